@@ -1,0 +1,17 @@
+Module GGlobal
+
+    Public GSDKDI As GGSDKeyD
+
+    Public Enum EGSDKeyDDomain
+        frmDisp = 2
+        GKDEncode = 3
+    End Enum
+
+    Public MMessage As GBasic.GMMessage = New GBasic.GMMessage
+    Public Config As GBasic.GConfig = New GBasic.GConfig
+    ''' <summary>
+    ''' Set only by GGSDKeyD.Init once the message database opens. Later Init calls then return True
+    ''' at once.
+    ''' </summary>
+    Public InitOK As Boolean
+End Module

@@ -1,0 +1,12 @@
+namespace Torvozo.CashDeskServices
+{
+    public enum AutomaticLetterLabelProductionModeEnum
+    {
+        /// <summary>
+        /// Moment at which letter labels are produced automatically.
+        /// </summary>
+        AfterEachReservation,
+        AtTheEndOfTheBatch,
+        AtConformityChecking
+    }
+}

@@ -1,0 +1,14 @@
+namespace Torvozo.CashDeskServices
+{
+	public enum B2BCustomerFunctionEnum
+	{
+		/// <summary>
+		/// Functions whose rights are queried through GetB2BCustomerRight.
+		/// </summary>
+		B2BCustomerIsMandatory,
+		B2BCustomerSelection,
+		B2BCustomerModification,
+		B2BCustomerSalesReport,
+		B2BCustomerPaymentsOnCreditReport
+	}
+}

@@ -1,0 +1,17 @@
+namespace Torvozo.CashDeskServices
+{
+	//------------------------- IssuingConfigurationValidationValueEnum --------------------------
+	public enum IssuingConfigurationValidationValueEnum
+	{
+		/// <summary>
+		/// Only AllIsOK is 0; the other codes number upward from 1 in declaration order, so
+		/// inserting a code shifts every later one.
+		/// </summary>
+		AllIsOK = 0,
+		UseLocalPrinterIsNotSupported,
+		BadPrinterType,
+		BadPrinterPort,
+		UseCoderSharingIsNotSupported,
+		BadPrinterServer,
+	} //IssuingConfigurationValidationValueEnum
+}

@@ -1,0 +1,18 @@
+using System;
+
+namespace Torvozo.CashDeskServices
+{
+	//------------------------- IssuingDeviceCapabilityEnum --------------------------
+	[Flags]
+	public enum IssuingDeviceCapabilityEnum
+	{
+		/// <summary>
+		/// Flags: a device reports its capabilities as a combination of these bits, with None (0)
+		/// when it reports none.
+		/// </summary>
+		None = 0x0000,
+		CleanThermoHead = 0x0001,
+		TestThermoHead = 0x0002,
+		UpdateFirmware = 0x0004,
+	} //IssuingDeviceCapabilityEnum
+}

@@ -1,0 +1,12 @@
+namespace Torvozo.CashDeskServices
+{
+	//------------------------- ProductOperationTypeEnum --------------------------
+	public enum ProductOperationTypeEnum
+	{
+		/// <summary>
+		/// Marks an operation as a sale (0) or a cancellation (1).
+		/// </summary>
+		Sale = 0,
+		Cancellation = 1,
+	} //ProductOperationTypeEnum
+}

@@ -1,0 +1,13 @@
+namespace Torvozo.CashDeskServices
+{
+	//------------------------- ProductTypeEnum --------------------------
+	public enum ProductTypeEnum
+	{
+		/// <summary>
+		/// The numbers differ from ProductTypeFilterEnum bits, so the two cannot be cast directly.
+		/// </summary>
+		Merchandise = 0,
+		Ticket = 1,
+		Package = 2,
+	} //ProductTypeEnum
+}

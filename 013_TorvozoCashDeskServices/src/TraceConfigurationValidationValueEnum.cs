@@ -1,0 +1,12 @@
+namespace Torvozo.CashDeskServices
+{
+	//------------------------- TraceConfigurationValidationValueEnum --------------------------
+	public enum TraceConfigurationValidationValueEnum
+	{
+		/// <summary>
+		/// The only non-zero code is 1.
+		/// </summary>
+		AllIsOK = 0,
+		BadEMailAddress,
+	} //TraceConfigurationValidationValueEnum
+}

@@ -1,0 +1,477 @@
+Option Strict Off
+Option Explicit On
+
+Imports GBasic
+Imports GSDControl
+Imports SelraLia
+Imports GACDTA
+Partial Public Class GImporter
+
+    ''' <summary>
+    ''' Returns a match only when the external reference resolves to exactly one period type. No
+    ''' result, an empty result and several results all give Nothing, so an ambiguous reference is
+    ''' treated the same as an unknown one.
+    ''' </summary>
+    Private Function GetPeriodType(ByVal ExternalRef As GBasic.GBString) As GData.GPeriodType
+        Dim periodType As New GData.GPeriodType()
+        Dim periodTypes As GBasic.GGenericCollection(Of GData.GPeriodType) = GData.GPeriodType.FindByExternalRef(ExternalRef)
+        If periodTypes Is Nothing Then
+            Return Nothing
+        End If
+        If periodTypes.Count = 1 Then
+            ' With Count = 1, the single entry is read at index 1.
+            periodType = periodTypes(1)
+            Return periodType
+        End If
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Same rule as GetPeriodType: exactly one calendar with this external reference, otherwise
+    ''' Nothing.
+    ''' </summary>
+    Private Function GetCalendar(ByVal ExternalRef As GBasic.GBString) As GData.GCalendar
+        Dim calendar As New GData.GCalendar()
+        Dim calendars As GBasic.GGenericCollection(Of GData.GCalendar) = GData.GCalendar.FindByExternalRef(ExternalRef)
+        If calendars Is Nothing Then
+            Return Nothing
+        End If
+        If calendars.Count = 1 Then
+            calendar = calendars(1)
+            Return calendar
+        End If
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Same rule as GetPeriodType: exactly one price group with this external reference, otherwise
+    ''' Nothing.
+    ''' </summary>
+    Private Function GetPriceGroup(ByVal ExternalRef As GBasic.GBString) As GData.GPriceGroup
+        Dim priceGroup As New GData.GPriceGroup()
+        Dim priceGroups As GBasic.GGenericCollection(Of GData.GPriceGroup) = GData.GPriceGroup.FindByExternalRef(ExternalRef)
+        If priceGroups Is Nothing Then
+            Return Nothing
+        End If
+        If priceGroups.Count = 1 Then
+            priceGroup = priceGroups(1)
+            Return priceGroup
+        End If
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Linear search of the catalogue's consumer categories that returns the first entry whose Id
+    ''' equals ConsumerId. Returns Nothing when the list is absent or nothing matches. Catalog
+    ''' itself must not be Nothing.
+    ''' </summary>
+    Private Function GetConsumer(ByVal Catalog As GACDTA.InventoryService.Catalog, ByVal ConsumerId As String) As GACDTA.InventoryService.Category
+        If Catalog.ConsumerCategories IsNot Nothing Then
+            For Each consumer As GACDTA.InventoryService.Category In Catalog.ConsumerCategories
+                If consumer.Id = ConsumerId Then
+                    Return consumer
+                End If
+            Next
+        End If
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Linear search of the validity categories that returns the first entry with the given Id, or
+    ''' Nothing. Every entry is cast to ValidityCategory, so an entry of another Category type
+    ''' raises InvalidCastException instead of being skipped.
+    ''' </summary>
+    Private Function GetValidity(ByVal Catalog As GACDTA.InventoryService.Catalog, ByVal ValidityId As String) As GACDTA.InventoryService.ValidityCategory
+        If Catalog.ValidityCategories IsNot Nothing Then
+            Dim validity As GACDTA.InventoryService.ValidityCategory
+            For Each category As GACDTA.InventoryService.Category In Catalog.ValidityCategories
+                validity = CType(CObj(category), GACDTA.InventoryService.ValidityCategory)
+                If validity.Id = ValidityId Then
+                    Return validity
+                End If
+            Next
+        End If
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Only these two printer codes have a local printer type. Any other string, including Nothing
+    ''' or an empty string, maps to 0.
+    ''' </summary>
+    Private Function GetPrinterType(ByVal DTAPrinterType As String) As GDevice.GDeclaration.EPrinterType
+        If DTAPrinterType = "COX70" Then
+            Return CType(10, GDevice.GDeclaration.EPrinterType)
+        End If
+        If DTAPrinterType = "CO460" Then
+            Return CType(22, GDevice.GDeclaration.EPrinterType)
+        End If
+        Return CType(0, GDevice.GDeclaration.EPrinterType)
+    End Function
+
+    ''' <summary>
+    ''' Maps an external date/time format string to a local display format. Exact matches are tried
+    ''' first, so "dd MMM yy" gives 17 and "yyyy-MM-dd" gives 18 rather than the generic 7 below.
+    ''' Separator and 12/24-hour style are not kept: "dd.MM.yyyy" and "dd/MM/yyyy" both give 7, and
+    ''' "HH:mm:ss" and "hh:mm:ss" both give 8.
+    ''' </summary>
+    Private Function GetDateFormat(ByVal DTAFormat As String) As GData.GDeclaration.EFieldDisplayFormat
+        Select Case DTAFormat
+            Case "ddd"
+                Return CType(1, GData.GDeclaration.EFieldDisplayFormat)
+            Case "dd MMM"
+                Return CType(2, GData.GDeclaration.EFieldDisplayFormat)
+            Case "MMM"
+                Return CType(3, GData.GDeclaration.EFieldDisplayFormat)
+            Case "MMM yyyy"
+                Return CType(4, GData.GDeclaration.EFieldDisplayFormat)
+            Case "ddd d MMM yyyy"
+                Return CType(5, GData.GDeclaration.EFieldDisplayFormat)
+            Case "yyyy"
+                Return CType(6, GData.GDeclaration.EFieldDisplayFormat)
+            Case "dd.MM.yyyy", "dd/MM/yyyy"
+                Return CType(7, GData.GDeclaration.EFieldDisplayFormat)
+            Case "HH:mm:ss", "hh:mm:ss"
+                Return CType(8, GData.GDeclaration.EFieldDisplayFormat)
+            Case "dd.MM.%Y", "dd/MM/%Y", "dd/MM/yy", "dd.MM.yy"
+                Return CType(9, GData.GDeclaration.EFieldDisplayFormat)
+            Case "hh:mm:ss AMPM"
+                Return CType(10, GData.GDeclaration.EFieldDisplayFormat)
+            Case "HH:mm", "hh:mm"
+                Return CType(11, GData.GDeclaration.EFieldDisplayFormat)
+            Case "MMM yy"
+                Return CType(12, GData.GDeclaration.EFieldDisplayFormat)
+            Case "yy"
+                Return CType(13, GData.GDeclaration.EFieldDisplayFormat)
+            Case "dddd d MMM yyyy"
+                Return CType(14, GData.GDeclaration.EFieldDisplayFormat)
+            Case "dddd"
+                Return CType(15, GData.GDeclaration.EFieldDisplayFormat)
+            Case "MMMM"
+                Return CType(16, GData.GDeclaration.EFieldDisplayFormat)
+            Case "dd MMM yy", "dd.MMM.yy", "dd.MMM.20yy"
+                Return CType(17, GData.GDeclaration.EFieldDisplayFormat)
+            Case "yyyy-MM-dd"
+                Return CType(18, GData.GDeclaration.EFieldDisplayFormat)
+            ' VB strings have no escape characters, so the backslashes are literal. Only a source
+            ' string that contains them matches this case.
+            Case "yyyy-MM-ddTHH\:mm\:ss"
+                Return CType(19, GData.GDeclaration.EFieldDisplayFormat)
+        End Select
+        ' Fallback for unlisted formats that contain day, month and year letters, with a
+        ' case-sensitive Contains. "d-M-yyyy" gives 7. "MM/yyyy" has no "d" and gives 0, and
+        ' "DD/MM/YYYY" also gives 0. DTAFormat must not be Nothing: Select Case tolerates it, but
+        ' Contains here would throw.
+        If DTAFormat.Contains("d") And DTAFormat.Contains("M") And DTAFormat.Contains("y") Then
+            Return CType(7, GData.GDeclaration.EFieldDisplayFormat)
+        End If
+        Return CType(0, GData.GDeclaration.EFieldDisplayFormat)
+    End Function
+
+    ''' <summary>
+    ''' Resolves only the two placeholders filled from the main currency. Their text is taken from
+    ''' the current main currency at call time. Every other placeholder yields an empty string.
+    ''' </summary>
+    Private Function GetPlaceHolderValue(ByVal DtaPlaceHolder As GACDTA.InventoryService.TextPrintItemPlaceHolder) As String
+        Select Case DtaPlaceHolder.PlaceHolder
+            Case CType(14, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return GGlobal.MyGdata.GD.MainCurrency.CodeIso.Value
+            Case CType(15, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return GGlobal.MyGdata.GD.MainCurrency.CodeAlpha.Value
+            Case Else
+                Return ""
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' Maps an external print placeholder to a local info code. A result of 0 means the placeholder
+    ''' gets no field, and callers cannot tell a traced unsupported value from an unknown one.
+    ''' Isdate is True only for 7, 45, 57, 58, 59 and 60.
+    ''' </summary>
+    Private Function GetPlaceHolder(ByVal DtaPlaceHolder As GACDTA.InventoryService.TextPlaceHolderEnum, ByRef Isdate As Boolean) As GData.GDeclaration.EInfoCode
+        ' Reset first so that every path, including Case Else, leaves a defined value in the
+        ' caller's variable.
+        Isdate = False
+        Select Case DtaPlaceHolder
+            Case CType(65, GACDTA.InventoryService.TextPlaceHolderEnum), CType(66, GACDTA.InventoryService.TextPlaceHolderEnum)
+                ' Known but unsupported placeholders are written to the trace at level 2 and
+                ' produce 0. Values that reach Case Else produce 0 without any trace.
+                GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
+                Return CType(0, GData.GDeclaration.EInfoCode)
+            Case CType(55, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(99, GData.GDeclaration.EInfoCode)
+            ' Several external values share one local code: 21, 25 and 34 give 34; 23 and 24 give
+            ' 37; 35 and 43 give 62; 5 and 12 give 104. The reverse mapping is therefore not
+            ' unique.
+            Case CType(25, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(34, GData.GDeclaration.EInfoCode)
+            Case CType(24, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(37, GData.GDeclaration.EInfoCode)
+            Case CType(21, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(34, GData.GDeclaration.EInfoCode)
+            Case CType(23, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(37, GData.GDeclaration.EInfoCode)
+            Case CType(34, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(34, GData.GDeclaration.EInfoCode)
+            Case CType(26, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(83, GData.GDeclaration.EInfoCode)
+            Case CType(27, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(84, GData.GDeclaration.EInfoCode)
+            Case CType(28, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(85, GData.GDeclaration.EInfoCode)
+            Case CType(30, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(86, GData.GDeclaration.EInfoCode)
+            Case CType(31, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(87, GData.GDeclaration.EInfoCode)
+            Case CType(32, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(88, GData.GDeclaration.EInfoCode)
+            Case CType(43, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(62, GData.GDeclaration.EInfoCode)
+            Case CType(38, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(64, GData.GDeclaration.EInfoCode)
+            Case CType(35, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(62, GData.GDeclaration.EInfoCode)
+            Case CType(40, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(63, GData.GDeclaration.EInfoCode)
+            Case CType(19, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(6, GData.GDeclaration.EInfoCode)
+            Case CType(18, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(5, GData.GDeclaration.EInfoCode)
+            Case CType(17, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(4, GData.GDeclaration.EInfoCode)
+            Case CType(16, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(3, GData.GDeclaration.EInfoCode)
+            Case CType(9, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(12, GData.GDeclaration.EInfoCode)
+            ' 7 and 60 both give 25, and 58 and 59 both give 23, always with Isdate set.
+            Case CType(7, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Isdate = True
+                Return CType(25, GData.GDeclaration.EInfoCode)
+            Case CType(6, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(105, GData.GDeclaration.EInfoCode)
+            Case CType(5, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(104, GData.GDeclaration.EInfoCode)
+            Case CType(12, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(104, GData.GDeclaration.EInfoCode)
+            Case CType(10, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(43, GData.GDeclaration.EInfoCode)
+            Case CType(11, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(44, GData.GDeclaration.EInfoCode)
+            Case CType(59, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Isdate = True
+                Return CType(23, GData.GDeclaration.EInfoCode)
+            Case CType(60, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Isdate = True
+                Return CType(25, GData.GDeclaration.EInfoCode)
+            Case CType(57, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Isdate = True
+                Return CType(22, GData.GDeclaration.EInfoCode)
+            Case CType(58, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Isdate = True
+                Return CType(23, GData.GDeclaration.EInfoCode)
+            Case CType(3, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(39, GData.GDeclaration.EInfoCode)
+            Case CType(0, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(10, GData.GDeclaration.EInfoCode)
+            Case CType(2, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(77, GData.GDeclaration.EInfoCode)
+            Case CType(4, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(82, GData.GDeclaration.EInfoCode)
+            Case CType(20, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(8, GData.GDeclaration.EInfoCode)
+            Case CType(47, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(89, GData.GDeclaration.EInfoCode)
+            Case CType(48, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(90, GData.GDeclaration.EInfoCode)
+            Case CType(49, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(91, GData.GDeclaration.EInfoCode)
+            Case CType(50, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(92, GData.GDeclaration.EInfoCode)
+            Case CType(45, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Isdate = True
+                Return CType(93, GData.GDeclaration.EInfoCode)
+            Case CType(51, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(94, GData.GDeclaration.EInfoCode)
+            Case CType(52, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(95, GData.GDeclaration.EInfoCode)
+            Case CType(37, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(96, GData.GDeclaration.EInfoCode)
+            Case CType(46, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(97, GData.GDeclaration.EInfoCode)
+            Case CType(53, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(98, GData.GDeclaration.EInfoCode)
+            Case CType(13, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(29, GData.GDeclaration.EInfoCode)
+            Case CType(70, GACDTA.InventoryService.TextPlaceHolderEnum)
+                Return CType(79, GData.GDeclaration.EInfoCode)
+            Case CType(39, GACDTA.InventoryService.TextPlaceHolderEnum), CType(41, GACDTA.InventoryService.TextPlaceHolderEnum), CType(44, GACDTA.InventoryService.TextPlaceHolderEnum)
+                GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
+                Return CType(0, GData.GDeclaration.EInfoCode)
+            Case CType(36, GACDTA.InventoryService.TextPlaceHolderEnum), CType(42, GACDTA.InventoryService.TextPlaceHolderEnum), CType(54, GACDTA.InventoryService.TextPlaceHolderEnum)
+                GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
+                Return CType(0, GData.GDeclaration.EInfoCode)
+            Case CType(22, GACDTA.InventoryService.TextPlaceHolderEnum), CType(33, GACDTA.InventoryService.TextPlaceHolderEnum), CType(56, GACDTA.InventoryService.TextPlaceHolderEnum)
+                GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
+                Return CType(0, GData.GDeclaration.EInfoCode)
+            Case CType(8, GACDTA.InventoryService.TextPlaceHolderEnum), CType(29, GACDTA.InventoryService.TextPlaceHolderEnum), CType(71, GACDTA.InventoryService.TextPlaceHolderEnum)
+                GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
+                Return CType(0, GData.GDeclaration.EInfoCode)
+            Case CType(67, GACDTA.InventoryService.TextPlaceHolderEnum), CType(68, GACDTA.InventoryService.TextPlaceHolderEnum), CType(69, GACDTA.InventoryService.TextPlaceHolderEnum)
+                GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
+                Return CType(0, GData.GDeclaration.EInfoCode)
+            Case CType(73, GACDTA.InventoryService.TextPlaceHolderEnum)
+                GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
+                Return CType(0, GData.GDeclaration.EInfoCode)
+            Case Else
+                Return CType(0, GData.GDeclaration.EInfoCode)
+        End Select
+    End Function
+
+    Private Function GetLocText(ByVal LocText As GACDTA.InventoryService.LocalizedText()) As String
+        Return GGlobal.GetText(LocText)
+    End Function
+
+    ''' <summary>
+    ''' Always adds a leading space and brackets, even when the text is empty. "Adult" becomes "
+    ''' (Adult)" and an empty text becomes " ()".
+    ''' </summary>
+    Private Function GetLocBracedText(ByVal LocText As GACDTA.InventoryService.LocalizedText()) As String
+        Return " (" & GGlobal.GetText(LocText) & ")"
+    End Function
+
+    ''' <summary>
+    ''' Same bracketing as GetLocBracedText, for text that is already resolved.
+    ''' </summary>
+    Private Function GetBracedText(ByVal value As String) As String
+        Return " (" & value & ")"
+    End Function
+
+    ''' <summary>
+    ''' Looks up a fixed string attribute by Key for a consumer and price category. An empty result
+    ''' means either no match or a match that cannot be returned as fixed text. VariableAttribute
+    ''' tells these two cases apart.
+    ''' </summary>
+    Private Function getAttributeValue(ByVal Product As GACDTA.InventoryService.Product, ByVal Key As String, ByVal ConsumerId As String, ByVal PriceCatId As String, ByRef VariableAttribute As Boolean) As String
+        ' VariableAttribute is only assigned further down, so these early returns leave the
+        ' caller's value unchanged.
+        If Product Is Nothing Then
+            Return ""
+        End If
+        If Product.Attributes Is Nothing OrElse Product.Attributes.Length = 0 Then
+            Return ""
+        End If
+        VariableAttribute = False
+        Dim matches As Boolean
+        For Each item As GACDTA.InventoryService.AttributeMapItem In Product.Attributes
+            If item.Value.Attribute.Key = Key Then
+                ' Each entry with the right key starts as a match and is ruled out only by a
+                ' conflicting category.
+                matches = True
+                ' An empty category id on either side acts as a wildcard. An entry for consumer
+                ' "C1" matches a request for "C1" or "", but not one for "C2". The price category
+                ' check below works the same way.
+                If Not String.IsNullOrEmpty(item.Key.ConsumerCategoryId) AndAlso Not String.IsNullOrEmpty(ConsumerId) AndAlso item.Key.ConsumerCategoryId <> ConsumerId Then
+                    matches = False
+                End If
+                If Not String.IsNullOrEmpty(item.Key.PriceCategoryId) AndAlso Not String.IsNullOrEmpty(PriceCatId) AndAlso item.Key.PriceCategoryId <> PriceCatId Then
+                    matches = False
+                End If
+                If matches Then
+                    ' The first matching entry that is fixed and holds a StringAttributeValue
+                    ' wins, so entry order in Product.Attributes decides between several such
+                    ' matches. And evaluates both operands.
+                    If Not item.Value.Attribute.IsVariable And TypeOf item.Value.Attribute.Value Is GACDTA.InventoryService.StringAttributeValue Then
+                        Return CType(item.Value.Attribute.Value, GACDTA.InventoryService.StringAttributeValue).Value
+                    End If
+                    ' A matching entry that is variable or not a string value only sets the flag,
+                    ' and the search goes on. A later fixed string match still returns its value,
+                    ' with VariableAttribute left True.
+                    VariableAttribute = True
+                End If
+            End If
+        Next
+        Return ""
+    End Function
+
+    'Event management
+    Public Delegate Sub ErrorEventEventHandler(ByVal err As GBasic.GError)
+    Public Delegate Sub MessageEventEventHandler(ByVal message As String)
+    ''' <summary>
+    ''' Reports progress as a running position against a total count of objects.
+    ''' </summary>
+    Public Delegate Sub ProgressEventEventHandler(ByVal TotalObjects As Integer, ByVal CurrentObject As Integer)
+
+    ''' <summary>
+    ''' Localised texts used by the importer. Only the first member has an explicit value; every
+    ''' later member takes the previous value plus one. Inserting or removing a member in the middle
+    ''' renumbers every member after it.
+    ''' </summary>
+    Private Enum GImporter_Text As Integer
+        <SelraLia.GTranslation("Cash Desk Model", SelraLia.GTranslation.Usage.Data)> LblCashDeskModel = 1 ' "Modello Cassetta",
+        <SelraLia.GTranslation("Group of sellable product", SelraLia.GTranslation.Usage.Data)> LblGroupOfSellableProduct ' "Gruppo di prodotti collegati",
+
+        <SelraLia.GTranslation("Too much boolean attributes of the same type for the same product", SelraLia.GTranslation.Usage.Data)> ErrBooleanAttribute
+        ' "Presenza di piu' attributi boolean delle stesso tipo per uno stesso prodotto",
+        <SelraLia.GTranslation("ProductType can't be found", SelraLia.GTranslation.Usage.Data)> ErrNotFountProductType ' "Tipo di prodotto non identificabile",
+        <SelraLia.GTranslation("Consumer can't be found", SelraLia.GTranslation.Usage.Data)> ErrNotFountConsumer  ' "Consumo non identificabile",
+        <SelraLia.GTranslation("Validity can't be found", SelraLia.GTranslation.Usage.Data)> ErrNotFountValidity ' "Validita' non identificabile",
+        <SelraLia.GTranslation("PriceGroup can't be found", SelraLia.GTranslation.Usage.Data)> ErrNotFountPriceGroup ' "Gruppo tariffario non identificabile",
+        <SelraLia.GTranslation("No time period defined", SelraLia.GTranslation.Usage.Data)> ErrNoTimePeriod ' "Non definito nessun periodo di tempo",
+        <SelraLia.GTranslation("Empty catalog", SelraLia.GTranslation.Usage.Data)> ErrEmptyCatalog ' "Catalogo vuoto",
+        <SelraLia.GTranslation("Too much product type", SelraLia.GTranslation.Usage.Data)> ErrTooMuchProductType ' "Troppi tipi di prodotto",
+        <SelraLia.GTranslation("Too much consumers", SelraLia.GTranslation.Usage.Data)> ErrTooMuchConsumer ' "Troppi tipi di consumatore",
+        <SelraLia.GTranslation("No currency defined", SelraLia.GTranslation.Usage.Data)> ErrNoCurrency ' "Currency non definita",
+        <SelraLia.GTranslation("Too much currency defined", SelraLia.GTranslation.Usage.Data)> ErrTooMuchCurrency ' "Troppe currency definite",
+        <SelraLia.GTranslation("Printing mask", SelraLia.GTranslation.Usage.Data)> LblPrintMask ' "Maschera di stampa",
+        <SelraLia.GTranslation("Unit", SelraLia.GTranslation.Usage.Data)> LblUnit ' "Unita'",
+        <SelraLia.GTranslation("Customer", SelraLia.GTranslation.Usage.Data)> LblCustomer ' "Cliente",
+        <SelraLia.GTranslation("Product type", SelraLia.GTranslation.Usage.Data)> LblProductType ' "Tipo di prodotto",
+        <SelraLia.GTranslation("Price category", SelraLia.GTranslation.Usage.Data)> LblPriceCategory ' "Categoria di prezzo",
+        <SelraLia.GTranslation("Currency", SelraLia.GTranslation.Usage.Data)> LblCurrency ' "Valuta",
+        <SelraLia.GTranslation("Importing contractor", SelraLia.GTranslation.Usage.Data)> LblImportContractor ' "Contraente di importazione",
+        <SelraLia.GTranslation("Un-validated products", SelraLia.GTranslation.Usage.Data)> LblUnvalidProduct ' "Prodotti non validati",
+        <SelraLia.GTranslation("Create sale profile", SelraLia.GTranslation.Usage.Data)> LblCreateSaleProfile ' "Crea sale profile",
+        <SelraLia.GTranslation("Update sale profile", SelraLia.GTranslation.Usage.Data)> LblUpdateSaleProfile ' "Aggiorna sale profile",
+        <SelraLia.GTranslation("Create product group", SelraLia.GTranslation.Usage.Data)> LblCreateProductGroup ' "Crea gruppi di prodotto",
+        <SelraLia.GTranslation("Update", SelraLia.GTranslation.Usage.Data)> LblUpdateProductGroup ' "Aggiorna gruppi di prodotto",
+        <SelraLia.GTranslation("Create product", SelraLia.GTranslation.Usage.Data)> LblCreateProduct ' "Crea prodotti",
+        <SelraLia.GTranslation("Update product", SelraLia.GTranslation.Usage.Data)> LblUpdateProduct ' "Aggiorna prodotti",
+        <SelraLia.GTranslation("Create attributes", SelraLia.GTranslation.Usage.Data)> LblCreateAttributes ' "Crea attributi",
+        <SelraLia.GTranslation("Create reference list", SelraLia.GTranslation.Usage.Data)> LblCreateRefList ' "Crea reference list",
+        <SelraLia.GTranslation("Update reference list", SelraLia.GTranslation.Usage.Data)> LblUpdateRefList ' "Aggiorna reference list",
+        <SelraLia.GTranslation("Create media", SelraLia.GTranslation.Usage.Data)> LblCreateMedium ' "Crea media",
+        <SelraLia.GTranslation("Create printmasks", SelraLia.GTranslation.Usage.Data)> LblCreatePrintMask ' "Crea printmask",
+        <SelraLia.GTranslation("Create validity categories", SelraLia.GTranslation.Usage.Data)> LblCreateValCat ' "Crea categorie di validita'",
+        <SelraLia.GTranslation("Create validity", SelraLia.GTranslation.Usage.Data)> LblCreateValidity ' "Crea validita'",
+        <SelraLia.GTranslation("Create consumer categories", SelraLia.GTranslation.Usage.Data)> LblCreateConsumerCat ' "Crea categorie di consumo",
+        <SelraLia.GTranslation("Create tax", SelraLia.GTranslation.Usage.Data)> LblCreateTax ' "Crea tasse",
+        <SelraLia.GTranslation("Update tax", SelraLia.GTranslation.Usage.Data)> LblUpdateTax ' "Aggiorna tasse",
+        <SelraLia.GTranslation("Create product categories", SelraLia.GTranslation.Usage.Data)> LblCreateProdCat ' "Crea categorie di prodotto",
+        <SelraLia.GTranslation("Create calendar", SelraLia.GTranslation.Usage.Data)> LblCreateCalendar ' "Crea calendario",
+        <SelraLia.GTranslation("Update calendar", SelraLia.GTranslation.Usage.Data)> LblUpdateCalendar ' "Aggiorna calendario",
+        <SelraLia.GTranslation("Create price periods", SelraLia.GTranslation.Usage.Data)> LblCreatePricePeriod ' "Crea periodi di prezzo",
+        <SelraLia.GTranslation("Create price categories", SelraLia.GTranslation.Usage.Data)> LblCreatePriceCat ' "Crea categorie di prezzo",
+        <SelraLia.GTranslation("Update price category assignment", SelraLia.GTranslation.Usage.Data)> LblUpdatePriceCat ' "Aggiorna assegnamento categoria di prezzo",
+        <SelraLia.GTranslation("Update validity", SelraLia.GTranslation.Usage.Data)> LblUpdateValidity ' "Aggiorna validity",
+        <SelraLia.GTranslation("Update consumer categories", SelraLia.GTranslation.Usage.Data)> LblUpdateConsumerCat ' "Aggiorna categorie di consumatore",
+        <SelraLia.GTranslation("Update product categories", SelraLia.GTranslation.Usage.Data)> LblUpdateProdCat ' "Aggiorna categorie di prodotto",
+        <SelraLia.GTranslation("Check of contractor", SelraLia.GTranslation.Usage.Data)> LblCheckContractor ' "Controllo del contraente",
+        <SelraLia.GTranslation("None", SelraLia.GTranslation.Usage.Data)> LblNone ' "Nessuno",
+        <SelraLia.GTranslation("Version is Ok", SelraLia.GTranslation.Usage.Data)> LblVersionOK ' "Versione OK",
+        <SelraLia.GTranslation("Ticket to be removed", SelraLia.GTranslation.Usage.Data)> LblMediumForCancel ' "Ticket da annullare",
+        <SelraLia.GTranslation("No print mask defined", SelraLia.GTranslation.Usage.Data)> ErrNoPrintMask ' "Nessuna printmask disponibile per l'importazione",
+        <SelraLia.GTranslation("Controlled ticket", SelraLia.GTranslation.Usage.Data)> LblControlledTicket ' "Ticket controllato",
+        <SelraLia.GTranslation("Paper ticket", SelraLia.GTranslation.Usage.Data)> LblPaperTicket ' "Biglietto cartaceo",
+        <GTranslation("Merchandize", GTranslation.Usage.Data)> LblMerchandize ' "Merchandize",
+        <SelraLia.GTranslation("Ticket definition without any validity", SelraLia.GTranslation.Usage.Data)> ErrTicketWitoutValidity ' "Tessera definita senza validita",
+        <SelraLia.GTranslation("Attribute type not supported", SelraLia.GTranslation.Usage.Data)> ErrNotSupportedAttributeType ' "Tipo di attributi non supportati",
+        ''' <summary>
+        ''' {0} receives the data type and {1} receives the attribute name, in that order.
+        ''' </summary>
+        <SelraLia.GTranslation("Unmanaged data type {0} for attribute '{1}'", SelraLia.GTranslation.Usage.Data)> ErrUnmanagedDataType ' "Tipo di dato '{0}' non gestito nella definizione attributo '{1}'",
+        <SelraLia.GTranslation("Summary", SelraLia.GTranslation.Usage.Data)> LblSummary ' "Sommario",
+        <SelraLia.GTranslation("During importing errors occurred!", SelraLia.GTranslation.Usage.Data)> LblErrorSummary ' "Attenzione, durante l'importazione sono stati rilevati degli errori da rivedere!",
+        <GTranslation("During importing warnings occurred!", GTranslation.Usage.Data)> LblWarnSummary ' "Attenzione, durante l'importazione sono stati rilevati degli avvisi da rivedere!",
+        <SelraLia.GTranslation("Package", SelraLia.GTranslation.Usage.Data)> LblPackage ' "Package"
+    End Enum
+
+End Class

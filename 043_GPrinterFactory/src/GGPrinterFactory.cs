@@ -1,0 +1,120 @@
+using Microsoft.VisualBasic.CompilerServices;
+using Microsoft.VisualBasic;
+using GDevice;
+using GDrvWinPrinter;
+using GUBI401;
+using GIER512;
+using GIER411;
+using GSD360;
+using GDrvBarCode;
+using GDrvKeyDuo;
+using GEvoSB;
+using GMEC4100;
+using GDrvTM88;
+using GDrvXML;
+using GDrvPF4USB;
+using GDrvCoUnlimited;
+using GDrvDTA;
+using GDrvVirtualPrinter;
+using GDrvKDGate;
+
+namespace GPrinterFactory
+{
+    [StandardModule()]
+    public sealed class GGPrinterFactory
+    {
+
+        /// <summary>
+        /// Maps the printer's configured type code to the driver that handles it, passing the same
+        /// printer to the driver's constructor. Each call creates a new driver, so two calls for
+        /// one printer yield two separate instances.
+        /// </summary>
+        public static GPrinterDriver CreatePrinterDriver(GPrinter Printer)
+        {
+            GPrinterDriver PrinterDriver;
+            // The type code is read once here, so every case tests the same value even if the
+            // printer's property changes later.
+            GDeclaration.EPrinterType loopVar = Printer.PrinterTypeCode;
+            switch (loopVar)
+            {
+                case GDeclaration.EPrinterType.PrinterStandard:
+                    PrinterDriver = new GDrvWinPrinter.GGDrvWinPrinter(Printer);
+                    break;
+                // Plain serial and RS-485 printers share one driver, so any change to it affects
+                // both types.
+                case GDeclaration.EPrinterType.PrinterCOM:
+                case GDeclaration.EPrinterType.PrinterCOM485:
+                    PrinterDriver = new GUBI401.GGUBI401(Printer);
+                    break;
+                case GDeclaration.EPrinterType.PrinterIER512:
+                    PrinterDriver = new GIER512.GGIER512(Printer);
+                    break;
+                case GDeclaration.EPrinterType.PrinterIER411:
+                    PrinterDriver = new GIER411.GGIER411(Printer);
+                    break;
+                // Elevator and normal emulation are handled by the SD360 driver as well.
+                case GDeclaration.EPrinterType.PrinterSD360:
+                case GDeclaration.EPrinterType.PrinterElevator:
+                case GDeclaration.EPrinterType.PrinterEmulationNormal:
+                    PrinterDriver = new GSD360.GGSD360(Printer);
+                    break;
+                case GDeclaration.EPrinterType.PrinterBarCode:
+                    PrinterDriver = new GDrvBarCode.GPrinterBarCode(Printer);
+                    break;
+                case GDeclaration.EPrinterType.PrinterKeyDuo:
+                    PrinterDriver = new GDrvKeyDuo.GGDrvKeyDuo(Printer);
+                    break;
+                case GDeclaration.EPrinterType.PrinterEvo:
+                case GDeclaration.EPrinterType.PrinterEvoSB:
+                    PrinterDriver = new GEvoSB.GGEvoSB(Printer);
+                    break;
+                // The MEC6100 is served by the MEC4100 driver.
+                case GDeclaration.EPrinterType.PrinterMEC4100:
+                case GDeclaration.EPrinterType.PrinterMEC6100:
+                    PrinterDriver = new GMEC4100.GGMEC4100(Printer);
+                    break;
+                case GDeclaration.EPrinterType.PrinterTM88:
+                    PrinterDriver = new GDrvTM88.GGDrvTM88(Printer);
+                    break;
+                case GDeclaration.EPrinterType.PrinterXML:
+                    PrinterDriver = new GDrvXML.GGDrvXML(Printer);
+                    break;
+                // All three F4 variants, USB, new USB and DH, share one driver.
+                case GDeclaration.EPrinterType.PrinterF4USB:
+                case GDeclaration.EPrinterType.PrinterNewF4USB:
+                case GDeclaration.EPrinterType.PrinterF4DH:
+                    PrinterDriver = new GDrvPF4USB.GGDrvF4USB(Printer);
+                    break;
+                // All four CoUnlimited variants use the same driver; the variant is left to that
+                // driver to tell apart.
+                case GDeclaration.EPrinterType.PrinterCoUnlimitedWin32Printer:
+                case GDeclaration.EPrinterType.PrinterCoUnlimitedJavaDirect:
+                case GDeclaration.EPrinterType.PrinterCoUnlimitedF4DH:
+                case GDeclaration.EPrinterType.PrinterCoUnlimitedCoRECS:
+                    PrinterDriver = new GDrvCoUnlimited.GGDrvCoUnlimited(Printer);
+                    break;
+                case GDeclaration.EPrinterType.PrinterDTA:
+                    PrinterDriver = new GDrvDTA.GGDrvDTA(Printer);
+                    break;
+                case GDeclaration.EPrinterType.PrinterVirtual:
+                    PrinterDriver = new GDrvVirtualPrinter.GGDrvVirtualPrinter(Printer);
+                    break;
+                // The KDGate software variants, with and without logging, reuse the hardware gate
+                // driver.
+                case GDeclaration.EPrinterType.PrinterKDGate:
+                case GDeclaration.EPrinterType.PrinterKDGateSoftware:
+                case GDeclaration.EPrinterType.PrinterKDGateSoftwareNolog:
+                    PrinterDriver = new GDrvKDGate.GGDrvKDGate(Printer);
+                    break;
+                default:
+                    // An unsupported type blocks on a modal message box before returning, so this
+                    // path needs a desktop session to show it; callers get null and must check for
+                    // it rather than expect an exception.
+                    Interaction.MsgBox("PrinterType not supported yet : " + Printer.PrinterTypeCode.ToString());
+                    PrinterDriver = null;
+                    break;
+            }
+            return PrinterDriver;
+        }
+    }
+}

@@ -1,0 +1,147 @@
+Partial Class frmBackgroundList
+#Region "Windows Form Designer generated code "
+	Public Sub New()
+		MyBase.New()
+		'This call is required by the Windows Form Designer.
+		InitializeComponent()
+	End Sub
+	'Form overrides dispose to clean up the component list.
+	Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
+		If Disposing Then
+			If Not components Is Nothing Then
+				components.Dispose()
+			End If
+		End If
+		MyBase.Dispose(Disposing)
+	End Sub
+	'Required by the Windows Form Designer
+	Private components As System.ComponentModel.IContainer
+	Public ToolTip1 As System.Windows.Forms.ToolTip
+	Public WithEvents cmdPrint As System.Windows.Forms.Button
+	Public WithEvents cmdOpen As System.Windows.Forms.Button
+	Public WithEvents cmdClose As System.Windows.Forms.Button
+	Public WithEvents cmdNew As System.Windows.Forms.Button
+	Public WithEvents cmdDelete As System.Windows.Forms.Button
+	Friend WithEvents TDBGrid1 As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+	'NOTE: The following procedure is required by the Windows Form Designer
+	'It can be modified using the Windows Form Designer.
+	'Do not modify it using the code editor.
+	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+		Me.components = New System.ComponentModel.Container
+		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmBackgroundList))
+		Me.ToolTip1 = New System.Windows.Forms.ToolTip(components)
+		Me.cmdPrint = New System.Windows.Forms.Button
+		Me.cmdOpen = New System.Windows.Forms.Button
+		Me.cmdClose = New System.Windows.Forms.Button
+		Me.cmdNew = New System.Windows.Forms.Button
+		Me.cmdDelete = New System.Windows.Forms.Button
+		Me.TDBGrid1 = New C1.Win.C1TrueDBGrid.C1TrueDBGrid
+		CType(Me.TDBGrid1, System.ComponentModel.ISupportInitialize).BeginInit()
+		Me.SuspendLayout()
+		Me.cmdPrint.Anchor = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right
+		Me.cmdPrint.BackColor = System.Drawing.SystemColors.Control
+		Me.cmdPrint.Cursor = System.Windows.Forms.Cursors.Default
+		Me.cmdPrint.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.cmdPrint.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.cmdPrint.Location = New System.Drawing.Point(706, 523)
+		Me.cmdPrint.Name = "cmdPrint"
+		Me.cmdPrint.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.cmdPrint.Size = New System.Drawing.Size(80, 27)
+		Me.cmdPrint.TabIndex = 3
+		Me.cmdPrint.Text = "&Print"
+		Me.cmdPrint.UseVisualStyleBackColor = True
+		Me.cmdOpen.Anchor = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right
+		Me.cmdOpen.BackColor = System.Drawing.SystemColors.Control
+		Me.cmdOpen.Cursor = System.Windows.Forms.Cursors.Default
+		Me.cmdOpen.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.cmdOpen.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.cmdOpen.Location = New System.Drawing.Point(448, 523)
+		Me.cmdOpen.Name = "cmdOpen"
+		Me.cmdOpen.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.cmdOpen.Size = New System.Drawing.Size(80, 27)
+		Me.cmdOpen.TabIndex = 0
+		Me.cmdOpen.Text = "&Open"
+		Me.cmdOpen.UseVisualStyleBackColor = True
+		Me.cmdClose.Anchor = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right
+		Me.cmdClose.BackColor = System.Drawing.SystemColors.Control
+		Me.cmdClose.Cursor = System.Windows.Forms.Cursors.Default
+		Me.cmdClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
+		Me.cmdClose.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.cmdClose.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.cmdClose.Location = New System.Drawing.Point(792, 523)
+		Me.cmdClose.Name = "cmdClose"
+		Me.cmdClose.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.cmdClose.Size = New System.Drawing.Size(80, 27)
+		Me.cmdClose.TabIndex = 4
+		Me.cmdClose.Text = "&Close"
+		Me.cmdClose.UseVisualStyleBackColor = True
+		Me.cmdNew.Anchor = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right
+		Me.cmdNew.BackColor = System.Drawing.SystemColors.Control
+		Me.cmdNew.Cursor = System.Windows.Forms.Cursors.Default
+		Me.cmdNew.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.cmdNew.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.cmdNew.Location = New System.Drawing.Point(534, 523)
+		Me.cmdNew.Name = "cmdNew"
+		Me.cmdNew.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.cmdNew.Size = New System.Drawing.Size(80, 27)
+		Me.cmdNew.TabIndex = 1
+		Me.cmdNew.Text = "&New"
+		Me.cmdNew.UseVisualStyleBackColor = True
+		Me.cmdDelete.Anchor = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right
+		Me.cmdDelete.BackColor = System.Drawing.SystemColors.Control
+		Me.cmdDelete.Cursor = System.Windows.Forms.Cursors.Default
+		Me.cmdDelete.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.cmdDelete.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.cmdDelete.Location = New System.Drawing.Point(620, 523)
+		Me.cmdDelete.Name = "cmdDelete"
+		Me.cmdDelete.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.cmdDelete.Size = New System.Drawing.Size(80, 27)
+		Me.cmdDelete.TabIndex = 2
+		Me.cmdDelete.Text = "&Delete"
+		Me.cmdDelete.UseVisualStyleBackColor = True
+		Me.TDBGrid1.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+					Or System.Windows.Forms.AnchorStyles.Left) _
+					Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+		Me.TDBGrid1.CaptionHeight = 17
+		Me.TDBGrid1.GroupByCaption = "Drag a column header here to group by that column"
+		Me.TDBGrid1.Images.Add(CType(resources.GetObject("TDBGrid1.Images"), System.Drawing.Image))
+		Me.TDBGrid1.Location = New System.Drawing.Point(9, 5)
+		Me.TDBGrid1.Name = "TDBGrid1"
+		Me.TDBGrid1.PreviewInfo.Location = New System.Drawing.Point(0, 0)
+		Me.TDBGrid1.PreviewInfo.Size = New System.Drawing.Size(0, 0)
+		Me.TDBGrid1.PreviewInfo.ZoomFactor = 75
+		Me.TDBGrid1.PrintInfo.PageSettings = CType(resources.GetObject("TDBGrid1.PrintInfo.PageSettings"), System.Drawing.Printing.PageSettings)
+		Me.TDBGrid1.RowHeight = 15
+		Me.TDBGrid1.Size = New System.Drawing.Size(863, 505)
+		Me.TDBGrid1.TabIndex = 20
+		Me.TDBGrid1.Text = "C1TrueDBGrid1"
+		Me.TDBGrid1.PropBag = resources.GetString("TDBGrid1.PropBag")
+		Me.AcceptButton = Me.cmdOpen
+		Me.BackColor = System.Drawing.SystemColors.Control
+		Me.CancelButton = Me.cmdClose
+		Me.ClientSize = New System.Drawing.Size(884, 562)
+		Me.Controls.Add(Me.TDBGrid1)
+		Me.Controls.Add(Me.cmdPrint)
+		Me.Controls.Add(Me.cmdOpen)
+		Me.Controls.Add(Me.cmdClose)
+		Me.Controls.Add(Me.cmdNew)
+		Me.Controls.Add(Me.cmdDelete)
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+		Me.Location = New System.Drawing.Point(4, 42)
+		Me.MaximizeBox = False
+		Me.MinimizeBox = False
+		Me.MinimumSize = New System.Drawing.Size(705, 480)
+		Me.Name = "frmBackgroundList"
+		Me.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.ShowInTaskbar = False
+		Me.SizeGripStyle = System.Windows.Forms.SizeGripStyle.Show
+		Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
+		Me.Text = "Background - List"
+		CType(Me.TDBGrid1, System.ComponentModel.ISupportInitialize).EndInit()
+		Me.ResumeLayout(False)
+
+	End Sub
+#End Region 
+End Class

@@ -1,0 +1,54 @@
+Partial Class mdiCompany
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TableLayoutPanel3 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TableLayoutPanel4 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TableLayoutPanel5 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TableLayoutPanel7 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TableLayoutPanel6 As System.Windows.Forms.TableLayoutPanel
+    Public WithEvents picLogo As System.Windows.Forms.PictureBox
+    Friend WithEvents lblFormat As System.Windows.Forms.Label
+    Public WithEvents cmdDelete As System.Windows.Forms.Button
+    Friend WithEvents _SSTab1_TabPage7 As System.Windows.Forms.TabPage
+    Friend WithEvents grpServer As System.Windows.Forms.GroupBox
+    Friend WithEvents lblServerPort As System.Windows.Forms.Label
+    Friend WithEvents lblServerName As System.Windows.Forms.Label
+    Friend WithEvents lblPassword As System.Windows.Forms.Label
+    Friend WithEvents lblLogin As System.Windows.Forms.Label
+    Friend WithEvents txtPassword As System.Windows.Forms.TextBox
+    Friend WithEvents txtLogin As System.Windows.Forms.TextBox
+    Friend WithEvents txtServerPort As System.Windows.Forms.TextBox
+    Friend WithEvents txtServerName As System.Windows.Forms.TextBox
+    Public WithEvents mskMail As GXMask.GMask
+    Public WithEvents lblMail As System.Windows.Forms.Label
+    Friend WithEvents chkSSL As System.Windows.Forms.CheckBox
+    Friend WithEvents _SSTab1_TabPage8 As System.Windows.Forms.TabPage
+    Friend WithEvents txtReceiptFooter As System.Windows.Forms.TextBox
+    Friend WithEvents lblReceiptFooter As System.Windows.Forms.Label
+    Friend WithEvents cmdFont As System.Windows.Forms.Button
+    Friend WithEvents FontDialog1 As System.Windows.Forms.FontDialog
+    Friend WithEvents fraAddReport As System.Windows.Forms.GroupBox
+    Friend WithEvents lblAddReport As System.Windows.Forms.Label
+    Friend WithEvents cmbAddReport As GXComboBox.GComboBox
+    Public WithEvents mskCom As System.Windows.Forms.TextBox
+    Public WithEvents lblCom As System.Windows.Forms.Label
+    Friend WithEvents chkMultilingual As System.Windows.Forms.CheckBox
+    Friend WithEvents cmbLanguages As System.Windows.Forms.ComboBox
+    Friend WithEvents TabPageFtp As System.Windows.Forms.TabPage
+    Friend WithEvents chkFtpEnabled As System.Windows.Forms.CheckBox
+    Friend WithEvents txtFtpPassword As System.Windows.Forms.TextBox
+    Friend WithEvents txtFtpUser As System.Windows.Forms.TextBox
+    Friend WithEvents lblFtpPassword As System.Windows.Forms.Label
+    Friend WithEvents lblFtpUser As System.Windows.Forms.Label
+    Friend WithEvents txtFtpHost As System.Windows.Forms.TextBox
+    Friend WithEvents lblFtpHost As System.Windows.Forms.Label
+    Friend WithEvents panelFtp As System.Windows.Forms.Panel
+    Public WithEvents GComboEndValidityList As GXCombo.GCombo
+    Public WithEvents lblEndValidityList As System.Windows.Forms.Label
+    Friend WithEvents txtReceiptEmailBody As System.Windows.Forms.TextBox
+    Friend WithEvents TableLayoutPanel8 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblEmailBody As System.Windows.Forms.Label
+    Friend WithEvents lblReceiptSecondLanguage As System.Windows.Forms.Label
+    Public WithEvents cmdNamesManager As System.Windows.Forms.Button
+End Class

@@ -1,0 +1,54 @@
+Friend Partial Class mdiCompany
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents lblIBANList As System.Windows.Forms.Label
+    Public WithEvents _SSTab1_TabPage3 As System.Windows.Forms.TabPage
+    Public WithEvents LblCDK_WithOrder As System.Windows.Forms.Label
+    Public WithEvents TV1 As AxMSComctlLib.AxTreeView
+	Public WithEvents optCashDeskLimit As System.Windows.Forms.RadioButton
+	Public WithEvents optWithDongle As System.Windows.Forms.RadioButton
+	Public WithEvents _SSTab1_TabPage4 As System.Windows.Forms.TabPage
+	Public WithEvents SSTab1 As System.Windows.Forms.TabControl
+	Public WithEvents ImageList1 As AxMSComctlLib.AxImageList
+	Friend WithEvents TDBGridIBAN As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+	Friend WithEvents chkUseTax As System.Windows.Forms.CheckBox
+	Friend WithEvents _SSTab1_TabPage5 As System.Windows.Forms.TabPage
+    Public WithEvents fraExplLink As System.Windows.Forms.GroupBox
+    Public WithEvents lstExplOut As System.Windows.Forms.ListBox
+    Public WithEvents lstExplIn As System.Windows.Forms.ListBox
+	Public WithEvents CmdAddExpLink As System.Windows.Forms.Button
+	Public WithEvents cmdDelExpLink As System.Windows.Forms.Button
+    Public WithEvents lblExplOut As System.Windows.Forms.Label
+    Public WithEvents LblExplIn As System.Windows.Forms.Label
+    Public WithEvents FraCompLink As System.Windows.Forms.GroupBox
+    Public WithEvents lstConfOut As System.Windows.Forms.ListBox
+    Public WithEvents lstConfIn As System.Windows.Forms.ListBox
+    Public WithEvents cmdAddCompLink As System.Windows.Forms.Button
+    Public WithEvents cmdDelCompLink As System.Windows.Forms.Button
+    Public WithEvents lblOut As System.Windows.Forms.Label
+    Public WithEvents lblIn As System.Windows.Forms.Label
+	Friend WithEvents _SSTab1_TabPage6 As System.Windows.Forms.TabPage
+	Public WithEvents fraTermBook As System.Windows.Forms.GroupBox
+    Public WithEvents lblTermBook As System.Windows.Forms.Label
+	Public WithEvents fraFreeBook As System.Windows.Forms.GroupBox
+    Public WithEvents lblFreeBookSaleDiscount As System.Windows.Forms.Label
+    Public WithEvents lblFreeBookInfo1 As System.Windows.Forms.Label
+    Public WithEvents lblFreeBookInfo2 As System.Windows.Forms.Label
+    Friend WithEvents cmbFreeBookSaleDiscount As GXComboBox.GComboBox
+	Friend WithEvents cmbTermBook As GXComboBox.GComboBox
+    Friend WithEvents cmbFreeBookInfo2 As GXComboBox.GComboBox
+    Friend WithEvents cmbFreeBookInfo1 As GXComboBox.GComboBox
+	Friend WithEvents fraCancel As System.Windows.Forms.GroupBox
+	Public WithEvents fraCancelMoreInfo As System.Windows.Forms.Panel
+    Public WithEvents _optAutomaticMoreInfoCancel_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _optAutomaticMoreInfoCancel_1 As System.Windows.Forms.RadioButton
+    Public WithEvents lblCancelMoreInfo As System.Windows.Forms.Label
+    Public WithEvents lblSecondCurrency As System.Windows.Forms.Label
+    Friend WithEvents cmbSecondCurrency As GXComboBox.GComboBox
+    Public WithEvents lblB2BOrderBy As System.Windows.Forms.Label
+    Friend WithEvents cmbB2BOrderBy As System.Windows.Forms.ComboBox
+	Friend WithEvents panelValidationButtons As System.Windows.Forms.FlowLayoutPanel
+    Public WithEvents MskCDK_WithOrder As GXMask.GMask
+    Public WithEvents mskCashDeskLimit As GXMask.GMask
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+End Class

@@ -1,0 +1,23 @@
+using System;
+
+namespace Torvozo.CashDeskPresentationLayer
+{
+    [Flags]
+    public enum Controls4PaymentTypeFilterWindowEnum : int
+    {
+        None = 0,
+
+        /// <summary>
+        /// One bit per control, so any set of controls fits in one mask.
+        /// </summary>
+        PaymentType = 0x0001,
+
+        IndifferentAmount = 0x0002,
+
+        Amount = 0x0004,
+
+        Attribute = 0x0008,
+
+        AttributeValue = 0x0010
+    }
+}

@@ -1,0 +1,10 @@
+namespace Torvozo.ConfiguratorServices
+{
+	public enum PriceCategoryLimitationEnum : int
+  {
+    /// <summary>
+    /// None is 0, the default value of any unset field of this type.
+    /// </summary>
+    None,
+  }
+}
