@@ -359,12 +359,12 @@ namespace Kc350Driver
 
         private void Trace(TraceLevel level, string format, params object[] args)
         {
-            GTrace.GetTrace(TraceSourceEnum.KC350, true).Print(level, format, args);
+            GTrace.GetTrace(TraceSourceEnum.Display, true).Print(level, format, args);
         }
 
         private void Trace(TraceLevel level, string message)
         {
-            GTrace.GetTrace(TraceSourceEnum.KC350, true).Print(level, message);
+            GTrace.GetTrace(TraceSourceEnum.Display, true).Print(level, message);
         }
 
         private void TraceException(string msg, Exception ex)

@@ -120,7 +120,7 @@ Module GGlobal
   Friend MyGcard As New GCard.GCGlobal
   Friend config As New GBasic.GConfig
   Friend Pers2B2C As GPersonToClient
-  Friend trace As New SelraLia.GTrace(SelraLia.TraceSourceEnum.GGDGDta)
+  Friend trace As New SelraLia.GTrace(SelraLia.TraceSourceEnum.GDTASale)
 
   Friend KeyCodes As String()
 

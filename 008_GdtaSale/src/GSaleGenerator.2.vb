@@ -62,7 +62,7 @@ Partial Public Class GSaleGenerator
             [Error].Info = Me.CompanyCode.Value
             [Error].message.Message = MMessage.FindMessage(1, 14)
             [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
-            trace.Print(TraceLevel.Panic, [Error].message.Message)
+            trace.Print(TraceLevel.Error, [Error].message.Message)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 14), True)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
             RaiseEvent ErrorEvent([Error])
@@ -71,8 +71,8 @@ Partial Public Class GSaleGenerator
         End If
         If PartnerContract IsNot Nothing Then
             ret = Me.GetInternalRefOfDTASale(IRCol, PartnerContract)
-            trace.Print(TraceLevel.Status, "============================================================")
-            trace.Print(TraceLevel.Status, "Integration of partner : " & PartnerContract.Partner_Code.Value & ", contract : " & PartnerContract.Contract_Code.Value)
+            trace.Print(TraceLevel.Info, "============================================================")
+            trace.Print(TraceLevel.Info, "Integration of partner : " & PartnerContract.Partner_Code.Value & ", contract : " & PartnerContract.Contract_Code.Value)
         Else
             ret = Me.GetInternalRefOfDTASale(IRCol, Me.CompanyCode)
         End If
@@ -100,7 +100,7 @@ Partial Public Class GSaleGenerator
             Message = GGLobal.MMessage.FindMessage(1, 9) + " " + CStr(IRCol.Count)
             GGLobal.HistoryLog.Log(Message, True)
             RaiseEvent messageevent(Message)
-            trace.Print(TraceLevel.Status, Message)
+            trace.Print(TraceLevel.Info, Message)
 
             ' The query returns orders sorted so that orders of the same partner and contract sit
             ' next to each other. Cash desk lookups and shift switches then happen once per group
@@ -118,7 +118,7 @@ Partial Public Class GSaleGenerator
                     [Error].Method = System.Reflection.MethodBase.GetCurrentMethod.Name
                     [Error].Info = CompanyCode.Value & " " & oInternalRef.Value
                     [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
-                    trace.Print(TraceLevel.Panic, [Error].message.Message)
+                    trace.Print(TraceLevel.Error, [Error].message.Message)
                     GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 1) & " ref: (" & oInternalRef.Value & ")", True)
 
                     GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
@@ -160,7 +160,7 @@ Partial Public Class GSaleGenerator
                             [Error].Method = System.Reflection.MethodBase.GetCurrentMethod.Name
                             [Error].Info = CompanyCode.Value & " " & CashState.Contract_Code.Value
                             [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
-                            trace.Print(TraceLevel.Panic, [Error].message.Message)
+                            trace.Print(TraceLevel.Error, [Error].message.Message)
                             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 13) & " (" & DTAConfig.B2CPaymentTypeCode.Value & ")", True)
                             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
                             RaiseEvent ErrorEvent([Error])
@@ -184,7 +184,7 @@ Partial Public Class GSaleGenerator
                         If Not ret Then
                             GGLobal.HistoryLog.Log([Error].message.Message, True)
                             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
-                            trace.Print(TraceLevel.Panic, [Error].message.Message)
+                            trace.Print(TraceLevel.Error, [Error].message.Message)
                             RaiseEvent ErrorEvent([Error])
                             Return False
 
@@ -200,13 +200,13 @@ Partial Public Class GSaleGenerator
                         If Not ret Then
                             Message = CompanyCode.Value & "-" & CashDeskCode.Value & "-" & CashDeskModelCode.Value & "-" & UserCode.Value
                             RaiseEvent StartCashStateEvent(Message)
-                            trace.Print(TraceLevel.Status, "Shift init : " & Message)
+                            trace.Print(TraceLevel.Info, "Shift init : " & Message)
                             GGLobal.HistoryLog.Log("", True)
                             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 27) & " " & Message, True)
                             ret = GSaleGSLGlobal_definst.GSL.CreateCurrentSCashState(CompanyCode, CashDeskCode, CashDeskModelCode, UserCode)
                             If Not ret Then
                                 GGLobal.HistoryLog.Log([Error].message.Message, True)
-                                trace.Print(TraceLevel.Panic, [Error].message.Message)
+                                trace.Print(TraceLevel.Error, [Error].message.Message)
                                 RaiseEvent ErrorEvent([Error])
                                 Return False
                             End If
@@ -247,7 +247,7 @@ Partial Public Class GSaleGenerator
                             [Error].Method = System.Reflection.MethodBase.GetCurrentMethod.Name
                             [Error].Info = "Flexible : " & CType(Contact, GB2CContact).ClientCode.Value & " | DTA: " & Contact.ContactID.Value
                             [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
-                            trace.Print(TraceLevel.Panic, [Error].message.Message)
+                            trace.Print(TraceLevel.Error, [Error].message.Message)
                             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 16) & " (" & [Error].Info & ")", True)
                             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
                             RaiseEvent ErrorEvent([Error])
@@ -264,7 +264,7 @@ Partial Public Class GSaleGenerator
                     [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
                     GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 15) & " (" & CashState.Contact_ContactID.Value & ")", True)
                     GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
-                    trace.Print(TraceLevel.Panic, [Error].message.Message)
+                    trace.Print(TraceLevel.Error, [Error].message.Message)
                     RaiseEvent ErrorEvent([Error])
                     Return False
                 End If
@@ -326,7 +326,7 @@ Partial Public Class GSaleGenerator
                     CashState.ConfirmationNumber.Value
                         [Error].message.Message = GGLobal.MMessage.FindMessage(1, 2)
                         [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
-                        trace.Print(TraceLevel.Panic, [Error].message.Message)
+                        trace.Print(TraceLevel.Error, [Error].message.Message)
                         GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 2) & " (" & CashState.ConfirmationNumber.Value & ")", True)
                         GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
 
@@ -356,17 +356,17 @@ Partial Public Class GSaleGenerator
             Message = GGLobal.MMessage.FindMessage(1, 10) & " " & CStr(number)
             GGLobal.HistoryLog.Log(Message, True)
             RaiseEvent MessageEvent(Message)
-            trace.Print(TraceLevel.Status, Message)
+            trace.Print(TraceLevel.Info, Message)
 
             Message = GGLobal.MMessage.FindMessage(1, 11) & " " & CStr(NextSOptionsR)
             GGLobal.HistoryLog.Log(Message, True)
             RaiseEvent MessageEvent(Message)
-            trace.Print(TraceLevel.Status, Message)
+            trace.Print(TraceLevel.Info, Message)
 
             Message = GGLobal.MMessage.FindMessage(1, 19) & " " & CStr(NextSCardNbr)
             GGLobal.HistoryLog.Log(Message, True)
             RaiseEvent MessageEvent(Message)
-            trace.Print(TraceLevel.Status, Message)
+            trace.Print(TraceLevel.Info, Message)
 
             ' Compaction runs only when at least one order was found.
             DallaBexGGCGlobal_definst.GGC.CompactOrderOfDTA(CompanyCode)
@@ -374,7 +374,7 @@ Partial Public Class GSaleGenerator
             Message = GGLobal.MMessage.FindMessage(1, 8)
             GGLobal.HistoryLog.Log(Message, True)
             RaiseEvent MessageEvent(Message)
-            trace.Print(TraceLevel.Status, Message)
+            trace.Print(TraceLevel.Info, Message)
         End If
 
         ' This is False when any sale failed, even if every later order posted.
@@ -434,7 +434,7 @@ Partial Public Class GSaleGenerator
             ' The full query text is logged so the failing statement can be reproduced.
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 3) & " [" & SQLQuery & "]", True)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
-            trace.Print(TraceLevel.Panic, [Error].message.Message)
+            trace.Print(TraceLevel.Error, [Error].message.Message)
             RaiseEvent errorEvent([Error])
         End If
         GetInternalRefOfDTASale = ret
@@ -487,7 +487,7 @@ Partial Public Class GSaleGenerator
             [Error].Info = PartnerContract.Partner_Code.Value & " " & PartnerContract.Contract_Code.Value
             [Error].message.Message = GGLobal.MMessage.FindMessage(1, 3)
             [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
-            trace.Print(TraceLevel.Panic, [Error].message.Message)
+            trace.Print(TraceLevel.Error, [Error].message.Message)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 3) & " [" & SQLQuery & "]", True)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
             RaiseEvent errorEvent([Error])
@@ -517,7 +517,7 @@ Partial Public Class GSaleGenerator
             [Error].Info = ST.Partner_CompanyCode.Value & " " & ST.Partner_Code.Value
             [Error].message.Message = GGLobal.MMessage.FindMessage(1, 4)
             [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
-            trace.Print(TraceLevel.Panic, [Error].message.Message)
+            trace.Print(TraceLevel.Error, [Error].message.Message)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 4) & " (" & ST.Partner_Code.Value & ")", True)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
             RaiseEvent ErrorEvent([Error])
@@ -533,7 +533,7 @@ Partial Public Class GSaleGenerator
             [Error].Info = ST.Contract_CompanyCode.Value & " " & ST.Contract_Code.Value
             [Error].message.Message = GGLobal.MMessage.FindMessage(1, 5)
             [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
-            trace.Print(TraceLevel.Panic, [Error].message.Message)
+            trace.Print(TraceLevel.Error, [Error].message.Message)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 5) & " (" & ST.Contract_Code.Value & ")", True)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
             RaiseEvent ErrorEvent([Error])

@@ -13,7 +13,7 @@ Partial Public Class GSaleGenerator
         If GDataGDGlobal_definst.GD.FindContractCustomer(CompanyCode, ContractCustomer_Code, contractCustomer) Then
             onCredit = contractCustomer.TermPaymentForInternet.Value
         Else
-            trace.Print(SelraLia.TraceLevel.Exception, [Error].message.Message)
+            trace.Print(SelraLia.TraceLevel.Error, [Error].message.Message)
             [Error].Level = GDeclaration.EErrorLevel.SystemError
             RaiseEvent ErrorEvent([Error])
             HistoryLog.Log([Error].message.Message & "(" & [Error].Info & ")", True, True)

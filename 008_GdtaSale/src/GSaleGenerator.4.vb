@@ -115,7 +115,7 @@ Partial Public Class GSaleGenerator
 
             OK = GGlobal.GSaleGSLGlobal.GSL.AddNewUpdateSOperation(GSO)
             If Not OK Then
-                GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                 GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                 RaiseEvent ErrorEvent(GGlobal.Error)
@@ -138,7 +138,7 @@ Partial Public Class GSaleGenerator
 
         If Not OK Then
 
-            GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+            GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
             GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
             RaiseEvent ErrorEvent(GGlobal.Error)
@@ -210,7 +210,7 @@ Partial Public Class GSaleGenerator
                             GGlobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 28))
                             GGlobal.HistoryLog.Log("")
 
-                            GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                            GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
 
                             RaiseEvent ErrorEvent(GGlobal.Error)
                             Return False
@@ -236,7 +236,7 @@ Partial Public Class GSaleGenerator
                             GGlobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 28))
                             GGlobal.HistoryLog.Log("")
 
-                            GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                            GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
 
                             RaiseEvent ErrorEvent(GGlobal.Error)
                             Return False
@@ -254,14 +254,14 @@ Partial Public Class GSaleGenerator
                     GGlobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 28))
                     GGlobal.HistoryLog.Log("")
 
-                    GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                    GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.Error)
                     Return False
                 End If
 
                 OK = GGlobal.GDataGDGlobal.GD.FindCurrencyByCodeIso(SI.CurrencyCode, Curr)
                 If Not OK Then
-                    GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                    GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                     GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                     GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & SI.CurrencyCode.Value & ")")
@@ -278,7 +278,7 @@ Partial Public Class GSaleGenerator
                 OK = CurrentPartnerContract.GetPublishedTicket(SI.ProductID, SI.ConsumerCategoryID, SI.PriceCategoryID, PublishedTicket)
                 If Not OK Then
 
-                    GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                    GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                     GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                     GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & SI.ProductID.Value & "|" & SI.PriceCategoryID.Value & ")")
@@ -293,7 +293,7 @@ Partial Public Class GSaleGenerator
                 OK = PG.Find(PublishedTicket.PriceGroupCompanyCode, PublishedTicket.PriceGroupCode)
                 If Not OK Then
 
-                    GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                    GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                     GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                     GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -308,7 +308,7 @@ Partial Public Class GSaleGenerator
                 OK = GGlobal.GDataGDGlobal.GD.FindTicketInPG(PG.CompanyCode, PG.Code, PublishedTicket.TicketCompanyCode, PublishedTicket.TicketCode, PublishedTicket.TicketMinUnit, Ticket)
                 If Not OK Then
 
-                    GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                    GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                     GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                     GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -342,7 +342,7 @@ Partial Public Class GSaleGenerator
                     ' order.
                     OK = GGlobal.GDataGDGlobal.GD.MainCurrency.Convert(GSO.Amount.Value, Curr, NewAmount.Value)
                     If Not OK Then
-                        GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                        GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                         GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                         GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -417,7 +417,7 @@ Partial Public Class GSaleGenerator
                        AndAlso PublishedTicket.IsControlled.Value Then
                         Dim Msg As String = GGlobal.MMessage.FindMessage(1, 21)
                         RaiseEvent CashStateEvent(textCash, GSO.TransactionCode.ToString, Msg)
-                        GGlobal.trace.Print(SelraLia.TraceLevel.Comment, Msg)
+                        GGlobal.trace.Print(SelraLia.TraceLevel.Warning, Msg)
                     End If
                 Else
                     GSO.NumControlTicket = FindOriginalNum(SI, ST)
@@ -519,7 +519,7 @@ Partial Public Class GSaleGenerator
                         SMI.Store.Value = True
                         OK = GSO.AddNewSSaleMoreInfo(SMI)
                         If OK = False Then
-                            GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                            GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                             GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                             GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -565,7 +565,7 @@ Partial Public Class GSaleGenerator
                                         End With
                                         OK = GSO.AddNewSSaleMoreInfo(LMBadgeSMI)
                                         If Not OK Then
-                                            GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                                            GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                                             GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                                             GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -586,7 +586,7 @@ Partial Public Class GSaleGenerator
                                         End With
                                         OK = GSO.AddNewSSaleMoreInfo(QtyLMBadgeSMI)
                                         If Not OK Then
-                                            GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                                            GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                                             GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                                             GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -621,7 +621,7 @@ Partial Public Class GSaleGenerator
                                         End With
 
                                         If Not OK Then
-                                            GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                                            GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                                             GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                                             GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -654,7 +654,7 @@ Partial Public Class GSaleGenerator
                             SMI.Store.Value = True
                             OK = GSO.AddNewSSaleMoreInfo(SMI)
                             If OK = False Then
-                                GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                                GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                                 GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                                 GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -676,7 +676,7 @@ Partial Public Class GSaleGenerator
                                 SMI.Store.Value = True
                                 OK = GSO.AddNewSSaleMoreInfo(SMI)
                                 If OK = False Then
-                                    GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                                    GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                                     GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                                     GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -706,7 +706,7 @@ Partial Public Class GSaleGenerator
                         SMI.Store.Value = True
                         OK = GSO.AddNewSSaleMoreInfo(SMI)
                         If OK = False Then
-                            GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                            GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                             GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                             GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -751,7 +751,7 @@ Partial Public Class GSaleGenerator
                                     SMI.Store.Value = True
                                     OK = GSO.AddNewSSaleMoreInfo(SMI)
                                     If OK = False Then
-                                        GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                                        GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                                         GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                                         GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -799,7 +799,7 @@ Partial Public Class GSaleGenerator
                                     SMI.Store.Value = True
                                     OK = GSO.AddNewSSaleMoreInfo(SMI)
                                     If OK = False Then
-                                        GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                                        GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                                         GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                                         GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -858,7 +858,7 @@ Partial Public Class GSaleGenerator
                                             OK = GSO.AddNewSSaleMoreInfo(SMI)
                                             If OK = False Then
 
-                                                GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                                                GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                                                 GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                                                 GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -902,7 +902,7 @@ Partial Public Class GSaleGenerator
 
                     If OK = False Then
 
-                        GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                        GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                         GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                         GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -930,7 +930,7 @@ Partial Public Class GSaleGenerator
 
 
                 If Not OK Then
-                    GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                    GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                     GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                     GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -1062,7 +1062,7 @@ Partial Public Class GSaleGenerator
 
             ' Nothing is fatal, while an empty collection simply writes no payment lines.
             If PaymentCol Is Nothing Then
-                GGlobal.trace.Print(SelraLia.TraceLevel.Errors, "Aucun règlement créés pour la commande : " & ST.ConfirmationNumber.Value)
+                GGlobal.trace.Print(SelraLia.TraceLevel.Error, "Aucun règlement créés pour la commande : " & ST.ConfirmationNumber.Value)
                 GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                 GGlobal.HistoryLog.Log("Aucun règlement créés pour la commande : " & ST.ConfirmationNumber.Value)
@@ -1117,7 +1117,7 @@ Partial Public Class GSaleGenerator
                 ' written.
                 OK = GGlobal.GDataGDGlobal.GD.FindPaymentType(DTAConfig.B2CPaymentTypeCompanyCode, New GBasic.GBString(Payment.Key), PT)
                 If Not OK Then
-                    GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                    GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                     GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                     GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
@@ -1155,7 +1155,7 @@ Partial Public Class GSaleGenerator
                 ' check covers either step.
                 If Not OK Then
 
-                    GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                    GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
 
                     RaiseEvent ErrorEvent(GGlobal.Error)
 
@@ -1193,7 +1193,7 @@ Partial Public Class GSaleGenerator
 
             If Not OK Then
 
-                GGlobal.trace.Print(SelraLia.TraceLevel.Errors, GGlobal.Error.message.Message)
+                GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                 GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
 
                 RaiseEvent ErrorEvent(GGlobal.Error)

@@ -39,8 +39,8 @@ Partial Public Class GSaleGenerator
         Dim GCRIInfoClient As DallaBex.GDeclaration.EInfoClient
         Dim MILinkQuantity As Short
 
-        trace.Print(TraceLevel.Information, "Début de la remise en ordre")
-        trace.Print(TraceLevel.Information, "Etat de l'order :")
+        trace.Print(TraceLevel.Info, "Début de la remise en ordre")
+        trace.Print(TraceLevel.Info, "Etat de l'order :")
 
         Dim result2 As Boolean
         ' Each key starts with the ID of the item's main item. A main item 12 gets "12-0" and an
@@ -52,7 +52,7 @@ Partial Public Class GSaleGenerator
         Dim lastClientCode As Integer
 
         For Each IntegrationTicketOrder In OrderCol
-            trace.Print(TraceLevel.Information, "Produit = " & IntegrationTicketOrder.ProductID.Value + " Id = " + IntegrationTicketOrder.OrderItemID.Value + " mainId = " & IntegrationTicketOrder.MainOrderItemID.Value)
+            trace.Print(TraceLevel.Info, "Produit = " & IntegrationTicketOrder.ProductID.Value + " Id = " + IntegrationTicketOrder.OrderItemID.Value + " mainId = " & IntegrationTicketOrder.MainOrderItemID.Value)
             Dim str As String
             If (IntegrationTicketOrder.MainOrderItemID.Value = "0") Then
                 str = IntegrationTicketOrder.OrderItemID.Value + "-" + "0"
@@ -62,12 +62,12 @@ Partial Public Class GSaleGenerator
             orderitemlist.Add(str, IntegrationTicketOrder)
         Next
 
-        trace.Print(TraceLevel.Information, "Première remise en ordre : ")
+        trace.Print(TraceLevel.Info, "Première remise en ordre : ")
         newOrderCol = New GGenericCollection(Of IntegrationTicketOrder)
 
         For Each item As String In orderitemlist.Keys
             Dim ItemOrder As IntegrationTicketOrder = orderitemlist.Item(item)
-            trace.Print(TraceLevel.Information, "Produit = " & ItemOrder.ProductID.Value + " Id = " + ItemOrder.OrderItemID.Value + " mainId = " + ItemOrder.MainOrderItemID.Value)
+            trace.Print(TraceLevel.Info, "Produit = " & ItemOrder.ProductID.Value + " Id = " + ItemOrder.OrderItemID.Value + " mainId = " + ItemOrder.MainOrderItemID.Value)
             newOrderCol.Add(ItemOrder)
         Next
         OrderCol = newOrderCol
@@ -99,12 +99,12 @@ Partial Public Class GSaleGenerator
                 ' that are separated by another contact form separate runs.
                 If cpitemref Is Nothing OrElse Not IsItSameContact(CompanyCode.Value, cpitemref.Contact_ContactID.Value, item.Contact_ContactID.Value) Then
                     cpitemref = item
-                    trace.Print(TraceLevel.Information, "Premier produit = " & item.ProductID.Value)
+                    trace.Print(TraceLevel.Info, "Premier produit = " & item.ProductID.Value)
                 End If
 
                 For Each KeyCode As String In KeyCodes
                     If item.ProductID.Value.EndsWith(KeyCode) Then
-                        trace.Print(TraceLevel.Information, "Produit trouvé = " & item.ProductID.Value)
+                        trace.Print(TraceLevel.Info, "Produit trouvé = " & item.ProductID.Value)
                         ' Clearing the main ID turns the accessory into a stand-alone line. Below
                         ' it gets MainInternalRef 0 and its own entry in oList instead of a link.
                         item.MainOrderItemID.Value = "0"
@@ -126,10 +126,10 @@ Partial Public Class GSaleGenerator
                 End If
             Next
             OrderCol = OrderColWithSomeNulMainProductId
-            trace.Print(TraceLevel.Information, "Fin de la remise en ordre")
+            trace.Print(TraceLevel.Info, "Fin de la remise en ordre")
 
             For Each item As IntegrationTicketOrder In OrderCol
-                trace.Print(TraceLevel.Information, "Produit = " & item.ProductID.Value + " Id = " + item.OrderItemID.Value + " mainId = " & item.MainOrderItemID.Value)
+                trace.Print(TraceLevel.Info, "Produit = " & item.ProductID.Value + " Id = " + item.OrderItemID.Value + " mainId = " & item.MainOrderItemID.Value)
             Next
         End If
 
@@ -376,7 +376,7 @@ Partial Public Class GSaleGenerator
                     GCSSaleOrder.MainInternalRef = 0
                     GCSSaleOrder.LinkQuantity = 0
                     oList.Add(GCSSaleOrder.InternalRef, IntegrationTicketOrder.OrderItemID.Value)
-                    trace.Print(TraceLevel.Information, "Produit Principal =" + GCSSaleOrder.TicketCode.Value + ", Ref =" + GCSSaleOrder.InternalRef.ToString + ", DTA ID =" + IntegrationTicketOrder.OrderItemID.Value)
+                    trace.Print(TraceLevel.Info, "Produit Principal =" + GCSSaleOrder.TicketCode.Value + ", Ref =" + GCSSaleOrder.InternalRef.ToString + ", DTA ID =" + IntegrationTicketOrder.OrderItemID.Value)
 
                 Else
 
@@ -385,8 +385,8 @@ Partial Public Class GSaleGenerator
                     ' main item came earlier in this loop, which the sorting above provides.
                     GCSSaleOrder.MainInternalRef = CType(oList.FindItem(IntegrationTicketOrder.MainOrderItemID.Value), Double)
                     GCSSaleOrder.LinkQuantity = 1
-                    trace.Print(TraceLevel.Information, "Produit Lié =" + GCSSaleOrder.TicketCode.Value + ", Ref =" + GCSSaleOrder.InternalRef.ToString + ", DTA ID =" + IntegrationTicketOrder.OrderItemID.Value)
-                    trace.Print(TraceLevel.Information, "Lié au Principal =" + GCSSaleOrder.TicketCode.Value + ", Ref =" + GCSSaleOrder.MainInternalRef.ToString + ", DTA ID =" + IntegrationTicketOrder.MainOrderItemID.Value)
+                    trace.Print(TraceLevel.Info, "Produit Lié =" + GCSSaleOrder.TicketCode.Value + ", Ref =" + GCSSaleOrder.InternalRef.ToString + ", DTA ID =" + IntegrationTicketOrder.OrderItemID.Value)
+                    trace.Print(TraceLevel.Info, "Lié au Principal =" + GCSSaleOrder.TicketCode.Value + ", Ref =" + GCSSaleOrder.MainInternalRef.ToString + ", DTA ID =" + IntegrationTicketOrder.MainOrderItemID.Value)
 
                 End If
 

@@ -430,7 +430,7 @@ Partial Public Class GSaleGenerator
 
                 Return barcode.CashDeskID.ToString("000") & barcode.TicketID.ToString("0000000")
             Catch ex As Exception
-                GGlobal.trace.Print(SelraLia.TraceLevel.ERRORS, ex.Message)
+                GGlobal.trace.Print(SelraLia.TraceLevel.Error, ex.Message)
                 Return identificator
             End Try
         End Function

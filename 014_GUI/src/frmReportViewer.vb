@@ -315,12 +315,12 @@ Friend Class frmReportViewer
                 Try
                     Dim msg As String = t.Exception.ToString()
                     Dim currentProcess As Process
-                    Dim ed As New SelraLia.GTrace(SelraLia.TraceSourceEnum.EGUserLog)
+                    Dim ed As New SelraLia.GTrace(SelraLia.TraceSourceEnum.Crash)
                     currentProcess = Process.GetCurrentProcess()
                     If (currentProcess IsNot Nothing) Then
                         msg = currentProcess.ProcessName + ": " + msg
                     End If
-                    ed.Print(SelraLia.TraceLevel.EGTraceLevelError, msg)
+                    ed.Print(SelraLia.TraceLevel.Error, msg)
                 Catch
                     'Trace failed
                 End Try

@@ -54,7 +54,7 @@ Public Class GGDevice
     'Version de GDevice
     Private GVersion As String
 
-    Public Shared TracePrintEngine As GTrace = New GTrace(TraceSourceEnum.TPrintEngine)
+    Public Shared TracePrintEngine As GTrace = New GTrace(TraceSourceEnum.GTSKPrinting)
 
     Public Function GetWaitForTicketModeLabel(ByVal mode As GDeclaration.WaitForTicketModeEnum) As String
         Return MMessage.FindMessage(23, mode)
@@ -616,7 +616,7 @@ L0:
                         End If
                     Next
                 Catch ex As Exception
-                    [Error].InitWithStringAndLog(SelraLia.TraceLevel.TLError1, "Error enumerating Printing.PrinterSettings.InstalledPrinters", "GGDevice", "FindIWinPrinterInConfig", ex.ToString)
+                    [Error].InitWithStringAndLog(SelraLia.TraceLevel.Error, "Error enumerating Printing.PrinterSettings.InstalledPrinters", "GGDevice", "FindIWinPrinterInConfig", ex.ToString)
                 End Try
             End If
         End If

@@ -358,7 +358,7 @@ Public Class GRequest
             RequestSerialize = CType(Ser.Deserialize(MemSt), GSerializeRequest)
             MemSt.Close()
         Catch ex As Exception
-            GGlobal.TracePrint(SelraLia.TraceLevel.High, "Request load error: " & path & " " & ex.Message)
+            GGlobal.TracePrint(SelraLia.TraceLevel.Error, "Request load error: " & path & " " & ex.Message)
             Return False
         End Try
         ' Fields are overwritten only after deserialization succeeded, so a bad file leaves this
@@ -373,7 +373,7 @@ Public Class GRequest
         ' GetFileName returns an empty string when the printer is unknown, and that path ends
         ' here.
         If String.IsNullOrEmpty([Path]) Then
-            GGDevice.TraceWithRequest(SelraLia.TraceLevel.High, "Cannot save request because path is empty", Me)
+            GGDevice.TraceWithRequest(SelraLia.TraceLevel.Error, "Cannot save request because path is empty", Me)
             Return False
         End If
         AddTraceData("Save: " & [Path])
@@ -391,7 +391,7 @@ Public Class GRequest
                     InfoFile.Write(MemSt.ToArray, 0, MemSt.ToArray.Length)
                     Exit Do
                 Catch ex As IO.DirectoryNotFoundException
-                    GGDevice.TraceWithRequest(SelraLia.TraceLevel.High, "Cannot save request because directory does not exist:" & ex.ToString, Me)
+                    GGDevice.TraceWithRequest(SelraLia.TraceLevel.Error, "Cannot save request because directory does not exist:" & ex.ToString, Me)
                     Return False
                 Catch ex As IOException
                     'FALLO ES PER ALGUN MOTIVO BLOQUEJAT AFAITAR
@@ -399,7 +399,7 @@ Public Class GRequest
                 Catch ex As Exception
                     ' Only these errors count toward the limit of 5 attempts.
                     I = I + 1
-                    GGDevice.TraceWithRequest(SelraLia.TraceLevel.High, "Cannot save request " & CStr(I) & "/" & CStr(5) & " :" & ex.ToString, Me)
+                    GGDevice.TraceWithRequest(SelraLia.TraceLevel.Error, "Cannot save request " & CStr(I) & "/" & CStr(5) & " :" & ex.ToString, Me)
                     If (I >= 5) Then
                         Return False
                     End If
@@ -702,7 +702,7 @@ Public Class GRequest
             If File.Exists(path) Then
                 Return True
             Else
-                GGDevice.TraceWithRequest(SelraLia.TraceLevel.High, "UpdateInProcess: file <" & path & "> does not exist " & i & "/" & 5, Me)
+                GGDevice.TraceWithRequest(SelraLia.TraceLevel.Error, "UpdateInProcess: file <" & path & "> does not exist " & i & "/" & 5, Me)
                 Thread.Sleep(50)
             End If
         Next

@@ -63,7 +63,8 @@ namespace SelraLia
         Error,
         Warning,
         Info,
-        Verbose
+        Verbose,
+        Debug
     }
     // ReSharper restore InconsistentNaming
 }

@@ -2,7 +2,7 @@ using System.Reflection;
 
 namespace TorvoZo.Resources.People
 {
-    public sealed class ResourceAccessor : Accessors.ResourceAccessorNew
+    public sealed class ResourceAccessor : ResourceAccessorNew
     {
         static ResourceAccessor()
         {

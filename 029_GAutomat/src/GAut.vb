@@ -397,7 +397,7 @@ L0:
 
     Public Function ReconnectRemoteDB() As Boolean
         Dim res As Boolean = GSL.Reconnect()
-        Trace(SelraLia.TraceLevel.TL_INFO, "ReconnectRemoteDB: " & res)
+        Trace(SelraLia.TraceLevel.Info, "ReconnectRemoteDB: " & res)
         TraceRemoteDBConnectionStatus()
         Return res
     End Function

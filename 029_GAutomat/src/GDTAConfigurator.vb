@@ -53,7 +53,7 @@ Public Class GDTAConfigurator
     ''' </summary>
     Public Shared Function ChangeDeviceConfig(devConfig As DeviceConfig, readSerialNumberOnly As Boolean) As Boolean
         MyTrace = New GTrace(TraceSourceEnum.GAutomat)
-        Trace(SelraLia.TraceLevel.Information, "ChangeDeviceConfig begin. {0} readSerialNumberOnly:{1}", devConfig.ToExtendedString, readSerialNumberOnly)
+        Trace(SelraLia.TraceLevel.Info, "ChangeDeviceConfig begin. {0} readSerialNumberOnly:{1}", devConfig.ToExtendedString, readSerialNumberOnly)
         RaiseEvent ImportEvent("ChangeDeviceConfig - Initializing...")
         If Not InitGBasic() Then
             LogError("Init GBasic")
@@ -90,7 +90,7 @@ Public Class GDTAConfigurator
             LogGError("UpdateGSDControl")
         Else
             DisconnectDatabases()
-            Trace(SelraLia.TraceLevel.Information, "ChangeDeviceConfig done. {0} readSerialNumberOnly:{1}", devConfig.ToExtendedString, readSerialNumberOnly)
+            Trace(SelraLia.TraceLevel.Info, "ChangeDeviceConfig done. {0} readSerialNumberOnly:{1}", devConfig.ToExtendedString, readSerialNumberOnly)
             Return True
         End If
 L0:
@@ -177,7 +177,7 @@ L0:
 
     Public Shared Function Import(resetInventory As Boolean, devConfig As DeviceConfig, scConfig As SaleChannelConfig, depot As Boolean) As Boolean
         MyTrace = New GTrace(TraceSourceEnum.GAutomat)
-        Trace(SelraLia.TraceLevel.Information, "Import begin. resetInventory:{0} depot:{1} {2} {3} ", resetInventory, depot, devConfig.ToExtendedString, scConfig.ToExtendedString)
+        Trace(SelraLia.TraceLevel.Info, "Import begin. resetInventory:{0} depot:{1} {2} {3} ", resetInventory, depot, devConfig.ToExtendedString, scConfig.ToExtendedString)
         RaiseEvent ImportEvent("Import started - Initializing...")
         If Not InitGBasic() Then
             LogError("Init GBasic")
@@ -238,7 +238,7 @@ L0:
                 LogGError("UpdateCashDesk")
             Else
                 DisconnectDatabases()
-                Trace(SelraLia.TraceLevel.Information, "Import done. resetInventory:{0} depot:{1} {2} {3} ", resetInventory, depot, devConfig.ToExtendedString, scConfig.ToExtendedString)
+                Trace(SelraLia.TraceLevel.Info, "Import done. resetInventory:{0} depot:{1} {2} {3} ", resetInventory, depot, devConfig.ToExtendedString, scConfig.ToExtendedString)
                 Return True
             End If
         End If
@@ -888,7 +888,7 @@ L0:
                     LogError("CheckContractors: nothing to import")
                     Return False
                 End If
-                Trace(SelraLia.TraceLevel.Information, "CheckContractors: nothing to do")
+                Trace(SelraLia.TraceLevel.Info, "CheckContractors: nothing to do")
                 Return True
             End If
             LogGError("Error CheckContractors")

@@ -126,7 +126,7 @@ Friend Module GGlobal
         End With
 
         If MyTrace IsNot Nothing Then
-            MyTrace.Print(SelraLia.TraceLevel.LevelError, strLastLogErrorMsg)
+            MyTrace.Print(SelraLia.TraceLevel.Error, strLastLogErrorMsg)
         End If
     End Sub
 
@@ -138,10 +138,10 @@ Friend Module GGlobal
         Dim level As SelraLia.TraceLevel
 
         If bError Then
-            level = SelraLia.TraceLevel.LevelError
+            level = SelraLia.TraceLevel.Error
             strLastLogErrorMsg = msg
         Else
-            level = SelraLia.TraceLevel.LevelWarning
+            level = SelraLia.TraceLevel.Warning
         End If
 
         If MyTrace IsNot Nothing Then
@@ -299,9 +299,9 @@ Friend Module GGlobal
 
         If bConnected <> _oldRemoteDBConnectionStatus Then 'state changed
             If Not bConnected Then 'was OK, is now NOK
-                Trace(SelraLia.TraceLevel.LevelWarning, "Shared database (GSale) connection error (see gsale.log/gmdb.log)")
+                Trace(SelraLia.TraceLevel.Warning, "Shared database (GSale) connection error (see gsale.log/gmdb.log)")
             Else 'was NOK, is now OK
-                Trace(SelraLia.TraceLevel.LevelWarning, "Shared database (GSale) connection OK")
+                Trace(SelraLia.TraceLevel.Warning, "Shared database (GSale) connection OK")
             End If
         End If
 

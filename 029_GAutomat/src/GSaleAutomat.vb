@@ -30,7 +30,7 @@ Friend Class GSaleAutomat
             StopCashDesk = True
             Exit Function
         End If
-        Trace(SelraLia.TraceLevel.Level_3, "StopCashDesk")
+        Trace(SelraLia.TraceLevel.Info, "StopCashDesk")
 
         ' Returns False when no shift is open, because the result is never set on that path.
         If Not IsCashDeskNotClosed Then

@@ -710,7 +710,7 @@ Public Class GSaleInfo
         DirPathControl = UpgradeSupport.GD.GSharedPath & "\Photo\Control"
         UpgradeSupport.GB.MakeDirectory(DirPathControl)
         If Not UpgradeSupport.GB.CopyFile(PhotoFilePathName, DirPathControl & "\" & PhotoFileName, False) Then
-            GGlobal.Trace(SelraLia.TraceLevel.ERROR_CS, "DoPhotoControl: Error saving photo <" & DirPathControl & "> : " & Err.Description & ":" & CStr(Err.Number))
+            GGlobal.Trace(SelraLia.TraceLevel.Error, "DoPhotoControl: Error saving photo <" & DirPathControl & "> : " & Err.Description & ":" & CStr(Err.Number))
         End If
 
     End Sub

@@ -694,7 +694,7 @@ Public Class GTicketInfo
         pTicketprice = _TicketPrice
         _bTicketValid = True
 
-        Trace(SelraLia.TraceLevel.LEVEL_MIN, "GetPriceWithLinkTickets {0} Date={1} Qty={2} : {3} ({4})", PriceGroupTicketId, DateVal, quantity, pPriceWithLT, _TicketPrice)
+        Trace(SelraLia.TraceLevel.Verbose, "GetPriceWithLinkTickets {0} Date={1} Qty={2} : {3} ({4})", PriceGroupTicketId, DateVal, quantity, pPriceWithLT, _TicketPrice)
         Return True
     End Function
 
@@ -1065,7 +1065,7 @@ Public Class GTicketInfo
                 traceS = "SaleDate=" & dateS.Value
         End Select
 
-        Trace(SelraLia.TraceLevel.LEVEL_MIN, "IsTicketOKForSale {0} - {1} : {2}", PriceGroupTicketId, traceS, result)
+        Trace(SelraLia.TraceLevel.Verbose, "IsTicketOKForSale {0} - {1} : {2}", PriceGroupTicketId, traceS, result)
 
         Return result
     End Function

@@ -43,7 +43,7 @@ namespace GDrvPF4USB
       if (_bInsideConnected)
         return;
       _bInsideConnected = true;
-      GGlobal.Trace(TraceLevel.Full,"Connected: try to setup the printer");
+      GGlobal.Trace(TraceLevel.Verbose,"Connected: try to setup the printer");
 
       int nFirstCount = 10;
       int nCount = 20;
@@ -73,7 +73,7 @@ namespace GDrvPF4USB
     }
 
     void InitPrinter() {
-      GGlobal.Trace(TraceLevel.Full,"InitPrinter");
+      GGlobal.Trace(TraceLevel.Verbose,"InitPrinter");
       this.SendCommand ("input ON");
       this.SendCommand("sysvar(18)=0");	// no auto-restore of default settings
       this.SendCommand("nasc -2"); //charactères accentués
@@ -126,7 +126,7 @@ namespace GDrvPF4USB
           this._connectType = GDeclaration.EConnectType.TCP;
         }
         catch(Exception e) {
-          GGlobal.Trace(TraceLevel.Basic,"Invalid Printer.Param string <" + Printer.Param + ">");
+          GGlobal.Trace(TraceLevel.Error,"Invalid Printer.Param string <" + Printer.Param + ">");
           errorMsg = e.Message;
           return false;
         }
@@ -184,7 +184,7 @@ namespace GDrvPF4USB
 
         string buf = ASCIIEncoding.ASCII.GetString(received);
         if(!int.TryParse(buf,out status)) {
-          GGlobal.Trace(_bInsideConnected ? TraceLevel.Debug : TraceLevel.Basic,"GetStatus: receive error <{0}>",buf);
+          GGlobal.Trace(_bInsideConnected ? TraceLevel.Debug : TraceLevel.Error,"GetStatus: receive error <{0}>",buf);
           return GDeclaration.ERequestStatus.InvalidAsnwer;
         }
         // Bits are checked in this order, so when several are set only the first one listed here
@@ -200,7 +200,7 @@ namespace GDrvPF4USB
         // Out of paper may be transient while a card is being printed, so it is re-read up to 3
         // more times, 50 ms apart; if the bit persists, the request is still reported as Printed.
         if((status & 0x04) != 0) {
-          GGlobal.Trace(TraceLevel.Full,"GetStatus: Out of paper Status={0} nCount={1}",status,nCount);
+          GGlobal.Trace(TraceLevel.Verbose,"GetStatus: Out of paper Status={0} nCount={1}",status,nCount);
           if (nCount < 3) {
             Thread.Sleep(50); // En attendant que le statut soit stabilisé à Out-of-paper
             nCount++;
@@ -217,7 +217,7 @@ namespace GDrvPF4USB
         return this.Edit_(request,false);
       }
       catch(Exception e) {
-        GGlobal.Trace(TraceLevel.Basic,"Error Edit: " + e.ToString());
+        GGlobal.Trace(TraceLevel.Error,"Error Edit: " + e.ToString());
         request.Status = GDeclaration.ERequestStatus.FailedWithPossiblePrint;
         request.StatusText = e.Message;
         request.UpdateInProcess();
@@ -233,7 +233,7 @@ namespace GDrvPF4USB
     GDevice.GDeclaration.ERequestStatus Edit_(GRequest request,bool bCancellation) {
       int rawStatus;
       request.Status = GetStatus(out rawStatus);
-      GGlobal.Trace(TraceLevel.Full,"Edit - Initial Status: {0} (raw={1})",request.Status,rawStatus);
+      GGlobal.Trace(TraceLevel.Verbose,"Edit - Initial Status: {0} (raw={1})",request.Status,rawStatus);
       if(request.Status != GDeclaration.ERequestStatus.Printed) {
         request.UpdateInProcess();
         return request.Status;
@@ -289,19 +289,19 @@ namespace GDrvPF4USB
             // dans un état bloquant, c'est normal, sinon il y a un problème avec l'imprimante.
             // Le seul état bloquant de l'imprimante qu'on ne puisse pas interpréter correctement
             // est "out of paper", soit le bit 2 (valeur 4). Voir la doc PF4.
-            GGlobal.Trace(TraceLevel.Basic,"Edit - {0,4:F0} ms: Time out printer not ready (raw={1})",ms,raw);
+            GGlobal.Trace(TraceLevel.Error,"Edit - {0,4:F0} ms: Time out printer not ready (raw={1})",ms,raw);
             request.Status = GDeclaration.ERequestStatus.PrinterNotResponding;
             bTimeout = true;
             break;
           }
           status = this.GetStatus(out raw);
           if(raw != rawNew) {
-            GGlobal.Trace(TraceLevel.Full,"Edit - {0,4:F0} ms: status={1} (raw={2})",ms,status,raw);
+            GGlobal.Trace(TraceLevel.Verbose,"Edit - {0,4:F0} ms: status={1} (raw={2})",ms,status,raw);
             rawNew = raw;
           }
         } while(status != GDeclaration.ERequestStatus.Printed || ms <= 100); // Temps d'impression de la carte
         if(!bTimeout) {
-          GGlobal.Trace(TraceLevel.Full,"Edit - {0,4:F0} ms: Printing successful (raw={1})",ms,raw);
+          GGlobal.Trace(TraceLevel.Verbose,"Edit - {0,4:F0} ms: Printing successful (raw={1})",ms,raw);
           request.Status = GDeclaration.ERequestStatus.Printed;
         }
         if(request.Status != GDeclaration.ERequestStatus.Printed)
@@ -393,7 +393,7 @@ namespace GDrvPF4USB
       int angle = field.WritingDirection;
       string tmpPath = Path.Combine(GGlobal.GB.FSystem.GetTempDir(),field.Info + ".BMP");
       if(!GBasic.GGBasic.ConvertPicture(path,tmpPath,GBasic.GDeclaration.EPictureFormat.BNB,wide,high,angle)) {
-        GGlobal.Trace(TraceLevel.Basic,"Error ConvertPicture <{0}> to {1}",path,tmpPath);
+        GGlobal.Trace(TraceLevel.Error,"Error ConvertPicture <{0}> to {1}",path,tmpPath);
         return;
       }
 
@@ -405,7 +405,7 @@ namespace GDrvPF4USB
         PrintPicture(x,y,image);
       }
       catch(Exception e) {
-        GGlobal.Trace(TraceLevel.Basic,"Error printing image <" + tmpPath + "> : " + e.Message);
+        GGlobal.Trace(TraceLevel.Error,"Error printing image <" + tmpPath + "> : " + e.Message);
       }
       // The temporary bitmap is removed even when printing it failed; a delete error is ignored.
       try {
@@ -718,12 +718,12 @@ namespace GDrvPF4USB
         this._comm.SendData(_buffer);
       }
       catch(Exception e) {
-        GGlobal.Trace(TraceLevel.Full,"Error SendBuffer: " + _buffer.Length + " bytes : " + e.ToString());
+        GGlobal.Trace(TraceLevel.Verbose,"Error SendBuffer: " + _buffer.Length + " bytes : " + e.ToString());
         return false;
       }
       // The buffer is cleared only after a successful send; on failure it is kept, and the next
       // card clears it before building.
-      GGlobal.Trace(TraceLevel.Full,"SendBuffer: " + _buffer.Length + " bytes");
+      GGlobal.Trace(TraceLevel.Verbose,"SendBuffer: " + _buffer.Length + " bytes");
       this.ClearSendBuffer();
       return true;
     }
@@ -769,7 +769,7 @@ namespace GDrvPF4USB
         this._comm.SendData(buf);
       }
       catch(Exception e) {
-        GGlobal.Trace(TraceLevel.Basic,"Error SendCommand <" + command + "> : " + e.ToString());
+        GGlobal.Trace(TraceLevel.Error,"Error SendCommand <" + command + "> : " + e.ToString());
         return false;
       }
       GGlobal.Trace(TraceLevel.Debug,"SendCommand <" + command + ">");

@@ -42,7 +42,7 @@ namespace GDrvPF4USB
         /// <summary>
         /// Driver's trace and debugging fascility
         /// </summary>
-        private static GTrace _trace = new GTrace(TraceSourceEnum.GDRVPF4USB);
+        private static GTrace _trace = new GTrace(TraceSourceEnum.GDrvPF4USB);
         /// <summary>
         /// Both overloads forward to the one tracer tagged GDRVPF4USB.
         /// </summary>

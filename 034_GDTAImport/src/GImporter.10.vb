@@ -15,7 +15,7 @@ Partial Public Class GImporter
         If Not Cat.Products Is Nothing AndAlso Cat.Products.Length > 0 Then
             Dim DataPres As New GData.GDataPresentation
             If Not DataPres.Find(GGlobal.GDTAI.Company.Code.Value, GData.GDeclaration.EDataType.Conf) Then
-                GGlobal.Trace.Print(SelraLia.TraceLevel.Alert, GGlobal.MyGdata.GD.Error.message.Message)
+                GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                 RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                 Return False
             End If
@@ -39,7 +39,7 @@ Partial Public Class GImporter
                 ' Nothing means the lookup itself failed, which differs from an empty result. The
                 ' whole import stops here, and tickets written for earlier products stay in place.
                 If GConsumers Is Nothing Then
-                    GGlobal.Trace.Print(SelraLia.TraceLevel.Alert, GGlobal.MyGdata.GD.Error.message.Message)
+                    GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                     Return False
                 End If
@@ -172,12 +172,12 @@ Partial Public Class GImporter
                         ' are still written for this ticket.
                         Dim Ret As Boolean = GTick.AddNew(False)
                         If Ret Then
-                            GGlobal.Trace.Print(SelraLia.TraceLevel.Administrative, GGlobal.MMessage.FindMessage(4, 26 _
+                            GGlobal.Trace.Print(SelraLia.TraceLevel.Info, GGlobal.MMessage.FindMessage(4, 26 _
                                                 ) & " " & GTick.Label.Value & " [" & Prod.Id & "] ==> " & Ret.ToString)
                         Else
-                            GGlobal.Trace.Print(SelraLia.TraceLevel.Alert, GGlobal.MMessage.FindMessage(4, 26 _
+                            GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MMessage.FindMessage(4, 26 _
                                                 ) & " " & GTick.Label.Value & " [" & Prod.Id & "] ==> " & Ret.ToString)
-                            GGlobal.Trace.Print(SelraLia.TraceLevel.Alert, GGlobal.MyGdata.GD.Error.message.Message)
+                            GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                         End If
 
                         ' Localized labels use the product name alone for zero or one category.
@@ -290,12 +290,12 @@ Partial Public Class GImporter
                             ' code.
                             Dim Ret As Boolean = GTick.Update(False)
                             If Ret Then
-                                GGlobal.Trace.Print(SelraLia.TraceLevel.Administrative, GGlobal.MMessage.FindMessage(4, 27 _
+                                GGlobal.Trace.Print(SelraLia.TraceLevel.Info, GGlobal.MMessage.FindMessage(4, 27 _
                                                     ) & " " & GTick.Label.Value & " [" & Prod.Id & "] ==> " & Ret.ToString)
                             Else
-                                GGlobal.Trace.Print(SelraLia.TraceLevel.Administrative, GGlobal.MMessage.FindMessage(4, 27 _
+                                GGlobal.Trace.Print(SelraLia.TraceLevel.Info, GGlobal.MMessage.FindMessage(4, 27 _
                                                     ) & " " & GTick.Label.Value & " [" & Prod.Id & "] ==> " & Ret.ToString)
-                                GGlobal.Trace.Print(SelraLia.TraceLevel.Alert, GGlobal.MyGdata.GD.Error.message.Message)
+                                GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                             End If
 
                             If Prod.ConsumerCategoryIds Is Nothing OrElse Prod.ConsumerCategoryIds.Length = 1 Then
@@ -400,13 +400,13 @@ Partial Public Class GImporter
                     ' A non-matching package is deactivated rather than deleted, once for each
                     ' consumer category that has a ticket. Missing tickets are skipped, and a
                     ' failed update aborts the import.
-                    GGlobal.Trace.Print(SelraLia.TraceLevel.Handling, "Package [" & GetLocText(prod.Name) & "] does not match import specification")
+                    GGlobal.Trace.Print(SelraLia.TraceLevel.Warning, "Package [" & GetLocText(prod.Name) & "] does not match import specification")
                     For Each cons As String In TickProd
                         Dim deact As GData.GTicket = GetProduct(ContCat, p, cons)
                         If deact Is Nothing Then Continue For
                         deact.Valid.Value = False
                         If Not deact.Update(False) Then
-                            GGlobal.Trace.Print(SelraLia.TraceLevel.Alert, GGlobal.MyGdata.GD.Error.message.Message)
+                            GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                             RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                             Return False
                         End If

@@ -15,7 +15,7 @@ Partial Public Class GImporter
         ' A contractor offering no currency cannot be imported.
         If Contractor.SupportedCurrencies Is Nothing OrElse Contractor.SupportedCurrencies.Length = 0 Then
             GGlobal.GDTAI.Error.InitWithString(GGlobal.MMessage.FindMessage(4, 12), GBasic.GDeclaration.EErrorLevel.Low, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
-            GGlobal.Trace.Print(SelraLia.TraceLevel.Low, GGlobal.MMessage.FindMessage(4, 12))
+            GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MMessage.FindMessage(4, 12))
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             Return False
         End If
@@ -43,7 +43,7 @@ Partial Public Class GImporter
         ' Reached when no supported currency is priced by every product that has price maps.
         If con Is Nothing Then
             GGlobal.GDTAI.Error.InitWithString(GGlobal.MMessage.FindMessage(4, 12), GBasic.GDeclaration.EErrorLevel.Low, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
-            GGlobal.Trace.Print(SelraLia.TraceLevel.Low, "Currency check failed")
+            GGlobal.Trace.Print(SelraLia.TraceLevel.Error, "Currency check failed")
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             Return (False)
         End If
@@ -66,7 +66,7 @@ Partial Public Class GImporter
                     ' A new currency needs a generated code and the company code before AddNew.
                     If GData.GCodeGenerator.GetNextCurrencyCode(GGlobal.GDTAI.Company, curr.Code.Value) = False Then
                         ' error reported by code generator
-                        GGlobal.Trace.Print(SelraLia.TraceLevel.Low, GGlobal.GDTAI.Error.message.Message)
+                        GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                         RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                         Return (False)
                     End If
@@ -89,7 +89,7 @@ Partial Public Class GImporter
 
                 ret = GGlobal.MyGdata.GD.MainCurrency.Update
                 If ret = False Then
-                    GGlobal.Trace.Print(SelraLia.TraceLevel.Low, GGlobal.MyGdata.GD.Error.message.Message)
+                    GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                     Return (False)
                 End If
@@ -99,14 +99,14 @@ Partial Public Class GImporter
                 TransfertCurrency(con, GGlobal.MyGdata.GD.MainCurrency)
                 ret = GGlobal.MyGdata.GD.MainCurrency.Update()
                 If ret = False Then
-                    GGlobal.Trace.Print(SelraLia.TraceLevel.Low, GGlobal.MyGdata.GD.Error.message.Message)
+                    GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                     Return (False)
                 End If
                 Me.DefaultCurrency = con.CurrencyCode.ToString
             Else
                 GGlobal.GDTAI.Error.InitWithString("Contractor currency " & con.CurrencyCode.ToString & " don't match previously imported " & GGlobal.MyGdata.GD.MainCurrency.CodeIso.Value, GBasic.GDeclaration.EErrorLevel.Low, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
-                GGlobal.Trace.Print(SelraLia.TraceLevel.Low, "Contractor currency " & con.CurrencyCode.ToString & " don't match previously imported " & GGlobal.MyGdata.GD.MainCurrency.CodeIso.Value)
+                GGlobal.Trace.Print(SelraLia.TraceLevel.Error, "Contractor currency " & con.CurrencyCode.ToString & " don't match previously imported " & GGlobal.MyGdata.GD.MainCurrency.CodeIso.Value)
                 RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                 Return (False)
             End If
@@ -117,7 +117,7 @@ Partial Public Class GImporter
         Dim found As Boolean
         If Catalogue Is Nothing OrElse Catalogue.Products Is Nothing Then
             GGlobal.GDTAI.Error.InitWithString(GGlobal.MMessage.FindMessage(4, 9), GBasic.GDeclaration.EErrorLevel.Low, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
-            GGlobal.Trace.Print(SelraLia.TraceLevel.Low, GGlobal.GDTAI.Error.message.Message)
+            GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             Return False
         End If
@@ -426,7 +426,7 @@ Partial Public Class GImporter
         Dim grCol As GBasic.GGenericCollection(Of GData.GGroup) = GData.GGroup.FindByExternalRef(extRef)
         If grCol Is Nothing Then
             ' problem to find 
-            GGlobal.Trace.Print(SelraLia.TraceLevel.Low, GGlobal.MyGdata.GD.Error.message.Message)
+            GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
             RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
             Return (Nothing)
         End If
@@ -434,7 +434,7 @@ Partial Public Class GImporter
         ' returned.
         If grCol.Count = 0 Then
             GGlobal.GDTAI.Error.InitWithString(GGlobal.MMessage.FindMessage(4, 7), GBasic.GDeclaration.EErrorLevel.Low, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, GroupId)
-            GGlobal.Trace.Print(SelraLia.TraceLevel.Low, GGlobal.GDTAI.Error.message.Message)
+            GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             Return (Nothing)
         End If
@@ -452,7 +452,7 @@ Partial Public Class GImporter
             ' The error is initialised, but the failure is announced through MessageEvent with the
             ' full exception text, and Nothing is returned.
             GGlobal.GDTAI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.Low, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
-            GGlobal.Trace.Print(SelraLia.TraceLevel.Low, ex.ToString)
+            GGlobal.Trace.Print(SelraLia.TraceLevel.Error, ex.ToString)
             RaiseEvent MessageEvent(ex.ToString)
             Return Nothing
         End Try
@@ -527,7 +527,7 @@ Partial Public Class GImporter
                                     ' returned when none is unique.
                                     Spgroupcolmi = GData.GMoreInfo.FindByExternalRef(ExtRef)
                                     If Spgroupcolmi Is Nothing Then
-                                        GGlobal.Trace.Print(SelraLia.TraceLevel.Low, GGlobal.MyGdata.GD.Error.message.Message)
+                                        GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                                         RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                                         Return (Nothing)
                                     ElseIf Spgroupcolmi.Count = 1 Then
@@ -567,7 +567,7 @@ Partial Public Class GImporter
         ' return False with no event, so callers cannot tell missing from ambiguous.
         If taxRefCol Is Nothing Then
             ' problem to find
-            GGlobal.Trace.Print(SelraLia.TraceLevel.Low, GGlobal.MyGdata.GD.Error.message.Message)
+            GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
             RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
             Return (False)
         ElseIf taxRefCol.Count = 1 Then
@@ -583,7 +583,7 @@ Partial Public Class GImporter
         ' Same rule as the tax lookup: exactly one group must carry this reference.
         If mainGrCol Is Nothing Then
             ' problem to find main product group
-            GGlobal.Trace.Print(SelraLia.TraceLevel.Low, GGlobal.MyGdata.GD.Error.message.Message)
+            GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
             RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
             Return (False)
         ElseIf mainGrCol.Count = 1 Then
@@ -601,7 +601,7 @@ Partial Public Class GImporter
         ' Same rule: exactly one sale profile must carry this reference.
         If saleProfCol Is Nothing Then
             ' problem to find default sale profile
-            GGlobal.Trace.Print(SelraLia.TraceLevel.Low, GGlobal.MyGdata.GD.Error.message.Message)
+            GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
             RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
             Return (False)
         ElseIf saleProfCol.Count = 1 Then

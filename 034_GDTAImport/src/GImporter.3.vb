@@ -225,7 +225,7 @@ Partial Public Class GImporter
             ' The price presentation must load first, because its sort direction may be
             ' changed and saved inside the loop.
             If dtp.Find(GGlobal.GDTAI.Company.Code.Value, GDeclaration.EDataType.PRPRICE) = False Then 'we init the dta instance of presentation 
-                GGlobal.Trace.Print(TraceLevel.ERROR_, GGlobal.MyGdata.GD.Error.message.Message)
+                GGlobal.Trace.Print(TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                 RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                 Return False
             End If
@@ -248,7 +248,7 @@ Partial Public Class GImporter
                 ' empty collection means the category has not been imported yet.
                 colg = GGroup.FindByExternalRef(ExtRefTmp)
                 If colg Is Nothing Then
-                    GGlobal.Trace.Print(TraceLevel.ERROR_, GGlobal.MyGdata.GD.Error.message.Message)
+                    GGlobal.Trace.Print(TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                     Return False
                 End If
@@ -268,9 +268,9 @@ Partial Public Class GImporter
                             grp.Label.Value = ContCat.Name
                         End If
                         Result = grp.AddNew
-                        GGlobal.Trace.Print(TraceLevel.INFO_, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 24) + " " + grp.Label.Value + " ==> " + Result.ToString)
+                        GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 24) + " " + grp.Label.Value + " ==> " + Result.ToString)
                     Else
-                        GGlobal.Trace.Print(TraceLevel.ERROR_, GGlobal.GDTAI.Error.message.Message)
+                        GGlobal.Trace.Print(TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                         RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                         Return False
                     End If
@@ -286,11 +286,11 @@ Partial Public Class GImporter
                         grp.Label.Value = ContCat.Name
                     End If
                     Result = grp.Update
-                    GGlobal.Trace.Print(TraceLevel.INFO_, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 25) + " " + grp.Label.Value + " ==> " + Result.ToString)
+                    GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 25) + " " + grp.Label.Value + " ==> " + Result.ToString)
                 End If
                 colpg = GPriceGroup.FindByExternalRef(ExtRefTmp)
                 If colpg Is Nothing Then
-                    GGlobal.Trace.Print(TraceLevel.ERROR_, GGlobal.MyGdata.GD.Error.message.Message)
+                    GGlobal.Trace.Print(TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                     Return False
                 End If
@@ -298,7 +298,7 @@ Partial Public Class GImporter
                     pg = New GPriceGroup
                     pg.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                     If GCodeGenerator.GetNextPriceGroupCode(GGlobal.GDTAI.Company, pg.Code.Value) = False Then
-                        GGlobal.Trace.Print(TraceLevel.ERROR_, GGlobal.GDTAI.Error.message.Message)
+                        GGlobal.Trace.Print(TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                         RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                         Return False
                     End If
@@ -334,7 +334,7 @@ Partial Public Class GImporter
                     ' by ref on the next import would find nothing and a second price group
                     ' would be created.
                     Result = pg.AddNew()
-                    GGlobal.Trace.Print(TraceLevel.INFO_, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 42) + " " + pg.Label.Value + " [" + cp.Id + "] ==> " + Result.ToString)
+                    GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 42) + " " + pg.Label.Value + " [" + cp.Id + "] ==> " + Result.ToString)
                     LabelPriceCategory(pg, cp.Name, ContCat.contractor.Name)
                     Me.TransfertPriceCategory(ContCat, cp, pg)
                     pg.Update()
@@ -365,7 +365,7 @@ Partial Public Class GImporter
                     If Me.GetDefaultSaleProfile(Sp) = True Then
                         Sp.LinkPriceGroup(pg)
                     End If
-                    GGlobal.Trace.Print(TraceLevel.INFO_, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 43) + " " + pg.Label.Value + " ==> " + Result.ToString)
+                    GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 43) + " " + pg.Label.Value + " ==> " + Result.ToString)
                 End If
             Next
         Else
@@ -425,7 +425,7 @@ Partial Public Class GImporter
             pg = New GPriceGroup
             pg.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
             If GCodeGenerator.GetNextPriceGroupCode(GGlobal.GDTAI.Company, pg.Code.Value) = False Then
-                GGlobal.Trace.Print(TraceLevel.ERROR_, GGlobal.GDTAI.Error.message.Message)
+                GGlobal.Trace.Print(TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                 RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                 Return False
             End If
@@ -451,7 +451,7 @@ Partial Public Class GImporter
                     Sp.LinkPriceGroup(pg)
                 End If
             End If
-            GGlobal.Trace.Print(TraceLevel.INFO_, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 42) + " " + pg.Label.Value + " ==> " + Result.ToString)
+            GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 42) + " " + pg.Label.Value + " ==> " + Result.ToString)
         ElseIf colpg.Count = 1 Then
             pg = colpg(1)
             LabelPriceCategory(pg, ContCat.contractor.Name)
@@ -460,7 +460,7 @@ Partial Public Class GImporter
                     Sp.LinkPriceGroup(pg)
                 End If
             End If
-            GGlobal.Trace.Print(TraceLevel.INFO_, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 43) + " " + pg.Label.Value + " ==> " + Result.ToString)
+            GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 43) + " " + pg.Label.Value + " ==> " + Result.ToString)
         End If
         Return True
     End Function

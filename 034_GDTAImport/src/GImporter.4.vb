@@ -41,7 +41,7 @@ Partial Public Class GImporter
             ' Failing to load the company's product-type presentation aborts before any category
             ' is touched.
             If Not Dp.Find(GGlobal.GDTAI.Company.Code.Value, GData.GDeclaration.EDataType.D_ProductType) Then
-                GGlobal.Trace.Print(SelraLia.TraceLevel.Critical, GGlobal.MyGdata.GD.Error.message.Message)
+                GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                 RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                 Return False
             End If
@@ -59,7 +59,7 @@ Partial Public Class GImporter
                 ' "not yet imported". The first failure aborts the whole import, and records
                 ' already written stay in place.
                 If ProtoC Is Nothing Then
-                    GGlobal.Trace.Print(SelraLia.TraceLevel.Critical, GGlobal.MyGdata.GD.Error.message.Message)
+                    GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                     Return False
                 End If
@@ -74,7 +74,7 @@ Partial Public Class GImporter
                     ' The code is generated before AddNew. If no code can be produced, nothing is
                     ' saved and the import stops.
                     If Not GData.GCodeGenerator.GetNextProductTypeCode(GGlobal.GDTAI.Company, Proto.Code.Value) Then
-                        GGlobal.Trace.Print(SelraLia.TraceLevel.Critical, GGlobal.GDTAI.Error.message.Message)
+                        GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                         RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                         Return False
                     End If
@@ -134,7 +134,7 @@ Partial Public Class GImporter
             ProtoC = GData.GProductType.FindByExternalRef(ExtRef)
 
             If ProtoC Is Nothing Then
-                GGlobal.Trace.Print(SelraLia.TraceLevel.Critical, GGlobal.MyGdata.GD.Error.message.Message)
+                GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                 RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                 Return False
             End If
@@ -142,7 +142,7 @@ Partial Public Class GImporter
             If ProtoC.Count = 0 Then
                 ' La catégorie de produit n'existe pas. Création
                 If Not GData.GCodeGenerator.GetNextProductTypeCode(GGlobal.GDTAI.Company, Proto.Code.Value) Then
-                    GGlobal.Trace.Print(SelraLia.TraceLevel.Critical, GGlobal.GDTAI.Error.message.Message)
+                    GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                     Return False
                 End If
@@ -198,7 +198,7 @@ Partial Public Class GImporter
                     Artifactcollection = GData.GProductType.FindByExternalRef(ExtRef2)
 
                     If Artifactcollection Is Nothing Then
-                        GGlobal.Trace.Print(SelraLia.TraceLevel.Critical, GGlobal.MyGdata.GD.Error.message.Message)
+                        GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                         RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                         Return False
                     End If
@@ -208,7 +208,7 @@ Partial Public Class GImporter
                         Proto = New GData.GProductType
                         ' Création du code Produit artificiel
                         If Not GData.GCodeGenerator.GetNextProductTypeCode(GGlobal.GDTAI.Company, Proto.Code.Value) Then
-                            GGlobal.Trace.Print(SelraLia.TraceLevel.Critical, GGlobal.GDTAI.Error.message.Message)
+                            GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                             Return False
                         End If
@@ -301,7 +301,7 @@ Partial Public Class GImporter
             Dp = New GData.GDataPresentation
             ' Failing to load the customer presentation aborts before any consumer category.
             If Not Dp.Find(GGlobal.GDTAI.Company.Code.Value, GData.GDeclaration.EDataType.D_Customer) Then
-                GGlobal.Trace.Print(SelraLia.TraceLevel.Critical, GGlobal.MyGdata.GD.Error.message.Message)
+                GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                 RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                 Return False
             End If
@@ -311,7 +311,7 @@ Partial Public Class GImporter
                 ProtoC = GData.GCustomerType.FindByExternalRef(ExtRef)
 
                 If ProtoC Is Nothing Then
-                    GGlobal.Trace.Print(SelraLia.TraceLevel.Critical, GGlobal.MyGdata.GD.Error.message.Message)
+                    GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                     Return False
                 End If
@@ -321,7 +321,7 @@ Partial Public Class GImporter
                     Proto = New GData.GCustomerType
 
                     If Not GData.GCodeGenerator.GetNextCustomerTypeCode(GGlobal.GDTAI.Company, Proto.Code.Value) Then
-                        GGlobal.Trace.Print(SelraLia.TraceLevel.Critical, GGlobal.GDTAI.Error.message.Message)
+                        GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                         RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                         Return False
                     End If
@@ -418,7 +418,7 @@ Partial Public Class GImporter
 
         ' La catégorie n'existe pas. Création
         If Not GData.GCodeGenerator.GetNextCustomerTypeCode(GGlobal.GDTAI.Company, Proto.Code.Value) Then
-            GGlobal.Trace.Print(SelraLia.TraceLevel.Critical, GGlobal.GDTAI.Error.message.Message)
+            GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             Return False
         End If
@@ -468,7 +468,7 @@ Partial Public Class GImporter
             ' Il y a des catégories de validité
             Dp = New GData.GDataPresentation
             If Not Dp.Find(GGlobal.GDTAI.Company.Code.Value, GData.GDeclaration.EDataType.D_Validity) Then
-                GGlobal.Trace.Print(SelraLia.TraceLevel.Critical, GGlobal.MyGdata.GD.Error.message.Message)
+                GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                 RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                 Return False
             End If
@@ -482,7 +482,7 @@ Partial Public Class GImporter
                 ProtoC = GData.GUnit.FindByExternalRef(ExtRef)
 
                 If ProtoC Is Nothing Then
-                    GGlobal.Trace.Print(SelraLia.TraceLevel.Critical, GGlobal.MyGdata.GD.Error.message.Message)
+                    GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                     Return False
                 End If
@@ -490,7 +490,7 @@ Partial Public Class GImporter
                 If ProtoC.Count = 0 Then
                     ' La catégorie n'existe pas. Création
                     If Not GData.GCodeGenerator.GetNextUnitCode(GGlobal.GDTAI.Company, Proto.Code.Value) Then
-                        GGlobal.Trace.Print(SelraLia.TraceLevel.Critical, GGlobal.GDTAI.Error.message.Message)
+                        GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                         RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                         Return False
                     End If
@@ -573,7 +573,7 @@ Partial Public Class GImporter
                     ProtoC2 = GData.GValidity.FindByExternalRef(ExtRef)
 
                     If ProtoC2 Is Nothing Then
-                        GGlobal.Trace.Print(SelraLia.TraceLevel.Critical, GGlobal.MyGdata.GD.Error.message.Message)
+                        GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                         RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                         Return False
                     End If

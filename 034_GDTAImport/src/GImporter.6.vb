@@ -25,8 +25,8 @@ Partial Public Class GImporter
 
         If medList.Count = 0 Then
             WarnCpt += 1
-            Trace.Print(SelraLia.TraceLevel.T_WARN, "MEDIUM INCONSISTENT")
-            Trace.Print(SelraLia.TraceLevel.T_WARN, "No media for product " + ProductLabel)
+            Trace.Print(SelraLia.TraceLevel.Warning, "MEDIUM INCONSISTENT")
+            Trace.Print(SelraLia.TraceLevel.Warning, "No media for product " + ProductLabel)
             Return
         End If
 
@@ -38,8 +38,8 @@ Partial Public Class GImporter
                 End If
             Else
                 WarnCpt += 1
-                Trace.Print(SelraLia.TraceLevel.T_WARN, "MEDIUM INCONSISTENT")
-                Trace.Print(SelraLia.TraceLevel.T_WARN, "Unknow media for product " + ProductLabel)
+                Trace.Print(SelraLia.TraceLevel.Warning, "MEDIUM INCONSISTENT")
+                Trace.Print(SelraLia.TraceLevel.Warning, "Unknow media for product " + ProductLabel)
             End If
         Next
 
@@ -47,8 +47,8 @@ Partial Public Class GImporter
         ' raises this warning even when no media matches it.
         If OneSupportOK = False AndAlso defMedType <> Nothing Then
             WarnCpt += 1
-            Trace.Print(SelraLia.TraceLevel.T_WARN, "MEDIUM INCONSISTENT")
-            Trace.Print(SelraLia.TraceLevel.T_WARN, "Default media not available for product " + ProductLabel)
+            Trace.Print(SelraLia.TraceLevel.Warning, "MEDIUM INCONSISTENT")
+            Trace.Print(SelraLia.TraceLevel.Warning, "Default media not available for product " + ProductLabel)
         End If
 
     End Sub
@@ -211,7 +211,7 @@ Partial Public Class GImporter
                     ' A failure to get a code aborts the whole media import and raises ErrorEvent.
                     ' Failures of AddNew or Update do not stop the loop.
                     If Not GCodeGenerator.GetNextSupportTypeCode(GGlobal.GDTAI.Company, sType.Code) Then
-                        Trace.Print(TraceLevel.T_WARNEX, GGlobal.GDTAI.Error.message.Message)
+                        Trace.Print(TraceLevel.Warning, GGlobal.GDTAI.Error.message.Message)
                         RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                         Return False
                     End If
@@ -225,7 +225,7 @@ Partial Public Class GImporter
                     If NumberOfContractors > 1 Then sType.Label &= GetBracedText(ContCat.Name)
 
                     r = sType.AddNew(Nothing, False)
-                    Trace.Print(TraceLevel.T_DETAIL, MMessage.FindMessage(4, 31) & " " & sType.Label & " [" & tmedia.Id & "] ==> " & r.ToString())
+                    Trace.Print(TraceLevel.Verbose, MMessage.FindMessage(4, 31) & " " & sType.Label & " [" & tmedia.Id & "] ==> " & r.ToString())
 
                 ElseIf lSupType.Count = 1 Then
 
@@ -517,7 +517,7 @@ Partial Public Class GImporter
         mi.Visible.Value = True
         mi.MIType = GData.GDeclaration.EMoreInfoType.Photo
         r = mi.AddNew(False)
-        Trace.Print(TraceLevel.T_DETAIL, MMessage.FindMessage(4, 28) & " " & mi.Label.Value & " ==> " & r.ToString())
+        Trace.Print(TraceLevel.Verbose, MMessage.FindMessage(4, 28) & " " & mi.Label.Value & " ==> " & r.ToString())
         Return r
     End Function
 

@@ -61,7 +61,7 @@ Partial Public Class GImporter
         ExternalRef = CreateExternalRefForMoreInfo(ContCat.CatalogId, Attr.AttributeTypeId, key)
         MoreInfos = GData.GMoreInfo.FindByExternalRef(ExternalRef)
         If MoreInfos Is Nothing Then
-            Trace.Print(TraceLevel.Level1_Error_Program, MyGdata.GD.Error.message.Message)
+            Trace.Print(TraceLevel.Error, MyGdata.GD.Error.message.Message)
             RaiseEvent ErrorEvent(MyGdata.GD.Error)
             Return False
         End If
@@ -70,7 +70,7 @@ Partial Public Class GImporter
         ' left unchanged and True is returned.
         If MoreInfos.Count = 0 Then
             If GDTAI.Company.GetNextMoreInfoCode(MoreInfo.Code.Value) = False Then
-                Trace.Print(TraceLevel.Level1_Error_Program, GDTAI.Error.message.Message)
+                Trace.Print(TraceLevel.Error, GDTAI.Error.message.Message)
                 RaiseEvent ErrorEvent(GDTAI.Error)
                 Return False
             End If
@@ -170,7 +170,7 @@ Partial Public Class GImporter
                 Else
                     ' An unknown type raises a warning-level error and the field is not saved.
                     GDTAI.Error.InitWithString(MMessage.FindMessage(4, 56), GBasic.GDeclaration.EErrorLevel.Error_Warning, Me.GetType.Name, Reflection.MethodBase.GetCurrentMethod.Name, GetLocText(Attrtype.Name))
-                    Trace.Print(TraceLevel.Level1_Error_Program, GDTAI.Error.message.Message)
+                    Trace.Print(TraceLevel.Error, GDTAI.Error.message.Message)
                     RaiseEvent ErrorEvent(GDTAI.Error)
                     Return False
                 End If
@@ -186,7 +186,7 @@ Partial Public Class GImporter
             ' of AddNew goes to the trace only.
             result = MoreInfo.AddNew()
 
-            Trace.Print(TraceLevel.Level4_Detail_Information, MMessage.FindMessage(4, 28) & " " & MoreInfo.Label.Value & " [" & Attr.AttributeTypeId & "] ==> " & result.ToString)
+            Trace.Print(TraceLevel.Verbose, MMessage.FindMessage(4, 28) & " " & MoreInfo.Label.Value & " [" & Attr.AttributeTypeId & "] ==> " & result.ToString)
         End If
 
         Return True
@@ -242,7 +242,7 @@ Partial Public Class GImporter
                 Else
                     ' unknwon datatype add an error message in the error container
                     GDTAI.Error.InitWithString(MMessage.FindMessage(4, 56), GBasic.GDeclaration.EErrorLevel.Error_Warning, Me.GetType.Name, Reflection.MethodBase.GetCurrentMethod.Name, GetLocText(Attrtype.Name) & attr.Value.ToString)
-                    Trace.Print(TraceLevel.Level1_Error_Program, GDTAI.Error.message.Message)
+                    Trace.Print(TraceLevel.Error, GDTAI.Error.message.Message)
 
                     RaiseEvent ErrorEvent(GDTAI.Error)
                     ' For an unsupported type the outputs stay NotDefined and empty.
@@ -328,14 +328,14 @@ Partial Public Class GImporter
         ExternalRef = New GBasic.GBString(FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(attr.Id)))
         RefLsts = GInfoList.FindByExternalRef(ExternalRef)
         If RefLsts Is Nothing Then
-            Trace.Print(TraceLevel.Level1_Error_Program, MyGdata.GD.Error.message.Message)
+            Trace.Print(TraceLevel.Error, MyGdata.GD.Error.message.Message)
             RaiseEvent ErrorEvent(MyGdata.GD.Error)
             Return False
         End If
         If RefLsts.Count = 0 Then
             Reflist = New GInfoList
             If GDTAI.Company.GetNextInfoListCode(Reflist.Code.Value) = False Then
-                Trace.Print(TraceLevel.Level1_Error_Program, GDTAI.Error.message.Message)
+                Trace.Print(TraceLevel.Error, GDTAI.Error.message.Message)
                 RaiseEvent ErrorEvent(GDTAI.Error)
                 Return False
             End If
@@ -348,13 +348,13 @@ Partial Public Class GImporter
 
             result = Reflist.AddNew()
 
-            Trace.Print(TraceLevel.Level4_Detail_Information, MMessage.FindMessage(4, 29) & " " & Reflist.Label.Value & " ==> " & result.ToString)
+            Trace.Print(TraceLevel.Verbose, MMessage.FindMessage(4, 29) & " " & Reflist.Label.Value & " ==> " & result.ToString)
 
         ElseIf RefLsts.Count = 1 Then
             ' The collection is 1-based. With more than one list for the same reference, result
             ' stays False and the function returns False, leaving Reflist as the caller passed it.
             Reflist = RefLsts.Item(1)
-            Trace.Print(TraceLevel.Level4_Detail_Information, MMessage.FindMessage(4, 30) & " " & Reflist.Label.Value & " ==> True")
+            Trace.Print(TraceLevel.Verbose, MMessage.FindMessage(4, 30) & " " & Reflist.Label.Value & " ==> True")
             reflistfound = True
             result = True
         End If
@@ -388,7 +388,7 @@ Partial Public Class GImporter
                     RefLstItm.Label.Value = GetLocText(itm.Name)
 
                     If GDTAI.Company.GetNextInfoListItemCode(Reflist.Code.Value, RefLstItm.Code.Value) = False Then
-                        Trace.Print(TraceLevel.Level1_Error_Program, GDTAI.Error.message.Message)
+                        Trace.Print(TraceLevel.Error, GDTAI.Error.message.Message)
                         RaiseEvent ErrorEvent(GDTAI.Error)
                         Return False
                     End If
@@ -402,7 +402,7 @@ Partial Public Class GImporter
 
                     Else
                         GDTAI.Error.InitWithString(MMessage.FindMessage(4, 56), GBasic.GDeclaration.EErrorLevel.Error_SavingDatas, Me.GetType.Name, Reflection.MethodBase.GetCurrentMethod.Name, itm.Value.GetType().ToString())
-                        Trace.Print(TraceLevel.Level3_Warning, GDTAI.Error.message.Message)
+                        Trace.Print(TraceLevel.Warning, GDTAI.Error.message.Message)
                         WarnCpt += 1
 
                     End If
@@ -441,7 +441,7 @@ Partial Public Class GImporter
         printfmts = GData.GPrintingFormat.FindByExternalRef(ExternalRef)
 
         If printfmts Is Nothing Then
-            Trace.Print(TraceLevel.Level1_Error_Program, MyGdata.GD.Error.message.Message)
+            Trace.Print(TraceLevel.Error, MyGdata.GD.Error.message.Message)
             RaiseEvent ErrorEvent(MyGdata.GD.Error)
             ErrCpt += 1
             Return False
@@ -458,14 +458,14 @@ Partial Public Class GImporter
             Else
                 printfmt.PrinterType_Code = GetPrinterType(printmask.PrinterType)
                 If printfmt.PrinterType_Code = EPrinterType.PTYP_None Then
-                    Trace.Print(TraceLevel.Level3_Warning, "WARNING: Printing Layout for " & printmask.PrinterType & " NOT IMPORTED")
+                    Trace.Print(TraceLevel.Warning, "WARNING: Printing Layout for " & printmask.PrinterType & " NOT IMPORTED")
                     WarnCpt += 1
                     Return False
                 End If
             End If
 
             If GDTAI.Company.GetNextPrintingFormatCode(printfmt.Code.Value) = False Then
-                Trace.Print(TraceLevel.Level1_Error_Program, GDTAI.Error.message.Message)
+                Trace.Print(TraceLevel.Error, GDTAI.Error.message.Message)
                 RaiseEvent ErrorEvent(GDTAI.Error)
                 ErrCpt += 1
                 Return False
@@ -481,9 +481,9 @@ Partial Public Class GImporter
                 ' The barcode medium only changes the warning text; either way no layout is
                 ' created.
                 If TicketMediaId = BarCodeMediumId Then
-                    Trace.Print(TraceLevel.Level3_Warning, "WARNING: Printing Layout for barcode support NOT IMPORTED")
+                    Trace.Print(TraceLevel.Warning, "WARNING: Printing Layout for barcode support NOT IMPORTED")
                 Else
-                    Trace.Print(TraceLevel.Level3_Warning, "WARNING: Printing Layout for unknown support NOT IMPORTED")
+                    Trace.Print(TraceLevel.Warning, "WARNING: Printing Layout for unknown support NOT IMPORTED")
                 End If
                 WarnCpt += 1
                 Return False
@@ -507,7 +507,7 @@ Partial Public Class GImporter
 
             result = printfmt.AddNew()
 
-            Trace.Print(TraceLevel.Level4_Detail_Information, MMessage.FindMessage(4, 32) & " " & printfmt.Label.Value & "[" & printfmt.Code.Value & "] ==> " & result.ToString)
+            Trace.Print(TraceLevel.Verbose, MMessage.FindMessage(4, 32) & " " & printfmt.Label.Value & "[" & printfmt.Code.Value & "] ==> " & result.ToString)
 
         ElseIf printfmts.Count = 1 Then
             printfmt = printfmts.Item(1)
@@ -546,7 +546,7 @@ Partial Public Class GImporter
                 result = printfmt.DeleteAllTextField()
             End If
 
-            Trace.Print(TraceLevel.Level4_Detail_Information, "Printing layout already exists " & printfmt.Label.Value & "[" & printfmt.Code.Value & "]")
+            Trace.Print(TraceLevel.Verbose, "Printing layout already exists " & printfmt.Label.Value & "[" & printfmt.Code.Value & "]")
 
         End If
 

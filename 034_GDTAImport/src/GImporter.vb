@@ -128,7 +128,7 @@ Partial Public Class GImporter
 			Msg = MMessage.FindMessage(4, 58) + " " + ErrCpt.ToString() + " " + MMessage.FindMessage(4, 59)
 			Msg += ", " + WarnCpt.ToString() + " " + MMessage.FindMessage(4, 60)
 
-			Trace.Print(SelraLia.TraceLevel.Notice, Msg)
+			Trace.Print(SelraLia.TraceLevel.Info, Msg)
 			RaiseEvent MessageEvent(Msg)
 		End If
 
@@ -146,12 +146,12 @@ Partial Public Class GImporter
 			If contractor.SeasonStartDateSpecified Then
 				MyGdata.GD.GDConfig.StartDate.Value = contractor.SeasonStartDate
 				needUpdateConfig = True
-				Trace.Print(SelraLia.TraceLevel.Notice, "Start Season date sets to " + contractor.SeasonStartDate.ToShortDateString())
+				Trace.Print(SelraLia.TraceLevel.Info, "Start Season date sets to " + contractor.SeasonStartDate.ToShortDateString())
 			End If
 			If (contractor.SeasonEndDateSpecified) Then
 				MyGdata.GD.GDConfig.EndDate.Value = contractor.SeasonEndDate
 				needUpdateConfig = True
-				Trace.Print(SelraLia.TraceLevel.Notice, "End Season date sets to " + contractor.SeasonEndDate.ToShortDateString())
+				Trace.Print(SelraLia.TraceLevel.Info, "End Season date sets to " + contractor.SeasonEndDate.ToShortDateString())
 			End If
 		End If
 

@@ -94,7 +94,7 @@ Module GGlobal
     Friend Sub InitWarning(ByVal errNum As EPublishMessages, ByVal Info As String, ByVal className As String, ByVal methodName As String)
         With GBasicGBGlobal_definst.GB.Error
             .InitWithString(GetPublishMessage(errNum), GDeclaration.EErrorLevel.EWarning, "", "", Info, "", CInt(errNum), "")
-            MLog.Log(SelraLia.TraceLevel.Warn, String.Format("{0}; Info=[{1}]", .message.Message, .Info))
+            MLog.Log(SelraLia.TraceLevel.Warning, String.Format("{0}; Info=[{1}]", .message.Message, .Info))
         End With
     End Sub
 

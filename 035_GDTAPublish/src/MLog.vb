@@ -14,7 +14,7 @@ Friend Module MLog
     ''' One trace instance is shared by every caller of this module, so enabling a level affects all
     ''' of them.
     ''' </summary>
-    Private trace As SelraLia.GTrace = New GTrace(SelraLia.TraceSourceEnum.Jalsabex)
+    Private trace As SelraLia.GTrace = New GTrace(SelraLia.TraceSourceEnum.GDTAPublish)
 
 #End Region 'Member Variables
 
@@ -108,11 +108,11 @@ Friend Module MLog
     Public Sub LogTitle(ByVal title As String)
         ' The check is done once up front, so no blank line or separator is written when Title
         ' tracing is off.
-        If Not trace.IsTraceEnabled(SelraLia.TraceLevel.Title) Then Return
-        Log(SelraLia.TraceLevel.Title, "")
-        Log(SelraLia.TraceLevel.Title, New String("-"c, 65))
-        Log(SelraLia.TraceLevel.Title, title)
-        Log(SelraLia.TraceLevel.Title, New String("-"c, 65))
+        If Not trace.IsTraceEnabled(SelraLia.TraceLevel.Info) Then Return
+        Log(SelraLia.TraceLevel.Info, "")
+        Log(SelraLia.TraceLevel.Info, New String("-"c, 65))
+        Log(SelraLia.TraceLevel.Info, title)
+        Log(SelraLia.TraceLevel.Info, New String("-"c, 65))
     End Sub
     ''' <summary>
     ''' Logs the specified title.
@@ -120,14 +120,14 @@ Friend Module MLog
     ''' <param name="title">The title.</param>
     ''' <param name="startDate">The start date.</param>
     Public Sub LogTitle(ByVal title As String, ByVal startDate As DateTime)
-        If Not trace.IsTraceEnabled(SelraLia.TraceLevel.Title) Then Return
-        Log(SelraLia.TraceLevel.Title, "")
-        Log(SelraLia.TraceLevel.Title, New String("-"c, 65))
-        Log(SelraLia.TraceLevel.Title, title)
+        If Not trace.IsTraceEnabled(SelraLia.TraceLevel.Info) Then Return
+        Log(SelraLia.TraceLevel.Info, "")
+        Log(SelraLia.TraceLevel.Info, New String("-"c, 65))
+        Log(SelraLia.TraceLevel.Info, title)
         ' The duration line sits between the title and the closing rule, so it stays inside the
         ' framed block.
-        LogDuration(SelraLia.TraceLevel.Title, startDate)
-        Log(SelraLia.TraceLevel.Title, New String("-"c, 65))
+        LogDuration(SelraLia.TraceLevel.Info, startDate)
+        Log(SelraLia.TraceLevel.Info, New String("-"c, 65))
     End Sub
 
     ''' <summary>
@@ -135,11 +135,11 @@ Friend Module MLog
     ''' </summary>
     ''' <param name="title">The title.</param>
     Public Sub LogSection(ByVal title As String)
-        If Not trace.IsTraceEnabled(SelraLia.TraceLevel.Title) Then Return
-        Log(SelraLia.TraceLevel.Title, "")
-        Log(SelraLia.TraceLevel.Title, New String("="c, 80))
-        Log(SelraLia.TraceLevel.Title, title)
-        Log(SelraLia.TraceLevel.Title, New String("="c, 80))
+        If Not trace.IsTraceEnabled(SelraLia.TraceLevel.Info) Then Return
+        Log(SelraLia.TraceLevel.Info, "")
+        Log(SelraLia.TraceLevel.Info, New String("="c, 80))
+        Log(SelraLia.TraceLevel.Info, title)
+        Log(SelraLia.TraceLevel.Info, New String("="c, 80))
     End Sub
 
     ''' <summary>
@@ -148,14 +148,14 @@ Friend Module MLog
     ''' <param name="title">The title.</param>
     ''' <param name="startDate">The start date.</param>
     Public Sub LogSection(ByVal title As String, ByVal startDate As String)
-        If Not trace.IsTraceEnabled(SelraLia.TraceLevel.Title) Then Return
-        Log(SelraLia.TraceLevel.Title, "")
-        Log(SelraLia.TraceLevel.Title, New String("="c, 80))
-        Log(SelraLia.TraceLevel.Title, title)
+        If Not trace.IsTraceEnabled(SelraLia.TraceLevel.Info) Then Return
+        Log(SelraLia.TraceLevel.Info, "")
+        Log(SelraLia.TraceLevel.Info, New String("="c, 80))
+        Log(SelraLia.TraceLevel.Info, title)
         ' CDate parses the text with the current culture and throws InvalidCastException when it
         ' cannot be read as a date.
-        LogDuration(SelraLia.TraceLevel.Title, CDate(startDate))
-        Log(SelraLia.TraceLevel.Title, New String("="c, 80))
+        LogDuration(SelraLia.TraceLevel.Info, CDate(startDate))
+        Log(SelraLia.TraceLevel.Info, New String("="c, 80))
     End Sub
 
     ''' <summary>

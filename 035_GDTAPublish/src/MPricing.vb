@@ -63,7 +63,7 @@ Friend Module MPricing
     '''<RefParam> list</RefParam>
     '''<RefUpdated> list</RefUpdated>
     Public Function GetPrices(ByVal company As GData.GCompany, ByVal tpg As GTmpTicketPriceGroup, ByVal proxy As GTmpProxy, ByVal Validity As GTmpKeyValidityCategory, ByRef list As GPricePeriodList) As Boolean
-        MLog.Log(TraceLevel.Normal, "PrepareProduct: GetPrices")
+        MLog.Log(TraceLevel.Info, "PrepareProduct: GetPrices")
         ' The window comes from the configured start and end dates.
         Return GetPrices(company, tpg, GGlobal.GDataGDGlobal_definst.GD.GDConfig.StartDate.Value, GGlobal.GDataGDGlobal_definst.GD.GDConfig.EndDate.Value, proxy, Validity, list)
     End Function
@@ -91,8 +91,8 @@ Friend Module MPricing
                 Dim LocalList As New GPricePeriodList
                 rc = GetPricePeriodList(tpg.Ticket, tpg.PriceGroup, Calendar.PeriodType_Code, StartDate, EndDate, False, LocalList)
                 If Not rc Then Return False
-                MLog.Log(TraceLevel.Light, "   Initial discounts for " & tpg.Ticket.GetKey)
-                MLog.Log(TraceLevel.Light, LocalList)
+                MLog.Log(TraceLevel.Verbose, "   Initial discounts for " & tpg.Ticket.GetKey)
+                MLog.Log(TraceLevel.Verbose, LocalList)
 
                 'récupérer la time list du pricegroup de base
                 Calendar = New GData.GCalendar
@@ -107,21 +107,21 @@ Friend Module MPricing
                 Dim list2 As New GPricePeriodList
                 rc = GetPricePeriodList(tpg.Ticket, BPriceGroup, Calendar.PeriodType_Code, StartDate, EndDate, False, list2)
                 If Not rc Then Return False
-                MLog.Log(TraceLevel.Light, "   Basic prices for " & tpg.Ticket.GetKey)
-                MLog.Log(TraceLevel.Light, list2)
+                MLog.Log(TraceLevel.Verbose, "   Basic prices for " & tpg.Ticket.GetKey)
+                MLog.Log(TraceLevel.Verbose, list2)
 
                 'fusionner les listes en appliquant les réductions
                 list = Merge(LocalList, list2)
-                MLog.Log(TraceLevel.Light, "   Prices after merging for " & tpg.Ticket.GetKey)
-                MLog.Log(TraceLevel.Light, list)
+                MLog.Log(TraceLevel.Verbose, "   Prices after merging for " & tpg.Ticket.GetKey)
+                MLog.Log(TraceLevel.Verbose, list)
 
             Case GData.GDeclaration.EPriceGroupType.VENTE
 
                 'Recherche de la première période des prix normaux
                 rc = GetPricePeriodList(tpg.Ticket, tpg.PriceGroup, Calendar.PeriodType_Code, StartDate, EndDate, False, list)
                 If Not rc Then Return False
-                MLog.Log(TraceLevel.Light, "   Initial prices for " & tpg.Ticket.GetKey)
-                MLog.Log(TraceLevel.Light, list)
+                MLog.Log(TraceLevel.Verbose, "   Initial prices for " & tpg.Ticket.GetKey)
+                MLog.Log(TraceLevel.Verbose, list)
 
         End Select
         'Vérifier si ce Pricegroup est exclusif ou pas
@@ -142,16 +142,16 @@ Friend Module MPricing
             ' ticket's DefaultPrice flag is off.
             rc = GetPricePeriodList(tpg.Ticket, CPriceGroup, Calendar.PeriodType_Code, StartDate, EndDate, True, list2)
             If Not rc Then Return False
-            MLog.Log(TraceLevel.Light, "   Basic prices for " & tpg.Ticket.GetKey)
-            MLog.Log(TraceLevel.Light, list2)
+            MLog.Log(TraceLevel.Verbose, "   Basic prices for " & tpg.Ticket.GetKey)
+            MLog.Log(TraceLevel.Verbose, list2)
             'Merge des deux pricegroup
             If list.Count > 0 Then
                 Dim list3 As GPricePeriodList = list
                 ' list3 is VENTE here, either from the first Merge or from GetPricePeriodList, so
                 ' own prices above 0 win and public prices fill the rest.
                 list = Merge(list3, list2)
-                MLog.Log(TraceLevel.Light, "   Prices after merging for " & tpg.Ticket.GetKey)
-                MLog.Log(TraceLevel.Light, list)
+                MLog.Log(TraceLevel.Verbose, "   Prices after merging for " & tpg.Ticket.GetKey)
+                MLog.Log(TraceLevel.Verbose, list)
             Else 'Pas de ticket dans le PriceGroup, donc on prend tout public
                 list = list2
             End If
@@ -159,19 +159,19 @@ Friend Module MPricing
 
         'étendre la gamme de prestation
         Call ExtandPrice(tpg.Ticket, list)
-        MLog.Log(TraceLevel.Light, "   Prices after extension for " & tpg.Ticket.GetKey)
-        MLog.Log(TraceLevel.Light, list)
+        MLog.Log(TraceLevel.Verbose, "   Prices after extension for " & tpg.Ticket.GetKey)
+        MLog.Log(TraceLevel.Verbose, list)
 
         'Fusionner les périodes contiguës
         Call Compact(Validity.DurationType, tpg.Ticket, list)
         ' Compacting after extension means equality is tested on the extended prices.
-        MLog.Log(TraceLevel.Light, "   Prices after compacting for " & tpg.Ticket.GetKey)
-        MLog.Log(TraceLevel.Light, list)
+        MLog.Log(TraceLevel.Verbose, "   Prices after compacting for " & tpg.Ticket.GetKey)
+        MLog.Log(TraceLevel.Verbose, list)
 
         'Let's use our pathetic solution
         GrosseMerde(list)
-        MLog.Log(TraceLevel.Light, "   Addition of minutes for " & tpg.Ticket.GetKey)
-        MLog.Log(TraceLevel.Light, list)
+        MLog.Log(TraceLevel.Verbose, "   Addition of minutes for " & tpg.Ticket.GetKey)
+        MLog.Log(TraceLevel.Verbose, list)
 
         Return True
     End Function
@@ -223,7 +223,7 @@ Friend Module MPricing
         Info = Info & "  Period par défaut : " & DefaultPeriod.Value
         Info = Info & "  Ticket DefaultPrice : " & Ticket.DefaultPrice.Value.ToString
 
-        MLog.Log(TraceLevel.Light, Info)
+        MLog.Log(TraceLevel.Verbose, Info)
 
         req = "SELECT PriceGroup.CompanyCode, PriceGroup.Code as PGCode, PriceGroup.Calendar_Type, PriceGroup.Calendar_Code,"
         req = req & "PriceGroup.Calendar_CompanyCode,PeriodType.Code, Period.StartDate, Period.EndDate,"
@@ -284,7 +284,7 @@ Friend Module MPricing
         req = req & " AND Period.EndDate>=" & New GBDate(StartDate).DateVBtoSQL(GGlobal.GDataGDGlobal_definst.GD.BaseType)
 
         rc = GGlobal.GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(req, Resultset)
-        MLog.Log(TraceLevel.Light, "   " & req & "=====> " & rc.ToString)
+        MLog.Log(TraceLevel.Verbose, "   " & req & "=====> " & rc.ToString)
 
         If rc Then
             While Not Resultset.EOF
@@ -310,8 +310,8 @@ Friend Module MPricing
                 Resultset.MoveNext()
 
             End While
-            MLog.Log(TraceLevel.Light, "   List after request")
-            MLog.Log(TraceLevel.Light, list)
+            MLog.Log(TraceLevel.Verbose, "   List after request")
+            MLog.Log(TraceLevel.Verbose, list)
             If Not Resultset Is Nothing Then
                 Resultset.Close()
             End If
@@ -370,8 +370,8 @@ Friend Module MPricing
 
                 rc = GGlobal.GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(req, Resultset)
 
-                MLog.Log(TraceLevel.Light, "   Search default price")
-                MLog.Log(TraceLevel.Light, "         " & req & "=====> " & rc.ToString)
+                MLog.Log(TraceLevel.Verbose, "   Search default price")
+                MLog.Log(TraceLevel.Verbose, "         " & req & "=====> " & rc.ToString)
 
                 While Not Resultset.EOF
                     PeriodCode.SQLToVB(Resultset.rdoColumns("Code").Value)
@@ -394,7 +394,7 @@ Friend Module MPricing
                     Info &= list.DefaultMoreUnitPrice.Value.ToString
                 End If
                 Info &= "]"
-                MLog.Log(TraceLevel.Light, Info)
+                MLog.Log(TraceLevel.Verbose, Info)
                 If Not Resultset Is Nothing Then
                     Resultset.Close()
                 End If

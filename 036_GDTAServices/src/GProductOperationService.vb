@@ -71,7 +71,7 @@ Public Class GProductOperationService
             logFile.LogSection("SetProductUnitPrice: Start")
             lastPriceRule = Nothing
             If String.IsNullOrEmpty(MapperModule.getProductID(productOperation)) Then
-                logFile.Log(SelraLia.TraceLevel.Information, "Product is not a DTA product: return inventory price")
+                logFile.Log(SelraLia.TraceLevel.Info, "Product is not a DTA product: return inventory price")
                 Return MyBase.SetProductUnitPrice(login, shift, transaction, productOperation)
             End If
             If productOperation.ValidityStartDate = Today Then
@@ -111,12 +111,12 @@ Public Class GProductOperationService
     Private Function GetDTAUnitPrice(ByVal productOperation As ProductOperationView) As Decimal
         logFile.LogChapter("CalculatePrice Request")
         Dim request As GACDTA.InventoryService.CalculatePriceRequest = GetCalculatePriceRequest(productOperation)
-        logFile.Log(SelraLia.TraceLevel.Information, request)
+        logFile.Log(SelraLia.TraceLevel.Info, request)
 
         logFile.LogChapter("CalculatePrice Response")
         Dim startTime As DateTime = Now
         Dim response As GACDTA.InventoryService.CalculatePriceResponse = GACDTA.GAccessControlDTA.GetInventoryService().CalculatePrice(request)
-        logFile.Log(SelraLia.TraceLevel.Information, response, startTime)
+        logFile.Log(SelraLia.TraceLevel.Info, response, startTime)
         If (Not response.CalculatedPrice.Attributes Is Nothing) AndAlso (response.CalculatedPrice.Attributes.Length > 0) Then
             For Each attrib As GACDTA.InventoryService.Attribute In response.CalculatedPrice.Attributes
                 GTransactionService.storeAttrib(attrib, productOperation)

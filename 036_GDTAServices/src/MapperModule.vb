@@ -388,7 +388,7 @@ Module MapperModule
     GGlobal.logFile.LogChapter("GetAttributeType Request")
     Dim req As New InventoryService.GetAttributeTypeRequest
     req.AttributeTypeId = attributeTypeId
-    GGlobal.logFile.Log(SelraLia.TraceLevel.Verbose4, req)
+    GGlobal.logFile.Log(SelraLia.TraceLevel.Verbose, req)
 
     GGlobal.logFile.LogChapter("GetAttibuteType Response")
     Dim res As InventoryService.GetAttributeTypeResponse
@@ -396,7 +396,7 @@ Module MapperModule
     Try
       Dim st As Date = Now
       res = GAccessControlDTA.GetInventoryService.GetAttributeType(req)
-      GGlobal.logFile.Log(SelraLia.TraceLevel.Verbose4, res, st)
+      GGlobal.logFile.Log(SelraLia.TraceLevel.Verbose, res, st)
       Return res.AttributeType
     Catch ex As Exception
       Return Nothing
@@ -414,7 +414,7 @@ Module MapperModule
       Try
         Dim st As Date = Now
         res = GAccessControlDTA.GetInventoryService.GetAttributeTypes(req)
-        GGlobal.logFile.Log(SelraLia.TraceLevel.Verbose4, res, st)
+        GGlobal.logFile.Log(SelraLia.TraceLevel.Verbose, res, st)
         If Not res Is Nothing AndAlso Not res.AttributeTypes Is Nothing Then
 
           ' The first type whose Tag matches wins. If none matches, the cache stays Nothing and

@@ -202,7 +202,7 @@ Public Class GContractFollowup
 
         ' Find the Period
         DoNothing = False
-        GICRI.Log.Print(SelraLia.TraceLevel.eFULLTrace, "AddNewInvoiceRide : " & ContractCustomer.Code.Value)
+        GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "AddNewInvoiceRide : " & ContractCustomer.Code.Value)
         Found = GInvoicing.GIGlobal.GI.FindCCFollowup(GICRI.Company.Code, ContractCustomer.CompanyCode, ContractCustomer.Code, GInvoicing.GDeclaration.EInvoiceType.eSale, CCFollowUp)
 
         ' Without any follow-up record, billing starts at the configured start date.
@@ -366,7 +366,7 @@ Public Class GContractFollowup
         Invoice.TermPaymentDetails = New GInvoicing.GCollectionGSalePaymentDetail
 
         OK = Invoice.DeleteAllDetail(True)
-        GICRI.Log.Print(SelraLia.TraceLevel.eFULLTrace, "CalculateInvoiceRide : " & Invoice.Code.Value)
+        GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "CalculateInvoiceRide : " & Invoice.Code.Value)
 
         If OK = True Then
             OK = CalculateInvoiceRideDetail(Invoice)
@@ -440,7 +440,7 @@ Public Class GContractFollowup
 
         TaxGrid = New GBasic.GGenericCollection(Of Double)
 
-        GICRI.Log.Print(SelraLia.TraceLevel.eFULLTrace, "CalculateInvoiceRideDetail : " & Invoice.Code.Value)
+        GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "CalculateInvoiceRideDetail : " & Invoice.Code.Value)
 
         OK = GetRides(Invoice.StartDate, Invoice.EndDate, False, TmpTotalAmount)
 
@@ -662,7 +662,7 @@ Public Class GContractFollowup
 
         RideFilters = InitializeFilters(ContractCustomer.CompanyCode, ContractCustomer.Code)
 
-        GICRI.Log.Print(SelraLia.TraceLevel.eFULLTrace, "GetRides _ RideFilters : " & RideFilters.Count)
+        GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "GetRides _ RideFilters : " & RideFilters.Count)
 
         InvoicedRides = GInvoicing.GGInvoicing.GetAllInvoiceRides(ContractCustomer)
 
@@ -672,7 +672,7 @@ Public Class GContractFollowup
         If Contract.InvoiceMode = GSDControl.IRide.RideForInvoicingModeEnum.RideInvoicingWithException Then
             If Not WithAlreadyInvoiced Then
                 RideFilters = GetUnInvoicedSales(RideFilters, InvoicedRides)
-                GICRI.Log.Print(SelraLia.TraceLevel.eFULLTrace, "GetRides _ UnInvoicedRideFilters : " & RideFilters.Count)
+                GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "GetRides _ UnInvoicedRideFilters : " & RideFilters.Count)
             End If
         End If
         RideViews = GSDControl.GAccessControl.CurrentAccessControl.GetRideForInvoicing( _
@@ -682,7 +682,7 @@ Public Class GContractFollowup
             Contract.InvoiceMode, _
             RideFilters)
         If Not RideViews Is Nothing Then
-            GICRI.Log.Print(SelraLia.TraceLevel.eFULLTrace, "GetRides _ RideViews : " & RideViews.Count)
+            GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "GetRides _ RideViews : " & RideViews.Count)
         End If
 
         PriceGroups = New GData.GCollectionGPriceGroup
@@ -754,9 +754,9 @@ Public Class GContractFollowup
                         Ride.Usage, Ticket)
 
 
-                    GICRI.Log.Print(SelraLia.TraceLevel.eFULLTrace, "GetRides _ Loading Ticket : " & Ride.TicketCode & " : " & CStr(Found))
+                    GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "GetRides _ Loading Ticket : " & Ride.TicketCode & " : " & CStr(Found))
                     If Found = False Then
-                        GICRI.Log.Print(SelraLia.TraceLevel.eFULLTrace, "GetRides _ Loading Ticket :( " & PriceGroup.CompanyCode.Value & _
+                        GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "GetRides _ Loading Ticket :( " & PriceGroup.CompanyCode.Value & _
                             ") (" & PriceGroup.Code.Value & _
                             ") (" & Ride.TicketCompanyCode & _
                             ") (" & Ride.TicketCode & _
@@ -776,9 +776,9 @@ Public Class GContractFollowup
                             OK = GData.GDGlobal.GD.FindTaxRate(Ticket.Tax_CompanyCode, _
                                                  Ticket.TaxCode, RideDetail.RideDate, TmpTaxRate)
 
-                            GICRI.Log.Print(SelraLia.TraceLevel.eFULLTrace, "GetRides _ Loading VAT : " & Ticket.TaxCode.Value & " : " & CStr(OK))
+                            GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "GetRides _ Loading VAT : " & Ticket.TaxCode.Value & " : " & CStr(OK))
                             If OK = False Then
-                                GICRI.Log.Print(SelraLia.TraceLevel.eFULLTrace, "GetRides _ Loading VAT :( " & Ticket.Tax_CompanyCode.Value & _
+                                GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "GetRides _ Loading VAT :( " & Ticket.Tax_CompanyCode.Value & _
                                     ") (" & Ticket.TaxCode.Value & _
                                     ") (" & RideDetail.RideDate.DateFormatString & ")")
                             End If
@@ -796,10 +796,10 @@ Public Class GContractFollowup
                     If Found = True Then
                         OK = PriceGroup.FindPriceWithDate(Ticket, Ride.Usage, GData.GDGlobal.GD.MainCurrency.Code, RideDetail.RideDate, TmpPrice, False)
 
-                        GICRI.Log.Print(SelraLia.TraceLevel.eFULLTrace, "GetRides _ Loading Price : " & Ticket.Code.Value & " : " & CStr(OK))
+                        GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "GetRides _ Loading Price : " & Ticket.Code.Value & " : " & CStr(OK))
 
                         If OK = False Then
-                            GICRI.Log.Print(SelraLia.TraceLevel.eFULLTrace, "GetRides _ Loading Price :( " & Ticket.Code.Value & _
+                            GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "GetRides _ Loading Price :( " & Ticket.Code.Value & _
                                 ") (" & Ride.Usage.ToString & _
                                 ") (" & RideDetail.RideDate.DateFormatString & ")")
                             ' A missing price returns False at once. RideDetails keeps only the
@@ -834,7 +834,7 @@ Public Class GContractFollowup
 
                     If Found = True Then RideDetails.Add(RideDetail)
 
-                    GICRI.Log.Print(SelraLia.TraceLevel.eFULLTrace, "GetRides _ AddLine: " & Found.ToString)
+                    GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "GetRides _ AddLine: " & Found.ToString)
                 End If
 NextRide:
             Next

@@ -5,7 +5,7 @@ Public Class GGICRide
   Public Error_Renamed As GBasic.GError
   Public Company As GData.GCompany
   Public PriceGroup As New GBasic.GBBoolean
-  Public Log As New SelraLia.GTrace(SelraLia.TraceSourceEnum.MQuery)
+  Public Log As New SelraLia.GTrace(SelraLia.TraceSourceEnum.GICRide)
   '
   Dim PathFile As String
   '

@@ -1096,7 +1096,7 @@ Public Class GGInvoicing
         _DateTime1 = DateAdd(DateInterval.Second, -1, _DateTime1)
         Invoice.EndDate.Value = _DateTime1
 
-        Trace.WriteArgs(_str, TraceLevel.Information, "Real invoice period: [{0} - {1}]", Invoice.StartDate.DateFormatString(), Invoice.EndDate.DateFormatString())
+        Trace.WriteArgs(_str, TraceLevel.Info, "Real invoice period: [{0} - {1}]", Invoice.StartDate.DateFormatString(), Invoice.EndDate.DateFormatString())
         ' Skip only blocks storing the invoice. When the period is valid the invoice is still
         ' calculated, and CalculateInvoice deletes its stored details.
         If Invoice.StartDate.Value >= Invoice.EndDate.Value Then
@@ -1877,7 +1877,7 @@ Public Class GGInvoicing
                 Invoice.DetailAmount.Value += InvoiceDetail.Amount.Value
                 InvoiceDetail.Voucher.SQLToVB(_Result3.rdoColumns("Voucher").Value)
                 Invoice.InvoiceDetails.Add(InvoiceDetail, Trim(Str$(InvoiceDetail.Num)))
-                Trace.WriteArgs(_str, TraceLevel.Information, "Add new item [{0} {1}]", InvoiceDetail.Label, GDataGDGlobal_definst.GD.MainCurrency.FormatCurrency(InvoiceDetail.Amount.Value, True))
+                Trace.WriteArgs(_str, TraceLevel.Info, "Add new item [{0} {1}]", InvoiceDetail.Label, GDataGDGlobal_definst.GD.MainCurrency.FormatCurrency(InvoiceDetail.Amount.Value, True))
             End If
             _Result3.MoveNext()
         End While
@@ -2102,7 +2102,7 @@ Public Class GGInvoicing
                     Invoice.SalePayDetailAmount.Value += SPD.Amount.Value
                     Invoice.SalePaymentDetails.Add(SPD, Trim(Str$(SPD.Num)))
                 End If
-                Trace.WriteArgs(_str, TraceLevel.Information, "Add new item [{0} {1}]", SPD.PaymentTypeCode, GDataGDGlobal_definst.GD.MainCurrency.FormatCurrency(SPD.Amount.Value, True))
+                Trace.WriteArgs(_str, TraceLevel.Info, "Add new item [{0} {1}]", SPD.PaymentTypeCode, GDataGDGlobal_definst.GD.MainCurrency.FormatCurrency(SPD.Amount.Value, True))
                 _Result.MoveNext()
             End While
         End If

@@ -886,7 +886,7 @@ Public Class GInvoice
             End If
         End If
 
-        Call Trace.WriteArgs(StepError, SelraLia.TraceLevel.INFOS, "New invoice code assigned = {0}", New Object() {mvarCode.Value})
+        Call Trace.WriteArgs(StepError, SelraLia.TraceLevel.Info, "New invoice code assigned = {0}", New Object() {mvarCode.Value})
 
         If OK Then
             ' Presentation settings are copied from the configuration here, replacing the

@@ -1,5 +1,5 @@
 Public Class Trace
-    Private Shared logFile As New SelraLia.GTrace(SelraLia.TraceSourceEnum.SourceInvoicing)
+    Private Shared logFile As New SelraLia.GTrace(SelraLia.TraceSourceEnum.GInvoicing)
 
     Public Enum AbortedReasonEnum
         NoData = 0
@@ -59,16 +59,16 @@ Public Class Trace
         WriteArgs(context, SelraLia.TraceLevel.Warning, "No invoice created ({0})", strReason)
     End Sub
     Public Shared Sub WriteSectionSeparator()
-        logFile.Print(SelraLia.TraceLevel.Special, New String("="c, 80))
+        logFile.Print(SelraLia.TraceLevel.Info, New String("="c, 80))
     End Sub
     Public Shared Sub WriteChapterSeparator()
-        logFile.Print(SelraLia.TraceLevel.Special, New String("-"c, 80))
+        logFile.Print(SelraLia.TraceLevel.Info, New String("-"c, 80))
     End Sub
     Public Shared Sub WriteStart(ByVal context As String)
-        WriteArgs(context, SelraLia.TraceLevel.About, "Start")
+        WriteArgs(context, SelraLia.TraceLevel.Info, "Start")
     End Sub
     Public Shared Sub WriteEnd(ByVal context As String)
-        WriteArgs(context, SelraLia.TraceLevel.About, "End")
+        WriteArgs(context, SelraLia.TraceLevel.Info, "End")
     End Sub
     ''' <summary>
     ''' Any exception from formatting or printing is discarded, so logging never throws into the

@@ -32,20 +32,20 @@ Friend Class PaymentTerminalTest
         If String.IsNullOrEmpty(e.Message) Then Exit Sub
         ' The trace source is created on the first non-empty message, not in the constructor.
         If Me._trace Is Nothing Then
-            Me._trace = SelraLia.GTrace.GetTrace(SelraLia.TraceSourceEnum.PAYMENT_TERMINAL_DRIVER, True)
+            Me._trace = SelraLia.GTrace.GetTrace(SelraLia.TraceSourceEnum.PaymentTerminal, True)
         End If
 
         Dim lev As SelraLia.TraceLevel
         Select Case e.Level
             Case Diagnostics.TraceLevel.Error
-                lev = SelraLia.TraceLevel.Err
+                lev = SelraLia.TraceLevel.Error
             Case Diagnostics.TraceLevel.Warning
-                lev = SelraLia.TraceLevel.Wrn
+                lev = SelraLia.TraceLevel.Warning
             Case Diagnostics.TraceLevel.Info
-                lev = SelraLia.TraceLevel.Inf
+                lev = SelraLia.TraceLevel.Info
             ' Verbose, Off and any other level are all logged as Vrb.
             Case Else
-                lev = SelraLia.TraceLevel.Vrb
+                lev = SelraLia.TraceLevel.Verbose
         End Select
         Me._trace.Print(lev, e.Message)
     End Sub

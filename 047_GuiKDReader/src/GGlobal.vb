@@ -359,9 +359,9 @@ Private Function ShowCursor(ByVal bShow As Integer) As Integer
                 Return
             End If
 
-            _trace = New GTrace(TraceSourceEnum.gdsBo)
+            _trace = New GTrace(TraceSourceEnum.GuiKDReader)
 
-            WriteTrace(TraceLevel.W3C_Information, "GuiKDReader: Start")
+            WriteTrace(TraceLevel.Info, "GuiKDReader: Start")
 
             GB.SetNoMsgBoxForError()
             If Not GB.Init(True) Then GoTo fail
@@ -463,7 +463,7 @@ Private Function ShowCursor(ByVal bShow As Integer) As Integer
                     ' Nothing and startup continues.
                     _BackgroundPicture = Tool.BitmapFromFile(bkgndPicture)
                 Catch ex As Exception
-                    WriteTrace(TraceLevel.W3C_Error, "Error loading Background Picture <{0}> : {1}", bkgndPicture, ex.Message)
+                    WriteTrace(TraceLevel.Error, "Error loading Background Picture <{0}> : {1}", bkgndPicture, ex.Message)
                 End Try
             End If
             ' Must run after _PicturePath is read.
@@ -543,7 +543,7 @@ fail:
         Finally
             ' Finally also runs on every early Return, including the already-running exit before
             ' _trace exists, where WriteTrace does nothing.
-            WriteTrace(TraceLevel.W3C_Information, "GuiKDReader: End")
+            WriteTrace(TraceLevel.Info, "GuiKDReader: End")
 
             Torvozo.Internationalization.ResourceFileManager.MyInstance.Dispose()
         End Try
@@ -555,24 +555,24 @@ fail:
         ' False.
         If dsnGDTA.Type <> GBasic.GDeclaration.EDBDriverType.SQLServer Then Return
         If Not GDta.GGDta.Init() Then
-            WriteTrace(TraceLevel.W3C_Error, "Internet Sales Database (GDTA) connection error : " & GB.Error.ToString())
+            WriteTrace(TraceLevel.Error, "Internet Sales Database (GDTA) connection error : " & GB.Error.ToString())
             Return
         End If
         GDta.GGDta.SetManageOfflineMode(True)
-        WriteTrace(TraceLevel.W3C_Information, "Internet Sales Database (GDTA) connected")
+        WriteTrace(TraceLevel.Info, "Internet Sales Database (GDTA) connected")
 
         If Not GGSD370.InitSD370(GD.CompanyCode.Value) Then
-            WriteTrace(TraceLevel.W3C_Error, "Access Control Database (SD350) connection error : " & GB.Error.ToString())
+            WriteTrace(TraceLevel.Error, "Access Control Database (SD350) connection error : " & GB.Error.ToString())
             Return
         End If
 
-        WriteTrace(TraceLevel.W3C_Information, "Access Control Database (SD350) connected")
+        WriteTrace(TraceLevel.Info, "Access Control Database (SD350) connected")
         ' Set only after both databases are connected.
         IsDtaConnected = True
     End Sub
 
     Public Sub ShowError(ByVal msg As String)
-        WriteTrace(TraceLevel.W3C_Error, msg)
+        WriteTrace(TraceLevel.Error, msg)
         If _ShowErrors Then
             MsgBox(msg, MsgBoxStyle.Critical)
         End If
@@ -606,9 +606,9 @@ fail:
         Dim currentRemoteDBConnectionStatus = GSL.IsConnected
         If currentRemoteDBConnectionStatus <> _oldRemoteDBConnectionStatus Then
             If Not currentRemoteDBConnectionStatus Then
-                WriteTrace(TraceLevel.W3C_Warning, "Shared database (GSale) connection error (see gsale.log/gmdb.log)")
+                WriteTrace(TraceLevel.Warning, "Shared database (GSale) connection error (see gsale.log/gmdb.log)")
             Else
-                WriteTrace(TraceLevel.W3C_Warning, "Shared database (GSale) connection OK")
+                WriteTrace(TraceLevel.Warning, "Shared database (GSale) connection OK")
             End If
         End If
         _oldRemoteDBConnectionStatus = currentRemoteDBConnectionStatus

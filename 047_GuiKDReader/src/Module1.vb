@@ -39,7 +39,7 @@ Public Class Trans
                 Return file.Length > 0
             End If
         Catch ex As Exception
-            WriteTrace(SelraLia.TraceLevel.Errors, "Error Checking Data To Receive: " & ex.ToString())
+            WriteTrace(SelraLia.TraceLevel.Error, "Error Checking Data To Receive: " & ex.ToString())
         End Try
         ' This is reached when the file is missing or any exception occurs.
         Return False
@@ -75,7 +75,7 @@ Public Class Trans
                 End If
             Next
         Catch ex As Exception
-            WriteTrace(SelraLia.TraceLevel.Errors, "Error Checking Data To Receive (Removable): " & ex.ToString())
+            WriteTrace(SelraLia.TraceLevel.Error, "Error Checking Data To Receive (Removable): " & ex.ToString())
         End Try
         Return False
 
@@ -132,7 +132,7 @@ Public Class Trans
             processTrans.WaitForExit(30000)
             WriteTrace(SelraLia.TraceLevel.Info, "ReceiveData: Done")
         Catch ex As Exception
-            WriteTrace(SelraLia.TraceLevel.Errors, "Error ReceiveData: " & ex.ToString())
+            WriteTrace(SelraLia.TraceLevel.Error, "Error ReceiveData: " & ex.ToString())
         End Try
         ' This is outside the Try, so it runs even when the launch fails.
         ReconnectDatabases()

@@ -149,7 +149,7 @@ Class Read
         ' clears IsDtaConnected, so later reads skip reservations entirely.
         If Not GGSD370.ExecuteQueryWithResultNoNbr(query, result) Then
             If Not GGSD370.IsConnected Then IsDtaConnected = False
-            WriteTrace(SelraLia.TraceLevel.Errors, GB.Error.ToString())
+            WriteTrace(SelraLia.TraceLevel.Error, GB.Error.ToString())
             Return True
         End If
 
@@ -172,7 +172,7 @@ Class Read
 
         If Not GDta.GGDta.ExecuteQueryWithResultNoNbr(query, result) Then
             If Not GDta.GGDta.IsConnected Then IsDtaConnected = False
-            WriteTrace(SelraLia.TraceLevel.Errors, GB.Error.ToString())
+            WriteTrace(SelraLia.TraceLevel.Error, GB.Error.ToString())
             ' The empty array lets the caller's loop run zero times.
             Return {}
         End If
@@ -192,7 +192,7 @@ Class Read
             If tarafCodedroitrefSplited.Length = 2 Then reservation.TicketCodeUsage = New GTicketCodeUsage(tarafCodedroitrefSplited(0), tarafCodedroitrefSplited(1))
             reservation.Ticket = GetTicket(reservation.TicketCodeUsage)
             If reservation.Ticket Is Nothing Then
-                WriteTrace(SelraLia.TraceLevel.Errors, "Invalid Product in reservation.  Id:{0} OrderItemID:{1} ProductID:{2} ", identification, reservation.OrderItemID, tarafCodedroitref)
+                WriteTrace(SelraLia.TraceLevel.Error, "Invalid Product in reservation.  Id:{0} OrderItemID:{1} ProductID:{2} ", identification, reservation.OrderItemID, tarafCodedroitref)
             Else
                 'OrderItem.PriceCategoryIDstr as [CATEGORIE TARIFAIRE-DOMAINE REF] 
                 Dim categorieTarifaireDomaineRef As String = GBString.ConvertFromSQL(result.rdoColumns("PriceCategoryID").Value)
@@ -201,7 +201,7 @@ Class Read
                 ' company.
                 If categorieTarifaireDomaineRefSplited.Length = 2 Then reservation.PriceGroup = GetPriceGroup(New GCodeAndCompany(categorieTarifaireDomaineRefSplited(1), categorieTarifaireDomaineRefSplited(0)))
                 If reservation.PriceGroup Is Nothing Then
-                    WriteTrace(SelraLia.TraceLevel.Errors, "Invalid PriceGroup in reservation.  Id:{0} OrderItemID:{1} PriceCategoryID:{2} ", identification, reservation.OrderItemID, categorieTarifaireDomaineRef)
+                    WriteTrace(SelraLia.TraceLevel.Error, "Invalid PriceGroup in reservation.  Id:{0} OrderItemID:{1} PriceCategoryID:{2} ", identification, reservation.OrderItemID, categorieTarifaireDomaineRef)
                 Else
                     ' Depot tickets get no end date.
                     If Not reservation.IsDepotTicket Then
@@ -209,7 +209,7 @@ Class Read
                         If reservation.Ticket.CalculateStopValidityDateInPG(reservation.PriceGroup, New GBasic.GBDate(reservation.ValidityStartDate), reservation.TicketCodeUsage.Usage, stopDate) Then
                             reservation.ValidityEndDate = stopDate.Value
                         Else
-                            WriteTrace(SelraLia.TraceLevel.Errors, "Error CalculateStopValidityDateInPG {0} {1} StartDate:{2} : {3}", reservation.PriceGroup.Code.Value, reservation.TicketCodeUsage, CType(reservation.ValidityStartDate, Object), GB.Error.ToString())
+                            WriteTrace(SelraLia.TraceLevel.Error, "Error CalculateStopValidityDateInPG {0} {1} StartDate:{2} : {3}", reservation.PriceGroup.Code.Value, reservation.TicketCodeUsage, CType(reservation.ValidityStartDate, Object), GB.Error.ToString())
                             ' The reservation then counts as valid only on its start day.
                             reservation.ValidityEndDate = reservation.ValidityStartDate
                         End If

@@ -60,7 +60,7 @@ Public Class frmShow
             Try
                 Me.BackgroundImage = CType(SelraLia.Tool.BitmapFromFile(sPicture), Image)
             Catch ex As Exception
-                WriteTrace(SelraLia.TraceLevel.Error_, "Error Setting BackgroundImage <{0}> : {1}", sPicture, ex)
+                WriteTrace(SelraLia.TraceLevel.Error, "Error Setting BackgroundImage <{0}> : {1}", sPicture, ex)
             End Try
 
         End If

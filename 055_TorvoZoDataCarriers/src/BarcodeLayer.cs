@@ -147,7 +147,7 @@ namespace TorvoZo.DataCarriers
 				System.Text.StringBuilder sb = new System.Text.StringBuilder();
 				// Interleaved2of5 data is written as ASCII text; every other symbology is written
 				// as spaced two-digit hex, for example "31 32 ".
-				if (this.BarcodeSymbology==BarcodeSymbology.Interleaved2of5) {
+				if (this.BarcodeSymbology==BarcodeSymbology.Interleaved2Of5) {
 					// for M10 to interpret barcode data as "ASCII" values
 					sb.Append(Encoding.ASCII.GetString(this.GetData()));
 				} else {

@@ -581,7 +581,7 @@ namespace TorvoZo.DataCarriers {
 
             foreach (Layer layer in Layers) {
                 // Any action other than Read or None counts as a pending write.
-                if (layer.LayerAction != LayerAction.Read && layer.LayerAction != LayerAction.None) {
+                if (layer.LayerAction != LayerAction.Read && layer.LayerAction != LayerAction.Unspecified) {
                     hasPendingUpdates = true;
                     break;
                 }
@@ -605,7 +605,7 @@ namespace TorvoZo.DataCarriers {
                 foreach (Layer layer in Layers) {
                     // Exact type equality: a subclass of a listed type does not count, unlike in
                     // RetrieveLayers.
-                    if (layer.GetType() == type && layer.LayerAction != LayerAction.Read && layer.LayerAction != LayerAction.None) {
+                    if (layer.GetType() == type && layer.LayerAction != LayerAction.Read && layer.LayerAction != LayerAction.Unspecified) {
                         hasPendingUpdates = true;
                         break;
                     }

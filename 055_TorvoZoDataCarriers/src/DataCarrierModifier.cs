@@ -378,7 +378,7 @@ namespace TorvoZo.DataCarriers
             }
 
             MagnetLayer magnetLayer = dc.AddNewMagnetLayer(LayerAction.Create,
-                MagnetRecordingType.ISOMagnet, trackNumber, kBPI, data);
+                MagnetRecordingType.ISO, trackNumber, kBPI, data);
 
 			return magnetLayer;
         }

@@ -168,7 +168,7 @@ namespace TorvoZo.Devices {
 					barcodeSymbology = BarcodeSymbology.Code128;
 					break;
 				default:
-					barcodeSymbology = BarcodeSymbology.Unknown;
+					barcodeSymbology = BarcodeSymbology.Undefined;
 					break;
 			}
 
@@ -183,17 +183,17 @@ namespace TorvoZo.Devices {
 
 			switch (recordingType) {
 				case Co460.RecordingType.MagneticIso:
-					magnetRecordingFormat = MagnetRecordingType.Iso;
+					magnetRecordingFormat = MagnetRecordingType.ISO;
 					break;
 				case Co460.RecordingType.MagneticSchlumberger:
 					magnetRecordingFormat = MagnetRecordingType.Schlumberger;
 					break;
 				
 				case Co460.RecordingType.MagneticSD440:
-					magnetRecordingFormat = MagnetRecordingType.Sd440;
+					magnetRecordingFormat = MagnetRecordingType.SD440;
 					break;
 				case Co460.RecordingType.MagneticSD450:
-					magnetRecordingFormat = MagnetRecordingType.Sd450;
+					magnetRecordingFormat = MagnetRecordingType.SD450;
 					break;
 				default:
 					magnetRecordingFormat = MagnetRecordingType.Unknown;

@@ -45,7 +45,7 @@ namespace TorvoZo.Devices
             case BarcodeSymbology.Code128: recordingTypes = Co460.RecordingType.BarcodeCODE128; break;
             case BarcodeSymbology.Code39: recordingTypes = Co460.RecordingType.BarcodeCODE39; break;
             case BarcodeSymbology.Ean: recordingTypes = Co460.RecordingType.BarcodeEAN; break;
-            case BarcodeSymbology.I2of5: recordingTypes = Co460.RecordingType.BarcodeI2of5; break;
+            case BarcodeSymbology.Interleaved2Of5: recordingTypes = Co460.RecordingType.BarcodeI2of5; break;
             }
             return recordingTypes;
         }
@@ -62,7 +62,7 @@ namespace TorvoZo.Devices
             Co460.RecordingType recordingTypes = Co460.RecordingType.Unknown;
             switch( magnetType )
             {
-            case MagnetRecordingType.Undefined: recordingTypes = Co460.RecordingType.Unknown; break;
+            case MagnetRecordingType.Unknown: recordingTypes = Co460.RecordingType.Unknown; break;
             case MagnetRecordingType.ISO: recordingTypes = Co460.RecordingType.MagneticIso; break;
             case MagnetRecordingType.Schlumberger: recordingTypes = Co460.RecordingType.MagneticSchlumberger; break;
             case MagnetRecordingType.SD450: recordingTypes = Co460.RecordingType.MagneticSD450; break;
@@ -199,7 +199,7 @@ namespace TorvoZo.Devices
         /// <returns>the converted magnet recording type</returns>
         internal static MagnetRecordingType GetMagnetRecordingType( Co460.RecordingType co460RecordingType )
         {
-            MagnetRecordingType magnetType = MagnetRecordingType.Undefined;
+            MagnetRecordingType magnetType = MagnetRecordingType.Unknown;
             // Barcode recording types and Unknown have no magnetic counterpart and come back as
             // Undefined.
             switch( co460RecordingType )

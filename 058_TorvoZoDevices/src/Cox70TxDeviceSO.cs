@@ -1208,10 +1208,10 @@ namespace TorvoZo.Devices {
                     // The barcode is always read as I2of5 at the fixed position and height. On a
                     // read error, the device is asked to move the ticket to the print position.
                     var barcodeData = _theDevice.ReadBarcode(position, height, Cox70Tx.ReadBarcodeErrorAction.MoveTicketToPrintPosition);
-                    var identification = IdentificationHelper.CreateBarcodeTicketIdentification(barcodeData, BarcodeSymbology.I2of5);
+                    var identification = IdentificationHelper.CreateBarcodeTicketIdentification(barcodeData, BarcodeSymbology.Interleaved2Of5);
 
                     dataCarrier = new DataCarrier(identification, DataCarrierReadWritePosition.Barcode);
-                    dataCarrier.AddNewBarcodeLayer(LayerAction.Read, BarcodeSymbology.I2of5, 0, position, height, BarcodeDirection.None, TicketSide.Front, barcodeData);
+                    dataCarrier.AddNewBarcodeLayer(LayerAction.Read, BarcodeSymbology.Interleaved2Of5, 0, position, height, BarcodeDirection.None, TicketSide.Front, barcodeData);
                 } catch (Exception ex) {
                     Thread.Sleep(200);
                     caughtEx = ex;
@@ -1502,7 +1502,7 @@ namespace TorvoZo.Devices {
             }
             // A layer with another symbology throws after any earlier layers have already been
             // drawn.
-            if (barcodeLayer.BarcodeSymbology != BarcodeSymbology.I2of5) {
+            if (barcodeLayer.BarcodeSymbology != BarcodeSymbology.Interleaved2Of5) {
                 throw new ArgumentException("invalid barcode symbology", "barcodeBlock");
             }
             if (barcodeLayer.GetData().Length == 0) {

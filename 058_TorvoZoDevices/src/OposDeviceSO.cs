@@ -756,7 +756,7 @@ namespace TorvoZo.Devices {
             }
 
             // Only I2Of5 barcodes can be drawn by this device.
-            if (barcodeLayer.BarcodeSymbology != BarcodeSymbology.I2Of5)
+            if (barcodeLayer.BarcodeSymbology != BarcodeSymbology.Interleaved2Of5)
             {
                 throw new ArgumentException("invalid barcode symbology", "barcodeBlock");
             }

@@ -39,7 +39,7 @@ namespace TorvoZo.Common.Identifications
 		/// the Interleaved_2Of5 symbology.
 		/// </summary>
 		private string _ticketId = "0000000";
-		private BarcodeSymbology _symbology = BarcodeSymbology.Interleaved_2Of5;
+		private BarcodeSymbology _symbology = BarcodeSymbology.Interleaved2Of5;
 
 		#endregion
 
@@ -63,7 +63,7 @@ namespace TorvoZo.Common.Identifications
 		{
 			if (identification == null) throw new ArgumentNullException("identification");
 			_ticketId = identification;
-			_symbology = BarcodeSymbology.Interleaved_2Of5;
+			_symbology = BarcodeSymbology.Interleaved2Of5;
 		}
 
 
