@@ -124,9 +124,9 @@ Friend Class ObjectPadHelper
         If sortDirection <> 0 Then
             _dataTableSortUpdated = True
             If sortDirection = SortEnum.ASC Then
-                _sortDirections(columnName) = ESortDirection.Ascending
+                _sortDirections(columnName) = ESortDirection.ASC
             Else
-                _sortDirections(columnName) = ESortDirection.Descending
+                _sortDirections(columnName) = ESortDirection.DESC
             End If
 
             ' The new sort number is past every used number and at least the count of sorted

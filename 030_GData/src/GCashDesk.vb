@@ -374,24 +374,24 @@ Public Class GCashDesk
         Mandatory = True
 
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 29, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.GERROR_LEVEL_ERROR, "GCashDesk", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 29, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCashDesk", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
         ' Each test is guarded by the result so far. Only the first missing field is reported, in
         ' the order company code, code, label, lock key.
         If Mandatory And mvarCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 29, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.GERROR_LEVEL_ERROR, "GCashDesk", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 29, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCashDesk", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
         If Mandatory And mvarLabel.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 29, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.GERROR_LEVEL_ERROR, "GCashDesk", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 29, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GCashDesk", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
         If Mandatory And mvarLockKey.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 29, Error_Renamed.EMandatoryLockKey, GBasic.GDeclaration.EErrorLevel.GERROR_LEVEL_ERROR, "GCashDesk", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, 29, Error_Renamed.EMandatoryLockKey, GBasic.GDeclaration.EErrorLevel.ELError, "GCashDesk", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
     End Function
@@ -430,7 +430,7 @@ Public Class GCashDesk
                 ' is looked at.
                 If Not Company.WithDongle.Value Then    'sale & no dongle
                     If GGlobal.MCashDesk.SaleCashDeskIsOk(Me, Company) = False Then
-                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 29, Error_Renamed.ESaleCashDeskOK, GBasic.GDeclaration.EErrorLevel.GERROR_LEVEL_ERROR, "GCashDesk", "ESaleCashDeskOK", "", "", 0, "")
+                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 29, Error_Renamed.ESaleCashDeskOK, GBasic.GDeclaration.EErrorLevel.ELError, "GCashDesk", "ESaleCashDeskOK", "", "", 0, "")
                         Exit Function
                     End If
                 End If
@@ -438,7 +438,7 @@ Public Class GCashDesk
                 ' A limit of zero or less skips the order check entirely.
                 If Company.CDKOrderLimit > 0 Then
                     If GGlobal.MCashDesk.OrderCashDeskIsOk(Me, Company) = False Then
-                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 29, Error_Renamed.EOrderCashDeskOK, GBasic.GDeclaration.EErrorLevel.GERROR_LEVEL_ERROR, "GCashDesk", "ESaleCashDeskOK", "", "", 0, "")
+                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 29, Error_Renamed.EOrderCashDeskOK, GBasic.GDeclaration.EErrorLevel.ELError, "GCashDesk", "ESaleCashDeskOK", "", "", 0, "")
                         Exit Function
                     End If
                 End If
@@ -450,7 +450,7 @@ Public Class GCashDesk
             If Company.WithDongle.Value Then
                 If Company.CDKOrderLimit > 0 Then
                     If GGlobal.MCashDesk.OrderCashDeskIsOk(Me, Company) = False Then
-                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 29, Error_Renamed.EOrderCashDeskOK, GBasic.GDeclaration.EErrorLevel.GERROR_LEVEL_ERROR, "GCashDesk", "ESaleCashDeskOK", "", "", 0, "")
+                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 29, Error_Renamed.EOrderCashDeskOK, GBasic.GDeclaration.EErrorLevel.ELError, "GCashDesk", "ESaleCashDeskOK", "", "", 0, "")
                         Exit Function
                     End If
                 End If

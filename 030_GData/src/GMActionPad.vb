@@ -270,7 +270,7 @@ Friend Class GMActionPad
         Try
             System.IO.File.WriteAllText(filename, actionPad.XMLDescriptionInternal)
         Catch ex As Exception
-            GDI.Error.InitWithString(ex.Message & vbNewLine & filename, GBasic.GDeclaration.EErrorLevel.EELInfo, "GMActionPad", "ExportToXMLFile", actionPad.CompanyCode.Value & " " & actionPad.Code.Value)
+            GDI.Error.InitWithString(ex.Message & vbNewLine & filename, GBasic.GDeclaration.EErrorLevel.EInfo, "GMActionPad", "ExportToXMLFile", actionPad.CompanyCode.Value & " " & actionPad.Code.Value)
             Return False
         End Try
         Return True
@@ -293,7 +293,7 @@ Friend Class GMActionPad
                 System.IO.File.SetAttributes(filename, IO.FileAttributes.Normal)
                 System.IO.File.Delete(filename)
             Catch ex As Exception
-                GDI.Error.InitWithString(ex.Message & vbNewLine & filename, GBasic.GDeclaration.EErrorLevel.EELInfo, "GMActionPad", "DeleteXMLFile", actionPad.CompanyCode.Value & " " & actionPad.Code.Value)
+                GDI.Error.InitWithString(ex.Message & vbNewLine & filename, GBasic.GDeclaration.EErrorLevel.EInfo, "GMActionPad", "DeleteXMLFile", actionPad.CompanyCode.Value & " " & actionPad.Code.Value)
                 Return False
             End Try
         End If
@@ -319,7 +319,7 @@ Friend Class GMActionPad
         Try
             fileEntries = System.IO.Directory.GetFiles(folderPath, "*.xml")
         Catch ex As Exception
-            GDI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.EELInfo, "GMActionPad", "ImportFromFolder", folderPath)
+            GDI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.EInfo, "GMActionPad", "ImportFromFolder", folderPath)
             Return False
         End Try
 

@@ -858,7 +858,7 @@ Class GMCompany
         If bOK Then
             ' nbr <> 1 covers both a missing code and a code stored more than once.
             If nbr <> 1 Then
-                GDI.Error.Init(MMessage, 1, 0, EErrorLevel.EError, "GMCompany", "FindCompany", CompanyCode.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 0, EErrorLevel.ELError, "GMCompany", "FindCompany", CompanyCode.Value, "", 0, "")
                 bOK = False
             Else
                 InitFromResultSet(MyResult, Company)
@@ -944,7 +944,7 @@ Class GMCompany
         bOK = bOK And nbr > 0
 
         If Not bOK Then
-            GDI.Error.Init(MMessage, 1, 0, EErrorLevel.EError, "GMCompany", "FindFirstCompany", Company.Code.Value, "", 0, "")
+            GDI.Error.Init(MMessage, 1, 0, EErrorLevel.ELError, "GMCompany", "FindFirstCompany", Company.Code.Value, "", 0, "")
             bOK = False
         Else
             ' The cursor is set on the first row before it is read, so FindNext can then step from
@@ -1386,7 +1386,7 @@ Class GMCompany
         MySQL = MySQL & " AND Code<>'AA'"
         bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
         If bOK And nbr > 0 Then
-            GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+            GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
             bOK = False
         End If
 
@@ -1396,7 +1396,7 @@ Class GMCompany
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1407,7 +1407,7 @@ Class GMCompany
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1418,7 +1418,7 @@ Class GMCompany
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1429,7 +1429,7 @@ Class GMCompany
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1440,7 +1440,7 @@ Class GMCompany
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1451,7 +1451,7 @@ Class GMCompany
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1462,7 +1462,7 @@ Class GMCompany
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1473,7 +1473,7 @@ Class GMCompany
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1484,7 +1484,7 @@ Class GMCompany
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1497,7 +1497,7 @@ Class GMCompany
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1508,7 +1508,7 @@ Class GMCompany
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1519,7 +1519,7 @@ Class GMCompany
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1530,7 +1530,7 @@ Class GMCompany
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1545,7 +1545,7 @@ Class GMCompany
             MySQL = MySQL & " AND Code" & GDI.ReservedPriceGroup.VBtoSQLDiff
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1556,7 +1556,7 @@ Class GMCompany
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1567,7 +1567,7 @@ Class GMCompany
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.EError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1771,7 +1771,7 @@ Class GMCompany
             ' Without First, both zero rows and two or more rows count as no match. With First,
             ' only zero rows does.
             If (Not First And nbr <> 1) Or (First And nbr = 0) Then
-                GDI.Error.Init(MMessage, 5, 2, EErrorLevel.EError, "GMTicket", "FindPrintingFormat", PrinterTypeCode, "", 0, "")
+                GDI.Error.Init(MMessage, 5, 2, EErrorLevel.ELError, "GMTicket", "FindPrintingFormat", PrinterTypeCode, "", 0, "")
                 bOK = False
             Else
                 PrintingFormat.CompanyCode.SQLToVB(rs.rdoColumns("CompanyCode").Value)
@@ -1835,7 +1835,7 @@ Class GMCompany
 
         If bOK Then
             If (Not First And nbr <> 1) Or (First And nbr = 0) Then
-                GDI.Error.Init(MMessage, 5, 3, EErrorLevel.EError, "GMTicket", "FindPrintingFormat", PrinterTypeCode, "", 0, "")
+                GDI.Error.Init(MMessage, 5, 3, EErrorLevel.ELError, "GMTicket", "FindPrintingFormat", PrinterTypeCode, "", 0, "")
                 bOK = False
             Else
                 PrintingFormat.CompanyCode.SQLToVB(rs.rdoColumns("CompanyCode").Value)

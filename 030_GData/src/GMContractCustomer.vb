@@ -1896,7 +1896,7 @@ Friend Class GMContractCustomer
                 End If
                 ' Ascending columns count the rows with a smaller value, and descending columns
                 ' the rows with a larger value, matching the directions of the ORDER BY.
-                Dim clause As String = firstPartClause & IIf(sortDirections(column) = ESortDirection.EDDAscending, "<", ">") & IIf(secondPartClause IsNot Nothing, secondPartClause, Nothing)
+                Dim clause As String = firstPartClause & IIf(sortDirections(column) = ESortDirection.ASC, "<", ">") & IIf(secondPartClause IsNot Nothing, secondPartClause, Nothing)
                 If greaterOrSmallerClause.Length > 0 Then
                     ' From the second column on, each test is prefixed by equality on all the
                     ' earlier columns, which subClause holds.
@@ -2008,7 +2008,7 @@ Friend Class GMContractCustomer
             End If
             orderByClause.Append(viewName & "." & column.ToString)
             reverseOrderByClause.Append(viewName & "." & column.ToString)
-            If sortDirections(column) = ESortDirection.EDDDescending Then
+            If sortDirections(column) = ESortDirection.DESC Then
                 orderByClause.Append(" DESC")
                 reverseOrderByClause.Append(" ASC")
             Else
@@ -2173,9 +2173,9 @@ Friend Class GMContractCustomer
         Dim viewName As String = GetContractCustomersViewTableName(companyCode, cashDeskCode)
         ' The old view is dropped before CREATE VIEW. The result of the drop is ignored, so the
         ' first call, when there is no view yet, still goes on to create it.
-        If GGlobal.MDB.BaseType = EDBDriverType.EDMXJetDB Then
+        If GGlobal.MDB.BaseType = EDBDriverType.EDBDriverTypeAccess Then
             GGlobal.MDB.ExecuteQuery("DROP TABLE " & viewName)
-        ElseIf GGlobal.MDB.BaseType = EDBDriverType.EDMSQLServer Then
+        ElseIf GGlobal.MDB.BaseType = EDBDriverType.GDBOSQLServer Then
             GGlobal.MDB.ExecuteQuery("DROP VIEW " & viewName)
         End If
         ' Both pad entry points pass createView True, so the view is rebuilt on every request. It

@@ -256,7 +256,7 @@ Friend Class GMMoreInfo
 		If ReturnValue Then
 			InitInfoListItem(FindResult, InfoListItem)
 		Else
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGMMoreInfo, Error_Renamed.EFindFirstInfoListItem, EErrorLevel.EErrorLevelError, "GMMoreInfo", "FindFirstInfoListItem", InfoList.CompanyCode.Value & " " & InfoList.Code.Value)
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGMMoreInfo, Error_Renamed.EFindFirstInfoListItem, EErrorLevel.ELError, "GMMoreInfo", "FindFirstInfoListItem", InfoList.CompanyCode.Value & " " & InfoList.Code.Value)
 		End If
 		FindFirstInfoListItem = ReturnValue
 		
@@ -542,7 +542,7 @@ Friend Class GMMoreInfo
 
         If ReturnValue Then
             If RecordCount <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGMMoreInfo, GMMoreInfo.Error_Renamed.EFindMoreInfo, EErrorLevel.EErrorLevelError, "GMMoreInfo", "FindMoreInfo", CompanyCode.Value & " " & Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGMMoreInfo, GMMoreInfo.Error_Renamed.EFindMoreInfo, EErrorLevel.ELError, "GMMoreInfo", "FindMoreInfo", CompanyCode.Value & " " & Code.Value)
                 ReturnValue = False
             Else
                 InitWithResult(rdoResult, MoreInfo)
@@ -784,7 +784,7 @@ Friend Class GMMoreInfo
         ReturnValue = GGlobal.MDB.ExecuteQueryWithResult(SQLQuery, rdoResult, RecordCount)
         If ReturnValue Then
             If RecordCount <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGMMoreInfo, GMMoreInfo.Error_Renamed.EFindInfoList, EErrorLevel.EErrorLevelError, "GMMoreInfo", "FindInfoList", CompanyCode.Value & Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGMMoreInfo, GMMoreInfo.Error_Renamed.EFindInfoList, EErrorLevel.ELError, "GMMoreInfo", "FindInfoList", CompanyCode.Value & Code.Value)
                 ReturnValue = False
             Else
                 InitInfoList(rdoResult, InfoList)
@@ -1055,7 +1055,7 @@ Friend Class GMMoreInfo
 		ReturnValue = GGlobal.MDB.ExecuteQueryWithResult(SQLQuery, rdoResult, RecordCount)
         If ReturnValue Then
             If RecordCount <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGMMoreInfo, GMMoreInfo.Error_Renamed.EFindInfoListItem, EErrorLevel.EErrorLevelError, "GMMoreInfo", "FindInfoListItem", CompanyCode.Value & InfoListCode.Value & Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGMMoreInfo, GMMoreInfo.Error_Renamed.EFindInfoListItem, EErrorLevel.ELError, "GMMoreInfo", "FindInfoListItem", CompanyCode.Value & InfoListCode.Value & Code.Value)
                 ReturnValue = False
             Else
                 InitInfoListItem(rdoResult, InfoListItem)
@@ -1267,7 +1267,7 @@ Friend Class GMMoreInfo
 
         If ReturnValue Then
             If RecCount <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGMMoreInfo, GMMoreInfo.Error_Renamed.EFindLinkMoreInfo, EErrorLevel.EErrorLevelError, "GMMoreInfo", "FindTicketLinkMoreInfo", MoreInfoKey.CompanyCode & MoreInfoKey.Code)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGMMoreInfo, GMMoreInfo.Error_Renamed.EFindLinkMoreInfo, EErrorLevel.ELError, "GMMoreInfo", "FindTicketLinkMoreInfo", MoreInfoKey.CompanyCode & MoreInfoKey.Code)
                 ReturnValue = False
             Else
                 InitTicketLinkMoreInfoWithResult(MoreInfo, Store, Obligatory, StartDate, EndDate, Use, Order, ApplyForAll, rdoResult)
@@ -1420,7 +1420,7 @@ Friend Class GMMoreInfo
 
         If ReturnValue Then
             If RecCount <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGMMoreInfo, GMMoreInfo.Error_Renamed.EFindLinkMoreInfo, EErrorLevel.EErrorLevelError, "GMMoreInfo", "FindPaymentLinkMoreInfo", MoreInfoCompanyCode.Value & MoreInfoCode.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGMMoreInfo, GMMoreInfo.Error_Renamed.EFindLinkMoreInfo, EErrorLevel.ELError, "GMMoreInfo", "FindPaymentLinkMoreInfo", MoreInfoCompanyCode.Value & MoreInfoCode.Value)
                 ReturnValue = False
             Else
                 InitPaymentLinkMoreInfoWithResult(rdoResult, MoreInfo, Obligatory, MIOrder)

@@ -2291,7 +2291,7 @@ Friend Class GMPriceGroup
                 End If
 
                 Dim requestSort As String =
-                    fullNameColumn + IIf(sortDirections(sortColumn) = GBasic.GDeclaration.ESortDirection.EAscending, "<", ">") + IIf(compareValueStr IsNot Nothing, compareValueStr, Nothing)
+                    fullNameColumn + IIf(sortDirections(sortColumn) = GBasic.GDeclaration.ESortDirection.ASC, "<", ">") + IIf(compareValueStr IsNot Nothing, compareValueStr, Nothing)
 
                 If requestWherePart.Length > 0 Then
                     requestSort = " OR (" & requestOrderPart.ToString & requestSort & ")"
@@ -2379,7 +2379,7 @@ Friend Class GMPriceGroup
             End If
             orderByClause.Append(viewName & "." & column & "")
             reverseOrderByClause.Append(viewName & "." & column & "")
-            If sortDirections(column) = GBasic.GDeclaration.ESortDirection.EDescending Then
+            If sortDirections(column) = GBasic.GDeclaration.ESortDirection.DESC Then
                 orderByClause.Append(" DESC")
                 reverseOrderByClause.Append(" ASC")
             Else
@@ -2459,9 +2459,9 @@ Friend Class GMPriceGroup
 
         viewName = GetPriceGroupsViewTableName(companyCode, cashDeskCode)
 
-        If GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.EMSACCESS Then
+        If GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess Then
             GGlobal.MDB.ExecuteQuery("DROP TABLE " & viewName)
-        ElseIf GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.EMSSQL Then
+        ElseIf GGlobal.MDB.BaseType = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
             GGlobal.MDB.ExecuteQuery("DROP VIEW " & viewName)
         End If
 

@@ -559,7 +559,7 @@ Partial Friend Class GMTicket
 
         If (ReturnValue) Then
             If (NumberOfRecord <> 1) Then
-                GDI.Error.InitWithString("Validity not found", GBasic.GDeclaration.EErrorLevel.EError, "GMTicket", "", "", "", 0, "")
+                GDI.Error.InitWithString("Validity not found", GBasic.GDeclaration.EErrorLevel.ELError, "GMTicket", "", "", "", 0, "")
                 ReturnValue = False
             Else
 

@@ -374,7 +374,7 @@ Partial Friend Class GMTicket
                 ' using "<" for ascending and ">" for descending. From the second key on, the test
                 ' is wrapped as " OR (prefix AND key<value)", where the prefix holds equality on
                 ' all earlier keys. This gives k1<v1 OR (k1=v1 AND k2<v2) OR ...
-                Dim clauseTmp As String = field + IIf(sortDirections.Item(property1) = GDeclaration.ESortDirection.Ascending, "<", ">") + IIf(value IsNot Nothing, value, usage)
+                Dim clauseTmp As String = field + IIf(sortDirections.Item(property1) = GDeclaration.ESortDirection.ASC, "<", ">") + IIf(value IsNot Nothing, value, usage)
                 If clauseTwo.Length > 0 Then
                     clauseTmp = " OR (" & clauseOne.ToString & clauseTmp & ")"
                 End If
@@ -469,7 +469,7 @@ Partial Friend Class GMTicket
 
             orderByClause.Append(tableName & "." & propertyName & "")
             reverseOrderByClause.Append(tableName & "." & propertyName & "")
-            If sortDirections.Item(propertyName) = GDeclaration.ESortDirection.Descending Then
+            If sortDirections.Item(propertyName) = GDeclaration.ESortDirection.DESC Then
                 orderByClause.Append(" DESC")
                 reverseOrderByClause.Append(" ASC")
             Else

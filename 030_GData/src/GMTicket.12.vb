@@ -95,9 +95,9 @@ Partial Friend Class GMTicket
 
         ' The existing object is dropped before it is recreated. Its result is not checked, so
         ' a missing object does not stop creation. Drivers other than these two drop nothing.
-        If GGlobal.MDB.BaseType = EDBDriverType.DRV_SQLSERVER Then
+        If GGlobal.MDB.BaseType = EDBDriverType.GDBOSQLServer Then
             GGlobal.MDB.ExecuteQuery("DROP TABLE " & tableName)
-        ElseIf GGlobal.MDB.BaseType = EDBDriverType.DRV_ACCESS Then
+        ElseIf GGlobal.MDB.BaseType = EDBDriverType.EDBDriverTypeAccess Then
             GGlobal.MDB.ExecuteQuery("DROP VIEW " & tableName)
         End If
 

@@ -215,7 +215,7 @@ Partial Friend Class GMTicket
                     If GNb > 0 Then
                         'Impossible de supprimer un service utilisé dans un contrat.
                         GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, 16, _
-                                               GBasic.GDeclaration.EErrorLevel.ELFunctional, _
+                                               GBasic.GDeclaration.EErrorLevel.ELError, _
                                                "GMTicket", "DeleteTicket", "", "", 0, "")
                         GExecute = False
                     End If

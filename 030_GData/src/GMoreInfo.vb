@@ -680,7 +680,7 @@ Public Class GMoreInfo
 
     If mvarInfoSys.Value Then
       With GGlobal.GDI.Error
-        .Init(GGlobal.MMessage, EGDDomain.EGDDGMoreInfo, CInt(EError.EValidateDelete), GBasic.GDeclaration.EErrorLevel.EGDError, "GMoreInfo", "ValidateDelete")
+        .Init(GGlobal.MMessage, EGDDomain.EGDDGMoreInfo, CInt(EError.EValidateDelete), GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfo", "ValidateDelete")
       End With
       ValidateDelete = False
     End If
@@ -710,19 +710,19 @@ Public Class GMoreInfo
     ' raised at a time.
     If mvarCompanyCode.Value = "" Then
       With GGlobal.GDI.Error
-        .Init(GGlobal.MMessage, EGDDomain.EGDDGMoreInfo, CInt(EError.EMandatoryCompanyCode), GBasic.GDeclaration.EErrorLevel.EGDError, "GMoreInfo", "Mandatory")
+        .Init(GGlobal.MMessage, EGDDomain.EGDDGMoreInfo, CInt(EError.EMandatoryCompanyCode), GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfo", "Mandatory")
       End With
       Mandatory = False
     End If
     If Mandatory And mvarCode.Value = "" Then
       With GGlobal.GDI.Error
-        .Init(GGlobal.MMessage, EGDDomain.EGDDGMoreInfo, CInt(EError.EMandatoryCode), GBasic.GDeclaration.EErrorLevel.EGDError, "GMoreInfo", "Mandatory")
+        .Init(GGlobal.MMessage, EGDDomain.EGDDGMoreInfo, CInt(EError.EMandatoryCode), GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfo", "Mandatory")
       End With
       Mandatory = False
     End If
     If Mandatory And mvarLabel.Value = "" Then
       With GGlobal.GDI.Error
-        .Init(GGlobal.MMessage, EGDDomain.EGDDGMoreInfo, CInt(EError.EMandatoryLabel), GBasic.GDeclaration.EErrorLevel.EGDError, "GMoreInfo", "Mandatory")
+        .Init(GGlobal.MMessage, EGDDomain.EGDDGMoreInfo, CInt(EError.EMandatoryLabel), GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfo", "Mandatory")
       End With
       Mandatory = False
     End If
@@ -730,7 +730,7 @@ Public Class GMoreInfo
     ' does not handle.
     If Mandatory And mvarMIType = GDeclaration.EMoreInfoType.EMITNone Then
       With GGlobal.GDI.Error
-        .Init(GGlobal.MMessage, EGDDomain.EGDDGMoreInfo, CInt(EError.EMandatoryMoreInfoType), GBasic.GDeclaration.EErrorLevel.EGDError, "GMoreInfo", "Mandatory")
+        .Init(GGlobal.MMessage, EGDDomain.EGDDGMoreInfo, CInt(EError.EMandatoryMoreInfoType), GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfo", "Mandatory")
       End With
       Mandatory = False
     End If
@@ -760,7 +760,7 @@ Public Class GMoreInfo
         rdoCompanyCode.SQLToVB(rdoResultSet.rdoColumns("CompanyCode").Value)
         rdoPrintingFormatCode.SQLToVB(rdoResultSet.rdoColumns("PrintingFormat_Code").Value)
         With GGlobal.GDI.Error
-          .Init(GGlobal.MMessage, EGDDomain.EGDDGMoreInfo, CInt(EError.EValidateVisible), GBasic.GDeclaration.EErrorLevel.EGDError, "GMoreInfo", "ValidateVisible", rdoCompanyCode.Value & " " & rdoPrintingFormatCode.Value)
+          .Init(GGlobal.MMessage, EGDDomain.EGDDGMoreInfo, CInt(EError.EValidateVisible), GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfo", "ValidateVisible", rdoCompanyCode.Value & " " & rdoPrintingFormatCode.Value)
         End With
         Return False
       End If

@@ -837,7 +837,7 @@ Public Class GParamTicket
         bResult = True
         ' Only an exact empty string counts as missing, so a code made of spaces passes.
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.EErrError, "GTicket", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.ELError, "GTicket", "Mandatory", "", "", 0, "")
             bResult = False
         End If
 
@@ -846,21 +846,21 @@ Public Class GParamTicket
         ' mode, then ticket. The And and Or here do not short-circuit, but every operand is a
         ' plain comparison, so evaluating all of them has no side effect.
         If bResult And (mvarPriceGroup_Code.Value = "" Or mvarPriceGroup_CompanyCode.Value = "") Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryPriceGroupCode, EErrorLevel.EErrError, "GTicket", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryPriceGroupCode, EErrorLevel.ELError, "GTicket", "Mandatory", "", "", 0, "")
             bResult = False
         End If
 
         ' The constructor sets PriceMode to ETPMAutomaticPrice, so this check fails only when a
         ' caller sets ETPMNone explicitly.
         If bResult And mvarPriceMode = ETicketPriceMode.ETPMNone Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryPriceMode, EErrorLevel.EErrError, "GTicket", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryPriceMode, EErrorLevel.ELError, "GTicket", "Mandatory", "", "", 0, "")
             bResult = False
         End If
 
         ' Both the ticket code and the ticket company must be filled. Ticket_MinUnit can stay at 0
         ' and still pass.
         If bResult And (mvarTicket_Code.Value = "" Or mvarTicket_CompanyCode.Value = "") Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryTicketCode, EErrorLevel.EErrError, "GTicket", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryTicketCode, EErrorLevel.ELError, "GTicket", "Mandatory", "", "", 0, "")
             bResult = False
         End If
 

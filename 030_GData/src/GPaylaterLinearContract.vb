@@ -162,15 +162,15 @@ Public Class GPaylaterLinearContract
 
         Ok = True
 
-        If (Ok) Then If (mvarCompanyCode.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.Error_Renamed, "GPaylaterLinearContract", "Mandatory", "", "", 0, "") : Ok = False
+        If (Ok) Then If (mvarCompanyCode.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.ELError, "GPaylaterLinearContract", "Mandatory", "", "", 0, "") : Ok = False
 
-        If (Ok) Then If (mvarCode.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCode, EErrorLevel.Error_Renamed, "GPaylaterLinearContract", "Mandatory", "", "", 0, "") : Ok = False
+        If (Ok) Then If (mvarCode.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCode, EErrorLevel.ELError, "GPaylaterLinearContract", "Mandatory", "", "", 0, "") : Ok = False
 
-        If (Ok) Then If (mvarLabel.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryLabel, EErrorLevel.Error_Renamed, "GPaylaterLinearContract", "Mandatory", "", "", 0, "") : Ok = False
+        If (Ok) Then If (mvarLabel.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryLabel, EErrorLevel.ELError, "GPaylaterLinearContract", "Mandatory", "", "", 0, "") : Ok = False
 
         ' Either part empty rejects the contract; a ticket code without its company code is not
         ' enough.
-        If (Ok) Then If (mvarTicket_CompanyCode.Value = "" OrElse mvarTicket_Code.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryLabel, EErrorLevel.Error_Renamed, "GPaylaterLinearContract", "Mandatory", "", "", 0, "") : Ok = False
+        If (Ok) Then If (mvarTicket_CompanyCode.Value = "" OrElse mvarTicket_Code.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryLabel, EErrorLevel.ELError, "GPaylaterLinearContract", "Mandatory", "", "", 0, "") : Ok = False
 
         Mandatory = Ok
 

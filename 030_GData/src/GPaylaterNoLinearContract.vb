@@ -96,11 +96,11 @@ Public Class GPaylaterNoLinearContract
 
         Ok = True
 
-        If (Ok) Then If (mvarCompanyCode.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.Error_Renamed, "GPaylaterNoLinearContract", "Mandatory", "", "", 0, "") : Ok = False
+        If (Ok) Then If (mvarCompanyCode.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.ELError, "GPaylaterNoLinearContract", "Mandatory", "", "", 0, "") : Ok = False
 
-        If (Ok) Then If (mvarCode.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCode, EErrorLevel.Error_Renamed, "GPaylaterNoLinearContract", "Mandatory", "", "", 0, "") : Ok = False
+        If (Ok) Then If (mvarCode.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCode, EErrorLevel.ELError, "GPaylaterNoLinearContract", "Mandatory", "", "", 0, "") : Ok = False
 
-        If (Ok) Then If (mvarLabel.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryLabel, EErrorLevel.Error_Renamed, "GPaylaterNoLinearContract", "Mandatory", "", "", 0, "") : Ok = False
+        If (Ok) Then If (mvarLabel.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryLabel, EErrorLevel.ELError, "GPaylaterNoLinearContract", "Mandatory", "", "", 0, "") : Ok = False
 
         Mandatory = Ok
 

@@ -307,15 +307,15 @@ Public Class GPaymentType
         Dim ok As Boolean
         ok = True
         If (mvarCompanyCode.Value = "") Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPaymentType, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EELError, "GPaymentType", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPaymentType, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GPaymentType", "Mandatory", "", "", 0, "")
             ok = False
         End If
         If (ok And mvarCode.Value = "") Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPaymentType, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EELError, "GPaymentType", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPaymentType, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GPaymentType", "Mandatory", "", "", 0, "")
             ok = False
         End If
         If (ok And mvarLabel.Value = "") Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPaymentType, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EELError, "GPaymentType", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPaymentType, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GPaymentType", "Mandatory", "", "", 0, "")
             ok = False
         End If
         Mandatory = ok
@@ -327,7 +327,7 @@ Public Class GPaymentType
         ' And binds tighter than Or, so this reads: matches the configured cash payment, or
         ' matches the configured term payment. Both code and company must match.
         If GGlobal.GDI.GDConfig.CashPayment_Code.Value = mvarCode.Value And GGlobal.GDI.GDConfig.CashPayment_CompanyCode.Value = mvarCompanyCode.Value Or GGlobal.GDI.GDConfig.TermPayment_Code.Value = mvarCode.Value And GGlobal.GDI.GDConfig.TermPayment_CompanyCode.Value = mvarCompanyCode.Value Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPaymentType, Error_Renamed.EValidateDelete, GBasic.GDeclaration.EErrorLevel.EELError, "GPaymentType", "ValidateDelete", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPaymentType, Error_Renamed.EValidateDelete, GBasic.GDeclaration.EErrorLevel.ELError, "GPaymentType", "ValidateDelete", "", "", 0, "")
             ok = False
         End If
         ValidateDelete = ok
@@ -361,7 +361,7 @@ Public Class GPaymentType
             ' payment code.
             If GGlobal.MPayment.FindPaymentTypeTape(mvarCompanyCode, mvarCode, mvarTape) Then
                 'When the tape has already been pointed, signals, no update
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPaymentType, Error_Renamed.EValidateUniqueTape, GBasic.GDeclaration.EErrorLevel.EELError, "GPaymentType", "ValidateDelete", mvarCode.Value, "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPaymentType, Error_Renamed.EValidateUniqueTape, GBasic.GDeclaration.EErrorLevel.ELError, "GPaymentType", "ValidateDelete", mvarCode.Value, "", 0, "")
                 ok = False
             End If
         End If

@@ -145,23 +145,23 @@ Option Explicit On
 		
 		ok = True
 		If mvarCompanyCode.Value = "" Then 
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriod, GData.GPeriod.EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EELError, "GPeriod", "Mandatory", "", "", 0, "")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriod, GData.GPeriod.EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GPeriod", "Mandatory", "", "", 0, "")
 			ok = False
 		End If
 		If ok And mvarCalendar_Code.Value = "" Then 
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriod, GData.GPeriod.EError.EMandatoryCalendarCode, GBasic.GDeclaration.EErrorLevel.EELError, "GPeriod", "Mandatory", "", "", 0, "")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriod, GData.GPeriod.EError.EMandatoryCalendarCode, GBasic.GDeclaration.EErrorLevel.ELError, "GPeriod", "Mandatory", "", "", 0, "")
             ok = False
         End If
         If ok And mvarPeriodType_Code.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriod, GData.GPeriod.EError.EMandatoryPeriodTypeCode, GBasic.GDeclaration.EErrorLevel.EELError, "GPeriod", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriod, GData.GPeriod.EError.EMandatoryPeriodTypeCode, GBasic.GDeclaration.EErrorLevel.ELError, "GPeriod", "Mandatory", "", "", 0, "")
             ok = False
         End If
         If ok And mvarStartDate.DateTimeIsNull Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriod, GData.GPeriod.EError.EMandatoryStartDate, GBasic.GDeclaration.EErrorLevel.EELError, "GPeriod", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriod, GData.GPeriod.EError.EMandatoryStartDate, GBasic.GDeclaration.EErrorLevel.ELError, "GPeriod", "Mandatory", "", "", 0, "")
             ok = False
         End If
         If ok And mvarEndDate.DateTimeIsNull Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriod, GData.GPeriod.EError.EMandatoryEndDate, GBasic.GDeclaration.EErrorLevel.EELError, "GPeriod", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriod, GData.GPeriod.EError.EMandatoryEndDate, GBasic.GDeclaration.EErrorLevel.ELError, "GPeriod", "Mandatory", "", "", 0, "")
             ok = False
         End If
         Mandatory = ok

@@ -159,19 +159,19 @@ Public Class GPeriodType
 		
 		ok = True
 		If mvarCompanyCode.Value = "" Then 
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriodType, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EELError, "GPeriodType", "Mandatory", "", "", 0, "")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriodType, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GPeriodType", "Mandatory", "", "", 0, "")
 			ok = False
 		End If
 		If ok And mvarCode.Value = "" Then 
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriodType, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EELError, "GPeriodType", "Mandatory", "", "", 0, "")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriodType, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GPeriodType", "Mandatory", "", "", 0, "")
 			ok = False
 		End If
 		If ok And mvarLabel.Value = "" Then 
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriodType, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EELError, "GPeriodType", "Mandatory", "", "", 0, "")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriodType, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GPeriodType", "Mandatory", "", "", 0, "")
 			ok = False
 		End If
 		If ok And mvarCalendar_Code.Value = "" Then 
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriodType, Error_Renamed.EMandatoryCalendarCode, GBasic.GDeclaration.EErrorLevel.EELError, "GPeriodType", "Mandatory", "", "", 0, "")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriodType, Error_Renamed.EMandatoryCalendarCode, GBasic.GDeclaration.EErrorLevel.ELError, "GPeriodType", "Mandatory", "", "", 0, "")
 			ok = False
 		End If
 		Mandatory = ok
@@ -209,7 +209,7 @@ Public Class GPeriodType
 		Calendar = New GCalendar
 		ok = GGlobal.MPlanning.FindCalendar(mvarCompanyCode, mvarCalendar_Code, mvarCalendar_Type, Calendar)
 		If Calendar.CType = GDeclaration.ECalendarType.ECATActivity Or Calendar.CType = GDeclaration.ECalendarType.ECATSale Then
-			GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriodType, Error_Renamed.EPeriodTypeImpossible, GBasic.GDeclaration.EErrorLevel.EELError, "GPeriodType", "ValidateCalendar", mvarCompanyCode.Value & " " & mvarCalendar_Code.Value, "", 0, "")
+			GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EGDDomain.EGDDGPeriodType, Error_Renamed.EPeriodTypeImpossible, GBasic.GDeclaration.EErrorLevel.ELError, "GPeriodType", "ValidateCalendar", mvarCompanyCode.Value & " " & mvarCalendar_Code.Value, "", 0, "")
 			ok = False
 		End If
         ValidateCalendar = ok

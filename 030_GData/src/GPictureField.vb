@@ -55,17 +55,17 @@ Public Class GPictureField
 		
 		OK = True
 		If CompanyCode.Value = "" Then 
-			GDI.Error.Init(MMessage, GDeclaration.EGDDomain.EGDDGPictureField, GData.GPictureField.EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EELError, "GPictureField", "Mandatory", "", "", 0, "")
+			GDI.Error.Init(MMessage, GDeclaration.EGDDomain.EGDDGPictureField, GData.GPictureField.EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GPictureField", "Mandatory", "", "", 0, "")
 			OK = False
 		End If
 		
 		If OK And Label.Value = "" Then 
-			GDI.Error.Init(MMessage, GDeclaration.EGDDomain.EGDDGPictureField, GData.GPictureField.EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EELError, "GPictureField", "Mandatory", "", "", 0, "")
+			GDI.Error.Init(MMessage, GDeclaration.EGDDomain.EGDDGPictureField, GData.GPictureField.EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GPictureField", "Mandatory", "", "", 0, "")
 			OK = False
 		End If
 		
 		If OK And PrintingFormat_Code.Value = "" Then 
-			GDI.Error.Init(MMessage, GDeclaration.EGDDomain.EGDDGPictureField, GData.GPictureField.EError.EMandatoryPrintingFormat_Code, GBasic.GDeclaration.EErrorLevel.EELError, "GPictureField", "Mandatory", "", "", 0, "")
+			GDI.Error.Init(MMessage, GDeclaration.EGDDomain.EGDDGPictureField, GData.GPictureField.EError.EMandatoryPrintingFormat_Code, GBasic.GDeclaration.EErrorLevel.ELError, "GPictureField", "Mandatory", "", "", 0, "")
 			OK = False
 		End If
 		Mandatory = OK

@@ -88,17 +88,17 @@ Imports GDevice.GDeclaration
 		Result = True
 		
 		If CompanyCode.Value = "" Then
-			GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCompanyCode, EErrorLevel.EGEError, "GPictureLoaded", "Mandatory", "", "", 0, "")
+			GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCompanyCode, EErrorLevel.ELError, "GPictureLoaded", "Mandatory", "", "", 0, "")
 			Result = False
 		End If
 		
 		If Result And Code.Value = "" Then
-			GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCode, EErrorLevel.EGEError, "GPictureLoaded", "Mandatory", "", "", 0, "")
+			GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCode, EErrorLevel.ELError, "GPictureLoaded", "Mandatory", "", "", 0, "")
 			Result = False
 		End If
 		
 		If Result And Label.Value = "" Then
-			GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryLabel, EErrorLevel.EGEError, "GPictureLoaded", "Mandatory", "", "", 0, "")
+			GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryLabel, EErrorLevel.ELError, "GPictureLoaded", "Mandatory", "", "", 0, "")
 			Result = False
 		End If
 		

@@ -270,34 +270,34 @@ Imports GBasic.GDeclaration
 
         Result = True
         If mvarCompanyCode.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCompanyCode, EErrorLevel.EGEError, "GPrice", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryCompanyCode, EErrorLevel.ELError, "GPrice", "Mandatory", "", "", 0, "")
             Result = False
         End If
 
         ' Testing Result first stops a second error from being raised once an earlier field has
         ' failed.
         If Result And mvarPriceGroup_CompanyCode.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryPriceGroupCode, EErrorLevel.EGEError, "GPrice", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryPriceGroupCode, EErrorLevel.ELError, "GPrice", "Mandatory", "", "", 0, "")
             Result = False
         End If
 
         If Result And mvarPriceGroup_Code.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryPriceGroupCode, EErrorLevel.EGEError, "GPrice", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryPriceGroupCode, EErrorLevel.ELError, "GPrice", "Mandatory", "", "", 0, "")
             Result = False
         End If
 
         If Result And mvarTicket_CompanyCode.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryTicketCode, EErrorLevel.EGEError, "GPrice", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryTicketCode, EErrorLevel.ELError, "GPrice", "Mandatory", "", "", 0, "")
             Result = False
         End If
 
         If Result And mvarTicket_Code.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryTicketCode, EErrorLevel.EGEError, "GPrice", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryTicketCode, EErrorLevel.ELError, "GPrice", "Mandatory", "", "", 0, "")
             Result = False
         End If
 
         If Result And mvarPeriodType_Cal.Value = "" Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryPeriodTypeCal, EErrorLevel.EGEError, "GPrice", "Mandatory", "", "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EMandatoryPeriodTypeCal, EErrorLevel.ELError, "GPrice", "Mandatory", "", "", 0, "")
             Result = False
         End If
 
@@ -357,7 +357,7 @@ Imports GBasic.GDeclaration
 
         Result = True
         If PG.Calendar_Code.Value <> mvarPeriodType_Cal.Value And PG.Calendar_CompanyCode.Value <> mvarPeriodType_CompanyCode.Value Then
-            GDI.Error.Init(MMessage, MyDomain, EError.EValidateCalendar, EErrorLevel.EGEError, "GPrice", "ValidateCalendar", mvarPeriodType_Cal.Value, "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, EError.EValidateCalendar, EErrorLevel.ELError, "GPrice", "ValidateCalendar", mvarPeriodType_Cal.Value, "", 0, "")
             Result = False
         End If
         ValidateCalendar = Result

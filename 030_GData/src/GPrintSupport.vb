@@ -152,7 +152,7 @@ Public Class GPrintSupport
 
         If support Is Nothing Then
             GGlobal.GDI.Error.InitWithString(BuildErrorMessageSupport(type),
-                                             GBasic.GDeclaration.EErrorLevel.Warning,
+                                             GBasic.GDeclaration.EErrorLevel.EHSmallWarning,
                                              "GPrintSupport",
                                              System.Reflection.MethodBase.GetCurrentMethod.Name,
                                              supportcc.ToString, "", 0, "")
@@ -187,7 +187,7 @@ Public Class GPrintSupport
         Next
 
         GGlobal.GDI.Error.InitWithString(BuildErrorMessageSupport(type),
-                                         GBasic.GDeclaration.EErrorLevel.Warning,
+                                         GBasic.GDeclaration.EErrorLevel.EHSmallWarning,
                                          "GPrintSupport",
                                          System.Reflection.MethodBase.GetCurrentMethod.Name,
                                          support.Label.Value & " (" & support.Code.Value & ")", "", 0, "")

@@ -206,21 +206,21 @@ Public Class GProductType
         If mvarCompanyCode.Value = "" Then
             GGlobal.GDI.Error.Init(GGlobal.MMessage, 18 _
             , EError.EMandatoryCompanyCode _
-            , GBasic.GDeclaration.EErrorLevel.EWarning _
+            , GBasic.GDeclaration.EErrorLevel.EHSmallWarning _
             , "GProductType", "Mandatory", "", "", 0, "")
             b = False
         End If
         If b And mvarCode.Value = "" Then
             GGlobal.GDI.Error.Init(GGlobal.MMessage, 18 _
             , EError.EMandatoryCode _
-            , GBasic.GDeclaration.EErrorLevel.EWarning _
+            , GBasic.GDeclaration.EErrorLevel.EHSmallWarning _
             , "GProductType", "Mandatory", "", "", 0, "")
             b = False
         End If
         If b And mvarLabel.Value = "" Then
             GGlobal.GDI.Error.Init(GGlobal.MMessage, 18 _
             , EError.EMandatoryLabel _
-            , GBasic.GDeclaration.EErrorLevel.EWarning _
+            , GBasic.GDeclaration.EErrorLevel.EHSmallWarning _
             , "GProductType", "Mandatory", "", "", 0, "")
             b = False
         End If

@@ -101,14 +101,14 @@ Public Class GTextField
 
         'Company Code
         If (CompanyCode.Value = "") Then
-            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EError, "GTextField", "Mandatory", "", "", 0, "")
+            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GTextField", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
         'Label
         If (Mandatory) Then
             If (Label.Value = "") Then
-                Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EError, "GTextField", "Mandatory", "", "", 0, "")
+                Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GTextField", "Mandatory", "", "", 0, "")
                 Mandatory = False
             End If
         End If
@@ -117,7 +117,7 @@ Public Class GTextField
         'PrintingFormat_Code
         If (Mandatory) Then
             If (PrintingFormat_Code.Value = "") Then
-                Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryPrintingFormat_Code, GBasic.GDeclaration.EErrorLevel.EError, "GTextField", "Mandatory", "", "", 0, "")
+                Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryPrintingFormat_Code, GBasic.GDeclaration.EErrorLevel.ELError, "GTextField", "Mandatory", "", "", 0, "")
                 Mandatory = False
             End If
         End If

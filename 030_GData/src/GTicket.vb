@@ -882,7 +882,7 @@ Public Class GTicket
             GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                     MyDomain, _
                                     EError.EValidateLinkPackage1, _
-                                    GBasic.GDeclaration.EErrorLevel.Error, _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GTicket", "ValidateLinkPackage", _
                                     mvarCompanyCode.Value & " " & _
                                     mvarCode.Value & " " & _
@@ -894,7 +894,7 @@ Public Class GTicket
             GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                     MyDomain, _
                                     EError.EValidateLinkPackage2, _
-                                    GBasic.GDeclaration.EErrorLevel.Error, _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GTicket", "ValidateLinkPackage", _
                                     Ticket.CompanyCode.Value & " " & _
                                     Ticket.Code.Value & " " & _
@@ -906,7 +906,7 @@ Public Class GTicket
             GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                     MyDomain, _
                                     EError.EValidateLinkPackage3, _
-                                    GBasic.GDeclaration.EErrorLevel.Error, _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GTicket", "ValidateLinkTicket", _
                                     mvarCompanyCode.Value & " " & _
                                     Ticket.CompanyCode.Value)
@@ -927,7 +927,7 @@ Public Class GTicket
             GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                     MyDomain, _
                                     EError.EMandatoryCompanyCode, _
-                                    GBasic.GDeclaration.EErrorLevel.Error, _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GTicket", "Mandatory")
             bResult = False
         End If
@@ -935,7 +935,7 @@ Public Class GTicket
             GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                           MyDomain, _
                                           EError.EMandatoryLabel, _
-                                          GBasic.GDeclaration.EErrorLevel.Error, _
+                                          GBasic.GDeclaration.EErrorLevel.ELError, _
                                           "GTicket", "Mandatory")
             bResult = False
         End If
@@ -943,7 +943,7 @@ Public Class GTicket
             GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                     MyDomain, _
                                     EError.EMandatoryType, _
-                                    GBasic.GDeclaration.EErrorLevel.Error, _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GTicket", "Mandatory")
             bResult = False
         End If
@@ -951,7 +951,7 @@ Public Class GTicket
             GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                     MyDomain, _
                                     EError.EMandatoryPriceMode, _
-                                    GBasic.GDeclaration.EErrorLevel.Error, _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GTicket", "Mandatory")
             bResult = False
         End If
@@ -959,7 +959,7 @@ Public Class GTicket
             GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                     MyDomain, _
                                     EError.EMandatoryProductTypeCode, _
-                                    GBasic.GDeclaration.EErrorLevel.Error, _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GTicket", "Mandatory")
             bResult = False
         End If
@@ -969,7 +969,7 @@ Public Class GTicket
             GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                     MyDomain, _
                                     EError.EMandatoryProductTypeCode, _
-                                    GBasic.GDeclaration.EErrorLevel.Error, _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GTicket", "Mandatory")
             bResult = False
         End If
@@ -977,7 +977,7 @@ Public Class GTicket
             GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                     MyDomain, _
                                     EError.EMandatoryCustomerTypeCode, _
-                                    GBasic.GDeclaration.EErrorLevel.Error, _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GTicket", "Mandatory")
             bResult = False
         End If
@@ -985,7 +985,7 @@ Public Class GTicket
             GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                     MyDomain, _
                                     EError.EMandatoryCustomerTypeCode, _
-                                    GBasic.GDeclaration.EErrorLevel.Error, _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GTicket", "Mandatory")
             bResult = False
         End If
@@ -993,7 +993,7 @@ Public Class GTicket
             GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                     MyDomain, _
                                     EError.EMandatoryUnitCode, _
-                                    GBasic.GDeclaration.EErrorLevel.Error, _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GTicket", "Mandatory")
             bResult = False
         End If
@@ -1001,7 +1001,7 @@ Public Class GTicket
             GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                     MyDomain, _
                                     EError.EMandatoryUnitCode, _
-                                    GBasic.GDeclaration.EErrorLevel.Error, _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GTicket", "Mandatory")
             bResult = False
         End If
@@ -1025,7 +1025,7 @@ Public Class GTicket
                 GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                         MyDomain, _
                                         EError.EValidateOverlap, _
-                                        GBasic.GDeclaration.EErrorLevel.Error, _
+                                        GBasic.GDeclaration.EErrorLevel.ELError, _
                                         "GTicket", "ValidateOverlap")
                 bResult = False
             End If
@@ -1044,7 +1044,7 @@ Public Class GTicket
             GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                     MyDomain, _
                                     EError.EValidateMinMaxUnit, _
-                                    GBasic.GDeclaration.EErrorLevel.Error, _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GTicket", "ValidateMinMaxUnit")
             bResult = False
         End If
@@ -1055,7 +1055,7 @@ Public Class GTicket
             GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                     MyDomain, _
                                     EError.EValidateMinMaxUnitEq, _
-                                    GBasic.GDeclaration.EErrorLevel.Error, _
+                                    GBasic.GDeclaration.EErrorLevel.ELError, _
                                     "GTicket", "ValidateMinMaxUnit")
             bResult = False
         End If
@@ -1795,7 +1795,7 @@ Public Class GTicket
                     GGlobal.GDI.Error.Init(GGlobal.MMessage, _
                                             MyDomain, _
                                             EError.EValidateSale, _
-                                            GBasic.GDeclaration.EErrorLevel.Error, _
+                                            GBasic.GDeclaration.EErrorLevel.ELError, _
                                             "GTicket", "ValidateSale")
                 End If
             End If

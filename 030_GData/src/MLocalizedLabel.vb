@@ -35,7 +35,7 @@ Module MLocalizedLabel
 
         ' The info text reads CompanyCode-Code-Unit [Language], e.g. "C1-P7-3 [ 2]". Str puts a
         ' leading space before a non-negative number.
-        Call GGlobal.GDI.Error.InitWithString("LocalizedLabel not found", GBasic.GDeclaration.EErrorLevel.EError, "GMLocalizedLabel", "FindLocalizedLabel", CompanyCode.Value & "-" & Code.Value & "-" & Unit & " [" & Str(Language) & "]")
+        Call GGlobal.GDI.Error.InitWithString("LocalizedLabel not found", GBasic.GDeclaration.EErrorLevel.ELError, "GMLocalizedLabel", "FindLocalizedLabel", CompanyCode.Value & "-" & Code.Value & "-" & Unit & " [" & Str(Language) & "]")
         Success = False
 
       Else

@@ -42,7 +42,7 @@ Public Class GB2BExporter
         Try
             Response = GGlobal.ContactServ.CreateContact(Request)
         Catch ex As Exception
-            GGlobal.GDTAI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.BDTAI, Me.GetType.Name, MethodInfo.GetCurrentMethod().Name, "", "", 0, "")
+            GGlobal.GDTAI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType.Name, MethodInfo.GetCurrentMethod().Name, "", "", 0, "")
             GGlobal.Trace.Print(SelraLia.TraceLevel.Error, ex.ToString())
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             Return False
@@ -66,7 +66,7 @@ Public Class GB2BExporter
         Try
             ResponseForGet = GGlobal.ContactServ.GetContact(RequestForGet)
         Catch ex As Exception
-            GGlobal.GDTAI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.BDTAI, Me.GetType.Name, MethodInfo.GetCurrentMethod().Name, "", "", 0, "")
+            GGlobal.GDTAI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType.Name, MethodInfo.GetCurrentMethod().Name, "", "", 0, "")
             GGlobal.Trace.Print(SelraLia.TraceLevel.Error, ex.ToString())
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             Return False
@@ -93,7 +93,7 @@ Public Class GB2BExporter
                 Try
                     ResponseForUpdAdress = GGlobal.ContactServ.UpdateContactAddress(RequestForUpdAdress)
                 Catch ex As Exception
-                    GGlobal.GDTAI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.BDTAI, Me.GetType.Name, MethodInfo.GetCurrentMethod().Name, "", "", 0, "")
+                    GGlobal.GDTAI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType.Name, MethodInfo.GetCurrentMethod().Name, "", "", 0, "")
                     GGlobal.Trace.Print(SelraLia.TraceLevel.Error, ex.ToString())
                     RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                     Return False
@@ -121,7 +121,7 @@ Public Class GB2BExporter
             Try
                 ResponseForUpdContact = GGlobal.ContactServ.UpdateContact(RequestForUpdContact)
             Catch ex As Exception
-                GGlobal.GDTAI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.BDTAI, Me.GetType.Name, MethodInfo.GetCurrentMethod().Name, "", "", 0, "")
+                GGlobal.GDTAI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType.Name, MethodInfo.GetCurrentMethod().Name, "", "", 0, "")
                 GGlobal.Trace.Print(SelraLia.TraceLevel.Error, ex.ToString())
                 RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                 Return False
@@ -215,7 +215,7 @@ Public Class GB2BExporter
             ResponseForCreateAddress = GGlobal.ContactServ.CreateContactAddress(RequestForCreateAddress)
 
         Catch ex As Exception
-            GGlobal.GDTAI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.BDTAI, Me.GetType.Name, MethodInfo.GetCurrentMethod().Name, "", "", 0, "")
+            GGlobal.GDTAI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType.Name, MethodInfo.GetCurrentMethod().Name, "", "", 0, "")
             GGlobal.Trace.Print(SelraLia.TraceLevel.Error, ex.ToString())
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             Return Nothing
@@ -243,7 +243,7 @@ Public Class GB2BExporter
         Try
             Response = GGlobal.ContactServ.GetContactAddress(Request)
         Catch ex As Exception
-            GGlobal.GDTAI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.BDTAI, Me.GetType.Name, MethodInfo.GetCurrentMethod().Name, "", "", 0, "")
+            GGlobal.GDTAI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType.Name, MethodInfo.GetCurrentMethod().Name, "", "", 0, "")
             GGlobal.Trace.Print(SelraLia.TraceLevel.Error, ex.ToString())
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             Return False

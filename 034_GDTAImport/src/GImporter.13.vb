@@ -14,7 +14,7 @@ Partial Public Class GImporter
 
         ' A contractor offering no currency cannot be imported.
         If Contractor.SupportedCurrencies Is Nothing OrElse Contractor.SupportedCurrencies.Length = 0 Then
-            GGlobal.GDTAI.Error.InitWithString(GGlobal.MMessage.FindMessage(4, 12), GBasic.GDeclaration.EErrorLevel.Low, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
+            GGlobal.GDTAI.Error.InitWithString(GGlobal.MMessage.FindMessage(4, 12), GBasic.GDeclaration.EErrorLevel.EInfo, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
             GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MMessage.FindMessage(4, 12))
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             Return False
@@ -42,7 +42,7 @@ Partial Public Class GImporter
 
         ' Reached when no supported currency is priced by every product that has price maps.
         If con Is Nothing Then
-            GGlobal.GDTAI.Error.InitWithString(GGlobal.MMessage.FindMessage(4, 12), GBasic.GDeclaration.EErrorLevel.Low, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
+            GGlobal.GDTAI.Error.InitWithString(GGlobal.MMessage.FindMessage(4, 12), GBasic.GDeclaration.EErrorLevel.EInfo, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
             GGlobal.Trace.Print(SelraLia.TraceLevel.Error, "Currency check failed")
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             Return (False)
@@ -105,7 +105,7 @@ Partial Public Class GImporter
                 End If
                 Me.DefaultCurrency = con.CurrencyCode.ToString
             Else
-                GGlobal.GDTAI.Error.InitWithString("Contractor currency " & con.CurrencyCode.ToString & " don't match previously imported " & GGlobal.MyGdata.GD.MainCurrency.CodeIso.Value, GBasic.GDeclaration.EErrorLevel.Low, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
+                GGlobal.GDTAI.Error.InitWithString("Contractor currency " & con.CurrencyCode.ToString & " don't match previously imported " & GGlobal.MyGdata.GD.MainCurrency.CodeIso.Value, GBasic.GDeclaration.EErrorLevel.EInfo, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
                 GGlobal.Trace.Print(SelraLia.TraceLevel.Error, "Contractor currency " & con.CurrencyCode.ToString & " don't match previously imported " & GGlobal.MyGdata.GD.MainCurrency.CodeIso.Value)
                 RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                 Return (False)
@@ -116,7 +116,7 @@ Partial Public Class GImporter
     Private Function CheckCurrency(ByVal ContractorId As String, ByVal Catalogue As Catalog, curr As Currency) As Boolean
         Dim found As Boolean
         If Catalogue Is Nothing OrElse Catalogue.Products Is Nothing Then
-            GGlobal.GDTAI.Error.InitWithString(GGlobal.MMessage.FindMessage(4, 9), GBasic.GDeclaration.EErrorLevel.Low, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
+            GGlobal.GDTAI.Error.InitWithString(GGlobal.MMessage.FindMessage(4, 9), GBasic.GDeclaration.EErrorLevel.EInfo, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
             GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             Return False
@@ -433,7 +433,7 @@ Partial Public Class GImporter
         ' Zero matches raise an error naming the group id. With several matches, Item(1) is
         ' returned.
         If grCol.Count = 0 Then
-            GGlobal.GDTAI.Error.InitWithString(GGlobal.MMessage.FindMessage(4, 7), GBasic.GDeclaration.EErrorLevel.Low, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, GroupId)
+            GGlobal.GDTAI.Error.InitWithString(GGlobal.MMessage.FindMessage(4, 7), GBasic.GDeclaration.EErrorLevel.EInfo, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, GroupId)
             GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             Return (Nothing)
@@ -451,7 +451,7 @@ Partial Public Class GImporter
         Catch ex As Exception
             ' The error is initialised, but the failure is announced through MessageEvent with the
             ' full exception text, and Nothing is returned.
-            GGlobal.GDTAI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.Low, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
+            GGlobal.GDTAI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.EInfo, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
             GGlobal.Trace.Print(SelraLia.TraceLevel.Error, ex.ToString)
             RaiseEvent MessageEvent(ex.ToString)
             Return Nothing

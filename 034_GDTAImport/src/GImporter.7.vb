@@ -169,7 +169,7 @@ Partial Public Class GImporter
                     End If
                 Else
                     ' An unknown type raises a warning-level error and the field is not saved.
-                    GDTAI.Error.InitWithString(MMessage.FindMessage(4, 56), GBasic.GDeclaration.EErrorLevel.Error_Warning, Me.GetType.Name, Reflection.MethodBase.GetCurrentMethod.Name, GetLocText(Attrtype.Name))
+                    GDTAI.Error.InitWithString(MMessage.FindMessage(4, 56), GBasic.GDeclaration.EErrorLevel.EHSmallWarning, Me.GetType.Name, Reflection.MethodBase.GetCurrentMethod.Name, GetLocText(Attrtype.Name))
                     Trace.Print(TraceLevel.Error, GDTAI.Error.message.Message)
                     RaiseEvent ErrorEvent(GDTAI.Error)
                     Return False
@@ -241,7 +241,7 @@ Partial Public Class GImporter
                     atval = CType(attr.Value, GACDTA.InventoryService.DecimalAttributeValue).Value.ToString
                 Else
                     ' unknwon datatype add an error message in the error container
-                    GDTAI.Error.InitWithString(MMessage.FindMessage(4, 56), GBasic.GDeclaration.EErrorLevel.Error_Warning, Me.GetType.Name, Reflection.MethodBase.GetCurrentMethod.Name, GetLocText(Attrtype.Name) & attr.Value.ToString)
+                    GDTAI.Error.InitWithString(MMessage.FindMessage(4, 56), GBasic.GDeclaration.EErrorLevel.EHSmallWarning, Me.GetType.Name, Reflection.MethodBase.GetCurrentMethod.Name, GetLocText(Attrtype.Name) & attr.Value.ToString)
                     Trace.Print(TraceLevel.Error, GDTAI.Error.message.Message)
 
                     RaiseEvent ErrorEvent(GDTAI.Error)
@@ -401,7 +401,7 @@ Partial Public Class GImporter
                         RefLstItm.AddNew()
 
                     Else
-                        GDTAI.Error.InitWithString(MMessage.FindMessage(4, 56), GBasic.GDeclaration.EErrorLevel.Error_SavingDatas, Me.GetType.Name, Reflection.MethodBase.GetCurrentMethod.Name, itm.Value.GetType().ToString())
+                        GDTAI.Error.InitWithString(MMessage.FindMessage(4, 56), GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType.Name, Reflection.MethodBase.GetCurrentMethod.Name, itm.Value.GetType().ToString())
                         Trace.Print(TraceLevel.Warning, GDTAI.Error.message.Message)
                         WarnCpt += 1
 

@@ -165,15 +165,15 @@ Partial Public Class GImporter
 
 			Select Case DTACurrency.RoundingRule
 				Case InventoryService.RoundingRuleEnum.Down
-					.BusinessRoundRule = GBasic.GDeclaration.ERoundDoubleMode.FLOOR
+					.BusinessRoundRule = GBasic.GDeclaration.ERoundDoubleMode.ERDMLowest
 				Case InventoryService.RoundingRuleEnum.Up
-					.BusinessRoundRule = GBasic.GDeclaration.ERoundDoubleMode.HALF_LOWER
+					.BusinessRoundRule = GBasic.GDeclaration.ERoundDoubleMode.ERDMNearest
 				Case InventoryService.RoundingRuleEnum.ToNextEven
-					.BusinessRoundRule = GBasic.GDeclaration.ERoundDoubleMode.HALF_UPPER
+					.BusinessRoundRule = GBasic.GDeclaration.ERoundDoubleMode.ERDMNearest
 				Case InventoryService.RoundingRuleEnum.ToNextOdd
-					.BusinessRoundRule = GBasic.GDeclaration.ERoundDoubleMode.HALF_UPPER
+					.BusinessRoundRule = GBasic.GDeclaration.ERoundDoubleMode.ERDMNearest
 				Case InventoryService.RoundingRuleEnum.ToNearest
-					.BusinessRoundRule = GBasic.GDeclaration.ERoundDoubleMode.HALF_LOWER
+					.BusinessRoundRule = GBasic.GDeclaration.ERoundDoubleMode.ERDMNearest
 			End Select
 
 			.CashPrecision.Value = CDbl(DTACurrency.RoundingPrecision)

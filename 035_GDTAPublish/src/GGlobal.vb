@@ -83,7 +83,7 @@ Module GGlobal
     End Sub
     Friend Sub InitError(ByVal message As String, ByVal Info As String, ByVal className As String, ByVal methodName As String)
         With GBasicGBGlobal_definst.GB.Error
-            .InitWithString(message, GDeclaration.EErrorLevel.EError, className, methodName, Info, "", 0, "")
+            .InitWithString(message, GDeclaration.EErrorLevel.ELError, className, methodName, Info, "", 0, "")
             MLog.Log(SelraLia.TraceLevel.Error, String.Format("{0}; Info=[{1}]", .message.Message, .Info))
         End With
     End Sub
@@ -93,7 +93,7 @@ Module GGlobal
     ''' </summary>
     Friend Sub InitWarning(ByVal errNum As EPublishMessages, ByVal Info As String, ByVal className As String, ByVal methodName As String)
         With GBasicGBGlobal_definst.GB.Error
-            .InitWithString(GetPublishMessage(errNum), GDeclaration.EErrorLevel.EWarning, "", "", Info, "", CInt(errNum), "")
+            .InitWithString(GetPublishMessage(errNum), GDeclaration.EErrorLevel.EHSmallWarning, "", "", Info, "", CInt(errNum), "")
             MLog.Log(SelraLia.TraceLevel.Warning, String.Format("{0}; Info=[{1}]", .message.Message, .Info))
         End With
     End Sub

@@ -105,9 +105,9 @@ Public Class GLogMaker
     End If
     ' Only EError and EWarning levels write a row; any other level leaves the log unchanged.
     Select Case err.Level
-      Case GDeclaration.EErrorLevel.EError
+      Case GDeclaration.EErrorLevel.ELError
         AddLine("<font color=""#FF0000"">" & GetMessage(GLogMaker.ELogMaker.EError) & "</font>", "<font color=""#FF0000"">" & s & "</font>")
-      Case GDeclaration.EErrorLevel.EWarning
+      Case GDeclaration.EErrorLevel.EHSmallWarning
         AddLine(GetMessage(GLogMaker.ELogMaker.EWarning), s)
     End Select
   End Sub

@@ -27,11 +27,11 @@ Module MCurrency
     ''' <param name="rule">The rule.</param>
     Friend Function GetCurrencyRoundingRule(ByVal rule As GBasic.GDeclaration.ERoundDoubleMode) As GDTACommon.RoundingRuleCodeEnum
         Select Case rule
-            Case GBasic.GDeclaration.ERoundDoubleMode.AppModeDefault
+            Case GBasic.GDeclaration.ERoundDoubleMode.ERDMNearest
                 Return GDTACommon.RoundingRuleCodeEnum.ROUND_NEAREST_PRECISION_DOWN
-            Case GBasic.GDeclaration.ERoundDoubleMode.ToLowerPrecision
+            Case GBasic.GDeclaration.ERoundDoubleMode.ERDMLowest
                 Return GDTACommon.RoundingRuleCodeEnum.ROUND_LOWER_PRECISION
-            Case GBasic.GDeclaration.ERoundDoubleMode.ToHigherPrecision
+            Case GBasic.GDeclaration.ERoundDoubleMode.ERDMHighest
                 Return GDTACommon.RoundingRuleCodeEnum.ROUND_HIGHER_PRECISION
         End Select
     End Function

@@ -497,7 +497,7 @@ Public Class GGInvoicing
         ' Access clears the Server entry. The value returned is the result of the Server
         ' write.
         Select Case BaseType
-            Case GBasic.GDeclaration.EDBDriverType.GDBOAccess
+            Case GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess
                 WriteDriverTypeInConfig = config.WriteString("Database", "DriverType", "ACCESS")
                 WriteDriverTypeInConfig = config.WriteString("Database", "Server", "")
             Case GBasic.GDeclaration.EDBDriverType.GDBOSQLServer
@@ -1454,7 +1454,7 @@ Public Class GGInvoicing
                     ' Access and SQL Server need different UPDATE-with-join syntax. The WHERE
                     ' clause that follows is shared by both forms.
                     Select Case GAccountGAGlobal_definst.GA.BaseType
-                        Case GBasic.GDeclaration.EDBDriverType.GDBOAccess
+                        Case GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess
                             Query = "UPDATE OrderOperation,OrderMoreInfo SET OrderOperation.BMoreInfo=" + BMI.VBtoSQL(GAccountGAGlobal_definst.GA.BaseType)
                         Case GBasic.GDeclaration.EDBDriverType.GDBOSQLServer
                             Query = "UPDATE OrderOperation"
@@ -1620,7 +1620,7 @@ Public Class GGInvoicing
                     Success2 = GAccountGAGlobal_definst.GA.ExecuteQuery(Query)
 
                     Select Case GAccountGAGlobal_definst.GA.BaseType
-                        Case GBasic.GDeclaration.EDBDriverType.GDBOAccess
+                        Case GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess
                             Query = "UPDATE SaleOperation,SaleMoreInfo SET SaleOperation.BMoreInfo=" + BMI.VBtoSQL(GAccountGAGlobal_definst.GA.BaseType)
                         Case GBasic.GDeclaration.EDBDriverType.GDBOSQLServer
 

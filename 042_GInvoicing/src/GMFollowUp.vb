@@ -124,7 +124,7 @@ Public Class GMFollowUp
             ' left as it was.
             If RowNumber <> 1 Then
                 GII.Error_Renamed.Init(MMessage, GBasic.GDeclaration.ESession.EBatchSession, _
-                                    0, GBasic.GDeclaration.EErrorLevel.EError, "GMTicketCCFollowup", "FindCCFollowup", CompanyCode.Value & " " & CCCode.Value, "", 0, "")
+                                    0, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicketCCFollowup", "FindCCFollowup", CompanyCode.Value & " " & CCCode.Value, "", 0, "")
                 Result = False
             Else
                 CCFollowup.CompanyCode.SQLToVB(RScustomer.rdoColumns("CompanyCode").Value)
@@ -171,7 +171,7 @@ Public Class GMFollowUp
             ' returned.
             If RowNumber <> 1 Then
                 GII.Error_Renamed.Init(MMessage, GBasic.GDeclaration.ESession.EBatchSession, _
-                                    0, GBasic.GDeclaration.EErrorLevel.EError, "GMCCFollowup", "FindLastInvoiceDate", " ", "", 0, "")
+                                    0, GBasic.GDeclaration.EErrorLevel.ELError, "GMCCFollowup", "FindLastInvoiceDate", " ", "", 0, "")
                 Result = False
             Else
                 LDate.SQLToVB(RScustomer.rdoColumns("LastInvoiceDate").Value)

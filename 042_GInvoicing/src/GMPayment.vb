@@ -199,7 +199,7 @@ Public Class GMPayment
             ' Access needs both tables listed in the UPDATE clause, while other drivers take the
             ' joined table through UPDATE ... FROM. The WHERE clause below serves both forms.
             Select Case GGlobal.MDB.BaseType
-                Case GBasic.GDeclaration.EDBDriverType.EDBDAccess
+                Case GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess
                     Myquery = "UPDATE Invoice,PaymentInvoice set Invoice.PaymentAmountRest=Invoice.PaymentAmountRest+PaymentInvoice.Amount "
                 Case Else
                     Myquery = "UPDATE Invoice set Invoice.PaymentAmountRest=Invoice.PaymentAmountRest+PaymentInvoice.Amount FROM PaymentInvoice "
@@ -259,7 +259,7 @@ Public Class GMPayment
             ' Zero rows means no such payment, and more than one means the key matched several
             ' rows. Both cases fail and leave Payment unchanged.
             If Nbr <> 1 Then
-                GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 2, 0, GBasic.GDeclaration.EErrorLevel.EError, "GMTicketPayment", "FindPayment", CompanyCode.Value & " " & Code.Value)
+                GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 2, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicketPayment", "FindPayment", CompanyCode.Value & " " & Code.Value)
                 Valid = False
             Else
                 InitPayment(MValues, Payment)
@@ -324,7 +324,7 @@ Public Class GMPayment
         If GCommit Then Valid = GGlobal.MDB.BeginTransaction()
         If Valid Then
             Select Case GGlobal.MDB.BaseType
-                Case GBasic.GDeclaration.EDBDriverType.EDBDAccess
+                Case GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess
                     Myquery = "UPDATE Invoice,PaymentInvoice SET Invoice.PaymentAmountRest=Invoice.PaymentAmountRest+PaymentInvoice.Amount "
                 Case Else
                     Myquery = "UPDATE Invoice SET Invoice.PaymentAmountRest=Invoice.PaymentAmountRest+PaymentInvoice.Amount FROM PaymentInvoice"
@@ -385,7 +385,7 @@ Public Class GMPayment
         ' the Nbr column.
         If Nbr <> 0 Then
             If MValues.rdoColumns("Nbr").Value <> 0 Then
-                GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 2, 1, GBasic.GDeclaration.EErrorLevel.EError, "GMPayment", "UnInvoicingPayment", Invoice.CompanyCode.Value & " " & Invoice.Code.Value)
+                GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 2, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "UnInvoicingPayment", Invoice.CompanyCode.Value & " " & Invoice.Code.Value)
                 Valid = False
             End If
         End If
@@ -402,7 +402,7 @@ Public Class GMPayment
             If Valid Then Valid = GGlobal.MDB.ExecuteQueryWithResult(Myquery, MValues, Nbr)
             If Nbr <> 0 Then
                 If MValues.rdoColumns("Nbr").Value <> 0 Then
-                    GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 2, 1, GBasic.GDeclaration.EErrorLevel.EError, "GMPayment", "UnInvoicingPayment", Invoice.CompanyCode.Value & " " & Invoice.Code.Value)
+                    GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 2, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "UnInvoicingPayment", Invoice.CompanyCode.Value & " " & Invoice.Code.Value)
                     Valid = False
                 End If
             End If
@@ -411,11 +411,11 @@ Public Class GMPayment
         If Valid Then
             ' The two drivers need different UPDATE join syntax, as in DeletePayment.
             Select Case GGlobal.MDB.BaseType
-                Case GBasic.GDeclaration.EDBDriverType.EDBDAccess
+                Case GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess
                     ' Each payment linked to this invoice gets its link amount back. A payment
                     ' with AmountRest 0 and a 30 link ends at 30.
                     Myquery = "UPDATE PaymentInvoice,Payment set Payment.AmountRest=Payment.AmountRest+PaymentInvoice.Amount "
-                Case GBasic.GDeclaration.EDBDriverType.EDBDSQLServer
+                Case GBasic.GDeclaration.EDBDriverType.GDBOSQLServer
                     Myquery = "UPDATE Payment SET Payment.AmountRest = Payment.AmountRest + PaymentInvoice.Amount"
                     Myquery = Myquery & " FROM PaymentInvoice"
             End Select

@@ -101,7 +101,7 @@ Friend Class frmAccountList
                             OK = Account.Delete(True)
                             
                         Else
-                            GData.GDGlobal.GD.Error.InitWithString(GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EDeleteImpossible), GBasic.GDeclaration.EErrorLevel.ERRORLevel_Error, "", "", Account.Code.Value & " " & Account.Label.Value, "", 0, "")
+                            GData.GDGlobal.GD.Error.InitWithString(GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EDeleteImpossible), GBasic.GDeclaration.EErrorLevel.ELError, "", "", Account.Code.Value & " " & Account.Label.Value, "", 0, "")
                             GUI.GErrorMessage.Display(GData.GDGlobal.GD.Error, True, "", "", Nothing)
                         End If
                     End If

@@ -151,7 +151,7 @@ Friend Class frmCashDeskModelList
 
                             ' Shown at once, for this model only. This error does not reach the
                             ' common display after the loop.
-                            GD.Error.InitWithString(GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eGUIMsg4CantDeleteReasonExternalRef), GBasic.GDeclaration.EErrorLevel.eIgnore, "", "", CashDeskModel.Code.Value & " " & CashDeskModel.Label.Value)
+                            GD.Error.InitWithString(GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eGUIMsg4CantDeleteReasonExternalRef), GBasic.GDeclaration.EErrorLevel.ENone, "", "", CashDeskModel.Code.Value & " " & CashDeskModel.Label.Value)
                             GUI.GErrorMessage.Display(GD.Error)
 
                         End If

@@ -114,7 +114,7 @@ Friend Class frmUserList
                     ' The logged-in cashier cannot be deleted. The match is on code, company and
                     ' password.
                     If MyCashier.Code.Value = GGlobal.UI.Cashier.Code.Value AndAlso MyCashier.CompanyCode.Value = GGlobal.UI.Cashier.CompanyCode.Value AndAlso GGlobal.UI.Cashier.Password.Value = MyCashier.Password.Value Then
-                        Call GDataGDGlobal_definst.GD.Error.InitWithString(GGlobal.MMessage.FindMessage(89, ELabel.EError_DeleteCurrentUser), GBasic.GDeclaration.EErrorLevel.ETechnical, "", "", GGlobal.UI.Cashier.Code.Value & " " & GGlobal.UI.Cashier.Name.Value, "", 0, "")
+                        Call GDataGDGlobal_definst.GD.Error.InitWithString(GGlobal.MMessage.FindMessage(89, ELabel.EError_DeleteCurrentUser), GBasic.GDeclaration.EErrorLevel.ELError, "", "", GGlobal.UI.Cashier.Code.Value & " " & GGlobal.UI.Cashier.Name.Value, "", 0, "")
                         NoError = False
                     End If
                     If NoError Then NoError = MyCashier.Delete(True)

@@ -94,7 +94,7 @@ L0:
 
             SErr = String.Empty
             If Not GDataGDGlobal_definst.GD.ChecKIfInfoListItemAreAllDate(InfoList.CompanyCode, InfoList.Code, SErr) Then
-                GDataGDGlobal_definst.GD.Error.InitWithString(MMessage.FindMessage(104, ELabel.ErrNotDate), GBasic.GDeclaration.EErrorLevel.gbLevelInformation, "InfoList", "Check Date", SErr, "", 0, "")
+                GDataGDGlobal_definst.GD.Error.InitWithString(MMessage.FindMessage(104, ELabel.ErrNotDate), GBasic.GDeclaration.EErrorLevel.EInfo, "InfoList", "Check Date", SErr, "", 0, "")
                 GUI.GErrorMessage.Display(GDataGDGlobal_definst.GD.Error, True, "", "", Nothing)
                 Exit Sub
             End If

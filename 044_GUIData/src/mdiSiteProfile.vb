@@ -338,7 +338,7 @@ Public Class mdiSiteProfile
     dsn = GDta.GGDta.GetDatabaseConfigurator.GetDSN(GGlobal.UI.Company.Code.Value)
     ' Only SQL Server connections become profile items. Any other driver type leaves that database
     ' disabled in the new profile.
-    If dsn IsNot Nothing AndAlso dsn.Type = GBasic.GDeclaration.EDBDriverType.ConnectionSQLServer Then
+    If dsn IsNot Nothing AndAlso dsn.Type = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
       Dim item As New GData.GSiteProfileItem
       item.ItemType = GData.GDeclaration.EDatabaseDescriptor.DTA
       item.ServerName = dsn.SQLServer
@@ -350,7 +350,7 @@ Public Class mdiSiteProfile
 
     'STK
     dsn = GStock.GGStock.GetDatabaseConfigurator().GetDSN(GGlobal.UI.Company.Code.Value)
-    If dsn IsNot Nothing AndAlso dsn.Type = GBasic.GDeclaration.EDBDriverType.ConnectionSQLServer Then
+    If dsn IsNot Nothing AndAlso dsn.Type = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
       Dim item As New GData.GSiteProfileItem
       item.ItemType = GData.GDeclaration.EDatabaseDescriptor.STK
       item.ServerName = dsn.SQLServer
@@ -363,7 +363,7 @@ Public Class mdiSiteProfile
     'GGC
     Dim conf As GBasic.IDatabaseConfigurator = (New DallaBex.GGCGlobal).GGC
     dsn = conf.GetDSN(GGlobal.UI.Company.Code.Value)
-    If dsn IsNot Nothing AndAlso dsn.Type = GBasic.GDeclaration.EDBDriverType.ConnectionSQLServer Then
+    If dsn IsNot Nothing AndAlso dsn.Type = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
       Dim item As New GData.GSiteProfileItem
       item.ItemType = GData.GDeclaration.EDatabaseDescriptor.CRM
       item.ServerName = dsn.SQLServer
@@ -379,7 +379,7 @@ Public Class mdiSiteProfile
 
     'GSL
     dsn = CType((New GSale.GSLGlobal).GSL, GBasic.IDatabaseConfigurator).GetDSN(GGlobal.UI.Company.Code.Value)
-    If dsn IsNot Nothing AndAlso dsn.Type = GBasic.GDeclaration.EDBDriverType.ConnectionSQLServer Then
+    If dsn IsNot Nothing AndAlso dsn.Type = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
       Dim item As New GData.GSiteProfileItem
       item.ItemType = GData.GDeclaration.EDatabaseDescriptor.GSL
       item.ServerName = dsn.SQLServer

@@ -553,7 +553,7 @@ fail:
         Dim dsnGDTA As GDsn = GDta.GGDta.GetDatabaseConfigurator().GetDSN(GD.CompanyCode.Value)
         ' Only a SQL Server DSN is connected; any other type returns silently with IsDtaConnected
         ' False.
-        If dsnGDTA.Type <> GBasic.GDeclaration.EDBDriverType.SQLServer Then Return
+        If dsnGDTA.Type <> GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then Return
         If Not GDta.GGDta.Init() Then
             WriteTrace(TraceLevel.Error, "Internet Sales Database (GDTA) connection error : " & GB.Error.ToString())
             Return

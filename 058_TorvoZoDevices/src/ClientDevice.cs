@@ -5,7 +5,6 @@ namespace TorvoZo.Devices
     using System.Diagnostics.CodeAnalysis;
     using System.Threading;
 
-    using TorvoZo.Common.IO;
     using TorvoZo.Common.Time;
     using TorvoZo.Communications;
     using TorvoZo.Diagnostics;

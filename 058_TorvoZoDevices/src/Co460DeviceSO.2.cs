@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using TorvoZo.Communications;
 using TorvoZo.DataCarriers;
 using TorvoZo.Diagnostics;
-using TorvoZo.Services;
 using TorvoZo.Common.Ticketing;
 using TorvoZo.Common.Identifications;
 using Co460 = TorvoZo.Devices.Co460.Co460;

@@ -4,19 +4,11 @@ using System.Drawing;
 using System.Management;
 using System.Security;
 
-using Auxiliary.Communications;
 using TorvoZo.Communications;
-using TorvoZo.Communications.EntryExit;
-using TorvoZo.Communications.Serial;
-using TorvoZo.Communications.Usb;
 using TorvoZo.Common.Identifications;
-using TorvoZo.Devices.Bill.E422;
 using TorvoZo.Diagnostics;
-using TorvoZo.Communications.Tcpip;
-using TorvoZo.Communications.Modem;
 using System.Windows.Forms;
 using TorvoZo.DataCarriers;
-using TorvoZo.Printing;
 
 namespace TorvoZo.Devices
 {

@@ -3,7 +3,6 @@ using System.Diagnostics.CodeAnalysis;
 using TorvoZo.Communications;
 using TorvoZo.DataCarriers;
 using TorvoZo.Common.Ticketing;
-using TorvoZo.Services;
 using TorvoZo.Common.Identifications; // BarcodeSymbology
 
 namespace TorvoZo.Devices

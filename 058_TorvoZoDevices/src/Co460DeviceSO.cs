@@ -1,10 +1,8 @@
 using System;
 using System.Collections.ObjectModel;
 using TorvoZo.Communications;
-using TorvoZo.Devices.Xml;
 using TorvoZo.DataCarriers;
 using TorvoZo.Diagnostics;
-using TorvoZo.Resources;
 using System.Drawing;
 
 namespace TorvoZo.Devices

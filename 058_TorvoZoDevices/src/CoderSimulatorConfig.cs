@@ -6,7 +6,6 @@ using System.Xml.Serialization;
 using TorvoZo.Communications;
 using TorvoZo.Diagnostics;
 using TorvoZo.Common.Identifications;
-using TorvoZo.Common.Text;
 using TorvoZo.DataCarriers;
 
 #endregion

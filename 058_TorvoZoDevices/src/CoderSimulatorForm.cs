@@ -8,11 +8,9 @@ using System.Windows.Forms;
 using System.Drawing.Printing;
 using System.Drawing.Imaging;
 using Microsoft.Win32;
-using WinFormsVersion;
 using TorvoZo.DataCarriers;
 using TorvoZo.Common;
 using TorvoZo.Common.Identifications;
-using TorvoZo.Devices.Utilities;
 
 namespace TorvoZo.Devices
 {

@@ -11,11 +11,8 @@ using System.Drawing.Imaging;
 using System.Text;
 using System.Windows.Forms;
 using TorvoZo.Communications;
-using TorvoZo.Images;
-using TorvoZo.Common.Images;
 using TorvoZo.Diagnostics;
 using TorvoZo.Common.Time;
-using TorvoZo.Common.Text;
 
 #pragma warning disable 1591
 #pragma warning disable SecurityHotspots

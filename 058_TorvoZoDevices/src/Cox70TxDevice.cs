@@ -9,7 +9,6 @@ using System.Text;
 using System.Threading;
 
 using TorvoZo.Common;
-using TorvoZo.Common.EntityCollections;
 using TorvoZo.Common.Identifications;
 using TorvoZo.Common.Ticketing;
 using TorvoZo.Common.Time;

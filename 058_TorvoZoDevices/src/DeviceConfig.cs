@@ -9,7 +9,6 @@ using TorvoZo.DataCarriers;
 using TorvoZo.Common;
 using TorvoZo.Communications;
 using TorvoZo.Common.Identifications;
-using TorvoZo.Common.Text;
 #endregion
 
 namespace TorvoZo.Devices

@@ -12,7 +12,6 @@ using System.Threading;
 
 using Evolis = TorvoZo.Devices.EvolisPrinter;
 using TorvoZo.Common.Identifications;
-using TorvoZo.Common.Messaging;
 using TorvoZo.Common.Ticketing;
 using TorvoZo.Common.Time;
 using TorvoZo.Communications;
@@ -553,7 +552,7 @@ namespace TorvoZo.Devices {
                         case TicketPosition.Tray2: {
                                 // NOTE: the old implementation always used TicketInsertMode.Automatic
                                 // let the Evolis printer do the feeding, to avoid -305 (feeder empty)
-                                Evolis.TicketInsertMode insertMode = GetEvolisTicketInsertMode(context.FeedParams.FeedPosition);
+                                EvolisPrinter.TicketInsertMode insertMode = GetEvolisTicketInsertMode(context.FeedParams.FeedPosition);
                                 _theEvolisDevice.SetTicketInsertMode(insertMode);
                                 this.Feed(context.FeedParams.FeedPosition);
                             }
@@ -574,12 +573,12 @@ namespace TorvoZo.Devices {
                     if (context.PrintParams != null
                      && ((context.PrintParams.PrintAction & TicketPrintAction.ClearPrintBuffer) != 0)
                         ) {
-                        _theEvolisDevice.ClearBitmap(Evolis.PrintColor.Black);
+                        _theEvolisDevice.ClearBitmap(EvolisPrinter.PrintColor.Black);
                     }
 
                     // The contrast stored in the production context is set before SequenceStart,
                     // so it applies to the sequence being opened.
-                    _theEvolisDevice.SetPrintContrast(Evolis.PrintColor.Black, context.EvolisPrintContrast);
+                    _theEvolisDevice.SetPrintContrast(EvolisPrinter.PrintColor.Black, context.EvolisPrintContrast);
                     _theEvolisDevice.SequenceStart();
                 }
 
@@ -604,7 +603,7 @@ namespace TorvoZo.Devices {
                     // we cannot simply call SequenceEnd, because with Evolis PriTal it will really
                     // drop the ticket from the feeder. Therefore we must do something different... (like the Enforcer did)
                     _theEvolisDevice.SetLine(new Point(1, 1), new Size(1, 1));
-                    _theEvolisDevice.PrintLayer(Evolis.PrintColor.Black);
+                    _theEvolisDevice.PrintLayer(EvolisPrinter.PrintColor.Black);
                 }
             }
 
@@ -644,7 +643,7 @@ namespace TorvoZo.Devices {
             var deviceStatus = new EvolisPrinterStatusInfo();
             // The current black contrast is captured in the status snapshot when the production
             // starts.
-            deviceStatus.ContrastBlack = _theEvolisDevice.GetPrintContrast(Evolis.PrintColor.Black);
+            deviceStatus.ContrastBlack = _theEvolisDevice.GetPrintContrast(EvolisPrinter.PrintColor.Black);
             // MyActiveConfig casts ActiveConfig and throws if it is not an EvolisPrinterConfig.
             var productionContext = new EvolisPrinterProductionContext(MyActiveConfig, deviceStatus, prodParamsList);
             AssignNewProductionContext(productionContext);
@@ -753,7 +752,7 @@ namespace TorvoZo.Devices {
             DataCarrier dataCarrier = null;
 
             // Where to feed ticket from (tray, manual feeding, external antenna)?
-            Evolis.FeedTicketType feedPos = GetEvolisTicketPosition(feedParams.FeedPosition);
+            EvolisPrinter.FeedTicketType feedPos = GetEvolisTicketPosition(feedParams.FeedPosition);
 
             // Read options
             Bll4.ReadUnit readUnit = GetBll4ReadUnit(readParams.ReadPositions);
@@ -820,7 +819,7 @@ namespace TorvoZo.Devices {
                     // ...).
                     DeviceHelper.DitherBitmap(imprint);
                     DeviceHelper.RotateImage(imprint);
-                    _theEvolisDevice.SetPrintBuffer(Evolis.PrintColor.Black, imprint);
+                    _theEvolisDevice.SetPrintBuffer(EvolisPrinter.PrintColor.Black, imprint);
                 }
             } catch (EvolisPrinterException ex) {
                 if (ex.EvolisPrinterError == EvolisPrinterError.FEEDER_EMPTY || ex.EvolisPrinterError == EvolisPrinterError.CARD_JAM) {
@@ -971,22 +970,22 @@ namespace TorvoZo.Devices {
         /// 0.254 and wide 2.0, and R25 gives narrow 0.508 and wide 2.5. Any other ratio throws
         /// InvalidOperationException.
         /// </summary>
-        internal static float CalculateI2Of5BarcodeWidth(int length, Evolis.BarcodeRatio barcodeRatio, int ratioMultiplier) {
+        internal static float CalculateI2Of5BarcodeWidth(int length, EvolisPrinter.BarcodeRatio barcodeRatio, int ratioMultiplier) {
             float result = 0.0f;
             switch (barcodeRatio) {
-                case Evolis.BarcodeRatio.R12: {
+                case EvolisPrinter.BarcodeRatio.R12: {
                         float narrow = 0.08466666F * ratioMultiplier;
                         float wide = 2.0f;
                         result = DataCarrierHelper.CalculateI2Of5BarcodeWidth(length, narrow, wide);
                         break;
                     }
-                case Evolis.BarcodeRatio.R13: {
+                case EvolisPrinter.BarcodeRatio.R13: {
                         float narrow = 0.08466666F * ratioMultiplier;
                         float wide = 3.0f;
                         result = DataCarrierHelper.CalculateI2Of5BarcodeWidth(length, narrow, wide);
                         break;
                     }
-                case Evolis.BarcodeRatio.R25: {
+                case EvolisPrinter.BarcodeRatio.R25: {
                         float narrow = 0.16933332F * ratioMultiplier;
                         float wide = 2.5f;
                         result = DataCarrierHelper.CalculateI2Of5BarcodeWidth(length, narrow, wide);
@@ -1014,7 +1013,7 @@ namespace TorvoZo.Devices {
             // Ratio R12 with multiplier 3 is used for every block, front or rear. The resulting
             // width is compared against barcodePos.Width below, so both must be in the same unit.
             EvolisBarcodeBlock result = null;
-            Evolis.BarcodeRatio ratio = Evolis.BarcodeRatio.R12;
+            EvolisPrinter.BarcodeRatio ratio = EvolisPrinter.BarcodeRatio.R12;
             int ratioMultiplier = 3;
             float barcodeWidth = CalculateI2Of5BarcodeWidth(barcodeData.Length, ratio, ratioMultiplier);
 
@@ -1022,7 +1021,7 @@ namespace TorvoZo.Devices {
                 // Barcode on the rear side
                 float barcodeHeight = barcodeWidth * caps.VerticalResolution / 25.4f;
 
-                Evolis.Rotation dir = Evolis.Rotation.Rot90;
+                EvolisPrinter.Rotation dir = EvolisPrinter.Rotation.Rot90;
                 float barcodePosX = 324f - barcodeHeight / 2;
                 float barcodePosY = 140f;
                 float barcodeLength = 118.11024f;
@@ -1090,29 +1089,29 @@ namespace TorvoZo.Devices {
                     // - 10) * 11.811 = 897.9.
                     float printPosX = (86.0213f - barcodePosY) * (caps.HorizontalResolution / 25.4f);
                     float printPosY = barcodePosX * (caps.VerticalResolution / 25.4f);
-                    Evolis.Rotation dir = Evolis.Rotation.Rot90;
+                    EvolisPrinter.Rotation dir = EvolisPrinter.Rotation.Rot90;
 
                     // Each direction picks a rotation and moves the start point by the print
                     // height. Rot90 subtracts it from X, Rot270 adds it to X, Rot180 subtracts it
                     // from Y and Rot0 adds it to Y. Any other direction keeps the Rot90 default
                     // set above, with no height offset.
                     if (barcodePos.PrintDirection == BarcodeDirection.LeadingEdgeToTrailingEdge) {
-                        dir = Evolis.Rotation.Rot90;
+                        dir = EvolisPrinter.Rotation.Rot90;
                         printPosX = (86.0213f - barcodePosY) * (caps.HorizontalResolution / 25.4f);
                         printPosX -= barcodePrintHeight;
                         printPosY = barcodePosX * (caps.VerticalResolution / 25.4f);
                     } else if (barcodePos.PrintDirection == BarcodeDirection.TrailingEdgeToLeadingEdge) {
-                        dir = Evolis.Rotation.Rot270;
+                        dir = EvolisPrinter.Rotation.Rot270;
                         printPosX = (86.0213f - barcodePosY) * (caps.HorizontalResolution / 25.4f);
                         printPosX += barcodePrintHeight;
                         printPosY = barcodePosX * (caps.VerticalResolution / 25.4f);
                     } else if (barcodePos.PrintDirection == BarcodeDirection.BottomEdgeToTopEdge) {
-                        dir = Evolis.Rotation.Rot180;
+                        dir = EvolisPrinter.Rotation.Rot180;
                         printPosX = (86.0213f - barcodePosY) * (caps.HorizontalResolution / 25.4f);
                         printPosY = barcodePosX * (caps.VerticalResolution / 25.4f);
                         printPosY -= barcodePrintHeight;
                     } else if (barcodePos.PrintDirection == BarcodeDirection.TopEdgeToBottomEdge) {
-                        dir = Evolis.Rotation.Rot0;
+                        dir = EvolisPrinter.Rotation.Rot0;
                         printPosX = (86.0213f - barcodePosY) * (caps.HorizontalResolution / 25.4f);
                         printPosY = barcodePosX * (caps.VerticalResolution / 25.4f);
                         printPosY += barcodePrintHeight;
@@ -1150,11 +1149,11 @@ namespace TorvoZo.Devices {
         /// Only Manual, Tray1 and Tray2 have their own feed types. Internal, External and every
         /// other position map to Automatic.
         /// </summary>
-        internal static Evolis.FeedTicketType GetEvolisTicketPosition(TicketPosition ticketPosition) {
-            Evolis.FeedTicketType result = Evolis.FeedTicketType.Automatic;
-            if (ticketPosition == TicketPosition.Manual) { result = Evolis.FeedTicketType.Manual; }
-            else if (ticketPosition == TicketPosition.Tray1) { result = Evolis.FeedTicketType.Feeder1; }
-            else if (ticketPosition == TicketPosition.Tray2) { result = Evolis.FeedTicketType.Feeder2; }
+        internal static EvolisPrinter.FeedTicketType GetEvolisTicketPosition(TicketPosition ticketPosition) {
+            EvolisPrinter.FeedTicketType result = EvolisPrinter.FeedTicketType.Automatic;
+            if (ticketPosition == TicketPosition.Manual) { result = EvolisPrinter.FeedTicketType.Manual; }
+            else if (ticketPosition == TicketPosition.Tray1) { result = EvolisPrinter.FeedTicketType.Feeder1; }
+            else if (ticketPosition == TicketPosition.Tray2) { result = EvolisPrinter.FeedTicketType.Feeder2; }
 
             return result;
         }
@@ -1163,10 +1162,10 @@ namespace TorvoZo.Devices {
         /// Only the trays select a feeder; every other position leaves the printer in automatic
         /// insert mode.
         /// </summary>
-        internal static Evolis.TicketInsertMode GetEvolisTicketInsertMode(TicketPosition ticketPosition) {
-            Evolis.TicketInsertMode result = Evolis.TicketInsertMode.Automatic;
-            if (ticketPosition == TicketPosition.Tray1) { result = Evolis.TicketInsertMode.Feeder1; }
-            else if (ticketPosition == TicketPosition.Tray2) { result = Evolis.TicketInsertMode.Feeder2; }
+        internal static EvolisPrinter.TicketInsertMode GetEvolisTicketInsertMode(TicketPosition ticketPosition) {
+            EvolisPrinter.TicketInsertMode result = EvolisPrinter.TicketInsertMode.Automatic;
+            if (ticketPosition == TicketPosition.Tray1) { result = EvolisPrinter.TicketInsertMode.Feeder1; }
+            else if (ticketPosition == TicketPosition.Tray2) { result = EvolisPrinter.TicketInsertMode.Feeder2; }
 
             return result;
         }
@@ -1308,10 +1307,10 @@ namespace TorvoZo.Devices {
                 // The printer counts as alive only if both feeder queries and their incident
                 // handling finish; any exception marks it dead.
                 try {
-                    Evolis.FeederSensorResult stateOfWarningSensor = _theEvolisDevice.GetFeederStatus(Evolis.FeederSensor.WarningSensor);
+                    EvolisPrinter.FeederSensorResult stateOfWarningSensor = _theEvolisDevice.GetFeederStatus(EvolisPrinter.FeederSensor.WarningSensor);
                     HandleTicketFeederWarnings(stateOfWarningSensor);
 
-                    Evolis.FeederSensorResult stateOfFinishSensor = _theEvolisDevice.GetFeederStatus(Evolis.FeederSensor.FinishSensor);
+                    EvolisPrinter.FeederSensorResult stateOfFinishSensor = _theEvolisDevice.GetFeederStatus(EvolisPrinter.FeederSensor.FinishSensor);
                     HandleTicketFeederFaults(stateOfFinishSensor);
                 } catch {
                     evolisIsAlive = false;
@@ -1398,10 +1397,10 @@ namespace TorvoZo.Devices {
                 // in between. The handlers lock the same object again, which a monitor allows on
                 // the same thread.
                 lock (_incidentsSynchronizer) {
-                    Evolis.FeederSensorResult stateOfWarningSensor = _theEvolisDevice.GetFeederStatus(Evolis.FeederSensor.WarningSensor);
+                    EvolisPrinter.FeederSensorResult stateOfWarningSensor = _theEvolisDevice.GetFeederStatus(EvolisPrinter.FeederSensor.WarningSensor);
                     HandleTicketFeederWarnings(stateOfWarningSensor);
 
-                    Evolis.FeederSensorResult stateOfFinishSensor = _theEvolisDevice.GetFeederStatus(Evolis.FeederSensor.FinishSensor);
+                    EvolisPrinter.FeederSensorResult stateOfFinishSensor = _theEvolisDevice.GetFeederStatus(EvolisPrinter.FeederSensor.FinishSensor);
                     HandleTicketFeederFaults(stateOfFinishSensor);
                 }
 
@@ -1419,7 +1418,7 @@ namespace TorvoZo.Devices {
             if (_theEvolisDevice.DeviceState != DeviceState.Download) {
                 // Feeder 1 insert with automatic eject is the default. Any card left inside is
                 // then sent to the reject box, with errors suppressed so initialization continues.
-                this._theEvolisDevice.SetTicketInsertAndEjectMode(Evolis.TicketInsertMode.Feeder1, Evolis.TicketEjectMode.Automatic);
+                this._theEvolisDevice.SetTicketInsertAndEjectMode(EvolisPrinter.TicketInsertMode.Feeder1, EvolisPrinter.TicketEjectMode.Automatic);
                 this.DiscardTicket(TicketPosition.Retract, true);
             }
 
@@ -1450,19 +1449,19 @@ namespace TorvoZo.Devices {
 
             // Ribbon, contrast and luminosity are reset first, and then the contrast from
             // PrintIntensityPercent is set; for example, 120 percent gives 12.
-            _theEvolisDevice.SetRibbonType(Evolis.RibbonType.MonochromeBlack);
-            _theEvolisDevice.ResetPrintContrast(Evolis.PrintColor.Black);
-            _theEvolisDevice.ResetPrintLuminosity(Evolis.PrintColor.Black);
+            _theEvolisDevice.SetRibbonType(EvolisPrinter.RibbonType.MonochromeBlack);
+            _theEvolisDevice.ResetPrintContrast(EvolisPrinter.PrintColor.Black);
+            _theEvolisDevice.ResetPrintLuminosity(EvolisPrinter.PrintColor.Black);
 
             int printContrastBlackValue = GetEvolisPrintContrast(evConfig.PrintIntensityPercent);
-            _theEvolisDevice.SetPrintContrast(Evolis.PrintColor.Black, printContrastBlackValue);
+            _theEvolisDevice.SetPrintContrast(EvolisPrinter.PrintColor.Black, printContrastBlackValue);
 
             // Smart Card Contact Station Offset (only needed, when using an Evolis Quantum printer!) (device port moves a litle longer)
             int smartCardReaderOffset = _theEvolisDevice.GetSmartCardOffsetPosition();
             Trace.Write("EvolisPrinterDeviceSO.ApplyConfig() - 'smart card offset position' is " + smartCardReaderOffset, TraceLevel.Debug, "Evolis", "CDL");
             // Only Quantum printers get the offset forced to 1500. Other types keep the offset
             // read above, which is only traced.
-            if (_theEvolisDevice.EvolisType == Evolis.EvolisPrinterType.Quantum) {
+            if (_theEvolisDevice.EvolisType == EvolisPrinter.EvolisPrinterType.Quantum) {
                 int newSmartCardReaderOffset = 1500;
                 _theEvolisDevice.SetSmartCardOffsetPosition(newSmartCardReaderOffset);
                 Trace.Write("EvolisPrinterDeviceSO.ApplyConfig() - 'smart card offset position' changed to " + newSmartCardReaderOffset, TraceLevel.Debug, "Evolis", "CDL");
@@ -1625,7 +1624,7 @@ namespace TorvoZo.Devices {
         /// smart card station. Manual and automatic feed types feed nothing, and the checks repeat
         /// every 33 ms until the timeout.
         /// </summary>
-        private Bll4.ReadUnit AutoScan3(Evolis.FeedTicketType feedPos, Bll4.ReadUnit readUnit, int timeout) {
+        private Bll4.ReadUnit AutoScan3(EvolisPrinter.FeedTicketType feedPos, Bll4.ReadUnit readUnit, int timeout) {
             Bll4.ReadUnit result = Bll4.ReadUnit.None;
 
             DateTime startTime = DateTime.Now;
@@ -1651,7 +1650,7 @@ namespace TorvoZo.Devices {
 
                         result = Bll4.ReadUnit.Internal;
                         break;
-                    } else if (feedPos == Evolis.FeedTicketType.Feeder1 || feedPos == Evolis.FeedTicketType.Feeder2) {
+                    } else if (feedPos == EvolisPrinter.FeedTicketType.Feeder1 || feedPos == EvolisPrinter.FeedTicketType.Feeder2) {
                         // Feed from printer feeder
                         _theEvolisDevice.FeedTicket(feedPos);
                         _theEvolisDevice.FeedToSmartCardContactStation();
@@ -1670,7 +1669,7 @@ namespace TorvoZo.Devices {
                         // Try reading barcode
                         result = Bll4.ReadUnit.Barcode;
                         break;
-                    } else if (feedPos == Evolis.FeedTicketType.Feeder1 || feedPos == Evolis.FeedTicketType.Feeder2) {
+                    } else if (feedPos == EvolisPrinter.FeedTicketType.Feeder1 || feedPos == EvolisPrinter.FeedTicketType.Feeder2) {
                         _theEvolisDevice.FeedTicket(feedPos);
                         result = Bll4.ReadUnit.Barcode;
                         break;
@@ -1804,7 +1803,7 @@ namespace TorvoZo.Devices {
 
             try {
                 // Where to feed ticket from (tray, manual feeding, external antenna)?
-                Evolis.FeedTicketType feedPos = GetEvolisTicketPosition(feedParams.FeedPosition);
+                EvolisPrinter.FeedTicketType feedPos = GetEvolisTicketPosition(feedParams.FeedPosition);
 
                 // Read options
                 Bll4.ReadUnit readUnit = GetBll4ReadUnit(readParams.ReadPositions);
@@ -1861,12 +1860,12 @@ namespace TorvoZo.Devices {
                 if (_theEvolisDevice.IsAlive()) {
                     // get status after operation
                     try {
-                        Evolis.FeederSensorResult stateOfWarningSensor = _theEvolisDevice.GetFeederStatus(Evolis.FeederSensor.WarningSensor);
+                        EvolisPrinter.FeederSensorResult stateOfWarningSensor = _theEvolisDevice.GetFeederStatus(EvolisPrinter.FeederSensor.WarningSensor);
                         HandleTicketFeederWarnings(stateOfWarningSensor);
                     } catch {}
 
                     try {
-                        Evolis.FeederSensorResult stateOfFinishSensor = _theEvolisDevice.GetFeederStatus(Evolis.FeederSensor.FinishSensor);
+                        EvolisPrinter.FeederSensorResult stateOfFinishSensor = _theEvolisDevice.GetFeederStatus(EvolisPrinter.FeederSensor.FinishSensor);
                         HandleTicketFeederFaults(stateOfFinishSensor);
                     } catch{}
                 }
@@ -1912,7 +1911,7 @@ namespace TorvoZo.Devices {
 
         /// <summary>Clears the bitmap used for printing.</summary>
         public void ClearPrintBuffer()  {
-            _theEvolisDevice.ClearBitmap(Evolis.PrintColor.All);
+            _theEvolisDevice.ClearBitmap(EvolisPrinter.PrintColor.All);
         }
 
         /// <summary>Updates the bitmap used for printing, using the supplied bitmap.</summary>
@@ -1920,7 +1919,7 @@ namespace TorvoZo.Devices {
         public void UpdatePrintBuffer(Bitmap imprint) {
             DeviceHelper.DitherBitmap(imprint);
             DeviceHelper.RotateImage(imprint);
-            _theEvolisDevice.SetPrintBuffer(Evolis.PrintColor.Black, imprint);
+            _theEvolisDevice.SetPrintBuffer(EvolisPrinter.PrintColor.Black, imprint);
         }
 
         /// <summary>Prints ticket with current data in bitmap buffers.</summary>
@@ -1942,14 +1941,14 @@ namespace TorvoZo.Devices {
 
         private void PrintTicketImpl(TicketPrintParams printParams) {
             // Get current (internal) print intensity
-            int previousIntensity = _theEvolisDevice.GetPrintContrast(Evolis.PrintColor.Black);
+            int previousIntensity = _theEvolisDevice.GetPrintContrast(EvolisPrinter.PrintColor.Black);
             try {
                 int printContrastBlackValue = GetEvolisPrintContrast(printParams.PrintIntensity ?? MyActiveConfig.PrintIntensityPercent);
-                _theEvolisDevice.SetPrintContrast(Evolis.PrintColor.Black, printContrastBlackValue);
-                _theEvolisDevice.PrintLayer(Evolis.PrintColor.Black);
+                _theEvolisDevice.SetPrintContrast(EvolisPrinter.PrintColor.Black, printContrastBlackValue);
+                _theEvolisDevice.PrintLayer(EvolisPrinter.PrintColor.Black);
             } finally {
                 // Reset (internal) print intensity
-               _theEvolisDevice.SetPrintContrast(Evolis.PrintColor.Black, previousIntensity);
+               _theEvolisDevice.SetPrintContrast(EvolisPrinter.PrintColor.Black, previousIntensity);
             }
         }
         #endregion
@@ -2001,22 +2000,22 @@ namespace TorvoZo.Devices {
             // Only the two trays can be fed; any other source raises MessageInvalidParameter.
             switch (source) {
                 case TicketPosition.Tray1:
-                    _theEvolisDevice.FeedTicket(Evolis.FeedTicketType.Feeder1);
+                    _theEvolisDevice.FeedTicket(EvolisPrinter.FeedTicketType.Feeder1);
                     break;
                 case TicketPosition.Tray2:
-                    _theEvolisDevice.FeedTicket(Evolis.FeedTicketType.Feeder2);
+                    _theEvolisDevice.FeedTicket(EvolisPrinter.FeedTicketType.Feeder2);
                     break;
                 default:
                     throw new DeviceException(DeviceErrorCode.MessageInvalidParameter, string.Format(CultureInfo.InvariantCulture, "Feed ticket: invalid source {0} ", source));   // DECIDED against Trc-Msg-Id= TraceMessages.Device.DeviceXInvalidParameterY
             }
 
             // handle sensors
-            Evolis.FeederSensorResult stateOfWarningSensor = _theEvolisDevice.GetFeederStatus(Evolis.FeederSensor.WarningSensor);
+            EvolisPrinter.FeederSensorResult stateOfWarningSensor = _theEvolisDevice.GetFeederStatus(EvolisPrinter.FeederSensor.WarningSensor);
             // After each feed, both sensors are read so the low and empty incidents follow the
             // tray state. Sensor errors propagate to the caller.
             HandleTicketFeederWarnings(stateOfWarningSensor);
 
-            Evolis.FeederSensorResult stateOfFinishSensor = _theEvolisDevice.GetFeederStatus(Evolis.FeederSensor.FinishSensor);
+            EvolisPrinter.FeederSensorResult stateOfFinishSensor = _theEvolisDevice.GetFeederStatus(EvolisPrinter.FeederSensor.FinishSensor);
             HandleTicketFeederFaults(stateOfFinishSensor);
 
             Trace.Write("EvolisPrinterDeviceSO.Feed() finished", TraceLevel.Debug, "Evolis", "CDL");
@@ -2044,13 +2043,13 @@ namespace TorvoZo.Devices {
 
         /// <summary>Handles the ticket feeder warnings.</summary>
         /// <param name="result">The feeder sensor result.</param>
-        private void HandleTicketFeederWarnings(Evolis.FeederSensorResult result) {
+        private void HandleTicketFeederWarnings(EvolisPrinter.FeederSensorResult result) {
             // A set bit raises the warning once, and a clear bit removes it, so repeated polls
             // raise events only on changes. Contains and Remove get a fresh instance, so they
             // match only if warnings with the same code compare equal.
             lock (_incidentsSynchronizer) {
                 // Feeder 1
-                if (((result & Evolis.FeederSensorResult.Feeder1) != 0)) {
+                if (((result & EvolisPrinter.FeederSensorResult.Feeder1) != 0)) {
                     // TERMINAL_01_AUTO_FEEDER_LOW
                     EvolisPrinterWarning warning = new EvolisPrinterWarning(EvolisPrinterWarningCode.Feeder1Low);
                     if (!_warnings.Contains(warning)) {
@@ -2066,7 +2065,7 @@ namespace TorvoZo.Devices {
                 }
 
                 // Feeder 2
-                if (((result & Evolis.FeederSensorResult.Feeder2) != 0)) {
+                if (((result & EvolisPrinter.FeederSensorResult.Feeder2) != 0)) {
                     // TERMINAL_01_AUTO_FEEDER_LOW
                     EvolisPrinterWarning warning = new EvolisPrinterWarning(EvolisPrinterWarningCode.Feeder2Low);
                     if (!_warnings.Contains(warning)) {
@@ -2085,12 +2084,12 @@ namespace TorvoZo.Devices {
 
         /// <summary>Handles the ticket feeder faults.</summary>
         /// <param name="result">The feeder sensor result.</param>
-        private void HandleTicketFeederFaults(Evolis.FeederSensorResult result) {
+        private void HandleTicketFeederFaults(EvolisPrinter.FeederSensorResult result) {
             // Faults follow the same pattern, fed from the finish sensor. A set bit means the tray
             // is empty, which IsTicketInPosition reads as no card in that tray.
             lock (_incidentsSynchronizer) {
                 // Feeder 1
-                if (((result & Evolis.FeederSensorResult.Feeder1) != 0)) {
+                if (((result & EvolisPrinter.FeederSensorResult.Feeder1) != 0)) {
                     // TERMINAL_01_AUTO_FEEDER_EMPTY
                     EvolisPrinterFault fault = new EvolisPrinterFault(EvolisPrinterFaultCode.Feeder1Empty);
                     if (!_faults.Contains(fault)) {
@@ -2106,7 +2105,7 @@ namespace TorvoZo.Devices {
                 }
 
                 // Feeder 2
-                if (((result & Evolis.FeederSensorResult.Feeder2) != 0)) {
+                if (((result & EvolisPrinter.FeederSensorResult.Feeder2) != 0)) {
                     // TERMINAL_01_AUTO_FEEDER_EMPTY
                     EvolisPrinterFault fault = new EvolisPrinterFault(EvolisPrinterFaultCode.Feeder2Empty);
                     if (!_faults.Contains(fault)) {
@@ -2228,14 +2227,14 @@ namespace TorvoZo.Devices {
             switch (position) {
                 // A tray counts as holding a card while its finish-sensor bit is clear.
                 case TicketPosition.Tray1: {
-                        Evolis.FeederSensorResult status = _theEvolisDevice.GetFeederStatus(Evolis.FeederSensor.FinishSensor);
-                        result = ((status & Evolis.FeederSensorResult.Feeder1) == 0);
+                        EvolisPrinter.FeederSensorResult status = _theEvolisDevice.GetFeederStatus(EvolisPrinter.FeederSensor.FinishSensor);
+                        result = ((status & EvolisPrinter.FeederSensorResult.Feeder1) == 0);
                     }
                     break;
 
                 case TicketPosition.Tray2: {
-                        Evolis.FeederSensorResult status = _theEvolisDevice.GetFeederStatus(Evolis.FeederSensor.FinishSensor);
-                        result = ((status & Evolis.FeederSensorResult.Feeder2) == 0);
+                        EvolisPrinter.FeederSensorResult status = _theEvolisDevice.GetFeederStatus(EvolisPrinter.FeederSensor.FinishSensor);
+                        result = ((status & EvolisPrinter.FeederSensorResult.Feeder2) == 0);
                     }
                     break;
 
@@ -2449,22 +2448,22 @@ namespace TorvoZo.Devices {
                 printIntensity = printParams.PrintIntensity.Value;
             }
             int printContrastBlackValue = GetEvolisPrintContrast(printIntensity);
-            _theEvolisDevice.SetPrintContrast(Evolis.PrintColor.Black, printContrastBlackValue);
+            _theEvolisDevice.SetPrintContrast(EvolisPrinter.PrintColor.Black, printContrastBlackValue);
 
             // Clearing happens before the new buffer is set, so it removes only older content.
             if ((printParams.PrintAction & TicketPrintAction.ClearPrintBuffer) != 0 ) {
-                _theEvolisDevice.ClearBitmap(Evolis.PrintColor.Black);
+                _theEvolisDevice.ClearBitmap(EvolisPrinter.PrintColor.Black);
             }
 
             // With Eject, the buffer is sent inside a printer sequence closed by SequenceEnd.
             // Without it, PrintLayer prints and the card is not ejected, as in SendSequenceEnd.
             if (printParams.Eject) {
                 _theEvolisDevice.SequenceStart();
-                _theEvolisDevice.SetPrintBuffer(Evolis.PrintColor.Black, imprint);
+                _theEvolisDevice.SetPrintBuffer(EvolisPrinter.PrintColor.Black, imprint);
                 _theEvolisDevice.SequenceEnd();
             } else {
-                _theEvolisDevice.SetPrintBuffer(Evolis.PrintColor.Black, imprint);
-                _theEvolisDevice.PrintLayer(Evolis.PrintColor.Black);
+                _theEvolisDevice.SetPrintBuffer(EvolisPrinter.PrintColor.Black, imprint);
+                _theEvolisDevice.PrintLayer(EvolisPrinter.PrintColor.Black);
             }
         }
         #endregion
@@ -2487,7 +2486,7 @@ namespace TorvoZo.Devices {
         /// <summary>Gets the status of the feeder.</summary>
         /// <param name="sensor">Sensor to query.</param>
         /// <returns>Sensor result.</returns>
-        public Evolis.FeederSensorResult GetFeederStatus(Evolis.FeederSensor sensor) {
+        public EvolisPrinter.FeederSensorResult GetFeederStatus(EvolisPrinter.FeederSensor sensor) {
             return _theEvolisDevice.GetFeederStatus(sensor);
         }
 

@@ -2,7 +2,6 @@ using System;
 using System.Threading;
 
 using TorvoZo.Diagnostics;
-using TorvoZo.Devices.Collections;
 using TorvoZo.Communications;
 using TorvoZo.DataCarriers;
 using System.Collections.Generic;

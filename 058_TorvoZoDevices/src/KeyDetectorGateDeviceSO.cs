@@ -5,13 +5,9 @@ namespace TorvoZo.Devices
     using System.Collections.ObjectModel;
     using System.IO;
     using System.Threading;
-    using TorvoZo.CardReaders;
-    using TorvoZo.CardReaders.AdditionalDevices;
     using TorvoZo.Common.Time;
     using TorvoZo.Communications;
     using TorvoZo.Diagnostics;
-    using TorvoZo.Logbook.ExternalInteractions;
-    using TorvoZo.Productivity;
 
     public class KeyDetectorGateDeviceSO : TicketReaderFamilyDeviceSO, IIOPortProvider
     {

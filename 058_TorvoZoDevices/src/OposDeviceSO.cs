@@ -10,7 +10,6 @@ using System.IO;
 using System.Globalization;
 using System.Windows.Forms;
 using TorvoZo.Common;
-using TorvoZo.Common.Geometry;
 using TorvoZo.Common.Time;
 using TorvoZo.Common.Ticketing;
 using TorvoZo.Common.Identifications;
@@ -19,10 +18,6 @@ using TorvoZo.Common.Identifications.UniqueIdCreation;
 using TorvoZo.Communications;
 using TorvoZo.DataCarriers;
 using TorvoZo.Diagnostics;
-using TorvoZo.Devices.Access;
-using TorvoZo.Devices.Common;
-using CBll4 = TorvoZo.Devices.Access.Bll4Cesar;
-using MBll4 = TorvoZo.Devices.Access.Bll4Milan;
 using System.Collections;
 
 #endregion

@@ -1,0 +1,108 @@
+''' <summary>
+''' A keyed collection as the VB6 Collection was: items from 1, found by position or by key
+''' (keys compared without case).
+''' </summary>
+Public Class GGenericCollection(Of T)
+    Implements IEnumerable(Of T)
+
+    Private ReadOnly mItems As New List(Of T)
+    Private ReadOnly mKeys As New List(Of String)
+
+    ''' <summary>
+    ''' Adds Item under Key (none when Nothing or ""), at the end or before/after the item that
+    ''' Before/After names (a position from 1 or a key).
+    ''' </summary>
+    Public Overridable Sub Add(ByVal Item As T, Optional ByVal Key As String = Nothing, Optional ByVal Before As Object = Nothing, Optional ByVal After As Object = Nothing)
+        If Not String.IsNullOrEmpty(Key) AndAlso IndexOfKey(Key) >= 0 Then Throw New ArgumentException("Key already exists: " & Key)
+        Dim at As Integer = mItems.Count
+        If Before IsNot Nothing Then
+            at = IndexOf(Before)
+        ElseIf After IsNot Nothing Then
+            at = IndexOf(After) + 1
+        End If
+        mItems.Insert(at, Item)
+        mKeys.Insert(at, If(String.IsNullOrEmpty(Key), Nothing, Key))
+    End Sub
+
+    Default Public ReadOnly Property Item(ByVal Index As Object) As T
+        Get
+            Return mItems(IndexOf(Index))
+        End Get
+    End Property
+
+    Public ReadOnly Property Count() As Integer
+        Get
+            Return mItems.Count
+        End Get
+    End Property
+
+    Public Sub Remove(ByVal Index As Object)
+        Dim i As Integer = IndexOf(Index)
+        mItems.RemoveAt(i)
+        mKeys.RemoveAt(i)
+    End Sub
+
+    Public Sub Clear()
+        mItems.Clear()
+        mKeys.Clear()
+    End Sub
+
+    Public Function ExistItem(ByVal Key As String) As Boolean
+        Return IndexOfKey(Key) >= 0
+    End Function
+
+    ''' <summary>
+    ''' The item of Key, or Nothing.
+    ''' </summary>
+    Public Function FindItem(ByVal Key As String) As T
+        Dim i As Integer = IndexOfKey(Key)
+        If i < 0 Then Return Nothing
+        Return mItems(i)
+    End Function
+
+    Public Function ToArray() As T()
+        Return mItems.ToArray()
+    End Function
+
+    Private Function IndexOf(ByVal Index As Object) As Integer
+        If TypeOf Index Is String Then
+            Dim i As Integer = IndexOfKey(CStr(Index))
+            If i < 0 Then Throw New ArgumentException("Key not found: " & CStr(Index))
+            Return i
+        End If
+        Return CInt(Index) - 1
+    End Function
+
+    Private Function IndexOfKey(ByVal Key As String) As Integer
+        If Key Is Nothing Then Return -1
+        For i As Integer = 0 To mKeys.Count - 1
+            If mKeys(i) IsNot Nothing AndAlso String.Equals(mKeys(i), Key, StringComparison.OrdinalIgnoreCase) Then Return i
+        Next
+        Return -1
+    End Function
+
+    Public Function GetEnumerator() As IEnumerator(Of T) Implements IEnumerable(Of T).GetEnumerator
+        Return mItems.GetEnumerator()
+    End Function
+
+    Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
+        Return mItems.GetEnumerator()
+    End Function
+
+End Class
+
+Public Class GCollectionString
+    Inherits GGenericCollection(Of String)
+End Class
+
+Public Class GCollectionGBString
+    Inherits GGenericCollection(Of GBString)
+End Class
+
+Public Class GCollectionInteger
+    Inherits GGenericCollection(Of Integer)
+End Class
+
+Public Class GCollectionGCodeAndCompany
+    Inherits GGenericCollection(Of GCodeAndCompany)
+End Class

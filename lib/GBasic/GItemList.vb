@@ -1,0 +1,91 @@
+''' <summary>
+''' An entry of a pick list: code, company code and the text shown.
+''' </summary>
+Public Class GItem
+
+    Public Code As String = ""
+    Public CompanyCode As String = ""
+    Public Label As String = ""
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal Code As String, ByVal CompanyCode As String, ByVal Label As String)
+        Me.Code = Code
+        Me.CompanyCode = CompanyCode
+        Me.Label = Label
+    End Sub
+
+    Public Function GetKey() As String
+        Return CompanyCode & Code
+    End Function
+
+    Public Overrides Function ToString() As String
+        Return Label
+    End Function
+
+End Class
+
+''' <summary>
+''' A pick list of GItem, keyed by company code and code.
+''' </summary>
+Public Class GItemList
+    Inherits GGenericCollection(Of GItem)
+
+    Public ReadOnly IsSorted As Boolean
+    Public ReadOnly DisplayCompanyCode As Boolean
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal IsSorted As Boolean, ByVal DisplayCompanyCode As Boolean)
+        Me.IsSorted = IsSorted
+        Me.DisplayCompanyCode = DisplayCompanyCode
+    End Sub
+
+    ''' <summary>
+    ''' The rows of Query as items: the shown text is the label, preceded by the code when
+    ''' DisplayCode and followed by the company code in brackets when DisplayCompanyCode.
+    ''' </summary>
+    Public Shared Function MakeListCodeAndCompany(ByVal MDB As GMDB, ByVal IsSorted As Boolean, ByVal DisplayCompanyCode As Boolean, ByVal Query As String, ByVal CodeColumn As String, ByVal CompanyColumn As String, ByVal LabelColumn As String, ByVal DisplayCode As Boolean) As GItemList
+        Dim list As New GItemList(IsSorted, DisplayCompanyCode)
+        Dim rs As GMDBResultSet = Nothing
+        If Not MDB.ExecuteQueryWithResultNoNbr(Query, rs) Then Return list
+        While Not rs.EOF
+            Dim code As String = GBString.ConvertFromSQL(rs.rdoColumns(CodeColumn).Value).Trim()
+            Dim company As String = GBString.ConvertFromSQL(rs.rdoColumns(CompanyColumn).Value).Trim()
+            Dim label As String = GBString.ConvertFromSQL(rs.rdoColumns(LabelColumn).Value).Trim()
+            If DisplayCode Then label = code & " " & label
+            If DisplayCompanyCode Then label &= " (" & company & ")"
+            Dim item As New GItem(code, company, label)
+            If Not list.ExistItem(item.GetKey()) Then list.Add(item, item.GetKey())
+            rs.MoveNext()
+        End While
+        rs.Close()
+        Return list
+    End Function
+
+    ''' <summary>
+    ''' Code, CompanyCode and Label of TableName, filtered by Where, ordered by code; the code is
+    ''' cut to CodeLength characters.
+    ''' </summary>
+    Public Shared Function MakeDefaultListCodeAndCompany(ByVal MDB As GMDB, ByVal DisplayCompanyCode As Boolean, ByVal TableName As String, ByVal Where As String, ByVal DisplayCode As Boolean, ByVal CodeLength As Integer) As GItemList
+        Dim query As String = "SELECT LEFT(Code, " & CodeLength & ") AS Code, CompanyCode, Label FROM " & TableName & " " & Where & " ORDER BY Code, CompanyCode"
+        Return MakeListCodeAndCompany(MDB, True, DisplayCompanyCode, query, "Code", "CompanyCode", "Label", DisplayCode)
+    End Function
+
+    Public Shared Function MakeListCodeOnly(ByVal MDB As GMDB, ByVal Query As String, ByVal CodeColumn As String, ByVal LabelColumn As String, ByVal CodeLength As Integer) As GItemList
+        Dim list As New GItemList(True, False)
+        Dim rs As GMDBResultSet = Nothing
+        If Not MDB.ExecuteQueryWithResultNoNbr(Query, rs) Then Return list
+        While Not rs.EOF
+            Dim code As String = Left(GBString.ConvertFromSQL(rs.rdoColumns(CodeColumn).Value).Trim(), CodeLength)
+            Dim item As New GItem(code, "", code & " " & GBString.ConvertFromSQL(rs.rdoColumns(LabelColumn).Value).Trim())
+            If Not list.ExistItem(item.GetKey()) Then list.Add(item, item.GetKey())
+            rs.MoveNext()
+        End While
+        rs.Close()
+        Return list
+    End Function
+
+End Class

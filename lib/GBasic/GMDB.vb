@@ -1,0 +1,330 @@
+Imports System.Data.Odbc
+Imports System.Text
+Imports System.Text.RegularExpressions
+
+''' <summary>
+''' A connection to one database through its ODBC DSN. The databases run on PostgreSQL, which
+''' takes the SQL Server dialect of the callers with the functions of db/tsql.sql; BaseType
+''' therefore reports SQL Server, and only [name] quoting and TOP n are rewritten here.
+''' </summary>
+Public Class GMDB
+    Implements IDisposable
+
+    Private mConnection As OdbcConnection
+    Private mTransaction As OdbcTransaction
+    ' SQL Server counts nested BEGIN TRAN: only the outermost end commits, and any failed level
+    ' rolls the whole transaction back.
+    Private mTransactionLevel As Integer
+    Private mTransactionFailed As Boolean
+    Private mDSN As String
+
+    Public ReadOnly Property BaseType() As GDeclaration.EDBDriverType
+        Get
+            Return GDeclaration.EDBDriverType.EDBDriverTypeSQLServer
+        End Get
+    End Property
+
+    Public ReadOnly Property DSN() As String
+        Get
+            Return mDSN
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Opens the database of the DSN; False (and GB.Error) when it can't be reached.
+    ''' </summary>
+    Public Function Init(ByVal DSN As String, Optional ByVal Job As GDeclaration.EDBJob = GDeclaration.EDBJob.EDBJobRW, Optional ByVal WithMessage As Boolean = True, Optional ByVal Exclusive As Boolean = False) As Boolean
+        Dispose()
+        mDSN = DSN
+        Dim cs As String = "DSN=" & DSN
+        If GBGlobal.Instance.UserName <> "" Then cs &= ";UID=" & GBGlobal.Instance.UserName & ";PWD=" & GBGlobal.Instance.Password
+        Try
+            mConnection = New OdbcConnection(cs)
+            mConnection.Open()
+            Return True
+        Catch ex As OdbcException
+            mConnection = Nothing
+            SetError(ex, "Init", DSN)
+            Return False
+        End Try
+    End Function
+
+    Public Function TestConnection() As Boolean
+        Dim rs As GMDBResultSet = Nothing
+        Return mConnection IsNot Nothing AndAlso ExecuteQueryWithResultNoNbr("SELECT 1", rs)
+    End Function
+
+    Public Sub BeginTransaction()
+        If mTransactionLevel = 0 Then
+            mTransaction = mConnection.BeginTransaction()
+            mTransactionFailed = False
+        End If
+        mTransactionLevel += 1
+    End Sub
+
+    ''' <summary>
+    ''' Ends a BeginTransaction: commits when Success and this is the outermost level and no
+    ''' level failed, rolls back otherwise.
+    ''' </summary>
+    Public Sub EndTransaction(ByVal Success As Boolean)
+        If mTransactionLevel = 0 Then Exit Sub
+        If Not Success Then mTransactionFailed = True
+        mTransactionLevel -= 1
+        If mTransactionLevel > 0 Then Exit Sub
+        Try
+            If mTransactionFailed Then
+                mTransaction.Rollback()
+            Else
+                mTransaction.Commit()
+            End If
+        Finally
+            mTransaction.Dispose()
+            mTransaction = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Runs a statement that returns no rows.
+    ''' </summary>
+    Public Function ExecuteQuery(ByVal Query As String) As Boolean
+        Try
+            Using cmd As OdbcCommand = NewCommand(Query)
+                cmd.ExecuteNonQuery()
+            End Using
+            Return True
+        Catch ex As OdbcException
+            SetError(ex, "ExecuteQuery", Query)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Runs a query; Result holds its rows and Nbr their number.
+    ''' </summary>
+    Public Function ExecuteQueryWithResult(ByVal Query As String, ByRef Result As GMDBResultSet, ByRef Nbr As Integer) As Boolean
+        Try
+            Using cmd As OdbcCommand = NewCommand(Query)
+                Using reader As OdbcDataReader = cmd.ExecuteReader()
+                    Result = New GMDBResultSet(reader)
+                End Using
+            End Using
+            Nbr = Result.RowCount
+            Return True
+        Catch ex As OdbcException
+            Result = Nothing
+            Nbr = 0
+            SetError(ex, "ExecuteQueryWithResult", Query)
+            Return False
+        End Try
+    End Function
+
+    Public Function ExecuteQueryWithResultNoNbr(ByVal Query As String, ByRef Result As GMDBResultSet) As Boolean
+        Return ExecuteQueryWithResult(Query, Result, 0)
+    End Function
+
+    Private Function NewCommand(ByVal Query As String) As OdbcCommand
+        Dim cmd As New OdbcCommand(ConvertSQL(Query), mConnection)
+        cmd.Transaction = mTransaction
+        Return cmd
+    End Function
+
+    Private Sub SetError(ByVal ex As Exception, ByVal Method As String, ByVal Info As String)
+        GBGlobal.Instance.Error.InitWithString(ex.Message, GDeclaration.EErrorLevel.ELError, "GMDB", Method, Info, ex.Message, 0, mDSN)
+    End Sub
+
+    ''' <summary>
+    ''' The two rewrites that PostgreSQL can't be taught: [name] becomes "name" (in lower case, as
+    ''' PostgreSQL folds the unquoted names of the schema), and SELECT TOP n becomes LIMIT n at
+    ''' the end of that SELECT. Text in quotes is left alone.
+    ''' </summary>
+    Friend Shared Function ConvertSQL(ByVal Query As String) As String
+        Dim sb As New StringBuilder(Query.Length)
+        Dim i As Integer = 0
+        While i < Query.Length
+            Dim c As Char = Query(i)
+            If c = "'"c Then
+                Dim j As Integer = Query.IndexOf("'"c, i + 1)
+                If j < 0 Then j = Query.Length - 1
+                sb.Append(Query, i, j - i + 1)
+                i = j + 1
+            ElseIf c = "["c AndAlso Query.IndexOf("]"c, i) > i Then
+                Dim j As Integer = Query.IndexOf("]"c, i)
+                sb.Append(""""c).Append(Query.Substring(i + 1, j - i - 1).ToLowerInvariant()).Append(""""c)
+                i = j + 1
+            Else
+                sb.Append(c)
+                i += 1
+            End If
+        End While
+        Dim sql As String = sb.ToString()
+        Do
+            Dim masked As String = MaskStrings(sql)
+            Dim found As Match = Nothing
+            For Each m As Match In TopPattern.Matches(masked)
+                found = m
+            Next
+            If found Is Nothing Then Exit Do
+            Dim topGroup As Group = found.Groups("top")
+            ' The SELECT ends at the parenthesis that closes around it, or at the end.
+            Dim depth As Integer = 0
+            Dim scopeEnd As Integer = masked.Length
+            For k As Integer = topGroup.Index To masked.Length - 1
+                If masked(k) = "("c Then
+                    depth += 1
+                ElseIf masked(k) = ")"c Then
+                    If depth = 0 Then
+                        scopeEnd = k
+                        Exit For
+                    End If
+                    depth -= 1
+                ElseIf masked(k) = ";"c AndAlso depth = 0 Then
+                    scopeEnd = k
+                    Exit For
+                End If
+            Next
+            Dim limit As String = ""
+            If Not found.Groups("percent").Success Then limit = " LIMIT " & found.Groups("n").Value
+            sql = sql.Substring(0, topGroup.Index) & sql.Substring(topGroup.Index + topGroup.Length, scopeEnd - topGroup.Index - topGroup.Length).TrimEnd() & limit & sql.Substring(scopeEnd)
+        Loop
+        Return sql
+    End Function
+
+    Private Shared ReadOnly TopPattern As New Regex("\bSELECT\s+(DISTINCT\s+)?(?<top>TOP\s+(?<n>\d+)(?<percent>\s+PERCENT)?\s+)", RegexOptions.IgnoreCase)
+
+    Private Shared Function MaskStrings(ByVal sql As String) As String
+        Dim chars As Char() = sql.ToCharArray()
+        Dim inString As Boolean = False
+        For k As Integer = 0 To chars.Length - 1
+            If chars(k) = "'"c Then
+                inString = Not inString
+            ElseIf inString Then
+                chars(k) = " "c
+            End If
+        Next
+        Return New String(chars)
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If mTransaction IsNot Nothing Then
+            mTransaction.Dispose()
+            mTransaction = Nothing
+        End If
+        mTransactionLevel = 0
+        If mConnection IsNot Nothing Then
+            mConnection.Dispose()
+            mConnection = Nothing
+        End If
+    End Sub
+
+End Class
+
+''' <summary>
+''' The rows of a query, walked as an RDO result set: rdoColumns("Name").Value on the current
+''' row, MoveNext, EOF. Column names are matched without case (PostgreSQL returns them in lower
+''' case); a NULL is DBNull.Value.
+''' </summary>
+Public Class GMDBResultSet
+
+    Private ReadOnly mRows As New List(Of Object())
+    Private ReadOnly mColumns As New GMDBColumns(Me)
+    Private mPosition As Integer
+
+    Friend Sub New(ByVal reader As IDataReader)
+        For k As Integer = 0 To reader.FieldCount - 1
+            mColumns.AddName(reader.GetName(k))
+        Next
+        While reader.Read()
+            Dim values(reader.FieldCount - 1) As Object
+            reader.GetValues(values)
+            mRows.Add(values)
+        End While
+    End Sub
+
+    Public ReadOnly Property rdoColumns() As GMDBColumns
+        Get
+            Return mColumns
+        End Get
+    End Property
+
+    Public ReadOnly Property EOF() As Boolean
+        Get
+            Return mPosition >= mRows.Count
+        End Get
+    End Property
+
+    Public ReadOnly Property RowCount() As Integer
+        Get
+            Return mRows.Count
+        End Get
+    End Property
+
+    Public Sub MoveNext()
+        If mPosition < mRows.Count Then mPosition += 1
+    End Sub
+
+    Public Sub MoveFirst()
+        mPosition = 0
+    End Sub
+
+    Public Sub Close()
+        mRows.Clear()
+        mPosition = 0
+    End Sub
+
+    Friend Function CurrentValue(ByVal index As Integer) As Object
+        Return mRows(mPosition)(index)
+    End Function
+
+End Class
+
+Public Class GMDBColumns
+
+    Private ReadOnly mResultSet As GMDBResultSet
+    Private ReadOnly mNames As New List(Of String)
+    Private ReadOnly mIndex As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
+
+    Friend Sub New(ByVal ResultSet As GMDBResultSet)
+        mResultSet = ResultSet
+    End Sub
+
+    Friend Sub AddName(ByVal Name As String)
+        If Not mIndex.ContainsKey(Name) Then mIndex.Add(Name, mNames.Count)
+        mNames.Add(Name)
+    End Sub
+
+    ''' <summary>
+    ''' A column by name or by position (from 0).
+    ''' </summary>
+    Default Public ReadOnly Property Item(ByVal Key As Object) As GMDBColumn
+        Get
+            Dim index As Integer
+            If TypeOf Key Is String Then
+                If Not mIndex.TryGetValue(CStr(Key), index) Then Throw New IndexOutOfRangeException("Column not found: " & CStr(Key))
+            Else
+                index = CInt(Key)
+            End If
+            Return New GMDBColumn(mResultSet, mNames(index), index)
+        End Get
+    End Property
+
+End Class
+
+Public Class GMDBColumn
+
+    Private ReadOnly mResultSet As GMDBResultSet
+    Private ReadOnly mIndex As Integer
+    Private ReadOnly mName As String
+
+    Friend Sub New(ByVal ResultSet As GMDBResultSet, ByVal Name As String, ByVal Index As Integer)
+        mResultSet = ResultSet
+        mName = Name
+        mIndex = Index
+    End Sub
+
+    Public ReadOnly Property Value() As Object
+        Get
+            Return mResultSet.CurrentValue(mIndex)
+        End Get
+    End Property
+
+End Class
