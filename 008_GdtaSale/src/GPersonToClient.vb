@@ -50,7 +50,7 @@ Public Class GPersonToClient
                     GGlobal.Error.Method = System.Reflection.MethodBase.GetCurrentMethod.Name
                     GGlobal.Error.Info = ContactAttribute.StringValue.Value
                     GGlobal.Error.message.Message = "Wrong Flexible client code:" & ContactAttribute.StringValue.Value
-                    GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Error
+                    GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.ELError
                     GGlobal.HistoryLog.Log(GGlobal.Error.message.Message)
                     GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
 
@@ -206,7 +206,7 @@ Public Class GPersonToClient
                     GGlobal.Error.Method = System.Reflection.MethodBase.GetCurrentMethod.Name
                     GGlobal.Error.Info = Address.Country.Value
                     GGlobal.Error.message.Message = "No corresponding Flexible code to DTA Country code:" & Address.Country.Value
-                    GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Error
+                    GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.ELError
                     GGlobal.HistoryLog.Log(GGlobal.Error.message.Message)
                     GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
                 End If

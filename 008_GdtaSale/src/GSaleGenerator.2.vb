@@ -61,7 +61,7 @@ Partial Public Class GSaleGenerator
             [Error].Method = System.Reflection.MethodBase.GetCurrentMethod.Name
             [Error].Info = Me.CompanyCode.Value
             [Error].message.Message = MMessage.FindMessage(1, 14)
-            [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
+            [Error].Level = GBasic.GDeclaration.EErrorLevel.Fatal
             trace.Print(TraceLevel.Error, [Error].message.Message)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 14), True)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
@@ -117,7 +117,7 @@ Partial Public Class GSaleGenerator
                     [Error].Class = Me.GetType.Name
                     [Error].Method = System.Reflection.MethodBase.GetCurrentMethod.Name
                     [Error].Info = CompanyCode.Value & " " & oInternalRef.Value
-                    [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
+                    [Error].Level = GBasic.GDeclaration.EErrorLevel.Fatal
                     trace.Print(TraceLevel.Error, [Error].message.Message)
                     GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 1) & " ref: (" & oInternalRef.Value & ")", True)
 
@@ -159,7 +159,7 @@ Partial Public Class GSaleGenerator
                             [Error].Class = Me.GetType.Name
                             [Error].Method = System.Reflection.MethodBase.GetCurrentMethod.Name
                             [Error].Info = CompanyCode.Value & " " & CashState.Contract_Code.Value
-                            [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
+                            [Error].Level = GBasic.GDeclaration.EErrorLevel.Fatal
                             trace.Print(TraceLevel.Error, [Error].message.Message)
                             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 13) & " (" & DTAConfig.B2CPaymentTypeCode.Value & ")", True)
                             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
@@ -246,7 +246,7 @@ Partial Public Class GSaleGenerator
                             [Error].Class = Me.GetType.Name
                             [Error].Method = System.Reflection.MethodBase.GetCurrentMethod.Name
                             [Error].Info = "Flexible : " & CType(Contact, GB2CContact).ClientCode.Value & " | DTA: " & Contact.ContactID.Value
-                            [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
+                            [Error].Level = GBasic.GDeclaration.EErrorLevel.Fatal
                             trace.Print(TraceLevel.Error, [Error].message.Message)
                             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 16) & " (" & [Error].Info & ")", True)
                             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
@@ -261,7 +261,7 @@ Partial Public Class GSaleGenerator
                     [Error].Class = Me.GetType.Name
                     [Error].Method = System.Reflection.MethodBase.GetCurrentMethod.Name
                     [Error].Info = CashState.ConfirmationNumber.Value
-                    [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
+                    [Error].Level = GBasic.GDeclaration.EErrorLevel.Fatal
                     GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 15) & " (" & CashState.Contact_ContactID.Value & ")", True)
                     GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
                     trace.Print(TraceLevel.Error, [Error].message.Message)
@@ -325,7 +325,7 @@ Partial Public Class GSaleGenerator
                         [Error].Info = CompanyCode.Value & " " & UserCode.Value & " " & CashDeskCode.Value & " " & CashDeskModelCode.Value & " " & _
                     CashState.ConfirmationNumber.Value
                         [Error].message.Message = GGLobal.MMessage.FindMessage(1, 2)
-                        [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
+                        [Error].Level = GBasic.GDeclaration.EErrorLevel.Fatal
                         trace.Print(TraceLevel.Error, [Error].message.Message)
                         GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 2) & " (" & CashState.ConfirmationNumber.Value & ")", True)
                         GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
@@ -430,7 +430,7 @@ Partial Public Class GSaleGenerator
             [Error].Method = System.Reflection.MethodBase.GetCurrentMethod.Name
             [Error].Info = Company.Value
             [Error].message.Message = GGLobal.MMessage.FindMessage(1, 3)
-            [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
+            [Error].Level = GBasic.GDeclaration.EErrorLevel.Fatal
             ' The full query text is logged so the failing statement can be reproduced.
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 3) & " [" & SQLQuery & "]", True)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
@@ -486,7 +486,7 @@ Partial Public Class GSaleGenerator
             [Error].Method = System.Reflection.MethodBase.GetCurrentMethod.Name
             [Error].Info = PartnerContract.Partner_Code.Value & " " & PartnerContract.Contract_Code.Value
             [Error].message.Message = GGLobal.MMessage.FindMessage(1, 3)
-            [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
+            [Error].Level = GBasic.GDeclaration.EErrorLevel.Fatal
             trace.Print(TraceLevel.Error, [Error].message.Message)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 3) & " [" & SQLQuery & "]", True)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
@@ -516,7 +516,7 @@ Partial Public Class GSaleGenerator
             [Error].Method = System.Reflection.MethodBase.GetCurrentMethod.Name
             [Error].Info = ST.Partner_CompanyCode.Value & " " & ST.Partner_Code.Value
             [Error].message.Message = GGLobal.MMessage.FindMessage(1, 4)
-            [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
+            [Error].Level = GBasic.GDeclaration.EErrorLevel.Fatal
             trace.Print(TraceLevel.Error, [Error].message.Message)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 4) & " (" & ST.Partner_Code.Value & ")", True)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)
@@ -532,7 +532,7 @@ Partial Public Class GSaleGenerator
             [Error].Method = System.Reflection.MethodBase.GetCurrentMethod.Name
             [Error].Info = ST.Contract_CompanyCode.Value & " " & ST.Contract_Code.Value
             [Error].message.Message = GGLobal.MMessage.FindMessage(1, 5)
-            [Error].Level = GBasic.GDeclaration.EErrorLevel.eFatal
+            [Error].Level = GBasic.GDeclaration.EErrorLevel.Fatal
             trace.Print(TraceLevel.Error, [Error].message.Message)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 5) & " (" & ST.Contract_Code.Value & ")", True)
             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 26), True)

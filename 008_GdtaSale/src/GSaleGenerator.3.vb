@@ -14,7 +14,7 @@ Partial Public Class GSaleGenerator
             onCredit = contractCustomer.TermPaymentForInternet.Value
         Else
             trace.Print(SelraLia.TraceLevel.Error, [Error].message.Message)
-            [Error].Level = GDeclaration.EErrorLevel.SystemError
+            [Error].Level = GDeclaration.EErrorLevel.ELError
             RaiseEvent ErrorEvent([Error])
             HistoryLog.Log([Error].message.Message & "(" & [Error].Info & ")", True, True)
             Return False

@@ -356,7 +356,7 @@ Partial Public Class GSaleGenerator
         ' before False is returned.
         If Not GSaleGSLGlobal_definst.GSL.AddNewUpdateSOperation(G7Sale, 1S) Then
             GGlobal.trace.Print(TraceLevel.[Error], GGlobal.Error.message.Message)
-            GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.One
+            GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.EInfo
             RaiseEvent ErrorEvent(GGlobal.Error)
             'Ajout Historique erreur
             GGlobal.HistoryLog.Log(GGlobal.Error.message.Message + "(" + GGlobal.Error.Info + ")", True, True)
@@ -371,7 +371,7 @@ Partial Public Class GSaleGenerator
         ' caller only sees False.
         If Not G7Sale.Update Then
             GGlobal.trace.Print(TraceLevel.[Error], GGlobal.Error.message.Message)
-            GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.One
+            GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.EInfo
             RaiseEvent ErrorEvent(GGlobal.Error)
             'Ajout Historique erreur
             GGlobal.HistoryLog.Log(GGlobal.Error.message.Message + "(" + GGlobal.Error.Info + ")", True, True)

@@ -41,7 +41,7 @@ Partial Public Class GSaleGenerator
             [Error].Method = MethodBase.GetCurrentMethod().Name
             [Error].Info = ST.Contract_Code.Value & " " & ST.Partner_Code.Value
             [Error].message.Message = MMessage.FindMessage(1, 22)
-            [Error].Level = GBasic.GDeclaration.EErrorLevel.enFatalError
+            [Error].Level = GBasic.GDeclaration.EErrorLevel.Fatal
             trace.Print(TraceLevel.Info, [Error].message.Message)
             RaiseEvent ErrorEvent([Error])
             HistoryLog.Log(MMessage.FindMessage(1, 22) & " (" & ST.ConfirmationNumber.Value & ")", True, True)
@@ -98,7 +98,7 @@ Partial Public Class GSaleGenerator
         ' The transaction with the first system must be open before the second one is started.
         If Not resultTi Then
             resultTi = GSL.EndTransaction(False)
-            [Error].Level = GBasic.GDeclaration.EErrorLevel.enFatalError
+            [Error].Level = GBasic.GDeclaration.EErrorLevel.Fatal
             RaiseEvent ErrorEvent([Error])
             HistoryLog.Log([Error].message.Message & " (" & ST.ConfirmationNumber.Value & ")", True, True)
             Return False
@@ -227,7 +227,7 @@ Partial Public Class GSaleGenerator
                             [Error].Method = MethodBase.GetCurrentMethod().Name
                             [Error].Info = ST.Contract_Code.Value & " " & ST.Partner_Code.Value & " " & ST.Contact_ContactID.Value
                             [Error].message.Message = MMessage.FindMessage(1, 20)
-                            [Error].Level = GBasic.GDeclaration.EErrorLevel.enWarning
+                            [Error].Level = GBasic.GDeclaration.EErrorLevel.EHSmallWarning
                             HistoryLog.Log(MMessage.FindMessage(1, 20) & " (" & ST.ConfirmationNumber.Value & ")", True, True)
                             trace.Print(TraceLevel.Warning, [Error].message.Message)
                             RaiseEvent ErrorEvent([Error])
@@ -294,7 +294,7 @@ Partial Public Class GSaleGenerator
             [Error].Method = MethodBase.GetCurrentMethod().Name
             [Error].Info = ST.Contract_Code.Value & " " & ST.Partner_Code.Value
             [Error].message.Message = MMessage.FindMessage(1, 18)
-            [Error].Level = GBasic.GDeclaration.EErrorLevel.enFatalError
+            [Error].Level = GBasic.GDeclaration.EErrorLevel.Fatal
             HistoryLog.Log(MMessage.FindMessage(1, 18) & " (" & DTAConfig.OrderPaymentTypeCode.Value & ")", True, True)
             HistoryLog.Log(MMessage.FindMessage(1, 26), True, True)
             resultIOp = GSL.EndTransaction(False)

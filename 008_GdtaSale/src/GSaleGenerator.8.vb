@@ -265,7 +265,7 @@ Partial Public Class GSaleGenerator
                 result2 = CurrentPartnerContract.GetPublishedTicket(IntegrationTicketOrder.ProductID, IntegrationTicketOrder.ConsumerCategoryID, IntegrationTicketOrder.PriceCategoryID, GPublishedTicket)
 
                 If result2 = False Then
-                    GGlobal.Error.Level = EErrorLevel.Information
+                    GGlobal.Error.Level = EErrorLevel.EInfo
                     trace.Print(TraceLevel.Error, GGlobal.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.Error)
                     HistoryLog.Log(GGlobal.Error.message.Message & " " + "(" + ST.ConfirmationNumber.Value + ")", True, True)
@@ -276,7 +276,7 @@ Partial Public Class GSaleGenerator
                 GPriceGroup = New GData.GPriceGroup
                 result2 = GDataGDGlobal_definst.GD.FindPriceGroup(GPublishedTicket.PriceGroupCompanyCode, GPublishedTicket.PriceGroupCode, GPriceGroup)
                 If result2 = False Then
-                    GGlobal.Error.Level = EErrorLevel.Information
+                    GGlobal.Error.Level = EErrorLevel.EInfo
                     trace.Print(TraceLevel.Error, GGlobal.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.Error)
                     HistoryLog.Log(GGlobal.Error.message.Message & " " + "(" + ST.ConfirmationNumber.Value + ")", True, True)
@@ -289,7 +289,7 @@ Partial Public Class GSaleGenerator
                     GPriceGroup.Code, GPublishedTicket.TicketCompanyCode, GPublishedTicket.TicketCode, _
                     GPublishedTicket.TicketMinUnit, GTicket)
                 If result2 = False Then
-                    GGlobal.Error.Level = EErrorLevel.Information
+                    GGlobal.Error.Level = EErrorLevel.EInfo
                     trace.Print(TraceLevel.Error, GGlobal.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.Error)
                     HistoryLog.Log(GGlobal.Error.message.Message & " " + "(" + ST.ConfirmationNumber.Value + ")", True, True)
@@ -300,7 +300,7 @@ Partial Public Class GSaleGenerator
                 ' The tax rate is taken as of the order's insert date, not today.
                 result2 = GDataGDGlobal_definst.GD.FindTaxRate(GTicket.Tax_CompanyCode, GTicket.TaxCode, ST.InsertDate, TaxAmount)
                 If result2 = False Then
-                    GGlobal.Error.Level = EErrorLevel.Information
+                    GGlobal.Error.Level = EErrorLevel.EInfo
                     trace.Print(TraceLevel.Error, GGlobal.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.Error)
                     HistoryLog.Log(GGlobal.Error.message.Message & " " + "(" + ST.ConfirmationNumber.Value + ")", True, True)
@@ -335,7 +335,7 @@ Partial Public Class GSaleGenerator
                     GGlobal.Error.Class = Me.GetType.Name
                     GGlobal.Error.Method = System.Reflection.MethodBase.GetCurrentMethod.Name
                     GGlobal.Error.Info = IntegrationTicketOrder.Order_InternalRef.Value
-                    GGlobal.Error.Level = EErrorLevel.Information
+                    GGlobal.Error.Level = EErrorLevel.EInfo
                     trace.Print(TraceLevel.Error, GGlobal.Error.message.Message)
                     HistoryLog.Log(MMessage.FindMessage(1, 15) + " " + "(" + tmp + ")", True, True)
                     HistoryLog.Log(MMessage.FindMessage(1, 28), True, True)
@@ -414,7 +414,7 @@ Partial Public Class GSaleGenerator
 
                 result2 = GCSSaleOrder.AddNew(False)
                 If result2 = False Then
-                    GGlobal.Error.Level = EErrorLevel.Information
+                    GGlobal.Error.Level = EErrorLevel.EInfo
                     trace.Print(TraceLevel.Error, GGlobal.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.Error)
                     HistoryLog.Log(GGlobal.Error.message.Message & " " + "(" + ST.ConfirmationNumber.Value + ")", True, True)
@@ -454,7 +454,7 @@ Partial Public Class GSaleGenerator
                             result2 = GCSMIOrder.AddNew(False)
 
                             If result2 = False Then
-                                GGlobal.Error.Level = EErrorLevel.Information
+                                GGlobal.Error.Level = EErrorLevel.EInfo
                                 trace.Print(TraceLevel.Error, GGlobal.Error.message.Message)
                                 RaiseEvent ErrorEvent(GGlobal.Error)
                                 HistoryLog.Log(GGlobal.Error.message.Message & " " + "(" + ST.ConfirmationNumber.Value + ")", True, True)
@@ -510,7 +510,7 @@ Partial Public Class GSaleGenerator
 
                                     result2 = GCSMIOrder.AddNew(False)
                                     If result2 = False Then
-                                        GGlobal.Error.Level = EErrorLevel.Information
+                                        GGlobal.Error.Level = EErrorLevel.EInfo
                                         trace.Print(TraceLevel.Error, GGlobal.Error.message.Message)
                                         RaiseEvent ErrorEvent(GGlobal.Error)
                                         HistoryLog.Log(GGlobal.Error.message.Message & " " + "(" + ST.ConfirmationNumber.Value + ")", True, True)
@@ -538,7 +538,7 @@ Partial Public Class GSaleGenerator
                 End If
 
                 If result2 = False Then
-                    GGlobal.Error.Level = EErrorLevel.Information
+                    GGlobal.Error.Level = EErrorLevel.EInfo
                     trace.Print(TraceLevel.Error, GGlobal.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.Error)
                     HistoryLog.Log(GGlobal.Error.message.Message & " " + "(" + ST.ConfirmationNumber.Value + ")", True, True)
@@ -577,7 +577,7 @@ Partial Public Class GSaleGenerator
             result2 = GCSPayOrder.AddNew(False)
 
             If result2 = False Then
-                GGlobal.Error.Level = EErrorLevel.Information
+                GGlobal.Error.Level = EErrorLevel.EInfo
                 trace.Print(TraceLevel.Error, GGlobal.Error.message.Message)
                 RaiseEvent ErrorEvent(GGlobal.Error)
                 HistoryLog.Log(GGlobal.Error.message.Message & " " + "(" + ST.ConfirmationNumber.Value + ")", True, True)

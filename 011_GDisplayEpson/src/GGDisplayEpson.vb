@@ -49,7 +49,7 @@ Public Class GGDisplayEpson
 		Exit Function
 
 Error_Renamed:
-		GBasicGBGlobal_definst.GB.Error.InitWithString("Erreur lors de l'initialisation de l'afficheur Epson", EErrorLevel.Information_Renamed, "GGDCitizen", "Init", m_Display.Param, Err.Description, Err.Number, "")
+		GBasicGBGlobal_definst.GB.Error.InitWithString("Erreur lors de l'initialisation de l'afficheur Epson", EErrorLevel.EInfo, "GGDCitizen", "Init", m_Display.Param, Err.Description, Err.Number, "")
 		' With the control dropped, Send returns without output and ClosePort does nothing.
 		MyMScomm = Nothing
 		Init = False
@@ -87,7 +87,7 @@ Error_Renamed:
 		Try
 			MyMScomm.Output = s
 		Catch ex As System.Exception
-			GBasicGBGlobal_definst.GB.Error.InitWithString("GGDisplayEpson Send Error", EErrorLevel.Information_Renamed, "GGDisplayEpson", "Send", m_Display.Param, ex.ToString, 0, "")
+			GBasicGBGlobal_definst.GB.Error.InitWithString("GGDisplayEpson Send Error", EErrorLevel.EInfo, "GGDisplayEpson", "Send", m_Display.Param, ex.ToString, 0, "")
 		End Try
 	End Sub
 

@@ -278,7 +278,7 @@ Friend Class GMInventory
                 ProductProperties.Add(oneProperty, oneProperty.Key)
             Case Else
                 GGlobal.GB.[Error].InitWithString("Invalid ValidityDateType",
-                   GBasic.GDeclaration.EErrorLevel.ERR_WARNING,
+                   GBasic.GDeclaration.EErrorLevel.EHSmallWarning,
                    Me.GetType.Name,
                    System.Reflection.MethodBase.GetCurrentMethod.Name,
                    Filter.Ticket.CompanyCode.Value + "-" + Filter.Ticket.Code.Value,

@@ -44,7 +44,7 @@ Public Shared Sub Display(ByVal Error_Renamed As GBasic.GError, Optional ByVal W
     MessageInfos = GlobMMessage.FindMessage(1, ELabel.ELTitle)
     
     ' Only the gbError level adds the Question style. Both branches are system modal.
-    If (Error_Renamed.Level = GBasic.GDeclaration.EErrorLevel.gbError) Then
+    If (Error_Renamed.Level = GBasic.GDeclaration.EErrorLevel.ELError) Then
       ' A non-empty Info follows the message after a blank line, prefixed with the ELInfo text.
       ' The ELTitle text is the caption.
       If (Error_Renamed.Info <> "") Then

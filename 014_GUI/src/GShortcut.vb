@@ -119,7 +119,7 @@ Public Class GShortcut
             currentFolder = subFolder
             Directory.CreateDirectory(subFolder)
         Catch ex
-            GBasicGBGlobal_definst.GB.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.Information, "GShortcut", Reflection.MethodBase.GetCurrentMethod.ToString, currentFolder, "", 0, "")
+            GBasicGBGlobal_definst.GB.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.EInfo, "GShortcut", Reflection.MethodBase.GetCurrentMethod.ToString, currentFolder, "", 0, "")
             Return False
         End Try
 

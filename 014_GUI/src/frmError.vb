@@ -74,8 +74,8 @@ Friend Class frmError
 
         cmdViewLog.Visible = (LogPath <> "") And (GBasicGBGlobal_definst.GB.ExistFile(LogPath, False) <> "")
         cmdDetail.Visible = AllowDetails
-        picAttention.Visible = (ErrorObject.Level = GBasic.GDeclaration.EErrorLevel.errAttention)
-        picCritical.Visible = (ErrorObject.Level = GBasic.GDeclaration.EErrorLevel.errCritical)
+        picAttention.Visible = (ErrorObject.Level = GBasic.GDeclaration.EErrorLevel.EHSmallWarning)
+        picCritical.Visible = (ErrorObject.Level = GBasic.GDeclaration.EErrorLevel.Fatal)
         txtInfo.Visible = ErrorObject.Info <> ""
         lblErrNumber.Visible = ErrorObject.ErrNumber <> 0
         txtDescription.Visible = ErrorObject.System <> ""

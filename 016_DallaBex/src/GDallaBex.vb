@@ -1609,7 +1609,7 @@ GetOut:
             If Res Then
                 ' When the DSN is not registered, it is created as an Access DSN on
                 ' DB\DallaBex.MDB under GPath.
-                Res = d.Find(DSN, GBasic.GDeclaration.EDBDriverType.EDBDriverAccess)
+                Res = d.Find(DSN, GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess)
                 If Not Res Then
                     d.InitAccess(DSN, GBasicGBGlobal_definst.GB.ConcatDirectoryFile(GBasicGBGlobal_definst.GB.GPath, "DB\DallaBex.MDB"))
                     Res = d.AddNew(False)
@@ -2109,7 +2109,7 @@ GetOut:
         If Not CashDeskCode.Value = "" Then
             ' At this point Result is the outcome of the last ReadLong alone. The missing-ini
             ' error is raised only when a cash desk code was found.
-            If Not Result Then Call GGlobal.GGCI.Error.Init(MMessage, GBasic.EMessageType.EMNoIniValue, 0, GBasic.GDeclaration.EErrorLevel.EELError, "GDallaBex", "FindLastCode", "", "", 0, "")
+            If Not Result Then Call GGlobal.GGCI.Error.Init(MMessage, GBasic.EMessageType.EMNoIniValue, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GDallaBex", "FindLastCode", "", "", 0, "")
         End If
 
         If rs IsNot Nothing Then
@@ -2268,7 +2268,7 @@ GetOut:
             If Not MDB Is Nothing Then
                 BaseType = MDB.BaseType
             Else
-                BaseType = GBasic.GDeclaration.EDBDriverType.EDBDriverAccess
+                BaseType = GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess
             End If
         End Get
     End Property
@@ -2559,7 +2559,7 @@ GetOut:
             Return True
         End If
 
-        If BaseType = GBasic.GDeclaration.EDBDriverType.EDBDriverSQLServer AndAlso MDB.IsSQLServerUnicode Then
+        If BaseType = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer AndAlso MDB.IsSQLServerUnicode Then
             ' Company and code are five characters and the label 64, with Unicode types on a
             ' Unicode SQL Server. Longer codes from ContractCustomer will not fit.
             SQL = "CREATE TABLE tmpCodeLabel ( CompanyCode nchar(5) not null, Code nchar(5) not null, Label nvarchar(64) not null)"

@@ -349,9 +349,9 @@ Partial Public Class GMClient
         ' The drop result is ignored, so a view that does not exist yet does not stop the
         ' creation. Jet is sent DROP TABLE, OLE DB is sent DROP VIEW, and for any other driver
         ' nothing is dropped before CREATE VIEW.
-        If GGlobal.GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.DBJET Then
+        If GGlobal.GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess Then
             GGlobal.GGCI.ExecuteQuery("DROP TABLE " & view)
-        ElseIf GGlobal.GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.DBOLEDB Then
+        ElseIf GGlobal.GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
             GGlobal.GGCI.ExecuteQuery("DROP VIEW " & view)
         End If
 

@@ -1214,7 +1214,7 @@ Imports GGCardSystem
             reverseOrderByClause.Append(tableName & "." & sortProperty & "")
             ' Each sort key gets opposite directions in the two clauses; the paging queries in
             ' UpdateObjectsPadTable need both.
-            If sortDirections(sortProperty) = GDeclaration.ESortDirection.DescendingOrder Then
+            If sortDirections(sortProperty) = GDeclaration.ESortDirection.DESC Then
                 orderByClause.Append(" DESC")
                 reverseOrderByClause.Append(" ASC")
             Else
@@ -1347,12 +1347,12 @@ Imports GGCardSystem
         ClsTableName = GetFamiliesViewTableName(companyCode)
 
         ' Verifier si la table "FamiliesView" existe sous forme de table ou de view
-        If GGCI.BaseType = GDeclaration.EDBDriverType.JetDBDriverType Then
+        If GGCI.BaseType = GDeclaration.EDBDriverType.EDBDriverTypeAccess Then
             ' The old object is dropped before it is recreated. Jet keeps it as a table and the
             ' SQL ODBC driver keeps it as a view, and no other driver drops anything. The result
             ' is ignored so that the first run, when nothing exists yet, still works.
             GGCI.ExecuteQuery("DROP TABLE " & ClsTableName)
-        ElseIf GGCI.BaseType = GDeclaration.EDBDriverType.SQLODBCDriverType Then
+        ElseIf GGCI.BaseType = GDeclaration.EDBDriverType.GDBOSQLServer Then
             GGCI.ExecuteQuery("DROP VIEW " & ClsTableName)
         End If
 

@@ -1126,9 +1126,9 @@ Public Class GMOrder
         'Suppression de la table si elle existe
         Dim viewName As String = GetOrdersViewTableName(companyCode)
         ' The drop result is ignored because the view does not exist yet on the first call.
-        If GGlobal.GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.EDDTSQLite Then
+        If GGlobal.GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess Then
             GGlobal.GGCI.ExecuteQuery("DROP TABLE " & viewName)
-        ElseIf GGlobal.GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.EDDTSQLServer Then
+        ElseIf GGlobal.GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
             GGlobal.GGCI.ExecuteQuery("DROP VIEW " & viewName)
         End If
 
@@ -1298,7 +1298,7 @@ Public Class GMOrder
                     valueStr = String.Concat("'", valueStr, "'")
                 End If
                 request = columnName &
-                    IIf(sortDirections(key) = GBasic.GDeclaration.ESortDirection.ESDAscending, "<", ">") &
+                    IIf(sortDirections(key) = GBasic.GDeclaration.ESortDirection.ASC, "<", ">") &
                     IIf(valueStr IsNot Nothing, valueStr, valueDate)
                 ' Each later key is guarded by equality on all previous keys, which are collected
                 ' in strictlyLowerValues.
@@ -1384,7 +1384,7 @@ Public Class GMOrder
                 orderByClause.Append(viewName & "." & column & "")
                 reverseOrderByClause.Append(viewName & "." & column & "")
             End If
-            If sortDirections(column) = GBasic.GDeclaration.ESortDirection.ESDDescending Then
+            If sortDirections(column) = GBasic.GDeclaration.ESortDirection.DESC Then
                 orderByClause.Append(" DESC")
                 reverseOrderByClause.Append(" ASC")
             Else

@@ -245,7 +245,7 @@ Public Class GPrinter
         Config.ReadInteger(printerSection, "Type", 0, iValue)
         Printer.PrinterType = GPrinterType.GetKnownPrinterType(CType(iValue, GDeclaration.EPrinterType))
         If Printer.PrinterType Is Nothing Then
-            GGlobal.GDevI.Error.InitWithString("Unknown PrinterType", GBasic.GDeclaration.EErrorLevel.critical_error, "GPrinter", Reflection.MethodBase.GetCurrentMethod.ToString, iValue.ToString)
+            GGlobal.GDevI.Error.InitWithString("Unknown PrinterType", GBasic.GDeclaration.EErrorLevel.Fatal, "GPrinter", Reflection.MethodBase.GetCurrentMethod.ToString, iValue.ToString)
             Return Nothing
         End If
 

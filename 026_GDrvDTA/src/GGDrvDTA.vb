@@ -472,7 +472,7 @@ Public Class GGDrvDTA
             success = System.Uri.IsWellFormedUriString(URL, System.UriKind.RelativeOrAbsolute) And UserCompanyCode.Length > 0
         End If
         If Not success Then
-            GBasicGBGlobal_definst.GB.Error.InitWithString("Invalid driver parameters", GBasic.GDeclaration.EErrorLevel.Error, Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, Printer.Param, "", 0, "")
+            GBasicGBGlobal_definst.GB.Error.InitWithString("Invalid driver parameters", GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, Printer.Param, "", 0, "")
             Return False
         End If
         ' This callback is process-wide on ServicePointManager, so it applies to every HTTPS

@@ -405,7 +405,7 @@ ErrorError:
         client = Nothing
         If _clients.TryGetValue(key, client) Then
             ' A cached miss still records a warning on every call.
-            If client Is Nothing Then GB.Error.InitWithString("B2C not found", GBasic.GDeclaration.EErrorLevel.ErrorWarning, "GCRMOrder", "GetClient", key)
+            If client Is Nothing Then GB.Error.InitWithString("B2C not found", GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCRMOrder", "GetClient", key)
             Return client
         End If
         client = New DallaBex.GClient

@@ -15,7 +15,7 @@ Friend Class GConfigAut
 
         CDesk = GGlobal.UI.CashDesk
         If CDesk.AutomatType.Value <> 1 And CDesk.AutomatType.Value <> 2 Then
-            GB.Error.InitWithString("CashDesk is not a Vending Machine", GBasic.GDeclaration.EErrorLevel.ErrorError, , , CDesk.Code.Value)
+            GB.Error.InitWithString("CashDesk is not a Vending Machine", GBasic.GDeclaration.EErrorLevel.ELError, , , CDesk.Code.Value)
             Return False
         End If
         CDesk = Nothing

@@ -53,7 +53,7 @@ Public Class GFileExp
         Catch ex As Exception
             ' A failure is recorded as fatal on the shared error object and reported by returning
             ' False, not by throwing.
-            BririRix.GGlobal.GGEXPI.Error.Init(BririRix.GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGFileExp, EGFileExp.EWriteError, GBasic.GDeclaration.EErrorLevel.EELFatal, "GFileExp", "WriteLine", mvarPath, ex.Message)
+            BririRix.GGlobal.GGEXPI.Error.Init(BririRix.GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGFileExp, EGFileExp.EWriteError, GBasic.GDeclaration.EErrorLevel.Fatal, "GFileExp", "WriteLine", mvarPath, ex.Message)
             WriteLine_Renamed = False
         End Try
     End Function
@@ -65,7 +65,7 @@ Public Class GFileExp
             sw.Close()
             CreateEmptyFile = True
         Catch ex As Exception
-            BririRix.GGlobal.GGEXPI.Error.Init(BririRix.GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGFileExp, EGFileExp.EWriteError, GBasic.GDeclaration.EErrorLevel.EELFatal, "GFileExp", "CreateEmptyFile", mvarPath, ex.Message)
+            BririRix.GGlobal.GGEXPI.Error.Init(BririRix.GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGFileExp, EGFileExp.EWriteError, GBasic.GDeclaration.EErrorLevel.Fatal, "GFileExp", "CreateEmptyFile", mvarPath, ex.Message)
             CreateEmptyFile = False
         End Try
     End Function

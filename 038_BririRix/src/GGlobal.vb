@@ -106,7 +106,7 @@ Module GGlobal
     ''' </summary>
     Public Function ErrMessage() As String
         Dim s As String
-        If GGEXPI.Error.Level = EErrorLevel.Warning Then
+        If GGEXPI.Error.Level = EErrorLevel.EHSmallWarning Then
             s = GGlobal.MMessage.FindMessage(33, 10)
         Else
             s = GGlobal.MMessage.FindMessage(33, 11)
@@ -161,7 +161,7 @@ Module GGlobal
         If FoundGMBatch Then
             SDCustomerType.Value = CStr(Ski370Ans.ACSkiCustomerType.SDInternalRef)
         Else
-            GGEXPI.Error.InitWithString(MMsg.GetGlobalErrMessage(ERunGlobalErrMsg.ERGEMSDCustomerTypeNotFound, True), EErrorLevel.Warning, "GGlobal", "GetSDCustomerType", TicketCode & Usage, "", 0, "")
+            GGEXPI.Error.InitWithString(MMsg.GetGlobalErrMessage(ERunGlobalErrMsg.ERGEMSDCustomerTypeNotFound, True), EErrorLevel.EHSmallWarning, "GGlobal", "GetSDCustomerType", TicketCode & Usage, "", 0, "")
         End If
         GetSDCustomerType = FoundGMBatch
     End Function
@@ -181,7 +181,7 @@ Module GGlobal
         If FoundGMBatch Then
             SDValidity.Value = CStr(Ski370Ans.ACSkiValidity.SDInternalRef)
         Else
-            GGEXPI.Error.InitWithString(MMsg.GetGlobalErrMessage(ERunGlobalErrMsg.ERGEMSDValidityNotFound, True), EErrorLevel.Warning, "GGlobal", "GetSDValidity", TicketCode & Usage, "", 0, "")
+            GGEXPI.Error.InitWithString(MMsg.GetGlobalErrMessage(ERunGlobalErrMsg.ERGEMSDValidityNotFound, True), EErrorLevel.EHSmallWarning, "GGlobal", "GetSDValidity", TicketCode & Usage, "", 0, "")
         End If
         GetSDValidity = FoundGMBatch
     End Function

@@ -208,7 +208,7 @@ Friend Class GMBatch
         If ret Then
             Call InitWithResult(result, Batch)
         Else
-            Call GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, 8, 0, GBasic.GDeclaration.EErrorLevel.ErrorMsg, "GMBatch", "Find", Code.Value, "", 0, "")
+            Call GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, 8, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GMBatch", "Find", Code.Value, "", 0, "")
         End If
 
         Find = ret
@@ -493,7 +493,7 @@ Friend Class GMBatch
         End If
         frmWorking.DefInstance.DisplayStatus("")
         If Not Result_Renamed Then
-            GBasicGBGlobal_definst.GB.Error.Level = GBasic.GDeclaration.EErrorLevel.ErrorMsg
+            GBasicGBGlobal_definst.GB.Error.Level = GBasic.GDeclaration.EErrorLevel.ELError
             Batch.Trace((GGlobal.ErrMessage))
             Run = False
             Exit Function
@@ -519,7 +519,7 @@ Friend Class GMBatch
                     End If
                 End If
                 If Not Result_Renamed Then
-                    GGlobal.GGEXPI.Error.Level = GBasic.GDeclaration.EErrorLevel.ErrorMsg
+                    GGlobal.GGEXPI.Error.Level = GBasic.GDeclaration.EErrorLevel.ELError
                 End If
             Else
                 Result_Renamed = GGlobal.BatchFile.CreateEmptyFile()
@@ -566,7 +566,7 @@ Friend Class GMBatch
                     Result_Renamed = GBasicGBGlobal_definst.GB.CopyFile(troiscent7 & "\Batch.txt", batchpath, True)
                 End If
                 If Not Result_Renamed Then
-                    GGlobal.GGEXPI.Error.Level = GBasic.GDeclaration.EErrorLevel.ErrorMsg
+                    GGlobal.GGEXPI.Error.Level = GBasic.GDeclaration.EErrorLevel.ELError
                 End If
             End If
         End If
@@ -639,7 +639,7 @@ Friend Class GMBatch
         Exit Function
 SetErrMsg:
         ExecuteShellCmd = False
-        GGlobal.GGEXPI.Error.InitWithString(Err.Description, GBasic.GDeclaration.EErrorLevel.ErrorMsg, "GMBatch", "ExecuteShellCmd", "[" & s.Value & "]", Err.Description, Err.Number, "")
+        GGlobal.GGEXPI.Error.InitWithString(Err.Description, GBasic.GDeclaration.EErrorLevel.ELError, "GMBatch", "ExecuteShellCmd", "[" & s.Value & "]", Err.Description, Err.Number, "")
     End Function
     ''' <summary>
     ''' StartDate and EndDate must already be created. The end date is computed first because

@@ -216,7 +216,7 @@ Friend Class GMExport
 		If Valid Then 
 			Call InitWithResult(Result, Export)
 		Else
-			GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, 13, 0, GBasic.GDeclaration.EErrorLevel.EPrompt, "GMExport", "Find", Code.Value)
+			GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, 13, 0, GBasic.GDeclaration.EErrorLevel.EInfo, "GMExport", "Find", Code.Value)
 		End If
 		
 		Find = Valid

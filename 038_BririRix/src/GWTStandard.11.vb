@@ -177,7 +177,7 @@ Partial Class GWTStandard
 				Case GDeclaration.ERefInfoCode.ERI_RunningExportNumOrder, GDeclaration.ERefInfoCode.ERI_RunningTableExpNumOrder
 					
 				Case Else
-					GGlobal.GGEXPI.Error.InitWithString(GGlobal.MMsg.GetGlobalErrMessage(GDeclaration.ERunGlobalErrMsg.ERGEMFieldNotValid, True), GBasic.GDeclaration.EErrorLevel.EErrLvlError, "GWTStandard", "MakeQueryVoucher", GGlobal.MMessage.FindMessage(0, ColExp.RefInfo_Code), "", 0, "")
+					GGlobal.GGEXPI.Error.InitWithString(GGlobal.MMsg.GetGlobalErrMessage(GDeclaration.ERunGlobalErrMsg.ERGEMFieldNotValid, True), GBasic.GDeclaration.EErrorLevel.ELError, "GWTStandard", "MakeQueryVoucher", GGlobal.MMessage.FindMessage(0, ColExp.RefInfo_Code), "", 0, "")
 					
 					MakeQueryVoucher = False
 					Exit Function

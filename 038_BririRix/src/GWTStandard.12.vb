@@ -228,7 +228,7 @@ Partial Friend Class GWTStandard
                 Case Else
                     ' An unknown code records an error and returns False with req only partly
                     ' built. Callers must check the result before running req.
-                    GGEXPI.Error.InitWithString(MMsg.GetGlobalErrMessage(ERunGlobalErrMsg.ERGEMFieldNotValid, True), GBasic.GDeclaration.EErrorLevel.EErrorUnknown, "GWTStandard", "MakeQuerySale", MMessage.FindMessage(0, ColExp.RefInfo_Code), "", 0, "")
+                    GGEXPI.Error.InitWithString(MMsg.GetGlobalErrMessage(ERunGlobalErrMsg.ERGEMFieldNotValid, True), GBasic.GDeclaration.EErrorLevel.ELError, "GWTStandard", "MakeQuerySale", MMessage.FindMessage(0, ColExp.RefInfo_Code), "", 0, "")
                     MakeQuerySale = False
                     Exit Function
             End Select

@@ -346,7 +346,7 @@ Partial Friend Class GWTStandard
                 Case Else
                     ' Any info not listed above is rejected, so a new field type must get its own
                     ' case here before it can be exported.
-                    GGlobal.GGEXPI.Error.InitWithString(GGlobal.MMsg.GetGlobalErrMessage(GDeclaration.ERunGlobalErrMsg.ERGEMFieldNotValid, True), GBasic.GDeclaration.EErrorLevel.NO_ERROR, "GWTStandard", "MakeQuerySale", GGlobal.MMessage.FindMessage(GDeclaration.ERefType.ERTField, CInt(colExp.RefInfo_Code)), "", 0, "")
+                    GGlobal.GGEXPI.Error.InitWithString(GGlobal.MMsg.GetGlobalErrMessage(GDeclaration.ERunGlobalErrMsg.ERGEMFieldNotValid, True), GBasic.GDeclaration.EErrorLevel.ENone, "GWTStandard", "MakeQuerySale", GGlobal.MMessage.FindMessage(GDeclaration.ERefType.ERTField, CInt(colExp.RefInfo_Code)), "", 0, "")
                     GoTo Error_Label
 
             End Select

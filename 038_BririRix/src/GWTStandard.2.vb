@@ -219,7 +219,7 @@ Partial Friend Class GWTStandard
 
 				Case Else
 					'-- !!!BUG!!!
-					GGEXPI.Error.InitWithString(GGlobal.MMsg.GetGlobalErrMessage(ERunGlobalErrMsg.ERGEMFieldNotValid, True), EErrorLevel.ELCriticError, "GWTStandard", "MakeQueryPaymentOrder", MMessage.FindMessage(0, ColExp.RefInfo_Code))
+					GGEXPI.Error.InitWithString(GGlobal.MMsg.GetGlobalErrMessage(ERunGlobalErrMsg.ERGEMFieldNotValid, True), EErrorLevel.Fatal, "GWTStandard", "MakeQueryPaymentOrder", MMessage.FindMessage(0, ColExp.RefInfo_Code))
 					' Any unknown info stops the whole query. req is left partly built, and the
 					' caller must ignore it.
 					MakeQueryPaymentOrder = False

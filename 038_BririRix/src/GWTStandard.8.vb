@@ -125,7 +125,7 @@ Partial Friend Class GWTStandard
 				' Any code not listed stops the build, so a new column must be added to this
 				' Select first.
 				Case Else
-					Call GGlobal.GGEXPI.Error.InitWithString(GGlobal.MMsg.GetGlobalErrMessage(GDeclaration.ERunGlobalErrMsg.ERGEMFieldNotValid, True), GBasic.GDeclaration.EErrorLevel.EL_Error, "GWTStandard", "MakeQueryCC", GGlobal.MMessage.FindMessage(0, CCInfo_Code), "", 0, "")
+					Call GGlobal.GGEXPI.Error.InitWithString(GGlobal.MMsg.GetGlobalErrMessage(GDeclaration.ERunGlobalErrMsg.ERGEMFieldNotValid, True), GBasic.GDeclaration.EErrorLevel.ELError, "GWTStandard", "MakeQueryCC", GGlobal.MMessage.FindMessage(0, CCInfo_Code), "", 0, "")
 					MakeQueryCC = False
 					Exit Function
 			End Select

@@ -77,7 +77,7 @@ Partial Friend Class GWTStandard
 						' Flag is a bit mask. A criterion whose flag lacks this export type's bits
 						' is only reported as a warning and stays in the limit.
 						If (Limit.CriteriaList.Item(i).RefCriteria.Flag And TableExp.TypeExp) <> TableExp.TypeExp Then
-							GGlobal.GGEXPI.Error.InitWithString(GGlobal.MMsg.GetGlobalErrMessage(GDeclaration.ERunGlobalErrMsg.ERGEMLimitNotUsed, True), GBasic.GDeclaration.EErrorLevel.ELWarning, "GWTStandard", "Run", Limit.Code.Value & " [" & GGlobal.MMessage.FindMessage(3, Limit.CriteriaList.Item(i).Criteria) & "]", "", 0, "")
+							GGlobal.GGEXPI.Error.InitWithString(GGlobal.MMsg.GetGlobalErrMessage(GDeclaration.ERunGlobalErrMsg.ERGEMLimitNotUsed, True), GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GWTStandard", "Run", Limit.Code.Value & " [" & GGlobal.MMessage.FindMessage(3, Limit.CriteriaList.Item(i).Criteria) & "]", "", 0, "")
 							TableExp.Trace(GGlobal.ErrMessage)
 						End If
 					Next 

@@ -65,7 +65,7 @@ Inherits GInvoicing.GAbstractContractFollowup
 		If ContractCustomer.InvoicingWithGroup.Value Then
 			
 			StatusMessage = GGlobal.MMessage.FindMessage(GInvoicing.GDeclaration.EMessageType.EMessError, ELabel.EerrorGroup)
-            GInvoicingGIGlobal_definst.GI.Error_Renamed.InitWithString(StatusMessage, GBasic.GDeclaration.EErrorLevel.ENoError, "GContractFollowUp", "AddNewInvoice", ContractCustomer.Name.Value, "", 0, "")
+            GInvoicingGIGlobal_definst.GI.Error_Renamed.InitWithString(StatusMessage, GBasic.GDeclaration.EErrorLevel.ENone, "GContractFollowUp", "AddNewInvoice", ContractCustomer.Name.Value, "", 0, "")
             AddNewInvoice = False
         Else
             VNewInvoice = True

@@ -503,46 +503,46 @@ namespace TorvoZo.Devices
                 {
                     // A print head allows producing contact, MSP, barcode and paper tickets.
                     // Producing RFID tickets also needs the external antenna.
-                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ProduceTicket, TicketMediaType.Contact );
-                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ProduceTicket, TicketMediaType.Msp );
-                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ProduceTicket, TicketMediaType.Barcode );
-                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ProduceTicket, TicketMediaType.Paper );
+                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ProduceTicket, TicketMediaType.MagneticCard );
+                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ProduceTicket, TicketMediaType.MagneticCard );
+                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ProduceTicket, TicketMediaType.BarCode );
+                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ProduceTicket, TicketMediaType.Receipt );
                 }
                 if( (utilisationBits.Bits & Co460.UtilisationBits.BllAntennaExtern) != 0 )
                 {
-                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ProduceTicket, TicketMediaType.Rfid );
+                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ProduceTicket, TicketMediaType.KeyTicket );
                 }
 
                 //EraseTicket
                 if( (utilisationBits.Bits & Co460.UtilisationBits.PrintHead) != 0 )
                 {
-                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.EraseTicket, TicketMediaType.Contact );
+                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.EraseTicket, TicketMediaType.MagneticCard );
                 }
 
                 //CheckBarcodeTicket
                 if( ((utilisationBits.Bits & Co460.UtilisationBits.BarcodeDiode1) != 0) ||
                     ((utilisationBits.Bits & Co460.UtilisationBits.BarcodeReader1) != 0) )
                 {
-                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ReadTicket, TicketMediaType.Barcode );
+                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ReadTicket, TicketMediaType.BarCode );
                 }
 
                 //CheckContactTicket
                 if( (utilisationBits.Bits & Co460.UtilisationBits.BllAntennaIntern) != 0 )
                 {
-                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ReadTicket, TicketMediaType.Contact );
-                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ReadTicket, TicketMediaType.Msp );
+                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ReadTicket, TicketMediaType.MagneticCard );
+                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ReadTicket, TicketMediaType.MagneticCard );
                 }
 
                 //CheckMagneticTicket
                 if( (utilisationBits.Bits & Co460.UtilisationBits.MagnetHead1) != 0 )
                 {
-                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ReadTicket, TicketMediaType.Magnetic );
+                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ReadTicket, TicketMediaType.MagneticCard );
                 }
 
                 //CheckRfidTicket
                 if( (utilisationBits.Bits & Co460.UtilisationBits.BllAntennaExtern) != 0 )
                 {
-                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ReadTicket, TicketMediaType.Rfid );
+                    deviceCapabilities.AddDeviceFunctionality( DeviceFunction.ReadTicket, TicketMediaType.KeyTicket );
                 }
 
                 DeviceEquipment deviceEquipment = DeviceEquipment.None;

@@ -238,13 +238,13 @@ namespace TorvoZo.Devices {
 			DataCarrierReadWritePosition[] positionsToReadFrom = new DataCarrierReadWritePosition[0];
 
 			switch (ticketMediaType) {
-				case TicketMediaType.Barcode:
+				case TicketMediaType.BarCode:
 					// Either barcode reader, crosswise or lengthwise, is enough.
 					if ((Capabilities.Equipment & DeviceEquipment.CrosswiseBarcodeReader) != 0 || (Capabilities.Equipment & DeviceEquipment.LengthwiseBarcodeReader) != 0) {
 						positionsToReadFrom = new DataCarrierReadWritePosition[] { DataCarrierReadWritePosition.BarcodeScanner };
 					}
 					break;
-				case TicketMediaType.Magnetic:
+				case TicketMediaType.MagneticCard:
 					if ((Capabilities.Equipment & DeviceEquipment.MagnetReader) != 0) {
 						positionsToReadFrom = new DataCarrierReadWritePosition[] { DataCarrierReadWritePosition.MagneticStripe };
 					}
@@ -252,12 +252,12 @@ namespace TorvoZo.Devices {
 				case TicketMediaType.KeyCard:
 				// Key cards and RFID share the keycard reader and are read at the internal
 				// antenna.
-				case TicketMediaType.RFID:
+				case TicketMediaType.KeyTicket:
 					if ((Capabilities.Equipment & DeviceEquipment.KeycardReader) != 0) {
 						positionsToReadFrom = new DataCarrierReadWritePosition[] { DataCarrierReadWritePosition.InternalAntenna };
 					}
 					break;
-				case TicketMediaType.SwatchRfid:
+				case TicketMediaType.Swatch:
 					if ((Capabilities.Equipment & DeviceEquipment.SwatchReader) != 0) {
 						// Swatch media are read only at the external antenna.
 						positionsToReadFrom = new DataCarrierReadWritePosition[] { DataCarrierReadWritePosition.ExternalAntenna };

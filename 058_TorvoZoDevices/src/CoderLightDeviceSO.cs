@@ -122,31 +122,31 @@ namespace TorvoZo.Devices {
 
 				caps.AddDeviceFunctionality(
 					DeviceFunction.ProduceTicket,
-					TicketMediaType.Paper);
+					TicketMediaType.Receipt);
 				// Beyond paper, ticket functions and reader equipment are advertised only when the
 				// sub-device reported application version info.
 				if(isTicketRegImplemented) {
 					caps.AddDeviceFunctionality(
 						DeviceFunction.ProduceTicket,
-						TicketMediaType.Rfid);
+						TicketMediaType.KeyTicket);
 					caps.AddDeviceFunctionality(
 						DeviceFunction.ProduceTicket,
-						TicketMediaType.MagStripe);
+						TicketMediaType.MagneticCard);
 					caps.AddDeviceFunctionality(
 						DeviceFunction.ProduceTicket,
-						TicketMediaType.BarCode1D);
+						TicketMediaType.BarCode);
 					caps.AddDeviceFunctionality(
 						DeviceFunction.EraseTicket,
-						TicketMediaType.Rfid);
+						TicketMediaType.KeyTicket);
 					caps.AddDeviceFunctionality(
 						DeviceFunction.ReadTicket,
-						TicketMediaType.Rfid);
+						TicketMediaType.KeyTicket);
 					caps.AddDeviceFunctionality(
 						DeviceFunction.ReadTicket,
-						TicketMediaType.MagStripe);
+						TicketMediaType.MagneticCard);
 					caps.AddDeviceFunctionality(
 						DeviceFunction.ReadTicket,
-						TicketMediaType.BarCode1D);
+						TicketMediaType.BarCode);
 				}//if
 
 				// Equipment

@@ -46,18 +46,18 @@ namespace TorvoZo.Devices
 
             // Three trays, matching Tray1 to Tray3 in the feed positions below.
             theCaps.TrayCount = 3;
-            theCaps.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.Passive);
-            theCaps.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.IsoSmartcard);
-            theCaps.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.MifareCard);
-            theCaps.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.Keycard);
-            theCaps.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.CreditCard);
-            theCaps.AddDeviceFunctionality(DeviceFunction.EraseTicket, TicketMediaType.Passive);
-            theCaps.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.Passive);
-            theCaps.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.IsoSmartcard);
-            theCaps.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.MifareCard);
-            theCaps.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.Keycard);
-            theCaps.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.CreditCard);
-            theCaps.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.Pin);
+            theCaps.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.KeyTicket);
+            theCaps.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.KeyCard);
+            theCaps.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.KeyCard);
+            theCaps.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.KeyCard);
+            theCaps.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.KeyCard);
+            theCaps.AddDeviceFunctionality(DeviceFunction.EraseTicket, TicketMediaType.KeyTicket);
+            theCaps.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.KeyTicket);
+            theCaps.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.KeyCard);
+            theCaps.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.KeyCard);
+            theCaps.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.KeyCard);
+            theCaps.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.KeyCard);
+            theCaps.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.KeyCard);
 
             // Equipment is a flag set combined with OR, so the simulator reports every listed
             // component at once.

@@ -120,17 +120,17 @@ namespace TorvoZo.Devices
 			if (this._theDevice.IsAlive() && this._theDevice.DeviceState != DeviceState.Download)
 			{
 				// Ticket functionality  --> CreateDeviceCapabilities
-				capabilities.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TorvoZo.Common.Ticketing.TicketMediaType.Channel);
-				capabilities.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TorvoZo.Common.Ticketing.TicketMediaType.ChannelAEAT);
-				capabilities.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TorvoZo.Common.Ticketing.TicketMediaType.ChannelAEATSAEL);
-				capabilities.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TorvoZo.Common.Ticketing.TicketMediaType.Cut);
+				capabilities.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TorvoZo.Common.Ticketing.TicketMediaType.Receipt);
+				capabilities.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TorvoZo.Common.Ticketing.TicketMediaType.Receipt);
+				capabilities.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TorvoZo.Common.Ticketing.TicketMediaType.Receipt);
+				capabilities.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TorvoZo.Common.Ticketing.TicketMediaType.Receipt);
 
 				// Only Channel media can be erased.
-				capabilities.AddDeviceFunctionality(DeviceFunction.EraseTicket, TorvoZo.Common.Ticketing.TicketMediaType.Channel);
+				capabilities.AddDeviceFunctionality(DeviceFunction.EraseTicket, TorvoZo.Common.Ticketing.TicketMediaType.Receipt);
 
-				capabilities.AddDeviceFunctionality(DeviceFunction.ReadTicket, TorvoZo.Common.Ticketing.TicketMediaType.Channel);
-				capabilities.AddDeviceFunctionality(DeviceFunction.ReadTicket, TorvoZo.Common.Ticketing.TicketMediaType.ChannelAEAT);
-				capabilities.AddDeviceFunctionality(DeviceFunction.ReadTicket, TorvoZo.Common.Ticketing.TicketMediaType.ChannelAEATSAEL);
+				capabilities.AddDeviceFunctionality(DeviceFunction.ReadTicket, TorvoZo.Common.Ticketing.TicketMediaType.Receipt);
+				capabilities.AddDeviceFunctionality(DeviceFunction.ReadTicket, TorvoZo.Common.Ticketing.TicketMediaType.Receipt);
+				capabilities.AddDeviceFunctionality(DeviceFunction.ReadTicket, TorvoZo.Common.Ticketing.TicketMediaType.Receipt);
 
 				DeviceEquipment equipment = DeviceEquipment.None;
 				equipment |= DeviceEquipment.PrintHead;

@@ -783,9 +783,9 @@ namespace TorvoZo.Devices {
             // with no printing caps is returned.
             if (_theDevice.IsAlive()) {
                 if (_theDevice.DeviceState != Devices.DeviceState.Download) {
-                    const TicketMediaType TICKET_CARD = TicketMediaType.ProximityCard;
-                    const TicketMediaType TICKET_PAPER = TicketMediaType.ContactlessTicket;
-                    const TicketMediaType TICKET_SWATCH = TicketMediaType.ContactTicket;
+                    const TicketMediaType TICKET_CARD = TicketMediaType.KeyCard;
+                    const TicketMediaType TICKET_PAPER = TicketMediaType.KeyTicket;
+                    const TicketMediaType TICKET_SWATCH = TicketMediaType.Swatch;
 
                     // All chip media functions and the keycard/swatch equipment depend only on the
                     // version string containing "BLL:".
@@ -793,10 +793,10 @@ namespace TorvoZo.Devices {
 
                     // ProduceTicket for barcodes is always added, even without a barcode scanner.
                     // Reading barcodes requires the scanner.
-                    caps.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.Barcode);
+                    caps.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.BarCode);
 
                     if (_theDevice.HasBarcodeScanner) {
-                        caps.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.Barcode);
+                        caps.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.BarCode);
                     }
 
                     if (bll) {
@@ -936,7 +936,7 @@ namespace TorvoZo.Devices {
             var readPositions = new DataCarrierReadWritePosition[] {};
 
             switch (ticketMediaType) {
-            case TicketMediaType.Barcode:
+            case TicketMediaType.BarCode:
                 if ((this.Capabilities.Equipment & DeviceEquipment.CrosswiseBarcodeReader) != 0 ||
                         (this.Capabilities.Equipment & DeviceEquipment.LengthwiseBarcodeReader) != 0) {
                     readPositions = new [] {
@@ -944,15 +944,15 @@ namespace TorvoZo.Devices {
                     };
                 }
                 break;
-            case TicketMediaType.ContactlessTicket:
-            case TicketMediaType.ContactTicket:
+            case TicketMediaType.KeyTicket:
+            case TicketMediaType.Swatch:
                 if ((this.Capabilities.Equipment & DeviceEquipment.KeycardReader) != 0) {
                     readPositions = new[] {
                         DataCarrierReadWritePosition.InternalAntenna
                     };
                 }
                 break;
-            case TicketMediaType.ProximityCard:
+            case TicketMediaType.KeyCard:
                 if ((this.Capabilities.Equipment & DeviceEquipment.SwatchReader) != 0) {
                     readPositions = new[] {
                         DataCarrierReadWritePosition.ExternalAntenna

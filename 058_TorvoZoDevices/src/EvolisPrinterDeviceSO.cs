@@ -1491,15 +1491,15 @@ namespace TorvoZo.Devices {
             // here queries the printer.
             if (_theEvolisDevice.IsAlive() && (_theEvolisDevice.DeviceState != DeviceState.Download)) {
                 // Device FUNCTIONS (reading)
-                result.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.Paper);
-                result.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.CombiCard);
-                result.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.Card);
+                result.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.Receipt);
+                result.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.KeyCard);
+                result.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.KeyCard);
 
                 // Device Functions (printing)
-                result.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.Chit);
-                result.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.Paper);
-                result.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.CombiCard);
-                result.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.Card);
+                result.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.BonCard);
+                result.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.Receipt);
+                result.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.KeyCard);
+                result.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.KeyCard);
 
                 // Device equipment
                 DeviceEquipment equipment = DeviceEquipment.None;
@@ -1694,8 +1694,8 @@ namespace TorvoZo.Devices {
             var result = new DataCarrierReadWritePosition[] { };
 
             switch (ticketMediaType) {
-                case TicketMediaType.Paper:
-                case TicketMediaType.CombiCard:
+                case TicketMediaType.Receipt:
+                case TicketMediaType.KeyCard:
                     result = new DataCarrierReadWritePosition[] { DataCarrierReadWritePosition.Internal };
                     break;
             }

@@ -371,14 +371,14 @@ namespace TorvoZo.Devices {
             // or missing equipment gives an empty array.
             switch (ticketMediaType)
             {
-                case TicketMediaType.Milan:
-                case TicketMediaType.Cesar:
+                case TicketMediaType.KeyCard:
+                case TicketMediaType.KeyCard:
                     if ((Capabilities.Equipment & DeviceEquipment.KeycardReader) != 0)
                     {
                         psoResult = new[] { DataCarrierReadWritePosition.Inner };
                     }
                     break;
-                case TicketMediaType.Opos:
+                case TicketMediaType.Swatch:
                     if ((Capabilities.Equipment & DeviceEquipment.SwatchReader) != 0)
                     {
                         psoResult = new[] { DataCarrierReadWritePosition.Outer };

@@ -163,11 +163,11 @@ namespace TorvoZo.Devices
 			// Only allow the detection of the device, if the firmware is the correct one.
             if (_theDevice.IsAlive() && (_theDevice.DeviceState != TorvoZo.Devices.DeviceState.Download))
             {
-                cap.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.TestMagneticTicket);
-                cap.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.AimTicket);
+                cap.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.MagneticCard);
+                cap.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.KeyTicket);
 
-                cap.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.TestMagneticTicket);
-                cap.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.AimTicket);
+                cap.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.MagneticCard);
+                cap.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.KeyTicket);
 
                 List<TicketPosition> trays = new List<TicketPosition>();
                 trays.Add(TicketPosition.Manual);

@@ -231,11 +231,11 @@ namespace TorvoZo.Devices {
 			// object.
 			if (_theDevice.IsAlive() && (_theDevice.DeviceState != DeviceState.Download)) {
 				// ticket production: print 'n feed & print 'n cut
-				result.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.FanfoldRefolded);
-				result.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.FanfoldTicket);
+				result.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.Receipt);
+				result.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.Receipt);
 				// ticket reading: read ticket, optional fetch card
-				result.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.FanfoldRefolded);
-				result.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.FanfoldTicket);
+				result.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.Receipt);
+				result.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.Receipt);
 				
 				List<TicketPosition> lTicketPos = new List<TicketPosition>();
 				// Manual is the only feed position offered.

@@ -134,9 +134,9 @@ namespace TorvoZo.Devices
 
             switch (ticketMediaType)
             {
-                case TicketMediaType.CASHCARD:
-                case TicketMediaType.CHECKCARD:
-                case TicketMediaType.TOGGLE_CARD:
+                case TicketMediaType.KeyCard:
+                case TicketMediaType.KeyCard:
+                case TicketMediaType.KeyCard:
                     readPositions = new DataCarrierReadWritePosition[]{DataCarrierReadWritePosition.INTERNAL};
                     break;
 
@@ -239,11 +239,11 @@ namespace TorvoZo.Devices
             // A device that is not alive or is in boot-kernel mode reports empty capabilities.
             if (_theDevice.IsAlive() && _theDevice.DeviceState != DeviceState.Download)
             {
-                deviceCapabilities.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.CASHCARD);
-                deviceCapabilities.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.TOGGLE_CARD);
+                deviceCapabilities.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.KeyCard);
+                deviceCapabilities.AddDeviceFunctionality(DeviceFunction.ProduceTicket, TicketMediaType.KeyCard);
 
-                deviceCapabilities.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.CASHCARD);
-                deviceCapabilities.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.TOGGLE_CARD);
+                deviceCapabilities.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.KeyCard);
+                deviceCapabilities.AddDeviceFunctionality(DeviceFunction.ReadTicket, TicketMediaType.KeyCard);
 
                 // NOTE: MoboPlus has no ticket feed and provides always automatic readout
                 deviceCapabilities.TicketFeedPositions = new List<TicketPosition> { TicketPosition.Manual };

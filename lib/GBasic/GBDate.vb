@@ -24,11 +24,11 @@ Public Class GBDate
     ''' <summary>
     ''' The date alone (midnight) as a SQL literal.
     ''' </summary>
-    Public Function DateVBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer) As String
+    Public Function DateVBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         Return ToSQL(Value.Date, BaseType)
     End Function
 
-    Public Function DateTimeVBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer) As String
+    Public Function DateTimeVBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         Return ToSQL(Value, BaseType)
     End Function
 
@@ -42,7 +42,7 @@ Public Class GBDate
     ''' <summary>
     ''' Takes a column's value; NULL gives the empty date.
     ''' </summary>
-    Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer)
+    Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
         If SQLValue Is Nothing OrElse IsDBNull(SQLValue) Then
             Value = Nothing
         Else

@@ -14,15 +14,15 @@ Public Class GBDouble
         Me.Value = Value
     End Sub
 
-    Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer) As String
+    Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         Return Value.ToString("R", CultureInfo.InvariantCulture)
     End Function
 
-    Public Function VBtoSQLEgal(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer) As String
+    Public Function VBtoSQLEgal(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         Return "=" & VBtoSQL(BaseType)
     End Function
 
-    Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer)
+    Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
         Value = If(SQLValue Is Nothing OrElse IsDBNull(SQLValue), 0, CDbl(SQLValue))
     End Sub
 
@@ -43,15 +43,15 @@ Public Class GBLong
         Me.Value = Value
     End Sub
 
-    Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer) As String
+    Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         Return Value.ToString(CultureInfo.InvariantCulture)
     End Function
 
-    Public Function VBtoSQLEgal(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer) As String
+    Public Function VBtoSQLEgal(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         Return "=" & VBtoSQL(BaseType)
     End Function
 
-    Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer)
+    Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
         Value = If(SQLValue Is Nothing OrElse IsDBNull(SQLValue), 0, CInt(SQLValue))
     End Sub
 
@@ -72,15 +72,15 @@ Public Class GBInteger
         Me.Value = Value
     End Sub
 
-    Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer) As String
+    Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         Return Value.ToString(CultureInfo.InvariantCulture)
     End Function
 
-    Public Function VBtoSQLEgal(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer) As String
+    Public Function VBtoSQLEgal(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         Return "=" & VBtoSQL(BaseType)
     End Function
 
-    Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer)
+    Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
         Value = If(SQLValue Is Nothing OrElse IsDBNull(SQLValue), 0S, CShort(SQLValue))
     End Sub
 
@@ -97,15 +97,15 @@ Public Class GBEnum
 
     Public Value As Integer
 
-    Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer) As String
+    Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         Return Value.ToString(CultureInfo.InvariantCulture)
     End Function
 
-    Public Function VBtoSQLEgal(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer) As String
+    Public Function VBtoSQLEgal(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         Return "=" & VBtoSQL(BaseType)
     End Function
 
-    Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer)
+    Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
         Value = If(SQLValue Is Nothing OrElse IsDBNull(SQLValue), 0, CInt(SQLValue))
     End Sub
 
@@ -125,16 +125,16 @@ Public Class GBBoolean
         Me.Value = Value
     End Sub
 
-    Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer) As String
+    Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         If BaseType = GDeclaration.EDBDriverType.EDBDriverTypeAccess Then Return If(Value, "True", "False")
         Return If(Value, "1", "0")
     End Function
 
-    Public Function VBtoSQLEgal(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer) As String
+    Public Function VBtoSQLEgal(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         Return "=" & VBtoSQL(BaseType)
     End Function
 
-    Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer)
+    Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
         If SQLValue Is Nothing OrElse IsDBNull(SQLValue) Then
             Value = False
         ElseIf TypeOf SQLValue Is String Then

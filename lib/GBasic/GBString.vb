@@ -15,18 +15,18 @@ Public Class GBString
     ''' <summary>
     ''' The value as a SQL literal, quotes doubled.
     ''' </summary>
-    Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer) As String
+    Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         Return "'" & Replace(Value, "'", "''") & "'"
     End Function
 
     ''' <summary>
     ''' "=literal", to follow a column name.
     ''' </summary>
-    Public Function VBtoSQLEgal(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer) As String
+    Public Function VBtoSQLEgal(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         Return "=" & VBtoSQL(BaseType)
     End Function
 
-    Public Function VBtoSQLDiff(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer) As String
+    Public Function VBtoSQLDiff(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         Return "<>" & VBtoSQL(BaseType)
     End Function
 
@@ -43,7 +43,7 @@ Public Class GBString
     ''' <summary>
     ''' Takes a column's value; NULL gives "".
     ''' </summary>
-    Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.EDBDriverTypeSQLServer)
+    Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
         Value = ConvertFromSQL(SQLValue)
     End Sub
 

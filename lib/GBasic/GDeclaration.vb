@@ -6,7 +6,7 @@ Public Module GDeclaration
 
     Public Enum EDBDriverType
         EDBDriverTypeAccess = 1
-        EDBDriverTypeSQLServer = 2
+        GDBOSQLServer = 2
     End Enum
 
     Public Enum EDBJob
@@ -14,11 +14,26 @@ Public Module GDeclaration
     End Enum
 
     Public Enum EErrorLevel
-        ELNone = 0
-        ELInfo = 1
-        ELWarning = 2
+        ENone = 0
+        EInfo = 1
+        EHSmallWarning = 2
         ELError = 3
-        ELFatal = 4
+        Fatal = 4
+    End Enum
+
+    Public Enum ESortDirection
+        ASC = 0
+        DESC = 1
+    End Enum
+
+    ''' <summary>
+    ''' How an amount is brought to a precision: left as it is, to the nearest step, down or up.
+    ''' </summary>
+    Public Enum ERoundDoubleMode
+        ERDMIgnore = 0
+        ERDMNearest = 1
+        ERDMLowest = 2
+        ERDMHighest = 3
     End Enum
 
 End Module

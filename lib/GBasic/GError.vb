@@ -24,7 +24,7 @@ Public Class GError
         message.Code = Code
     End Sub
 
-    Public Sub InitWithString(ByVal Text As String, Optional ByVal Level As GDeclaration.EErrorLevel = GDeclaration.EErrorLevel.ELError, Optional ByVal ClassName As String = "", Optional ByVal Method As String = "", Optional ByVal Info As String = "", Optional ByVal System As String = "", Optional ByVal ErrNumber As Integer = 0, Optional ByVal Source As String = "")
+    Public Sub InitWithString(ByRef Text As String, Optional ByVal Level As GDeclaration.EErrorLevel = GDeclaration.EErrorLevel.ELError, Optional ByVal ClassName As String = "", Optional ByVal Method As String = "", Optional ByVal Info As String = "", Optional ByVal System As String = "", Optional ByVal ErrNumber As Integer = 0, Optional ByVal Source As String = "")
         message = New GMessage
         message.Message = Text
         Me.Level = Level

@@ -29,7 +29,7 @@ Public Class GGBasic
         mWithMessageBox = WithMessageBox
         mGPath = Environment.GetEnvironmentVariable("G7PATH")
         If String.IsNullOrEmpty(mGPath) OrElse Not Directory.Exists(mGPath) Then
-            [Error].InitWithString("G7PATH is not set to the install folder", GDeclaration.EErrorLevel.ELFatal, "GGBasic", "Init", mGPath)
+            [Error].InitWithString("G7PATH is not set to the install folder", GDeclaration.EErrorLevel.Fatal, "GGBasic", "Init", mGPath)
             If mWithMessageBox Then MsgBox([Error].ToString(), MsgBoxStyle.Critical)
             Return False
         End If

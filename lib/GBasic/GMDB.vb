@@ -20,7 +20,7 @@ Public Class GMDB
 
     Public ReadOnly Property BaseType() As GDeclaration.EDBDriverType
         Get
-            Return GDeclaration.EDBDriverType.EDBDriverTypeSQLServer
+            Return GDeclaration.EDBDriverType.GDBOSQLServer
         End Get
     End Property
 

@@ -1,0 +1,65 @@
+using System;
+using System.Diagnostics;
+using System.Reflection;
+
+namespace Torvozo.Helpers
+{
+    /// <summary>
+    /// Writes the suite's trace: method entries and exits (when method call tracking is on),
+    /// messages with a level, and exceptions.
+    /// </summary>
+    public static class TraceHelper
+    {
+        /// <summary>
+        /// True when method entries and exits are to be traced.
+        /// </summary>
+        public static bool UseMethodCallTracking { get; set; }
+
+        public static void TraceMethodEntered(MethodBase method)
+        {
+            TraceMethodEntered(method, null);
+        }
+
+        public static void TraceMethodEntered(MethodBase method, string details)
+        {
+            Write(FormatMethod("Entered", method, details), TraceLevel.Verbose);
+        }
+
+        public static void TraceMethodLeft(MethodBase method)
+        {
+            TraceMethodLeft(method, null);
+        }
+
+        public static void TraceMethodLeft(MethodBase method, string details)
+        {
+            Write(FormatMethod("Left", method, details), TraceLevel.Verbose);
+        }
+
+        public static void Write(string message, TraceLevel level)
+        {
+            Trace.WriteLine(string.Format("{0:yyyy-MM-dd HH:mm:ss.fff} {1}: {2}", DateTime.Now, level, message));
+        }
+
+        public static void WriteException(Exception exception)
+        {
+            Write(exception.ToString(), TraceLevel.Error);
+        }
+
+        private static string FormatMethod(string what, MethodBase method, string details)
+        {
+            string name = (method.DeclaringType == null) ? method.Name : method.DeclaringType.FullName + "." + method.Name;
+            return string.IsNullOrEmpty(details) ? string.Format("{0} {1}", what, name) : string.Format("{0} {1} ({2})", what, name, details);
+        }
+    }
+
+    public static class EnumHelper
+    {
+        /// <summary>
+        /// Parses the name of an enum value; false (and the default value) when the text is none.
+        /// </summary>
+        public static bool EnumTryParse<T>(string text, out T value) where T : struct
+        {
+            return Enum.TryParse<T>(text, out value);
+        }
+    }
+}

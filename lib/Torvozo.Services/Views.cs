@@ -1,0 +1,179 @@
+using System;
+
+namespace Torvozo.Services
+{
+    /// <summary>
+    /// Levels at which settings are kept, from the most general to the most personal.
+    /// </summary>
+    public enum SettingsLevelEnum
+    {
+        Unknown = 0,
+        General = 1,
+        Company = 2,
+        CashDesk = 3,
+        SaleProfile = 4,
+        User = 5
+    }
+
+    /// <summary>
+    /// Which condition on an attribute's value applies; several may be combined.
+    /// </summary>
+    [Flags]
+    public enum AttributeValueRestrictionsEnum
+    {
+        None = 0,
+        Mandatory = 1,
+        Readonly = 2,
+        Fixed = 4,
+        Skip = 8,
+        ListFilter = 16
+    }
+
+    [Serializable]
+    public class CompanyView : BaseView
+    {
+        public CompanyView()
+        {
+        }
+
+        public CompanyView(string id, string stringRepresentation)
+        {
+            Id = id;
+            StringRepresentation = stringRepresentation;
+        }
+    }
+
+    [Serializable]
+    public class UserView : BaseView
+    {
+    }
+
+    [Serializable]
+    public class CultureView : BaseView
+    {
+    }
+
+    /// <summary>
+    /// A choice of a list: its id and text.
+    /// </summary>
+    [Serializable]
+    public class ListItemView : BaseView
+    {
+        public ListItemView()
+        {
+        }
+
+        public ListItemView(string id, string stringRepresentation)
+        {
+            Id = id;
+            StringRepresentation = stringRepresentation;
+        }
+    }
+
+    /// <summary>
+    /// Settings kept at a level.
+    /// </summary>
+    [Serializable]
+    public class ConfigurationView : BaseView
+    {
+        public SettingsLevelEnum Level { get; set; }
+    }
+
+    /// <summary>
+    /// What an additional datum is: its default value and the conditions on its value.
+    /// </summary>
+    [Serializable]
+    public class AttributeTypeView : BaseView
+    {
+        public object DefaultValue { get; set; }
+        public AttributeValueRestrictionsEnum AttributeValueRestrictions { get; set; }
+    }
+
+    [Serializable]
+    public class ListAttributeTypeView : AttributeTypeView
+    {
+        public ListItemView[] List { get; set; }
+        public AttributeTypeView ValueOutsideList { get; set; }
+    }
+
+    [Serializable]
+    public class DateAttributeTypeView : AttributeTypeView
+    {
+        public DateTime MinValue { get; set; }
+        public DateTime MaxValue { get; set; }
+    }
+
+    [Serializable]
+    public class NumericAttributeTypeView : AttributeTypeView
+    {
+        public decimal MinValue { get; set; }
+        public decimal MaxValue { get; set; }
+    }
+
+    [Serializable]
+    public class StringAttributeTypeView : AttributeTypeView
+    {
+        public int Length { get; set; }
+    }
+
+    [Serializable]
+    public class MultilineStringAttributeTypeView : StringAttributeTypeView
+    {
+    }
+
+    [Serializable]
+    public class EMailAttributeTypeView : StringAttributeTypeView
+    {
+    }
+
+    /// <summary>
+    /// An additional datum: its type and value.
+    /// </summary>
+    [Serializable]
+    public class AttributeView : BaseView
+    {
+        public string AttributeTypeId { get; set; }
+        public object Value { get; set; }
+    }
+}
+
+namespace Torvozo.Services
+{
+    public enum ReportTypeEnum
+    {
+        None = 0,
+        Any,
+        Receipt,
+        Preview,
+        RoundCopy,
+        ShiftReport,
+        OrderReport,
+        OrderRelated,
+        WorkShopRelated,
+        CashDrawerReport,
+        CashChange,
+        CashFigures,
+        Sales
+    }
+
+    /// <summary>
+    /// What a detail of a validation tells.
+    /// </summary>
+    public enum ValidationViewDetailType
+    {
+        None = 0
+    }
+
+    /// <summary>
+    /// A report a service can produce.
+    /// </summary>
+    [Serializable]
+    public class ReportView : BaseView
+    {
+    }
+
+    [Serializable]
+    public class EMailView : BaseView
+    {
+    }
+}
