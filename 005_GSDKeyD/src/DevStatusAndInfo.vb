@@ -115,7 +115,7 @@ Public Structure DevStatusAndInfo
             Case CO_ERROR.GKD_SCD_NODEVICE
                 _code = GDeclaration.ERequestStatus.GDevStateNoDevice
             Case CO_ERROR.NO_ERR
-                _code = GDeclaration.ERequestStatus.GDevStateOK
+                _code = GDeclaration.ERequestStatus.ERSSuccess
             Case CO_ERROR.GKD_SCD_BADPARAM, CO_ERROR.GKD_SCD_BADCMD
                 _code = GDeclaration.ERequestStatus.GDevStateInvalidCommand
             Case Else

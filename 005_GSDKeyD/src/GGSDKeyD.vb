@@ -32,10 +32,10 @@ Public Class GGSDKeyD
         ' A missing Database/Message entry reports the ini file and returns False without trying
         ' the database.
         If Not Config.ReadString("Database", "Message", "", sDataBase) Then
-            GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.MissingIniFileOrEntry) & " GSDKeyD.ini",
+            GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMConfigError) & " GSDKeyD.ini",
                 Me.GetType.Name, Reflection.MethodBase.GetCurrentMethod.Name)
         ElseIf Not MMessage.Init(GB.G7Path & "\" & sDataBase) Then
-            GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.DatabaseNotAvailable) & " GSDKeyD",
+            GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMDataBase) & " GSDKeyD",
                 Me.GetType.Name, Reflection.MethodBase.GetCurrentMethod.Name)
         Else
             InitOK = True

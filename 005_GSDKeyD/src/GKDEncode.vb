@@ -83,7 +83,7 @@ Public Class GKDEncode
         Dim serialNumber As New DataCarrierIdView(descriptor)
         If Not String.IsNullOrEmpty(request.SerialNumberToCheck.Value) AndAlso
             Not serialNumber.Equals(New DataCarrierIdView(request.SerialNumberToCheck.Value)) Then
-            request.Status = ERequestStatus.WrongSerialNumber
+            request.Status = ERequestStatus.ERSWrongKeycard
             Return False
         End If
         Return True
@@ -130,7 +130,7 @@ Public Class GKDEncode
         Dim dc = New DataCarrierIdView(KcDir.Descriptor)
         If Not String.IsNullOrEmpty(Request.SerialNumberToCheck.Value) AndAlso
             Not dc.Equals(New DataCarrierIdView(Request.SerialNumberToCheck.Value)) Then
-            Request.Status = ERequestStatus.WrongSerialNumber
+            Request.Status = ERequestStatus.ERSWrongKeycard
             Return False
         End If
 
@@ -230,7 +230,7 @@ Public Class GKDEncode
         ' copied to SerialNumberToCheck so the error can show it.
         If Rq.MoneticSerialNumber <> "" AndAlso Rq.MoneticSerialNumber <> newMoneticSerialNumber Then
             Rq.SerialNumberToCheck.Value = Rq.MoneticSerialNumber
-            Rq.Status = ERequestStatus.WrongSerialNumber
+            Rq.Status = ERequestStatus.ERSWrongKeycard
             Return False
         End If
         Rq.MoneticSerialNumber = newMoneticSerialNumber

@@ -48,7 +48,7 @@ Public Class GGDtaSale
                                 False)
 
       If Init = False Then
-        GGlobal.GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIM_ERROR_CONFIG) & " GdtaSale.ini", "GGdtaSale", System.Reflection.MethodBase.GetCurrentMethod().Name, "")
+        GGlobal.GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMConfigError) & " GdtaSale.ini", "GGdtaSale", System.Reflection.MethodBase.GetCurrentMethod().Name, "")
       End If
 
     End If
@@ -59,7 +59,7 @@ Public Class GGDtaSale
       ' The message file name comes from the ini and is resolved under G7Path, not GPath.
       Init = GGlobal.MMessage.Init(GGlobal.GBasicGBGlobal_definst.GB.G7Path & "\" & appini)
       If Init = False Then
-        GGlobal.GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIM_ERROR_MESSAGE) & " " & "GdtaSale", "GGdtaSale", System.Reflection.MethodBase.GetCurrentMethod().Name, "")
+        GGlobal.GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMMessageError) & " " & "GdtaSale", "GGdtaSale", System.Reflection.MethodBase.GetCurrentMethod().Name, "")
       End If
 
 

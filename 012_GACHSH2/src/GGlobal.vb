@@ -37,7 +37,7 @@ Module GGlobal
         MyConfig.ReadBoolean("Param", "SkipGetCounters", False, SkipGetCounters)
         'Chargement des fichiers de messages
         If Not MMessage.Init(GB.G7Path & "\" & mdbName) Then
-            GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.InitializationFailure) & " GACHSH2", "GGLobal", "Init", "")
+            GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMInitError) & " GACHSH2", "GGLobal", "Init", "")
             Return False
         End If
         InitOK = True

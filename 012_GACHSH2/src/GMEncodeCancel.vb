@@ -299,7 +299,7 @@ Public Class GMEncodeCancel
         If Not IsHandshake2Control_(False, Request, MakeCodingBarCode(), UTID, bSentOK, bmHS2, Ticket) Then Return False
         If Request.IsPaper AndAlso bSentOK Then
             With Field
-                .FieldType = GDevice.GDeclaration.EFieldType.BARCODE
+                .FieldType = GDevice.GDeclaration.EFieldType.BarCode
                 .Format = 10 ' CODE 128
                 .AutoIncr = GDevice.GDeclaration.EAutoIncrStatus.UNDEFINED
                 .Info = bmHS2.ToBarcodeString

@@ -1588,13 +1588,13 @@ GetOut:
                 Res = Config.ReadString("Database", "Message", "", MDataBaseName, False)
                 MDataBaseName = GBasicGBGlobal_definst.GB.ConcatDirectoryFile(GBasicGBGlobal_definst.GB.G7Path, MDataBaseName)
                 If Not Res Then
-                    GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIM_IniNotFound) & " DallaBex.ini", Me.GetType().Name, System.Reflection.MethodInfo.GetCurrentMethod().Name, "")
+                    GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMConfigError) & " DallaBex.ini", Me.GetType().Name, System.Reflection.MethodInfo.GetCurrentMethod().Name, "")
                 End If
 
                 If Res Then
                     Res = MMessage.Init(MDataBaseName)
                     If Not Res Then
-                        GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIM_CannotInit) & " DallaBex", Me.GetType().Name, System.Reflection.MethodInfo.GetCurrentMethod().Name, "")
+                        GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMInitError) & " DallaBex", Me.GetType().Name, System.Reflection.MethodInfo.GetCurrentMethod().Name, "")
                     End If
                 End If
                 If Res Then
@@ -1619,7 +1619,7 @@ GetOut:
                 End If
                 If Not Res Then
                     If Not Res Then
-                        GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIM_IniNotFound) & " DallaBex", Me.GetType().Name, System.Reflection.MethodInfo.GetCurrentMethod().Name, "")
+                        GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMConfigError) & " DallaBex", Me.GetType().Name, System.Reflection.MethodInfo.GetCurrentMethod().Name, "")
                     End If
 
                     ' A failed connection is reported, but Res is forced back to True. Init then

@@ -63,7 +63,7 @@ Public Class GGDrvDTA
         Request.Status = GDevice.GDeclaration.ERequestStatus.Processing
         Request.UpdateInProcess()
         Request.Status = EditTicket(Request)
-        If Request.Status = GDevice.GDeclaration.ERequestStatus.Printing Then
+        If Request.Status = GDevice.GDeclaration.ERequestStatus.ERSSuccess Then
             Request.NumberOfPrinted = 1
         End If
         Request.UpdateInProcess()
@@ -98,7 +98,7 @@ Public Class GGDrvDTA
                 Next
             End If
             If success Then
-                Return GDevice.GDeclaration.ERequestStatus.Printing
+                Return GDevice.GDeclaration.ERequestStatus.ERSSuccess
             Else
                 Return GDevice.GDeclaration.ERequestStatus.RequestError
             End If
@@ -306,7 +306,7 @@ Public Class GGDrvDTA
         Request.Status = GDevice.GDeclaration.ERequestStatus.Processing
         Request.UpdateInProcess()
         Request.Status = CancelTicket(Request)
-        If Request.Status = GDevice.GDeclaration.ERequestStatus.Printing Then
+        If Request.Status = GDevice.GDeclaration.ERequestStatus.ERSSuccess Then
             Request.NumberOfPrinted = 1
         End If
         Request.UpdateInProcess()
@@ -327,7 +327,7 @@ Public Class GGDrvDTA
                 success = Not (ceA Is Nothing OrElse ceA.Length <> 0)
             End If
             If success Then
-                Return GDevice.GDeclaration.ERequestStatus.Printing
+                Return GDevice.GDeclaration.ERequestStatus.ERSSuccess
             Else
                 If Not ceA Is Nothing AndAlso ceA.Length > 0 Then Request.StatusText = ceA(0).ErrorMessage
                 Return GDevice.GDeclaration.ERequestStatus.RequestError
@@ -401,11 +401,11 @@ Public Class GGDrvDTA
         End If
         If success Then
             success = Config.ReadString("Database", "Message", "", messageFile, False)
-            If Not success Then GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.InitFileNotFound) & " " & "GDrvDTA.ini", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
+            If Not success Then GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMConfigError) & " " & "GDrvDTA.ini", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
         End If
         If success Then
             success = MMessage.Init(GBasicGBGlobal_definst.GB.ConcatDirectoryFile(GBasicGBGlobal_definst.GB.G7Path, messageFile))
-            If Not success Then GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.InitMessageNotFound) & " GDrvDTA", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
+            If Not success Then GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMMessageError) & " GDrvDTA", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
         End If
         If success Then success = InitParam()
         Return success
@@ -436,7 +436,7 @@ Public Class GGDrvDTA
                 success = False
             End Try
         End If
-        If success Then Return GDevice.GDeclaration.ERequestStatus.Printing Else Return GDevice.GDeclaration.ERequestStatus.Offline
+        If success Then Return GDevice.GDeclaration.ERequestStatus.ERSSuccess Else Return GDevice.GDeclaration.ERequestStatus.Offline
     End Function
     Private Function getResponse(ByVal sender As Object, ByVal certificate As System.Security.Cryptography.X509Certificates.X509Certificate, ByVal chain As System.Security.Cryptography.X509Certificates.X509Chain, ByVal sslPolicy As System.Net.Security.SslPolicyErrors) As Boolean
         ' Accepts a server certificate only when there are no SSL policy errors.

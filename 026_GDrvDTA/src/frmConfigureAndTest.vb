@@ -249,7 +249,7 @@ Public Class frmConfigureAndTest
         status = driver.GetStatus()
         Me.Cursor = Cursors.Default
 
-        If status = GDevice.GDeclaration.ERequestStatus.EOK Then
+        If status = GDevice.GDeclaration.ERequestStatus.ERSSuccess Then
             MsgBox(MMessage.FindMessage(GDrvDTA.Translation.TranslationSource.EMMessageDriverDTA, ELabel.EMsgStatusOK), MsgBoxStyle.Information, MMessage.FindMessage(GDrvDTA.Translation.TranslationSource.EMMessageDriverDTA, ELabel.ETitle))
         Else
             MsgBox(MMessage.FindMessage(GDrvDTA.Translation.TranslationSource.EMMessageDriverDTA, ELabel.EMsgStatusNOK), MsgBoxStyle.Exclamation, MMessage.FindMessage(GDrvDTA.Translation.TranslationSource.EMMessageDriverDTA, ELabel.ETitle))

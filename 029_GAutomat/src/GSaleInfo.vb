@@ -291,7 +291,7 @@ Public Class GSaleInfo
             Return GDeclaration.EStatePrintTicket.EPrintingInProgress
         End If
 
-        If Request.Status = GDevice.GDeclaration.ERequestStatus.ERequestStatusOK And Request.SerialNumber.Value <> "" Then
+        If Request.Status = GDevice.GDeclaration.ERequestStatus.ERSSuccess And Request.SerialNumber.Value <> "" Then
 
             'Associate TDC Number to the codes
             If EditSaleOpe Is MainOpe Then
@@ -334,7 +334,7 @@ Public Class GSaleInfo
                 Request.Status = GDevice.GDeclaration.ERequestStatus.ERequestStatusLockToPrint
                 Request.UpdateInProcess()
 
-            Case GDevice.GDeclaration.ERequestStatus.ERequestStatusOK
+            Case GDevice.GDeclaration.ERequestStatus.ERSSuccess
                 'One ticket has been printed
                 Request.DeleteInProcess()
                 ' Each OK request counts one ticket. Once the count reaches Quantity, the next
@@ -360,7 +360,7 @@ Public Class GSaleInfo
                         _lastPrintErrorCode = GDeclaration.EPrintError.ERSSDKCFull
                     Case GDevice.GDeclaration.ERequestStatus.EERequestStatusNotEnoughManagerAuthorization
                         _lastPrintErrorCode = GDeclaration.EPrintError.ERSNotEnoughAutorisation
-                    Case GDevice.GDeclaration.ERequestStatus.EERequestStatusKeycardMissingOrIncorrect
+                    Case GDevice.GDeclaration.ERequestStatus.ERSBadOrMissingKeycard
                         _lastPrintErrorCode = GDeclaration.EPrintError.ERSBadOrMissingKeycard
                     Case GDevice.GDeclaration.ERequestStatus.EERequestStatusKeycardIllegible
                         _lastPrintErrorCode = GDeclaration.EPrintError.ERSDamagedKeycard
@@ -1030,7 +1030,7 @@ Public Class GSaleInfo
         End If
 
         RequestToEdit = New GDevice.GRequest
-        RequestToEdit.RequestType = GDevice.GDeclaration.ERequestType.ERequestTypePrint
+        RequestToEdit.RequestType = GDevice.GDeclaration.ERequestType.ERTPrint
         RequestToEdit.CompanyCode.Value = GGlobal.MyCompany.Code.Value
         RequestToEdit.CashDeskCode.Value = UpgradeSupport.GSL.SCashState.CashDeskCode.Value
         RequestToEdit.CashDeskModelCode.Value = UpgradeSupport.GSL.SCashState.CashDeskModelCode.Value

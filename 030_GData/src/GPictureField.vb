@@ -119,7 +119,7 @@ Public Class GPictureField
 		Dim M As GRMoreInfo
 		
 		If PictureLoaded_Code.Value <> "" Then
-			FType = EFieldType.PICTURE
+			FType = EFieldType.EFDIMG
 			F.Info = PictureLoaded_Code.Value
         ElseIf (Not test) Then
 			If MoreInfo_Code.Value <> "" Then 

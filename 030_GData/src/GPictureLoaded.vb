@@ -111,7 +111,7 @@ Imports GDevice.GDeclaration
 	''' </summary>
 	Private Sub Class_Initialize_Renamed()
 		CompanyCode.Value = ""
-		PrinterType_Code = EPrinterType.EGPTNone
+		PrinterType_Code = EPrinterType.EPTNone
 		Code.Value = ""
 		Label.Value = ""
         InsertDate.Value = VB.Now

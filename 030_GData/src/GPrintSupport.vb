@@ -127,7 +127,7 @@ Public Class GPrintSupport
     Private Shared ReadOnly Property CancelSupports As GPrintSupport()
         Get
             If _cancelSupports Is Nothing Then
-                _cancelSupports = LoadSupports(GDevice.GDeclaration.SupportTypeEnum.Cancellation)
+                _cancelSupports = LoadSupports(GDevice.GDeclaration.SupportTypeEnum.Cancel)
             End If
             Return _cancelSupports.ToArray()
         End Get
@@ -137,7 +137,7 @@ Public Class GPrintSupport
         Select Case type
             Case GDevice.GDeclaration.SupportTypeEnum.Print
                 Return PrintSupports
-            Case GDevice.GDeclaration.SupportTypeEnum.Cancellation
+            Case GDevice.GDeclaration.SupportTypeEnum.Cancel
                 Return CancelSupports
             ' Only Print and Cancellation are cached; any other type gives Nothing rather than an
             ' empty array.
@@ -261,7 +261,7 @@ Public Class GPrintSupport
         ' Both lists are written before GDev.Save, and the cache is reset last so later reads see
         ' the new lists.
         GDevice.GDSupport.SaveAll(devicesPrintSupports.ToArray(), GDevice.GDeclaration.SupportTypeEnum.Print)
-        GDevice.GDSupport.SaveAll(devicesCancelSupports.ToArray(), GDevice.GDeclaration.SupportTypeEnum.Cancellation)
+        GDevice.GDSupport.SaveAll(devicesCancelSupports.ToArray(), GDevice.GDeclaration.SupportTypeEnum.Cancel)
         GDeviceGDevGlobal_definst.GDev.Save()
 
         ResetCache()

@@ -43,10 +43,10 @@ namespace GDrvCoUnlimited
 
             switch (_printerDriver.Printer.PrinterTypeCode)
             {
-                case GDevice.GDeclaration.EPrinterType.CoderUnlimited3S:
+                case GDevice.GDeclaration.EPrinterType.EPTCoUnlimited3S:
                     _nbTrays = 3;
                     break;
-                case GDevice.GDeclaration.EPrinterType.CoderUnlimited1S:
+                case GDevice.GDeclaration.EPrinterType.EPTCoUnlimited1S:
                     _nbTrays = 1;
                     break;
                 default:
@@ -751,13 +751,13 @@ namespace GDrvCoUnlimited
         {
             DevStatusAndInfo status = _printerDriver.ConnectCo460(1);
             UpdateTestPrintFrame();
-            if (status.Code == GDevice.GDeclaration.ERequestStatus.eRSNotConnected)
+            if (status.Code == GDevice.GDeclaration.ERequestStatus.GDevStateNoConnection)
             {
                 Display(status.ToString());
                 return false;
             }
 
-            if (status.Code != GDevice.GDeclaration.ERequestStatus.eRSSuccessful)
+            if (status.Code != GDevice.GDeclaration.ERequestStatus.ERSSuccess)
                 Display(status.ToString());
 
             return true;

@@ -49,12 +49,12 @@ Public Class KeyDuoPrinterDriver
 
       Config.Init(iniFilename)
       If Not Config.ReadString("Database", "Message", "Message\GMGDrvKeyDuo.mdb", Message, False) Then
-        errorMsg = GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EDelivery3) & " GDrvKeyDuo.ini"
+        errorMsg = GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMConfigError) & " GDrvKeyDuo.ini"
         Return False
       End If
 
       If Not MMessage.Init(GBasicGBGlobal_definst.GB.G7Path & "\" & Message) Then
-        errorMsg = GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EDelivery1) & " GDrvKeyDuo"
+        errorMsg = GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMMessageError) & " GDrvKeyDuo"
         Return False
       End If
 
@@ -64,7 +64,7 @@ Public Class KeyDuoPrinterDriver
       NumPortKD = CShort(Mid(Left(Printer.Param, InStr(Printer.Param, ",", CompareMethod.Binary) - 1), 4))
 
       Dim testStatus As ERequestStatus = Me.TestKD(True, True)
-      If testStatus <> ERequestStatus.ESuccess Then
+      If testStatus <> ERequestStatus.ERSSuccess Then
         errorMsg = GDeviceGDevGlobal_definst.GDev.GetStatus(testStatus)
         Return False
       End If
@@ -96,7 +96,7 @@ ExitWhenError:
       If Not OpenPortUpdateRequest(kd, Request) Then Return Request.Status
 
       If ACCancelKeycard(kd, Request, bExtAntenna) Then
-        Request.Status = ERequestStatus.EAnnulled
+        Request.Status = ERequestStatus.CanceledTicket
         Request.NumberOfPrinted = Request.Quantity
       End If
     End Using
@@ -115,7 +115,7 @@ ExitWhenError:
       If Not OpenPortUpdateRequest(kd, Request) Then Return Request.Status
 
       If GSDKeyD.GKDEncode.Recycle(kd, Request, bExtAntenna) Then
-        Request.Status = ERequestStatus.ESuccess
+        Request.Status = ERequestStatus.ERSSuccess
       End If
       Request.NumberOfPrinted = Request.NumberOfRecycledKeycard
       Request.Quantity = Request.NumberOfRecycledKeycard
@@ -138,7 +138,7 @@ ExitWhenError:
       ReadRental(kd, Request, bExtAntenna)
     End Using
 
-    Request.Status = ERequestStatus.ESuccess
+    Request.Status = ERequestStatus.ERSSuccess
     Request.NumberOfPrinted = Request.Quantity
     Request.UpdateInProcess()
     Return Request.Status
@@ -155,7 +155,7 @@ ExitWhenError:
 
       If RentalCode(kd, Request, bExtAntenna) Then
         Request.NumberOfPrinted = Request.Quantity
-        Request.Status = ERequestStatus.EProcessing
+        Request.Status = ERequestStatus.Processing
       End If
     End Using
     Request.UpdateInProcess()
@@ -164,7 +164,7 @@ ExitWhenError:
 
   Public Function EjectCard(ByVal Request As GDevice.GRequest) As Boolean Implements GDevice.IPrinterRecycle.EjectCard
     Request.NumberOfPrinted = Request.Quantity
-    Request.Status = ERequestStatus.ESuccess
+    Request.Status = ERequestStatus.ERSSuccess
     Return Request.UpdateInProcess()
   End Function
 
@@ -196,11 +196,11 @@ ExitWhenError:
         End If
       Catch ex As Exception
         Trace(TraceLevel.Error, "Error KeyDetectector does not respond - COM" & NumPortKD & " : " & ex.Message)
-        Return ERequestStatus.EErrorCommunication
+        Return ERequestStatus.GDevStateCommunicationError
       End Try
     End Using
 
-    Return ERequestStatus.ESuccess
+    Return ERequestStatus.ERSSuccess
   End Function
 
 
@@ -217,7 +217,7 @@ ExitWhenError:
 
     If Request.IsSpecimen Then
       Request.NumberOfPrinted = Request.Quantity
-      Request.Status = ERequestStatus.ESuccess
+      Request.Status = ERequestStatus.ERSSuccess
       Request.UpdateInProcess()
       Return Request.Status
     Else
@@ -227,7 +227,7 @@ ExitWhenError:
 
         If ACEncodeKeycard(kd, Request, False, bDeleteExpiredlevels, bExtAntenna, bBatchPrint).Result Then
           Request.NumberOfPrinted += 1
-          Request.Status = ERequestStatus.EProcessing
+          Request.Status = ERequestStatus.Processing
         End If
       End Using
       Request.UpdateInProcess()
@@ -250,7 +250,7 @@ ExitWhenError:
       ReadPersoClient(kd, Request, bExtAntenna)
     End Using
 
-    Request.Status = ERequestStatus.ESuccess
+    Request.Status = ERequestStatus.ERSSuccess
     Request.UpdateInProcess()
     Return (Request.SerialNumber.Value <> "")
   End Function
@@ -266,13 +266,13 @@ ExitWhenError:
       Try
         kd.Connect()
       Catch ex As Exception
-        Request.Status = ERequestStatus.EErrorSerialLineNotOpen
+        Request.Status = ERequestStatus.eRSBadPort
         Return False
       End Try
       GSDKeyD.GKDEncode.ReadPermission(kd, Request, bExtAntenna)
     End Using
 
-    Request.Status = ERequestStatus.ESuccess
+    Request.Status = ERequestStatus.ERSSuccess
     Return True
 
   End Function
@@ -289,23 +289,23 @@ ExitWhenError:
 
       Select Case Request.MoneticFunction
         Case GDeclaration.ERTRequestMoneticType.EOperationTotal, GDeclaration.ERTRequestMoneticType.EOperationAFF
-          Request.Status = ERequestStatus.ESuccess
+          Request.Status = ERequestStatus.ERSSuccess
           ' Leaving the Using block by GoTo still disposes kd.
           GoTo exitfunction
         Case GDeclaration.ERTRequestMoneticType.EGetValue
           'Get balance
           If ReadMonetic(kd, Request, bExtAntenna) Then
-            Request.Status = ERequestStatus.ESuccess
+            Request.Status = ERequestStatus.ERSSuccess
             GoTo exitfunction
           End If
         Case GDeclaration.ERTRequestMoneticType.EDebit
           If WriteMonetic(kd, Request, bExtAntenna) Then
-            Request.Status = ERequestStatus.ESuccess
+            Request.Status = ERequestStatus.ERSSuccess
             GoTo exitfunction
           End If
 
         Case Else
-          Request.Status = ERequestStatus.EErrorParam
+          Request.Status = ERequestStatus.GDevStateWrongParameter
           Request.StatusText = "TreatMonetic Unknown function " & Request.MoneticFunction.ToString()
       End Select
     End Using

@@ -18,7 +18,7 @@ namespace GDrvPF4USB
     internal const int PointsPerMm = 8;
     internal string PrinterCommChannel {
       get {
-        return _connectType != GDeclaration.EConnectType.USB ? "uart1:" : "usb1:";
+        return _connectType != GDeclaration.EConnectType.ECUSB ? "uart1:" : "usb1:";
       }
     }
 
@@ -113,7 +113,7 @@ namespace GDrvPF4USB
         } catch {
         }
         _comm = new USBComm(Printer.PrinterType.VendorId,Printer.PrinterType.ProductId,realDevicePath);
-        this._connectType = GDeclaration.EConnectType.USB;
+        this._connectType = GDeclaration.EConnectType.ECUSB;
       }
       else {
         try {
@@ -194,7 +194,7 @@ namespace GDrvPF4USB
         if((status & 0x20) != 0)
           return GDeclaration.ERequestStatus.TCPNotConnected;
         if((status & 0x08) != 0)
-          return GDeclaration.ERequestStatus.PrinterOffline;
+          return GDeclaration.ERequestStatus.Offline;
         if((status & 0x80) != 0)
           return GDeclaration.ERequestStatus.PrinterOverheated;
         // Out of paper may be transient while a card is being printed, so it is re-read up to 3
@@ -208,7 +208,7 @@ namespace GDrvPF4USB
             continue;
           }
         }
-        return GDeclaration.ERequestStatus.Printed;
+        return GDeclaration.ERequestStatus.ERSSuccess;
       }
     }
 
@@ -234,7 +234,7 @@ namespace GDrvPF4USB
       int rawStatus;
       request.Status = GetStatus(out rawStatus);
       GGlobal.Trace(TraceLevel.Verbose,"Edit - Initial Status: {0} (raw={1})",request.Status,rawStatus);
-      if(request.Status != GDeclaration.ERequestStatus.Printed) {
+      if(request.Status != GDeclaration.ERequestStatus.ERSSuccess) {
         request.UpdateInProcess();
         return request.Status;
       }
@@ -299,12 +299,12 @@ namespace GDrvPF4USB
             GGlobal.Trace(TraceLevel.Verbose,"Edit - {0,4:F0} ms: status={1} (raw={2})",ms,status,raw);
             rawNew = raw;
           }
-        } while(status != GDeclaration.ERequestStatus.Printed || ms <= 100); // Temps d'impression de la carte
+        } while(status != GDeclaration.ERequestStatus.ERSSuccess || ms <= 100); // Temps d'impression de la carte
         if(!bTimeout) {
           GGlobal.Trace(TraceLevel.Verbose,"Edit - {0,4:F0} ms: Printing successful (raw={1})",ms,raw);
-          request.Status = GDeclaration.ERequestStatus.Printed;
+          request.Status = GDeclaration.ERequestStatus.ERSSuccess;
         }
-        if(request.Status != GDeclaration.ERequestStatus.Printed)
+        if(request.Status != GDeclaration.ERequestStatus.ERSSuccess)
           break;
 
         if(this._bBatch) // If batch, don't wait the printer is ok. Otherwise very long
@@ -314,7 +314,7 @@ namespace GDrvPF4USB
       // A request whose quantity was already reached, including one needing no new card, ends as
       // Printed.
       if(request.NumberOfPrinted == request.Quantity)
-        request.Status = GDeclaration.ERequestStatus.Printed;
+        request.Status = GDeclaration.ERequestStatus.ERSSuccess;
 
       request.UpdateInProcess();
       return request.Status;
@@ -423,14 +423,14 @@ namespace GDrvPF4USB
         switch(field.FieldType) {
           default:
             break;
-          case GDeclaration.EFieldType.Text:
+          case GDeclaration.EFieldType.EFDTXT:
           case GDeclaration.EFieldType.MultiLineText:
             this.EditTextField(field);
             break;
           case GDeclaration.EFieldType.BarCode:
             this.EditBarCodeField(field);
             break;
-          case GDeclaration.EFieldType.DateTime:
+          case GDeclaration.EFieldType.EFDDTE:
             field.Info = DateTime.Now.ToString("G");
             this.EditTextField(field);
             break;
@@ -444,7 +444,7 @@ namespace GDrvPF4USB
           case GDeclaration.EFieldType.LoadedPictureField:
             this.EditLoadedPictureField(field);
             break;
-          case GDeclaration.EFieldType.Picture:
+          case GDeclaration.EFieldType.EFDIMG:
             this.EditPictureField(field);
             break;
           case GDeclaration.EFieldType.CodeToIdentifyTheUseOfCrossSheet:
@@ -505,7 +505,7 @@ namespace GDrvPF4USB
         }
 
         GRField field = new GRField();
-        field.FieldType = GDeclaration.EFieldType.Text;
+        field.FieldType = GDeclaration.EFieldType.EFDTXT;
         field.Info = text;
         field.XPos = (short)x;
         field.YPos = (short)y;

@@ -48,7 +48,7 @@ Public Class GGDTAImport
                 Res = GGlobal.MMessage.Init(InitString)
             End If
             If Not Res Then
-                GGlobal.MyGbasic.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.GMessageNotAvailable) & " GDTAImport", Me.GetType.Name, Reflection.MethodBase.GetCurrentMethod.Name, "")
+                GGlobal.MyGbasic.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMMessageError) & " GDTAImport", Me.GetType.Name, Reflection.MethodBase.GetCurrentMethod.Name, "")
             End If
         End If
 

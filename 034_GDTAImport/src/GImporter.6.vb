@@ -253,7 +253,7 @@ Partial Public Class GImporter
             Case TicketMediaTypeEnum.MagneticStripe
                 Return New MediaKind(GDevice.GDeclaration.MediaKindEnum.Barcode)
             Case TicketMediaTypeEnum.KeyCard
-                Return New MediaKind(GDevice.GDeclaration.MediaKindEnum.KeyCard)
+                Return New MediaKind(GDevice.GDeclaration.MediaKindEnum.Keycard)
             Case TicketMediaTypeEnum.SwissPass
                 Return New MediaKind(GDevice.GDeclaration.MediaKindEnum.RF)
             Case Else
@@ -270,7 +270,7 @@ Partial Public Class GImporter
     Private Function GetMediaKind(ByVal Gtype As GDevice.GDeclaration.MediaKindEnum) As TicketMediaTypeEnum
 
         Select Case Gtype
-            Case GDevice.GDeclaration.MediaKindEnum.KeyCard
+            Case GDevice.GDeclaration.MediaKindEnum.Keycard
                 Return TicketMediaTypeEnum.KeyCard
             Case GDevice.GDeclaration.MediaKindEnum.Barcode
                 Return TicketMediaTypeEnum.MagneticStripe

@@ -457,7 +457,7 @@ Partial Public Class GImporter
                 printfmt.PrinterType_Code = GDevice.GDeclaration.EPrinterType.PTYP_GenericPrinter_OESC_Virtual
             Else
                 printfmt.PrinterType_Code = GetPrinterType(printmask.PrinterType)
-                If printfmt.PrinterType_Code = EPrinterType.PTYP_None Then
+                If printfmt.PrinterType_Code = EPrinterType.EPTNone Then
                     Trace.Print(TraceLevel.Warning, "WARNING: Printing Layout for " & printmask.PrinterType & " NOT IMPORTED")
                     WarnCpt += 1
                     Return False

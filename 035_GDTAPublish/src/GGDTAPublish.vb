@@ -37,7 +37,7 @@ Public Class GGDTAPublish
                 mMessageFilename = "Message\GMGDTAPublish.mdb"
                 Init = MMessage.Init(GBasicGBGlobal_definst.GB.G7Path & "\" & mMessageFilename)
                 If Not Init Then
-                    GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.exm_ProcComponent) & " GDTAPublish", "GGDTAPublish", System.Reflection.MethodBase.GetCurrentMethod.Name, "")
+                    GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMInitError) & " GDTAPublish", "GGDTAPublish", System.Reflection.MethodBase.GetCurrentMethod.Name, "")
                 End If
             End If
         End If

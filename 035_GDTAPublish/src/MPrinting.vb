@@ -448,15 +448,15 @@ Module MPrinting
 
         Dim styleList As New List(Of FontStyleEnum)
 
-        If (tf.Style And GD.GDeclaration.EFieldStyle.eBold) = GD.GDeclaration.EFieldStyle.eBold Then
+        If (tf.Style And GD.GDeclaration.EFieldStyle.EFSBold) = GD.GDeclaration.EFieldStyle.EFSBold Then
             styleList.Add(FontStyleEnum.Bold)
         End If
 
-        If (tf.Style And GD.GDeclaration.EFieldStyle.eSouligne) = GD.GDeclaration.EFieldStyle.eSouligne Then
+        If (tf.Style And GD.GDeclaration.EFieldStyle.EFSUnderLine) = GD.GDeclaration.EFieldStyle.EFSUnderLine Then
             styleList.Add(FontStyleEnum.Underline)
         End If
 
-        If (tf.Style And GD.GDeclaration.EFieldStyle.eItalique) = GD.GDeclaration.EFieldStyle.eItalique Then
+        If (tf.Style And GD.GDeclaration.EFieldStyle.EFSItalic) = GD.GDeclaration.EFieldStyle.EFSItalic Then
             styleList.Add(FontStyleEnum.Italic)
         End If
 

@@ -74,12 +74,12 @@ Public Class GGEvoSB
                 Dim infoText = "Port COM" & NumPortKD
                 Return New DevStatusAndInfo(ERequestStatus.eRSBadKeyDetectorPort, infoText)
             End Try
-            Return New DevStatusAndInfo(ERequestStatus.eRSOK)
+            Return New DevStatusAndInfo(ERequestStatus.ERSSuccess)
         End If
         ' The gate path allows up to 3 connection tries and reuses kd when it is already connected
         ' and configured.
         Dim result = ConnectAndInitKDGate(3, False)
-        If (result.Code = ERequestStatus.eRSOK) Then
+        If (result.Code = ERequestStatus.ERSSuccess) Then
             bll = New BLLSIO(kd.Communication)
         End If
         Return result
@@ -91,7 +91,7 @@ Public Class GGEvoSB
     ''' </summary>
     Private Function OpenPortUpdateRequest(ByRef bll As BLLDevice, Request As GDevice.GRequest) As Boolean
         Dim result = OpenPort(bll)
-        If (result.Code <> ERequestStatus.eRSOK) Then
+        If (result.Code <> ERequestStatus.ERSSuccess) Then
             Request.Status = result.Code
             Request.StatusText = result.Info
             Request.UpdateInProcess()
@@ -136,13 +136,13 @@ Public Class GGEvoSB
 
         With Config
             If Not .ReadString("Database", "Message", "", Path, False) Then
-				GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.CanNotFoundInFileInit) & " GEvoSB.ini", Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod().Name, "")
+				GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.EIMConfigError) & " GEvoSB.ini", Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod().Name, "")
 				GoTo done
 			End If
 		End With
 
         If Not MMessage.Init(GBasicGBGlobal_definst.GB.G7Path & "\" & Path) Then
-			GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.CanNotInitObject) & " GEvoSB", Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod().Name, "")
+			GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.EIMInitError) & " GEvoSB", Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod().Name, "")
             GoTo done
         End If
 
@@ -209,7 +209,7 @@ done:
     ''' Marking every card as printed makes the request count as finished.
     ''' </summary>
     Public Overrides Function Cancel(Request As GDevice.GRequest) As GDeclaration.ERequestStatus
-        Dim result = ERequestStatus.eRSOK
+        Dim result = ERequestStatus.ERSSuccess
         Request.NumberOfPrinted = Request.Quantity
         Request.Status = result
         Request.UpdateInProcess()
@@ -222,9 +222,9 @@ done:
     ''' </summary>
     Public Overrides Function GetStatus() As GDevice.GDeclaration.ERequestStatus
         Dim result = TestFeeder()
-        If result <> ERequestStatus.eRSOK Then Return result
+        If result <> ERequestStatus.ERSSuccess Then Return result
         If (Printer.PrinterTypeCode = GDeclaration.EPrinterType.eCardPrinter_CP820) Then
-            Return ERequestStatus.eRSOK
+            Return ERequestStatus.ERSSuccess
         End If
         Return TestKD()
     End Function
@@ -272,7 +272,7 @@ done:
         ' With forceConnection False, an alive and configured gate is reused as is. The flag is
         ' cleared before reconnecting, so a failed connect or init leaves it False and the next
         ' call retries.
-        If (Not forceConnection AndAlso _isConnectedAndConfigured AndAlso IsKDGateAlive()) Then Return New DevStatusAndInfo(ERequestStatus.eRSOK)
+        If (Not forceConnection AndAlso _isConnectedAndConfigured AndAlso IsKDGateAlive()) Then Return New DevStatusAndInfo(ERequestStatus.ERSSuccess)
         _isConnectedAndConfigured = False
         Try
             ConnectKDGate(maxTry)
@@ -287,7 +287,7 @@ done:
             Return New DevStatusAndInfo(ERequestStatus.eRSBadKeyDetectorPort, ex.Message)
         End Try
         _isConnectedAndConfigured = True
-        Return New DevStatusAndInfo(ERequestStatus.eRSOK)
+        Return New DevStatusAndInfo(ERequestStatus.ERSSuccess)
     End Function
 
     Private Sub InitKDGate()
@@ -300,12 +300,12 @@ done:
 
     Private Function TestKD() As GDeclaration.ERequestStatus
         ' A port of zero or less means no key detector is configured, and that counts as OK.
-        If (NumPortKD <= 0) Then Return ERequestStatus.eRSOK
+        If (NumPortKD <= 0) Then Return ERequestStatus.ERSSuccess
         Dim bll As BLLDevice = Nothing
         Dim result = OpenPort(bll)
-        If (result.Code <> ERequestStatus.eRSOK) Then Return result.Code
+        If (result.Code <> ERequestStatus.ERSSuccess) Then Return result.Code
         ' eEvoKDGate was already initialised by ConnectAndInitKDGate in OpenPort.
-        If KDModel = EEvoKDModel.eEvoKDGate Then Return ERequestStatus.eRSOK ' no test possible
+        If KDModel = EEvoKDModel.eEvoKDGate Then Return ERequestStatus.ERSSuccess ' no test possible
         Using bll
             Try
                 bll.SendAsciiTelegram("u0001000000")
@@ -321,7 +321,7 @@ done:
                 Return ERequestStatus.eRSBadKeyDetector
             End Try
         End Using
-        Return ERequestStatus.eRSOK
+        Return ERequestStatus.ERSSuccess
     End Function
 
     '=========================================
@@ -340,7 +340,7 @@ done:
 
         Dim i As Short = Nothing
 
-        Dim result As ERequestStatus = ERequestStatus.eRSOK
+        Dim result As ERequestStatus = ERequestStatus.ERSSuccess
 
         ' The card state is polled up to 5 times and the loop stops on the first OK answer with a
         ' non-negative State1. After 5 failures cr holds the last error and is translated below.
@@ -411,7 +411,7 @@ done:
 
     ' for compatibility with old version
     Public Overrides Function Edit(Request As GDevice.GRequest, ByRef StringToPrint As String) As GDeclaration.ERequestStatus
-        Request.Status = GDeclaration.ERequestStatus.eRSPrinting
+        Request.Status = GDeclaration.ERequestStatus.InPrinting
         Request.UpdateInProcess()
 
         If Request.PaperSource = EPaperSource.ePSContactless Then ' Contactless
@@ -432,7 +432,7 @@ done:
         cr = sbEvSetBacSelection(bacSelection)
 
         Dim result As ERequestStatus = TranslateErrorEvolis(cr)
-        If result <> ERequestStatus.eRSOK Then
+        If result <> ERequestStatus.ERSSuccess Then
             Request.Status = result
             Request.UpdateInProcess()
             Return Request.Status
@@ -445,7 +445,7 @@ done:
         For card = Request.NumberOfPrinted + 1 To Request.Quantity
 
 			result = TestFeeder(bacSelection)
-			If result <> ERequestStatus.eRSOK Then
+			If result <> ERequestStatus.ERSSuccess Then
 				Request.Status = result
 				Request.UpdateInProcess()
                 Return Request.Status
@@ -457,7 +457,7 @@ done:
                 ' Choose a RFID Ticket with Headset
                 ' import rfid badges from headset coding
                 For retry = 1 To MaxRetryEncode
-                    Request.Status = ERequestStatus.eRSPrinting
+                    Request.Status = ERequestStatus.InPrinting
                     Request.StatusText = ""
 					If Not GetTicket(Request, True) Then Return Request.Status
 
@@ -518,7 +518,7 @@ done:
 
 		' A final read of both feeders refreshes the saved feeder state.
 		TestFeeder(ESetBacSelection.ESBSBoth)
-        Request.Status = ERequestStatus.eRSOK
+        Request.Status = ERequestStatus.ERSSuccess
         Request.UpdateInProcess()
 		Return Request.Status
 
@@ -565,7 +565,7 @@ done:
             End Try
         End Using
 
-		Request.Status = ERequestStatus.eRSOK
+		Request.Status = ERequestStatus.ERSSuccess
 		Request.UpdateInProcess()
 		' Status is OK even when the descriptor is empty, but the function then returns False.
 		Return (Request.SerialNumber.Value <> "")
@@ -679,20 +679,20 @@ done:
     Private Function TranslateErrorEvolis(cr As ErrorEvolis) As GDeclaration.ERequestStatus
         Dim result As ERequestStatus
         Select Case cr
-            Case ErrorEvolis.EEvoOK : result = ERequestStatus.eRSOK
+            Case ErrorEvolis.EEvoOK : result = ERequestStatus.ERSSuccess
             Case ErrorEvolis.EEvoErrorOpenPort : result = ERequestStatus.eRSBadPort
             Case ErrorEvolis.EEvoWriteError : result = ERequestStatus.eRSBadPort
             Case ErrorEvolis.EEvoNoAnswer : result = ERequestStatus.eRSBadPort
             Case ErrorEvolis.EEvoErrorCommand : result = ERequestStatus.eRSBadPort
             Case ErrorEvolis.EEvoErrorParameter : result = ERequestStatus.eRSBadPort
-            Case ErrorEvolis.EEvoErrorTimeOut : result = ERequestStatus.eRSTimeOut
+            Case ErrorEvolis.EEvoErrorTimeOut : result = ERequestStatus.GDevStateDevTimeout
             Case ErrorEvolis.EEvoErrorHead : result = ERequestStatus.eRSBadHeadSpooler
             Case ErrorEvolis.EEvoCoverOpen : result = ERequestStatus.eRSELCOpen
             Case ErrorEvolis.EEvoFeederEmpty : result = ERequestStatus.eRSSupplyEmpty
             Case ErrorEvolis.EEvoErrorRibbon : result = ERequestStatus.eRSRibbonEnd
             ' Unknown codes map to eRSTimeOut. Port, write, no-answer, command and parameter
             ' errors all map to eRSBadPort.
-            Case Else : result = ERequestStatus.eRSTimeOut
+            Case Else : result = ERequestStatus.GDevStateDevTimeout
         End Select
         Return result
     End Function
@@ -749,18 +749,18 @@ done:
             End If
 
             Select Case field.FieldType
-                Case GDeclaration.EFieldType.eChar, EFieldType.eFillInTextBox
+                Case GDeclaration.EFieldType.EFDTXT, EFieldType.eFillInTextBox
                     EditTextField(field)
-                Case GDeclaration.EFieldType.ePicture
+                Case GDeclaration.EFieldType.EFDIMG
                     EditPictureField(field)
-                Case GDeclaration.EFieldType.eBarCode
+                Case GDeclaration.EFieldType.BarCode
                     EditBarCodeField(field, field.Info, False)
                 Case EFieldType.eAccessControlBarcode
                     ' These values come from EditAccessControlBarcode for the same card. When they
                     ' are empty, EditBarCodeField prints nothing.
                     field.Info = _saveAccessControlBarcodeData
                     EditBarCodeField(field, _saveAccessControlHumanReadableBC, False)
-                Case GDeclaration.EFieldType.eDateField
+                Case GDeclaration.EFieldType.EFDDTE
                     ' Info holds the format pattern and is replaced by the current date and time
                     ' formatted with it.
                     field.Info = VBa.Format(Now, field.Info)
@@ -1035,7 +1035,7 @@ ErrorError:
 		' ask instructor level .... & periode (only present on woman badge)
 		Dim bll As BLLDevice = Nothing
         Dim doa = OpenPort(bll)
-        If doa.Code <> ERequestStatus.eRSOK Then
+        If doa.Code <> ERequestStatus.ERSSuccess Then
             Request.Status = doa.Code
             Request.StatusText = doa.Info
             Return False
@@ -1045,7 +1045,7 @@ ErrorError:
             GKDEncode.ReadPermission(bll, Request, IsExternal(Request.PaperSource))
         End Using
 
-        Request.Status = ERequestStatus.eRSOK
+        Request.Status = ERequestStatus.ERSSuccess
         Return True
     End Function
 
@@ -1054,7 +1054,7 @@ ErrorError:
     ''' </summary>
     Public Function EjectCard(Request As GDevice.GRequest) As Boolean Implements GDevice.IPrinterReadPermission.EjectCard
         Request.NumberOfPrinted = Request.Quantity
-        Request.Status = ERequestStatus.eRSOK
+        Request.Status = ERequestStatus.ERSSuccess
         Dim result = Request.UpdateInProcess()
         Return result
     End Function
@@ -1074,17 +1074,17 @@ ErrorError:
                 ' eRTNone and eRTCheckPerm succeed without reading the card. A failed read or
                 ' write leaves the status as the encoder call left it.
                 Case ERTRequestMoneticType.eRTNone, ERTRequestMoneticType.eRTCheckPerm
-                    Request.Status = ERequestStatus.eRSOK
+                    Request.Status = ERequestStatus.ERSSuccess
                 Case ERTRequestMoneticType.eRTRead
                     If GKDEncode.ReadMonetic(bll, Request, IsExternal(Request.PaperSource)) Then
-                        Request.Status = ERequestStatus.eRSOK
+                        Request.Status = ERequestStatus.ERSSuccess
                     End If
                 Case ERTRequestMoneticType.eRTWrite
                     If GKDEncode.WriteMonetic(bll, Request, IsExternal(Request.PaperSource)) Then
-                        Request.Status = ERequestStatus.eRSOK
+                        Request.Status = ERequestStatus.ERSSuccess
                     End If
                 Case Else
-                    Request.Status = ERequestStatus.eRSUnknownCmd
+                    Request.Status = ERequestStatus.GDevStateInvalidCommand
             End Select
         End Using
 

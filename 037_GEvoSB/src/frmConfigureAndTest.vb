@@ -100,7 +100,7 @@ Friend Class frmConfigureAndTest
 
         lblKDModel.Text = FindMsg(ELabel.lblKDModel)
         optKDDuo.Text = GDevice.GPrinterType.GetKnownPrinterType(GDevice.GDeclaration.EPrinterType.EPrinterEvolisDuo).Label
-        optKDGate.Text = GDevice.GPrinterType.GetKnownPrinterType(GDevice.GDeclaration.EPrinterType.EPrinterKDGate).Label
+        optKDGate.Text = GDevice.GPrinterType.GetKnownPrinterType(GDevice.GDeclaration.EPrinterType.EPTKeyDetectorGate).Label
 		
 		lblFeeder.Text = FindMsg(ELabel.ElblFeeder)
 		

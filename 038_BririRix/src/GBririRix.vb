@@ -61,7 +61,7 @@ Public Class GBririRix
                 Init = MMessage.Init(AppPath)
             End If
             If Init = False Then
-                UpgradeSupport.GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.MessageFileNotInitialized) & " GExport", Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod().Name, "")
+                UpgradeSupport.GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.EIMMessageError) & " GExport", Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod().Name, "")
             End If
         End If
         'Read the data source (Dans le fichier BririRix.ini)
@@ -72,7 +72,7 @@ Public Class GBririRix
             If Init Then
                 Init = GGlobal.MDB.Init(DSN)
                 If Init = False Then
-                    UpgradeSupport.GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.DatabaseNotInitialized) & " GExport.mdb", Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod().Name, "")
+                    UpgradeSupport.GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.EIMDataBase) & " GExport.mdb", Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod().Name, "")
                 End If
             End If
         End If
@@ -85,7 +85,7 @@ Public Class GBririRix
             ' Reported both when the key cannot be read and when the database fails to open, so
             ' WDSN may be empty in the message.
             If Init = False Then
-                UpgradeSupport.GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.DatabaseNotInitialized) & " " & WDSN, Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod().Name, "")
+                UpgradeSupport.GBasicGBGlobal_definst.GB.ErrorInitMessage(MessageForInit(EInitMessages.EIMDataBase) & " " & WDSN, Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod().Name, "")
             End If
         End If
         'InitRefInfoList

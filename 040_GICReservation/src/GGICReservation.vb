@@ -43,13 +43,13 @@ Public Class GGICReservation
       ' value.
       Init = Config.ReadString("Database", "Message", "", PathFile, False)
       If Init = False Then
-        Call GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EInitMissingValue) & " GICReservation.ini", Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, "")
+        Call GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMConfigError) & " GICReservation.ini", Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, "")
       End If
 
       If Init Then
         Init = MMessage.Init(GBasicGBGlobal_definst.GB.G7Path & "\" & PathFile) 'G7 message file
         If Init = False Then
-          Call GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EInitMessageFile) & " GICReservation", Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, "")
+          Call GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMMessageError) & " GICReservation", Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, "")
         End If
       End If
     End If

@@ -53,13 +53,13 @@ Public Class GGICRide
       'Load Message file
       If Init Then
         Init = GGlobal.Config.ReadString("Database", "Message", "", PathFile, False)
-        If Not Init Then GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EInitIni) & " GICRide.ini", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
+        If Not Init Then GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMConfigError) & " GICRide.ini", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
 
         If Init Then
           ' The path read from the ini is taken relative to G7Path, while the ini itself sits
           ' under GPath.
           Init = GGlobal.MMessage.Init(GBasicGBGlobal_definst.GB.G7Path & "\" & PathFile)
-          If Not Init Then GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EInitMessage) & " GICRide", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
+          If Not Init Then GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMMessageError) & " GICRide", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
         End If
       End If
 

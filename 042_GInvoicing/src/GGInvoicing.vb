@@ -354,13 +354,13 @@ Public Class GGInvoicing
             If Init Then
                 Init = config.ReadString("Database", "Message", "", d)
                 If Not Init Then
-                    GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.MENotFound) + " GInvoicing.ini", GetType(GGInvoicing).Name, GetCurrentMethod.Name)
+                    GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMMessageError) + " GInvoicing.ini", GetType(GGInvoicing).Name, GetCurrentMethod.Name)
                 End If
                 If Init Then
                     ' The message file name comes from the ini and is resolved under G7Path.
                     Init = MMessage.Init(GBasicGBGlobal_definst.GB.G7Path + "\" + d)
                     If Not Init Then
-                        GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.MMNotFound) + " GInvoicing", _
+                        GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMMessageError) + " GInvoicing", _
                             GetType(GGInvoicing).Name, GetCurrentMethod.Name)
                     End If
                 End If
@@ -416,7 +416,7 @@ Public Class GGInvoicing
         End If
 
         If Not Success Then
-            GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.MENotFound) + " GInvoicing.ini", GetType(GGInvoicing).Name, GetCurrentMethod.Name)
+            GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMMessageError) + " GInvoicing.ini", GetType(GGInvoicing).Name, GetCurrentMethod.Name)
             Exit Function
         End If
 
@@ -488,7 +488,7 @@ Public Class GGInvoicing
                 End If
         End Select
         If Not Success Then
-            GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.MENotFound) + " [DSN=" + DSN + "]", GetType(GGInvoicing).Name, GetCurrentMethod.Name)
+            GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMMessageError) + " [DSN=" + DSN + "]", GetType(GGInvoicing).Name, GetCurrentMethod.Name)
         End If
         Return Success
     End Function

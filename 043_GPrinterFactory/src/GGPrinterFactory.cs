@@ -37,72 +37,72 @@ namespace GPrinterFactory
             GDeclaration.EPrinterType loopVar = Printer.PrinterTypeCode;
             switch (loopVar)
             {
-                case GDeclaration.EPrinterType.PrinterStandard:
+                case GDeclaration.EPrinterType.EPTWinPrinter:
                     PrinterDriver = new GDrvWinPrinter.GGDrvWinPrinter(Printer);
                     break;
                 // Plain serial and RS-485 printers share one driver, so any change to it affects
                 // both types.
-                case GDeclaration.EPrinterType.PrinterCOM:
+                case GDeclaration.EPrinterType.EPTUBI401:
                 case GDeclaration.EPrinterType.PrinterCOM485:
                     PrinterDriver = new GUBI401.GGUBI401(Printer);
                     break;
-                case GDeclaration.EPrinterType.PrinterIER512:
+                case GDeclaration.EPrinterType.EPTIER512:
                     PrinterDriver = new GIER512.GGIER512(Printer);
                     break;
-                case GDeclaration.EPrinterType.PrinterIER411:
+                case GDeclaration.EPrinterType.EPTIER411:
                     PrinterDriver = new GIER411.GGIER411(Printer);
                     break;
                 // Elevator and normal emulation are handled by the SD360 driver as well.
-                case GDeclaration.EPrinterType.PrinterSD360:
-                case GDeclaration.EPrinterType.PrinterElevator:
-                case GDeclaration.EPrinterType.PrinterEmulationNormal:
+                case GDeclaration.EPrinterType.EPTSD360:
+                case GDeclaration.EPrinterType.EPTSD360_3:
+                case GDeclaration.EPrinterType.EPTSD370_TX_3:
                     PrinterDriver = new GSD360.GGSD360(Printer);
                     break;
-                case GDeclaration.EPrinterType.PrinterBarCode:
+                case GDeclaration.EPrinterType.EPTBCScanner:
                     PrinterDriver = new GDrvBarCode.GPrinterBarCode(Printer);
                     break;
-                case GDeclaration.EPrinterType.PrinterKeyDuo:
+                case GDeclaration.EPrinterType.EPTKeyDuo:
                     PrinterDriver = new GDrvKeyDuo.GGDrvKeyDuo(Printer);
                     break;
-                case GDeclaration.EPrinterType.PrinterEvo:
-                case GDeclaration.EPrinterType.PrinterEvoSB:
+                case GDeclaration.EPrinterType.EPTEvolisSBT:
+                case GDeclaration.EPrinterType.EPTEvolisSB:
                     PrinterDriver = new GEvoSB.GGEvoSB(Printer);
                     break;
                 // The MEC6100 is served by the MEC4100 driver.
-                case GDeclaration.EPrinterType.PrinterMEC4100:
-                case GDeclaration.EPrinterType.PrinterMEC6100:
+                case GDeclaration.EPrinterType.EPTINTERMEC4100:
+                case GDeclaration.EPrinterType.EPTINTERMEC3400:
                     PrinterDriver = new GMEC4100.GGMEC4100(Printer);
                     break;
-                case GDeclaration.EPrinterType.PrinterTM88:
+                case GDeclaration.EPrinterType.EPTEpsonTM88:
                     PrinterDriver = new GDrvTM88.GGDrvTM88(Printer);
                     break;
-                case GDeclaration.EPrinterType.PrinterXML:
+                case GDeclaration.EPrinterType.EPTBGenericXML:
                     PrinterDriver = new GDrvXML.GGDrvXML(Printer);
                     break;
                 // All three F4 variants, USB, new USB and DH, share one driver.
-                case GDeclaration.EPrinterType.PrinterF4USB:
-                case GDeclaration.EPrinterType.PrinterNewF4USB:
-                case GDeclaration.EPrinterType.PrinterF4DH:
+                case GDeclaration.EPrinterType.EPTINTERMECPF4_USB:
+                case GDeclaration.EPrinterType.EPTINTERMECPM43C:
+                case GDeclaration.EPrinterType.EPTINTERMECF4:
                     PrinterDriver = new GDrvPF4USB.GGDrvF4USB(Printer);
                     break;
                 // All four CoUnlimited variants use the same driver; the variant is left to that
                 // driver to tell apart.
-                case GDeclaration.EPrinterType.PrinterCoUnlimitedWin32Printer:
-                case GDeclaration.EPrinterType.PrinterCoUnlimitedJavaDirect:
-                case GDeclaration.EPrinterType.PrinterCoUnlimitedF4DH:
-                case GDeclaration.EPrinterType.PrinterCoUnlimitedCoRECS:
+                case GDeclaration.EPrinterType.EPTCoUnlimited1S:
+                case GDeclaration.EPrinterType.EPTCoUnlimited3S:
+                case GDeclaration.EPrinterType.EPTCoUnlimitedLeporello:
+                case GDeclaration.EPrinterType.EPTCOUnlimitedBasicOPOS:
                     PrinterDriver = new GDrvCoUnlimited.GGDrvCoUnlimited(Printer);
                     break;
-                case GDeclaration.EPrinterType.PrinterDTA:
+                case GDeclaration.EPrinterType.EPTVirtualDTA:
                     PrinterDriver = new GDrvDTA.GGDrvDTA(Printer);
                     break;
-                case GDeclaration.EPrinterType.PrinterVirtual:
+                case GDeclaration.EPrinterType.EPTVirtualPrinter:
                     PrinterDriver = new GDrvVirtualPrinter.GGDrvVirtualPrinter(Printer);
                     break;
                 // The KDGate software variants, with and without logging, reuse the hardware gate
                 // driver.
-                case GDeclaration.EPrinterType.PrinterKDGate:
-                case GDeclaration.EPrinterType.PrinterKDGateSoftware:
+                case GDeclaration.EPrinterType.EPTKeyDetectorGate:
+                case GDeclaration.EPrinterType.EPTMobileReaderGate:
                 case GDeclaration.EPrinterType.PrinterKDGateSoftwareNolog:
                     PrinterDriver = new GDrvKDGate.GGDrvKDGate(Printer);
                     break;

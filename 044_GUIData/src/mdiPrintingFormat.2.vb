@@ -625,7 +625,7 @@ err_cmdDeleteText_Click:
             Request.LocalPrinterCode = Supp.Printer.LocalPrinterCode
             Request.DistantPrinterCode = Supp.Printer.DistantPrinterCode
             Request.TicketCode.Value = "FAJ1"
-            Request.RequestType = ERequestType.RTPrint
+            Request.RequestType = ERequestType.ERTPrint
             Request.PaperSource = Supp.PrinterSource.Value
 
             ' Marks the job as a sample, valid for today only.
@@ -673,7 +673,7 @@ err_cmdDeleteText_Click:
             ' gDONE. While it still waits for Tsk printing, polling goes on until the time limit.
             If GDeviceGDevGlobal_definst.GDev.FindRequestInProcess((Request.CashDeskCode), (Request.Code), (Request.LocalPrinterCode), (Request.DistantPrinterCode), Request) Then
                 If Not Request.WaitForTskPrinting Then
-                    If Request.Status = GDeclaration.ERequestStatus.gDONE Then
+                    If Request.Status = GDeclaration.ERequestStatus.ERSSuccess Then
                         Return (True)
                     Else
                         Return (False)

@@ -132,7 +132,7 @@ Partial Friend Class mdiPrintingFormat
 			SSTab1.TabPages.Item(2).Enabled = True
 			' The second tab is only usable when the format has a printer type; the printer change
 			' handler applies the same rule.
-			If P.PrinterType_Code <> GDevice.GDeclaration.EPrinterType.EPT_NULL Then
+			If P.PrinterType_Code <> GDevice.GDeclaration.EPrinterType.EPTNone Then
 				SSTab1.TabPages.Item(1).Enabled = True
 			Else
 				SSTab1.TabPages.Item(1).Enabled = False
@@ -683,7 +683,7 @@ NewError:
 			Form.Z = Pic
 			Form.row = line
 			Form.col = 8
-			Form.FieldType = GDevice.GDeclaration.EFieldType.EFT_PICTURE
+			Form.FieldType = GDevice.GDeclaration.EFieldType.EFDIMG
 
 			' lance l'ecran
 			Form.ShowDialog()

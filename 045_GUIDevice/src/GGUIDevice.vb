@@ -54,14 +54,14 @@ Class GGUIDevice
             ' The database name from the ini file is taken relative to G7Path.
             MDataBaseName = GBasicGBGlobal_definst.GB.ConcatDirectoryFile(GBasicGBGlobal_definst.GB.G7Path, MDataBaseName)
             If Not Init Then
-                GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EUnableToLoadGBasic) & " GUIDevice.ini", Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
+                GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMInitError) & " GUIDevice.ini", Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
             End If
 
 
             If Init Then
                 Init = MMessage.Init(MDataBaseName)
                 If Not Init Then
-                    GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EMessageNotInited) & " GUIDevice", Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
+                    GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMMessageError) & " GUIDevice", Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
                 End If
             End If
 

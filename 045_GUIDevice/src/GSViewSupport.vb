@@ -24,7 +24,7 @@ Friend Class GSViewSupport
     _Reader = reader
 
     If reader IsNot Nothing Then
-      If reader.ReaderType.Code = GDeclaration.EReaderType.Printer Then
+      If reader.ReaderType.Code = GDeclaration.EReaderType.ERDPrinter Then
         ' si en lector hay una impresora, se busca una fuente válida para el soporte
         Dim sources() As PrinterSource
         sources = reader.Printer.PrinterType.GetAllPrinterSourcesForMediaKind(_Support.MediaKind)
@@ -101,7 +101,7 @@ Friend Class GSViewSupport
             Continue For
           End If
           readers.Add(reader)
-        Case GDeclaration.EReaderType.Barcode
+        Case GDeclaration.EReaderType.ERDBarCode
           ' Barcode readers are offered only for supports with no media kind.
           If _Support.MediaKind Is Nothing Then ' No lleva ni banda magnetica ni chip
             readers.Add(reader)
@@ -130,9 +130,9 @@ Friend Class GSViewSupport
     ' Only printer readers have selectable sources; an empty array means the printer has none
     ' for this media kind.
     Select Case Reader.ReaderType.Code
-      Case GDeclaration.EReaderType.Barcode, GDeclaration.EReaderType.SmartCard
+      Case GDeclaration.EReaderType.ERDBarCode, GDeclaration.EReaderType.SmartCard
         Return Nothing
-      Case GDeclaration.EReaderType.Printer
+      Case GDeclaration.EReaderType.ERDPrinter
         Return _Reader.Printer.PrinterType.GetAllPrinterSourcesForMediaKind(_Support.MediaKind)
     End Select
     Return Nothing
@@ -164,7 +164,7 @@ Friend Class GSViewSupport
 
     ' Elimina todas las asociaciones a impresoras
     For Each reader As GReader In GReader.GetAllReaders
-      If reader.ReaderType.Code = GDeclaration.EReaderType.Printer Then
+      If reader.ReaderType.Code = GDeclaration.EReaderType.ERDPrinter Then
         reader.Delete()
       End If
     Next
@@ -175,7 +175,7 @@ Friend Class GSViewSupport
         Continue For
       End If
       Dim reader As GReader = support.Reader
-      If reader.ReaderType.Code = GDeclaration.EReaderType.Printer Then
+      If reader.ReaderType.Code = GDeclaration.EReaderType.ERDPrinter Then
         ' Reuse the reader already saved for this printer, so supports sharing one printer share
         ' a single reader record instead of adding duplicates.
         Dim oldReader As GReader = GReader.GetFirstReaderWithPrinter(reader.Printer)

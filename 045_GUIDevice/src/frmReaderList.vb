@@ -182,7 +182,7 @@ Friend Class frmReaderList
 		X.NumberOfRows = 0
 		
 		For Each R In GDevice.GReader.GetAllReaders
-			If R.ReaderType.Code <> GDevice.GDeclaration.EReaderType.EReaderPrinter Then
+			If R.ReaderType.Code <> GDevice.GDeclaration.EReaderType.ERDPrinter Then
 				I = X.NumberOfRows
 				X.NumberOfRows = X.NumberOfRows + 1
 				
@@ -192,9 +192,9 @@ Friend Class frmReaderList
 				
 				S = ""
 				Select Case R.ReaderType.Code
-					Case GDevice.GDeclaration.EReaderType.EReaderPrinter
+					Case GDevice.GDeclaration.EReaderType.ERDPrinter
 						S = R.Printer.PrinterName
-					Case GDevice.GDeclaration.EReaderType.EReaderTC42
+					Case GDevice.GDeclaration.EReaderType.ERDTC42
 						S = R.ParamTC42
 					Case Else
 						S = ""

@@ -262,8 +262,8 @@ Friend Class frmSupportList
     ''' after a save does not ask for confirmation.
     ''' </summary>
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOk.Click
-        GSPrintSupport.SaveSupports(_printList, GDevice.GDeclaration.SupportTypeEnum.EPrint)
-        GSPrintSupport.SaveSupports(_cancelList, GDevice.GDeclaration.SupportTypeEnum.ECancel)
+        GSPrintSupport.SaveSupports(_printList, GDevice.GDeclaration.SupportTypeEnum.Print)
+        GSPrintSupport.SaveSupports(_cancelList, GDevice.GDeclaration.SupportTypeEnum.Cancel)
         GSViewSupport.SaveSupports(_viewList)
         GDeviceGDevGlobal_definst.GDev.Save()
         Modify = False
@@ -287,10 +287,10 @@ Friend Class frmSupportList
 
         Me.LoadMessage()
 
-        _printList = GSPrintSupport.GetSupports(GGlobal.UI.Company, GDevice.GDeclaration.SupportTypeEnum.EPrint)
+        _printList = GSPrintSupport.GetSupports(GGlobal.UI.Company, GDevice.GDeclaration.SupportTypeEnum.Print)
         tdbgPrintSupport.SetDataBinding(_printList, "", True)
         tdbgPrintSupport.RowHeight = 0
-        _cancelList = GSPrintSupport.GetSupports(GGlobal.UI.Company, GDevice.GDeclaration.SupportTypeEnum.ECancel)
+        _cancelList = GSPrintSupport.GetSupports(GGlobal.UI.Company, GDevice.GDeclaration.SupportTypeEnum.Cancel)
         tdbgCancel.SetDataBinding(_cancelList, "", True)
         tdbgCancel.RowHeight = 0
         _viewList = GSViewSupport.GetViewSupports(GGlobal.UI.Company)

@@ -202,7 +202,7 @@ Friend Class mdiPrinter
 		If Not Me.PrinterType Is Nothing Then
 			' Only printer types whose own connect type is USB fill the list. For others the list
 			' is left as it is.
-			If Me.PrinterType.ConnectType <> GDevice.GDeclaration.EConnectType.ECNXUSB Then
+			If Me.PrinterType.ConnectType <> GDevice.GDeclaration.EConnectType.ECUSB Then
 				Exit Sub
 			End If
 			Me.cboUSBDevices.Items.Clear()
@@ -712,7 +712,7 @@ Friend Class mdiPrinter
 			mskName.Text = Me.PrinterType.Label
 
 			Select Case Me.PrinterType.ConnectType
-				Case GDevice.GDeclaration.EConnectType.ECNXSerial
+				Case GDevice.GDeclaration.EConnectType.ECSerial
 					toptConnect(OPT_Serial).Checked = True
 					CmbSpeed.Text = CStr(Me.PrinterType.Speed)
 					Select Case Me.PrinterType.Parity
@@ -723,22 +723,22 @@ Friend Class mdiPrinter
 					End Select
 					CmbWordLenght.Text = CStr(Me.PrinterType.LongWord)
 					CmbStopbit.Text = CStr(Me.PrinterType.StopBit)
-				Case GDevice.GDeclaration.EConnectType.ECNXParallel
+				Case GDevice.GDeclaration.EConnectType.ECParallel
 					toptConnect(OPT_Parallel).Checked = True
-				Case GDevice.GDeclaration.EConnectType.ECNXUSB
+				Case GDevice.GDeclaration.EConnectType.ECUSB
 					toptConnect(OPT_USB).Checked = True
 					LoadComboUSBDevices()
                     chkAutoSelectUSBDevice.Checked = True
 				' Arcnet is the connect type shown as the Windows printer option, here and in
 				' ShowConnectTypes.
-				Case GDevice.GDeclaration.EConnectType.ECNXArcnet
+				Case GDevice.GDeclaration.EConnectType.ECWinPrinter
 					toptConnect(OPT_WinPrinter).Checked = True
-				Case GDevice.GDeclaration.EConnectType.ECNXDisc
+				Case GDevice.GDeclaration.EConnectType.ECDisk
 					toptConnect(OPT_Disc).Checked = True
 					txtDiscPath.Text = ""
-				Case GDevice.GDeclaration.EConnectType.ECNXKeyboard
+				Case GDevice.GDeclaration.EConnectType.ECKeyboard
 					toptConnect(OPT_Keyboard).Checked = True
-				Case GDevice.GDeclaration.EConnectType.ECNXUrl
+				Case GDevice.GDeclaration.EConnectType.ECURL
 					toptConnect(OPT_URL).Checked = True
 					PrinterRef = GBasicGBGlobal_definst.GB.InternalRef()
 			End Select
@@ -769,13 +769,13 @@ Friend Class mdiPrinter
 	End Sub
 
 	Private Sub ShowConnectTypes()
-		toptConnect(OPT_Serial).Enabled = (Me.PrinterType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECNXSerial) <> 0
-		toptConnect(OPT_Parallel).Enabled = (Me.PrinterType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECNXParallel) <> 0
-		toptConnect(OPT_USB).Enabled = (Me.PrinterType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECNXUSB) <> 0
-		toptConnect(OPT_WinPrinter).Enabled = (Me.PrinterType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECNXArcnet) <> 0
-		toptConnect(OPT_Disc).Enabled = (Me.PrinterType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECNXDisc) <> 0
-		toptConnect(OPT_Keyboard).Enabled = (Me.PrinterType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECNXKeyboard) <> 0
-		toptConnect(OPT_URL).Enabled = (Me.PrinterType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECNXUrl) <> 0
+		toptConnect(OPT_Serial).Enabled = (Me.PrinterType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECSerial) <> 0
+		toptConnect(OPT_Parallel).Enabled = (Me.PrinterType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECParallel) <> 0
+		toptConnect(OPT_USB).Enabled = (Me.PrinterType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECUSB) <> 0
+		toptConnect(OPT_WinPrinter).Enabled = (Me.PrinterType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECWinPrinter) <> 0
+		toptConnect(OPT_Disc).Enabled = (Me.PrinterType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECDisk) <> 0
+		toptConnect(OPT_Keyboard).Enabled = (Me.PrinterType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECKeyboard) <> 0
+		toptConnect(OPT_URL).Enabled = (Me.PrinterType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECURL) <> 0
 	End Sub
 
 	Private Sub mdiPrinter_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load

@@ -230,11 +230,11 @@ Friend Class mdiReader
         ' Only bar code, TC42 and printer types carry connection data; other types get just the
         ' wait time and the swallowing flag.
         Select Case _readerType.Code
-            Case GDevice.GDeclaration.EReaderType.EReaderBarCodeType
+            Case GDevice.GDeclaration.EReaderType.ERDBarCode
                 TmpReader.SetReaderBarCode()
-            Case GDevice.GDeclaration.EReaderType.EReaderTC42Type
+            Case GDevice.GDeclaration.EReaderType.ERDTC42
                 TmpReader.SetReaderTC42(GetParamTC42)
-            Case GDevice.GDeclaration.EReaderType.EreaderPrinterType
+            Case GDevice.GDeclaration.EReaderType.ERDPrinter
                 TmpReader.SetReaderPrinter(CType(cmbPrinters.SelectedItem, GDevice.GPrinter))
         End Select
 
@@ -290,12 +290,12 @@ Friend Class mdiReader
             ' An existing reader's option comes from its reader type code: TC42 is serial, bar
             ' code is keyboard, printer type is printer.
             Select Case _reader.ReaderType.Code
-                Case GDevice.GDeclaration.EReaderType.EReaderBarCodeType
+                Case GDevice.GDeclaration.EReaderType.ERDBarCode
                     optConnect.Item(OPT_Keyboard).Checked = True
-                Case GDevice.GDeclaration.EReaderType.EReaderTC42Type
+                Case GDevice.GDeclaration.EReaderType.ERDTC42
                     optConnect.Item(OPT_Serial).Checked = True
                     SetParamTC42(_reader.ParamTC42)
-                Case GDevice.GDeclaration.EReaderType.EreaderPrinterType
+                Case GDevice.GDeclaration.EReaderType.ERDPrinter
                     optConnect.Item(OPT_Printer).Checked = True
                     cmbPrinters.SelectedItem = _reader.Printer
             End Select
@@ -304,7 +304,7 @@ Friend Class mdiReader
             ' A new reader starts from the type's default connection and, for serial, its default
             ' line settings.
             Select Case _readerType.ConnectType
-                Case GDevice.GDeclaration.EConnectType.EConnectSerial
+                Case GDevice.GDeclaration.EConnectType.ECSerial
                     optConnect.Item(OPT_Serial).Checked = True
                     CmbSpeed.Text = CStr(_readerType.Speed)
                     Select Case _readerType.Parity
@@ -320,13 +320,13 @@ Friend Class mdiReader
                     CmbWordLenght.Text = CStr(_readerType.LongWord)
                     CmbStopbit.Text = CStr(_readerType.StopBit)
 					
-                Case GDevice.GDeclaration.EConnectType.EConnectParallel
+                Case GDevice.GDeclaration.EConnectType.ECParallel
                     optConnect.Item(OPT_Parallel).Checked = True
-                Case GDevice.GDeclaration.EConnectType.EConnectKeyboard
+                Case GDevice.GDeclaration.EConnectType.ECKeyboard
                     optConnect.Item(OPT_Keyboard).Checked = True
-                Case GDevice.GDeclaration.EConnectType.EConnectDisk
+                Case GDevice.GDeclaration.EConnectType.ECDisk
                     optConnect.Item(OPT_Disk).Checked = True
-                Case GDevice.GDeclaration.EConnectType.EConnectPrinter
+                Case GDevice.GDeclaration.EConnectType.ECWinPrinter
                     optConnect.Item(OPT_Printer).Checked = True
             End Select
             chkSwalling.Checked = False
@@ -417,16 +417,16 @@ Friend Class mdiReader
     Private Sub ShowConnectTypes()
         ' AvailConnectTypes is a set of flags, and each option is enabled when its flag is set.
         ' Items 0 to 4 follow the OPT_ constants.
-        optConnect.Item(0).Enabled = (_readerType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.EConnectSerial) <> 0
-        optConnect.Item(1).Enabled = (_readerType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.EConnectParallel) <> 0
-        optConnect.Item(2).Enabled = (_readerType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.EConnectKeyboard) <> 0
-        optConnect.Item(3).Enabled = (_readerType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.EConnectDisk) <> 0
-        optConnect.Item(4).Enabled = (_readerType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.EConnectPrinter) <> 0
+        optConnect.Item(0).Enabled = (_readerType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECSerial) <> 0
+        optConnect.Item(1).Enabled = (_readerType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECParallel) <> 0
+        optConnect.Item(2).Enabled = (_readerType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECKeyboard) <> 0
+        optConnect.Item(3).Enabled = (_readerType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECDisk) <> 0
+        optConnect.Item(4).Enabled = (_readerType.AvailConnectTypes And GDevice.GDeclaration.EConnectType.ECWinPrinter) <> 0
     End Sub
 
     Private Sub DisplayCardSupport(ByRef CardSupport As GDevice.GDeclaration.ECardSupportType)
         Select Case CardSupport
-            Case GDevice.GDeclaration.ECardSupportType.ECardSupportMagnetic
+            Case GDevice.GDeclaration.ECardSupportType.ECSTrack2
                 lblCardSupport.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ElblMagCardSupport)
             Case GDevice.GDeclaration.ECardSupportType.ECardSupportSmart
                 lblCardSupport.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ElblSmartCardSupport)
@@ -625,14 +625,14 @@ Friend Class mdiReader
                             End If
                         End If
                         If CmbSpeed.Text = "" Then
-                            If _readerType.ConnectType = GDevice.GDeclaration.EConnectType.EConnectSerial Then
+                            If _readerType.ConnectType = GDevice.GDeclaration.EConnectType.ECSerial Then
                                 CmbSpeed.Text = CStr(_readerType.Speed)
                             ElseIf CmbSpeed.Items.Count > 0 Then
                                 CmbSpeed.Text = Microsoft.VisualBasic.Compatibility.VB6.GetItemString(CmbSpeed, 0)
                             End If
                         End If
                         If CmbParity.Text = "" Then
-                            If _readerType.ConnectType = GDevice.GDeclaration.EConnectType.EConnectSerial Then
+                            If _readerType.ConnectType = GDevice.GDeclaration.EConnectType.ECSerial Then
                                 Select Case _readerType.Parity
                                     Case "O"
                                         CmbParity.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ECMBParityO)
@@ -646,14 +646,14 @@ Friend Class mdiReader
                             End If
                         End If
                         If CmbWordLenght.Text = "" Then
-                            If _readerType.ConnectType = GDevice.GDeclaration.EConnectType.EConnectSerial Then
+                            If _readerType.ConnectType = GDevice.GDeclaration.EConnectType.ECSerial Then
                                 CmbWordLenght.Text = CStr(_readerType.LongWord)
                             ElseIf CmbWordLenght.Items.Count > 0 Then
                                 CmbWordLenght.Text = Microsoft.VisualBasic.Compatibility.VB6.GetItemString(CmbWordLenght, 0)
                             End If
                         End If
                         If CmbStopbit.Text = "" Then
-                            If _readerType.ConnectType = GDevice.GDeclaration.EConnectType.EConnectSerial Then
+                            If _readerType.ConnectType = GDevice.GDeclaration.EConnectType.ECSerial Then
                                 CmbStopbit.Text = CStr(_readerType.StopBit)
                             ElseIf CmbStopbit.Items.Count > 0 Then
                                 CmbStopbit.Text = Microsoft.VisualBasic.Compatibility.VB6.GetItemString(CmbStopbit, 0)

@@ -198,7 +198,7 @@ Friend Partial Class frmInfo
             ' Load ends the program.
             Init = GGlobal.MMessage.Init(GGlobal.MDataBaseName)
             If Not Init Then
-                GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.eCantReadMessageFile) & " GUIInfo", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, GGlobal.MDataBaseName)
+                GBasicGBGlobal_definst.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMMessageError) & " GUIInfo", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, GGlobal.MDataBaseName)
             End If
 
 

@@ -686,7 +686,7 @@ fail:
                 Continue For
             End If
             Select Case printer.PrinterTypeCode
-                Case GDevice.GDeclaration.EPrinterType.KEYDETECTOR, _
+                Case GDevice.GDeclaration.EPrinterType.EPTKeyDetectorGate, _
                     GDevice.GDeclaration.EPrinterType.TICKETREADER, _
                     GDevice.GDeclaration.EPrinterType.TICKETREADER_H_0_LC2, _
                     GDevice.GDeclaration.EPrinterType.TICKETREADER_SI0

@@ -6,7 +6,6 @@ using TorvoZo.DataCarriers;
 using TorvoZo.Diagnostics;
 using TorvoZo.Common.Ticketing;
 using TorvoZo.Common.Identifications;
-using Co460 = TorvoZo.Devices.Co460.Co460;
 
 namespace TorvoZo.Devices
 {

@@ -174,7 +174,7 @@ namespace TorvoZo.Devices
     /// Creates the <see cref="T:DeviceTypeInformation"/> object for this class.
     /// </summary>
     /// <returns></returns>
-    protected override TorvoZo.DataCarriers.DeviceTypeInformation CreateTypeInformation()
+    protected override DeviceTypeInformation CreateTypeInformation()
     {
       return new DeviceTypeInformation("KeyDetector DUO", "Main", "KDDuo");
     }
@@ -183,7 +183,7 @@ namespace TorvoZo.Devices
     /// Determine and create a device specific <see cref="T:SerialNumberInfo">serial number information</see> object, which is then added to the serial number information collection in the base class.
     /// </summary>
     /// <returns></returns>
-    protected override IList<TorvoZo.DataCarriers.SerialNumberInfo> CreateSerialNumberInfoCollection()
+    protected override IList<SerialNumberInfo> CreateSerialNumberInfoCollection()
     {
       List<SerialNumberInfo> serialNoCol = new List<SerialNumberInfo>();
       // The serial number stays empty for a boot kernel (see Connect), so that case also gives an
@@ -199,7 +199,7 @@ namespace TorvoZo.Devices
     /// Determine and create a device specific <see cref="T:VersionInfo">version information</see> object, which is then added to the version information collection in the base class.
     /// </summary>
     /// <returns></returns>
-    protected override IList<TorvoZo.DataCarriers.VersionInfo> CreateVersionInfoCollection()
+    protected override IList<VersionInfo> CreateVersionInfoCollection()
     {
       List<VersionInfo> verCol = new List<VersionInfo>();
       // A version of 0.0.0 means no version has been applied yet, and the list stays empty.

@@ -3,7 +3,7 @@ using System.Diagnostics;
 using System.Collections.Generic;
 using System.Management;
 using TorvoZo.Communications;
-using Bll4;
+using SioVersionInfo = TorvoZo.Devices.Bll4.SioVersionInfo;
 
 namespace TorvoZo.Devices
 {

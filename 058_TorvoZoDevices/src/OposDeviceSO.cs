@@ -13,7 +13,6 @@ using TorvoZo.Common;
 using TorvoZo.Common.Time;
 using TorvoZo.Common.Ticketing;
 using TorvoZo.Common.Identifications;
-using TorvoZo.Common.Identifications.UniqueIdCreation;
 // from TorvoZo
 using TorvoZo.Communications;
 using TorvoZo.DataCarriers;

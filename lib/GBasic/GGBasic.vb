@@ -12,6 +12,16 @@ Public Class GGBasic
     Public Password As String = ""
     Public [Error] As New GError
 
+    Public Enum EInitMessages
+        EIMConfigError = 1
+        EIMDataBase = 2
+        EIMMessageError = 3
+        EIMFile = 4
+        EIMInitError = 5
+    End Enum
+
+    Private Shared mLastInternalRef As Double
+
     ''' <summary>
     ''' The install root, from the environment variable G7PATH.
     ''' </summary>
@@ -20,6 +30,129 @@ Public Class GGBasic
             Return mGPath
         End Get
     End Property
+
+    ''' <summary>
+    ''' The programs' folders (messages, reports, models) sit in the install root.
+    ''' </summary>
+    Public ReadOnly Property G7Path() As String
+        Get
+            Return mGPath
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The folder of this machine's own files (LocalIni, print queues); one machine runs the
+    ''' whole suite, so it is the install root too.
+    ''' </summary>
+    Public ReadOnly Property GLocalPath() As String
+        Get
+            Return mGPath
+        End Get
+    End Property
+
+    Public ReadOnly Property GHelpPath() As String
+        Get
+            Return ConcatDirectoryFile(mGPath, "Help")
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Directory and File joined by one backslash.
+    ''' </summary>
+    Public Function ConcatDirectoryFile(ByVal Directory As String, ByVal File As String) As String
+        If Directory = "" Then Return File
+        Return Directory.TrimEnd("\"c, "/"c) & "\" & File.TrimStart("\"c, "/"c)
+    End Function
+
+    ''' <summary>
+    ''' A new internal reference: the time (to the second) followed by a counter, always greater
+    ''' than the last one given.
+    ''' </summary>
+    Public Function InternalRef() As Double
+        SyncLock GetType(GGBasic)
+            Dim ref As Double = CDbl(Now.ToString("yyMMddHHmmss")) * 1000
+            If ref <= mLastInternalRef Then ref = mLastInternalRef + 1
+            mLastInternalRef = ref
+            Return ref
+        End SyncLock
+    End Function
+
+    ''' <summary>
+    ''' The error of a failed initialisation, shown in a box when Init was asked to.
+    ''' </summary>
+    Public Sub ErrorInitMessage(ByVal Message As String, ByVal ClassName As String, ByVal Method As String, ByVal Info As String)
+        [Error].InitWithString(Message, GDeclaration.EErrorLevel.Fatal, ClassName, Method, Info)
+        If mWithMessageBox Then MsgBox([Error].ToString(), MsgBoxStyle.Critical)
+    End Sub
+
+    ''' <summary>
+    ''' Text cut or padded with spaces to Length characters, for columns of a listing.
+    ''' </summary>
+    Public Function Tabul(ByVal Text As String, ByVal Length As Integer) As String
+        If Text Is Nothing Then Text = ""
+        If Text.Length >= Length Then Return Text.Substring(0, Length)
+        Return Text.PadRight(Length)
+    End Function
+
+    ''' <summary>
+    ''' Keeps Language in Ini\GBasic.ini for the next start.
+    ''' </summary>
+    Public Sub SaveLanguageInConfig()
+        Dim config As New GConfig(mGPath & "\Ini\GBasic.ini")
+        config.WriteString("Database", "Language", Language)
+    End Sub
+
+    ''' <summary>
+    ''' The machine's lock key from the dongle. No dongle can be read here, so it fails.
+    ''' </summary>
+    Public Function LockKey(ByRef Key As String) As Boolean
+        Key = ""
+        [Error].InitWithString("Lock key not available (no dongle)", GDeclaration.EErrorLevel.ELError, "GGBasic", "LockKey")
+        Return False
+    End Function
+
+    Public Function IsDoubleLT(ByVal A As Double, ByVal B As Double) As Boolean
+        Return A < B AndAlso Not IsDoubleEQ(A, B)
+    End Function
+
+    Public Function IsDoubleGE(ByVal A As Double, ByVal B As Double) As Boolean
+        Return A > B OrElse IsDoubleEQ(A, B)
+    End Function
+
+    Public Function IsDoubleEQ(ByVal A As Double, ByVal B As Double) As Boolean
+        Return Math.Abs(A - B) < 0.0000001
+    End Function
+
+    ''' <summary>
+    ''' Amount brought to a multiple of Precision; Mode says how (nearest by default). Symmetric:
+    ''' a negative amount is rounded as its opposite.
+    ''' </summary>
+    Public Function RoundDoubleWithPrecisionSym(ByVal Amount As Double, ByVal Precision As Double, Optional ByVal Mode As GDeclaration.ERoundDoubleMode = GDeclaration.ERoundDoubleMode.ERDMNearest) As Double
+        Return Math.Sign(Amount) * RoundDoubleWithPrecisionAsym(Math.Abs(Amount), Precision, Mode)
+    End Function
+
+    Public Function RoundDoubleWithPrecisionSym_Decimal(ByVal Amount As Double, ByVal Precision As Double, Optional ByVal Mode As GDeclaration.ERoundDoubleMode = GDeclaration.ERoundDoubleMode.ERDMNearest) As Decimal
+        Return CDec(RoundDoubleWithPrecisionSym(Amount, Precision, Mode))
+    End Function
+
+    ''' <summary>
+    ''' Amount brought to a multiple of Precision along the number line (down is towards minus
+    ''' infinity, halves go up).
+    ''' </summary>
+    Public Function RoundDoubleWithPrecisionAsym(ByVal Amount As Double, ByVal Precision As Double, Optional ByVal Mode As GDeclaration.ERoundDoubleMode = GDeclaration.ERoundDoubleMode.ERDMNearest) As Double
+        If Precision <= 0 OrElse Mode = GDeclaration.ERoundDoubleMode.ERDMIgnore Then Return Amount
+        ' The steps are counted in decimal so that 0.1 + 0.2 lands on its step.
+        Dim steps As Decimal = CDec(Amount) / CDec(Precision)
+        Select Case Mode
+            Case GDeclaration.ERoundDoubleMode.ERDMLowest
+                steps = Decimal.Floor(Decimal.Round(steps, 9))
+            Case GDeclaration.ERoundDoubleMode.ERDMHighest
+                steps = Decimal.Ceiling(Decimal.Round(steps, 9))
+            Case Else
+                steps = Decimal.Floor(Decimal.Round(steps, 9) + 0.5D)
+        End Select
+        Return CDbl(steps * CDec(Precision))
+    End Function
 
     ''' <summary>
     ''' Reads the install root and the settings of Ini\GBasic.ini. WithMessageBox shows the errors
@@ -36,11 +169,133 @@ Public Class GGBasic
         mGPath = mGPath.TrimEnd("\"c, "/"c)
         Dim config As New GConfig(mGPath & "\Ini\GBasic.ini")
         config.ReadString("Database", "Language", "", Language)
+        Dim newCashDesk As Boolean
+        config.ReadBoolean("Parameters", "NewCashDesk", True, newCashDesk)
+        mIsNewCashDesk = newCashDesk
         If UserName <> "" Then
             Me.UserName = UserName
             Me.Password = Password
         End If
         Return True
+    End Function
+
+    Private Shared mIsNewCashDesk As Boolean = True
+
+    ''' <summary>
+    ''' True where the cash desk is the new one (Ini\GBasic.ini [Parameters] NewCashDesk).
+    ''' </summary>
+    Public Shared ReadOnly Property IsNewCashDesk() As Boolean
+        Get
+            Return mIsNewCashDesk
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The folder of the running program.
+    ''' </summary>
+    Public Shared Function GetExePath() As String
+        Return AppDomain.CurrentDomain.BaseDirectory.TrimEnd("\"c, "/"c)
+    End Function
+
+    ''' <summary>
+    ''' GBasic's own text for an initialisation failure (the message catalogues may be what
+    ''' failed).
+    ''' </summary>
+    Public Shared Function MessageForInit(ByVal Message As EInitMessages) As String
+        Select Case Message
+            Case EInitMessages.EIMConfigError
+                Return "Missing or invalid setting in"
+            Case EInitMessages.EIMDataBase
+                Return "Cannot open the database"
+            Case EInitMessages.EIMMessageError
+                Return "Cannot read the messages of"
+            Case EInitMessages.EIMFile
+                Return "File not found:"
+            Case Else
+                Return "Initialisation failed:"
+        End Select
+    End Function
+
+    Public Const IdSeparator As String = "|"
+
+    ''' <summary>
+    ''' The id of a row for the outside world: its parts (company code, code, usage, ...) joined
+    ''' by IdSeparator. A parent and child id is the parent's three parts then the child's.
+    ''' </summary>
+    Public Shared Function FormatId(ByVal ParamArray Parts As Object()) As String
+        Dim texts As New List(Of String)
+        For Each p As Object In Parts
+            If TypeOf p Is GBString Then
+                texts.Add(CType(p, GBString).Value)
+            Else
+                texts.Add(CStr(p))
+            End If
+        Next
+        Return String.Join(IdSeparator, texts.ToArray())
+    End Function
+
+    Private Shared Function IdParts(ByVal Id As String) As String()
+        If Id Is Nothing Then Return New String() {}
+        Return Id.Split(New String() {IdSeparator}, StringSplitOptions.None)
+    End Function
+
+    ''' <summary>
+    ''' Where company code and code sit: the child's in a parent and child id, the last two
+    ''' parts of a 4-part id (type, status, company, code), else the first two.
+    ''' </summary>
+    Private Shared Function CompanyIndex(ByVal parts As String()) As Integer
+        Select Case parts.Length
+            Case 6
+                Return 3
+            Case 4
+                Return 2
+            Case Else
+                Return 0
+        End Select
+    End Function
+
+    Private Shared Function Part(ByVal parts As String(), ByVal index As Integer) As String
+        If index < parts.Length Then Return parts(index)
+        Return ""
+    End Function
+
+    Public Shared Function IsParentChildId(ByVal Id As String) As Boolean
+        Return IdParts(Id).Length = 6
+    End Function
+
+    Public Shared Function GetCompanyCodeFromId(ByVal Id As String) As GBString
+        Dim parts As String() = IdParts(Id)
+        Return New GBString(Part(parts, CompanyIndex(parts)))
+    End Function
+
+    Public Shared Function GetCodeFromId(ByVal Id As String) As GBString
+        Dim parts As String() = IdParts(Id)
+        Return New GBString(Part(parts, CompanyIndex(parts) + 1))
+    End Function
+
+    Public Shared Function GetValidityUnitFromId(ByVal Id As String) As Short
+        Dim parts As String() = IdParts(Id)
+        Dim s As String = Part(parts, CompanyIndex(parts) + 2)
+        If s = "" Then Return 0
+        Return CShort(s)
+    End Function
+
+    Public Shared Function GetChildCodeFromId(ByVal Id As String) As GBString
+        Return GetCodeFromId(Id)
+    End Function
+
+    Public Shared Function GetParentCompanyCodeFromId(ByVal Id As String) As GBString
+        Return New GBString(Part(IdParts(Id), 0))
+    End Function
+
+    Public Shared Function GetParentCodeFromId(ByVal Id As String) As GBString
+        Return New GBString(Part(IdParts(Id), 1))
+    End Function
+
+    Public Shared Function GetParentValidityUnitFromId(ByVal Id As String) As Short
+        Dim s As String = Part(IdParts(Id), 2)
+        If s = "" Then Return 0
+        Return CShort(s)
     End Function
 
 End Class

@@ -106,3 +106,7 @@ End Class
 Public Class GCollectionGCodeAndCompany
     Inherits GGenericCollection(Of GCodeAndCompany)
 End Class
+
+Public Class GCollectionGMessage
+    Inherits GGenericCollection(Of GMessage)
+End Class

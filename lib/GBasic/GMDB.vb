@@ -313,11 +313,9 @@ Public Class GMDBColumn
 
     Private ReadOnly mResultSet As GMDBResultSet
     Private ReadOnly mIndex As Integer
-    Private ReadOnly mName As String
 
     Friend Sub New(ByVal ResultSet As GMDBResultSet, ByVal Name As String, ByVal Index As Integer)
         mResultSet = ResultSet
-        mName = Name
         mIndex = Index
     End Sub
 

@@ -1,0 +1,107 @@
+''' <summary>
+''' GMDB on the database GBasicTest (db/GBasicTest.sql), reached by its ODBC DSN.
+''' </summary>
+Public Class GMDBTests
+    Implements IDisposable
+
+    Private ReadOnly MDB As New GMDB
+
+    Public Sub New()
+        Assert.True(MDB.Init("GBasicTest"), "DSN GBasicTest: run db/setup")
+        MDB.ExecuteQuery("DELETE FROM Note")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        MDB.Dispose()
+    End Sub
+
+    Private Function Count(ByVal sql As String) As Integer
+        Dim rs As GMDBResultSet = Nothing
+        Dim n As Integer
+        Assert.True(MDB.ExecuteQueryWithResult(sql, rs, n))
+        Return CInt(rs.rdoColumns(0).Value)
+    End Function
+
+    <Fact>
+    Public Sub QueryWithBracketsTopPlusAndIif()
+        Dim rs As GMDBResultSet = Nothing
+        Dim n As Integer
+        Assert.True(MDB.ExecuteQueryWithResult("SELECT TOP 2 [Code] + '-' + Label AS Txt, iif(Qty > 1, 'many', 'one') AS Kind FROM [Order] WHERE Label <> '[x]' ORDER BY Code DESC", rs, n))
+        Assert.Equal(2, n)
+        Assert.Equal("C3-Third", rs.rdoColumns("Txt").Value)
+        Assert.Equal("many", rs.rdoColumns("KIND").Value)
+    End Sub
+
+    <Fact>
+    Public Sub TopInsideSubqueryLimitsOnlyTheSubquery()
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM [Order] WHERE Code IN (SELECT TOP 1 Code FROM [Order] ORDER BY Qty DESC)"))
+    End Sub
+
+    <Fact>
+    Public Sub ResultSetIsWalkedToEOF()
+        Dim rs As GMDBResultSet = Nothing
+        Dim n As Integer
+        Assert.True(MDB.ExecuteQueryWithResult("SELECT Code, Qty FROM [Order] ORDER BY Code", rs, n))
+        Dim codes As String = ""
+        Dim total As Integer
+        While Not rs.EOF
+            codes &= CStr(rs.rdoColumns("Code").Value)
+            total += CInt(rs.rdoColumns("Qty").Value)
+            rs.MoveNext()
+        End While
+        Assert.Equal("A1B2C3", codes)
+        Assert.Equal(6, total)
+        rs.MoveFirst()
+        Assert.Equal("A1", rs.rdoColumns("code").Value)
+    End Sub
+
+    <Fact>
+    Public Sub TransactionEndedWithFailureIsRolledBack()
+        MDB.BeginTransaction()
+        Assert.True(MDB.ExecuteQuery("INSERT INTO Note VALUES ('kept?', '2024-01-01')"))
+        MDB.EndTransaction(False)
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM Note"))
+    End Sub
+
+    <Fact>
+    Public Sub FailedInnerTransactionRollsBackTheOuterOne()
+        MDB.BeginTransaction()
+        MDB.ExecuteQuery("INSERT INTO Note VALUES ('outer', '2024-01-01')")
+        MDB.BeginTransaction()
+        MDB.ExecuteQuery("INSERT INTO Note VALUES ('inner', '2024-01-01')")
+        MDB.EndTransaction(False)
+        MDB.EndTransaction(True)
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM Note"))
+    End Sub
+
+    <Fact>
+    Public Sub FailingQueryReturnsFalseAndSetsTheError()
+        Dim rs As GMDBResultSet = Nothing
+        Dim n As Integer
+        Assert.False(MDB.ExecuteQueryWithResult("SELECT NoSuchColumn FROM [Order]", rs, n))
+        Assert.Equal("ExecuteQueryWithResult", New GBGlobal().GB.Error.Method)
+    End Sub
+
+    <Fact>
+    Public Sub FormattedStringAndDateGoInAndComeBackUnchanged()
+        Dim txt As New GBString("O'Brien's ""x""")
+        Dim created As New GBDate(New Date(2024, 3, 5, 14, 7, 9))
+        Assert.Equal("'O''Brien''s ""x""'", txt.VBtoSQL(MDB.BaseType))
+        Assert.Equal("'2024-03-05 14:07:09'", created.DateTimeVBtoSQL(MDB.BaseType))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO Note VALUES (" & txt.VBtoSQL(MDB.BaseType) & ", " & created.DateTimeVBtoSQL(MDB.BaseType) & ")"))
+        Dim rs As GMDBResultSet = Nothing
+        Dim n As Integer
+        Assert.True(MDB.ExecuteQueryWithResult("SELECT Txt, Created FROM Note WHERE Txt" & txt.VBtoSQLEgal(MDB.BaseType) & " AND Created=" & created.DateTimeVBtoSQL(MDB.BaseType), rs, n))
+        Assert.Equal(1, n)
+        Dim back As New GBDate
+        back.SQLToVB(rs.rdoColumns("Created").Value)
+        Assert.Equal(created.Value, back.Value)
+    End Sub
+
+    <Fact>
+    Public Sub AccessDateFormatIsUsedForAccess()
+        Dim d As New GBDate(New Date(2024, 3, 5, 14, 7, 9))
+        Assert.Equal("#03/05/2024 00:00:00#", d.DateVBtoSQL(GDeclaration.EDBDriverType.EDBDriverTypeAccess))
+    End Sub
+
+End Class
