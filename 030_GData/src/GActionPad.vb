@@ -206,7 +206,7 @@ Public Class GActionPad
     If Not found Then
 
       ' The searched keys go into the error detail.
-      GGlobal.GDI.Error.Init(MMessage, EGDMODomain.EGDOMOActionPad, EError.ENotFound, _
+      GGlobal.GDI.Error.Init(MMessage, EGDDomain.EGDDGActionPad, EError.ENotFound, _
                     EErrorLevel.Fatal, "GActionPad", "Find", companyCode & ", " & code)
 
     End If
@@ -246,7 +246,7 @@ Public Class GActionPad
     If String.IsNullOrEmpty(CompanyCode.Value) Then
 
       GGlobal.GDI.Error.Init(MMessage, _
-                    EGDMODomain.EGDOMOActionPad, _
+                    EGDDomain.EGDDGActionPad, _
                     EError.EMandatoryCompanyCode, _
                     EErrorLevel.Fatal, _
                     "GActionPad", _
@@ -257,7 +257,7 @@ Public Class GActionPad
     ElseIf String.IsNullOrEmpty(Code.Value) Then
 
       GGlobal.GDI.Error.Init(MMessage, _
-                    EGDMODomain.EGDOMOActionPad, _
+                    EGDDomain.EGDDGActionPad, _
                     EError.EMandatoryCode, _
                     EErrorLevel.Fatal, _
                     "GActionPad", _
@@ -268,7 +268,7 @@ Public Class GActionPad
     ElseIf String.IsNullOrEmpty(Label.Value) Then
 
       GGlobal.GDI.Error.Init(MMessage, _
-                    EGDMODomain.EGDOMOActionPad, _
+                    EGDDomain.EGDDGActionPad, _
                     EError.EMandatoryLabel, _
                     EErrorLevel.Fatal, _
                     "GActionPad", _
@@ -280,7 +280,7 @@ Public Class GActionPad
     ElseIf String.IsNullOrEmpty(XMLDescription) Then
 
       GGlobal.GDI.Error.Init(MMessage, _
-                    EGDMODomain.EGDOMOActionPad, _
+                    EGDDomain.EGDDGActionPad, _
                     EError.EMandatoryDescriptionXML, _
                     EErrorLevel.Fatal, _
                     "GActionPad", _

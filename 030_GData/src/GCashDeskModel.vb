@@ -565,7 +565,7 @@ Public Class GCashDeskModel
         mvarStatus = 1
         mvarCalendar_CompanyCode.Value = ""
         mvarCalendar_Code.Value = ""
-        mvarCalendar_Type.Value = GCalendar.EICSType.EICalendarNone
+        mvarCalendar_Type.Value = GDeclaration.ECalendarType.ECATNone
         mvarAccount_CompanyCode.Value = ""
         mvarGeographic.Value = False
         mvarLockContractCustomer.Value = False

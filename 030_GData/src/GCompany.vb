@@ -955,7 +955,7 @@ Partial Public Class GCompany
             ' reason as well as False.
             Allow = False
             ' Access refused
-            GDI.Error.Init(MMessage, EGDModules.EGDMCompany, Error_Renamed.EAllow, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "Allow", "", "", LastErrorStack.ENone, "")
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCompany, Error_Renamed.EAllow, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "Allow", "", "", 0, "")
         End If
     End Function
 
@@ -1113,7 +1113,7 @@ Partial Public Class GCompany
         ' An account is only added to the company whose code it carries. The foreign code is
         ' passed into the error.
         If Code.Value <> Account.CompanyCode.Value Then
-            GDI.Error.Init(MMessage, EGDModules.EGDMCompany, Error_Renamed.EAddNewAccount, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "AddNewAccount", Account.CompanyCode.Value, "", LastErrorStack.ENone, "")
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCompany, Error_Renamed.EAddNewAccount, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "AddNewAccount", Account.CompanyCode.Value, "", 0, "")
             AddNewAccount = False
             Exit Function
         End If
@@ -1133,7 +1133,7 @@ Partial Public Class GCompany
 
         ' Same ownership rule as AddNewAccount.
         If Code.Value <> Account.CompanyCode.Value Then
-            GDI.Error.Init(MMessage, EGDModules.EGDMCompany, Error_Renamed.EDeleteAccount, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "DeleteAccount", Account.CompanyCode.Value, "", LastErrorStack.ENone, "")
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCompany, Error_Renamed.EDeleteAccount, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "DeleteAccount", Account.CompanyCode.Value, "", 0, "")
             DeleteAccount = False
             Exit Function
         End If
@@ -1298,7 +1298,7 @@ Partial Public Class GCompany
 
         ' Tests if Code is set
         If mvarCode.Value = "" Then
-            GDI.Error.Init(MMessage, EGDModules.EGDMCompany, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "Mandatory", "", "", LastErrorStack.ENone, "")
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCompany, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "Mandatory", "", "", 0, "")
             Mandatory = False
         Else
             ' Normalises the code to its integer form: "007" becomes "7", and "2.5" becomes "2"
@@ -1311,7 +1311,7 @@ Partial Public Class GCompany
         ' tests if the LIBELLE is set.
         If Mandatory = True And mvarName.Value = "" Then
 
-            GDI.Error.Init(MMessage, EGDModules.EGDMCompany, Error_Renamed.EMandatoryName, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "Mandatory", "", "", LastErrorStack.ENone, "")
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCompany, Error_Renamed.EMandatoryName, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "Mandatory", "", "", 0, "")
             Mandatory = False
 
         End If
@@ -1349,7 +1349,7 @@ Partial Public Class GCompany
         ' calendar must belong to this company. The calendar code itself is not checked.
         If mvarWeaCalendar_CompanyCode.Value <> "" AndAlso mvarCode.Value <> mvarWeaCalendar_CompanyCode.Value Then
 
-            GDI.Error.Init(MMessage, EGDModules.EGDMCompany, Error_Renamed.EValidateWeaCalendar, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidateWeaCalendar", "", "", LastErrorStack.ENone, "")
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCompany, Error_Renamed.EValidateWeaCalendar, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidateWeaCalendar", "", "", 0, "")
             ValidateWeaCalendar = False
 
         End If
@@ -1396,7 +1396,7 @@ Partial Public Class GCompany
 
             If mvarCode.Value <> mvarPriceGroup_CompanyCode.Value Then
 
-                GDI.Error.Init(MMessage, EGDModules.EGDMCompany, Error_Renamed.EValidatePriceGroup, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidatePriceGroup", "", "", LastErrorStack.ENone, "")
+                GDI.Error.Init(MMessage, EGDDomain.EGDDGCompany, Error_Renamed.EValidatePriceGroup, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidatePriceGroup", "", "", 0, "")
                 ValidatePriceGroup = False
 
             End If
@@ -1411,14 +1411,14 @@ Partial Public Class GCompany
 
                     If PriceGroup.PGType <> EPriceGroupType.EPGDescribed Then
 
-                        GDI.Error.Init(MMessage, EGDModules.EGDMCompany, Error_Renamed.EValidatePriceGroupDesc, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidatePriceGroup", "", "", LastErrorStack.ENone, "")
+                        GDI.Error.Init(MMessage, EGDDomain.EGDDGCompany, Error_Renamed.EValidatePriceGroupDesc, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidatePriceGroup", "", "", 0, "")
                         ValidatePriceGroup = False
 
                     Else
 
                         If PriceGroup.Group_Code.Value <> "" Then
 
-                            GDI.Error.Init(MMessage, EGDModules.EGDMCompany, Error_Renamed.EValidatePriceGroupgroup, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidatePriceGroup", "", "", LastErrorStack.ENone, "")
+                            GDI.Error.Init(MMessage, EGDDomain.EGDDGCompany, Error_Renamed.EValidatePriceGroupgroup, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidatePriceGroup", "", "", 0, "")
                             ValidatePriceGroup = False
 
                         End If
@@ -1442,7 +1442,7 @@ Partial Public Class GCompany
         ' this company's code.
         If mvarActCalendar_CompanyCode.Value <> "" AndAlso mvarCode.Value <> mvarActCalendar_CompanyCode.Value Then
 
-            GDI.Error.Init(MMessage, EGDModules.EGDMCompany, Error_Renamed.EValidateActCalendar, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidateActCalendar", "", "", LastErrorStack.ENone, "")
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCompany, Error_Renamed.EValidateActCalendar, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidateActCalendar", "", "", 0, "")
             ValidateActCalendar = False
 
         End If
@@ -1462,7 +1462,7 @@ Partial Public Class GCompany
         ' Same ownership rule as the week calendar.
         If mvarDayCalendar_CompanyCode.Value <> "" AndAlso mvarCode.Value <> mvarDayCalendar_CompanyCode.Value Then
 
-            GDI.Error.Init(MMessage, EGDModules.EGDMCompany, Error_Renamed.EValidateDayCalendar, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidateDayCalendar", "", "", LastErrorStack.ENone, "")
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCompany, Error_Renamed.EValidateDayCalendar, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "ValidateDayCalendar", "", "", 0, "")
             ValidateDayCalendar = False
 
         End If
@@ -2178,9 +2178,9 @@ Partial Public Class GCompany
         mvarCDuplicateSupport_Code.Value = ""
         mvarPriceGroup_CompanyCode.Value = ""
         mvarPriceGroup_Code.Value = ""
-        mvarActCalendar_Type.Value = GDeclaration.ECalendarType.ECATStandard
-        mvarWeaCalendar_Type.Value = GDeclaration.ECalendarType.ECATStandard
-        mvarDayCalendar_Type.Value = GDeclaration.ECalendarType.ECATStandard
+        mvarActCalendar_Type.Value = GDeclaration.ECalendarType.ECATNone
+        mvarWeaCalendar_Type.Value = GDeclaration.ECalendarType.ECATNone
+        mvarDayCalendar_Type.Value = GDeclaration.ECalendarType.ECATNone
         mvarLogo = Nothing
         mvarTaxID.Value = ""
         mvarWithDongle.Value = False

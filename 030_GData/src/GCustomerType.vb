@@ -229,21 +229,21 @@ Public Class GCustomerType
 
         If mvarCompanyCode.Value = "" Then
 
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, g_ErrorLevCrash, "GCustomerType", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCustomerType", "Mandatory", "", "", 0, "")
             Mandatory = False
 
         End If
 
         If Mandatory And mvarCode.Value = "" Then
 
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCode, g_ErrorLevCrash, "GCustomerType", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCustomerType", "Mandatory", "", "", 0, "")
             Mandatory = False
 
         End If
 
         If Mandatory And mvarLabel.Value = "" Then
 
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryLabel, g_ErrorLevCrash, "GCustomerType", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GCustomerType", "Mandatory", "", "", 0, "")
             Mandatory = False
 
         End If

@@ -196,7 +196,7 @@ Imports GBasic.GBasic
     ''' </summary>
     Public Shared Function MakeItemListWithInvoicingWithGroup(ByVal Company As GCompany, ByVal WithSuppliers As Boolean) As GBasic.GItemList
         Dim Query As String
-        Query = "SELECT Code, CompanyCode, Name FROM ContractCustomer WHERE CompanyCode" & Company.ConfigCodeToSQLEgal(WithSuppliers) & " AND InvoicingWithGroup=" & GBasic.GBBoolean.VBtoSQL(GGlobal.MDB.BaseType, True)
+        Query = "SELECT Code, CompanyCode, Name FROM ContractCustomer WHERE CompanyCode" & Company.ConfigCodeToSQLEgal(WithSuppliers) & " AND InvoicingWithGroup=" & GBasic.GBBoolean.VBtoSQL(True, GGlobal.MDB.BaseType)
         Return GItemList.MakeListCodeAndCompany(GGlobal.MDB, _
                                                 False, _
                                                 Company.IsOtherConfigSuppliers(), _

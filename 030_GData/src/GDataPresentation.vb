@@ -94,10 +94,10 @@ Public Class GDataPresentation
 
         ' On failure, the error Info holds the company code and data type for tracing.
         If String.IsNullOrEmpty(CompanyCode.Value) Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCompanyCode, g_ErrorLevCrash, "GDataPresentation", "Validate", CompanyCode.Value & ", " & DataType.ToString, "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GDataPresentation", "Validate", CompanyCode.Value & ", " & DataType.ToString, "", 0, "")
             Validate = False
         ElseIf String.IsNullOrEmpty(CInt(DataType)) Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryDataType, g_ErrorLevCrash, "GDataPresentation", "Validate", CompanyCode.Value & ", " & DataType.ToString, "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryDataType, GBasic.GDeclaration.EErrorLevel.ELError, "GDataPresentation", "Validate", CompanyCode.Value & ", " & DataType.ToString, "", 0, "")
             Validate = False
         Else
             Validate = True
@@ -114,7 +114,7 @@ Public Class GDataPresentation
         If Not Find Then
             ' When no single matching row exists, ENotFound is logged and this object's fields are
             ' left unchanged.
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.ENotFound, g_ErrorLevCrash, "GDataPresentation", "Find", companyCode & ", " & dataType.ToString, "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.ENotFound, GBasic.GDeclaration.EErrorLevel.ELError, "GDataPresentation", "Find", companyCode & ", " & dataType.ToString, "", 0, "")
         End If
 
     End Function

@@ -386,6 +386,8 @@ Public Module GDeclaration
         EICProductUnitPriceWithoutSymbol
         ''' <summary>Additional control BarCode of the pass, product or card.</summary>
         EICAdditionalControlBarCode
+        ''' <summary>Amount of the main ticket</summary>
+        EICMainTicketAmount
     End Enum
 
     ''' <summary>
@@ -611,6 +613,20 @@ Public Module GDeclaration
         ETDGeneralData
         ''' <summary>GG Accounting Transmission Mode</summary>
         ETDAccountingData
+        ''' <summary>Upload between a master and a slave cash desk</summary>
+        ETDInternalUpload
+        ''' <summary>Download between a master and a slave cash desk</summary>
+        ETDInternalDownload
+    End Enum
+
+    ''' <summary>
+    ''' What the Transmission links of a cash desk allow it (flags, GCashDesk.GetAuthorization).
+    ''' </summary>
+    <Flags()> Public Enum EAuthorizationMask As Short
+        EAMCashDeskAddNew = 1
+        EAMCashDeskUpdateMachine = 2
+        EAMCashDeskModelUpdateHistorical = 4
+        EAMCashDeskModelDownload = 8
     End Enum
 
     ''' <summary>

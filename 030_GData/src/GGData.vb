@@ -299,6 +299,9 @@ Partial Public Class GGData
         End Select
     End Function
     Public GSharedPath As String
+    ' The type of the cash desk of this machine, found by Connect; ConnectCashier limits the
+    ' cashier's services to the profile of this type.
+    Private CashDeskTypeCode As New GBasic.GBString
     ''' <summary>
     ''' Code of the reserved price group that every ticket lookup falls back to. FindTicket,
     ''' FindTicketListWithLabel and FindTicketWithoutKey read it from here or from GDI.
@@ -1793,7 +1796,7 @@ Partial Public Class GGData
             New TRefInfo(GDeclaration.EInfoCode.EICPriceGroupLabel), _
             New TRefInfo(GDeclaration.EInfoCode.EICNumControlTicket), _
             New TRefInfo(GDeclaration.EInfoCode.EICVoucher), _
-            New TRefInfo(GDeclaration.EInfoCode.EICBarCodeAlrilia, GDeclaration.ERefInfoType.ERITBarCode), _
+            New TRefInfo(GDeclaration.EInfoCode.EICBarCodeTemposki, GDeclaration.ERefInfoType.ERITBarCode), _
             New TRefInfo(GDeclaration.EInfoCode.EICTicketWithTVA), _
             New TRefInfo(GDeclaration.EInfoCode.EICQuantityWithTVA, GDeclaration.ERefInfoType.ERITNumber), _
             New TRefInfo(GDeclaration.EInfoCode.EICAmountWithTVA), _
@@ -1858,7 +1861,7 @@ Partial Public Class GGData
             Dim ri As GData.GRefInfo = New GData.GRefInfo
             ri.Code = Info.Code
             ri.Type = Info.Type
-            ri.Label = MMessage.FindMessage(GDeclaration.EDomain.EDCNCRefInfoCodeLabel, ri.Code)
+            ri.Label = MMessage.FindMessage(GDeclaration.EGDDomain.ECNCRefInfoLabel, ri.Code)
             Call ri.AddNew(True)
         Next
     End Sub
@@ -1869,7 +1872,7 @@ Partial Public Class GGData
     Private Function AddNewGroupType(ByVal mode As CreateDataModeEnum, ByVal GroupTypeCode As GDeclaration.EGroupTypeCode, ByVal Exclusive As Boolean) As Boolean
         Dim Gt As GData.GGroupType = New GData.GGroupType
         Gt.Code.Value = GGlobal.GDI.GetGroupTypeCode(GroupTypeCode).Value
-        Gt.Label.Value = MMessage.FindMessage(GDeclaration.EDomain.EDCNCGroupTypeLabel, GroupTypeCode)
+        Gt.Label.Value = MMessage.FindMessage(GDeclaration.EGDDomain.ECNCGroupTypeLabel, GroupTypeCode)
         Gt.Exclusive.Value = Exclusive
         If mode = CreateDataModeEnum.AddNew Then
             Return Gt.AddNew(True)
@@ -3041,7 +3044,7 @@ Partial Public Class GGData
             If dataPresentation IsNot Nothing Then
                 ' A SortOrder other than name or custom leaves the clause empty, so no ORDER BY is
                 ' added.
-                If dataPresentation.SortOrder = GDeclaration.ESortOrder.ESOName Then
+                If dataPresentation.SortOrder = GDeclaration.ESortOrder.ESORepresentation Then
                     Select Case dataPresentation.Representation
                         Case GDeclaration.ERepresentation.ERName
                             complement = " ORDER BY " & LabelField
@@ -3082,7 +3085,7 @@ Partial Public Class GGData
     End Function
 
     Public Function FindMsgDatabaseDescriptor(ByVal type As GDeclaration.EDatabaseDescriptor) As String
-        Return MMessage.FindMessage(GDeclaration.EDomain.EDCNCDatabaseDescriptorLabel, type)
+        Return MMessage.FindMessage(GDeclaration.EGDDomain.EGDDDatabaseDescriptor, type)
     End Function
 
     Public Function AddLinkInvoiceGroup(ByVal ContractCustomer_CompanyCode As GBasic.GBString, ByVal ContractCustomer_Code As GBasic.GBString, ByVal Group As GData.GGroup, ByVal GCommit As Boolean) As Boolean

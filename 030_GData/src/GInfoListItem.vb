@@ -142,25 +142,25 @@ Public Class GInfoListItem
     ' Checks run in the order company, info list, code, label. Because of "OK And", only the first
     ' missing field raises an error.
     If mvarCompanyCode.Value = "" Then
-      GGlobal.GDI.Error.Init(MMessage, CInt(EGDMODomain.EGDOMOGInfoListItem), Error_Renamed.EMandatoryCompanyCode, _
+      GGlobal.GDI.Error.Init(MMessage, CInt(EGDDomain.EGDDGInfoListItem), Error_Renamed.EMandatoryCompanyCode, _
       EErrorLevel.Fatal, "GInfoListItem", "Mandatory")
       OK = False
     End If
 
     If OK And mvarInfoList_Code.Value = "" Then
-      GGlobal.GDI.Error.Init(MMessage, CInt(EGDMODomain.EGDOMOGInfoListItem), Error_Renamed.EMandatoryInfoList, EErrorLevel.Fatal, _
+      GGlobal.GDI.Error.Init(MMessage, CInt(EGDDomain.EGDDGInfoListItem), Error_Renamed.EMandatoryInfoList, EErrorLevel.Fatal, _
                     "GInfoListItem", "Mandatory")
       OK = False
     End If
 
     If OK And mvarCode.Value = "" Then
-      GGlobal.GDI.Error.Init(MMessage, CInt(EGDMODomain.EGDOMOGInfoListItem), Error_Renamed.EMandatoryCode, EErrorLevel.Fatal, _
+      GGlobal.GDI.Error.Init(MMessage, CInt(EGDDomain.EGDDGInfoListItem), Error_Renamed.EMandatoryCode, EErrorLevel.Fatal, _
                     "GInfoListItem", "Mandatory")
       OK = False
     End If
 
     If OK And mvarLabel.Value = "" Then
-      GGlobal.GDI.Error.Init(MMessage, CInt(EGDMODomain.EGDOMOGInfoListItem), Error_Renamed.EMandatoryInfo, EErrorLevel.Fatal, _
+      GGlobal.GDI.Error.Init(MMessage, CInt(EGDDomain.EGDDGInfoListItem), Error_Renamed.EMandatoryInfo, EErrorLevel.Fatal, _
                     "GInfoListItem", "Mandatory")
       OK = False
     End If

@@ -710,7 +710,7 @@ Friend Class GMMoreInfo
             ' "COL", the text "COL-") passed through TranslateLikeCriteria, restricted to the
             ' EInfoList type.
             SQLQuery = SQLQuery & " AND Code LIKE " & GBString.TranslateLikeCriteria(InfoList.Code.Value & "-", True)
-            SQLQuery = SQLQuery & " AND Type=" & CStr(ELocalizationObjectType.EInfoList)
+            SQLQuery = SQLQuery & " AND Type=" & CStr(ELocalizationObjectType.EInfoListItem)
             ReturnValue = GGlobal.MDB.ExecuteQuery(SQLQuery)
         End If
 
@@ -890,7 +890,7 @@ Friend Class GMMoreInfo
         ReturnValue = True
         SQLQuery = "SELECT CompanyCode, Code, Type"
         SQLQuery = SQLQuery & " FROM InfoList"
-        SQLQuery = SQLQuery & " WHERE Type<>" & EInfoListType.EOrdinaryList
+        SQLQuery = SQLQuery & " WHERE Type<>" & EInfoListType.EDefault
         ReturnValue = GGlobal.MDB.ExecuteQueryWithResultNoNbr(SQLQuery, rdoResult)
         If (ReturnValue) Then
             While Not rdoResult.EOF

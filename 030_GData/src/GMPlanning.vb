@@ -1009,7 +1009,7 @@ Friend Class GMPlanning
             ' At least one covering period is enough. With several, the first row is used, and the
             ' query has no ORDER BY.
             If MyCount < 1 Then
-                GDI.Error.Init(MMessage, EMErrCode.EMErrNotFound, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "FindPeriodType", Calendar.CompanyCode.Value + " " + Calendar.Code.Value + DateValidity.DateTimeFormatString)
+                GDI.Error.Init(MMessage, MyDomain, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "FindPeriodType", Calendar.CompanyCode.Value + " " + Calendar.Code.Value + DateValidity.DateTimeFormatString)
                 MyBoolean = False
             Else
                 InitPeriodType(MyResultSet, PeriodType)
@@ -1086,7 +1086,7 @@ Friend Class GMPlanning
             ' StartDate make this fail, whereas FindPeriodTypeWithDate takes the first row.
             ' PeriodType and Prorata are left untouched on failure.
             If MyCount <> 1 Then
-                GDI.Error.Init(MMessage, EMErrCode.EMErrNotFound, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "FindPeriodType", Calendar.CompanyCode.Value + " " + Calendar.Code.Value + StartDate.DateTimeFormatString)
+                GDI.Error.Init(MMessage, MyDomain, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "FindPeriodType", Calendar.CompanyCode.Value + " " + Calendar.Code.Value + StartDate.DateTimeFormatString)
                 MyBoolean = False
             Else
                 InitPeriodType(MyResultSet, PeriodType)

@@ -53,7 +53,7 @@ Partial Friend Class GMTicket
     ''' filteredObjectsNumber to the filtered count. Returns False if the page query fails; a failed
     ''' count leaves filteredObjectsNumber at 0.
     ''' </summary>
-    Public Function UpdateObjectsPadTable(ByVal companyCode As GBasic.GBString, ByVal cashDeskCode As GBasic.GBString, ByVal filtersFromString As Dictionary(Of String, GBasic.GBString), ByVal filtersFromInfoList As Dictionary(Of String, GBasic.GBString), ByVal filtersFromStartDouble As Dictionary(Of String, GBasic.GBDouble), ByVal filtersFromEndDouble As Dictionary(Of String, GBasic.GBDouble), ByVal sortDirections As Dictionary(Of String, GDeclaration.ESortDirection), ByVal currentPageNumber As Integer, ByRef table As DataTable, ByRef filteredObjectsNumber As Integer, ByVal limitedIds As GBasic.GCollectionGBString) As Boolean
+    Public Function UpdateObjectsPadTable(ByVal companyCode As GBasic.GBString, ByVal cashDeskCode As GBasic.GBString, ByVal filtersFromString As Dictionary(Of String, GBasic.GBString), ByVal filtersFromInfoList As Dictionary(Of String, GBasic.GBString), ByVal filtersFromStartDouble As Dictionary(Of String, GBasic.GBDouble), ByVal filtersFromEndDouble As Dictionary(Of String, GBasic.GBDouble), ByVal sortDirections As Dictionary(Of String, GBasic.GDeclaration.ESortDirection), ByVal currentPageNumber As Integer, ByRef table As DataTable, ByRef filteredObjectsNumber As Integer, ByVal limitedIds As GBasic.GCollectionGBString) As Boolean
         ' Get the request to fill the PAD.
         Dim selectClause As New StringBuilder()
         Dim orderByClause As New StringBuilder()
@@ -266,7 +266,7 @@ Partial Friend Class GMTicket
         Return total
     End Function
 
-    Public Function GetObjectsPadPage(ByVal companyCode As GBasic.GBString, ByVal cashDeskCode As GBasic.GBString, ByVal filtersFromString As Dictionary(Of String, GBasic.GBString), ByVal filtersFromInfoList As Dictionary(Of String, GBasic.GBString), ByVal filtersFromStartDouble As Dictionary(Of String, GBasic.GBDouble), ByVal filtersFromEndDouble As Dictionary(Of String, GBasic.GBDouble), ByVal sortDirections As Dictionary(Of String, GDeclaration.ESortDirection), ByVal objectId As String, ByVal limitedIds As GBasic.GCollectionGBString) As Integer
+    Public Function GetObjectsPadPage(ByVal companyCode As GBasic.GBString, ByVal cashDeskCode As GBasic.GBString, ByVal filtersFromString As Dictionary(Of String, GBasic.GBString), ByVal filtersFromInfoList As Dictionary(Of String, GBasic.GBString), ByVal filtersFromStartDouble As Dictionary(Of String, GBasic.GBDouble), ByVal filtersFromEndDouble As Dictionary(Of String, GBasic.GBDouble), ByVal sortDirections As Dictionary(Of String, GBasic.GDeclaration.ESortDirection), ByVal objectId As String, ByVal limitedIds As GBasic.GCollectionGBString) As Integer
         ' Returns the 1-based page that holds objectId under the given filters and sort. Returns
         ' -1 when the Id is empty, does not match exactly one row, or the page query fails.
         If String.IsNullOrEmpty(objectId) Then
@@ -374,7 +374,7 @@ Partial Friend Class GMTicket
                 ' using "<" for ascending and ">" for descending. From the second key on, the test
                 ' is wrapped as " OR (prefix AND key<value)", where the prefix holds equality on
                 ' all earlier keys. This gives k1<v1 OR (k1=v1 AND k2<v2) OR ...
-                Dim clauseTmp As String = field + IIf(sortDirections.Item(property1) = GDeclaration.ESortDirection.ASC, "<", ">") + IIf(value IsNot Nothing, value, usage)
+                Dim clauseTmp As String = field + IIf(sortDirections.Item(property1) = GBasic.GDeclaration.ESortDirection.ASC, "<", ">") + IIf(value IsNot Nothing, value, usage)
                 If clauseTwo.Length > 0 Then
                     clauseTmp = " OR (" & clauseOne.ToString & clauseTmp & ")"
                 End If
@@ -427,7 +427,7 @@ Partial Friend Class GMTicket
         End If
     End Function
 
-    Private Function BuildObjectsPadRequest(ByVal companyCode As GBasic.GBString, ByVal cashDeskCode As GBasic.GBString, ByVal filtersFromString As Dictionary(Of String, GBasic.GBString), ByVal filtersFromInfoList As Dictionary(Of String, GBasic.GBString), ByVal filtersFromStartDouble As Dictionary(Of String, GBasic.GBDouble), ByVal filtersFromEndDouble As Dictionary(Of String, GBasic.GBDouble), ByVal sortDirections As Dictionary(Of String, GDeclaration.ESortDirection), ByVal limitedIds As GBasic.GCollectionGBString, ByVal createView As Boolean, ByRef selectClause As StringBuilder, ByRef orderByClause As StringBuilder, ByRef reverseOrderByClause As StringBuilder, ByRef whereClause As StringBuilder) As Boolean
+    Private Function BuildObjectsPadRequest(ByVal companyCode As GBasic.GBString, ByVal cashDeskCode As GBasic.GBString, ByVal filtersFromString As Dictionary(Of String, GBasic.GBString), ByVal filtersFromInfoList As Dictionary(Of String, GBasic.GBString), ByVal filtersFromStartDouble As Dictionary(Of String, GBasic.GBDouble), ByVal filtersFromEndDouble As Dictionary(Of String, GBasic.GBDouble), ByVal sortDirections As Dictionary(Of String, GBasic.GDeclaration.ESortDirection), ByVal limitedIds As GBasic.GCollectionGBString, ByVal createView As Boolean, ByRef selectClause As StringBuilder, ByRef orderByClause As StringBuilder, ByRef reverseOrderByClause As StringBuilder, ByRef whereClause As StringBuilder) As Boolean
         '# Create the temporary view.
         If createView AndAlso Not Me.CreateTicketsView(companyCode, cashDeskCode, limitedIds) Then
             Return False
@@ -469,7 +469,7 @@ Partial Friend Class GMTicket
 
             orderByClause.Append(tableName & "." & propertyName & "")
             reverseOrderByClause.Append(tableName & "." & propertyName & "")
-            If sortDirections.Item(propertyName) = GDeclaration.ESortDirection.DESC Then
+            If sortDirections.Item(propertyName) = GBasic.GDeclaration.ESortDirection.DESC Then
                 orderByClause.Append(" DESC")
                 reverseOrderByClause.Append(" ASC")
             Else

@@ -316,7 +316,7 @@ Partial Friend Class GMTicket
 		' A reload ticket must have the same PermissionType as the ticket being reloaded.
 		req = req & " AND PT.PermissionType=" & Ticket.PermissionType
 		' Only reload tickets that have a unit count or use custom pricing are listed.
-		req = req & " AND (PT.PermissionNumberOfUnits IS NOT NULL OR PT.PriceMode=" & GDeclaration.ETicketPriceMode.eTPMCustomPrice & ")"
+		req = req & " AND (PT.PermissionNumberOfUnits IS NOT NULL OR PT.PriceMode=" & GDeclaration.ETicketPriceMode.ETPMManualPrice & ")"
 
 		If PriceGroup.Group_Code.Value <> "" Then
 			req = req & " AND GT2.Group_Type" & PriceGroup.Group_Type.VBtoSQLEgal()

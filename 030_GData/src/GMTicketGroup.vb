@@ -249,7 +249,7 @@ Friend Class GMTicketGroup
         result = GGlobal.MDB.ExecuteQueryWithResult(query, rs, count)
         If result Then
             If count <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EDataSubType.EDSTGroup, Error_Renamed.EFindGroup, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicketGroup", "FindGroup", CompanyCode.Value & " " & Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EFindGroup, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicketGroup", "FindGroup", CompanyCode.Value & " " & Code.Value)
                 result = False
             Else
                 InitGroup(rs, Group)
@@ -470,7 +470,7 @@ Friend Class GMTicketGroup
         result = GGlobal.MDB.ExecuteQueryWithResult(query, rs, count)
         If result = True Then
             If count <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EDataSubType.EDSTGroup, Error_Renamed.EFindGroupType, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicketGroup", "FindGroupType", Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EFindGroupType, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicketGroup", "FindGroupType", Code.Value)
                 result = False
             Else
                 GroupType.Code.SQLToVB(rs.rdoColumns("Code").Value)
@@ -745,7 +745,7 @@ Friend Class GMTicketGroup
         result = GGlobal.MDB.ExecuteQueryWithResult(query, RG, count)
         If result Then
             If count <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, GDeclaration.EDataSubType.EDSTGroup, Error_Renamed.EFindLinkTicket, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicketGroup", "FindLinkTicket", Group.CompanyCode.Value _
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EFindLinkTicket, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicketGroup", "FindLinkTicket", Group.CompanyCode.Value _
                 & " " & Group.Code.Value _
                 & " " & Ticket.CompanyCode.Value _
                 & " " & Str(Ticket.MinUnit))

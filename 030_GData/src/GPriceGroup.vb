@@ -357,15 +357,15 @@ Imports GBasic
     ''' </summary>
     Private Function Mandatory() As Boolean
         Mandatory = True
-        If mvarCompanyCode.Value = GAConst.KEmptyString Then
+        If mvarCompanyCode.Value = "" Then
             GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 0, , "GPriceGroup", "Mandatory")
             Mandatory = False
         End If
-        If Mandatory And mvarCode.Value = GAConst.KEmptyString Then
+        If Mandatory And mvarCode.Value = "" Then
             GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 1, , "GPriceGroup", "Mandatory")
             Mandatory = False
         End If
-        If Mandatory And mvarLabel.Value = GAConst.KEmptyString Then
+        If Mandatory And mvarLabel.Value = "" Then
             GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 2, , "GPriceGroup", "Mandatory")
             Mandatory = False
         End If
@@ -379,14 +379,14 @@ Imports GBasic
         If mvarCode.Value <> GGlobal.GDI.ReservedPriceGroup.Value Then
 
             ' A calendar reference needs both its company code and its code.
-            If Mandatory And mvarCode.Value <> GGlobal.GDI.ReservedPriceGroup.Value And (mvarCalendar_CompanyCode.Value = GAConst.KEmptyString Or mvarCalendar_Code.Value = GAConst.KEmptyString) Then
+            If Mandatory And mvarCode.Value <> GGlobal.GDI.ReservedPriceGroup.Value And (mvarCalendar_CompanyCode.Value = "" Or mvarCalendar_Code.Value = "") Then
                 GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 4, , "GPriceGroup", "Mandatory")
                 Mandatory = False
             End If
 
             ' Only discount groups need a base price group, and both parts of its key must be
             ' filled.
-            If Mandatory And mvarCode.Value <> GGlobal.GDI.ReservedPriceGroup.Value And (mvarPGType = EPriceGroupType.EPGDiscount And (mvarBPriceGroup_CompanyCode.Value = GAConst.KEmptyString Or mvarBPriceGroup_Code.Value = GAConst.KEmptyString)) Then
+            If Mandatory And mvarCode.Value <> GGlobal.GDI.ReservedPriceGroup.Value And (mvarPGType = EPriceGroupType.EPGDiscount And (mvarBPriceGroup_CompanyCode.Value = "" Or mvarBPriceGroup_Code.Value = "")) Then
                 GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 5, , "GPriceGroup", "Mandatory")
                 Mandatory = False
             End If
@@ -528,29 +528,29 @@ Imports GBasic
         ' Now is read twice, so InsertDate and UpdateDate can differ by a few ticks.
         mvarUpdateDate.Value = Now
         mvarInsertDate.Value = Now
-        mvarCompanyCode.Value = KEmptyString
+        mvarCompanyCode.Value = ""
 
-        mvarCode.Value = KEmptyString
+        mvarCode.Value = ""
 
-        mvarLabel.Value = KEmptyString
+        mvarLabel.Value = ""
 
         mvarStatus = 1
 
         mvarPGType = EPriceGroupType.EPGTNone
 
-        mvarGroup_CompanyCode.Value = KEmptyString
+        mvarGroup_CompanyCode.Value = ""
 
-        mvarGroup_Type.Value = KEmptyString
+        mvarGroup_Type.Value = ""
 
-        mvarGroup_Code.Value = KEmptyString
+        mvarGroup_Code.Value = ""
 
-        mvarBPriceGroup_CompanyCode.Value = KEmptyString
+        mvarBPriceGroup_CompanyCode.Value = ""
 
-        mvarBPriceGroup_Code.Value = KEmptyString
+        mvarBPriceGroup_Code.Value = ""
 
-        mvarCalendar_CompanyCode.Value = KEmptyString
+        mvarCalendar_CompanyCode.Value = ""
 
-        mvarCalendar_Code.Value = KEmptyString
+        mvarCalendar_Code.Value = ""
         mvarExclusive.Value = False
         mvarSale.Value = True
         mvarLoyalty.Value = False

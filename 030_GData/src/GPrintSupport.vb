@@ -25,7 +25,7 @@ Public Class GPrintSupport
     End Function
 
 
-    Private Const MyDomain As GBasic.GDeclaration.EGDDomain = GBasic.GDeclaration.EGDDomain.EGDDGPrintSupport
+    Private Const MyDomain As GDeclaration.EGDDomain = GDeclaration.EGDDomain.GPrintSupport
 
     Private Enum ELabel
         errCheckDeviceAdapter

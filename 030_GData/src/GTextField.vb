@@ -1355,7 +1355,7 @@ notAMacro:
         BackColor = 0
         TextColor = 0
 
-        WritingDirection = GDevice.GDeclaration.EFieldWritingDirection.LeftToRight
+        WritingDirection = GDevice.GDeclaration.EFieldWritingDirection.EFWDLeftToRight
 
         Style = 0
         Font.Value = ""

@@ -2437,6 +2437,16 @@ namespace TorvoZo.Devices {
         /// <summary>Prints the specified imprint.</summary>
         /// <param name="imprint">Bitmap to print.</param>
         /// <param name="printParams">Specifies the printing parameters.</param>
+        /// <summary>
+        /// The Evolis printer has no built-in test card; a test print is a PrintTicket with a test image.
+        /// </summary>
+        public void PrintTestCard(TicketTestCardParams printParams) {
+            if (InProductionMode()) {
+                throw new DeviceException(DeviceErrorCode.TicketProductionInterference);
+            }
+            throw new NotSupportedException("the Evolis printer has no test card");
+        }
+
         public void PrintTicket(Bitmap imprint, TicketPrintParams printParams) {
             DeviceHelper.DitherBitmap(imprint);
             DeviceHelper.RotateImage(imprint);

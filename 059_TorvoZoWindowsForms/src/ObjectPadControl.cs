@@ -1897,7 +1897,7 @@ namespace TorvoZo.Windows.Forms
 			string caption = Localization.GetText(Properties.Resources.ControlObjectPad_Inventory, "ObjectPadControl_Inventory");
 			if (this.ParentForm is SecondaryWindowForm && ((SecondaryWindowForm)this.ParentForm).Manager != null) // Standard test
 				caption = ((SecondaryWindowForm)this.ParentForm).Manager.TitleText;
-			if (DialogResult.Yes == StandardMessageBox.Show((IWin32Window)this.ParentForm, Localization.GetText(Properties.Resources.ControlObjectPad_ReallyDelete, "ObjectPadControl_ReallyDelete"),
+			if (StandardMessageBoxButtons.Yes == StandardMessageBox.Show((IWin32Window)this.ParentForm, Localization.GetText(Properties.Resources.ControlObjectPad_ReallyDelete, "ObjectPadControl_ReallyDelete"),
                 caption, MessageBoxButtons.YesNo, MessageBoxIcon.Question, string.Empty))
 			{
 				// Set wait cursor

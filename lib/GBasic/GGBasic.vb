@@ -170,7 +170,7 @@ Public Class GGBasic
         Dim config As New GConfig(mGPath & "\Ini\GBasic.ini")
         config.ReadString("Database", "Language", "", Language)
         Dim newCashDesk As Boolean
-        config.ReadBoolean("Parameters", "NewCashDesk", True, newCashDesk)
+        config.ReadBoolean("IXNOREL", "NEWCASHDESK", True, newCashDesk)
         mIsNewCashDesk = newCashDesk
         If UserName <> "" Then
             Me.UserName = UserName
@@ -182,7 +182,7 @@ Public Class GGBasic
     Private Shared mIsNewCashDesk As Boolean = True
 
     ''' <summary>
-    ''' True where the cash desk is the new one (Ini\GBasic.ini [Parameters] NewCashDesk).
+    ''' True where the cash desk is the new one (Ini\GBasic.ini [IXNOREL] NEWCASHDESK=1/0, as the installer writes it).
     ''' </summary>
     Public Shared ReadOnly Property IsNewCashDesk() As Boolean
         Get

@@ -37,7 +37,11 @@ Public Class GMDB
         Dispose()
         mDSN = DSN
         Dim cs As String = "DSN=" & DSN
-        If GBGlobal.Instance.UserName <> "" Then cs &= ";UID=" & GBGlobal.Instance.UserName & ";PWD=" & GBGlobal.Instance.Password
+        ' The password of an old version (SelraLia.GG7.OverridePassword) replaces the login's.
+        Dim pwd As String = GBGlobal.Instance.Password
+        If Not String.IsNullOrEmpty(SelraLia.GG7.Password) Then pwd = SelraLia.GG7.Password
+        If GBGlobal.Instance.UserName <> "" Then cs &= ";UID=" & GBGlobal.Instance.UserName
+        If pwd <> "" Then cs &= ";PWD=" & pwd
         Try
             mConnection = New OdbcConnection(cs)
             mConnection.Open()
@@ -54,34 +58,47 @@ Public Class GMDB
         Return mConnection IsNot Nothing AndAlso ExecuteQueryWithResultNoNbr("SELECT 1", rs)
     End Function
 
-    Public Sub BeginTransaction()
+    ''' <summary>
+    ''' Starts a transaction, or one more level of the open one; False when it can't be begun.
+    ''' </summary>
+    Public Function BeginTransaction() As Boolean
         If mTransactionLevel = 0 Then
-            mTransaction = mConnection.BeginTransaction()
+            Try
+                mTransaction = mConnection.BeginTransaction()
+            Catch ex As OdbcException
+                SetError(ex, "BeginTransaction", mDSN)
+                Return False
+            End Try
             mTransactionFailed = False
         End If
         mTransactionLevel += 1
-    End Sub
+        Return True
+    End Function
 
     ''' <summary>
     ''' Ends a BeginTransaction: commits when Success and this is the outermost level and no
-    ''' level failed, rolls back otherwise.
+    ''' level failed, rolls back otherwise. False when nothing was begun or the commit fails.
     ''' </summary>
-    Public Sub EndTransaction(ByVal Success As Boolean)
-        If mTransactionLevel = 0 Then Exit Sub
+    Public Function EndTransaction(ByVal Success As Boolean) As Boolean
+        If mTransactionLevel = 0 Then Return False
         If Not Success Then mTransactionFailed = True
         mTransactionLevel -= 1
-        If mTransactionLevel > 0 Then Exit Sub
+        If mTransactionLevel > 0 Then Return True
         Try
             If mTransactionFailed Then
                 mTransaction.Rollback()
             Else
                 mTransaction.Commit()
             End If
+            Return True
+        Catch ex As OdbcException
+            SetError(ex, "EndTransaction", mDSN)
+            Return False
         Finally
             mTransaction.Dispose()
             mTransaction = Nothing
         End Try
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Runs a statement that returns no rows.
