@@ -1440,7 +1440,7 @@ namespace TorvoZo.Windows.Forms
                     controlScreen = ((ToolStripItem) TouchScreenItemWrapperFactory.GetItemKey(itemWrapper)).Owner;
                 }
                 // nei filter dialog la tastiera non deve apparire al focus
-                if (controlScreen.Parent is FilterDialogs.FilterDialogBase)
+                if (controlScreen.Parent is FilterDialogBase)
                 {
                     ShowOnFocus = false;
                 }

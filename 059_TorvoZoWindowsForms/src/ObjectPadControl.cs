@@ -1294,7 +1294,7 @@ namespace TorvoZo.Windows.Forms
 			}
 		}
 
-		internal static void ManageFormFocus(bool dispose, Form linkedForm, Form ownerForm)
+		internal static void ManageFormFocus(bool dispose, Form linkedForm = null, Form ownerForm = null)
 		{
 			if (dispose)
 			{

@@ -54,6 +54,14 @@ namespace TorvoZo.Resources
         /// The image under <paramref name="key"/> at <paramref name="width"/> x <paramref name="height"/>
         /// (an icon gives its image of that size); null when the assembly holds none.
         /// </summary>
+        public Bitmap GetBitmap(string key)
+        {
+            using (Stream stream = OpenResource(key))
+            {
+                return stream == null ? null : new Bitmap(Image.FromStream(stream));
+            }
+        }
+
         public Bitmap GetBitmap(string key, int width, int height)
         {
             using (Stream stream = OpenResource(key))

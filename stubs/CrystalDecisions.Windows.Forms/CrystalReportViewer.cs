@@ -83,6 +83,8 @@ namespace CrystalDecisions.Windows.Forms
             BackColor = SystemColors.AppWorkspace;
         }
 
+        public double ZoomingScale { get { return _viewer.ZoomFactor / 100.0; } }
+
         internal Font PageFont { get { return new Font(FontFamily.GenericMonospace, 9f * _viewer.ZoomFactor / 100f); } }
 
         internal Rectangle PageBounds

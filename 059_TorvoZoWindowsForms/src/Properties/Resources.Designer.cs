@@ -47,6 +47,12 @@ namespace TorvoZo.Windows.Forms.Properties {
             }
         }
         
+        internal static string Today {
+            get {
+                return ResourceManager.GetString("Today", resourceCulture);
+            }
+        }
+        
         /// <summary>
         ///   Looks up a localized string similar to Add.
         /// </summary>

@@ -1,0 +1,102 @@
+using System;
+using System.Drawing;
+using System.Threading;
+using System.Windows.Forms;
+
+namespace TorvoZo.Windows.Forms
+{
+	/// <summary>
+	/// Runs a long work on a worker thread. When it lasts longer than the timeout, a waiting window
+	/// with an abort button is shown; aborting leaves the work to end on its own and tells the
+	/// caller it was cancelled.
+	/// </summary>
+	public class AbortableTask
+	{
+		public delegate void Worker();
+
+		/// <summary>
+		/// Raised on the calling thread before the waiting window is shown, so that its owner,
+		/// caption, icon and message can be set.
+		/// </summary>
+		public event EventHandler WaitingFormIsRequired;
+
+		public Form WaitingFormOwner { get; set; }
+		public string WaitingFormCaption { get; set; }
+		public Icon WaitingFormIcon { get; set; }
+		public string WaitingFormMessage { get; set; }
+
+		/// <summary>
+		/// Returns true when the user aborted the work, false when it ended. An exception of the
+		/// work is thrown again here.
+		/// </summary>
+		public bool DoAbortableWork(Worker worker, int timeoutInSeconds)
+		{
+			Exception failure = null;
+			Thread thread = new Thread(() =>
+			{
+				try
+				{
+					worker();
+				}
+				catch (Exception exception)
+				{
+					failure = exception;
+				}
+			});
+			thread.IsBackground = true;
+			thread.Start();
+
+			bool aborted = false;
+			if (!thread.Join(TimeSpan.FromSeconds(Math.Max(0, timeoutInSeconds))))
+			{
+				if (WaitingFormIsRequired != null)
+				{
+					WaitingFormIsRequired(this, EventArgs.Empty);
+				}
+				aborted = ShowWaitingForm(thread);
+			}
+			if (!aborted && failure != null)
+			{
+				throw new InvalidOperationException(failure.Message, failure);
+			}
+			return aborted;
+		}
+
+		private bool ShowWaitingForm(Thread thread)
+		{
+			using (Form form = new Form())
+			using (Label label = new Label())
+			using (Button buttonAbort = new Button())
+			using (System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer())
+			{
+				form.Text = WaitingFormCaption ?? string.Empty;
+				if (WaitingFormIcon != null) form.Icon = WaitingFormIcon;
+				form.FormBorderStyle = FormBorderStyle.FixedDialog;
+				form.ControlBox = false;
+				form.ShowInTaskbar = false;
+				form.StartPosition = WaitingFormOwner != null ? FormStartPosition.CenterParent : FormStartPosition.CenterScreen;
+				form.ClientSize = new Size(320, 110);
+				label.Text = WaitingFormMessage ?? string.Empty;
+				label.Bounds = new Rectangle(12, 12, 296, 50);
+				buttonAbort.Text = "Abort";
+				buttonAbort.Bounds = new Rectangle(120, 70, 80, 28);
+				buttonAbort.DialogResult = DialogResult.Abort;
+				form.Controls.Add(label);
+				form.Controls.Add(buttonAbort);
+				form.CancelButton = buttonAbort;
+				timer.Interval = 100;
+				timer.Tick += (sender, e) =>
+				{
+					if (!thread.IsAlive)
+					{
+						form.DialogResult = DialogResult.OK;
+					}
+				};
+				timer.Start();
+				DialogResult result = WaitingFormOwner != null ? form.ShowDialog(WaitingFormOwner) : form.ShowDialog();
+				timer.Stop();
+				return result == DialogResult.Abort && thread.IsAlive;
+			}
+		}
+	}
+}

@@ -1,0 +1,432 @@
+using System;
+using System.ComponentModel;
+using System.Drawing;
+using System.Windows.Forms;
+
+namespace TorvoZo.Windows.Forms
+{
+	/// <summary>
+	/// Touch button of the pads: can be shown pressed, has a tool tip text, a predefined or custom
+	/// image size, and may open a drop-down panel (a control or a form) below itself.
+	/// </summary>
+	public class ActionButton : Button
+	{
+		public enum SizeType
+		{
+			None,
+			Normal,
+			Single = Normal,
+			Large,
+			Broad,
+			Double = Broad,
+			Custom
+		}
+
+		public enum ShadingStyleType
+		{
+			None,
+			Light,
+			Dark
+		}
+
+		/// <summary>Edge of a single-size button, in pixels.</summary>
+		private const int SingleSize = 48;
+
+		private bool _pressed;
+		private string _toolTipText = string.Empty;
+		private Control _dropDownPanel;
+		private bool _autoCloseDropDown = true;
+		private SizeType _predefinedSize = SizeType.Custom;
+		private Size _customImageSize = Size.Empty;
+		private ToolTip _toolTip;
+
+		public ActionButton()
+		{
+			this.FlatStyle = FlatStyle.Flat;
+		}
+
+		/// <summary>
+		/// Shows the button as pushed in (inverted colours) while true.
+		/// </summary>
+		[DefaultValue(false)]
+		public bool Pressed
+		{
+			get { return _pressed; }
+			set
+			{
+				_pressed = value;
+				Invalidate();
+			}
+		}
+
+		[DefaultValue("")]
+		public string ToolTipText
+		{
+			get { return _toolTipText; }
+			set
+			{
+				_toolTipText = value ?? string.Empty;
+				if (_toolTip == null && _toolTipText.Length > 0)
+				{
+					_toolTip = new ToolTip();
+				}
+				if (_toolTip != null)
+				{
+					_toolTip.SetToolTip(this, _toolTipText);
+				}
+			}
+		}
+
+		/// <summary>
+		/// The panel shown below the button when it is clicked: a form is shown owned by the
+		/// button's form, any other control is placed on the button's form.
+		/// </summary>
+		[Browsable(false), DefaultValue(null)]
+		public Control DropDownPanel
+		{
+			get { return _dropDownPanel; }
+			set
+			{
+				if (_dropDownPanel != null)
+				{
+					_dropDownPanel.VisibleChanged -= DropDownPanel_VisibleChanged;
+				}
+				_dropDownPanel = value;
+				if (_dropDownPanel != null)
+				{
+					_dropDownPanel.Visible = false;
+					_dropDownPanel.VisibleChanged += DropDownPanel_VisibleChanged;
+				}
+			}
+		}
+
+		/// <summary>
+		/// When true, a click on a button inside the drop-down panel closes the panel.
+		/// </summary>
+		[DefaultValue(true)]
+		public bool AutoCloseDropDown
+		{
+			get { return _autoCloseDropDown; }
+			set { _autoCloseDropDown = value; }
+		}
+
+		/// <summary>
+		/// Normal (Single) is a square of 48 pixels, Broad (Double) twice as wide, Large twice as
+		/// wide and high; None and Custom keep the size given.
+		/// </summary>
+		[DefaultValue(SizeType.Custom)]
+		public SizeType PredefinedSize
+		{
+			get { return _predefinedSize; }
+			set
+			{
+				_predefinedSize = value;
+				if (value == SizeType.Normal)
+				{
+					this.Size = new Size(SingleSize, SingleSize);
+				}
+				else if (value == SizeType.Broad)
+				{
+					this.Size = new Size(2 * SingleSize + 1, SingleSize);
+				}
+				else if (value == SizeType.Large)
+				{
+					this.Size = new Size(2 * SingleSize + 1, 2 * SingleSize + 1);
+				}
+			}
+		}
+
+		/// <summary>
+		/// Size the image is drawn in; empty draws it in its own size.
+		/// </summary>
+		public Size CustomImageSize
+		{
+			get { return _customImageSize; }
+			set
+			{
+				_customImageSize = value;
+				Invalidate();
+			}
+		}
+
+		protected override void OnClick(EventArgs e)
+		{
+			base.OnClick(e);
+			if (_dropDownPanel != null)
+			{
+				if (_dropDownPanel.Visible)
+				{
+					_dropDownPanel.Hide();
+				}
+				else
+				{
+					ShowDropDownPanel();
+				}
+			}
+		}
+
+		private void ShowDropDownPanel()
+		{
+			Form dropDownForm = _dropDownPanel as Form;
+			Point below = PointToScreen(new Point(0, Height));
+			if (dropDownForm != null)
+			{
+				Rectangle screen = Screen.FromControl(this).WorkingArea;
+				dropDownForm.StartPosition = FormStartPosition.Manual;
+				dropDownForm.Location = new Point(
+					Math.Max(screen.Left, Math.Min(below.X, screen.Right - dropDownForm.Width)),
+					below.Y + dropDownForm.Height > screen.Bottom ? Math.Max(screen.Top, PointToScreen(Point.Empty).Y - dropDownForm.Height) : below.Y);
+				Form owner = FindForm();
+				if (owner != null && dropDownForm.Owner == null && owner != dropDownForm)
+				{
+					dropDownForm.Owner = owner;
+				}
+				dropDownForm.Show();
+			}
+			else
+			{
+				Form form = FindForm();
+				if (form == null) return;
+				if (_dropDownPanel.Parent != form)
+				{
+					form.Controls.Add(_dropDownPanel);
+				}
+				_dropDownPanel.Location = form.PointToClient(below);
+				_dropDownPanel.BringToFront();
+				_dropDownPanel.Show();
+			}
+			HookAutoClose(_dropDownPanel, true);
+		}
+
+		private void HookAutoClose(Control control, bool add)
+		{
+			foreach (Control child in control.Controls)
+			{
+				if (child is ButtonBase)
+				{
+					child.Click -= DropDownButton_Click;
+					if (add) child.Click += DropDownButton_Click;
+				}
+				HookAutoClose(child, add);
+			}
+		}
+
+		private void DropDownButton_Click(object sender, EventArgs e)
+		{
+			ActionButton button = sender as ActionButton;
+			// A button that opens its own drop-down keeps this one open.
+			if (_autoCloseDropDown && _dropDownPanel != null && (button == null || button.DropDownPanel == null))
+			{
+				_dropDownPanel.Hide();
+			}
+		}
+
+		private void DropDownPanel_VisibleChanged(object sender, EventArgs e)
+		{
+			if (_dropDownPanel != null && !_dropDownPanel.Visible)
+			{
+				HookAutoClose(_dropDownPanel, false);
+			}
+			Pressed = _dropDownPanel != null && _dropDownPanel.Visible;
+		}
+
+		protected override void OnPaint(PaintEventArgs e)
+		{
+			if (!_pressed && _customImageSize.IsEmpty)
+			{
+				base.OnPaint(e);
+				return;
+			}
+
+			Color back = _pressed ? ForeColor : BackColor;
+			Color fore = _pressed ? BackColor : ForeColor;
+			if (!Enabled)
+			{
+				fore = SystemColors.GrayText;
+			}
+			using (SolidBrush brush = new SolidBrush(back))
+			{
+				e.Graphics.FillRectangle(brush, ClientRectangle);
+			}
+			Rectangle textRectangle = ClientRectangle;
+			if (Image != null)
+			{
+				Size imageSize = _customImageSize.IsEmpty ? Image.Size : _customImageSize;
+				Rectangle imageRectangle = new Rectangle((Width - imageSize.Width) / 2, 3, imageSize.Width, imageSize.Height);
+				if (string.IsNullOrEmpty(Text))
+				{
+					imageRectangle.Y = (Height - imageSize.Height) / 2;
+				}
+				e.Graphics.DrawImage(Image, imageRectangle);
+				textRectangle = new Rectangle(0, imageRectangle.Bottom, Width, Math.Max(0, Height - imageRectangle.Bottom));
+			}
+			TextRenderer.DrawText(e.Graphics, Text, Font, textRectangle, fore,
+				TextFormatFlags.HorizontalCenter | TextFormatFlags.VerticalCenter | TextFormatFlags.WordBreak);
+			using (Pen pen = new Pen(fore))
+			{
+				e.Graphics.DrawRectangle(pen, 0, 0, Width - 1, Height - 1);
+			}
+		}
+
+		protected override void Dispose(bool disposing)
+		{
+			if (disposing)
+			{
+				DropDownPanel = null;
+				if (_toolTip != null)
+				{
+					_toolTip.Dispose();
+					_toolTip = null;
+				}
+			}
+			base.Dispose(disposing);
+		}
+	}
+
+	/// <summary>
+	/// Action button that never takes the focus and never activates its window, so typing keeps
+	/// going to the control that has the focus.
+	/// </summary>
+	public class NoActivationActionButton : ActionButton
+	{
+		public NoActivationActionButton()
+		{
+			SetStyle(ControlStyles.Selectable, false);
+			UpdateStyles();
+		}
+
+		protected override void WndProc(ref Message m)
+		{
+			if (m.Msg == (int)Messages.WM_MOUSEACTIVATE)
+			{
+				m.Result = new IntPtr((int)WindowVariations.MA_NOACTIVATE);
+				return;
+			}
+			base.WndProc(ref m);
+		}
+	}
+
+	/// <summary>
+	/// Form that shows without taking the activation, for pads and drop-downs that type into
+	/// another window.
+	/// </summary>
+	public class NoActivationForm : Form
+	{
+		private const int WS_EX_NOACTIVATE = 0x08000000;
+		private const int WS_EX_TOOLWINDOW = 0x00000080;
+
+		public NoActivationForm()
+		{
+			this.FormBorderStyle = FormBorderStyle.None;
+			this.ShowInTaskbar = false;
+			this.StartPosition = FormStartPosition.Manual;
+			this.TopMost = true;
+		}
+
+		protected override bool ShowWithoutActivation
+		{
+			get { return true; }
+		}
+
+		protected override CreateParams CreateParams
+		{
+			get
+			{
+				CreateParams cp = base.CreateParams;
+				cp.ExStyle |= WS_EX_NOACTIVATE | WS_EX_TOOLWINDOW;
+				return cp;
+			}
+		}
+
+		protected override void WndProc(ref Message m)
+		{
+			if (m.Msg == (int)Messages.WM_MOUSEACTIVATE)
+			{
+				m.Result = new IntPtr((int)WindowVariations.MA_NOACTIVATE);
+				return;
+			}
+			base.WndProc(ref m);
+		}
+	}
+
+	/// <summary>
+	/// Panel that holds the buttons of a pad; with AllowActivation false a click on it does not
+	/// activate its window.
+	/// </summary>
+	public class ActionPadGui : UserControl
+	{
+		private bool _allowActivation = true;
+
+		public ActionPadGui()
+		{
+			this.BackColor = TorvoZo.Drawing.Colors.Anthracite;
+		}
+
+		[DefaultValue(true)]
+		public bool AllowActivation
+		{
+			get { return _allowActivation; }
+			set
+			{
+				_allowActivation = value;
+				SetStyle(ControlStyles.Selectable, value);
+			}
+		}
+
+		protected override void WndProc(ref Message m)
+		{
+			if (!_allowActivation && m.Msg == (int)Messages.WM_MOUSEACTIVATE)
+			{
+				m.Result = new IntPtr((int)WindowVariations.MA_NOACTIVATE);
+				return;
+			}
+			base.WndProc(ref m);
+		}
+	}
+
+	/// <summary>
+	/// Calls of the touch-screen extension made on forms and pads.
+	/// </summary>
+	public static class TouchScreenExtensionMethods
+	{
+		/// <summary>
+		/// Lets the touch-screen extension follow this form (move, close) like the ones it opened.
+		/// </summary>
+		public static void AddFormToBeTracked(this Form form)
+		{
+			TouchScreenExtension.AddFormToBeTracked(form);
+		}
+
+		/// <summary>
+		/// Places the pad's form at the bottom right, outside the control it serves.
+		/// </summary>
+		public static void AlignTouchscreenExtensionFormBottomRightOutside(this ITouchScreenControl touchScreenControl)
+		{
+			TouchScreenExtension.AlignTouchscreenExtensionFormBottomRightOutside(touchScreenControl);
+		}
+
+		/// <summary>
+		/// Gives the control the pad that fits its kind.
+		/// </summary>
+		public static void Add(this Control control)
+		{
+			TouchScreenExtension.Add(control);
+		}
+
+		/// <summary>
+		/// Gives the control the pad named.
+		/// </summary>
+		public static void Add(this Control control, Control touchScreenControl)
+		{
+			TouchScreenExtension.Add(control, touchScreenControl);
+		}
+
+		/// <summary>
+		/// Takes the control's pad away.
+		/// </summary>
+		public static void Remove(this Control control)
+		{
+			TouchScreenExtension.Remove(control);
+		}
+	}
+}

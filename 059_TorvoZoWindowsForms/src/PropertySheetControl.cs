@@ -1,0 +1,255 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Windows.Forms;
+using CrystalDecisions.CrystalReports.Engine;
+
+namespace TorvoZo.Windows.Forms
+{
+	/// <summary>
+	/// Base of the property sheets: shows and edits the bound objects, tells its form when saving
+	/// becomes required or the mandatory data are filled, and saves the objects on request.
+	/// </summary>
+	public class PropertySheetControl : UserControl
+	{
+		public enum RequestedItemType
+		{
+			None,
+			Next,
+			Previous
+		}
+
+		/// <summary>
+		/// The item the user asked to move to from a sheet, read by the object pad.
+		/// </summary>
+		public static RequestedItemType RequestedItem = RequestedItemType.None;
+
+		protected ArrayList boundObjects = new ArrayList();
+		private TypeDisplay _typeDisplay;
+		private bool _mandatoryDataFilled = true;
+		private bool _allowItemNavigation = true;
+		private bool _nextEnabled;
+		private bool _previousEnabled;
+
+		public PropertySheetControl()
+		{
+		}
+
+		public PropertySheetControl(IVisualObject visualObject)
+			: this(new TypeDisplay(typeof(PropertySheetControl), visualObject))
+		{
+		}
+
+		public PropertySheetControl(TypeDisplay typeDisplay)
+		{
+			_typeDisplay = typeDisplay;
+		}
+
+		public event EventHandler SaveRequired;
+		public event EventHandler SaveNoLongerRequired;
+		public event EventHandler MandatoryDataFilledChanged;
+		public event EventHandler TypeDisplayChanged;
+		public event EventHandler ItemNavigation;
+
+		/// <summary>
+		/// The object the controls edit: the bound object itself, or a copy for several.
+		/// </summary>
+		[Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+		public IStorableObject WorkingObject { get; set; }
+
+		[Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+		public TypeDisplay TypeDisplay
+		{
+			get { return _typeDisplay; }
+			set
+			{
+				_typeDisplay = value;
+				if (TypeDisplayChanged != null)
+				{
+					TypeDisplayChanged(this, EventArgs.Empty);
+				}
+			}
+		}
+
+		[Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+		public bool MandatoryDataFilled
+		{
+			get { return _mandatoryDataFilled; }
+			set
+			{
+				bool changed = _mandatoryDataFilled != value;
+				_mandatoryDataFilled = value;
+				if (changed && MandatoryDataFilledChanged != null)
+				{
+					MandatoryDataFilledChanged(this, EventArgs.Empty);
+				}
+			}
+		}
+
+		public virtual bool IsReadOnly
+		{
+			get { return false; }
+		}
+
+		public virtual bool ShowAsModalDialog
+		{
+			get { return false; }
+		}
+
+		public virtual string HelpFilePath
+		{
+			get { return null; }
+		}
+
+		public virtual bool AllowReportSheet
+		{
+			get { return false; }
+		}
+
+		public virtual List<OneToOneRelationStruct> AdditionalReports
+		{
+			get { return null; }
+		}
+
+		public virtual bool RestoreStateNeeded
+		{
+			get { return false; }
+		}
+
+		[DefaultValue(true)]
+		public bool AllowItemNavigation
+		{
+			get { return _allowItemNavigation; }
+			set { _allowItemNavigation = value; }
+		}
+
+		[Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+		public bool NextEnabled
+		{
+			get { return _nextEnabled; }
+			set { _nextEnabled = value; }
+		}
+
+		[Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+		public bool PreviousEnabled
+		{
+			get { return _previousEnabled; }
+			set { _previousEnabled = value; }
+		}
+
+		/// <summary>
+		/// Shows the objects: they become the bound objects and the controls are filled from them.
+		/// </summary>
+		public void BindTo(IStorableObject[] objects)
+		{
+			foreach (IStorableObject bound in boundObjects)
+			{
+				bound.SaveRequired -= BoundObject_SaveRequired;
+			}
+			boundObjects = new ArrayList();
+			WorkingObject = null;
+			if (objects != null)
+			{
+				foreach (IStorableObject storable in objects)
+				{
+					if (storable == null) continue;
+					boundObjects.Add(storable);
+					storable.SaveRequired += BoundObject_SaveRequired;
+				}
+			}
+			if (boundObjects.Count > 0)
+			{
+				BindProperties();
+			}
+		}
+
+		/// <summary>
+		/// Fills the controls from the bound objects; each sheet does it for its own type.
+		/// </summary>
+		protected virtual void BindProperties()
+		{
+			WorkingObject = boundObjects.Count == 1 ? (IStorableObject)boundObjects[0] : null;
+		}
+
+		/// <summary>
+		/// Saves every bound object, then tells the form nothing is left to save.
+		/// </summary>
+		public virtual void SaveBoundObjects()
+		{
+			foreach (IStorableObject storable in boundObjects)
+			{
+				storable.Save();
+			}
+			OnSaveNoLongerRequired(EventArgs.Empty);
+		}
+
+		public virtual bool RestoreState()
+		{
+			return true;
+		}
+
+		/// <summary>
+		/// Puts the focus on the first control that takes it.
+		/// </summary>
+		public virtual void SetFocusOnFirstProperty()
+		{
+			SelectNextControl(null, true, true, true, true);
+		}
+
+		public virtual ReportDocument GetReportSheet()
+		{
+			return null;
+		}
+
+		public virtual ReportDocument GetAdditionalReport(OneToOneRelationStruct additionalReport)
+		{
+			return null;
+		}
+
+		protected virtual void OnSaveRequired(EventArgs e)
+		{
+			if (SaveRequired != null)
+			{
+				SaveRequired(this, e);
+			}
+		}
+
+		protected virtual void OnSaveNoLongerRequired(EventArgs e)
+		{
+			if (SaveNoLongerRequired != null)
+			{
+				SaveNoLongerRequired(this, e);
+			}
+		}
+
+		/// <summary>
+		/// Asks the object pad for the next or previous object.
+		/// </summary>
+		protected virtual void OnItemNavigation(RequestedItemType requestedItem)
+		{
+			RequestedItem = requestedItem;
+			if (ItemNavigation != null)
+			{
+				ItemNavigation(this, EventArgs.Empty);
+			}
+		}
+
+		private void BoundObject_SaveRequired(object sender, EventArgs e)
+		{
+			OnSaveRequired(e);
+		}
+
+		protected override void Dispose(bool disposing)
+		{
+			if (disposing)
+			{
+				foreach (IStorableObject bound in boundObjects)
+				{
+					bound.SaveRequired -= BoundObject_SaveRequired;
+				}
+			}
+			base.Dispose(disposing);
+		}
+	}
+}

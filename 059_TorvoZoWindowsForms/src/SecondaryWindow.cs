@@ -1,0 +1,646 @@
+using System;
+using System.ComponentModel;
+using System.Drawing;
+using System.Reflection;
+using System.Windows.Forms;
+
+namespace TorvoZo.Windows.Forms
+{
+	public delegate void SecondaryWindowEventHandler(object sender, SecondaryWindowEventArgs e);
+
+	/// <summary>
+	/// Asks the owner of a window to show a secondary window for <see cref="Manager"/>, optionally
+	/// hosting <see cref="Control"/>.
+	/// </summary>
+	public class SecondaryWindowEventArgs : EventArgs
+	{
+		public SecondaryWindowEventArgs(ISecondaryWindowManager manager)
+			: this(manager, null)
+		{
+		}
+
+		public SecondaryWindowEventArgs(ISecondaryWindowManager manager, Control control)
+		{
+			Manager = manager;
+			Control = control;
+		}
+
+		public ISecondaryWindowManager Manager { get; private set; }
+
+		public Control Control { get; private set; }
+	}
+
+	/// <summary>
+	/// What a window needs from its manager: cursor, size, result and the requests it raises.
+	/// </summary>
+	public interface IWindowManager : INotifyPropertyChanged, IDisposable
+	{
+		bool UseTouchScreenExtension { get; set; }
+		Cursor Cursor { get; set; }
+		Size Size { get; set; }
+		DialogResult DialogResult { get; set; }
+
+		event EventHandler CloseWindowRequired;
+		event StandardMessageBoxEventHandler StandardMessageBoxRequired;
+		event StandardMessageBoxCustomEventHandler StandardMessageBoxCustomRequired;
+		event SecondaryWindowEventHandler SecondaryWindowRequired;
+
+		void ProcessKeyPress(KeyPressEventArgs e);
+	}
+
+	/// <summary>
+	/// What a <see cref="SecondaryWindowForm"/> shows of its manager: title, header, definition,
+	/// validation buttons and the actions available.
+	/// </summary>
+	public interface ISecondaryWindowManager : IWindowManager
+	{
+		string ControlHeader { get; set; }
+		Image DefinitionImage { get; set; }
+		string DefinitionText { get; set; }
+		SecondaryWindowForm.ValidationLayoutEnum ValidationLayout { get; set; }
+		SecondaryWindowForm.EnabledActionsEnum AvailableActions { get; set; }
+		Icon TitleIcon { get; set; }
+		string TitleText { get; set; }
+
+		void ProcessKeyDown(KeyEventArgs e);
+		void ProcessKeyUp(KeyEventArgs e);
+	}
+
+	/// <summary>
+	/// Holds the state of a secondary window. Every setter throws ObjectDisposedException once
+	/// disposed and raises PropertyChanged with the property's name.
+	/// </summary>
+	public class SecondaryWindowManager : ISecondaryWindowManager
+	{
+		private string _controlHeader = string.Empty;
+		private Image _definitionImage;
+		private string _definitionText = string.Empty;
+		private SecondaryWindowForm.ValidationLayoutEnum _validationLayout = SecondaryWindowForm.ValidationLayoutEnum.SaveCancel;
+		private SecondaryWindowForm.EnabledActionsEnum _availableActions = SecondaryWindowForm.EnabledActionsEnum.All;
+		private Icon _titleIcon;
+		private string _titleText = string.Empty;
+		private bool _useTouchScreenExtension;
+		private Cursor _cursor = Cursors.Default;
+		private Size _size = new Size(600, 400);
+		private DialogResult _dialogResult;
+
+		public virtual string ControlHeader
+		{
+			get { return _controlHeader; }
+			set { CheckDisposed(); _controlHeader = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
+		}
+
+		public virtual Image DefinitionImage
+		{
+			get { return _definitionImage; }
+			set { CheckDisposed(); _definitionImage = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
+		}
+
+		public virtual string DefinitionText
+		{
+			get { return _definitionText; }
+			set { CheckDisposed(); _definitionText = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
+		}
+
+		public virtual SecondaryWindowForm.ValidationLayoutEnum ValidationLayout
+		{
+			get { return _validationLayout; }
+			set { CheckDisposed(); _validationLayout = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
+		}
+
+		public virtual SecondaryWindowForm.EnabledActionsEnum AvailableActions
+		{
+			get { return _availableActions; }
+			set { CheckDisposed(); _availableActions = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
+		}
+
+		public virtual Icon TitleIcon
+		{
+			get { return _titleIcon; }
+			set { CheckDisposed(); _titleIcon = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
+		}
+
+		public virtual string TitleText
+		{
+			get { return _titleText; }
+			set { CheckDisposed(); _titleText = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
+		}
+
+		public virtual bool UseTouchScreenExtension
+		{
+			get { return _useTouchScreenExtension; }
+			set { CheckDisposed(); _useTouchScreenExtension = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
+		}
+
+		public virtual Cursor Cursor
+		{
+			get { return _cursor; }
+			set { CheckDisposed(); _cursor = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
+		}
+
+		public virtual Size Size
+		{
+			get { return _size; }
+			set { CheckDisposed(); _size = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
+		}
+
+		/// <summary>
+		/// Written by whoever showed the window, once it has closed.
+		/// </summary>
+		public virtual DialogResult DialogResult
+		{
+			get { return _dialogResult; }
+			set { CheckDisposed(); _dialogResult = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
+		}
+
+		public virtual event EventHandler CloseWindowRequired;
+
+		protected virtual void OnCloseWindowRequired(EventArgs e)
+		{
+			CheckDisposed();
+			if (CloseWindowRequired != null)
+			{
+				CloseWindowRequired(this, e);
+			}
+		}
+
+		public virtual event StandardMessageBoxEventHandler StandardMessageBoxRequired;
+
+		protected virtual void OnStandardMessageBoxRequired(StandardMessageBoxEventArgs e)
+		{
+			CheckDisposed();
+			if (StandardMessageBoxRequired != null)
+			{
+				StandardMessageBoxRequired(this, e);
+			}
+		}
+
+		public virtual event StandardMessageBoxCustomEventHandler StandardMessageBoxCustomRequired;
+
+		protected virtual void OnStandardMessageBoxCustomRequired(StandardMessageBoxCustomEventArgs e)
+		{
+			CheckDisposed();
+			if (StandardMessageBoxCustomRequired != null)
+			{
+				StandardMessageBoxCustomRequired(this, e);
+			}
+		}
+
+		public virtual event SecondaryWindowEventHandler SecondaryWindowRequired;
+
+		public virtual void OnSecondaryWindowRequired(SecondaryWindowEventArgs e)
+		{
+			CheckDisposed();
+			if (SecondaryWindowRequired != null)
+			{
+				SecondaryWindowRequired(this, e);
+			}
+		}
+
+		public virtual void ProcessKeyPress(KeyPressEventArgs e)
+		{
+			CheckDisposed();
+			e.Handled = false;
+		}
+
+		public virtual void ProcessKeyDown(KeyEventArgs e)
+		{
+			CheckDisposed();
+			e.Handled = false;
+		}
+
+		public virtual void ProcessKeyUp(KeyEventArgs e)
+		{
+			CheckDisposed();
+			e.Handled = false;
+		}
+
+		public virtual event PropertyChangedEventHandler PropertyChanged;
+
+		protected virtual void OnPropertyChanged(PropertyChangedEventArgs e)
+		{
+			if (PropertyChanged != null)
+			{
+				PropertyChanged(this, e);
+			}
+		}
+
+		/// <summary>
+		/// Called from a property accessor: "set_TitleText" raises "TitleText".
+		/// </summary>
+		protected virtual void OnPropertyChanged(MethodBase propertyMethodBase)
+		{
+			if (propertyMethodBase == null) return;
+			OnPropertyChanged(new PropertyChangedEventArgs(propertyMethodBase.Name.Substring(4)));
+		}
+
+		protected bool Disposed { get; private set; }
+
+		private void CheckDisposed()
+		{
+			if (Disposed) throw new ObjectDisposedException(GetType().Name);
+		}
+
+		public void Dispose()
+		{
+			Dispose(true);
+			GC.SuppressFinalize(this);
+		}
+
+		protected virtual void Dispose(bool disposing)
+		{
+			Disposed = true;
+		}
+	}
+
+	/// <summary>
+	/// Dialog frame of the suite: a header naming the hosted control, the control itself, the
+	/// object's image and definition, and the validation buttons chosen by the manager.
+	/// </summary>
+	public class SecondaryWindowForm : Form
+	{
+		public enum ValidationLayoutEnum
+		{
+			Standard,
+			None,
+			SaveCancel,
+			OkCancel,
+			ButtonOKButtonCancel,
+			Button1OK1ApplyButton1Cancel,
+			ButtonClose,
+			Button3ApplyButton3Cancel,
+			ButtonApplyButtonOKButtonCancel,
+			Button2OK2ApplyButton2Cancel,
+			Button3OK3ApplyButton3Cancel,
+			Button4OK4ApplyButton4Cancel,
+			ValidationSectionVisible,
+			NoScanner,
+			ButtonsRightAligned
+		}
+
+		[Flags]
+		public enum ValidationButtonsEnum
+		{
+			None = 0,
+			Ok = 1,
+			Cancel = 2,
+			Apply = 4,
+			Help = 8,
+			Close = 16,
+			ButtonClose = Close,
+			ButtonCloseButtonHelp = Close | Help,
+			ButtonOKButtonCancelButtonApply = Ok | Cancel | Apply
+		}
+
+		[Flags]
+		public enum EnabledActionsEnum
+		{
+			None = 0,
+			OK = 1,
+			ActionOK = OK,
+			ActionOKEnabled = OK,
+			BtnOk = OK,
+			Cancel = 2,
+			BtnCancel = Cancel,
+			Apply = 4,
+			SaveAllowed = 8,
+			All = OK | Cancel | Apply | SaveAllowed
+		}
+
+		private ISecondaryWindowManager _manager;
+		private UserControl _userControl;
+		private ValidationButtonsEnum _validationButtons = ValidationButtonsEnum.Ok | ValidationButtonsEnum.Cancel;
+		private bool _showUserControlHeader = true;
+
+		protected Panel panelHeader;
+		protected Label labelHeader;
+		protected Panel panelMain;
+		protected Panel panelUserControl;
+		protected Panel panelValidation;
+		protected PictureBox pictureBoxObjectImage;
+		protected Label labelGlossaryDefinition;
+		protected Button buttonOK;
+		protected Button buttonCancel;
+		protected Button buttonApply;
+		protected Button buttonHelp;
+		protected Button buttonClose;
+
+		public SecondaryWindowForm()
+		{
+			InitializeComponent();
+		}
+
+		private void InitializeComponent()
+		{
+			this.panelHeader = new Panel();
+			this.labelHeader = new Label();
+			this.panelMain = new Panel();
+			this.panelUserControl = new Panel();
+			this.panelValidation = new Panel();
+			this.pictureBoxObjectImage = new PictureBox();
+			this.labelGlossaryDefinition = new Label();
+			this.buttonOK = new Button();
+			this.buttonCancel = new Button();
+			this.buttonApply = new Button();
+			this.buttonHelp = new Button();
+			this.buttonClose = new Button();
+			((ISupportInitialize)(this.pictureBoxObjectImage)).BeginInit();
+			this.SuspendLayout();
+
+			this.labelHeader.Dock = DockStyle.Fill;
+			this.labelHeader.TextAlign = ContentAlignment.MiddleLeft;
+			this.labelHeader.Name = "labelHeader";
+			this.panelHeader.Controls.Add(this.labelHeader);
+			this.panelHeader.Dock = DockStyle.Top;
+			this.panelHeader.Height = 26;
+			this.panelHeader.Name = "panelHeader";
+
+			this.panelUserControl.Dock = DockStyle.Fill;
+			this.panelUserControl.Name = "panelUserControl";
+			this.panelMain.Controls.Add(this.panelUserControl);
+			this.panelMain.Dock = DockStyle.Fill;
+			this.panelMain.Name = "panelMain";
+
+			this.pictureBoxObjectImage.Location = new Point(8, 6);
+			this.pictureBoxObjectImage.Size = new Size(32, 32);
+			this.pictureBoxObjectImage.SizeMode = PictureBoxSizeMode.Zoom;
+			this.pictureBoxObjectImage.Name = "pictureBoxObjectImage";
+			this.labelGlossaryDefinition.Location = new Point(46, 4);
+			this.labelGlossaryDefinition.Size = new Size(260, 52);
+			this.labelGlossaryDefinition.Name = "labelGlossaryDefinition";
+
+			this.buttonOK.Name = "buttonOK";
+			this.buttonOK.Text = "OK";
+			this.buttonOK.Click += ButtonOK_Click;
+			this.buttonCancel.Name = "buttonCancel";
+			this.buttonCancel.Text = "Cancel";
+			this.buttonCancel.Click += ButtonCancel_Click;
+			this.buttonApply.Name = "buttonApply";
+			this.buttonApply.Text = "Apply";
+			this.buttonApply.Click += ButtonApply_Click;
+			this.buttonHelp.Name = "buttonHelp";
+			this.buttonHelp.Text = "Help";
+			this.buttonHelp.Click += ButtonHelp_Click;
+			this.buttonClose.Name = "buttonClose";
+			this.buttonClose.Text = "Close";
+			this.buttonClose.Click += ButtonCancel_Click;
+			foreach (Button button in new Button[] { buttonHelp, buttonApply, buttonCancel, buttonClose, buttonOK })
+			{
+				button.Size = new Size(80, 28);
+				button.Anchor = AnchorStyles.Right | AnchorStyles.Bottom;
+				this.panelValidation.Controls.Add(button);
+			}
+			this.panelValidation.Controls.Add(this.pictureBoxObjectImage);
+			this.panelValidation.Controls.Add(this.labelGlossaryDefinition);
+			this.panelValidation.Dock = DockStyle.Bottom;
+			this.panelValidation.Height = 60;
+			this.panelValidation.Name = "panelValidation";
+
+			this.Controls.Add(this.panelMain);
+			this.Controls.Add(this.panelValidation);
+			this.Controls.Add(this.panelHeader);
+			this.AcceptButton = this.buttonOK;
+			this.CancelButton = this.buttonCancel;
+			this.KeyPreview = true;
+			this.StartPosition = FormStartPosition.CenterParent;
+			this.ShowInTaskbar = false;
+			this.ClientSize = new Size(600, 400);
+			((ISupportInitialize)(this.pictureBoxObjectImage)).EndInit();
+			this.ResumeLayout(false);
+			UpdateValidationButtons();
+		}
+
+		/// <summary>
+		/// The manager whose title, definition, buttons and actions this window shows; changes it
+		/// reports are shown at once.
+		/// </summary>
+		[Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+		public ISecondaryWindowManager Manager
+		{
+			get { return _manager; }
+			set
+			{
+				if (_manager != null)
+				{
+					_manager.PropertyChanged -= SecondaryWindowManager_PropertyChanged;
+				}
+				_manager = value;
+				if (_manager != null)
+				{
+					_manager.PropertyChanged += SecondaryWindowManager_PropertyChanged;
+					if (!_manager.Size.IsEmpty)
+					{
+						this.Size = _manager.Size;
+					}
+					ApplyManager();
+				}
+			}
+		}
+
+		/// <summary>
+		/// The control shown in the middle of the window, docked to fill it.
+		/// </summary>
+		[Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+		public virtual UserControl UserControl
+		{
+			get { return _userControl; }
+			set
+			{
+				if (_userControl != null && panelUserControl.Controls.Contains(_userControl))
+				{
+					panelUserControl.Controls.Remove(_userControl);
+				}
+				_userControl = value;
+				if (_userControl != null)
+				{
+					_userControl.Dock = DockStyle.Fill;
+					if (!panelUserControl.Controls.Contains(_userControl))
+					{
+						panelUserControl.Controls.Add(_userControl);
+					}
+				}
+			}
+		}
+
+		[DefaultValue(true)]
+		public bool ShowUserControlHeader
+		{
+			get { return _showUserControlHeader; }
+			set
+			{
+				_showUserControlHeader = value;
+				panelHeader.Visible = value;
+			}
+		}
+
+		/// <summary>
+		/// The buttons shown at the bottom; set from the manager's ValidationLayout, or directly.
+		/// </summary>
+		[Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+		public ValidationButtonsEnum ValidationButtons
+		{
+			get { return _validationButtons; }
+			set
+			{
+				_validationButtons = value;
+				UpdateValidationButtons();
+			}
+		}
+
+		/// <summary>
+		/// Text of the header above the hosted control.
+		/// </summary>
+		public string UserControlHeader
+		{
+			get { return labelHeader.Text; }
+			set { labelHeader.Text = value; }
+		}
+
+		public event EventHandler ApplyButtonClick;
+
+		protected virtual void OnApplyButtonClick(EventArgs e)
+		{
+			if (ApplyButtonClick != null)
+			{
+				ApplyButtonClick(this, e);
+			}
+		}
+
+		public event EventHandler HelpButtonClick;
+
+		protected virtual void OnHelpButtonClick(EventArgs e)
+		{
+			if (HelpButtonClick != null)
+			{
+				HelpButtonClick(this, e);
+			}
+		}
+
+		protected override void OnKeyDown(KeyEventArgs e)
+		{
+			base.OnKeyDown(e);
+			if (!e.Handled && _manager != null) _manager.ProcessKeyDown(e);
+		}
+
+		protected override void OnKeyUp(KeyEventArgs e)
+		{
+			base.OnKeyUp(e);
+			if (!e.Handled && _manager != null) _manager.ProcessKeyUp(e);
+		}
+
+		protected override void OnKeyPress(KeyPressEventArgs e)
+		{
+			base.OnKeyPress(e);
+			if (!e.Handled && _manager != null) _manager.ProcessKeyPress(e);
+		}
+
+		protected override void Dispose(bool disposing)
+		{
+			if (disposing && _manager != null)
+			{
+				_manager.PropertyChanged -= SecondaryWindowManager_PropertyChanged;
+			}
+			base.Dispose(disposing);
+		}
+
+		private void SecondaryWindowManager_PropertyChanged(object sender, PropertyChangedEventArgs e)
+		{
+			if (IsDisposed) return;
+			if (InvokeRequired)
+			{
+				BeginInvoke(new PropertyChangedEventHandler(SecondaryWindowManager_PropertyChanged), sender, e);
+				return;
+			}
+			ApplyManager();
+		}
+
+		private void ApplyManager()
+		{
+			ISecondaryWindowManager manager = _manager;
+			if (manager == null) return;
+
+			this.Text = manager.TitleText;
+			if (manager.TitleIcon != null)
+			{
+				this.Icon = manager.TitleIcon;
+			}
+			if (!string.IsNullOrEmpty(manager.ControlHeader)) labelHeader.Text = manager.ControlHeader;
+			pictureBoxObjectImage.Image = manager.DefinitionImage;
+			labelGlossaryDefinition.Text = manager.DefinitionText;
+			this.Cursor = manager.Cursor ?? Cursors.Default;
+
+			ValidationButtons = ButtonsOf(manager.ValidationLayout);
+
+			EnabledActionsEnum actions = manager.AvailableActions;
+			buttonOK.Enabled = (actions & EnabledActionsEnum.OK) != 0;
+			buttonCancel.Enabled = (actions & EnabledActionsEnum.Cancel) != 0;
+			buttonApply.Enabled = (actions & EnabledActionsEnum.Apply) != 0 && (actions & EnabledActionsEnum.SaveAllowed) != 0;
+		}
+
+		private static ValidationButtonsEnum ButtonsOf(ValidationLayoutEnum layout)
+		{
+			switch (layout)
+			{
+				case ValidationLayoutEnum.None:
+					return ValidationButtonsEnum.None;
+				case ValidationLayoutEnum.ButtonClose:
+				case ValidationLayoutEnum.Button3ApplyButton3Cancel:
+					return ValidationButtonsEnum.ButtonClose;
+				case ValidationLayoutEnum.ButtonApplyButtonOKButtonCancel:
+				case ValidationLayoutEnum.Button2OK2ApplyButton2Cancel:
+				case ValidationLayoutEnum.Button3OK3ApplyButton3Cancel:
+				case ValidationLayoutEnum.Button4OK4ApplyButton4Cancel:
+					return ValidationButtonsEnum.ButtonOKButtonCancelButtonApply;
+				default:
+					return ValidationButtonsEnum.Ok | ValidationButtonsEnum.Cancel;
+			}
+		}
+
+		/// <summary>
+		/// Shows the chosen buttons right-aligned at the bottom, in the order OK, Cancel/Close,
+		/// Apply, Help.
+		/// </summary>
+		private void UpdateValidationButtons()
+		{
+			int x = panelValidation.ClientSize.Width - 8;
+			Button[] order = { buttonHelp, buttonApply, buttonClose, buttonCancel, buttonOK };
+			ValidationButtonsEnum[] flags = { ValidationButtonsEnum.Help, ValidationButtonsEnum.Apply, ValidationButtonsEnum.Close, ValidationButtonsEnum.Cancel, ValidationButtonsEnum.Ok };
+			for (int i = 0; i < order.Length; i++)
+			{
+				bool visible = (_validationButtons & flags[i]) != 0;
+				order[i].Visible = visible;
+				if (visible)
+				{
+					x -= order[i].Width;
+					order[i].Location = new Point(x, (panelValidation.Height - order[i].Height) / 2);
+					x -= 6;
+				}
+			}
+			this.AcceptButton = (_validationButtons & ValidationButtonsEnum.Ok) != 0 ? buttonOK : null;
+			this.CancelButton = (_validationButtons & ValidationButtonsEnum.Cancel) != 0 ? buttonCancel
+				: (_validationButtons & ValidationButtonsEnum.Close) != 0 ? buttonClose : null;
+		}
+
+		private void ButtonOK_Click(object sender, EventArgs e)
+		{
+			this.DialogResult = DialogResult.OK;
+			if (!this.Modal) this.Close();
+		}
+
+		private void ButtonCancel_Click(object sender, EventArgs e)
+		{
+			this.DialogResult = DialogResult.Cancel;
+			if (!this.Modal) this.Close();
+		}
+
+		private void ButtonApply_Click(object sender, EventArgs e)
+		{
+			OnApplyButtonClick(EventArgs.Empty);
+		}
+
+		private void ButtonHelp_Click(object sender, EventArgs e)
+		{
+			OnHelpButtonClick(EventArgs.Empty);
+		}
+	}
+}
