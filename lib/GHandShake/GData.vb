@@ -294,6 +294,7 @@ End Class
 
 ''' <summary>One passage of a permission at a checkpoint.</summary>
 Public Class GTransaction
+    Public Id As Integer
     Public DDate As New GBasic.GBDate
     Public Venue As New GVenue
     Public Area As GLocation
@@ -304,6 +305,7 @@ Public Class GTransaction
     Public Status As Integer
 
     Friend Sub New(ByVal Node As XmlElement)
+        Id = ReadInteger(Node, "Id")
         DDate = ReadDate(Node, "Date")
         Venue.Entry = Node.GetAttribute("Entry") = "1"
         Venue.FirstEntry = Node.GetAttribute("FirstEntry") = "1"

@@ -4,8 +4,9 @@
 ''' </summary>
 Public Module GGlobal
 
-    ''' <summary>The chip id that the suite gives to printed barcodes.</summary>
-    Public Const BarcodeChipId As Integer = 100
+    ''' <summary>The chip id that the suite gives to printed barcodes (GDevice EChipType.BARCODE):
+    ''' a barcode's data carrier id is "12-serial" (012 GMEncodeCancel, 028 LuhnCheck("12", ...)).</summary>
+    Public Const BarcodeChipId As Integer = 12
 
     Public Enum EACHS2Coding
         eUndefined = 0
@@ -26,6 +27,7 @@ Public Module GGlobal
         eSkipAccessPass_ = &H10
         eSkipNotFoundTransaction = &H20
         eWithErroneousTxPresence = &H40
+        EIO_ERRONEOUS_TRANSACTIONS = eWithErroneousTxPresence
         EIO_NOT_INVOICED = &H80
         EIO_INQUIRY_PERMISSIONS = &H100
         EIO_TEST_PERMISSIONS = &H200
@@ -92,9 +94,9 @@ Public Module GGlobal
         Return MakeUTID(chip, serial)
     End Function
 
-    ''' <summary>Barcode serial: cash desk on 3 digits and ticket on 10, e.g. 12 and 345 give "0120000000345".</summary>
+    ''' <summary>Barcode serial: cash desk on 3 digits and ticket on 7, e.g. 12 and 345 give "0120000345".</summary>
     Public Function MakeSerialNumberBarCode(ByVal CashDeskID As Integer, ByVal TicketID As Integer) As String
-        Return CashDeskID.ToString("000") & TicketID.ToString("0000000000")
+        Return CashDeskID.ToString("000") & TicketID.ToString("0000000")
     End Function
 
     Public Function MakeUTIDBarCode(ByVal CashDeskID As Integer, ByVal TicketID As Integer) As String

@@ -107,6 +107,7 @@ Public Class GRequest
                 End Using
             End Using
         Catch ex As Exception
+            If TypeOf ex Is SocketException Then resp.SocketErrorCode = CType(ex, SocketException).ErrorCode
             resp.SetError(GResponseView.StatusEnum.eErrorCommunication, "HS2 server " & Config.HS2ServerName.Value & ":" & Config.HS2ServerPort & " not reached", ex.Message)
             Return resp
         End Try
@@ -133,6 +134,8 @@ Public Class GResponseView
     Public StrSend As String = ""
     Public StrResponse As String = ""
     Public HSHAnswer As GHSHData
+    ''' <summary>The Winsock code (e.g. 10061 refused) when the server was not reached over the socket.</summary>
+    Public SocketErrorCode As Integer
     Public GBError As New GBasic.GError
 
     Friend Sub SetError(ByVal Status As StatusEnum, ByVal Message As String, ByVal Info As String)
