@@ -49,8 +49,8 @@ namespace CheckAccount.Tests
         [Fact]
         public void OpenShiftsAreListed()
         {
-            Exec("GSale", "DELETE FROM SCashState",
-                "INSERT INTO SCashState (UserCode, CashDeskCode, CashDeskModelCode, PositionNumber, CreationDate, AccountingDate, Status) VALUES ('U1','C2','M',3,'2026-12-14 08:00','2026-12-14',1), ('U2','C1','M',1,'2026-12-13 08:00','2026-12-13',2)");
+            Exec("GSale", "DELETE FROM SOperation", "DELETE FROM SCashState",
+                "INSERT INTO SCashState (UserCode, CashDeskCode, CashDeskModelCode, PositionNumber, CreationDate, AccountingDate, Status, InternalRef) VALUES ('U1','C2','M',3,'2026-12-14 08:00','2026-12-14',1,'T1'), ('U2','C1','M',1,'2026-12-13 08:00','2026-12-13',2,'T2')");
             using (var form = new frmMain())
             {
                 Click(form, "cmdCheckOpenShifts_Click");
