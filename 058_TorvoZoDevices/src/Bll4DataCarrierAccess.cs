@@ -107,10 +107,10 @@ namespace TorvoZo.Devices
 				DataCarrierReadWritePosition readPosition = dc.ReadPosition;
 				switch (readPosition)
 				{
-					case DataCarrierReadWritePosition.Left:
+					case DataCarrierReadWritePosition.InternalAntenna:
 						readUnit = ChipInfo.Is125kHz(chipId) ? Bll4.ReadUnit.InternalAntenna125kHz : Bll4.ReadUnit.InternalAntenna;
 						break;
-					case DataCarrierReadWritePosition.Right:
+					case DataCarrierReadWritePosition.ExternalAntenna:
 						readUnit = ChipInfo.Is125kHz(chipId) ? Bll4.ReadUnit.ExternalAntenna125kHz : Bll4.ReadUnit.ExternalAntenna;
 						break;
 					default:
@@ -121,10 +121,10 @@ namespace TorvoZo.Devices
 			{
 				switch (dc.ReadPosition)
 				{
-					case DataCarrierReadWritePosition.Right:
+					case DataCarrierReadWritePosition.ExternalAntenna:
 						readUnit = Bll4.ReadUnit.ExternalAntenna;
 						break;
-					case DataCarrierReadWritePosition.Left:
+					case DataCarrierReadWritePosition.InternalAntenna:
 						readUnit = Bll4.ReadUnit.InternalAntenna;
 						break;
 					default:
@@ -207,11 +207,11 @@ namespace TorvoZo.Devices
 				Bll4.OnlineId onlineId = PhysicalCardDataUtils.CardDataListExtractBll4OnlineId(cardDatas);
 				if ((onlineId.ReadUnit & Bll4.ReadUnit.InternalAntenna) != 0)
 				{
-					readPosition = DataCarrierReadWritePosition.Left;
+					readPosition = DataCarrierReadWritePosition.InternalAntenna;
 				}
 				else if ((onlineId.ReadUnit & Bll4.ReadUnit.ExternalAntenna) != 0)
 				{
-					readPosition = DataCarrierReadWritePosition.Right;
+					readPosition = DataCarrierReadWritePosition.ExternalAntenna;
 				}
 			}
 			else if (PhysicalCardDataUtils.CardDataListContainsBllDirectory(cardDatas))
@@ -219,11 +219,11 @@ namespace TorvoZo.Devices
 				Bll4.Directory directory = PhysicalCardDataUtils.CardDataListExtractBll4Directory(cardDatas);
 				if ((directory.ReadUnit & Bll4.ReadUnit.InternalAntenna) != 0)
 				{
-					readPosition = DataCarrierReadWritePosition.Left;
+					readPosition = DataCarrierReadWritePosition.InternalAntenna;
 				}
 				else if ((directory.ReadUnit & Bll4.ReadUnit.ExternalAntenna) != 0)
 				{
-					readPosition = DataCarrierReadWritePosition.Right;
+					readPosition = DataCarrierReadWritePosition.ExternalAntenna;
 				}
 			}
 			else if (PhysicalCardDataUtils.CardDataListContainsBllLayer(cardDatas))
@@ -231,11 +231,11 @@ namespace TorvoZo.Devices
 				Bll4.Layer layer = PhysicalCardDataUtils.CardDataListExtractFirstBllLayer(cardDatas);
 				if ((layer.Antenna & Bll4.ReadUnit.InternalAntenna) != 0)
 				{
-					readPosition = DataCarrierReadWritePosition.Left;
+					readPosition = DataCarrierReadWritePosition.InternalAntenna;
 				}
 				else if ((layer.Antenna & Bll4.ReadUnit.ExternalAntenna) != 0)
 				{
-					readPosition = DataCarrierReadWritePosition.Right;
+					readPosition = DataCarrierReadWritePosition.ExternalAntenna;
 				}
 			}
 			return readPosition;

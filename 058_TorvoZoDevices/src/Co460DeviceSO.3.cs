@@ -55,7 +55,7 @@ namespace TorvoZo.Devices
       {
         Trace.Write("Co460.AsyncMessageHandler(): 'CardInsertedEvent' received", TraceLevel.Debug, "Co460", "CDL");
         // An insertion reported at the front is presented as manual insertion.
-        TicketPosition position = this.GetTicketPosition(((Co460.CardInsertedEventArgs)args).Position);
+        TicketPosition position = GetTicketPosition(((Co460.CardInsertedEventArgs)args).Position);
         if (position == TicketPosition.Front)
         {
           position = TicketPosition.Manual;
@@ -77,7 +77,7 @@ namespace TorvoZo.Devices
       else if (args is Co460.CardRemovedEventArgs)
       {
         Trace.Write("Co460.AsyncMessageHandler(): 'CardRemovedEvent' received", TraceLevel.Debug, "Co460", "CDL");
-        TicketPosition position = this.GetTicketPosition(((Co460.CardRemovedEventArgs)args).Position);
+        TicketPosition position = GetTicketPosition(((Co460.CardRemovedEventArgs)args).Position);
         // A removal reported as manual is presented as removal at the front, mirroring the mapping
         // for insertions.
         if (position == TicketPosition.Manual)
@@ -474,7 +474,7 @@ namespace TorvoZo.Devices
       IList<MifareLayer> mifareLayers = dataCarrier.RetrieveLayers<MifareLayer>();
       foreach (MifareLayer mifareLayer in mifareLayers)
       {
-        if (mifareLayer.LayerAction == LayerAction.Write)
+        if (mifareLayer.LayerAction == LayerAction.Create)
         {
           Bll4.ReadUnit readUnit = Bll4DataCarrierAccess.ExtractBll4ReadUnit(dataCarrier);
           DataCarrierDescriptor descriptor = (DataCarrierDescriptor)dataCarrier.Identification;
@@ -534,8 +534,8 @@ namespace TorvoZo.Devices
       // First pass: a short TorvoZo record with no payload for every Nop or Write layer.
       foreach (RFLayer rfLayer in rfLayers)
       {
-        if ((rfLayer.LayerAction == LayerAction.Nop)
-          || (rfLayer.LayerAction == LayerAction.Write))
+        if ((rfLayer.LayerAction == LayerAction.Unspecified)
+          || (rfLayer.LayerAction == LayerAction.Create))
         {
           Bll4.ReadUnit readUnit = Bll4DataCarrierAccess.ExtractBll4ReadUnit(dataCarrier);
           DataCarrierDescriptor descriptor = (DataCarrierDescriptor)dataCarrier.Identification;
@@ -565,8 +565,8 @@ namespace TorvoZo.Devices
       // layer. A Write layer therefore produces two records, and an Erase layer only this one.
       foreach (RFLayer rfLayer in rfLayers)
       {
-        if ((rfLayer.LayerAction == LayerAction.Erase)
-          || (rfLayer.LayerAction == LayerAction.Write))
+        if ((rfLayer.LayerAction == LayerAction.Delete)
+          || (rfLayer.LayerAction == LayerAction.Create))
         {
           Bll4.WriteFlags recWriteFlags = writeFlags;
           // Layers with application number 32 get the OnCardCompatibility write flag added. Other
@@ -635,7 +635,7 @@ namespace TorvoZo.Devices
       // in the second loop.
       foreach (MagnetLayer magnetLayer in magnetLayers)
       {
-        if (magnetLayer.LayerAction == LayerAction.Nop)
+        if (magnetLayer.LayerAction == LayerAction.Unspecified)
         {
           Co460MagneticTrack magTrack = new Co460MagneticTrack();
           magTrack.BitDensity = (byte)magnetLayer.BitDensity;
@@ -647,8 +647,8 @@ namespace TorvoZo.Devices
       }
       foreach (MagnetLayer magnetLayer in magnetLayers)
       {
-        if ((magnetLayer.LayerAction == LayerAction.Erase) || 
-	        (magnetLayer.LayerAction == LayerAction.Write))
+        if ((magnetLayer.LayerAction == LayerAction.Delete) || 
+	        (magnetLayer.LayerAction == LayerAction.Create))
         {
           Co460MagneticTrack magTrack = new Co460MagneticTrack();
           magTrack.BitDensity = (byte)magnetLayer.BitDensity;
@@ -662,7 +662,7 @@ namespace TorvoZo.Devices
 
     private void SendBarcodeLayer(DataCarrier dataCarrier, bool dummy)
     {
-      IList<BarcodeLayer> barcodeLayers = dataCarrier.RetrieveLayers<BarcodeLayer>(LayerAction.Erase);
+      IList<BarcodeLayer> barcodeLayers = dataCarrier.RetrieveLayers<BarcodeLayer>(LayerAction.Delete);
       foreach (BarcodeLayer barcodeLayer in barcodeLayers)
       {
 	      // Layers with no data are skipped, so no empty barcode block is sent.

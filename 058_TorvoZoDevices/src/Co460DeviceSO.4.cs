@@ -136,9 +136,9 @@ namespace TorvoZo.Devices
             }
             // The sequence must stay start, then erase all tracks, then write card. The erase is
             // carried out by the final write-card command on the magnetic ISO/bank position.
-            SendStartCommand(ejectPosition, DataCarrierReadWritePosition.MagneticTrackIsoBank);
+            SendStartCommand(ejectPosition, DataCarrierReadWritePosition.MagnetReader);
             _theDevice.EraseAllMagnetTracks();
-            SendWriteCard(DataCarrierReadWritePosition.MagneticTrackIsoBank);
+            SendWriteCard(DataCarrierReadWritePosition.MagnetReader);
         }
 
         /// <summary>
@@ -529,7 +529,7 @@ namespace TorvoZo.Devices
             {
                 // Only layers marked Write or WriteMandatory become tracks. If no layer qualifies,
                 // an empty track list is still sent, followed by the write command.
-                if (layer.LayerAction == LayerAction.Write || layer.LayerAction == LayerAction.WriteMandatory)
+                if (layer.LayerAction == LayerAction.Create || layer.LayerAction == LayerAction.Update)
                 {
                     Co460MagneticTrack track = new Co460MagneticTrack();
                     // Track number and bit density are narrowed to byte. The recording type is
@@ -544,9 +544,9 @@ namespace TorvoZo.Devices
             }
             // The order must stay start, then set stripe data, then write card. The data is
             // buffered between the two commands and written by the final one.
-            SendStartCommand(ejectPosition, DataCarrierReadWritePosition.MagneticTrackIsoBank, magneticOption);
+            SendStartCommand(ejectPosition, DataCarrierReadWritePosition.MagnetReader, magneticOption);
             _theDevice.SetMagneticStripeData(tracks);
-            SendWriteCard(DataCarrierReadWritePosition.MagneticTrackIsoBank, verification, magneticOption);
+            SendWriteCard(DataCarrierReadWritePosition.MagnetReader, verification, magneticOption);
         }
 
         #endregion
@@ -1197,7 +1197,7 @@ namespace TorvoZo.Devices
             }
             // Unspecified feed positions and read technologies are rejected up front, because the
             // feed and read steps below need a concrete value.
-            if (feedParams.FeedPosition == TicketPosition.Unspecified)
+            if (feedParams.FeedPosition == TicketPosition.Unknown)
             {
                 throw new ArgumentException("The feed position must not be 0!", "feedParams");
             }
@@ -1220,13 +1220,13 @@ namespace TorvoZo.Devices
             // barcode stripe. Such a request just feeds the ticket and returns an empty barcode
             // identification. Any other combination performs a real read.
             if (readParams.ReadPositions.Length == 1 &&
-                readParams.ContainsReadPosition(DataCarrierReadWritePosition.BarcodeStripe) &&
+                readParams.ContainsReadPosition(DataCarrierReadWritePosition.BarcodeScanner) &&
                 readParams.CreateOnly)
             {
                 Feed(feedParams);
                 result = new DataCarrierReadResult();
                 result.AssignDataCarrier(new DataCarrier(IdentificationHelper.CreateEmptyBarcodeTicketIdentification(),
-                    DataCarrierReadWritePosition.BarcodeStripe));
+                    DataCarrierReadWritePosition.BarcodeScanner));
                 // The sensor flags are set to all barcode readers, so the later start and write
                 // commands of this production take the barcode path into account.
                 context.Sensorflags = Co460.SensorFlags.AllBarcodeReaders;

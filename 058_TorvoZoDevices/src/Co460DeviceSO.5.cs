@@ -496,7 +496,7 @@ namespace TorvoZo.Devices
 			bool isPresent = false;
 
 			// Only the single given antenna is resolved to a BLL read unit.
-			var readUnit = this.GetBll4ReadUnit(new[] {antenna});
+			var readUnit = GetBll4ReadUnit(new[] {antenna});
 
 			isPresent = _bll4DataCarrierAccess.IsDataCarrierPresent(readUnit);
 
@@ -574,7 +574,7 @@ namespace TorvoZo.Devices
 				{
 					// Any read position other than External, including the slot, is recorded as
 					// Internal.
-					myContext.CurrentPosition = result.DataCarrier.ReadPosition == DataCarrierReadWritePosition.External ? Co460.TransportPosition.External : Co460.TransportPosition.Internal;
+					myContext.CurrentPosition = result.DataCarrier.ReadPosition == DataCarrierReadWritePosition.ExternalAntenna ? Co460.TransportPosition.External : Co460.TransportPosition.Internal;
 					myContext.Sensorflags = GetCo460SensorFlags(result.DataCarrier.ReadPosition);
 				}
 
@@ -639,7 +639,7 @@ namespace TorvoZo.Devices
 
 				Co460.TransportPosition sourcePos = Co460.TransportPosition.Internal;
 				// A FeedPosition of None means the ticket is expected inside the unit.
-				if (feedParams.FeedPosition != PhysicalPosition.None)
+				if (feedParams.FeedPosition != TicketPosition.Unknown)
 				{
 					sourcePos = GetCo460SourcePosition(feedParams.FeedPosition);
 				}
@@ -673,7 +673,7 @@ namespace TorvoZo.Devices
 				// update position props of the production context
 				if (myContext != null)
 				{
-					myContext.CurrentPosition = result.DataCarrier.ReadPosition == DataCarrierReadWritePosition.External ? Co460.TransportPosition.External : Co460.TransportPosition.Internal;
+					myContext.CurrentPosition = result.DataCarrier.ReadPosition == DataCarrierReadWritePosition.ExternalAntenna ? Co460.TransportPosition.External : Co460.TransportPosition.Internal;
 					myContext.Sensorflags = GetCo460SensorFlags(result.DataCarrier.ReadPosition);
 				}
 
@@ -890,7 +890,7 @@ namespace TorvoZo.Devices
 			// read online id only when the other data were valid
 			if (Co460PhysicalCardDataHelper.CardDataListContainsBllDirectory(cardDatas) || Co460PhysicalCardDataHelper.CardDataListContainsBllLayer(cardDatas))
 			{
-				Bll4.ReadUnit bll4ReadUnit = this.GetBll4ReadUnit(co460SensorFlags);
+				Bll4.ReadUnit bll4ReadUnit = GetBll4ReadUnit(co460SensorFlags);
 				Bll4.OnlineId onlineId = null;
 				// The secure flags select the online id read: Convenient alone, Secure alone, or
 				// both (All). With neither set, no online id is read.
@@ -933,7 +933,7 @@ namespace TorvoZo.Devices
 				// read online id only when the other data were valid
 				if (Co460PhysicalCardDataHelper.CardDataListContainsBllDirectory(cardDatas) || Co460PhysicalCardDataHelper.CardDataListContainsBllLayer(cardDatas))
 				{
-					Bll4.ReadUnit bll4ReadUnit = this.GetBll4ReadUnit(co460SensorFlags);
+					Bll4.ReadUnit bll4ReadUnit = GetBll4ReadUnit(co460SensorFlags);
 					Bll4.OnlineId onlineId = null;
 
 					if ((bll4SecureFlags & Bll4.SecureFlags.Convenient) != 0 && (bll4SecureFlags & Bll4.SecureFlags.Secure) == 0)
@@ -1042,26 +1042,26 @@ namespace TorvoZo.Devices
 					{
 #pragma warning disable 612, 618
 
-						dataCarrier.AddNewMifareLayer(LayerAction.Standard, bll4Layer.LayerNumber, bll4Layer.ApplicationNumber, bll4Layer.CompanyNumber, bll4Layer.LevelData.FixedBits);
+						dataCarrier.AddNewMifareLayer(LayerAction.Read, bll4Layer.LayerNumber, bll4Layer.ApplicationNumber, bll4Layer.CompanyNumber, bll4Layer.LevelData.FixedBits);
 
 #pragma warning restore 612, 618
 					}
 					else
 					{
-						dataCarrier.AddNewRFLayer(LayerAction.Standard, bll4Layer.LayerNumber, bll4Layer.ApplicationNumber, bll4Layer.CompanyNumber, bll4Layer.LevelData.FixedBits, bll4Layer.LevelData.VariableBits);
+						dataCarrier.AddNewRFLayer(LayerAction.Read, bll4Layer.LayerNumber, bll4Layer.ApplicationNumber, bll4Layer.CompanyNumber, bll4Layer.LevelData.FixedBits, bll4Layer.LevelData.VariableBits);
 					}
 				}
 
 				var bll4FreeSpaceLayer = cardData as Bll4.FreeSpaceLayer;
 				if (bll4FreeSpaceLayer != null)
 				{
-					dataCarrier.AddNewFreeSpaceLayer(LayerAction.Standard, bll4FreeSpaceLayer.LayerNumber, bll4FreeSpaceLayer.ErrorCode, bll4FreeSpaceLayer.LayerFlags, bll4FreeSpaceLayer.DirectoryFlags, bll4FreeSpaceLayer.ExpirationDate, bll4FreeSpaceLayer.LevelHeaderData, bll4FreeSpaceLayer.LevelData);
+					dataCarrier.AddNewFreeSpaceLayer(LayerAction.Read, bll4FreeSpaceLayer.LayerNumber, bll4FreeSpaceLayer.ErrorCode, bll4FreeSpaceLayer.LayerFlags, bll4FreeSpaceLayer.DirectoryFlags, bll4FreeSpaceLayer.ExpirationDate, bll4FreeSpaceLayer.LevelHeaderData, bll4FreeSpaceLayer.LevelData);
 				}
 
 				var co460MagneticRecord = cardData as Co460MagneticTrack;
 				if (co460MagneticRecord != null)
 				{
-					dataCarrier.AddNewMagnetLayer(LayerAction.Standard, GetMagnetRecordingType(co460MagneticRecord.RecordingType), co460MagneticRecord.TrackNumber, co460MagneticRecord.BitDensity, co460MagneticRecord.TrackData);
+					dataCarrier.AddNewMagnetLayer(LayerAction.Read, GetMagnetRecordingType(co460MagneticRecord.RecordingType), co460MagneticRecord.TrackNumber, co460MagneticRecord.BitDensity, co460MagneticRecord.TrackData);
 				}
 
 				var co460BarcodeBlock = cardData as Co460BarcodeBlock;
@@ -1070,7 +1070,7 @@ namespace TorvoZo.Devices
 				if (co460BarcodeBlock != null && co460BarcodeBlock.BlockData.Length > 0)
 				{
 					var contentAsString = Encoding.ASCII.GetString(co460BarcodeBlock.BlockData);
-					dataCarrier.AddNewBarcodeLayer(LayerAction.Standard, BarcodeSymbology.Code128, co460BarcodeBlock.PositionX, co460BarcodeBlock.PositionY, co460BarcodeBlock.Height, GetBarcodeDirection(co460BarcodeBlock.Direction), GetTicketReadSide(co460BarcodeBlock.ReadSide), contentAsString);
+					dataCarrier.AddNewBarcodeLayer(LayerAction.Read, BarcodeSymbology.Code128, co460BarcodeBlock.PositionX, co460BarcodeBlock.PositionY, co460BarcodeBlock.Height, GetBarcodeDirection(co460BarcodeBlock.Direction), GetTicketReadSide(co460BarcodeBlock.ReadSide), contentAsString);
 				}
 			}
 

@@ -70,7 +70,7 @@ namespace TorvoZo.Devices {
 				
 			}
 			else if (Co460PhysicalCardDataHelper.CardDataListContainsMagnetTrack(cardDatas)) {
-				carrierPosition = DataCarrierReadWritePosition.MagneticStripe;
+				carrierPosition = DataCarrierReadWritePosition.MagnetReader;
 
 			}
 			else if (Co460PhysicalCardDataHelper.CardDataListContainsBarcodeBlock(cardDatas)) {
@@ -246,7 +246,7 @@ namespace TorvoZo.Devices {
 					break;
 				case TicketMediaType.MagneticCard:
 					if ((Capabilities.Equipment & DeviceEquipment.MagnetReader) != 0) {
-						positionsToReadFrom = new DataCarrierReadWritePosition[] { DataCarrierReadWritePosition.MagneticStripe };
+						positionsToReadFrom = new DataCarrierReadWritePosition[] { DataCarrierReadWritePosition.MagnetReader };
 					}
 					break;
 				case TicketMediaType.KeyCard:

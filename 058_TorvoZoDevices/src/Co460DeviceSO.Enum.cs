@@ -84,17 +84,17 @@ namespace TorvoZo.Devices
             Co460.SensorFlags sensorFlags = Co460.SensorFlags.None;
             switch( readPosition )
             {
-            case DataCarrierReadWritePosition.MagneticReader:
+            case DataCarrierReadWritePosition.MagnetReader:
                 sensorFlags = Co460.SensorFlags.MagneticReader;
                 break;
 
-            case DataCarrierReadWritePosition.Internal:
+            case DataCarrierReadWritePosition.InternalAntenna:
                 sensorFlags = Co460.SensorFlags.InternalBllAntenna;
                 break;
-            case DataCarrierReadWritePosition.External:
+            case DataCarrierReadWritePosition.ExternalAntenna:
                 sensorFlags = Co460.SensorFlags.ExternalBllAntenna;
                 break;
-            case DataCarrierReadWritePosition.InsertedTicket:
+            case DataCarrierReadWritePosition.BarcodeScanner:
                 sensorFlags = Co460.SensorFlags.AllBarcodeReaders;
                 break;
             }
@@ -132,7 +132,7 @@ namespace TorvoZo.Devices
 
             // The configured reader usage only matters when InsertedTicket is requested. The other
             // positions add their flag regardless of the configuration.
-            if( readParams.ContainsReadPosition( DataCarrierReadWritePosition.InsertedTicket ) )
+            if( readParams.ContainsReadPosition( DataCarrierReadWritePosition.BarcodeScanner ) )
             {
                 if( (barcodeReaderUsage & Co460Config.BarcodeReaders.CrossWise) != 0 )
                 {
@@ -145,17 +145,17 @@ namespace TorvoZo.Devices
                 }
             }
 
-            if( readParams.ContainsReadPosition( DataCarrierReadWritePosition.MagneticReader ) )
+            if( readParams.ContainsReadPosition( DataCarrierReadWritePosition.MagnetReader ) )
             {
                 sensorFlags |= Co460.SensorFlags.MagneticReader;
             }
 
-            if( readParams.ContainsReadPosition( DataCarrierReadWritePosition.Internal ) )
+            if( readParams.ContainsReadPosition( DataCarrierReadWritePosition.InternalAntenna ) )
             {
                 sensorFlags |= Co460.SensorFlags.InternalBllAntenna;
             }
 
-            if( readParams.ContainsReadPosition( DataCarrierReadWritePosition.External ) )
+            if( readParams.ContainsReadPosition( DataCarrierReadWritePosition.ExternalAntenna ) )
             {
                 sensorFlags |= Co460.SensorFlags.ExternalBllAntenna;
             }
@@ -218,7 +218,7 @@ namespace TorvoZo.Devices
         /// <returns>the converted barcode direction</returns>
         internal static BarcodeDirection GetBarcodeDirection( Co460.BarcodeDirection co460BarcodeDirection )
         {
-            BarcodeDirection barcodeDirection = BarcodeDirection.Undefined;
+            BarcodeDirection barcodeDirection = BarcodeDirection.Unknown;
             // Horizontal and Vertical fold into LeftToRight and BottomToTop. Converting back to
             // the device enum therefore never yields Horizontal or Vertical again.
             switch( co460BarcodeDirection )

@@ -872,7 +872,7 @@ namespace TorvoZo.Devices
 			{
 				// A position with PrintDirection None produces no block, and the method returns
 				// null.
-				if (barcodePos.PrintDirection != BarcodeDirection.None)
+				if (barcodePos.PrintDirection != BarcodeDirection.Unknown)
 				{
 					float corX                 = barcodePos.X;
 					float corY                 = barcodePos.Y;
@@ -1186,7 +1186,7 @@ namespace TorvoZo.Devices
 
 			foreach (DataCarrierReadWritePosition pos in positions)
 			{
-				if ((pos & DataCarrierReadWritePosition.Barcode) != 0)
+				if ((pos & DataCarrierReadWritePosition.BarcodeScanner) != 0)
 				{
 					bll4ReadUnit |= Bll4.ReadUnit.Barcode;
 				}
@@ -1201,7 +1201,7 @@ namespace TorvoZo.Devices
 					bll4ReadUnit |= Bll4.ReadUnit.ExternalAntenna;
 				}
 
-				if ((pos &  DataCarrierReadWritePosition.Magnet) != 0)
+				if ((pos &  DataCarrierReadWritePosition.MagnetReader) != 0)
 				{
 					bll4ReadUnit |= Bll4.ReadUnit.Magnet;
 				}

@@ -438,7 +438,7 @@ namespace TorvoZo.Devices {
                 // changed while it is being enumerated.
                 List<Layer> list = new List<Layer>();
                 foreach(Layer layer in dataCarrier.Layers) {
-                    if(layer.LayerAction == LayerAction.ReadRemove) {
+                    if(layer.LayerAction == LayerAction.Delete) {
                         list.Add(layer);
                     }
                 }
@@ -1218,7 +1218,7 @@ namespace TorvoZo.Devices {
         /// <see cref="ITicketDataCarrierReader.DetermineSingleReadPosition"/>
         /// </summary>
         public DataCarrierReadWritePosition[] DetermineSingleReadPosition(TicketMediaType ticketMediaType) {
-            return new DataCarrierReadWritePosition[] { DataCarrierReadWritePosition.IsoFrontSlot };
+            return new DataCarrierReadWritePosition[] { DataCarrierReadWritePosition.InternalAntenna };
         }
         /// <summary>
         /// Gets supported chip Ids <see cref="ChipId"/>.
@@ -1284,12 +1284,12 @@ namespace TorvoZo.Devices {
                 } else {
                     // at the moment do not support chip Id 12 - let it fall through to a result with no identification..
                     if(!_useRandomizer && (_fixChipId == 12) && 
-                        readParams.ContainsReadPosition(DataCarrierReadWritePosition.OptR)) {
+                        readParams.ContainsReadPosition(DataCarrierReadWritePosition.BarcodeScanner)) {
                         string number = _fixSerialNumber.ToString();
                         BarcodeSymbology barcodeType = BarcodeSymbology.Code2of5InterleavedGS1;
                         Identification identification = IdentificationHelper.CreateBarcodeTicketIdentification(number, barcodeType);
                         dataCarrier = new DataCarrier(identification);
-                    } else if(readParams.ContainsReadPosition(DataCarrierReadWritePosition.IsoFrontSlot)) {
+                    } else if(readParams.ContainsReadPosition(DataCarrierReadWritePosition.InternalAntenna)) {
                         UInt32 chipId = _fixChipId;
                         // FixSerialNumber is parsed before UseRandomizer is checked, so it must
                         // hold a decimal number that fits UInt64 even when random ids are used;
@@ -1305,8 +1305,8 @@ namespace TorvoZo.Devices {
                         // alongside it do not matter.
                         bool serialNumberOnly = (readParams.ReadOption & DataCarrierReadOption.SerialNumberOnly) != 0 ? true : false;
                         Identification identification = IdentificationHelper.CreateTicketIdentification(chipId, number, serialNumberOnly);
-                        dataCarrier = new DataCarrier(identification, DataCarrierReadWritePosition.IsoFrontSlot);
-                    } else if(readParams.ContainsReadPosition(DataCarrierReadWritePosition.IsoBackSlot)) {
+                        dataCarrier = new DataCarrier(identification, DataCarrierReadWritePosition.InternalAntenna);
+                    } else if(readParams.ContainsReadPosition(DataCarrierReadWritePosition.ExternalAntenna)) {
                         UInt32 chipId = _fixChipId;
                         UInt64 number = UInt64.Parse(_fixSerialNumber);
                         if(_useRandomizer) {
@@ -1315,8 +1315,8 @@ namespace TorvoZo.Devices {
                         }
                         bool serialNumberOnly = (readParams.ReadOption & DataCarrierReadOption.SerialNumberOnly) != 0 ? true : false;
                         Identification identification = IdentificationHelper.CreateTicketIdentification(chipId, number, serialNumberOnly);
-                        dataCarrier = new DataCarrier(identification, DataCarrierReadWritePosition.IsoBackSlot);
-                    } else if(readParams.ContainsReadPosition(DataCarrierReadWritePosition.OptR)) {
+                        dataCarrier = new DataCarrier(identification, DataCarrierReadWritePosition.ExternalAntenna);
+                    } else if(readParams.ContainsReadPosition(DataCarrierReadWritePosition.BarcodeScanner)) {
                         string number = _fixSerialNumber.ToString();
                         if(_useRandomizer) {
                             // Random barcodes are 20 digits, each 1 to 8; otherwise the fix serial
@@ -1326,7 +1326,7 @@ namespace TorvoZo.Devices {
                         BarcodeSymbology barcodeType = BarcodeSymbology.Code2of5InterleavedGS1;
                         Identification identification = IdentificationHelper.CreateBarcodeTicketIdentification(number, barcodeType);
                         dataCarrier = new DataCarrier(identification);
-                    } else if(readParams.ContainsReadPosition(DataCarrierReadWritePosition.MsrSlot)) {
+                    } else if(readParams.ContainsReadPosition(DataCarrierReadWritePosition.MagnetReader)) {
                         string number = _fixSerialNumber.ToString();
                         if(_useRandomizer) {
                             // Random magnetic ids are 10 digits, each 1 to 8.
@@ -1358,7 +1358,7 @@ namespace TorvoZo.Devices {
                 // The back slot always reports a carrier. Every other antenna reports one only
                 // while a read result is kept, that is after a non-null read and before the next
                 // print.
-                if(antenna == DataCarrierReadWritePosition.IsoBackSlot) {
+                if(antenna == DataCarrierReadWritePosition.ExternalAntenna) {
                     isPresent = true;
                 } else {
                     isPresent = (_recentlyReadDataCarrier != null);
@@ -1403,7 +1403,7 @@ namespace TorvoZo.Devices {
         /// </summary>
         /// <param name="dataCarrier"></param>                                
         private void SendBarcodeLayer(DataCarrier dataCarrier) {
-            IList<BarcodeLayer> barcodeLayerList = dataCarrier.RetrieveLayers<BarcodeLayer>(LayerAction.Print);
+            IList<BarcodeLayer> barcodeLayerList = dataCarrier.RetrieveLayers<BarcodeLayer>(LayerAction.Create);
             foreach(BarcodeLayer layer in barcodeLayerList) {
                 // Only barcode layers with the Print action and non-empty data are drawn. If all
                 // of them are empty, no blank card is created.

@@ -93,14 +93,14 @@ namespace TorvoZo.Devices
 				{
 					// Firmware bug until 2.1.70  (Clear command ineffective if more than one item in permission table)
 
-					if (config.PermissionTableUpdateOption != OposDeviceSO.PermissionTableUpdateOption.None)
+					if (config.PermissionTableUpdateOption != PermissionTableUpdateOption.NoChange)
 					{
 						// Clear is forced only when there is something to write: an access system
 						// config or at least one permission entry. It is OR'ed into the caller's
 						// object, so it stays set on later applies.
-						if (config.AccessSystemConfig != OposDeviceSO.AccessSystemConfig.None || config.PermissionTable.GetEntries().Count > 0)
+						if (config.AccessSystemConfig != AccessSystemConfig.None || config.PermissionTable.GetEntries().Count > 0)
 						{
-							size60Config.PermissionTableUpdateOption |= OposDeviceSO.PermissionTableUpdateOption.Clear;
+							size60Config.PermissionTableUpdateOption |= PermissionTableUpdateOption.Clear;
 						}
 					}
 				}

@@ -80,7 +80,7 @@ namespace TorvoZo.Devices {
             var readUnit = Bll4.ReadUnit.None;
 
             foreach (var pos in positions) {
-                if ((pos & DataCarrierReadWritePosition.Barcode) != 0) {
+                if ((pos & DataCarrierReadWritePosition.BarcodeScanner) != 0) {
                     readUnit |= Bll4.ReadUnit.Barcode;
                 }
                 if ((pos & DataCarrierReadWritePosition.InternalAntenna) != 0) {
@@ -176,7 +176,7 @@ namespace TorvoZo.Devices {
             } else {
                 // A None direction yields no block at all. SendBarcodeLayer then draws nothing and
                 // leaves the production barcode data untouched.
-                if (barcodePos.PrintDirection == BarcodeDirection.None) {
+                if (barcodePos.PrintDirection == BarcodeDirection.Unknown) {
                     return null;
                 }
 
@@ -940,7 +940,7 @@ namespace TorvoZo.Devices {
                 if ((this.Capabilities.Equipment & DeviceEquipment.CrosswiseBarcodeReader) != 0 ||
                         (this.Capabilities.Equipment & DeviceEquipment.LengthwiseBarcodeReader) != 0) {
                     readPositions = new [] {
-                        DataCarrierReadWritePosition.Barcode
+                        DataCarrierReadWritePosition.BarcodeScanner
                     };
                 }
                 break;
@@ -1210,8 +1210,8 @@ namespace TorvoZo.Devices {
                     var barcodeData = _theDevice.ReadBarcode(position, height, Cox70Tx.ReadBarcodeErrorAction.MoveTicketToPrintPosition);
                     var identification = IdentificationHelper.CreateBarcodeTicketIdentification(barcodeData, BarcodeSymbology.Interleaved2Of5);
 
-                    dataCarrier = new DataCarrier(identification, DataCarrierReadWritePosition.Barcode);
-                    dataCarrier.AddNewBarcodeLayer(LayerAction.Read, BarcodeSymbology.Interleaved2Of5, 0, position, height, BarcodeDirection.None, TicketSide.Front, barcodeData);
+                    dataCarrier = new DataCarrier(identification, DataCarrierReadWritePosition.BarcodeScanner);
+                    dataCarrier.AddNewBarcodeLayer(LayerAction.Read, BarcodeSymbology.Interleaved2Of5, 0, position, height, BarcodeDirection.Unknown, TicketSide.Front, barcodeData);
                 } catch (Exception ex) {
                     Thread.Sleep(200);
                     caughtEx = ex;
@@ -1485,7 +1485,7 @@ namespace TorvoZo.Devices {
         }
 
         private void SendBarcodeLayer(DataCarrier dataCarrier) {
-            var barcodeLayerList = dataCarrier.RetrieveLayers<BarcodeLayer>(LayerAction.Write);
+            var barcodeLayerList = dataCarrier.RetrieveLayers<BarcodeLayer>(LayerAction.Create);
 
             // Only write layers with data are sent. Empty layers are skipped silently here, while
             // the single-layer overload rejects them.

@@ -19,7 +19,7 @@ namespace TorvoZo.Devices
         private bool _createOnly = false;
 
         private DataCarrierReadWritePosition[] _readPositions =
-            new DataCarrierReadWritePosition[] { DataCarrierReadWritePosition.Default }; // default ticket position
+            new DataCarrierReadWritePosition[] { DataCarrierReadWritePosition.InternalAntenna }; // default ticket position
         private bool _checkRfidTicketManufactures = false;
         private List<RfidTicketManufacturer> _allowedRfidTicketManufacturers = new List<RfidTicketManufacturer>();
 

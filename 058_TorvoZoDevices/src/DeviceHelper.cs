@@ -1394,7 +1394,7 @@ namespace TorvoZo.Devices
             }
             Trace.Write("DeviceHelper.CheckAndUpdatePermissionTable() entered", TraceLevel.DEBUG, "CDL-Helper", "CDL");
 
-            if (config.PermissionTableUpdateOption == PermissionTableUpdateOption.None)
+            if (config.PermissionTableUpdateOption == PermissionTableUpdateOption.NoChange)
             {
                 return;
             }

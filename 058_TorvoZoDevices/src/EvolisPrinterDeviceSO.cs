@@ -628,7 +628,7 @@ namespace TorvoZo.Devices {
             }
 
             // Extract ticket feed parameters
-            var feedParams = prodParamsList.ExtractParams<TicketFeedParams>();
+            var feedParams = DeviceHelper.ExtractParams<TicketFeedParams>(prodParamsList);
 
             // Internal is accepted in addition to the capability list, which names only the trays,
             // Manual and External. Missing feed parameters are allowed, and then the card must
@@ -684,21 +684,21 @@ namespace TorvoZo.Devices {
                 SendSequenceStart(productionContext);
 
                 // Read at external antenna
-                if (result == null && readParams.ContainsReadPosition(DataCarrierReadWritePosition.External)) {
+                if (result == null && readParams.ContainsReadPosition(DataCarrierReadWritePosition.ExternalAntenna)) {
                     result = ReadTicketImpl(feedParams, readParams, 500);
                 }
 
                 // Read at internal position
-                if (result == null && readParams.ContainsReadPosition(DataCarrierReadWritePosition.Internal)) {
+                if (result == null && readParams.ContainsReadPosition(DataCarrierReadWritePosition.InternalAntenna)) {
                     result = ReadTicketImpl(feedParams, readParams, 1500);
                 }
 
                 // Barcode "scanning"
-                if (result == null && readParams.ContainsReadPosition(DataCarrierReadWritePosition.Barcode)) {
+                if (result == null && readParams.ContainsReadPosition(DataCarrierReadWritePosition.BarcodeScanner)) {
                     // With CreateOnly, an empty barcode identification is returned without
                     // touching the device.
                     if (readParams.CreateOnly) {
-                        result = new DataCarrier(IdentificationHelper.CreateEmptyBarcodeTicketIdentification(), DataCarrierReadWritePosition.Barcode);
+                        result = new DataCarrier(IdentificationHelper.CreateEmptyBarcodeTicketIdentification(), DataCarrierReadWritePosition.BarcodeScanner);
                     } else {
                         // Specific firmware must be written to printer in order to force the device master to
                         // send the instruction to read a barcode. Otherwise an empty data carrier will be returned ({0000000000}).
@@ -867,7 +867,7 @@ namespace TorvoZo.Devices {
                 if (dataCarrier.HasPendingLayerUpdates(new Type[] { typeof(RFLayer), typeof(FreeSpaceLayer), typeof(MifareLayer) })) {
                     // For internal reads the card is moved from print position to the smart card
                     // station and given 150 ms before writing.
-                    if (dataCarrier.ReadPosition == DataCarrierReadWritePosition.Internal) {
+                    if (dataCarrier.ReadPosition == DataCarrierReadWritePosition.InternalAntenna) {
                         // move ticket from Print Position to Smart Card Position
 
                         _theEvolisDevice.FeedToSmartCardContactStation();
@@ -877,7 +877,7 @@ namespace TorvoZo.Devices {
                 }
             } catch (Bll4DeviceException ex) {
                 // The recovery feed is skipped only for a card at the external antenna.
-                if (dataCarrier.ReadPosition != DataCarrierReadWritePosition.External) {
+                if (dataCarrier.ReadPosition != DataCarrierReadWritePosition.ExternalAntenna) {
                     // something went wrong after the ticket was lifted into the print position
                     // => tell printer to use automatic feed command
                     try {_theEvolisDevice.FeedTicket();} catch {};
@@ -900,7 +900,7 @@ namespace TorvoZo.Devices {
         /// Layers without data are skipped, because GetEvolisBarcodeBlock rejects empty data.
         /// </summary>
         private void SendBarcodeLayer(DataCarrier dataCarrier) {
-            var barcodeLayers = dataCarrier.RetrieveLayers<BarcodeLayer>(LayerAction.Write);
+            var barcodeLayers = dataCarrier.RetrieveLayers<BarcodeLayer>(LayerAction.Create);
             foreach (var barcodeLayer in barcodeLayers) {
                 if (barcodeLayer.GetData().Length > 0) {
                     SendBarcodeLayer(barcodeLayer);
@@ -1039,7 +1039,7 @@ namespace TorvoZo.Devices {
             } else {
                 // A position with PrintDirection None yields null, and SendBarcodeLayer then
                 // queues nothing.
-                if (barcodePos.PrintDirection != BarcodeDirection.None) {
+                if (barcodePos.PrintDirection != BarcodeDirection.Unknown) {
                     float barcodePosX;
                     float barcodePosY;
 
@@ -1056,23 +1056,23 @@ namespace TorvoZo.Devices {
                             // Near leaves the position unchanged. A code wider than its box gives
                             // a negative shift. For example, Width 40 with a 30 mm code, centred
                             // from leading to trailing edge, moves X by 5.
-                            if (barcodePos.PrintDirection == BarcodeDirection.LeadingEdgeToTrailingEdge) {
+                            if (barcodePos.PrintDirection == BarcodeDirection.LeftToRight) {
                                 barcodePosX = barcodePosX + (barcodePos.Width - barcodeWidth) / 2;
-                            } else if (barcodePos.PrintDirection == BarcodeDirection.TrailingEdgeToLeadingEdge) {
+                            } else if (barcodePos.PrintDirection == BarcodeDirection.RightToLeft) {
                                 barcodePosX = barcodePosX - (barcodePos.Width - barcodeWidth) / 2;
-                            } else if (barcodePos.PrintDirection == BarcodeDirection.BottomEdgeToTopEdge) {
+                            } else if (barcodePos.PrintDirection == BarcodeDirection.BottomToTop) {
                                 barcodePosY = barcodePosY + (barcodePos.Width - barcodeWidth) / 2;
-                            } else if (barcodePos.PrintDirection == BarcodeDirection.TopEdgeToBottomEdge) {
+                            } else if (barcodePos.PrintDirection == BarcodeDirection.TopToBottom) {
                                 barcodePosY = barcodePosY - (barcodePos.Width - barcodeWidth) / 2;
                             }
                         } else if (barcodePos.Alignment == StringAlignment.Far) {
-                            if (barcodePos.PrintDirection == BarcodeDirection.LeadingEdgeToTrailingEdge) {
+                            if (barcodePos.PrintDirection == BarcodeDirection.LeftToRight) {
                                 barcodePosX = barcodePosX + (barcodePos.Width - barcodeWidth);
-                            } else if (barcodePos.PrintDirection == BarcodeDirection.TrailingEdgeToLeadingEdge) {
+                            } else if (barcodePos.PrintDirection == BarcodeDirection.RightToLeft) {
                                 barcodePosX = barcodePosX - (barcodePos.Width - barcodeWidth);
-                            } else if (barcodePos.PrintDirection == BarcodeDirection.BottomEdgeToTopEdge) {
+                            } else if (barcodePos.PrintDirection == BarcodeDirection.BottomToTop) {
                                 barcodePosY = barcodePosY + (barcodePos.Width - barcodeWidth);
-                            } else if (barcodePos.PrintDirection == BarcodeDirection.TopEdgeToBottomEdge) {
+                            } else if (barcodePos.PrintDirection == BarcodeDirection.TopToBottom) {
                                 barcodePosY = barcodePosY - (barcodePos.Width - barcodeWidth);
                             }
                         }
@@ -1095,22 +1095,22 @@ namespace TorvoZo.Devices {
                     // height. Rot90 subtracts it from X, Rot270 adds it to X, Rot180 subtracts it
                     // from Y and Rot0 adds it to Y. Any other direction keeps the Rot90 default
                     // set above, with no height offset.
-                    if (barcodePos.PrintDirection == BarcodeDirection.LeadingEdgeToTrailingEdge) {
+                    if (barcodePos.PrintDirection == BarcodeDirection.LeftToRight) {
                         dir = EvolisPrinter.Rotation.Rot90;
                         printPosX = (86.0213f - barcodePosY) * (caps.HorizontalResolution / 25.4f);
                         printPosX -= barcodePrintHeight;
                         printPosY = barcodePosX * (caps.VerticalResolution / 25.4f);
-                    } else if (barcodePos.PrintDirection == BarcodeDirection.TrailingEdgeToLeadingEdge) {
+                    } else if (barcodePos.PrintDirection == BarcodeDirection.RightToLeft) {
                         dir = EvolisPrinter.Rotation.Rot270;
                         printPosX = (86.0213f - barcodePosY) * (caps.HorizontalResolution / 25.4f);
                         printPosX += barcodePrintHeight;
                         printPosY = barcodePosX * (caps.VerticalResolution / 25.4f);
-                    } else if (barcodePos.PrintDirection == BarcodeDirection.BottomEdgeToTopEdge) {
+                    } else if (barcodePos.PrintDirection == BarcodeDirection.BottomToTop) {
                         dir = EvolisPrinter.Rotation.Rot180;
                         printPosX = (86.0213f - barcodePosY) * (caps.HorizontalResolution / 25.4f);
                         printPosY = barcodePosX * (caps.VerticalResolution / 25.4f);
                         printPosY -= barcodePrintHeight;
-                    } else if (barcodePos.PrintDirection == BarcodeDirection.TopEdgeToBottomEdge) {
+                    } else if (barcodePos.PrintDirection == BarcodeDirection.TopToBottom) {
                         dir = EvolisPrinter.Rotation.Rot0;
                         printPosX = (86.0213f - barcodePosY) * (caps.HorizontalResolution / 25.4f);
                         printPosY = barcodePosX * (caps.VerticalResolution / 25.4f);
@@ -1184,13 +1184,13 @@ namespace TorvoZo.Devices {
 
             Bll4.ReadUnit result = Bll4.ReadUnit.None;
             foreach(var position in positions) {
-                if ((position & DataCarrierReadWritePosition.Barcode) != 0) {
+                if ((position & DataCarrierReadWritePosition.BarcodeScanner) != 0) {
                     result |= Bll4.ReadUnit.Barcode;
                 }
-                if ((position & DataCarrierReadWritePosition.Internal) != 0) {
+                if ((position & DataCarrierReadWritePosition.InternalAntenna) != 0) {
                     result |= Bll4.ReadUnit.InternalAntenna;
                 }
-                if ((position & DataCarrierReadWritePosition.External) != 0) {
+                if ((position & DataCarrierReadWritePosition.ExternalAntenna) != 0) {
                     result |= Bll4.ReadUnit.ExternalAntenna;
                 }
             }
@@ -1696,7 +1696,7 @@ namespace TorvoZo.Devices {
             switch (ticketMediaType) {
                 case TicketMediaType.Receipt:
                 case TicketMediaType.KeyCard:
-                    result = new DataCarrierReadWritePosition[] { DataCarrierReadWritePosition.Internal };
+                    result = new DataCarrierReadWritePosition[] { DataCarrierReadWritePosition.InternalAntenna };
                     break;
             }
 
@@ -1713,7 +1713,7 @@ namespace TorvoZo.Devices {
             if (readParams == null) {
                 throw new ArgumentNullException("readParams");
             }
-            if (readParams.Technology == DataCarrierTechnologyFlags.None) {
+            if (readParams.Technology == DataCarrierTechnology.None) {
                 throw new ArgumentException("The read technology in the readParams must not be 0!", "readParams");
             }
             if (readParams.ReadPositions == null || readParams.ReadPositions.Length == 0) {
@@ -1784,7 +1784,7 @@ namespace TorvoZo.Devices {
             if (readParams == null) {
                 throw new ArgumentNullException("readParams");
             }
-            if (readParams.Technology == DataCarrierTechnologyFlags.None) {
+            if (readParams.Technology == DataCarrierTechnology.None) {
                 throw new ArgumentException("The read technology in the readParams must not be 0!", "readParams");
             }
             // Unlike InitProduction and ReadTicket, Internal is not accepted here, because the

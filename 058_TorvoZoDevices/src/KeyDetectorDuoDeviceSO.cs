@@ -429,7 +429,7 @@ namespace TorvoZo.Devices
                 case TicketMediaType.KeyCard:
                 case TicketMediaType.Other:
                 case TicketMediaType.Swatch:
-                    result = new DataCarrierReadWritePosition[]{DataCarrierReadWritePosition.InternalPosition};
+                    result = new DataCarrierReadWritePosition[]{DataCarrierReadWritePosition.InternalAntenna};
                     break;
 
                 default:
@@ -907,11 +907,11 @@ namespace TorvoZo.Devices
             Bll4.ReadUnit result = Bll4.ReadUnit.None;
             foreach (DataCarrierReadWritePosition position in positions)
             {
-                if ((position & DataCarrierReadWritePosition.InternalPosition) != 0)
+                if ((position & DataCarrierReadWritePosition.InternalAntenna) != 0)
                 {
                     result |= Bll4.ReadUnit.InternalAntenna;
                 }
-                if ((position & DataCarrierReadWritePosition.ExternalPosition) != 0)
+                if ((position & DataCarrierReadWritePosition.ExternalAntenna) != 0)
                 {
                     result |= Bll4.ReadUnit.ExternalAntenna;
                 }
@@ -1202,11 +1202,11 @@ namespace TorvoZo.Devices
 
             // Both antennas map to TicketPosition.Manual. A carrier on each yields two Manual
             // entries. Each check is a separate device query.
-            if (IsDataCarrierPresent(DataCarrierReadWritePosition.InternalPosition))
+            if (IsDataCarrierPresent(DataCarrierReadWritePosition.InternalAntenna))
             {
                 result.Add(TicketPosition.Manual);
             }
-            if (IsDataCarrierPresent(DataCarrierReadWritePosition.ExternalPosition))
+            if (IsDataCarrierPresent(DataCarrierReadWritePosition.ExternalAntenna))
             {
                 result.Add(TicketPosition.Manual);
             }

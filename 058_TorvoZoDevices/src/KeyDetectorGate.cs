@@ -174,7 +174,7 @@ namespace TorvoZo.Devices
 			{
 			// Frame layout: byte 0 is the function id, byte 1 the option.
 			byte[] command = new byte[2];
-			command[0] = (byte) FunctionId.KeyboardInput;
+			command[0] = (byte) DeviceCommand.GetKeyboardInput;
 			command[1] = (byte)KeyboardOption.Enable; // empty anyway
 
 			// Holding Synchronizer keeps this exchange from interleaving with other commands that
@@ -194,7 +194,7 @@ namespace TorvoZo.Devices
 		public byte[] ReadKeyboardBuffer()
 			{
 			byte[] command = new byte[2];
-			command[0] = (byte) FunctionId.KeyboardInput;
+			command[0] = (byte) DeviceCommand.GetKeyboardInput;
 			command[1] = (byte)KeyboardOption.GetBuffer;
 
 			byte[] buf   = new byte[0];
@@ -207,7 +207,7 @@ namespace TorvoZo.Devices
 					// so we now use the CommandDirect here.
 					resp = CommandDirect(command);
 					// The reply must echo the function id in byte 0.
-					if (resp[0] != (byte) FunctionId.KeyboardInput)
+					if (resp[0] != (byte) DeviceCommand.GetKeyboardInput)
 						{
 						throw new DeviceException(DeviceErrorCode.MessageUnexpectedResponse);
 						}
@@ -251,7 +251,7 @@ namespace TorvoZo.Devices
 			try
 				{
 				byte[] command = new byte[2];
-				command[0] = (byte) FunctionId.KeyboardInput;
+				command[0] = (byte) DeviceCommand.GetKeyboardInput;
 				command[1] = (byte)KeyboardOption.Disable;
 
 				lock (Synchronizer)
@@ -272,7 +272,7 @@ namespace TorvoZo.Devices
 		private byte[] KeyboardInputCommand(KeyboardOption option)
 			{
 			byte[] command = new byte[2];
-			command[0] = (byte) FunctionId.KeyboardInput;
+			command[0] = (byte) DeviceCommand.GetKeyboardInput;
 			command[1] = (byte) option;
 
 			byte[] ret = new byte [0];

@@ -109,14 +109,14 @@ namespace TorvoZo.Devices
             try
             {
                 // USB キーボードのエミュレーションを有効にする
-                ((TorvoZo.CardReaders.KeyDetectorGate)this.BaseDevice).EnableKeyboardInput();
+                ((KeyDetectorGate)this.BaseDevice).EnableKeyboardInput();
                 var data = new List<byte>();
 
                 DateTime start = DateTime.Now;
                 // The loop runs at least once, so a zero or negative timeout still makes one read.
                 do
                 {
-                    byte[] buf = ((TorvoZo.CardReaders.KeyDetectorGate)this.BaseDevice).ReadKeyboardBuffer();
+                    byte[] buf = ((KeyDetectorGate)this.BaseDevice).ReadKeyboardBuffer();
                     if (buf.Length > 0)
                     {
                         for (int i = 0; i < buf.Length; i++)
@@ -149,7 +149,7 @@ namespace TorvoZo.Devices
             finally
             {
                 // USB キーボードのエミュレーションを無効にする
-                ((TorvoZo.CardReaders.KeyDetectorGate)this.BaseDevice).DisableKeyboardInput();
+                ((KeyDetectorGate)this.BaseDevice).DisableKeyboardInput();
             }
 
             return result;

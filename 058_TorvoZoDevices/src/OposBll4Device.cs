@@ -259,6 +259,12 @@ namespace TorvoZo.Devices
         /// Checks if the OPOS reader returns an error.
         /// </summary>
         /// <param name="response">The response.</param>
+        /// <summary>An OPOS error reply starts with 'F' (0x46) followed by the error code.</summary>
+        private static bool IsErrorMessage(byte[] response)
+        {
+            return response.Length >= 2 && response[0] == 0x46;
+        }
+
         public override void CheckResponse(byte[] response)
         {
             // An empty reply is reported as no response, not parsed.

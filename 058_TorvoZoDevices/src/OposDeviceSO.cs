@@ -371,16 +371,15 @@ namespace TorvoZo.Devices {
             switch (ticketMediaType)
             {
                 case TicketMediaType.KeyCard:
-                case TicketMediaType.KeyCard:
                     if ((Capabilities.Equipment & DeviceEquipment.KeycardReader) != 0)
                     {
-                        psoResult = new[] { DataCarrierReadWritePosition.Inner };
+                        psoResult = new[] { DataCarrierReadWritePosition.InternalAntenna };
                     }
                     break;
                 case TicketMediaType.Swatch:
                     if ((Capabilities.Equipment & DeviceEquipment.SwatchReader) != 0)
                     {
-                        psoResult = new[] { DataCarrierReadWritePosition.Outer };
+                        psoResult = new[] { DataCarrierReadWritePosition.ExternalAntenna };
                     }
                     break;
             }
@@ -454,11 +453,11 @@ namespace TorvoZo.Devices {
 
             // Outer counts only when no ticket is inserted, and Inner only when one is. Any other
             // position value, including Inner and Outer combined, gives false.
-            if (antenna == DataCarrierReadWritePosition.Outer)
+            if (antenna == DataCarrierReadWritePosition.ExternalAntenna)
             {
                 result = isDataCarrierPresent && !isTicketInserted;
             }
-            else if (antenna == DataCarrierReadWritePosition.Inner)
+            else if (antenna == DataCarrierReadWritePosition.InternalAntenna)
             {
                 result = isDataCarrierPresent && isTicketInserted;
             }
@@ -622,12 +621,12 @@ namespace TorvoZo.Devices {
             // Zuordnung der Antennen!!!!
             foreach (DataCarrierReadWritePosition position in positions)
             {
-                if ((position & DataCarrierReadWritePosition.Inner) != DataCarrierReadWritePosition.None)
+                if ((position & DataCarrierReadWritePosition.InternalAntenna) != DataCarrierReadWritePosition.None)
                 {
                     result |= Bll4.ReadUnit.InternalAntenna;
                 }
 
-                if ((position & DataCarrierReadWritePosition.Outer) != DataCarrierReadWritePosition.None)
+                if ((position & DataCarrierReadWritePosition.ExternalAntenna) != DataCarrierReadWritePosition.None)
                 {
                     result |= Bll4.ReadUnit.ExternalAntenna;
                 }
@@ -721,7 +720,7 @@ namespace TorvoZo.Devices {
         /// <param name="dataCarrier">dataCarrier</param>
         private void SendBarcodeLayer(DataCarrier dataCarrier)
         {
-            IList<BarcodeLayer> barcodeLayers = dataCarrier.RetrieveLayers<BarcodeLayer>(LayerAction.PendingUpdate);
+            IList<BarcodeLayer> barcodeLayers = dataCarrier.RetrieveLayers<BarcodeLayer>(LayerAction.Create);
 
             // Barcode layers with empty data are skipped here, because the single-layer overload
             // rejects them with an exception.
@@ -832,7 +831,7 @@ namespace TorvoZo.Devices {
             {
                 // A position with PrintDirection None yields a null block. The caller then neither
                 // draws it nor records it for production.
-                if (barcodePos.PrintDirection != BarcodeDirection.None)
+                if (barcodePos.PrintDirection != BarcodeDirection.Unknown)
                 {
                     float posX = barcodePos.X;
                     float posY = barcodePos.Y;
@@ -846,38 +845,38 @@ namespace TorvoZo.Devices {
                     {
                         if (barcodePos.Alignment == StringAlignment.Center)
                         {
-                            if (barcodePos.PrintDirection == BarcodeDirection.OutsideIn)
+                            if (barcodePos.PrintDirection == BarcodeDirection.LeftToRight)
                             {
                                 posX += (barcodePos.Width - blockWidth) / 2;
                             }
-                            else if (barcodePos.PrintDirection == BarcodeDirection.InsideOut)
+                            else if (barcodePos.PrintDirection == BarcodeDirection.RightToLeft)
                             {
                                 posX -= (barcodePos.Width - blockWidth) / 2;
                             }
-                            else if (barcodePos.PrintDirection == BarcodeDirection.TopDown)
+                            else if (barcodePos.PrintDirection == BarcodeDirection.TopToBottom)
                             {
                                 posY += (barcodePos.Width - blockWidth) / 2;
                             }
-                            else if (barcodePos.PrintDirection == BarcodeDirection.BottomUp)
+                            else if (barcodePos.PrintDirection == BarcodeDirection.BottomToTop)
                             {
                                 posY -= (barcodePos.Width - blockWidth) / 2;
                             }
                         }
                         else if (barcodePos.Alignment == StringAlignment.Far)
                         {
-                            if (barcodePos.PrintDirection == BarcodeDirection.OutsideIn)
+                            if (barcodePos.PrintDirection == BarcodeDirection.LeftToRight)
                             {
                                 posX += barcodePos.Width - blockWidth;
                             }
-                            else if (barcodePos.PrintDirection == BarcodeDirection.InsideOut)
+                            else if (barcodePos.PrintDirection == BarcodeDirection.RightToLeft)
                             {
                                 posX -= barcodePos.Width - blockWidth;
                             }
-                            else if (barcodePos.PrintDirection == BarcodeDirection.TopDown)
+                            else if (barcodePos.PrintDirection == BarcodeDirection.TopToBottom)
                             {
                                 posY += barcodePos.Width - blockWidth;
                             }
-                            else if (barcodePos.PrintDirection == BarcodeDirection.BottomUp)
+                            else if (barcodePos.PrintDirection == BarcodeDirection.BottomToTop)
                             {
                                 posY -= barcodePos.Width - blockWidth;
                             }
@@ -901,14 +900,14 @@ namespace TorvoZo.Devices {
                     // RightToLeft and adds the height instead of subtracting it, so the example
                     // above becomes 657.25 + 100 = 757.25 dots. TopDown and BottomUp keep
                     // LeftToRight and the offsets computed above.
-                    if (barcodePos.PrintDirection == BarcodeDirection.OutsideIn)
+                    if (barcodePos.PrintDirection == BarcodeDirection.LeftToRight)
                     {
                         barcodeDirection = Opos.BarcodeDirection.LeftToRight;
                         offsetX = posX * caps.HorizontalResolution / 25.4f;
                         offsetY = (85.725f - posY) * caps.VerticalResolution / 25.4f;
                         offsetY -= height;
                     }
-                    else if (barcodePos.PrintDirection == BarcodeDirection.InsideOut)
+                    else if (barcodePos.PrintDirection == BarcodeDirection.RightToLeft)
                     {
                         barcodeDirection = Opos.BarcodeDirection.RightToLeft;
                         offsetX = posX * caps.HorizontalResolution / 25.4f;

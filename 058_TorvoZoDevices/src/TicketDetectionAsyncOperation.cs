@@ -51,17 +51,17 @@ namespace TorvoZo.Devices
                 {
                     // The manual position is checked first, so it wins when tickets are present at
                     // both positions.
-                    if (_device.IsDataCarrierPresent(DataCarrierReadWritePosition.Manual))
+                    if (_device.IsDataCarrierPresent(DataCarrierReadWritePosition.ExternalAntenna))
                     {
                         args = new TicketDetectedEventArgs();
                         args.TicketPosition = TicketPosition.Manual;
-                        args.ReadAntenna = DataCarrierReadWritePosition.Manual;
+                        args.ReadAntenna = DataCarrierReadWritePosition.ExternalAntenna;
                     }
-                    else if (_device.IsDataCarrierPresent(DataCarrierReadWritePosition.TopReader))
+                    else if (_device.IsDataCarrierPresent(DataCarrierReadWritePosition.InternalAntenna))
                     {
                         args = new TicketDetectedEventArgs();
                         args.TicketPosition = TicketPosition.Manual;
-                        args.ReadAntenna = DataCarrierReadWritePosition.TopReader;
+                        args.ReadAntenna = DataCarrierReadWritePosition.InternalAntenna;
                     }
                     else
                     {

@@ -135,9 +135,7 @@ namespace TorvoZo.Devices
             switch (ticketMediaType)
             {
                 case TicketMediaType.KeyCard:
-                case TicketMediaType.KeyCard:
-                case TicketMediaType.KeyCard:
-                    readPositions = new DataCarrierReadWritePosition[]{DataCarrierReadWritePosition.INTERNAL};
+                    readPositions = new DataCarrierReadWritePosition[]{DataCarrierReadWritePosition.InternalAntenna};
                     break;
 
                 default:
@@ -281,11 +279,11 @@ namespace TorvoZo.Devices
             // antennas, and a position with neither flag adds nothing, leaving None.
             foreach (DataCarrierReadWritePosition position in positions)
             {
-                if ((position & DataCarrierReadWritePosition.INTERNAL) != 0)
+                if ((position & DataCarrierReadWritePosition.InternalAntenna) != 0)
                 {
                     readUnit |= Bll4.ReadUnit.InternalAntenna;
                 }
-                if ((position & DataCarrierReadWritePosition.EXTERNAL) != 0)
+                if ((position & DataCarrierReadWritePosition.ExternalAntenna) != 0)
                 {
                     readUnit |= Bll4.ReadUnit.ExternalAntenna;
                 }
@@ -927,11 +925,11 @@ namespace TorvoZo.Devices
             List<TicketPosition> ticketPositions = new List<TicketPosition>();
             // This works without activation. Each antenna with a card adds a Manual entry, so
             // cards at both antennas give two entries.
-            if (IsDataCarrierPresent(DataCarrierReadWritePosition.INTERNAL))
+            if (IsDataCarrierPresent(DataCarrierReadWritePosition.InternalAntenna))
             {
                 ticketPositions.Add(TicketPosition.Manual);
             }
-            if (IsDataCarrierPresent(DataCarrierReadWritePosition.EXTERNAL))
+            if (IsDataCarrierPresent(DataCarrierReadWritePosition.ExternalAntenna))
             {
                 ticketPositions.Add(TicketPosition.Manual);
             }

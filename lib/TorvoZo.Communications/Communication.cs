@@ -13,6 +13,7 @@ namespace TorvoZo.Communications
 		protected bool Disposed
 		{
 			get { return _disposed; }
+			set { _disposed = value; }
 		}
 
 		public abstract void Connect();

@@ -56,6 +56,12 @@ namespace TorvoZo.Diagnostics
             set { _level = value; }
         }
 
+        /// <summary>Writes a message at level Info without category.</summary>
+        public static void Write(string message)
+        {
+            Write(message, TraceLevel.Info, string.Empty, string.Empty);
+        }
+
         public static void Write(string message, TraceLevel level, string category, string component)
         {
             if (level > _level || level == TraceLevel.None)

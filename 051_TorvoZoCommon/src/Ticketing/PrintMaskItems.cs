@@ -59,6 +59,31 @@ namespace TorvoZo.Common.Ticketing
                 graphics.Restore(state);
             }
         }
+
+        /// <summary>
+        /// Draws an image into a rectangle turned by angle degrees, around its top left corner or
+        /// its centre (NoFlip: around the centre, without flipping the image upside down).
+        /// </summary>
+        public static void DrawBitmap(Graphics graphics, Image image, Rectangle rectangle, float angle, RotationMode rotationMode)
+        {
+            GraphicsState state = graphics.Save();
+            try
+            {
+                PointF pivot = rotationMode == RotationMode.AroundTopLeftCorner
+                    ? new PointF(rectangle.X, rectangle.Y)
+                    : new PointF(rectangle.X + rectangle.Width / 2F, rectangle.Y + rectangle.Height / 2F);
+                if (rotationMode == RotationMode.NoFlip && Math.Abs(angle % 360) > 90 && Math.Abs(angle % 360) < 270)
+                    angle -= 180;
+                graphics.TranslateTransform(pivot.X, pivot.Y);
+                graphics.RotateTransform(angle);
+                graphics.TranslateTransform(-pivot.X, -pivot.Y);
+                graphics.DrawImage(image, rectangle);
+            }
+            finally
+            {
+                graphics.Restore(state);
+            }
+        }
     }
 
     /// <summary>

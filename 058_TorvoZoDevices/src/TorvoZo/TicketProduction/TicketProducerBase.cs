@@ -398,12 +398,12 @@ namespace TorvoZo.TicketProduction
 			{
                 // Every position except TransferPos counts as printable here, including any
                 // position added to the enum later.
-                bReturnValue = (dataCarrier.ReadPosition != DataCarrierReadWritePosition.TransferPos);
+                bReturnValue = (dataCarrier.ReadPosition != DataCarrierReadWritePosition.ExternalAntenna);
 			}
 			else
 			if (_device is CoderLightDevice)
 			{
-                bReturnValue = (dataCarrier.ReadPosition != DataCarrierReadWritePosition.TransferPos);
+                bReturnValue = (dataCarrier.ReadPosition != DataCarrierReadWritePosition.ExternalAntenna);
 			}
 			else
 			if (_device is KeyDetectorDuoDevice)
@@ -435,8 +435,8 @@ namespace TorvoZo.TicketProduction
 			else
 			if (_device is Cox70TxDevice)
 			{
-                bReturnValue = ( (dataCarrier.ReadPosition == DataCarrierReadWritePosition.FrontPos)
-                              || (dataCarrier.ReadPosition == DataCarrierReadWritePosition.ReadOpticalPos)
+                bReturnValue = ( (dataCarrier.ReadPosition == DataCarrierReadWritePosition.InternalAntenna)
+                              || (dataCarrier.ReadPosition == DataCarrierReadWritePosition.BarcodeScanner)
     			               );
 			}
 			else
@@ -444,24 +444,24 @@ namespace TorvoZo.TicketProduction
 			{
                 // Compared with Cox70TxDevice and EvolisPrinterDevice, ReadMagneticPos is also
                 // accepted here.
-                bReturnValue = ( (dataCarrier.ReadPosition == DataCarrierReadWritePosition.FrontPos)
-                              || (dataCarrier.ReadPosition == DataCarrierReadWritePosition.ReadOpticalPos)
-                              || (dataCarrier.ReadPosition == DataCarrierReadWritePosition.ReadMagneticPos)
+                bReturnValue = ( (dataCarrier.ReadPosition == DataCarrierReadWritePosition.InternalAntenna)
+                              || (dataCarrier.ReadPosition == DataCarrierReadWritePosition.BarcodeScanner)
+                              || (dataCarrier.ReadPosition == DataCarrierReadWritePosition.MagnetReader)
     			               );
 			}
 			else
 			if (_device is EvolisPrinterDevice)
 			{
-                bReturnValue = ( (dataCarrier.ReadPosition == DataCarrierReadWritePosition.FrontPos)
-                              || (dataCarrier.ReadPosition == DataCarrierReadWritePosition.ReadOpticalPos)
+                bReturnValue = ( (dataCarrier.ReadPosition == DataCarrierReadWritePosition.InternalAntenna)
+                              || (dataCarrier.ReadPosition == DataCarrierReadWritePosition.BarcodeScanner)
     			               );
 			}
 			else
 			if (_device.GetType().ToString() == "TorvoZo.Devices.Ski370Device")
 			{
-                bReturnValue = ( (dataCarrier.ReadPosition == DataCarrierReadWritePosition.FrontPos)
-                              || (dataCarrier.ReadPosition == DataCarrierReadWritePosition.ReadOpticalPos)
-                              || (dataCarrier.ReadPosition == DataCarrierReadWritePosition.ReadMagneticPos)
+                bReturnValue = ( (dataCarrier.ReadPosition == DataCarrierReadWritePosition.InternalAntenna)
+                              || (dataCarrier.ReadPosition == DataCarrierReadWritePosition.BarcodeScanner)
+                              || (dataCarrier.ReadPosition == DataCarrierReadWritePosition.MagnetReader)
                                );
             }
 
