@@ -9,3 +9,23 @@ CREATE OR REPLACE FUNCTION iif(c boolean, a text, b text) RETURNS text LANGUAGE 
 CREATE OR REPLACE FUNCTION isnull(a anyelement, b anyelement) RETURNS anyelement LANGUAGE sql IMMUTABLE AS 'SELECT COALESCE(a, b)';
 CREATE OR REPLACE FUNCTION cstr(a anyelement) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT a::text';
 CREATE OR REPLACE FUNCTION len(a text) RETURNS integer LANGUAGE sql IMMUTABLE AS 'SELECT length(rtrim(a))';
+-- GBasic's SQLConverter: the Access functions of its forms (GDateDiff, GDatePart, GFormatDouble).
+CREATE OR REPLACE FUNCTION datediff(i text, a timestamp, b timestamp) RETURNS integer LANGUAGE sql IMMUTABLE AS $$
+  SELECT CASE lower(i)
+    WHEN 'yyyy' THEN date_part('year', b) - date_part('year', a)
+    WHEN 'q' THEN (date_part('year', b) - date_part('year', a)) * 4 + date_part('quarter', b) - date_part('quarter', a)
+    WHEN 'm' THEN (date_part('year', b) - date_part('year', a)) * 12 + date_part('month', b) - date_part('month', a)
+    WHEN 'ww' THEN (date_trunc('week', b)::date - date_trunc('week', a)::date) / 7
+    WHEN 'h' THEN date_part('epoch', date_trunc('hour', b) - date_trunc('hour', a)) / 3600
+    WHEN 'n' THEN date_part('epoch', date_trunc('minute', b) - date_trunc('minute', a)) / 60
+    WHEN 's' THEN date_part('epoch', date_trunc('second', b) - date_trunc('second', a))
+    ELSE b::date - a::date END::integer $$;
+CREATE OR REPLACE FUNCTION datepart(i text, a timestamp) RETURNS integer LANGUAGE sql IMMUTABLE AS $$
+  SELECT CASE lower(i)
+    WHEN 'yyyy' THEN date_part('year', a) WHEN 'q' THEN date_part('quarter', a) WHEN 'm' THEN date_part('month', a)
+    WHEN 'y' THEN date_part('doy', a) WHEN 'w' THEN date_part('dow', a) + 1 WHEN 'ww' THEN date_part('week', a)
+    WHEN 'h' THEN date_part('hour', a) WHEN 'n' THEN date_part('minute', a) WHEN 's' THEN date_part('second', a)
+    ELSE date_part('day', a) END::integer $$;
+CREATE OR REPLACE FUNCTION vbformat(a numeric, f text) RETURNS text LANGUAGE sql IMMUTABLE AS $$
+  SELECT CASE WHEN coalesce(f, '') = '' THEN a::text ELSE to_char(a, 'FM' || translate(f, '#', '9')) END $$;
+CREATE OR REPLACE FUNCTION vbformat(a double precision, f text) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT vbformat(a::numeric, f)';

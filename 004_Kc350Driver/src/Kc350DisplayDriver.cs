@@ -11,7 +11,7 @@ namespace Kc350Driver
     {
         #region Fields
 
-        private static GGBasic GB = new GBGlobal().GB;
+        private static GGBasic GB = GBGlobal.GB;
 
         private Communication _comm;
 

@@ -28,7 +28,7 @@ Public Class GGSDKeyD
             Exit Function
         End If
 
-        Config.Init(GB.GPath & "\ini\GSDKeyD.ini")
+        Config.Init(GB.GPath & "\Ini\GSDKeyD.ini")
         ' A missing Database/Message entry reports the ini file and returns False without trying
         ' the database.
         If Not Config.ReadString("Database", "Message", "", sDataBase) Then

@@ -2,6 +2,11 @@ Module GGlobal
 
     Public GSDKDI As GGSDKeyD
 
+    Friend GB As GBasic.GGBasic = New GBasic.GBGlobal().GB
+    Friend GDev As GDevice.GGDevice = New GDevice.GDevGlobal().GDev
+    Friend GD As GData.GGData = New GData.GDGlobal().GD
+    Friend GGSDC As GSDControl.GGSDControl = New GSDControl.GSDGlobal().GGSDC
+
     Public Enum EGSDKeyDDomain
         frmDisp = 2
         GKDEncode = 3

@@ -488,11 +488,11 @@ namespace Torvozo.PresentationLayer {
 		/// assigns them must handle a null array and a null selection.
 		/// </summary>
 		private OneToOneRelationStruct[] _firstOneToOneObjects = null;
-		private OneToOneRelationStruct _firstOneToOneSelectedObject = null;
+		private OneToOneRelationStruct _firstOneToOneSelectedObject;
 		private OneToOneRelationStruct[] _secondOneToOneObjects = null;
-		private OneToOneRelationStruct _secondOneToOneSelectedObject = null;
+		private OneToOneRelationStruct _secondOneToOneSelectedObject;
 		private OneToOneRelationStruct[] _thirdOneToOneObjects = null;
-		private OneToOneRelationStruct _thirdOneToOneSelectedObject = null;
+		private OneToOneRelationStruct _thirdOneToOneSelectedObject;
 		/// <summary>
 		/// A period starts unspecified. Its picker values keep their creation-time defaults even
 		/// while this flag is false, so readers must check the flag before using the dates.

@@ -15,6 +15,7 @@ namespace Torvozo.PresentationLayer
         LoginIsValid,
         UserIsNotValid,
         UserPasswordIsNotValid,
+        MustChangeUserPassword,
     }
     #endregion LoginValidityEnum
     #endregion ENUMERATOR

@@ -155,8 +155,8 @@ Friend Class FormCustom
         ' The Code column is shown only for the CodeAlone and CodeLabel representations. It stays
         ' in the table either way, since cmdAdd reads it.
         gridColumn.Visible =
-            representation = DataPresentationRepresentationEnum.CodeAlone _
-            Or representation = DataPresentationRepresentationEnum.CodeLabel
+            representation = DataPresentationRepresentationEnum.NameCode _
+            Or representation = DataPresentationRepresentationEnum.CodeName
         '
         ' label
         '
@@ -178,7 +178,7 @@ Friend Class FormCustom
         _objectList.Clear()
         Dim foundData As Boolean
         Select Case dataType
-            Case DataPresentationTypeEnum.ProductType
+            Case DataPresentationTypeEnum.ProductCategories
                 '
                 Dim productTypeList As New List(Of GProductType)
                 foundData = GGlobal.MyGData.FindAllProductTypes(New GBString(companyCode), productTypeList)
@@ -200,7 +200,7 @@ Friend Class FormCustom
                     Next productType
                     '
                 End If
-            Case DataPresentationTypeEnum.CustomerType
+            Case DataPresentationTypeEnum.ConsumerCategories
                 '
                 Dim customerTypeList As New List(Of GCustomerType)
                 foundData = GGlobal.MyGData.FindAllCustomerTypes(New GBString(companyCode), customerTypeList)
@@ -218,7 +218,7 @@ Friend Class FormCustom
                     Next customerType
                     '
                 End If
-            Case DataPresentationTypeEnum.Validity
+            Case DataPresentationTypeEnum.ValidityCategories
                 '
                 Dim validityList _
                     As New List(Of GValidity)
@@ -240,7 +240,7 @@ Friend Class FormCustom
                     Next validity
                     '
                 End If
-            Case DataPresentationTypeEnum.PriceGroup
+            Case DataPresentationTypeEnum.PriceCategories
                 '
                 Dim priceGroupList As New List(Of GPriceGroup)
                 foundData = GGlobal.MyGData.FindAllPriceGroup(New GBString(companyCode), priceGroupList)
@@ -258,7 +258,7 @@ Friend Class FormCustom
                     Next priceGroup
                     '
                 End If
-            Case DataPresentationTypeEnum.Ticket
+            Case DataPresentationTypeEnum.Products
                 '
                 Dim ticketList As New List(Of GTicket)
                 foundData = GGlobal.MyGData.FindAllTickets(New GBString(companyCode), ticketList)
@@ -278,7 +278,7 @@ Friend Class FormCustom
                     Next ticket
                     '
                 End If
-            Case DataPresentationTypeEnum.ContractCustomer
+            Case DataPresentationTypeEnum.B2BCustomers
                 '
                 Dim contractCustomerList As New List(Of GContractCustomer)
                 foundData = GGlobal.MyGData.FindAllContractCustomer(New GBString(companyCode), contractCustomerList)
@@ -296,7 +296,7 @@ Friend Class FormCustom
                     Next contractCustomer
                     '
                 End If
-            Case DataPresentationTypeEnum.PaymentType
+            Case DataPresentationTypeEnum.PaymentTypes
                 '
                 Dim paymentTypeList As New List(Of GPaymentType)
                 foundData = GGlobal.MyGData.FindAllPaymentTypes(New GBString(companyCode), paymentTypeList)
@@ -314,7 +314,7 @@ Friend Class FormCustom
                     Next paymentType
                     '
                 End If
-            Case DataPresentationTypeEnum.CashDeskModel
+            Case DataPresentationTypeEnum.SaleProfiles
                 '
                 Dim cashDeskModelList As New List(Of GCashDeskModel)
                 foundData = GGlobal.MyGData.FindAllCashDeskModel(New GBString(companyCode), cashDeskModelList)

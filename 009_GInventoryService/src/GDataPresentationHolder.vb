@@ -156,21 +156,21 @@ Public Class GDataPresentationHolder
 	Public Overrides Function ToString() As String
 		Dim strName As String = String.Empty
 		Select Case CType(CType(Me._dataPresentation.DataType, Integer), Torvozo.ConfiguratorServices.DataPresentationTypeEnum)
-			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.ProductCategory
+			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.ProductCategories
 				strName = FindMessage(LocalizationEnum.ProductCategoriesDataPresentation)
-			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.ConsumerCategory
+			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.ConsumerCategories
 				strName = FindMessage(LocalizationEnum.ConsumerCategoriesDataPresentation)
-			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.ValidityCategory
+			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.ValidityCategories
 				strName = FindMessage(LocalizationEnum.ValidityCategoriesDataPresentation)
-			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.PriceCategory
+			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.PriceCategories
 				strName = FindMessage(LocalizationEnum.PriceCategoriesDataPresentation)
-			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.Product
+			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.Products
 				strName = FindMessage(LocalizationEnum.ProductsDataPresentation)
-			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.SaleProfile
+			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.SaleProfiles
 				strName = FindMessage(LocalizationEnum.SaleProfilesDataPresentation)
-			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.Customer
+			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.B2BCustomers
 				strName = FindMessage(LocalizationEnum.B2BCustomersDataPresentation)
-			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.PaymentType
+			Case Torvozo.ConfiguratorServices.DataPresentationTypeEnum.PaymentTypes
 				strName = FindMessage(LocalizationEnum.PaymentTypesDataPresentation)
 		End Select
 		Return strName

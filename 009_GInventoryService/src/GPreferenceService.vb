@@ -194,12 +194,12 @@ Public Class GPreferenceService
 
         Dim level As SettingsLevelEnum
         Dim companyCode As String = GBasic.GGBasic.GetCompanyCodeFromId(id).Value
-        If companyCode = SettingsLevelEnum.Layout.ToString() Then
-            level = SettingsLevelEnum.Layout
+        If companyCode = SettingsLevelEnum.CashDesk.ToString() Then
+            level = SettingsLevelEnum.CashDesk
         ElseIf companyCode = SettingsLevelEnum.SaleProfile.ToString() Then
             level = SettingsLevelEnum.SaleProfile
-        ElseIf companyCode = SettingsLevelEnum.Cashier.ToString() Then
-            level = SettingsLevelEnum.Cashier
+        ElseIf companyCode = SettingsLevelEnum.User.ToString() Then
+            level = SettingsLevelEnum.User
         End If
 
         ' The preference id is passed as the owner id. This works because
@@ -271,8 +271,8 @@ Public Class GPreferenceService
         If login Is Nothing Then Return New ValidationView(False, FindMessage(LocalizationEnum.NullLoginIsNotAllowed))
 
         Select Case [function]
-            Case ObjectPadFunctionEnum.NewObject, ObjectPadFunctionEnum.Duplicate, _
-                 ObjectPadFunctionEnum.ObjectEdition, ObjectPadFunctionEnum.ObjectRemove, _
+            Case ObjectPadFunctionEnum.New, ObjectPadFunctionEnum.ObjectDuplication, _
+                 ObjectPadFunctionEnum.ObjectUpdate, ObjectPadFunctionEnum.ObjectDeletion, _
                  ObjectPadFunctionEnum.Export
                 Return New ValidationView(True)
             Case ObjectPadFunctionEnum.Import, ObjectPadFunctionEnum.PreferenceEdition
@@ -293,7 +293,7 @@ Public Class GPreferenceService
         If login Is Nothing Then Return New ValidationView(False, FindMessage(LocalizationEnum.NullLoginIsNotAllowed))
 
         Select Case [function]
-            Case ObjectFunctionEnum.NewObject
+            Case ObjectFunctionEnum.Create
                 If shortObject Is Nothing Then Return New ValidationView(False, FindMessage(LocalizationEnum.NullPreferenceIsNotAllowed))
                 Return New ValidationView(True)
             Case ObjectFunctionEnum.Duplicate
@@ -311,9 +311,9 @@ Public Class GPreferenceService
                 Dim preference As PreferenceView = baseObject
                 ' Only one cash desk preference may exist, so a Layout preference cannot be
                 ' duplicated once GUISale exists in the Layout folder.
-                If preference.Level = SettingsLevelEnum.Layout AndAlso HelperModule.Exists(Path.GetFileNameWithoutExtension("GUISale.ini"), SettingsLevelEnum.Layout) Then Return New ValidationView(False, FindMessage(LocalizationEnum.ObjectCashDeskUniqueAlreadyExists))
+                If preference.Level = SettingsLevelEnum.CashDesk AndAlso HelperModule.Exists(Path.GetFileNameWithoutExtension("GUISale.ini"), SettingsLevelEnum.CashDesk) Then Return New ValidationView(False, FindMessage(LocalizationEnum.ObjectCashDeskUniqueAlreadyExists))
                 Return New ValidationView(True)
-            Case ObjectFunctionEnum.ObjectRemove
+            Case ObjectFunctionEnum.Remove
                 Dim baseObject As BaseView = Nothing
 
                 If shortObject IsNot Nothing AndAlso _
@@ -327,7 +327,7 @@ Public Class GPreferenceService
 
                 Dim preference As PreferenceView = baseObject
                 ' A Layout preference is never removable; Delete refuses it as well.
-                If preference.Level = SettingsLevelEnum.Layout Then Return New ValidationView(False, FindMessage(LocalizationEnum.CashDeskPreferenceCannotBeRemove))
+                If preference.Level = SettingsLevelEnum.CashDesk Then Return New ValidationView(False, FindMessage(LocalizationEnum.CashDeskPreferenceCannotBeRemove))
                 Return New ValidationView(True)
         End Select
 
@@ -342,8 +342,8 @@ Public Class GPreferenceService
     Public Overrides Function GetPreferenceRight(ByVal login As LoginView, ByVal [function] As PreferenceFunctionEnum) As ValidationView
 
         Select Case [function]
-            Case PreferenceFunctionEnum.CreateNewCashDeskPreference
-                If HelperModule.Exists(Path.GetFileNameWithoutExtension("GUISale.ini"), SettingsLevelEnum.Layout) Then
+            Case PreferenceFunctionEnum.CreateCashDeskPreference
+                If HelperModule.Exists(Path.GetFileNameWithoutExtension("GUISale.ini"), SettingsLevelEnum.CashDesk) Then
                     Return New ValidationView(False, FindMessage(LocalizationEnum.ObjectCashDeskUniqueAlreadyExists))
                 End If
         End Select
@@ -428,12 +428,12 @@ Public Class GPreferenceService
         'Travail direct sur les fichiers Preferences (On-The-Fly)
         'Caisse
         Dim str As String = String.Empty
-        Dim preferencePath As String = Path.Combine(HelperModule.GetFolderPath(SettingsLevelEnum.Layout), "GUISale.ini")
+        Dim preferencePath As String = Path.Combine(HelperModule.GetFolderPath(SettingsLevelEnum.CashDesk), "GUISale.ini")
         ' Evaluating CashDesk here is what fills _cashDesk, which the next line reads
         ' directly. The row exists only when GUISale.ini is present and the local cash desk is
         ' found.
         If File.Exists(preferencePath) AndAlso CashDesk IsNot Nothing Then
-            str = GetPreferenceIdFromOwnerAndLevel(True, SettingsLevelEnum.Layout, [String].Empty)
+            str = GetPreferenceIdFromOwnerAndLevel(True, SettingsLevelEnum.CashDesk, [String].Empty)
             _dataTable.Rows.Add(str, _cashDesk.StringRepresentation, FindMessage(LocalizationEnum.OwnerTypeCashDesk))
             _totalObjectsNumber += 1
         End If
@@ -455,7 +455,7 @@ Public Class GPreferenceService
         End If
 
         'Utilisateur
-        preferencePath = HelperModule.GetFolderPath(SettingsLevelEnum.Cashier)
+        preferencePath = HelperModule.GetFolderPath(SettingsLevelEnum.User)
         If Directory.Exists(preferencePath) Then
             For Each preferenceFile As String In Directory.GetFiles(preferencePath, "*.ini")
                 preferencePath = preferenceFile
@@ -466,7 +466,7 @@ Public Class GPreferenceService
                     Dim label As String = cashier.Name.Value
                     If Not String.IsNullOrEmpty(label) Then label = label + " "
                     label = label + cashier.Surname.Value
-                    str = GetPreferenceIdFromOwnerAndLevel(True, SettingsLevelEnum.Cashier, cashier.Code.Value)
+                    str = GetPreferenceIdFromOwnerAndLevel(True, SettingsLevelEnum.User, cashier.Code.Value)
                     _dataTable.Rows.Add(str, label, FindMessage(LocalizationEnum.OwnerTypeUser))
                     _totalObjectsNumber += 1
                 End If
@@ -696,9 +696,9 @@ Public Class GPreferenceService
     Public Overrides Function GetFilterItems(ByVal login As LoginView, ByVal columnName As String) As ShortView()
 
         If columnName = _cColumnType Then
-            Return New List(Of ShortView)() From {New ShortView(SettingsLevelEnum.Layout.ToString(), FindMessage(LocalizationEnum.OwnerTypeCashDesk), FindMessage(LocalizationEnum.OwnerTypeCashDesk)), _
+            Return New List(Of ShortView)() From {New ShortView(SettingsLevelEnum.CashDesk.ToString(), FindMessage(LocalizationEnum.OwnerTypeCashDesk), FindMessage(LocalizationEnum.OwnerTypeCashDesk)), _
                                                   New ShortView(SettingsLevelEnum.SaleProfile.ToString(), FindMessage(LocalizationEnum.OwnerTypeSaleProfile), FindMessage(LocalizationEnum.OwnerTypeSaleProfile)), _
-                                                  New ShortView(SettingsLevelEnum.Cashier.ToString(), FindMessage(LocalizationEnum.OwnerTypeUser), FindMessage(LocalizationEnum.OwnerTypeUser))}.ToArray()
+                                                  New ShortView(SettingsLevelEnum.User.ToString(), FindMessage(LocalizationEnum.OwnerTypeUser), FindMessage(LocalizationEnum.OwnerTypeUser))}.ToArray()
         End If
 
         Return Nothing
@@ -717,8 +717,8 @@ Public Class GPreferenceService
     ''' unsaved cash desk preference is registered, this new view is returned but not added.
     ''' </summary>
     Public Overrides Function CreateNewCashDeskPreference(ByVal login As LoginView) As PreferenceView
-        Dim modelFile As String = HelperModule.GetDefaultPreferenceFile(SettingsLevelEnum.Layout)
-        Dim preferences As New GCashDeskPreferences(SettingsLevelEnum.Layout, modelFile)
+        Dim modelFile As String = HelperModule.GetDefaultPreferenceFile(SettingsLevelEnum.CashDesk)
+        Dim preferences As New GCashDeskPreferences(SettingsLevelEnum.CashDesk, modelFile)
         Dim preferenceView = GetPreferenceViewFrom(preferences)
         preferenceView.StringRepresentation = FindMessage(LocalizationEnum.NewCashDeskPreferenceStringRepresentation)
         preferenceView.OwnerId = Nothing
@@ -747,8 +747,8 @@ Public Class GPreferenceService
     ''' _addNewPreference.
     ''' </summary>
     Public Overrides Function CreateNewUserPreference(ByVal login As LoginView) As PreferenceView
-        Dim modelFile As String = HelperModule.GetDefaultPreferenceFile(SettingsLevelEnum.Cashier)
-        Dim preferences As New GCashDeskPreferences(SettingsLevelEnum.Cashier, modelFile)
+        Dim modelFile As String = HelperModule.GetDefaultPreferenceFile(SettingsLevelEnum.User)
+        Dim preferences As New GCashDeskPreferences(SettingsLevelEnum.User, modelFile)
         Dim preferenceView = GetPreferenceViewFrom(preferences)
         preferenceView.StringRepresentation = FindMessage(LocalizationEnum.NewUserPreferenceStringRepresentation)
         preferenceView.OwnerId = Nothing
@@ -776,11 +776,11 @@ Public Class GPreferenceService
         'Creation de la cible
         Dim targetPreference As PreferenceView = Nothing
         Select Case sourcePreference.Level
-            Case SettingsLevelEnum.Layout
+            Case SettingsLevelEnum.CashDesk
                 targetPreference = PreferenceServiceManager.MyInstance.CreateNewCashDeskPreference(login)
             Case SettingsLevelEnum.SaleProfile
                 targetPreference = PreferenceServiceManager.MyInstance.CreateNewSaleProfilePreference(login)
-            Case SettingsLevelEnum.Cashier
+            Case SettingsLevelEnum.User
                 targetPreference = PreferenceServiceManager.MyInstance.CreateNewUserPreference(login)
         End Select
 
@@ -885,7 +885,7 @@ Public Class GPreferenceService
 
             If Not String.IsNullOrEmpty(preference.OwnerId) Then
                 Select Case preference.Level
-                    Case SettingsLevelEnum.Layout
+                    Case SettingsLevelEnum.CashDesk
                         If CashDesk Is Nothing Then Exit Select
                         preference.StringRepresentation = CashDesk.StringRepresentation
 
@@ -895,7 +895,7 @@ Public Class GPreferenceService
                         ' The same holds for _cashiers below.
                         preference.StringRepresentation = _saleProfiles(preference.OwnerId).StringRepresentation
 
-                    Case SettingsLevelEnum.Cashier
+                    Case SettingsLevelEnum.User
                         preference.StringRepresentation = _cashiers(preference.OwnerId).StringRepresentation
                 End Select
             End If
@@ -949,7 +949,7 @@ Public Class GPreferenceService
     Public Overrides Function GetListItem(ByVal login As LoginView, _
                                           ByVal preference As PreferenceView, _
                                           ByVal preferenceDataList As PreferenceDataListEnum) As ShortView()
-        Dim level As SettingsLevelEnum = SettingsLevelEnum.Layout
+        Dim level As SettingsLevelEnum = SettingsLevelEnum.CashDesk
         If preference IsNot Nothing Then level = preference.Level
         Return GetMyListItem(login, preference, level, preferenceDataList)
     End Function
@@ -1169,15 +1169,15 @@ Public Class GPreferenceService
         If preference IsNot Nothing Then realOwnerLevel = preference.Level
 
         Select Case preferenceDataList
-            Case PreferenceDataListEnum.ActionPad,
-                 PreferenceDataListEnum.FavoritePad
+            Case PreferenceDataListEnum.PaymentsActionPad,
+                 PreferenceDataListEnum.FavoriteActionPad
                 ' Action pads are reloaded on each request so pads added since startup appear.
                 ' The result has a "None" entry at index 0.
                 InitActionPadsList()
                 Return _actionPadsArray
 
-            Case PreferenceDataListEnum.CashDeskPad,
-                 PreferenceDataListEnum.ShiftHistoryPad
+            Case PreferenceDataListEnum.CashDeskActionPad,
+                 PreferenceDataListEnum.ShiftHistoryActionPad
                 InitActionPadsList()
 
                 ' login must not be Nothing here. Users who are neither admin nor super admin
@@ -1188,7 +1188,7 @@ Public Class GPreferenceService
                 If currentCashier Is Nothing OrElse (Not currentCashier.IsAdmin AndAlso Not currentCashier.IsSuperAdmin AndAlso Not currentCashier.Allow("SCDICashDeskCustomize")) Then
                     If preference IsNot Nothing Then
                         Select Case preferenceDataList
-                            Case PreferenceDataListEnum.CashDeskPad
+                            Case PreferenceDataListEnum.CashDeskActionPad
                                 If [String].IsNullOrEmpty(preference.CashDeskPadId) Then
                                     Return Nothing
                                 End If
@@ -1198,7 +1198,7 @@ Public Class GPreferenceService
                                     Return cashDeskPadArray
                                 End If
 
-                            Case PreferenceDataListEnum.ShiftHistoryPad
+                            Case PreferenceDataListEnum.ShiftHistoryActionPad
                                 If [String].IsNullOrEmpty(preference.ShiftHistoryPadId) Then
                                     Return Nothing
                                 End If
@@ -1213,15 +1213,15 @@ Public Class GPreferenceService
                     Return _actionPadsArray
                 End If
 
-            Case PreferenceDataListEnum.OwnerId
+            Case PreferenceDataListEnum.Owner
                 ' A one-entry array. For Layout it holds the local cash desk, which is Nothing
                 ' when none was found.
                 Dim myOwnerIds As ShortView() = New ShortView(0) {}
                 Select Case realOwnerLevel
-                    Case SettingsLevelEnum.Layout
+                    Case SettingsLevelEnum.CashDesk
                         myOwnerIds(0) = CashDesk
                     Case SettingsLevelEnum.SaleProfile, _
-                         SettingsLevelEnum.Cashier
+                         SettingsLevelEnum.User
                         Dim myOwnerCode As String = Nothing
                         If preference IsNot Nothing Then myOwnerCode = GBasic.GGBasic.GetCodeFromId(preference.OwnerId).Value
                         ' An owner whose preference file already exists is fixed: the list
@@ -1231,7 +1231,7 @@ Public Class GPreferenceService
                         If HelperModule.Exists(myOwnerCode, level) Then
                             If realOwnerLevel = SettingsLevelEnum.SaleProfile AndAlso _saleProfiles.ContainsKey(preference.OwnerId) Then
                                 myOwnerIds(0) = _saleProfiles(preference.OwnerId)
-                            ElseIf realOwnerLevel = SettingsLevelEnum.Cashier AndAlso _cashiers.ContainsKey(preference.OwnerId) Then
+                            ElseIf realOwnerLevel = SettingsLevelEnum.User AndAlso _cashiers.ContainsKey(preference.OwnerId) Then
                                 myOwnerIds(0) = _cashiers(preference.OwnerId)
                             Else
                                 Return Nothing
@@ -1244,7 +1244,7 @@ Public Class GPreferenceService
                                         loSortedDictionary(saleProfile.StringRepresentation & saleProfile.Id) = saleProfile
                                     End If
                                 Next
-                            ElseIf realOwnerLevel = SettingsLevelEnum.Cashier AndAlso _cashiersArray IsNot Nothing AndAlso _cashiersArray.Length > 0 Then
+                            ElseIf realOwnerLevel = SettingsLevelEnum.User AndAlso _cashiersArray IsNot Nothing AndAlso _cashiersArray.Length > 0 Then
                                 For Each cashier In _cashiersArray
                                     If Not HelperModule.Exists(GBasic.GGBasic.GetCodeFromId(cashier.Id).Value, level) Then
                                         loSortedDictionary(cashier.StringRepresentation & cashier.Id) = cashier
@@ -1333,7 +1333,7 @@ Public Class GPreferenceService
     Friend Function FindExistingPreferenceView(ByVal level As SettingsLevelEnum, ByVal ownerId As String) As PreferenceView
 
         Dim preferencesName As String = GBasic.GGBasic.GetCodeFromId(ownerId).Value
-        If level = SettingsLevelEnum.Layout Then preferencesName = Path.GetFileNameWithoutExtension("GUISale.ini")
+        If level = SettingsLevelEnum.CashDesk Then preferencesName = Path.GetFileNameWithoutExtension("GUISale.ini")
 
         Dim id As String = GetPreferenceIdFromOwnerAndLevel(True, level, ownerId)
         If Not String.IsNullOrEmpty(id) AndAlso _existingPreferences.ContainsKey(id) Then
@@ -1383,14 +1383,14 @@ Public Class GPreferenceService
         preference.RideStartDate = gCDPreferences.Ride_StartDate
         If Not String.IsNullOrEmpty(preference.OwnerId) Then
             Select Case gCDPreferences.Level
-                Case SettingsLevelEnum.Layout
+                Case SettingsLevelEnum.CashDesk
                     If CashDesk Is Nothing Then Exit Select
                     preference.StringRepresentation = CashDesk.StringRepresentation
 
                 Case SettingsLevelEnum.SaleProfile
                     preference.StringRepresentation = _saleProfiles(preference.OwnerId).StringRepresentation
 
-                Case SettingsLevelEnum.Cashier
+                Case SettingsLevelEnum.User
                     preference.StringRepresentation = _cashiers(preference.OwnerId).StringRepresentation
             End Select
         End If
@@ -1510,8 +1510,8 @@ Public Class GPreferenceService
 
         Dim id As String = [String].Empty
         Select Case level
-            Case SettingsLevelEnum.Layout
-                id = GBasic.GGBasic.FormatId(New GBasic.GBString(SettingsLevelEnum.Layout.ToString()), _
+            Case SettingsLevelEnum.CashDesk
+                id = GBasic.GGBasic.FormatId(New GBasic.GBString(SettingsLevelEnum.CashDesk.ToString()), _
                                              New GBasic.GBString(Path.GetFileNameWithoutExtension("GUISale.ini")))
             Case SettingsLevelEnum.SaleProfile
                 If Not String.IsNullOrEmpty(ownerId) Then
@@ -1521,12 +1521,12 @@ Public Class GPreferenceService
                     id = GBasic.GGBasic.FormatId(New GBasic.GBString(SettingsLevelEnum.SaleProfile.ToString()), _
                                                  New GBasic.GBString(System.Guid.NewGuid().ToString()))
                 End If
-            Case SettingsLevelEnum.Cashier
+            Case SettingsLevelEnum.User
                 If Not String.IsNullOrEmpty(ownerId) Then
-                    id = GBasic.GGBasic.FormatId(New GBasic.GBString(SettingsLevelEnum.Cashier.ToString()), _
+                    id = GBasic.GGBasic.FormatId(New GBasic.GBString(SettingsLevelEnum.User.ToString()), _
                                                  GBasic.GGBasic.GetCodeFromId(ownerId))
                 ElseIf Not OnlyReallyExisting Then
-                    id = GBasic.GGBasic.FormatId(New GBasic.GBString(SettingsLevelEnum.Cashier.ToString()), _
+                    id = GBasic.GGBasic.FormatId(New GBasic.GBString(SettingsLevelEnum.User.ToString()), _
                                                  New GBasic.GBString(System.Guid.NewGuid().ToString()))
                 End If
         End Select
@@ -1962,7 +1962,7 @@ Public Class GPreferenceService
             LoadFile()
             _filePath = HelperModule.GetFolderPath(pLevel)
             _fileName = [String].Empty
-            If Me.Level = SettingsLevelEnum.Layout Then _fileName = "GUISale.ini"
+            If Me.Level = SettingsLevelEnum.CashDesk Then _fileName = "GUISale.ini"
         End Sub
 
 
@@ -2797,7 +2797,7 @@ Public Class GPreferenceService
             ' The Layout file is never deleted, matching GetObjectRight, which refuses
             ' ObjectRemove for Layout. Returns True only when the file existed and is gone
             ' afterwards.
-            If File.Exists(Path.Combine(FilePath, FileName)) AndAlso Level <> SettingsLevelEnum.Layout Then
+            If File.Exists(Path.Combine(FilePath, FileName)) AndAlso Level <> SettingsLevelEnum.CashDesk Then
                 File.Delete(Path.Combine(FilePath, FileName))
                 Return Not File.Exists(Path.Combine(FilePath, FileName))
             End If
@@ -2817,7 +2817,7 @@ Public Class GPreferenceService
 
         Public Overrides Function ToString() As String
             Select Case Level
-                Case SettingsLevelEnum.Layout
+                Case SettingsLevelEnum.CashDesk
                     Return FindMessage(LocalizationEnum.OwnerTypeCashDesk)
                 Case SettingsLevelEnum.SaleProfile
                     Dim loGModel As GData.GCashDeskModel
@@ -2825,7 +2825,7 @@ Public Class GPreferenceService
                     If Not loGModel Is Nothing Then
                         Return loGModel.Label.Value
                     End If
-                Case SettingsLevelEnum.Cashier
+                Case SettingsLevelEnum.User
                     Dim loGCashier As New GData.GCashier
                     If MyGData.FindCashier(MyGData.CompanyCode, New GBasic.GBString(Owner), loGCashier) Then
                         Dim lstrtmp As String = loGCashier.Name.Value

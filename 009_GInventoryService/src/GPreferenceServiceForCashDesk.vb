@@ -112,7 +112,7 @@ Public Class GPreferenceServiceForCashDesk
 					isAllowed = gCashier.Allow("SSCashDeskConfigurationUpd")
 				End If
 
-				If level = SettingsLevelEnum.CashDeskModel Then
+				If level = SettingsLevelEnum.SaleProfile Then
 					isAllowed = gCashier.Allow("SSCashDeskModelConfigurationUpd")
 				End If
 
@@ -142,7 +142,7 @@ Public Class GPreferenceServiceForCashDesk
 		Else
 			preferenceView = GPreferenceService.MyInstance.FindExistingPreferenceView(SettingsLevelEnum.User, login.UserId)
 			If preferenceView Is Nothing AndAlso Not String.IsNullOrEmpty(GGInventoryService.MyInstance.SaleProfileConnectionId) Then
-				preferenceView = GPreferenceService.MyInstance.FindExistingPreferenceView(SettingsLevelEnum.CashDeskModel, GGInventoryService.MyInstance.SaleProfileConnectionId)
+				preferenceView = GPreferenceService.MyInstance.FindExistingPreferenceView(SettingsLevelEnum.SaleProfile, GGInventoryService.MyInstance.SaleProfileConnectionId)
 			End If
 
 			If preferenceView Is Nothing Then

@@ -234,7 +234,7 @@ Public Class GProductServiceForCashDesk
             ' "Name" and "Ticket_Usage" sort descending, in the table's column order. Each is
             ' included only if the loaded table has it.
             If column.ColumnName = "Name" OrElse column.ColumnName = "Ticket_Usage" Then
-                defaultColumnsToSort.Add(New SortView(column.ColumnName, SortEnum.DescendingOrder))
+                defaultColumnsToSort.Add(New SortView(column.ColumnName, SortEnum.Desc))
             End If
         Next
         Return defaultColumnsToSort.ToArray()

@@ -61,7 +61,7 @@ Public Class GTopicService
 
 	Public Overrides Function GetRootTopics(login As LoginView) As TopicView()
 		Return New TopicView() {
-			New TopicView(nTicketing, GGlobal.MyGMessage.FindMessage(_cDomain, _cTicketing), TopicTypeEnum.TaskPadTopic,
+			New TopicView(nTicketing, GGlobal.MyGMessage.FindMessage(_cDomain, _cTicketing), TopicTypeEnum.TaskPad,
                              CType(TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Objects.Topic", 32, 32), Image))
            }
        End Function
@@ -76,7 +76,7 @@ Public Class GTopicService
 				subTopics.Add(New ObjectPadTopicView(nTicketing & nDataPresentation, GGlobal.MyGMessage.FindMessage(_cDomain, _cDataPresentation), ObjectPadTypeEnum.DataPresentation, CType(TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Objects.DataPresentation", 16, 16), Image)))
 			End If
 			' The CashDesk topic is always shown. Only its children depend on rights.
-			subTopics.Add(New TopicView(nTicketing & nCashDesk, GGlobal.MyGMessage.FindMessage(_cDomain, _cCashDesk), TopicTypeEnum.TaskPadTopic, CType(TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Objects.Topic", 32, 32), Image)))
+			subTopics.Add(New TopicView(nTicketing & nCashDesk, GGlobal.MyGMessage.FindMessage(_cDomain, _cCashDesk), TopicTypeEnum.TaskPad, CType(TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Objects.Topic", 32, 32), Image)))
                Return subTopics.ToArray()
            ElseIf topic.Id = nTicketing & nCashDesk Then
                Dim subTopics As New List(Of TopicView)(2)

@@ -147,7 +147,7 @@ Module HelperModule
     Friend Function Exists(ByVal owner As String, ByVal level As SettingsLevelEnum) As Boolean
         Dim _owner As String = owner
         'For premierMachine the file for level machine has a fix owner (so Inspector flexGrid
-        If level = SettingsLevelEnum.Machine Then
+        If level = SettingsLevelEnum.CashDesk Then
             _owner = Path.GetFileNameWithoutExtension(_cGUISaleFileName)
         End If
         Return File.Exists(Path.Combine(GetFolderPath(level), _owner & ".ini"))
@@ -161,12 +161,12 @@ Module HelperModule
     Friend Function FindExistingGCashDeskPreferences(ByVal owner As String, ByVal level As SettingsLevelEnum) As GCashDeskPreferences
         Dim _owner As String = owner
         'For premierMachine the file for level machine has a fix owner (so Inspector flexGrid
-        If level = SettingsLevelEnum.Machine Then
+        If level = SettingsLevelEnum.CashDesk Then
             _owner = Path.GetFileNameWithoutExtension(_cGUISaleFileName)
         End If
         If Exists(_owner, level) Then
             Return New GCashDeskPreferences(_owner, level)
-        ElseIf (level = SettingsLevelEnum.Machine) Then 'default
+        ElseIf (level = SettingsLevelEnum.CashDesk) Then 'default
             Dim defaultPreferenceFile As String = GetDefaultPreferenceFile(level)
             Return New GCashDeskPreferences(level, defaultPreferenceFile)
         Else
@@ -205,9 +205,9 @@ Module HelperModule
             _preferenceUserFolder = Path.Combine(_preferenceFolderCashDesk, "User")
         End If
         Select Case level
-            Case SettingsLevelEnum.Machine
+            Case SettingsLevelEnum.CashDesk
                 folderPath = _preferenceFolderCashDesk
-            Case SettingsLevelEnum.CashDeskModel
+            Case SettingsLevelEnum.SaleProfile
                 folderPath = _preferenceSaleProfileFolder
             Case SettingsLevelEnum.User
                 folderPath = _preferenceUserFolder
@@ -228,7 +228,7 @@ Module HelperModule
             _defaultPreferenceFile = Path.Combine(Path.Combine(Path.Combine(MyGBasic.GLocalPath, "LocalIni"), MyGBasic.ActiveSeasonCode), "GuiSale.ini")
         End If
         Select Case level
-            Case SettingsLevelEnum.Machine, SettingsLevelEnum.CashDeskModel, SettingsLevelEnum.User
+            Case SettingsLevelEnum.CashDesk, SettingsLevelEnum.SaleProfile, SettingsLevelEnum.User
                 If File.Exists(_defaultPreferenceFile) Then
                     Return _defaultPreferenceFile
                 End If

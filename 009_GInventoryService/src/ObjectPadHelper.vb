@@ -123,7 +123,7 @@ Friend Class ObjectPadHelper
 
         If sortDirection <> 0 Then
             _dataTableSortUpdated = True
-            If sortDirection = SortEnum.ASC Then
+            If sortDirection = SortEnum.Asc Then
                 _sortDirections(columnName) = ESortDirection.ASC
             Else
                 _sortDirections(columnName) = ESortDirection.DESC

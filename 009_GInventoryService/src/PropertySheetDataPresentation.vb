@@ -110,17 +110,17 @@ Public Class PropertySheetDataPresentation
                 ' NameCode, CodeName gives NotInitialized, and later objects cannot bring a value
                 ' back.
                 If CType(boundObjects(index), GDataPresentationHolder).Representation <> CType(WorkingObject, GDataPresentationHolder).Representation Then
-                    CType(WorkingObject, GDataPresentationHolder).Representation = DataPresentationRepresentationEnum.NotInitialized
+                    CType(WorkingObject, GDataPresentationHolder).Representation = DataPresentationRepresentationEnum.Name
                 End If
                 If CType(boundObjects(index), GDataPresentationHolder).SortOrder <> CType(WorkingObject, GDataPresentationHolder).SortOrder Then
-                    CType(WorkingObject, GDataPresentationHolder).SortOrder = DataPresentationSortOrderEnum.NotInitialized
+                    CType(WorkingObject, GDataPresentationHolder).SortOrder = DataPresentationSortOrderEnum.Representation
                 End If
             Next
 
             ' ****************
             ' * Representation
             ' ****************
-            _dataPresentationRepresentation.Add(DataPresentationRepresentationEnum.NotInitialized, New OneToOneRelationStruct(DataPresentationRepresentationEnum.NotInitialized, FindMessage(LocalizationEnum.RepresentationName)))
+            _dataPresentationRepresentation.Add(DataPresentationRepresentationEnum.Name, New OneToOneRelationStruct(DataPresentationRepresentationEnum.Name, FindMessage(LocalizationEnum.RepresentationName)))
             ' The NotInitialized entry added just above carries the RepresentationName text, so a
             ' mixed selection shows that entry. Dictionary.Add throws on an existing key, so this
             ' block relies on running once per instance.
@@ -141,10 +141,10 @@ Public Class PropertySheetDataPresentation
             ' **************
             ' * Sort Order
             ' **************
-            _dataPresentationSortOrder.Add(DataPresentationSortOrderEnum.NotInitialized, New OneToOneRelationStruct(DataPresentationSortOrderEnum.NotInitialized, FindMessage(LocalizationEnum.SortOrderRepresentation)))
+            _dataPresentationSortOrder.Add(DataPresentationSortOrderEnum.Representation, New OneToOneRelationStruct(DataPresentationSortOrderEnum.Representation, FindMessage(LocalizationEnum.SortOrderRepresentation)))
             ' Only two sort orders exist: NotInitialized, shown with the SortOrderRepresentation
             ' text, and RepresentationCodeName, shown as custom.
-            _dataPresentationSortOrder.Add(DataPresentationSortOrderEnum.RepresentationCodeName, New OneToOneRelationStruct(DataPresentationSortOrderEnum.RepresentationCodeName, FindMessage(LocalizationEnum.SortOrderCustom)))
+            _dataPresentationSortOrder.Add(DataPresentationSortOrderEnum.Custom, New OneToOneRelationStruct(DataPresentationSortOrderEnum.Custom, FindMessage(LocalizationEnum.SortOrderCustom)))
 
             Dim valuesListOrder(_dataPresentationSortOrder.Values.Count - 1) As OneToOneRelationStruct
             _dataPresentationSortOrder.Values.CopyTo(valuesListOrder, 0)
@@ -178,7 +178,7 @@ Public Class PropertySheetDataPresentation
                         dataPresentation.SortOrder = CType(WorkingObject, GDataPresentationHolder).SortOrder
                         ' ResetSortOrder picks its list by the working object's DataType. It runs
                         ' once per bound object, before that object is saved.
-                        If dataPresentation.SortOrder = DataPresentationSortOrderEnum.NotInitialized Then ResetSortOrder()
+                        If dataPresentation.SortOrder = DataPresentationSortOrderEnum.Representation Then ResetSortOrder()
                     End If
                     dataPresentation.Save()
                 Next
@@ -229,7 +229,7 @@ Public Class PropertySheetDataPresentation
                 dataPresentation.Representation = DirectCast(representationSelected.RelatedObject, DataPresentationRepresentationEnum)
             Else
                 ' An empty selection is stored as NotInitialized.
-                dataPresentation.Representation = DataPresentationRepresentationEnum.NotInitialized
+                dataPresentation.Representation = DataPresentationRepresentationEnum.Name
             End If
         End If
     End Sub
@@ -242,7 +242,7 @@ Public Class PropertySheetDataPresentation
                     Dim sortOrderSelected As OneToOneRelationStruct = CType(oneToOneSortOrder.SelectedObject, OneToOneRelationStruct)
                     dataPresentation.SortOrder = CType(sortOrderSelected.RelatedObject, DataPresentationSortOrderEnum)
                 Else
-                    dataPresentation.SortOrder = DataPresentationSortOrderEnum.NotInitialized
+                    dataPresentation.SortOrder = DataPresentationSortOrderEnum.Representation
                 End If
             End If
             ' Runs only outside list filling, so the Representation enable state and browse
@@ -259,49 +259,49 @@ Public Class PropertySheetDataPresentation
         If list Is Nothing Then
             Return False
         End If
-        If CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.ProductType Then
+        If CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.ProductCategories Then
             Dim productTypeList As New List(Of GData.GProductType)
             For Each current As GData.GProductType In list
                 productTypeList.Add(current)
             Next
             Return GGlobal.MyGData.UpdateProductTypeSortOrder(productTypeList, True)
-        ElseIf CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.CustomerType Then
+        ElseIf CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.ConsumerCategories Then
             Dim customerTypeList As New List(Of GData.GCustomerType)
             For Each current As GData.GCustomerType In list
                 customerTypeList.Add(current)
             Next
             Return GGlobal.MyGData.UpdateCustomerTypeSortOrder(customerTypeList, True)
-        ElseIf CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.Validity Then
+        ElseIf CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.ValidityCategories Then
             Dim validityList As New List(Of GData.GValidity)
             For Each current As GData.GValidity In list
                 validityList.Add(current)
             Next
             Return GGlobal.MyGData.UpdateValiditySortOrder(validityList, True)
-        ElseIf CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.PriceGroup Then
+        ElseIf CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.PriceCategories Then
             Dim priceGroupList As New List(Of GData.GPriceGroup)
             For Each current As GData.GPriceGroup In list
                 priceGroupList.Add(current)
             Next
             Return GGlobal.MyGData.UpdatePriceGroupSortOrder(priceGroupList, True)
-        ElseIf CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.Ticket Then
+        ElseIf CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.Products Then
             Dim ticketList As New List(Of GData.GTicket)
             For Each current As GData.GTicket In list
                 ticketList.Add(current)
             Next
             Return GGlobal.MyGData.UpdateTicketSortOrder(ticketList, True)
-        ElseIf CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.ContractCustomer Then
+        ElseIf CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.B2BCustomers Then
             Dim contractCustomerList As New List(Of GData.GContractCustomer)
             For Each current As GData.GContractCustomer In list
                 contractCustomerList.Add(current)
             Next
             Return GGlobal.MyGData.UpdateContractCustomerSortOrder(contractCustomerList, True)
-        ElseIf CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.PaymentType Then
+        ElseIf CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.PaymentTypes Then
             Dim paymentTypeList As New List(Of GData.GPaymentType)
             For Each current As GData.GPaymentType In list
                 paymentTypeList.Add(current)
             Next
             Return GGlobal.MyGData.UpdatePaymentTypeSortOrder(paymentTypeList, True)
-        ElseIf CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.CashDeskModel Then
+        ElseIf CType(WorkingObject, GDataPresentationHolder).DataType = DataPresentationTypeEnum.SaleProfiles Then
             Dim cashDeskModelList As New List(Of GData.GCashDeskModel)
             For Each current As GData.GCashDeskModel In list
                 cashDeskModelList.Add(current)
@@ -315,21 +315,21 @@ Public Class PropertySheetDataPresentation
     ''' </summary>
     Private Function ResetSortOrder() As Boolean
         Select Case CType(WorkingObject, GDataPresentationHolder).DataType
-            Case DataPresentationTypeEnum.ProductType
+            Case DataPresentationTypeEnum.ProductCategories
                 Return GGlobal.MyGData.ResetProductTypeSortOrder(True)
-            Case DataPresentationTypeEnum.CustomerType
+            Case DataPresentationTypeEnum.ConsumerCategories
                 Return GGlobal.MyGData.ResetCustomerTypeSortOrder(True)
-            Case DataPresentationTypeEnum.Validity
+            Case DataPresentationTypeEnum.ValidityCategories
                 Return GGlobal.MyGData.ResetValiditySortOrder(True)
-            Case DataPresentationTypeEnum.PriceGroup
+            Case DataPresentationTypeEnum.PriceCategories
                 Return GGlobal.MyGData.ResetPriceGroupSortOrder(True)
-            Case DataPresentationTypeEnum.Ticket
+            Case DataPresentationTypeEnum.Products
                 Return GGlobal.MyGData.ResetTicketSortOrder(True)
-            Case DataPresentationTypeEnum.ContractCustomer
+            Case DataPresentationTypeEnum.B2BCustomers
                 Return GGlobal.MyGData.ResetContractCustomerSortOrder(True)
-            Case DataPresentationTypeEnum.PaymentType
+            Case DataPresentationTypeEnum.PaymentTypes
                 Return GGlobal.MyGData.ResetPaymentTypeSortOrder(True)
-            Case DataPresentationTypeEnum.CashDeskModel
+            Case DataPresentationTypeEnum.SaleProfiles
                 Return GGlobal.MyGData.ResetCashDeskModelSortOrder(True)
         End Select
     End Function
@@ -342,17 +342,17 @@ Public Class PropertySheetDataPresentation
             ' check.
             Dim sortOrderSelected As OneToOneRelationStruct = CType(oneToOneSortOrder.SelectedObject, OneToOneRelationStruct)
 
-            If dataPresentation.DataType = DataPresentationTypeEnum.ContractCustomer Then
+            If dataPresentation.DataType = DataPresentationTypeEnum.B2BCustomers Then
                 ' Representation can be edited only for ContractCustomer, and only while the sort
                 ' order is NotInitialized. Every other type keeps it disabled, so SaveBoundObjects
                 ' never writes Representation for them.
-                oneToOneRepresentation.Enabled = DirectCast(sortOrderSelected.RelatedObject, DataPresentationSortOrderEnum) = DataPresentationSortOrderEnum.NotInitialized
+                oneToOneRepresentation.Enabled = DirectCast(sortOrderSelected.RelatedObject, DataPresentationSortOrderEnum) = DataPresentationSortOrderEnum.Representation
             Else
                 oneToOneRepresentation.Enabled = False
             End If
 
             ' The browse handler stays wired only while the custom sort order is selected.
-            If DirectCast(sortOrderSelected.RelatedObject, DataPresentationSortOrderEnum) = DataPresentationSortOrderEnum.NotInitialized Then
+            If DirectCast(sortOrderSelected.RelatedObject, DataPresentationSortOrderEnum) = DataPresentationSortOrderEnum.Representation Then
                 ' Event for BrowseButtonClicked has already been fired when the property sheet observes the SelectedObjectChanged event
                 ' Do not delete this comment : see comment in SetFocusOnFirstProperty
                 _isExistBrowseButtonClickedEvent = False

@@ -30,7 +30,7 @@ Module GGlobal
         If InitOK Then Return True
         Dim MyConfig As New GBasic.GConfig
         Dim mdbName As String = Nothing
-        MyConfig.Init(GB.GPath & "\ini\GACHSH2.ini")
+        MyConfig.Init(GB.GPath & "\Ini\GACHSH2.ini")
         ' The default path is relative and is joined to G7Path below, not to GPath where the
         ' ini file lives.
         MyConfig.ReadString("Database", "Message", "Message\GMGACHSH2.mdb", mdbName, False)

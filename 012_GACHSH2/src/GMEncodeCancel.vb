@@ -21,7 +21,7 @@ Public Class GMEncodeCancel
 #Region "Encode & Cancel"
 
     Public Function EncodeKeycard(ByVal bll As IDataCarrierUpdater, ByVal dc As RFDataCarrier, _
-                ByVal Request As GRequest, ByVal AutoRecycle As Boolean, ByVal DeleteExpiredLevels As Boolean, ByVal IsBatch As Boolean) As EncodeKeycardResponseView
+                ByVal Request As GDevice.GRequest, ByVal AutoRecycle As Boolean, ByVal DeleteExpiredLevels As Boolean, ByVal IsBatch As Boolean) As EncodeKeycardResponseView
         Dim bIsHS2Layer As Boolean
         Dim bmHS2 As New bm_HS2
         Dim bControlNeeded As Boolean
@@ -71,7 +71,7 @@ Public Class GMEncodeCancel
     End Function
 
     'Barcode voucher per HandShake 2.0
-    Public Function CreateBarcodePermissions(ByVal request As GRequest) As CreateBarcodePermissionsView
+    Public Function CreateBarcodePermissions(ByVal request As GDevice.GRequest) As CreateBarcodePermissionsView
 
         If GGlobal.GGSDC.CommonConfig.UseBarCode AndAlso _
             Not (request.IsSpecimen OrElse request.IsDuplicate() OrElse _
@@ -104,7 +104,7 @@ Public Class GMEncodeCancel
         Return New CreateBarcodePermissionsView(CreateBarcodePermissionsStatusEnum.NOT_PERFORMED)
     End Function
 
-    Public Function AddBarcodePermissions(ByVal request As GRequest, ByVal barcodeData As String) As CreateBarcodePermissionsStatusEnum
+    Public Function AddBarcodePermissions(ByVal request As GDevice.GRequest, ByVal barcodeData As String) As CreateBarcodePermissionsStatusEnum
         Dim bControlNeeded As Boolean
         Dim bmHS2 As bm_HS2
 
@@ -139,7 +139,7 @@ Public Class GMEncodeCancel
         Return CreateBarcodePermissionsStatusEnum.SUCCESS
     End Function
 
-    Private Function IsHandshake2Control_(ByVal readAllPermissions As Boolean, ByVal Request As GRequest, ByVal coding As GHandShake.GGlobal.EACHS2Coding, _
+    Private Function IsHandshake2Control_(ByVal readAllPermissions As Boolean, ByVal Request As GDevice.GRequest, ByVal coding As GHandShake.GGlobal.EACHS2Coding, _
                                         ByVal UTID As String, ByRef bSentOK As Boolean, ByRef bm As bm_HS2, ByRef FirstTicketHS2 As GRTicketCode) As Boolean
         Dim bFound As Boolean
         Dim bFoundWithUPID As Boolean
@@ -249,7 +249,7 @@ Public Class GMEncodeCancel
         Return True
     End Function
 
-    Private Function IsHandshake2ControlBCAdd(ByVal Request As GRequest, ByVal CashDeskID As Integer, ByVal TicketID As Integer, ByRef bSentOK As Boolean) As Boolean
+    Private Function IsHandshake2ControlBCAdd(ByVal Request As GDevice.GRequest, ByVal CashDeskID As Integer, ByVal TicketID As Integer, ByRef bSentOK As Boolean) As Boolean
         Dim bmHS2 As New bm_HS2
         Dim Ticket As GRTicketCode = Nothing
         ' Same UTID construction as in IsHandshake2ControlBCNew, so the barcode addresses the
@@ -259,7 +259,7 @@ Public Class GMEncodeCancel
         Return IsHandshake2Control_(True, Request, MakeCodingBarCode(), DataCarrierID, bSentOK, bmHS2, Ticket)
     End Function
 
-    Private Function IsHandshake2ControlBCAdd(ByVal Request As GRequest, ByRef bSentOK As Boolean, ByVal SerialNumber As String) As Boolean
+    Private Function IsHandshake2ControlBCAdd(ByVal Request As GDevice.GRequest, ByRef bSentOK As Boolean, ByVal SerialNumber As String) As Boolean
         Dim bmHS2 As New bm_HS2
         Dim Ticket As GRTicketCode = Nothing
         Dim DataCarrierID As String = MakeUTID(SerialNumber)
@@ -271,7 +271,7 @@ Public Class GMEncodeCancel
         Return IsHandshake2Control_(True, Request, MakeCodingBarCode(), DataCarrierID, bSentOK, bmHS2, Ticket)
     End Function
 
-    Private Function IsHandshake2ControlBCNew(ByVal Request As GRequest, ByRef bSentOK As Boolean, ByVal Field As GRField, ByRef UTID As String) As Boolean
+    Private Function IsHandshake2ControlBCNew(ByVal Request As GDevice.GRequest, ByRef bSentOK As Boolean, ByVal Field As GRField, ByRef UTID As String) As Boolean
 
         Dim bmHS2 As New bm_HS2
         Dim Ticket As GRTicketCode = Nothing
@@ -312,7 +312,7 @@ Public Class GMEncodeCancel
 
     End Function
 
-    Public Function CancelKeycard(ByVal bll As BLLDevice, ByVal dc As RFDataCarrier, ByVal Request As GRequest) As Boolean
+    Public Function CancelKeycard(ByVal bll As BLLDevice, ByVal dc As RFDataCarrier, ByVal Request As GDevice.GRequest) As Boolean
         Dim ErrCode As GDevice.GDeclaration.ERequestStatus
         ' Stops at the first ticket the control refuses; cancellations already made for earlier
         ' tickets stand.
@@ -330,23 +330,23 @@ Public Class GMEncodeCancel
     End Function
 
     'This function prepare an element of a white list. The element would be add to a white list but the request to the control device
-    Private Function FindControlData(ByVal Request As GRequest, ByVal Ticket As GRTicketCode, ByVal FirstPermission As GPermission, ByRef Permission As GPermission) As Boolean
+    Private Function FindControlData(ByVal Request As GDevice.GRequest, ByVal Ticket As GRTicketCode, ByVal FirstPermission As GPermission, ByRef Permission As GPermission) As Boolean
         Return FindOrCheckControlData(Request, Ticket, False, FirstPermission, Permission)
     End Function
 
 #End Region
 
-    Friend Shared Function CheckControlData(ByVal Request As GRequest, ByVal Ticket As GRTicketCode) As Boolean
+    Friend Shared Function CheckControlData(ByVal Request As GDevice.GRequest, ByVal Ticket As GRTicketCode) As Boolean
         Dim P As GPermission = Nothing
 
         Return FindOrCheckControlData(Request, Ticket, True, Nothing, P)
     End Function
 
-    Private Shared Function FindOrCheckControlData(ByVal Request As GRequest, ByVal Ticket As GRTicketCode, ByVal bCheckOnly As Boolean, ByVal FirstPermission As GPermission, ByRef Permission As GPermission) As Boolean
+    Private Shared Function FindOrCheckControlData(ByVal Request As GDevice.GRequest, ByVal Ticket As GRTicketCode, ByVal bCheckOnly As Boolean, ByVal FirstPermission As GPermission, ByRef Permission As GPermission) As Boolean
 
         Dim bRet As Boolean
         Dim bFound As Boolean
-        Dim TicketData As GTicket
+        Dim TicketData As GData.GTicket
         Dim gid2 As New GSDControl.GACHS2G7Data
         Dim NumberOfUnits As Integer
         Dim FieldName As String
@@ -593,7 +593,7 @@ Public Class GMEncodeCancel
         Return True
     End Function
 
-    Private Shared Sub SendPhoto(ByVal request As GRequest, ByVal permission As GPermission)
+    Private Shared Sub SendPhoto(ByVal request As GDevice.GRequest, ByVal permission As GPermission)
 
         Dim sGRMI As GRMoreInfo
         Dim sGMI As GMoreInfo
@@ -625,8 +625,8 @@ Public Class GMEncodeCancel
 
     End Sub
 
-    Private Shared Function FindControlDataWithUPID(ByVal Request As GRequest, ByVal Ticket As GRTicketCode, ByRef Permission As GPermission) As Boolean
-        Dim TicketData As GTicket
+    Private Shared Function FindControlDataWithUPID(ByVal Request As GDevice.GRequest, ByVal Ticket As GRTicketCode, ByRef Permission As GPermission) As Boolean
+        Dim TicketData As GData.GTicket
         Dim TSP As GTSProperty
         Dim PermissionName As String
 
@@ -666,7 +666,7 @@ Public Class GMEncodeCancel
         Return True
     End Function
 
-    Private Shared Function GetTicketData(ByVal Request As GRequest, ByVal Ticket As GRTicketCode) As GTicket
+    Private Shared Function GetTicketData(ByVal Request As GDevice.GRequest, ByVal Ticket As GRTicketCode) As GData.GTicket
         Return GData.GDataProxy.GetTicket(New GCodeAndCompany(Request.CompanyCode.Value, Request.PriceGroupCode.Value), New GTicketCodeUsage(Request.CompanyCode.Value, Ticket.TicketCode))
     End Function
 

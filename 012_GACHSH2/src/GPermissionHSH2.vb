@@ -89,7 +89,7 @@ Imports GSDControl
     ''' </summary>
     Public Overrides Function IsRefundable() As Boolean
         Select Case Me.TicketPermissionType
-            Case GDeclaration.ETicketPermissionType.EValue, GDeclaration.ETicketPermissionType.EStoredValue, GDeclaration.ETicketPermissionType.EStoredValueHandFee
+            Case GData.GDeclaration.ETicketPermissionType.EValue, GData.GDeclaration.ETicketPermissionType.EStoredValue, GData.GDeclaration.ETicketPermissionType.EStoredValueHandFee
                 Return Me.RemainingCredit > 0
             Case Else : Return False
         End Select
@@ -100,7 +100,7 @@ Imports GSDControl
     ''' </summary>
     Public Overrides Function IsReloadable() As Boolean
         Select Case Me.TicketPermissionType
-            Case GDeclaration.ETicketPermissionType.EValue, GDeclaration.ETicketPermissionType.EStoredValue, GDeclaration.ETicketPermissionType.EStoredValueHandFee
+            Case GData.GDeclaration.ETicketPermissionType.EValue, GData.GDeclaration.ETicketPermissionType.EStoredValue, GData.GDeclaration.ETicketPermissionType.EStoredValueHandFee
                 Return Not Me.IsOutdated(Date.Now)
             Case Else
                 Return False
@@ -133,7 +133,7 @@ Imports GSDControl
         End If
 
         Select Case Me.TicketPermissionType
-            Case GDeclaration.ETicketPermissionType.EValue, GDeclaration.ETicketPermissionType.EStoredValue, GDeclaration.ETicketPermissionType.EStoredValueHandFee
+            Case GData.GDeclaration.ETicketPermissionType.EValue, GData.GDeclaration.ETicketPermissionType.EStoredValue, GData.GDeclaration.ETicketPermissionType.EStoredValueHandFee
                 If Me.RemainingCredit <> Ticket.PermissionNumberOfUnits.Value Then
                     Return False
                 End If
@@ -147,7 +147,7 @@ Imports GSDControl
     End Function
 
     Public Overrides Function IsPaylaterAble() As Boolean
-        Dim TicketPermType As GDeclaration.ETicketPermissionType = Me.TicketPermissionType
+        Dim TicketPermType As GData.GDeclaration.ETicketPermissionType = Me.TicketPermissionType
         Select Case TicketPermType
             Case GData.GDeclaration.ETicketPermissionType.EStoredValue
                 ' Both conditions are always evaluated, because And does not short-circuit.
@@ -189,8 +189,8 @@ Imports GSDControl
         Dim flag As Boolean = True
         Dim displayedValueIndex As GPermissionHSH2.ELabel
 
-        Select Case CType(Me.TicketPermissionType, GDeclaration.ETicketPermissionType)
-            Case GDeclaration.ETicketPermissionType.EStoredValue
+        Select Case CType(Me.TicketPermissionType, GData.GDeclaration.ETicketPermissionType)
+            Case GData.GDeclaration.ETicketPermissionType.EStoredValue
                 displayedValueIndex = GPermissionHSH2.ELabel.ELRemainingTimeCredit
 
             Case GData.GDeclaration.ETicketPermissionType.EValid
@@ -223,7 +223,7 @@ Imports GSDControl
         If Not MyBase.IsValid(currentDateHour) Then Return False
 
         Select Case Me.TicketPermissionType
-            Case GDeclaration.ETicketPermissionType.EStoredValue, GDeclaration.ETicketPermissionType.EValue, GDeclaration.ETicketPermissionType.EStoredValueHandFee
+            Case GData.GDeclaration.ETicketPermissionType.EStoredValue, GData.GDeclaration.ETicketPermissionType.EValue, GData.GDeclaration.ETicketPermissionType.EStoredValueHandFee
                 Return Me.RemainingCredit > 0
             Case Else : Return True
         End Select

@@ -119,7 +119,7 @@ namespace Torvozo.CashDeskServices
         /// The report is returned as a Crystal Reports ReportDocument cast from the helper's object
         /// result.
         /// </summary>
-        public CrystalDecisions.CrystalReports.Engine.ReportDocument GetB2CCustomerReport(Torvozo.Services.LoginView login, string b2cCustomerId)
+        public CrystalDecisions.CrystalReports.Engine.ReportDocument GetB2CCustomerReport(LoginView login, string b2cCustomerId)
         {
             var parArray = new Object[] { login, b2cCustomerId };
             return (ReportDocument)ServicesHelper.CallMethod(RegisteredServices, System.Reflection.MethodBase.GetCurrentMethod(), parArray);

@@ -29,5 +29,7 @@ namespace Torvozo.CashDeskServices
 			StringRepresentation = stringRepresentation;
 			Image = image;
 		}
+
+		public Image Image { get; set; }
 	}
 }

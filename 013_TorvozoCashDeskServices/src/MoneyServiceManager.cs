@@ -1,4 +1,5 @@
 using System.Collections.Generic;
+using System.Linq;
 using System.Reflection;
 
 using Torvozo.Services;
@@ -73,9 +74,10 @@ namespace Torvozo.CashDeskServices
 	  public  MoneyLevelView GetLastMoneyLevel(LoginView login, ShiftView shift, TransactionView transaction, MoneyLevelSourceEnum source)
 	  {
       object[] parameter = { login, shift, transaction, source };
-      // Cast to a single MoneyLevelView rather than an array, although it goes through the same
-      // union helper as GetMoneyLevels.
-      return (MoneyLevelView)ServicesHelper.CallMethodWithUnion(RegisteredServices, MethodBase.GetCurrentMethod(), parameter);
+      // The union helper answers with the levels of all services, as for GetMoneyLevels; the
+      // most recent of them is the last level.
+      MoneyLevelView[] levels = (MoneyLevelView[])ServicesHelper.CallMethodWithUnion(RegisteredServices, MethodBase.GetCurrentMethod(), parameter);
+      return (levels == null) ? null : levels.OrderBy(level => level.Date).LastOrDefault();
     }
 		public ValidationView AddMoneyLevel(LoginView login, MoneyLevelView moneyLevel)
 		{

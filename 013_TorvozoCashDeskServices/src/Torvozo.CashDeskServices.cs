@@ -1100,6 +1100,35 @@ namespace Torvozo.CashDeskServices {
         {
             return (Torvozo.Services.EMailView)ServicesHelper.CallMethod(RegisteredServices, System.Reflection.MethodBase.GetCurrentMethod(), login, shift, report, attributes, addressee);
         }
+        
+        /// <summary>
+        /// Report documents handed out to a window, kept until DontUseAnyMoreReports releases them.
+        /// </summary>
+        List<CrystalDecisions.CrystalReports.Engine.ReportDocument> _usedReports = new List<CrystalDecisions.CrystalReports.Engine.ReportDocument>();
+        
+        /// <summary>
+        /// Keeps a report document in use (a null one, when no service gave any, is not kept).
+        /// </summary>
+        public void UseReport(CrystalDecisions.CrystalReports.Engine.ReportDocument report)
+        {
+            if (report != null && !_usedReports.Contains(report))
+            {
+                _usedReports.Add(report);
+            }
+        }
+        
+        /// <summary>
+        /// Closes and disposes every report document kept by UseReport.
+        /// </summary>
+        public void DontUseAnyMoreReports()
+        {
+            foreach (CrystalDecisions.CrystalReports.Engine.ReportDocument report in _usedReports)
+            {
+                report.Close();
+                report.Dispose();
+            }
+            _usedReports.Clear();
+        }
     }
 
     /// <summary>
@@ -1172,124 +1201,6 @@ namespace Torvozo.CashDeskServices {
             if (TraceHelper.UseMethodCallTracking)
                 ServicesHelper.TraceMethodNotImplemented(System.Reflection.MethodBase.GetCurrentMethod());
             return (FamilyView)(null);
-        }
-    }
-    
-    /// <summary>
-    /// Order Service Manager
-    /// </summary>
-    public sealed class OrderServiceManager : IOrderService
-    {
-        /// <summary>
-        /// Singleton that forwards each IOrderService call to the services in RegisteredServices.
-        /// Its private constructor leaves MyInstance as the only way in, and the service list is
-        /// created on first read.
-        /// </summary>
-        static OrderServiceManager _myInstance;
-        List<IOrderService> _registeredServices;
-
-        OrderServiceManager()
-        {
-        }
-
-        /// <summary>
-        /// Returns the OrderServiceManager Singleton Instance
-        /// </summary>
-        public static OrderServiceManager MyInstance
-        {
-            get
-            {
-                if (_myInstance == null)
-                {
-                    _myInstance = new OrderServiceManager();
-                }
-                return _myInstance;
-            }
-        }
-
-        /// <summary>
-        /// Returns the Registered Services
-        /// </summary>
-        public List<IOrderService> RegisteredServices
-        {
-            get
-            {
-                if (_registeredServices == null)
-                {
-                    _registeredServices = new List<IOrderService>();
-                }
-                return _registeredServices;
-            }
-        }
-
-        /// <summary>
-        /// Returns an order on file
-        /// </summary>
-        public OrderView GetOrder(LoginView login, string orderId)
-        {
-            return (OrderView)ServicesHelper.CallMethod(RegisteredServices, System.Reflection.MethodBase.GetCurrentMethod(), login, orderId);
-        }
-        
-        /// <summary>
-        /// Returns the Order ShortView
-        /// </summary>
-        public ShortView GetOrderShortView(LoginView login, string orderId)
-        {
-            return (ShortView)ServicesHelper.CallMethod(RegisteredServices, System.Reflection.MethodBase.GetCurrentMethod(), login, orderId);
-        }
-        
-        /// <summary>
-        /// Returns an OrderPayment on file
-        /// </summary>
-        public OrderPaymentView GetOrderPayment(LoginView login, string orderPaymentId)
-        {
-            return (OrderPaymentView)ServicesHelper.CallMethod(RegisteredServices, System.Reflection.MethodBase.GetCurrentMethod(), login, orderPaymentId);
-        }
-        
-        /// <summary>
-        /// Returns the OrderPayment ShortView
-        /// </summary>
-        public ShortView GetOrderPaymentShortView(LoginView login, string orderPaymentId)
-        {
-            return (ShortView)ServicesHelper.CallMethod(RegisteredServices, System.Reflection.MethodBase.GetCurrentMethod(), login, orderPaymentId);
-        }
-        
-        /// <summary>
-        /// Updates order attributes from shift transaction
-        /// </summary>
-        public ValidationView UpdateOrderFromShift(LoginView login, ShiftView shift, TransactionView transaction, OrderView order)
-        {
-            // UpdateOrderFromShift and UpdateShiftFromOrder take the same parameter types in the
-            // same order. Only the MethodBase from GetCurrentMethod distinguishes the two calls,
-            // so each body must stay inside its own member and not be shared through a common
-            // helper.
-            return (ValidationView)ServicesHelper.CallMethod(RegisteredServices, System.Reflection.MethodBase.GetCurrentMethod(), login, shift, transaction, order);
-        }
-        
-        /// <summary>
-        /// Updates shift attributes from order
-        /// </summary>
-        public ValidationView UpdateShiftFromOrder(LoginView login, ShiftView shift, TransactionView transaction, OrderView order)
-        {
-            // This shares its parameter types with UpdateOrderFromShift. The MethodBase from
-            // GetCurrentMethod is what tells the two apart.
-            return (ValidationView)ServicesHelper.CallMethod(RegisteredServices, System.Reflection.MethodBase.GetCurrentMethod(), login, shift, transaction, order);
-        }
-        
-        /// <summary>
-        /// Updates shift attributes from order payment
-        /// </summary>
-        public ValidationView UpdateShiftFromOrderPayment(LoginView login, ShiftView shift, TransactionView transaction, OrderPaymentView orderPayment)
-        {
-            return (ValidationView)ServicesHelper.CallMethod(RegisteredServices, System.Reflection.MethodBase.GetCurrentMethod(), login, shift, transaction, orderPayment);
-        }
-        
-        /// <summary>
-        /// Determines whether an order is a quote and has a mailable print media
-        /// </summary>
-        public ValidationView IsQuoteAndMailable(LoginView login, OrderView order)
-        {
-            return (ValidationView)ServicesHelper.CallMethod(RegisteredServices, System.Reflection.MethodBase.GetCurrentMethod(), login, order);
         }
     }
     

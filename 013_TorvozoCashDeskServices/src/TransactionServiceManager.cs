@@ -767,7 +767,7 @@ namespace Torvozo.CashDeskServices
             // Whenever no service returns an enum value, the result falls back to
             // CancelProductOperation, so this method never returns null despite its nullable
             // return type.
-            return new ProductOperationDeletionModeEnum?((result is ProductOperationDeletionModeEnum) ? (ProductOperationDeletionModeEnum)result : ProductOperationDeletionModeEnum.CancelProductOperation);
+            return new ProductOperationDeletionModeEnum?((result is ProductOperationDeletionModeEnum) ? (ProductOperationDeletionModeEnum)result : ProductOperationDeletionModeEnum.Cancel);
         }
 
         /// <summary>

@@ -203,6 +203,13 @@ Public Module GDeclaration
     End Enum
 
     ''' <summary>
+    ''' The domain of the mail dialog, as frmMailMessage names it.
+    ''' </summary>
+    Public Enum MessageType
+        EMSG_GUI = EGUIDomain.EGUIDfrmMailMessage
+    End Enum
+
+    ''' <summary>
     ''' Values are powers of two, so modes can be combined with Or and tested with And.
     ''' </summary>
     <Flags()> _

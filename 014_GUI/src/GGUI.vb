@@ -4,7 +4,7 @@ Imports GBasic.GFunDate
 Imports GBasic.GFWindowsHandle
 Imports GPLApplication.GPLApplication
 Imports GBasic.GFString
-Imports GReportViewer
+Imports GUI.GReportViewer
 Imports System.Drawing.Printing
 Imports System.Globalization
 Imports System.Net 'to send by mail

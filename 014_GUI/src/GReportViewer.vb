@@ -106,6 +106,16 @@ Public Class GReportViewer
         ToWindow
         ToPrinter
         ToMail
+        ' Names that the callers give to the window.
+        crptToWindow = ToWindow
+        Screen = ToWindow
+        Window = ToWindow
+        ToVideo = ToWindow
+        DestinationPreview = ToWindow
+        DestinationWindow = ToWindow
+        gDestWindow = ToWindow
+        gwDeviceWindow = ToWindow
+        rptPreview = ToWindow
     End Enum
 
     Public Parameters As Dictionary(Of Int16, String)
@@ -129,7 +139,7 @@ Public Class GReportViewer
         End Set
     End Property
 
-    Private _reportDocument As ReportDocument
+    Friend _reportDocument As ReportDocument
 
     ''' <summary>
     ''' Parameters are read by position 0 to Count-1, so their keys must run from 0 without gaps, or

@@ -21,13 +21,13 @@ Friend Class frmPrintList
 
     Private Sub cmdShow_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdShow.Click
         item = lstChoices.SelectedIndex
-        destination = DestinationEnum.ToWindow
+        destination = GReportViewer.DestinationEnum.ToWindow
         Me.Close()
     End Sub
 
     Private Sub cmdPrint_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdPrint.Click
         item = lstChoices.SelectedIndex
-        destination = DestinationEnum.ToPrinter
+        destination = GReportViewer.DestinationEnum.ToPrinter
         Me.Close()
     End Sub
 
@@ -47,7 +47,7 @@ Friend Class frmPrintList
         cmdShow.Enabled = lstChoices.Items.Count > 0
         LoadMessage()
         ' Defaults apply on every load, whatever the caller set beforehand.
-        destination = DestinationEnum.ToWindow
+        destination = GReportViewer.DestinationEnum.ToWindow
         item = ""
         If Not withButtons Then
             hideButtons()

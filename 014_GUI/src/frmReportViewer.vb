@@ -66,7 +66,7 @@ Friend Class frmReportViewer
     Private Function GetMessage(ByVal code As EfrmReportViewer) As String
         ' All texts of this form come from the report viewer message group, looked up by the enum
         ' code.
-        Return GGlobal.GlobMMessage.FindMessage(EGUIDenums.EGUserMessages.EUMReportViewer, code)
+        Return GGlobal.GlobMMessage.FindMessage(GDeclaration.EGUIDomain.EGUIDfrmReportViewer, code)
     End Function
 #End Region
 

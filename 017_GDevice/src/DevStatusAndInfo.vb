@@ -130,7 +130,7 @@ Public Structure DevStatusAndInfo
     ''' Appends " - " and the detail only when detail is present, e.g. "&lt;status&gt; - port busy".
     ''' </summary>
     Public Overrides Function ToString() As String
-        Dim retString = GDev.GetStatus(_code)
+        Dim retString = GDevI.GetStatus(_code)
         If Not String.IsNullOrEmpty(_info) Then
             retString += " - " + _info
         End If

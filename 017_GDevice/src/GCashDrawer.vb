@@ -71,7 +71,7 @@ Public Class GCashDrawer
         If pulseValue > 255 Then pulseValue = 255
 
         ' ESC p with drawer pin 0, the on-time byte, and an off-time byte of 0.
-        command = ControlChars.Esc & "p" & ControlChars.NullChar & Chr(pulseValue) & ControlChars.NullChar
+        command = Chr(27) & "p" & ControlChars.NullChar & Chr(pulseValue) & ControlChars.NullChar
 
         Return RawPrinterHelper.SendStringToPrinter(Me.PrinterName, command)
     End Function

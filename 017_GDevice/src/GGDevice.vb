@@ -163,7 +163,7 @@ Public Class GGDevice
             ' The base file is copied only when the season copy is missing, so edits already saved
             ' to the season copy are never overwritten here.
             If Not FileTargetConfig.IsAccessible() Then
-                FileSourceConfig.Path = UpgradeSupport.GBasicGBGlobal_definst.GB.ConcatDirectoryFile(UpgradeSupport.GBasicGBGlobal_definst.GB.GLocalPath, "LocalIni\GDevice.Ini")
+                FileSourceConfig.Path = UpgradeSupport.GBasicGBGlobal_definst.GB.ConcatDirectoryFile(UpgradeSupport.GBasicGBGlobal_definst.GB.GLocalPath, "LocalIni\GDevice.ini")
                 FileSourceConfig.Copy(FileTargetConfig.Path, True)
             End If
             ConfigFile = FileTargetConfig.Path
@@ -197,10 +197,10 @@ Public Class GGDevice
         Try
             ' CreateDirectory does nothing when the folder already exists. The Windows file system
             ' ignores case, so these are the same folders as the PRINT constants.
-            Directory.CreateDirectory(Path.Combine(UpgradeSupport.GBasicGBGlobal_definst.GB.GLocalPath, "Print\InProcess"))
-            Directory.CreateDirectory(Path.Combine(UpgradeSupport.GBasicGBGlobal_definst.GB.GLocalPath, "Print\Out"))
-            Directory.CreateDirectory(Path.Combine(UpgradeSupport.GBasicGBGlobal_definst.GB.GLocalPath, "Print\Wait"))
-            Directory.CreateDirectory(Path.Combine(UpgradeSupport.GBasicGBGlobal_definst.GB.GLocalPath, "Print\Photo"))
+            Directory.CreateDirectory(Path.Combine(UpgradeSupport.GBasicGBGlobal_definst.GB.GLocalPath, "PRINT\INPROCESS"))
+            Directory.CreateDirectory(Path.Combine(UpgradeSupport.GBasicGBGlobal_definst.GB.GLocalPath, "PRINT\OUT"))
+            Directory.CreateDirectory(Path.Combine(UpgradeSupport.GBasicGBGlobal_definst.GB.GLocalPath, "PRINT\WAIT"))
+            Directory.CreateDirectory(Path.Combine(UpgradeSupport.GBasicGBGlobal_definst.GB.GLocalPath, "PRINT\PHOTO"))
         Catch ex As Exception
             UpgradeSupport.GBasicGBGlobal_definst.GB.ErrorInitMessage("CreateDirectory Error: " & ex.ToString, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -241,7 +241,7 @@ Public Class GGDevice
         [Error] = UpgradeSupport.GBasicGBGlobal_definst.GB.Error
 
         ' With an active season code, this is the season copy that Init reads.
-        Dim ConfigFile As String = UpgradeSupport.GBasicGBGlobal_definst.GB.ConcatDirectoryFile(UpgradeSupport.GBasicGBGlobal_definst.GB.GLocalPath, "Localini\" & UpgradeSupport.GBasicGBGlobal_definst.GB.ActiveSeasonCode)
+        Dim ConfigFile As String = UpgradeSupport.GBasicGBGlobal_definst.GB.ConcatDirectoryFile(UpgradeSupport.GBasicGBGlobal_definst.GB.GLocalPath, "LocalIni\" & UpgradeSupport.GBasicGBGlobal_definst.GB.ActiveSeasonCode)
         ConfigFile = UpgradeSupport.GBasicGBGlobal_definst.GB.ConcatDirectoryFile(ConfigFile, "GDevice.ini")
         Dim WriteFile As StreamWriter
 
@@ -256,7 +256,7 @@ Public Class GGDevice
             WriteFile = New StreamWriter(ConfigFile, False, System.Text.Encoding.Unicode)
         Catch ex As System.Exception
             'File open failure
-            [Error].InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.ELError1, "GGDevice", "Save", "GDevice.ini")
+            [Error].InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.ELError, "GGDevice", "Save", "GDevice.ini")
             Return False
         End Try
 

@@ -187,6 +187,17 @@ Public Class GPrinter
         Return LocalPrinterCode()
     End Function
 
+    ''' <summary>
+    ''' True when at least one printer is configured; printerMode gets "LOCAL" when every printer
+    ''' is local and "DISTANT" otherwise (empty when there is none).
+    ''' </summary>
+    Public Shared Function FindPrinter(ByRef printerMode As String) As Boolean
+        printerMode = ""
+        If _printers.Count = 0 Then Return False
+        printerMode = If(_printers.TrueForAll(Function(p) p.IsLocal), "LOCAL", "DISTANT")
+        Return True
+    End Function
+
     Friend Shared Sub Reset()
         _printers = New List(Of GPrinter)
     End Sub

@@ -52,7 +52,7 @@ namespace CheckAccount
         private static bool InitUI()
         {
             // GPath must be set before ReadVersion, which builds the ini path from it.
-            GB = new GBasic.GBGlobal().GB;
+            GB = GBasic.GBGlobal.GB;
             GPath = SelraLia.GG7.GetGPath();
             var version = ReadVersion();
             // A missing or unparsable version stops start-up before any database access.

@@ -15,9 +15,9 @@ Public Class GBarCodeField
     Public YDim As Short
     Public Info As New GBString
     Public InfoCode As New GBString
-    Public Style As GDevice.GDeclaration.EBarCodeStyle
+    Public Style As Integer 'TMP
     Public WritingDirection As GDevice.GDeclaration.EFieldWritingDirection
-    Public Format As GDevice.GDeclaration.EBarCodeFormat
+    Public Format As Integer 'TMP
     Public PrintingFormat_Code As New GBString
 
     Private Enum Error_Renamed
@@ -135,6 +135,25 @@ Public Class GBarCodeField
     ''' Defaults give an empty, unplaced field with no barcode format and any writing direction, so
     ''' a new object fails the mandatory checks until its codes are filled.
     ''' </summary>
+    ''' <summary>
+    ''' Adds the bar code to the fields of the print request: its design text, place, size, style,
+    ''' direction and format. The printer handler draws it. Always True.
+    ''' </summary>
+    Public Function PrepareToEdit(ByRef r As GDevice.GRequest, Optional ByRef test As Boolean = False) As Boolean
+        Dim F As New GDevice.GRField
+        F.FieldType = GDevice.GDeclaration.EFieldType.BarCode
+        F.Info = Info.Value
+        F.XPos = XPos
+        F.YPos = YPos
+        F.XDim = XDim
+        F.YDim = YDim
+        F.Style = Style
+        F.WritingDirection = WritingDirection
+        F.Format = Format
+        r.RFields.Add(F, Nothing, Nothing, Nothing)
+        Return True
+    End Function
+
     Private Sub Class_Initialize_Renamed()
         CompanyCode.Value = ""
         InternalRef = 0
@@ -147,7 +166,7 @@ Public Class GBarCodeField
         InfoCode.Value = ""
         Style = 0
         WritingDirection = GDevice.GDeclaration.EFieldWritingDirection.EFWDAny
-        Format = GDevice.GDeclaration.EBarCodeFormat.EBCFNone
+        Format = 0 'TMP
         PrintingFormat_Code.Value = ""
     End Sub
     Public Sub New()

@@ -1043,7 +1043,7 @@ Partial Public Class GGData
             If OK Then
                 ' Settings come from ini\GData.ini under GB.GPath. The message file named there is
                 ' resolved against GB.G7Path instead.
-                Config.Init(GB.ConcatDirectoryFile(GB.GPath, "ini\GData.ini"))
+                Config.Init(GB.ConcatDirectoryFile(GB.GPath, "Ini\GData.ini"))
             End If
             If OK Then
                 OK = Config.ReadString("Database", "Message", "", MessageFile, False)
@@ -1203,7 +1203,7 @@ Partial Public Class GGData
     ''' </summary>
     Private Sub ApplyMigration_ReceiptFooter()
         Dim Config As New GBasic.GConfig
-        Config.Init(GB.GPath & "\INI\GSeason.ini")
+        Config.Init(GB.GPath & "\Ini\GSeason.ini")
         Dim Count As Short
         Dim Keys() As String = Nothing
         Dim Values() As String = Nothing
@@ -3072,7 +3072,7 @@ Partial Public Class GGData
         Return MLocalizedLabel.UpdateMainLabelsFromLocalized(language)
     End Function
     Public Function GetLanguagesInUse() As GDeclaration.EListLanguage()
-        Return Me.MLocalizedLabel.GetLanguagesInUse
+        Return MLocalizedLabel.GetLanguagesInUse
     End Function
 #End Region
 

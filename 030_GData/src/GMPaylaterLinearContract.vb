@@ -247,7 +247,7 @@ Friend Class GMPaylaterLinearContract
 
         MinUnit = New GBasic.GBDouble(0)
 
-        If Not PriceGroup.FindPriceWithDate(Ticket, Ticket.MinUnit, GDI.MainCurrency.Code, New GBasic.GBDate(Date.Now), MinUnit) Then
+        If Not PriceGroup.FindPriceWithDate(Ticket, Ticket.MinUnit, GDI.MainCurrency.Code, New GBasic.GBDate(Date.Now), MinUnit, False) Then
             GetPaylaterData = Nothing
 
             Exit Function
@@ -295,7 +295,7 @@ Friend Class GMPaylaterLinearContract
         ' The cap applies only when the max ticket has a current price below the computed amount.
         ' The units then become the exact debt, not the rounded-up blocks. For example, 7.5 capped
         ' at 6 gives 150 units instead of 180.
-        If Not LinkTicket Is Nothing AndAlso PriceGroup.FindPriceWithDate(LinkTicket, LinkTicket.MinUnit, GDI.MainCurrency.Code, New GBasic.GBDate(Date.Now), MaxAmount) AndAlso MaxAmount.Value < Amount.Value Then
+        If Not LinkTicket Is Nothing AndAlso PriceGroup.FindPriceWithDate(LinkTicket, LinkTicket.MinUnit, GDI.MainCurrency.Code, New GBasic.GBDate(Date.Now), MaxAmount, False) AndAlso MaxAmount.Value < Amount.Value Then
             Amount.Value = MaxAmount.Value
             PermissionNumberOfUnits = Math.Abs(RemainingCredit)
         End If

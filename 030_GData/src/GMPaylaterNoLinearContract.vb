@@ -162,7 +162,7 @@ Friend Class GMPaylaterNoLinearContract
                 InitWithResult(myResult, Contract)
             End If
         Else
-            Call GDI.Error.Init(MMessage, 75, , , "GMPaylaterNoLinearContract", "FindContract", CompanyCode.Value & " " & Code.Value)
+            Call GDI.Error.Init(MMessage, 75, 0, , "GMPaylaterNoLinearContract", "FindContract", CompanyCode.Value & " " & Code.Value)
         End If
 
         If Not myResult Is Nothing Then myResult.Close()
@@ -198,7 +198,7 @@ Friend Class GMPaylaterNoLinearContract
             If ticket Is Nothing OrElse ticket.PermissionType <> ETicketPermissionType.ETPTHour OrElse ticket.PermissionNumberOfUnits.Value <= 0 OrElse ticket.PermissionNumberOfUnits.LongIsNull Then Continue For
             Dim priceAmount As New GBasic.GBDouble(0)
             ' A ticket with no price today in the main currency is skipped.
-            If Not PriceGroup.FindPriceWithDate(ticket, ticketCU.Usage, GDI.MainCurrency.Code, New GBasic.GBDate(Now), priceAmount) Then Continue For
+            If Not PriceGroup.FindPriceWithDate(ticket, ticketCU.Usage, GDI.MainCurrency.Code, New GBasic.GBDate(Now), priceAmount, False) Then Continue For
             ' Two tickets with the same hour count share a key, and the one met later replaces
             ' the earlier one.
             prices.Item(ticket.PermissionNumberOfUnits.Value) = ticketCU

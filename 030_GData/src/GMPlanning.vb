@@ -272,7 +272,7 @@ Friend Class GMPlanning
         If MyBoolean Then
             ' Zero or several rows both count as not found, and Calendar is left untouched.
             If Count <> 1 Then
-                GDI.Error.Init(MMessage, EMErrCode.EMErrRecordNotFound, Error_Renamed.EFindCalendar, GBasic.GDeclaration.EErrorLevel.ELError, "GMPlanning", "FindCalendar", CompanyCode.Value + " " + Code.Value + " " + CStr(CType_Renamed))
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCalendar, GBasic.GDeclaration.EErrorLevel.ELError, "GMPlanning", "FindCalendar", CompanyCode.Value + " " + Code.Value + " " + CStr(CType_Renamed))
                 MyBoolean = False
             Else
                 ' Calendar must already be an object, because it is filled in place and never
@@ -580,7 +580,7 @@ Friend Class GMPlanning
 
         If MyBoolean Then
             If Count <> 1 Then
-                GDI.Error.Init(MMessage, EMErrCode.EMErrRecordNotFound, Error_Renamed.EFindPeriodType, GBasic.GDeclaration.EErrorLevel.ELError, "GMPlanning", "FindPeriodType", CompanyCode.Value + " " + Calendar_Code.Value + CStr(Calendar_Type) + " " + Code.Value)
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindPeriodType, GBasic.GDeclaration.EErrorLevel.ELError, "GMPlanning", "FindPeriodType", CompanyCode.Value + " " + Calendar_Code.Value + CStr(Calendar_Type) + " " + Code.Value)
                 MyBoolean = False
             Else
                 InitPeriodType(MyResultSet, PeriodType)
@@ -737,7 +737,7 @@ Friend Class GMPlanning
         If Found Then
             InitPeriodType(MyPeriodTypeResult, PeriodType)
         Else
-            GDI.Error.Init(MMessage, EMErrCode.EMErrRecordNotFound, Error_Renamed.EFindFirstPeriodType, GBasic.GDeclaration.EErrorLevel.ELError, "GMPlanning", "FindFirstPeriodType", CompanyCode.Value + " " + Calendar_Code.Value)
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindFirstPeriodType, GBasic.GDeclaration.EErrorLevel.ELError, "GMPlanning", "FindFirstPeriodType", CompanyCode.Value + " " + Calendar_Code.Value)
             Found = False
         End If
         FindFirstPeriodType = Found
@@ -906,7 +906,7 @@ Friend Class GMPlanning
         If MyBoolean Then
             InitPeriod(MyPeriodResult, Period)
         Else
-            GDI.Error.Init(MMessage, EMErrCode.EMErrRecordNotFound, Error_Renamed.EFindFirstPeriod, GBasic.GDeclaration.EErrorLevel.ELError, "GMPlanning", "FindFirstPeriod", PeriodType.CompanyCode.Value + " " + PeriodType.Calendar_Code.Value + " " + PeriodType.Code.Value)
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindFirstPeriod, GBasic.GDeclaration.EErrorLevel.ELError, "GMPlanning", "FindFirstPeriod", PeriodType.CompanyCode.Value + " " + PeriodType.Calendar_Code.Value + " " + PeriodType.Code.Value)
             MyBoolean = False
         End If
         FindFirstPeriod = MyBoolean
@@ -967,7 +967,7 @@ Friend Class GMPlanning
         If MyBoolean Then
             ' Zero or several rows both count as not found, and Period is left untouched.
             If MyCount <> 1 Then
-                GDI.Error.Init(MMessage, EMErrCode.EMErrRecordNotFound, Error_Renamed.EFindPeriod, GBasic.GDeclaration.EErrorLevel.ELError, "GMPlanning", "FindPeriod", CompanyCode.Value + " " + CStr(InternalRef))
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindPeriod, GBasic.GDeclaration.EErrorLevel.ELError, "GMPlanning", "FindPeriod", CompanyCode.Value + " " + CStr(InternalRef))
                 MyBoolean = False
             Else
                 InitPeriod(MyResultSet, Period)

@@ -128,7 +128,7 @@ Public Class GPictureField
 				' If the request holds no such more-info, Info stays empty.
 				M = r.FindMoreInfo(MoreInfo_CompanyCode.Value, MoreInfo_Code.Value)
 				If Not M Is Nothing Then F.Info = M.Value
-			ElseIf InfoCode.Value = CStr(EMoreInfoCode.EMICBarCode) Then 
+			ElseIf InfoCode.Value = CStr(GDeclaration.EInfoCode.EICPhotoClient) Then 
 				FType = EFieldType.LINK
                 ' For example, cash desk "C01" and client "42" give "C01_42".
                 F.Info = r.CashDeskCode.Value & "_" & r.ClientCode.Value

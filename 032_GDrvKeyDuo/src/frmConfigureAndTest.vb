@@ -72,7 +72,7 @@ Friend Class frmConfigureAndTest
 
             Catch ex As Exception
 
-                Dim infoError As GSDKeyD.DevStatusAndInfo = New GSDKeyD.DevStatusAndInfo(ex)
+                Dim infoError As GDevice.DevStatusAndInfo = New GDevice.DevStatusAndInfo(ex)
                 Display(infoError.ToString)
                 Exit Sub
             End Try

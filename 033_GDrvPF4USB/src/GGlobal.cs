@@ -17,7 +17,7 @@ namespace GDrvPF4USB
         /// Static initialisers run in textual order, so each instance field must stay above the
         /// accessor that reads it, or that accessor initialiser meets a null instance.
         /// </summary>
-        public static GBasic.GGBasic GB = _GBasic_inst.GB;
+        public static GBasic.GGBasic GB = GBasic.GBGlobal.GB;
 
         // Import 'GDevice' main class accessor
         private static GDevice.GDevGlobal _GDevice_inst = new GDevice.GDevGlobal();

@@ -330,7 +330,7 @@ Partial Public Class GImporter
 
                                             ' A left-to-right part number with XPos strictly
                                             ' between 5 and 20 produces nothing.
-                                            If fld.XPos > 5 And fld.XPos < 20 And fld.WritingDirection = GDevice.GDeclaration.EFieldWritingDirection.LeftToRight Then
+                                            If fld.XPos > 5 And fld.XPos < 20 And fld.WritingDirection = GDevice.GDeclaration.EFieldWritingDirection.EFWDLeftToRight Then
                                                 Continue For
                                             End If
 
@@ -767,7 +767,7 @@ Partial Public Class GImporter
                 End If
 
             End If
-            GetFieldProperties.WritingDirection = GDevice.GDeclaration.EFieldWritingDirection.UpToBottom
+            GetFieldProperties.WritingDirection = GDevice.GDeclaration.EFieldWritingDirection.EFWDTopToBottom
 
         ElseIf pit.Angle = 180 Then ' the top left corner is lower left
             GetFieldProperties.XPos = OrX
@@ -781,7 +781,7 @@ Partial Public Class GImporter
                     OldStart = GetFieldProperties.YPos
                 End If
             End If
-            GetFieldProperties.WritingDirection = GDevice.GDeclaration.EFieldWritingDirection.RightToLeft
+            GetFieldProperties.WritingDirection = GDevice.GDeclaration.EFieldWritingDirection.EFWDRightToLeft
         ElseIf pit.Angle = 270 Then ' the top left corner is lower right
             GetFieldProperties.YPos = OrY
             GetFieldProperties.XPos = OrX
@@ -794,7 +794,7 @@ Partial Public Class GImporter
                     OldStart = GetFieldProperties.XPos
                 End If
             End If
-            GetFieldProperties.WritingDirection = GDevice.GDeclaration.EFieldWritingDirection.BottomUp
+            GetFieldProperties.WritingDirection = GDevice.GDeclaration.EFieldWritingDirection.EFWDBottomToTop
         Else
             GetFieldProperties.XPos = OrX
             GetFieldProperties.YPos = OrY
@@ -808,7 +808,7 @@ Partial Public Class GImporter
                     OldStart = GetFieldProperties.YPos
                 End If
             End If
-            GetFieldProperties.WritingDirection = GDevice.GDeclaration.EFieldWritingDirection.LeftToRight
+            GetFieldProperties.WritingDirection = GDevice.GDeclaration.EFieldWritingDirection.EFWDLeftToRight
         End If
 
         ' Positions are rounded to one decimal after all zone offsets have been applied.

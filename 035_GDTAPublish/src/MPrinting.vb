@@ -499,7 +499,7 @@ Module MPrinting
 
         Dim frame As New Coordinates
         Select Case tf.WritingDirection
-            Case EFieldWritingDirection.eVertical
+            Case EFieldWritingDirection.EFWDTopToBottom
                 frame.X = CDec(tf.XDim * MODIFFONT)
                 'rotation de 90° trigo
                 If tf.NumberOfChar > 0 Then
@@ -509,7 +509,7 @@ Module MPrinting
                     ' XDim of 54 and XPos 10 give a length of 43.
                     frame.Y = CDec(Pf.XDim - (tf.XPos + 1))
                 End If
-            Case EFieldWritingDirection.eHorizontalReverse
+            Case EFieldWritingDirection.EFWDRightToLeft
                 'rotation de 180° trigo
                 frame.Y = CDec(tf.XDim * MODIFFONT)
                 If (tf.NumberOfChar > 0) Then
@@ -519,7 +519,7 @@ Module MPrinting
                     ' example, YPos 30 gives a length of 29.
                     frame.X = CDec((tf.YPos - 1))
                 End If
-            Case EFieldWritingDirection.eVerticalReverse
+            Case EFieldWritingDirection.EFWDBottomToTop
                 'rotation de 270° trigo
                 frame.X = CDec(tf.XDim * MODIFFONT)
                 'cas special pour compenser la mauvaise position du champ TF.Xpos dans le positionnement de GSD
@@ -563,11 +563,11 @@ Module MPrinting
 
 
         Select Case tf.WritingDirection
-            Case EFieldWritingDirection.eVertical
+            Case EFieldWritingDirection.EFWDTopToBottom
                 Return 90D
-            Case EFieldWritingDirection.eHorizontalReverse
+            Case EFieldWritingDirection.EFWDRightToLeft
                 Return 180D
-            Case EFieldWritingDirection.eVerticalReverse
+            Case EFieldWritingDirection.EFWDBottomToTop
                 Return 270D
             Case Else
                 Return 0
@@ -585,15 +585,15 @@ Module MPrinting
 
 
         Select Case tf.WritingDirection
-            Case EFieldWritingDirection.eVertical
+            Case EFieldWritingDirection.EFWDTopToBottom
                 ' For example, with Pf.XDim 54, XPos 10 and a frame of 4.4 by 43, the half sum is
                 ' 23.7, so Y = 54 - 33.7 = 20.3 and X = YPos - 23.7.
                 location.Y = CDec(Pf.XDim - (tf.XPos + CDbl((pm.Size.X / 2)) + CDbl((pm.Size.Y / 2))))
                 location.X = CDec(tf.YPos - CDbl((pm.Size.X / 2) + (pm.Size.Y / 2)))
-            Case EFieldWritingDirection.eHorizontalReverse
+            Case EFieldWritingDirection.EFWDRightToLeft
                 location.Y = CDec(Pf.XDim - (tf.XPos))
                 location.X = CDec(tf.YPos - CDbl(pm.Size.X))
-            Case EFieldWritingDirection.eVerticalReverse
+            Case EFieldWritingDirection.EFWDBottomToTop
                 location.Y = CDec(Pf.XDim - (tf.XPos - CDbl((pm.Size.Y / 2)) + CDbl((pm.Size.X / 2))))
                 location.X = CDec(tf.YPos - CDbl((pm.Size.Y / 2)) + CDbl((pm.Size.X / 2)))
             Case Else

@@ -209,11 +209,11 @@ Public Class PrintLayoutToBitmap
 	Private Function ConvertRotation(ByVal WritingDirection As GDevice.GDeclaration.EFieldWritingDirection) As Integer
 
 		Select Case WritingDirection
-			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDBottomUp
+			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDBottomToTop
 				Return 90
-			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDUpDown
+			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDTopToBottom
 				Return 180
-			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDTopDown
+			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDTopToBottom
 				Return 270
 			Case Else
 				Return 0
@@ -233,11 +233,11 @@ Public Class PrintLayoutToBitmap
 
 		' Same mapping as ConvertRotation; keep both in step.
 		Select Case field.WritingDirection
-			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDBottomUp
+			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDBottomToTop
 				rot = 90
-			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDUpDown
+			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDTopToBottom
 				rot = 180
-			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDTopDown
+			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDTopToBottom
 				rot = 270
 			Case Else
 				rot = 0

@@ -8,6 +8,8 @@ using Torvozo.CashDeskServices;
 using Torvozo.Internationalization;
 using Torvozo.PresentationLayer;
 using Torvozo.Services;
+
+using LoginValidityEnum = Torvozo.CashDeskPresentationLayer.LoginValidityEnum;
 using TorvoZo.Resources.CashDeskServices;
 using TorvoZo.Windows.Forms;
 using TorvoZo.Resources;
@@ -617,15 +619,15 @@ namespace Torvozo.CashDeskApplication
                     switch (loginValidation.Value)
                     {
                         case LoginValidationValueEnum.InvalidLoginMode:
-                            return LoginValidityEnum.InvalidLoginMode;
+                            return LoginValidityEnum.LoginModeIsNotValid;
                         case LoginValidationValueEnum.InvalidSaleProfileId:
-                            return LoginValidityEnum.InvalidSaleProfileTarget;
+                            return LoginValidityEnum.SaleProfileIsNotValid;
                         case LoginValidationValueEnum.InvalidSaleProfilePassword:
-                            return LoginValidityEnum.InvalidSaleProfilePassword;
+                            return LoginValidityEnum.SaleProfilePasswordIsNotValid;
                         case LoginValidationValueEnum.InvalidUserId:
-                            return LoginValidityEnum.InvalidUserTarget;
+                            return LoginValidityEnum.UserIsNotValid;
                         default:
-                            return LoginValidityEnum.InvalidUserPassword;
+                            return LoginValidityEnum.UserPasswordIsNotValid;
                     }
                 }
             }
@@ -639,7 +641,7 @@ namespace Torvozo.CashDeskApplication
                 Torvozo.Application.HelperClass.ShowValidationViewMessage(this, settingResult);
             }
             Cursor = cursorTemp;
-            return LoginValidityEnum.OK;
+            return LoginValidityEnum.AllIsOK;
         }
     }
 }

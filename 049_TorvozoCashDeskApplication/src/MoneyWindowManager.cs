@@ -11,6 +11,8 @@ using Torvozo.Services;
 using TorvoZo.Resources.CashDeskServices;
 using TorvoZo.Windows.Forms;
 
+using MoneyMovementTypeEnum = Torvozo.CashDeskPresentationLayer.MoneyMovementTypeEnum;
+
 namespace Torvozo.CashDeskApplication
 {
 	#region Enums ***************************************************************
@@ -145,7 +147,7 @@ namespace Torvozo.CashDeskApplication
 					this.DefinitionImage = this._defaultMoneyCorrectionImage;
 					this.TitleText = FindMessage(LocalizationEnum.SingularTextAllCorrections);
 					this.DefinitionText = FindMessage(LocalizationEnum.GlossaryDefinitionAllCorrections);
-					this.MoneyMovementType = MoneyMovementTypeEnum.Correction;
+					this.MoneyMovementType = MoneyMovementTypeEnum.Corrections;
 					this.EnabledActions = EnabledActions4MoneyWindowEnum.UseAmount | EnabledActions4MoneyWindowEnum.DocumenTypeVisible;
 					break;
 				case MoneyActionEnum.MakeOverageCorrection:
@@ -153,7 +155,7 @@ namespace Torvozo.CashDeskApplication
 					this.DefinitionImage = this._defaultOverageCorrectionImage;
 					this.TitleText = FindMessage(LocalizationEnum.SingularTextOverageCorrection);
 					this.DefinitionText = FindMessage(LocalizationEnum.GlossaryDefinitionOverageCorrection);
-					this.MoneyMovementType = MoneyMovementTypeEnum.Correction;
+					this.MoneyMovementType = MoneyMovementTypeEnum.Corrections;
 					this.EnabledActions = EnabledActions4MoneyWindowEnum.UseAmount;
 					break;
 				case MoneyActionEnum.MakeShortageCorrection:

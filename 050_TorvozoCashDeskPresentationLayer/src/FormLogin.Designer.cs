@@ -280,7 +280,7 @@ namespace Torvozo.CashDeskPresentationLayer
                     Manager_PropertyChanged(Manager, 
                                             new System.ComponentModel.PropertyChangedEventArgs("FocusedControl"));
 
-                e.Cancel = (validity != LoginValidityEnum.Ok);
+                e.Cancel = (validity != LoginValidityEnum.AllIsOK);
 
                 Cursor = oldCursor;
             }

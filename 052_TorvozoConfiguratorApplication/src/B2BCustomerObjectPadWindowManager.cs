@@ -36,7 +36,7 @@ namespace Torvozo.ConfiguratorApplication
     #region Constructors
 
     public B2BCustomerObjectPadWindowManager(LoginView login)
-      : this(login, new B2BCustomerLimitationView(B2BCustomerLimitationEnum.All))
+      : this(login, new B2BCustomerLimitationView(B2BCustomerLimitationEnum.None))
     { }
 
     bool _isMyTypeDisplayInitNeeded = true;

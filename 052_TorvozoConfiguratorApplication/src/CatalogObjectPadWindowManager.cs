@@ -39,7 +39,7 @@ namespace Torvozo.ConfiguratorApplication
     /// Public entry point with no limitation beyond the "All" catalog view.
     /// </summary>
     public CatalogObjectPadWindowManager(LoginView login)
-      : this(login, new CatalogLimitationView(CatalogLimitationEnum.All))
+      : this(login, new CatalogLimitationView(CatalogLimitationEnum.None))
     { }
 
     bool _isMyTypeDisplayInitNeeded = true;

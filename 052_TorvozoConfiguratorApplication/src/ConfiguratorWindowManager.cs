@@ -132,6 +132,8 @@ namespace Torvozo.ConfiguratorApplication
                                 // service; the other types build a local window manager for the
                                 // login. Any unlisted type leaves the manager null.
                                 case ObjectPadTypeEnum.Undefined:
+                                case ObjectPadTypeEnum.ActionPad:
+                                case ObjectPadTypeEnum.DataPresentation:
                                     objectPadManager = TopicServiceManager.MyInstance.GetObjectPad(_login, topicView);
                                     break;
 

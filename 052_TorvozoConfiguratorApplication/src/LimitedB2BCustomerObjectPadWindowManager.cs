@@ -11,7 +11,7 @@ namespace Torvozo.ConfiguratorApplication
   public class LimitedB2BCustomerObjectPadWindowManager : B2BCustomerObjectPadWindowManager
   {
     public LimitedB2BCustomerObjectPadWindowManager(LoginView login, string[] allowedB2BCustomerIds)
-      : base(login, new B2BCustomerLimitationView(B2BCustomerLimitationEnum.All, allowedB2BCustomerIds))
+      : base(login, new B2BCustomerLimitationView(B2BCustomerLimitationEnum.None, allowedB2BCustomerIds))
     { }
   }
 }

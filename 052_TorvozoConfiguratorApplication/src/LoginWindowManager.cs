@@ -71,10 +71,10 @@ namespace Torvozo.ConfiguratorApplication
                     return LoginValidityEnum.MustChangeUserPassword;
                 }
 
-                return LoginValidityEnum.False;
+                return LoginValidityEnum.UserIsNotValid;
             }
 
-            return LoginValidityEnum.True;
+            return LoginValidityEnum.LoginIsValid;
         }
     }
 }

@@ -57,7 +57,7 @@ namespace Torvozo.ConfiguratorApplication
 			// A null view is replaced by an empty cash-desk level view, whatever the subclass. Id,
 			// Level and every other property can then read the view without a null check, and
 			// Retrieve keeps that same level if its fetch fails.
-			this.preferenceView = preferenceView != null ? preferenceView : new PreferenceView( SettingsLevelEnum.CashDeskLevel );
+			this.preferenceView = preferenceView != null ? preferenceView : new PreferenceView( SettingsLevelEnum.CashDesk );
 		}
 
 		#endregion Constructors
@@ -882,11 +882,11 @@ namespace Torvozo.ConfiguratorApplication
 			// new is not consulted through this call. Cash desk and sales profile levels map to
 			// their own classes; any other level, including an unknown one, yields a
 			// PreferenceUser.
-			if ( Level == SettingsLevelEnum.CashDeskLevel )
+			if ( Level == SettingsLevelEnum.CashDesk )
 			{
 				return new PreferenceCashDesk( this.windowManagerOwner, this.login, preferenceViewClone );
 			}
-			else if ( Level == SettingsLevelEnum.SaleProfileLevel )
+			else if ( Level == SettingsLevelEnum.SaleProfile )
 			{
 				return new PreferenceSaleProfile( this.windowManagerOwner, this.login, preferenceViewClone );
 			}
@@ -904,7 +904,7 @@ namespace Torvozo.ConfiguratorApplication
 			// The rights check uses a short view holding only the id and the text form. A null
 			// right is treated as permission, and the update is then attempted. When the right is
 			// refused, the result stays null.
-			ValidationView validationViewRight = PreferenceServiceManager.MyInstance.GetObjectRight( this.login, Preference.PreferenceViewToShortView( this.preferenceView ), ObjectFunctionEnum.UpdateObject );
+			ValidationView validationViewRight = PreferenceServiceManager.MyInstance.GetObjectRight( this.login, Preference.PreferenceViewToShortView( this.preferenceView ), ObjectFunctionEnum.Update );
 			ValidationView validationViewResult = null;
 			if ( ( validationViewRight == null ) || ( validationViewRight.Value == true ) )
 			{
@@ -937,7 +937,7 @@ namespace Torvozo.ConfiguratorApplication
 		{
 			// Unlike Save, the right message is shown before the removal is attempted. A null
 			// right again counts as permission.
-			ValidationView validationViewRight = PreferenceServiceManager.MyInstance.GetObjectRight( this.login, Preference.PreferenceViewToShortView( this.preferenceView ), ObjectFunctionEnum.DeleteObject );
+			ValidationView validationViewRight = PreferenceServiceManager.MyInstance.GetObjectRight( this.login, Preference.PreferenceViewToShortView( this.preferenceView ), ObjectFunctionEnum.Delete );
 			HelperClass.ShowValidationViewMessage( this.windowManagerOwner, validationViewRight );
 			ValidationView validationViewResult = null;
 			if ( ( validationViewRight == null ) || ( validationViewRight.Value == true ) )

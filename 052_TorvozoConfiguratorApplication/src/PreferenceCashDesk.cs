@@ -24,6 +24,6 @@ namespace Torvozo.ConfiguratorApplication
 		/// <summary>
 		/// Content : niveau de l'objet
 		/// </summary>
-		public new SettingsLevelEnum Level { get { return SettingsLevelEnum.CashDeskLevel; } }
+		public new SettingsLevelEnum Level { get { return SettingsLevelEnum.CashDesk; } }
 	}
 }

@@ -32,7 +32,7 @@ namespace Torvozo.ConfiguratorApplication
                     case SettingsLevelEnum.SaleProfile:
                         mPref = new PreferenceSaleProfile(this, login, pView);
                         break;
-                    case SettingsLevelEnum.Personal:
+                    case SettingsLevelEnum.User:
                         mPref = new PreferenceUser(this, login, pView);
                         break;
                 }

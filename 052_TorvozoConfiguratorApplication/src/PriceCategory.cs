@@ -86,7 +86,7 @@ namespace Torvozo.ConfiguratorApplication
       public override void Save()
       {
          ValidationView withRightValidationView = PriceCategoryServiceManager.MyInstance.
-            GetObjectRight(_login, PriceCategoryViewToShortView(_priceCategory), ObjectFunctionEnum.WithRight);
+            GetObjectRight(_login, PriceCategoryViewToShortView(_priceCategory), ObjectFunctionEnum.Update);
          ValidationView updateValidationView = null;
          // A null right result counts as granted. Only an explicit false skips the update.
          if (withRightValidationView == null || withRightValidationView.Value)

@@ -83,7 +83,7 @@ namespace Torvozo.ConfiguratorApplication
       public override void Save()
       {
          ValidationView withRightValidationView = ProductServiceManager.MyInstance.
-            GetObjectRight(_login, ProductViewToShortView(_product), ObjectFunctionEnum.WithRight);
+            GetObjectRight(_login, ProductViewToShortView(_product), ObjectFunctionEnum.Update);
          ValidationView updateValidationView = null;
          // A null right counts as granted. Only an explicit false prevents UpdateObject.
          if (withRightValidationView == null || withRightValidationView.Value)

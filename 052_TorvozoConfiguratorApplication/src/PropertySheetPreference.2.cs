@@ -246,7 +246,7 @@ namespace Torvozo.ConfiguratorApplication
                     ShortView[] owners = PreferenceServiceManager.MyInstance.GetListItem(
                         _login,
                         Preference.PreferenceToPreferenceView(Preference),
-                        PreferenceDataListEnum.OwnerList);
+                        PreferenceDataListEnum.Owner);
                     _owners.Clear();
                     // A null result from the service is treated like an empty list: no owners, an
                     // empty combo, and the owner controls disabled.
@@ -330,7 +330,7 @@ namespace Torvozo.ConfiguratorApplication
                 ShortView[] products = PreferenceServiceManager.MyInstance.GetListItem(
                     _login,
                     Preference.PreferenceToPreferenceView(Preference),
-                    PreferenceDataListEnum.ProductList);
+                    PreferenceDataListEnum.Product);
                 // An unset ProductId is normalised to String.Empty so that ContainsKey below never
                 // receives null, which would throw.
                 string productId = !String.IsNullOrEmpty(Preference.ProductId) ? Preference.ProductId : String.Empty;
@@ -417,8 +417,8 @@ namespace Torvozo.ConfiguratorApplication
                 // Every DayChangePreference value must be a key of _dayChangePreferences. The time
                 // picker can only be edited in Forced mode.
                 oneToOneDayChangePreference.SelectedObject = _dayChangePreferences[Preference.DayChangePreference];
-                dateTimePickerDayChangeTime.Enabled = Preference.DayChangePreference == DayChangePreferenceEnum.Forced;
-                if (Preference.DayChangePreference == DayChangePreferenceEnum.Forced)
+                dateTimePickerDayChangeTime.Enabled = Preference.DayChangePreference != DayChangePreferenceEnum.Default;
+                if (Preference.DayChangePreference != DayChangePreferenceEnum.Default)
                 {
                     // On switching to Forced, the picker is reset to midnight of its current day
                     // by subtracting the whole time of day. For example, 14:30 becomes 00:00 of

@@ -291,9 +291,9 @@ namespace Torvozo.ConfiguratorApplication
 
             ShortView[] priceCategories = null;
             if (pref != null)
-                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, pref, PreferenceDataListEnum.PriceCategoryList);
+                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, pref, PreferenceDataListEnum.PriceCategory);
             else
-                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, _level, PreferenceDataListEnum.PriceCategoryList);
+                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, _level, PreferenceDataListEnum.PriceCategory);
             if (priceCategories != null)
             {
                 // priceCategories is reused below as the result holder for every server list, not
@@ -315,9 +315,9 @@ namespace Torvozo.ConfiguratorApplication
             oneToOnePriceCategory.Enabled = (_priceCategories.Count > 1);
 
             if (pref != null)
-                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, pref, PreferenceDataListEnum.PaymentList);
+                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, pref, PreferenceDataListEnum.Payment);
             else
-                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, _level, PreferenceDataListEnum.PaymentList);
+                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, _level, PreferenceDataListEnum.Payment);
             if (priceCategories != null)
             {
                 List<OneToOneRelationStruct> listPriceCategories = new List<OneToOneRelationStruct>(priceCategories.Length);
@@ -333,7 +333,7 @@ namespace Torvozo.ConfiguratorApplication
 
             // Dictionary.Add throws on a duplicate key. A second LoadControls on the same instance
             // would therefore fail here, because these fixed option sets are never cleared.
-            _beginningOfTransactionActions.Add(BeginningOfTransactionActionEnum.SetCurrentDate, new OneToOneRelationStruct(BeginningOfTransactionActionEnum.SetCurrentDate, FindMessage(LocalizationEnum.ValidityStartDateSetToToday)));
+            _beginningOfTransactionActions.Add(BeginningOfTransactionActionEnum.BackToToday, new OneToOneRelationStruct(BeginningOfTransactionActionEnum.BackToToday, FindMessage(LocalizationEnum.ValidityStartDateSetToToday)));
             _beginningOfTransactionActions.Add(BeginningOfTransactionActionEnum.KeepSelectedDate, new OneToOneRelationStruct(BeginningOfTransactionActionEnum.KeepSelectedDate, FindMessage(LocalizationEnum.ValidityStartDateKeepSelectedDate)));
             OneToOneRelationStruct[] values = new OneToOneRelationStruct[_beginningOfTransactionActions.Values.Count];
             _beginningOfTransactionActions.Values.CopyTo(values, 0);
@@ -350,16 +350,16 @@ namespace Torvozo.ConfiguratorApplication
             oneToOneSDeliveryMode.FillValuesList(values);
 
             _dayChangePreferences.Add(DayChangePreferenceEnum.Default, new OneToOneRelationStruct(DayChangePreferenceEnum.Default, FindMessage(LocalizationEnum.ValidityStartDateDefault)));
-            _dayChangePreferences.Add(DayChangePreferenceEnum.Tomorrow, new OneToOneRelationStruct(DayChangePreferenceEnum.Tomorrow, FindMessage(LocalizationEnum.ValidityStartDateTomorrowFrom)));
-            _dayChangePreferences.Add(DayChangePreferenceEnum.Yesterday, new OneToOneRelationStruct(DayChangePreferenceEnum.Yesterday, FindMessage(LocalizationEnum.ValidityStartDateYesterdayUntil)));
+            _dayChangePreferences.Add(DayChangePreferenceEnum.TomorrowFrom, new OneToOneRelationStruct(DayChangePreferenceEnum.TomorrowFrom, FindMessage(LocalizationEnum.ValidityStartDateTomorrowFrom)));
+            _dayChangePreferences.Add(DayChangePreferenceEnum.YesterdayUntil, new OneToOneRelationStruct(DayChangePreferenceEnum.YesterdayUntil, FindMessage(LocalizationEnum.ValidityStartDateYesterdayUntil)));
             values = new OneToOneRelationStruct[_dayChangePreferences.Values.Count];
             _dayChangePreferences.Values.CopyTo(values, 0);
             oneToOneDayChangePreference.FillValuesList(values);
 
             if (pref != null)
-                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, pref, PreferenceDataListEnum.ActionPadsFavorite);
+                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, pref, PreferenceDataListEnum.FavoriteActionPad);
             else
-                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, _level, PreferenceDataListEnum.ActionPadsFavorite);
+                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, _level, PreferenceDataListEnum.FavoriteActionPad);
             if (priceCategories != null)
             {
                 List<OneToOneRelationStruct> listPriceCategories = new List<OneToOneRelationStruct>(priceCategories.Length);
@@ -374,9 +374,9 @@ namespace Torvozo.ConfiguratorApplication
             oneToOnePadsFavorite.Enabled = (_actionPadsFavorite.Count > 1);
 
             if (pref != null)
-                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, pref, PreferenceDataListEnum.ActionPadsPayment);
+                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, pref, PreferenceDataListEnum.PaymentsActionPad);
             else
-                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, _level, PreferenceDataListEnum.ActionPadsPayment);
+                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, _level, PreferenceDataListEnum.PaymentsActionPad);
             if (priceCategories != null)
             {
                 List<OneToOneRelationStruct> listPriceCategories = new List<OneToOneRelationStruct>(priceCategories.Length);
@@ -391,9 +391,9 @@ namespace Torvozo.ConfiguratorApplication
             oneToOnePadsPayment.Enabled = (_actionPadsPayment.Count > 1);
 
             if (pref != null)
-                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, pref, PreferenceDataListEnum.ActionPadsCashDesk);
+                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, pref, PreferenceDataListEnum.CashDeskActionPad);
             else
-                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, _level, PreferenceDataListEnum.ActionPadsCashDesk);
+                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, _level, PreferenceDataListEnum.CashDeskActionPad);
             if (priceCategories != null)
             {
                 List<OneToOneRelationStruct> listPriceCategories = new List<OneToOneRelationStruct>(priceCategories.Length);
@@ -408,9 +408,9 @@ namespace Torvozo.ConfiguratorApplication
             oneToOnePadsCashDesk.Enabled = (_actionPadsCashDesk.Count > 1);
 
             if (pref != null)
-                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, pref, PreferenceDataListEnum.ActionPadsShiftHistory);
+                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, pref, PreferenceDataListEnum.ShiftHistoryActionPad);
             else
-                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, _level, PreferenceDataListEnum.ActionPadsShiftHistory);
+                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, _level, PreferenceDataListEnum.ShiftHistoryActionPad);
             if (priceCategories != null)
             {
                 List<OneToOneRelationStruct> listPriceCategories = new List<OneToOneRelationStruct>(priceCategories.Length);
@@ -425,9 +425,9 @@ namespace Torvozo.ConfiguratorApplication
             oneToOnePadsShiftHistory.Enabled = (_actionPadsShiftHistory.Count > 1);
 
             if (pref != null)
-                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, pref, PreferenceDataListEnum.B2BCustomerList);
+                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, pref, PreferenceDataListEnum.B2BCustomer);
             else
-                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, _level, PreferenceDataListEnum.B2BCustomerList);
+                priceCategories = PreferenceServiceManager.MyInstance.GetListItem(_login, _level, PreferenceDataListEnum.B2BCustomer);
             if (priceCategories != null)
             {
                 List<OneToOneRelationStruct> listPriceCategories = new List<OneToOneRelationStruct>(priceCategories.Length);
@@ -474,6 +474,34 @@ namespace Torvozo.ConfiguratorApplication
         /// Re-running the selection handler when the enabled state changes keeps the working object
         /// in step with the control.
         /// </summary>
+        /// <summary>
+        /// The three selection handlers write the chosen item into the working preference; a
+        /// disabled control (mass edition not taken up) writes nothing.
+        /// </summary>
+        private void oneToOnePriceCategory_SelectedObjectChanged(object sender, EventArgs e)
+        {
+            if (Preference == null || !oneToOnePriceCategory.Enabled || !(oneToOnePriceCategory.SelectedObject is OneToOneRelationStruct))
+                return;
+
+            Preference.PriceCategoryId = ((ShortView)((OneToOneRelationStruct)oneToOnePriceCategory.SelectedObject).RelatedObject).Id;
+        }
+
+        private void oneToOnePayment_SelectedObjectChanged(object sender, EventArgs e)
+        {
+            if (Preference == null || !oneToOnePayment.Enabled || !(oneToOnePayment.SelectedObject is OneToOneRelationStruct))
+                return;
+
+            Preference.PaymentId = ((ShortView)((OneToOneRelationStruct)oneToOnePayment.SelectedObject).RelatedObject).Id;
+        }
+
+        private void oneToOneDayChangePreference_SelectedObjectChanged(object sender, EventArgs e)
+        {
+            if (Preference == null || !oneToOneDayChangePreference.Enabled || !(oneToOneDayChangePreference.SelectedObject is OneToOneRelationStruct))
+                return;
+
+            Preference.DayChangePreference = (DayChangePreferenceEnum)((OneToOneRelationStruct)oneToOneDayChangePreference.SelectedObject).RelatedObject;
+        }
+
         private void oneToOnePriceCategory_EnabledChanged(object sender, EventArgs e)
         {
             if (Preference == null)

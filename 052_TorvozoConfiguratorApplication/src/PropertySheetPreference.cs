@@ -52,7 +52,7 @@ namespace Torvozo.ConfiguratorApplication
         private readonly Dictionary<DayChangePreferenceEnum, OneToOneRelationStruct> _dayChangePreferences = new Dictionary<DayChangePreferenceEnum, OneToOneRelationStruct>(2);
         private readonly Dictionary<InvoiceDeliveryModeEnum, OneToOneRelationStruct> _invoiceDeliveryModes = new Dictionary<InvoiceDeliveryModeEnum, OneToOneRelationStruct>(2);
 
-        private SettingsLevelEnum _level = SettingsLevelEnum.Operating;
+        private SettingsLevelEnum _level = SettingsLevelEnum.Unknown;
         private Preference _preference;
         /// <summary>
         /// Stays true until the sheet has been shown once, so work done only on the first display

@@ -3,8 +3,12 @@ namespace Torvozo.ConfiguratorServices
     public enum CatalogLimitationEnum
     {
         /// <summary>
-        /// Only value, so every catalog limitation is None.
+        /// All catalogs.
         /// </summary>
-        None
+        None,
+        /// <summary>
+        /// Only the catalogs whose ids the limitation gives.
+        /// </summary>
+        AllowLimitation
     }
 }

@@ -13,5 +13,6 @@ namespace Torvozo.ConfiguratorServices
     /// </summary>
     Paper = 1,
 		Email = 2,
+		PaperAndEmail = Paper | Email,
 	}
 }

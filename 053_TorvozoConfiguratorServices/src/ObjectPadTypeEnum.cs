@@ -39,5 +39,13 @@ namespace Torvozo.ConfiguratorServices
     /// Contains all configuration settings for a products.
     /// </summary>
     Product,
+    /// <summary>
+    /// Contains all configuration settings for a catalog.
+    /// </summary>
+    Catalog,
+    /// <summary>
+    /// A pad whose kind the topic does not tell; the topic service provides it.
+    /// </summary>
+    Undefined,
 	}
 }

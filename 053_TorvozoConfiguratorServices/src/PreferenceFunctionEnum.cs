@@ -7,5 +7,6 @@ namespace Torvozo.ConfiguratorServices
 	public enum PreferenceFunctionEnum : int
 	{
 		CreateCashDeskPreference, CreateSaleProfilePreference, CreateUserPreference,
+		ReadPreferenceCashDesk, ReadPreferenceSaleProfile, ReadPreferenceUser,
 	}
 }

@@ -218,7 +218,7 @@ namespace Torvozo.CRMApplication
 		public override void Save()
 		{
 			// Check functional and technical rights.
-			ValidationView validationViewFunctionalRight = FamilyServiceManager.MyInstance.GetObjectRight(this._login, Family.FamilyViewToShortView(this._familyView), ObjectFunctionEnum.ObjectUpdate);
+			ValidationView validationViewFunctionalRight = FamilyServiceManager.MyInstance.GetObjectRight(this._login, Family.FamilyViewToShortView(this._familyView), ObjectFunctionEnum.Update);
 			ValidationView validationView = null;
 			// Technical right.
 			if (validationViewFunctionalRight == null || validationViewFunctionalRight.Value)
@@ -256,7 +256,7 @@ namespace Torvozo.CRMApplication
 		public override void Delete()
 		{
 			// Check functional and technical rights.
-			ValidationView validationViewFunctionalRight = FamilyServiceManager.MyInstance.GetObjectRight(this._login, Family.FamilyViewToShortView(this._familyView), ObjectFunctionEnum.ObjectDeletion);
+			ValidationView validationViewFunctionalRight = FamilyServiceManager.MyInstance.GetObjectRight(this._login, Family.FamilyViewToShortView(this._familyView), ObjectFunctionEnum.Delete);
 			// Warn if right problem.
 			Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, validationViewFunctionalRight);
 			// The rights message is shown before any removal attempt. Removal runs only when the

@@ -405,7 +405,7 @@ namespace Torvozo.CRMApplication
 				//
 				// Check if the update-object-right exists
 				//
-				ValidationView validationView = B2CCustomerServiceManager.MyInstance.GetObjectRight(login, b2cCustomerShortView, ObjectFunctionEnum.ObjectEdit);
+				ValidationView validationView = B2CCustomerServiceManager.MyInstance.GetObjectRight(login, b2cCustomerShortView, ObjectFunctionEnum.Update);
 				// A null validation result leaves the sheet editable. Only an explicit false value
 				// makes it read-only.
 				readOnly = ((validationView != null) && (!validationView.Value));
@@ -434,7 +434,7 @@ namespace Torvozo.CRMApplication
 				//
 				// Check if the update-object-right exists
 				//
-				ValidationView validationView = FamilyServiceManager.MyInstance.GetObjectRight(login, familyShortView, ObjectFunctionEnum.ObjectEdit);
+				ValidationView validationView = FamilyServiceManager.MyInstance.GetObjectRight(login, familyShortView, ObjectFunctionEnum.Update);
 				// A null validation result leaves the sheet editable.
 				readOnly = ((validationView != null) && (!validationView.Value));
 			}
@@ -460,7 +460,7 @@ namespace Torvozo.CRMApplication
 				//
 				// Check if the update-object-right exists
 				//
-				ValidationView validationView = OrderServiceManager.MyInstance.GetObjectRight(login, orderShortView, ObjectFunctionEnum.ObjectEdit);
+				ValidationView validationView = OrderServiceManager.MyInstance.GetObjectRight(login, orderShortView, ObjectFunctionEnum.Update);
 				// A null validation result leaves the sheet editable.
 				readOnly = ((validationView != null) && (!validationView.Value));
 			}
@@ -487,7 +487,7 @@ namespace Torvozo.CRMApplication
 				//
 				// Check if the update-object-right exists
 				//
-				ValidationView validationView = OrderServiceManager.MyInstance.GetObjectRight(login, orderPaymentShortView, ObjectFunctionEnum.ObjectEdit);
+				ValidationView validationView = OrderServiceManager.MyInstance.GetObjectRight(login, orderPaymentShortView, ObjectFunctionEnum.Update);
 				// A null validation result leaves the sheet editable.
 				readOnly = ((validationView != null) && (!validationView.Value));
 			}

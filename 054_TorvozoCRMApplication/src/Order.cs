@@ -523,7 +523,7 @@ namespace Torvozo.CRMApplication
         /// </summary>
         public override void Save()
         {
-            ValidationView vv = OrderServiceManager.MyInstance.GetObjectRight(_login, OrderViewToShortView(_orderView), ObjectFunctionEnum.Edit);
+            ValidationView vv = OrderServiceManager.MyInstance.GetObjectRight(_login, OrderViewToShortView(_orderView), ObjectFunctionEnum.Update);
             ValidationView objectValidation = null;
             ValidationView operationValidation = null;
 

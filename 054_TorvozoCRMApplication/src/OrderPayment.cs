@@ -262,7 +262,7 @@ namespace Torvozo.CRMApplication
 		/// </summary>
 		public override void Save()
 		{
-            var validationView1 = Torvozo.CRMServices.OrderServiceManager.MyInstance.GetObjectRight(_login, OrderPaymentViewToShortView(_orderPaymentView), ObjectFunctionEnum.Change);
+            var validationView1 = Torvozo.CRMServices.OrderServiceManager.MyInstance.GetObjectRight(_login, OrderPaymentViewToShortView(_orderPaymentView), ObjectFunctionEnum.Update);
 
             // Stays null when the update is skipped. The null is then passed to
             // ShowValidationViewMessage and counts as success in the final test.

@@ -20,7 +20,7 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
         {
             ISelectionService selectionService = this.GetService(typeof(ISelectionService)) as ISelectionService;
             // Both services are required. If either is missing, the action silently does nothing.
-            IPropertyEditorProviderService propertyEditorProviderService = this.GetService(typeof(TorvoZo.Design.IPropertyEditorProviderService)) as IPropertyEditorProviderService;
+            IPropertyEditorProviderService propertyEditorProviderService = this.GetService(typeof(IPropertyEditorProviderService)) as IPropertyEditorProviderService;
             if ((null != selectionService) && (null != propertyEditorProviderService))
             {
                 ICollection selectedComp = selectionService.GetSelectedComponents();

@@ -10,6 +10,7 @@ namespace TorvoZo.Devices.Gui
    using System.Text;
    using System.Threading;
    using System.Windows.Forms;
+   using PowerState = TorvoZo.Devices.PowerState;
 
    /// <summary>
    /// Form/dialog for testing device implementation.
@@ -293,6 +294,7 @@ namespace TorvoZo.Devices.Gui
 		 this.cmbDeviceType.Items.Add(new ListBoxItem((int)DeviceType.KeyDetectorDuo, "KeyDetector DUO"));
 		 this.cmbDeviceType.Items.Add(new ListBoxItem((int)DeviceType.KeyDetectorGate, "KeyDetector.Gate"));
 		 this.cmbDeviceType.Items.Add(new ListBoxItem((int)DeviceType.MobileReaderGate, "MobileReader.Gate"));
+		 this.cmbDeviceType.Items.Add(new ListBoxItem((int)DeviceType.CoderSimulatorGui, "Coder Simulator"));
 
 		 // Setting the index raises comboBoxDevice_SelectedIndexChanged, which fills the port
 		 // list. The list must be filled before any port is looked up.
@@ -337,7 +339,7 @@ namespace TorvoZo.Devices.Gui
 
 			// While the device is powered on, the type, port and connect controls stay disabled,
 			// so the startup device cannot be swapped from the form.
-			bool poweredOn = this._device.PowerState == PowerState.On;
+			bool poweredOn = this._device.PowerState == PowerState.Online;
 			this.cmbDeviceType.Enabled = !poweredOn;
 			this.cmbDevicePort.Enabled = !poweredOn;
 			this.buttonConnect.Enabled = !poweredOn;
@@ -620,7 +622,7 @@ namespace TorvoZo.Devices.Gui
 			PowerState newPowerState = eventArgs.PowerState;
 
 			this.textBoxPowerState.Text = newPowerState.ToString();
-			if (newPowerState == PowerState.On)
+			if (newPowerState == PowerState.Online)
 			{
 			   this.textBoxName.Text = this._device.Name;
 			   this.textBoxVersionString.Text = this._device.VersionString;

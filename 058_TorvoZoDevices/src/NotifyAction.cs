@@ -36,7 +36,7 @@ namespace TorvoZo.Devices
     {
         public enum State
         {
-            Enter, Download, Reconnect, Exit, ManualSwitchOn
+            Enter, Download, Reconnect, Exit, ManualSwitchOn, Erasing
         }
 
         private readonly State _state;

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Specialized;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
@@ -29,6 +30,37 @@ namespace TorvoZo.Windows.Forms
 			Dark
 		}
 
+		/// <summary>
+		/// Where the shortcut key is shown: nowhere, in the text, in the tool tip, or in both.
+		/// </summary>
+		public enum ShortcutKeyDisplay
+		{
+			Never,
+			WithText,
+			WithToolTip,
+			WithTextAndToolTip
+		}
+
+		/// <summary>
+		/// The values a new button has; the action pad files leave out a property holding its
+		/// default.
+		/// </summary>
+		public static readonly ContentAlignment DefaultTextAlign = ContentAlignment.MiddleCenter;
+		public static readonly ContentAlignment DefaultImageAlign = ContentAlignment.MiddleCenter;
+		public static readonly TextImageRelation DefaultTextImageRelation = TextImageRelation.Overlay;
+		public static readonly Color DefaultGroupBackColor = Color.Empty;
+		public static readonly bool DefaultPressed = false;
+		public static readonly bool DefaultShade = false;
+		public static readonly bool DefaultBlocked = false;
+		public static readonly bool DefaultUseBlocked = false;
+		public static readonly ShortcutKeyDisplay DefaultDisplayShortcutKey = ShortcutKeyDisplay.Never;
+		public static readonly Keys DefaultShortcutKey = Keys.None;
+		public static readonly string DefaultToolTipText = string.Empty;
+		public static readonly AnchorStyles DefaultAnchor = AnchorStyles.Top | AnchorStyles.Left;
+		public static readonly DockStyle DefaultDock = DockStyle.None;
+		public static readonly bool DefaultTabStop = true;
+		public static readonly string DefaultActionId = string.Empty;
+
 		/// <summary>Edge of a single-size button, in pixels.</summary>
 		private const int SingleSize = 48;
 
@@ -39,6 +71,15 @@ namespace TorvoZo.Windows.Forms
 		private SizeType _predefinedSize = SizeType.Custom;
 		private Size _customImageSize = Size.Empty;
 		private ToolTip _toolTip;
+		private bool _shade;
+		private bool _blocked;
+		private bool _useBlocked;
+		private Keys _shortcutKey = Keys.None;
+		private ShortcutKeyDisplay _displayShortcutKey = ShortcutKeyDisplay.Never;
+		private string _actionId = string.Empty;
+		private string _imageResourceKey = string.Empty;
+		private Color _groupBackColor = Color.Empty;
+		private readonly StringDictionary _userTagTable = new StringDictionary();
 
 		public ActionButton()
 		{
@@ -72,8 +113,17 @@ namespace TorvoZo.Windows.Forms
 				}
 				if (_toolTip != null)
 				{
-					_toolTip.SetToolTip(this, _toolTipText);
+					_toolTip.SetToolTip(this, ToolTipWithShortcut);
 				}
+			}
+		}
+
+		private string ToolTipWithShortcut
+		{
+			get
+			{
+				bool shown = _shortcutKey != Keys.None && (_displayShortcutKey == ShortcutKeyDisplay.WithToolTip || _displayShortcutKey == ShortcutKeyDisplay.WithTextAndToolTip);
+				return shown ? _toolTipText + " (" + ShortcutText + ")" : _toolTipText;
 			}
 		}
 
@@ -151,6 +201,7 @@ namespace TorvoZo.Windows.Forms
 
 		protected override void OnClick(EventArgs e)
 		{
+			if (IsBlocked) return;
 			base.OnClick(e);
 			if (_dropDownPanel != null)
 			{
@@ -230,9 +281,113 @@ namespace TorvoZo.Windows.Forms
 			Pressed = _dropDownPanel != null && _dropDownPanel.Visible;
 		}
 
+		/// <summary>
+		/// Draws the button darker, so it stands apart from its neighbours of another group.
+		/// </summary>
+		[DefaultValue(false)]
+		public bool Shade
+		{
+			get { return _shade; }
+			set { _shade = value; Invalidate(); }
+		}
+
+		/// <summary>
+		/// With UseBlocked, a blocked button is drawn greyed and ignores clicks.
+		/// </summary>
+		[DefaultValue(false)]
+		public bool Blocked
+		{
+			get { return _blocked; }
+			set { _blocked = value; Invalidate(); }
+		}
+
+		[DefaultValue(false)]
+		public bool UseBlocked
+		{
+			get { return _useBlocked; }
+			set { _useBlocked = value; Invalidate(); }
+		}
+
+		private bool IsBlocked
+		{
+			get { return _useBlocked && _blocked; }
+		}
+
+		/// <summary>
+		/// The key that clicks the button; DisplayShortcutKey tells where it is shown.
+		/// </summary>
+		[DefaultValue(Keys.None)]
+		public Keys ShortcutKey
+		{
+			get { return _shortcutKey; }
+			set { _shortcutKey = value; ToolTipText = _toolTipText; Invalidate(); }
+		}
+
+		[DefaultValue(ShortcutKeyDisplay.Never)]
+		public ShortcutKeyDisplay DisplayShortcutKey
+		{
+			get { return _displayShortcutKey; }
+			set { _displayShortcutKey = value; ToolTipText = _toolTipText; Invalidate(); }
+		}
+
+		/// <summary>
+		/// The action the button starts, as the action pad services name it.
+		/// </summary>
+		[DefaultValue("")]
+		public string ActionId
+		{
+			get { return _actionId; }
+			set { _actionId = value ?? string.Empty; }
+		}
+
+		/// <summary>
+		/// The key of the image in the product resources; setting it loads that image.
+		/// </summary>
+		[DefaultValue("")]
+		public string ImageResourceKey
+		{
+			get { return _imageResourceKey; }
+			set
+			{
+				_imageResourceKey = value ?? string.Empty;
+				if (_imageResourceKey.Length > 0)
+				{
+					Image = TorvoZo.Resources.ResourceAccessorNew.MyInstance.GetBitmap(_imageResourceKey);
+				}
+			}
+		}
+
+		/// <summary>
+		/// Background of the button's group, used when the panel shades its groups.
+		/// </summary>
+		public Color GroupBackColor
+		{
+			get { return _groupBackColor; }
+			set { _groupBackColor = value; Invalidate(); }
+		}
+
+		/// <summary>
+		/// Free key/value pairs the action pad keeps with the button (actions, localized texts).
+		/// </summary>
+		[DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+		public StringDictionary UserTagTable
+		{
+			get { return _userTagTable; }
+		}
+
+		private string ShortcutText
+		{
+			get { return new KeysConverter().ConvertToString(_shortcutKey); }
+		}
+
+		private bool ShortcutInText
+		{
+			get { return _shortcutKey != Keys.None && (_displayShortcutKey == ShortcutKeyDisplay.WithText || _displayShortcutKey == ShortcutKeyDisplay.WithTextAndToolTip); }
+		}
+
 		protected override void OnPaint(PaintEventArgs e)
 		{
-			if (!_pressed && _customImageSize.IsEmpty)
+			if (!_pressed && _customImageSize.IsEmpty && !_shade && !IsBlocked && !ShortcutInText)
 			{
 				base.OnPaint(e);
 				return;
@@ -240,10 +395,15 @@ namespace TorvoZo.Windows.Forms
 
 			Color back = _pressed ? ForeColor : BackColor;
 			Color fore = _pressed ? BackColor : ForeColor;
-			if (!Enabled)
+			if (_shade)
+			{
+				back = ControlPaint.Dark(back, 0.1f);
+			}
+			if (!Enabled || IsBlocked)
 			{
 				fore = SystemColors.GrayText;
 			}
+			string text = ShortcutInText ? Text + " (" + ShortcutText + ")" : Text;
 			using (SolidBrush brush = new SolidBrush(back))
 			{
 				e.Graphics.FillRectangle(brush, ClientRectangle);
@@ -253,14 +413,14 @@ namespace TorvoZo.Windows.Forms
 			{
 				Size imageSize = _customImageSize.IsEmpty ? Image.Size : _customImageSize;
 				Rectangle imageRectangle = new Rectangle((Width - imageSize.Width) / 2, 3, imageSize.Width, imageSize.Height);
-				if (string.IsNullOrEmpty(Text))
+				if (string.IsNullOrEmpty(text))
 				{
 					imageRectangle.Y = (Height - imageSize.Height) / 2;
 				}
 				e.Graphics.DrawImage(Image, imageRectangle);
 				textRectangle = new Rectangle(0, imageRectangle.Bottom, Width, Math.Max(0, Height - imageRectangle.Bottom));
 			}
-			TextRenderer.DrawText(e.Graphics, Text, Font, textRectangle, fore,
+			TextRenderer.DrawText(e.Graphics, text, Font, textRectangle, fore,
 				TextFormatFlags.HorizontalCenter | TextFormatFlags.VerticalCenter | TextFormatFlags.WordBreak);
 			using (Pen pen = new Pen(fore))
 			{

@@ -236,9 +236,51 @@ namespace TorvoZo.Windows.Forms
 	/// </summary>
 	public class NumericBox : TextBox
 	{
+		private bool _allowNegativeSign = true;
+		private bool _allowDecimalSeparator = true;
+
 		public NumericBox()
 		{
 			TextAlign = HorizontalAlignment.Right;
+		}
+
+		[DefaultValue(true)]
+		public bool AllowNegativeSign
+		{
+			get { return _allowNegativeSign; }
+			set { _allowNegativeSign = value; }
+		}
+
+		[DefaultValue(true)]
+		public bool AllowDecimalSeparator
+		{
+			get { return _allowDecimalSeparator; }
+			set { _allowDecimalSeparator = value; }
+		}
+
+		/// <summary>
+		/// The number typed; 0 while the text is empty or no number.
+		/// </summary>
+		[Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+		public double Value
+		{
+			get
+			{
+				double value;
+				return double.TryParse(Text, NumberStyles.Number, CultureInfo.CurrentCulture, out value) ? value : 0d;
+			}
+			set { Text = value.ToString(CultureInfo.CurrentCulture); }
+		}
+
+		public event EventHandler ValueChanged;
+
+		protected override void OnTextChanged(EventArgs e)
+		{
+			base.OnTextChanged(e);
+			if (ValueChanged != null)
+			{
+				ValueChanged(this, e);
+			}
 		}
 
 		protected override void OnKeyPress(KeyPressEventArgs e)
@@ -249,11 +291,11 @@ namespace TorvoZo.Windows.Forms
 			{
 				return;
 			}
-			if (e.KeyChar.ToString() == separator && Text.IndexOf(separator, StringComparison.Ordinal) < 0)
+			if (_allowDecimalSeparator && e.KeyChar.ToString() == separator && Text.IndexOf(separator, StringComparison.Ordinal) < 0)
 			{
 				return;
 			}
-			if (e.KeyChar == '-' && SelectionStart == 0 && Text.IndexOf('-') < 0)
+			if (_allowNegativeSign && e.KeyChar == '-' && SelectionStart == 0 && Text.IndexOf('-') < 0)
 			{
 				return;
 			}

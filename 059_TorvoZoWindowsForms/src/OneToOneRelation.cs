@@ -46,6 +46,9 @@ namespace TorvoZo.Windows.Forms
 		private readonly Button _buttonBrowse = new Button();
 		private readonly Button _buttonEdit = new Button();
 		private bool _settingSelection;
+		private bool _withNullObject;
+		// The entry offered for "no object" when WithNullObject is set; it reads as null.
+		private static readonly OneToOneRelationStruct NullObject = new OneToOneRelationStruct(null, string.Empty);
 
 		public OneToOneRelation()
 		{
@@ -79,6 +82,10 @@ namespace TorvoZo.Windows.Forms
 			try
 			{
 				_comboBox.Items.Clear();
+				if (_withNullObject)
+				{
+					_comboBox.Items.Add(NullObject);
+				}
 				if (values != null)
 				{
 					foreach (object value in values)
@@ -100,9 +107,13 @@ namespace TorvoZo.Windows.Forms
 		[Browsable(false), DefaultValue(null)]
 		public object SelectedObject
 		{
-			get { return _comboBox.SelectedItem; }
+			get { return (_withNullObject && object.Equals(_comboBox.SelectedItem, NullObject)) ? null : _comboBox.SelectedItem; }
 			set
 			{
+				if (value == null && _withNullObject)
+				{
+					value = NullObject;
+				}
 				if (value != null && !_comboBox.Items.Contains(value))
 				{
 					_comboBox.Items.Add(value);
@@ -129,6 +140,40 @@ namespace TorvoZo.Windows.Forms
 		{
 			get { return _buttonEdit.Image; }
 			set { _buttonEdit.Image = value; }
+		}
+
+		public void ResetButtonBrowseImage()
+		{
+			ButtonBrowseImage = null;
+		}
+
+		public void ResetButtonEditImage()
+		{
+			ButtonEditImage = null;
+		}
+
+		[DefaultValue(true)]
+		public bool ButtonBrowseVisible
+		{
+			get { return _buttonBrowse.Visible; }
+			set { _buttonBrowse.Visible = value; }
+		}
+
+		/// <summary>
+		/// True to offer an empty entry, which selects no object; set it before filling the list.
+		/// </summary>
+		[DefaultValue(false)]
+		public bool WithNullObject
+		{
+			get { return _withNullObject; }
+			set { _withNullObject = value; }
+		}
+
+		[DefaultValue(false)]
+		public bool Sorted
+		{
+			get { return _comboBox.Sorted; }
+			set { _comboBox.Sorted = value; }
 		}
 
 		[DefaultValue(true)]

@@ -2,6 +2,7 @@ using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
+using System.Reflection;
 using System.Windows.Forms;
 using CrystalDecisions.CrystalReports.Engine;
 
@@ -26,14 +27,25 @@ namespace TorvoZo.Windows.Forms
 		public static RequestedItemType RequestedItem = RequestedItemType.None;
 
 		protected ArrayList boundObjects = new ArrayList();
+		private readonly Dictionary<Control, PropertyInfo> _controlProperties = new Dictionary<Control, PropertyInfo>();
+		private readonly Dictionary<MassEditionLabel, Control> _labelControls = new Dictionary<MassEditionLabel, Control>();
 		private TypeDisplay _typeDisplay;
 		private bool _mandatoryDataFilled = true;
 		private bool _allowItemNavigation = true;
 		private bool _nextEnabled;
 		private bool _previousEnabled;
 
+		/// <summary>
+		/// The area that holds a sheet's own controls.
+		/// </summary>
+		protected Panel panelUserControl;
+
 		public PropertySheetControl()
 		{
+			panelUserControl = new Panel();
+			panelUserControl.Name = "panelUserControl";
+			panelUserControl.Dock = DockStyle.Fill;
+			Controls.Add(panelUserControl);
 		}
 
 		public PropertySheetControl(IVisualObject visualObject)
@@ -42,6 +54,7 @@ namespace TorvoZo.Windows.Forms
 		}
 
 		public PropertySheetControl(TypeDisplay typeDisplay)
+			: this()
 		{
 			_typeDisplay = typeDisplay;
 		}
@@ -161,7 +174,74 @@ namespace TorvoZo.Windows.Forms
 			if (boundObjects.Count > 0)
 			{
 				BindProperties();
+				UpdateMassEdition();
 			}
+		}
+
+		/// <summary>
+		/// Tells which property of the edited objects the control shows.
+		/// </summary>
+		protected void SetControlProperty(Control control, PropertyInfo property)
+		{
+			_controlProperties[control] = property;
+		}
+
+		/// <summary>
+		/// Ties a label to the control it names. With several objects bound, a control whose
+		/// property differs between them stays disabled until its label is clicked.
+		/// </summary>
+		protected void SetLabelControls(MassEditionLabel label, Control control)
+		{
+			_labelControls[label] = control;
+			label.LinkClicked += MassEditionLabel_LinkClicked;
+		}
+
+		/// <summary>
+		/// Sets a property of the working object and tells the form saving is required.
+		/// </summary>
+		protected void SetWorkingObjectValue(PropertyInfo property, object value)
+		{
+			if (WorkingObject == null) return;
+			property.SetValue(WorkingObject, value, null);
+			OnSaveRequired(EventArgs.Empty);
+		}
+
+		private void UpdateMassEdition()
+		{
+			bool massEdition = boundObjects.Count > 1;
+			foreach (KeyValuePair<MassEditionLabel, Control> pair in _labelControls)
+			{
+				bool differs = massEdition && ValuesDiffer(pair.Value);
+				pair.Key.MassEdition = differs;
+				pair.Value.Enabled = !differs;
+			}
+		}
+
+		/// <summary>
+		/// Whether the property the control (or a control inside it) shows differs between the
+		/// bound objects.
+		/// </summary>
+		private bool ValuesDiffer(Control control)
+		{
+			foreach (KeyValuePair<Control, PropertyInfo> pair in _controlProperties)
+			{
+				if (pair.Key != control && !control.Contains(pair.Key)) continue;
+				if (!pair.Value.DeclaringType.IsInstanceOfType(boundObjects[0])) continue;
+				object first = pair.Value.GetValue(boundObjects[0], null);
+				for (int i = 1; i < boundObjects.Count; i++)
+				{
+					if (!object.Equals(first, pair.Value.GetValue(boundObjects[i], null))) return true;
+				}
+			}
+			return false;
+		}
+
+		private void MassEditionLabel_LinkClicked(object sender, EventArgs e)
+		{
+			MassEditionLabel label = (MassEditionLabel)sender;
+			label.MassEdition = false;
+			_labelControls[label].Enabled = true;
+			OnSaveRequired(EventArgs.Empty);
 		}
 
 		/// <summary>

@@ -84,6 +84,19 @@ namespace TorvoZo.Windows.Forms
 		private Size _size = new Size(600, 400);
 		private DialogResult _dialogResult;
 
+		public SecondaryWindowManager()
+		{
+		}
+
+		public SecondaryWindowManager(Icon titleIcon, string titleText, string controlHeader, Image definitionImage, string definitionText)
+		{
+			_titleIcon = titleIcon;
+			_titleText = titleText;
+			_controlHeader = controlHeader;
+			_definitionImage = definitionImage;
+			_definitionText = definitionText;
+		}
+
 		public virtual string ControlHeader
 		{
 			get { return _controlHeader; }

@@ -1,13 +1,18 @@
 Imports System.Globalization
 
 ''' <summary>
-''' A date and time value and its SQL forms.
+''' A date and time value and its SQL forms. A new GBDate holds the present moment; the null
+''' date (SetDateNull, a NULL column) is Date.MinValue and goes to SQL as NULL.
 ''' </summary>
 Public Class GBDate
 
     Public Value As Date
 
+    Private Const DBDateFormat As String = "yyyy-MM-dd"
+    Private Const DBDateTimeFormat As String = "yyyy-MM-dd HH:mm:ss"
+
     Public Sub New()
+        Value = Now
     End Sub
 
     Public Sub New(ByVal Value As Date)
@@ -15,20 +20,144 @@ Public Class GBDate
     End Sub
 
     ''' <summary>
+    ''' The date alone as text that sorts and compares like the date.
+    ''' </summary>
+    Public Function DateFormatStringDB() As String
+        Return Value.ToString(DBDateFormat, CultureInfo.InvariantCulture)
+    End Function
+
+    ''' <summary>
     ''' The date and time as text that the database reads back as the same moment.
     ''' </summary>
-    Public Shared Function DateTimeFormatStringDB() As String
-        Return "yyyy-MM-dd HH:mm:ss"
+    Public Function DateTimeFormatStringDB() As String
+        Return Value.ToString(DBDateTimeFormat, CultureInfo.InvariantCulture)
+    End Function
+
+    ''' <summary>
+    ''' The date as yyyyMMdd (the form the calendar controls take).
+    ''' </summary>
+    Public Function DateFormatStringRevDB() As String
+        Return Value.ToString("yyyyMMdd", CultureInfo.InvariantCulture)
+    End Function
+
+    ''' <summary>
+    ''' The user's short date pattern (a .NET format string).
+    ''' </summary>
+    Public Shared Function StringFormatOfDate() As String
+        Return CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
+    End Function
+
+    ''' <summary>
+    ''' The date as the user writes it; the time as hours, minutes and seconds.
+    ''' </summary>
+    Public Function DateFormatString() As String
+        Return Value.ToString(StringFormatOfDate())
+    End Function
+
+    Public Function TimeFormatString() As String
+        Return Value.ToString("HH:mm:ss")
+    End Function
+
+    Public Function DateTimeFormatString() As String
+        Return DateFormatString() & " " & TimeFormatString()
+    End Function
+
+    Public Function ConvertToISO8601Date() As String
+        Return Value.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
+    End Function
+
+    Public Function ConvertToISO8601DateTime() As String
+        Return Value.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture)
+    End Function
+
+    ''' <summary>
+    ''' Takes a date or date and time written in ISO 8601; text that is none keeps the null date.
+    ''' </summary>
+    Public Sub ConvertFromISO8601DateTime(ByVal Text As String)
+        Dim d As Date
+        If Date.TryParse(Text, CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then
+            Value = d
+        Else
+            SetDateTimeNull()
+        End If
+    End Sub
+
+    Public Sub SetDateNull()
+        Value = Date.MinValue
+    End Sub
+
+    Public Sub SetDateTimeNull()
+        Value = Date.MinValue
+    End Sub
+
+    Public Function DateIsNull() As Boolean
+        Return Value.Date = Date.MinValue
+    End Function
+
+    Public Function DateTimeIsNull() As Boolean
+        Return Value = Date.MinValue
+    End Function
+
+    Public Function IsSupTo(ByVal Other As GBDate) As Boolean
+        Return Value > Other.Value
+    End Function
+
+    Public Function IsSupOrEgalTo(ByVal Other As GBDate) As Boolean
+        Return Value >= Other.Value
+    End Function
+
+    Public Function IsInfTo(ByVal Other As GBDate) As Boolean
+        Return Value < Other.Value
+    End Function
+
+    Public Function IsInfOrEgalTo(ByVal Other As GBDate) As Boolean
+        Return Value <= Other.Value
+    End Function
+
+    Public Function IsEgalTo(ByVal Other As GBDate) As Boolean
+        Return Value = Other.Value
+    End Function
+
+    Public Function IsToday() As Boolean
+        Return Value.Date = Today
+    End Function
+
+    ''' <summary>
+    ''' Midnight of the day; the last second of the day.
+    ''' </summary>
+    Public Function StartOfDay() As Date
+        Return Value.Date
+    End Function
+
+    Public Shared Function StartOfDay(ByVal d As Date) As Date
+        Return d.Date
+    End Function
+
+    Public Function EndOfDay() As Date
+        Return Value.Date.AddDays(1).AddSeconds(-1)
+    End Function
+
+    ''' <summary>
+    ''' d moved on by the time of day of Time.
+    ''' </summary>
+    Public Shared Function AddTime(ByVal d As Date, ByVal Time As Date) As Date
+        Return d.Add(Time.TimeOfDay)
     End Function
 
     ''' <summary>
     ''' The date alone (midnight) as a SQL literal.
     ''' </summary>
     Public Function DateVBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
+        If DateTimeIsNull() Then Return "NULL"
         Return ToSQL(Value.Date, BaseType)
     End Function
 
+    Public Shared Function DateVBtoSQL(ByVal d As Date, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
+        Return New GBDate(d).DateVBtoSQL(BaseType)
+    End Function
+
     Public Function DateTimeVBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
+        If DateTimeIsNull() Then Return "NULL"
         Return ToSQL(Value, BaseType)
     End Function
 
@@ -36,22 +165,38 @@ Public Class GBDate
         If BaseType = GDeclaration.EDBDriverType.EDBDriverTypeAccess Then
             Return "#" & d.ToString("MM/dd/yyyy HH:mm:ss", CultureInfo.InvariantCulture) & "#"
         End If
-        Return "'" & d.ToString(DateTimeFormatStringDB(), CultureInfo.InvariantCulture) & "'"
+        Return "'" & d.ToString(DBDateTimeFormat, CultureInfo.InvariantCulture) & "'"
     End Function
 
     ''' <summary>
-    ''' Takes a column's value; NULL gives the empty date.
+    ''' Takes a column's value; NULL gives the null date.
     ''' </summary>
     Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
-        If SQLValue Is Nothing OrElse IsDBNull(SQLValue) Then
-            Value = Nothing
-        Else
-            Value = CDate(SQLValue)
-        End If
+        Value = ConvertDateFromSQL(SQLValue)
     End Sub
+
+    Public Shared Function ConvertDateFromSQL(ByVal SQLValue As Object) As Date
+        If SQLValue Is Nothing OrElse IsDBNull(SQLValue) Then Return Date.MinValue
+        Return CDate(SQLValue)
+    End Function
 
     Public Overrides Function ToString() As String
         Return Value.ToString()
     End Function
+
+End Class
+
+''' <summary>
+''' A period from StartDate to EndDate.
+''' </summary>
+Public Class GBTimePeriod
+
+    Public StartDate As GBDate
+    Public EndDate As GBDate
+
+    Public Sub New(ByVal StartDate As GBDate, ByVal EndDate As GBDate)
+        Me.StartDate = StartDate
+        Me.EndDate = EndDate
+    End Sub
 
 End Class

@@ -1,11 +1,12 @@
 ''' <summary>
-''' The global object of GBasic: every New GBGlobal gives the same GB.
+''' The global object of GBasic: GBGlobal.GB (or GB of any New GBGlobal, from VB) is the one
+''' GGBasic that every component shares.
 ''' </summary>
 Public Class GBGlobal
 
     Friend Shared ReadOnly Instance As New GGBasic
 
-    Public ReadOnly Property GB() As GGBasic
+    Public Shared ReadOnly Property GB() As GGBasic
         Get
             Return Instance
         End Get

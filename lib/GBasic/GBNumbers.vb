@@ -14,7 +14,19 @@ Public Class GBDouble
         Me.Value = Value
     End Sub
 
+    ' The null value (SetNull, a NULL column), written to SQL as NULL.
+    Private Const NullValue As Double = Double.MinValue
+
+    Public Sub SetNull()
+        Value = NullValue
+    End Sub
+
+    Public Function DoubleIsNull() As Boolean
+        Return Value = NullValue
+    End Function
+
     Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
+        If DoubleIsNull() Then Return "NULL"
         Return Value.ToString("R", CultureInfo.InvariantCulture)
     End Function
 
@@ -23,7 +35,7 @@ Public Class GBDouble
     End Function
 
     Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
-        Value = If(SQLValue Is Nothing OrElse IsDBNull(SQLValue), 0, CDbl(SQLValue))
+        Value = If(SQLValue Is Nothing OrElse IsDBNull(SQLValue), NullValue, CDbl(SQLValue))
     End Sub
 
     Public Overrides Function ToString() As String
@@ -43,7 +55,19 @@ Public Class GBLong
         Me.Value = Value
     End Sub
 
+    ' The null value (SetNull, a NULL column), written to SQL as NULL.
+    Private Const NullValue As Integer = Integer.MinValue
+
+    Public Sub SetNull()
+        Value = NullValue
+    End Sub
+
+    Public Function LongIsNull() As Boolean
+        Return Value = NullValue
+    End Function
+
     Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
+        If LongIsNull() Then Return "NULL"
         Return Value.ToString(CultureInfo.InvariantCulture)
     End Function
 
@@ -52,7 +76,7 @@ Public Class GBLong
     End Function
 
     Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
-        Value = If(SQLValue Is Nothing OrElse IsDBNull(SQLValue), 0, CInt(SQLValue))
+        Value = If(SQLValue Is Nothing OrElse IsDBNull(SQLValue), NullValue, CInt(SQLValue))
     End Sub
 
     Public Overrides Function ToString() As String
@@ -130,20 +154,28 @@ Public Class GBBoolean
         Return If(Value, "1", "0")
     End Function
 
+    Public Shared Function VBtoSQL(ByVal Value As Boolean, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
+        Return New GBBoolean(Value).VBtoSQL(BaseType)
+    End Function
+
     Public Function VBtoSQLEgal(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         Return "=" & VBtoSQL(BaseType)
     End Function
 
     Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
+        Value = ConvertFromSQL(SQLValue)
+    End Sub
+
+    Public Shared Function ConvertFromSQL(ByVal SQLValue As Object) As Boolean
         If SQLValue Is Nothing OrElse IsDBNull(SQLValue) Then
-            Value = False
+            Return False
         ElseIf TypeOf SQLValue Is String Then
             Dim s As String = CStr(SQLValue).Trim()
-            Value = s = "1" OrElse s = "-1" OrElse String.Equals(s, "true", StringComparison.OrdinalIgnoreCase)
+            Return s = "1" OrElse s = "-1" OrElse String.Equals(s, "true", StringComparison.OrdinalIgnoreCase)
         Else
-            Value = CDbl(SQLValue) <> 0
+            Return CDbl(SQLValue) <> 0
         End If
-    End Sub
+    End Function
 
     Public Overrides Function ToString() As String
         Return Value.ToString()

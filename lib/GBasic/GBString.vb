@@ -3,7 +3,7 @@
 ''' </summary>
 Public Class GBString
 
-    Public Value As String = ""
+    Public Property Value() As String = ""
 
     Public Sub New()
     End Sub
@@ -16,7 +16,7 @@ Public Class GBString
     ''' The value as a SQL literal, quotes doubled.
     ''' </summary>
     Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
-        Return "'" & Replace(Value, "'", "''") & "'"
+        Return "'" & Strings.Replace(Value, "'", "''") & "'"
     End Function
 
     ''' <summary>
@@ -31,14 +31,106 @@ Public Class GBString
     End Function
 
     ''' <summary>
+    ''' The same three forms for a text that is not held in a GBString.
+    ''' </summary>
+    Public Shared Function VBtoSQL(ByVal Value As String, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
+        Return New GBString(Value).VBtoSQL(BaseType)
+    End Function
+
+    Public Shared Function VBtoSQLEgal(ByVal Value As String, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
+        Return New GBString(Value).VBtoSQLEgal(BaseType)
+    End Function
+
+    Public Shared Function VBtoSQLDiff(ByVal Value As String, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
+        Return New GBString(Value).VBtoSQLDiff(BaseType)
+    End Function
+
+    ''' <summary>
     ''' The value, with the user's wildcards * and ? turned into % and _, as a LIKE pattern
     ''' literal; AddPercent lets it match any continuation.
     ''' </summary>
-    Public Function TranslateLikeCriteria(ByVal AddPercent As Boolean) As String
-        Dim s As String = Replace(Replace(Replace(Value, "'", "''"), "*", "%"), "?", "_")
+    Public Function TranslateLikeCriteria(Optional ByVal AddPercent As Boolean = False) As String
+        Dim s As String = Strings.Replace(Strings.Replace(Strings.Replace(Value, "'", "''"), "*", "%"), "?", "_")
         If AddPercent AndAlso Not s.EndsWith("%") Then s &= "%"
         Return "'" & s & "'"
     End Function
+
+    Public Shared Function TranslateLikeCriteria(ByVal Value As String, ByVal AddPercent As Boolean) As String
+        Return New GBString(Value).TranslateLikeCriteria(AddPercent)
+    End Function
+
+    ''' <summary>
+    ''' The value as a pattern literal of a Crystal Reports formula (wildcards * and ? kept);
+    ''' AddStar lets it match any continuation.
+    ''' </summary>
+    Public Function TranslateLikeCRCriteria(Optional ByVal AddStar As Boolean = False) As String
+        Dim s As String = Strings.Replace(Value, "'", "''")
+        If AddStar AndAlso Not s.EndsWith("*") Then s &= "*"
+        Return "'" & s & "'"
+    End Function
+
+    ''' <summary>
+    ''' The value made fit for a Crystal Reports formula string in single quotes.
+    ''' </summary>
+    Public Function VBtoCR() As String
+        Return Strings.Replace(Value, "'", "''")
+    End Function
+
+    ''' <summary>
+    ''' Splits the value at the first Separator: First is the text before it, Remain the text
+    ''' after it ("" when there is no separator).
+    ''' </summary>
+    Public Sub Separate(ByVal Separator As String, ByRef First As String, ByRef Remain As String, Optional ByVal Compare As CompareMethod = CompareMethod.Binary)
+        Dim p As Integer = InStr(1, Value, Separator, Compare)
+        If p = 0 Then
+            First = Value
+            Remain = ""
+        Else
+            First = Left(Value, p - 1)
+            Remain = Mid(Value, p + Len(Separator))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The position (from 1) of the last Find in the value; 0 when there is none.
+    ''' </summary>
+    Public Function LastPosition(ByVal Find As String, Optional ByVal Compare As CompareMethod = CompareMethod.Binary) As Integer
+        Return InStrRev(Value, Find, -1, Compare)
+    End Function
+
+    ''' <summary>
+    ''' Replaces every Find of the value by ReplaceWith.
+    ''' </summary>
+    Public Sub Replace(ByVal Find As String, ByVal ReplaceWith As String)
+        Value = Strings.Replace(Value, Find, ReplaceWith)
+    End Sub
+
+    ''' <summary>
+    ''' The value as a field of a file of lines whose fields are separated by ";".
+    ''' </summary>
+    Public Function ToStringFile() As String
+        Return Strings.Replace(Strings.Replace(Value.Trim(), ";", ","), vbCrLf, " ")
+    End Function
+
+    Public Shared Widening Operator CType(ByVal Text As GBString) As String
+        If Text Is Nothing Then Return Nothing
+        Return Text.Value
+    End Operator
+
+    ''' <summary>
+    ''' A GBString joins a text as its value.
+    ''' </summary>
+    Public Shared Operator &(ByVal A As GBString, ByVal B As String) As String
+        Return CType(A, String) & B
+    End Operator
+
+    Public Shared Operator &(ByVal A As String, ByVal B As GBString) As String
+        Return A & CType(B, String)
+    End Operator
+
+    Public Shared Operator &(ByVal A As GBString, ByVal B As GBString) As String
+        Return CType(A, String) & CType(B, String)
+    End Operator
 
     ''' <summary>
     ''' Takes a column's value; NULL gives "".

@@ -3,37 +3,49 @@
 ''' </summary>
 Public Class GCodeAndCompany
 
-    Public Code As New GBString
-    Public CompanyCode As New GBString
-    Public Label As New GBString
+    Public Code As String = ""
+    Public CompanyCode As String = ""
+    Public Label As String = ""
 
     Public Sub New()
     End Sub
 
     Public Sub New(ByVal Code As String, ByVal CompanyCode As String)
-        Me.Code.Value = Code
-        Me.CompanyCode.Value = CompanyCode
+        Me.Code = Code
+        Me.CompanyCode = CompanyCode
     End Sub
 
     Public Function GetCode() As String
-        Return Code.Value
+        Return Code
     End Function
 
     Public Function GetCompanyCode() As String
-        Return CompanyCode.Value
+        Return CompanyCode
     End Function
 
     ''' <summary>
     ''' The key of the pair in a collection: company code then code.
     ''' </summary>
     Public Function GetKey() As String
-        Return CompanyCode.Value & Code.Value
+        Return CompanyCode & Code
     End Function
 
     Public Function Duplicate() As GCodeAndCompany
-        Dim copy As New GCodeAndCompany(Code.Value, CompanyCode.Value)
-        copy.Label.Value = Label.Value
+        Dim copy As New GCodeAndCompany(Code, CompanyCode)
+        copy.Label = Label
         Return copy
+    End Function
+
+    ''' <summary>
+    ''' Two keys with the same code and company code are the same key.
+    ''' </summary>
+    Public Overrides Function Equals(ByVal obj As Object) As Boolean
+        Dim other As GCodeAndCompany = TryCast(obj, GCodeAndCompany)
+        Return other IsNot Nothing AndAlso other.Code = Code AndAlso other.CompanyCode = CompanyCode
+    End Function
+
+    Public Overrides Function GetHashCode() As Integer
+        Return GetKey().GetHashCode()
     End Function
 
     Public Overrides Function ToString() As String
@@ -47,22 +59,34 @@ End Class
 ''' </summary>
 Public Class GTicketCodeUsage
 
-    Public CompanyCode As New GBString
-    Public Code As New GBString
-    Public MinUnit As Short
-    Public Label As New GBString
+    Public CompanyCode As String = ""
+    Public Code As String = ""
+    Public Usage As Short
 
     Public Sub New()
     End Sub
 
-    Public Sub New(ByVal CompanyCode As String, ByVal Code As String, ByVal MinUnit As Short)
-        Me.CompanyCode.Value = CompanyCode
-        Me.Code.Value = Code
-        Me.MinUnit = MinUnit
+    Public Sub New(ByVal CompanyCode As String, ByVal Code As String, ByVal Usage As Short)
+        Me.CompanyCode = CompanyCode
+        Me.Code = Code
+        Me.Usage = Usage
+    End Sub
+
+    ''' <summary>
+    ''' From a ticket code followed by its usage in two digits (Code + Right('0' + Usage, 2)).
+    ''' </summary>
+    Public Sub New(ByVal CompanyCode As String, ByVal CodeUsage As String)
+        Me.CompanyCode = CompanyCode
+        If CodeUsage.Length > 2 Then
+            Code = CodeUsage.Substring(0, CodeUsage.Length - 2)
+            Usage = CShort(CodeUsage.Substring(CodeUsage.Length - 2))
+        Else
+            Code = CodeUsage
+        End If
     End Sub
 
     Public Function GetKey() As String
-        Return CompanyCode.Value & Code.Value & MinUnit.ToString("00")
+        Return CompanyCode & Code & Usage.ToString("00")
     End Function
 
     Public Overrides Function ToString() As String

@@ -71,8 +71,14 @@ Public Class GConfig
         Return False
     End Function
 
-    Public Function ReadInteger(ByVal Section As String, ByVal Key As String, ByVal DefaultValue As Integer, ByRef Value As Integer, Optional ByRef NotFound As Boolean = False) As Boolean
-        Return ReadLong(Section, Key, DefaultValue, Value, NotFound)
+    ''' <summary>
+    ''' A VB6 Integer: 16 bits.
+    ''' </summary>
+    Public Function ReadInteger(ByVal Section As String, ByVal Key As String, ByVal DefaultValue As Short, ByRef Value As Short, Optional ByRef NotFound As Boolean = False) As Boolean
+        Dim n As Integer
+        Dim found As Boolean = ReadLong(Section, Key, DefaultValue, n, NotFound) AndAlso n >= Short.MinValue AndAlso n <= Short.MaxValue
+        Value = If(found, CShort(n), DefaultValue)
+        Return found
     End Function
 
     Public Function ReadDouble(ByVal Section As String, ByVal Key As String, ByVal DefaultValue As Double, ByRef Value As Double, Optional ByRef NotFound As Boolean = False) As Boolean
@@ -148,27 +154,76 @@ Public Class GConfig
     ''' </summary>
     Public Function ReadSection(ByVal Section As String, ByRef Keys As Collection) As Boolean
         Keys = New Collection
-        Dim lines As List(Of String) = ReadLines()
-        Dim first As Integer, last As Integer
-        If Not FindSection(lines, Section, first, last) Then Return False
-        For i As Integer = first To last - 1
-            Dim p As Integer = lines(i).IndexOf("="c)
-            If p > 0 AndAlso Not lines(i).TrimStart().StartsWith(";") Then
-                Dim k As String = lines(i).Substring(0, p).Trim()
-                If Not Keys.Contains(k) Then Keys.Add(lines(i).Substring(p + 1).Trim(), k)
-            End If
+        Dim entries As List(Of KeyValuePair(Of String, String)) = SectionEntries(Section)
+        If entries Is Nothing Then Return False
+        For Each e As KeyValuePair(Of String, String) In entries
+            If Not Keys.Contains(e.Key) Then Keys.Add(e.Value, e.Key)
         Next
         Return True
     End Function
 
+    ''' <summary>
+    ''' The keys of Section and their values in two arrays (from 0), Count long.
+    ''' </summary>
+    Public Function ReadSection(ByVal Section As String, ByRef Count As Short, ByRef Keys() As String, ByRef Values() As String) As Boolean
+        Dim entries As List(Of KeyValuePair(Of String, String)) = SectionEntries(Section)
+        If entries Is Nothing Then
+            Count = 0
+            Keys = Nothing
+            Values = Nothing
+            Return False
+        End If
+        Count = CShort(entries.Count)
+        ReDim Keys(entries.Count - 1)
+        ReDim Values(entries.Count - 1)
+        For i As Integer = 0 To entries.Count - 1
+            Keys(i) = entries(i).Key
+            Values(i) = entries(i).Value
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The keys of Section of the file FileName with their values; Nothing when the section is
+    ''' missing.
+    ''' </summary>
+    Public Function ReadSection(ByVal FileName As String, ByVal Section As String) As Dictionary(Of String, String)
+        Init(FileName)
+        Dim entries As List(Of KeyValuePair(Of String, String)) = SectionEntries(Section)
+        If entries Is Nothing Then Return Nothing
+        Dim values As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        For Each e As KeyValuePair(Of String, String) In entries
+            If Not values.ContainsKey(e.Key) Then values.Add(e.Key, e.Value)
+        Next
+        Return values
+    End Function
+
+    Private Function SectionEntries(ByVal Section As String) As List(Of KeyValuePair(Of String, String))
+        Dim lines As List(Of String) = ReadLines()
+        Dim first As Integer, last As Integer
+        If Not FindSection(lines, Section, first, last) Then Return Nothing
+        Dim entries As New List(Of KeyValuePair(Of String, String))
+        For i As Integer = first To last - 1
+            Dim p As Integer = lines(i).IndexOf("="c)
+            If p > 0 AndAlso Not lines(i).TrimStart().StartsWith(";") Then
+                entries.Add(New KeyValuePair(Of String, String)(lines(i).Substring(0, p).Trim(), lines(i).Substring(p + 1).Trim()))
+            End If
+        Next
+        Return entries
+    End Function
+
+    ' UTF-8 written without a byte order mark, which other readers of the file (unixODBC) would
+    ' take for text.
+    Private Shared ReadOnly IniEncoding As New Text.UTF8Encoding(False)
+
     Private Function ReadLines() As List(Of String)
         If mFileName Is Nothing OrElse Not File.Exists(mFileName) Then Return New List(Of String)
-        Return New List(Of String)(File.ReadAllLines(mFileName, Text.Encoding.Default))
+        Return New List(Of String)(File.ReadAllLines(mFileName, IniEncoding))
     End Function
 
     Private Function WriteLines(ByVal lines As List(Of String)) As Boolean
         Try
-            File.WriteAllLines(mFileName, lines.ToArray(), Text.Encoding.Default)
+            File.WriteAllLines(mFileName, lines.ToArray(), IniEncoding)
             Return True
         Catch ex As IOException
             Return False

@@ -13,12 +13,27 @@ Public Module GDeclaration
         EDBJobRW = 0
     End Enum
 
+    ''' <summary>
+    ''' How many rows a query that looks for one row found.
+    ''' </summary>
+    Public Enum EQueryNumberOfRecords
+        Zero = 0
+        One = 1
+    End Enum
+
     Public Enum EErrorLevel
         ENone = 0
         EInfo = 1
         EHSmallWarning = 2
         ELError = 3
         Fatal = 4
+    End Enum
+
+    ''' <summary>
+    ''' The root of a registry key (the Windows value).
+    ''' </summary>
+    Public Enum HKEY_REGISTRY
+        HKEY_USERS = &H80000003
     End Enum
 
     Public Enum ESortDirection

@@ -36,6 +36,14 @@ Public Class GError
         Me.Source = Source
     End Sub
 
+    ''' <summary>
+    ''' InitWithString, and the error written to the GBasicError trace at TraceLevel.
+    ''' </summary>
+    Public Sub InitWithStringAndLog(ByVal TraceLevel As SelraLia.TraceLevel, ByVal Text As String, Optional ByVal ClassName As String = "", Optional ByVal Method As String = "", Optional ByVal Info As String = "")
+        InitWithString(Text, GDeclaration.EErrorLevel.ELError, ClassName, Method, Info)
+        SelraLia.GTrace.GetTrace(SelraLia.TraceSourceEnum.GBasicError, True).Print(TraceLevel, ToString())
+    End Sub
+
     Public Overrides Function ToString() As String
         Dim s As String = message.Message
         If Info <> "" Then s &= " (" & Info & ")"
@@ -53,4 +61,13 @@ Public Class GMessage
     Public Domain As Integer
     Public Code As Integer
     Public Message As String = ""
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal Domain As Integer, ByVal Code As Integer, ByVal Message As String)
+        Me.Domain = Domain
+        Me.Code = Code
+        Me.Message = Message
+    End Sub
 End Class

@@ -50,6 +50,135 @@ Public Class GGBasic
         End Get
     End Property
 
+    Public ReadOnly FSystem As New GFSystem
+    Public ReadOnly SQLConverter As New GSQLConverter
+    Private mNoMsgBoxForError As Boolean
+
+    ''' <summary>
+    ''' The working folder of the program.
+    ''' </summary>
+    Public ReadOnly Property GCurrentPath() As String
+        Get
+            Return Environment.CurrentDirectory
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' From now on the errors of ErrorInitMessage are never shown in a box, whatever Init is
+    ''' given (services, kiosks).
+    ''' </summary>
+    Public Sub SetNoMsgBoxForError()
+        mNoMsgBoxForError = True
+    End Sub
+
+    ''' <summary>
+    ''' Init for a web service: no box is ever shown.
+    ''' </summary>
+    Public Function InitFromWebService() As Boolean
+        SetNoMsgBoxForError()
+        Return Init(False)
+    End Function
+
+    ''' <summary>
+    ''' Copies Source to Target; False (and GB.Error) when it can't, or when Target exists and
+    ''' Overwrite is not set.
+    ''' </summary>
+    Public Function CopyFile(ByVal Source As String, ByVal Target As String, Optional ByVal Overwrite As Boolean = False) As Boolean
+        Try
+            File.Copy(Source, Target, Overwrite)
+            Return True
+        Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException
+            [Error].InitWithString(ex.Message, GDeclaration.EErrorLevel.ELError, "GGBasic", "CopyFile", Source & " -> " & Target)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The name of the file FileName (its full path when WithPath); "" when it does not exist.
+    ''' </summary>
+    Public Function ExistFile(ByVal FileName As String, Optional ByVal WithPath As Boolean = False) As String
+        If Not File.Exists(FileName) Then Return ""
+        If WithPath Then Return FileName
+        Return Path.GetFileName(FileName)
+    End Function
+
+    Public Function FileIsAccessible(ByVal FileName As String, Optional ByVal WithError As Boolean = False) As Boolean
+        Return New GBasicFile(FileName).IsAccessible(WithError)
+    End Function
+
+    ''' <summary>
+    ''' True when the folder exists; WithError sets GB.Error when it does not.
+    ''' </summary>
+    Public Function DirIsAccessible(ByVal DirName As String, Optional ByVal WithError As Boolean = False) As Boolean
+        If Directory.Exists(DirName) Then Return True
+        If WithError Then [Error].InitWithString(MessageForInit(EInitMessages.EIMFile), GDeclaration.EErrorLevel.ELError, "GGBasic", "DirIsAccessible", DirName)
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Makes the folder and every missing folder above it.
+    ''' </summary>
+    Public Function MakeDirectory(ByVal DirName As String) As Boolean
+        Try
+            Directory.CreateDirectory(DirName)
+            Return True
+        Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException
+            [Error].InitWithString(ex.Message, GDeclaration.EErrorLevel.ELError, "GGBasic", "MakeDirectory", DirName)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Deletes the folder with all it holds.
+    ''' </summary>
+    Public Function DeleteAllDirectory(ByVal DirName As String) As Boolean
+        Try
+            Directory.Delete(DirName, True)
+            Return True
+        Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException
+            [Error].InitWithString(ex.Message, GDeclaration.EErrorLevel.ELError, "GGBasic", "DeleteAllDirectory", DirName)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Splits FullName into its folder (DirName, without the last backslash) and FileName.
+    ''' </summary>
+    Public Sub AnalyzePath(ByVal FullName As String, ByRef DirName As String, ByRef FileName As String)
+        Dim p As Integer = FullName.LastIndexOfAny(New Char() {"\"c, "/"c})
+        DirName = If(p < 0, "", FullName.Substring(0, p))
+        FileName = FullName.Substring(p + 1)
+    End Sub
+
+    ''' <summary>
+    ''' The item of Key in a Collection, or Nothing.
+    ''' </summary>
+    Public Function FindColItem(ByVal Col As Collection, ByVal Key As String) As Object
+        If Not Col.Contains(Key) Then Return Nothing
+        Return Col.Item(Key)
+    End Function
+
+    Public Function ExistColItem(ByVal Col As Collection, ByVal Key As String) As Boolean
+        Return Col.Contains(Key)
+    End Function
+
+    ''' <summary>
+    ''' An image as the bytes of a PNG file, to be kept in a database column; Nothing gives
+    ''' Nothing.
+    ''' </summary>
+    Public Function ImageToBytes(ByVal Image As Drawing.Image) As Byte()
+        If Image Is Nothing Then Return Nothing
+        Using ms As New MemoryStream
+            Image.Save(ms, Drawing.Imaging.ImageFormat.Png)
+            Return ms.ToArray()
+        End Using
+    End Function
+
+    Public Shared Function StreamToImage(ByVal Bytes As Byte()) As Drawing.Image
+        If Bytes Is Nothing OrElse Bytes.Length = 0 Then Return Nothing
+        Return Drawing.Image.FromStream(New MemoryStream(Bytes))
+    End Function
+
     Public ReadOnly Property GHelpPath() As String
         Get
             Return ConcatDirectoryFile(mGPath, "Help")
@@ -80,9 +209,9 @@ Public Class GGBasic
     ''' <summary>
     ''' The error of a failed initialisation, shown in a box when Init was asked to.
     ''' </summary>
-    Public Sub ErrorInitMessage(ByVal Message As String, ByVal ClassName As String, ByVal Method As String, ByVal Info As String)
+    Public Sub ErrorInitMessage(ByVal Message As String, ByVal ClassName As String, ByVal Method As String, Optional ByVal Info As String = "")
         [Error].InitWithString(Message, GDeclaration.EErrorLevel.Fatal, ClassName, Method, Info)
-        If mWithMessageBox Then MsgBox([Error].ToString(), MsgBoxStyle.Critical)
+        If mWithMessageBox AndAlso Not mNoMsgBoxForError Then MsgBox([Error].ToString(), MsgBoxStyle.Critical)
     End Sub
 
     ''' <summary>
@@ -105,10 +234,108 @@ Public Class GGBasic
     ''' <summary>
     ''' The machine's lock key from the dongle. No dongle can be read here, so it fails.
     ''' </summary>
-    Public Function LockKey(ByRef Key As String) As Boolean
-        Key = ""
+    Public Function LockKey(ByRef Key As GBString) As Boolean
+        If Key Is Nothing Then Key = New GBString
+        Key.Value = ""
         [Error].InitWithString("Lock key not available (no dongle)", GDeclaration.EErrorLevel.ELError, "GGBasic", "LockKey")
         Return False
+    End Function
+
+    ''' <summary>
+    ''' The lock key as text; "" when it can't be read (always, here).
+    ''' </summary>
+    Public Function GetLockKey() As String
+        Dim key As New GBString
+        LockKey(key)
+        Return key.Value
+    End Function
+
+    ''' <summary>
+    ''' The label of any object of the suite: its Label (a GBString or a text), else its text.
+    ''' </summary>
+    Public Shared Function GetLabel(ByVal o As Object) As String
+        If o Is Nothing Then Return ""
+        Dim label As Object
+        Try
+            label = o.Label
+        Catch ex As MissingMemberException
+            Return o.ToString()
+        End Try
+        If TypeOf label Is GBString Then Return CType(label, GBString).Value
+        Return CStr(label)
+    End Function
+
+    ''' <summary>
+    ''' Text made fit for a Crystal Reports formula string in single quotes.
+    ''' </summary>
+    Public Function VBtoCR(ByVal Text As String) As String
+        Return Replace(Text, "'", "''")
+    End Function
+
+    ''' <summary>
+    ''' "Field = criteria", or "Field LIKE criteria" when the criteria (a SQL literal, as
+    ''' GBString.TranslateLikeCriteria makes it) holds a wildcard; Egal False negates it. IgnoreCase
+    ''' compares both sides in upper case.
+    ''' </summary>
+    Public Function CreateSQLLimitation(ByVal Egal As Boolean, ByVal Field As String, ByVal Criteria As String, Optional ByVal IgnoreCase As Boolean = False) As String
+        Field = Field.Trim()
+        If IgnoreCase Then
+            Field = "UPPER(" & Field & ")"
+            Criteria = "UPPER(" & Criteria & ")"
+        End If
+        If Criteria.Contains("%") OrElse Criteria.Contains("_") Then
+            Return Field & If(Egal, " LIKE ", " NOT LIKE ") & Criteria
+        End If
+        Return Field & If(Egal, "=", "<>") & Criteria
+    End Function
+
+    ''' <summary>
+    ''' The same for a Crystal Reports selection formula: {Field} = 'x', or {Field} LIKE 'x*' when
+    ''' the criteria (from GBString.TranslateLikeCRCriteria) holds * or ?.
+    ''' </summary>
+    Public Function CreateCRLimitation(ByVal Egal As Boolean, ByVal Field As String, ByVal Criteria As String, Optional ByVal IgnoreCase As Boolean = False) As String
+        Field = Field.Trim()
+        If IgnoreCase Then
+            Field = "UpperCase(" & Field & ")"
+            Criteria = "UpperCase(" & Criteria & ")"
+        End If
+        Dim cond As String
+        If Criteria.Contains("*") OrElse Criteria.Contains("?") Then
+            cond = Field & " LIKE " & Criteria
+        Else
+            cond = Field & " = " & Criteria
+        End If
+        If Egal Then Return cond
+        Return "NOT (" & cond & ")"
+    End Function
+
+    ''' <summary>
+    ''' A list typed by the user ("A, B,C") as the SQL literals of an IN ( ) list.
+    ''' </summary>
+    Public Function PrepareEnumCriteria(ByVal List As String) As String
+        Dim items As New List(Of String)
+        For Each item As String In List.Split(","c)
+            items.Add(New GBString(item.Trim()).VBtoSQL())
+        Next
+        Return String.Join(",", items.ToArray())
+    End Function
+
+    ''' <summary>
+    ''' A list of tickets written code and usage (two digits) as the literals of their codes.
+    ''' </summary>
+    Public Function PrepareTicketEnumCriteria(ByVal List As String) As String
+        Dim items As New List(Of String)
+        For Each item As String In List.Split(","c)
+            items.Add(New GBString(New GTicketCodeUsage("", item.Trim()).Code).VBtoSQL())
+        Next
+        Return String.Join(",", items.ToArray())
+    End Function
+
+    ''' <summary>
+    ''' The Luhn check digit of a chip id and a serial number, as the suite computes it.
+    ''' </summary>
+    Public Shared Function LuhnCheck(ByVal ChipID As String, ByVal SerialNumber As String) As Integer
+        Return SelraLia.Tool.LuhnCheck(ChipID, SerialNumber)
     End Function
 
     Public Function IsDoubleLT(ByVal A As Double, ByVal B As Double) As Boolean
@@ -163,12 +390,15 @@ Public Class GGBasic
         mGPath = Environment.GetEnvironmentVariable("G7PATH")
         If String.IsNullOrEmpty(mGPath) OrElse Not Directory.Exists(mGPath) Then
             [Error].InitWithString("G7PATH is not set to the install folder", GDeclaration.EErrorLevel.Fatal, "GGBasic", "Init", mGPath)
-            If mWithMessageBox Then MsgBox([Error].ToString(), MsgBoxStyle.Critical)
+            If mWithMessageBox AndAlso Not mNoMsgBoxForError Then MsgBox([Error].ToString(), MsgBoxStyle.Critical)
             Return False
         End If
         mGPath = mGPath.TrimEnd("\"c, "/"c)
         Dim config As New GConfig(mGPath & "\Ini\GBasic.ini")
         config.ReadString("Database", "Language", "", Language)
+        Dim season As New GConfig(mGPath & "\Ini\GSeason.ini")
+        season.ReadString("Season", "Code", "", mActiveSeasonCode)
+        season.ReadString("Season", "Label", "", mActiveSeasonLabel)
         Dim newCashDesk As Boolean
         config.ReadBoolean("IXNOREL", "NEWCASHDESK", True, newCashDesk)
         mIsNewCashDesk = newCashDesk
@@ -178,6 +408,25 @@ Public Class GGBasic
         End If
         Return True
     End Function
+
+    Private mActiveSeasonCode As String = ""
+    Private mActiveSeasonLabel As String = ""
+
+    ''' <summary>
+    ''' The season the installation works in (Ini\GSeason.ini [Season] Code and Label); its
+    ''' machine settings are under LocalIni\&lt;code&gt;.
+    ''' </summary>
+    Public ReadOnly Property ActiveSeasonCode() As String
+        Get
+            Return mActiveSeasonCode
+        End Get
+    End Property
+
+    Public ReadOnly Property ActiveSeasonLabel() As String
+        Get
+            Return mActiveSeasonLabel
+        End Get
+    End Property
 
     Private Shared mIsNewCashDesk As Boolean = True
 
@@ -282,6 +531,10 @@ Public Class GGBasic
 
     Public Shared Function GetChildCodeFromId(ByVal Id As String) As GBString
         Return GetCodeFromId(Id)
+    End Function
+
+    Public Shared Function GetChildCompanyCodeFromId(ByVal Id As String) As GBString
+        Return GetCompanyCodeFromId(Id)
     End Function
 
     Public Shared Function GetParentCompanyCodeFromId(ByVal Id As String) As GBString

@@ -3,7 +3,7 @@
 ''' (keys compared without case).
 ''' </summary>
 Public Class GGenericCollection(Of T)
-    Implements IEnumerable(Of T)
+    Implements IEnumerable(Of T), ICollection
 
     Private ReadOnly mItems As New List(Of T)
     Private ReadOnly mKeys As New List(Of String)
@@ -13,6 +13,7 @@ Public Class GGenericCollection(Of T)
     ''' Before/After names (a position from 1 or a key).
     ''' </summary>
     Public Overridable Sub Add(ByVal Item As T, Optional ByVal Key As String = Nothing, Optional ByVal Before As Object = Nothing, Optional ByVal After As Object = Nothing)
+        SyncKeys()
         If Not String.IsNullOrEmpty(Key) AndAlso IndexOfKey(Key) >= 0 Then Throw New ArgumentException("Key already exists: " & Key)
         Dim at As Integer = mItems.Count
         If Before IsNot Nothing Then
@@ -30,13 +31,29 @@ Public Class GGenericCollection(Of T)
         End Get
     End Property
 
-    Public ReadOnly Property Count() As Integer
+    Public ReadOnly Property Count() As Integer Implements ICollection.Count
         Get
             Return mItems.Count
         End Get
     End Property
 
+    ''' <summary>
+    ''' The items as a list; what is added to it is added without a key.
+    ''' </summary>
+    Public ReadOnly Property Collection() As IList
+        Get
+            Return mItems
+        End Get
+    End Property
+
+    Private Sub SyncKeys()
+        While mKeys.Count < mItems.Count
+            mKeys.Add(Nothing)
+        End While
+    End Sub
+
     Public Sub Remove(ByVal Index As Object)
+        SyncKeys()
         Dim i As Integer = IndexOf(Index)
         mItems.RemoveAt(i)
         mKeys.RemoveAt(i)
@@ -74,6 +91,7 @@ Public Class GGenericCollection(Of T)
     End Function
 
     Private Function IndexOfKey(ByVal Key As String) As Integer
+        SyncKeys()
         If Key Is Nothing Then Return -1
         For i As Integer = 0 To mKeys.Count - 1
             If mKeys(i) IsNot Nothing AndAlso String.Equals(mKeys(i), Key, StringComparison.OrdinalIgnoreCase) Then Return i
@@ -88,6 +106,22 @@ Public Class GGenericCollection(Of T)
     Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
         Return mItems.GetEnumerator()
     End Function
+
+    Private Sub CopyTo(ByVal Target As Array, ByVal Index As Integer) Implements ICollection.CopyTo
+        CType(mItems, ICollection).CopyTo(Target, Index)
+    End Sub
+
+    Private ReadOnly Property SyncRoot() As Object Implements ICollection.SyncRoot
+        Get
+            Return CType(mItems, ICollection).SyncRoot
+        End Get
+    End Property
+
+    Private ReadOnly Property IsSynchronized() As Boolean Implements ICollection.IsSynchronized
+        Get
+            Return False
+        End Get
+    End Property
 
 End Class
 
@@ -105,6 +139,24 @@ End Class
 
 Public Class GCollectionGCodeAndCompany
     Inherits GGenericCollection(Of GCodeAndCompany)
+
+    ''' <summary>
+    ''' " AND ((CodeField='c' AND CompanyCodeField='cc') OR ...)" over the pairs of the list, to
+    ''' follow a WHERE; Exclude negates it. "" when the list is empty.
+    ''' </summary>
+    Public Function MakeSQLLimitEgal(ByVal CodeField As String, ByVal CompanyCodeField As String, ByVal Exclude As Boolean) As String
+        If Count = 0 Then Return ""
+        Dim pairs As New List(Of String)
+        For Each cc As GCodeAndCompany In Me
+            pairs.Add("(" & CodeField & GBString.VBtoSQLEgal(cc.Code) & " AND " & CompanyCodeField & GBString.VBtoSQLEgal(cc.CompanyCode) & ")")
+        Next
+        Return " AND " & If(Exclude, "NOT ", "") & "(" & String.Join(" OR ", pairs.ToArray()) & ")"
+    End Function
+
+End Class
+
+Public Class GCollectionBoolean
+    Inherits GGenericCollection(Of Boolean)
 End Class
 
 Public Class GCollectionGMessage

@@ -16,6 +16,18 @@ Public Class GItem
         Me.Label = Label
     End Sub
 
+    ''' <summary>
+    ''' What follows the code in the key: the company code.
+    ''' </summary>
+    Public Property Suffix() As String
+        Get
+            Return CompanyCode
+        End Get
+        Set(ByVal Value As String)
+            CompanyCode = Value
+        End Set
+    End Property
+
     Public Function GetKey() As String
         Return CompanyCode & Code
     End Function
@@ -44,10 +56,11 @@ Public Class GItemList
     End Sub
 
     ''' <summary>
-    ''' The rows of Query as items: the shown text is the label, preceded by the code when
-    ''' DisplayCode and followed by the company code in brackets when DisplayCompanyCode.
+    ''' The rows of Query as items: the shown text is the label, preceded by the code (padded to
+    ''' CodeLength) when DisplayCode and followed by the company code in brackets when
+    ''' DisplayCompanyCode.
     ''' </summary>
-    Public Shared Function MakeListCodeAndCompany(ByVal MDB As GMDB, ByVal IsSorted As Boolean, ByVal DisplayCompanyCode As Boolean, ByVal Query As String, ByVal CodeColumn As String, ByVal CompanyColumn As String, ByVal LabelColumn As String, ByVal DisplayCode As Boolean) As GItemList
+    Public Shared Function MakeListCodeAndCompany(ByVal MDB As GMDB, ByVal IsSorted As Boolean, ByVal DisplayCompanyCode As Boolean, ByVal Query As String, ByVal CodeColumn As String, ByVal CompanyColumn As String, ByVal LabelColumn As String, Optional ByVal DisplayCode As Boolean = True, Optional ByVal CodeLength As Integer = 5) As GItemList
         Dim list As New GItemList(IsSorted, DisplayCompanyCode)
         Dim rs As GMDBResultSet = Nothing
         If Not MDB.ExecuteQueryWithResultNoNbr(Query, rs) Then Return list
@@ -55,7 +68,7 @@ Public Class GItemList
             Dim code As String = GBString.ConvertFromSQL(rs.rdoColumns(CodeColumn).Value).Trim()
             Dim company As String = GBString.ConvertFromSQL(rs.rdoColumns(CompanyColumn).Value).Trim()
             Dim label As String = GBString.ConvertFromSQL(rs.rdoColumns(LabelColumn).Value).Trim()
-            If DisplayCode Then label = code & " " & label
+            If DisplayCode Then label = code.PadRight(CodeLength) & " " & label
             If DisplayCompanyCode Then label &= " (" & company & ")"
             Dim item As New GItem(code, company, label)
             If Not list.ExistItem(item.GetKey()) Then list.Add(item, item.GetKey())
@@ -67,11 +80,11 @@ Public Class GItemList
 
     ''' <summary>
     ''' Code, CompanyCode and Label of TableName, filtered by Where, ordered by code; the code is
-    ''' cut to CodeLength characters.
+    ''' shown padded to CodeLength characters.
     ''' </summary>
-    Public Shared Function MakeDefaultListCodeAndCompany(ByVal MDB As GMDB, ByVal DisplayCompanyCode As Boolean, ByVal TableName As String, ByVal Where As String, ByVal DisplayCode As Boolean, ByVal CodeLength As Integer) As GItemList
-        Dim query As String = "SELECT LEFT(Code, " & CodeLength & ") AS Code, CompanyCode, Label FROM " & TableName & " " & Where & " ORDER BY Code, CompanyCode"
-        Return MakeListCodeAndCompany(MDB, True, DisplayCompanyCode, query, "Code", "CompanyCode", "Label", DisplayCode)
+    Public Shared Function MakeDefaultListCodeAndCompany(ByVal MDB As GMDB, ByVal DisplayCompanyCode As Boolean, ByVal TableName As String, ByVal Where As String, Optional ByVal DisplayCode As Boolean = True, Optional ByVal CodeLength As Integer = 5) As GItemList
+        Dim query As String = "SELECT Code, CompanyCode, Label FROM " & TableName & " " & Where & " ORDER BY Code, CompanyCode"
+        Return MakeListCodeAndCompany(MDB, True, DisplayCompanyCode, query, "Code", "CompanyCode", "Label", DisplayCode, CodeLength)
     End Function
 
     Public Shared Function MakeListCodeOnly(ByVal MDB As GMDB, ByVal Query As String, ByVal CodeColumn As String, ByVal LabelColumn As String, ByVal CodeLength As Integer) As GItemList
@@ -79,8 +92,8 @@ Public Class GItemList
         Dim rs As GMDBResultSet = Nothing
         If Not MDB.ExecuteQueryWithResultNoNbr(Query, rs) Then Return list
         While Not rs.EOF
-            Dim code As String = Left(GBString.ConvertFromSQL(rs.rdoColumns(CodeColumn).Value).Trim(), CodeLength)
-            Dim item As New GItem(code, "", code & " " & GBString.ConvertFromSQL(rs.rdoColumns(LabelColumn).Value).Trim())
+            Dim code As String = GBString.ConvertFromSQL(rs.rdoColumns(CodeColumn).Value).Trim()
+            Dim item As New GItem(code, "", code.PadRight(CodeLength) & " " & GBString.ConvertFromSQL(rs.rdoColumns(LabelColumn).Value).Trim())
             If Not list.ExistItem(item.GetKey()) Then list.Add(item, item.GetKey())
             rs.MoveNext()
         End While

@@ -101,11 +101,12 @@ Public Class GMDB
     End Function
 
     ''' <summary>
-    ''' Runs a statement that returns no rows.
+    ''' Runs a statement that returns no rows. Values, when given, fill the ? of the statement in
+    ''' order (Nothing is NULL).
     ''' </summary>
-    Public Function ExecuteQuery(ByVal Query As String) As Boolean
+    Public Function ExecuteQuery(ByVal Query As String, ByVal ParamArray Values() As Object) As Boolean
         Try
-            Using cmd As OdbcCommand = NewCommand(Query)
+            Using cmd As OdbcCommand = NewCommand(Query, Values)
                 cmd.ExecuteNonQuery()
             End Using
             Return True
@@ -116,11 +117,11 @@ Public Class GMDB
     End Function
 
     ''' <summary>
-    ''' Runs a query; Result holds its rows and Nbr their number.
+    ''' Runs a query; Result holds its rows and Nbr their number. Values fill the ? in order.
     ''' </summary>
-    Public Function ExecuteQueryWithResult(ByVal Query As String, ByRef Result As GMDBResultSet, ByRef Nbr As Integer) As Boolean
+    Public Function ExecuteQueryWithResult(ByVal Query As String, ByRef Result As GMDBResultSet, ByRef Nbr As Integer, ByVal ParamArray Values() As Object) As Boolean
         Try
-            Using cmd As OdbcCommand = NewCommand(Query)
+            Using cmd As OdbcCommand = NewCommand(Query, Values)
                 Using reader As OdbcDataReader = cmd.ExecuteReader()
                     Result = New GMDBResultSet(reader)
                 End Using
@@ -139,9 +140,124 @@ Public Class GMDB
         Return ExecuteQueryWithResult(Query, Result, 0)
     End Function
 
-    Private Function NewCommand(ByVal Query As String) As OdbcCommand
+    ''' <summary>
+    ''' The rows of a query in a DataTable.
+    ''' </summary>
+    Public Function ExecuteQueryWithResultNoNbr(ByVal Query As String, ByRef Table As DataTable) As Boolean
+        Try
+            Using cmd As OdbcCommand = NewCommand(Query)
+                Using adapter As New OdbcDataAdapter(cmd)
+                    Table = New DataTable
+                    adapter.Fill(Table)
+                End Using
+            End Using
+            Return True
+        Catch ex As OdbcException
+            Table = Nothing
+            SetError(ex, "ExecuteQueryWithResultNoNbr", Query)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The rows of a query as an open reader, which the caller closes.
+    ''' </summary>
+    Public Function ExecuteQueryWithResultNoNbr(ByVal Query As String, ByRef Reader As IDataReader) As Boolean
+        Try
+            Reader = NewCommand(Query).ExecuteReader()
+            Return True
+        Catch ex As OdbcException
+            Reader = Nothing
+            SetError(ex, "ExecuteQueryWithResultNoNbr", Query)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Writes Value (a picture, a file's content) into the binary column Field of the rows of
+    ''' Table that Where (" WHERE ...") selects.
+    ''' </summary>
+    Public Function UpdateBlob(ByVal Table As String, ByVal Field As String, ByVal Where As String, ByVal Value As Byte()) As Boolean
+        Return ExecuteQuery("UPDATE " & Table & " SET " & Field & "=? " & Where, New Object() {Value})
+    End Function
+
+    ''' <summary>
+    ''' The same with the content of the file FileName.
+    ''' </summary>
+    Public Function UpdateBlob(ByVal Table As String, ByVal Field As String, ByVal Where As String, ByVal FileName As String) As Boolean
+        Dim content As Byte()
+        Try
+            content = File.ReadAllBytes(FileName)
+        Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException
+            SetError(ex, "UpdateBlob", FileName)
+            Return False
+        End Try
+        Return UpdateBlob(Table, Field, Where, content)
+    End Function
+
+    ''' <summary>
+    ''' Inserts every row of Rows into TableName, column by column of the same name.
+    ''' </summary>
+    Public Function InsertDataTable(ByVal Rows As DataTable, ByVal TableName As String) As Boolean
+        Dim names As New List(Of String)
+        Dim marks As New List(Of String)
+        For Each c As DataColumn In Rows.Columns
+            names.Add(c.ColumnName)
+            marks.Add("?")
+        Next
+        Dim sql As String = "INSERT INTO " & TableName & " (" & String.Join(", ", names.ToArray()) & ") VALUES (" & String.Join(", ", marks.ToArray()) & ")"
+        For Each r As DataRow In Rows.Rows
+            If Not ExecuteQuery(sql, r.ItemArray) Then Return False
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The database keeps its text in UTF-8: no column or literal needs a national (N) form, so
+    ''' queries stay as they are and the SQL Server Unicode types are never used.
+    ''' </summary>
+    Public Function MakeQueryUnicode(ByVal Query As String) As String
+        Return Query
+    End Function
+
+    Public Function IsSQLServerUnicode() As Boolean
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Keeps other connections out of the database (an advisory lock of this connection) until
+    ''' UnLockDatabase.
+    ''' </summary>
+    Public Function LockDatabase() As Boolean
+        Return ExecuteQuery("SELECT pg_advisory_lock(hashtext(current_database()))")
+    End Function
+
+    Public Function UnLockDatabase() As Boolean
+        Return ExecuteQuery("SELECT pg_advisory_unlock(hashtext(current_database()))")
+    End Function
+
+    ''' <summary>
+    ''' Locks Table for this connection until UnLockTable: a transaction is begun and ends there.
+    ''' </summary>
+    Public Function LockTable(ByVal Table As String) As Boolean
+        If Not BeginTransaction() Then Return False
+        If ExecuteQuery("LOCK TABLE " & Table & " IN EXCLUSIVE MODE") Then Return True
+        EndTransaction(False)
+        Return False
+    End Function
+
+    Public Function UnLockTable(ByVal Table As String) As Boolean
+        Return EndTransaction(True)
+    End Function
+
+    Private Function NewCommand(ByVal Query As String, Optional ByVal Values() As Object = Nothing) As OdbcCommand
         Dim cmd As New OdbcCommand(ConvertSQL(Query), mConnection)
         cmd.Transaction = mTransaction
+        If Values IsNot Nothing Then
+            For Each v As Object In Values
+                cmd.Parameters.AddWithValue("?", If(v Is Nothing, DBNull.Value, v))
+            Next
+        End If
         Return cmd
     End Function
 
@@ -342,4 +458,12 @@ Public Class GMDBColumn
         End Get
     End Property
 
+End Class
+
+''' <summary>
+''' The database of a local Access file, once opened through DAO. The file's data lives in the
+''' PostgreSQL database named after it, which GMDB opens by its data source (GDsn.InitAccess).
+''' </summary>
+Public Class GMDBDAO
+    Inherits GMDB
 End Class

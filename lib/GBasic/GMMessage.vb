@@ -89,3 +89,18 @@ Public Class GMMessage
     End Function
 
 End Class
+
+''' <summary>
+''' The text (in the developers' language) of a message number given as an enumeration value.
+''' </summary>
+<AttributeUsage(AttributeTargets.Field)>
+Public Class GMessageDescriptionAttribute
+    Inherits Attribute
+
+    Public ReadOnly Description As String
+
+    Public Sub New(ByVal Description As String)
+        Me.Description = Description
+    End Sub
+
+End Class

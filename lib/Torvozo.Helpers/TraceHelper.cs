@@ -62,4 +62,31 @@ namespace Torvozo.Helpers
             return Enum.TryParse<T>(text, out value);
         }
     }
+
+    /// <summary>
+    /// Tells about an exception that was caught, e.g. while sending a mail.
+    /// </summary>
+    public class ExceptionEventArgs : EventArgs
+    {
+        public ExceptionEventArgs(Exception exception)
+        {
+            Exception = exception;
+        }
+
+        public Exception Exception { get; private set; }
+    }
+
+    public static class EMailHelper
+    {
+        private static readonly System.Text.RegularExpressions.Regex EmailAddressRegex =
+            new System.Text.RegularExpressions.Regex(@"^[^@\s;,<>]+@[^@\s;,<>]+\.[^@\s;,<>.]+$");
+
+        /// <summary>
+        /// True for one address of the form name@domain.tld (no spaces, no list); false for null.
+        /// </summary>
+        public static bool IsEmailAddress(string text)
+        {
+            return text != null && EmailAddressRegex.IsMatch(text.Trim());
+        }
+    }
 }

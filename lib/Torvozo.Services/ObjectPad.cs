@@ -65,7 +65,16 @@ namespace Torvozo.Services
         FilteredObjectsNumberRequired,
         StoreLocation,
         StoreWithScrollFilter,
-        StoreWithSelectFilter
+        StoreWithSelectFilter,
+        ExportProvided,
+        PrintProvided,
+        PrepareExport,
+        Print,
+        Import,
+        ChangeConfiguration,
+        DeleteConfiguration,
+        PreferenceEdition,
+        DisplayPreference
     }
 
     /// <summary>
@@ -74,6 +83,21 @@ namespace Torvozo.Services
     [Serializable]
     public class ObjectPadLimitationView : BaseView
     {
+        public ObjectPadLimitationView(Enum limitationType, string[] limitationIds)
+        {
+            LimitationType = limitationType;
+            LimitationIds = limitationIds;
+        }
+
+        /// <summary>
+        /// The kind of limitation, a value of the enum of the pad's objects.
+        /// </summary>
+        public Enum LimitationType { get; private set; }
+
+        /// <summary>
+        /// The ids of the objects the pad is limited to; null when the kind says all.
+        /// </summary>
+        public string[] LimitationIds { get; private set; }
     }
 
     [Serializable]

@@ -76,6 +76,13 @@ namespace Torvozo.Services
     [Serializable]
     public class ConfigurationView : BaseView
     {
+        public ConfigurationView(string id, string stringRepresentation, SettingsLevelEnum level)
+        {
+            Id = id;
+            StringRepresentation = stringRepresentation;
+            Level = level;
+        }
+
         public SettingsLevelEnum Level { get; set; }
     }
 

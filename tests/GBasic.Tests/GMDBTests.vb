@@ -104,4 +104,28 @@ Public Class GMDBTests
         Assert.Equal("#03/05/2024 00:00:00#", d.DateVBtoSQL(GDeclaration.EDBDriverType.EDBDriverTypeAccess))
     End Sub
 
+    <Fact>
+    Public Sub ValuesAreBoundInOrderNothingAsNullAndBlobsRoundTrip()
+        Assert.True(MDB.ExecuteQuery("CREATE TEMP TABLE Pic (Code varchar(5), Img bytea, Remark varchar(10))"))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO Pic VALUES (?, NULL, ?)", "P1", Nothing))
+        Dim logo As Byte() = {0, 1, 2, 255, 39}
+        Assert.True(MDB.UpdateBlob("Pic", "Img", " WHERE Code='P1'", logo))
+        Dim rs As GMDBResultSet = Nothing
+        Assert.True(MDB.ExecuteQueryWithResult("SELECT Img, Remark FROM Pic WHERE Code=?", rs, 0, "P1"))
+        Assert.Equal(logo, CType(rs.rdoColumns("Img").Value, Byte()))
+        Assert.True(IsDBNull(rs.rdoColumns("Remark").Value))
+    End Sub
+
+    <Fact>
+    Public Sub ConverterDatePatternsReadMAsMonthOrMinuteLikeVB()
+        Dim c As GSQLConverter = GBGlobal.GB.SQLConverter
+        Dim d As String = "CAST('2024-03-05 14:07:09' AS timestamp)"
+        Dim rs As GMDBResultSet = Nothing
+        Assert.True(MDB.ExecuteQueryWithResult("SELECT " & c.GFormatDate(MDB.BaseType, d, "yyyy/mm/dd") & " AS A, " & c.GFormatDate(MDB.BaseType, d, "hh:nn") & " AS B, " & c.GFormatDate(MDB.BaseType, d, "d.M.yyyy HH:mm") & " AS C, " & c.GDateDiff(GDeclaration.EDBDriverType.EDBDriverTypeAccess, "n", d, "CAST('2024-03-05 15:00:00' AS timestamp)") & " AS D", rs, 0))
+        Assert.Equal("2024/03/05", rs.rdoColumns("A").Value)
+        Assert.Equal("14:07", rs.rdoColumns("B").Value)
+        Assert.Equal("5.3.2024 14:07", rs.rdoColumns("C").Value)
+        Assert.Equal(53, CInt(rs.rdoColumns("D").Value))
+    End Sub
+
 End Class

@@ -58,6 +58,9 @@ namespace TorvoZo.Devices
         public abstract void Initialize(DeviceInitializeOptions deviceInitOptions);
         public abstract void Shutdown();
         public abstract IAsyncResult BeginInitialize(DeviceInitializeOptions deviceInitOptions, AsyncCallback finishedCallback);
+
+        /// <summary>Starts initializing with no options and no callback.</summary>
+        public IAsyncResult BeginInitialize() { return BeginInitialize(DeviceInitializeOptions.None, null); }
         public abstract void EndInitialize(IAsyncResult ar);
         public abstract bool WaitUntilInitialized(int timeout);
         public abstract bool IsInitialized();

@@ -23,6 +23,7 @@ namespace TorvoZo.Devices
     /// <summary>A device with a cleaning cycle.</summary>
     public interface ICleanable
     {
+        void StartCleaningCycle();
     }
 
     /// <summary>A device with a cash drawer port.</summary>

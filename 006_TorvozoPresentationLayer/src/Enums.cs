@@ -1,0 +1,89 @@
+using System;
+
+namespace Torvozo.PresentationLayer
+{
+    #region ENUMERATOR
+    #region Controls4GenericWindowEnum
+    /// <summary>
+    /// The controls of the generic window; flags, so a manager shows and enables any set of them.
+    /// </summary>
+    [Flags]
+    public enum Controls4GenericWindowEnum
+    {
+        None = 0,
+        FirstOneToOneRelationControl = 0x0001,
+        SecondOneToOneRelationControl = 0x0002,
+        ThirdOneToOneRelationControl = 0x0004,
+        FirstTextBoxControl = 0x0008,
+        SecondTextBoxControl = 0x0010,
+        ThirdTextBoxControl = 0x0020,
+        FirstTimePeriodControl = 0x0040,
+        SecondTimePeriodControl = 0x0080,
+    }
+    #endregion Controls4GenericWindowEnum
+
+    #region DateTimeTypeEnum
+    /// <summary>
+    /// What a date/time capture asks for: a date (today or now as default), a time, or both.
+    /// </summary>
+    public enum DateTimeTypeEnum
+    {
+        DateTime,
+        Date,
+        DateUsingNowInsteadOfToday,
+        Time,
+    }
+    #endregion DateTimeTypeEnum
+
+    #region DateTypeEnum
+    /// <summary>
+    /// Which pickers a small date/time control shows; Date | Time shows both.
+    /// </summary>
+    [Flags]
+    public enum DateTypeEnum
+    {
+        Date = 0x0001,
+        Time = 0x0002,
+    }
+    #endregion DateTypeEnum
+
+    #region EnabledActions4AdditionalDataWindowEnum
+    /// <summary>
+    /// The buttons of the additional data window: which ones are offered (Allow*, GoTo*,
+    /// FinishProcess) and which ones are enabled (Enabled*).
+    /// </summary>
+    [Flags]
+    public enum EnabledActions4AdditionalDataWindowEnum
+    {
+        None = 0,
+        AllowNavigation = 0x0001,
+        AllowSkipping = 0x0002,
+        AllowApplyToAll = 0x0004,
+        EnabledApplyToAll = 0x0008,
+        GoToBack = 0x0010,
+        GoToNext = 0x0020,
+        FinishProcess = 0x0040,
+        EnabledNextFinish = 0x0080,
+        EnabledNextFinishWithSkip = 0x0100,
+        EnabledCancelProcess = 0x0200,
+        EnabledText = 0x0400,
+    }
+    #endregion EnabledActions4AdditionalDataWindowEnum
+
+    #region EMailConfigurationValidityEnum
+    /// <summary>
+    /// The first field of an e-mail configuration that is not valid.
+    /// </summary>
+    public enum EMailConfigurationValidityEnum
+    {
+        EMailConfigurationIsValid,
+        ShipperAddressIsNotValid,
+        SMTPServerAddressIsNotValid,
+        SMTPPortNumberIsNotValid,
+        LoginIsNotValid,
+        PasswordIsNotValid,
+        FeedbackEMailAddressIsNotValid,
+    }
+    #endregion EMailConfigurationValidityEnum
+    #endregion ENUMERATOR
+}

@@ -1,0 +1,423 @@
+''' <summary>
+''' The enumerations of the device layer. A module, so that they are reached both as
+''' GDeclaration.X and, inside GDevice or with Imports GDevice, as X.
+''' </summary>
+Public Module GDeclaration
+
+    ''' <summary>Status of a print request, kept in its XML file and used as the message code of section 0.</summary>
+    Public Enum ERequestStatus
+        ERSNone = 0
+        ERSWait = 1
+        ERSContinuous = 2
+        ERSUsed = 3
+        ERSSaleCancel = 4
+        ERSSaleRetry = 5
+        ERSSuccess = 6
+        ERSSDCodeOK = 7
+        ERSSDExist = 8
+        ERSSDCodeError = 9
+        ERSSDControlTicketNotFound = 10
+        ERSSDCancelError = 11
+        ERSSDEndValidityDateNotFOund = 12
+        ERSWrongKeycard = 13
+        ERSPrinterNotFound = 14
+        ERSBadOrMissingKeycard = 15
+        ERSUserCanceled = 16
+        Processing = 17
+        InPrinting = 18
+        CanceledTicket = 19
+        ComponentError = 20
+        DataCarrierError = 21
+        EERequestStatusCodeCheckingFailed_KeycardTooFarFromAntenna = 22
+        EERequestStatusKeycardIllegible = 23
+        EERequestStatusNotAbleToRewriteOnSingleUseCard = 24
+        EERequestStatusNotEnoughManagerAuthorization = 25
+        EERequestStatusSingleUseMoneticCardCannotBePrinted = 26
+        EERequestStatusStoredValueCardAlreadyCreated = 27
+        EErrorDeviceDatatransfer = 28
+        ERequestStatusAssignedRTickets = 29
+        ERequestStatusAssignedSerialNumber = 30
+        ERequestStatusAssignedSerialNumberToRead = 31
+        ERequestStatusBadCardPositionUnknown = 32
+        ERequestStatusLockToPrint = 33
+        ERequestStatusSCVCardNearlyEmpty = 34
+        ERequestStatusSerialNumberRead = 35
+        ERequestStatusSingleUseCardNotCompatible = 36
+        ERequestStatusUnlockToPrint = 37
+        eRSBadDirCard = 38
+        eRSBadHeadSpooler = 39
+        eRSBadKeyDetector = 40
+        eRSBadKeyDetectorPort = 41
+        eRSBadPort = 42
+        eRSContactlessOK = 43
+        eRSELCOpen = 44
+        eRSKeyCardEncodeError = 45
+        eRSNeedKeyCardPrinter = 46
+        eRSRibbonEnd = 47
+        eRSSupplyEmpty = 48
+        EWriting = 49
+        Failed = 50
+        FailedWithPossiblePrint = 51
+        GDevFatalError = 52
+        GDevStateCommunicationError = 53
+        GDevStateDevFailure = 54
+        GDevStateDevNoData = 55
+        GDevStateDevTimeout = 56
+        GDevStateError = 57
+        GDevStateErrorCommDriver = 58
+        GDevStateInvalidCommand = 59
+        GDevStateInvalidSupportCard = 60
+        GDevStateMoveCardToCardReader = 61
+        GDevStateNoConnection = 62
+        GDevStateNoDevice = 63
+        GDevStatePrinterFailure = 64
+        GDevStateReaderFailure = 65
+        GDevStateShutTerXx = 66
+        GDevStateWaitingForFirstStatus = 67
+        GDevStateWrongParameter = 68
+        GDevUnknownFirmwareVersion = 69
+        HS2_CONTROL_DEVICE__ERROR = 70
+        HS2_CONTROL_DEVICE__READ_BARCODE_ERROR = 71
+        InfoOK = 72
+        InvalidAsnwer = 73
+        NotConnectedToGSDKeyD = 74
+        NotSaleableTicket = 75
+        Offline = 76
+        PArrayCorrupted = 77
+        PrinterNotResponding = 78
+        PrinterOverheated = 79
+        RequestError = 80
+        TCPNotConnected = 81
+        UNDEFINED = 82
+    End Enum
+
+    ''' <summary>Printer type, stored as its number in GDevice.ini ([PrinterN] Type) and in the print layouts.</summary>
+    Public Enum EPrinterType
+        EPTNone = 0
+        EPTIER512 = 1
+        EPTUBI401 = 2
+        EPTINTERMECF4 = 3
+        EPTINTERMEC4100 = 4
+        EPTSD360 = 5
+        EPTIER411 = 6
+        EPTINTERMEC3400 = 7
+        EPTSD360_3 = 8
+        EPTSD370_TX_3 = 9
+        EPTEvolisSB = 10
+        EPTEvolisSBT = 11
+        EPTEpsonTM88 = 12
+        EPTWinPrinter = 13
+        EPTKeyDuo = 14
+        EPTBCScanner = 15
+        EPTBGenericXML = 16
+        EPTINTERMECPF4_USB = 17
+        EPTINTERMECPM43C = 18
+        EPTINTERMECPM45C = 19
+        EPTCoUnlimited1S = 20
+        EPTCoUnlimited3S = 21
+        EPTVirtualDTA = 22
+        EPTCoUnlimitedLeporello = 23
+        EPTCOUnlimitedBasicOPOS = 24
+        EPTVirtualPrinter = 25
+        EPTKeyDetectorGate = 26
+        EPTMobileReaderGate = 27
+        EPTSD805 = 28
+        co460 = 29
+        co460BonCadeau = 30
+        CoderUnlimitedRecycler = 31
+        coX70 = 32
+        eCardPrinter_CP8000_KD = 33
+        eCardPrinter_CP820 = 34
+        ECPRNoName = 35
+        ECPRStar300 = 36
+        EPrinterATLASBT1500R = 37
+        EPrinterDualFeeder = 38
+        EPrinterEvolisDesignation = 39
+        EPrinterEvolisDuo = 40
+        EPRTCognitiveFKP3Support = 41
+        EPRTCognitiveFKP5Support = 42
+        EPRTPrintPlus2M = 43
+        EPRTPrintPlus2MFF = 44
+        EPRTPrintPlus2MS = 45
+        EPRTReceiptPrinter = 46
+        EPRTTPF70 = 47
+        EPRTTPF85 = 48
+        EPTPapterminal = 49
+        F25Duplex = 50
+        F30Duplex = 51
+        FiscalPrinter = 52
+        PDFP = 53
+        PrinterCOM485 = 54
+        PrinterKDGateSoftwareNolog = 55
+        PTYP_GenericPrinter_OESC_Virtual = 56
+        TICKETREADER = 57
+        TICKETREADER_H_0_LC2 = 58
+        TICKETREADER_SI0 = 59
+        ZXP9 = 60
+    End Enum
+
+    ''' <summary>Paper source of a printer, stored as its number in GDevice.ini (PaperSource_N, CompanyN entries).</summary>
+    Public Enum EPaperSource
+        EPSNone = 0
+        EPSPaper = 1
+        EPSKeyCardStack = 2
+        EPSFrontKeyCard = 3
+        EPSOnitContactLess = 4
+        EPSFrontPaper = 5
+        EPSPaperBack = 6
+        EPSKeyCardStack1 = 7
+        EPSKeyCardStack2 = 8
+        EPSKeycardStack3 = 9
+        EPSPaperStack1 = 10
+        EPSPaperStack2 = 11
+        EPSPaperStack3 = 12
+        EPSKeyCardStack1_2 = 13
+        EPSKeyCardStack1_3 = 14
+        EPSKeyCardStack2_3 = 15
+        EPSKeyCardStack1_2_3 = 16
+        EPSPaperStack1_2 = 17
+        EPSPaperStack1_3 = 18
+        EPSPaperStack2_3 = 19
+        EPSPaperStack1_2_3 = 20
+        EPSPaper1 = 21
+        EPSPaper2 = 22
+        EPSKeyTicketFanfold1 = 23
+        EPSDisk = 24
+        AB_FIRST = 25
+        AB_ONLY = 26
+        ABC_FIRST = 27
+        ABC_ONLY = 28
+        ANY_LEPORELLO_PAGE = 29
+        Cartes = 30
+        Cartes2 = 31
+        Cartes2BAC = 32
+        CartesBAC = 33
+        CartesDEnsemble = 34
+        CartesEnsembleBAC = 35
+        CR80Printer = 36
+        DONOTHING = 37
+        EDLabelPrinterAutoEject = 38
+        EDLabelPrinterFeeder1 = 39
+        EDLabelPrinterFeeder2 = 40
+        EDLabelPrinterPreFeeder1 = 41
+        EDLabelPrinterPreFeeder2 = 42
+        EDLabelPrinterPreFeeder2Both = 43
+        ENone = 44
+        EPS_PRINTER = 45
+        ePSContactless = 46
+        EPSFeeder1 = 47
+        EPSFeeder1Reverse = 48
+        EPSFeeder2 = 49
+        EPSFeeder2Reverse = 50
+        EPSFeederBoth = 51
+        EPSFeederBothReverse = 52
+        ePSKeyCardPrinterFeederA = 53
+        ePSKeyCardPrinterFeederB = 54
+        ePSSource0 = 55
+        ePSSource1 = 56
+        ePSSource2 = 57
+        ePSSource3 = 58
+        FRONT_LEGACY = 59
+        FRONT_SIDE = 60
+        IDCARD_PRINTER = 61
+        LEPORELLO_PAGE_1 = 62
+        LEPORELLO_PAGE_2 = 63
+        Manual = 64
+        RFReader = 65
+        STACKER_A = 66
+        STACKER_A_ONLY = 67
+        STACKER_A_REENTRY = 68
+        STACKER_B = 69
+        STACKER_B_ONLY = 70
+        STACKER_C = 71
+        STACKER_C_ONLY = 72
+        STACKER_LEGACY = 73
+        WithDrawal = 74
+    End Enum
+
+    ''' <summary>Connections: flags, so that a printer type lists the ones it allows.</summary>
+    <Flags()>
+    Public Enum EConnectType
+        ECNone = 0
+        ECSerial = 1
+        ECParallel = 2
+        ECUSB = 4
+        ECWinPrinter = 8
+        ECKeyboard = 16
+        ECDisk = 32
+        ECURL = 64
+        TCP = 128
+        ECTNullModem = 256
+        ECTStraight = 512
+        ECTPrinter = 1024
+    End Enum
+
+    Public Enum EPictureType
+        EPITNone = 0
+        EPITBlackWhite = 1
+        EPITColor = 2
+    End Enum
+
+    Public Enum EReaderType
+        ERDPrinter = 0
+        ERDBarCode = 1
+        ERDTC42 = 2
+        SmartCard = 3
+    End Enum
+
+    ''' <summary>Chip of a keycard; its number is the first part of a chip serial number.</summary>
+    Public Enum EChipType
+        Flexspace = 1
+        AxessCompatibleTI = 2
+        AxessCompatibleInfineon = 3
+        KCV4050 = 4
+        SwatchV4050 = 5
+        KCISOCombiLegic = 6
+        KCEco = 7
+        KeyTicket = 8
+        KCISO = 9
+        KCISODual = 10
+    End Enum
+
+    Public Enum SupportTypeEnum
+        Print = 0
+        Cancel = 1
+        BOX = 2
+        gNULL = 3
+        PrinterTicket = 4
+        Ticket = 5
+    End Enum
+
+    Public Enum MediaKindEnum
+        Paper = 0
+        KeyTicket = 1
+        Keycard = 2
+        SwatchGloves = 3
+        Badge = 4
+        Barcode = 5
+        Contactless = 6
+        FreeCard = 7
+        Magnetic = 8
+        mkThermo = 9
+        RF = 10
+        SmartCard = 11
+        Ticket = 12
+    End Enum
+
+    Public Enum EDisplayType
+        EDTEpson = 0
+        EDTCitizen = 1
+        EDTKC350 = 2
+    End Enum
+
+    Public Enum ECardSupportType
+        ECSNone = 0
+        ECSNoCard = 1
+        ECSTrack2 = 2
+        ECardSupportSmart = 3
+    End Enum
+
+    Public Enum WaitForTicketModeEnum
+        PutKeycard = 0
+        RemoveKeycard = 1
+        InsertTicket = 2
+    End Enum
+
+    ''' <summary>Message section of a class of GDevice (the same numbers as EMessageArborescence and EMsgCategory).</summary>
+    Public Enum EGDevDomain
+        EGDevMRequest = 25
+        GTskPrinting = 27
+    End Enum
+
+    ''' <summary>Font style of a field: flags.</summary>
+    <Flags()>
+    Public Enum EFieldStyle
+        EFSRegular = 0
+        EFSBold = 1
+        EFSItalic = 2
+        EFSUnderLine = 4
+        eReverse = 8
+    End Enum
+
+    Public Enum EFieldType
+        EFDTXT = 0
+        EFDIMG = 1
+        BarCode = 2
+        EFDDTE = 3
+        CodeToIdentifyTheUseOfCrossSheet = 4
+        eAccessControlBarcode = 5
+        EFDCTN = 6
+        EFDCTS = 7
+        EFDCTU = 8
+        EFDLUH = 9
+        EFDTF3 = 10
+        EFDUCN = 11
+        eFillInTextBox = 12
+        eSerialNumber = 13
+        eSerialNumberFull = 14
+        eSerialNumberWithLuhnKey = 15
+        eSpecimenDate = 16
+        eSpecimenNumber = 17
+        eTicketCode = 18
+        eUserPicture = 19
+        IDOtherPersonNumberInBarCode10 = 20
+        IDPerso = 21
+        IDPersoInBarCode10 = 22
+        IDPersoInBarCode7 = 23
+        IDPersoWithLuhnKey = 24
+        lblEtiquette = 25
+        lblField = 26
+        LINK = 27
+        LoadedPictureField = 28
+        MultiLineText = 29
+        QRCode = 30
+    End Enum
+
+    ''' <summary>Writing direction of a field, stored as its number in the print layouts.</summary>
+    Public Enum EFieldWritingDirection
+        EFWDLeftToRight = 0
+        EFWDTopToBottom = 1
+        EFWDRightToLeft = 2
+        EFWDBottomToTop = 3
+        Ascending = 4
+        Descending = 5
+        EFWDAny = 6
+        EFWDUnset = 7
+        Left = 8
+        Right = 9
+    End Enum
+
+    Public Enum ERequestType
+        ERTNone = 0
+        ERTPrint = 1
+    End Enum
+
+    Public Enum ERTRequestMoneticType
+        EDebit = 0
+        EGetValue = 1
+        EOperationAFF = 2
+        EOperationTotal = 3
+        eRTCheckPerm = 4
+        eRTNone = 5
+        eRTRead = 6
+        eRTWrite = 7
+    End Enum
+
+    Public Enum NotifyNotSecureEnum
+        None = 0
+    End Enum
+
+    ''' <summary>Message sections of the GDevice catalogue, beside the numbered ones (0 status, 3 printer type, ...).</summary>
+    Public Enum EMessageArborescence
+        EMsgGlobal = 24
+        EMsgGDevi = 25
+    End Enum
+
+    Public Enum EEvoKDModel
+        eEvoKDGate = 0
+        eEvoKDLib = 1
+        KDModelCollector = 2
+        KDModelGate = 3
+    End Enum
+
+End Module

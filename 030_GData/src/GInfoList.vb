@@ -1,0 +1,40 @@
+Option Strict Off
+Option Explicit On
+
+''' <summary>
+''' A list of values offered for a more-info (InfoList), whose items are GInfoListItem. Records are
+''' stored through GGlobal.MMoreInfo.
+''' </summary>
+Public Class GInfoList
+
+    Public CompanyCode As New GBasic.GBString
+    Public Code As New GBasic.GBString
+    Public Label As New GBasic.GBString
+    Public Type As GDeclaration.EInfoListType
+    Public ExternalRef As New GBasic.GBString
+
+    Public Shared Function MakeItemList(ByVal Company As GCompany, ByVal WithSuppliers As Boolean) As GBasic.GItemList
+        Return GGData.MakeDefaultItemList("InfoList", Company, WithSuppliers)
+    End Function
+
+    Public Function AddNew(ByVal GCommit As Boolean) As Boolean
+        Return GGlobal.MMoreInfo.AddNewInfoList(Me, GCommit)
+    End Function
+
+    Public Function Update(ByVal GCommit As Boolean) As Boolean
+        Return GGlobal.MMoreInfo.UpdateInfoList(Me, GCommit)
+    End Function
+
+    Public Function Delete(ByVal GCommit As Boolean) As Boolean
+        Return GGlobal.MMoreInfo.DeleteInfoList(Me, GCommit)
+    End Function
+
+    Public Function FindFirstInfoListItem(ByRef InfoListItem As GInfoListItem) As Boolean
+        Return GGlobal.MMoreInfo.FindFirstInfoListItem(Me, InfoListItem)
+    End Function
+
+    Public Function FindNextInfoListItem(ByRef InfoListItem As GInfoListItem) As Boolean
+        Return GGlobal.MMoreInfo.FindNextInfoListItem(InfoListItem)
+    End Function
+
+End Class

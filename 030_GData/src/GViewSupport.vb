@@ -1,0 +1,45 @@
+Option Strict Off
+Option Explicit On
+
+''' <summary>
+''' Pairs a data-layer support with the reader and reader source that read it (the view side of
+''' GPrintSupport).
+''' </summary>
+Public Class GViewSupport
+
+    Private ReadOnly _support As GSupport
+    Private ReadOnly _reader As GDevice.GReader
+    Private ReadOnly _readerSource As GDevice.PrinterSource
+
+    Public Sub New(ByVal support As GSupport, ByVal reader As GDevice.GReader, ByVal readerSource As GDevice.PrinterSource)
+        _support = support
+        _reader = reader
+        _readerSource = readerSource
+    End Sub
+
+    Public ReadOnly Property Support As GSupport
+        Get
+            Return _support
+        End Get
+    End Property
+
+    Public ReadOnly Property Reader As GDevice.GReader
+        Get
+            Return _reader
+        End Get
+    End Property
+
+    Public ReadOnly Property ReaderSource As GDevice.PrinterSource
+        Get
+            Return _readerSource
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Drops the view supports that GDevice keeps, so they are read again after a reconnection.
+    ''' </summary>
+    Public Shared Sub ResetCache()
+        GDevice.GDSupportView.Reset()
+    End Sub
+
+End Class

@@ -1,0 +1,70 @@
+Imports System.Diagnostics
+
+''' <summary>
+''' The calls into the system (GB.FSystem). A "window" of another program is the process that
+''' shows it, and its handle that process's id.
+''' </summary>
+Public Class GFSystem
+
+    Public ReadOnly SysSpecialFolder As New GFSpecialFolder
+
+    Public Sub Sleep(ByVal Milliseconds As Integer)
+        Threading.Thread.Sleep(Milliseconds)
+    End Sub
+
+    Public Function GetTempDir() As String
+        Return Path.GetTempPath()
+    End Function
+
+    Public Function GetComputerName() As String
+        Return Environment.MachineName
+    End Function
+
+    ''' <summary>
+    ''' The handle of the program named ClassName, or of the window titled Title; 0 when none
+    ''' runs.
+    ''' </summary>
+    Public Function FindWindowByName(ByVal ClassName As String, ByVal Title As String) As Integer
+        For Each p As Process In Process.GetProcesses()
+            If (Not String.IsNullOrEmpty(ClassName) AndAlso String.Equals(p.ProcessName, ClassName, StringComparison.OrdinalIgnoreCase)) _
+                OrElse (Not String.IsNullOrEmpty(Title) AndAlso p.MainWindowTitle = Title) Then
+                Return p.Id
+            End If
+        Next
+        Return 0
+    End Function
+
+    ''' <summary>
+    ''' Asks the program of the window to close; one that can't be asked is ended.
+    ''' </summary>
+    Public Sub CloseWindow(ByVal Wnd As Integer)
+        Dim p As Process = Process.GetProcessById(Wnd)
+        If Not p.CloseMainWindow() Then p.Kill()
+    End Sub
+
+    Public Sub SetFocusWindow(ByVal Wnd As Integer)
+        AppActivate(Wnd)
+    End Sub
+
+End Class
+
+''' <summary>
+''' The folders that the system keeps for every user; WithSeparator ends the path with one.
+''' </summary>
+Public Class GFSpecialFolder
+
+    Public Function GetDesktopDirectoryCommon(ByVal WithSeparator As Boolean) As String
+        Return Folder(Environment.SpecialFolder.CommonDesktopDirectory, WithSeparator)
+    End Function
+
+    Public Function GetProgramsCommon(ByVal WithSeparator As Boolean) As String
+        Return Folder(Environment.SpecialFolder.CommonPrograms, WithSeparator)
+    End Function
+
+    Private Shared Function Folder(ByVal Which As Environment.SpecialFolder, ByVal WithSeparator As Boolean) As String
+        Dim s As String = Environment.GetFolderPath(Which)
+        If WithSeparator Then s &= Path.DirectorySeparatorChar
+        Return s
+    End Function
+
+End Class

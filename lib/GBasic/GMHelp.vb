@@ -1,0 +1,15 @@
+''' <summary>
+''' The help file of a program (FileName) and the display of its pages.
+''' </summary>
+Public Class GMHelp
+
+    Public FileName As String = ""
+
+    ''' <summary>
+    ''' Shows the page Topic of the help file over the window Handle.
+    ''' </summary>
+    Public Sub DisplayTopic(ByVal Handle As Integer, ByVal Topic As String)
+        Windows.Forms.Help.ShowHelp(Windows.Forms.Control.FromHandle(New IntPtr(Handle)), FileName, Windows.Forms.HelpNavigator.Topic, Topic)
+    End Sub
+
+End Class

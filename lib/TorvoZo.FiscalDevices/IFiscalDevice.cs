@@ -1,0 +1,77 @@
+using System;
+using SelraLia;
+
+namespace TorvoZo.FiscalDevices
+{
+    /// <summary>
+    /// A fiscal device (fiscal printer or journal) driven by a plug-in. The host listens to its
+    /// events and disposes it when done.
+    /// </summary>
+    public interface IFiscalDevice : IDisposable
+    {
+        event EventHandler<TraceEventArgs> Trace;
+        event EventHandler DeviceStateChanged;
+        event EventHandler<ErrorClearedEventArgs> ErrorCleared;
+        event EventHandler<ErrorOccurredEventArgs> ErrorOccurred;
+        event EventHandler<IrregularityDetectedEventArgs> IrregularityDetected;
+        event EventHandler<JournalizeEventArgs> Journalize;
+    }
+
+    /// <summary>
+    /// Implemented by fiscal devices that keep shifts.
+    /// </summary>
+    public interface IShift
+    {
+    }
+
+    /// <summary>A trace line of the device, with its level.</summary>
+    public class TraceEventArgs : EventArgs
+    {
+        public TraceEventArgs(TraceLevel level, string message)
+        {
+            Level = level;
+            Message = message;
+        }
+
+        public TraceLevel Level { get; }
+        public string Message { get; }
+    }
+
+    /// <summary>
+    /// An event of the device carrying data; ToExtendedString gives its kind and data for a log.
+    /// </summary>
+    public abstract class FiscalDeviceEventArgs : EventArgs
+    {
+        protected FiscalDeviceEventArgs(string data)
+        {
+            Data = data;
+        }
+
+        public string Data { get; }
+
+        public string ToExtendedString()
+        {
+            return GetType().Name + ": " + Data;
+        }
+    }
+
+    public class ErrorClearedEventArgs : FiscalDeviceEventArgs
+    {
+        public ErrorClearedEventArgs(string data) : base(data) { }
+    }
+
+    public class ErrorOccurredEventArgs : FiscalDeviceEventArgs
+    {
+        public ErrorOccurredEventArgs(string data) : base(data) { }
+    }
+
+    public class IrregularityDetectedEventArgs : FiscalDeviceEventArgs
+    {
+        public IrregularityDetectedEventArgs(string data) : base(data) { }
+    }
+
+    public class JournalizeEventArgs : FiscalDeviceEventArgs
+    {
+        public JournalizeEventArgs(string data) : base(data) { }
+    }
+}

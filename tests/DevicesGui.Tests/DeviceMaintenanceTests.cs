@@ -1,0 +1,87 @@
+using System;
+using System.Linq;
+using System.Windows.Forms;
+using TorvoZo.Devices;
+using TorvoZo.Devices.Gui;
+using Xunit;
+
+namespace DevicesGui.Tests
+{
+    public class DeviceMaintenanceTests
+    {
+        [Fact]
+        public void CommandLineSelectsTheDeviceAndItsPortFromTheListsAndConnects()
+        {
+            using (DeviceMaintenanceForm form = new DeviceMaintenanceForm(new[] { "cox70tx", "lpt3" }))
+            {
+                ComboBox types = Find<ComboBox>(form, "cmbDeviceType");
+                ComboBox ports = Find<ComboBox>(form, "cmbDevicePort");
+                Assert.Equal("Cox70TX", types.SelectedItem.ToString());
+                Assert.Equal(new[] { "LPT1", "LPT2", "LPT3", "LPT4" }, ports.Items.Cast<object>().Select(i => i.ToString()));
+                Assert.Equal("LPT3", ports.SelectedItem.ToString());
+                // no coder on this port: the device reports itself not online, so nothing is offered
+                Assert.NotEqual(string.Empty, Find<TextBox>(form, "textBoxPowerState").Text);
+                Assert.False(Find<Button>(form, "buttonDownload").Enabled);
+                Assert.False(Find<Button>(form, "buttonStartCleaningCycle").Enabled);
+                form.Close();
+            }
+        }
+
+        [Fact]
+        public void PortWithoutNumberAfterItsPrefixIsRefused()
+        {
+            Assert.Throws<FormatException>(() => new DeviceMaintenanceForm(new[] { "KeyDetector", "COMx" }));
+        }
+
+        [Fact]
+        public void SimulatorConnectsFromTheFormAndShowsItsState()
+        {
+            using (DeviceMaintenanceForm form = new DeviceMaintenanceForm(new string[0]))
+            {
+                form.Show();
+                ComboBox types = Find<ComboBox>(form, "cmbDeviceType");
+                types.SelectedItem = types.Items.Cast<object>().Single(i => i.ToString() == "Coder Simulator");
+                Assert.Equal("None", Find<ComboBox>(form, "cmbDevicePort").SelectedItem.ToString());
+
+                Find<Button>(form, "buttonConnect").PerformClick();
+
+                Assert.Equal("Normal / Online / Idle", Find<TextBox>(form, "textBoxPowerState").Text);
+                Assert.Equal("Coder Simulator with GUI", Find<TextBox>(form, "textBoxName").Text);
+                Assert.True(Find<Button>(form, "buttonDownload").Enabled);
+                Assert.True(Find<Button>(form, "buttonStartCleaningCycle").Enabled);
+                form.Close();
+            }
+        }
+
+        [Fact]
+        public void FirmwareUpdateFormTakesTheFileToTheDevicesUpdateCall()
+        {
+            Device simulator = DeviceFactory.CreateDevice(new CoderSimulatorConfig());
+            using (FirmwareUpdateForm dlg = new FirmwareUpdateForm(simulator, "TX020103.x70", null))
+            {
+                Assert.Equal(DialogResult.OK, dlg.ShowDialog());
+            }
+
+            // a device without firmware update is left alone and the dialog answers No
+            Device printer = DeviceFactory.CreateDevice(new WindowsPrinterConfig());
+            using (FirmwareUpdateForm dlg = new FirmwareUpdateForm(printer, "TX020103.x70", null))
+            {
+                Assert.Equal(DialogResult.No, dlg.ShowDialog());
+            }
+        }
+
+        [Fact]
+        public void ConfigFactoryPutsThePortWhereTheModelTakesIt()
+        {
+            WindowsPrinterConfig printer = (WindowsPrinterConfig)DeviceConfigFactory.CreateDeviceConfig(DeviceType.WindowsPrinter, "Office");
+            Assert.Equal("Office", printer.PrinterName);
+            Assert.Equal("COM4", ((KeyDetectorDuoConfig)DeviceConfigFactory.CreateDeviceConfig(DeviceType.KeyDetectorDuo, "COM4")).PortName);
+            Assert.Null(DeviceConfigFactory.CreateDeviceConfig(DeviceType.SerialNumberInputGui, "COM1"));
+        }
+
+        private static T Find<T>(Form form, string name) where T : Control
+        {
+            return (T)form.Controls.Find(name, false).Single();
+        }
+    }
+}

@@ -1,0 +1,218 @@
+''' <summary>
+''' GData on the database GData (db/GData.sql), reached by the DSNs of g7/Ini/GData.ini. Each test
+''' writes inside a transaction that it rolls back, so the database keeps only its seed rows.
+''' </summary>
+Public Class GDataTests
+    Implements IDisposable
+
+    Private ReadOnly GD As GGData = (New GDGlobal).GD
+    Private ReadOnly Company01 As New GBString("01")
+
+    Public Sub New()
+        Assert.True(GD.Init(), "GGData.Init: run db/setup, G7PATH=g7")
+        Assert.True(GD.BeginTransaction())
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        GD.EndTransaction(False)
+    End Sub
+
+    <Fact>
+    Public Sub InitFindsTheOnlyCompanyAndLeavesUnconfiguredContractModulesOut()
+        Assert.Equal(1, GD.NumberOfCompany)
+        Assert.Equal("01", GD.CompanyCode.Value)
+        ' The contract modules are loaded, but none has a DSN in GData.ini.
+        Assert.Null(GD.GDCB)
+        Assert.Null(GD.GDCBedDay)
+    End Sub
+
+    <Fact>
+    Public Sub CompanyRoundTrip()
+        Dim Company As New GCompany
+        Company.Code.Value = "T1"
+        Company.Name.Value = "Test company"
+        Assert.True(Company.AddNew(False), GD.Error.ToString())
+        Company.Name.Value = "Renamed"
+        Assert.True(Company.Update(False), GD.Error.ToString())
+        Dim Found As New GCompany
+        Assert.True(GD.FindCompany(New GBString("T1"), Found))
+        Assert.Equal("Renamed", Found.Name.Value.Trim())
+        Assert.True(Found.Delete(False), GD.Error.ToString())
+        Assert.False(GD.FindCompany(New GBString("T1"), New GCompany))
+    End Sub
+
+    Private Function NewTicket(ByVal Code As String) As GTicket
+        Dim Ticket As New GTicket
+        Ticket.CompanyCode.Value = "01"
+        Ticket.Code.Value = Code
+        Ticket.Label.Value = "Day pass"
+        Ticket.MinUnit = 1
+        Ticket.MaxUnit = 1
+        Ticket.TType = GDeclaration.ETicketType.ETTSimpleTicket
+        Ticket.PriceMode = GDeclaration.ETicketPriceMode.ETPMAutomaticPrice
+        Ticket.ProductType_CompanyCode.Value = "01"
+        Ticket.ProductType_Code.Value = "P"
+        Ticket.CustomerType_CompanyCode.Value = "01"
+        Ticket.CustomerType_Code.Value = "C"
+        Ticket.Unit_CompanyCode.Value = "01"
+        Ticket.Unit_Code.Value = "U"
+        Return Ticket
+    End Function
+
+    <Fact>
+    Public Sub TicketRoundTrip()
+        Dim Ticket As GTicket = NewTicket("TK1")
+        Assert.True(Ticket.AddNew(False), GD.Error.ToString())
+        Ticket.Label.Value = "Two days"
+        Assert.True(Ticket.Update(False), GD.Error.ToString())
+        Dim Found As New GTicket
+        Assert.True(GD.FindTicket(Company01, New GBString("TK1"), 1, Found), GD.Error.ToString())
+        Assert.Equal("Two days", Found.Label.Value.Trim())
+        Assert.True(Found.Delete(True, False), GD.Error.ToString())
+        Assert.False(GD.FindTicket(Company01, New GBString("TK1"), 1, New GTicket))
+    End Sub
+
+    Private Sub AddCalendar()
+        Dim Calendar As New GCalendar
+        Calendar.CompanyCode.Value = "01"
+        Calendar.Code.Value = "CAL"
+        Calendar.Label.Value = "Prices"
+        Calendar.CType = GDeclaration.ECalendarType.ECATPrice
+        Assert.True(Calendar.AddNew(False), GD.Error.ToString())
+        Dim PeriodType As New GPeriodType
+        PeriodType.CompanyCode.Value = "01"
+        PeriodType.Calendar_Code.Value = "CAL"
+        PeriodType.Calendar_Type = GDeclaration.ECalendarType.ECATPrice
+        PeriodType.Code.Value = "HIGH"
+        PeriodType.Label.Value = "High season"
+        Assert.True(PeriodType.AddNew(False), GD.Error.ToString())
+        Dim Period As New GPeriod
+        Period.CompanyCode.Value = "01"
+        Period.Calendar_Code.Value = "CAL"
+        Period.Calendar_Type = GDeclaration.ECalendarType.ECATPrice
+        Period.PeriodType_Code.Value = "HIGH"
+        Period.StartDate.Value = New Date(2000, 1, 1)
+        Period.EndDate.Value = New Date(2099, 12, 31)
+        Assert.True(Period.AddNew(False), GD.Error.ToString())
+    End Sub
+
+    Private Function NewPriceGroup(ByVal Code As String, ByVal Exclusive As Boolean) As GPriceGroup
+        Dim PriceGroup As New GPriceGroup
+        PriceGroup.CompanyCode.Value = "01"
+        PriceGroup.Code.Value = Code
+        PriceGroup.Label.Value = "Group " & Code
+        PriceGroup.PGType = GDeclaration.EPriceGroupType.EPGDescribed
+        PriceGroup.Calendar_CompanyCode.Value = "01"
+        PriceGroup.Calendar_Code.Value = "CAL"
+        PriceGroup.Calendar_Type = GDeclaration.ECalendarType.ECATPrice
+        PriceGroup.Exclusive.Value = Exclusive
+        Return PriceGroup
+    End Function
+
+    <Fact>
+    Public Sub PriceGroupRoundTrip()
+        AddCalendar()
+        Dim PriceGroup As GPriceGroup = NewPriceGroup("PG1", False)
+        Assert.True(PriceGroup.AddNew(False), GD.Error.ToString())
+        PriceGroup.Label.Value = "Adults"
+        Assert.True(PriceGroup.Update(False), GD.Error.ToString())
+        Dim Found As New GPriceGroup
+        Assert.True(Found.Find(Company01, New GBString("PG1")), GD.Error.ToString())
+        Assert.Equal("Adults", Found.Label.Value.Trim())
+        Assert.True(Found.Delete(True, False), GD.Error.ToString())
+        Assert.False(New GPriceGroup().Find(Company01, New GBString("PG1")))
+    End Sub
+
+    ''' <summary>
+    ''' A price group with no price for a ticket sells it at the price of the company's default
+    ''' price group, unless it is exclusive.
+    ''' </summary>
+    <Fact>
+    Public Sub PriceOfATicketFallsBackToTheDefaultPriceGroupUnlessExclusive()
+        AddCalendar()
+        Dim Ticket As GTicket = NewTicket("TK2")
+        Assert.True(Ticket.AddNew(False), GD.Error.ToString())
+        For Each pg As GPriceGroup In {NewPriceGroup("DEF", False), NewPriceGroup("OPEN", False), NewPriceGroup("EXCL", True)}
+            Assert.True(pg.AddNew(False), GD.Error.ToString())
+        Next
+        Dim Company As New GCompany
+        Assert.True(GD.FindCompany(Company01, Company))
+        Company.PriceGroup_CompanyCode.Value = "01"
+        Company.PriceGroup_Code.Value = "DEF"
+        Assert.True(Company.Update(False), GD.Error.ToString())
+        Dim DefaultPrice As New GPrice
+        DefaultPrice.CompanyCode.Value = "01"
+        DefaultPrice.PriceGroup_CompanyCode.Value = "01"
+        DefaultPrice.PriceGroup_Code.Value = "DEF"
+        DefaultPrice.Ticket_CompanyCode.Value = "01"
+        DefaultPrice.Ticket_Code.Value = "TK2"
+        DefaultPrice.Ticket_MinUnit = 1
+        DefaultPrice.PeriodType_CompanyCode.Value = "01"
+        DefaultPrice.PeriodType_cal.Value = "CAL"
+        DefaultPrice.PeriodType_CalType = GDeclaration.ECalendarType.ECATPrice
+        DefaultPrice.PeriodType_Code.Value = "HIGH"
+        DefaultPrice.TCurrency_CompanyCode.Value = GD.MainCurrency.CompanyCode.Value
+        DefaultPrice.TCurrency_Code.Value = GD.MainCurrency.Code.Value
+        DefaultPrice.Price.Value = 42
+        Assert.True(DefaultPrice.AddNew(False), GD.Error.ToString())
+        Dim Price As New GBDouble
+        Dim Day As New GBDate(New Date(2030, 7, 1))
+        Dim Open As New GPriceGroup
+        Assert.True(Open.Find(Company01, New GBString("OPEN")))
+        Assert.True(Open.FindPriceWithDate(Ticket, 1, GD.MainCurrency.Code, Day, Price, False), GD.Error.ToString())
+        Assert.Equal(42.0, Price.Value)
+        Dim Excl As New GPriceGroup
+        Assert.True(Excl.Find(Company01, New GBString("EXCL")))
+        Assert.False(Excl.FindPriceWithDate(Ticket, 1, GD.MainCurrency.Code, Day, Price, False))
+    End Sub
+
+    <Fact>
+    Public Sub CashDeskRoundTrip()
+        Dim CashDesk As New GCashDesk
+        CashDesk.CompanyCode.Value = "01"
+        CashDesk.Code.Value = "CD1"
+        CashDesk.Label.Value = "Front desk"
+        CashDesk.LockKey.Value = "KEY-CD1"
+        Assert.True(CashDesk.AddNew(False), GD.Error.ToString())
+        CashDesk.Label.Value = "Back desk"
+        Assert.True(CashDesk.Update(False), GD.Error.ToString())
+        Dim Found As New GCashDesk
+        Assert.True(GD.FindCashDesk(Company01, New GBString("CD1"), Found), GD.Error.ToString())
+        Assert.Equal("Back desk", Found.Label.Value.Trim())
+        Assert.True(Found.Delete(False), GD.Error.ToString())
+        Assert.False(GD.FindCashDesk(Company01, New GBString("CD1"), New GCashDesk))
+    End Sub
+
+    ''' <summary>
+    ''' A cashier's profile allows only the services linked to it.
+    ''' </summary>
+    <Fact>
+    Public Sub ProfileRefusesAServiceItDoesNotHave()
+        ' GSafe has its own connection: its transaction is rolled back here.
+        Assert.True(GSafe.GSA.BeginTransaction())
+        Try
+            For Each code As String In {"SGDTicket", "SGDTicketUpd"}
+                Dim Service As New GSafe.GService
+                Service.Code.Value = code
+                Service.Flag.Value = If(code = "SGDTicket", "80000000000000000000000080000000", "80000000000000000000000080000001")
+                Service.Label.Value = code
+                Assert.True(Service.AddNew())
+            Next
+            Dim Profile As New GSafe.GProfile
+            Profile.CompanyCode.Value = "01"
+            Profile.Code.Value = "SELLER"
+            Profile.Label.Value = "Seller"
+            Assert.True(Profile.AddNew())
+            Dim Ticket As New GSafe.GService
+            Assert.True(GSafe.GSA.FindService(New GBString("SGDTicket"), Ticket))
+            Assert.True(Profile.LinkAutorisation(Ticket))
+            Dim Found As GSafe.GProfile = Nothing
+            Assert.True(GSafe.GSA.FindProfile(Company01, New GBString("SELLER"), Found))
+            Assert.True(Found.Allow("SGDTicket"))
+            Assert.False(Found.Allow("SGDTicketUpd"))
+        Finally
+            GSafe.GSA.EndTransaction(False)
+        End Try
+    End Sub
+
+End Class

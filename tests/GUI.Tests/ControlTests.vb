@@ -1,0 +1,69 @@
+''' <summary>
+''' The input rules of the masked and numeric boxes.
+''' </summary>
+Public Class ControlTests
+
+    ''' <summary>
+    ''' Typing into a GMask as a user does (the key handler is protected).
+    ''' </summary>
+    Private Class TypedMask
+        Inherits GXMask.GMask
+        Public Sub Type(ByVal keys As String)
+            For Each c As Char In keys
+                OnKeyPress(New KeyPressEventArgs(c))
+            Next
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub MaskPlacesTypedDigitsAroundLiteralsAndRefusesLetters()
+        Dim msk As New TypedMask
+        Dim changes As Integer
+        AddHandler msk.Change, Sub(s, e) changes += 1
+        msk.Mask = "##:##"
+        Assert.Equal("  :  ", msk.Text)
+        msk.Type("1x2")
+        Assert.Equal("12:  ", msk.Text)
+        msk.Type("30")
+        Assert.Equal("12:30", msk.Text)
+        Assert.True(changes >= 4)
+        ' Back frees the last digit, and the literal is skipped on the way.
+        msk.Type(ChrW(Keys.Back))
+        Assert.Equal("12:3 ", msk.Text)
+    End Sub
+
+    <Fact>
+    Public Sub MaskFormatsAssignedTextAndUpperCasesWithoutUpperLower()
+        Dim msk As New GXMask.GMask
+        msk.Mask = "##/##/####"
+        msk.Text = "12052020"
+        Assert.Equal("12/05/2020", msk.Text)
+        msk.Text = "1/2"
+        Assert.Equal("12/  /    ", msk.Text)
+        Dim code As New TypedMask
+        code.UpperLower = False
+        code.Mask = "AAAAA"
+        code.Type("ab-c")
+        Assert.Equal("ABC  ", code.Text)
+    End Sub
+
+    <Fact>
+    Public Sub NumericShowsValuesThroughItsFormatAndSign()
+        Dim num As New GXNumeric.GNumeric
+        num.ViewFormat = "##,##0.0#"
+        num.Text = Str(1234.5)
+        Assert.Equal(1234.5.ToString("##,##0.0#"), num.Text)
+        Assert.Equal(1234.5, CDbl(num.Text))
+        num.Text = "-3"
+        Assert.Equal("3.0", num.Text.Replace(Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator, "."))
+        num.Negative = True
+        num.Text = "-3"
+        Assert.Equal(-3.0, CDbl(num.Text))
+        num.Text = "abc"
+        Assert.Equal(0.0, CDbl(num.Text))
+        num.GAllowEmpty = True
+        num.Text = ""
+        Assert.Equal("", num.Text)
+    End Sub
+
+End Class

@@ -1,0 +1,44 @@
+''' <summary>
+''' A dialog opened and answered as a user does (needs a display: run under xvfb-run).
+''' </summary>
+Public Class DialogTests
+
+    ''' <summary>
+    ''' Once the dialog is up, types Text into its field Field and presses Button.
+    ''' </summary>
+    Private Shared Sub Answer(ByVal Field As String, ByVal Text As String, ByVal ParamArray Buttons As String())
+        Dim timer As New Timer With {.Interval = 200}
+        Dim step_ As Integer = 0
+        AddHandler timer.Tick,
+            Sub(s, e)
+                Dim dialog As Form = Form.ActiveForm
+                If dialog Is Nothing AndAlso Application.OpenForms.Count > 0 Then dialog = Application.OpenForms(Application.OpenForms.Count - 1)
+                If dialog Is Nothing Then Return
+                If step_ = 0 Then dialog.Controls(Field).Text = Text
+                If step_ < Buttons.Length Then CType(dialog.Controls(Buttons(step_)), Button).PerformClick()
+                step_ += 1
+                If step_ >= Buttons.Length Then timer.Stop()
+            End Sub
+        timer.Start()
+    End Sub
+
+    <Fact>
+    Public Sub AskIntegerReturnsTheNumberTypedWithinItsRange()
+        Dim gu As GUI.GGUI = New GUI.GUIGlobal().GU
+        Dim value As Integer = 5
+        Answer("mskValue", "7", "cmdOK")
+        Assert.Equal(DialogResult.OK, gu.AskInteger(1, 10, value))
+        Assert.Equal(7, value)
+    End Sub
+
+    <Fact>
+    Public Sub AskIntegerRefusesANumberOutOfRange()
+        Dim gu As GUI.GGUI = New GUI.GUIGlobal().GU
+        Dim value As Integer = 5
+        ' OK does nothing while 99 is out of range; Cancel then closes and value stays.
+        Answer("mskValue", "99", "cmdOK", "cmdCancel")
+        Assert.Equal(DialogResult.Cancel, gu.AskInteger(1, 10, value))
+        Assert.Equal(5, value)
+    End Sub
+
+End Class
