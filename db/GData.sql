@@ -1,8 +1,9 @@
 -- GData: the central master data (companies, tickets, price groups and prices, cash desks,
 -- cashiers, contracts, print layouts), with the tables and columns that GData's SQL reads and
--- writes. Booleans are smallint (GBasic writes them as 1/0); dates are timestamp. The rights of
--- GSafe (Profile, Service, ProfileService) live here too, reached by the DSN GSafe, and so do the
--- contracts of the contract modules GDC* (table Contract) when Ini\GData.ini names their DSN.
+-- writes. Booleans are smallint (GBasic writes them as 1/0); dates are timestamp; whole numbers
+-- default to 0, as the Access number fields did. The rights of GSafe (Profile, Service,
+-- ProfileService) live here too, reached by the DSN GSafe, and so do the contracts of the
+-- contract modules GDC* (table Contract) when Ini\GData.ini names their DSN.
 -- dsn: GData
 -- dsn: GSafe
 CREATE TABLE Contract (
@@ -16,13 +17,13 @@ CREATE TABLE Contract (
   PrivilegedPriceGroup varchar,
   Ticket_CompanyCode varchar,
   Ticket_Code varchar,
-  Ticket_MinUnit integer
+  Ticket_MinUnit integer DEFAULT 0
 );
 CREATE TABLE Calendar (
   Code varchar,
   CompanyCode varchar,
   Label varchar,
-  Type integer,
+  Type integer DEFAULT 0,
   PeriodType_Code varchar,
   InsertDate timestamp,
   UpdateDate timestamp,
@@ -33,27 +34,27 @@ CREATE TABLE CashDeskModel (
   Code varchar,
   Label varchar,
   Password varchar,
-  Valid smallint,
+  Valid smallint DEFAULT 0,
   InsertDate timestamp,
   UpdateDate timestamp,
   Calendar_CompanyCode varchar,
   Calendar_Code varchar,
-  Calendar_Type integer,
+  Calendar_Type integer DEFAULT 0,
   Account_CompanyCode varchar,
   Account_Code varchar,
-  Geographic smallint,
-  LockContractCustomer smallint,
+  Geographic smallint DEFAULT 0,
+  LockContractCustomer smallint DEFAULT 0,
   ExternalRef varchar,
-  SortOrder integer
+  SortOrder integer DEFAULT 0
 );
 CREATE TABLE Cashier (
   CompanyCode varchar,
   Code varchar,
   Name varchar,
-  AmountMonitoring smallint,
+  AmountMonitoring smallint DEFAULT 0,
   Calendar_Code varchar,
   Calendar_CompanyCode varchar,
-  Calendar_Type integer,
+  Calendar_Type integer DEFAULT 0,
   Comment varchar,
   EndDate timestamp,
   ExternalRef varchar,
@@ -61,11 +62,11 @@ CREATE TABLE Cashier (
   InsertDate timestamp,
   Job varchar,
   Mail varchar,
-  MailAdvertCompta integer,
-  MailAdvertDTA integer,
-  MailAdvertExport integer,
-  MailAdvertRide integer,
-  MailAdvertInvoice integer,
+  MailAdvertCompta integer DEFAULT 0,
+  MailAdvertDTA integer DEFAULT 0,
+  MailAdvertExport integer DEFAULT 0,
+  MailAdvertRide integer DEFAULT 0,
+  MailAdvertInvoice integer DEFAULT 0,
   Password varchar,
   PortableNumber varchar,
   Profile_Code varchar,
@@ -75,7 +76,7 @@ CREATE TABLE Cashier (
   Surname varchar,
   TelephonNumber varchar,
   UpdateDate timestamp,
-  Valid smallint
+  Valid smallint DEFAULT 0
 );
 CREATE TABLE TCurrency (
   CompanyCode varchar,
@@ -83,16 +84,16 @@ CREATE TABLE TCurrency (
   Label varchar,
   Code varchar,
   Format varchar,
-  CurrencyType integer,
+  CurrencyType integer DEFAULT 0,
   CurrencyPrecision double precision,
   CashPrecision double precision,
   BusinessRound double precision,
-  BusinessRoundRule integer,
-  CashRoundRule integer,
+  BusinessRoundRule integer DEFAULT 0,
+  CashRoundRule integer DEFAULT 0,
   CodeIso varchar,
-  WithBlank smallint,
+  WithBlank smallint DEFAULT 0,
   ExternalRef varchar,
-  SymbolFirst smallint
+  SymbolFirst smallint DEFAULT 0
 );
 CREATE TABLE Price (
   TCurrency_Code varchar,
@@ -102,10 +103,10 @@ CREATE TABLE Price (
   PriceGroup_Code varchar,
   Ticket_CompanyCode varchar,
   Ticket_Code varchar,
-  Ticket_MinUnit integer,
+  Ticket_MinUnit integer DEFAULT 0,
   PeriodType_CompanyCode varchar,
   PeriodType_Cal varchar,
-  PeriodType_CalType integer,
+  PeriodType_CalType integer DEFAULT 0,
   PeriodType_Code varchar,
   Price double precision,
   MoreUnitPrice double precision,
@@ -119,9 +120,9 @@ CREATE TABLE ContractCustomer (
   Code varchar,
   CompanyCode varchar,
   Name varchar,
-  contracttype integer,
+  contracttype integer DEFAULT 0,
   Contract_Code varchar,
-  Valid smallint,
+  Valid smallint DEFAULT 0,
   Address1 varchar,
   Address2 varchar,
   Address3 varchar,
@@ -139,7 +140,7 @@ CREATE TABLE ContractCustomer (
   LegalStatus varchar,
   Comment varchar,
   CustomerType_CompanyCode varchar,
-  CustomerType integer,
+  CustomerType integer DEFAULT 0,
   DateOfPayment_CompanyCode varchar,
   DateOfPayment varchar,
   DateOfPaymentType_CompanyCode varchar,
@@ -150,15 +151,15 @@ CREATE TABLE ContractCustomer (
   DefaultPayment varchar,
   Nationality_CompanyCode varchar,
   Nationality varchar,
-  CashDeskPayment smallint,
-  NumberOfVoucher smallint,
-  OrderEntry smallint,
-  InvoicingWithGroup smallint,
+  CashDeskPayment smallint DEFAULT 0,
+  NumberOfVoucher smallint DEFAULT 0,
+  OrderEntry smallint DEFAULT 0,
+  InvoicingWithGroup smallint DEFAULT 0,
   InsertDate timestamp,
   UpdateDate timestamp,
   ActCalendar_CompanyCode varchar,
   ActCalendar_Code varchar,
-  ActCalendar_Type integer,
+  ActCalendar_Type integer DEFAULT 0,
   BAddress1 varchar,
   BAddress2 varchar,
   BAddress3 varchar,
@@ -179,17 +180,17 @@ CREATE TABLE ContractCustomer (
   Account_Code varchar,
   Account_CompanyCode varchar,
   TaxID varchar,
-  DeliveryNoteValid smallint,
-  SmallDeliveryNote integer,
-  BigDeliveryNote integer,
-  DeliveryNoteCopyQuantity integer,
+  DeliveryNoteValid smallint DEFAULT 0,
+  SmallDeliveryNote integer DEFAULT 0,
+  BigDeliveryNote integer DEFAULT 0,
+  DeliveryNoteCopyQuantity integer DEFAULT 0,
   ExternalRef varchar,
-  SortOrder integer,
+  SortOrder integer DEFAULT 0,
   DunningDate_CompanyCode varchar,
   DunningDate_Code varchar,
   RideContract_Code varchar,
   RideContract_CompanyCode varchar,
-  TermPaymentForInternet smallint
+  TermPaymentForInternet smallint DEFAULT 0
 );
 CREATE TABLE ContractCustomerGroup (
   Group_Code varchar,
@@ -209,7 +210,7 @@ CREATE TABLE TGroup (
 );
 CREATE TABLE GESKI (
   LastUpdateDate timestamp,
-  ResettingPassword integer
+  ResettingPassword integer DEFAULT 0
 );
 CREATE TABLE Company (
   Code varchar(10) PRIMARY KEY,
@@ -230,20 +231,20 @@ CREATE TABLE Company (
   Capital varchar,
   Comment varchar,
   Logo bytea,
-  Valid smallint,
-  Autorisation integer,
-  CashDeskLimit integer,
+  Valid smallint DEFAULT 0,
+  Autorisation integer DEFAULT 0,
+  CashDeskLimit integer DEFAULT 0,
   InsertDate timestamp,
   UpdateDate timestamp,
   ActCalendar_CompanyCode varchar,
   ActCalendar_Code varchar,
-  ActCalendar_Type integer,
+  ActCalendar_Type integer DEFAULT 0,
   WeaCalendar_CompanyCode varchar,
   WeaCalendar_Code varchar,
-  WeaCalendar_Type integer,
+  WeaCalendar_Type integer DEFAULT 0,
   DayCalendar_CompanyCode varchar,
   DayCalendar_Code varchar,
-  DayCalendar_Type integer,
+  DayCalendar_Type integer DEFAULT 0,
   DuplicateSupport_CompanyCode varchar,
   DuplicateSupport_Code varchar,
   ReceiptSupport_CompanyCode varchar,
@@ -253,10 +254,10 @@ CREATE TABLE Company (
   PriceGroup_CompanyCode varchar,
   PriceGroup_Code varchar,
   TaxID varchar,
-  WithDongle smallint,
-  CDKOrderLimit integer,
-  UseTax smallint,
-  B2BOrderBy integer,
+  WithDongle smallint DEFAULT 0,
+  CDKOrderLimit integer DEFAULT 0,
+  UseTax smallint DEFAULT 0,
+  B2BOrderBy integer DEFAULT 0,
   FreeBookSaleDiscount_CompanyCode varchar,
   FreeBookSaleDiscount_Code varchar,
   FreeBookInfo1_CompanyCode varchar,
@@ -265,39 +266,39 @@ CREATE TABLE Company (
   FreeBookInfo2_Code varchar,
   TermBookInfo_CompanyCode varchar,
   TermBookInfo_Code varchar,
-  AutomaticMoreInfoCancel smallint,
+  AutomaticMoreInfoCancel smallint DEFAULT 0,
   SecondCurrency_CompanyCode varchar,
   SecondCurrency_Code varchar,
   ExternalRef varchar,
   MailServerName varchar,
-  MailServerPort integer,
+  MailServerPort integer DEFAULT 0,
   MailServerLogin varchar,
   MailServerPwd varchar,
-  MailSSL smallint,
+  MailSSL smallint DEFAULT 0,
   AddReportInfo_CompanyCode varchar,
   AddReportInfo_Code varchar,
-  FtpEnabled smallint,
+  FtpEnabled smallint DEFAULT 0,
   FtpHost varchar,
   FtpUser varchar,
   FtpPassword varchar
 );
 CREATE TABLE CashDeskModelPaper (
-  StartNum integer,
-  EndNum integer,
+  StartNum integer DEFAULT 0,
+  EndNum integer DEFAULT 0,
   CompanyCode varchar,
   Paper_CompanyCode varchar,
   Paper_Code varchar,
   CashDeskModel_Code varchar,
-  Quantity integer,
+  Quantity integer DEFAULT 0,
   InternalRef double precision,
   StockDate timestamp
 );
 CREATE TABLE Stock (
-  EndNum integer,
+  EndNum integer DEFAULT 0,
   CompanyCode varchar,
   Paper_Code varchar,
-  StartNum integer,
-  Quantity integer,
+  StartNum integer DEFAULT 0,
+  Quantity integer DEFAULT 0,
   InternalRef double precision,
   StockDate timestamp
 );
@@ -312,21 +313,21 @@ CREATE TABLE PriceGroup (
   Code varchar,
   Label varchar,
   CompanyCode varchar,
-  type integer,
-  Sale smallint,
-  Loyalty smallint,
+  type integer DEFAULT 0,
+  Sale smallint DEFAULT 0,
+  Loyalty smallint DEFAULT 0,
   Group_CompanyCode varchar,
   Group_Code varchar,
   Group_Type varchar,
-  SortOrder integer,
+  SortOrder integer DEFAULT 0,
   BPriceGroup_Code varchar,
-  Exclusive smallint,
+  Exclusive smallint DEFAULT 0,
   InsertDate timestamp,
   UpdateDate timestamp,
   BPriceGroup_CompanyCode varchar,
   Calendar_CompanyCode varchar,
   Calendar_Code varchar,
-  Calendar_Type integer,
+  Calendar_Type integer DEFAULT 0,
   ExternalRef varchar
 );
 CREATE TABLE ContractPriceGroup (
@@ -340,18 +341,18 @@ CREATE TABLE ActionPad (
   Code varchar,
   Label varchar,
   XMLDescription varchar,
-  IsSystem smallint,
+  IsSystem smallint DEFAULT 0,
   ExternalRef varchar
 );
 CREATE TABLE CashDesk (
   CompanyCode varchar,
   Code varchar,
-  Sale smallint,
+  Sale smallint DEFAULT 0,
   Label varchar,
-  TicketMachine smallint,
+  TicketMachine smallint DEFAULT 0,
   LockKey varchar,
   Calendar_CompanyCode varchar,
-  Calendar_Type integer,
+  Calendar_Type integer DEFAULT 0,
   Calendar_Code varchar,
   InsertDate timestamp,
   UpdateDate timestamp,
@@ -367,36 +368,36 @@ CREATE TABLE CashDesk (
   AutomatChangeValidityHour timestamp,
   AutomatSendTransactionsHour timestamp,
   AutomatMaxAmountPayment double precision,
-  AutomatLanguage1 integer,
-  AutomatLanguage2 integer,
-  AutomatLanguage3 integer,
-  AutomatLanguage4 integer,
-  AutomatLanguage5 integer,
-  AutomatLanguage6 integer,
-  AutomatType integer,
-  AutomatReceiptRequired smallint,
-  AutomatForceDeposit smallint,
-  AutomatDisplayMode integer,
+  AutomatLanguage1 integer DEFAULT 0,
+  AutomatLanguage2 integer DEFAULT 0,
+  AutomatLanguage3 integer DEFAULT 0,
+  AutomatLanguage4 integer DEFAULT 0,
+  AutomatLanguage5 integer DEFAULT 0,
+  AutomatLanguage6 integer DEFAULT 0,
+  AutomatType integer DEFAULT 0,
+  AutomatReceiptRequired smallint DEFAULT 0,
+  AutomatForceDeposit smallint DEFAULT 0,
+  AutomatDisplayMode integer DEFAULT 0,
   AutomatRestartHour timestamp,
-  AutomatDisplayTermAmount smallint,
-  AutomatSendOnDisk smallint,
+  AutomatDisplayTermAmount smallint DEFAULT 0,
+  AutomatSendOnDisk smallint DEFAULT 0,
   AutomatStartHour timestamp,
   AReloadPGroup_CompanyCode varchar,
   AutomatReloadPriceGroupCode varchar,
   AExtensionPGroup_CompanyCode varchar,
   AutomatExtensionPriceGroupCode varchar,
-  AReloadEnabled smallint,
-  AExtensionEnabled smallint,
-  APayLaterEnabled smallint,
+  AReloadEnabled smallint DEFAULT 0,
+  AExtensionEnabled smallint DEFAULT 0,
+  APayLaterEnabled smallint DEFAULT 0,
   APayLaterFilter_CompanyCode varchar,
   APayLaterFilter_GroupType varchar,
   APayLaterFilter_Code varchar,
-  AutoReceiveInventory smallint,
-  AutoSendShift smallint,
-  UseFtp smallint,
+  AutoReceiveInventory smallint DEFAULT 0,
+  AutoSendShift smallint DEFAULT 0,
+  UseFtp smallint DEFAULT 0,
   CashDeskType_Code varchar,
-  COrder smallint,
-  KeepPermissionData smallint,
+  COrder smallint DEFAULT 0,
+  KeepPermissionData smallint DEFAULT 0,
   ExternalRef varchar,
   NetworkPath varchar,
   SiteProfileCode varchar
@@ -410,7 +411,7 @@ CREATE TABLE CashDeskSaleProfile (
 CREATE TABLE Transmission (
   CompanyCode varchar,
   Code varchar,
-  TFunction integer,
+  TFunction integer DEFAULT 0,
   Master_CompanyCode varchar,
   Master_Code varchar
 );
@@ -419,12 +420,12 @@ CREATE TABLE CoderHeating (
   CashDesk_Code varchar,
   SupportType_CompanyCode varchar,
   SupportType_Code varchar,
-  CoderFamily integer,
-  UseMetamorphosis smallint,
-  PrintStrobe integer,
-  EraseStrobe integer,
-  FastEraseStrobe integer,
-  Pressure integer
+  CoderFamily integer DEFAULT 0,
+  UseMetamorphosis smallint DEFAULT 0,
+  PrintStrobe integer DEFAULT 0,
+  EraseStrobe integer DEFAULT 0,
+  FastEraseStrobe integer DEFAULT 0,
+  Pressure integer DEFAULT 0
 );
 CREATE TABLE CashDeskModelGroup (
   CashDeskModel_CompanyCode varchar,
@@ -449,25 +450,25 @@ CREATE TABLE CashDeskModelCompany (
   CashDeskModel_CompanyCode varchar,
   CashDeskModel_Code varchar,
   Company_Code varchar,
-  SaleContractCustomer smallint
+  SaleContractCustomer smallint DEFAULT 0
 );
 CREATE TABLE Ticket (
   CompanyCode varchar,
   Code varchar,
-  MinUnit integer,
-  MaxUnit integer,
+  MinUnit integer DEFAULT 0,
+  MaxUnit integer DEFAULT 0,
   Label varchar,
-  SortOrder integer,
+  SortOrder integer DEFAULT 0,
   ProductType_CompanyCode varchar,
   ProductType_Code varchar,
   Unit_CompanyCode varchar,
   Unit_Code varchar,
   CustomerType_CompanyCode varchar,
   CustomerType_Code varchar,
-  Type integer,
+  Type integer DEFAULT 0,
   InsertDate timestamp,
   UpdateDate timestamp,
-  UsedForStock smallint
+  UsedForStock smallint DEFAULT 0
 );
 CREATE TABLE GroupTicket (
   CompanyCode varchar,
@@ -475,7 +476,7 @@ CREATE TABLE GroupTicket (
   Group_Code varchar,
   Ticket_CompanyCode varchar,
   Ticket_Code varchar,
-  Ticket_MinUnit integer,
+  Ticket_MinUnit integer DEFAULT 0,
   Group_CompanyCode varchar
 );
 CREATE TABLE TmpCDMCompany (
@@ -497,18 +498,18 @@ CREATE TABLE TmpCDMPriceGroup (
   PriceGroup_CompanyCode varchar,
   PriceGroup_Code varchar,
   PriceGroup_Label varchar,
-  PriceGroup_Sale smallint,
-  PriceGroup_Loyalty smallint
+  PriceGroup_Sale smallint DEFAULT 0,
+  PriceGroup_Loyalty smallint DEFAULT 0
 );
 CREATE TABLE TmpCDMTicket (
   CashDeskModel_CompanyCode varchar,
   CashDeskModel_Code varchar,
   Ticket_CompanyCode varchar,
   Ticket_Code varchar,
-  Ticket_MinUnit integer,
-  Ticket_MaxUnit integer,
+  Ticket_MinUnit integer DEFAULT 0,
+  Ticket_MaxUnit integer DEFAULT 0,
   Ticket_Label varchar,
-  Ticket_Usage integer
+  Ticket_Usage integer DEFAULT 0
 );
 CREATE TABLE TmpCashDeskOpen (
   CompanyCode varchar,
@@ -516,7 +517,7 @@ CREATE TABLE TmpCashDeskOpen (
   CashDeskCode varchar,
   UserCode varchar,
   OpenDate timestamp,
-  Mode integer
+  Mode integer DEFAULT 0
 );
 CREATE TABLE TmpCashDeskModelOpen (
   CompanyCode varchar,
@@ -526,7 +527,7 @@ CREATE TABLE TmpCashDeskModelOpen (
 CREATE TABLE CashDeskType (
   Code varchar,
   Label varchar,
-  IsSystem smallint,
+  IsSystem smallint DEFAULT 0,
   CDTCodeModel varchar
 );
 CREATE TABLE CompanyService (
@@ -536,17 +537,17 @@ CREATE TABLE CompanyService (
 CREATE TABLE TmpAllTicket (
   Ticket_CompanyCode varchar,
   Ticket_Code varchar,
-  Ticket_MinUnit integer,
-  Ticket_MaxUnit integer,
+  Ticket_MinUnit integer DEFAULT 0,
+  Ticket_MaxUnit integer DEFAULT 0,
   Ticket_Label varchar,
-  Ticket_Usage integer
+  Ticket_Usage integer DEFAULT 0
 );
 CREATE TABLE Account (
   CompanyCode varchar,
   Code varchar,
   Num varchar,
   Label varchar,
-  Country integer,
+  Country integer DEFAULT 0,
   BankName varchar,
   BankBIC varchar,
   BankAddress1 varchar,
@@ -560,7 +561,7 @@ CREATE TABLE Duplicate (
   Company_Code varchar,
   PrintingFormat_CompanyCode varchar,
   PrintingFormat_Code varchar,
-  PFType integer
+  PFType integer DEFAULT 0
 );
 CREATE TABLE Receipt (
   Company_Code varchar,
@@ -570,8 +571,8 @@ CREATE TABLE Receipt (
 CREATE TABLE CompanyLink (
   CompanyCode varchar,
   SupplierCompany_Code varchar,
-  UseConfigData smallint,
-  UseExploitationData smallint
+  UseConfigData smallint DEFAULT 0,
+  UseExploitationData smallint DEFAULT 0
 );
 CREATE TABLE PriceGroupTicketPrintFormat (
   CompanyCode varchar,
@@ -579,8 +580,8 @@ CREATE TABLE PriceGroupTicketPrintFormat (
   PriceGroup_Code varchar,
   Ticket_CompanyCode varchar,
   Ticket_Code varchar,
-  Ticket_MinUnit integer,
-  PFType integer,
+  Ticket_MinUnit integer DEFAULT 0,
+  PFType integer DEFAULT 0,
   PrintingFormat_CompanyCode varchar,
   PrintingFormat_Code varchar
 );
@@ -590,16 +591,16 @@ CREATE TABLE PriceGroupTicketMoreInfo (
   PriceGroup_Code varchar,
   Ticket_CompanyCode varchar,
   Ticket_Code varchar,
-  Ticket_MinUnit integer,
+  Ticket_MinUnit integer DEFAULT 0,
   MoreInfo_CompanyCode varchar,
   MoreInfo_Code varchar,
-  Store smallint,
-  Obligatory smallint,
+  Store smallint DEFAULT 0,
+  Obligatory smallint DEFAULT 0,
   StartDate timestamp,
   EndDate timestamp,
-  Use integer,
-  MIOrder integer,
-  ApplyForAll smallint
+  Use integer DEFAULT 0,
+  MIOrder integer DEFAULT 0,
+  ApplyForAll smallint DEFAULT 0
 );
 CREATE TABLE PriceGroupLinkTicket (
   CompanyCode varchar,
@@ -607,16 +608,16 @@ CREATE TABLE PriceGroupLinkTicket (
   PriceGroup_Code varchar,
   MTicket_CompanyCode varchar,
   MTicket_Code varchar,
-  MTicket_MinUnit integer,
+  MTicket_MinUnit integer DEFAULT 0,
   LTicket_CompanyCode varchar,
   LTicket_Code varchar,
-  LTicket_MinUnit integer,
-  LinkTicketType integer,
-  OnePrinting smallint,
-  FreeLink smallint,
-  QuantityDeducted smallint,
-  Quantity integer,
-  MoreInfoLink smallint
+  LTicket_MinUnit integer DEFAULT 0,
+  LinkTicketType integer DEFAULT 0,
+  OnePrinting smallint DEFAULT 0,
+  FreeLink smallint DEFAULT 0,
+  QuantityDeducted smallint DEFAULT 0,
+  Quantity integer DEFAULT 0,
+  MoreInfoLink smallint DEFAULT 0
 );
 CREATE TABLE ParamTicket (
   CompanyCode varchar,
@@ -624,57 +625,57 @@ CREATE TABLE ParamTicket (
   PriceGroup_Code varchar,
   Ticket_CompanyCode varchar,
   Ticket_Code varchar,
-  Ticket_MinUnit integer,
-  ValidityDateType integer,
+  Ticket_MinUnit integer DEFAULT 0,
+  ValidityDateType integer DEFAULT 0,
   Duration double precision,
-  DurationUnit integer,
-  WithoutUsage smallint,
+  DurationUnit integer DEFAULT 0,
+  WithoutUsage smallint DEFAULT 0,
   ValidityDate timestamp,
-  EndSeason smallint,
-  Printable smallint,
-  OnePrinting smallint,
-  Duplicate smallint,
-  PriceMode integer,
+  EndSeason smallint DEFAULT 0,
+  Printable smallint DEFAULT 0,
+  OnePrinting smallint DEFAULT 0,
+  Duplicate smallint DEFAULT 0,
+  PriceMode integer DEFAULT 0,
   Tax_CompanyCode varchar,
   TaxCode varchar,
-  DefaultPrice smallint,
-  ProrataPrice smallint,
-  Discount smallint,
-  Valid smallint,
-  VariableSupport smallint,
+  DefaultPrice smallint DEFAULT 0,
+  ProrataPrice smallint DEFAULT 0,
+  Discount smallint DEFAULT 0,
+  Valid smallint DEFAULT 0,
+  VariableSupport smallint DEFAULT 0,
   Calendar_CompanyCode varchar,
   Calendar_Code varchar,
-  Calendar_Type integer,
-  SaleValidityRule integer,
+  Calendar_Type integer DEFAULT 0,
+  SaleValidityRule integer DEFAULT 0,
   Support_CompanyCode varchar,
   Support_Code varchar,
-  CRetraining smallint,
-  CRetrainingType integer,
-  CDuplicate smallint,
+  CRetraining smallint DEFAULT 0,
+  CRetrainingType integer DEFAULT 0,
+  CDuplicate smallint DEFAULT 0,
   CSupport_CompanyCode varchar,
   CSupport_Code varchar,
-  CVariableSupport smallint,
+  CVariableSupport smallint DEFAULT 0,
   RefundTicket_CompanyCode varchar,
   RefundTicket_Code varchar,
-  RefundTicket_MinUnit integer,
+  RefundTicket_MinUnit integer DEFAULT 0,
   ReloadGroupTicket_CompanyCode varchar,
   ReloadGroupTicket_Code varchar,
-  PermissionType integer,
-  PermissionNumberOfUnits integer,
+  PermissionType integer DEFAULT 0,
+  PermissionNumberOfUnits integer DEFAULT 0,
   DuplicatePrintingFormat_Code varchar,
   DuplicatePrintingFormat_CompanyCode varchar,
   ExternalRef varchar,
-  DepositAllowed smallint,
-  B2CRequired smallint,
+  DepositAllowed smallint DEFAULT 0,
+  B2CRequired smallint DEFAULT 0,
   PaylaterContractOver_CompanyCode varchar,
   PaylaterContractOver_Code varchar,
-  PaylaterContractOver_Type integer,
+  PaylaterContractOver_Type integer DEFAULT 0,
   PaylaterContractRefund_CompanyCode varchar,
   PaylaterContractRefund_Code varchar,
-  PaylaterContractRefund_Type integer,
-  LinkedCancelable smallint,
-  TomorrowSaleAllowed smallint,
-  DepositRequired smallint,
+  PaylaterContractRefund_Type integer DEFAULT 0,
+  LinkedCancelable smallint DEFAULT 0,
+  TomorrowSaleAllowed smallint DEFAULT 0,
+  DepositRequired smallint DEFAULT 0,
   EndValidityReference_CompanyCode varchar,
   EndValidityReference_Code varchar
 );
@@ -684,8 +685,8 @@ CREATE TABLE PriceGroupTicketSupport (
   PriceGroup_Code varchar,
   Ticket_CompanyCode varchar,
   Ticket_Code varchar,
-  Ticket_MinUnit integer,
-  TicketSupportType integer,
+  Ticket_MinUnit integer DEFAULT 0,
+  TicketSupportType integer DEFAULT 0,
   Support_CompanyCode varchar,
   Support_Code varchar
 );
@@ -693,7 +694,7 @@ CREATE TABLE InfoList (
   CompanyCode varchar,
   Code varchar,
   Label varchar,
-  Type integer,
+  Type integer DEFAULT 0,
   ExternalRef varchar
 );
 CREATE TABLE Support (
@@ -701,11 +702,11 @@ CREATE TABLE Support (
   ExternalRef varchar,
   Code varchar,
   Label varchar,
-  Duplicate smallint,
+  Duplicate smallint DEFAULT 0,
   Logo bytea,
   Ticket_CompanyCode varchar,
   Ticket_Code varchar,
-  Ticket_MinUnit integer,
+  Ticket_MinUnit integer DEFAULT 0,
   SupportType_CompanyCode varchar,
   SupportType_Code varchar,
   InsertDate timestamp,
@@ -717,40 +718,40 @@ CREATE TABLE TextField (
   Label varchar,
   XPos double precision,
   YPos double precision,
-  XDim integer,
-  YDim integer,
+  XDim integer DEFAULT 0,
+  YDim integer DEFAULT 0,
   FrameWidth double precision,
   FrameHeight double precision,
-  Alignment integer,
-  LineAlignment integer,
+  Alignment integer DEFAULT 0,
+  LineAlignment integer DEFAULT 0,
   Info varchar,
-  InfoType integer,
+  InfoType integer DEFAULT 0,
   InfoCode varchar,
-  FirstChar integer,
-  NumberOfChar integer,
-  DisplayFormat integer,
-  BackColor integer,
-  TextColor integer,
-  WritingDirection integer,
-  Style integer,
+  FirstChar integer DEFAULT 0,
+  NumberOfChar integer DEFAULT 0,
+  DisplayFormat integer DEFAULT 0,
+  BackColor integer DEFAULT 0,
+  TextColor integer DEFAULT 0,
+  WritingDirection integer DEFAULT 0,
+  Style integer DEFAULT 0,
   Font varchar,
-  ULCase integer,
+  ULCase integer DEFAULT 0,
   PrintingFormat_Code varchar,
-  AutoIncr integer,
-  Editable smallint,
-  TicketInfoType integer,
+  AutoIncr integer DEFAULT 0,
+  Editable smallint DEFAULT 0,
+  TicketInfoType integer DEFAULT 0,
   MoreInfo_CompanyCode varchar,
   MoreInfo_Code varchar,
   Advert_CompanyCode varchar,
   Advert_Code varchar,
   Ticket_CompanyCode varchar,
   Ticket_Code varchar,
-  Ticket_MinUnit integer
+  Ticket_MinUnit integer DEFAULT 0
 );
 CREATE TABLE PaymentTypeMoreInfo (
   MoreInfo_CompanyCode varchar,
-  Obligatory smallint,
-  MIOrder integer,
+  Obligatory smallint DEFAULT 0,
+  MIOrder integer DEFAULT 0,
   PaymentType_Code varchar,
   PaymentType_CompanyCode varchar,
   CompanyCode varchar,
@@ -759,30 +760,30 @@ CREATE TABLE PaymentTypeMoreInfo (
 CREATE TABLE Package (
   CompanyCode varchar,
   STicket_Code varchar,
-  STicket_MinUnit integer,
+  STicket_MinUnit integer DEFAULT 0,
   PTicket_Code varchar,
-  PTicket_MinUnit integer,
-  Quantity integer,
+  PTicket_MinUnit integer DEFAULT 0,
+  Quantity integer DEFAULT 0,
   RateTax double precision,
-  WithLink smallint,
-  Use integer
+  WithLink smallint DEFAULT 0,
+  Use integer DEFAULT 0
 );
 CREATE TABLE Validity (
   CompanyCode varchar,
   Code varchar,
   Label varchar,
-  Usage integer,
+  Usage integer DEFAULT 0,
   ExternalRef varchar,
-  SortOrder integer,
-  RefUnit integer,
-  NumberOfRefUnit integer
+  SortOrder integer DEFAULT 0,
+  RefUnit integer DEFAULT 0,
+  NumberOfRefUnit integer DEFAULT 0
 );
 CREATE TABLE Unit (
   CompanyCode varchar,
   Code varchar,
   Label varchar,
-  RefUnit integer,
-  NumberOfRefUnit integer,
+  RefUnit integer DEFAULT 0,
+  NumberOfRefUnit integer DEFAULT 0,
   InsertDate timestamp,
   UpdateDate timestamp,
   ExternalRef varchar
@@ -792,11 +793,11 @@ CREATE TABLE CustomerType (
   Code varchar,
   Label varchar,
   UpdateDate timestamp,
-  AgeMin integer,
-  AgeMax integer,
+  AgeMin integer DEFAULT 0,
+  AgeMax integer DEFAULT 0,
   ExternalRef varchar,
-  SortOrder integer,
-  InsertDate integer
+  SortOrder integer DEFAULT 0,
+  InsertDate integer DEFAULT 0
 );
 CREATE TABLE ProductType (
   CompanyCode varchar,
@@ -804,16 +805,16 @@ CREATE TABLE ProductType (
   Label varchar,
   UpdateDate timestamp,
   ExternalRef varchar,
-  SortOrder integer,
+  SortOrder integer DEFAULT 0,
   InsertDate timestamp
 );
 CREATE TABLE LocalizedLabel (
   CompanyCode varchar,
-  Code integer,
-  Type integer,
+  Code integer DEFAULT 0,
+  Type integer DEFAULT 0,
   Label varchar,
-  Language integer,
-  Unit integer
+  Language integer DEFAULT 0,
+  Unit integer DEFAULT 0
 );
 CREATE TABLE TaxPeriod (
   CompanyCode varchar,
@@ -831,7 +832,7 @@ CREATE TABLE Tax (
 );
 CREATE TABLE Period (
   CompanyCode varchar,
-  Calendar_Type integer,
+  Calendar_Type integer DEFAULT 0,
   Calendar_Code varchar,
   InternalRef double precision,
   Startdate timestamp,
@@ -841,7 +842,7 @@ CREATE TABLE Period (
 CREATE TABLE PeriodType (
   CompanyCode varchar,
   Calendar_Code varchar,
-  Calendar_Type integer,
+  Calendar_Type integer DEFAULT 0,
   Code varchar,
   Label varchar,
   ExternalRef varchar
@@ -865,23 +866,23 @@ CREATE TABLE PictureField (
   Label varchar,
   XPos double precision,
   YPos double precision,
-  ZoomX integer,
-  ZoomY integer,
+  ZoomX integer DEFAULT 0,
+  ZoomY integer DEFAULT 0,
   Path varchar,
   InfoCode varchar,
-  Style integer,
-  Rotation integer,
-  Format integer,
+  Style integer DEFAULT 0,
+  Rotation integer DEFAULT 0,
+  Format integer DEFAULT 0,
   PrintingFormat_Code varchar,
   PictureLoaded_CompanyCode varchar,
-  PictureLoaded_PrinterTypeCode integer,
+  PictureLoaded_PrinterTypeCode integer DEFAULT 0,
   PictureLoaded_Code varchar,
   MoreInfo_CompanyCode varchar,
   MoreInfo_Code varchar
 );
 CREATE TABLE PictureLoaded (
   CompanyCode varchar,
-  PrinterType_Code integer,
+  PrinterType_Code integer DEFAULT 0,
   Code varchar,
   Label varchar,
   InsertDate timestamp,
@@ -893,44 +894,44 @@ CREATE TABLE MoreInfo (
   InfoListCode varchar,
   InfoList_CompanyCode varchar,
   Label varchar,
-  MinLength integer,
-  MaxLength integer,
+  MinLength integer DEFAULT 0,
+  MaxLength integer DEFAULT 0,
   Format varchar,
   RegExp varchar,
-  Type integer,
-  FreeEdit smallint,
-  MultiLine smallint,
-  ProcessType integer,
-  InfoSys smallint,
-  Visible smallint,
-  PersonalData smallint,
+  Type integer DEFAULT 0,
+  FreeEdit smallint DEFAULT 0,
+  MultiLine smallint DEFAULT 0,
+  ProcessType integer DEFAULT 0,
+  InfoSys smallint DEFAULT 0,
+  Visible smallint DEFAULT 0,
+  PersonalData smallint DEFAULT 0,
   MIDefaultValue varchar,
   MinValue varchar,
   MaxValue varchar,
   InsertDate timestamp,
   UpdateDate timestamp,
   ExternalRef varchar,
-  New integer
+  New integer DEFAULT 0
 );
 CREATE TABLE PrintingFormatBackground (
   CompanyCode varchar,
   Background_CompanyCode varchar,
   PrintingFormat_Code varchar,
-  Background_Printer integer,
+  Background_Printer integer DEFAULT 0,
   Background_Code varchar
 );
 CREATE TABLE PrintingFormat (
   CompanyCode varchar,
   Code varchar,
   Label varchar,
-  XDim integer,
-  YDim integer,
+  XDim integer DEFAULT 0,
+  YDim integer DEFAULT 0,
   InsertDate timestamp,
   UpdateDate timestamp,
-  PrinterType_Code integer,
+  PrinterType_Code integer DEFAULT 0,
   Support_CompanyCode varchar,
   Support_Code varchar,
-  OPOSUsage integer,
+  OPOSUsage integer DEFAULT 0,
   ExternalRef varchar
 );
 CREATE TABLE Paper (
@@ -940,12 +941,12 @@ CREATE TABLE Paper (
   Price double precision,
   Currency_CompanyCode varchar,
   CurrencyCode varchar,
-  CashDeskStock smallint,
-  SequentialPaper smallint
+  CashDeskStock smallint DEFAULT 0,
+  SequentialPaper smallint DEFAULT 0
 );
 CREATE TABLE Background (
   CompanyCode varchar,
-  PrinterType_Code integer,
+  PrinterType_Code integer DEFAULT 0,
   Code varchar,
   Label varchar,
   InsertDate timestamp,
@@ -954,17 +955,17 @@ CREATE TABLE Background (
 CREATE TABLE PaymentType (
   CompanyCode varchar,
   Label varchar,
-  PrincipalCurrency smallint,
-  Sale smallint,
+  PrincipalCurrency smallint DEFAULT 0,
+  Sale smallint DEFAULT 0,
   DefaultCurrency_CompanyCode varchar,
   DefaultCurrency varchar,
-  SelectCurrency smallint,
-  Tape integer,
-  DisplayOrder integer,
-  Cash smallint,
+  SelectCurrency smallint DEFAULT 0,
+  Tape integer DEFAULT 0,
+  DisplayOrder integer DEFAULT 0,
+  Cash smallint DEFAULT 0,
   ExternalRef varchar,
-  SortOrder integer,
-  UseCashDrawer smallint,
+  SortOrder integer DEFAULT 0,
+  UseCashDrawer smallint DEFAULT 0,
   Code varchar
 );
 CREATE TABLE ExchangeRate (
@@ -992,22 +993,22 @@ CREATE TABLE Config (
   TermPayment_Code varchar,
   CashPayment_CompanyCode varchar,
   CashPayment_Code varchar,
-  UseControlTicketNumber smallint,
-  NewFontsCodingUnit smallint,
+  UseControlTicketNumber smallint DEFAULT 0,
+  NewFontsCodingUnit smallint DEFAULT 0,
   StartDate timestamp,
   EndDate timestamp,
   BlockingReason_CompanyCode varchar,
   BlockingReason_Code varchar,
-  SaleProfileWithInventory smallint,
+  SaleProfileWithInventory smallint DEFAULT 0,
   EndValidityList_CompanyCode varchar,
   EndValidityList_Code varchar,
-  FrenchFiscalRule smallint
+  FrenchFiscalRule smallint DEFAULT 0
 );
 CREATE TABLE DataPresentation (
   CompanyCode varchar,
-  DataType integer,
-  Representation integer,
-  SortOrder integer
+  DataType integer DEFAULT 0,
+  Representation integer DEFAULT 0,
+  SortOrder integer DEFAULT 0
 );
 CREATE TABLE PaylaterLinear (
   CompanyCode varchar,
@@ -1017,10 +1018,10 @@ CREATE TABLE PaylaterLinear (
   UpdateDate timestamp,
   Ticket_CompanyCode varchar,
   Ticket_Code varchar,
-  Ticket_MinUnit integer,
+  Ticket_MinUnit integer DEFAULT 0,
   Max_TicketCompanyCode varchar,
   Max_TicketCode varchar,
-  Max_TicketMinUnit integer
+  Max_TicketMinUnit integer DEFAULT 0
 );
 CREATE TABLE PaylaterNoLinear (
   CompanyCode varchar,
@@ -1034,7 +1035,7 @@ CREATE TABLE PaylaterNoLinearTicket (
   Contract_Code varchar,
   Ticket_CompanyCode varchar,
   Ticket_Code varchar,
-  Ticket_MinUnit integer
+  Ticket_MinUnit integer DEFAULT 0
 );
 CREATE TABLE ContractPriceGroupLink (
   CompanyCode varchar,
@@ -1045,14 +1046,14 @@ CREATE TABLE ContractPriceGroupLink (
   RPriceGroup_Code varchar
 );
 CREATE TABLE PrinterType (
-  Code integer,
+  Code integer DEFAULT 0,
   Label varchar,
-  PaperSource integer,
-  speed integer,
-  LongWord integer,
+  PaperSource integer DEFAULT 0,
+  speed integer DEFAULT 0,
+  LongWord integer DEFAULT 0,
   Parity varchar,
-  StopBit integer,
-  ConnectType integer
+  StopBit integer DEFAULT 0,
+  ConnectType integer DEFAULT 0
 );
 CREATE TABLE BarCodeField (
   CompanyCode varchar,
@@ -1060,26 +1061,26 @@ CREATE TABLE BarCodeField (
   Label varchar,
   XPos double precision,
   YPos double precision,
-  XDim integer,
-  YDim integer,
+  XDim integer DEFAULT 0,
+  YDim integer DEFAULT 0,
   Info varchar,
   InfoCode varchar,
-  Style integer,
-  WritingDirection integer,
-  Format integer,
+  Style integer DEFAULT 0,
+  WritingDirection integer DEFAULT 0,
+  Format integer DEFAULT 0,
   PrintingFormat_Code varchar
 );
 CREATE TABLE RefInfo (
-  Code integer,
-  Type integer,
+  Code integer DEFAULT 0,
+  Type integer DEFAULT 0,
   Label varchar
 );
 CREATE TABLE SupportType (
   CompanyCode varchar,
   Code varchar,
   Label varchar,
-  Kind integer,
-  EraseLength integer
+  Kind integer DEFAULT 0,
+  EraseLength integer DEFAULT 0
 );
 CREATE TABLE SiteProfile (
   Code varchar,
@@ -1089,15 +1090,15 @@ CREATE TABLE SiteProfile (
 );
 CREATE TABLE SiteProfileItem (
   SiteProfileCode varchar,
-  ItemType integer,
-  Enabled smallint,
-  DatabaseType integer,
+  ItemType integer DEFAULT 0,
+  Enabled smallint DEFAULT 0,
+  DatabaseType integer DEFAULT 0,
   ServerName varchar
 );
 CREATE TABLE GroupType (
   Label varchar,
   Code varchar,
-  Exclusive smallint
+  Exclusive smallint DEFAULT 0
 );
 CREATE TABLE ProfileService (
   Profile_CompanyCode varchar,

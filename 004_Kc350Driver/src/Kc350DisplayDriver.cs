@@ -48,7 +48,7 @@ namespace Kc350Driver
             {
                 TraceException($"Init KC350 on <{_communicationChannel}>", ex);
                 string err = "KC350 Display Init Error" + "\r\n" + ex.Message;
-                GB.Error.InitWithString(ref err, GDeclaration.EErrorLevel.EHSmallWarning, this.GetType().Name, MethodBase.GetCurrentMethod().Name, _communicationChannel);
+                GB.Error.InitWithString(ref err, GBasic.GDeclaration.EErrorLevel.EHSmallWarning, this.GetType().Name, MethodBase.GetCurrentMethod().Name, _communicationChannel);
                 // Releases the port opened by Connect so a later Init can reopen it.
                 Dispose();
                 return false;
@@ -285,7 +285,7 @@ namespace Kc350Driver
             {
                 TraceException($"SendData on <{_communicationChannel}>", ex);
                 string err = "KC350 Display SendData Error" + "\r\n" + ex.Message;
-                GB.Error.InitWithString(ref err, GDeclaration.EErrorLevel.EHSmallWarning, this.GetType().Name, MethodBase.GetCurrentMethod().Name, _communicationChannel);
+                GB.Error.InitWithString(ref err, GBasic.GDeclaration.EErrorLevel.EHSmallWarning, this.GetType().Name, MethodBase.GetCurrentMethod().Name, _communicationChannel);
                 return false;
             }
         }

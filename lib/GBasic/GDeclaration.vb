@@ -36,6 +36,13 @@ Public Module GDeclaration
         HKEY_USERS = &H80000003
     End Enum
 
+    ''' <summary>
+    ''' The format ConvertPicture writes: BNB, a black and white bitmap.
+    ''' </summary>
+    Public Enum EPictureFormat
+        BNB = 1
+    End Enum
+
     Public Enum ESortDirection
         ASC = 0
         DESC = 1
@@ -52,3 +59,18 @@ Public Module GDeclaration
     End Enum
 
 End Module
+
+''' <summary>
+''' The answer of a question box (the values of MsgBoxResult).
+''' </summary>
+Public Enum GReturnAction
+    VBCancel = 2
+    VBYes = 6
+End Enum
+
+''' <summary>
+''' The Type of a row of Ticket; GSNormal is GData's ETicketType.ETTSimpleTicket.
+''' </summary>
+Public Enum GSTypeTicket
+    GSNormal = 1
+End Enum

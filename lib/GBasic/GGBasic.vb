@@ -52,6 +52,7 @@ Public Class GGBasic
 
     Public ReadOnly FSystem As New GFSystem
     Public ReadOnly SQLConverter As New GSQLConverter
+    Public ReadOnly Dongle As New GDongle
     Private mNoMsgBoxForError As Boolean
 
     ''' <summary>
@@ -172,6 +173,58 @@ Public Class GGBasic
             Image.Save(ms, Drawing.Imaging.ImageFormat.Png)
             Return ms.ToArray()
         End Using
+    End Function
+
+    ''' <summary>
+    ''' Writes the picture Source as Target in Format (BNB: a black and white bitmap), Width by
+    ''' Height pixels, turned Angle quarter turns anticlockwise (the writing direction of the
+    ''' field). False (and GB.Error) when Source can't be read or Target written.
+    ''' </summary>
+    Public Shared Function ConvertPicture(ByVal Source As String, ByVal Target As String, ByVal Format As GDeclaration.EPictureFormat, ByVal Width As Integer, ByVal Height As Integer, ByVal Angle As Integer) As Boolean
+        Try
+            Using picture As Drawing.Image = Drawing.Image.FromFile(Source)
+                Select Case Angle Mod 4
+                    Case 1
+                        picture.RotateFlip(Drawing.RotateFlipType.Rotate270FlipNone)
+                    Case 2
+                        picture.RotateFlip(Drawing.RotateFlipType.Rotate180FlipNone)
+                    Case 3
+                        picture.RotateFlip(Drawing.RotateFlipType.Rotate90FlipNone)
+                End Select
+                Using result As New Drawing.Bitmap(picture, Math.Max(Width, 1), Math.Max(Height, 1))
+                    For y As Integer = 0 To result.Height - 1
+                        For x As Integer = 0 To result.Width - 1
+                            Dim c As Drawing.Color = result.GetPixel(x, y)
+                            Dim dark As Boolean = c.A >= 128 AndAlso c.GetBrightness() < 0.5
+                            result.SetPixel(x, y, If(dark, Drawing.Color.Black, Drawing.Color.White))
+                        Next
+                    Next
+                    result.Save(Target, Drawing.Imaging.ImageFormat.Bmp)
+                End Using
+            End Using
+            Return True
+        Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is OutOfMemoryException OrElse TypeOf ex Is ArgumentException OrElse TypeOf ex Is Runtime.InteropServices.ExternalException
+            GBGlobal.Instance.Error.InitWithString(ex.Message, GDeclaration.EErrorLevel.ELError, "GGBasic", "ConvertPicture", Source & " -> " & Target)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' A serial number written chip-serial (after an optional tag and _) followed by its Luhn
+    ''' check digit: 12-34567 gives 12-34567-c. KeepTag keeps the tag; text of another form is
+    ''' given back as it is.
+    ''' </summary>
+    Public Shared Function FormatSerialNumberWithLuhnKey(ByVal SerialNumber As String, ByVal KeepTag As Boolean) As String
+        Dim tag As String = ""
+        Dim value As String = SerialNumber
+        Dim p As Integer = value.LastIndexOf("_"c)
+        If p >= 0 Then
+            tag = value.Substring(0, p + 1)
+            value = value.Substring(p + 1)
+        End If
+        Dim parts As String() = value.Split("-"c)
+        If parts.Length <> 2 Then Return SerialNumber
+        Return If(KeepTag, tag, "") & value & "-" & LuhnCheck(parts(0), parts(1)).ToString()
     End Function
 
     Public Shared Function StreamToImage(ByVal Bytes As Byte()) As Drawing.Image

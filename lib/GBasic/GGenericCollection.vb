@@ -162,3 +162,11 @@ End Class
 Public Class GCollectionGMessage
     Inherits GGenericCollection(Of GMessage)
 End Class
+
+Public Class GCollectionLong
+    Inherits GGenericCollection(Of Long)
+End Class
+
+Public Class GCollectionGBDouble
+    Inherits GGenericCollection(Of GBDouble)
+End Class

@@ -1,0 +1,1 @@
+namespace Torvozo.CRMServices { }
