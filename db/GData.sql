@@ -810,7 +810,7 @@ CREATE TABLE ProductType (
 );
 CREATE TABLE LocalizedLabel (
   CompanyCode varchar,
-  Code integer DEFAULT 0,
+  Code varchar,
   Type integer DEFAULT 0,
   Label varchar,
   Language integer DEFAULT 0,

@@ -103,7 +103,11 @@ Error_Renamed:
 	' '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 	' Définitions Win API
 	' '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-	Private Declare Function CharToOem Lib "user32" Alias "CharToOemA" (ByVal lpszSrc As String, ByVal lpszDst As String) As Integer
+	' user32 CharToOemA, done by .NET: the text in the display's code page (PC437), one char per byte.
+	Private Function CharToOem(ByVal lpszSrc As String, ByRef lpszDst As String) As Integer
+		lpszDst = System.Text.Encoding.GetEncoding(28591).GetString(System.Text.Encoding.GetEncoding(437).GetBytes(lpszSrc))
+		Return 1
+	End Function
 
 End Class
 

@@ -275,7 +275,7 @@ Public Class GPrintSupport
         Dim columns As New Dictionary(Of GCodeAndCompany, GCodeAndCompany)
         Dim rs As System.Data.IDataReader = Nothing
 
-        If True Then 'TMP
+        If Not GGlobal.MDB.ExecuteQueryWithResultNoNbr(query, rs) Then
             Return columns
         End If
 

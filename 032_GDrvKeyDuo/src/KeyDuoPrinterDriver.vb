@@ -78,7 +78,7 @@ ExitWhenError:
   End Function
 
 
-  Public Overrides Function ConfigureAndTest() As Boolean
+  Public Overrides Function ConfigureAndTest(ByVal allowConfig As Boolean) As Boolean
     With New frmConfigureAndTest
       .ObjPr = Me
       .ShowDialog()
@@ -162,7 +162,7 @@ ExitWhenError:
     Return Request.Status
   End Function
 
-  Public Function EjectCard(ByVal Request As GDevice.GRequest) As Boolean Implements GDevice.IPrinterRecycle.EjectCard
+  Public Function EjectCard(ByVal Request As GDevice.GRequest) As Boolean Implements GDevice.IPrinterReadPermission.EjectCard
     Request.NumberOfPrinted = Request.Quantity
     Request.Status = ERequestStatus.ERSSuccess
     Return Request.UpdateInProcess()
@@ -239,7 +239,7 @@ ExitWhenError:
   ''' The serial number is cleared first, so a failed read returns False even though the status
   ''' becomes ESuccess.
   ''' </summary>
-  Public Function GetSerialNumber(ByVal Request As GDevice.GRequest) As Boolean
+  Public Function GetSerialNumber(ByVal Request As GDevice.GRequest) As Boolean Implements GDevice.IPrinterReadPermission.GetSerialNumber
     Dim bExtAntenna As Boolean = Me.UseExternAerial(Request)
     Request.SerialNumber.Value = ""
     Request.NumberOfPrinted = Request.Quantity

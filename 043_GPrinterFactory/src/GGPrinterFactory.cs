@@ -62,7 +62,7 @@ namespace GPrinterFactory
                     PrinterDriver = new GDrvBarCode.GPrinterBarCode(Printer);
                     break;
                 case GDeclaration.EPrinterType.EPTKeyDuo:
-                    PrinterDriver = new GDrvKeyDuo.GGDrvKeyDuo(Printer);
+                    PrinterDriver = new GDrvKeyDuo.KeyDuoPrinterDriver(Printer);
                     break;
                 case GDeclaration.EPrinterType.EPTEvolisSBT:
                 case GDeclaration.EPrinterType.EPTEvolisSB:
@@ -83,7 +83,7 @@ namespace GPrinterFactory
                 case GDeclaration.EPrinterType.EPTINTERMECPF4_USB:
                 case GDeclaration.EPrinterType.EPTINTERMECPM43C:
                 case GDeclaration.EPrinterType.EPTINTERMECF4:
-                    PrinterDriver = new GDrvPF4USB.GGDrvF4USB(Printer);
+                    PrinterDriver = new GDrvPF4USB.F4UsbPrinterDriver(Printer);
                     break;
                 // All four CoUnlimited variants use the same driver; the variant is left to that
                 // driver to tell apart.

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
+using Torvozo.PresentationLayer;
 using System.Reflection;
 
 namespace Torvozo.CashDeskPresentationLayer

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
+using Torvozo.PresentationLayer;
 
 namespace Torvozo.CashDeskPresentationLayer
 {
@@ -8,6 +9,11 @@ namespace Torvozo.CashDeskPresentationLayer
     /// <param name="sender">sender</param>
     /// <param name="e">an event args</param>
     public delegate void MoneyTicketTypeEventHandler(object sender, MoneyTicketTypeEventArgs e);
+
+    /// <summary>arguments of <see cref="MoneyTicketTypeEventHandler"/></summary>
+    public class MoneyTicketTypeEventArgs : EventArgs
+    {
+    }
 
     /// <summary>
     /// Groups several money capture control managers and raises a single event when any one of

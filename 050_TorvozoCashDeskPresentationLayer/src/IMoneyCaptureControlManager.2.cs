@@ -2,17 +2,8 @@ namespace Torvozo.CashDeskPresentationLayer
 {
     using System;
     using System.ComponentModel;
+    using Torvozo.PresentationLayer;
 
-    #region Delegates
-
-    /// <summary>
-    /// Event handler Delegate.
-    /// </summary>
-    /// <param name="sender">Object sender.</param>
-    /// <param name="e">ValueChanged event's arguments.</param>
-    public delegate void ValueChangedEventHandler(object sender, ValueChangedEventArgs e);
-
-    #endregion
 
     /// <summary>
     /// Manages a MoneyCaptureControl.

@@ -1,6 +1,7 @@
 using System;
 using System.ComponentModel;
 using System.Reflection;
+using Torvozo.PresentationLayer;
 
 namespace Torvozo.CashDeskPresentationLayer
 {
@@ -318,22 +319,6 @@ namespace Torvozo.CashDeskPresentationLayer
         }
 
         #endregion
-    }
-    #endregion
-
-    #region public class ValueChangedEventArgs : EventArgs
-    
-    /// <summary>
-    /// Event Arguments to be passed with handlers for ValueChanged events
-    /// </summary>
-    public class ValueChangedEventArgs : EventArgs
-    {
-        /// <summary>
-        /// Initializes a new instance of the ValueChangedEventArgs class
-        /// </summary>
-        public ValueChangedEventArgs() { }
-
-        public static new ValueChangedEventArgs Empty { get; private set; }
     }
     #endregion
 }

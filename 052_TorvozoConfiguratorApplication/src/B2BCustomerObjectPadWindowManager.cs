@@ -8,6 +8,7 @@ using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Windows.Forms;
+using ObjectPadWindowManager = Torvozo.Application.ObjectPadWindowManager;
 using PropertySheetControl = TorvoZo.Windows.Forms.PropertySheetControl;
 
 namespace Torvozo.ConfiguratorApplication

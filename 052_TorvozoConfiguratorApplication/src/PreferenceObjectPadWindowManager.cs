@@ -7,6 +7,8 @@ using Torvozo.ConfiguratorServices;
 using Torvozo.ConfiguratorPresentationLayer.CashDeskManagement;
 using Torvozo.ConfiguratorPresentationLayer.PreferenceManagement;
 using Torvozo.PresentationLayer;
+using PropertySheetControl = TorvoZo.Windows.Forms.PropertySheetControl;
+using ObjectPadWindowManager = Torvozo.Application.ObjectPadWindowManager;
 
 namespace Torvozo.ConfiguratorApplication
 {

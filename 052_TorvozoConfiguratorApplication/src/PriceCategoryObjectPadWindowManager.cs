@@ -8,6 +8,7 @@ using Torvozo.ConfiguratorServices;
 using Torvozo.PresentationLayer;
 using Torvozo.ConfiguratorPresentationLayer;
 using TorvoZo.Resources;
+using ObjectPadWindowManager = Torvozo.Application.ObjectPadWindowManager;
 
 namespace Torvozo.ConfiguratorApplication
 {

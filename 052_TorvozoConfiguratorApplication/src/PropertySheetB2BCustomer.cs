@@ -8,6 +8,7 @@ using Torvozo.Application;
 using Torvozo.ConfiguratorServices;
 using Torvozo.ConfiguratorPresentationLayer;
 using Torvozo.PresentationLayer;
+using PropertySheetControl = Torvozo.Application.PropertySheetControl;
 
 
 namespace Torvozo.ConfiguratorApplication

@@ -6,6 +6,7 @@ using Torvozo.Application;
 using Torvozo.ConfiguratorServices;
 using Torvozo.Services;
 using TorvoZo.Windows.Forms;
+using PropertySheetControl = Torvozo.Application.PropertySheetControl;
 
 namespace Torvozo.ConfiguratorApplication
 {

@@ -11,6 +11,7 @@ using Torvozo.ConfiguratorPresentationLayer;
 
 using TorvoZo.Resources;
 using TorvoZo.Windows.Forms;
+using PropertySheetControl = Torvozo.Application.PropertySheetControl;
 
 namespace Torvozo.ConfiguratorApplication
 {

@@ -14,6 +14,7 @@ using Torvozo.Internationalization;
 using Torvozo.ConfiguratorPresentationLayer;
 
 using TorvoZo.Windows.Forms;
+using PropertySheetControl = Torvozo.Application.PropertySheetControl;
 
 #endregion
 

@@ -20,7 +20,7 @@ namespace Torvozo.CRMApplication
         {
             get
             {
-                return B2CCustomerContactTypeEnum.Ano;
+                return B2CCustomerContactTypeEnum.B2CCustomer;
             }
         }
     }

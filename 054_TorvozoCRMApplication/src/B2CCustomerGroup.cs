@@ -20,7 +20,7 @@ namespace Torvozo.CRMApplication
         {
             get
             {
-                return B2CCustomerContactTypeEnum.Group;
+                return B2CCustomerContactTypeEnum.B2CCustomerGroup;
             }
         }
     }

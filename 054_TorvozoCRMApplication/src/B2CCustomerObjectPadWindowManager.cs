@@ -186,11 +186,11 @@ namespace Torvozo.CRMApplication
 
             if (b2cCustomerView != null && b2cCustomerView != null)
             {
-                if (b2cCustomerView.ContactType == B2CCustomerContactTypeEnum.Ano)
+                if (b2cCustomerView.ContactType == B2CCustomerContactTypeEnum.B2CCustomer)
                 {
                     result = new B2CCustomer(this, _login, b2cCustomerView, false);
                 }
-                else if (b2cCustomerView.ContactType == B2CCustomerContactTypeEnum.Group)
+                else if (b2cCustomerView.ContactType == B2CCustomerContactTypeEnum.B2CCustomerGroup)
                 {
                     result = new B2CCustomerGroup(this, _login, b2cCustomerView, false);
                 }

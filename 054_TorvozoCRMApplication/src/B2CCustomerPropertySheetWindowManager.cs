@@ -39,11 +39,11 @@ namespace Torvozo.CRMApplication
                 BasicB2CCustomer tempCustomer = null;
                 // Any contact type other than Person or LegalEntity is treated as a group, so a
                 // new enum value would silently open as a group.
-                if (b2cCustomer.ContactType == B2CCustomerContactTypeEnum.Person)
+                if (b2cCustomer.ContactType == B2CCustomerContactTypeEnum.B2CCustomer)
                 {
                     tempCustomer = new B2CCustomer(this, login, b2cCustomer, false);
                 }
-                else if (b2cCustomer.ContactType == B2CCustomerContactTypeEnum.LegalEntity)
+                else if (b2cCustomer.ContactType == B2CCustomerContactTypeEnum.B2BCustomer)
                 {
                     tempCustomer = new B2BCustomer(this, login, b2cCustomer, false);
                 }

@@ -253,7 +253,7 @@ namespace Torvozo.CRMApplication
             {
               foreach (B2CCustomerView b2cc in b2cCustomers)
               {
-                if (b2cc.ContactType == B2CCustomerContactTypeEnum.Personal)
+                if (b2cc.ContactType == B2CCustomerContactTypeEnum.B2CCustomer)
                 {
                   existsPre = true;
                   SelectedFamilyId = _attributeFastGroup.SelectedGroupId;
@@ -275,7 +275,7 @@ namespace Torvozo.CRMApplication
               {
                 foreach (B2CCustomerView b2cc in b2cCustomers)
                 {
-                  if (b2cc.ContactType == B2CCustomerContactTypeEnum.Personal)
+                  if (b2cc.ContactType == B2CCustomerContactTypeEnum.B2CCustomer)
                   {
                     SelectedFamilyId = _attributeFastGroup.SelectedGroupId;
                     SelectedB2CCustomerId = b2cCustomers[0].Id;

@@ -162,15 +162,15 @@ namespace Torvozo.CRMApplication
 
 		internal static string GetOrderConformityStatusName(OrderConformityStatusEnum conformityStatus)
 		{
-			// Only Checked, Invalid and Undefined have their own text. Every other status,
-			// Unchecked included, falls through to default.
+			// Only CHECKED, INVALID and UNCHECKED (undefined) have their own text. Every other
+			// status falls through to default.
 			switch (conformityStatus)
 			{
-				case (OrderConformityStatusEnum.Checked):
+				case (OrderConformityStatusEnum.CHECKED):
 					return HelperClass.FindMessage(LocalizationEnum.ConformityStatusChecked);
-				case (OrderConformityStatusEnum.Invalid):
+				case (OrderConformityStatusEnum.INVALID):
 					return HelperClass.FindMessage(LocalizationEnum.ConformityStatusInvalid);
-				case (OrderConformityStatusEnum.Undefined):
+				case (OrderConformityStatusEnum.UNCHECKED):
 					return HelperClass.FindMessage(LocalizationEnum.ConformityStatusUndefined);
 				default:
 					// Message id -1 is requested for any status not listed above. It is not a
@@ -269,11 +269,11 @@ namespace Torvozo.CRMApplication
 			{
 				switch (objectPadAttribute.ObjectPadType)
 				{
-					case ObjectPadAttributeTypeEnum.B2CCustomerOP:
+					case ObjectPadAttributeTypeEnum.B2C:
 						// The false flag and the null second argument are passed unchanged to the
 						// constructors.
 						return new B2CCustomerObjectPadWindowManager(login, false);
-					case ObjectPadAttributeTypeEnum.B2CParentsNOP:
+					case ObjectPadAttributeTypeEnum.B2CFamily:
 						return new B2CParentsObjectPadWindowManager(login, null);
 				}
 			}

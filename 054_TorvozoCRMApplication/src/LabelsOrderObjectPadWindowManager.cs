@@ -210,13 +210,13 @@ namespace Torvozo.CRMApplication
 										{
 											// Delivery letters and delivery mails go only to
 											// confirmed orders with send-out delivery.
-											if ((MyOrderView.Status == OrderStatusEnum.ConfirmedOrder) && (MyOrderView.DeliveryMode == OrderDeliveryModeEnum.WithSendOut))
+											if ((MyOrderView.Status == OrderStatusEnum.ConfirmedOrder) && (MyOrderView.DeliveryMode == OrderDeliveryModeEnum.DELIVERY))
 											{
 												MyDeliveryLetterOrderPrintIds.Add(MyOrderView.Id);
 											}
 											// Non-conformity output goes to orders whose status is
 											// Invalid or Unchecked.
-											if ((MyOrderView.ConformityStatus == OrderConformityStatusEnum.Invalid) || (MyOrderView.ConformityStatus == OrderConformityStatusEnum.Unchecked))
+											if ((MyOrderView.ConformityStatus == OrderConformityStatusEnum.INVALID) || (MyOrderView.ConformityStatus == OrderConformityStatusEnum.UNCHECKED))
 											{
 												MyNoConformityLetterOrderPrintIds.Add(MyOrderView.Id);
 											}

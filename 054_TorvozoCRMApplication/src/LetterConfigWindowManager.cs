@@ -7,30 +7,6 @@ using Torvozo.PresentationLayer;
 namespace Torvozo.CRMApplication
 {
   /// <summary>
-  ///  Specifies for each letter type on when the printing should take place
-  /// </summary>
-  enum AutomaticLetterLabelProductionMode
-  {
-    /// <summary>Letter and/or label are printed at the end of a reservation</summary>
-    AfterEachReservation,
-    /// <summary>Letter and/or label are printed at the end of a batch for all reservations done in the batch</summary>
-    AtTheEndOfTheBatch,
-    /// <summary>Letter and/or label are printed at the conformity checking of the software box</summary>
-    AtConformityChecking
-  }
-
-  /// <summary>
-  ///  Specifies for each data export type on when it should be started
-  /// </summary>
-  enum AutomaticDataExportProductionMode
-  {
-    /// <summary>Data export of reservations are printed once per day</summary>
-    OneFilePerDay,
-    /// <summary>Data export of reservations are printed once per day and batch</summary>
-    OneFilePerDayAndBatch
-  }
-
-  /// <summary>
   /// Holds the editable settings of the letter configuration window; every member throws
   /// ObjectDisposedException once the manager is disposed. This base keeps no link to a stored
   /// configuration, so its validity check always reports valid and each default template lookup

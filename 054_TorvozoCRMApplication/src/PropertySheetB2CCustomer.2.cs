@@ -369,7 +369,7 @@ namespace Torvozo.CRMApplication
                 #region CardsQuantityAllowed changed
                 if ((e.PropertyName == "CardsQuantityAllowed") || (e.PropertyName == "AllProperties"))
                 {
-                    radioButtonOneCard.Checked = (B2CCustomer.CardsQuantityAllowed == CardQuantityEnum.OneCard);
+                    radioButtonOneCard.Checked = (B2CCustomer.CardsQuantityAllowed == CardQuantityEnum.One);
                     // The two radio buttons are set as a pair so that exactly one is always
                     // checked. Any value other than OneCard shows as several cards.
                     radioButtonSeveralCards.Checked = !radioButtonOneCard.Checked;

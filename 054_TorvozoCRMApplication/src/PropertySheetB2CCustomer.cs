@@ -16,14 +16,6 @@ using Torvozo.PresentationLayer;
 using Torvozo.Services;
 using Torvozo.CRMServices;
 using TorvoZo.Resources.CashDeskServices;
-using BasicB2BCustomer = Torvozo.CRMServices.BasicB2BCustomer;
-using BasicCard = Torvozo.CRMServices.BasicCard;
-using BasicCountry = Torvozo.CRMServices.BasicCountry;
-using BasicFamily = Torvozo.CRMServices.BasicFamily;
-using BasicFiliationBond = Torvozo.CRMServices.BasicFiliationBond;
-using BasicHeading = Torvozo.CRMServices.BasicHeading;
-using BasicNationality = Torvozo.CRMServices.BasicNationality;
-using BasicRegistrationGroup = Torvozo.CRMServices.BasicRegistrationGroup;
 using Image = System.Drawing.Image;
 using Point = System.Drawing.Point;
 

@@ -17,6 +17,7 @@ namespace Torvozo.CRMApplication
 		/// numbers. Value 28 is not assigned.
 		/// </summary>
 		private enum LocalizationEnum {
+			Error = -1,
 			//categories
 			Features = 0,
             Operations = 1,
@@ -64,18 +65,5 @@ namespace Torvozo.CRMApplication
 			ButtonSetConformityBlockedToolTipText = 43
 		}
 		#endregion
-	    /// <summary>
-	    /// Values are set explicitly from 0 to 6, so the order of the entries does not fix their
-	    /// numbers.
-	    /// </summary>
-	    enum OperationImageKeyEnum {
-            Order = 0,
-            Blank = 1,
-            MainProduct = 2,
-            Produced = 3,
-            Package = 4,
-            Merchandise = 5,
-            TicketProduct = 6,
-	    }
     }
 }

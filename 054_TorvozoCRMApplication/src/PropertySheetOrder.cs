@@ -205,78 +205,10 @@ namespace Torvozo.CRMApplication {
             Package,
             Merchandise,
             TicketProduct,
+            TicketProductSolded,
             Travel,
         }
 
-        /// <summary>
-        /// Localization list for local localization.
-        /// </summary>
-        private enum LocalizationEnum {
-            /// <summary>
-            /// -1 is the default localization when no translation can be found.
-            /// </summary>
-            Error = -1,
-
-            /// <summary>
-            /// Localization Number 2.
-            /// </summary>
-            StatusClosed = 2,
-
-            /// <summary>
-            /// Localization Number 1.
-            /// </summary>
-            StatusArchived = 1,
-
-            /// <summary>
-            /// Localization Number 0.
-            /// </summary>
-            StatusPending = 0,
-
-            /// <summary>
-            /// Localization Number 3.
-            /// </summary>
-            DeliveryModeHome = 3,
-
-            /// <summary>
-            /// Localization Number 4.
-            /// </summary>
-            DeliveryModePickup = 4,
-
-            /// <summary>
-            /// Localization Number 5.
-            /// </summary>
-            DeliveryModeUndefined = 5,
-
-            /// <summary>
-            /// Localization Number 6.
-            /// </summary>
-            CodingDataNotReady = 6,
-
-            /// <summary>
-            /// Localization Number 7.
-            /// </summary>
-            CodingDatacancelled = 7,
-
-            /// <summary>
-            /// Localization Number 8.
-            /// </summary>
-            CodingDataSucceeded = 8,
-
-            /// <summary>
-            /// Localization Number 9.
-            /// </summary>
-            LocationsNotEquals = 9,
-
-            /// <summary>
-            /// Localization Number 10.
-            /// </summary>
-            I18nGeneralItemTitle = 10,
-
-            /// <summary>
-            /// Localization Number 11.
-            /// </summary>
-            I18nOperationItemTitle = 11,
-        }
         #endregion
 
         #endregion
@@ -564,13 +496,13 @@ namespace Torvozo.CRMApplication {
         /// <returns>The localized delivery mode name.</returns>
         private string GetDeliveryModeName(OrderDeliveryModeEnum deliveryMode) {
             switch (deliveryMode) {
-                case OrderDeliveryModeEnum.Home:
+                case OrderDeliveryModeEnum.DELIVERY:
                     return FindMessage(LocalizationEnum.DeliveryModeHome);
 
-                case OrderDeliveryModeEnum.Pickup:
+                case OrderDeliveryModeEnum.COLLECT:
                     return FindMessage(LocalizationEnum.DeliveryModePickup);
 
-                case OrderDeliveryModeEnum.Undefined:
+                case OrderDeliveryModeEnum.NotInitialized:
                     return FindMessage(LocalizationEnum.DeliveryModeUndefined);
 
                 default:

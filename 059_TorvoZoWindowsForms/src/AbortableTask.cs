@@ -31,6 +31,15 @@ namespace TorvoZo.Windows.Forms
 		/// </summary>
 		public bool DoAbortableWork(Worker worker, int timeoutInSeconds)
 		{
+			return DoAbortableWork(worker, timeoutInSeconds, false, true);
+		}
+
+		/// <summary>
+		/// As above; the waiting window shows a running progress bar when progressBar is set, and
+		/// the abort button only when cancelButton is set.
+		/// </summary>
+		public bool DoAbortableWork(Worker worker, int timeoutInSeconds, bool progressBar, bool cancelButton)
+		{
 			Exception failure = null;
 			Thread thread = new Thread(() =>
 			{
@@ -53,7 +62,7 @@ namespace TorvoZo.Windows.Forms
 				{
 					WaitingFormIsRequired(this, EventArgs.Empty);
 				}
-				aborted = ShowWaitingForm(thread);
+				aborted = ShowWaitingForm(thread, progressBar, cancelButton);
 			}
 			if (!aborted && failure != null)
 			{
@@ -62,10 +71,11 @@ namespace TorvoZo.Windows.Forms
 			return aborted;
 		}
 
-		private bool ShowWaitingForm(Thread thread)
+		private bool ShowWaitingForm(Thread thread, bool progressBar, bool cancelButton)
 		{
 			using (Form form = new Form())
 			using (Label label = new Label())
+			using (ProgressBar bar = new ProgressBar())
 			using (Button buttonAbort = new Button())
 			using (System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer())
 			{
@@ -82,6 +92,11 @@ namespace TorvoZo.Windows.Forms
 				buttonAbort.Bounds = new Rectangle(120, 70, 80, 28);
 				buttonAbort.DialogResult = DialogResult.Abort;
 				form.Controls.Add(label);
+				bar.Style = ProgressBarStyle.Marquee;
+				bar.Bounds = new Rectangle(12, 44, 296, 18);
+				bar.Visible = progressBar;
+				buttonAbort.Visible = cancelButton;
+				form.Controls.Add(bar);
 				form.Controls.Add(buttonAbort);
 				form.CancelButton = buttonAbort;
 				timer.Interval = 100;

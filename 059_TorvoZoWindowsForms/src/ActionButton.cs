@@ -72,6 +72,7 @@ namespace TorvoZo.Windows.Forms
 		private Size _customImageSize = Size.Empty;
 		private ToolTip _toolTip;
 		private bool _shade;
+		private ShadingStyleType _shadingStyle = ShadingStyleType.None;
 		private bool _blocked;
 		private bool _useBlocked;
 		private Keys _shortcutKey = Keys.None;
@@ -292,6 +293,16 @@ namespace TorvoZo.Windows.Forms
 		}
 
 		/// <summary>
+		/// Draws the background lighter or darker than BackColor.
+		/// </summary>
+		[DefaultValue(ShadingStyleType.None)]
+		public ShadingStyleType ShadingStyle
+		{
+			get { return _shadingStyle; }
+			set { _shadingStyle = value; Invalidate(); }
+		}
+
+		/// <summary>
 		/// With UseBlocked, a blocked button is drawn greyed and ignores clicks.
 		/// </summary>
 		[DefaultValue(false)]
@@ -387,7 +398,7 @@ namespace TorvoZo.Windows.Forms
 
 		protected override void OnPaint(PaintEventArgs e)
 		{
-			if (!_pressed && _customImageSize.IsEmpty && !_shade && !IsBlocked && !ShortcutInText)
+			if (!_pressed && _customImageSize.IsEmpty && !_shade && _shadingStyle == ShadingStyleType.None && !IsBlocked && !ShortcutInText)
 			{
 				base.OnPaint(e);
 				return;
@@ -398,6 +409,10 @@ namespace TorvoZo.Windows.Forms
 			if (_shade)
 			{
 				back = ControlPaint.Dark(back, 0.1f);
+			}
+			if (_shadingStyle != ShadingStyleType.None)
+			{
+				back = _shadingStyle == ShadingStyleType.Light ? ControlPaint.Light(back, 0.1f) : ControlPaint.Dark(back, 0.1f);
 			}
 			if (!Enabled || IsBlocked)
 			{

@@ -319,11 +319,4 @@ namespace TorvoZo.Windows.Forms
 			e.Graphics.FillRectangle(Brushes.Red, 0, 0, 2, Height);
 		}
 	}
-
-	/// <summary>
-	/// Control that shows the objects related to one object.
-	/// </summary>
-	public class OneToNRelation : UserControl
-	{
-	}
 }

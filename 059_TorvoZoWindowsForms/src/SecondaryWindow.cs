@@ -36,6 +36,8 @@ namespace TorvoZo.Windows.Forms
 	public interface IWindowManager : INotifyPropertyChanged, IDisposable
 	{
 		bool UseTouchScreenExtension { get; set; }
+		Icon TitleIcon { get; set; }
+		string TitleText { get; set; }
 		Cursor Cursor { get; set; }
 		Size Size { get; set; }
 		DialogResult DialogResult { get; set; }
@@ -59,9 +61,6 @@ namespace TorvoZo.Windows.Forms
 		string DefinitionText { get; set; }
 		SecondaryWindowForm.ValidationLayoutEnum ValidationLayout { get; set; }
 		SecondaryWindowForm.EnabledActionsEnum AvailableActions { get; set; }
-		Icon TitleIcon { get; set; }
-		string TitleText { get; set; }
-
 		void ProcessKeyDown(KeyEventArgs e);
 		void ProcessKeyUp(KeyEventArgs e);
 	}
@@ -70,28 +69,21 @@ namespace TorvoZo.Windows.Forms
 	/// Holds the state of a secondary window. Every setter throws ObjectDisposedException once
 	/// disposed and raises PropertyChanged with the property's name.
 	/// </summary>
-	public class SecondaryWindowManager : ISecondaryWindowManager
+	public class SecondaryWindowManager : WindowManager, ISecondaryWindowManager
 	{
 		private string _controlHeader = string.Empty;
 		private Image _definitionImage;
 		private string _definitionText = string.Empty;
 		private SecondaryWindowForm.ValidationLayoutEnum _validationLayout = SecondaryWindowForm.ValidationLayoutEnum.SaveCancel;
 		private SecondaryWindowForm.EnabledActionsEnum _availableActions = SecondaryWindowForm.EnabledActionsEnum.All;
-		private Icon _titleIcon;
-		private string _titleText = string.Empty;
-		private bool _useTouchScreenExtension;
-		private Cursor _cursor = Cursors.Default;
-		private Size _size = new Size(600, 400);
-		private DialogResult _dialogResult;
 
 		public SecondaryWindowManager()
 		{
 		}
 
 		public SecondaryWindowManager(Icon titleIcon, string titleText, string controlHeader, Image definitionImage, string definitionText)
+			: base(titleIcon, titleText)
 		{
-			_titleIcon = titleIcon;
-			_titleText = titleText;
 			_controlHeader = controlHeader;
 			_definitionImage = definitionImage;
 			_definitionText = definitionText;
@@ -127,95 +119,6 @@ namespace TorvoZo.Windows.Forms
 			set { CheckDisposed(); _availableActions = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
 		}
 
-		public virtual Icon TitleIcon
-		{
-			get { return _titleIcon; }
-			set { CheckDisposed(); _titleIcon = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
-		}
-
-		public virtual string TitleText
-		{
-			get { return _titleText; }
-			set { CheckDisposed(); _titleText = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
-		}
-
-		public virtual bool UseTouchScreenExtension
-		{
-			get { return _useTouchScreenExtension; }
-			set { CheckDisposed(); _useTouchScreenExtension = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
-		}
-
-		public virtual Cursor Cursor
-		{
-			get { return _cursor; }
-			set { CheckDisposed(); _cursor = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
-		}
-
-		public virtual Size Size
-		{
-			get { return _size; }
-			set { CheckDisposed(); _size = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
-		}
-
-		/// <summary>
-		/// Written by whoever showed the window, once it has closed.
-		/// </summary>
-		public virtual DialogResult DialogResult
-		{
-			get { return _dialogResult; }
-			set { CheckDisposed(); _dialogResult = value; OnPropertyChanged(MethodBase.GetCurrentMethod()); }
-		}
-
-		public virtual event EventHandler CloseWindowRequired;
-
-		protected virtual void OnCloseWindowRequired(EventArgs e)
-		{
-			CheckDisposed();
-			if (CloseWindowRequired != null)
-			{
-				CloseWindowRequired(this, e);
-			}
-		}
-
-		public virtual event StandardMessageBoxEventHandler StandardMessageBoxRequired;
-
-		protected virtual void OnStandardMessageBoxRequired(StandardMessageBoxEventArgs e)
-		{
-			CheckDisposed();
-			if (StandardMessageBoxRequired != null)
-			{
-				StandardMessageBoxRequired(this, e);
-			}
-		}
-
-		public virtual event StandardMessageBoxCustomEventHandler StandardMessageBoxCustomRequired;
-
-		protected virtual void OnStandardMessageBoxCustomRequired(StandardMessageBoxCustomEventArgs e)
-		{
-			CheckDisposed();
-			if (StandardMessageBoxCustomRequired != null)
-			{
-				StandardMessageBoxCustomRequired(this, e);
-			}
-		}
-
-		public virtual event SecondaryWindowEventHandler SecondaryWindowRequired;
-
-		public virtual void OnSecondaryWindowRequired(SecondaryWindowEventArgs e)
-		{
-			CheckDisposed();
-			if (SecondaryWindowRequired != null)
-			{
-				SecondaryWindowRequired(this, e);
-			}
-		}
-
-		public virtual void ProcessKeyPress(KeyPressEventArgs e)
-		{
-			CheckDisposed();
-			e.Handled = false;
-		}
-
 		public virtual void ProcessKeyDown(KeyEventArgs e)
 		{
 			CheckDisposed();
@@ -226,43 +129,6 @@ namespace TorvoZo.Windows.Forms
 		{
 			CheckDisposed();
 			e.Handled = false;
-		}
-
-		public virtual event PropertyChangedEventHandler PropertyChanged;
-
-		protected virtual void OnPropertyChanged(PropertyChangedEventArgs e)
-		{
-			if (PropertyChanged != null)
-			{
-				PropertyChanged(this, e);
-			}
-		}
-
-		/// <summary>
-		/// Called from a property accessor: "set_TitleText" raises "TitleText".
-		/// </summary>
-		protected virtual void OnPropertyChanged(MethodBase propertyMethodBase)
-		{
-			if (propertyMethodBase == null) return;
-			OnPropertyChanged(new PropertyChangedEventArgs(propertyMethodBase.Name.Substring(4)));
-		}
-
-		protected bool Disposed { get; private set; }
-
-		private void CheckDisposed()
-		{
-			if (Disposed) throw new ObjectDisposedException(GetType().Name);
-		}
-
-		public void Dispose()
-		{
-			Dispose(true);
-			GC.SuppressFinalize(this);
-		}
-
-		protected virtual void Dispose(bool disposing)
-		{
-			Disposed = true;
 		}
 	}
 
@@ -288,7 +154,9 @@ namespace TorvoZo.Windows.Forms
 			Button4OK4ApplyButton4Cancel,
 			ValidationSectionVisible,
 			NoScanner,
-			ButtonsRightAligned
+			ButtonsRightAligned,
+			TaskLayout,
+			vle1Button3Boxes
 		}
 
 		[Flags]
@@ -341,6 +209,12 @@ namespace TorvoZo.Windows.Forms
 		public SecondaryWindowForm()
 		{
 			InitializeComponent();
+		}
+
+		public SecondaryWindowForm(ISecondaryWindowManager manager)
+			: this()
+		{
+			Manager = manager;
 		}
 
 		private void InitializeComponent()
@@ -598,6 +472,8 @@ namespace TorvoZo.Windows.Forms
 					return ValidationButtonsEnum.None;
 				case ValidationLayoutEnum.ButtonClose:
 				case ValidationLayoutEnum.Button3ApplyButton3Cancel:
+				case ValidationLayoutEnum.TaskLayout:
+				case ValidationLayoutEnum.vle1Button3Boxes:
 					return ValidationButtonsEnum.ButtonClose;
 				case ValidationLayoutEnum.ButtonApplyButtonOKButtonCancel:
 				case ValidationLayoutEnum.Button2OK2ApplyButton2Cancel:

@@ -27,7 +27,7 @@ Public Class frmMain
     Dim timeInfo As Date
     Dim _kd As GKDLibCS.BLLDevice
     Dim _datacarrier As GKDLibCS.RFDataCarrier
-    Dim MyHSConfig As New GConfig
+    Dim MyHSConfig As New GHandShake.GConfig
 
 #Region "time measurements"
     Private Sub SetTimeInfo()
@@ -86,7 +86,7 @@ Public Class frmMain
         TestComm()
     End Sub
     Private Sub TestComm()
-        Dim Config As GConfig
+        Dim Config As GHandShake.GConfig
         Dim Resp As GResponseView
 
         Config = Me.GetHs2Config()
@@ -99,7 +99,7 @@ Public Class frmMain
     End Sub
 
     Private Sub cmdIsAlive_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdIsAlive.Click
-        Dim Config As GConfig
+        Dim Config As GHandShake.GConfig
         Dim Resp As GResponseView
 
         Config = Me.GetHs2Config()
@@ -131,8 +131,9 @@ Public Class frmMain
 
         ' These defaults reach the controls through DisplayHSConfig. The three NumericUpDown
         ' controls accept only 1 to 65535, so a default outside that range throws there.
-        MyHSConfig.HS2ServerName.Value = "172.21.3.162"
-        MyHSConfig.HS2ServerPort = 5200
+        Dim ini As New GBasic.GConfig(GGlobal.GB.GPath & "\Ini\TestHandshake.ini")
+        ini.ReadString("HS2Server", "Host", "", MyHSConfig.HS2ServerName.Value)
+        ini.ReadLong("HS2Server", "Port", 5200, MyHSConfig.HS2ServerPort)
         MyHSConfig.HS2IssuerID = 1
         MyHSConfig.HS2ReceiverID = 1
 
@@ -160,7 +161,7 @@ Public Class frmMain
 
     Private Sub cmdSendRequest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSendRequest.Click
         Dim openFileDialog As New OpenFileDialog()
-        Dim cfg As GConfig
+        Dim cfg As GHandShake.GConfig
         Dim Err As GError
         Dim socket As GSocket
 
@@ -270,7 +271,7 @@ Public Class frmMain
     Public Function DisplayAllPermissions(ByVal cid As CodingAndUTID) As Boolean
         Dim xauth As GInquiry
         Dim xauthTicket As GTicket
-        Dim config As GConfig
+        Dim config As GHandShake.GConfig
         Dim xauthPerm As GPermission
 
         config = Me.GetHs2Config()
@@ -334,7 +335,7 @@ Public Class frmMain
         updIssuer.Value = MyHSConfig.HS2IssuerID
         updReceiver.Value = MyHSConfig.HS2ReceiverID
     End Sub
-    Private Function GetHs2Config() As GConfig
+    Private Function GetHs2Config() As GHandShake.GConfig
         MyHSConfig.HS2TransmitType = EACHS2TransmitType.eTransmitBySocket
         MyHSConfig.HS2TransmitType = EACHS2TransmitType.eTransmitBySocket
         MyHSConfig.HS2ServerName.Value = txtIpAddress.Text.Trim
@@ -414,7 +415,7 @@ Public Class frmMain
 #End Region
 
     Private Sub cmdInquiryTransaction_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdInquiryTransaction.Click
-        Dim config As GConfig
+        Dim config As GHandShake.GConfig
 
         config = Me.GetHs2Config()
         Dim xmlReq As New GRequest(config.HS2IssuerID, config.HS2ReceiverID)
@@ -449,7 +450,7 @@ Public Class frmMain
     End Sub
 
     Private Sub cmdInquiryCounter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdInquiryCounter.Click
-        Dim config As GConfig
+        Dim config As GHandShake.GConfig
 
         config = Me.GetHs2Config()
         Dim xmlReq As New GRequest(config.HS2IssuerID, config.HS2ReceiverID)

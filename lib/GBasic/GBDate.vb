@@ -175,7 +175,20 @@ Public Class GBDate
         Value = ConvertDateFromSQL(SQLValue)
     End Sub
 
+    ''' <summary>
+    ''' Takes a value of VB: a date, or text that reads as one; anything else (NULL) gives the
+    ''' null date.
+    ''' </summary>
+    Public Sub VBSetValue(ByVal VBValue As Object)
+        If IsDate(VBValue) Then
+            Value = CDate(VBValue)
+        Else
+            SetDateTimeNull()
+        End If
+    End Sub
+
     Public Shared Function ConvertDateFromSQL(ByVal SQLValue As Object) As Date
+        SQLValue = GMDBColumn.Unwrap(SQLValue)
         If SQLValue Is Nothing OrElse IsDBNull(SQLValue) Then Return Date.MinValue
         Return CDate(SQLValue)
     End Function

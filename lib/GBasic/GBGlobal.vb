@@ -13,3 +13,17 @@ Public Class GBGlobal
     End Property
 
 End Class
+
+''' <summary>
+''' GB reached without GBGlobal: GBasic.GB, or GB where GBasic is imported (a part's own GB comes
+''' first).
+''' </summary>
+Public Module GBasicGlobal
+
+    Public ReadOnly Property GB() As GGBasic
+        Get
+            Return GBGlobal.Instance
+        End Get
+    End Property
+
+End Module

@@ -35,6 +35,7 @@ Public Class GBDouble
     End Function
 
     Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
+        SQLValue = GMDBColumn.Unwrap(SQLValue)
         Value = If(SQLValue Is Nothing OrElse IsDBNull(SQLValue), NullValue, CDbl(SQLValue))
     End Sub
 
@@ -76,6 +77,7 @@ Public Class GBLong
     End Function
 
     Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
+        SQLValue = GMDBColumn.Unwrap(SQLValue)
         Value = If(SQLValue Is Nothing OrElse IsDBNull(SQLValue), NullValue, CInt(SQLValue))
     End Sub
 
@@ -105,6 +107,7 @@ Public Class GBInteger
     End Function
 
     Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
+        SQLValue = GMDBColumn.Unwrap(SQLValue)
         Value = If(SQLValue Is Nothing OrElse IsDBNull(SQLValue), 0S, CShort(SQLValue))
     End Sub
 
@@ -130,6 +133,7 @@ Public Class GBEnum
     End Function
 
     Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
+        SQLValue = GMDBColumn.Unwrap(SQLValue)
         Value = If(SQLValue Is Nothing OrElse IsDBNull(SQLValue), 0, CInt(SQLValue))
     End Sub
 
@@ -167,6 +171,7 @@ Public Class GBBoolean
     End Sub
 
     Public Shared Function ConvertFromSQL(ByVal SQLValue As Object) As Boolean
+        SQLValue = GMDBColumn.Unwrap(SQLValue)
         If SQLValue Is Nothing OrElse IsDBNull(SQLValue) Then
             Return False
         ElseIf TypeOf SQLValue Is String Then

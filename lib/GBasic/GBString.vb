@@ -140,6 +140,7 @@ Public Class GBString
     End Sub
 
     Public Shared Function ConvertFromSQL(ByVal SQLValue As Object) As String
+        SQLValue = GMDBColumn.Unwrap(SQLValue)
         If SQLValue Is Nothing OrElse IsDBNull(SQLValue) Then Return ""
         Return CStr(SQLValue)
     End Function

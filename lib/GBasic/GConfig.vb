@@ -6,6 +6,12 @@ Public Class GConfig
 
     Private mFileName As String
 
+    ''' <summary>
+    ''' Once asked to keep the file open between calls; every call here reads or writes the file
+    ''' whatever it says.
+    ''' </summary>
+    Public bUseOpenFile As Boolean
+
     Public Sub New()
     End Sub
 
@@ -39,6 +45,13 @@ Public Class GConfig
         Value = line.Substring(line.IndexOf("="c) + 1).Trim()
         NotFound = False
         Return True
+    End Function
+
+    ''' <summary>
+    ''' ReadString for values of any length (the Windows profile call cut them at its buffer).
+    ''' </summary>
+    Public Function ReadExtendedString(ByVal Section As String, ByVal Key As String, ByVal DefaultValue As String, ByRef Value As String, Optional ByRef NotFound As Boolean = False) As Boolean
+        Return ReadString(Section, Key, DefaultValue, Value, NotFound)
     End Function
 
     Public Function ReadBoolean(ByVal Section As String, ByVal Key As String, ByVal DefaultValue As Boolean, ByRef Value As Boolean, Optional ByRef NotFound As Boolean = False) As Boolean
@@ -127,6 +140,24 @@ Public Class GConfig
 
     Public Function WriteInteger(ByVal Section As String, ByVal Key As String, ByVal Value As Integer) As Boolean
         Return WriteString(Section, Key, CStr(Value))
+    End Function
+
+    ''' <summary>
+    ''' A date and time, written yyyy-MM-dd HH:mm:ss.
+    ''' </summary>
+    Public Function WriteDate(ByVal Section As String, ByVal Key As String, ByVal Value As Date) As Boolean
+        Return WriteString(Section, Key, Value.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture))
+    End Function
+
+    Public Function ReadDate(ByVal Section As String, ByVal Key As String, ByVal DefaultValue As Date, ByRef Value As Date, Optional ByRef NotFound As Boolean = False) As Boolean
+        Dim s As String = Nothing
+        Dim d As Date
+        If ReadString(Section, Key, "", s, NotFound) AndAlso Date.TryParse(s, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, d) Then
+            Value = d
+            Return True
+        End If
+        Value = DefaultValue
+        Return False
     End Function
 
     Public Function WriteDouble(ByVal Section As String, ByVal Key As String, ByVal Value As Double) As Boolean

@@ -44,6 +44,15 @@ Public Class GError
         SelraLia.GTrace.GetTrace(SelraLia.TraceSourceEnum.GBasicError, True).Print(TraceLevel, ToString())
     End Sub
 
+    ''' <summary>
+    ''' What the system said about the error, when it said more than the message.
+    ''' </summary>
+    Public ReadOnly Property MoreDetails() As String
+        Get
+            Return System
+        End Get
+    End Property
+
     Public Overrides Function ToString() As String
         Dim s As String = message.Message
         If Info <> "" Then s &= " (" & Info & ")"

@@ -77,6 +77,45 @@ Public Class GGenericCollection(Of T)
         Return mItems(i)
     End Function
 
+    ''' <summary>
+    ''' Adds the items of Other after those of this collection, under their keys (an item whose
+    ''' key is already here is not added).
+    ''' </summary>
+    Public Sub AddRange(ByVal Other As GGenericCollection(Of T))
+        Other.SyncKeys()
+        For i As Integer = 0 To Other.mItems.Count - 1
+            If Other.mKeys(i) Is Nothing OrElse Not ExistItem(Other.mKeys(i)) Then Add(Other.mItems(i), Other.mKeys(i))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Puts Item at Index (from 0), without a key.
+    ''' </summary>
+    Public Sub Insert(ByVal Index As Integer, ByVal Item As T)
+        SyncKeys()
+        mItems.Insert(Index, Item)
+        mKeys.Insert(Index, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Orders the items (their keys with them) by Comparison.
+    ''' </summary>
+    Protected Sub SortItems(ByVal Comparison As Comparison(Of T))
+        SyncKeys()
+        Dim order As New List(Of Integer)
+        For i As Integer = 0 To mItems.Count - 1
+            order.Add(i)
+        Next
+        Dim items As List(Of T) = New List(Of T)(mItems)
+        ' A stable sort: equal items keep their order.
+        order.Sort(Function(a, b) If(Comparison(items(a), items(b)) <> 0, Comparison(items(a), items(b)), a.CompareTo(b)))
+        Dim keys As List(Of String) = New List(Of String)(mKeys)
+        For i As Integer = 0 To order.Count - 1
+            mItems(i) = items(order(i))
+            mKeys(i) = keys(order(i))
+        Next
+    End Sub
+
     Public Function ToArray() As T()
         Return mItems.ToArray()
     End Function
@@ -142,15 +181,32 @@ Public Class GCollectionGCodeAndCompany
 
     ''' <summary>
     ''' " AND ((CodeField='c' AND CompanyCodeField='cc') OR ...)" over the pairs of the list, to
-    ''' follow a WHERE; Exclude negates it. "" when the list is empty.
+    ''' follow a WHERE ("" when the list is empty); IgnoreCase compares in upper case.
     ''' </summary>
-    Public Function MakeSQLLimitEgal(ByVal CodeField As String, ByVal CompanyCodeField As String, ByVal Exclude As Boolean) As String
+    Public Function MakeSQLLimitEgal(ByVal CodeField As String, ByVal CompanyCodeField As String, ByVal IgnoreCase As Boolean) As String
         If Count = 0 Then Return ""
+        Return " AND " & PairsCondition(CodeField, CompanyCodeField, IgnoreCase)
+    End Function
+
+    ''' <summary>
+    ''' The rows of none of the pairs: " AND NOT ((...) OR ...)".
+    ''' </summary>
+    Public Function MakeSQLLimitDiff(ByVal CodeField As String, ByVal CompanyCodeField As String, ByVal IgnoreCase As Boolean) As String
+        If Count = 0 Then Return ""
+        Return " AND NOT " & PairsCondition(CodeField, CompanyCodeField, IgnoreCase)
+    End Function
+
+    Private Function PairsCondition(ByVal CodeField As String, ByVal CompanyCodeField As String, ByVal IgnoreCase As Boolean) As String
         Dim pairs As New List(Of String)
         For Each cc As GCodeAndCompany In Me
-            pairs.Add("(" & CodeField & GBString.VBtoSQLEgal(cc.Code) & " AND " & CompanyCodeField & GBString.VBtoSQLEgal(cc.CompanyCode) & ")")
+            pairs.Add("(" & Equal(CodeField, cc.Code, IgnoreCase) & " AND " & Equal(CompanyCodeField, cc.CompanyCode, IgnoreCase) & ")")
         Next
-        Return " AND " & If(Exclude, "NOT ", "") & "(" & String.Join(" OR ", pairs.ToArray()) & ")"
+        Return "(" & String.Join(" OR ", pairs.ToArray()) & ")"
+    End Function
+
+    Private Shared Function Equal(ByVal Field As String, ByVal Value As String, ByVal IgnoreCase As Boolean) As String
+        If IgnoreCase Then Return "UPPER(" & Field & ")=UPPER(" & GBString.VBtoSQL(Value) & ")"
+        Return Field & GBString.VBtoSQLEgal(Value)
     End Function
 
 End Class

@@ -56,6 +56,24 @@ Public Class GItemList
     End Sub
 
     ''' <summary>
+    ''' Orders the items by their shown text.
+    ''' </summary>
+    Public Sub Sort()
+        SortItems(Function(a, b) String.Compare(a.Label, b.Label, StringComparison.CurrentCultureIgnoreCase))
+    End Sub
+
+    ''' <summary>
+    ''' The position (from 0) of the item of Code and Suffix (codes compared trimmed); -1 when
+    ''' there is none.
+    ''' </summary>
+    Public Function SearchItem(ByVal Code As String, ByVal Suffix As String) As Integer
+        For i As Integer = 1 To Count
+            If Trim(Item(i).Code) = Trim(Code) AndAlso Trim(Item(i).Suffix) = Trim(Suffix) Then Return i - 1
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>
     ''' The rows of Query as items: the shown text is the label, preceded by the code (padded to
     ''' CodeLength) when DisplayCode and followed by the company code in brackets when
     ''' DisplayCompanyCode.

@@ -458,6 +458,14 @@ Public Class GMDBColumn
         End Get
     End Property
 
+    ''' <summary>
+    ''' A column given where its value is meant (RDO's default property) stands for its value.
+    ''' </summary>
+    Friend Shared Function Unwrap(ByVal SQLValue As Object) As Object
+        If TypeOf SQLValue Is GMDBColumn Then Return CType(SQLValue, GMDBColumn).Value
+        Return SQLValue
+    End Function
+
 End Class
 
 ''' <summary>

@@ -84,6 +84,48 @@ Public Class GMMessage
         Return False
     End Function
 
+    ''' <summary>
+    ''' Fills List with the texts of Domain, in the order of their codes.
+    ''' </summary>
+    Public Sub GetList(ByVal Domain As Integer, ByVal List As GCollectionGMessage)
+        Dim message As GMessage = Nothing
+        If FindFirstMessage(Domain, message) Then
+            Do
+                List.Add(message)
+            Loop While FindNextMessage(message)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The text of Domain and Code in Language (a language as GB.Language names them); its key
+    ''' when there is none.
+    ''' </summary>
+    Public Function FindMessageWithLanguage(ByVal Domain As Integer, ByVal Code As Integer, ByVal Language As String) As String
+        Try
+            Using cn As New OdbcConnection("DSN=" & MessageDSN)
+                cn.Open()
+                Using cmd As New OdbcCommand("SELECT Text FROM Message WHERE Catalogue = ? AND Domain = ? AND Code = ? AND Language = ?", cn)
+                    cmd.Parameters.AddWithValue("@Catalogue", mCatalogue)
+                    cmd.Parameters.AddWithValue("@Domain", Domain)
+                    cmd.Parameters.AddWithValue("@Code", Code)
+                    cmd.Parameters.AddWithValue("@Language", Language)
+                    Dim text As Object = cmd.ExecuteScalar()
+                    If text IsNot Nothing AndAlso Not IsDBNull(text) Then Return CStr(text)
+                End Using
+            End Using
+        Catch ex As OdbcException
+            GBGlobal.Instance.Error.InitWithString(ex.Message, GDeclaration.EErrorLevel.ELError, "GMMessage", "FindMessageWithLanguage", mSource, ex.Message, 0, MessageDSN)
+        End Try
+        Return mCatalogue & " " & Domain & "." & Code
+    End Function
+
+    ''' <summary>
+    ''' Shows the error in a box.
+    ''' </summary>
+    Public Sub Display(ByVal [Error] As GError)
+        MsgBox([Error].ToString(), MsgBoxStyle.Exclamation)
+    End Sub
+
     Private Shared Function MakeKey(ByVal Domain As Integer, ByVal Code As Integer) As Long
         Return (CLng(Domain) << 32) Or (CLng(Code) And &HFFFFFFFFL)
     End Function

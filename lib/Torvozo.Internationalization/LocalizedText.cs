@@ -90,6 +90,14 @@ namespace Torvozo.Internationalization
         }
 
         /// <summary>
+        /// Text number <paramref name="number"/> of the domain numbered <paramref name="domain"/>.
+        /// </summary>
+        public string GetLocalizedText(string mdbFileName, int domain, int number)
+        {
+            return GetLocalizedText(mdbFileName, domain.ToString(CultureInfo.InvariantCulture), number);
+        }
+
+        /// <summary>
         /// Text of <paramref name="key"/> in <paramref name="culture"/> (the current one when null);
         /// the default value, or the key when there is none, when the catalogue has no text.
         /// </summary>

@@ -128,4 +128,12 @@ Public Class GMDBTests
         Assert.Equal(53, CInt(rs.rdoColumns("D").Value))
     End Sub
 
+    <Fact>
+    Public Sub LimitationsUseLikeOnlyForWildcardsAndTicketListsDropTheUsage()
+        Dim gb As GGBasic = GBGlobal.GB
+        Assert.Equal(2, Count("SELECT COUNT(*) FROM [Order] WHERE " & gb.CreateSQLLimitation(False, "Code", New GBString("A*").TranslateLikeCriteria(False))))
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM [Order] WHERE " & gb.CreateSQLLimitation(True, "Code", New GBString("B2").TranslateLikeCriteria(False))))
+        Assert.Equal(2, Count("SELECT COUNT(*) FROM [Order] WHERE Code IN (" & gb.PrepareTicketEnumCriteria("A101, C302") & ")"))
+    End Sub
+
 End Class

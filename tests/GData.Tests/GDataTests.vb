@@ -29,32 +29,32 @@ Public Class GDataTests
     <Fact>
     Public Sub CompanyRoundTrip()
         Dim Company As New GCompany
-        Company.Code.Value = "T1"
+        Company.Code.Value = "7"
         Company.Name.Value = "Test company"
         Assert.True(Company.AddNew(False), GD.Error.ToString())
         Company.Name.Value = "Renamed"
         Assert.True(Company.Update(False), GD.Error.ToString())
         Dim Found As New GCompany
-        Assert.True(GD.FindCompany(New GBString("T1"), Found))
+        Assert.True(GD.FindCompany(New GBString("7"), Found))
         Assert.Equal("Renamed", Found.Name.Value.Trim())
         Assert.True(Found.Delete(False), GD.Error.ToString())
-        Assert.False(GD.FindCompany(New GBString("T1"), New GCompany))
+        Assert.False(GD.FindCompany(New GBString("7"), New GCompany))
     End Sub
 
-    Private Function NewTicket(ByVal Code As String) As GTicket
+    Private Function NewTicket(ByVal Code As String, Optional ByVal CompanyCode As String = "01") As GTicket
         Dim Ticket As New GTicket
-        Ticket.CompanyCode.Value = "01"
+        Ticket.CompanyCode.Value = CompanyCode
         Ticket.Code.Value = Code
         Ticket.Label.Value = "Day pass"
         Ticket.MinUnit = 1
         Ticket.MaxUnit = 1
         Ticket.TType = GDeclaration.ETicketType.ETTSimpleTicket
         Ticket.PriceMode = GDeclaration.ETicketPriceMode.ETPMAutomaticPrice
-        Ticket.ProductType_CompanyCode.Value = "01"
+        Ticket.ProductType_CompanyCode.Value = CompanyCode
         Ticket.ProductType_Code.Value = "P"
-        Ticket.CustomerType_CompanyCode.Value = "01"
+        Ticket.CustomerType_CompanyCode.Value = CompanyCode
         Ticket.CustomerType_Code.Value = "C"
-        Ticket.Unit_CompanyCode.Value = "01"
+        Ticket.Unit_CompanyCode.Value = CompanyCode
         Ticket.Unit_Code.Value = "U"
         Return Ticket
     End Function
@@ -72,22 +72,22 @@ Public Class GDataTests
         Assert.False(GD.FindTicket(Company01, New GBString("TK1"), 1, New GTicket))
     End Sub
 
-    Private Sub AddCalendar()
+    Private Sub AddCalendar(Optional ByVal CompanyCode As String = "01")
         Dim Calendar As New GCalendar
-        Calendar.CompanyCode.Value = "01"
+        Calendar.CompanyCode.Value = CompanyCode
         Calendar.Code.Value = "CAL"
         Calendar.Label.Value = "Prices"
         Calendar.CType = GDeclaration.ECalendarType.ECATPrice
         Assert.True(Calendar.AddNew(False), GD.Error.ToString())
         Dim PeriodType As New GPeriodType
-        PeriodType.CompanyCode.Value = "01"
+        PeriodType.CompanyCode.Value = CompanyCode
         PeriodType.Calendar_Code.Value = "CAL"
         PeriodType.Calendar_Type = GDeclaration.ECalendarType.ECATPrice
         PeriodType.Code.Value = "HIGH"
         PeriodType.Label.Value = "High season"
         Assert.True(PeriodType.AddNew(False), GD.Error.ToString())
         Dim Period As New GPeriod
-        Period.CompanyCode.Value = "01"
+        Period.CompanyCode.Value = CompanyCode
         Period.Calendar_Code.Value = "CAL"
         Period.Calendar_Type = GDeclaration.ECalendarType.ECATPrice
         Period.PeriodType_Code.Value = "HIGH"
@@ -96,13 +96,13 @@ Public Class GDataTests
         Assert.True(Period.AddNew(False), GD.Error.ToString())
     End Sub
 
-    Private Function NewPriceGroup(ByVal Code As String, ByVal Exclusive As Boolean) As GPriceGroup
+    Private Function NewPriceGroup(ByVal Code As String, ByVal Exclusive As Boolean, Optional ByVal CompanyCode As String = "01") As GPriceGroup
         Dim PriceGroup As New GPriceGroup
-        PriceGroup.CompanyCode.Value = "01"
+        PriceGroup.CompanyCode.Value = CompanyCode
         PriceGroup.Code.Value = Code
         PriceGroup.Label.Value = "Group " & Code
         PriceGroup.PGType = GDeclaration.EPriceGroupType.EPGDescribed
-        PriceGroup.Calendar_CompanyCode.Value = "01"
+        PriceGroup.Calendar_CompanyCode.Value = CompanyCode
         PriceGroup.Calendar_Code.Value = "CAL"
         PriceGroup.Calendar_Type = GDeclaration.ECalendarType.ECATPrice
         PriceGroup.Exclusive.Value = Exclusive
@@ -129,25 +129,27 @@ Public Class GDataTests
     ''' </summary>
     <Fact>
     Public Sub PriceOfATicketFallsBackToTheDefaultPriceGroupUnlessExclusive()
-        AddCalendar()
-        Dim Ticket As GTicket = NewTicket("TK2")
+        Dim Company As New GCompany
+        Company.Code.Value = "8"
+        Company.Name.Value = "Prices"
+        Assert.True(Company.AddNew(False), GD.Error.ToString())
+        AddCalendar("8")
+        Dim Ticket As GTicket = NewTicket("TK2", "8")
         Assert.True(Ticket.AddNew(False), GD.Error.ToString())
-        For Each pg As GPriceGroup In {NewPriceGroup("DEF", False), NewPriceGroup("OPEN", False), NewPriceGroup("EXCL", True)}
+        For Each pg As GPriceGroup In {NewPriceGroup("DEF", False, "8"), NewPriceGroup("OPEN", False, "8"), NewPriceGroup("EXCL", True, "8")}
             Assert.True(pg.AddNew(False), GD.Error.ToString())
         Next
-        Dim Company As New GCompany
-        Assert.True(GD.FindCompany(Company01, Company))
-        Company.PriceGroup_CompanyCode.Value = "01"
+        Company.PriceGroup_CompanyCode.Value = "8"
         Company.PriceGroup_Code.Value = "DEF"
         Assert.True(Company.Update(False), GD.Error.ToString())
         Dim DefaultPrice As New GPrice
-        DefaultPrice.CompanyCode.Value = "01"
-        DefaultPrice.PriceGroup_CompanyCode.Value = "01"
+        DefaultPrice.CompanyCode.Value = "8"
+        DefaultPrice.PriceGroup_CompanyCode.Value = "8"
         DefaultPrice.PriceGroup_Code.Value = "DEF"
-        DefaultPrice.Ticket_CompanyCode.Value = "01"
+        DefaultPrice.Ticket_CompanyCode.Value = "8"
         DefaultPrice.Ticket_Code.Value = "TK2"
         DefaultPrice.Ticket_MinUnit = 1
-        DefaultPrice.PeriodType_CompanyCode.Value = "01"
+        DefaultPrice.PeriodType_CompanyCode.Value = "8"
         DefaultPrice.PeriodType_cal.Value = "CAL"
         DefaultPrice.PeriodType_CalType = GDeclaration.ECalendarType.ECATPrice
         DefaultPrice.PeriodType_Code.Value = "HIGH"
@@ -158,11 +160,11 @@ Public Class GDataTests
         Dim Price As New GBDouble
         Dim Day As New GBDate(New Date(2030, 7, 1))
         Dim Open As New GPriceGroup
-        Assert.True(Open.Find(Company01, New GBString("OPEN")))
+        Assert.True(Open.Find(New GBString("8"), New GBString("OPEN")))
         Assert.True(Open.FindPriceWithDate(Ticket, 1, GD.MainCurrency.Code, Day, Price, False), GD.Error.ToString())
         Assert.Equal(42.0, Price.Value)
         Dim Excl As New GPriceGroup
-        Assert.True(Excl.Find(Company01, New GBString("EXCL")))
+        Assert.True(Excl.Find(New GBString("8"), New GBString("EXCL")))
         Assert.False(Excl.FindPriceWithDate(Ticket, 1, GD.MainCurrency.Code, Day, Price, False))
     End Sub
 
