@@ -18,6 +18,26 @@ namespace Torvozo.CashDeskPresentationLayer
 
         ChangeOverage = 0x0004, 
 
-        ChangeShortage = 0x0008
+        ChangeShortage = 0x0008,
+
+        /// <summary>
+        /// The payment types offered are shown.
+        /// </summary>
+        UseAvailablePaymentTypes = 0x0010,
+
+        /// <summary>
+        /// The payment type can be chosen.
+        /// </summary>
+        UsePaymentType = 0x0020,
+
+        /// <summary>
+        /// The amount can be entered.
+        /// </summary>
+        UseAmount = 0x0040,
+
+        /// <summary>
+        /// The number of documents is shown.
+        /// </summary>
+        DocumenTypeVisible = 0x0080
     }
 }

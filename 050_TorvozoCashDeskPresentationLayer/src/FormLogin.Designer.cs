@@ -602,6 +602,15 @@ namespace Torvozo.CashDeskPresentationLayer
             }
         }
 
+        private void oneToOneSaleProfile_SelectedObjectChanged(object sender, System.EventArgs e)
+        {
+            if (Manager != null && oneToOneSaleProfile.SelectedObject is TorvoZo.Windows.Forms.OneToOneRelationStruct)
+            {
+                Torvozo.PresentationLayer.ListItem saleProfile = ((TorvoZo.Windows.Forms.OneToOneRelationStruct)oneToOneSaleProfile.SelectedObject).RelatedObject as Torvozo.PresentationLayer.ListItem;
+                Manager.SaleProfileId = (saleProfile != null) ? saleProfile.Id : null;
+            }
+        }
+
         private void textBoxSaleProfile_Leave(object sender, System.EventArgs e)
         {
             if (Manager != null)

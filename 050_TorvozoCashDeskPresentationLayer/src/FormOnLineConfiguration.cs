@@ -289,7 +289,7 @@ namespace Torvozo.CashDeskPresentationLayer
 						break;
 				}
 
-				if (onLineConfigurationValidityEnum != OnLineConfigurationValidityEnum.Valid)
+				if (onLineConfigurationValidityEnum != OnLineConfigurationValidityEnum.AllIsOK)
 				{
 					// Keeps the form open so the user can correct the entry.
 					e.Cancel = true;

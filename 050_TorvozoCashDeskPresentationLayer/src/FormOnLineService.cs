@@ -122,7 +122,7 @@ namespace Torvozo.CashDeskPresentationLayer {
                         // Closing is cancelled for any result other than IsValid, including values
                         // the switch does not map to a control, so the dialog stays open with
                         // nothing focused in that case.
-                        e.Cancel = (isOnLineServiceValid != OnLineServiceValidityEnum.IsValid);
+                        e.Cancel = (isOnLineServiceValid != OnLineServiceValidityEnum.AllIsOK);
 
                         this.Cursor = savedCursor;
                     }

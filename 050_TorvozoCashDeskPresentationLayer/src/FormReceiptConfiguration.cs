@@ -160,7 +160,7 @@ namespace Torvozo.CashDeskPresentationLayer
 				}
 				// Any result other than Valid keeps the form open, including values the switch
 				// does not handle.
-				e.Cancel = (iResult != ReceiptConfigurationValidityEnum.Valid);
+				e.Cancel = (iResult != ReceiptConfigurationValidityEnum.ReceiptConfigurationIsValid);
 				Cursor = cOld;
 			}
 		}

@@ -58,7 +58,7 @@ namespace Torvozo.ConfiguratorApplication
             LoginValidationView loginValidationView = LoginServiceManager.MyInstance.ValidateLogin(_company, UserView, UserPassword);
 
             // A null validation result counts as a valid login.
-            if (loginValidationView != null && loginValidationView.Value != LoginValidationValueEnum.Allowed)
+            if (loginValidationView != null && loginValidationView.Value != LoginValidationValueEnum.Valid)
             {
                 //Reset the LoginResult
                 DialogResult = DialogResult.Cancel;

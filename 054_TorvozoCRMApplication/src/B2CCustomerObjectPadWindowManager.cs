@@ -43,7 +43,7 @@ namespace Torvozo.CRMApplication
         /// them with this pad.
         /// </summary>
         private List<ObjectPadWindowManager> _createdObjectPadWM;
-        private List<PropertySheetControl> _createdPropertySheets;
+        private List<TorvoZo.Windows.Forms.PropertySheetControl> _createdPropertySheets;
         /// <summary>
         /// Short view of the customer last built by GetObject or AddNewObject, reused by
         /// GetPropertySheetControl to avoid a second service call for the same id.
@@ -269,7 +269,7 @@ namespace Torvozo.CRMApplication
             return result;
         }
 
-        public override PropertySheetControl GetPropertySheetControl(object id, out Size propertySheetSize)
+        public override TorvoZo.Windows.Forms.PropertySheetControl GetPropertySheetControl(object id, out Size propertySheetSize)
         {
             propertySheetSize = Torvozo.PresentationLayer.PresentationLayerHelper.cStandardWindowSize;
             if (id == null || String.IsNullOrEmpty(id.ToString()))

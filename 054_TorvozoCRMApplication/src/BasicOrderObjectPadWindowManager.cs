@@ -47,7 +47,7 @@ namespace Torvozo.CRMApplication
 		/// lists stay null until the first item is added.
 		/// </summary>
 		private List<ObjectPadWindowManager> _createdObjectPadWM;
-		private List<PropertySheetControl> _createdPropertySheets;
+		private List<TorvoZo.Windows.Forms.PropertySheetControl> _createdPropertySheets;
 
 		private ShortView _lastLoadedShortView = null;
 		private Type _lastLoadedShortViewType = null;
@@ -166,7 +166,7 @@ namespace Torvozo.CRMApplication
 			return null;
 		}
 
-		public override PropertySheetControl GetPropertySheetControl(Object id, out Size propertySheetSize)
+		public override TorvoZo.Windows.Forms.PropertySheetControl GetPropertySheetControl(Object id, out Size propertySheetSize)
 		{
 			propertySheetSize = PresentationLayerHelper.cStandardWindowSize;
 			if (id == null || String.IsNullOrEmpty(id.ToString()))

@@ -184,7 +184,7 @@ namespace Torvozo.CRMApplication
 
         #region GetPropertySheetControl
 
-        public override PropertySheetControl GetPropertySheetControl(object id, out System.Drawing.Size propertySheetSize)
+        public override TorvoZo.Windows.Forms.PropertySheetControl GetPropertySheetControl(object id, out System.Drawing.Size propertySheetSize)
         {
             // Size is set before any early return because the out parameter must be assigned on
             // every path.
@@ -257,7 +257,7 @@ namespace Torvozo.CRMApplication
         #region properties
 
         private List<ObjectPadWindowManager> _createdObjectPadWM;
-        private List<PropertySheetControl> _createdPropertySheets;
+        private List<TorvoZo.Windows.Forms.PropertySheetControl> _createdPropertySheets;
         private readonly LoginView _login;
         private string _defaultFamilyName;
 

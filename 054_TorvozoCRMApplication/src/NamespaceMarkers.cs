@@ -1,5 +1,6 @@
 // The files name these namespaces in using directives but call nothing of them; the markers let
 // the namespaces exist.
+namespace Torvozo.Resources.B2CCustomer { internal static class NamespaceMarker { } }
 namespace Torvozo.Resources.Order { internal static class NamespaceMarker { } }
 namespace Torvozo.Resources.Family { internal static class NamespaceMarker { } }
 namespace Torvozo.Resources.Contract { internal static class NamespaceMarker { } }
@@ -25,3 +26,6 @@ namespace Torvozo.CRMApplication.Dialog { internal static class NamespaceMarker 
 namespace Torvozo.CRMApplication.Authorization { internal static class NamespaceMarker { } }
 namespace Torvozo.AddOnCGL.CRMApplication { internal static class NamespaceMarker { } }
 namespace Torvozo.PresentationLayer.GridControl { internal static class NamespaceMarker { } }
+namespace Torvozo.Application.SignatureLibrary { internal static class NamespaceMarker { } }
+namespace Torvozo.Application.ServicesAccess { internal static class NamespaceMarker { } }
+namespace Torvozo.Application.Reporting { internal static class NamespaceMarker { } }

@@ -17,7 +17,7 @@ using Torvozo.PresentationLayer;
 
 namespace Torvozo.CRMApplication
 {
-    internal partial class PropertySheetB2CCustomer : PropertySheetControl
+    internal partial class PropertySheetB2CCustomer : Torvozo.Application.PropertySheetControl
     {
         #region Property handling
 

@@ -12,7 +12,7 @@ using System.Net;
 
 namespace Torvozo.CRMApplication
 {
-    internal partial class PropertySheetB2CCustomer : PropertySheetControl
+    internal partial class PropertySheetB2CCustomer : Torvozo.Application.PropertySheetControl
     {
         #region Events
 

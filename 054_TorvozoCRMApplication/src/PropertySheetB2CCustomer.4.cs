@@ -22,7 +22,7 @@ namespace Torvozo.CRMApplication
     /// <summary>
     /// Control d'édition d'un client B2C
     /// </summary>
-    internal partial class PropertySheetB2CCustomer : PropertySheetControl
+    internal partial class PropertySheetB2CCustomer : Torvozo.Application.PropertySheetControl
     {
 
         #region Méthodes privées

@@ -23,7 +23,7 @@ namespace Torvozo.CRMApplication
 {
     #region Class PropertySheetB2CCustomer
 
-    internal partial class PropertySheetB2CCustomer : PropertySheetControl
+    internal partial class PropertySheetB2CCustomer : Torvozo.Application.PropertySheetControl
     {
         #region Constants, Variables, Enums
 

@@ -15,7 +15,7 @@ using Torvozo.Internationalization;
 
 namespace Torvozo.CRMApplication
 {
-  internal class PropertySheetFamily : PropertySheetControl
+  internal class PropertySheetFamily : Torvozo.Application.PropertySheetControl
   {
     #region enum
     enum LocalizationEnum

@@ -16,7 +16,7 @@ namespace Torvozo.CRMApplication
     /// Control which allow to edit and create orders.
     /// </summary>
     // Access Level : Internal
-	internal partial class PropertySheetOrder : PropertySheetControl
+	internal partial class PropertySheetOrder : Torvozo.Application.PropertySheetControl
     {
         #region EventHandlers
         /// <summary>

@@ -11,7 +11,7 @@ using System.ComponentModel;
 
 namespace Torvozo.CRMApplication
 {
-    internal partial class PropertySheetOrder : PropertySheetControl
+    internal partial class PropertySheetOrder : Torvozo.Application.PropertySheetControl
     {
         protected override void BindProperties()
         {

@@ -13,7 +13,7 @@ namespace Torvozo.CRMApplication
     using System.Drawing;
     using System.Windows.Forms;
 
-    internal partial class PropertySheetOrder : PropertySheetControl
+    internal partial class PropertySheetOrder : Torvozo.Application.PropertySheetControl
     {
         private void UpdateOrderOperations()
         {

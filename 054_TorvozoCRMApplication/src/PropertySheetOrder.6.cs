@@ -9,7 +9,7 @@ namespace Torvozo.CRMApplication
 	/// <summary>
 	/// Manages the property sheet controls for orders, delivers different types of instances
 	/// </summary>
-	internal partial class PropertySheetOrder : PropertySheetControl
+	internal partial class PropertySheetOrder : Torvozo.Application.PropertySheetControl
 	{
 		#region LocalizationEnum
 		/// <summary>

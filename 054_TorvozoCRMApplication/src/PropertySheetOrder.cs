@@ -25,7 +25,7 @@ namespace Torvozo.CRMApplication {
     /// <summary>
     /// This class is a <see cref="PropertySheetControl"/>. It is always used as a control, never a windows.
     /// </summary>
-    internal partial class PropertySheetOrder : PropertySheetControl {
+    internal partial class PropertySheetOrder : Torvozo.Application.PropertySheetControl {
         #region Members
 
         private const int _cLocalizationDomain = 3;

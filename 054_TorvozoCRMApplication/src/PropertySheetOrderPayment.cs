@@ -14,7 +14,7 @@ using Torvozo.PresentationLayer;
 
 namespace Torvozo.CRMApplication
 {
-	internal class PropertySheetOrderPayment : PropertySheetControl
+	internal class PropertySheetOrderPayment : Torvozo.Application.PropertySheetControl
 	{
 		private bool _firstPresentation = true;
 		private Dictionary<String, OneToOneRelationStruct> _b2bCustomers = new Dictionary<String, OneToOneRelationStruct>();

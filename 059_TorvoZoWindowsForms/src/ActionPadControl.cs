@@ -22,23 +22,12 @@ namespace TorvoZo.Windows.Forms
 	public class ActionPad : ScalingPanel
 	{
 		private string _fileName = string.Empty;
-		private int _margin;
 		private Control _currentPanel;
 
 		/// <summary>
 		/// Raised when a button of one of the panels is clicked; the sender is the button.
 		/// </summary>
 		public event EventHandler ButtonClicked;
-
-		/// <summary>
-		/// The space in pixels kept around the shown panel.
-		/// </summary>
-		[DefaultValue(0)]
-		public new int Margin
-		{
-			get { return _margin; }
-			set { _margin = value; Padding = new Padding(value); }
-		}
 
 		/// <summary>
 		/// The action pad file; setting a file name loads its panels.

@@ -16,6 +16,7 @@ namespace TorvoZo.Windows.Forms
 		private Image _backgroundImageScaling;
 		private int _cutHorizontal;
 		private int _cutVertical;
+		private int _margin;
 
 		public ScalingPanel()
 		{
@@ -34,6 +35,16 @@ namespace TorvoZo.Windows.Forms
 		{
 			get { return _cutVertical; }
 			set { _cutVertical = value; UpdateBackground(); }
+		}
+
+		/// <summary>
+		/// The space in pixels kept between the border and the contents.
+		/// </summary>
+		[DefaultValue(0)]
+		public new int Margin
+		{
+			get { return _margin; }
+			set { _margin = value; Padding = new Padding(value); }
 		}
 
 		/// <summary>

@@ -58,6 +58,13 @@ Public Module GDeclaration
         ERDMHighest = 3
     End Enum
 
+    ''' <summary>
+    ''' The PFType of a ticket's printing format link (GData's EPFType: 2 is the cancel receipt).
+    ''' </summary>
+    Public Enum ERackPFType
+        rackpfConfirmationCancel = 2
+    End Enum
+
 End Module
 
 ''' <summary>
@@ -74,3 +81,4 @@ End Enum
 Public Enum GSTypeTicket
     GSNormal = 1
 End Enum
+

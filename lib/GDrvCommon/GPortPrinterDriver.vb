@@ -4,9 +4,10 @@ Imports TorvoZo.Communications
 
 ''' <summary>
 ''' Base of the printer drivers that no part holds (compiled into each of them, see their .vbproj):
-''' only what GPrinterFactory and GPrinterDriver call. The printer's Connection names where the
-''' bytes go: "COMn" or a /dev path is a serial port, "host:port" a TCP port (the device stand-in
-''' stubs/TicketPrinter listens there), anything else a file that every job is appended to.
+''' only what GPrinterFactory and GPrinterDriver call. The printer's Param (up to its first comma, as
+''' in "COM3,9600") names where the bytes go: "COMn" or a /dev path is a serial port, "host:port" a
+''' TCP port (the device stand-in stubs/TicketPrinter listens there), anything else a file that
+''' every job is appended to.
 ''' </summary>
 Public MustInherit Class GPortPrinterDriver
     Inherits GDevice.GPrinterDriver
@@ -19,7 +20,7 @@ Public MustInherit Class GPortPrinterDriver
     End Sub
 
     Public Overrides Function Init(ByVal bBatch As Boolean, ByRef errorMsg As String) As Boolean
-        Dim target As String = Trim(Printer.Connection)
+        Dim target As String = Trim(Split(Printer.Param, ",")(0))
         Dim colon As Integer = target.LastIndexOf(":"c)
         Try
             If target.StartsWith("COM", StringComparison.OrdinalIgnoreCase) OrElse target.StartsWith("/dev/") Then
@@ -37,7 +38,7 @@ Public MustInherit Class GPortPrinterDriver
                 _file = target
                 Return True
             Else
-                errorMsg = "No connection for printer " & Printer.PrinterName
+                errorMsg = "No port for printer " & Printer.PrinterName
                 Return False
             End If
             _port.Connect()

@@ -1,0 +1,128 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using System.Text;
+using System.Threading;
+using GDevice;
+using Xunit;
+
+namespace Drivers.Tests
+{
+    /// <summary>
+    /// GDevice initialised once on a copy of the install folder holding one printer, so that the
+    /// queue files written by the tests stay out of g7/.
+    /// </summary>
+    public class DeviceFixture : IDisposable
+    {
+        public readonly string Root;
+        public readonly GGDevice GDev;
+
+        public DeviceFixture()
+        {
+            Root = Path.Combine(Path.GetTempPath(), "DriversTests" + Process.GetCurrentProcess().Id);
+            Directory.CreateDirectory(Path.Combine(Root, "Ini"));
+            Directory.CreateDirectory(Path.Combine(Root, "LocalIni"));
+            string g7 = Environment.GetEnvironmentVariable("G7PATH");
+            File.Copy(Path.Combine(g7, "Ini", "GBasic.ini"), Path.Combine(Root, "Ini", "GBasic.ini"), true);
+            File.WriteAllText(Path.Combine(Root, "LocalIni", "GDevice.ini"),
+                "[Ixnorel]\nVersion=7\n[Database]\nGDevice=GDevice\nMessage=Message\\GMGDevice.mdb\n" +
+                "[Device]\nNumberOfCompany=0\nNumberOfPrinter=1\nNumberOfReader=0\n" +
+                "[Printer1]\nType=" + (int)GDeclaration.EPrinterType.EPTEpsonTM88 + "\nName=Receipt\nParam=\ndx=0\ndy=0\ncut=0\n" +
+                "PaperSource_" + (int)GDeclaration.EPaperSource.EPSPaper + "=1-PAPER\n");
+            Environment.SetEnvironmentVariable("G7PATH", Root);
+            GDev = new GDevGlobal().GDev;
+            if (!GDev.Init()) throw new InvalidOperationException("GDevice Init failed");
+        }
+
+        public void Dispose()
+        {
+            Directory.Delete(Root, true);
+        }
+    }
+
+    [CollectionDefinition("Device")]
+    public class DeviceCollection : ICollectionFixture<DeviceFixture> { }
+
+    [Collection("Device")]
+    public class PrinterDriverTests
+    {
+        private readonly DeviceFixture F;
+
+        public PrinterDriverTests(DeviceFixture fixture)
+        {
+            F = fixture;
+        }
+
+        private GRequest Queue(string code, short quantity, params string[] texts)
+        {
+            GRequest request = new GRequest();
+            request.CashDeskCode.Value = "C1";
+            request.Code.Value = code;
+            request.LocalPrinterCode = 1;
+            request.DistantPrinterCode = 1;
+            request.Quantity = quantity;
+            request.PaperSource = GDeclaration.EPaperSource.EPSPaper;
+            foreach (string text in texts)
+            {
+                GRField field = new GRField();
+                field.Info = text;
+                request.RFields.Add(field);
+            }
+            Assert.True(request.AddNew());
+            return request;
+        }
+
+        private GRequest Served(GRequest request)
+        {
+            GRequest result = new GRequest();
+            Assert.True(F.GDev.FindRequestInProcess(request.CashDeskCode, request.Code, request.LocalPrinterCode, request.DistantPrinterCode, result));
+            result.DeleteInProcess(true);
+            return result;
+        }
+
+        private bool Serve()
+        {
+            return GTSKPrinting.GGTskPrinting.ServeNext(F.GDev, p => new GDrvTM88.GGDrvTM88(p));
+        }
+
+        [Fact]
+        public void QueuedRequestReachesThePrinterAsOneJobPerCopy()
+        {
+            string output = Path.Combine(F.Root, "tm88.out");
+            TcpListener printer = TicketPrinter.Program.Listen(0, output);
+            GPrinter.GetPrinter(1).Param = "127.0.0.1:" + ((IPEndPoint)printer.LocalEndpoint).Port;
+            GRequest request = Queue("R-1", 2, "Adult", "Day ticket");
+
+            Assert.True(Serve());
+
+            GRequest served = Served(request);
+            Assert.Equal(GDeclaration.ERequestStatus.ERSSuccess, served.Status);
+            Assert.Equal((short)2, served.NumberOfPrinted);
+            string job = "\x1b@Adult\nDay ticket\n\x1b" + "d\x03\x1dV\x01";
+            for (int i = 0; i < 50 && (!File.Exists(output) || new FileInfo(output).Length < 2 * job.Length); i++)
+                Thread.Sleep(100);
+            printer.Stop();
+            Assert.Equal(job + job, Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(output)));
+        }
+
+        [Fact]
+        public void PrinterNotListeningLeavesTheRequestUnprintedWithTheReason()
+        {
+            TcpListener closed = new TcpListener(IPAddress.Loopback, 0);
+            closed.Start();
+            int port = ((IPEndPoint)closed.LocalEndpoint).Port;
+            closed.Stop();
+            GPrinter.GetPrinter(1).Param = "127.0.0.1:" + port;
+            GRequest request = Queue("R-2", 1, "Child");
+
+            Assert.True(Serve());
+
+            GRequest served = Served(request);
+            Assert.Equal(GDeclaration.ERequestStatus.GDevStateNoConnection, served.Status);
+            Assert.Equal((short)0, served.NumberOfPrinted);
+            Assert.StartsWith("127.0.0.1:" + port, served.StatusText);
+        }
+    }
+}
