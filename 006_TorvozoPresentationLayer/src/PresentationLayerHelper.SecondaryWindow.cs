@@ -90,6 +90,10 @@ namespace Torvozo.PresentationLayer
             {
                 return new FormList((IListWindowManager)manager);
             }
+            else if (manager is ICheckListWindowManager)
+            {
+                return new FormCheckList((ICheckListWindowManager)manager);
+            }
             else if (manager is ILoginWindowManager)
             {
                 return new FormLogin((ILoginWindowManager)manager);

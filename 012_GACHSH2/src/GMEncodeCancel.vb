@@ -364,7 +364,7 @@ Public Class GMEncodeCancel
         ' rebuilt with a new UPId.
         If Ticket.PermissionUPID <> "" Then
             If bCheckOnly Then Return True
-            If Ticket.PermissionType <> GData.GDeclaration.ETicketPermissionType.NONE Then
+            If Ticket.PermissionType <> GData.GDeclaration.ETicketPermissionType.ETPTNone Then
                 Return FindControlDataWithUPID(Request, Ticket, Permission)
             End If
         End If
@@ -523,11 +523,11 @@ Public Class GMEncodeCancel
         ' An unknown permission type, or no unit count on either the ticket or the ticket data,
         ' leaves out the quantity property; the permission is still returned.
         Select Case TicketData.PermissionType
-            Case GData.GDeclaration.ETicketPermissionType.DAYS
+            Case GData.GDeclaration.ETicketPermissionType.ETPTDays
                 TSP.TType = "DAYS"
-            Case GData.GDeclaration.ETicketPermissionType.POINTS
+            Case GData.GDeclaration.ETicketPermissionType.ETPTPoints
                 TSP.TType = "POINTS"
-            Case GData.GDeclaration.ETicketPermissionType.TIMETICKETPERIOD
+            Case GData.GDeclaration.ETicketPermissionType.ETPTHour
                 TSP.TType = "TIMETICKETPERIOD"
             Case Else
                 bRet = False
@@ -603,7 +603,7 @@ Public Class GMEncodeCancel
 
                 ' An empty MoreInfoPhotoControl accepts any photo-type info. Only the first match
                 ' is attached.
-                If sGMI.MIType = GData.GDeclaration.EMoreInfoType.PHOTO And _
+                If sGMI.MIType = GData.GDeclaration.EMoreInfoType.EMITPhoto And _
                     (sGRMI.Code = GGlobal.GGSDC.MoreInfoPhotoControl Or _
                          GGlobal.GGSDC.MoreInfoPhotoControl = "") Then
                     Dim sPhotoFileName As String = sGRMI.Value
@@ -642,11 +642,11 @@ Public Class GMEncodeCancel
         PermissionName = Nothing
 
         Select Case Ticket.PermissionType
-            Case GData.GDeclaration.ETicketPermissionType.DAYS
+            Case GData.GDeclaration.ETicketPermissionType.ETPTDays
                 PermissionName = "DAYS"
-            Case GData.GDeclaration.ETicketPermissionType.POINTS
+            Case GData.GDeclaration.ETicketPermissionType.ETPTPoints
                 PermissionName = "POINTS"
-            Case GData.GDeclaration.ETicketPermissionType.TIMETICKETPERIOD
+            Case GData.GDeclaration.ETicketPermissionType.ETPTHour
                 PermissionName = "TIMETICKETPERIOD"
         End Select
 

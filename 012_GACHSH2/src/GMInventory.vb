@@ -3,8 +3,6 @@ Imports GSDControl.GDeclaration
 Imports GBasic.GDeclaration
 Imports GData.GDeclaration
 Imports GDevice.GDeclaration
-Imports GDevice.GGlobal
-Imports GData.GGlobal
 Imports GBasic.GGlobal
 Imports GHandShake.GGlobal
 
@@ -91,13 +89,13 @@ Friend Class GMInventory
         ' Units, points and time tickets take their duration from the ticket's unit count. Every
         ' other type uses the usage.
         Select Case Filter.Ticket.PermissionType
-            Case ETicketPermissionType.UNITS_NUMBER
+            Case ETicketPermissionType.ETPTDays
                 Result.DurationType = GSDControl.GDeclaration.ELawControl.UNITSTICKET_UNIT
                 Result.Duration = Filter.Ticket.PermissionNumberOfUnits.Value
-            Case ETicketPermissionType.POINTS_NUMBER
+            Case ETicketPermissionType.ETPTPoints
                 Result.DurationType = GSDControl.GDeclaration.ELawControl.POINTTICKET_POINT
                 Result.Duration = Filter.Ticket.PermissionNumberOfUnits.Value
-            Case ETicketPermissionType.TIME_TICKET
+            Case ETicketPermissionType.ETPTHour
                 Result.DurationType = GSDControl.GDeclaration.ELawControl.TIME_TICKET
                 Result.Duration = Filter.Ticket.PermissionNumberOfUnits.Value
             Case Else
@@ -207,13 +205,13 @@ Friend Class GMInventory
         ' No unit, point or period property is added when the unit count is null.
         If (Not Filter.Ticket.PermissionNumberOfUnits.LongIsNull()) Then
             Select Case Filter.Ticket.PermissionType
-                Case GData.GDeclaration.ETicketPermissionType.UNITS_NUMBER
+                Case GData.GDeclaration.ETicketPermissionType.ETPTDays
                     oneProperty = New GSDControl.GDTAProperty("HS2-DAYS", Filter.Ticket.PermissionNumberOfUnits.Value.ToString())
                     ProductProperties.Add(oneProperty, oneProperty.Key)
-                Case GData.GDeclaration.ETicketPermissionType.POINTS_NUMBER
+                Case GData.GDeclaration.ETicketPermissionType.ETPTPoints
                     oneProperty = New GSDControl.GDTAProperty("HS2-POINTS", Filter.Ticket.PermissionNumberOfUnits.Value.ToString())
                     ProductProperties.Add(oneProperty, oneProperty.Key)
-                Case GData.GDeclaration.ETicketPermissionType.TIME_TICKET
+                Case GData.GDeclaration.ETicketPermissionType.ETPTHour
                     oneProperty = New GSDControl.GDTAProperty("HS2-TIMETICKETPERIOD", Filter.Ticket.PermissionNumberOfUnits.Value.ToString())
                     ProductProperties.Add(oneProperty, oneProperty.Key)
             End Select
@@ -225,7 +223,7 @@ Friend Class GMInventory
         tmpInt = 0
 
         Select Case Filter.Ticket.ValidityDateType
-            Case EValidityDateMode.DURATION
+            Case EValidityDateMode.EVDMUnit
                 'EndDate-Type-Composed
                 newUnit = New GData.GUnit()
                 oneProperty = New GSDControl.GDTAProperty("HS2-EndDate-Type", "HS2-EndDate-Type-Composed")
@@ -247,7 +245,7 @@ Friend Class GMInventory
                 'EndDate-Unit
                 oneProperty = New GSDControl.GDTAProperty("HS2-EndDate-Unit", TranslateUnit(Line))
                 ProductProperties.Add(oneProperty, oneProperty.Key)
-            Case EValidityDateMode.OCCUPATION
+            Case EValidityDateMode.EVDMTicket
                 'EndDate-Type-Composed
                 oneProperty = New GSDControl.GDTAProperty("HS2-EndDate-Type", "HS2-EndDate-Type-Composed")
                 ProductProperties.Add(oneProperty, oneProperty.Key)
@@ -265,7 +263,7 @@ Friend Class GMInventory
                 GGlobal.GD.UnitRefInterval(Filter.Ticket.DurationUnit, Line)
                 oneProperty = New GSDControl.GDTAProperty("HS2-EndDate-Unit", TranslateUnit(Line))
                 ProductProperties.Add(oneProperty, oneProperty.Key)
-            Case EValidityDateMode.DATE_OF_OCCUPATION
+            Case EValidityDateMode.EVDMFixedDate
                 oneProperty = New GSDControl.GDTAProperty("HS2-EndDate-Type", "HS2-EndDate-Type-Fixed")
                 ProductProperties.Add(oneProperty, oneProperty.Key)
 

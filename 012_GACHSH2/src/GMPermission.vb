@@ -1,9 +1,7 @@
 Imports GHandShake.GGlobal
 Imports GSDControl
 Imports GSDControl.GGlobal
-Imports GData.GGlobal
 Imports GData.GDeclaration
-Imports GDevice.GGlobal
 Imports GDevice.GDeclaration
 Imports GBasic.GDeclaration
 
@@ -302,9 +300,9 @@ Friend Class GMPermission
                     ' code changes. This will avoid new delivery
                     Select Case Ticket.PermissionType
                         ' Other permission types leave CreditPurchased and CreditUsed untouched.
-                        Case ETicketPermissionType.UNITS_NUMBER, _
-                             ETicketPermissionType.POINTS_NUMBER, _
-                             ETicketPermissionType.TIME_TICKET
+                        Case ETicketPermissionType.ETPTDays, _
+                             ETicketPermissionType.ETPTPoints, _
+                             ETicketPermissionType.ETPTHour
                             ReadCredit = GGlobal.GGSDHS2.GetCredit(CompanyCode,
                                                           .coding,
                                                           .UTID,

@@ -89,7 +89,7 @@ Imports GSDControl
     ''' </summary>
     Public Overrides Function IsRefundable() As Boolean
         Select Case Me.TicketPermissionType
-            Case GData.GDeclaration.ETicketPermissionType.EValue, GData.GDeclaration.ETicketPermissionType.EStoredValue, GData.GDeclaration.ETicketPermissionType.EStoredValueHandFee
+            Case GData.GDeclaration.ETicketPermissionType.ETPTPoints, GData.GDeclaration.ETicketPermissionType.ETPTHour, GData.GDeclaration.ETicketPermissionType.ETPTStoredValueHandFee
                 Return Me.RemainingCredit > 0
             Case Else : Return False
         End Select
@@ -100,7 +100,7 @@ Imports GSDControl
     ''' </summary>
     Public Overrides Function IsReloadable() As Boolean
         Select Case Me.TicketPermissionType
-            Case GData.GDeclaration.ETicketPermissionType.EValue, GData.GDeclaration.ETicketPermissionType.EStoredValue, GData.GDeclaration.ETicketPermissionType.EStoredValueHandFee
+            Case GData.GDeclaration.ETicketPermissionType.ETPTPoints, GData.GDeclaration.ETicketPermissionType.ETPTHour, GData.GDeclaration.ETicketPermissionType.ETPTStoredValueHandFee
                 Return Not Me.IsOutdated(Date.Now)
             Case Else
                 Return False
@@ -133,7 +133,7 @@ Imports GSDControl
         End If
 
         Select Case Me.TicketPermissionType
-            Case GData.GDeclaration.ETicketPermissionType.EValue, GData.GDeclaration.ETicketPermissionType.EStoredValue, GData.GDeclaration.ETicketPermissionType.EStoredValueHandFee
+            Case GData.GDeclaration.ETicketPermissionType.ETPTPoints, GData.GDeclaration.ETicketPermissionType.ETPTHour, GData.GDeclaration.ETicketPermissionType.ETPTStoredValueHandFee
                 If Me.RemainingCredit <> Ticket.PermissionNumberOfUnits.Value Then
                     Return False
                 End If
@@ -149,7 +149,7 @@ Imports GSDControl
     Public Overrides Function IsPaylaterAble() As Boolean
         Dim TicketPermType As GData.GDeclaration.ETicketPermissionType = Me.TicketPermissionType
         Select Case TicketPermType
-            Case GData.GDeclaration.ETicketPermissionType.EStoredValue
+            Case GData.GDeclaration.ETicketPermissionType.ETPTHour
                 ' Both conditions are always evaluated, because And does not short-circuit.
                 Return Me.IsAlreadyUsed And Not Me.IsOutdated(Date.Now)
             Case Else
@@ -190,13 +190,13 @@ Imports GSDControl
         Dim displayedValueIndex As GPermissionHSH2.ELabel
 
         Select Case CType(Me.TicketPermissionType, GData.GDeclaration.ETicketPermissionType)
-            Case GData.GDeclaration.ETicketPermissionType.EStoredValue
+            Case GData.GDeclaration.ETicketPermissionType.ETPTHour
                 displayedValueIndex = GPermissionHSH2.ELabel.ELRemainingTimeCredit
 
-            Case GData.GDeclaration.ETicketPermissionType.EValid
+            Case GData.GDeclaration.ETicketPermissionType.ETPTDays
                 displayedValueIndex = GPermissionHSH2.ELabel.ELRemainingDays
 
-            Case GData.GDeclaration.ETicketPermissionType.EValue
+            Case GData.GDeclaration.ETicketPermissionType.ETPTPoints
                 displayedValueIndex = GPermissionHSH2.ELabel.ELRemainingPoints
             Case Else
                 flag = False
@@ -223,7 +223,7 @@ Imports GSDControl
         If Not MyBase.IsValid(currentDateHour) Then Return False
 
         Select Case Me.TicketPermissionType
-            Case GData.GDeclaration.ETicketPermissionType.EStoredValue, GData.GDeclaration.ETicketPermissionType.EValue, GData.GDeclaration.ETicketPermissionType.EStoredValueHandFee
+            Case GData.GDeclaration.ETicketPermissionType.ETPTHour, GData.GDeclaration.ETicketPermissionType.ETPTPoints, GData.GDeclaration.ETicketPermissionType.ETPTStoredValueHandFee
                 Return Me.RemainingCredit > 0
             Case Else : Return True
         End Select

@@ -277,6 +277,20 @@ Public Module GDeclaration
         KeyTicket = 8
         KCISO = 9
         KCISODual = 10
+        Barcode = 12
+        MIFARE_DESFIRE_EV1_4K = 13
+        RESERVED_14 = 14
+        ULTRALIGHT = 15
+        ULTRALIGHT_C = 16
+        ULTRALIGHT_NANO = 17
+        MIFARE_STD_4K = 18
+        SMARTMX_2 = 19
+        SMARTMX_2_DF = 20
+    End Enum
+
+    ''' <summary>How a printed field changes from ticket to ticket (GRField.AutoIncr).</summary>
+    Public Enum EAutoIncrStatus
+        UNDEFINED = 0
     End Enum
 
     Public Enum SupportTypeEnum
@@ -308,6 +322,22 @@ Public Module GDeclaration
         EDTEpson = 0
         EDTCitizen = 1
         EDTKC350 = 2
+    End Enum
+
+    ''' <summary>Barcode format of a layout's barcode field (GRField.Format).</summary>
+    Public Enum EBarCodeFormat
+        EBCNone = 0
+        Interleaved2Of5Check = 1
+        Industrial2Of5 = 2
+        Code39 = 3
+        Code_39 = Code39
+        Code128 = 4
+        EAN128 = 5
+        EAN13 = 6
+        EAN8 = 7
+        UPCA = 8
+        UPCE = 9
+        EBCCustom = 10
     End Enum
 
     Public Enum ECardSupportType

@@ -120,8 +120,8 @@ Public Class frmConfigureAndTest
     Private Sub LoadMessage()
         Me.Text = MMessage.FindMessage(GDrvDTA.Translation.TranslationSource.EMMessageDriverDTA, ELabel.ETitle) + " " + driver.Printer.LocalPrinterCode.ToString
 
-        Me.cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EOK)
-        Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECancel)
+        Me.cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+        Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
         Me.cmdGetStatus.Text = MMessage.FindMessage(GDrvDTA.Translation.TranslationSource.EMMessageDriverDTA, ELabel.EcmdGetStatus)
         Me.lblPartner.Text = MMessage.FindMessage(GDrvDTA.Translation.TranslationSource.EMMessageDriverDTA, ELabel.ElblPartner)
         Me.lblContract.Text = MMessage.FindMessage(GDrvDTA.Translation.TranslationSource.EMMessageDriverDTA, ELabel.ElblContract)

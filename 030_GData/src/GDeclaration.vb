@@ -589,6 +589,8 @@ Public Module GDeclaration
         ETPTPoints
         ''' <summary>Define the Ticket Permission Type as an hours permission </summary>
         ETPTHour
+        ''' <summary>Define the Ticket Permission Type as a stored value with handling fee </summary>
+        ETPTStoredValueHandFee
     End Enum
 
     ''' <summary>

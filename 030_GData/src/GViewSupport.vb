@@ -36,10 +36,10 @@ Public Class GViewSupport
     End Property
 
     ''' <summary>
-    ''' Drops the view supports that GDevice keeps, so they are read again after a reconnection.
+    ''' Called with GPrintSupport.ResetCache when GData disconnects. View supports are made by
+    ''' their callers and kept by GDevice (GDSupportView), so GData has none cached to drop.
     ''' </summary>
     Public Shared Sub ResetCache()
-        GDevice.GDSupportView.Reset()
     End Sub
 
 End Class

@@ -29,7 +29,7 @@ Friend Class frmConfigureAndTest
 
     Private Sub LoadMessage()
 
-        cmdClose.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGCancel)
+        cmdClose.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
         Text = GGlobal.MMessage.FindMessage(0, ELabel.ETitle)
 
         cmdRead.Text = GGlobal.MMessage.FindMessage(0, ELabel.EcmdRead)
@@ -157,9 +157,9 @@ Friend Class frmConfigureAndTest
         Dim message As String
         Dim messageResult As GUI.GDeclaration.EGGUIDglobalMessages
         If success Then
-            messageResult = GUI.GDeclaration.EGGUIDglobalMessages.EGSuccess
+            messageResult = GUI.GDeclaration.EGGUIDglobalMessages.EGUSucceeded
         Else
-            messageResult = GUI.GDeclaration.EGGUIDglobalMessages.EGFailed
+            messageResult = GUI.GDeclaration.EGGUIDglobalMessages.EGUFailed
         End If
         message = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(control.Text) & " : " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(messageResult)
 

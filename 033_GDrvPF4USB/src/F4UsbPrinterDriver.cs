@@ -470,15 +470,15 @@ namespace GDrvPF4USB
         return true; // no access control
 
       CreateBarcodePermissionsView view = GAccessControl.CurrentAccessControl.CreateBarcodePermissions(request);
-      if(view.Status == CreateBarcodePermissionsStatusEnum.NoBarcode)
+      if(view.Status == CreateBarcodePermissionsStatusEnum.NOT_PERFORMED)
         return true; // skip printing
-      if(view.Status == CreateBarcodePermissionsStatusEnum.Error) 
+      if(view.Status == CreateBarcodePermissionsStatusEnum.FAILED) 
         return false; // stop the current printing.
 
-      GRField field = view.BarcodePrintData;
+      GRField field = view.Field;
       this.EditBarCodeField(field);
-      if(!string.IsNullOrEmpty(view.HumanReadableInformation))
-        this.EditReadableBC(view.HumanReadableInformation,field.XPos,field.YPos,field.WritingDirection);
+      if(!string.IsNullOrEmpty(view.BarcodeData))
+        this.EditReadableBC(view.BarcodeData,field.XPos,field.YPos,field.WritingDirection);
 
       return true;
     }

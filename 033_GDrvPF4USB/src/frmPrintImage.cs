@@ -52,8 +52,8 @@ namespace GDrvPF4USB
             // load messages
             frm.Text = FindMsg(MsgEnum.Title);
             frm.lblImage.Text = FindMsg(MsgEnum.lblImage);
-            frm.cmdClose.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDGM_CLOSE);
-            frm.cmdPrint.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDGM_PRINT);
+            frm.cmdClose.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClose);
+            frm.cmdPrint.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint);
 
             frm.cboImage.Items.AddRange(images);
             if (frm.cboImage.Items.Count > 0)

@@ -78,8 +78,8 @@ namespace GDrvPF4USB
             cmdPrinterInfo.Text = FindMsg(MsgEnum.cmdPrinterInfo);
             cmdPrintSample.Text = FindMsg(MsgEnum.cmdPrintSample);
             cmdSendCommand.Text = FindMsg(MsgEnum.cmdSendCommand);
-            cmdClose.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDGM_CLOSE);
-            cmdClear.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDGM_CLEAR);
+            cmdClose.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClose);
+            cmdClear.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClear);
         }
 
         #endregion

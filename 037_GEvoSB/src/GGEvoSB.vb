@@ -195,7 +195,7 @@ done:
     End Function
 #End Region
 
-    Public Overrides Function ConfigureAndTest() As Boolean
+    Public Overrides Function ConfigureAndTest(ByVal allowConfig As Boolean) As Boolean
         Dim frm As New frmConfigureAndTest
         With frm
             .ObjPr = Me
@@ -550,7 +550,7 @@ done:
 #End Region
 
 #Region "Read Serial Number"
-    Public Function GetSerialNumber(Request As GDevice.GRequest) As Boolean
+    Public Function GetSerialNumber(Request As GDevice.GRequest) As Boolean Implements GDevice.IPrinterReadPermission.GetSerialNumber
 
         Dim bll As BLLDevice = Nothing
         If Not OpenPortUpdateRequest(bll, Request) Then Return False

@@ -48,7 +48,7 @@ Friend Module GGlobal
     Public Declare Function GetTickCount Lib "kernel32.dll" () As Integer
     Public Declare Function SetWindowPos Lib "user32" (ByVal hwnd As Integer, ByVal hWndInsertAfter As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
 
-    Private _trace As New GTrace(CType(14, TraceSourceEnum))
+    Private _trace As New GTrace(TraceSourceEnum.GEvoSB)
 
     ''' <summary>
     ''' Writes only these eight keys. NoControlBarCode, SBDebug, DeleteExpired, AutoRecycleRearStack

@@ -69,8 +69,8 @@ Friend Class frmConfigureAndTest
 	Private Sub LoadMessage()
 		Dim Stack As Short
 		
-		cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDGlobalLabelCancel)
-		cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDGlobalLabelOK)
+		cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+		cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
 		
 		Me.Text = FindMsg(IIf(bEvolisCard, ELabel.ETitleEvolisCard, ELabel.ETitleEvolisTicket))
 		

@@ -10,6 +10,7 @@ using Torvozo.PresentationLayer;
 
 using TorvoZo.Resources;
 using TorvoZo.Windows.Forms;
+using FilterView = Torvozo.CashDeskServices.FilterView;
 
 namespace Torvozo.CashDeskApplication
 {

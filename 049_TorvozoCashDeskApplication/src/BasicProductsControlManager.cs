@@ -24,7 +24,7 @@ using System.Reflection;
 
 namespace Torvozo.CashDeskApplication
 {
-    internal abstract class BasicProductsControlManager : AdditionalProductsControlManager
+    internal abstract class BasicProductsControlManager : Torvozo.CashDeskPresentationLayer.AdditionalProductsControlManager
     {
         #region enums
         private enum ProductTypeEnum

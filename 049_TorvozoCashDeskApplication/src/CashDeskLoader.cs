@@ -13,6 +13,7 @@ using Torvozo.Resources;
 using Torvozo.Services;
 using TorvoZo.Windows.Forms;
 using GCashDeskService;
+using LoginView = Torvozo.CashDeskServices.LoginView;
 
 namespace Torvozo.CashDeskApplication
 {

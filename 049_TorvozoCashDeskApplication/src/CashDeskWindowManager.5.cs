@@ -17,6 +17,7 @@ using Torvozo.PresentationLayer;
 using Torvozo.CashDeskServices;
 using Torvozo.CashDeskPresentationLayer;
 using Torvozo.ConfiguratorApplication;
+using LoginView = Torvozo.CashDeskServices.LoginView;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -17,6 +17,7 @@ namespace Torvozo.CashDeskApplication
 #region Torvozo - Namespaces - PresentationLayer	
 	using Torvozo.PresentationLayer;
     using Torvozo.CashDeskPresentationLayer;
+    using LoginView = Torvozo.CashDeskServices.LoginView;
 #endregion
 
 	/// <summary>

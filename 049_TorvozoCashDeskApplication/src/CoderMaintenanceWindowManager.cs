@@ -12,6 +12,7 @@ using Torvozo.CashDeskPresentationLayer;
 using Torvozo.PresentationLayer;
 using Torvozo.Application;
 using Torvozo.Services;
+using LoginView = Torvozo.CashDeskServices.LoginView;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -1,5 +1,6 @@
 using Torvozo.CashDeskServices;
 using Torvozo.Services;
+using LoginView = Torvozo.CashDeskServices.LoginView;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -12,6 +12,7 @@ using Torvozo.PresentationLayer;
 using Torvozo.Services;
 using TorvoZo.Resources.CashDeskServices;
 using TorvoZo.Windows.Forms;
+using LoginView = Torvozo.CashDeskServices.LoginView;
 
 namespace Torvozo.CashDeskApplication
 {

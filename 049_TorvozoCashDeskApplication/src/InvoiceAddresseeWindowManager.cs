@@ -8,6 +8,7 @@ using Torvozo.PresentationLayer;
 using Torvozo.Services;
 using TorvoZo.Resources;
 using TorvoZo.Windows.Forms;
+using LoginView = Torvozo.CashDeskServices.LoginView;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -11,6 +11,7 @@ using TorvoZo.Resources;
 using Torvozo.Internationalization;
 using System.Reflection;
 using System.Threading;
+using LoginView = Torvozo.CashDeskServices.LoginView;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -13,6 +13,7 @@ using LoginValidityEnum = Torvozo.CashDeskPresentationLayer.LoginValidityEnum;
 using TorvoZo.Resources.CashDeskServices;
 using TorvoZo.Windows.Forms;
 using TorvoZo.Resources;
+using LoginView = Torvozo.CashDeskServices.LoginView;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -5,6 +5,7 @@ using Torvozo.CashDeskPresentationLayer;
 using Torvozo.CashDeskServices;
 using Torvozo.Services;
 using TorvoZo.Windows.Forms;
+using FilterView = Torvozo.CashDeskServices.FilterView;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -9,6 +9,7 @@ using Torvozo.Services;
 using TorvoZo.Windows.Forms;
 
 using System.Drawing;
+using FilterView = Torvozo.CashDeskServices.FilterView;
 
 namespace Torvozo.CashDeskApplication
 {

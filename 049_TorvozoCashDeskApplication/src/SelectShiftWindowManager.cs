@@ -15,6 +15,8 @@ using TorvozoPresentationLayer = Torvozo.PresentationLayer;
 using Controls4GenericWindowEnum = Torvozo.PresentationLayer.Controls4GenericWindowEnum;
 using Torvozo.CashDeskServices;
 using Torvozo.Services;
+using LoginView = Torvozo.CashDeskServices.LoginView;
+using FilterView = Torvozo.CashDeskServices.FilterView;
 
 namespace Torvozo.CashDeskApplication
 {

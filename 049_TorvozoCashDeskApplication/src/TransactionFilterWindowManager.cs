@@ -6,6 +6,7 @@ using Torvozo.CashDeskServices;
 using Torvozo.Services;
 using Torvozo.PresentationLayer;
 using Torvozo.CashDeskPresentationLayer;
+using FilterView = Torvozo.CashDeskServices.FilterView;
 
 namespace Torvozo.CashDeskApplication
 {

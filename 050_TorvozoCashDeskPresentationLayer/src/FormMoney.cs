@@ -15,7 +15,7 @@ namespace Torvozo.CashDeskPresentationLayer
     {
         #region Fields
 
-        private const int _cLocalizationDomain = 68;
+        private const int _cLocalizationDomain = 42;
         private IMoneyWindowManager _manager;
         private TableLayoutPanel tableLayoutPanel;
         private Label labelPaymentType;

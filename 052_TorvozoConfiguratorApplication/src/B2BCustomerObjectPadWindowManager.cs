@@ -37,7 +37,7 @@ namespace Torvozo.ConfiguratorApplication
     #region Constructors
 
     public B2BCustomerObjectPadWindowManager(LoginView login)
-      : this(login, new B2BCustomerLimitationView(B2BCustomerLimitationEnum.None))
+      : this(login, new B2BCustomerLimitationView(B2BCustomerLimitationEnum.None, null))
     { }
 
     bool _isMyTypeDisplayInitNeeded = true;

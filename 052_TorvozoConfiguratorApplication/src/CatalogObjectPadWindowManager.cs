@@ -40,7 +40,7 @@ namespace Torvozo.ConfiguratorApplication
     /// Public entry point with no limitation beyond the "All" catalog view.
     /// </summary>
     public CatalogObjectPadWindowManager(LoginView login)
-      : this(login, new CatalogLimitationView(CatalogLimitationEnum.None))
+      : this(login, new CatalogLimitationView(CatalogLimitationEnum.None, null))
     { }
 
     bool _isMyTypeDisplayInitNeeded = true;

@@ -919,8 +919,8 @@ namespace Torvozo.ConfiguratorApplication
 			}
 			// Messages are shown after the notices, with the right first and the update result
 			// second.
-			HelperClass.ShowValidationViewMessage( this.windowManagerOwner, validationViewRight );
-			HelperClass.ShowValidationViewMessage( this.windowManagerOwner, validationViewResult );
+			Torvozo.Application.HelperClass.ShowValidationViewMessage( this.windowManagerOwner, validationViewRight );
+			Torvozo.Application.HelperClass.ShowValidationViewMessage( this.windowManagerOwner, validationViewResult );
 			// A null validation counts as success for both the right and the result. The id is
 			// recorded only when neither was refused. A refused right leaves the result null, but
 			// the right itself blocks the record.
@@ -938,14 +938,14 @@ namespace Torvozo.ConfiguratorApplication
 			// Unlike Save, the right message is shown before the removal is attempted. A null
 			// right again counts as permission.
 			ValidationView validationViewRight = PreferenceServiceManager.MyInstance.GetObjectRight( this.login, Preference.PreferenceViewToShortView( this.preferenceView ), ObjectFunctionEnum.Delete );
-			HelperClass.ShowValidationViewMessage( this.windowManagerOwner, validationViewRight );
+			Torvozo.Application.HelperClass.ShowValidationViewMessage( this.windowManagerOwner, validationViewRight );
 			ValidationView validationViewResult = null;
 			if ( ( validationViewRight == null ) || ( validationViewRight.Value == true ) )
 			{
 				validationViewResult = PreferenceServiceManager.MyInstance.RemoveObject( this.login, this.preferenceView );
 			}
 			// Delete raises no change notice and does not touch LastSavedObjectIdToSelect.
-			HelperClass.ShowValidationViewMessage( this.windowManagerOwner, validationViewResult );
+			Torvozo.Application.HelperClass.ShowValidationViewMessage( this.windowManagerOwner, validationViewResult );
 		}
 
 		/// <summary>

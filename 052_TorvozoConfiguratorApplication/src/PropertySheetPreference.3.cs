@@ -502,6 +502,86 @@ namespace Torvozo.ConfiguratorApplication
             Preference.DayChangePreference = (DayChangePreferenceEnum)((OneToOneRelationStruct)oneToOneDayChangePreference.SelectedObject).RelatedObject;
         }
 
+        private void oneToOneOwner_SelectedObjectChanged(object sender, EventArgs e)
+        {
+            if (Preference == null || !oneToOneOwner.Enabled || !(oneToOneOwner.SelectedObject is OneToOneRelationStruct))
+                return;
+
+            Preference.OwnerId = ((ShortView)((OneToOneRelationStruct)oneToOneOwner.SelectedObject).RelatedObject).Id;
+        }
+
+        private void oneToOneProduct_SelectedObjectChanged(object sender, EventArgs e)
+        {
+            if (Preference == null || !oneToOneProduct.Enabled || !(oneToOneProduct.SelectedObject is OneToOneRelationStruct))
+                return;
+
+            Preference.ProductId = ((ShortView)((OneToOneRelationStruct)oneToOneProduct.SelectedObject).RelatedObject).Id;
+        }
+
+        private void oneToOneB2BCustomer_SelectedObjectChanged(object sender, EventArgs e)
+        {
+            if (Preference == null || !oneToOneB2BCustomer.Enabled || !(oneToOneB2BCustomer.SelectedObject is OneToOneRelationStruct))
+                return;
+
+            Preference.B2bCustomerId = ((ShortView)((OneToOneRelationStruct)oneToOneB2BCustomer.SelectedObject).RelatedObject).Id;
+        }
+
+        private void oneToOnePadsCashDesk_SelectedObjectChanged(object sender, EventArgs e)
+        {
+            if (Preference == null || !oneToOnePadsCashDesk.Enabled || !(oneToOnePadsCashDesk.SelectedObject is OneToOneRelationStruct))
+                return;
+
+            Preference.CashDeskPadId = ((ShortView)((OneToOneRelationStruct)oneToOnePadsCashDesk.SelectedObject).RelatedObject).Id;
+        }
+
+        private void oneToOnePadsShiftHistory_SelectedObjectChanged(object sender, EventArgs e)
+        {
+            if (Preference == null || !oneToOnePadsShiftHistory.Enabled || !(oneToOnePadsShiftHistory.SelectedObject is OneToOneRelationStruct))
+                return;
+
+            Preference.ShiftHistoryPadId = ((ShortView)((OneToOneRelationStruct)oneToOnePadsShiftHistory.SelectedObject).RelatedObject).Id;
+        }
+
+        private void oneToOnePadsFavorite_SelectedObjectChanged(object sender, EventArgs e)
+        {
+            if (Preference == null || !oneToOnePadsFavorite.Enabled || !(oneToOnePadsFavorite.SelectedObject is OneToOneRelationStruct))
+                return;
+
+            Preference.FavoritePadId = ((ShortView)((OneToOneRelationStruct)oneToOnePadsFavorite.SelectedObject).RelatedObject).Id;
+        }
+
+        private void oneToOnePadsPayment_SelectedObjectChanged(object sender, EventArgs e)
+        {
+            if (Preference == null || !oneToOnePadsPayment.Enabled || !(oneToOnePadsPayment.SelectedObject is OneToOneRelationStruct))
+                return;
+
+            Preference.PaymentPadId = ((ShortView)((OneToOneRelationStruct)oneToOnePadsPayment.SelectedObject).RelatedObject).Id;
+        }
+
+        private void oneToOneBeginningOfTransaction_SelectedObjectChanged(object sender, EventArgs e)
+        {
+            if (Preference == null || !oneToOneBeginningOfTransactionAction.Enabled || !(oneToOneBeginningOfTransactionAction.SelectedObject is OneToOneRelationStruct))
+                return;
+
+            Preference.BeginningOfTransactionAction = (BeginningOfTransactionActionEnum)((OneToOneRelationStruct)oneToOneBeginningOfTransactionAction.SelectedObject).RelatedObject;
+        }
+
+        private void oneToOneRelationSDeliveryMode_SelectedObjectChanged(object sender, EventArgs e)
+        {
+            if (Preference == null || !oneToOneSDeliveryMode.Enabled || !(oneToOneSDeliveryMode.SelectedObject is OneToOneRelationStruct))
+                return;
+
+            Preference.SInvoiceDeliveryMode = (InvoiceDeliveryModeEnum)((OneToOneRelationStruct)oneToOneSDeliveryMode.SelectedObject).RelatedObject;
+        }
+
+        private void oneToOneRelationDeliveryMode_SelectedObjectChanged(object sender, EventArgs e)
+        {
+            if (Preference == null || !oneToOneDeliveryMode.Enabled || !(oneToOneDeliveryMode.SelectedObject is OneToOneRelationStruct))
+                return;
+
+            Preference.InvoiceDeliveryMode = (InvoiceDeliveryModeEnum)((OneToOneRelationStruct)oneToOneDeliveryMode.SelectedObject).RelatedObject;
+        }
+
         private void oneToOnePriceCategory_EnabledChanged(object sender, EventArgs e)
         {
             if (Preference == null)

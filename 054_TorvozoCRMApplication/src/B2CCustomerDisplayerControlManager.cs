@@ -17,7 +17,7 @@ namespace Torvozo.CRMApplication
 	/// Shows a private customer's generic attributes, plus an optional extra attribute, and in the
 	/// quick group wizard lets the user search matching customer groups and pick one.
 	/// </summary>
-	class B2CCustomerDisplayerControlManager : GenericDisplayerControlManager
+	class B2CCustomerDisplayerControlManager : Torvozo.Application.GenericDisplayerControlManager
 	{
 		#region const, enum
 

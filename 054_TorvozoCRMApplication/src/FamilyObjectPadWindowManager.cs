@@ -163,7 +163,7 @@ namespace Torvozo.CRMApplication
                 if (validationView != null && !validationView.Value)
                 {
                     // NOT allowed to create new family !!!! SHow error
-                    HelperClass.ShowValidationViewMessage(this, validationView);
+                    Torvozo.Application.HelperClass.ShowValidationViewMessage(this, validationView);
                 }
                 else
                 {

@@ -126,12 +126,12 @@ namespace Torvozo.CRMApplication
       {
         // All actions are enabled first and then narrowed. Finish stays only while the current
         // step reports its mandatory data filled.
-        EnabledActions4AdditionalDataWindowEnum enabledActions = EnabledActions4AdditionalDataWindowEnum.BackAction | EnabledActions4AdditionalDataWindowEnum.NextAction | EnabledActions4AdditionalDataWindowEnum.FinishAction | EnabledActions4AdditionalDataWindowEnum.CancelAction | EnabledActions4AdditionalDataWindowEnum.ApplyToAll | EnabledActions4AdditionalDataWindowEnum.HelpAction;
+        EnabledActions4AdditionalDataWindowEnum enabledActions = EnabledActions4AdditionalDataWindowEnum.GoToBack | EnabledActions4AdditionalDataWindowEnum.GoToNext | EnabledActions4AdditionalDataWindowEnum.FinishProcess | EnabledActions4AdditionalDataWindowEnum.EnabledCancelProcess | EnabledActions4AdditionalDataWindowEnum.AllowApplyToAll;
 
         //No mandatory data field filled
         if ((_currentAttribute == null) || (!_currentAttribute.IsMandatoryDataFilled))
         {
-          enabledActions &= ~EnabledActions4AdditionalDataWindowEnum.FinishAction;
+          enabledActions &= ~EnabledActions4AdditionalDataWindowEnum.FinishProcess;
         }
 
         //Total restrictions depending on the index
@@ -139,13 +139,13 @@ namespace Torvozo.CRMApplication
         {
           // The group step is the first step, so it has no Back and no ApplyToAll.
           case CurrentControlContext.B2CCustomerGroup:
-            enabledActions &= ~EnabledActions4AdditionalDataWindowEnum.BackAction;
-            enabledActions &= ~EnabledActions4AdditionalDataWindowEnum.ApplyToAll;
+            enabledActions &= ~EnabledActions4AdditionalDataWindowEnum.GoToBack;
+            enabledActions &= ~EnabledActions4AdditionalDataWindowEnum.AllowApplyToAll;
             break;
 
           // The members step is the last step, so it has no Next.
           case CurrentControlContext.B2CCustomers:
-            enabledActions &= ~EnabledActions4AdditionalDataWindowEnum.NextAction;
+            enabledActions &= ~EnabledActions4AdditionalDataWindowEnum.GoToNext;
             break;
 
           // With no current step (the None context), every action is disabled.

@@ -125,7 +125,7 @@ namespace Torvozo.CRMApplication
             }
 
             ValidationView validationResult = B2CCustomerServiceManager.MyInstance.UpdateFastB2CCustomers(_login, _fastB2cCustomerGroup, previousLinkedFastB2CCustomers, newLinkedFastB2CCustomers);
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, validationResult);
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, validationResult);
 
             // A null validation result counts as success. SelectedGroupId is set only on success.
             if ((validationResult == null) || (validationResult.Value))

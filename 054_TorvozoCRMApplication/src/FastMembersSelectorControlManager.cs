@@ -346,7 +346,7 @@ namespace Torvozo.CRMApplication
             // the link list.
             if (this._existingB2cCustomers.ContainsKey(controlManager.SourceId))
             {
-                StandardMessageBoxButtons yesNoCancelButton = HelperClass.ShowQuestionMessageBox(
+                StandardMessageBoxButtons yesNoCancelButton = Torvozo.Application.HelperClass.ShowQuestionMessageBox(
                     this._windowManagerOwner,
                     FindMessage(LocalizationEnum.DeleteLinkAndConfirmDeleteB2CCustomer),
                     string.Empty);

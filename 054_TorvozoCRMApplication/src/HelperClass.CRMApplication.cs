@@ -263,7 +263,7 @@ namespace Torvozo.CRMApplication
 		/// the attribute is null or its type is neither of the two handled cases, so callers must
 		/// check for null.
 		/// </summary>
-		internal static ObjectPadWindowManager CreateObjectPadWindowManagerFromAttribute(LoginView login, ObjectPadAttributeTypeView objectPadAttribute)
+		internal static Torvozo.Application.ObjectPadWindowManager CreateObjectPadWindowManagerFromAttribute(LoginView login, ObjectPadAttributeTypeView objectPadAttribute)
 		{
 			if (objectPadAttribute != null)
 			{

@@ -264,7 +264,7 @@ namespace Torvozo.CRMApplication
         this.DialogResult = DialogResult.Cancel;
         if (!string.IsNullOrEmpty(letterValidationResult.Message))
         {
-          StandardMessageBoxEventArgs ea = HelperClass.GetStandardMessageBoxEventArgs(letterValidationResult.Message, string.Empty);
+          StandardMessageBoxEventArgs ea = Torvozo.Application.HelperClass.GetStandardMessageBoxEventArgs(letterValidationResult.Message, string.Empty);
           ea.Parameters.StandardMessageBoxIcon = StandardMessageBoxIcon.Information;
           ea.Parameters.StandardMessageBoxButtons = StandardMessageBoxButtons.OK;
           // Shows the default cursor while the message box waits for the user, then puts the

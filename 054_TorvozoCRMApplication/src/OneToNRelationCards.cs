@@ -469,7 +469,7 @@ namespace Torvozo.CRMApplication
             if (card == null)
             {
                 this.Cursor = Cursors.Default;
-                HelperClass.ShowWarningMessageBox(GetWindowManagerToUse(), FindMessage(LocalizationEnum.NullCardIsNotAllowed), string.Empty);
+                Torvozo.Application.HelperClass.ShowWarningMessageBox(GetWindowManagerToUse(), FindMessage(LocalizationEnum.NullCardIsNotAllowed), string.Empty);
                 this.Cursor = memoryCursor;
                 return;
             }
@@ -571,7 +571,7 @@ namespace Torvozo.CRMApplication
 								if ((validationView != null) && (!validationView.Value))
                                 {
                                     this.Cursor = Cursors.Default;
-                                    HelperClass.ShowValidationViewMessage(GetWindowManagerToUse(), validationView);
+                                    Torvozo.Application.HelperClass.ShowValidationViewMessage(GetWindowManagerToUse(), validationView);
                                     this.Cursor = Cursors.WaitCursor;
                                     validates = false;
                                 }
@@ -582,7 +582,7 @@ namespace Torvozo.CRMApplication
 							if (isBlockingAdded == true)
 							{
                                 this.Cursor = Cursors.Default;
-                                StandardMessageBoxButtons messageBoxButton = HelperClass.ShowQuestionMessageBox(GetWindowManagerToUse(),
+                                StandardMessageBoxButtons messageBoxButton = Torvozo.Application.HelperClass.ShowQuestionMessageBox(GetWindowManagerToUse(),
                                     FindMessage(LocalizationEnum.BlockAccessControl), string.Empty);
                                 bool lockAccessControl = (messageBoxButton == StandardMessageBoxButtons.Yes);
                                 this.Cursor = Cursors.WaitCursor;
@@ -590,7 +590,7 @@ namespace Torvozo.CRMApplication
 							    if ((validationView != null) && (!validationView.Value))
 							    {
 								    this.Cursor = Cursors.Default;
-								    HelperClass.ShowValidationViewMessage(GetWindowManagerToUse(), validationView);
+								    Torvozo.Application.HelperClass.ShowValidationViewMessage(GetWindowManagerToUse(), validationView);
 								    this.Cursor = Cursors.WaitCursor;
 							    }
 						    }
@@ -602,7 +602,7 @@ namespace Torvozo.CRMApplication
 			                        if ((validationView != null) && (!validationView.Value))
 			                        {
 				                        this.Cursor = Cursors.Default;
-				                        HelperClass.ShowValidationViewMessage(GetWindowManagerToUse(), validationView);
+				                        Torvozo.Application.HelperClass.ShowValidationViewMessage(GetWindowManagerToUse(), validationView);
 				                        this.Cursor = Cursors.WaitCursor;
 			                        }
                                 }
@@ -653,7 +653,7 @@ namespace Torvozo.CRMApplication
 			if ((right != null) && (!right.Value))
             {
                 this.Cursor = Cursors.Default;
-                HelperClass.ShowValidationViewMessage(GetWindowManagerToUse(), right);
+                Torvozo.Application.HelperClass.ShowValidationViewMessage(GetWindowManagerToUse(), right);
                 this.Cursor = Cursors.WaitCursor;
                 e.Cancel = true;
             }
@@ -697,7 +697,7 @@ namespace Torvozo.CRMApplication
                 {
                     message = FindMessage(LocalizationEnum.ConfirmDeleteSeveralCards);
                 }
-                StandardMessageBoxButtons messageBoxButton = HelperClass.ShowQuestionMessageBox(GetWindowManagerToUse(), message, 
+                StandardMessageBoxButtons messageBoxButton = Torvozo.Application.HelperClass.ShowQuestionMessageBox(GetWindowManagerToUse(), message, 
                     string.Empty);
                 this.Cursor = Cursors.WaitCursor;
                 if (messageBoxButton != StandardMessageBoxButtons.Yes)
@@ -730,7 +730,7 @@ namespace Torvozo.CRMApplication
                 if ((validationView != null) && (!validationView.Value))
                 {
                     this.Cursor = Cursors.Default;
-                    HelperClass.ShowValidationViewMessage(GetWindowManagerToUse(), validationView);
+                    Torvozo.Application.HelperClass.ShowValidationViewMessage(GetWindowManagerToUse(), validationView);
                     this.Cursor = Cursors.WaitCursor;
                 }
                 else
@@ -756,7 +756,7 @@ namespace Torvozo.CRMApplication
 			    if ((validationView != null) && (!validationView.Value))
 			    {
 				    this.Cursor = Cursors.Default;
-				    HelperClass.ShowValidationViewMessage(GetWindowManagerToUse(), validationView);
+				    Torvozo.Application.HelperClass.ShowValidationViewMessage(GetWindowManagerToUse(), validationView);
 				    this.Cursor = Cursors.WaitCursor;
 			    }
                 else

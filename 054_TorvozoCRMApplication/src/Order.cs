@@ -546,9 +546,9 @@ namespace Torvozo.CRMApplication
 
             // All three results are passed to the message helper, including the ones that stayed
             // null because an earlier step failed.
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, vv);
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, objectValidation);
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, operationValidation);
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, vv);
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, objectValidation);
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, operationValidation);
 
             // l'objet n'est retenu que si aucune validation n'a échoué
             if ((vv == null || vv.Value)
@@ -567,14 +567,14 @@ namespace Torvozo.CRMApplication
         public override void Delete()
         {
             ValidationView vv = OrderServiceManager.MyInstance.GetObjectRight(_login, OrderViewToShortView(_orderView), ObjectFunctionEnum.Delete);
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, vv);
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, vv);
 
             ValidationView objectValidation = null;
             if (vv == null || vv.Value)
             {
                 objectValidation = OrderServiceManager.MyInstance.RemoveObject(_login, _orderView);
             }
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, objectValidation);
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, objectValidation);
         }
 
         public override void Retrieve()

@@ -194,7 +194,7 @@ namespace Torvozo.CRMApplication
                                     // attribute id.
                                     ListAttributeTypeView latv = new ListAttributeTypeView(Guid.NewGuid().ToString(), null, lvMassOrder, AttributeValueRestrictionsEnum.DelimitatesLength, lisLists, false, false, null);
 
-                                    using (var controlManager = HelperClass.GetListAttributeTypeViewControlManager(latv))
+                                    using (var controlManager = Torvozo.Application.HelperClass.GetListAttributeTypeViewControlManager(latv))
                                     {
                                         using (var control = new ControlListData(controlManager))
                                         {
@@ -246,7 +246,7 @@ namespace Torvozo.CRMApplication
                                     }
                                     // The validation result is shown before the check below, so
                                     // errors appear even though processing stops.
-                                    HelperClass.ShowValidationViewMessage(this, vvGestionMasse, messagePrefix);
+                                    Torvozo.Application.HelperClass.ShowValidationViewMessage(this, vvGestionMasse, messagePrefix);
 
                                     // The mass-validation result replaces the earlier right
                                     // result. Null again counts as valid.

@@ -280,8 +280,8 @@ namespace Torvozo.CRMApplication
 			}
 			// Both results are shown only after the events. The rights message comes first, then
 			// the update message.
-			HelperClass.ShowValidationViewMessage(_windowManagerOwner, validationView1);
-			HelperClass.ShowValidationViewMessage(_windowManagerOwner, validationView2);
+			Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, validationView1);
+			Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, validationView2);
 			if ((validationView1 == null || validationView1.Value) && (validationView2 == null || validationView2.Value))
 			{
 				LastSavedObjectIdToSelect = Id;
@@ -297,13 +297,13 @@ namespace Torvozo.CRMApplication
         {
             var validationView1 = Torvozo.CRMServices.OrderServiceManager.MyInstance.GetObjectRight(_login, OrderPaymentViewToShortView(_orderPaymentView), ObjectFunctionEnum.Delete);
             
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, validationView1);
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, validationView1);
             ValidationView validationView2 = null;
             if (validationView1 == null || validationView1.Value)
             {
                 validationView2 = Torvozo.CRMServices.OrderServiceManager.MyInstance.RemoveObject(_login, _orderPaymentView);
             }
-            HelperClass.ShowValidationViewMessage(_windowManagerOwner, validationView2);
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, validationView2);
         }
 
         /// <summary>

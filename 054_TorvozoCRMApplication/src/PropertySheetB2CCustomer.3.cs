@@ -25,12 +25,12 @@ namespace Torvozo.CRMApplication
 
             EMailConfigurationView eMailConfiguration = EMailServiceManager.MyInstance.GetEMailConfiguration();
 
-            ValidationView validation = HelperClass.ValidateEMailConfiguration(eMailConfiguration);
+            ValidationView validation = Torvozo.Application.HelperClass.ValidateEMailConfiguration(eMailConfiguration);
             // A null validation result counts as valid; only an explicit false blocks sending and
             // shows the message.
             if ((validation != null) && !validation.Value)
             {
-                HelperClass.ShowValidationViewMessage(_windowManagerOwner, validation);
+                Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, validation);
                 return;
             }
 

@@ -34,7 +34,7 @@ namespace Torvozo.CRMApplication
         /// </summary>
         private const Int32 _cLocalizationDomain = 0;
 
-        private static string FindMessage(LocalizationEnum localizationNumber)
+        private string FindMessage(LocalizationEnum localizationNumber)
         {
             return LocalizedText.MyInstance.GetLocalizedText(MyLocalization.MdbFileName, _cLocalizationDomain, (Int32)localizationNumber);
         }

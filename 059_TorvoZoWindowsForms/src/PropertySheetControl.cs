@@ -28,7 +28,7 @@ namespace TorvoZo.Windows.Forms
 
 		protected ArrayList boundObjects = new ArrayList();
 		private readonly Dictionary<Control, PropertyInfo> _controlProperties = new Dictionary<Control, PropertyInfo>();
-		private readonly Dictionary<MassEditionLabel, Control> _labelControls = new Dictionary<MassEditionLabel, Control>();
+		private readonly Dictionary<MassEditionLabel, Control[]> _labelControls = new Dictionary<MassEditionLabel, Control[]>();
 		private TypeDisplay _typeDisplay;
 		private bool _mandatoryDataFilled = true;
 		private bool _allowItemNavigation = true;
@@ -192,7 +192,15 @@ namespace TorvoZo.Windows.Forms
 		/// </summary>
 		protected void SetLabelControls(MassEditionLabel label, Control control)
 		{
-			_labelControls[label] = control;
+			SetLabelControls(label, new Control[] { control });
+		}
+
+		/// <summary>
+		/// Ties a label to the several controls it names; they are enabled together.
+		/// </summary>
+		protected void SetLabelControls(MassEditionLabel label, Control[] controls)
+		{
+			_labelControls[label] = controls;
 			label.LinkClicked += MassEditionLabel_LinkClicked;
 		}
 
@@ -209,11 +217,14 @@ namespace TorvoZo.Windows.Forms
 		private void UpdateMassEdition()
 		{
 			bool massEdition = boundObjects.Count > 1;
-			foreach (KeyValuePair<MassEditionLabel, Control> pair in _labelControls)
+			foreach (KeyValuePair<MassEditionLabel, Control[]> pair in _labelControls)
 			{
-				bool differs = massEdition && ValuesDiffer(pair.Value);
+				bool differs = massEdition && Array.Exists(pair.Value, ValuesDiffer);
 				pair.Key.MassEdition = differs;
-				pair.Value.Enabled = !differs;
+				foreach (Control control in pair.Value)
+				{
+					control.Enabled = !differs;
+				}
 			}
 		}
 
@@ -240,7 +251,10 @@ namespace TorvoZo.Windows.Forms
 		{
 			MassEditionLabel label = (MassEditionLabel)sender;
 			label.MassEdition = false;
-			_labelControls[label].Enabled = true;
+			foreach (Control control in _labelControls[label])
+			{
+				control.Enabled = true;
+			}
 			OnSaveRequired(EventArgs.Empty);
 		}
 

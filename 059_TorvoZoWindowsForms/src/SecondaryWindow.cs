@@ -156,7 +156,8 @@ namespace TorvoZo.Windows.Forms
 			NoScanner,
 			ButtonsRightAligned,
 			TaskLayout,
-			vle1Button3Boxes
+			vle1Button3Boxes,
+			MultipleSelection
 		}
 
 		[Flags]

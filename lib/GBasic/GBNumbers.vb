@@ -5,7 +5,21 @@ Imports System.Globalization
 ''' </summary>
 Public Class GBDouble
 
-    Public Value As Double
+    Private mValue As Double
+    Private mIsNull As Boolean
+
+    ''' <summary>
+    ''' The value; setting it ends a null (SetNull, a NULL column).
+    ''' </summary>
+    Public Property Value() As Double
+        Get
+            Return mValue
+        End Get
+        Set(ByVal NewValue As Double)
+            mValue = NewValue
+            mIsNull = False
+        End Set
+    End Property
 
     Public Sub New()
     End Sub
@@ -14,15 +28,16 @@ Public Class GBDouble
         Me.Value = Value
     End Sub
 
-    ' The null value (SetNull, a NULL column), written to SQL as NULL.
-    Private Const NullValue As Double = Double.MinValue
-
+    ''' <summary>
+    ''' Makes the value null (0, written to SQL as NULL).
+    ''' </summary>
     Public Sub SetNull()
-        Value = NullValue
+        mValue = 0
+        mIsNull = True
     End Sub
 
     Public Function DoubleIsNull() As Boolean
-        Return Value = NullValue
+        Return mIsNull
     End Function
 
     Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
@@ -36,7 +51,11 @@ Public Class GBDouble
 
     Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
         SQLValue = GMDBColumn.Unwrap(SQLValue)
-        Value = If(SQLValue Is Nothing OrElse IsDBNull(SQLValue), NullValue, CDbl(SQLValue))
+        If SQLValue Is Nothing OrElse IsDBNull(SQLValue) Then
+            SetNull()
+        Else
+            Value = CDbl(SQLValue)
+        End If
     End Sub
 
     Public Overrides Function ToString() As String
@@ -47,7 +66,21 @@ End Class
 
 Public Class GBLong
 
-    Public Value As Integer
+    Private mValue As Integer
+    Private mIsNull As Boolean
+
+    ''' <summary>
+    ''' The value; setting it ends a null (SetNull, a NULL column).
+    ''' </summary>
+    Public Property Value() As Integer
+        Get
+            Return mValue
+        End Get
+        Set(ByVal NewValue As Integer)
+            mValue = NewValue
+            mIsNull = False
+        End Set
+    End Property
 
     Public Sub New()
     End Sub
@@ -56,15 +89,16 @@ Public Class GBLong
         Me.Value = Value
     End Sub
 
-    ' The null value (SetNull, a NULL column), written to SQL as NULL.
-    Private Const NullValue As Integer = Integer.MinValue
-
+    ''' <summary>
+    ''' Makes the value null (0, written to SQL as NULL).
+    ''' </summary>
     Public Sub SetNull()
-        Value = NullValue
+        mValue = 0
+        mIsNull = True
     End Sub
 
     Public Function LongIsNull() As Boolean
-        Return Value = NullValue
+        Return mIsNull
     End Function
 
     Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
@@ -78,7 +112,11 @@ Public Class GBLong
 
     Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
         SQLValue = GMDBColumn.Unwrap(SQLValue)
-        Value = If(SQLValue Is Nothing OrElse IsDBNull(SQLValue), NullValue, CInt(SQLValue))
+        If SQLValue Is Nothing OrElse IsDBNull(SQLValue) Then
+            SetNull()
+        Else
+            Value = CInt(SQLValue)
+        End If
     End Sub
 
     Public Overrides Function ToString() As String

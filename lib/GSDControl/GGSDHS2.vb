@@ -316,9 +316,9 @@ Public Class GGSDHS2
     Public Function GetCredit(ByVal CompanyCode As String, ByVal Coding As EACHS2Coding, ByVal UTID As String, ByVal UPId As String, ByVal PermissionType As GData.GDeclaration.ETicketPermissionType, ByRef Purchased As Integer, ByRef Used As Integer) As Boolean
         Dim quantity As String
         Select Case PermissionType
-            Case GData.GDeclaration.ETicketPermissionType.UNITS_NUMBER : quantity = "DAYS"
-            Case GData.GDeclaration.ETicketPermissionType.POINTS_NUMBER : quantity = "POINTS"
-            Case GData.GDeclaration.ETicketPermissionType.TIME_TICKET : quantity = "TIMETICKETPERIOD"
+            Case GData.GDeclaration.ETicketPermissionType.ETPTDays : quantity = "DAYS"
+            Case GData.GDeclaration.ETicketPermissionType.ETPTPoints : quantity = "POINTS"
+            Case GData.GDeclaration.ETicketPermissionType.ETPTHour : quantity = "TIMETICKETPERIOD"
             Case Else : Return False
         End Select
         If Not GetAllPermissions(CompanyCode, Coding, UTID).Value Then Return False

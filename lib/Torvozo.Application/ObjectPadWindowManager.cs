@@ -45,6 +45,15 @@ namespace Torvozo.Application
             set { _lastUpdatedObjectId = value; }
         }
 
+        /// <summary>
+        /// The pad to choose the value of an object pad attribute from; a pad that offers none
+        /// answers null.
+        /// </summary>
+        public virtual ObjectPadWindowManager GetObjectPadWindowManagerFromAttribute(ObjectPadAttributeTypeView objectPadAttribute)
+        {
+            return null;
+        }
+
         public override DataTable ObjectTable
         {
             get { return _objectTable; }

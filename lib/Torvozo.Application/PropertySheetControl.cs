@@ -25,14 +25,12 @@ namespace Torvozo.Application
             _service = service;
         }
 
-        protected LoginView Login
+        /// <summary>
+        /// Tells the form whether the mandatory data of the sheet are filled.
+        /// </summary>
+        protected void SetMandatoryDataFilled(bool mandatoryDataFilled)
         {
-            get { return _login; }
-        }
-
-        protected IObjectPadService Service
-        {
-            get { return _service; }
+            MandatoryDataFilled = mandatoryDataFilled;
         }
     }
 }

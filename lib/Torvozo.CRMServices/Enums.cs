@@ -12,10 +12,13 @@ namespace Torvozo.CRMServices
         B2CCustomerGroup
     }
 
+    /// <summary>
+    /// The gender of a person; the default value (0) tells none.
+    /// </summary>
     public enum B2CCustomerKindEnum
     {
-        Male = 0,
-        Female
+        Male = 1,
+        Female = 2
     }
 
     /// <summary>

@@ -77,7 +77,9 @@ namespace Drivers.Tests
         private GRequest Served(GRequest request)
         {
             GRequest result = new GRequest();
-            Assert.True(F.GDev.FindRequestInProcess(request.CashDeskCode, request.Code, request.LocalPrinterCode, request.DistantPrinterCode, result));
+            GBasic.GBString cashDesk = request.CashDeskCode, code = request.Code;
+            short local = request.LocalPrinterCode, distant = request.DistantPrinterCode;
+            Assert.True(F.GDev.FindRequestInProcess(ref cashDesk, ref code, ref local, ref distant, ref result));
             result.DeleteInProcess(true);
             return result;
         }

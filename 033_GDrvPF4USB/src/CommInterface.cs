@@ -1,0 +1,163 @@
+using System;
+using System.IO;
+using System.IO.Ports;
+using System.Net.Sockets;
+using System.Threading;
+using GDevice;
+
+namespace GDrvPF4USB
+{
+  internal delegate void ConnectedEventHandler();
+
+  internal delegate bool DelegatePrintImage(PrintImageParam param);
+
+  /// <summary>
+  /// The link to the printer. It opens on the first send or read and raises Connected each time it
+  /// has (re)opened; a failed send closes it, so the next call opens it again.
+  /// </summary>
+  internal abstract class CommInterface : IDisposable {
+    public event ConnectedEventHandler Connected;
+
+    protected abstract Stream Open();
+    protected abstract int Available { get; }
+    Stream _stream;
+
+    Stream Link {
+      get {
+        if(_stream == null) {
+          _stream = Open();
+          if(Connected != null)
+            Connected();
+        }
+        return _stream;
+      }
+    }
+
+    public void SendData(byte[] data) {
+      try {
+        Link.Write(data,0,data.Length);
+        Link.Flush();
+      }
+      catch {
+        Close();
+        throw;
+      }
+    }
+
+    /// <summary>
+    /// The bytes that came within the timeout (ms), the wait ending once some have come and no more
+    /// follow; empty when none came.
+    /// </summary>
+    public byte[] ReadData(int timeout) {
+      Stream link = Link;
+      MemoryStream received = new MemoryStream();
+      DateTime end = DateTime.Now.AddMilliseconds(timeout);
+      byte[] buffer = new byte[1024];
+      while(DateTime.Now < end) {
+        if(Available > 0) {
+          int n = link.Read(buffer,0,Math.Min(buffer.Length,Available));
+          received.Write(buffer,0,n);
+          end = DateTime.Now.AddMilliseconds(50);
+        }
+        else
+          Thread.Sleep(10);
+      }
+      return received.ToArray();
+    }
+
+    public void Purge() {
+      byte[] buffer = new byte[1024];
+      while(_stream != null && Available > 0)
+        _stream.Read(buffer,0,Math.Min(buffer.Length,Available));
+    }
+
+    protected virtual void Close() {
+      if(_stream != null)
+        _stream.Dispose();
+      _stream = null;
+    }
+
+    public void Dispose() {
+      Close();
+    }
+  }
+
+  /// <summary>
+  /// A USB printer, through its printer device (/dev/usb/lpN): the path given, or else the one
+  /// whose USB vendor and product ids match.
+  /// </summary>
+  internal class USBComm : CommInterface {
+    readonly ushort _vendorId, _productId;
+    readonly string _devicePath;
+    FileStream _device;
+
+    public USBComm(ushort vendorId,ushort productId,string devicePath) {
+      _vendorId = vendorId;
+      _productId = productId;
+      _devicePath = devicePath;
+    }
+
+    protected override Stream Open() {
+      string path = _devicePath;
+      if(string.IsNullOrEmpty(path))
+        foreach(string lp in Directory.GetDirectories("/sys/class/usbmisc","lp*")) {
+          string usb = Path.Combine(lp,"device/..");
+          if(File.Exists(Path.Combine(usb,"idVendor"))
+              && Convert.ToUInt16(File.ReadAllText(Path.Combine(usb,"idVendor")).Trim(),16) == _vendorId
+              && Convert.ToUInt16(File.ReadAllText(Path.Combine(usb,"idProduct")).Trim(),16) == _productId)
+            path = "/dev/usb/" + Path.GetFileName(lp);
+        }
+      if(path == null)
+        throw new IOException(string.Format("no USB printer {0:X4}:{1:X4}",_vendorId,_productId));
+      _device = new FileStream(path,FileMode.Open,FileAccess.ReadWrite);
+      return _device;
+    }
+
+    // A printer device tells no count of waiting bytes; a read of it returns what has come.
+    protected override int Available {
+      get { return _device != null ? 1024 : 0; }
+    }
+  }
+
+  /// <summary>
+  /// A printer on a serial port (COMn, /dev/ttyX) or on a TCP port ("host:port"), as its Param
+  /// says.
+  /// </summary>
+  internal class SerialComm : CommInterface {
+    readonly string _portName;
+    readonly GSerialPortSettings _settings;
+    SerialPort _port;
+    TcpClient _client;
+
+    public SerialComm(string portName,GSerialPortSettings settings) {
+      _portName = portName;
+      _settings = settings;
+    }
+
+    protected override Stream Open() {
+      int colon = _portName.LastIndexOf(':');
+      int tcpPort;
+      if(colon > 0 && int.TryParse(_portName.Substring(colon + 1),out tcpPort)) {
+        _client = new TcpClient(_portName.Substring(0,colon),tcpPort);
+        return _client.GetStream();
+      }
+      _port = new SerialPort(_portName,_settings.BaudRate,_settings.Parity,_settings.DataBits,_settings.StopBits);
+      _port.Open();
+      return _port.BaseStream;
+    }
+
+    protected override int Available {
+      get { return _client != null ? _client.Available : _port != null ? _port.BytesToRead : 0; }
+    }
+
+    protected override void Close() {
+      base.Close();
+      if(_client != null)
+        _client.Close();
+      if(_port != null)
+        _port.Close();
+      _client = null;
+      _port = null;
+    }
+  }
+}
