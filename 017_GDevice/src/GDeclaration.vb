@@ -289,7 +289,7 @@ Public Module GDeclaration
     End Enum
 
     ''' <summary>How a printed field changes from ticket to ticket (GRField.AutoIncr).</summary>
-    Public Enum EAutoIncrStatus
+    Public Enum EAutoIncrStatus As Short
         UNDEFINED = 0
     End Enum
 

@@ -18,7 +18,6 @@ using System.Windows.Forms;
 using CD = Torvozo.CashDeskServices;
 using DateTimeHelper = Torvozo.Services.DateTimeHelper;
 using PLHelper = Torvozo.PresentationLayer.PresentationLayerHelper;
-using SD = TorvoZo.Resources.Object;
 using TorvoZo.Windows.Forms.GridControls;
 using TorvoZo.Windows.Forms.TouchControls;
 

@@ -3,8 +3,6 @@ using TorvoZo.Resources;
 using Torvozo.CashDeskPresentationLayer;
 using Torvozo.Internationalization;
 using Torvozo.PresentationLayer;
-using TorvoZo.Resources.ButtonIDs;
-using Torvozo.CashDeskPresentationLayer.ProductsAndBarcodes;
 
 namespace Torvozo.CashDeskApplication
 {

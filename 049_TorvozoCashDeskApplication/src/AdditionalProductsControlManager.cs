@@ -1,18 +1,14 @@
 using System;
 using System.Collections.Generic;
 using TorvoZo.Windows.Forms;
-using TorvoZo.Resources.GridViewColumnIDs;
 using Torvozo.CashDeskServices;
 using TorvoZo.Windows.Forms.GridControls;
 using DevExpress.XtraGrid.Columns;
 using DevExpress.XtraGrid.Views.Layout;
 using TorvoZo.Resources;
 using Torvozo.CashDeskPresentationLayer;
-using Torvozo.CashDeskPresentationLayer.ProductsAndBarcodes;
-using Torvozo.CashDeskApplication.DataHandlerExtensions;
 using System.Drawing;
 using System.Windows.Forms;
-using Torvozo.CashDeskApplication.Dialogs;
 using Torvozo.Internationalization;
 
 namespace Torvozo.CashDeskApplication

@@ -9,7 +9,6 @@ using Torvozo.CashDeskPresentationLayer;
 using Torvozo.CashDeskServices;
 using Torvozo.Helpers;
 using Torvozo.Internationalization;
-using Torvozo.Resources;
 using Torvozo.Services;
 using TorvoZo.Windows.Forms;
 using GCashDeskService;

@@ -3,8 +3,6 @@ using System.ComponentModel;
 using System.Windows.Forms;
 
 using Torvozo.Application;
-using Torvozo.CashDeskApplication.CRMApplication;
-using Torvozo.CashDeskApplication.ExportOptionApplication;
 using Torvozo.CashDeskPresentationLayer;
 using Torvozo.CashDeskServices;
 using Torvozo.ConfiguratorApplication;

@@ -11,7 +11,6 @@ namespace Torvozo.CashDeskApplication
   using CrystalDecisions.Shared;
   using DevExpress.XtraEditors;
   using TorvoZo.Drawing;
-  using TorvoZo.Utility;
   using TorvoZo.Windows.Forms;
   using TorvoZo.Windows.Forms.CrystalReportControls;
   using Torvozo.Application;

@@ -13,7 +13,6 @@ using Torvozo.CRMApplication;
 
 using Torvozo.PresentationLayer;
 
-using Torvozo.InternationalizationLib;
 
 using Torvozo.Services;
 

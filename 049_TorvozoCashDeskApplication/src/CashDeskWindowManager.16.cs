@@ -19,7 +19,6 @@ using TorvoZo.Windows.Forms;
 using TorvoZo.Windows.Forms.CrystalReportControls;
 using TorvoZo.Windows.Forms.GridControls;
 using DialogResult = System.Windows.Forms.DialogResult;
-using View = TorvoZo.Windows.Forms.GridControls.View;
 
 namespace Torvozo.CashDeskApplication
 {

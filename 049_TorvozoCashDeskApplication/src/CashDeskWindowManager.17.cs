@@ -12,7 +12,6 @@ using Torvozo.Application;
 using Torvozo.CashDeskApplication.Properties;
 using Torvozo.CashDeskPresentationLayer;
 using Torvozo.CashDeskServices;
-using Torvozo.Exceptions.Business;
 using Torvozo.Helpers;
 using Torvozo.Internationalization;
 using Torvozo.PresentationLayer;

@@ -8,7 +8,6 @@ using Torvozo.Application;
 using Torvozo.CashDeskPresentationLayer;
 using Torvozo.CashDeskServices;
 using Torvozo.CRMApplication;
-using Torvozo.Helpers.Automat;
 using Torvozo.Internationalization;
 using Torvozo.PresentationLayer;
 using Torvozo.Services;

@@ -4,7 +4,6 @@ using System.Threading;
 using System.Collections.Generic;
 using System.Windows.Forms;
 using TorvoZo.Windows.Forms;
-using Torvozo.Exceptions.Business;
 using Torvozo.Internationalization;
 using Torvozo.CashDeskApplication.Properties;
 using Torvozo.CashDeskServices;

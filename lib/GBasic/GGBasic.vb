@@ -18,6 +18,7 @@ Public Class GGBasic
         EIMMessageError = 3
         EIMFile = 4
         EIMInitError = 5
+        ParameterFile = 6
     End Enum
 
     Private Shared mLastInternalRef As Double
@@ -513,6 +514,8 @@ Public Class GGBasic
                 Return "Cannot read the messages of"
             Case EInitMessages.EIMFile
                 Return "File not found:"
+            Case EInitMessages.ParameterFile
+                Return "Cannot read the parameter file"
             Case Else
                 Return "Initialisation failed:"
         End Select

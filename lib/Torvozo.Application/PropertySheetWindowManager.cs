@@ -9,18 +9,10 @@ namespace Torvozo.Application
     /// </summary>
     public class PropertySheetWindowManager : Torvozo.PresentationLayer.PropertySheetWindowManager
     {
-        private readonly LoginView _login;
-
         public PropertySheetWindowManager(LoginView login, SecondaryWindowManager secondaryWindowManager)
             : base(secondaryWindowManager.TitleIcon, secondaryWindowManager.TitleText, secondaryWindowManager.ControlHeader,
                 secondaryWindowManager.DefinitionImage, secondaryWindowManager.DefinitionText)
         {
-            _login = login;
-        }
-
-        protected LoginView Login
-        {
-            get { return _login; }
         }
     }
 }
