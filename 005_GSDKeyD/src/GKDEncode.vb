@@ -143,7 +143,7 @@ Public Class GKDEncode
             If GSDControl.GAccessControl.CurrentAccessControl IsNot Nothing Then
                 Dim blVal = GSDControl.GAccessControl.CurrentAccessControl.RecycleDataCarrier(Request.CompanyCode.Value, bll, KcDir)
                 If Not blVal.Value Then
-                    Request.Status = EDeviceError.ErrorBLL
+                    Request.Status = ERequestStatus.DataCarrierError
                     Request.StatusText = blVal.ErrorMessage
                     Return False
                 End If
@@ -162,7 +162,7 @@ Public Class GKDEncode
             For Each aPermission In permissions.Permissions
                 Dim blVal = GSDControl.GAccessControl.CurrentAccessControl.DeletePermissionOnDataCarrier(Request.CompanyCode.Value, bll, KcDir, aPermission)
                 If Not blVal.Value Then
-                    Request.Status = EDeviceError.ErrorBLL
+                    Request.Status = ERequestStatus.DataCarrierError
                     Request.StatusText = blVal.ErrorMessage
                     Return False
                 End If
@@ -191,7 +191,7 @@ Public Class GKDEncode
         ' A card without a layer for this company is reported as invalid rather than as a read
         ' error.
         If moneticDirEntry Is Nothing Then
-            Rq.Status = EDeviceError.InvalidCard
+            Rq.Status = ERequestStatus.GDevStateInvalidSupportCard
             Return False
         End If
 
@@ -340,7 +340,7 @@ Public Class GKDEncode
         ' card read.
         Dim sdCompId = GetSDCompanyId(Rq.CompanyCode.Value)
         If sdCompId <= 0 Then
-            Rq.Status = EDeviceError.UnknownCompanyCode
+            Rq.Status = ERequestStatus.UnknownCompanyCode
             Return False
         End If
 

@@ -23,7 +23,7 @@ Public Class GDallaBex
     Public [Error] As GError
     Public LocalDSN As String
 
-    Private Config As GConfig
+    Private Config As GBasic.GConfig
 
     '------------------------------------------------------------------------
     'déclaration des objets
@@ -182,7 +182,7 @@ Public Class GDallaBex
         GGlobal.InitOk = False
     End Sub
     '-----------------------------------------------------------------------------
-    Public Function BeginTransaction() As Boolean
+    Public Function BeginTransaction() As Boolean Implements IDatabaseConfigurator.BeginTransaction
         ' Every database wrapper below follows one rule. When the call fails with error number 10,
         ' the connection is marked lost, which raises ServerStatusChanged once. Any other error
         ' number leaves IsConnected as it was, so callers must still check the returned Boolean.
@@ -192,7 +192,7 @@ Public Class GDallaBex
         End If
     End Function
     '-----------------------------------------------------------------------------
-    Public Function EndTransaction(ByRef Result As Boolean) As Boolean
+    Public Function EndTransaction(ByRef Result As Boolean) As Boolean Implements IDatabaseConfigurator.EndTransaction
         EndTransaction = MDB.EndTransaction(Result)
         If Not (EndTransaction) And [Error].ErrNumber = 10 Then
             _isConnectedWithEvt = False
@@ -200,8 +200,8 @@ Public Class GDallaBex
     End Function
     '-----------------------------------------------------------------------------
     Public Function ExecuteQueryWithResult( _
-                ByVal Query As String, ByRef Result As GBasic.GMDBResultSet, _
-                ByRef nbr As Integer) As Boolean
+                ByRef Query As String, ByRef Result As GBasic.GMDBResultSet, _
+                ByRef nbr As Integer) As Boolean Implements IDatabaseConfigurator.ExecuteQueryWithResult
         ExecuteQueryWithResult = MDB.ExecuteQueryWithResult( _
                 Query, Result, nbr)
         If Not (ExecuteQueryWithResult) And [Error].ErrNumber = 10 Then
@@ -210,7 +210,7 @@ Public Class GDallaBex
     End Function
 
     Public Function ExecuteQueryWithResultNoNbr( _
-                ByVal Query As String, ByRef Result As GBasic.GMDBResultSet) As Boolean
+                ByRef Query As String, ByRef Result As GBasic.GMDBResultSet) As Boolean Implements IDatabaseConfigurator.ExecuteQueryWithResultNoNbr
         ExecuteQueryWithResultNoNbr = MDB.ExecuteQueryWithResultNoNbr( _
                 Query, Result)
         If Not (ExecuteQueryWithResultNoNbr) And [Error].ErrNumber = 10 Then
@@ -228,7 +228,7 @@ Public Class GDallaBex
     End Function
 
     '-----------------------------------------------------------------------------
-    Public Function ExecuteQuery(ByVal Query As String) As Boolean
+    Public Function ExecuteQuery(ByRef Query As String) As Boolean Implements IDatabaseConfigurator.ExecuteQuery
         ExecuteQuery = MDB.ExecuteQuery(Query)
         If Not (ExecuteQuery) And [Error].ErrNumber = 10 Then
             _isConnectedWithEvt = False
@@ -1502,7 +1502,7 @@ GetOut:
         End If
 
         '  * Traitement du fichier d'entrée *
-        Config = New GConfig(GBasicGBGlobal_definst.GB.ConcatDirectoryFile(GBasicGBGlobal_definst.GB.GLocalPath, "LocalIni\DallaBex.ini"))
+        Config = New GBasic.GConfig(GBasicGBGlobal_definst.GB.ConcatDirectoryFile(GBasicGBGlobal_definst.GB.GLocalPath, "LocalIni\DallaBex.ini"))
 
         Config.ReadString("Database", "DallaBex", "DallaBex", _DSN, False)
         Config.ReadString("LocalDatabase", "DallaBexLocal", "DallaBexLocal", LocalDSN, False)
@@ -2263,7 +2263,7 @@ GetOut:
     ''' after DisconnectDB uses Access syntax.
     ''' </summary>
     ReadOnly Property BaseType() As GBasic.GDeclaration.EDBDriverType _
-    Implements IServerManager.BaseType
+    Implements IServerManager.BaseType, IDatabaseConfigurator.BaseType
         Get
             If Not MDB Is Nothing Then
                 BaseType = MDB.BaseType
@@ -2276,7 +2276,7 @@ GetOut:
     ''' <summary>
     ''' Without a database object the query is returned unchanged.
     ''' </summary>
-    Public Function MakeQueryUnicode(ByVal query As String) As String
+    Public Function MakeQueryUnicode(ByVal query As String) As String Implements IDatabaseConfigurator.MakeQueryUnicode
         If Not MDB Is Nothing Then
             MakeQueryUnicode = MDB.MakeQueryUnicode(query)
         Else
@@ -2292,7 +2292,7 @@ GetOut:
     Private _normalPhotoPath As String
     Friend _DSN As String
 
-    Public Function ConnectDB() As Boolean
+    Public Function ConnectDB() As Boolean Implements IDatabaseConfigurator.ConnectDB
         MDB = New GMDB
         ' The base is opened read-write. The outcome becomes IsConnected, which raises
         ' ServerStatusChanged when it changes.
@@ -2300,7 +2300,7 @@ GetOut:
         _isConnectedWithEvt = ConnectDB
     End Function
 
-    Public Sub DisconnectDB()
+    Public Sub DisconnectDB() Implements IDatabaseConfigurator.DisconnectDB
         If Not MDB Is Nothing Then
             MDB.Dispose()
             MDB = Nothing
@@ -2383,7 +2383,7 @@ GetOut:
 
     End Function
 
-    ReadOnly Property JobType() As GBasic.GDeclaration.EDBJob Implements IServerManager.JobType
+    ReadOnly Property JobType() As GBasic.GDeclaration.EDBJob Implements IServerManager.JobType, IDatabaseConfigurator.JobType
         Get
             JobType = GBasic.GDeclaration.EDBJob.EDBJobRW
         End Get
@@ -2443,6 +2443,40 @@ GetOut:
             _normalPhotoPath = value
         End Set
     End Property
+
+    Function IsDataBaseUnicode() As Boolean Implements IDatabaseConfigurator.IsDataBaseUnicode
+        IsDataBaseUnicode = Not MDB Is Nothing AndAlso MDB.IsSQLServerUnicode
+    End Function
+
+    Public Function LockDatabase() As Boolean Implements IDatabaseConfigurator.LockDatabase
+        Return MDB.LockDatabase
+    End Function
+
+    Public Function UnLockDatabase() As Boolean Implements IDatabaseConfigurator.UnLockDatabase
+        Return MDB.UnLockDatabase
+    End Function
+
+    Public Function LockTable(ByRef table As String) As Boolean Implements IDatabaseConfigurator.LockTable
+        Return MDB.LockTable(table)
+    End Function
+
+    Public Function UnLockTable(ByRef table As String) As Boolean Implements IDatabaseConfigurator.UnLockTable
+        Return MDB.UnLockTable(table)
+    End Function
+
+    ''' <summary>
+    ''' Access clears the Server entry of DallaBex.ini; the value returned is that of the last write.
+    ''' </summary>
+    Public Function WriteDriverTypeInConfig(ByRef BaseType As GBasic.GDeclaration.EDBDriverType, ByRef Server As String) As Boolean Implements IDatabaseConfigurator.WriteDriverTypeInConfig
+        Select Case BaseType
+            Case GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess
+                WriteDriverTypeInConfig = Config.WriteString("Database", "DriverType", "ACCESS")
+                WriteDriverTypeInConfig = Config.WriteString("Database", "Server", "")
+            Case GBasic.GDeclaration.EDBDriverType.GDBOSQLServer
+                WriteDriverTypeInConfig = Config.WriteString("Database", "DriverType", "SQL")
+                WriteDriverTypeInConfig = Config.WriteString("Database", "Server", Server)
+        End Select
+    End Function
 #End Region
 #End Region
 

@@ -791,7 +791,7 @@ Imports GGCardSystem
         ByVal companyCode As GBasic.GBString, _
         ByVal filtersFromString As Dictionary(Of String, GBasic.GBString), _
         ByVal filtersFromInfoList As Dictionary(Of String, GBasic.GBString), _
-        ByVal sortDirections As Dictionary(Of String, GDeclaration.ESortDirection), _
+        ByVal sortDirections As Dictionary(Of String, GBasic.GDeclaration.ESortDirection), _
         ByVal currentPageNumber As Integer, _
         ByRef table As System.Data.DataTable, _
         ByRef filteredObjectsNumber As Integer) As Boolean
@@ -993,7 +993,7 @@ Imports GGCardSystem
         ByVal companyCode As GBasic.GBString, _
         ByVal filtersFromString As Dictionary(Of String, GBasic.GBString), _
         ByVal filtersFromInfoList As Dictionary(Of String, GBasic.GBString), _
-        ByVal sortDirections As Dictionary(Of String, GDeclaration.ESortDirection), _
+        ByVal sortDirections As Dictionary(Of String, GBasic.GDeclaration.ESortDirection), _
         ByVal objectId As String) As Integer
 
         Dim ClsSelect As New Text.StringBuilder
@@ -1177,7 +1177,7 @@ Imports GGCardSystem
         ByVal companyCode As GBasic.GBString, _
         ByVal filtersFromString As Dictionary(Of String, GBasic.GBString), _
         ByVal filtersFromInfoList As Dictionary(Of String, GBasic.GBString), _
-        ByVal sortDirections As Dictionary(Of String, GDeclaration.ESortDirection), _
+        ByVal sortDirections As Dictionary(Of String, GBasic.GDeclaration.ESortDirection), _
         ByRef selectClause As Text.StringBuilder, _
         ByRef orderByClause As Text.StringBuilder, _
         ByRef reverseOrderByClause As Text.StringBuilder, _
@@ -1214,7 +1214,7 @@ Imports GGCardSystem
             reverseOrderByClause.Append(tableName & "." & sortProperty & "")
             ' Each sort key gets opposite directions in the two clauses; the paging queries in
             ' UpdateObjectsPadTable need both.
-            If sortDirections(sortProperty) = GDeclaration.ESortDirection.DESC Then
+            If sortDirections(sortProperty) = GBasic.GDeclaration.ESortDirection.DESC Then
                 orderByClause.Append(" DESC")
                 reverseOrderByClause.Append(" ASC")
             Else

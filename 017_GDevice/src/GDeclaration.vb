@@ -89,6 +89,7 @@ Public Module GDeclaration
         RequestError = 80
         TCPNotConnected = 81
         UNDEFINED = 82
+        UnknownCompanyCode = 83
     End Enum
 
     ''' <summary>Printer type, stored as its number in GDevice.ini ([PrinterN] Type) and in the print layouts.</summary>

@@ -208,7 +208,7 @@ done:
     ''' <summary>
     ''' Marking every card as printed makes the request count as finished.
     ''' </summary>
-    Public Overrides Function Cancel(Request As GDevice.GRequest) As GDeclaration.ERequestStatus
+    Public Overrides Function Cancel(Request As GDevice.GRequest) As GDevice.GDeclaration.ERequestStatus
         Dim result = ERequestStatus.ERSSuccess
         Request.NumberOfPrinted = Request.Quantity
         Request.Status = result
@@ -298,7 +298,7 @@ done:
         End Using
     End Sub
 
-    Private Function TestKD() As GDeclaration.ERequestStatus
+    Private Function TestKD() As GDevice.GDeclaration.ERequestStatus
         ' A port of zero or less means no key detector is configured, and that counts as OK.
         If (NumPortKD <= 0) Then Return ERequestStatus.ERSSuccess
         Dim bll As BLLDevice = Nothing
@@ -331,7 +331,7 @@ done:
     '
     'GetStatus : True == No error
     '=========================================
-    Private Function TestFeeder(Optional nBac As ESetBacSelection = ESetBacSelection.ESBSBoth) As GDeclaration.ERequestStatus
+    Private Function TestFeeder(Optional nBac As ESetBacSelection = ESetBacSelection.ESBSBoth) As GDevice.GDeclaration.ERequestStatus
 
         Dim Bac1Empty, Bac1empty1, Bac2Empty, Bac2Empty1 As Boolean
 
@@ -410,7 +410,7 @@ done:
     Private bBatchPrint As Boolean
 
     ' for compatibility with old version
-    Public Overrides Function Edit(Request As GDevice.GRequest, ByRef StringToPrint As String) As GDeclaration.ERequestStatus
+    Public Overrides Function Edit(Request As GDevice.GRequest, ByRef StringToPrint As String) As GDevice.GDeclaration.ERequestStatus
         Request.Status = GDeclaration.ERequestStatus.InPrinting
         Request.UpdateInProcess()
 
@@ -529,7 +529,7 @@ done:
 	''' No card is moved. Status changes here only on success and otherwise keeps what the encoder
 	''' set after Edit's eRSPrinting.
 	''' </summary>
-	Private Function EditContactless(ByRef Request As GDevice.GRequest) As GDeclaration.ERequestStatus
+	Private Function EditContactless(ByRef Request As GDevice.GRequest) As GDevice.GDeclaration.ERequestStatus
 
 		Dim bll As BLLDevice = Nothing
 		If Not OpenPortUpdateRequest(bll, Request) Then Return Request.Status
@@ -578,7 +578,7 @@ done:
 	''' ePSKeyCardPrinterFeederA and ePSKeyCardPrinterFeederB are not listed, so those sources print
 	''' without encoding.
 	''' </summary>
-	Private Function IsSourceKeyCard(P As GDeclaration.EPaperSource) As Boolean
+	Private Function IsSourceKeyCard(P As GDevice.GDeclaration.EPaperSource) As Boolean
         Return (P = EPaperSource.ePSSource0 Or P = EPaperSource.ePSSource1 Or P = EPaperSource.ePSSource2 _
             Or P = EPaperSource.ePSSource3 Or P = GDeclaration.EPaperSource.ePSContactless)
     End Function
@@ -676,7 +676,7 @@ done:
 
     End Function
 
-    Private Function TranslateErrorEvolis(cr As ErrorEvolis) As GDeclaration.ERequestStatus
+    Private Function TranslateErrorEvolis(cr As ErrorEvolis) As GDevice.GDeclaration.ERequestStatus
         Dim result As ERequestStatus
         Select Case cr
             Case ErrorEvolis.EEvoOK : result = ERequestStatus.ERSSuccess
@@ -1092,7 +1092,7 @@ ErrorError:
         Return Request.Status
     End Function
 
-	Private Function IsExternal(PaperSource As GDeclaration.EPaperSource) As Boolean
+	Private Function IsExternal(PaperSource As GDevice.GDeclaration.EPaperSource) As Boolean
         Return (PaperSource = EPaperSource.ePSContactless)
     End Function
 

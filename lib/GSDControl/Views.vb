@@ -72,10 +72,10 @@ End Class
     Public RequestStatus As ValidationView
     Public Permissions As GPermissionCollection
 
-    ''' <summary>Back from the Base64 text that a request carries; Nothing when there is none.</summary>
-    Public Shared Function Deserialize(ByVal RawData As String) As PermissionResponseView
-        If String.IsNullOrEmpty(RawData) Then Return Nothing
-        Using stream As New MemoryStream(Convert.FromBase64String(RawData))
+    ''' <summary>Back from the bytes that a request carries; Nothing when there are none.</summary>
+    Public Shared Function Deserialize(ByVal RawData As Byte()) As PermissionResponseView
+        If RawData Is Nothing OrElse RawData.Length = 0 Then Return Nothing
+        Using stream As New MemoryStream(RawData)
             Return CType(New BinaryFormatter().Deserialize(stream), PermissionResponseView)
         End Using
     End Function
