@@ -29,3 +29,5 @@ CREATE OR REPLACE FUNCTION datepart(i text, a timestamp) RETURNS integer LANGUAG
 CREATE OR REPLACE FUNCTION vbformat(a numeric, f text) RETURNS text LANGUAGE sql IMMUTABLE AS $$
   SELECT CASE WHEN coalesce(f, '') = '' THEN a::text ELSE to_char(a, 'FM' || translate(f, '#', '9')) END $$;
 CREATE OR REPLACE FUNCTION vbformat(a double precision, f text) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT vbformat(a::numeric, f)';
+-- T-SQL RTRIM takes a number too (009 builds ids from RTRIM([DataType]) of an integer column).
+CREATE OR REPLACE FUNCTION rtrim(a integer) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT a::text';

@@ -17,6 +17,7 @@ namespace Torvozo.PresentationLayer
         string CustomSelectionToolTipText { get; }
         bool EnabledSelection { get; }
         int MaximumHeight { get; }
+        string SourceId { get; }
         void Select();
         bool ValidateValues();
     }

@@ -678,7 +678,7 @@ Public Class GB2BCustomerService
 
                 Case "ContractCustomerTypeLabel"
                     ' Get all ContractCustomerType
-                    Dim infoListCode As New GBasic.GBString(GGlobal.MyGData.GetSystemInfoList(GData.GDeclaration.EInfoListType.ContractCustomerType).Code)
+                    Dim infoListCode As New GBasic.GBString(GGlobal.MyGData.GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysContractCustomerType).Code)
                     filterItems = New List(Of GData.GInfoListItem)
                     ' InfoListItemIsEmpty is tested first, and OrElse skips the lookup when it is
                     ' True. Either an empty list or a failed lookup gives Nothing, which is not

@@ -74,7 +74,7 @@ Partial Public Class CashDeskTaskPad
     Try
       ' VBtoSQLEgal must supply the comparison after [CompanyCode], so that only the current
       ' company's pads are counted.
-      If (Not cashier Is Nothing AndAlso cashier.Allow("SCDIActionPad")) Then labelQtyActionPads.Text = New Data.Odbc.OdbcCommand("SELECT COUNT(*) FROM ActionPad WHERE [CompanyCode] " & GGInventoryService.MyInstance.Company.Code.VBtoSQLEgal(), odbcConnection).ExecuteScalar.ToString
+      If (Not cashier Is Nothing AndAlso cashier.Allow("SCDIActionPad")) Then labelQtyActionPads.Text = New Data.Odbc.OdbcCommand(GBasic.GMDB.ConvertSQL("SELECT COUNT(*) FROM ActionPad WHERE [CompanyCode] " & GGInventoryService.MyInstance.Company.Code.VBtoSQLEgal()), odbcConnection).ExecuteScalar.ToString
     Finally
       odbcConnection.Close()
     End Try

@@ -135,7 +135,7 @@ Public Class GAction
 	Public ReadOnly Property UserTagTableKey() As String
 		Get
 			' Add action data
-			Return GData.GActionPad.AppendIds(_cActionIdTag, Me.ActionPadAction.ToString(), Me.Priority.ToString(), Guid.NewGuid().ToString())
+			Return GData.GActionPad.AppendIds(New String() {_cActionIdTag, Me.ActionPadAction.ToString(), Me.Priority.ToString(), Guid.NewGuid().ToString()})
 		End Get
 	End Property
 
@@ -260,7 +260,7 @@ Public Class GAction
 					Dim ticket As GData.GTicket = GData.GDataProxy.GetTicket(referenceId)
 					If ticket IsNot Nothing Then
 						' The validity unit is decoded from the same reference id.
-						Return GGlobal.MyGData.GetLabel(ticket, GBasic.GGBasic.GetValidityUnitFromId(referenceId))
+						Return GGlobal.MyGData.GetLabel(ticket, New Object() {GBasic.GGBasic.GetValidityUnitFromId(referenceId)})
 					End If
 				End If
 
@@ -279,7 +279,7 @@ Public Class GAction
 				Dim validity As GData.GValidity = GData.GDataProxy.GetValidity(GBasic.GGBasic.GetCompanyCodeFromId(referenceId), GBasic.GGBasic.GetCodeFromId(referenceId), GBasic.GGBasic.GetValidityUnitFromId(referenceId))
 
 				If validity IsNot Nothing Then
-					Return GGlobal.MyGData.GetLabel(validity, GBasic.GGBasic.GetValidityUnitFromId(referenceId))
+					Return GGlobal.MyGData.GetLabel(validity, New Object() {GBasic.GGBasic.GetValidityUnitFromId(referenceId)})
 				End If
 
 			Case ActionPadActionEnum.SelectB2CCustomer, ActionPadActionEnum.SelectCustomerType, _
@@ -306,13 +306,13 @@ Public Class GAction
 				Select Case referenceId
 					' Report ids are stored as ReportTypeEnum names. An unknown name falls
 					' through to the raw id.
-					Case ReportTypeEnum.All.ToString
+					Case ReportTypeEnum.Any.ToString
 						Return GAction.FindMessage(LocalizationEnum.AllReports)
 
-					Case ReportTypeEnum.Shift.ToString
+					Case ReportTypeEnum.ShiftReport.ToString
 						Return GAction.FindMessage(LocalizationEnum.ShiftReport)
 
-					Case ReportTypeEnum.Order.ToString
+					Case ReportTypeEnum.OrderReport.ToString
 						Return GAction.FindMessage(LocalizationEnum.OrderReport)
 
 

@@ -134,7 +134,7 @@ Public Class GDataPresentationHolder
 		' under the old type.
 		If (GGBasic.FormatId(Me._dataPresentation.CompanyCode, New GBString(CInt(Me._dataPresentation.DataType).ToString)) <> Me._previousDataPresentationCode) Then
 			Dim temDataPresentation As New GDataPresentation
-			If temDataPresentation.Find(GGBasic.GetCompanyCodeFromId(Me._previousDataPresentationCode).Value, CType(Integer.Parse(GGBasic.GetCodeFromId(Me._previousDataPresentationCode).Value), GDeclaration.EDataType)) Then
+			If temDataPresentation.Find(GGBasic.GetCompanyCodeFromId(Me._previousDataPresentationCode).Value, CType(Integer.Parse(GGBasic.GetCodeFromId(Me._previousDataPresentationCode).Value), GData.GDeclaration.EDataType)) Then
 				Dim temDataPresentationHolder As New GDataPresentationHolder(temDataPresentation)
 				temDataPresentationHolder.Delete()
 			End If

@@ -154,13 +154,13 @@ Public Class GGInventoryService
 
                Dim guiSaleFile As New GBasic.GBasicFile()
                guiSaleFile.Path =
-                   GGlobal.MyGBasic.ConcatDirectoryFile(d1File.Root, "GUISale.INI")
+                   GGlobal.MyGBasic.ConcatDirectoryFile(d1File.Root, "GUISale.ini")
                ' The shared GUISale.INI is copied only when the season folder has none yet, so an
                ' existing season copy is kept.
                If Not guiSaleFile.IsAccessible(False) Then
                    Dim file As New GBasic.GBasicFile(GGlobal.MyGBasic.ConcatDirectoryFile(
                            GGlobal.MyGBasic.ConcatDirectoryFile(GGlobal.MyGBasic.GLocalPath, "LocalIni"),
-                           "GUISale.INI"))
+                           "GUISale.ini"))
                    If Not file.Copy(guiSaleFile.Path, True) Then
                        Return New ValidationView(False, GetExceptionString())
                    End If

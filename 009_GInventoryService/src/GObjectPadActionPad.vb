@@ -423,9 +423,9 @@ Public Class GObjectPadActionPad
             whereClause = _baseWhereClause
 
             'Updating total number of records
-            _totalObjectsNumber = CInt(New Odbc.OdbcCommand("SELECT COUNT(*)" & _
+            _totalObjectsNumber = CInt(New Odbc.OdbcCommand(GBasic.GMDB.ConvertSQL("SELECT COUNT(*)" & _
                                                             _fromClause & _
-                                                            _baseWhereClause, _connection).ExecuteScalar())
+                                                            _baseWhereClause), _connection).ExecuteScalar())
 
             'Clear the table 
             ObjectTable.BeginInit()
@@ -448,7 +448,7 @@ Public Class GObjectPadActionPad
             _objectTable.Clear()
 
             'Fill the table with items satisfy the filter
-            Dim dataAdapter As New Odbc.OdbcDataAdapter(sqlString, _connection)
+            Dim dataAdapter As New Odbc.OdbcDataAdapter(GBasic.GMDB.ConvertSQL(sqlString), _connection)
             ' Fill returns the number of rows added, which becomes the filtered count.
             _filteredObjectsNumber = dataAdapter.Fill(_objectTable)
 

@@ -365,7 +365,7 @@ Public Class GObjectPadDataPresentation
 			Dim totalObjectsNumberWhereClause As String = Me._baseWhereClause
 			' The total counts every record of the company and ignores the filter. The
 			' filtered count is the number of rows Fill adds.
-			Me._totalObjectsNumber = CInt((New OdbcCommand("SELECT COUNT(*)" & Me._fromClause & Me._baseWhereClause, Me._connection)).ExecuteScalar)
+			Me._totalObjectsNumber = CInt((New OdbcCommand(GBasic.GMDB.ConvertSQL("SELECT COUNT(*)" & Me._fromClause & Me._baseWhereClause), Me._connection)).ExecuteScalar)
 
 			'	begin to update the DataTable
 			Me.ObjectTable.BeginInit()
@@ -392,7 +392,7 @@ Public Class GObjectPadDataPresentation
 			' The command to fill the schema and eventually the state of the tables
 			Me._objectTable.Clear()
 
-			Dim odbcDataAdapterDataPresentation As New OdbcDataAdapter(sqlStatement, Me._connection)
+			Dim odbcDataAdapterDataPresentation As New OdbcDataAdapter(GBasic.GMDB.ConvertSQL(sqlStatement), Me._connection)
 			' Rows arrive ordered by DataType, but the grid's default sort on DataTypeName
 			' reorders them for display.
 			Me._filteredObjectsNumber = odbcDataAdapterDataPresentation.Fill(Me._objectTable)

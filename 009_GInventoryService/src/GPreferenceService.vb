@@ -313,7 +313,7 @@ Public Class GPreferenceService
                 ' duplicated once GUISale exists in the Layout folder.
                 If preference.Level = SettingsLevelEnum.CashDesk AndAlso HelperModule.Exists(Path.GetFileNameWithoutExtension("GUISale.ini"), SettingsLevelEnum.CashDesk) Then Return New ValidationView(False, FindMessage(LocalizationEnum.ObjectCashDeskUniqueAlreadyExists))
                 Return New ValidationView(True)
-            Case ObjectFunctionEnum.Remove
+            Case ObjectFunctionEnum.Delete
                 Dim baseObject As BaseView = Nothing
 
                 If shortObject IsNot Nothing AndAlso _
@@ -547,7 +547,7 @@ Public Class GPreferenceService
 
         'Set filters if differents
         If filters IsNot Nothing AndAlso filters.Length > 0 Then
-            For Each filter In filters
+            For Each filter As FilterView In filters
 
                 If TypeOf filter Is DateRangeFilterView Then
                     Dim rangeFilter As DateRangeFilterView = CType(filter, DateRangeFilterView)

@@ -73,7 +73,7 @@ Public Class GPreferenceServiceForInventory
 		End If
 
 		Select Case [function]
-			Case ObjectFunctionEnum.Add, ObjectFunctionEnum.Delete, ObjectFunctionEnum.Details
+			Case ObjectFunctionEnum.Add, ObjectFunctionEnum.Delete, ObjectFunctionEnum.Update
 				If login Is Nothing Then
 					Return New ValidationView(False, FindMessage(LocalizationEnum.NullLoginIsNotAllowed))
 				End If

@@ -89,7 +89,7 @@ Public Class GPriceCategoryService
 
 		Select Case [function]
 			' Any non-null object passes here. The derived services add their own restrictions.
-			Case ObjectFunctionEnum.Add, ObjectFunctionEnum.Delete, ObjectFunctionEnum.Details
+			Case ObjectFunctionEnum.Add, ObjectFunctionEnum.Delete, ObjectFunctionEnum.Update
 				Return New ValidationView(True)
 			Case Else
 				Return New ValidationView(False, FindMessage(LocalizationEnum.ObjectManagementFunctionNotAllowed))

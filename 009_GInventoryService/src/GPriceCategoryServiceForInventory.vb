@@ -93,7 +93,7 @@ Public Class GPriceCategoryServiceForInventory
 		End If
 
 		Select Case [function]
-			Case ObjectFunctionEnum.Add, ObjectFunctionEnum.Delete, ObjectFunctionEnum.Details
+			Case ObjectFunctionEnum.Add, ObjectFunctionEnum.Delete, ObjectFunctionEnum.Update
 				Return New ValidationView(True)
 			Case Else
 				Return New ValidationView(False, FindMessage(LocalizationEnum.ObjectManagementFunctionNotAllowed))

@@ -149,9 +149,9 @@ Public Class GTouchButtonControl
 
             For Each localizedText As GLocalizedText In Me._localizedTextList.Values
                 'text
-                Dim key As String = GData.GActionPad.AppendIds( _
+                Dim key As String = GData.GActionPad.AppendIds(New String() { _
                                             _cLocalizedTextTag, _
-                                            localizedText.Language.ToString)
+                                            localizedText.Language.ToString})
                 ' Empty values are not stored, so a language with no text has no entry in the
                 ' table.
                 If Not localizedText Is Nothing AndAlso _
@@ -172,9 +172,9 @@ Public Class GTouchButtonControl
 
             For Each localizedToolTip As GLocalizedText In Me._localizedToolTipList.Values
                 'tooltip
-                Dim key As String = GData.GActionPad.AppendIds( _
+                Dim key As String = GData.GActionPad.AppendIds(New String() { _
                                             _cLocalizedToolTipTag, _
-                                            localizedToolTip.Language.ToString)
+                                            localizedToolTip.Language.ToString})
                 If Not localizedToolTip Is Nothing AndAlso _
                         Not String.IsNullOrEmpty(localizedToolTip.Value) Then
                     If connector.ContainsUserTagTableEntry(key) Then

@@ -6,7 +6,7 @@ Imports GData
 Imports Torvozo.PresentationLayer
 Imports Torvozo.Services
 Imports Torvozo.ConfiguratorServices
-Imports GPreferenceService
+Imports GInventoryService.GPreferenceService
 
 
 ''' <summary>
@@ -225,7 +225,7 @@ Module HelperModule
     ''' </summary>
     Friend Function GetDefaultPreferenceFile(ByVal level As SettingsLevelEnum) As String
         If _defaultPreferenceFile Is Nothing Then
-            _defaultPreferenceFile = Path.Combine(Path.Combine(Path.Combine(MyGBasic.GLocalPath, "LocalIni"), MyGBasic.ActiveSeasonCode), "GuiSale.ini")
+            _defaultPreferenceFile = Path.Combine(Path.Combine(Path.Combine(MyGBasic.GLocalPath, "LocalIni"), MyGBasic.ActiveSeasonCode), "GUISale.ini")
         End If
         Select Case level
             Case SettingsLevelEnum.CashDesk, SettingsLevelEnum.SaleProfile, SettingsLevelEnum.User

@@ -251,6 +251,17 @@ Public Class PropertySheetDataPresentation
         End If
     End Sub
 
+    ''' <summary>
+    ''' Opens the custom sort order of the working object's type; OK stores the order the user set.
+    ''' </summary>
+    Private Sub oneToOneSortOrder_BrowseButtonClicked(ByVal sender As Object, ByVal e As EventArgs)
+        If TypeOf WorkingObject Is GDataPresentationHolder Then
+            Using dialog As New FormCustom(DirectCast(WorkingObject, GDataPresentationHolder))
+                If dialog.ShowDialog(Me.FindForm) = DialogResult.OK Then UpdateSortOrder(dialog.ObjectList)
+            End Using
+        End If
+    End Sub
+
 #End Region
 
 #Region "Data Access"

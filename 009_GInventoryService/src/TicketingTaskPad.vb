@@ -81,12 +81,12 @@ Partial Public Class TicketingTaskPad
             ' counts to the current company.
             If cashier IsNot Nothing AndAlso cashier.Allow("SCDIActionPad") Then
                 ' Count action pads
-                Me.labelQtyActionPads.Text = (New OdbcCommand("SELECT COUNT(*) FROM ActionPad WHERE [CompanyCode] " + GGInventoryService.MyInstance.Company.Code.VBtoSQLEgal, connection).ExecuteScalar.ToString)
+                Me.labelQtyActionPads.Text = (New OdbcCommand(GBasic.GMDB.ConvertSQL("SELECT COUNT(*) FROM ActionPad WHERE [CompanyCode] " + GGInventoryService.MyInstance.Company.Code.VBtoSQLEgal), connection).ExecuteScalar.ToString)
             End If
 
             If cashier IsNot Nothing AndAlso cashier.Allow("SCDIDataPresentation") Then
                 ' Count data presentations
-                Me.labelQtyDataPresentation.Text = (New OdbcCommand("SELECT COUNT(*) FROM DataPresentation WHERE [CompanyCode] " + GGInventoryService.MyInstance.Company.Code.VBtoSQLEgal, connection).ExecuteScalar.ToString)
+                Me.labelQtyDataPresentation.Text = (New OdbcCommand(GBasic.GMDB.ConvertSQL("SELECT COUNT(*) FROM DataPresentation WHERE [CompanyCode] " + GGInventoryService.MyInstance.Company.Code.VBtoSQLEgal), connection).ExecuteScalar.ToString)
             End If
         Finally
             connection.Close()

@@ -276,7 +276,9 @@ Public Class GShortcut
     ''' Used after creating shortcuts to tell the shell that associations changed, so it refreshes
     ''' links and icons.
     ''' </summary>
-    Private Declare Sub SHChangeNotify Lib "shell32.dll" (ByVal wEventId As Int32, ByVal uFlags As Int32, ByVal dwItem1 As Int32, ByVal dwItem2 As Int32)
+    Private Shared Sub SHChangeNotify(ByVal wEventId As Int32, ByVal uFlags As Int32, ByVal dwItem1 As Int32, ByVal dwItem2 As Int32)
+        ' No Windows shell here (shell32.dll): the desktop watches its folders itself.
+    End Sub
 
     ''' <summary>
     ''' Describes one link: where it goes, which exe it starts with which arguments, and whether it

@@ -262,7 +262,7 @@ Imports System.Runtime.InteropServices
         ' Gcommit False, the caller owns the transaction.
         If Gcommit Then Ok = GGlobal.GGCI.BeginTransaction()
 
-        If Me.CardType = GData.GDeclaration.ECardType.ecMilesCard Then
+        If Me.CardType = GData.GDeclaration.ECardType.ELOYALTY_MILES Then
 
             If Ok Then
             ' Linked cards are looked up and removed only when the owner defines the contract.
@@ -339,7 +339,7 @@ Imports System.Runtime.InteropServices
 
 
     Ok = True
-    If Me.CardType = GData.GDeclaration.ECardType.ecMilesCard Then
+    If Me.CardType = GData.GDeclaration.ECardType.ELOYALTY_MILES Then
       ' Deletion is refused when the owner defines the contract on linked miles cards. Other card
       ' types are never blocked here.
       Ok = Not GGlobal.MClient.UniqueMilesCardOwnerDefinesContractOnLinkedMilesCards(Me.CompanyCode, Me.Client_Code)
@@ -390,7 +390,7 @@ Imports System.Runtime.InteropServices
         Me.MilesOwner_Code.Value = ""
 
         Me.CardSystemCode = GGCardSystem.GDeclaration.ECardSystem.ecCSNone
-        Me.CardType = GData.GDeclaration.ECardType.ecNoCard
+        Me.CardType = Nothing
         Me.ContractCode.Value = ""
 
     End Sub

@@ -493,15 +493,15 @@ Imports GDeclaration.ECardQuantity
 		ok = True
 		
 		If ok And (mvarCompanyCode.Value = "") Then
-			GGCI.Error.Init(MMessage, ETableName.ECardHolder, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.ELError, "GClient", "Mandatory", "", "", 0, "")
+			GGCI.Error.Init(MMessage, EGGCDomain.EGGCGClient, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.ELError, "GClient", "Mandatory", "", "", 0, "")
 			ok = False
 		End If
 		If ok And (mvarCode.Value = "") Then
-			GGCI.Error.Init(MMessage, ETableName.ECardHolder, Error_Renamed.EMandatoryCode, EErrorLevel.ELError, "GClient", "Mandatory", "", "", 0, "")
+			GGCI.Error.Init(MMessage, EGGCDomain.EGGCGClient, Error_Renamed.EMandatoryCode, EErrorLevel.ELError, "GClient", "Mandatory", "", "", 0, "")
 			ok = False
 		End If
 		If ok And (mvarName.Value = "") Then
-			GGCI.Error.Init(MMessage, ETableName.ECardHolder, Error_Renamed.EMandatoryName, EErrorLevel.ELError, "GClient", "Mandatory", "", "", 0, "")
+			GGCI.Error.Init(MMessage, EGGCDomain.EGGCGClient, Error_Renamed.EMandatoryName, EErrorLevel.ELError, "GClient", "Mandatory", "", "", 0, "")
 			ok = False
 		End If
 		Mandatory = ok
@@ -517,7 +517,7 @@ Imports GDeclaration.ECardQuantity
 
 		Ok = Not MClient.UniqueMilesCardOwnerDefinesContractOnLinkedMilesCards(CompanyCode, Code)
 		If Not Ok Then
-			GGCI.Error.Init(MMessage, ETableName.ECardHolder, Error_Renamed.EMilesOwnerCardUsedCannotBeDeleted,
+			GGCI.Error.Init(MMessage, EGGCDomain.EGGCGClient, Error_Renamed.EMilesOwnerCardUsedCannotBeDeleted,
 							EErrorLevel.ELError, "GClient", "ValidateDelete", "", "", 0, "")
 		End If
 

@@ -277,17 +277,17 @@ Imports GBasic.GBDate
 		Ok = True
 		
 		If mvarCompanyCode.Value = "" Then
-			GGCI.Error.Init(MMessage, ETableName.EClientPaymentOperation, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.ELError, "GPaymentOperation", "Mandatory", "", "", 0, "")
+			GGCI.Error.Init(MMessage, EGGCDomain.EGGCClientPaymentOperation, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.ELError, "GPaymentOperation", "Mandatory", "", "", 0, "")
 			Ok = False
 		End If
 		If Ok And (mvarCashState_InternalRef.Value = "") Then
-			GGCI.Error.Init(MMessage, ETableName.EClientPaymentOperation, Error_Renamed.EMandatoryCashStateInternalRef, EErrorLevel.ELError, "GPaymentOperation", "Mandatory", "", "", 0, "")
+			GGCI.Error.Init(MMessage, EGGCDomain.EGGCClientPaymentOperation, Error_Renamed.EMandatoryCashStateInternalRef, EErrorLevel.ELError, "GPaymentOperation", "Mandatory", "", "", 0, "")
 			Ok = False
 		End If
 		' The operation date starts as a null date, not as Now, so this test fails until the
 		' caller sets it.
 		If Ok And mvarOperationDate.DateTimeIsNull Then
-			GGCI.Error.Init(MMessage, ETableName.EClientPaymentOperation, Error_Renamed.EMandatoryOperationDate, EErrorLevel.ELError, "GPaymentOperation", "Mandatory", "", "", 0, "")
+			GGCI.Error.Init(MMessage, EGGCDomain.EGGCClientPaymentOperation, Error_Renamed.EMandatoryOperationDate, EErrorLevel.ELError, "GPaymentOperation", "Mandatory", "", "", 0, "")
 			Ok = False
 		End If
 		Mandatory = Ok

@@ -228,6 +228,14 @@ Public Class GDallaBex
     End Function
 
     '-----------------------------------------------------------------------------
+    Friend Function ExecuteQueryWithValues(ByVal Query As String, ByRef Result As GBasic.GMDBResultSet, ByRef nbr As Integer, ByVal ParamArray Values() As Object) As Boolean
+        ExecuteQueryWithValues = MDB.ExecuteQueryWithResult(Query, Result, nbr, Values)
+        If Not (ExecuteQueryWithValues) And [Error].ErrNumber = 10 Then
+            _isConnectedWithEvt = False
+        End If
+    End Function
+
+    '-----------------------------------------------------------------------------
     Public Function ExecuteQuery(ByRef Query As String) As Boolean Implements IDatabaseConfigurator.ExecuteQuery
         ExecuteQuery = MDB.ExecuteQuery(Query)
         If Not (ExecuteQuery) And [Error].ErrNumber = 10 Then
@@ -674,7 +682,7 @@ Public Class GDallaBex
         ' Only InfoListItem rows of the given company are cleared. Lists configured under another
         ' company code keep their old rows and only gain the missing ones.
         SQL = "DELETE FROM tmpInfoLabel" & _
-            " WHERE InfoType=" & CInt(GDeclaration.EInfoType.EITInfoListItem) & _
+            " WHERE InfoType=" & CInt(GDeclaration.EInfoLabelType.EILTList) & _
             " AND CompanyCode" & companyCode.VBtoSQLEgal
 
         ExecuteQuery(SQL)
@@ -798,7 +806,7 @@ Public Class GDallaBex
         System.GC.WaitForPendingFinalizers()
 
         'Suppression de toutes les cash desk model dans tmpInfoLabel
-        SQL = "DELETE FROM tmpInfoLabel WHERE InfoType=" & CInt(GDeclaration.EInfoType.EITCashDeskModel)
+        SQL = "DELETE FROM tmpInfoLabel WHERE InfoType=" & CInt(GDeclaration.EInfoLabelType.EILTCashDeskModel)
 
         ExecuteQuery(SQL)
 
@@ -814,7 +822,7 @@ Public Class GDallaBex
             CDModelLbl.SQLToVB(rs.rdoColumns("Label"))
 
             SQL = "INSERT INTO tmpInfoLabel (InfoType,CompanyCode,InfoList_Code,Code,Label)"
-            SQL = SQL & " VALUES (" & CInt(GDeclaration.EInfoType.EITCashDeskModel)
+            SQL = SQL & " VALUES (" & CInt(GDeclaration.EInfoLabelType.EILTCashDeskModel)
             SQL = SQL & "," & CompCode.VBtoSQL
             SQL = SQL & ",' '"
             SQL = SQL & "," & CDModelCode.VBtoSQL
@@ -836,13 +844,13 @@ Public Class GDallaBex
         ' SearchItemList adds for each list.
         SQL = SQL & " WHERE CompanyCode=' '"
         SQL = SQL & " AND Code='*'"
-        SQL = SQL & " AND InfoType=" & CInt(GDeclaration.EInfoType.EITCashDeskModel)
+        SQL = SQL & " AND InfoType=" & CInt(GDeclaration.EInfoLabelType.EILTCashDeskModel)
         Result = ExecuteQueryWithResult(SQL, rs2, Nbr)
         If Result And Not (Nbr = 1) Then
             rs2.Close()
             rs2 = Nothing
             SQL = "INSERT INTO tmpInfoLabel (InfoType,CompanyCode,InfoList_Code,Code,Label)"
-            SQL = SQL & " VALUES (" & CInt(GDeclaration.EInfoType.EITCashDeskModel)
+            SQL = SQL & " VALUES (" & CInt(GDeclaration.EInfoLabelType.EILTCashDeskModel)
             SQL = SQL & "," & "' '" & "," & "' '" & "," & "'*','')"
             Result = ExecuteQuery(SQL)
         End If
@@ -872,7 +880,7 @@ Public Class GDallaBex
         System.GC.WaitForPendingFinalizers()
 
         'Suppression de toutes les InfoList temporaires
-        SQL = "DELETE FROM tmpInfoLabel WHERE InfoType=" & CInt(GDeclaration.EInfoType.EITCustomer)
+        SQL = "DELETE FROM tmpInfoLabel WHERE InfoType=" & CInt(GDeclaration.EInfoLabelType.EILTB2BCustomer)
 
         ExecuteQuery(SQL)
 
@@ -894,7 +902,7 @@ Public Class GDallaBex
             ClientLabel.SQLToVB(rs.rdoColumns("Name"))
 
             SQL = "INSERT INTO tmpInfoLabel (InfoType,CompanyCode,InfoList_Code,Code,Label)"
-            SQL = SQL & " VALUES (" & CInt(GDeclaration.EInfoType.EITCustomer)
+            SQL = SQL & " VALUES (" & CInt(GDeclaration.EInfoLabelType.EILTB2BCustomer)
             SQL = SQL & "," & CompCode.VBtoSQL
             SQL = SQL & ",' '"
             SQL = SQL & "," & ClientCode.VBtoSQL
@@ -920,13 +928,13 @@ Public Class GDallaBex
         SQL = "SELECT * FROM tmpInfoLabel "
         SQL = SQL & " WHERE CompanyCode=' '"
         SQL = SQL & " AND Code=' '"
-        SQL = SQL & " AND InfoType=" & CInt(GDeclaration.EInfoType.EITCustomer)
+        SQL = SQL & " AND InfoType=" & CInt(GDeclaration.EInfoLabelType.EILTB2BCustomer)
         Result = ExecuteQueryWithResult(SQL, rs2, Nbr)
         If Result And Not (Nbr = 1) Then
             rs2.Close()
             rs2 = Nothing
             SQL = "INSERT INTO tmpInfoLabel (InfoType,CompanyCode,InfoList_Code,Code,Label)"
-            SQL = SQL & " VALUES (" & CInt(GDeclaration.EInfoType.EITCustomer)
+            SQL = SQL & " VALUES (" & CInt(GDeclaration.EInfoLabelType.EILTB2BCustomer)
             ' The blank customer entry uses a space as its code, not '*', in both tables.
             SQL = SQL & "," & "' '" & "," & "' '" & "," & "' ','')"
             Result = ExecuteQuery(SQL)
@@ -1079,11 +1087,11 @@ GetOut:
             SQL = SQL & " WHERE CompanyCode" & ILCompanyCode.VBtoSQLEgal
             SQL = SQL & " AND InfoList_Code" & Infolist_Code.VBtoSQLEgal
             SQL = SQL & " AND Code" & ILCode.VBtoSQLEgal
-            SQL = SQL & " AND InfoType=" & CInt(GDeclaration.EInfoType.EITInfoListItem)
+            SQL = SQL & " AND InfoType=" & CInt(GDeclaration.EInfoLabelType.EILTList)
             Result = ExecuteQueryWithResult(SQL, rs2, Nbr)
             If Result And Not (Nbr = 1) Then
                 SQL = "INSERT INTO tmpInfoLabel (InfoType,CompanyCode,InfoList_Code,Code,Label)"
-                SQL = SQL & " VALUES (" & CInt(GDeclaration.EInfoType.EITInfoListItem)
+                SQL = SQL & " VALUES (" & CInt(GDeclaration.EInfoLabelType.EILTList)
                 SQL = SQL & "," & ILCompanyCode.VBtoSQL
                 SQL = SQL & "," & Infolist_Code.VBtoSQL
                 SQL = SQL & "," & ILCode.VBtoSQL
@@ -1103,7 +1111,7 @@ GetOut:
         SQL = SQL & " WHERE CompanyCode=' '"
         SQL = SQL & " AND InfoList_Code" & Code.VBtoSQLEgal
         SQL = SQL & " AND Code='*'"
-        SQL = SQL & " AND InfoType=" & CInt(GDeclaration.EInfoType.EITInfoListItem)
+        SQL = SQL & " AND InfoType=" & CInt(GDeclaration.EInfoLabelType.EILTList)
         Result = ExecuteQueryWithResult(SQL, rs2, Nbr)
         ' A blank-company '*' row is added once per list. UpdateClientInfoToEdit treats the code
         ' '*' as no value.
@@ -1111,7 +1119,7 @@ GetOut:
             rs2.Close()
             rs2 = Nothing
             SQL = "INSERT INTO tmpInfoLabel (InfoType,CompanyCode,InfoList_Code,Code,Label)"
-            SQL = SQL & " VALUES ( " & CInt(GDeclaration.EInfoType.EITInfoListItem)
+            SQL = SQL & " VALUES ( " & CInt(GDeclaration.EInfoLabelType.EILTList)
             SQL = SQL & ",' '," & Code.VBtoSQL() & ",'*', '')"
             Result = ExecuteQuery(SQL)
         End If
@@ -1295,7 +1303,7 @@ GetOut:
 
             SQL = "SELECT COUNT(*) AS NBR FROM tmpInfoLabel"
             SQL = SQL & " WHERE InfoList_Code" & Code.VBtoSQLEgal
-            SQL = SQL & " AND InfoType=" & CInt(GDeclaration.EInfoType.EITInfoListItem)
+            SQL = SQL & " AND InfoType=" & CInt(GDeclaration.EInfoLabelType.EILTList)
             Result = ExecuteQueryWithResult(SQL, rs, Nbr)
             ' The '*' row added by SearchItemList is counted too, so a list that went through
             ' CopyInfolist is never reported empty. A failed query caches False.
@@ -1517,7 +1525,7 @@ GetOut:
             Dim ModelDBFileName As String, DBFileName As String
             Site = GData.GSiteProfile.FindProfileOfCurrentCashDesk()
             If Site IsNot Nothing Then
-                CahierChargesItem = Site.FindItem(GData.GDeclaration.EDatabaseDescriptor.DBDALLABEX)
+                CahierChargesItem = Site.FindItem(GData.GDeclaration.EDatabaseDescriptor.DallaBex)
                 If Not CahierChargesItem Is Nothing AndAlso CahierChargesItem.Enabled Then 'SQL Server
                     _normalPhotoPath = Site.CRMPhotoPath
                     d = GBasic.GDsn.MakeDsnSQLServer(_DSN, CahierChargesItem.ServerName, SQLServerDBName)
@@ -2109,7 +2117,7 @@ GetOut:
         If Not CashDeskCode.Value = "" Then
             ' At this point Result is the outcome of the last ReadLong alone. The missing-ini
             ' error is raised only when a cash desk code was found.
-            If Not Result Then Call GGlobal.GGCI.Error.Init(MMessage, GBasic.EMessageType.EMNoIniValue, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GDallaBex", "FindLastCode", "", "", 0, "")
+            If Not Result Then Call GGlobal.GGCI.Error.Init(MMessage, EGGCDomain.EGGCGDallaBex, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GDallaBex", "FindLastCode", "", "", 0, "")
         End If
 
         If rs IsNot Nothing Then
@@ -2208,7 +2216,7 @@ GetOut:
     '------------------------------------------------------------------------------
     Private Sub Class_Initialize_Renamed()
         'Instanciation des variables
-        Config = New GConfig
+        Config = New GBasic.GConfig
         ' Each construction replaces the managers and the message object held in GGlobal, so all
         ' instances share whichever were created last.
         GGlobal.MMessage = New GBasic.GMMessage
@@ -2609,6 +2617,14 @@ GetOut:
         End If
 
         Return Result
+    End Function
+
+    ''' <summary>
+    ''' The orders of the external reference that were already produced (moved to the edited
+    ''' orders); Nothing when there is none or the query fails.
+    ''' </summary>
+    Public Function GetProducedOrdersFromRef(ByVal CompanyCode As GBasic.GBString, ByVal ExternalRef As GBasic.GBString) As List(Of GOrder)
+        Return GGlobal.MOrder.GetAllFromRef(GDeclaration.EOrderWorkTable.EOWTEdit, CompanyCode, ExternalRef)
     End Function
 
     '------------------------------------------------------------------------------

@@ -341,7 +341,7 @@ Public Class GLimit
         If (mvarCompanyCode.Value = "") Then
 
             GGCI.Error.Init(MMessage, _
-                            EConGError.EConGMandatory, _
+                            EGGCDomain.EGGCGLimit, _
                             EError.EMandatoryCompanyCode, _
                             EErrorLevel.ELError, _
                             "GLimit", _
@@ -354,7 +354,7 @@ Public Class GLimit
         If (ValidationOk) And (mvarCode.Value = "") Then
 
             GGCI.Error.Init(MMessage, _
-                            EConGError.EConGMandatory, _
+                            EGGCDomain.EGGCGLimit, _
                             EError.EMandatoryCode, _
                             EErrorLevel.ELError, _
                             "GLimit", _
@@ -367,7 +367,7 @@ Public Class GLimit
         If (ValidationOk) And (mvarLabel.Value = "") Then
 
             GGCI.Error.Init(MMessage, _
-                            EConGError.EConGMandatory, _
+                            EGGCDomain.EGGCGLimit, _
                             EError.EMandatoryLabel, _
                             EErrorLevel.ELError, _
                             "GLimit", _
@@ -382,7 +382,7 @@ Public Class GLimit
         If (ValidationOk) And (mvarCriteriaTypeCode = 0) Then
 
             GGCI.Error.Init(MMessage, _
-                            EConGError.EConGMandatory, _
+                            EGGCDomain.EGGCGLimit, _
                             EError.EMandatoryCriteriaTypeCode, _
                             EErrorLevel.ELError, _
                             "GLimit", _

@@ -619,7 +619,7 @@ Partial Public Class GMClient
             If Res Then
                 ' UpdateAllMilesCards runs only for a miles card and only after the insert
                 ' succeeded.
-                If BadgeHisto.CardType = GData.GDeclaration.ECardType.CARD_TYPE_MILESCARD Then
+                If BadgeHisto.CardType = GData.GDeclaration.ECardType.ELOYALTY_MILES Then
                     Res = UpdateAllMilesCards(BadgeHisto.CompanyCode, BadgeHisto.Client_Code, BadgeHisto.MilesOwner_CompanyCode, BadgeHisto.MilesOwner_Code, BadgeHisto.ContractCode)
                 End If
             End If
@@ -643,7 +643,7 @@ Partial Public Class GMClient
             End If
 
             If Res Then
-                If BadgeHisto.CardType = GData.GDeclaration.ECardType.CARD_TYPE_MILESCARD Then
+                If BadgeHisto.CardType = GData.GDeclaration.ECardType.ELOYALTY_MILES Then
                     Res = UpdateAllMilesCards(BadgeHisto.CompanyCode, BadgeHisto.Client_Code, BadgeHisto.MilesOwner_CompanyCode, BadgeHisto.MilesOwner_Code, BadgeHisto.ContractCode)
                 End If
             End If

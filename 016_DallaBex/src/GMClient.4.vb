@@ -76,7 +76,7 @@ Partial Public Class GMClient
 			
 			' For miles cards, UpdateAllMilesCards is also called with this card's client, miles
 			' owner and contract, only when the update succeeded.
-			If OK AndAlso BadgeHisto.CardType = ECardType.Miles Then
+			If OK AndAlso BadgeHisto.CardType = ECardType.ELOYALTY_MILES Then
 				OK = UpdateAllMilesCards(BadgeHisto.CompanyCode, BadgeHisto.Client_Code, BadgeHisto.MilesOwner_CompanyCode, BadgeHisto.MilesOwner_Code, BadgeHisto.ContractCode)
 			End If
 			
@@ -96,7 +96,7 @@ Partial Public Class GMClient
 			
 			If OK Then OK = GGlobal.GGCI.ExecuteQuery(Query)
 			
-			If OK AndAlso not BadgeHisto is Nothing AndAlso BadgeHisto.CardType = ECardType.Miles Then
+			If OK AndAlso not BadgeHisto is Nothing AndAlso BadgeHisto.CardType = ECardType.ELOYALTY_MILES Then
 				OK = UpdateAllMilesCards(BadgeHisto.CompanyCode, BadgeHisto.Client_Code, BadgeHisto.MilesOwner_CompanyCode, BadgeHisto.MilesOwner_Code, BadgeHisto.ContractCode)
 			End If
 			

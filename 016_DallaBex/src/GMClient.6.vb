@@ -24,7 +24,7 @@ Partial Public Class GMClient
             End If
         End If
 
-        Dim Global_Renamed As New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.IL_MERE).Code)
+        Dim Global_Renamed As New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysClientType).Code)
 
         view = GetClientsViewTableName(companyCode)
         selectClause = New System.Text.StringBuilder("SELECT " & view & ".Id, " & view & ".Name,")
@@ -183,7 +183,7 @@ Partial Public Class GMClient
         Dim whereClause_NComp As System.Text.StringBuilder
         Dim viewClause As System.Text.StringBuilder
 
-        Dim Global_Renamed As New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.IL_MERE).Code)
+        Dim Global_Renamed As New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysClientType).Code)
         Dim company As GData.GCompany
         Dim AddOptFamily As Boolean = False
 
@@ -219,7 +219,7 @@ Partial Public Class GMClient
         ' With code "A1" and label "Shop", CODE gives "A1 Shop" and any other setting gives "Shop
         ' (A1)".
         company = GData.GDataProxy.GetCompany(UpgradeSupport.GDataGDGlobal_definst.GD.CompanyCode)
-        If Not company Is Nothing AndAlso company.B2BOrderBy = GData.GDeclaration.EOrderContractCustomer.CODE Then
+        If Not company Is Nothing AndAlso company.B2BOrderBy = GData.GDeclaration.EOrderContractCustomer.EOCCCode Then
             selectClause_Comp.Append(", LTRIM(RTRIM(t3.Code)) + ' ' + LTRIM(RTRIM(t3.Label)) As ContractCustomerLabel")
         Else
             selectClause_Comp.Append(", LTRIM(RTRIM(t3.Label)) + ' (' + LTRIM(RTRIM(t3.Code)) + ')' As ContractCustomerLabel")
@@ -249,7 +249,7 @@ Partial Public Class GMClient
             whereClause_Comp.Append(" OR RTRIM(t1.CompanyCode) = '')")
             whereClause_Comp.Append(" AND c.Country_ListCode = t1.Code")
             whereClause_Comp.Append(" AND t1.InfoList_Code" & GGlobal.GGCI.CConfig.InfoListCountry.VBtoSQLEgal)
-            whereClause_Comp.Append(" AND t1.InfoType=" & CStr(GDeclaration.EInfoList.IL_PAYS))
+            whereClause_Comp.Append(" AND t1.InfoType=" & CStr(GDeclaration.EInfoLabelType.EILTList))
             whereClause_Comp.Append(")")
         End If
         If Not GGlobal.GGCI.InfoListItemIsEmpty(Global_Renamed) Then
@@ -257,7 +257,7 @@ Partial Public Class GMClient
             whereClause_Comp.Append(" OR RTRIM(t2.CompanyCode) = '')")
             whereClause_Comp.Append(" AND c.ClientType = t2.Code")
             whereClause_Comp.Append(" AND t2.InfoList_Code" & Global_Renamed.VBtoSQLEgal)
-            whereClause_Comp.Append(" AND t2.InfoType=" & CStr(GDeclaration.EInfoList.IL_PAYS))
+            whereClause_Comp.Append(" AND t2.InfoType=" & CStr(GDeclaration.EInfoLabelType.EILTList))
             whereClause_Comp.Append(")")
         End If
         ' A client counts as having a contract customer only when both parts of the reference are
@@ -274,7 +274,7 @@ Partial Public Class GMClient
             whereClause_Comp.Append(" AND EXISTS (SELECT * FROM BadgeHisto")
             whereClause_Comp.Append(" WHERE BadgeHisto.CompanyCode=c.CompanyCode")
             whereClause_Comp.Append(" AND BadgeHisto.Client_Code=c.Code")
-            whereClause_Comp.Append(" AND BadgeHisto.CardType =" & CStr(EProductType.PRMiles))
+            whereClause_Comp.Append(" AND BadgeHisto.CardType =" & CStr(CInt(GData.GDeclaration.ECardType.ELOYALTY_MILES)))
             whereClause_Comp.Append(" AND BadgeHisto.MilesOwner_CompanyCode IS NULL")
             whereClause_Comp.Append(" AND BadgeHisto.MilesOwner_Code IS NULL)")
         End If
@@ -315,7 +315,7 @@ Partial Public Class GMClient
             whereClause_NComp.Append(" OR RTRIM(t1.CompanyCode) = '')")
             whereClause_NComp.Append(" AND c.Country_ListCode = t1.Code")
             whereClause_NComp.Append(" AND t1.InfoList_Code" & GGlobal.GGCI.CConfig.InfoListCountry.VBtoSQLEgal)
-            whereClause_NComp.Append(" AND t1.InfoType=" & CStr(GDeclaration.EInfoList.IL_PAYS))
+            whereClause_NComp.Append(" AND t1.InfoType=" & CStr(GDeclaration.EInfoLabelType.EILTList))
             whereClause_NComp.Append(")")
         End If
         If Not GGlobal.GGCI.InfoListItemIsEmpty(Global_Renamed) Then
@@ -323,7 +323,7 @@ Partial Public Class GMClient
             whereClause_NComp.Append(" OR RTRIM(t2.CompanyCode) = '')")
             whereClause_NComp.Append(" AND c.ClientType = t2.Code")
             whereClause_NComp.Append(" AND t2.InfoList_Code" & Global_Renamed.VBtoSQLEgal)
-            whereClause_NComp.Append(" AND t2.InfoType=" & CStr(GDeclaration.EInfoList.IL_PAYS))
+            whereClause_NComp.Append(" AND t2.InfoType=" & CStr(GDeclaration.EInfoLabelType.EILTList))
             whereClause_NComp.Append(")")
         End If
         ' Here t3 is limited to its blank entry, so clients without a contract customer appear
@@ -338,7 +338,7 @@ Partial Public Class GMClient
             whereClause_NComp.Append(" AND EXISTS (SELECT * FROM BadgeHisto")
             whereClause_NComp.Append(" WHERE BadgeHisto.CompanyCode=c.CompanyCode")
             whereClause_NComp.Append(" AND BadgeHisto.Client_Code=c.Code")
-            whereClause_NComp.Append(" AND BadgeHisto.CardType =" & CStr(EProductType.PRMiles))
+            whereClause_NComp.Append(" AND BadgeHisto.CardType =" & CStr(CInt(GData.GDeclaration.ECardType.ELOYALTY_MILES)))
             whereClause_NComp.Append(" AND BadgeHisto.MilesOwner_CompanyCode IS NULL")
             whereClause_NComp.Append(" AND BadgeHisto.MilesOwner_Code IS NULL)")
         End If

@@ -502,7 +502,7 @@ Partial Public Class GMClient
 
         If Not boolRC Or retrow = 0 Then
             boolRC = False
-            GGCI.Error.Init(MMessage, ErrorCode.ERecordNotFound, Error_Renamed.EFindLinkedMilesBadge, EErrorLevel.ELError, "GMClient", "GetAllLinkedMilesCards", "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindLinkedMilesBadge, EErrorLevel.ELError, "GMClient", "GetAllLinkedMilesCards", "")
         End If
         If Not IsNothing(res) Then
             res.Close()

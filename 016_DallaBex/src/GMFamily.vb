@@ -192,13 +192,13 @@ Imports GGCardSystem
             ' The external reference must match exactly one family of the company. Zero or
             ' duplicate matches fail.
             If RowNumber <> 1 Then
-                Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamily, GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value)
+                Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamily, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value)
                 MyResult = False
             Else
                 Call InitFamilyWithResult(MyResult2, Family)
             End If
         Else
-            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamily, GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value)
+            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamily, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value)
         End If
 
         If MyResult2 IsNot Nothing Then MyResult2.Close()
@@ -267,7 +267,7 @@ Imports GGCardSystem
             ' Exactly one row is required. On success the member and client collections are loaded
             ' as well, and their outcome becomes the result.
             If RowNumber <> 1 Then
-                Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamily, GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value)
+                Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamily, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value)
                 MyResult = False
             Else
                 Call InitFamilyWithResult(MyResult2, Family)
@@ -275,7 +275,7 @@ Imports GGCardSystem
                 MyResult = initMemberAndClientCollection(Family)
             End If
         Else
-            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamily, GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value)
+            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamily, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value)
         End If
 
         If MyResult2 IsNot Nothing Then MyResult2.Close()
@@ -540,7 +540,7 @@ Imports GGCardSystem
         MyResult = GGCI.ExecuteQueryWithResult(Query, MyResult2, RowNumber)
         If MyResult Then
             If RowNumber <> 1 Then
-                Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindMember, GDeclaration.EErrorLevel.ElError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value)
+                Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindMember, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value)
                 MyResult = False
             Else
                 Member.CompanyCode.SQLToVB(MyResult2.rdoColumns("CompanyCode"))
@@ -550,7 +550,7 @@ Imports GGCardSystem
                 Member.FamilyLink_ListCode.SQLToVB(MyResult2.rdoColumns("FamilyLink_ListCode"))
             End If
         Else
-            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindMember, GDeclaration.EErrorLevel.ElError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value)
+            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindMember, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value)
         End If
 
         If MyResult2 IsNot Nothing Then MyResult2.Close()
@@ -583,7 +583,7 @@ Imports GGCardSystem
             Call InitMember(MemberResult, Member)
         End If
         If Not MyResult Then
-            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFirstMember, GDeclaration.EErrorLevel.ElError, "GMMember", "FindFirstMember")
+            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFirstMember, GBasic.GDeclaration.EErrorLevel.ElError, "GMMember", "FindFirstMember")
         End If
         FindFirstMember = MyResult
     End Function
@@ -639,7 +639,7 @@ Imports GGCardSystem
         End If
 
         If Not trouve Then
-            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindOneFamilyChef, GDeclaration.EErrorLevel.ElError, "GMFamily", "FindOneFamilyChef", Family_Code.Value)
+            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindOneFamilyChef, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindOneFamilyChef", Family_Code.Value)
         End If
 
         FindOneFamilyChef = trouve
@@ -711,7 +711,7 @@ Imports GGCardSystem
         ' Exactly one head member is required. Having none or more than one is reported as an
         ' error.
         If (Not MyResult) Or (Not RowNumber = 1) Then
-            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamilyChef, GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyChef", FamilyCode.Value)
+            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamilyChef, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyChef", FamilyCode.Value)
             MyResult = False
         Else
             Call InitMember(MyResult2, Member)
@@ -768,14 +768,14 @@ Imports GGCardSystem
             ' The client must belong to exactly one family. The family is then loaded in full,
             ' members and clients included.
             If RowNumber <> 1 Then
-                Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamilyFromClient, GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value)
+                Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamilyFromClient, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value)
                 MyResult = False
             Else
                 Client_Code.SQLToVB(MyResult2.rdoColumns("Family_Code").Value)
                 MyResult = FindFamily(CompanyCode, Client_Code, Family)
             End If
         Else
-            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamilyFromClient, GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value)
+            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamilyFromClient, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value)
         End If
 
         If MyResult2 IsNot Nothing Then MyResult2.Close()
@@ -1317,7 +1317,7 @@ Imports GGCardSystem
 
 
         fromClauseBuilderType1 = New Text.StringBuilder(" FROM Family as f" & _
-            IIf(GGCI.InfoListItemIsEmpty(GGCI.CConfig.FamilyTypeList), "", ", tmpInfoLabel AS t"))
+            CStr(IIf(GGCI.InfoListItemIsEmpty(GGCI.CConfig.FamilyTypeList), "", ", tmpInfoLabel AS t")))
         fromClauseBuilderType2 = New Text.StringBuilder(fromClauseBuilderType1.ToString)
         fromClauseBuilderType2.Append(", Member AS m, Client AS c")
 
@@ -1330,7 +1330,7 @@ Imports GGCardSystem
             whereClauseBuilderType1.Append(" OR RTRIM(t.CompanyCode) = '')")
             whereClauseBuilderType1.Append(" AND f.FamilyType_ListCode = t.Code")
             whereClauseBuilderType1.Append(" AND t.InfoList_Code" & GGCI.CConfig.FamilyTypeList.VBtoSQLEgal)
-            whereClauseBuilderType1.Append(" AND t.InfoType=" & GDeclaration.EInfoType.ListItem & ")")
+            whereClauseBuilderType1.Append(" AND t.InfoType=" & GDeclaration.EInfoLabelType.EILTList & ")")
         End If
 
         whereClauseBuilderType2 = New Text.StringBuilder(whereClauseBuilderType1.ToString)
@@ -1347,12 +1347,12 @@ Imports GGCardSystem
         ClsTableName = GetFamiliesViewTableName(companyCode)
 
         ' Verifier si la table "FamiliesView" existe sous forme de table ou de view
-        If GGCI.BaseType = GDeclaration.EDBDriverType.EDBDriverTypeAccess Then
+        If GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess Then
             ' The old object is dropped before it is recreated. Jet keeps it as a table and the
             ' SQL ODBC driver keeps it as a view, and no other driver drops anything. The result
             ' is ignored so that the first run, when nothing exists yet, still works.
             GGCI.ExecuteQuery("DROP TABLE " & ClsTableName)
-        ElseIf GGCI.BaseType = GDeclaration.EDBDriverType.GDBOSQLServer Then
+        ElseIf GGCI.BaseType = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
             GGCI.ExecuteQuery("DROP VIEW " & ClsTableName)
         End If
 

@@ -15,7 +15,7 @@ Public Class GMLimit
 		End If
 		
 		If bExecuted Then
-			sSQL = "INSERT INTO Limit (CompanyCode,Code,CriteriaTypeCode,Label,Comment)"
+			sSQL = "INSERT INTO [Limit] (CompanyCode,Code,CriteriaTypeCode,Label,Comment)"
 			
 			sSQL = sSQL & "VALUES (" & Limit.CompanyCode.VBtoSQL
 			sSQL = sSQL & "," & Limit.Code.VBtoSQL
@@ -35,7 +35,7 @@ Public Class GMLimit
 			GGCI.Error.Class = "GMLimit"
 			GGCI.Error.Method = "AddNew"
 			GGCI.Error.Info = Limit.Code.Value & "-" & Limit.Label.Value
-			GGCI.Error.message.Message = GGlobal.MMessage.FindMessage(eMessageRecord.ECLimitAlreadyExist, 1)
+			GGCI.Error.message.Message = GGlobal.MMessage.FindMessage(EGGCDomain.EGGCGMLimit, 1)
 		End If
 		AddNew = bExecuted
 	End Function
@@ -53,7 +53,7 @@ Public Class GMLimit
 		End If
 		
 		If bExecuted Then
-			sSQL = "DELETE FROM Limit"
+			sSQL = "DELETE FROM [Limit]"
 			sSQL = sSQL & " WHERE Code" & Limit.Code.VBtoSQLEgal
 			sSQL = sSQL & " AND CompanyCode" & Limit.CompanyCode.VBtoSQLEgal
 			sSQL = sSQL & " AND CriteriaTypeCode=" & Limit.CriteriaTypeCode
@@ -75,7 +75,7 @@ Public Class GMLimit
 		End If
 		
 		If bExecuted Then
-			sSQL = "UPDATE Limit SET Label=" & Limit.Label.VBtoSQL
+			sSQL = "UPDATE [Limit] SET Label=" & Limit.Label.VBtoSQL
 			sSQL = sSQL & ", Comment=" & Limit.Comment.VBtoSQL
 			sSQL = sSQL & " WHERE Code" & Limit.Code.VBtoSQLEgal
 			sSQL = sSQL & " AND CompanyCode" & Limit.CompanyCode.VBtoSQLEgal
@@ -96,7 +96,7 @@ Public Class GMLimit
 		Dim sSQL As String
 		
 		sSQL = "SELECT CompanyCode,Code,CriteriaTypeCode,Label,Comment"
-		sSQL = sSQL & " FROM Limit"
+		sSQL = sSQL & " FROM [Limit]"
 		sSQL = sSQL & " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
 		sSQL = sSQL & " AND Code" & Code.VBtoSQLEgal
 		sSQL = sSQL & " AND CriteriaTypeCode=" & CriteriaTypeCode
@@ -106,7 +106,7 @@ Public Class GMLimit
 		If bFind Then
 			Call InitWithResult(result, Limit)
 		Else
-			GGCI.Error.Init(GGlobal.MMessage, GBasic.GDeclaration.eMessageRecord.ECLimitAlreadyExist, 0, CType(0, GBasic.GDeclaration.EErrorLevel), "GMLimit", "Find", Code.Value, "", 0, "")
+			GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMLimit, 0, CType(0, GBasic.GDeclaration.EErrorLevel), "GMLimit", "Find", Code.Value, "", 0, "")
 		End If
 		If Not result Is Nothing Then
 			result.Close()

@@ -981,7 +981,7 @@ Public Class GMOrder
                 request.Append(" FROM ")
                 request.Append(GGlobal.GGCI.GetOrderTableName(DirectCast(IIf(stat = StatusEnum.Closed, EOrderWorkTable.EOWTEdit, EOrderWorkTable.EOWTCurrent), EOrderWorkTable)))
                 request.Append(" AS O, Client AS C, tmpInfoLabel AS I, tmpInfoLabel AS S, tmpCurrency AS R, tmpCodeLabel AS B")
-                request.Append(" WHERE I.InfoType=" & EInfoListType.EILTOrderStatus)
+                request.Append(" WHERE I.InfoType=" & EInfoLabelType.EILTList)
                 ' testCompanyCodeIsNull
                 request.Append(" AND ((O.CompanyCode=I.CompanyCode")
                 request.Append(" AND O.Status_ListCode=I.Code AND I.InfoList_Code")
@@ -1002,7 +1002,7 @@ Public Class GMOrder
             ' expected: each extra one repeats the order with its own format, and with none the
             ' order branches return nothing.
             request.Append(" AND RTRIM(R.CompanyCode)=''")
-            request.Append(" AND S.InfoType=" & EInfoListType.EILTLocation)
+            request.Append(" AND S.InfoType=" & EInfoLabelType.EILTCashDeskModel)
             ' The location must match SaleCashDeskModel, either for the order's company or for a
             ' blank company. Home-delivery orders are stored with '*' there, so they appear only
             ' if a location item has that code.
@@ -1035,7 +1035,7 @@ Public Class GMOrder
                 request.Append(" FROM ")
                 request.Append(GGlobal.GGCI.GetOrderTableName(DirectCast(IIf(stat = StatusEnum.Closed, EOrderWorkTable.EOWTEdit, EOrderWorkTable.EOWTCurrent), EOrderWorkTable)))
                 request.Append(" AS O, Client AS C, tmpInfoLabel AS I, tmpInfoLabel AS S, tmpCurrency AS R, tmpCodeLabel AS B")
-                request.Append(" WHERE I.InfoType=" & EInfoListType.EILTOrderStatus)
+                request.Append(" WHERE I.InfoType=" & EInfoLabelType.EILTList)
                 ' testCompanyCodeIsNull
                 request.Append(" AND ((O.CompanyCode=I.CompanyCode")
                 request.Append(" AND O.Status_ListCode=I.Code AND I.InfoList_Code")
@@ -1053,7 +1053,7 @@ Public Class GMOrder
             End If
             request.Append(" AND O.CompanyCode=C.CompanyCode AND O.Client_Code=C.Code")
             request.Append(" AND RTRIM(R.CompanyCode)=''")
-            request.Append(" AND S.InfoType=" & EInfoListType.EILTLocation)
+            request.Append(" AND S.InfoType=" & EInfoLabelType.EILTCashDeskModel)
             request.Append(" AND ((O.CompanyCode=S.CompanyCode AND O.SaleCashDeskModel=S.Code)")
             request.Append(" OR (RTRIM(S.CompanyCode)='' AND O.SaleCashDeskModel=S.Code))")
             ' Orders without a contract customer join tmpCodeLabel on its blank row. If no row has

@@ -134,15 +134,15 @@ Imports GBasic.GDeclaration
         ret = True
 
         If ret And mvarCompanyCode.Value = "" Then
-            GGCI.Error.Init(MMessage, ErrorCode.EMandatory, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.ELError, "GMember", "Mandatory", "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMember, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.ELError, "GMember", "Mandatory", "")
             ret = False
         End If
         If ret And mvarFamily_Code.Value = "" Then
-            GGCI.Error.Init(MMessage, ErrorCode.EMandatory, Error_Renamed.EMandatoryFamily_Code, EErrorLevel.ELError, "GMember", "Mandatory", "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMember, Error_Renamed.EMandatoryFamily_Code, EErrorLevel.ELError, "GMember", "Mandatory", "")
             ret = False
         End If
         If ret And mvarClient_Code.Value = "" Then
-            GGCI.Error.Init(MMessage, ErrorCode.EMandatory, Error_Renamed.EMandatoryClient_Code, EErrorLevel.ELError, "GMember", "Mandatory", "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMember, Error_Renamed.EMandatoryClient_Code, EErrorLevel.ELError, "GMember", "Mandatory", "")
             ret = False
         End If
 

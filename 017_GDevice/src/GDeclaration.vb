@@ -303,6 +303,17 @@ Public Module GDeclaration
         Ticket = 5
     End Enum
 
+    ''' <summary>Coder families (CoderFamily.Value); the Lynx is the Coder Unlimited family.</summary>
+    Public Enum CoderFamilyEnum
+        cf370TX = 0
+        cfLynx = 1
+    End Enum
+
+    ''' <summary>Style of a layout's barcode field (GBarCodeField.Style).</summary>
+    Public Enum EBarCodeStyle
+        Regular = 0
+    End Enum
+
     Public Enum MediaKindEnum
         Paper = 0
         KeyTicket = 1
@@ -328,6 +339,7 @@ Public Module GDeclaration
     ''' <summary>Barcode format of a layout's barcode field (GRField.Format).</summary>
     Public Enum EBarCodeFormat
         EBCNone = 0
+        EBCFNone = EBCNone
         Interleaved2Of5Check = 1
         Industrial2Of5 = 2
         Code39 = 3

@@ -17,3 +17,14 @@ Public Class GDevGlobal
     End Sub
 
 End Class
+
+''' <summary>
+''' GDevGlobal as a global object: callers write GDevice.GDev without making a GDevGlobal.
+''' </summary>
+Public Module GDevGlobalObject
+    Public ReadOnly Property GDev() As GGDevice
+        Get
+            Return New GDevGlobal().GDev
+        End Get
+    End Property
+End Module

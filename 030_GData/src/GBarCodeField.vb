@@ -15,9 +15,9 @@ Public Class GBarCodeField
     Public YDim As Short
     Public Info As New GBString
     Public InfoCode As New GBString
-    Public Style As Integer 'TMP
+    Public Style As GDevice.GDeclaration.EBarCodeStyle
     Public WritingDirection As GDevice.GDeclaration.EFieldWritingDirection
-    Public Format As Integer 'TMP
+    Public Format As GDevice.GDeclaration.EBarCodeFormat
     Public PrintingFormat_Code As New GBString
 
     Private Enum Error_Renamed
@@ -166,7 +166,7 @@ Public Class GBarCodeField
         InfoCode.Value = ""
         Style = 0
         WritingDirection = GDevice.GDeclaration.EFieldWritingDirection.EFWDAny
-        Format = 0 'TMP
+        Format = GDevice.GDeclaration.EBarCodeFormat.EBCFNone
         PrintingFormat_Code.Value = ""
     End Sub
     Public Sub New()

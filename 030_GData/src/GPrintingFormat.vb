@@ -162,7 +162,7 @@ Public Class GPrintingFormat
             TextField.Font.Value = "Arial"
             TextField.DisplayFormat = GDeclaration.EFieldDisplayFormat.EFDFNone  ' Pas de format
             TextField.Info.Value = "SPECIMEN" 'L'information du template
-            TextField.Style = 0 'TMP
+            TextField.Style = GDevice.GDeclaration.EFieldStyle.EFSRegular
             TextField.WritingDirection = GDevice.GDeclaration.EFieldWritingDirection.EFWDUnset
             TextField.XDim = 4
             TextField.YDim = 4

@@ -19,7 +19,8 @@ namespace GDrvPF4USB
     public event ConnectedEventHandler Connected;
 
     protected abstract Stream Open();
-    protected abstract int Available { get; }
+    /// <summary>Reads what has come within the timeout (ms) into the buffer; 0 when nothing came.</summary>
+    protected abstract int ReadSome(byte[] buffer,int timeout);
     Stream _stream;
 
     Stream Link {
@@ -51,24 +52,20 @@ namespace GDrvPF4USB
     public byte[] ReadData(int timeout) {
       Stream link = Link;
       MemoryStream received = new MemoryStream();
-      DateTime end = DateTime.Now.AddMilliseconds(timeout);
       byte[] buffer = new byte[1024];
-      while(DateTime.Now < end) {
-        if(Available > 0) {
-          int n = link.Read(buffer,0,Math.Min(buffer.Length,Available));
-          received.Write(buffer,0,n);
-          end = DateTime.Now.AddMilliseconds(50);
-        }
-        else
-          Thread.Sleep(10);
+      int n = ReadSome(buffer,timeout);
+      while(n > 0) {
+        received.Write(buffer,0,n);
+        n = ReadSome(buffer,50);
       }
       return received.ToArray();
     }
 
     public void Purge() {
       byte[] buffer = new byte[1024];
-      while(_stream != null && Available > 0)
-        _stream.Read(buffer,0,Math.Min(buffer.Length,Available));
+      if(_stream != null)
+        while(ReadSome(buffer,0) > 0) {
+        }
     }
 
     protected virtual void Close() {
@@ -113,9 +110,25 @@ namespace GDrvPF4USB
       return _device;
     }
 
-    // A printer device tells no count of waiting bytes; a read of it returns what has come.
-    protected override int Available {
-      get { return _device != null ? 1024 : 0; }
+    // A printer device tells no count of waiting bytes and its read waits for data, so a read is
+    // left pending across calls until something comes.
+    IAsyncResult _pending;
+    readonly byte[] _pendingBuffer = new byte[1024];
+
+    protected override int ReadSome(byte[] buffer,int timeout) {
+      if(_pending == null)
+        _pending = _device.BeginRead(_pendingBuffer,0,_pendingBuffer.Length,null,null);
+      if(!_pending.AsyncWaitHandle.WaitOne(timeout))
+        return 0;
+      int n = _device.EndRead(_pending);
+      _pending = null;
+      Array.Copy(_pendingBuffer,buffer,n);
+      return n;
+    }
+
+    protected override void Close() {
+      base.Close();
+      _pending = null;
     }
   }
 
@@ -146,8 +159,14 @@ namespace GDrvPF4USB
       return _port.BaseStream;
     }
 
-    protected override int Available {
-      get { return _client != null ? _client.Available : _port != null ? _port.BytesToRead : 0; }
+    protected override int ReadSome(byte[] buffer,int timeout) {
+      DateTime end = DateTime.Now.AddMilliseconds(timeout);
+      int available;
+      while((available = _client != null ? _client.Available : _port.BytesToRead) == 0 && DateTime.Now < end)
+        Thread.Sleep(10);
+      if(available == 0)
+        return 0;
+      return (_client != null ? (Stream)_client.GetStream() : _port.BaseStream).Read(buffer,0,Math.Min(buffer.Length,available));
     }
 
     protected override void Close() {

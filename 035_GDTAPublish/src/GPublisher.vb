@@ -52,7 +52,7 @@ Public Class GPublisher
         ' Only the Access driver is wrapped in a transaction. EndTransaction receives the outcome,
         ' so the published ticket rows and the stored contractor and catalogue are closed
         ' together.
-        If GGDta.BaseType = GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess Then
+        If GGDta.BaseType = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
             GGDta.BeginTransaction()
         End If
 
@@ -64,7 +64,7 @@ Public Class GPublisher
         If bOK Then bOK = StoreContractor(cd)
         If bOK Then bOK = StoreCatalogue(cat)
 
-        If GGDta.BaseType = GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess Then
+        If GGDta.BaseType = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
             GGDta.EndTransaction(bOK)
         End If
 
@@ -110,7 +110,7 @@ Public Class GPublisher
 
         ' Only the Access driver stores the text. The old row is deleted before the new one is
         ' added, so a failed delete leaves the previous contractor untouched.
-        If GGDta.BaseType = GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess Then
+        If GGDta.BaseType = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
             MLog.Log(TraceLevel.Info, "Store contractor")
             bOK = oContractor.Delete(False)
             If bOK Then
@@ -143,7 +143,7 @@ Public Class GPublisher
 
         ' Same replace pattern as StoreContractor: delete the old catalogue, then add the new one,
         ' and only with the Access driver.
-        If GGDta.BaseType = GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess Then
+        If GGDta.BaseType = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
             MLog.Log(TraceLevel.Info, "Store catalog")
             bOK = oTicketCatalog.Delete(False)
             If bOK Then
@@ -1785,7 +1785,7 @@ Public Class GPublisher
         Dim bOK As Boolean
         Dim pTicket As GPublishedTicket
 
-        If GGDta.BaseType = GBasic.GDeclaration.EDBDriverType.EDBDriverTypeAccess Then
+        If GGDta.BaseType = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
             'Ajoute le ticket dans la table PublishedTicket 
             pTicket = tpg.GetPublishedTicket(__pc, pv)
 

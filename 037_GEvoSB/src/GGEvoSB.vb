@@ -180,7 +180,7 @@ Public Class GGEvoSB
         End If
         ' The CP820 must report feeder type 1 and the CP8000_KD type 0. Other printer types are
         ' not checked.
-        If (Printer.PrinterTypeCode = GDeclaration.EPrinterType.eCardPrinter_CP820 And nb <> 1) Or (Printer.PrinterTypeCode = GDeclaration.EPrinterType.eCardPrinter_CP8000_KD And nb <> 0) Then
+        If (Printer.PrinterTypeCode = GDevice.GDeclaration.EPrinterType.eCardPrinter_CP820 And nb <> 1) Or (Printer.PrinterTypeCode = GDevice.GDeclaration.EPrinterType.eCardPrinter_CP8000_KD And nb <> 0) Then
             errorMsg = FindMsg(ELabel.ErrStackerDoesNotMatch) & " (code:" & nb & ")"
             Trace(TraceLevel.Error, errorMsg)
             Return False
@@ -223,7 +223,7 @@ done:
     Public Overrides Function GetStatus() As GDevice.GDeclaration.ERequestStatus
         Dim result = TestFeeder()
         If result <> ERequestStatus.ERSSuccess Then Return result
-        If (Printer.PrinterTypeCode = GDeclaration.EPrinterType.eCardPrinter_CP820) Then
+        If (Printer.PrinterTypeCode = GDevice.GDeclaration.EPrinterType.eCardPrinter_CP820) Then
             Return ERequestStatus.ERSSuccess
         End If
         Return TestKD()
@@ -357,7 +357,7 @@ done:
 
 		' The CP820 branch compares State1 to 1 exactly instead of testing bits, and saves feeder
 		' 2 as EFS_UNKNOWN.
-		If Printer.PrinterTypeCode = GDeclaration.EPrinterType.eCardPrinter_CP820 Then
+		If Printer.PrinterTypeCode = GDevice.GDeclaration.EPrinterType.eCardPrinter_CP820 Then
 			Dim mvarFeeder1 As EFeederState
 
 			If State1 = 1 Then
@@ -411,7 +411,7 @@ done:
 
     ' for compatibility with old version
     Public Overrides Function Edit(Request As GDevice.GRequest, ByRef StringToPrint As String) As GDevice.GDeclaration.ERequestStatus
-        Request.Status = GDeclaration.ERequestStatus.InPrinting
+        Request.Status = GDevice.GDeclaration.ERequestStatus.InPrinting
         Request.UpdateInProcess()
 
         If Request.PaperSource = EPaperSource.ePSContactless Then ' Contactless
@@ -421,9 +421,9 @@ done:
         Dim cr As ErrorEvolis
         Dim bacSelection As ESetBacSelection
         Select Case Request.PaperSource
-            Case GDeclaration.EPaperSource.ePSSource1, EPaperSource.ePSKeyCardPrinterFeederA
+            Case GDevice.GDeclaration.EPaperSource.ePSSource1, EPaperSource.ePSKeyCardPrinterFeederA
                 bacSelection = ESetBacSelection.ESBSBac1
-            Case GDeclaration.EPaperSource.ePSSource2, EPaperSource.ePSKeyCardPrinterFeederB
+            Case GDevice.GDeclaration.EPaperSource.ePSSource2, EPaperSource.ePSKeyCardPrinterFeederB
                 bacSelection = ESetBacSelection.ESBSBac2
             Case Else
                 bacSelection = ESetBacSelection.ESBSBoth
@@ -580,7 +580,7 @@ done:
 	''' </summary>
 	Private Function IsSourceKeyCard(P As GDevice.GDeclaration.EPaperSource) As Boolean
         Return (P = EPaperSource.ePSSource0 Or P = EPaperSource.ePSSource1 Or P = EPaperSource.ePSSource2 _
-            Or P = EPaperSource.ePSSource3 Or P = GDeclaration.EPaperSource.ePSContactless)
+            Or P = EPaperSource.ePSSource3 Or P = GDevice.GDeclaration.EPaperSource.ePSContactless)
     End Function
 
 #Region "Internal Procedure for Edit"
@@ -749,23 +749,23 @@ done:
             End If
 
             Select Case field.FieldType
-                Case GDeclaration.EFieldType.EFDTXT, EFieldType.eFillInTextBox
+                Case GDevice.GDeclaration.EFieldType.EFDTXT, EFieldType.eFillInTextBox
                     EditTextField(field)
-                Case GDeclaration.EFieldType.EFDIMG
+                Case GDevice.GDeclaration.EFieldType.EFDIMG
                     EditPictureField(field)
-                Case GDeclaration.EFieldType.BarCode
+                Case GDevice.GDeclaration.EFieldType.BarCode
                     EditBarCodeField(field, field.Info, False)
                 Case EFieldType.eAccessControlBarcode
                     ' These values come from EditAccessControlBarcode for the same card. When they
                     ' are empty, EditBarCodeField prints nothing.
                     field.Info = _saveAccessControlBarcodeData
                     EditBarCodeField(field, _saveAccessControlHumanReadableBC, False)
-                Case GDeclaration.EFieldType.EFDDTE
+                Case GDevice.GDeclaration.EFieldType.EFDDTE
                     ' Info holds the format pattern and is replaced by the current date and time
                     ' formatted with it.
                     field.Info = VBa.Format(Now, field.Info)
                     EditTextField(field)
-                Case GDeclaration.EFieldType.eUserPicture
+                Case GDevice.GDeclaration.EFieldType.eUserPicture
                     If field.Info = "" Then GoTo NextField
                     find = EditPictureField(field)
 
@@ -773,7 +773,7 @@ done:
                 ' eSerialNumberWithLuhnKey prints B, eSpecimenDate prints C, eSerialNumber prints
                 ' A-B and eSerialNumberFull prints all of it. Any other part count prints the
                 ' whole string for every type.
-                Case EFieldType.eSerialNumberFull, GDeclaration.EFieldType.eSerialNumber, EFieldType.eSerialNumberWithLuhnKey, _
+                Case EFieldType.eSerialNumberFull, GDevice.GDeclaration.EFieldType.eSerialNumber, EFieldType.eSerialNumberWithLuhnKey, _
                         EFieldType.eSpecimenDate, EFieldType.eSpecimenNumber
                     If (Request.SerialNumber.Value = "") Then
                         GoTo NextField
@@ -824,12 +824,12 @@ NextField:
             Select Case barCodePermRes.Status
                 ' NoAccess refuses the card; AllAccess prints without a barcode. Any other status
                 ' prints the barcode with its human-readable text forced.
-                Case CreateBarcodePermissionsStatusEnum.NoAccess : Return False 'ERROR
-                Case CreateBarcodePermissionsStatusEnum.AllAccess : Return True 'OK
+                Case CreateBarcodePermissionsStatusEnum.FAILED : Return False 'ERROR
+                Case CreateBarcodePermissionsStatusEnum.NOT_PERFORMED : Return True 'OK
                 Case Else
-                    _saveAccessControlBarcodeData = barCodePermRes.BarcodePrintData.Info
-                    _saveAccessControlHumanReadableBC = barCodePermRes.HumanReadableInformation
-                    EditBarCodeField(barCodePermRes.BarcodePrintData, barCodePermRes.HumanReadableInformation, True)
+                    _saveAccessControlBarcodeData = barCodePermRes.Field.Info
+                    _saveAccessControlHumanReadableBC = barCodePermRes.BarcodeData
+                    EditBarCodeField(barCodePermRes.Field, barCodePermRes.BarcodeData, True)
             End Select
         End If
         Return True 'OK
@@ -938,21 +938,21 @@ NextField:
         If String.IsNullOrEmpty(Field.Info) Then Return
         Dim writingDirection As Integer
         Select Case Field.WritingDirection
-            Case GDeclaration.EWritingDirection.eRight : writingDirection = 0
-            Case GDeclaration.EWritingDirection.eUp : writingDirection = 90
-            Case GDeclaration.EWritingDirection.eLeft : writingDirection = 180
-            Case GDeclaration.EWritingDirection.eDown : writingDirection = 270
+            Case GDevice.GDeclaration.EFieldWritingDirection.EFWDLeftToRight : writingDirection = 0
+            Case GDevice.GDeclaration.EFieldWritingDirection.EFWDBottomToTop : writingDirection = 90
+            Case GDevice.GDeclaration.EFieldWritingDirection.EFWDRightToLeft : writingDirection = 180
+            Case GDevice.GDeclaration.EFieldWritingDirection.EFWDTopToBottom : writingDirection = 270
             Case Else : writingDirection = 0
         End Select
         If bRotatePrint Then writingDirection = (writingDirection + 180) Mod 360
         ' Strikethrough is drawn by swapping the colours: text in the back colour on a text-colour
         ' background.
-        If Field.Style = FontStyle.FontStyleStrikethrough Then
+        If Field.Style = EFieldStyle.eReverse Then
             sbEvPageSetTextColor(Field.BackColor)
             sbEvPageSetBkColor(0, Field.TextColor)
         Else
             sbEvPageSetTextColor(Field.TextColor)
-			sbEvPageSetBkColor(Field.BackColor = vbWhite, Field.BackColor)     'removal 11/03/2002 for Blue box printing
+			sbEvPageSetBkColor(Field.BackColor = &HFFFFFF, Field.BackColor)     'removal 11/03/2002 for Blue box printing
 		End If
 
         Dim p = Field.Font
@@ -974,13 +974,13 @@ NextField:
 
         Else
             sbEvPageSetFontHeight(Field.FontHeight * 10)
-            sbEvPageSetFontBold(Field.Style = FontStyle.FontStyleBold)
+            sbEvPageSetFontBold(Field.Style = EFieldStyle.EFSBold)
             sbEvPageSetFontWidth(Field.FontWidth * 10)
 
         End If
 
-        sbEvPageSetFontItalic(Field.Style = FontStyle.FontStyleItalic)
-        sbEvPageSetFontUnderlined(Field.Style = FontStyle.FontStyleUnderLine)
+        sbEvPageSetFontItalic(Field.Style = EFieldStyle.EFSItalic)
+        sbEvPageSetFontUnderlined(Field.Style = EFieldStyle.EFSUnderLine)
 
         Dim dp = ComputePointInTenthOfMillimeter(Field)
         sbEvPageTextDraw(Field.Info, dp.X, dp.Y)

@@ -426,7 +426,7 @@ Friend Class frmConfigureAndTest
     ''' </summary>
     Private Function OpenPortKD() As GKDLibCS.BLLDevice
         Dim bll As GKDLibCS.BLLDevice = Nothing
-        Dim rp As GSDKeyD.DevStatusAndInfo
+        Dim rp As GDevice.DevStatusAndInfo
         rp = ObjPr.OpenPort(bll)
         If rp.Code <> GDevice.GDeclaration.ERequestStatus.InfoOK Then
             MsgBox("Error OpenPort KeyDetector" & vbCrLf & rp.Info)
@@ -455,7 +455,7 @@ Friend Class frmConfigureAndTest
         Try
             dir = bll.ReadDirectory(GKDLibCS.BLLDevice.MakeReadingUnit(bExternal), GSDControl.GAccessControl.GetBllReadFlags())
         Catch ex As Exception
-            Dim rp As New GSDKeyD.DevStatusAndInfo(ex)
+            Dim rp As New GDevice.DevStatusAndInfo(ex)
             Me.Display(rp.ToString)
             Exit Sub
         Finally

@@ -185,7 +185,7 @@ Friend Partial Class frmInfo
 
 		If Init Then
 			
-            GGlobal.Config = New GConfig
+            GGlobal.Config = New GBasic.GConfig
             ' Settings come from ini\GUIInfo.ini under GPath. The message database defaults to
             ' Message\GMGUIInfo.mdb, taken relative to G7Path below.
             GGlobal.Config.Init(CStr(GBasicGBGlobal_definst.GB.ConcatDirectoryFile((GBasicGBGlobal_definst.GB.GPath), "ini\GUIInfo.ini")))
@@ -210,11 +210,11 @@ Friend Partial Class frmInfo
 		
 		Title = GGPLApplication_definst.GetProductName() & " - " & GGlobal.MMessage.FindMessage(MyDomain, EMessage.EMCaption) & " " & SelraLia.GG7.GetAppInstallVersion()
 		
-		cmdQuit.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eCancel)
+		cmdQuit.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
 		cmdExport.Text = GGlobal.MMessage.FindMessage(MyDomain, EMessage.EMcmdExport)
-		cmdSaveAs.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eSaveAs)
+		cmdSaveAs.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUSaveAs)
 		
-		cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ePrint)
+		cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint)
 		
 		Me.frmLock.Text = ""
 		SSTab1.TabPages.Item(CTABKey).Text = GGlobal.MMessage.FindMessage(MyDomain, EMessage.EMtabKey)
@@ -269,13 +269,13 @@ Friend Partial Class frmInfo
 
 		lstLanguage.Items.Clear()
 		
-		lstLanguage.Items.Add(GD.GetLanguageString(GData.GDeclaration.EListLanguage.eFrench))
-		lstLanguage.Items.Add(GD.GetLanguageString(GData.GDeclaration.EListLanguage.ePortuguese))
-		lstLanguage.Items.Add(GD.GetLanguageString(GData.GDeclaration.EListLanguage.eEnglish))
-		lstLanguage.Items.Add(GD.GetLanguageString(GData.GDeclaration.EListLanguage.eSpanish))
-		lstLanguage.Items.Add(GD.GetLanguageString(GData.GDeclaration.EListLanguage.eGerman))
-		lstLanguage.Items.Add(GD.GetLanguageString(GData.GDeclaration.EListLanguage.eTurkish))
-		lstLanguage.Items.Add(GD.GetLanguageString(GData.GDeclaration.EListLanguage.eItalian))
+		lstLanguage.Items.Add(GD.GetLanguageString(GData.GDeclaration.EListLanguage.fr))
+		lstLanguage.Items.Add(GD.GetLanguageString(GData.GDeclaration.EListLanguage.pt))
+		lstLanguage.Items.Add(GD.GetLanguageString(GData.GDeclaration.EListLanguage.en))
+		lstLanguage.Items.Add(GD.GetLanguageString(GData.GDeclaration.EListLanguage.es))
+		lstLanguage.Items.Add(GD.GetLanguageString(GData.GDeclaration.EListLanguage.de))
+		lstLanguage.Items.Add(GD.GetLanguageString(GData.GDeclaration.EListLanguage.tr))
+		lstLanguage.Items.Add(GD.GetLanguageString(GData.GDeclaration.EListLanguage.it))
 
 		' Selects the item equal to the current language. During Load the change handler exits
 		' because bComponentsLoaded is still False.
@@ -357,7 +357,7 @@ Friend Partial Class frmInfo
 		AddPropertyValue(GGlobal.MMessage.FindMessage(MyDomain, EMessage.EMlblSInstallDate), SelraLia.GG7.GetAppInstallDate())
         AddPropertyValue(GGlobal.MMessage.FindMessage(MyDomain, EMessage.EMtabKey), theValue.Value)
 
-		AddPropertyValue(GGlobal.MMessage.FindMessage(MyDomain, EMessage.AutomaticUpdate), GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(IIf(FlexibleAutomaticUpdate, GUI.GDeclaration.EGGUIDglobalMessages.eYesth, GUI.GDeclaration.EGGUIDglobalMessages.eNoth)))
+		AddPropertyValue(GGlobal.MMessage.FindMessage(MyDomain, EMessage.AutomaticUpdate), GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(IIf(FlexibleAutomaticUpdate, GUI.GDeclaration.EGGUIDglobalMessages.EGUYes, GUI.GDeclaration.EGGUIDglobalMessages.EGUNo)))
 
         AddPropertyValue(GGlobal.MMessage.FindMessage(MyDomain, EMessage.EMlblSActiveLanguage), GBasicGBGlobal_definst.GB.Language)
 
@@ -425,16 +425,16 @@ Friend Partial Class frmInfo
             'DB information of the current site
             Dim theInfoDB As New List(Of DBInfo)
 
-            theInfoDB.Add(New DBInfo(GData.GDeclaration.EDatabaseDescriptor.eDBG, GGDta.GetDatabaseConfigurator))
-            theInfoDB.Add(New DBInfo(GData.GDeclaration.EDatabaseDescriptor.eDBS, GGStock.GetDatabaseConfigurator))
-            theInfoDB.Add(New DBInfo(GData.GDeclaration.EDatabaseDescriptor.eDBC, (New GGCGlobal()).GGC))
-            theInfoDB.Add(New DBInfo(GData.GDeclaration.EDatabaseDescriptor.eDBL, (New GSLGlobal).GSL))
+            theInfoDB.Add(New DBInfo(GData.GDeclaration.EDatabaseDescriptor.GDTA, GGDta.GetDatabaseConfigurator))
+            theInfoDB.Add(New DBInfo(GData.GDeclaration.EDatabaseDescriptor.GStock, GGStock.GetDatabaseConfigurator))
+            theInfoDB.Add(New DBInfo(GData.GDeclaration.EDatabaseDescriptor.DallaBex, (New GGCGlobal()).GGC))
+            theInfoDB.Add(New DBInfo(GData.GDeclaration.EDatabaseDescriptor.GSale, (New GSLGlobal).GSL))
 
 
             ' eDBA and eDBI are listed only on a central cash desk.
             If Cashdesk IsNot Nothing AndAlso Cashdesk.IsCentral Then
-                theInfoDB.Add(New DBInfo(GData.GDeclaration.EDatabaseDescriptor.eDBA, (New GAGlobal).GA))
-                theInfoDB.Add(New DBInfo(GData.GDeclaration.EDatabaseDescriptor.eDBI, (New GIGlobal).GI))
+                theInfoDB.Add(New DBInfo(GData.GDeclaration.EDatabaseDescriptor.GAccount, (New GAGlobal).GA))
+                theInfoDB.Add(New DBInfo(GData.GDeclaration.EDatabaseDescriptor.GInvoicing, (New GIGlobal).GI))
             End If
 
             For Each infodb In theInfoDB
@@ -1232,10 +1232,10 @@ Friend Partial Class frmInfo
         Dim Res01 As Boolean
         Dim sDTAVersion As String = String.Empty ' New Version if upgrade is available (for instance version 8)
         Dim sDTAConfigFile As String
-        Dim oGConfig As GConfig
+        Dim oGConfig As GBasic.GConfig
 
         sDTAConfigFile = GBasicGBGlobal_definst.GB.GPath + "\ini\Guidta.ini"
-        oGConfig = New GConfig
+        oGConfig = New GBasic.GConfig
         oGConfig.Init(sDTAConfigFile)
         Res01 = oGConfig.ReadString("VersionDTA", "Version", "", sDTAVersion, False)
 
@@ -1254,7 +1254,7 @@ Friend Partial Class frmInfo
     Private Sub cmdDTAVer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDTAVer.Click
         Dim Res01 As Boolean
         Dim sDTAConfigFile As String
-        Dim oGConfig As GConfig
+        Dim oGConfig As GBasic.GConfig
 
 
         If Windows.Forms.MessageBox.Show("Confimez le passage en DTA V" & DTAVer & " (irréversible)?", "Passage en DTA V" & DTAVer, System.Windows.Forms.MessageBoxButtons.YesNo, System.Windows.Forms.MessageBoxIcon.Question) <> Windows.Forms.DialogResult.Yes Then Exit Sub
@@ -1262,7 +1262,7 @@ Friend Partial Class frmInfo
         Cursor = Windows.Forms.Cursors.WaitCursor
 
         sDTAConfigFile = GBasicGBGlobal_definst.GB.GPath + "\ini\Guidta.ini"
-        oGConfig = New GConfig
+        oGConfig = New GBasic.GConfig
         oGConfig.Init(sDTAConfigFile)
         Res01 = oGConfig.WriteString("VersionDTA", "Version", DTAVer)
         If Res01 Then

@@ -655,7 +655,7 @@ namespace Torvozo.CashDeskApplication
                                 {
                                     StandardMessageBoxEventArgs args = new StandardMessageBoxEventArgs(FindMessage(LocalizationEnum.OrderInvoicePrinting), ApplicationServiceManager.MyInstance.GetApplicationTitle(), StandardMessageBoxButtons.YesNo, StandardMessageBoxIcon.Information, FindMessage(LocalizationEnum.ReportInvoiceTitle));
                                     OnStandardMessageBoxRequired(args);
-                                    if (args.Result == StandardMessageBoxResult.Yes)
+                                    if (args.Result == StandardMessageBoxButtons.Yes)
                                     {
                                         DoSingleInvoiceOfTransaction(invoiceReport, _currentContext.Transaction, false);
                                     }

@@ -477,7 +477,7 @@ namespace Torvozo.CashDeskApplication
                 if (messageBox != null)
                 {
                     OnStandardMessageBoxRequired(messageBox);
-                    if (messageBox.Result == StandardMessageBoxResult.Yes)
+                    if (messageBox.Result == StandardMessageBoxButtons.Yes)
                     {
                         _closingOrders = true;
                         return _closingOrders;

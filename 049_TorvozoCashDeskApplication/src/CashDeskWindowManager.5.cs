@@ -1027,7 +1027,7 @@ namespace Torvozo.CashDeskApplication
                 // A Yes answer releases this call's blocker and returns here, so nothing is added
                 // and the current operation stays as it is. Any other answer continues with the
                 // add.
-                if (messageBoxEventArgs.Result == StandardMessageBoxResult.Yes)
+                if (messageBoxEventArgs.Result == StandardMessageBoxButtons.Yes)
                 {
                     RestoreUserInteraction(guid);
                     return;

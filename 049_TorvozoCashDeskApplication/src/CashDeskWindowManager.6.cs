@@ -15,9 +15,9 @@ using TorvoZo.Windows.Forms;
 using TorvoZo.Windows.Forms.TouchControls;
 using ProductCancellationModeEnum = Torvozo.CashDeskServices.ProductCancellationModeEnum;
 using ProductOperationDeletionModeEnum = Torvozo.CashDeskServices.ProductOperationDeletionModeEnum;
-using StandardMessageBoxButtons = System.Windows.Forms.StandardMessageBoxButtons;
+using StandardMessageBoxButtons = TorvoZo.Windows.Forms.StandardMessageBoxButtons;
 using StandardMessageBoxEventArgs = TorvoZo.Windows.Forms.StandardMessageBoxEventArgs;
-using StandardMessageBoxIcon = System.Windows.Forms.StandardMessageBoxIcon;
+using StandardMessageBoxIcon = TorvoZo.Windows.Forms.StandardMessageBoxIcon;
 using TransactionCancellationModeEnum = Torvozo.CashDeskServices.TransactionCancellationModeEnum;
 namespace Torvozo.CashDeskApplication
 {

@@ -623,8 +623,8 @@ namespace Torvozo.CashDeskApplication
                     return;
                 }
 
-                StandardMessageBoxResult result = HelperClass.ShowQuestionMessageBox(this, FindMessage(LocalizationEnum.SoftwareUpdateAvailable), string.Empty);
-                if (result == StandardMessageBoxResult.Yes)
+                StandardMessageBoxButtons result = HelperClass.ShowQuestionMessageBox(this, FindMessage(LocalizationEnum.SoftwareUpdateAvailable), string.Empty);
+                if (result == StandardMessageBoxButtons.Yes)
                 {
                     validationView = ApplicationServiceManager.MyInstance.UpdateApplicationSoftware();
 

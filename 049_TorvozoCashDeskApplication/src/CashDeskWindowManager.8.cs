@@ -370,17 +370,17 @@ namespace Torvozo.CashDeskApplication
                         CashDeskServices.MoneyMovementTypeEnum moneyMovementType = new CashDeskServices.MoneyMovementTypeEnum();
                         switch (moneyWindowManager.MoneyMovementType)
                         {
-                            case Torvozo.CashDeskPresentationLayer.MoneyMovementTypeEnum.FloatIn:
-                                moneyMovementType = CashDeskServices.MoneyMovementTypeEnum.FloatIn;
+                            case Torvozo.CashDeskPresentationLayer.MoneyMovementTypeEnum.InPayment:
+                                moneyMovementType = CashDeskServices.MoneyMovementTypeEnum.InPayment;
                                 break;
-                            case Torvozo.CashDeskPresentationLayer.MoneyMovementTypeEnum.FloatOut:
-                                moneyMovementType = CashDeskServices.MoneyMovementTypeEnum.FloatOut;
+                            case Torvozo.CashDeskPresentationLayer.MoneyMovementTypeEnum.OutPayment:
+                                moneyMovementType = CashDeskServices.MoneyMovementTypeEnum.OutPayment;
                                 break;
-                            case Torvozo.CashDeskPresentationLayer.MoneyMovementTypeEnum.Deposit:
-                                moneyMovementType = CashDeskServices.MoneyMovementTypeEnum.Deposit;
+                            case Torvozo.CashDeskPresentationLayer.MoneyMovementTypeEnum.OverageCorrection:
+                                moneyMovementType = CashDeskServices.MoneyMovementTypeEnum.OverageCorrection;
                                 break;
-                            case Torvozo.CashDeskPresentationLayer.MoneyMovementTypeEnum.Withdraw:
-                                moneyMovementType = CashDeskServices.MoneyMovementTypeEnum.Withdraw;
+                            case Torvozo.CashDeskPresentationLayer.MoneyMovementTypeEnum.ShortageCorrection:
+                                moneyMovementType = CashDeskServices.MoneyMovementTypeEnum.ShortageCorrection;
                                 break;
                         }
 

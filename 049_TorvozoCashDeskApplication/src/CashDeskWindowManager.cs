@@ -18,6 +18,7 @@ namespace Torvozo.CashDeskApplication
 	using Torvozo.PresentationLayer;
     using Torvozo.CashDeskPresentationLayer;
     using LoginView = Torvozo.CashDeskServices.LoginView;
+    using StandardMessageBoxButtons = TorvoZo.Windows.Forms.StandardMessageBoxButtons;
 #endregion
 
 	/// <summary>

@@ -327,7 +327,7 @@ namespace Torvozo.CashDeskApplication
                     e.Parameters.Text = string.Format(LocalizedText.StringConcatenationBrackets, FindMessage(LocalizationEnum.FirmwaresUpdateConfirmation) + "\n", string.Format(LocalizedText.StringConcatenationColon, FindMessage(LocalizationEnum.Firmware), openFileDialogEventArgs.FileName));
                     e.Parameters.StandardMessageBoxButtons = StandardMessageBoxButtons.YesNo;
                     OnStandardMessageBoxRequired(e);
-                    if (e.Result == StandardMessageBoxResult.Yes)
+                    if (e.Result == StandardMessageBoxButtons.Yes)
                     {
                         FirmwareUpdateView firmwareUpdateView = new FirmwareUpdateView();
                         firmwareUpdateView.Filename = openFileDialogEventArgs.FileName;

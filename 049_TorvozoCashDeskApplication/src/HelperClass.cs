@@ -22,6 +22,7 @@ using Torvozo.Services;
 using TorvoZo.Resources;
 using TorvoZo.Windows.Forms;
 using TorvoZo.Windows.Forms.CrystalReportControls;
+using ObjectPadWindowManager = Torvozo.Application.ObjectPadWindowManager;
 
 
 namespace Torvozo.CashDeskApplication

@@ -607,7 +607,7 @@ namespace Torvozo.CashDeskApplication
                         autoLogon.UserPassword = string.Empty;
                     // Only an automatic logon update confirmed with Yes escapes the Cancel result.
                     // It falls through and stores the login even though validation failed.
-                    if (_usage == LoginWindowManagerUsageEnum.UpdateAutoLogon && message.Result == StandardMessageBoxResult.Yes)
+                    if (_usage == LoginWindowManagerUsageEnum.UpdateAutoLogon && message.Result == StandardMessageBoxButtons.Yes)
                         DialogResult = DialogResult.OK;
                 }
                 AttributeTypeView[] attributeTypes = LoginServiceManager.MyInstance.GetLoginAttributeTypes(autoLogon);

@@ -163,7 +163,7 @@ namespace Torvozo.CashDeskApplication
 					this.DefinitionImage = this._defaultShortageCorrectionImage;
 					this.TitleText = FindMessage(LocalizationEnum.SingularTextShortageCorrection);
 					this.DefinitionText = FindMessage(LocalizationEnum.GlossaryDefinitionShortageCorrection);
-					this.MoneyMovementType = MoneyMovementTypeEnum.Surplus;
+					this.MoneyMovementType = MoneyMovementTypeEnum.ShortageCorrection;
 					this.EnabledActions = EnabledActions4MoneyWindowEnum.DocumenTypeVisible;
 					break;
 			}
@@ -196,11 +196,11 @@ namespace Torvozo.CashDeskApplication
 			if (this.Amount == 0m)
 			{
 				this.Cursor = currentCursor;
-				return MoneyValidityEnum.EmptyAmount;
+				return MoneyValidityEnum.AmountIsNotValid;
 			}
 
 			this.Cursor = currentCursor;
-			return MoneyValidityEnum.Valid;
+			return MoneyValidityEnum.AllIsValid;
 		}
 
 		public override Boolean IsDocumentCountVisible()

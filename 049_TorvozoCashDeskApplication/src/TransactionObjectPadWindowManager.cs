@@ -8,6 +8,7 @@ using Torvozo.Services;
 using System.Collections.Generic;
 using Torvozo.Internationalization;
 using Torvozo.CashDeskPresentationLayer;
+using PropertySheetControl = TorvoZo.Windows.Forms.PropertySheetControl;
 
 
 namespace Torvozo.CashDeskApplication

@@ -8,6 +8,7 @@ using Torvozo.Internationalization;
 using Torvozo.Services;
 using TorvoZo.Resources;
 using TorvoZo.Windows.Forms;
+using PropertySheetControl = TorvoZo.Windows.Forms.PropertySheetControl;
 
 namespace Torvozo.CRMApplication
 {

@@ -11,6 +11,7 @@ using Torvozo.Services;
 using TorvoZo.Windows.Forms;
 
 using ObjectPadWindowManager = Torvozo.Application.ObjectPadWindowManager;
+using PropertySheetControl = TorvoZo.Windows.Forms.PropertySheetControl;
 
 
 namespace Torvozo.CRMApplication

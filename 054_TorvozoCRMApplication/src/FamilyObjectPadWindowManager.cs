@@ -7,6 +7,7 @@ using Torvozo.CRMServices;
 using System.Windows.Forms;
 using Torvozo.Application;
 using System.Drawing;
+using PropertySheetControl = TorvoZo.Windows.Forms.PropertySheetControl;
 
 namespace Torvozo.CRMApplication
 {

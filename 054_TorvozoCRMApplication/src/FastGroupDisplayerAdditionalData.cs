@@ -264,7 +264,7 @@ namespace Torvozo.CRMApplication
                 }
 
                 _createdControlManager = new B2CCustomerDisplayerControlManager(_windowManagerOwner, _login, _fastB2cCustomerGroup, 
-                    additionalAttributeToShow, showGroupDataAndNoIndividualData: true, showMergedInformation: _isNewCreatedGroup);
+                    additionalAttributeToShow, isFastGroupWizardUsing: true, enabledSelection: _isNewCreatedGroup);
                 _createdControlManager.OneValueChanged += ControlManager_OneValueChanged;
                 _createdControlManager.SelectionDone += ControlManager_SelectionDone;
 

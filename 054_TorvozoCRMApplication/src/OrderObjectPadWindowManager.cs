@@ -46,7 +46,7 @@ namespace Torvozo.CRMApplication
         private readonly LoginView _login;
         
         private TypeDisplay[] _handledTypes = null;
-        private TypeDisplay _myTypeDisplay = null;
+        private TypeDisplay _myTypeDisplay;
 
         private object _capturingOrderId = null;
 

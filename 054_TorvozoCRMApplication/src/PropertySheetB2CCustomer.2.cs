@@ -603,7 +603,7 @@ namespace Torvozo.CRMApplication
             // change notification back into B2CCustomer_PropertyChanged.
             if (oneToOneRelationNationality.SelectedObject is OneToOneRelationStruct)
             {
-                string nationalityId = ((OneToOneRelationStruct)oneToOneRelationNationality.SelectedObject).RelatedObject.Id;
+                string nationalityId = ((BaseView)((OneToOneRelationStruct)oneToOneRelationNationality.SelectedObject).RelatedObject).Id;
                 if (B2CCustomer.NationalityId != nationalityId) { B2CCustomer.NationalityId = nationalityId; }
             }
             else if (B2CCustomer.NationalityId != null) { B2CCustomer.NationalityId = null; }
@@ -734,7 +734,7 @@ namespace Torvozo.CRMApplication
             // the Id is written only when it changes.
             if (oneToOneRelationHeading.SelectedObject is OneToOneRelationStruct)
             {
-                string headingId = ((OneToOneRelationStruct)oneToOneRelationHeading.SelectedObject).RelatedObject.Id;
+                string headingId = ((BaseView)((OneToOneRelationStruct)oneToOneRelationHeading.SelectedObject).RelatedObject).Id;
                 if (B2CCustomer.HeadingId != headingId) { B2CCustomer.HeadingId = headingId; }
             }
             else if (B2CCustomer.HeadingId != null) { B2CCustomer.HeadingId = null; }
@@ -810,7 +810,7 @@ namespace Torvozo.CRMApplication
             // the Id is written only when it changes.
             if (oneToOneRelationB2BCustomer.SelectedObject is OneToOneRelationStruct)
             {
-                string b2BCustomerId = ((OneToOneRelationStruct)oneToOneRelationB2BCustomer.SelectedObject).RelatedObject.Id;
+                string b2BCustomerId = ((BaseView)((OneToOneRelationStruct)oneToOneRelationB2BCustomer.SelectedObject).RelatedObject).Id;
                 if (B2CCustomer.B2BCustomerId != b2BCustomerId) { B2CCustomer.B2BCustomerId = b2BCustomerId; }
             }
             else if (B2CCustomer.B2BCustomerId != null) { B2CCustomer.B2BCustomerId = null; }
@@ -827,7 +827,7 @@ namespace Torvozo.CRMApplication
             // Same rule for the customer type. A non-struct selection clears B2CCustomerTypeId.
             if (oneToOneRelationB2CCustomerType.SelectedObject is OneToOneRelationStruct)
             {
-                string b2CCustomerTypeId = ((OneToOneRelationStruct)oneToOneRelationB2CCustomerType.SelectedObject).RelatedObject.Id;
+                string b2CCustomerTypeId = ((BaseView)((OneToOneRelationStruct)oneToOneRelationB2CCustomerType.SelectedObject).RelatedObject).Id;
                 if (B2CCustomer.B2CCustomerTypeId != b2CCustomerTypeId) { B2CCustomer.B2CCustomerTypeId = b2CCustomerTypeId; }
             }
             else if (B2CCustomer.B2CCustomerTypeId != null) { B2CCustomer.B2CCustomerTypeId = null; }
@@ -910,7 +910,7 @@ namespace Torvozo.CRMApplication
             // Same rule for the country. A non-struct selection clears CountryId.
             if (oneToOneRelationCountry.SelectedObject is OneToOneRelationStruct)
             {
-                string countryId = ((OneToOneRelationStruct)oneToOneRelationCountry.SelectedObject).RelatedObject.Id;
+                string countryId = ((BaseView)((OneToOneRelationStruct)oneToOneRelationCountry.SelectedObject).RelatedObject).Id;
                 if (B2CCustomer.CountryId != countryId) { B2CCustomer.CountryId = countryId; }
             }
             else if (B2CCustomer.CountryId != null) { B2CCustomer.CountryId = null; }

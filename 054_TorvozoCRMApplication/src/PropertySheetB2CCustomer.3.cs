@@ -9,6 +9,8 @@ using Torvozo.CRMServices;
 using Torvozo.Internationalization;
 using System.Net.Mail;
 using System.Net;
+using ObjectPadWindowManager = Torvozo.Application.ObjectPadWindowManager;
+using GenericDisplayerControlManager = Torvozo.Application.GenericDisplayerControlManager;
 
 namespace Torvozo.CRMApplication
 {

@@ -8,6 +8,7 @@ using Torvozo.PresentationLayer;
 using System.Collections.Generic;
 using Torvozo.Application.Reporting;
 using System.ComponentModel;
+using ObjectPadWindowManager = Torvozo.Application.ObjectPadWindowManager;
 
 namespace Torvozo.CRMApplication
 {

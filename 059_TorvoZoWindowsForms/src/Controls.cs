@@ -134,6 +134,15 @@ namespace TorvoZo.Windows.Forms
 			}
 		}
 
+		/// <summary>
+		/// Fills the list, sorted by text when asked.
+		/// </summary>
+		public void FillValues(object[] values, bool sorted)
+		{
+			_listBox.Sorted = sorted;
+			FillValues(values);
+		}
+
 		public override object SelectedObject
 		{
 			get { return base.SelectedObject; }

@@ -22,6 +22,8 @@ namespace TorvoZo.Windows.Forms
 
     public enum SaveOption
     {
-        WithQuestion, WithSave, WithoutSave
+        WithQuestion, WithSave, WithoutSave,
+        /// <summary>Saves without asking, as a part of the sheet does before it works on the saved object.</summary>
+        Hierarchically
     }
 }

@@ -12,6 +12,7 @@ namespace TorvoZo.Windows.Forms
 	public class MassEditionLabel : Label
 	{
 		private bool _massEdition;
+		private bool _massEditionAllowed = true;
 
 		public event EventHandler LinkClicked;
 
@@ -21,10 +22,25 @@ namespace TorvoZo.Windows.Forms
 			get { return _massEdition; }
 			set
 			{
-				_massEdition = value;
+				_massEdition = value && _massEditionAllowed;
+				value = _massEdition;
 				Cursor = value ? Cursors.Hand : Cursors.Default;
 				Font = new Font(Font, value ? Font.Style | FontStyle.Underline : Font.Style & ~FontStyle.Underline);
 				ForeColor = value ? SystemColors.HotTrack : SystemColors.ControlText;
+			}
+		}
+
+		/// <summary>
+		/// False keeps the label from ever offering mass edition (its controls stay as set).
+		/// </summary>
+		[DefaultValue(true)]
+		public bool MassEditionAllowed
+		{
+			get { return _massEditionAllowed; }
+			set
+			{
+				_massEditionAllowed = value;
+				if (!value) MassEdition = false;
 			}
 		}
 

@@ -47,7 +47,13 @@ namespace TorvoZo.Windows.Forms
 		Adding = 1,
 		Opening = 2,
 		ReorderingAccepted = 4,
-		AllOnlyOne = 8
+		AllOnlyOne = 8,
+		ButtonAddEnabled = 16,
+		ButtonEditEnabled = 32,
+		ButtonDeleteEnabled = 64,
+		/// <summary>The rows are kept sorted by their text.</summary>
+		UseSortedListView = 128,
+		DefaultCustomization = Adding | Opening
 	}
 
 	/// <summary>
@@ -64,13 +70,32 @@ namespace TorvoZo.Windows.Forms
 		private readonly Button _buttonDelete = new Button();
 		private readonly Button _buttonUp = new Button();
 		private readonly Button _buttonDown = new Button();
+		private readonly Button _buttonFavourite = new Button();
 		private OneToNRelationCustomization _customization = OneToNRelationCustomization.Adding | OneToNRelationCustomization.Opening;
 		private bool _allowAdd = true;
+		private bool _allowOpen = true;
+		private bool _allowDelete = true;
+		private bool _allowSetAsFavourite = true;
+		private object _favouriteObject;
+		private EventHandler _setAsFavouriteClicked;
 
+		/// <summary>
+		/// Raised before AddClicked; cancelling it skips AddClicked.
+		/// </summary>
+		public event CancelEventHandler AddClicking;
 		public event EventHandler AddClicked;
 		public event EventHandler OpenClicked;
 		public event CancelEventHandler DeleteClicking;
 		public event EventHandler DeleteClicked;
+
+		/// <summary>
+		/// The favourite button is shown while this event has a handler.
+		/// </summary>
+		public event EventHandler SetAsFavouriteClicked
+		{
+			add { _setAsFavouriteClicked += value; UpdateButtons(); }
+			remove { _setAsFavouriteClicked -= value; UpdateButtons(); }
+		}
 
 		public OneToNRelation()
 		{
@@ -88,7 +113,7 @@ namespace TorvoZo.Windows.Forms
 			_panelButtons.Dock = DockStyle.Right;
 			_panelButtons.FlowDirection = FlowDirection.TopDown;
 			_panelButtons.Width = 90;
-			foreach (Button button in new Button[] { _buttonAdd, _buttonOpen, _buttonDelete, _buttonUp, _buttonDown })
+			foreach (Button button in new Button[] { _buttonAdd, _buttonOpen, _buttonDelete, _buttonFavourite, _buttonUp, _buttonDown })
 			{
 				button.Width = 84;
 				_panelButtons.Controls.Add(button);
@@ -98,7 +123,9 @@ namespace TorvoZo.Windows.Forms
 			_buttonDelete.Text = "-";
 			_buttonUp.Text = "\u25B2";
 			_buttonDown.Text = "\u25BC";
-			_buttonAdd.Click += (sender, e) => OnAddClicked(EventArgs.Empty);
+			_buttonFavourite.Text = "\u2605";
+			_buttonAdd.Click += (sender, e) => AddSelected();
+			_buttonFavourite.Click += (sender, e) => { if (_setAsFavouriteClicked != null) _setAsFavouriteClicked(this, EventArgs.Empty); };
 			_buttonOpen.Click += (sender, e) => OnOpenClicked(EventArgs.Empty);
 			_buttonDelete.Click += (sender, e) => DeleteSelected();
 			_buttonUp.Click += (sender, e) => MoveSelected(-1);
@@ -117,6 +144,7 @@ namespace TorvoZo.Windows.Forms
 			{
 				_customization = value;
 				listViewSelection.MultiSelect = (value & OneToNRelationCustomization.AllOnlyOne) == 0;
+				listViewSelection.Sorting = (value & OneToNRelationCustomization.UseSortedListView) != 0 ? SortOrder.Ascending : SortOrder.None;
 				UpdateButtons();
 			}
 		}
@@ -129,6 +157,48 @@ namespace TorvoZo.Windows.Forms
 		{
 			get { return _allowAdd; }
 			set { _allowAdd = value; UpdateButtons(); }
+		}
+
+		/// <summary>
+		/// False disables the open button (and opening by double click).
+		/// </summary>
+		[DefaultValue(true)]
+		public bool AllowOpen
+		{
+			get { return _allowOpen; }
+			set { _allowOpen = value; UpdateButtons(); }
+		}
+
+		[DefaultValue(true)]
+		public bool AllowDelete
+		{
+			get { return _allowDelete; }
+			set { _allowDelete = value; UpdateButtons(); }
+		}
+
+		[DefaultValue(true)]
+		public bool AllowSetAsFavourite
+		{
+			get { return _allowSetAsFavourite; }
+			set { _allowSetAsFavourite = value; UpdateButtons(); }
+		}
+
+		/// <summary>
+		/// The related object shown as the favourite one: its row is bold.
+		/// </summary>
+		[Browsable(false)]
+		public object FavouriteObject
+		{
+			get { return _favouriteObject; }
+			set
+			{
+				_favouriteObject = value;
+				foreach (ListViewItem item in listViewSelection.Items)
+				{
+					bool favourite = value != null && object.Equals(RelatedObjectOf(item), value);
+					item.Font = new Font(listViewSelection.Font, favourite ? FontStyle.Bold : FontStyle.Regular);
+				}
+			}
 		}
 
 		/// <summary>
@@ -202,6 +272,38 @@ namespace TorvoZo.Windows.Forms
 			UpdateButtons();
 		}
 
+		/// <summary>
+		/// Replaces the rows by these objects, keeping the favourite one.
+		/// </summary>
+		public void FillListView(System.Collections.ICollection relatedObjects)
+		{
+			FillListView(relatedObjects, _favouriteObject);
+		}
+
+		/// <summary>
+		/// Replaces the rows by these objects, shown by their text; a derived relation shows its own columns.
+		/// </summary>
+		public virtual void FillListView(System.Collections.ICollection relatedObjects, object favouriteObject)
+		{
+			listViewSelection.Items.Clear();
+			foreach (object relatedObject in relatedObjects)
+			{
+				ListViewItem item = new ListViewItem(Convert.ToString(relatedObject));
+				item.Tag = relatedObject;
+				listViewSelection.Items.Add(item);
+			}
+			FavouriteObject = favouriteObject;
+			CustomizeGui();
+		}
+
+		/// <summary>
+		/// Shows the buttons as the customization and the selection allow.
+		/// </summary>
+		protected void CustomizeGui()
+		{
+			UpdateButtons();
+		}
+
 		protected virtual void OnAddClicked(EventArgs e)
 		{
 			if (AddClicked != null) AddClicked(this, e);
@@ -215,6 +317,13 @@ namespace TorvoZo.Windows.Forms
 		private static object RelatedObjectOf(ListViewItem item)
 		{
 			return item.Tag;
+		}
+
+		private void AddSelected()
+		{
+			CancelEventArgs cancel = new CancelEventArgs();
+			if (AddClicking != null) AddClicking(this, cancel);
+			if (!cancel.Cancel) OnAddClicked(EventArgs.Empty);
 		}
 
 		private void DeleteSelected()
@@ -250,11 +359,13 @@ namespace TorvoZo.Windows.Forms
 		{
 			int selected = listViewSelection.SelectedItems.Count;
 			bool reorder = (_customization & OneToNRelationCustomization.ReorderingAccepted) != 0;
-			_buttonAdd.Visible = (_customization & OneToNRelationCustomization.Adding) != 0;
+			_buttonAdd.Visible = (_customization & (OneToNRelationCustomization.Adding | OneToNRelationCustomization.ButtonAddEnabled)) != 0;
 			_buttonAdd.Enabled = _allowAdd && Enabled;
-			_buttonOpen.Visible = (_customization & OneToNRelationCustomization.Opening) != 0 || (_customization & OneToNRelationCustomization.AllOnlyOne) != 0;
-			_buttonOpen.Enabled = selected == 1;
-			_buttonDelete.Enabled = selected > 0;
+			_buttonOpen.Visible = (_customization & (OneToNRelationCustomization.Opening | OneToNRelationCustomization.ButtonEditEnabled | OneToNRelationCustomization.AllOnlyOne)) != 0;
+			_buttonOpen.Enabled = _allowOpen && selected == 1;
+			_buttonDelete.Enabled = _allowDelete && selected > 0;
+			_buttonFavourite.Visible = _setAsFavouriteClicked != null;
+			_buttonFavourite.Enabled = _allowSetAsFavourite && selected == 1;
 			_buttonUp.Visible = reorder;
 			_buttonDown.Visible = reorder;
 			_buttonUp.Enabled = selected == 1 && listViewSelection.SelectedItems[0].Index > 0;

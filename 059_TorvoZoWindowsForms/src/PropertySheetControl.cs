@@ -198,7 +198,7 @@ namespace TorvoZo.Windows.Forms
 		/// <summary>
 		/// Ties a label to the several controls it names; they are enabled together.
 		/// </summary>
-		protected void SetLabelControls(MassEditionLabel label, Control[] controls)
+		protected void SetLabelControls(MassEditionLabel label, params Control[] controls)
 		{
 			_labelControls[label] = controls;
 			label.LinkClicked += MassEditionLabel_LinkClicked;
@@ -216,7 +216,15 @@ namespace TorvoZo.Windows.Forms
 
 		private void UpdateMassEdition()
 		{
-			bool massEdition = boundObjects.Count > 1;
+			UpdateControlsAppearance(boundObjects.Count > 1);
+		}
+
+		/// <summary>
+		/// Marks the labels whose controls differ between the bound objects (mass edition) and
+		/// disables those controls; without mass edition every labelled control is enabled.
+		/// </summary>
+		protected void UpdateControlsAppearance(bool massEdition)
+		{
 			foreach (KeyValuePair<MassEditionLabel, Control[]> pair in _labelControls)
 			{
 				bool differs = massEdition && Array.Exists(pair.Value, ValuesDiffer);
@@ -245,6 +253,14 @@ namespace TorvoZo.Windows.Forms
 				}
 			}
 			return false;
+		}
+
+		/// <summary>
+		/// Tells the form whether the mandatory data are filled.
+		/// </summary>
+		protected void SetMandatoryDataFilled(bool mandatoryDataFilled)
+		{
+			MandatoryDataFilled = mandatoryDataFilled;
 		}
 
 		private void MassEditionLabel_LinkClicked(object sender, EventArgs e)

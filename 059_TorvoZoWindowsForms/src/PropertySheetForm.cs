@@ -531,7 +531,7 @@ namespace TorvoZo.Windows.Forms
                 }
                 // Saving goes through the Apply path, so the sheet saves its objects and the save
                 // flag and title are reset.
-                if (_saveIsRequired && (option == SaveOption.WithSave || (option == SaveOption.WithQuestion && buttonPressed == StandardMessageBoxButtons.Yes)))
+                if (_saveIsRequired && (option == SaveOption.WithSave || option == SaveOption.Hierarchically || (option == SaveOption.WithQuestion && buttonPressed == StandardMessageBoxButtons.Yes)))
                 {
                     this.OnApplyButtonClick(EventArgs.Empty);
                 }

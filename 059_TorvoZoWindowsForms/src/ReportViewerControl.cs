@@ -197,6 +197,7 @@ namespace TorvoZo.Windows.Forms
                         break;
 
                     case ActionButtonsLocationEnum.Left:
+                    case ActionButtonsLocationEnum.TopLefttoBottomLeft:
                         panelToolStripReport.Dock = DockStyle.Left;
                         toolStripReportActions.Size = panelToolStripReport.Size;
                         toolStripReportActions.LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow;
@@ -1973,7 +1974,8 @@ namespace TorvoZo.Windows.Forms
             None,
             Left,
             Right,
-            Top
+            Top,
+            TopLefttoBottomLeft
         }
 
         /// <summary>

@@ -157,7 +157,14 @@ namespace TorvoZo.Windows.Forms
 			ButtonsRightAligned,
 			TaskLayout,
 			vle1Button3Boxes,
-			MultipleSelection
+			MultipleSelection,
+			// Where the validation buttons stand; the sides combine, and the buttons stay OK and Cancel.
+			Left = 0x20,
+			Right = 0x40,
+			Top = 0x80,
+			Bottom = 0x100,
+			RightDown = 0x200,
+			TypeListFirst = 0x400
 		}
 
 		[Flags]
@@ -311,11 +318,13 @@ namespace TorvoZo.Windows.Forms
 				if (_manager != null)
 				{
 					_manager.PropertyChanged -= SecondaryWindowManager_PropertyChanged;
+					_manager.StandardMessageBoxRequired -= SecondaryWindowManager_StandardMessageBoxRequired;
 				}
 				_manager = value;
 				if (_manager != null)
 				{
 					_manager.PropertyChanged += SecondaryWindowManager_PropertyChanged;
+					_manager.StandardMessageBoxRequired += SecondaryWindowManager_StandardMessageBoxRequired;
 					if (!_manager.Size.IsEmpty)
 					{
 						this.Size = _manager.Size;
@@ -323,6 +332,19 @@ namespace TorvoZo.Windows.Forms
 					ApplyManager();
 				}
 			}
+		}
+
+		/// <summary>
+		/// A message the manager asks for is shown over this window.
+		/// </summary>
+		private void SecondaryWindowManager_StandardMessageBoxRequired(object sender, StandardMessageBoxEventArgs e)
+		{
+			if (e.Parameters.Owner == null)
+			{
+				e.Parameters.Owner = this;
+			}
+			e.Result = StandardMessageBox.Show(e.Parameters);
+			e.Handled = true;
 		}
 
 		/// <summary>

@@ -118,6 +118,20 @@ Public Class GBDate
         Return Value = Other.Value
     End Function
 
+    ''' <summary>
+    ''' True when both are of the same calendar day.
+    ''' </summary>
+    Public Function IsDayEgalTo(ByVal Other As GBDate) As Boolean
+        Return Value.Date = Other.Value.Date
+    End Function
+
+    ''' <summary>
+    ''' The value in a .NET date and time format.
+    ''' </summary>
+    Public Function FormatString(ByVal Format As String) As String
+        Return Value.ToString(Format)
+    End Function
+
     Public Function IsToday() As Boolean
         Return Value.Date = Today
     End Function

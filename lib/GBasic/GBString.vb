@@ -13,20 +13,24 @@ Public Class GBString
     End Sub
 
     ''' <summary>
-    ''' The value as a SQL literal, quotes doubled.
+    ''' The value as a SQL literal, quotes doubled. An empty text is no value: NULL (an unset
+    ''' code is stored as NULL, and read back as "").
     ''' </summary>
     Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
-        Return "'" & Strings.Replace(Value, "'", "''") & "'"
+        If Text() = "" Then Return "NULL"
+        Return "'" & Text().Replace("'", "''") & "'"
     End Function
 
     ''' <summary>
-    ''' "=literal", to follow a column name.
+    ''' "=literal", to follow a column name; " IS NULL" for an empty text.
     ''' </summary>
     Public Function VBtoSQLEgal(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
+        If Text() = "" Then Return " IS NULL"
         Return "=" & VBtoSQL(BaseType)
     End Function
 
     Public Function VBtoSQLDiff(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
+        If Text() = "" Then Return " IS NOT NULL"
         Return "<>" & VBtoSQL(BaseType)
     End Function
 
@@ -50,7 +54,7 @@ Public Class GBString
     ''' literal; AddPercent lets it match any continuation.
     ''' </summary>
     Public Function TranslateLikeCriteria(Optional ByVal AddPercent As Boolean = False) As String
-        Dim s As String = Strings.Replace(Strings.Replace(Strings.Replace(Value, "'", "''"), "*", "%"), "?", "_")
+        Dim s As String = Text().Replace("'", "''").Replace("*", "%").Replace("?", "_")
         If AddPercent AndAlso Not s.EndsWith("%") Then s &= "%"
         Return "'" & s & "'"
     End Function
@@ -64,7 +68,7 @@ Public Class GBString
     ''' AddStar lets it match any continuation.
     ''' </summary>
     Public Function TranslateLikeCRCriteria(Optional ByVal AddStar As Boolean = False) As String
-        Dim s As String = Strings.Replace(Value, "'", "''")
+        Dim s As String = Text().Replace("'", "''")
         If AddStar AndAlso Not s.EndsWith("*") Then s &= "*"
         Return "'" & s & "'"
     End Function
@@ -73,7 +77,7 @@ Public Class GBString
     ''' The value made fit for a Crystal Reports formula string in single quotes.
     ''' </summary>
     Public Function VBtoCR() As String
-        Return Strings.Replace(Value, "'", "''")
+        Return Text().Replace("'", "''")
     End Function
 
     ''' <summary>
@@ -101,15 +105,20 @@ Public Class GBString
     ''' <summary>
     ''' Replaces every Find of the value by ReplaceWith.
     ''' </summary>
+    ' The value, "" for Nothing.
+    Private Function Text() As String
+        Return If(Value, "")
+    End Function
+
     Public Sub Replace(ByVal Find As String, ByVal ReplaceWith As String)
-        Value = Strings.Replace(Value, Find, ReplaceWith)
+        Value = Text().Replace(Find, ReplaceWith)
     End Sub
 
     ''' <summary>
     ''' The value as a field of a file of lines whose fields are separated by ";".
     ''' </summary>
     Public Function ToStringFile() As String
-        Return Strings.Replace(Strings.Replace(Value.Trim(), ";", ","), vbCrLf, " ")
+        Return Text().Trim().Replace(";", ",").Replace(vbCrLf, " ")
     End Function
 
     Public Shared Widening Operator CType(ByVal Text As GBString) As String

@@ -97,8 +97,11 @@ Public Class GBasicFile
         Return New FileInfo(Path).Length
     End Function
 
-    Public Function GetFileDateTime() As Date
-        Return File.GetLastWriteTime(Path)
+    ''' <summary>
+    ''' When the file was last written.
+    ''' </summary>
+    Public Function GetFileDateTime() As GBDate
+        Return New GBDate(File.GetLastWriteTime(Path))
     End Function
 
     Public Overrides Function ToString() As String

@@ -437,7 +437,8 @@ Public Class GGBasic
 
     ''' <summary>
     ''' Reads the install root and the settings of Ini\GBasic.ini. WithMessageBox shows the errors
-    ''' of ErrorInitMessage in a box; UserName and Password, when given, are the database login.
+    ''' of ErrorInitMessage in a box; UserName and Password, when given, are the database login
+    ''' (else the one of [Database] UserName and Password).
     ''' </summary>
     Public Function Init(Optional ByVal WithMessageBox As Boolean = True, Optional ByVal UserName As String = "", Optional ByVal Password As String = "") As Boolean
         mWithMessageBox = WithMessageBox
@@ -459,6 +460,10 @@ Public Class GGBasic
         If UserName <> "" Then
             Me.UserName = UserName
             Me.Password = Password
+        Else
+            ' The installation's database login, for the connections the callers open themselves.
+            config.ReadString("Database", "UserName", "", Me.UserName)
+            config.ReadString("Database", "Password", "", Me.Password)
         End If
         Return True
     End Function

@@ -270,7 +270,7 @@ Public Class GMDB
     ''' PostgreSQL folds the unquoted names of the schema), and SELECT TOP n becomes LIMIT n at
     ''' the end of that SELECT. Text in quotes is left alone.
     ''' </summary>
-    Friend Shared Function ConvertSQL(ByVal Query As String) As String
+    Public Shared Function ConvertSQL(ByVal Query As String) As String
         Dim sb As New StringBuilder(Query.Length)
         Dim i As Integer = 0
         While i < Query.Length

@@ -5,12 +5,17 @@
 Public Class GACSkiCompany
     Public CompanyCode As New GBasic.GBString
     Public SDCompanyCode As New GBasic.GBString
+    ' The server and database of the company's ski-control data.
+    Public DAZServer As New GBasic.GBString
+    Public DAZDatabase As New GBasic.GBString
 
     Public Function Find(ByVal CompanyCode As GBasic.GBString) As Boolean
         Dim result As GBasic.GMDBResultSet = Nothing
-        If Not GACSkiDB.FindRow("SELECT SDCompanyCode FROM ACSkiCompany WHERE CompanyCode = ?", result, CompanyCode.Value) Then Return False
+        If Not GACSkiDB.FindRow("SELECT SDCompanyCode, DAZServer, DAZDatabase FROM ACSkiCompany WHERE CompanyCode = ?", result, CompanyCode.Value) Then Return False
         Me.CompanyCode.Value = CompanyCode.Value
         SDCompanyCode.Value = CStr(result.rdoColumns("SDCompanyCode").Value)
+        DAZServer.Value = CStr(result.rdoColumns("DAZServer").Value)
+        DAZDatabase.Value = CStr(result.rdoColumns("DAZDatabase").Value)
         Return True
     End Function
 End Class
@@ -22,6 +27,7 @@ End Class
 Public Class GACSkiDomain
     Public SDCompanyCode As New GBasic.GBString
     Public SDCompanyID As Integer
+    Public SDLabel As New GBasic.GBString
 
     Public Function Find(ByVal SDCompanyCode As GBasic.GBString) As Boolean
         Dim result As GBasic.GMDBResultSet = Nothing
@@ -29,6 +35,40 @@ Public Class GACSkiDomain
         Me.SDCompanyCode.Value = SDCompanyCode.Value
         SDCompanyID = CInt(result.rdoColumns("SDCompanyID").Value)
         Return True
+    End Function
+
+    ''' <summary>
+    ''' The ski-control company of number SDCompanyID, with its label.
+    ''' </summary>
+    Public Function Find(ByVal SDCompanyID As Short) As Boolean
+        Dim result As GBasic.GMDBResultSet = Nothing
+        If Not GACSkiDB.FindRow("SELECT SDCompanyCode, SDLabel FROM ACSkiDomain WHERE SDCompanyID = ?", result, SDCompanyID) Then Return False
+        SDCompanyCode.Value = CStr(result.rdoColumns("SDCompanyCode").Value)
+        SDLabel.Value = CStr(result.rdoColumns("SDLabel").Value)
+        Me.SDCompanyID = SDCompanyID
+        Return True
+    End Function
+End Class
+
+''' <summary>
+''' The ski-control companies that a G7 company issues keycards for (table ACSkiPool of the GData
+''' database).
+''' </summary>
+Public Class GACSkiPool
+    ''' <summary>
+    ''' The numbers (SDCompanyID) of the ski-control companies that CompanyCode issues for; empty
+    ''' when there is none or the table can't be read.
+    ''' </summary>
+    Public Shared Function GetAllEmitDomain(ByVal CompanyCode As String) As Short()
+        Dim result As GBasic.GMDBResultSet = Nothing
+        Dim domains As New List(Of Short)
+        If GACSkiDB.FindRow("SELECT SDCompanyID FROM ACSkiPool WHERE CompanyCode = ? ORDER BY SDCompanyID", result, CompanyCode) Then
+            While Not result.EOF
+                domains.Add(CShort(result.rdoColumns("SDCompanyID").Value))
+                result.MoveNext()
+            End While
+        End If
+        Return domains.ToArray()
     End Function
 End Class
 

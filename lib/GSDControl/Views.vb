@@ -130,6 +130,22 @@ End Class
 Public Class GDTAProperty
     Public Key As String
     Public Value As String
+    ' The kind of the value and whether it is a permission property (published as a permission
+    ' attribute) or one of no category (read by GDTAPublish).
+    Public Type As TypeEnum = TypeEnum.EString
+    Public Category As CategoryEnum = CategoryEnum.ENone
+
+    Public Enum TypeEnum
+        EString = 0
+        EInteger = 1
+        EDecimal = 2
+        EBoolean = 3
+    End Enum
+
+    Public Enum CategoryEnum
+        ENone = 0
+        EPermission = 1
+    End Enum
 
     Public Sub New(ByVal Key As String, ByVal Value As String)
         Me.Key = Key

@@ -51,6 +51,29 @@ namespace TorvoZo.Resources
         }
 
         /// <summary>
+        /// The icon under <paramref name="key"/> at <paramref name="width"/> x <paramref name="height"/>
+        /// (the icon's image of that size, or the image scaled to it); null when the assembly holds none.
+        /// </summary>
+        public Icon GetIcon(string key, int width, int height)
+        {
+            using (Stream stream = OpenResource(key))
+            {
+                if (stream == null)
+                {
+                    return null;
+                }
+                if (IsIcon(stream))
+                {
+                    return new Icon(stream, width, height);
+                }
+            }
+            using (Bitmap bitmap = GetBitmap(key, width, height))
+            {
+                return Icon.FromHandle(bitmap.GetHicon());
+            }
+        }
+
+        /// <summary>
         /// The image under <paramref name="key"/> at <paramref name="width"/> x <paramref name="height"/>
         /// (an icon gives its image of that size); null when the assembly holds none.
         /// </summary>

@@ -72,6 +72,18 @@ namespace Torvozo.Application
             }
         }
 
+        /// <summary>
+        /// As above, the message preceded by a line naming what was validated.
+        /// </summary>
+        public static void ShowValidationViewMessage(IWindowManager windowManagerOwner, ValidationView validationView, string messagePrefix)
+        {
+            if (validationView != null && !validationView.Value)
+            {
+                string text = string.IsNullOrEmpty(messagePrefix) ? validationView.Message : messagePrefix + Environment.NewLine + validationView.Message;
+                ShowMessageBox(windowManagerOwner, text, string.Empty, StandardMessageBoxButtons.OK, StandardMessageBoxIcon.Warning);
+            }
+        }
+
         public static StandardMessageBoxButtons ShowInformationMessageBox(IWindowManager windowManagerOwner, string text, string caption)
         {
             return ShowMessageBox(windowManagerOwner, text, caption, StandardMessageBoxButtons.OK, StandardMessageBoxIcon.Information);

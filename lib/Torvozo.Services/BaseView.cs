@@ -33,6 +33,12 @@ namespace Torvozo.Services
             StringRepresentation = stringRepresentation;
         }
 
+        public ShortView(string id, string shortName, string stringRepresentation)
+            : this(id, stringRepresentation)
+        {
+            ShortName = shortName;
+        }
+
         public string ShortName { get; set; }
     }
 

@@ -26,7 +26,32 @@ namespace Torvozo.Services
         Readonly = 2,
         Fixed = 4,
         Skip = 8,
-        ListFilter = 16
+        ListFilter = 16,
+        VisibleReadOnly = 32,
+        MustBeFilled = 64,
+        DelimitatesLength = 128
+    }
+
+    /// <summary>
+    /// Which numbers a numeric attribute takes.
+    /// </summary>
+    public enum NumericAttributeTypeEnum
+    {
+        Integer = 0,
+        Decimal,
+        Float,
+        PositiveInteger,
+        UnsignedInteger
+    }
+
+    /// <summary>
+    /// Where the image of an attribute stands beside its value.
+    /// </summary>
+    public enum ImagePlacementEnum
+    {
+        Left = 0,
+        Above,
+        Before
     }
 
     [Serializable]
@@ -44,8 +69,19 @@ namespace Torvozo.Services
     }
 
     [Serializable]
-    public class UserView : BaseView
+    public class UserView : ShortView
     {
+        public UserView()
+        {
+        }
+
+        /// <summary>
+        /// A user: its id, its code (the short name typed at login) and its label.
+        /// </summary>
+        public UserView(string id, string shortName, string stringRepresentation)
+            : base(id, shortName, stringRepresentation)
+        {
+        }
     }
 
     [Serializable]
@@ -99,6 +135,25 @@ namespace Torvozo.Services
     [Serializable]
     public class ListAttributeTypeView : AttributeTypeView
     {
+        public ListAttributeTypeView()
+        {
+        }
+
+        public ListAttributeTypeView(string id, string stringRepresentation, object defaultValue, AttributeValueRestrictionsEnum attributeValueRestrictions,
+            ListItemView[] list, bool valueOutsideListAuthorized, bool multiSelectionAllowed, AttributeTypeView valueOutsideList)
+        {
+            Id = id;
+            StringRepresentation = stringRepresentation;
+            DefaultValue = defaultValue;
+            AttributeValueRestrictions = attributeValueRestrictions;
+            List = list;
+            ValueOutsideListAuthorized = valueOutsideListAuthorized;
+            MultiSelectionAllowed = multiSelectionAllowed;
+            ValueOutsideList = valueOutsideList;
+        }
+
+        public bool ValueOutsideListAuthorized { get; set; }
+        public bool MultiSelectionAllowed { get; set; }
         public ListItemView[] List { get; set; }
         public AttributeTypeView ValueOutsideList { get; set; }
     }
@@ -115,6 +170,9 @@ namespace Torvozo.Services
     {
         public decimal MinValue { get; set; }
         public decimal MaxValue { get; set; }
+        public NumericAttributeTypeEnum NumericType { get; set; }
+        public System.Drawing.Image Image { get; set; }
+        public ImagePlacementEnum ImagePlacement { get; set; }
     }
 
     [Serializable]

@@ -47,6 +47,13 @@ namespace MSComctlLib
 
         public new Node Parent => (Node)base.Parent;
 
+        /// <summary>True when the node is the tree's selected one; set True to select it.</summary>
+        public bool Selected
+        {
+            get { return TreeView != null && TreeView.SelectedNode == this; }
+            set { if (value && TreeView != null) TreeView.SelectedNode = this; }
+        }
+
         /// <summary>1-based position in the tree's Nodes collection.</summary>
         public new int Index => Owner.IndexOf(this) + 1;
     }

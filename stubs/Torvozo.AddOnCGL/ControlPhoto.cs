@@ -28,6 +28,16 @@ namespace Torvozo.AddOnCGL
         }
 
         /// <summary>
+        /// Starts with the given photo shown; it stays Photo until another one is taken.
+        /// </summary>
+        public ControlPhoto(Image photo)
+            : this()
+        {
+            _photo = photo;
+            pictureBoxPreview.Image = photo;
+        }
+
+        /// <summary>
         /// The last photo taken; null until one is taken.
         /// </summary>
         public Image Photo

@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' Product added alongside another for a category pair, with its own quantity, usage type and print
 ''' masks.

@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' One entry of a product's additional-item map, pairing a category key with the item to add.
 ''' </summary>

@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' Map key made of a consumer category id and a price category id. An id left as Nothing is omitted
 ''' from the XML.

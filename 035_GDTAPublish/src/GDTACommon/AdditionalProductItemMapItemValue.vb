@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' Value half of an additional-product map entry. It wraps the item in its own element, and a
 ''' Nothing item writes none.

@@ -1,6 +1,6 @@
 Imports System.Xml.Serialization
 
-Namespace GDTACommon
+Namespace GWSDTACommon
 <System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"), _
  System.SerializableAttribute(), _
  System.Diagnostics.DebuggerStepThroughAttribute(), _

@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 
     ''' <remarks/>
     <System.Serializable(),

@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports System.Collections
 
-Namespace GDTACommon
+Namespace GWSDTACommon
 
 
     ''' <remarks/>
@@ -76,7 +76,7 @@ Namespace GDTACommon
                                          ByRef xml As String) As Boolean
 
             ' A new manager is built on every call.
-            Dim manager As New GBasic.XmlManager(GetType(Contractor))
+            Dim manager As New XmlManager(GetType(Contractor))
 
             Return manager.serialize(obj,
                                      xml)
@@ -89,7 +89,7 @@ Namespace GDTACommon
         Public Shared Function deserialize(ByVal xml As String,
                                            ByRef obj As Contractor) As Boolean
 
-            Dim manager As New GBasic.XmlManager(GetType(Contractor))
+            Dim manager As New XmlManager(GetType(Contractor))
 
             Return manager.deserialize(xml,
                                        obj)

@@ -4,7 +4,7 @@ Imports System.Xml.Serialization
 Imports GData
 Imports GDta
 
-Namespace GDTACommon
+Namespace GWSDTACommon
     ''' <summary>
     ''' An order line for tickets, built on the common OrderItem members. The sales namespace in
     ''' XmlType also qualifies the child elements, so they must match the service schema exactly.

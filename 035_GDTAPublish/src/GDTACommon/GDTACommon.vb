@@ -1,6 +1,6 @@
 Imports System.Xml.Serialization
 
-Namespace GDTACommon
+Namespace GWSDTACommon
 #Region "GdtaCommon class"
 ''' <summary>
 ''' Serialized value entry in the permission namespace. DefinedValue, ConsumedValue and

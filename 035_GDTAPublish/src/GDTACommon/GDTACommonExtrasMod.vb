@@ -5,7 +5,7 @@ Imports SelraLia
 
 Imports GDTAPublish.GDTACommon
 
-Namespace GDTACommon
+Namespace GWSDTACommon
 
     <System.Serializable(),
      System.Diagnostics.DebuggerStepThrough(),

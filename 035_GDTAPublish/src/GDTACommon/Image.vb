@@ -1,6 +1,6 @@
 imports GDTAPublish.GDTACommon
 
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' Image data in the common namespace. Height, Width and Length are unsigned, so they can never be
 ''' negative.

@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' Attribute value that holds an image in the common namespace. A Value of Nothing writes no Value
 ''' element.

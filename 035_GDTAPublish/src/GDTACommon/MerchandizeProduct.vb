@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 <System.Xml.Serialization.XmlInclude(GetType(TicketProduct)), _
  System.Xml.Serialization.XmlInclude(GetType(ValidationProduct)), _
  System.Xml.Serialization.XmlInclude(GetType(PackageProduct)), _

@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' Amount with its currency. As a Decimal, 12.50 stays exactly 12.50 with no binary rounding. Both
 ''' members are always written.

@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' One product inside a package, with a fixed quantity or an optional variable-quantity range.
 ''' </summary>

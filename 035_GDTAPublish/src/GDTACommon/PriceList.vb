@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' Price list in the catalog namespace. Its Name texts are LocalizedText items from the common
 ''' namespace. The list's other members stay in the catalog namespace.

@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' One price entry within a price list, with optional per-item template flag, unit price and
 ''' ranges.

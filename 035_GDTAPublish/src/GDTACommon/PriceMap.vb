@@ -1,6 +1,6 @@
 Imports GDTAPublish.GDTACommon
 
-Namespace GDTACommon
+Namespace GWSDTACommon
 
 ''' <summary>
 ''' Links a consumer and price category pair to one or more price lists.

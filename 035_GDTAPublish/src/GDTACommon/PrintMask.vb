@@ -3,7 +3,7 @@ Imports System.ComponentModel
 Imports System.Diagnostics
 Imports System.Xml.Serialization
 
-Namespace GDTACommon
+Namespace GWSDTACommon
 
     <XmlType(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9_1/catalog"), _
     Serializable(), _

@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' One print-mask map entry pairing a lookup key with the mask to use. It has only the implicit
 ''' constructor, so Key and Value start as Nothing.

@@ -1,6 +1,6 @@
 Imports GDTAPublish.GDTACommon
 
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' Lookup key for a print mask, built from media type, consumer and price category, attributes and
 ''' usage.

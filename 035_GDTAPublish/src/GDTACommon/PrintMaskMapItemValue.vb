@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' Value half of a print-mask map entry: which print mask to use and on which ticket media. Ids
 ''' left as Nothing are omitted.

@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 
     ''' <remarks/>
     <Serializable(),

@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' Tax rate with localized descriptions and its rate items. The descriptions are LocalizedText
 ''' items from the common namespace.

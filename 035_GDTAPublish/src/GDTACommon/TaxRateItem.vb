@@ -3,7 +3,7 @@ Imports System.ComponentModel
 Imports System.Diagnostics
 Imports System.Xml.Serialization
 
-Namespace GDTACommon
+Namespace GWSDTACommon
 
     <Serializable(), _
     DebuggerStepThrough(), _

@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' XmlInclude lets a ValidationProduct be written with xsi:type wherever a TicketProduct is
 ''' declared.

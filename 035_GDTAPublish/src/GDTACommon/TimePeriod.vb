@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 
     ''' <remarks/>
     <System.Serializable(),
@@ -22,7 +22,7 @@ Namespace GDTACommon
      System.CodeDom.Compiler.GeneratedCode("xsd", "4.0.30319.1"),
      System.Xml.Serialization.XmlType([Namespace]:="http://www.torvozo.com/contractor/dtaservice/v9_1/common")>
     Partial Public Class DailyTimePeriodSeries
-        Inherits GDTAPublish.GDTACommon.TimePeriodSeriesBase
+        Inherits GWSDTACommon.TimePeriodSeriesBase
     End Class   ' DailyTimePeriodSeries
 
     ''' <remarks/>

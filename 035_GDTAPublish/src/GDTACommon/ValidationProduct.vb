@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' Ticket product that carries validation data. The XmlInclude attributes on TicketProduct and
 ''' MerchandizeProduct let it be written with xsi:type where a base type is declared.

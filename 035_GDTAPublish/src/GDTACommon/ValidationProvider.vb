@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' Provider details for a validation product. All three strings are optional elements and are left
 ''' out when Nothing.

@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' Amount and unit pair used by price-list items. Both members are always written. An unset Unit
 ''' serializes as the enum's zero value.

@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' Price range for products sold at a variable price. Each bound is a separate Money with its own
 ''' currency code, and a Nothing bound writes no element.

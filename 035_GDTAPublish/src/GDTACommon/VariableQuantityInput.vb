@@ -1,4 +1,4 @@
-Namespace GDTACommon
+Namespace GWSDTACommon
 ''' <summary>
 ''' Quantity range for a variable package item. Either bound may be left out independently.
 ''' </summary>

@@ -2,7 +2,7 @@ Imports System.CodeDom.Compiler
 Imports System.ComponentModel
 Imports System.Xml.Serialization
 
-Namespace GDTACommon
+Namespace GWSDTACommon
     ''' <summary>
     ''' An access location in the contractor namespace, with its online state.
     ''' </summary>

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Namespace GDTACommon
+Namespace GWSDTACommon
     
     ''' <summary>
     ''' XmlSerializer writes each member's name as the element text, so renaming a member changes

@@ -1,5 +1,5 @@
 Imports GDTAPublish
-Namespace Global.WelbeLor.FENDEVOCommon
+Namespace Global.GWSDTACommon
 
     ''' <summary>
     ''' XmlSerializer writes member names, not numbers, so a renamed member changes the XML and must

@@ -1,5 +1,5 @@
 Imports GDTAPublish
-Namespace Global.WelbeLor.FENDEVOCommon
+Namespace Global.GWSDTACommon
     ''' <summary>
     ''' Values run from 0 to 82 without gaps. Add new members at the end so stored or cast integers
     ''' keep their meaning. The XML carries member names, so each must match a catalog schema

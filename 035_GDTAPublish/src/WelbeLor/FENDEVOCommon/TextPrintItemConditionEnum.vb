@@ -3,7 +3,7 @@ Option Strict On
 
 
 Imports GDTAPublish
-Namespace Global.WelbeLor.FENDEVOCommon
+Namespace Global.GWSDTACommon
     <Serializable(), _
      System.CodeDom.Compiler.GeneratedCode("xsd", "4.0.30319.1"), _
      System.Xml.Serialization.XmlType(Namespace:="http://www.vendor.example/contractor/dtaservice/v9_1/catalog")> _

@@ -1,0 +1,115 @@
+''' <summary>
+''' The codes of the partner booking data. The numbers are stored in the GDta database, so they
+''' stay as they are.
+''' </summary>
+Public Class GDeclaration
+
+    ''' <summary>The access control of a company's partner booking (Config.ACType).</summary>
+    Public Enum EControlType
+        ENone = 0
+        None = ENone
+        Dll370 = 1
+        _370 = Dll370
+        HS2 = 2
+        WSDTr370 = 3
+        AdmisionControl = 4
+    End Enum
+
+    Public Enum ELastPublishState
+        ENone = 0
+        ESuccess = 1
+        EError = 2
+    End Enum
+
+    ''' <summary>Warnings a publication may raise (Config.PublishWarning holds their sum).</summary>
+    <Flags()> Public Enum EPublishWarning
+        ELocalization = 1
+        ETicketEncodable = 2
+        EmailCapture = 4
+        IssuePackage = 8
+    End Enum
+
+    Public Enum EPublishType
+        EOPOS = 0
+        DataTransfer = 1
+    End Enum
+
+    Public Enum EPartnerType
+        EPartnerCustomer = 0
+        Organizer = 1
+        Retailer = 2
+    End Enum
+
+    Public Enum EOperationType
+        Other = 0
+        Sale = 1
+        Positive = Sale
+        Cancelation = 2
+    End Enum
+
+    Public Enum EOrderType
+        Preorder = 0
+        Postorder = 1
+        Both = 2
+        ROEFree = 3
+        ROEExchanged = 4
+        enManual = 5
+    End Enum
+
+    Public Enum EDeliveryMode
+        OtherDeliveryMode = 0
+        Express = 1
+        Manual = 2
+    End Enum
+
+    Public Enum EGender
+        Not_Defined = 0
+        Male = 1
+        Female = 2
+    End Enum
+
+    Public Enum EIntegrationStatus
+        ToIntegrate = 0
+        DTAIntegrated = 1
+        Reserved = 2
+        Produced = 3
+        SubItem = 4
+    End Enum
+
+    Public Enum EIdentificationType
+        CREDIT_CARD = 0
+        ETICKET = 1
+        QRCode = 2
+        OF_BOOKING_WITHOUT_CARD = 3
+    End Enum
+
+    Public Enum EAttributeType
+        Photo = 1
+    End Enum
+
+    ''' <summary>The web methods of the ContractorService, as the audit log records them.</summary>
+    Public Enum EContractorService
+        Catalog = 0
+        OrderTicket = 1
+        OrderCancelation = 2
+        TicketCancelation = 3
+        IdentificationBlockage = 4
+        IdentificationUnblockage = 5
+        ConsumptionState = 6
+        SystemAvailability = 7
+        PermissionAccess = 8
+        PermissionListAccess = 9
+        PermissionBlockage = 10
+        PermissionUnblockage = 11
+        Version = 12
+    End Enum
+
+    Public Enum ELogType
+        Info = 0
+        Warning = 1
+        [Error] = 2
+        Debug = 3
+        AuditLog = 4
+    End Enum
+
+End Class

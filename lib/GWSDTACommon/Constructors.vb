@@ -1,0 +1,129 @@
+Namespace GWSDTACommon
+
+    ' The constructors that the web service and its plug-ins build these answers with. Each
+    ' class keeps a parameterless constructor for the XML serializer.
+
+    Partial Public Class ErrorInformation
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal ErrorCode As Integer, ByVal ErrorMessage As String)
+            Me.ErrorCode = ErrorCode
+            Me.ErrorMessage = ErrorMessage
+        End Sub
+    End Class
+
+    Partial Public Class OrderError
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal SuccessfulFlag As Boolean)
+            Me.SuccessfulFlag = SuccessfulFlag
+        End Sub
+
+        Public Sub New(ByVal SuccessfulFlag As Boolean, ByVal ErrorCode As Integer, ByVal ErrorMessage As String)
+            MyBase.New(ErrorCode, ErrorMessage)
+            Me.SuccessfulFlag = SuccessfulFlag
+        End Sub
+
+        Public Sub New(ByVal SuccessfulFlag As Boolean, ByVal ErrorInfo As ErrorInformation)
+            Me.New(SuccessfulFlag, ErrorInfo.ErrorCode, ErrorInfo.ErrorMessage)
+        End Sub
+    End Class
+
+    Partial Public Class CancelationError
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal ItemId As String, ByVal ReservationNumber As String, ByVal ErrorCode As Integer, ByVal ErrorMessage As String)
+            MyBase.New(ErrorCode, ErrorMessage)
+            Me.ItemId = ItemId
+            Me.ReservationNumber = ReservationNumber
+        End Sub
+
+        Public Sub New(ByVal ItemId As String, ByVal ReservationNumber As String, ByVal ErrorInfo As ErrorInformation)
+            Me.New(ItemId, ReservationNumber, ErrorInfo.ErrorCode, ErrorInfo.ErrorMessage)
+        End Sub
+    End Class
+
+    Partial Public Class PermissionError
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal PermissionSerialNumber As String, ByVal ErrorCode As Integer, ByVal ErrorMessage As String)
+            MyBase.New(ErrorCode, ErrorMessage)
+            Me.PermissionSerialNumber = PermissionSerialNumber
+        End Sub
+
+        Public Sub New(ByVal PermissionSerialNumber As String, ByVal ErrorInfo As ErrorInformation)
+            Me.New(PermissionSerialNumber, ErrorInfo.ErrorCode, ErrorInfo.ErrorMessage)
+        End Sub
+    End Class
+
+    Partial Public Class IdentificationError
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal Identification As Identification, ByVal ErrorCode As Integer, ByVal ErrorMessage As String)
+            MyBase.New(ErrorCode, ErrorMessage)
+            Me.Identification = Identification
+        End Sub
+
+        Public Sub New(ByVal Identification As Identification, ByVal ErrorInfo As ErrorInformation)
+            Me.New(Identification, ErrorInfo.ErrorCode, ErrorInfo.ErrorMessage)
+        End Sub
+    End Class
+
+    Partial Public Class ConsumptionItem
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal TicketItemId As String, ByVal ReservationId As String, ByVal Permission As PermissionStatusEnum)
+            Me.TicketItemId = TicketItemId
+            Me.ReservationId = ReservationId
+            Me.Permission = Permission
+        End Sub
+    End Class
+
+    Partial Public Class Seller
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal TicketSellerID As String, ByVal TicketSellerName As String, ByVal PointOfSaleName As String)
+            Me.TicketSellerID = TicketSellerID
+            Me.TicketSellerName = TicketSellerName
+            Me.PointOfSaleName = PointOfSaleName
+        End Sub
+    End Class
+
+    Partial Public Class Version
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal ContractorSystemVersion As String, ByVal DTAContractorInterfaceVersion As String)
+            Me.ContractorSystemVersion = ContractorSystemVersion
+            Me.DTAContractorInterfaceVersion = DTAContractorInterfaceVersion
+        End Sub
+    End Class
+
+    Partial Public Class AccessLocationItem
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal AccessLocationId As String, ByVal SystemOnlineFlag As Boolean)
+            Me.AccessLoccationId = AccessLocationId
+            Me.SystemOnlineFlag = SystemOnlineFlag
+        End Sub
+    End Class
+
+    Partial Public Class Value
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal Amount As Decimal, ByVal Unit As ValueUnitEnum)
+            Me.Amount = Amount
+            Me.Unit = Unit
+        End Sub
+    End Class
+
+End Namespace
