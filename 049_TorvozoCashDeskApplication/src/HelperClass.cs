@@ -2532,5 +2532,48 @@ namespace Torvozo.CashDeskApplication
         }
         #endregion
         #endregion
+        #region Messages and data control managers of Torvozo.Application
+
+        // The cash desk windows ask these of this class; they are the ones of Torvozo.Application.
+        internal static void ShowValidationViewMessage(IWindowManager windowManagerOwner, ValidationView validationView)
+        {
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(windowManagerOwner, validationView);
+        }
+
+        internal static void ShowValidationViewMessage(IWindowManager windowManagerOwner, ValidationView validationView, string messagePrefix)
+        {
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(windowManagerOwner, validationView, messagePrefix);
+        }
+
+        internal static StandardMessageBoxEventArgs GetStandardMessageBoxEventArgs(string text, string caption)
+        {
+            return Torvozo.Application.HelperClass.GetStandardMessageBoxEventArgs(text, caption);
+        }
+
+        internal static StandardMessageBoxButtons ShowInformationMessageBox(IWindowManager windowManagerOwner, string text, string caption)
+        {
+            return Torvozo.Application.HelperClass.ShowInformationMessageBox(windowManagerOwner, text, caption);
+        }
+
+        internal static StandardMessageBoxButtons ShowWarningMessageBox(IWindowManager windowManagerOwner, string text, string caption)
+        {
+            return Torvozo.Application.HelperClass.ShowWarningMessageBox(windowManagerOwner, text, caption);
+        }
+
+        internal static StandardMessageBoxButtons ShowQuestionMessageBox(IWindowManager windowManagerOwner, string text, string caption)
+        {
+            return Torvozo.Application.HelperClass.ShowQuestionMessageBox(windowManagerOwner, text, caption);
+        }
+
+        internal static ValidationView ValidateEMailConfiguration(EMailConfigurationView eMailConfiguration)
+        {
+            return Torvozo.Application.HelperClass.ValidateEMailConfiguration(eMailConfiguration);
+        }
+
+        internal static IListDataControlManager GetListAttributeTypeViewControlManager(ListAttributeTypeView listAttributeType)
+        {
+            return Torvozo.Application.HelperClass.GetListAttributeTypeViewControlManager(listAttributeType);
+        }
+        #endregion
     }
 }
