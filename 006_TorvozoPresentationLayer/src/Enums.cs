@@ -19,6 +19,22 @@ namespace Torvozo.PresentationLayer
         ThirdTextBoxControl = 0x0020,
         FirstTimePeriodControl = 0x0040,
         SecondTimePeriodControl = 0x0080,
+        FirstOneToOneListComboBox = 0x0100,
+        SecondOneToOneListComboBox = 0x0200,
+        FirstOneToOneControl = FirstOneToOneRelationControl,
+        SecondOneToOneControl = SecondOneToOneRelationControl,
+        SerialNumber = 0x0400,
+        One2OneCombo = 0x0800,
+        FirstTextBox = FirstTextBoxControl,
+        SecondTextBox = SecondTextBoxControl,
+        ThirdTextBox = ThirdTextBoxControl,
+        FirstOneToOne = FirstOneToOneRelationControl,
+        SecondOneToOne = SecondOneToOneRelationControl,
+        ThirdOneToOne = ThirdOneToOneRelationControl,
+        FirstPeriod = FirstTimePeriodControl,
+        SecondPeriod = SecondTimePeriodControl,
+        FirstOneToOneList = 0x1000,
+        SecondOneToOneList = 0x2000,
     }
     #endregion Controls4GenericWindowEnum
 
@@ -32,6 +48,14 @@ namespace Torvozo.PresentationLayer
         Date,
         DateUsingNowInsteadOfToday,
         Time,
+        OnlyDateWithoutConstraints,
+        OnlyDateWithMinMaxConstraints,
+        DateTimeWithMinMaxConstraints,
+        OnlyTimeWithMinMaxConstraints,
+        OnlyTime,
+        DateNumericTextBox,
+        DateAndTime,
+        DateCalendar,
     }
     #endregion DateTimeTypeEnum
 
@@ -67,6 +91,15 @@ namespace Torvozo.PresentationLayer
         EnabledNextFinishWithSkip = 0x0100,
         EnabledCancelProcess = 0x0200,
         EnabledText = 0x0400,
+        GoToPrevious = GoToBack,
+        Cancel = 0x0800,
+        ResetTransactionAttribute = 0x1000,
+        Ok = 0x2000,
+        ResetFormatAttribute = 0x4000,
+        Skip = AllowSkipping,
+        SelectAll = 0x8000,
+        FinalOk = 0x10000,
+        ShowOnlyCashDesk = 0x20000,
     }
     #endregion EnabledActions4AdditionalDataWindowEnum
 
@@ -83,6 +116,13 @@ namespace Torvozo.PresentationLayer
         LoginIsNotValid,
         PasswordIsNotValid,
         FeedbackEMailAddressIsNotValid,
+        MissingEMailAddressFeedback,
+        MissingEMailAddressShipper,
+        MissingLogin,
+        MissingPassword,
+        MissingPort,
+        MissingSMTPServer,
+        Valid = EMailConfigurationIsValid,
     }
     #endregion EMailConfigurationValidityEnum
     #endregion ENUMERATOR

@@ -9,6 +9,8 @@ namespace Torvozo.CashDeskServices
 		/// Tells an attribute editor whether it creates or modifies.
 		/// </summary>
 		Creation,
-		Modification
+		Modification,
+		AttributesForProductAttributesOrigin,
+		NormalMode,
 	}
 }

@@ -9,6 +9,14 @@ namespace Torvozo.CashDeskServices
 		B2BCustomerSelection,
 		B2BCustomerModification,
 		B2BCustomerSalesReport,
-		B2BCustomerPaymentsOnCreditReport
+		B2BCustomerPaymentsOnCreditReport,
+		B2BCustomerMandatory = B2BCustomerIsMandatory,
+		B2BCustomer,
+		ApplyToTransaction,
+		B2BCustomerByCustomerNumber,
+		B2BCustomerObjectPad,
+		B2BCustomerAdministration,
+		B2CCustomerChangeAfterward,
+		Create,
 	}
 }

@@ -5,6 +5,7 @@ namespace Torvozo.CashDeskServices
 		/// <summary>
 		/// Function whose right is queried through GetCashDrawerRight.
 		/// </summary>
-		ManualOpening
+		ManualOpening,
+		OpenCashDrawer = ManualOpening,
 	}
 }

@@ -7,5 +7,7 @@ namespace Torvozo.CashDeskServices
         /// </summary>
         AllIsOK,
 		BadCommunicationChannel,
+        Valid = AllIsOK,
+        Invalid,
     }
 }

@@ -7,6 +7,9 @@ namespace Torvozo.CashDeskServices
 		/// </summary>
 		Immediate,
 		ProductOperationWizard,
-		ImmediateNoConfirmationNoReload
+		ImmediateNoConfirmationNoReload,
+		NoOperation,
+		NonTransactioned,
+		OperationMacro,
 	}
 }

@@ -5,6 +5,7 @@ namespace Torvozo.CashDeskServices
 		/// <summary>
 		/// Function whose right is checked for data carriers.
 		/// </summary>
-		RecycleDataCarriers
+		RecycleDataCarriers,
+		ModifyOnTransactionOrOperationLevel,
 	}
 }

@@ -13,6 +13,12 @@ namespace Torvozo.CashDeskServices
 		ElectronicPaymentDone,
 		ElectronicPaymentPending,
 		ElectronicPaymentFailed,
-		ElectronicPaymentFailedWithPaymentValidation
+		ElectronicPaymentFailedWithPaymentValidation,
+		Success,
+		Pending = ElectronicPaymentPending,
+		Cancelled,
+		Failed = ElectronicPaymentFailed,
+		Complete,
+		AlreadyPending = PreviousPaymentPending,
 	}
 }

@@ -7,6 +7,9 @@ namespace Torvozo.CashDeskServices
         /// </summary>
         AllIsOK,
 		BadCommunicationChannel,
-		BadDeviceId
+		BadDeviceId,
+        Valid = AllIsOK,
+        MissingDeviceId,
+        MissingCommunicationChannel,
     }
 }

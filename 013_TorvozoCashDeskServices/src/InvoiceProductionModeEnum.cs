@@ -10,5 +10,12 @@ namespace Torvozo.CashDeskServices
 		/// Value 3 equals Print | Email (1 | 2), though the enum is not marked with Flags.
 		/// </summary>
 		EmailOrPrint = 3,
+		Immediat,
+		WhenSynchronized,
+		PrintOnTransactionEnd,
+		OnDemand,
+		Nothing,
+		EmailAndPrint,
+		Never,
 	} //InvoiceProductionModeEnum
 }

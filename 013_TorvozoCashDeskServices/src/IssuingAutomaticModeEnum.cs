@@ -9,5 +9,7 @@ namespace Torvozo.CashDeskServices
 		/// </summary>
 		AutomaticEndOfOperation = 0,
 		AutomaticEndOfTransaction = 1,
+		Operation = AutomaticEndOfOperation,
+		Transaction = AutomaticEndOfTransaction,
 	} //IssuingAutomaticModeEnum
 }

@@ -13,5 +13,11 @@ namespace Torvozo.CashDeskServices
 		BadPrinterPort,
 		UseCoderSharingIsNotSupported,
 		BadPrinterServer,
+		IsValid = AllIsOK,
+		IsProvidedPortWrong = BadPrinterPort,
+		IsProvidedPrinterWrong = BadPrinterType,
+		IsProvidedServerWrong = BadPrinterServer,
+		NoPortProvided,
+		NoPrinterProvided,
 	} //IssuingConfigurationValidationValueEnum
 }

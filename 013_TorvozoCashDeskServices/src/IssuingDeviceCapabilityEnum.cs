@@ -14,5 +14,8 @@ namespace Torvozo.CashDeskServices
 		CleanThermoHead = 0x0001,
 		TestThermoHead = 0x0002,
 		UpdateFirmware = 0x0004,
+		CanCleanThermoHead = CleanThermoHead,
+		CanTestThermoHead = TestThermoHead,
+		CanUpdateFirmware = UpdateFirmware,
 	} //IssuingDeviceCapabilityEnum
 }

@@ -9,5 +9,8 @@ namespace Torvozo.CashDeskServices
 		ManualDuplicateTicket = 0,
 		ManualIssuing = 1,
 		IssuingDefectsReport = 2,
+		ClearIssuing,
+		ModifyIssuingStatus,
+		Create,
 	} //IssuingFunctionEnum
 }

@@ -10,5 +10,14 @@ namespace Torvozo.CashDeskServices
 		Keycard = 1,
 		Barcode = 2,
 		Swatch = 3,
+		None = Unknown,
+		NotSet,
+		MagneticStripe,
+		ChipCard,
+		RFIDCard,
+		ProximityCard,
+		Card,
+		Voucher,
+		TransferableVoucher,
 	} //IssuingMediaTypeEnum
 }

@@ -11,5 +11,12 @@ namespace Torvozo.CashDeskServices
 		IssuingInProgress = 2,
 		IssuingError = 3,
 		IssuingDone = 4,
+		Incomplete,
+		NotStarted,
+		InProgress = IssuingInProgress,
+		Done = IssuingDone,
+		None,
+		Finish,
+		Failed,
 	} //IssuingStatusEnum
 }

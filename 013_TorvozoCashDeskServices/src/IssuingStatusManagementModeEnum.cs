@@ -18,5 +18,12 @@ namespace Torvozo.CashDeskServices
 		No = 0x0010,
 		OK = 0x0020,
 		WaitForDeviceWarmingUp = 0x0040,
+		ContinueIgnoreNoCanceler = 0x0080,
+		ContinueIgnoreCanceler = 0x0100,
+		BlockCanceler = 0x0200,
+		AskForManualFeeding = 0x0400,
+		IgnoreAskForManualFeeding = 0x0800,
+		WaitForCodingUnitReady = 0x1000,
+		Acknowledged = 0x2000,
 	} //IssuingStatusManagementModeEnum
 }

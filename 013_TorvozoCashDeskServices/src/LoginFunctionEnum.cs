@@ -13,5 +13,11 @@ namespace Torvozo.CashDeskServices
 		LoginUseDetails = 4,
 		LockApplication = 5,
 		NegativeSale = 6,
+		LockAndUnlockApplication,
+		ExitApplication,
+		AccessRightManagement,
+		NegativeSales = NegativeSale,
+		LockWorkstation,
+		Details,
 	} //LoginFunctionEnum
 }

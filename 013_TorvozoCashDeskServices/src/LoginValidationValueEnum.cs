@@ -13,5 +13,16 @@ namespace Torvozo.CashDeskServices
 		BadUser,
 		BadUserPassword,
 		BadLoginMode,
+		Validated = AllIsOK,
+		LoginModeNotAllowed,
+		ServerNotAvailable,
+		MoreThanOneSimultaneousUse,
+		AlreadyInUse,
+		InvalidUserId = BadUser,
+		Ok = AllIsOK,
+		InvalidSaleProfilePassword = BadSaleProfilePassword,
+		InvalidUserPassword = BadUserPassword,
+		InvalidLoginMode = BadLoginMode,
+		InvalidSaleProfileId = BadSaleProfile,
 	} //LoginValidationValueEnum
 }

@@ -9,5 +9,8 @@ namespace Torvozo.CashDeskServices
 		AllIsOK = 0,
 		BadCommunicationChannel,
 		BadDeviceId,
+		Valid = AllIsOK,
+		InvalidValues,
+		ConfigurationModificationRefused,
 	} //PaymentTerminalConfigurationValidationValueEnum
 }

@@ -7,6 +7,8 @@ namespace Torvozo.CashDeskServices
 		/// <summary>
 		/// The only non-zero code is 1.
 		/// </summary>
-		BadCheckOnLineStatusInMinutes
+		BadCheckOnLineStatusInMinutes,
+		Valid = AllIsOK,
+		InvalidValues,
 	} //PreferencesValidationValueEnum
 }

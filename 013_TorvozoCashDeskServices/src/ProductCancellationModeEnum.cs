@@ -13,5 +13,10 @@ namespace Torvozo.CashDeskServices
 		IssuedProducts = 0x0001,
 		NotIssuedProducts = 0x0002,
 		IncludeAdditionalProductsIssuedSeparately = 0x0004,
+		Explicit = 0x0008,
+		UseCancellationReasonOrVoid = 0x0010,
+		Undelivered = 0x0020,
+		Normal = 0x0040,
+		WithoutIssuing = 0x0080,
 	} //ProductCancellationModeEnum
 }

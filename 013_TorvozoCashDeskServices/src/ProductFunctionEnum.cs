@@ -11,5 +11,10 @@ namespace Torvozo.CashDeskServices
 		AdditionalProductQuantitySelection = 2,
 		AdditionalProductQuantityModification = 3,
 		AdditionalProductUnitPriceSelection = 4,
+		FirstQuantity,
+		SecondQuantity,
+		UnitPriceVariation,
+		Deposit,
+		OutOfValidityProductsSale,
 	} //ProductFunctionEnum
 }

@@ -8,5 +8,15 @@ namespace Torvozo.CashDeskServices
 		/// </summary>
 		Sale = 0,
 		Cancellation = 1,
+		Cancelled,
+		Refund,
+		Credit,
+		Debit,
+		Cancel,
+		NormalSale,
+		Return,
+		DirectSalesCopy,
+		Issue,
+		Sales = Sale,
 	} //ProductOperationTypeEnum
 }

@@ -9,5 +9,11 @@ namespace Torvozo.CashDeskServices
 		Merchandise = 0,
 		Ticket = 1,
 		Package = 2,
+		ZoneProduct,
+		CountingProduct,
+		PlainProduct,
+		Card,
+		Voucher,
+		TransferableTicket,
 	} //ProductTypeEnum
 }

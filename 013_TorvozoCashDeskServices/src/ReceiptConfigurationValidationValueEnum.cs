@@ -10,5 +10,9 @@ namespace Torvozo.CashDeskServices
 		BadAutomaticReceipt,
 		BadOnDemandReceipt,
 		BadComment,
+		Valid = AllIsOK,
+		InvalidValues,
+		ConfigurationModificationRefused,
+		ShiftManagingModificationRefused,
 	} //ReceiptConfigurationValidationValueEnum
 }

@@ -9,5 +9,7 @@ namespace Torvozo.CashDeskServices
 		AllIsOK = 0,
 		AskConfirmation,
 		StopRecycleDataCarrierForAll,
+		DenyRecycling,
+		Recyclable = AllIsOK,
 	} //RecycleDataCarrierValidationValueEnum
 }

@@ -11,5 +11,11 @@ namespace Torvozo.CashDeskServices
 		ShiftAccountingDateModification = 2,
 		SalesTracking = 3,
 		PaymentBalance = 4,
+		ClearTransaction,
+		PrintShiftReport,
+		CloseShiftRollReading,
+		CloseShift,
+		ChangeAccountingDate = ShiftAccountingDateModification,
+		AdjustClosedShift,
 	} //ShiftFunctionEnum
 }

@@ -8,5 +8,6 @@ namespace Torvozo.CashDeskServices
 		/// </summary>
 		AllIsOK = 0,
 		BadEMailAddress,
+		Ok = AllIsOK,
 	} //TraceConfigurationValidationValueEnum
 }

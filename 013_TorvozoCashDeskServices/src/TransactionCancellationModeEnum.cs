@@ -11,5 +11,9 @@ namespace Torvozo.CashDeskServices
 		CancelOnlyProducts = 1,
 		NegativeSalesAll = 2,
 		NegativeSalesOnlyProducts = 3,
+		Cancel,
+		UseCancellationReasons,
+		OnlyOperations,
+		OnlyOperationsAndUseCancellationReasons,
 	} //TransactionCancellationModeEnum
 }

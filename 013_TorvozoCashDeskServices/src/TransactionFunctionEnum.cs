@@ -12,5 +12,12 @@ namespace Torvozo.CashDeskServices
 		Discount = 3,
 		EndOrderVoucher = 4,
 		ExtendedProductOperationAdding = 5,
+		AddingProductOperationExtendedOnAdditionalData,
+		Sale,
+		Cancel,
+		UseOrderVoucher,
+		UseExtendedProductOperationAdding = ExtendedProductOperationAdding,
+		SaleCancellation,
+		CancelTransaction,
 	} //TransactionFunctionEnum
 }

@@ -13,6 +13,9 @@ using Torvozo.Services;
 using TorvoZo.Windows.Forms;
 using GCashDeskService;
 using LoginView = Torvozo.CashDeskServices.LoginView;
+using LoginServiceManager = Torvozo.CashDeskServices.LoginServiceManager;
+using LoginValidationValueEnum = Torvozo.CashDeskServices.LoginValidationValueEnum;
+using LoginValidationView = Torvozo.CashDeskServices.LoginValidationView;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -19,6 +19,7 @@ using Torvozo.Services;
 using TorvoZo.Windows.Forms;
 using Torvozo.Helpers;
 using LoginView = Torvozo.CashDeskServices.LoginView;
+using LoginServiceManager = Torvozo.CashDeskServices.LoginServiceManager;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -19,6 +19,7 @@ using TorvoZo.Windows.Forms;
 using TorvoZo.Windows.Forms.CrystalReportControls;
 using TorvoZo.Windows.Forms.GridControls;
 using DialogResult = System.Windows.Forms.DialogResult;
+using EMailView = Torvozo.CashDeskServices.EMailView;
 
 namespace Torvozo.CashDeskApplication
 {

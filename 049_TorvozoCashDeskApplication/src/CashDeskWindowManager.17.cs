@@ -18,6 +18,7 @@ using Torvozo.PresentationLayer;
 using CrystalDecisions.Windows.Forms;
 using Torvozo.CRMApplication;
 using Torvozo.Services;
+using LoginServiceManager = Torvozo.CashDeskServices.LoginServiceManager;
 
 namespace Torvozo.CashDeskApplication
 {
@@ -234,7 +235,8 @@ namespace Torvozo.CashDeskApplication
             Tomorrow,
             TomorrowAndBlocked,
             SpecificDate,
-            SpecificDateAndBlocked
+            SpecificDateAndBlocked,
+            TomorrowAfterHour,
         }
 
         #endregion
@@ -385,7 +387,8 @@ namespace Torvozo.CashDeskApplication
             Barcode,
             BarcodeAndBlocked,
             Swatch,
-            SwatchAndBlocked
+            SwatchAndBlocked,
+            TicketMediumOff,
         }
 
         #endregion

@@ -11,6 +11,7 @@ using Torvozo.CashDeskServices;
 using Torvozo.CashDeskPresentationLayer;
 using Torvozo.CRMApplication;
 using Torvozo.PresentationLayer;
+using LoginView = Torvozo.CashDeskServices.LoginView;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -16,6 +16,7 @@ using Torvozo.Services;
 using GCashDeskService;
 
 using TorvoZo.Windows.Forms;
+using LoginServiceManager = Torvozo.CashDeskServices.LoginServiceManager;
 
 namespace Torvozo.CashDeskApplication
 {

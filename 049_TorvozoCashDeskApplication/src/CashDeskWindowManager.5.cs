@@ -18,6 +18,7 @@ using Torvozo.CashDeskServices;
 using Torvozo.CashDeskPresentationLayer;
 using Torvozo.ConfiguratorApplication;
 using LoginView = Torvozo.CashDeskServices.LoginView;
+using LoginServiceManager = Torvozo.CashDeskServices.LoginServiceManager;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -19,6 +19,7 @@ using StandardMessageBoxButtons = TorvoZo.Windows.Forms.StandardMessageBoxButton
 using StandardMessageBoxEventArgs = TorvoZo.Windows.Forms.StandardMessageBoxEventArgs;
 using StandardMessageBoxIcon = TorvoZo.Windows.Forms.StandardMessageBoxIcon;
 using TransactionCancellationModeEnum = Torvozo.CashDeskServices.TransactionCancellationModeEnum;
+using LoginServiceManager = Torvozo.CashDeskServices.LoginServiceManager;
 namespace Torvozo.CashDeskApplication
 {
     internal partial class CashDeskWindowManager : Torvozo.CashDeskPresentationLayer.CashDeskWindowManager

@@ -19,6 +19,8 @@ using TorvoZo.Resources.CashDeskServices;
 using TorvoZo.Windows.Forms;
 
 using Torvozo.CashDeskPresentationLayer;
+using LoginServiceManager = Torvozo.CashDeskServices.LoginServiceManager;
+using LoginView = Torvozo.CashDeskServices.LoginView;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -512,7 +512,7 @@ namespace Torvozo.CashDeskApplication
                                 // YesNo doubles as the "go ahead" value. Cases where no question
                                 // is asked, namely NonTransactioned actions or two or more
                                 // attribute types, keep it and go straight to the perform call.
-                                System.Windows.Forms.StandardMessageBoxButtons buttonYesNo = System.Windows.Forms.StandardMessageBoxButtons.YesNo;
+                                TorvoZo.Windows.Forms.StandardMessageBoxButtons buttonYesNo = TorvoZo.Windows.Forms.StandardMessageBoxButtons.YesNo;
                                 if (dataCarrierAction.Type != CashDeskServices.DataCarrierActionTypeEnum.NonTransactioned)
                                 {
                                     // A confirmation question is asked only when there are fewer
@@ -540,7 +540,7 @@ namespace Torvozo.CashDeskApplication
                                 // The action is performed only when the question box returns the
                                 // same value as the initial YesNo. Any other answer skips the
                                 // perform call and the reload.
-                                if (buttonYesNo == System.Windows.Forms.StandardMessageBoxButtons.YesNo)
+                                if (buttonYesNo == TorvoZo.Windows.Forms.StandardMessageBoxButtons.YesNo)
                                 {
                                     ValidationView executeActionValidation = null;
                                     if (this.SelectedNode.Tag is DataCarrierView)

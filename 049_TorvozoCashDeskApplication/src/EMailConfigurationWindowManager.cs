@@ -9,6 +9,7 @@ using Torvozo.PresentationLayer;
 using Torvozo.Services;
 using TorvoZo.Resources.CashDeskServices;
 using TorvoZo.Windows.Forms;
+using Object = System.Object;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -13,6 +13,7 @@ using Torvozo.Services;
 using TorvoZo.Resources.CashDeskServices;
 using TorvoZo.Windows.Forms;
 using LoginView = Torvozo.CashDeskServices.LoginView;
+using Object = System.Object;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -463,7 +463,9 @@ namespace Torvozo.CashDeskApplication
             BigSizeActionPad,
             MediumSizeActionPad,
             SmallSizeActionPad,
-            SmallSizeActionPadWithNumPad
+            SmallSizeActionPadWithNumPad,
+            BibCustomSet,
+            BibSet,
         }
 
         // Main entry point for computing of action pad panels embedding xml string (in the input parameter) for shift's tours
@@ -1330,7 +1332,10 @@ namespace Torvozo.CashDeskApplication
         {
             None,
             Print,
-            Email
+            Email,
+            Nothing,
+            Cancelled,
+            Undefined,
         }
 
         // Conveniant readyonly fields for receipt images

@@ -14,6 +14,9 @@ using TorvoZo.Resources.CashDeskServices;
 using TorvoZo.Windows.Forms;
 using TorvoZo.Resources;
 using LoginView = Torvozo.CashDeskServices.LoginView;
+using LoginServiceManager = Torvozo.CashDeskServices.LoginServiceManager;
+using LoginValidationValueEnum = Torvozo.CashDeskServices.LoginValidationValueEnum;
+using LoginValidationView = Torvozo.CashDeskServices.LoginValidationView;
 
 namespace Torvozo.CashDeskApplication
 {
@@ -585,13 +588,13 @@ namespace Torvozo.CashDeskApplication
                     if (_usage == LoginWindowManagerUsageEnum.UpdateAutoLogon)
                     {
                         message.Parameters.Text += "\n" + FindMessage(LocalizationEnum.ContinueWithSaveQuestion);
-                        message.Parameters.StandardMessageBoxIcon = System.Windows.Forms.StandardMessageBoxIcon.Question;
+                        message.Parameters.StandardMessageBoxIcon = TorvoZo.Windows.Forms.StandardMessageBoxIcon.Question;
                         message.Parameters.StandardMessageBoxButtons = StandardMessageBoxButtons.YesNo;
                     }
                     else
                     {
-                        message.Parameters.StandardMessageBoxIcon = System.Windows.Forms.StandardMessageBoxIcon.Warning;
-                        message.Parameters.StandardMessageBoxButtons = System.Windows.Forms.StandardMessageBoxButtons.OK;
+                        message.Parameters.StandardMessageBoxIcon = TorvoZo.Windows.Forms.StandardMessageBoxIcon.Warning;
+                        message.Parameters.StandardMessageBoxButtons = TorvoZo.Windows.Forms.StandardMessageBoxButtons.OK;
                     }
                     // The wait cursor is swapped out while the box is open, then restored.
                     Cursor = Cursors.Default;

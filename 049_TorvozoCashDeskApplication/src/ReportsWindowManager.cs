@@ -14,6 +14,7 @@ using System.Windows.Forms;
 using System.Drawing;
 using System.Reflection;
 using System.ComponentModel;
+using EMailView = Torvozo.Services.EMailView;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -13,6 +13,7 @@ using Torvozo.Internationalization;
 using Torvozo.Helpers;
 using TorvoZo.Windows.Forms;
 using Torvozo.PresentationLayer;
+using FilterView = Torvozo.CashDeskServices.FilterView;
 
 #endregion
 

@@ -120,8 +120,8 @@ namespace Torvozo.CashDeskApplication
                 if (!string.IsNullOrEmpty(validationView.Message))
                 {
                     StandardMessageBoxEventArgs eventArgs = HelperClass.GetStandardMessageBoxEventArgs(validationView.Message, string.Empty);
-                    eventArgs.Parameters.StandardMessageBoxIcon = System.Windows.Forms.StandardMessageBoxIcon.Information;
-                    eventArgs.Parameters.StandardMessageBoxButtons = System.Windows.Forms.StandardMessageBoxButtons.Ok;
+                    eventArgs.Parameters.StandardMessageBoxIcon = TorvoZo.Windows.Forms.StandardMessageBoxIcon.Information;
+                    eventArgs.Parameters.StandardMessageBoxButtons = TorvoZo.Windows.Forms.StandardMessageBoxButtons.Ok;
                     // Show the normal cursor while the message box waits for the user, then put
                     // the caller's cursor back.
                     Cursor = System.Windows.Forms.Cursors.Default;

@@ -11,6 +11,7 @@ using System.IO.Compression;
 using System.Collections.Generic;
 using TorvoZo.Windows.Forms;
 using Torvozo.PresentationLayer;
+using EMailView = Torvozo.Services.EMailView;
 
 namespace Torvozo.CashDeskApplication
 {   
@@ -150,8 +151,8 @@ namespace Torvozo.CashDeskApplication
                     EMailServiceManager.MyInstance.SendEMail(configuration, mail);
                     
                     StandardMessageBoxEventArgs eventArgs = Torvozo.Application.HelperClass.GetStandardMessageBoxEventArgs(FindMessage(LocalizationEnum.TraceFileSentOKMessage), string.Empty);
-                    eventArgs.Parameters.StandardMessageBoxIcon = System.Windows.Forms.StandardMessageBoxIcon.Information;
-                    eventArgs.Parameters.StandardMessageBoxButtons = System.Windows.Forms.StandardMessageBoxButtons.OKCancel;
+                    eventArgs.Parameters.StandardMessageBoxIcon = TorvoZo.Windows.Forms.StandardMessageBoxIcon.Information;
+                    eventArgs.Parameters.StandardMessageBoxButtons = TorvoZo.Windows.Forms.StandardMessageBoxButtons.OKCancel;
                     eventArgs.Parameters.Caption = FindMessage(LocalizationEnum.TraceFileSentOKTitle);
                     PresentationLayerHelper.ShowStandardMessageBox(this, eventArgs);
                 }
@@ -162,8 +163,8 @@ namespace Torvozo.CashDeskApplication
                     PresentationLayerHelper.WriteException(ex);
                     
                     StandardMessageBoxEventArgs eventArgs = Torvozo.Application.HelperClass.GetStandardMessageBoxEventArgs(ex.Message, string.Empty);
-                    eventArgs.Parameters.StandardMessageBoxIcon = System.Windows.Forms.StandardMessageBoxIcon.Error;
-                    eventArgs.Parameters.StandardMessageBoxButtons = System.Windows.Forms.StandardMessageBoxButtons.OKCancel;
+                    eventArgs.Parameters.StandardMessageBoxIcon = TorvoZo.Windows.Forms.StandardMessageBoxIcon.Error;
+                    eventArgs.Parameters.StandardMessageBoxButtons = TorvoZo.Windows.Forms.StandardMessageBoxButtons.OKCancel;
                     eventArgs.Parameters.Caption = FindMessage(LocalizationEnum.TraceFileSentOKTitle);
                     PresentationLayerHelper.ShowStandardMessageBox(this, eventArgs);
                 }

@@ -19,6 +19,14 @@ namespace Torvozo.CashDeskPresentationLayer
         
         User = 0x0008,
         
-        UserPassword = 0x0010
+        UserPassword = 0x0010,
+        RadioButtonReportsArchiveAndCreateShift = 0x0020,
+        ComboBoxServerId = 0x0040,
+        RadioButtonReceiptsShiftAndContinueShift = 0x0080,
+        RadioButtonReceiptsShiftAndNewShift = 0x0100,
+        RadioButtonReceiptsShiftAndResumeShift = 0x0200,
+        ModeCombo = LoginMode,
+        SaleProfileCombo = SaleProfile,
+        UserTextBox = User,
     }
 }

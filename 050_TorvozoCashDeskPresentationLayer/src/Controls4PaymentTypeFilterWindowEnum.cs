@@ -18,6 +18,10 @@ namespace Torvozo.CashDeskPresentationLayer
 
         Attribute = 0x0008,
 
-        AttributeValue = 0x0010
+        AttributeValue = 0x0010,
+        PaymentTypes = 0x0020,
+        IndifferentPaymentAmount = 0x0040,
+        Attributes = 0x0080,
+        AttributeValues = 0x0100,
     }
 }

@@ -16,6 +16,10 @@ namespace Torvozo.CashDeskPresentationLayer
 
         UpdateAccountingDate = 0x0004,
 
-        CreateEmptyClosedShift = 0x0008
+        CreateEmptyClosedShift = 0x0008,
+        AccountingDate = 0x0010,
+        OpenDate = 0x0020,
+        ExecutionDate = 0x0040,
+        AdjustCancel = 0x0080,
     }
 }

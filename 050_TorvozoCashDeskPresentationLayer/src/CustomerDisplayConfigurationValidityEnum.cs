@@ -7,6 +7,8 @@ namespace Torvozo.CashDeskPresentationLayer
         /// </summary>
         CustomerDisplayConfigurationIsValid,
 
-        CommunicationChannelIsNotValid
+        CommunicationChannelIsNotValid,
+        InvalidCustomerDisplayConfiguration,
+        ValidConfiguration = CustomerDisplayConfigurationIsValid,
     }
 }

@@ -9,6 +9,16 @@ namespace Torvozo.CashDeskPresentationLayer
 
         FromAvailableMedia,
 
-        FromUserCapture
+        FromUserCapture,
+        CardHolder,
+        TravelRollComponent,
+        Transceiver,
+        OrderRollComponent,
+        Compact,
+        Assisted,
+        ExternalId,
+        Barcode,
+        BarcodeAndRfCard,
+        RfCard,
     }
 }

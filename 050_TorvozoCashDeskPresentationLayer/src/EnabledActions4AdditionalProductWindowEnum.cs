@@ -16,6 +16,9 @@ namespace Torvozo.CashDeskPresentationLayer
 
         ChangeAdditionalQuantity = 0x0002,
 
-        ChangeUnitPrice = 0x0004
+        ChangeUnitPrice = 0x0004,
+        AllowFirstQuantityModification = ChangeQuantity,
+        AllowSecondQuantityModification = ChangeAdditionalQuantity,
+        AllowUnitPriceModification = ChangeUnitPrice,
     }
 }

@@ -14,6 +14,8 @@ namespace Torvozo.CashDeskPresentationLayer
         /// </summary>
         Edit = 0x0001,
 
-        Check = 0x0002
+        Check = 0x0002,
+        AllowModifyProductByMandatoryCheckbox = 0x0004,
+        AllowDirectModifyFirstQuantityByActionButtons = 0x0008,
     }
 }

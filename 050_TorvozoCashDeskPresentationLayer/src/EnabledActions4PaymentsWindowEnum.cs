@@ -23,6 +23,12 @@ namespace Torvozo.CashDeskPresentationLayer
         /// </summary>
         ClickOK = 0x0010,
 
-        ClickCancel = 0x0020
+        ClickCancel = 0x0020,
+        CanShowBalance = 0x0040,
+        CanAddCurrentPayment = AddCurrentPayment,
+        CanShowPaymentDetails = ViewPayment,
+        CanEditPayment = EditPayment,
+        CanDeletePayment = DeletePayment,
+        CanCloseTheWindow = 0x0080,
     }
 }

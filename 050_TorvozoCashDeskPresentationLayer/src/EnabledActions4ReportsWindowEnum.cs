@@ -12,6 +12,7 @@ namespace Torvozo.CashDeskPresentationLayer
         /// <summary>
         /// EMail is the only action that can be enabled here.
         /// </summary>
-        EMail = 0x0001
+        EMail = 0x0001,
+        SendEMail = 0x0002,
     }
 }

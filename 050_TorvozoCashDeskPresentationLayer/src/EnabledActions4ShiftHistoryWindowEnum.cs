@@ -14,6 +14,9 @@ namespace Torvozo.CashDeskPresentationLayer
 
         FilterTransaction = 0x0002,
 
-        Cancel = 0x0004
+        Cancel = 0x0004,
+        ExistFilter = 0x0008,
+        ExistSelectedItem = 0x0010,
+        ExistSelectedTransaction = 0x0020,
     }
 }

@@ -28,7 +28,11 @@ namespace Torvozo.CashDeskPresentationLayer
         /// <summary>
         /// Swatch media type.
         /// </summary>
-        Swatch
+        Swatch,
+        None = Unknown,
+        Card,
+        Voucher,
+        TransferableVoucher,
     }
     #endregion
 
@@ -134,7 +138,13 @@ namespace Torvozo.CashDeskPresentationLayer
         /// <summary>
         /// Erase Imprint Before Production validity.
         /// </summary>
-        EraseImprintBeforeProductionIsNotSupported
+        EraseImprintBeforeProductionIsNotSupported,
+        IsProvidedPortWrong = PrinterPortIsNotValid,
+        IsProvidedPrinterWrong = PrinterTypeIsNotValid,
+        IsProvidedServerWrong = PrinterServerIsNotValid,
+        NoPortProvided,
+        NoPrinterProvided,
+        IsValid = AllIsOK,
     }
 
     /// <summary>
@@ -153,7 +163,10 @@ namespace Torvozo.CashDeskPresentationLayer
         /// <summary>
         /// Fix red.             
         /// </summary>
-        FixRed
+        FixRed,
+        Invalid,
+        Data,
+        Default,
     }
 
     /// <summary>
@@ -223,5 +236,8 @@ namespace Torvozo.CashDeskPresentationLayer
         /// Package product type.
         /// </summary>
         Package = 0x3,
+        Card,
+        Voucher,
+        TransferableVoucher,
     }
 }

@@ -9,6 +9,9 @@ namespace Torvozo.CashDeskPresentationLayer
 
         CommunicationChannelIsNotValid,
 
-        DeviceIdIsNotValid
+        DeviceIdIsNotValid,
+        MissingDeviceId,
+        MissingCommunicationChannel,
+        Valid = FiscalDeviceConfigurationIsValid,
     }
 }

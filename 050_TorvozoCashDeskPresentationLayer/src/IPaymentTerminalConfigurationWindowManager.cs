@@ -114,6 +114,9 @@ namespace Torvozo.CashDeskPresentationLayer
         /// <summary>
         /// DeviceId is invalid.
         /// </summary>
-        DeviceIdIsNotValid
+        DeviceIdIsNotValid,
+        InvalidValues,
+        ConfigurationModificationRefused,
+        Valid = PaymentTerminalConfigurationIsValid,
     }
 }

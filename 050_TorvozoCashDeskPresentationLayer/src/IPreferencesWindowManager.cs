@@ -81,6 +81,8 @@ namespace Torvozo.CashDeskPresentationLayer
         /// <summary>
         /// CheckOnLineStatusInMinutes validity.
         /// </summary>
-        CheckOnLineStatusInMinutesIsNotValid
+        CheckOnLineStatusInMinutesIsNotValid,
+        InvalidValues,
+        Valid,
     }
 }

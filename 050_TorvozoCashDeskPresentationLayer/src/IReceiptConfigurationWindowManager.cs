@@ -135,6 +135,10 @@ namespace Torvozo.CashDeskPresentationLayer
         /// <summary>
         /// Comment validity.
         /// </summary>
-        CommentIsNotValid
+        CommentIsNotValid,
+        InvalidValues,
+        ConfigurationModificationRefused,
+        ShiftManagingModificationRefused,
+        Valid,
     }
 }

@@ -133,6 +133,8 @@ namespace Torvozo.CashDeskPresentationLayer
         /// <summary>
         /// Cancel button is enabled.
         /// </summary>
-        Cancel = 0x0002
+        Cancel = 0x0002,
+        Close = 0x0004,
+        Select = 0x0008,
     }
 }

@@ -25,6 +25,16 @@ namespace Torvozo.CashDeskPresentationLayer
         /// The linked operation.
         /// </summary>
         LinkedOperation,
+        Information,
+        ProductOperation,
+        CustomOperation,
+        Product,
+        OrderProduct,
+        Cancel = CancelOperation,
+        Issue,
+        Command,
+        Refund,
+        Payment = PaymentOperation,
     }
 
     /// <summary>
@@ -43,6 +53,9 @@ namespace Torvozo.CashDeskPresentationLayer
         /// <summary>
         /// Issuing progress is in progress.
         /// </summary>                                                                                                             
-        IssuingInProgress
+        IssuingInProgress,
+        None,
+        Done,
+        Partial,
     }
 }

@@ -164,7 +164,13 @@ namespace TorvoZo.Windows.Forms
 			Top = 0x80,
 			Bottom = 0x100,
 			RightDown = 0x200,
-			TypeListFirst = 0x400
+			TypeListFirst = 0x400,
+			DisplayIconAndReportErrors,
+			RequiredControlsCloseWindow,
+			DetailView,
+			ListValidation,
+			SelectionYesNo,
+			LaunchByValidationKey,
 		}
 
 		[Flags]

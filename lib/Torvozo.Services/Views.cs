@@ -29,7 +29,14 @@ namespace Torvozo.Services
         ListFilter = 16,
         VisibleReadOnly = 32,
         MustBeFilled = 64,
-        DelimitatesLength = 128
+        DelimitatesLength = 128,
+        OnlyAttributesOfCashDesk = 0x0100,
+        NoUserChange = 0x0200,
+        IDemand = 0x0400,
+        ReadOnly = Readonly,
+        NotNull = 0x0800,
+        Unchangeable = 0x1000,
+        LimitedToValues = 0x2000,
     }
 
     /// <summary>
