@@ -388,6 +388,10 @@ Public Module GDeclaration
         EICAdditionalControlBarCode
         ''' <summary>Amount of the main ticket</summary>
         EICMainTicketAmount
+        ''' <summary>Currency code of the order</summary>
+        EICOrderCurrencyCode
+        ''' <summary>Client code given at entry</summary>
+        EICEntryClientCode
     End Enum
 
     ''' <summary>
@@ -867,6 +871,8 @@ Public Module GDeclaration
         ECCUTCommContract
         ''' <summary>Gratuity Surcharge in gcoread</summary>
         ECCUTRideContract
+        ''' <summary>Green card (the control list leaves its zero-price tickets out)</summary>
+        ECCUTGreenCardContract
     End Enum
 
     ''' <summary>

@@ -34,6 +34,19 @@ Public Class GValidity
         Return False
     End Function
 
+    ''' <summary>
+    ''' The label in the expected language, else in the default language, else the validity's own
+    ''' Label tagged with the default language.
+    ''' </summary>
+    Public Shared Function FindBestLabel(ByVal Validity As GValidity, ByVal ExpectedLanguage As GDeclaration.EListLanguage) As GLabelView
+        FindBestLabel = New GLabelView()
+        If Not MLocalizedLabel.Find(Validity.CompanyCode, Validity.Code, Validity.Usage, ExpectedLanguage, GDeclaration.ELocalizationObjectType.EValidity, FindBestLabel) AndAlso
+           Not (ExpectedLanguage <> GGlobal.GDI.DefaultLanguage AndAlso MLocalizedLabel.Find(Validity.CompanyCode, Validity.Code, Validity.Usage, GGlobal.GDI.DefaultLanguage, GDeclaration.ELocalizationObjectType.EValidity, FindBestLabel)) Then
+            FindBestLabel.Label = Validity.Label.Value
+            FindBestLabel.Language = GGlobal.GDI.DefaultLanguage
+        End If
+    End Function
+
     Public Shared Function FindByExternalRef(ByVal ExternalRef As GBasic.GBString) As GBasic.GGenericCollection(Of GValidity)
         Return GGlobal.MTicket.FindValidityByExternalRef(ExternalRef)
     End Function

@@ -83,7 +83,7 @@ Public Class GGDTAPublish
         ' A failed deserialization further down just returns False.
         If ticketCatalogue.Catalogue.Value = "" Then
             'message d'erreur
-            GBasicGBGlobal_definst.GB.Error.InitWithString("Catalogue not found", GDeclaration.EErrorLevel.EHSmallWarning, "GGDTAPublish", System.Reflection.MethodBase.GetCurrentMethod.Name, ticketCatalogue.Partner_Code.Value & "-" & ticketCatalogue.Contract_Code.Value, "", 0, "")
+            GBasicGBGlobal_definst.GB.Error.InitWithString("Catalogue not found", GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GGDTAPublish", System.Reflection.MethodBase.GetCurrentMethod.Name, ticketCatalogue.Partner_Code.Value & "-" & ticketCatalogue.Contract_Code.Value, "", 0, "")
             Return False
         End If
 
@@ -362,7 +362,7 @@ Public Class GGDTAPublish
 
         If ticketCatalogue.Catalogue.Value = "" Then
             'message d'erreur
-            GBasicGBGlobal_definst.GB.Error.InitWithString("Catalogue not found", GDeclaration.EErrorLevel.EHSmallWarning, "GGDTAPublish", System.Reflection.MethodBase.GetCurrentMethod.Name, ticketCatalogue.Partner_Code.Value & "-" & ticketCatalogue.Contract_Code.Value, "", 0, "")
+            GBasicGBGlobal_definst.GB.Error.InitWithString("Catalogue not found", GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GGDTAPublish", System.Reflection.MethodBase.GetCurrentMethod.Name, ticketCatalogue.Partner_Code.Value & "-" & ticketCatalogue.Contract_Code.Value, "", 0, "")
             Return False
         End If
 

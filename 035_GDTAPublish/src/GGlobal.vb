@@ -72,6 +72,7 @@ Module GGlobal
         EInconstantTicketPrintableValue = 34
         EInconstantTicketCodingValue = 35
         EPeriodTooShort = 36
+        ETicketObjectTypeDoNotMatchProductObjectType = 37
     End Enum
 
     ''' <summary>
@@ -83,7 +84,7 @@ Module GGlobal
     End Sub
     Friend Sub InitError(ByVal message As String, ByVal Info As String, ByVal className As String, ByVal methodName As String)
         With GBasicGBGlobal_definst.GB.Error
-            .InitWithString(message, GDeclaration.EErrorLevel.ELError, className, methodName, Info, "", 0, "")
+            .InitWithString(message, GBasic.GDeclaration.EErrorLevel.ELError, className, methodName, Info, "", 0, "")
             MLog.Log(SelraLia.TraceLevel.Error, String.Format("{0}; Info=[{1}]", .message.Message, .Info))
         End With
     End Sub
@@ -93,7 +94,7 @@ Module GGlobal
     ''' </summary>
     Friend Sub InitWarning(ByVal errNum As EPublishMessages, ByVal Info As String, ByVal className As String, ByVal methodName As String)
         With GBasicGBGlobal_definst.GB.Error
-            .InitWithString(GetPublishMessage(errNum), GDeclaration.EErrorLevel.EHSmallWarning, "", "", Info, "", CInt(errNum), "")
+            .InitWithString(GetPublishMessage(errNum), GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "", "", Info, "", CInt(errNum), "")
             MLog.Log(SelraLia.TraceLevel.Warning, String.Format("{0}; Info=[{1}]", .message.Message, .Info))
         End With
     End Sub

@@ -105,9 +105,9 @@ Public Class GLogMaker
     End If
     ' Only EError and EWarning levels write a row; any other level leaves the log unchanged.
     Select Case err.Level
-      Case GDeclaration.EErrorLevel.ELError
+      Case GBasic.GDeclaration.EErrorLevel.ELError
         AddLine("<font color=""#FF0000"">" & GetMessage(GLogMaker.ELogMaker.EError) & "</font>", "<font color=""#FF0000"">" & s & "</font>")
-      Case GDeclaration.EErrorLevel.EHSmallWarning
+      Case GBasic.GDeclaration.EErrorLevel.EHSmallWarning
         AddLine(GetMessage(GLogMaker.ELogMaker.EWarning), s)
     End Select
   End Sub
@@ -141,7 +141,7 @@ Public Class GLogMaker
   End Enum
 
   Private Function GetMessage(code As GLogMaker.ELogMaker) As String
-    Return MMessage.FindMessage(3, CShort(code))
+    Return GGDTAPublish.MMessage.FindMessage(3, CShort(code))
   End Function
 
 End Class

@@ -297,7 +297,7 @@ Public Class GPublisher
             'Saison
             .Season = New GDTACommon.Season
             .Season.ActualSeasonStartDate = GGlobal.GDataGDGlobal_definst.GD.GDConfig.StartDate.Value
-            .Season.ActualSeasonEndDate = GGlobal.GDataGDGlobal_definst.GD.GDConfig.EndDate.Value()
+            .Season.ActualSeasonEndDate = GGlobal.GDataGDGlobal_definst.GD.GDConfig.EndDate.Value
 
             ' The next season starts at midnight of the day after the current end and ends one
             ' year after the current end. A season ending at 17:00 gives a next start at 00:00 the
@@ -852,7 +852,7 @@ Public Class GPublisher
         For Each mi As GTmpMoreInfo In MoreInfoList
             Dim attrType As GDTACommon.AttributeType
             Select Case mi.MIType
-                Case GData.GDeclaration.EMoreInfoType.EListOfValues
+                Case GData.GDeclaration.EMoreInfoType.EMITList
                     '--Attributes de type StringAttributeType et Valeurs possibles = Item de Liste
                     attrType = New GDTACommon.EnumAttributeType
                     With CType(attrType, GDTACommon.EnumAttributeType)
@@ -891,22 +891,22 @@ Public Class GPublisher
 
                         .EnumAttributeItems = eal.ToArray()
                     End With
-                Case GData.GDeclaration.EMoreInfoType.ERegularExpression
+                Case GData.GDeclaration.EMoreInfoType.EMITText
                     '--StringAttributeType avec Format via regular expression
                     attrType = New GDTACommon.StringAttributeType
                     With CType(attrType, GDTACommon.StringAttributeType)
                         .RegularExpression = mi.RegExp.Value
                     End With
-                Case GData.GDeclaration.EMoreInfoType.EBoolean
+                Case GData.GDeclaration.EMoreInfoType.EMITBoolean
                     attrType = New GDTACommon.BooleanAttributeType
 
-                Case GData.GDeclaration.EMoreInfoType.EDate
+                Case GData.GDeclaration.EMoreInfoType.EMITDate
                     attrType = New GDTACommon.DateAttributeType
 
-                Case GData.GDeclaration.EMoreInfoType.EDateTime
+                Case GData.GDeclaration.EMoreInfoType.EMITDateTime
                     attrType = New GDTACommon.DateTimeAttributeType
 
-                Case GData.GDeclaration.EMoreInfoType.ELong
+                Case GData.GDeclaration.EMoreInfoType.EMITLong
                     attrType = New GDTACommon.LongAttributeType
 
                     With CType(attrType, GDTACommon.LongAttributeType)
@@ -916,7 +916,7 @@ Public Class GPublisher
 
                     End With
 
-                Case GData.GDeclaration.EMoreInfoType.EULong
+                Case GData.GDeclaration.EMoreInfoType.EMITUlong
                     attrType = New GDTACommon.UnsignedLongAttributeType
 
                     With CType(attrType, GDTACommon.UnsignedLongAttributeType)
@@ -924,7 +924,7 @@ Public Class GPublisher
                         .MinIncludedSpecified = GMoreInfo.GetValue(mi.MaxValue.Value, .MinIncluded)
                     End With
 
-                Case GData.GDeclaration.EMoreInfoType.EInteger
+                Case GData.GDeclaration.EMoreInfoType.EMITInteger
                     attrType = New GDTACommon.IntAttributeType
                     With CType(attrType, GDTACommon.IntAttributeType)
                         .MaxIncludedSpecified = GMoreInfo.GetValue(mi.MaxValue.Value, .MaxIncluded)
@@ -1371,7 +1371,7 @@ Public Class GPublisher
 
             ' Image more infos are left out of the attribute map because they only drive
             ' PhotoRequired on the product.
-            If mimpg.MIType <> GData.GDeclaration.EMoreInfoType.EImage Then
+            If mimpg.MIType <> GData.GDeclaration.EMoreInfoType.EMITPhoto Then
                 Attributes.Add(New GDTACommon.AttributeMapItem(attrMapKey, attrMapValue))
             End If
         Next mimpg
@@ -1563,13 +1563,13 @@ Public Class GPublisher
 
                     '--Usage 
                     Select Case ap.lOptional
-                        Case GData.GDeclaration.ELinkTicketType.EMandatory
+                        Case GData.GDeclaration.ELinkTicketType.ELTTMandatory
                             .UsageType = GDTACommon.AdditionalProductUsageEnum.Mandatory
 
-                        Case GData.GDeclaration.ELinkTicketType.EOptional
+                        Case GData.GDeclaration.ELinkTicketType.ELTTOptional
                             .UsageType = GDTACommon.AdditionalProductUsageEnum.Optional
 
-                        Case GData.GDeclaration.ELinkTicketType.ERecommended
+                        Case GData.GDeclaration.ELinkTicketType.ELTTRecommended
                             .UsageType = GDTACommon.AdditionalProductUsageEnum.Recommended
                     End Select
                 End With
@@ -1730,7 +1730,7 @@ Public Class GPublisher
             Return False
         End If
 
-        catalogTMP.Contract = New GContract
+        catalogTMP.Contract = New GDta.GContract
         bOK = catalogTMP.Contract.Find(__pc.Contract_CompanyCode, __pc.Contract_Code)
         If bOK = False Then
             InitError(EPublishMessages.EContractNotFound, __pc.Contract_CompanyCode.Value & "-" & __pc.Contract_Code.Value, _
@@ -1899,7 +1899,7 @@ Public Class GPublisher
                 Else
                     sQuery = "SELECT DISTINCT T.CompanyCode, T.Code, T.MinUnit, T.MaxUnit"
                     sQuery = sQuery & " FROM GroupTicket as GT, Ticket as T"
-                    sQuery = sQuery & " WHERE GT.Group_Type" & GGlobal.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.ETicket).VBtoSQLEgal()
+                    sQuery = sQuery & " WHERE GT.Group_Type" & GGlobal.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCGEO).VBtoSQLEgal()
                     sQuery = sQuery & groupTicketList.MakeSQLLimitEgal("GT.Group_Code", "GT.CompanyCode", False)
                     sQuery = sQuery & " AND T.Code = GT.Ticket_Code"
                     sQuery = sQuery & " AND T.MinUnit = GT.Ticket_MinUnit"
@@ -2432,7 +2432,7 @@ Public Class GPublisher
             ' is skipped.
             If tpg.Ticket.Usage >= Usage Then
                 '--Photo obligatoire ou optionnelle
-                If MI.MIType = GData.GDeclaration.EMoreInfoType.EImage Then
+                If MI.MIType = GData.GDeclaration.EMoreInfoType.EMITPhoto Then
                     If MI.FreeEdit.Value Then
                         PhotoRequired = GDTACommon.NoOptionalMandatoryEnum.optional
                     Else

@@ -65,7 +65,7 @@ Friend Class GTmpProxy
         Return _SupportedChipTypes
     End Function
     Public Function GetCalendar(ByVal key As GTmpKey, ByRef calendar As GData.GCalendar) As Boolean
-        calendar = GData.GDataProxy.GetCalendar(key.GetCompanyCode(), key.GetCode(), GData.GDeclaration.ECalendarType.Ticket)
+        calendar = GData.GDataProxy.GetCalendar(key.GetCompanyCode(), key.GetCode(), GData.GDeclaration.ECalendarType.ECATPrice)
         Return Not calendar Is Nothing
     End Function
 

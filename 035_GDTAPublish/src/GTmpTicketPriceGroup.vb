@@ -141,7 +141,7 @@ Friend Class GTmpTicket
         ' Only a ticket that is not controlled, not printable and has periodical validity is
         ' merchandise. Any one of the three conditions makes it a ticket product. Or evaluates all
         ' three operands.
-        If Me.IsControlled Or Me.Printable.Value Or (Me.ValidityDateType <> GData.GDeclaration.EValidityDateMode.PeriodicalValidityDate) Then
+        If Me.IsControlled Or Me.Printable.Value Or (Me.ValidityDateType <> GData.GDeclaration.EValidityDateMode.EVDMUnit) Then
             Return GGlobal.EProductObjectType.TicketProduct
         Else
             Return GGlobal.EProductObjectType.Merchandize

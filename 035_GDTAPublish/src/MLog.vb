@@ -75,7 +75,7 @@ Friend Module MLog
                 txt.Append(itm.Value.EndDate.Value.ToString("dd/MM/yy hh:mm:ss") + "   ")
                 ' Price_Price lists hold amounts and are formatted in the main currency. Every
                 ' other type holds percentages.
-                If list.Type = GData.GDeclaration.EPriceGroupType.Price_Price Then
+                If list.Type = GData.GDeclaration.EPriceGroupType.EPGDescribed Then
                     If itm.Value.Price.DoubleIsNull Then
                         ' When the price is null, padding stands in for it so the following column
                         ' stays roughly in place.

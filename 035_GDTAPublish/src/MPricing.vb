@@ -17,7 +17,7 @@ Friend Module MPricing
 
         Public DefaultPrice As New GBDouble
         Public DefaultMoreUnitPrice As New GBDouble
-        Public Type As GData.GDeclaration.EPriceGroupType = GData.GDeclaration.EPriceGroupType.VENTE
+        Public Type As GData.GDeclaration.EPriceGroupType = GData.GDeclaration.EPriceGroupType.EPGDescribed
 
         Sub New()
             MyBase.New()
@@ -77,7 +77,7 @@ Friend Module MPricing
         'Recherche de la période normale pour le ticket dans le PriceGroup
 
         Select Case tpg.Ticket.PriceMode
-            Case GData.GDeclaration.ETicketPriceMode.MANUEL, GData.GDeclaration.ETicketPriceMode.GRATUIT
+            Case GData.GDeclaration.ETicketPriceMode.ETPMManualPrice, GData.GDeclaration.ETicketPriceMode.ETPMManualUnit
                 InitError(GGlobal.EPublishMessages.EManualPriceModeNotManaged, tpg.GetKey, System.Reflection.MethodBase.GetCurrentMethod.Name)
                 Return False
         End Select
@@ -86,7 +86,7 @@ Friend Module MPricing
         rc = proxy.GetCalendar(New GTmpKey(tpg.PriceGroup.Calendar_CompanyCode, tpg.PriceGroup.Calendar_Code), Calendar)
         If Not rc Then Return False
         Select Case tpg.PriceGroup.PGType
-            Case GData.GDeclaration.EPriceGroupType.REMISE
+            Case GData.GDeclaration.EPriceGroupType.EPGDiscount
 
                 Dim LocalList As New GPricePeriodList
                 rc = GetPricePeriodList(tpg.Ticket, tpg.PriceGroup, Calendar.PeriodType_Code, StartDate, EndDate, False, LocalList)
@@ -115,7 +115,7 @@ Friend Module MPricing
                 MLog.Log(TraceLevel.Verbose, "   Prices after merging for " & tpg.Ticket.GetKey)
                 MLog.Log(TraceLevel.Verbose, list)
 
-            Case GData.GDeclaration.EPriceGroupType.VENTE
+            Case GData.GDeclaration.EPriceGroupType.EPGDescribed
 
                 'Recherche de la première période des prix normaux
                 rc = GetPricePeriodList(tpg.Ticket, tpg.PriceGroup, Calendar.PeriodType_Code, StartDate, EndDate, False, list)
@@ -228,13 +228,13 @@ Friend Module MPricing
         req = "SELECT PriceGroup.CompanyCode, PriceGroup.Code as PGCode, PriceGroup.Calendar_Type, PriceGroup.Calendar_Code,"
         req = req & "PriceGroup.Calendar_CompanyCode,PeriodType.Code, Period.StartDate, Period.EndDate,"
         Select Case PriceGroup.PGType
-            Case GData.GDeclaration.EPriceGroupType.REMISE
+            Case GData.GDeclaration.EPriceGroupType.EPGDiscount
 
                 ' Discount columns are aliased to Price and MoreUnitPrice so the reading loop
                 ' below works for both group types.
                 req = req & "Price.DiscountPrice as Price, Price.DiscountMoreUnitPrice as MoreUnitPrice"
 
-            Case GData.GDeclaration.EPriceGroupType.VENTE
+            Case GData.GDeclaration.EPriceGroupType.EPGDescribed
 
                 req = req & "Price.Price, Price.MoreUnitPrice"
 
@@ -268,11 +268,11 @@ Friend Module MPricing
         req = req & " AND PriceGroup.Type=" & PriceGroup.PGType
 
         Select Case PriceGroup.PGType
-            Case GData.GDeclaration.EPriceGroupType.REMISE
+            Case GData.GDeclaration.EPriceGroupType.EPGDiscount
 
                 req = req & " AND Price.DiscountPrice<>" & periodPrice.VBtoSQL
 
-            Case GData.GDeclaration.EPriceGroupType.VENTE
+            Case GData.GDeclaration.EPriceGroupType.EPGDescribed
 
                 req = req & " AND Price.Price<>" & periodPrice.VBtoSQL
 
@@ -324,11 +324,11 @@ Friend Module MPricing
                 req = "SELECT PeriodType.Code,"
 
                 Select Case PriceGroup.PGType
-                    Case GData.GDeclaration.EPriceGroupType.REMISE
+                    Case GData.GDeclaration.EPriceGroupType.EPGDiscount
 
                         req = req & "Price.DiscountPrice as Price, Price.DiscountMoreUnitPrice as MoreUnitPrice"
 
-                    Case GData.GDeclaration.EPriceGroupType.VENTE
+                    Case GData.GDeclaration.EPriceGroupType.EPGDescribed
 
                         req = req & "Price.Price, Price.MoreUnitPrice"
 
@@ -358,11 +358,11 @@ Friend Module MPricing
                 req = req & " AND PriceGroup.Type=" & PriceGroup.PGType
 
                 Select Case PriceGroup.PGType
-                    Case GData.GDeclaration.EPriceGroupType.REMISE
+                    Case GData.GDeclaration.EPriceGroupType.EPGDiscount
 
                         req = req & " AND Price.DiscountPrice<>" & periodPrice.VBtoSQL
 
-                    Case GData.GDeclaration.EPriceGroupType.VENTE
+                    Case GData.GDeclaration.EPriceGroupType.EPGDescribed
 
                         req = req & " AND Price.Price<>" & periodPrice.VBtoSQL
 
@@ -453,8 +453,8 @@ Friend Module MPricing
                 ' For REMISE the result is base * (100 - discount) / 100, so a base of 40 with a
                 ' discount of 25 gives 30. Otherwise the own price is used when it is above 0,
                 ' else the base price.
-                list(key).Price.Value = CalculatePrice(list(key).Price.Value, listBase(key).Price.Value, False, list.Type = GData.GDeclaration.EPriceGroupType.REMISE)
-                list(key).MoreUnitPrice.Value = CalculatePrice(list(key).MoreUnitPrice.Value, listBase(key).MoreUnitPrice.Value, False, list.Type = GData.GDeclaration.EPriceGroupType.REMISE)
+                list(key).Price.Value = CalculatePrice(list(key).Price.Value, listBase(key).Price.Value, False, list.Type = GData.GDeclaration.EPriceGroupType.EPGDiscount)
+                list(key).MoreUnitPrice.Value = CalculatePrice(list(key).MoreUnitPrice.Value, listBase(key).MoreUnitPrice.Value, False, list.Type = GData.GDeclaration.EPriceGroupType.EPGDiscount)
 
                 ResultList.Add(key, list(key))
             Next
@@ -463,19 +463,19 @@ Friend Module MPricing
             ' no later than list1. BaseOn1 is True when listBase ends up as list1.
             If list.Keys(0) >= listBase.Keys(0) Then
                 ' Déterminer la table de base (qui viens de remiser)
-                ResultList = MergeLists(list, listBase, False, list.Type = GData.GDeclaration.EPriceGroupType.REMISE)
+                ResultList = MergeLists(list, listBase, False, list.Type = GData.GDeclaration.EPriceGroupType.EPGDiscount)
             Else
-                ResultList = MergeLists(listBase, list, True, list.Type = GData.GDeclaration.EPriceGroupType.REMISE)
+                ResultList = MergeLists(listBase, list, True, list.Type = GData.GDeclaration.EPriceGroupType.EPGDiscount)
             End If
         End If
         ' The result is always typed VENTE, so a later Merge with public prices takes the
         ' non-discount path.
-        ResultList.Type = GData.GDeclaration.EPriceGroupType.VENTE
+        ResultList.Type = GData.GDeclaration.EPriceGroupType.EPGDescribed
 
         ' Defaults combine by the same rule. For a discount, a null default on either side gives a
         ' null default.
-        ResultList.DefaultPrice.Value = CalculatePrice(list.DefaultPrice.Value, listBase.DefaultPrice.Value, False, list.Type = GData.GDeclaration.EPriceGroupType.REMISE)
-        ResultList.DefaultMoreUnitPrice.Value = CalculatePrice(list.DefaultMoreUnitPrice.Value, listBase.DefaultMoreUnitPrice.Value, False, list.Type = GData.GDeclaration.EPriceGroupType.REMISE)
+        ResultList.DefaultPrice.Value = CalculatePrice(list.DefaultPrice.Value, listBase.DefaultPrice.Value, False, list.Type = GData.GDeclaration.EPriceGroupType.EPGDiscount)
+        ResultList.DefaultMoreUnitPrice.Value = CalculatePrice(list.DefaultMoreUnitPrice.Value, listBase.DefaultMoreUnitPrice.Value, False, list.Type = GData.GDeclaration.EPriceGroupType.EPGDiscount)
 
         Return ResultList
 
@@ -683,9 +683,9 @@ Friend Module MPricing
                 If BaseOn1 Then
                     ' Rounded with the main currency's commercial rounding. For example, d1 = 40
                     ' and d2 = 25 gives 30.
-                    Return GGlobal.GDataGDGlobal_definst.GD.MainCurrency.CalculateBusinessAmount(d1 * (100 - d2) / 100, GData.GDeclaration.ERoundMode.COMMERCIAL)
+                    Return GGlobal.GDataGDGlobal_definst.GD.MainCurrency.CalculateBusinessAmount(d1 * (100 - d2) / 100, GData.GDeclaration.ERoundMode.ERMSymetric)
                 Else
-                    Return GGlobal.GDataGDGlobal_definst.GD.MainCurrency.CalculateBusinessAmount(d2 * (100 - d1) / 100, GData.GDeclaration.ERoundMode.COMMERCIAL)
+                    Return GGlobal.GDataGDGlobal_definst.GD.MainCurrency.CalculateBusinessAmount(d2 * (100 - d1) / 100, GData.GDeclaration.ERoundMode.ERMSymetric)
                 End If
             End If
         Else
@@ -727,7 +727,7 @@ Friend Module MPricing
         If Priceperiod.MoreUnitPrice.DoubleIsNull Then
             ' Without a more-unit price the price is scaled and rounded. Price 20 with MinUnit 1
             ' and Usage 3 gives 60.
-            Priceperiod.Price.Value = GGlobal.GDataGDGlobal_definst.GD.MainCurrency.CalculateBusinessAmount(Priceperiod.Price.Value * Ticket.Usage / Ticket.MinUnit, GData.GDeclaration.ERoundMode.COMMERCIAL)
+            Priceperiod.Price.Value = GGlobal.GDataGDGlobal_definst.GD.MainCurrency.CalculateBusinessAmount(Priceperiod.Price.Value * Ticket.Usage / Ticket.MinUnit, GData.GDeclaration.ERoundMode.ERMSymetric)
         Else
             ' Price 20, more-unit 8, MinUnit 1 and Usage 3 gives 20 + 2 * 8 = 36, with no
             ' rounding.

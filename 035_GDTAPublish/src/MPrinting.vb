@@ -85,8 +85,8 @@ Module MPrinting
                 ' Every EPFType value from eSale up to eCancel inclusive is visited, by numeric
                 ' order. The printable check below only passes for eSale and eCancel, but the
                 ' linked-ticket loop further down runs for every value in the range.
-                For printingType As GD.GDeclaration.EPFType = GD.GDeclaration.EPFType.eSale To GD.GDeclaration.EPFType.eCancel
-                    If printingType = GD.GDeclaration.EPFType.eSale Then
+                For printingType As GD.GDeclaration.EPFType = GD.GDeclaration.EPFType.EPFTSale To GD.GDeclaration.EPFType.EPFTCancel
+                    If printingType = GD.GDeclaration.EPFType.EPFTSale Then
                         Dim supportlist As New List(Of GData.GSupport)
                         ' Variable support: only the one support named on the ticket is looked up.
                         ' Otherwise every support of the price group is collected.
@@ -98,7 +98,7 @@ Module MPrinting
                                 supportlist.Add(support)
                             End If
                         Else
-                            retour = tpg.Ticket.FindAllSupportsInPG(tpg.PriceGroup.CompanyCode, tpg.PriceGroup.Code, GData.GDeclaration.ETicketSupportType.Support, supportlist)
+                            retour = tpg.Ticket.FindAllSupportsInPG(tpg.PriceGroup.CompanyCode, tpg.PriceGroup.Code, GData.GDeclaration.ETicketSupportType.ETSTSale, supportlist)
                         End If
 
                         If retour Then
@@ -137,7 +137,7 @@ Module MPrinting
                     ' And binds tighter than OrElse, so this reads as (sale And Printable) OrElse
                     ' (cancel And CRetraining). And does not short-circuit, so both Value
                     ' properties are always read.
-                    If printingType = GD.GDeclaration.EPFType.eSale And tpg.Ticket.Printable.Value OrElse (printingType = GD.GDeclaration.EPFType.eCancel And tpg.Ticket.CRetraining.Value) Then
+                    If printingType = GD.GDeclaration.EPFType.EPFTSale And tpg.Ticket.Printable.Value OrElse (printingType = GD.GDeclaration.EPFType.EPFTCancel And tpg.Ticket.CRetraining.Value) Then
                         pf = New GD.GPrintingFormat
                         retour = GGlobal.GDataGDGlobal_definst.GD.FindPrintingFormatForOPOS(tpg.PriceGroup.CompanyCode, tpg.PriceGroup.Code, tpg.Ticket, printingType, pfList)
 
@@ -176,7 +176,7 @@ Module MPrinting
                                 ' known whether the mask will be published. A format whose fields
                                 ' all map to nothing is still referenced here, even though it is
                                 ' not added to PrintMasks.
-                                If printingType = GD.GDeclaration.EPFType.eSale Then
+                                If printingType = GD.GDeclaration.EPFType.EPFTSale Then
                                     tpg.SalePrintMaskIds.Add(pmMapId, key.GetKey)
                                 Else
                                     tpg.CancelPrintMaskIds.Add(pmMapId, key.GetKey)
@@ -264,7 +264,7 @@ Module MPrinting
                         Else
                             ' A missing printing format is fatal only for a sale. The cancel pass
                             ' may have none.
-                            If printingType = GD.GDeclaration.EPFType.eSale Then
+                            If printingType = GD.GDeclaration.EPFType.EPFTSale Then
                                 InitError(GGlobal.EPublishMessages.ENoPrintingFormat, tpg.Ticket.GetKey & " " & tpg.PriceGroup.GetKey, System.Reflection.MethodBase.GetCurrentMethod.Name)
                                 Return False
                             Else
@@ -363,7 +363,7 @@ Module MPrinting
                             Else
                                 ' Same rule for linked tickets: only a missing sale format aborts
                                 ' the publication.
-                                If printingType = GD.GDeclaration.EPFType.eSale Then
+                                If printingType = GD.GDeclaration.EPFType.EPFTSale Then
                                     InitError(GGlobal.EPublishMessages.ENoPrintingFormat, linkedTicket.GetKey & " " & tpg.PriceGroup.GetKey, System.Reflection.MethodBase.GetCurrentMethod.Name)
                                     Return False
                                 Else
@@ -428,7 +428,7 @@ Module MPrinting
 
 
         ' Reverse style prints white text on a black frame. Otherwise the text is black on white.
-        If (tf.Style And GD.GDeclaration.EFieldStyle.eReverse) = GD.GDeclaration.EFieldStyle.eReverse Then
+        If (tf.Style And GDevice.GDeclaration.EFieldStyle.eReverse) = GDevice.GDeclaration.EFieldStyle.eReverse Then
             pmi.Frame.FrameColor.B = 0
             pmi.Frame.FrameColor.G = 0
             pmi.Frame.FrameColor.R = 0
@@ -448,15 +448,15 @@ Module MPrinting
 
         Dim styleList As New List(Of FontStyleEnum)
 
-        If (tf.Style And GD.GDeclaration.EFieldStyle.EFSBold) = GD.GDeclaration.EFieldStyle.EFSBold Then
+        If (tf.Style And GDevice.GDeclaration.EFieldStyle.EFSBold) = GDevice.GDeclaration.EFieldStyle.EFSBold Then
             styleList.Add(FontStyleEnum.Bold)
         End If
 
-        If (tf.Style And GD.GDeclaration.EFieldStyle.EFSUnderLine) = GD.GDeclaration.EFieldStyle.EFSUnderLine Then
+        If (tf.Style And GDevice.GDeclaration.EFieldStyle.EFSUnderLine) = GDevice.GDeclaration.EFieldStyle.EFSUnderLine Then
             styleList.Add(FontStyleEnum.Underline)
         End If
 
-        If (tf.Style And GD.GDeclaration.EFieldStyle.EFSItalic) = GD.GDeclaration.EFieldStyle.EFSItalic Then
+        If (tf.Style And GDevice.GDeclaration.EFieldStyle.EFSItalic) = GDevice.GDeclaration.EFieldStyle.EFSItalic Then
             styleList.Add(FontStyleEnum.Italic)
         End If
 
@@ -765,12 +765,12 @@ Module MPrinting
         End If
 
         Select Case TF.ULCase
-            Case GD.GDeclaration.EFieldULCase.eLowerCase
+            Case GD.GDeclaration.EFieldULCase.EFULCLower
                 ' ToLower and ToUpper use the current culture.
                 Value = Value.ToLower
-            Case GD.GDeclaration.EFieldULCase.eUpperCase
+            Case GD.GDeclaration.EFieldULCase.EFULCUpper
                 Value = Value.ToUpper
-            Case GD.GDeclaration.EFieldULCase.eCapitalize
+            Case GD.GDeclaration.EFieldULCase.EFULFirstUpper
                 ' Capitalize uppercases the first character and lowercases the rest. One
                 ' character, or an empty string, is simply uppercased.
                 If Value.Length > 1 Then
@@ -802,47 +802,47 @@ Module MPrinting
 
         Select Case TF.InfoCode
 
-            Case GD.GDeclaration.EInfoCode.eCompanyCode
+            Case GD.GDeclaration.EInfoCode.EICCompanyCode
                 pmi = New TextPrintItemFixText
                 pmi.Text = FormatFixedText(TF, catalogTMP.Company.Code.Value)
                 TextPrintItems.Add(pmi)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.eCompanyName
+            Case GD.GDeclaration.EInfoCode.EICCompanyName
                 pmi = New TextPrintItemFixText
                 pmi.Text = FormatFixedText(TF, catalogTMP.Company.Name.Value)
                 TextPrintItems.Add(pmi)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ECashierNumber
+            Case GD.GDeclaration.EInfoCode.EICUserCode
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.CashierNumber
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ECashierName
+            Case GD.GDeclaration.EInfoCode.EICUserName
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.CashierName
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ECashDeskNumber
+            Case GD.GDeclaration.EInfoCode.EICCashDeskCode
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.CashDeskNumber
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ECashDeskName
+            Case GD.GDeclaration.EInfoCode.EICCashDeskLabel
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.CashDeskName
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ECashDeskModel_Code
+            Case GD.GDeclaration.EInfoCode.EICCashDeskModelCode
                 pmi = New TextPrintItemFixText
                 pmi.Text = FormatFixedText(TF, catalogTMP.CashDeskModel.Code.Value)
                 TextPrintItems.Add(pmi)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ETicketSellerName
+            Case GD.GDeclaration.EInfoCode.EICCashDeskModelLabel
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.TicketSellerName
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ETicketCode
+            Case GD.GDeclaration.EInfoCode.EICTicketCode
                 ' The attribute name strings must match the cases in GetAttributeValue and
                 ' SetPrintValue exactly; a mismatch yields an empty value.
                 If Not PrintAttributes.ExistItem("TicketCode") Then
@@ -855,7 +855,7 @@ Module MPrinting
                 pmif.AttributeKey = "TicketCode"
                 TextPrintItems.Add(pmif)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ETicketLabel
+            Case GD.GDeclaration.EInfoCode.EICTicketLabel
                 If Not PrintAttributes.ExistItem("TicketLabel") Then
                     PrintAttributes.Add("TicketLabel", "TicketLabel")
                 End If
@@ -866,7 +866,7 @@ Module MPrinting
                 pmif.AttributeKey = "TicketLabel"
                 TextPrintItems.Add(pmif)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ECustomerType_Code
+            Case GD.GDeclaration.EInfoCode.EICCustomerType
                 If Not PrintAttributes.ExistItem("CustomerType") Then
                     PrintAttributes.Add("CustomerType", "CustomerType")
                 End If
@@ -877,7 +877,7 @@ Module MPrinting
                 pmif.AttributeKey = "CustomerType"
                 TextPrintItems.Add(pmif)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ECustomerType_Label
+            Case GD.GDeclaration.EInfoCode.EICCustomerTypeLabel
                 If Not PrintAttributes.ExistItem("CustomerTypeLabel") Then
                     PrintAttributes.Add("CustomerTypeLabel", "CustomerTypeLabel")
                 End If
@@ -888,7 +888,7 @@ Module MPrinting
                 pmif.AttributeKey = "CustomerTypeLabel"
                 TextPrintItems.Add(pmif)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ETicketType
+            Case GD.GDeclaration.EInfoCode.EICTicketType
                 If Not PrintAttributes.ExistItem("TicketType") Then
                     PrintAttributes.Add("TicketType", "TicketType")
                 End If
@@ -899,7 +899,7 @@ Module MPrinting
                 pmif.AttributeKey = "TicketType"
                 TextPrintItems.Add(pmif)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EUnitTicket
+            Case GD.GDeclaration.EInfoCode.EICUnitTicket
                 If Not PrintAttributes.ExistItem("UnitTicket") Then
                     PrintAttributes.Add("UnitTicket", "UnitTicket")
                 End If
@@ -910,7 +910,7 @@ Module MPrinting
                 pmif.AttributeKey = "UnitTicket"
                 TextPrintItems.Add(pmif)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EUseTicket
+            Case GD.GDeclaration.EInfoCode.EICUseTicket
                 If Not PrintAttributes.ExistItem("UseTicket") Then
                     PrintAttributes.Add("UseTicket", "UseTicket")
                 End If
@@ -921,19 +921,19 @@ Module MPrinting
                 pmif.AttributeKey = "UseTicket"
                 TextPrintItems.Add(pmif)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ESaleQuantity
+            Case GD.GDeclaration.EInfoCode.EICSaleQuantity
                 'technicalId renvoie a la chaine de reference StringPrints de GSD
                 'Données saisies dans paye.DataCap
                 'Pb : si in ne met pas de préfixe quantity, le texte saisi devient nouveau Attribut dans la compil
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".SaleQuantity", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.ENumTicket
+            Case GD.GDeclaration.EInfoCode.EICNumTicket
                 'technicalId Renvoie à la chaine de reference StringPrints de GSD
                 'Données saisies dans paye.DataCap
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".NumTicket", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
             ' Both codes print the same order total placeholder.
-            Case GD.GDeclaration.EInfoCode.EOrderTotalPrice, GD.GDeclaration.EInfoCode.eOrderAmount
+            Case GD.GDeclaration.EInfoCode.EICAmount, GD.GDeclaration.EInfoCode.EICTransactionAmount
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.OrderTotalPrice
                 TextPrintItems.Add(pmid)
@@ -941,11 +941,11 @@ Module MPrinting
             ' A Visual Basic Case with no statements does not fall through to the next Case.
             ' EOrderCurrency_Code and EEntryClientCode therefore add no item, log no warning and
             ' return False.
-            Case GD.GDeclaration.EInfoCode.EOrderCurrency_Code
+            Case GD.GDeclaration.EInfoCode.EICOrderCurrencyCode
             ' Empty branch as well. It produces nothing and does not share the EValidFrom handling
             ' below.
-            Case GD.GDeclaration.EInfoCode.EEntryClientCode
-            Case GD.GDeclaration.EInfoCode.EValidFrom
+            Case GD.GDeclaration.EInfoCode.EICEntryClientCode
+            Case GD.GDeclaration.EInfoCode.EICStartValidityDate
 
                 'Tous les champs de type datevalidFrom sont traduit par le champ _VALIDITY_START dans la commande DC
                 'Remarque : aucune différence entre le champ DF et TF de GSD
@@ -958,7 +958,7 @@ Module MPrinting
                 pmid.FormatString = GetFormat(TF.DisplayFormat)
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EValidUntil
+            Case GD.GDeclaration.EInfoCode.EICStopValidityDate
 
                 'Tous les champs de type datevalidUntil sont traduit par le champ _VALIDITY_END dans la commande DC
                 'Remarque : aucune différence entre le champ DF et TF de GSD
@@ -967,77 +967,77 @@ Module MPrinting
                 pmid.FormatString = GetFormat(TF.DisplayFormat)
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EAccountingDate
+            Case GD.GDeclaration.EInfoCode.EICAccountingDate
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".AccountingDate", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EOrderDate
+            Case GD.GDeclaration.EInfoCode.EICCurrentDate
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.OrderDate
                 pmid.FormatString = GetFormat(TF.DisplayFormat)
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ECurrentHour
+            Case GD.GDeclaration.EInfoCode.EICCurrentHour
                 'Techniquement converti en Date supplémentaire dans la commande
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".CurrentHour", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EDayCode
+            Case GD.GDeclaration.EInfoCode.EICDayCode
 
                 'DayCode correspond a l'attribute du bloc ValidityInfo
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".DayCode", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EFrancAmount
+            Case GD.GDeclaration.EInfoCode.EICTransactionAmountEURO
                 'technicalID est traduit dans la commande DC par le champ Amount en EUR avec une conversion FR
                 'Donnee saisie dans paye.MoneyCap
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".AmountEURO", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EPaymentType_Code
+            Case GD.GDeclaration.EInfoCode.EICPaymentType
                 'pas casse en paiement multiple
                 'Donnee saisie dans Order.Header ?
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.PaymentType
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EPaymentAmount
+            Case GD.GDeclaration.EInfoCode.EICPaymentAmount
                 'contructeur attendu en TTC
                 'Donnee saisie dans paye.MoneyCap)
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".PaymentAmount", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.ETax
+            Case GD.GDeclaration.EInfoCode.EICTax
                 'contructeur attendu en TTC
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".Tax", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EEuroTicketPrice
+            Case GD.GDeclaration.EInfoCode.EICEuroTicketPrice
                 'contructeur attendu en TTC
                 'Donnee saisie dans paye.MoneyCap
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".EuroTicketPrice", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EB2BUID
+            Case GD.GDeclaration.EInfoCode.EICContractCusTomerCode
                 'string saisie dans Order.Header.FlowInfo.
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2BUID
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2BExpiryStartDate
+            Case GD.GDeclaration.EInfoCode.EICStartSeasonDate
 
                 pmi = New TextPrintItemFixText
                 'pas utile car chaine fixe dans la réalité
                 pmi.Text = FormatFixedText(TF, GGlobal.GDataGDGlobal_definst.GD.GDConfig.StartDate.FormatString(GetFormat(TF.DisplayFormat)))
                 TextPrintItems.Add(pmi)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2BExpiryEndDate
+            Case GD.GDeclaration.EInfoCode.EICEndSeasonDate
 
                 pmi = New TextPrintItemFixText
                 'pas utile car chaine fixe dans la réalité
                 pmi.Text = FormatFixedText(TF, GGlobal.GDataGDGlobal_definst.GD.GDConfig.EndDate.FormatString(GetFormat(TF.DisplayFormat)))
                 TextPrintItems.Add(pmi)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2BName
+            Case GD.GDeclaration.EInfoCode.EICContractCustomerName
                 'Donnee saisie dans le block Order.Header.DistributionInfo.Partner
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2BName
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EUnitLabel
+            Case GD.GDeclaration.EInfoCode.EICUnitLabel
                 'Devrait être traduit par le champ VALIDY_UNIT (block ValidityInfo)
                 If Not PrintAttributes.ExistItem("UnitLabel") Then
                     PrintAttributes.Add("UnitLabel", "UnitLabel")
@@ -1049,7 +1049,7 @@ Module MPrinting
                 pmif.AttributeKey = "UnitLabel"
                 TextPrintItems.Add(pmif)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EProductTypeLabel
+            Case GD.GDeclaration.EInfoCode.EICProductTypeLabel
                 If Not PrintAttributes.ExistItem("ProductTypeLabel") Then
                     PrintAttributes.Add("ProductTypeLabel", "ProductTypeLabel")
                 End If
@@ -1060,7 +1060,7 @@ Module MPrinting
                 pmif.AttributeKey = "ProductTypeLabel"
                 TextPrintItems.Add(pmif)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EOrderItemDate
+            Case GD.GDeclaration.EInfoCode.EICPrintingDate
                 'Date transformee en chaine de caractere au format demande par GSD, et affecte au
                 'champ technical ID correspondant a la date de chaque ligne de vente (OrderItemDate)
                 pmid = New TextPrintItemPlaceHolder
@@ -1069,12 +1069,12 @@ Module MPrinting
                 pmid.FormatString = GetFormat(TF.DisplayFormat)
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ECurPaymentAmount
+            Case GD.GDeclaration.EInfoCode.EICCurPaymentAmount
                 'contructeur attendu en TTC
                 'Donnee saisie dans paye.MoneyCap
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".CurPaymentAmount", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EPriceGroupCode
+            Case GD.GDeclaration.EInfoCode.EICPriceGroupCode
                 'Devrait correspondre au champs technical ID PriceGroupCode et PriceGroupCodeinUseinfo ?
                 If Not PrintAttributes.ExistItem("PriceGroupCode") Then
                     PrintAttributes.Add("PriceGroupCode", "PriceGroupCode")
@@ -1088,7 +1088,7 @@ Module MPrinting
                 publishTextField = True
                 'Aussi present sous le block TypeInfo du ProductItem
                 'ProductType = actuellement "ticket sans produits attaches"
-            Case GD.GDeclaration.EInfoCode.EPriceGroupLabel
+            Case GD.GDeclaration.EInfoCode.EICPriceGroupLabel
                 If Not PrintAttributes.ExistItem("PriceGroupLabel") Then
                     PrintAttributes.Add("PriceGroupLabel", "PriceGroupLabel")
                 End If
@@ -1101,60 +1101,60 @@ Module MPrinting
                 publishTextField = True
                 'Aussi affecte au block itemInfo pour les lignes de vente
                 'Non exploitable pour l'instant
-            Case GD.GDeclaration.EInfoCode.ESerialNb
+            Case GD.GDeclaration.EInfoCode.EICNumControlTicket
                 'Donnee saisie dans le block SerialNumberInfo, pour les tickets a duree calibree
                 'Premier bloc numero de serie, avant le DC
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.PermissionSerialNumber
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EVoucher
+            Case GD.GDeclaration.EInfoCode.EICVoucher
                 'Non renseigne dans GSD
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".Voucher", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.ETicketWithTVA
+            Case GD.GDeclaration.EInfoCode.EICTicketWithTVA
                 'Non renseigne dans GSD
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".TicketWithTVA", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EQuantityWithTVA
+            Case GD.GDeclaration.EInfoCode.EICQuantityWithTVA
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".QuantityWithTVA", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EAmountWithTVA
+            Case GD.GDeclaration.EInfoCode.EICAmountWithTVA
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".AmountWithTVA", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EAmountEUROWithTVA
+            Case GD.GDeclaration.EInfoCode.EICAmountEUROWithTVA
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".AmountEUROWithTVA", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.ETicketWithoutTVA
+            Case GD.GDeclaration.EInfoCode.EICTicketWithoutTVA
                 'Non renseigne dans GSD
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".TicketWithoutTVA", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EQuantityWithoutTVA
+            Case GD.GDeclaration.EInfoCode.EICQuantityWithoutTVA
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".QuantityWithoutTVA", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EAmountWithoutTVA
+            Case GD.GDeclaration.EInfoCode.EICAmountWithoutTVA
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".AmountWithoutTVA", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EAmountEUROWithoutTVA
+            Case GD.GDeclaration.EInfoCode.EICAmountEUROWithoutTVA
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".AmountEUROWithoutTVA", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EProductTaxRate
+            Case GD.GDeclaration.EInfoCode.EICTaxRate
                 'taux de la tva en pourcentage
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.ProductTaxRate
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ETotalTaxAmount
+            Case GD.GDeclaration.EInfoCode.EICSubTotalTaxAmount
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".TotalTaxAmount", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.ETotalTaxAmountEURO
+            Case GD.GDeclaration.EInfoCode.EICSubTotalTaxAmountEURO
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".TotalTaxAmountEURO", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.ESIRET
+            Case GD.GDeclaration.EInfoCode.EICSiretCode
                 'Non renseigné dans GSD
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".SiretCode", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EB2CIdentifier
+            Case GD.GDeclaration.EInfoCode.EICClientCode
                 'login du client authentifié
                 'enregistré dans le bloc Order.Header.DistributionInfo.Customer.Identifier.Login
                 'Peut être un username ou un auteId
@@ -1162,83 +1162,83 @@ Module MPrinting
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2CIdentifier
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2CLastName
+            Case GD.GDeclaration.EInfoCode.EICClientName
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2CLastName
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2CFirstName
+            Case GD.GDeclaration.EInfoCode.EICClientSurname
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2CFirstName
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EMainTicket
+            Case GD.GDeclaration.EInfoCode.EICMainTicket
                 'Non renseigné dans GSD
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".MainTicket", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.ECardGroupLabel
+            Case GD.GDeclaration.EInfoCode.EICCardGroupLabel
                 'Non renseigné dans GSD
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".CardGroupLabel", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.ELoyaltyContractCode
+            Case GD.GDeclaration.EInfoCode.EICLoyaltyContractCode
                 'Non renseigné dans GSD
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".LoyaltyContractCode", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.ELoyaltyContractLabel
+            Case GD.GDeclaration.EInfoCode.EICLoyaltyContractLabel
                 'Non renseigné dans GSD
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".LoyaltyContractLabel", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.ELoyaltyCardCreation
+            Case GD.GDeclaration.EInfoCode.EICLoyaltyCardCreation
                 'Non renseigné dans GSD
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".LoyaltyCardCreation", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.ELoyaltyCardDelivery
+            Case GD.GDeclaration.EInfoCode.EICLoyaltyCardDelivery
                 'Non renseigné dans GSD
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".LoyaltyCardDelivery", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.ELoyaltyCardExpiration
+            Case GD.GDeclaration.EInfoCode.EICLoyaltyCardExpiration
                 'Non renseigné dans GSD
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".LoyaltyCardExpiration", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EClientGuaranteeType
+            Case GD.GDeclaration.EInfoCode.EICClientGuaranteeTypeToEdit
                 'Non renseigné dans GSD
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".ClientGuaranteeType", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EClientGuarantee
+            Case GD.GDeclaration.EInfoCode.EICClientGuaranteeToEdit
                 'Non renseigné dans GSD
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".ClientGuarantee", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EClientTypeList
+            Case GD.GDeclaration.EInfoCode.EICClientTypeListToEdit
                 'Non renseigné dans GSD
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".ClientTypeList", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.ESerialNumber
+            Case GD.GDeclaration.EInfoCode.EICNumMainControlTicket
                 pmid = New TextPrintItemPlaceHolder
                 ' Same placeholder as ESerialNb.
                 pmid.PlaceHolder = TextPlaceHolderEnum.PermissionSerialNumber
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.ETaxRate
+            Case GD.GDeclaration.EInfoCode.EICTicketTaxRate
 
                 pmid = New TextPrintItemPlaceHolder
                 ' Same placeholder as EProductTaxRate.
                 pmid.PlaceHolder = TextPlaceHolderEnum.ProductTaxRate
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EOrderItemUnitPrice
+            Case GD.GDeclaration.EInfoCode.EICProductUnitPriceTaxIncluded
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.OrderItemUnitPrice
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EOrderItemActTaxAmount
+            Case GD.GDeclaration.EInfoCode.EICProductUnitPriceTaxAmount
                 'doublon entre commande et facture deployée a distance
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".ProductUnitPriceTaxAmount", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EOrderUnitPriceTaxHT
+            Case GD.GDeclaration.EInfoCode.EICProductUnitPriceTaxFree
                 'Non renseigné dans GSD
                 InitWarning(GGlobal.EPublishMessages.ETextFieldNotManaged, TF.CompanyCode.Value & "-" & TF.PrintingFormat_Code.Value & ".ProductUnitPriceTaxFree", System.Reflection.MethodBase.GetCurrentMethod.Name)
                 publishTextField = False
-            Case GD.GDeclaration.EInfoCode.EValidity
+            Case GD.GDeclaration.EInfoCode.EICValidity
                 'Chaine de reference StringPrints de GSD.
                 'a mettre en dur dans paye.DataCap
                 If Not PrintAttributes.ExistItem("Validity") Then
@@ -1251,111 +1251,111 @@ Module MPrinting
                 pmif.AttributeKey = "Validity"
                 TextPrintItems.Add(pmif)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EValidityCategory
+            Case GD.GDeclaration.EInfoCode.EICValidityLabel
                 'peut etre a renseigner dans la commande DC
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.ValidityCategory
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2BAddress1stLine
+            Case GD.GDeclaration.EInfoCode.EICB2BAddress1
                 'Order.header.DistributionInfo.Partner.Address.AddressLine1
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2BAddress1stLine
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2BAddress2ndLine
+            Case GD.GDeclaration.EInfoCode.EICB2BAddress2
                 'Order.header.DistributionInfo.Partner.Address.AddressLine2
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2BAddress2ndLine
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2BAddress3rdLine
+            Case GD.GDeclaration.EInfoCode.EICB2BAddress3
                 'Order.header.DistributionInfo.Partner.Address.AddressLine3
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2BAddress3rdLine
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2BCity
+            Case GD.GDeclaration.EInfoCode.EICB2BCity
                 'Order.header.DistributionInfo.Partner.Address.City
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2BCity
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2BZipCode
+            Case GD.GDeclaration.EInfoCode.EICB2BZipCode
                 'Order.header.DistributionInfo.Partner.Address.ZipCode
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2BZipCode
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2BCountryCode
+            Case GD.GDeclaration.EInfoCode.EICB2BCountry
                 'Order.header.DistributionInfo.Partner.Address.CountryCode
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2BCountryCode
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2CAddress1stLine
+            Case GD.GDeclaration.EInfoCode.EICB2CAddress1
                 'Out of Scope
                 'Order.header.DistributionInfo.Customer.Address.AddressLine1
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2CAddress1stLine
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2CAddress2ndLine
+            Case GD.GDeclaration.EInfoCode.EICB2CAddress2
                 'Out of Scope
                 'Order.header.DistributionInfo.Customer.Address.AddressLine2
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2CAddress2ndLine
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2CAddress3rdLine
+            Case GD.GDeclaration.EInfoCode.EICB2CAddress3
                 'Out of Scope
                 'Order.header.DistributionInfo.Customer.Address.AddressLine3
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2CAddress3rdLine
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2CAddress4thLine
+            Case GD.GDeclaration.EInfoCode.EICB2CAddress4
                 'Out of Scope
                 'Order.header.DistributionInfo.Customer.Address.AddressLine4
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2CAddress4thLine
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2CBirthDate
+            Case GD.GDeclaration.EInfoCode.EICB2CBirthDate
                 'Out of Scope
                 'Order.header.DistributionInfo.Customer.Address.DateOfBirth
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2CBirthDate
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2CCity
+            Case GD.GDeclaration.EInfoCode.EICB2CCity
                 'Out of Scope
                 'Order.header.DistributionInfo.Customer.Address.City
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2CCity
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2CZipCode
+            Case GD.GDeclaration.EInfoCode.EICB2CZipCode
                 'Out of Scope
                 'Order.header.DistributionInfo.Customer.Address.ZipCode
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2CZipCode
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2CTitle
+            Case GD.GDeclaration.EInfoCode.EICB2CTitle
                 'Out of Scope
                 'Order.header.DistributionInfo.Customer.Address.Title
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2CTitle
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.eB2CNationality
+            Case GD.GDeclaration.EInfoCode.EICB2CNationality
                 'Out of Scope
                 pmid = New TextPrintItemPlaceHolder
                 pmid.PlaceHolder = TextPlaceHolderEnum.B2CNationality
                 TextPrintItems.Add(pmid)
                 publishTextField = True
-            Case GD.GDeclaration.EInfoCode.EB2CCountryCode
+            Case GD.GDeclaration.EInfoCode.EICB2CCountry
                 'Out of Scope
                 'Order.header.DistributionInfo.Customer.Address.CountryCode
                 pmid = New TextPrintItemPlaceHolder
@@ -1390,23 +1390,23 @@ Module MPrinting
         Dim pmi As TextPrintItemFixText = Nothing
         Dim TextPrintItems As List(Of TextPrintItem) = New List(Of TextPrintItem)
 
-        If TF.InfoCode <> GD.GDeclaration.EInfoCode.eInfoUndefined Then
+        If TF.InfoCode <> GD.GDeclaration.EInfoCode.EICNone Then
             'Cas Infocode
             publishTextField = TranslateTextFieldEnum(catalogTMP, textPMI, TF, PrintAttributes, tpg.PrintAttributes)
         ElseIf TF.MoreInfo_Code.Value <> "" Then
             'Cas Infoinput
-            If TF.MoreInfo_Code.Value = "CTNUM" AndAlso TF.TicketInfoType <> GD.GDeclaration.ETicketInfoType.eTicketInfoNotset Then
+            If TF.MoreInfo_Code.Value = "CTNUM" AndAlso TF.TicketInfoType <> GD.GDeclaration.ETicketInfoType.ETITNone Then
                 'Cas renseignement d'un attribut numero de serie (ex: numero de puce identifiant)
                 'Donc on renseigne un placeholder au lieu d'un attribut
                 Dim pmip As New TextPrintItemPlaceHolder
                 Select Case TF.TicketInfoType
-                    Case GD.GDeclaration.ETicketInfoType.eDataCarrierChipId
+                    Case GD.GDeclaration.ETicketInfoType.ETITChipId
                         pmip.PlaceHolder = TextPlaceHolderEnum.DataCarrierChipId
                         TextPrintItems.Add(pmip)
-                    Case GD.GDeclaration.ETicketInfoType.eDataCarrierSerialNumber
+                    Case GD.GDeclaration.ETicketInfoType.ETITSerNum
                         pmip.PlaceHolder = TextPlaceHolderEnum.DataCarrierSerialNumber
                         TextPrintItems.Add(pmip)
-                    Case GD.GDeclaration.ETicketInfoType.eDataCarrierLuhnNumber
+                    Case GD.GDeclaration.ETicketInfoType.ETITLuhn
                         pmip.PlaceHolder = TextPlaceHolderEnum.DataCarrierLuhnNumber
                         TextPrintItems.Add(pmip)
                     Case Else
@@ -1458,7 +1458,7 @@ Module MPrinting
         Dim TextPrintItems As List(Of TextPrintItem) = New List(Of TextPrintItem)
 
 
-        If TF.InfoCode <> GD.GDeclaration.EInfoCode.eInfoUndefined Then
+        If TF.InfoCode <> GD.GDeclaration.EInfoCode.EICNone Then
             'Cas Infocode
             publishTextField = TranslateTextFieldEnum(catalogTMP, textPMI, TF, PrintAttributes, lt.LPrintAttributes)
         ElseIf TF.MoreInfo_Code.Value <> "" Then
@@ -1514,19 +1514,19 @@ Module MPrinting
             ' product type, no mask is built.
             linkedTicketFound = False
             'Rendu de la chaine selon Index infoCode
-            If TF.TicketInfoType <> GD.GDeclaration.ETicketInfoType.eTicketInfoNotset Then
+            If TF.TicketInfoType <> GD.GDeclaration.ETicketInfoType.ETITNone Then
                 Select Case TF.TicketInfoType
-                    Case GD.GDeclaration.ETicketInfoType.eTicketCode
+                    Case GD.GDeclaration.ETicketInfoType.ETITCode
                         pmi = New TextPrintItemFixText
                         'Formatage chaine comme IS
                         pmi.Text = linkedTicket.Code.Value & CInt(linkedTicket.Usage)
                         linkedTicketFound = True
-                    Case GD.GDeclaration.ETicketInfoType.eTicketLabel
+                    Case GD.GDeclaration.ETicketInfoType.ETITLabel
                         pmi = New TextPrintItemFixText
                         'Formatage chaine comme IS
                         pmi.Text = linkedTicket.Label.Value
                         linkedTicketFound = True
-                    Case GD.GDeclaration.ETicketInfoType.eProductType
+                    Case GD.GDeclaration.ETicketInfoType.ETITProductTypeLabel
                         pmi = New TextPrintItemFixText
                         Dim pt As New GD.GProductType
 
@@ -1622,57 +1622,57 @@ Module MPrinting
                                 ByVal languageList As List(Of GDta.GSupportedLanguage), ByRef PrintMasks As List(Of PrintMask)) As Boolean
         Dim pmi As TextPrintItemFixText = Nothing
 
-        If TF.InfoCode <> GD.GDeclaration.EInfoCode.eInfoUndefined Then
+        If TF.InfoCode <> GD.GDeclaration.EInfoCode.EICNone Then
             ' This list has to mirror the attribute-name cases in TranslateTextFieldEnum. When a
             ' mask already exists, this is the only path that registers attributes on the ticket
             ' price group. A code added there but not here would be missing from every later
             ' ticket that reuses the same mask.
             Select Case TF.InfoCode
-                Case GD.GDeclaration.EInfoCode.ETicketCode
+                Case GD.GDeclaration.EInfoCode.EICTicketCode
                     If Not tpg.PrintAttributes.ExistItem("TicketCode") Then
                         tpg.PrintAttributes.Add("TicketCode", "TicketCode")
                     End If
-                Case GD.GDeclaration.EInfoCode.ETicketLabel
+                Case GD.GDeclaration.EInfoCode.EICTicketLabel
                     If Not tpg.PrintAttributes.ExistItem("TicketLabel") Then
                         tpg.PrintAttributes.Add("TicketLabel", "TicketLabel")
                     End If
-                Case GD.GDeclaration.EInfoCode.ECustomerType_Code
+                Case GD.GDeclaration.EInfoCode.EICCustomerType
                     If Not tpg.PrintAttributes.ExistItem("CustomerType") Then
                         tpg.PrintAttributes.Add("CustomerType", "CustomerType")
                     End If
-                Case GD.GDeclaration.EInfoCode.ECustomerType_Label
+                Case GD.GDeclaration.EInfoCode.EICCustomerTypeLabel
                     If Not tpg.PrintAttributes.ExistItem("CustomerTypeLabel") Then
                         tpg.PrintAttributes.Add("CustomerTypeLabel", "CustomerTypeLabel")
                     End If
-                Case GD.GDeclaration.EInfoCode.ETicketType
+                Case GD.GDeclaration.EInfoCode.EICTicketType
                     If Not tpg.PrintAttributes.ExistItem("TicketType") Then
                         tpg.PrintAttributes.Add("TicketType", "TicketType")
                     End If
-                Case GD.GDeclaration.EInfoCode.EUnitTicket
+                Case GD.GDeclaration.EInfoCode.EICUnitTicket
                     If Not tpg.PrintAttributes.ExistItem("UnitTicket") Then
                         tpg.PrintAttributes.Add("UnitTicket", "UnitTicket")
                     End If
-                Case GD.GDeclaration.EInfoCode.EUseTicket
+                Case GD.GDeclaration.EInfoCode.EICUseTicket
                     If Not tpg.PrintAttributes.ExistItem("UseTicket") Then
                         tpg.PrintAttributes.Add("UseTicket", "UseTicket")
                     End If
-                Case GD.GDeclaration.EInfoCode.EUnitLabel
+                Case GD.GDeclaration.EInfoCode.EICUnitLabel
                     If Not tpg.PrintAttributes.ExistItem("UnitLabel") Then
                         tpg.PrintAttributes.Add("UnitLabel", "UnitLabel")
                     End If
-                Case GD.GDeclaration.EInfoCode.EProductTypeLabel
+                Case GD.GDeclaration.EInfoCode.EICProductTypeLabel
                     If Not tpg.PrintAttributes.ExistItem("ProductTypeLabel") Then
                         tpg.PrintAttributes.Add("ProductTypeLabel", "ProductTypeLabel")
                     End If
-                Case GD.GDeclaration.EInfoCode.EPriceGroupCode
+                Case GD.GDeclaration.EInfoCode.EICPriceGroupCode
                     If Not tpg.PrintAttributes.ExistItem("PriceGroupCode") Then
                         tpg.PrintAttributes.Add("PriceGroupCode", "PriceGroupCode")
                     End If
-                Case GD.GDeclaration.EInfoCode.EPriceGroupLabel
+                Case GD.GDeclaration.EInfoCode.EICPriceGroupLabel
                     If Not tpg.PrintAttributes.ExistItem("PriceGroupLabel") Then
                         tpg.PrintAttributes.Add("PriceGroupLabel", "PriceGroupLabel")
                     End If
-                Case GD.GDeclaration.EInfoCode.EValidity
+                Case GD.GDeclaration.EInfoCode.EICValidity
                     If Not tpg.PrintAttributes.ExistItem("Validity") Then
                         tpg.PrintAttributes.Add("Validity", "Validity")
                     End If
@@ -1751,44 +1751,44 @@ Module MPrinting
     ''' </summary>
     Private Function GetFormat(ByVal DisplayFormat As GD.GDeclaration.EFieldDisplayFormat) As String
         Select Case DisplayFormat
-            Case GD.GDeclaration.EFieldDisplayFormat.eWddd
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFDay
                 Return "ddd"
-            Case GD.GDeclaration.EFieldDisplayFormat.eDddMmm
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFDayMonth
                 Return "dd MMM"
-            Case GD.GDeclaration.EFieldDisplayFormat.eMmm
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFMonth
                 Return "MMM"
-            Case GD.GDeclaration.EFieldDisplayFormat.eMmm_yyyy
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFMonthYear
                 Return "MMM yyyy"
-            Case GD.GDeclaration.EFieldDisplayFormat.eYyyy
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFYear
                 Return "yyyy"
-            Case GD.GDeclaration.EFieldDisplayFormat.eDddDMmmYyyy
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFDayMonthYear
                 ' A single d prints the day without a leading zero.
                 Return "ddd d MMM yyyy"
-            Case GD.GDeclaration.EFieldDisplayFormat.eDdMmYyyy
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFDateStd
                 Return "dd/MM/yyyy"
-            Case GD.GDeclaration.EFieldDisplayFormat.eDdMmYy
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFDate
                 Return "dd/MM/yy"
-            Case GD.GDeclaration.EFieldDisplayFormat.eHhMmSs
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFHourStd
                 Return "HH:mm:ss"
-            Case GD.GDeclaration.EFieldDisplayFormat.eHHams
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFHour
                 Return "hh:mm:ss AMPM"
-            Case GD.GDeclaration.EFieldDisplayFormat.eHhMm
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFHourMinutes
                 Return "HH:mm"
-            Case GD.GDeclaration.EFieldDisplayFormat.eMmmYy
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFMonthShortYear
                 Return "MMM yy"
-            Case GD.GDeclaration.EFieldDisplayFormat.eYy
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFShortYear
                 Return "yy"
-            Case GD.GDeclaration.EFieldDisplayFormat.eWdddDMmmYyyy
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFFullDate
                 Return "dddd d MMM yyyy"
-            Case GD.GDeclaration.EFieldDisplayFormat.eWddddMmmm
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFFullDay
                 Return "dddd"
-            Case GD.GDeclaration.EFieldDisplayFormat.eWddddMmmmYyyy
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFFullMonth
                 Return "MMMM"
-            Case GD.GDeclaration.EFieldDisplayFormat.eDdMmmYy
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFTextDate
                 Return "dd MMM yy"
-            Case GD.GDeclaration.EFieldDisplayFormat.eIsoDate
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFISO8601Date
                 Return "yyyy-MM-dd"
-            Case GD.GDeclaration.EFieldDisplayFormat.eIsoTime
+            Case GD.GDeclaration.EFieldDisplayFormat.EFDFISO8601DateTime
                 ' The escaped colons print literally instead of the culture's time separator, and
                 ' T is copied as is.
                 Return "yyyy-MM-ddTHH\:mm\:ss"

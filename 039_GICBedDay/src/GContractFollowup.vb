@@ -72,7 +72,7 @@ Inherits GInvoicing.GAbstractContractFollowup
             'UPGRADE_WARNING: Couldn't resolve default property of object ContractCustomer.CompanyCode. Click for more: 'ms-help://MS.VSCC.10.0/commoner/redir/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
             'UPGRADE_WARNING: Couldn't resolve default property of object ContractCustomer.Code. Click for more: 'ms-help://MS.VSCC.10.0/commoner/redir/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
             'UPGRADE_WARNING: Couldn't resolve default property of object Group. Click for more: 'ms-help://MS.VSCC.10.0/commoner/redir/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            If Not GInvoicingGIGlobal_definst.GI.FindInvoiceWithContractCustomer(ContractCustomer.CompanyCode, ContractCustomer.Code, Group, GInvoicing.GDeclaration.EInvoiceType.EInvoiceTypeExceeding, ExcInvoice) Then
+            If Not GInvoicingGIGlobal_definst.GI.FindInvoiceWithContractCustomer(ContractCustomer.CompanyCode, ContractCustomer.Code, Group, GInvoicing.GDeclaration.EInvoiceType.EITExceeding, ExcInvoice) Then
                 'create a invoice type exceeding
                 Invoice = New GInvoicing.GInvoice
                 Invoice.IDateMode = IDateMode
@@ -86,7 +86,7 @@ Inherits GInvoicing.GAbstractContractFollowup
             'UPGRADE_WARNING: Couldn't resolve default property of object ContractCustomer.Code. Click for more: 'ms-help://MS.VSCC.10.0/commoner/redir/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
             'UPGRADE_WARNING: Couldn't resolve default property of object ContractCustomer.CompanyCode. Click for more: 'ms-help://MS.VSCC.10.0/commoner/redir/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
             'UPGRADE_WARNING: Couldn't resolve default property of object Group. Click for more: 'ms-help://MS.VSCC.10.0/commoner/redir/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            If Not GInvoicingGIGlobal_definst.GI.FindInvoiceWithContractCustomer(ContractCustomer.CompanyCode, ContractCustomer.Code, Group, GInvoicing.GDeclaration.EInvoiceType.EInvoiceTypeNormal, ExcInvoice) Then
+            If Not GInvoicingGIGlobal_definst.GI.FindInvoiceWithContractCustomer(ContractCustomer.CompanyCode, ContractCustomer.Code, Group, GInvoicing.GDeclaration.EInvoiceType.EITStandard, ExcInvoice) Then
                 ' The normal invoice is created only when the exceeding step did not return False.
                 If VNewInvoice Then
                     'create a invoice type normal
@@ -110,7 +110,7 @@ Inherits GInvoicing.GAbstractContractFollowup
         Dim VCalculateInvoice As Boolean = True
 
 
-        If Invoice.IType = GInvoicing.GDeclaration.EInvoiceType.EInvoiceTypeExceeding Then
+        If Invoice.IType = GInvoicing.GDeclaration.EInvoiceType.EITExceeding Then
             'invoice type exceeding
             VCalculateInvoice = CalculateInvoiceExceeding(Invoice, WithPersist)
         Else
@@ -192,7 +192,7 @@ Inherits GInvoicing.GAbstractContractFollowup
         '1-Look for last invoice type exceeding
         VReturn = GInvoicingGIGlobal_definst.GI.FindCCFollowup(GGlobal.GICBDI.Company.Code, _
                                                                ContractCustomer.CompanyCode, _
-                                                               ContractCustomer.Code, GInvoicing.GDeclaration.EInvoiceType.EInvoiceTypeExceeding, _
+                                                               ContractCustomer.Code, GInvoicing.GDeclaration.EInvoiceType.EITExceeding, _
                                                             XIFollowup)
 
         ' With no follow-up of exceeding invoices, the configured start date is used.
@@ -261,7 +261,7 @@ Inherits GInvoicing.GAbstractContractFollowup
                 ' An empty or reversed period creates nothing and leaves NbInvoice raised.
                 VNewInvoice = True
             Else
-                Invoice.Status = GInvoicing.GDeclaration.EInvoiceStatus.EInvoiceStatusNew
+                Invoice.Status = GInvoicing.GDeclaration.EInvoiceStatus.EISControl
                 Invoice.CurrencyCode.Value = GDataGDGlobal_definst.GD.MainCurrency.Code.Value
 
                 'Init value specifiaque for Invoice.
@@ -278,7 +278,7 @@ Inherits GInvoicing.GAbstractContractFollowup
                 Invoice.InvoiceDate.Value = Inv.Value
                 '/* not need
                 Invoice.MoreInfo.Value = False
-                Invoice.IType = GInvoicing.GDeclaration.EInvoiceType.EInvoiceTypeExceeding
+                Invoice.IType = GInvoicing.GDeclaration.EInvoiceType.EITExceeding
 
                 ' True means the calculation failed. From here on, True means the invoice is not
                 ' saved, and it also takes back the NbInvoice increment at the end.
@@ -294,14 +294,14 @@ Inherits GInvoicing.GAbstractContractFollowup
                     'init value for invoice amount
                     If Invoice.InvoiceAmount.Value = 0 Then
                         'Case all detail are cancelled
-                        If Invoice.IsAllDetailCancelled() And (Not CType(GInvoicingGIGlobal_definst.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.ENullInvoice.ENullInvoiceCheckAllDetailCancelled, Boolean)) Then
+                        If Invoice.IsAllDetailCancelled() And (Not CType(GInvoicingGIGlobal_definst.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.ENullInvoice.ENICancel, Boolean)) Then
                             ' NullInvoice is a set of bits, and a set bit turns off the matching
                             ' check. A zero-amount invoice is then saved instead of being treated
                             ' as null.
                             VCalculateInvoice = True
-                        ElseIf Invoice.DetailAmount.Value = Invoice.SaleAmount.Value And (Not CType(GInvoicingGIGlobal_definst.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.ENullInvoice.ENullInvoiceCheckAmount, Boolean)) Then
+                        ElseIf Invoice.DetailAmount.Value = Invoice.SaleAmount.Value And (Not CType(GInvoicingGIGlobal_definst.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.ENullInvoice.ENISalePay, Boolean)) Then
                             VCalculateInvoice = True
-                        ElseIf Invoice.NumberOfDetailFree = Invoice.InvoiceDetails.Count And (Not CType(GInvoicingGIGlobal_definst.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.ENullInvoice.ENullInvoiceCheckFree, Boolean)) Then
+                        ElseIf Invoice.NumberOfDetailFree = Invoice.InvoiceDetails.Count And (Not CType(GInvoicingGIGlobal_definst.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.ENullInvoice.ENIFree, Boolean)) Then
                             VCalculateInvoice = True
                         End If
                     End If
@@ -573,7 +573,7 @@ Inherits GInvoicing.GAbstractContractFollowup
                                     VDetailInvoice = Invoice.InvoiceDetails.FindItem(VContractCustomerTicket)
                                     If VDetailInvoice Is Nothing Then
                                         VDetailInvoice = New GInvoicing.GInvoiceDetail
-                                        VDetailInvoice.IDType = GInvoicing.GDeclaration.EInvoiceDetailType.EInvoiceDetailTypeTicket
+                                        VDetailInvoice.IDType = GInvoicing.GDeclaration.EInvoiceDetailType.EIDTStandard
                                         VDetailInvoice.OperationDate.Value = VOpDate.Value
                                         VDetailInvoice.AccountingDate.Value = VOpDate.Value
                                         VDetailInvoice.CompanyCode.Value = Invoice.CompanyCode.Value
@@ -1005,10 +1005,10 @@ Inherits GInvoicing.GAbstractContractFollowup
             VQuery = VQuery & " AND ID.Invoice_Code=I.Code "
             VQuery = VQuery & " AND I.ContractCustomer_CompanyCode" & ContractCustomer.CompanyCode.VBtoSQLEgal
             VQuery = VQuery & " AND I.ContractCustomer_Code" & ContractCustomer.Code.VBtoSQLEgal
-            VQuery = VQuery & " AND I.Status = " & CInt(GInvoicing.GDeclaration.EInvoiceStatus.EInvoiceStatusValidate)
+            VQuery = VQuery & " AND I.Status = " & CInt(GInvoicing.GDeclaration.EInvoiceStatus.EISValid)
             ' Normal invoices only; earlier exceeding invoices are kept out by the exceeding
             ' invoice's start date.
-            VQuery = VQuery & " AND I.IType = " & CInt(GInvoicing.GDeclaration.EInvoiceType.EInvoiceTypeNormal)
+            VQuery = VQuery & " AND I.IType = " & CInt(GInvoicing.GDeclaration.EInvoiceType.EITStandard)
             VQuery = VQuery & " Group By OperationDate,AccountingDate,UnitPrice "
         Else
             'construct query
@@ -1019,8 +1019,8 @@ Inherits GInvoicing.GAbstractContractFollowup
             VQuery = VQuery & " AND ID.Invoice_Code=I.Code "
             VQuery = VQuery & " AND I.ContractCustomer_CompanyCode" & ContractCustomer.CompanyCode.VBtoSQLEgal
             VQuery = VQuery & " AND I.ContractCustomer_Code" & ContractCustomer.Code.VBtoSQLEgal
-            VQuery = VQuery & " AND I.Status = " & CInt(GInvoicing.GDeclaration.EInvoiceStatus.EInvoiceStatusValidate)
-            VQuery = VQuery & " AND I.IType = " & CInt(GInvoicing.GDeclaration.EInvoiceType.EInvoiceTypeNormal)
+            VQuery = VQuery & " AND I.Status = " & CInt(GInvoicing.GDeclaration.EInvoiceStatus.EISValid)
+            VQuery = VQuery & " AND I.IType = " & CInt(GInvoicing.GDeclaration.EInvoiceType.EITStandard)
             VQuery = VQuery & " Group By OperationDate,AccountingDate,Group_Code,UnitPrice "
         End If
         'run query

@@ -53,14 +53,14 @@ Public Class GContractFollowup
         Dim RetSale As Boolean
         RetSale = True
         ' An existing invoice leaves RetSale True, so the sale step still runs.
-        If Not GInvoicingGIGlobal_definst.GI.FindInvoiceWithContractCustomer(ContractCustomer.CompanyCode, ContractCustomer.Code, Group, GInvoicing.GDeclaration.EInvoiceType.EInvoiceTypeSaleReservation, InvoiceDetail) Then
+        If Not GInvoicingGIGlobal_definst.GI.FindInvoiceWithContractCustomer(ContractCustomer.CompanyCode, ContractCustomer.Code, Group, GInvoicing.GDeclaration.EInvoiceType.EITReservation, InvoiceDetail) Then
             RetInvoiceDetail = New GInvoicing.GInvoice
             RetInvoiceDetail.IDateMode = IDateMode
             RetSale = AddNewInvoiceReservation(StartDate, EndDate, Inv, Group, RetInvoiceDetail, NbInvoice)
         End If
 
 
-        If Not GInvoicingGIGlobal_definst.GI.FindInvoiceWithContractCustomer(ContractCustomer.CompanyCode, ContractCustomer.Code, Group, GInvoicing.GDeclaration.EInvoiceType.EInvoiceTypeSale, InvoiceDetail) Then
+        If Not GInvoicingGIGlobal_definst.GI.FindInvoiceWithContractCustomer(ContractCustomer.CompanyCode, ContractCustomer.Code, Group, GInvoicing.GDeclaration.EInvoiceType.EITStandard, InvoiceDetail) Then
 
             If RetSale Then
                 RetInvoiceDetail = New GInvoicing.GInvoice
@@ -80,7 +80,7 @@ Public Class GContractFollowup
         Dim Ret As Boolean
         Ret = True
 
-        If (Invoice.IType = GInvoicing.GDeclaration.EInvoiceType.EInvoiceTypeSaleReservation) Then
+        If (Invoice.IType = GInvoicing.GDeclaration.EInvoiceType.EITReservation) Then
             Ret = CalculateInvoiceReservation(Invoice, WithPersist)
         Else
             Ret = GInvoicingGIGlobal_definst.GI.CalculateInvoice(Invoice, WithPersist, IGlobal, Me, False, Nothing)
@@ -145,7 +145,7 @@ Public Class GContractFollowup
         Ret = False
 
 
-        InvoiceFollowupExist = GInvoicingGIGlobal_definst.GI.FindCCFollowup(GICRI.Company.Code, ContractCustomer.CompanyCode, ContractCustomer.Code, GInvoicing.GDeclaration.EInvoiceType.EInvoiceTypeSaleReservation, Follow)
+        InvoiceFollowupExist = GInvoicingGIGlobal_definst.GI.FindCCFollowup(GICRI.Company.Code, ContractCustomer.CompanyCode, ContractCustomer.Code, GInvoicing.GDeclaration.EInvoiceType.EITReservation, Follow)
 
         ' Without a follow-up or a last invoice date, billing starts at the configured start date.
         If Not InvoiceFollowupExist Then
@@ -185,7 +185,7 @@ Public Class GContractFollowup
             If Invoice.StartDate.Value >= Invoice.EndDate.Value Then
                 Ret = True
             Else
-                Invoice.Status = GInvoicing.GDeclaration.EInvoiceStatus.EInvoiceStatusEstimated
+                Invoice.Status = GInvoicing.GDeclaration.EInvoiceStatus.EISControl
                 Invoice.CurrencyCode.Value = GDataGDGlobal_definst.GD.MainCurrency.Code.Value
                 ' Group fields are set only when a group is given. Otherwise they keep their
                 ' defaults.
@@ -198,7 +198,7 @@ Public Class GContractFollowup
                 Invoice.ContractCustomer_Code.Value = ContractCustomer.Code.Value
                 Invoice.InvoiceDate.Value = Inv.Value
                 Invoice.MoreInfo.Value = False
-                Invoice.IType = GInvoicing.GDeclaration.EInvoiceType.EInvoiceTypeSaleReservation
+                Invoice.IType = GInvoicing.GDeclaration.EInvoiceType.EITReservation
                 FollowupOK = CalculateInvoice(Invoice, False, True)
                 ' From here on, Ret means "skip this invoice", not success. The value returned is
                 ' FollowupOK.
@@ -214,11 +214,11 @@ Public Class GContractFollowup
                     ' details cancelled, sales fully repaying the details, or every detail free.
                     ' Without the matching bit it is skipped.
                     If Invoice.InvoiceAmount.Value = 0 Then
-                        If Invoice.IsAllDetailCancelled And Not ((GInvoicingGIGlobal_definst.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.ENullInvoice.ENullInvoiceCancelDetail) = GInvoicing.GDeclaration.ENullInvoice.ENullInvoiceCancelDetail) Then
+                        If Invoice.IsAllDetailCancelled And Not ((GInvoicingGIGlobal_definst.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.ENullInvoice.ENICancel) = GInvoicing.GDeclaration.ENullInvoice.ENICancel) Then
                             Ret = True  'Facture a zero avec detail annule
-                        ElseIf Invoice.DetailAmount.Value = Invoice.SaleAmount.Value And Not ((GInvoicingGIGlobal_definst.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.ENullInvoice.ENullInvoiceRepayAmount) = GInvoicing.GDeclaration.ENullInvoice.ENullInvoiceRepayAmount) Then
+                        ElseIf Invoice.DetailAmount.Value = Invoice.SaleAmount.Value And Not ((GInvoicingGIGlobal_definst.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.ENullInvoice.ENISalePay) = GInvoicing.GDeclaration.ENullInvoice.ENISalePay) Then
                             Ret = True
-                        ElseIf Invoice.NumberOfDetailFree = Invoice.InvoiceDetails.Count And Not ((GInvoicingGIGlobal_definst.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.ENullInvoice.ENullInvoiceFreeDetail) = GInvoicing.GDeclaration.ENullInvoice.ENullInvoiceFreeDetail) Then
+                        ElseIf Invoice.NumberOfDetailFree = Invoice.InvoiceDetails.Count And Not ((GInvoicingGIGlobal_definst.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.ENullInvoice.ENIFree) = GInvoicing.GDeclaration.ENullInvoice.ENIFree) Then
                             Ret = True
                         End If
                     End If
@@ -392,7 +392,7 @@ Public Class GContractFollowup
                     TicketCode.Value = Trim(RdoCol.rdoColumns("Ticket_Code").Value)
                     TicketMinUnit = RdoCol.rdoColumns("Ticket_MinUnit").Value
                     InvoiceDetail = New GInvoicing.GInvoiceDetail
-                    InvoiceDetail.IDType = GInvoicing.GDeclaration.EInvoiceDetailType.EInvoiceDetailTypeDetail
+                    InvoiceDetail.IDType = GInvoicing.GDeclaration.EInvoiceDetailType.EIDTStandard
                     InvoiceDetail.AccountingDate.Value = RdoCol.rdoColumns("BDate").Value
                     InvoiceDetail.CompanyCode.Value = Invoice.CompanyCode.Value
                     InvoiceDetail.Invoice_Code.Value = Invoice.Code.Value
@@ -537,7 +537,7 @@ Public Class GContractFollowup
             Do While Not RdoCol.EOF
                 InvoiceDetail = New GInvoicing.GInvoiceDetail
                 NbMinByUnit = RdoCol.rdoColumns("Unit").Value
-                InvoiceDetail.IDType = GInvoicing.GDeclaration.EInvoiceDetailType.EInvoiceDetailTypeDetail
+                InvoiceDetail.IDType = GInvoicing.GDeclaration.EInvoiceDetailType.EIDTStandard
                 InvoiceDetail.AccountingDate.Value = RdoCol.rdoColumns("BDate").Value
                 InvoiceDetail.CompanyCode.Value = Invoice.CompanyCode.Value
                 InvoiceDetail.Invoice_Code.Value = Invoice.Code.Value
@@ -1015,8 +1015,8 @@ Public Class GContractFollowup
             StrSql = StrSql & " and ID.Invoice_Code=I.Code "
             StrSql = StrSql & " and I.ContractCustomer_CompanyCode" & ContractCustomer.CompanyCode.VBtoSQLEgal
             StrSql = StrSql & " and I.ContractCustomer_Code" & ContractCustomer.Code.VBtoSQLEgal
-            StrSql = StrSql & " and I.Status = " & GInvoicing.GDeclaration.EInvoiceStatus.EInvoiceStatusValidate
-            StrSql = StrSql & " and I.IType = " & GInvoicing.GDeclaration.EInvoiceType.EInvoiceTypeSale
+            StrSql = StrSql & " and I.Status = " & GInvoicing.GDeclaration.EInvoiceStatus.EISValid
+            StrSql = StrSql & " and I.IType = " & GInvoicing.GDeclaration.EInvoiceType.EITStandard
             StrSql = StrSql & " Group By OperationDate,AccountingDate,UnitPrice "
 
         Else
@@ -1028,8 +1028,8 @@ Public Class GContractFollowup
             StrSql = StrSql & " AND ID.Invoice_Code=I.Code "
             StrSql = StrSql & " AND I.ContractCustomer_CompanyCode" & ContractCustomer.CompanyCode.VBtoSQLEgal
             StrSql = StrSql & " AND I.ContractCustomer_Code" & ContractCustomer.Code.VBtoSQLEgal
-            StrSql = StrSql & " AND I.Status = " & GInvoicing.GDeclaration.EInvoiceStatus.EInvoiceStatusValidate
-            StrSql = StrSql & " AND I.IType = " & GInvoicing.GDeclaration.EInvoiceType.EInvoiceTypeSale
+            StrSql = StrSql & " AND I.Status = " & GInvoicing.GDeclaration.EInvoiceStatus.EISValid
+            StrSql = StrSql & " AND I.IType = " & GInvoicing.GDeclaration.EInvoiceType.EITStandard
             StrSql = StrSql & " GROUP BY OperationDate,AccountingDate,Group_Code,UnitPrice "
         End If
 
@@ -1065,7 +1065,7 @@ Public Class GContractFollowup
 
         Ret = True
 
-        If Invoice.IType = GInvoicing.GDeclaration.EInvoiceType.EInvoiceTypeSaleReservation Then
+        If Invoice.IType = GInvoicing.GDeclaration.EInvoiceType.EITReservation Then
             ' With GCommit, a transaction is opened on the invoicing store and on the resource
             ' store, because the validation and the booking update must land together.
             If GCommit Then

@@ -47,7 +47,7 @@ Public Class GContractFollowup
         OK = True
 
         ' Create Sales
-        If (GInvoicing.GIGlobal.GI.FindInvoiceWithContractCustomer(ContractCustomer.CompanyCode, ContractCustomer.Code, Group, GInvoicing.GDeclaration.EInvoiceType.eSale, TmpInvoice) = False) Then
+        If (GInvoicing.GIGlobal.GI.FindInvoiceWithContractCustomer(ContractCustomer.CompanyCode, ContractCustomer.Code, Group, GInvoicing.GDeclaration.EInvoiceType.EITRide, TmpInvoice) = False) Then
             Invoice = New GInvoicing.GInvoice
             Invoice.IDateMode = IDateMode
             Invoice.PriceGroup.Value = GICRI.PriceGroup.Value
@@ -58,7 +58,7 @@ Public Class GContractFollowup
         ' Expense invoices are attempted only when the sale step succeeded or was not needed.
         If OK = True Then
             ' Create Expenses
-            If (GInvoicing.GIGlobal.GI.FindInvoiceWithContractCustomer(ContractCustomer.CompanyCode, ContractCustomer.Code, Group, GInvoicing.GDeclaration.EInvoiceType.eExpense, TmpInvoice) = False) Then
+            If (GInvoicing.GIGlobal.GI.FindInvoiceWithContractCustomer(ContractCustomer.CompanyCode, ContractCustomer.Code, Group, GInvoicing.GDeclaration.EInvoiceType.EITStandard, TmpInvoice) = False) Then
                 Invoice = New GInvoicing.GInvoice
                 Invoice.InvoiceVouchers = InvoiceVouchers
                 Invoice.IDateMode = IDateMode
@@ -82,7 +82,7 @@ Public Class GContractFollowup
         OK = True
         ' Sale invoices are priced from rides. Every other type is priced by the common invoicing
         ' routine.
-        If Invoice.IType = GInvoicing.GDeclaration.EInvoiceType.eSale Then
+        If Invoice.IType = GInvoicing.GDeclaration.EInvoiceType.EITRide Then
             OK = CalculateInvoiceRide(Invoice, WithPersist)
         Else
             TotalGroupePriceList = Contract.ValPriceGroup()
@@ -203,7 +203,7 @@ Public Class GContractFollowup
         ' Find the Period
         DoNothing = False
         GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "AddNewInvoiceRide : " & ContractCustomer.Code.Value)
-        Found = GInvoicing.GIGlobal.GI.FindCCFollowup(GICRI.Company.Code, ContractCustomer.CompanyCode, ContractCustomer.Code, GInvoicing.GDeclaration.EInvoiceType.eSale, CCFollowUp)
+        Found = GInvoicing.GIGlobal.GI.FindCCFollowup(GICRI.Company.Code, ContractCustomer.CompanyCode, ContractCustomer.Code, GInvoicing.GDeclaration.EInvoiceType.EITRide, CCFollowUp)
 
         ' Without any follow-up record, billing starts at the configured start date.
         If Found = False Then
@@ -258,9 +258,9 @@ Public Class GContractFollowup
             ' is restored below.
             If Invoice.StartDate.Value >= Invoice.EndDate.Value Then
                 DoNothing = True
-                GInvoicing.Trace.WriteAbortedReason(STitle, GInvoicing.Trace.AbortedReasonEnum.eEmptyPeriod)
+                GInvoicing.Trace.WriteAbortedReason(STitle, GInvoicing.Trace.AbortedReasonEnum.InvalidPeriod)
             Else
-                Invoice.Status = GInvoicing.GDeclaration.EInvoiceStatus.eCalculated
+                Invoice.Status = GInvoicing.GDeclaration.EInvoiceStatus.EISControl
 
                 Invoice.CurrencyCode.Value = GData.GDGlobal.GD.MainCurrency.Code.Value
 
@@ -276,7 +276,7 @@ Public Class GContractFollowup
 
                 Invoice.MoreInfo.Value = False
 
-                Invoice.IType = GInvoicing.GDeclaration.EInvoiceType.eSale
+                Invoice.IType = GInvoicing.GDeclaration.EInvoiceType.EITRide
 
                 OK = CalculateInvoiceRide(Invoice, False)
                 DoNothing = Not OK
@@ -287,20 +287,20 @@ Public Class GContractFollowup
 
                 If Invoice.InvoiceDetails.Count = 0 Then
                     DoNothing = True
-                    GInvoicing.Trace.WriteAbortedReason(STitle, GInvoicing.Trace.AbortedReasonEnum.eNoDetail)
+                    GInvoicing.Trace.WriteAbortedReason(STitle, GInvoicing.Trace.AbortedReasonEnum.NoData)
                 ElseIf Invoice.InvoiceAmount.Value = 0 Then
                     ' IConfig.NullInvoice is a bit set. A zero invoice is skipped unless the flag
                     ' for its case is set: all details cancelled, detail equal to sale, or every
                     ' detail free.
-                    If Invoice.IsAllDetailCancelled() = True And ((GInvoicing.GIGlobal.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.EINullInvoice.eCreditedInvoice) <> GInvoicing.GDeclaration.EINullInvoice.eCreditedInvoice) Then
+                    If Invoice.IsAllDetailCancelled() = True And ((GInvoicing.GIGlobal.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.ENullInvoice.ENICancel) <> GInvoicing.GDeclaration.ENullInvoice.ENICancel) Then
                         DoNothing = True
-                        GInvoicing.Trace.WriteAbortedReason(STitle, GInvoicing.Trace.AbortedReasonEnum.eBalancedInvoice)
-                    ElseIf Invoice.DetailAmount.Value = Invoice.SaleAmount.Value And ((GInvoicing.GIGlobal.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.EINullInvoice.eNullTotalAmount) <> GInvoicing.GDeclaration.EINullInvoice.eNullTotalAmount) Then
+                        GInvoicing.Trace.WriteAbortedReason(STitle, GInvoicing.Trace.AbortedReasonEnum.CancellationNotAllowed)
+                    ElseIf Invoice.DetailAmount.Value = Invoice.SaleAmount.Value And ((GInvoicing.GIGlobal.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.ENullInvoice.ENISalePay) <> GInvoicing.GDeclaration.ENullInvoice.ENISalePay) Then
                         DoNothing = True
-                        GInvoicing.Trace.WriteAbortedReason(STitle, GInvoicing.Trace.AbortedReasonEnum.eNullTotalAmount)
-                    ElseIf Invoice.NumberOfDetailFree() = Invoice.InvoiceDetails.Count And ((GInvoicing.GIGlobal.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.EINullInvoice.eNullDetail) <> GInvoicing.GDeclaration.EINullInvoice.eNullDetail) Then
+                        GInvoicing.Trace.WriteAbortedReason(STitle, GInvoicing.Trace.AbortedReasonEnum.CashNotAllowed)
+                    ElseIf Invoice.NumberOfDetailFree() = Invoice.InvoiceDetails.Count And ((GInvoicing.GIGlobal.GI.IConfig.NullInvoice And GInvoicing.GDeclaration.ENullInvoice.ENIFree) <> GInvoicing.GDeclaration.ENullInvoice.ENIFree) Then
                         DoNothing = True
-                        GInvoicing.Trace.WriteAbortedReason(STitle, GInvoicing.Trace.AbortedReasonEnum.eNullDetail)
+                        GInvoicing.Trace.WriteAbortedReason(STitle, GInvoicing.Trace.AbortedReasonEnum.FreeNotAllowed)
                     End If
                 End If
 
@@ -449,7 +449,7 @@ Public Class GContractFollowup
             For Each RideDetail In RideDetails
                 InvoiceDetail = New GInvoicing.GInvoiceDetail
 
-                InvoiceDetail.IDType = GInvoicing.GDeclaration.EInvoiceDetailType.eRide
+                InvoiceDetail.IDType = GInvoicing.GDeclaration.EInvoiceDetailType.EIDTStandard
 
                 InvoiceDetail.OperationDate.Value = RideDetail.RideDate.Value
                 InvoiceDetail.AccountingDate.Value = RideDetail.RideDate.Value
@@ -530,8 +530,8 @@ Public Class GContractFollowup
         SQLQueryString = SQLQueryString & " WHERE I.CompanyCode" & ContractCustomer.CompanyCode.VBtoSQLEgal
         SQLQueryString = SQLQueryString & " AND I.ContractCustomer_CompanyCode" & ContractCustomer.CompanyCode.VBtoSQLEgal
         SQLQueryString = SQLQueryString & " AND I.ContractCustomer_Code" & ContractCustomer.Code.VBtoSQLEgal
-        SQLQueryString = SQLQueryString & " AND I.Status = " & GInvoicing.GDeclaration.EInvoiceStatus.eValidated
-        SQLQueryString = SQLQueryString & " AND I.IType = " & GInvoicing.GDeclaration.EInvoiceType.eSale
+        SQLQueryString = SQLQueryString & " AND I.Status = " & GInvoicing.GDeclaration.EInvoiceStatus.EISValid
+        SQLQueryString = SQLQueryString & " AND I.IType = " & GInvoicing.GDeclaration.EInvoiceType.EITRide
 
         OK = GInvoicing.GIGlobal.GI.ExecuteQueryWithResultNoNbr(SQLQueryString, rs)
 

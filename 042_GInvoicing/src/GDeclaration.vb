@@ -71,6 +71,7 @@ Public Module GDeclaration
     Public Enum EInvoiceStatus
         EISControl = 1
         EISValid = 2
+        EISCancel = 3
     End Enum
 
     Public Enum EInvoiceDetailType
@@ -85,6 +86,8 @@ Public Module GDeclaration
         EITContractDiscount = 3
         EITReservation = 4
         EITRide = 5
+        EITTicket = 6
+        EITInvoiceInfo = 7
     End Enum
 
     Public Enum EIDateMode
@@ -170,6 +173,12 @@ Public Module GDeclaration
         ENIFree = 1
         ENISalePay = 2
         ENICancel = 4
+    End Enum
+    ''' <summary>
+    ''' Message domains of the invoicing message file (FindMessage's first argument).
+    ''' </summary>
+    Public Enum EMessageType
+        EMessError = 1
     End Enum
         <Flags()> Public Enum EITotalsPresentation
         eitptotals = 1

@@ -13,7 +13,7 @@ Public Class GGInvoicing
     Private _DSN As String
     Public IConfig As GIConfig
     Public MMessage As GMMessage
-    Public config As GConfig
+    Public config As GBasic.GConfig
     Public ExistOrderMIs As GCollectionGBString
     Public ExistSaleMIs As GCollectionGBString
 
@@ -35,6 +35,12 @@ Public Class GGInvoicing
         ETicketNotFound = 1
     End Enum
 
+
+    Public ReadOnly Property Name() As String Implements IDatabaseConfigurator.Name
+        Get
+            Return "GInvoicing"
+        End Get
+    End Property
 
     ''' <summary>
     ''' Returns the type's default value when no database object exists.
@@ -95,8 +101,8 @@ Public Class GGInvoicing
         Dim d As String
         d = DSN
         If String.IsNullOrEmpty(d) Then
-            Dim IniConfig As GConfig
-            IniConfig = New GConfig
+            Dim IniConfig As GBasic.GConfig
+            IniConfig = New GBasic.GConfig
             IniConfig.Init(GBasicGBGlobal_definst.GB.GPath + "\INI\" + "GInvoicing.ini")
             IniConfig.ReadString("Database", "GInvoicing", "GInvoicing", d)
             d = GetDSNName(d, CompanyCode)
@@ -375,7 +381,7 @@ Public Class GGInvoicing
                 Init = FindConfig(CompanyCode, IConfig)
                 If Not Init Then
                     IConfig.CompanyCode.Value = CompanyCode.Value
-                    Init = IConfig.AddNew()
+                    Init = IConfig.AddNew(True)
                 End If
             End If
 
@@ -591,7 +597,7 @@ Public Class GGInvoicing
             _Query += " FROM GroupTicket "
             ' The company code comes from the global invoicing config, not from CC.
             _Query += " WHERE CompanyCode " + GGlobal.GII.IConfig.CompanyCode.VBtoSQLEgal()
-            _Query += " AND Group_Type " + GDataGDGlobal_definst.GD.GetGroupTypeCode(GGroup.GetDefaultGroupType(GData.GDeclaration.EGroupType.EGInvoiceGroup)).VBtoSQLEgal
+            _Query += " AND Group_Type " + GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCInvoice).VBtoSQLEgal
             _Query += " AND Group_Code" + New GBString(G).VBtoSQLEgal
 
             GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(_Query, _Result)
@@ -963,7 +969,7 @@ Public Class GGInvoicing
         _Str += " WHERE CompanyCode " & CF.ContractCustomer.CompanyCode.VBtoSQLEgal
         _Str += " AND ContractCustomer_CompanyCode " & CF.ContractCustomer.CompanyCode.VBtoSQLEgal
         _Str += " AND ContractCustomer_Code " & CF.ContractCustomer.Code.VBtoSQLEgal
-        _Str += " AND (status=" & CStr(Invoice.enum_status.EISValidated) + ")"
+        _Str += " AND (status=" & CStr(EInvoiceStatus.EISValid) + ")"
         Success = ExecuteQueryWithResult(_Str, GI, declinason)
         ' A count above zero is required before any column is read.
         If Success AndAlso declinason > 0 Then
@@ -1372,7 +1378,7 @@ Public Class GGInvoicing
             Query = " SELECT Group_Code,Ticket_Code,Ticket_MinUnit "
             Query += " FROM GroupTicket "
             Query += " WHERE CompanyCode " & Invoice.CompanyCode.VBtoSQLEgal
-            Query += " AND Group_Type " & GDataGDGlobal_definst.GD.GetGroupTypeCode(GGroup.GetDefaultGroupType(GData.GDeclaration.EGroupType.EGInvoiceGroup)).VBtoSQLEgal
+            Query += " AND Group_Type " & GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCInvoice).VBtoSQLEgal
             Query += " AND Group_Code " & Invoice.Group_Code.VBtoSQLEgal
             Success2 = GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(Query, _Result)
 
@@ -1782,7 +1788,7 @@ Public Class GGInvoicing
             ' ExcludedPriceGroup are dropped. The key is "company-code". ExcludedPriceGroup is
             ' used here without a check for Nothing, so callers must pass it for this contract
             ' type.
-            If (BuildIt) And (CF.ContractCustomer.ContractType = EContractCUType.ECTGroup) Then
+            If (BuildIt) And (CF.ContractCustomer.ContractType = EContractCUType.ECCUTRideContract) Then
                 _Code.SQLToVB(_Result3.rdoColumns("PriceGroupCompanyCode").Value)
                 _Code2.SQLToVB(_Result3.rdoColumns("PriceGroupCode").Value)
                 TargetCodeAndCompany = ExcludedPriceGroup.FindItem(Trim(_Code.Value) + "-" + Trim(_Code2.Value))
@@ -1816,7 +1822,7 @@ Public Class GGInvoicing
                 If _GBString Is Nothing Then
                     ' A ticket with no label in the Ticket table aborts the whole invoice. The
                     ' error text carries the reference and the date.
-                    Query = MMessage.FindMessage(ErrorLablel.ETicketNotFound, GGBasic.EMessageType.EMErrorCode)
+                    Query = MMessage.FindMessage(ErrorLablel.ETicketNotFound, EMessageType.EMessError)
                     tmpStr1 = InvoiceDetail.Reference.Value + " " + InvoiceDetail.AccountingDate.DateFormatString()
                     GGlobal.GII.Error_Renamed.InitWithString(Query, GBasic.GDeclaration.EErrorLevel.ELError, "GGinvoicing", "CalculateInvoiceDetail", tmpStr1)
                     Return False
@@ -2211,7 +2217,7 @@ Public Class GGInvoicing
                 _Str += " AND S.ContractCustomerCode IS NOT NULL "
                 _Str += " AND S.ContractCustomerCode " & _CC.Code.VBtoSQLEgal
                 ' For green-card contracts, zero-price tickets are left out.
-                If CCType = EContractCUType.ECTGreen_Card Then
+                If CCType = EContractCUType.ECCUTGreenCardContract Then
                     _Str += " AND S.TicketPrice <>0 "
                 End If
                 _Str += " GROUP BY S.Voucher,CS.UserCode,CS.CashDeskCode,CS.CashDeskModelCode,S.TicketCode,S.TicketMinUnit,S.TicketUsage,S.PriceGroupCode,S.TicketPrice"
@@ -2228,7 +2234,7 @@ Public Class GGInvoicing
                 _Str += " AND S.TicketCompanyCode " & GII.IConfig.CompanyCode.VBtoSQLEgal
                 _Str += " AND S.ContractCustomerCode IS NOT NULL "
                 _Str += " AND S.ContractCustomerCode " & _CC.Code.VBtoSQLEgal
-                If CCType = EContractCUType.ECTGreen_Card Then
+                If CCType = EContractCUType.ECCUTGreenCardContract Then
                     _Str += " AND S.TicketPrice <>0 "
                 End If
 
@@ -2422,7 +2428,7 @@ Public Class GGInvoicing
         _Str += ",SaleAmount,PaymentAmountRest,Comment "
         _Str += " FROM Invoice"
         _Str += " WHERE CompanyCode " & CompanyCode.VBtoSQLEgal
-        _Str += " AND status = " & Invoice.enum_status.EISValidated
+        _Str += " AND status = " & EInvoiceStatus.EISValid
         If Code.Value <> "" Then
             _Str += " AND ContractCustomer_CompanyCode " & CompanyCode.VBtoSQLEgal
             _Str += " AND ContractCustomer_Code " & Code.VBtoSQLEgal
@@ -2584,7 +2590,7 @@ Public Class GGInvoicing
 
         Dim _BasicFile As New GBasicFile
         Dim _BslCon As Boolean
-        Dim _Config As New GConfig
+        Dim _Config As New GBasic.GConfig
         Dim _DSN As GDsn
         Dim dt As DataTable
         Dim DriverType2 As GBasic.GDeclaration.EDBDriverType
@@ -2693,7 +2699,7 @@ Public Class GGInvoicing
     Private Sub Class_Initialize_Renamed()
         ' Construction replaces the shared objects in GGlobal, so a second instance resets the
         ' managers of the first.
-        config = New GConfig
+        config = New GBasic.GConfig
         IConfig = New GIConfig
         GGlobal.MMessage = New GMMessage
         MMessage = GGlobal.MMessage

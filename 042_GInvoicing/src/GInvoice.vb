@@ -722,7 +722,7 @@ Public Class GInvoice
             ' An empty delay code, or one not found in the EInfoListDayNumToPayment list, leaves
             ' no delay to apply.
             If ContractCu.DateOfPayment.Value <> "" Then
-                Found = GDataGDGlobal_definst.GD.FindInfoListItem(mvarCompanyCode, New GBasic.GBString(GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.EInfoListDayNumToPayment).Code), ContractCu.DateOfPayment, DateOfPaymentType)
+                Found = GDataGDGlobal_definst.GD.FindInfoListItem(mvarCompanyCode, New GBasic.GBString(GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysDateOfPayment).Code), ContractCu.DateOfPayment, DateOfPaymentType)
                 If Not Found Then
                     DateTrouve = True
                 End If
@@ -733,7 +733,7 @@ Public Class GInvoice
             ' This lookup fills BillingPeriod from the EInfoListDateOfPaymentType list. That item
             ' decides below whether counting starts at the end of the month.
             If ContractCu.DateOfPaymentType.Value <> "" Then
-                Found = GDataGDGlobal_definst.GD.FindInfoListItem(mvarCompanyCode, New GBasic.GBString(GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.EInfoListDateOfPaymentType).Code), ContractCu.DateOfPaymentType, BillingPeriod)
+                Found = GDataGDGlobal_definst.GD.FindInfoListItem(mvarCompanyCode, New GBasic.GBString(GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysDateOfPaymentType).Code), ContractCu.DateOfPaymentType, BillingPeriod)
                 If Not Found Then
                     DateTrouve = True
                 End If
@@ -839,7 +839,7 @@ Public Class GInvoice
         ' Items are indexed from 1. Only a unit price of exactly 0 counts; quantity is not
         ' considered.
         For ii = 1 To Me.InvoiceDetails.Count
-            If Me.InvoiceDetails.Items(ii).UnitPrice.Value = 0 Then
+            If Me.InvoiceDetails.Item(ii).UnitPrice.Value = 0 Then
                 Total += 1
             End If
         Next ii
@@ -869,7 +869,7 @@ Public Class GInvoice
             Group = Nothing
         Else
             Group = New GData.GGroup
-            OK = GDataGDGlobal_definst.GD.FindGroup(GGlobal.GII.IConfig.CompanyCode, GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCContractCustomer), mvarGroup_Code, Group)
+            OK = GDataGDGlobal_definst.GD.FindGroup(GGlobal.GII.IConfig.CompanyCode, GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCInvoice), mvarGroup_Code, Group)
 
             ' If the group isn't found, OK is False and nothing is added. The trace below still
             ' logs the code as it stood.
@@ -935,9 +935,9 @@ Public Class GInvoice
             For ii = 1 To Me.InvoiceDetails.Count
                 ' Each detail gets this invoice's code before it is written, so mvarCode must
                 ' already be final; AddNew assigns it.
-                Me.InvoiceDetails.Items(ii).Invoice_Code.Value = mvarCode.Value
+                Me.InvoiceDetails.Item(ii).Invoice_Code.Value = mvarCode.Value
                 ' Add Detail
-                OK = InvoiceDetails.Items(ii).AddNew(False)
+                OK = InvoiceDetails.Item(ii).AddNew(False)
                 ' The first failed add stops the loop, and EndTransaction receives False.
                 If Not OK Then
                     Exit For
@@ -1015,9 +1015,9 @@ Public Class GInvoice
                 ' This follows the same rules as the invoice details: the code is stamped first,
                 ' and the loop stops at the first failure.
                 For ii = 1 To Me.InformationDetails.Count
-                    Me.InformationDetails.Items(ii).Invoice_Code.Value = mvarCode.Value
+                    Me.InformationDetails.Item(ii).Invoice_Code.Value = mvarCode.Value
                     ' Add Detail
-                    OK = InformationDetails.Items(ii).AddNew(False)
+                    OK = InformationDetails.Item(ii).AddNew(False)
                     If Not OK Then
                         Exit For
                     End If
@@ -1118,7 +1118,7 @@ Public Class GInvoice
                     OK = GAccountGAGlobal_definst.GA.InvoicingSaleOperation(mvarCompanyCode, mvarCode, mvarStartDate, mvarEndDate, mvarGroup_Code, mvarContractcustomer_Code, Message)
                 End If
                 If OK Then
-                    OK = GGlobal.MInvoice.InvoicingAdjustmentOperation(Me)
+                    OK = GGlobal.MInvoice.InvoicingAdjustmentOperation(Me, False)
                 End If
             End If
             ' A sales contract gets a discount posting and a commission contract gets a commission
@@ -1126,18 +1126,18 @@ Public Class GInvoice
             If OK And mvarIType = EInvoiceType.EITContractDiscount Then
                 If ContractCu.OrderEntry.Value Then
                     ' Do a debt order
-                    If ContractCu.ContractType = EContractCUType.ECUSales Then
+                    If ContractCu.ContractType = EContractCUType.ECCUTContract Then
                         OK = GAccountGAGlobal_definst.GA.InvoicingDiscountOrderOperation(mvarCompanyCode, mvarCode, mvarEndDate, mvarGroup_Code, mvarContractcustomer_Code, Message)
                     End If
-                    If ContractCu.ContractType = EContractCUType.ECUCommission Then
+                    If ContractCu.ContractType = EContractCUType.ECCUTCommContract Then
                         OK = GAccountGAGlobal_definst.GA.InvoicingCommissionOrderOperation(mvarCompanyCode, mvarCode, mvarEndDate, mvarGroup_Code, mvarContractcustomer_Code, Message)
                     End If
                 Else
                     ' Do a debt sale
-                    If ContractCu.ContractType = EContractCUType.ECUSales Then
+                    If ContractCu.ContractType = EContractCUType.ECCUTContract Then
                         OK = GAccountGAGlobal_definst.GA.InvoicingDiscountSaleOperation(mvarCompanyCode, mvarCode, mvarEndDate, mvarGroup_Code, mvarContractcustomer_Code, Message)
                     End If
-                    If ContractCu.ContractType = EContractCUType.ECUCommission Then
+                    If ContractCu.ContractType = EContractCUType.ECCUTCommContract Then
                         OK = GAccountGAGlobal_definst.GA.InvoicingCommissionSaleOperation(mvarCompanyCode, mvarCode, mvarEndDate, mvarGroup_Code, mvarContractcustomer_Code, Message)
                     End If
                 End If
@@ -1164,7 +1164,7 @@ Public Class GInvoice
                 ' With a group, the last invoice date is kept on the group link rather than on the
                 ' follow-up record itself.
                 If Group_Code.Value <> "" Then
-                    OK = GDataGDGlobal_definst.GD.FindGroup(mvarCompanyCode, GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCContractCustomer), mvarGroup_Code, Group)
+                    OK = GDataGDGlobal_definst.GD.FindGroup(mvarCompanyCode, GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCInvoice), mvarGroup_Code, Group)
                     Founded = CCF.FindLastInvoiceDate(Group, LastDate)
                     If Not Founded Then
                         OK = CCF.LinkGroup(Group, mvarEndDate, False)
@@ -1294,7 +1294,7 @@ Public Class GInvoice
             End If
             If OK Then
                 If mvarGroup_Code.Value <> "" Then
-                    OK = GDataGDGlobal_definst.GD.FindGroup(mvarCompanyCode, GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCContractCustomer), mvarGroup_Code, Group)
+                    OK = GDataGDGlobal_definst.GD.FindGroup(mvarCompanyCode, GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCInvoice), mvarGroup_Code, Group)
                 End If
                 ' Contract-discount invoices keep their follow-up under the standard type, as in
                 ' Validate. The last-date lookup below still uses the invoice's own type.
@@ -1918,7 +1918,7 @@ Public Class GInvoice
             FormatedAmount = Currencie.FormatCurrency(mvarContractDiscount.Value, True)
             CRP.FFormulas(52) = "FGDiscountAmountV='" & GBasicGBGlobal_definst.GB.VBtoCR(FormatedAmount) & "'"
 
-            If Precision.ContractType = EContractCUType.ECUCommission Then
+            If Precision.ContractType = EContractCUType.ECCUTCommContract Then
                 CRP.FFormulas(53) = "FGDiscountAmount='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(8, 47)) & "'"
             Else
                 CRP.FFormulas(53) = "FGDiscountAmount='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(8, 41)) & "'"
@@ -1966,14 +1966,14 @@ Public Class GInvoice
             CRP.FFormulas(DecimalPos) = "''"
         Next DecimalPos
 
-        If (GGlobal.GII.IConfig.ICompanyPresentation And ECompanyPresentation.egpCompanyName) = ECompanyPresentation.egpCompanyName Then
+        If (GGlobal.GII.IConfig.ICompanyPresentation And EICompanyPresentation.eicpname) = EICompanyPresentation.eicpname Then
             ' EFCCapital is 23, so EFCCapital - 23 is slot 0 and EFCCapital - 11 is slot 12.
             CRP.FFormulas(EEdition.EFCCapital - 23) = "FCName='" & Company.Name.VBtoCR() & "'"
         Else
             CRP.FFormulas(EEdition.EFCCapital - 23) = "FCName=''"
         End If
 
-        If (GGlobal.GII.IConfig.ICompanyPresentation And ECompanyPresentation.egpAddress) = ECompanyPresentation.egpAddress Then
+        If (GGlobal.GII.IConfig.ICompanyPresentation And EICompanyPresentation.eicpadress) = EICompanyPresentation.eicpadress Then
             CRP.FFormulas(EEdition.EFCCapital - 22) = "FCAdress1='" & Company.Address1.VBtoCR() & "'"
             CRP.FFormulas(EEdition.EFCCapital - 21) = "FCAdress2='" & Company.Address2.VBtoCR() & "'"
             CRP.FFormulas(EEdition.EFCCapital - 20) = "FCAdress3='" & Company.Address3.VBtoCR() & "'"
@@ -2002,29 +2002,29 @@ Public Class GInvoice
         End If
 
 
-        If (GGlobal.GII.IConfig.ICompanyPresentation And ECompanyPresentation.egpSIREN) = ECompanyPresentation.egpSIREN _
+        If (GGlobal.GII.IConfig.ICompanyPresentation And EICompanyPresentation.eicpexternref) = EICompanyPresentation.eicpexternref _
             And (Company.ExternRef.Value <> "") Then
             CRP.FFormulas(EEdition.EFCCapital - 14) = "FCSiren='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(8, 24)) & " " & Company.ExternRef.VBtoCR() & "'"
         Else
             CRP.FFormulas(EEdition.EFCCapital - 14) = "FCSiren=''"
         End If
 
-        If (GGlobal.GII.IConfig.ICompanyPresentation And ECompanyPresentation.egpCapital) = ECompanyPresentation.egpCapital _
+        If (GGlobal.GII.IConfig.ICompanyPresentation And EICompanyPresentation.eicpcapital) = EICompanyPresentation.eicpcapital _
            And (Company.Capital.Value <> "") Then
             CRP.FFormulas(EEdition.EFCCapital - 13) = "FCCapital='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(8, 23)) & " " & Company.Capital.VBtoCR() & "'"
         Else
             CRP.FFormulas(EEdition.EFCCapital - 13) = "FCCapital=''"
         End If
 
-        If ((GGlobal.GII.IConfig.ICompanyPresentation And ECompanyPresentation.egpActivity) _
-            = ECompanyPresentation.egpActivity) And (Company.ActivityCode.Value <> "") Then
+        If ((GGlobal.GII.IConfig.ICompanyPresentation And EICompanyPresentation.eicpactivitycode) _
+            = EICompanyPresentation.eicpactivitycode) And (Company.ActivityCode.Value <> "") Then
             CRP.FFormulas(EEdition.EFCCapital - 12) = "FCActCode='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(8, 25)) & " " & Company.ActivityCode.VBtoCR() & "'"
         Else
             CRP.FFormulas(EEdition.EFCCapital - 12) = "FCActCode=''"
         End If
 
-        If ((GGlobal.GII.IConfig.ICompanyPresentation And ECompanyPresentation.egpStatus) _
-            = ECompanyPresentation.egpStatus) And (Company.LegalStatus.Value <> "") Then
+        If ((GGlobal.GII.IConfig.ICompanyPresentation And EICompanyPresentation.eicplegalstatus) _
+            = EICompanyPresentation.eicplegalstatus) And (Company.LegalStatus.Value <> "") Then
             CRP.FFormulas(EEdition.EFCCapital - 11) = "FCLegalStatus='" & Company.LegalStatus.VBtoCR() & "'"
         Else
             CRP.FFormulas(EEdition.EFCCapital - 11) = "FCLegalStatus=''"
@@ -2049,14 +2049,14 @@ Public Class GInvoice
 
         CRP.FFormulas(0) = "FCCName='" & Precision.Name.VBtoCR() & "'"
 
-        If (GGlobal.GII.IConfig.IContractCustomerPresentation And EContractCustomerPresentation.egcpActivity) = EContractCustomerPresentation.egcpActivity _
+        If (GGlobal.GII.IConfig.IContractCustomerPresentation And EIContractCustomerPresentation.eiccpactivitycode) = EIContractCustomerPresentation.eiccpactivitycode _
            And (Precision.ActivityCode.Value <> "") Then
             CRP.FFormulas(1) = "FCCActCode='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(8, 25)) & " " & Precision.ActivityCode.VBtoCR() & "'"
         Else
             CRP.FFormulas(1) = "FCCActCode=''"
         End If
 
-        If (GGlobal.GII.IConfig.IContractCustomerPresentation And EContractCustomerPresentation.egcpStatus) = EContractCustomerPresentation.egcpStatus _
+        If (GGlobal.GII.IConfig.IContractCustomerPresentation And EIContractCustomerPresentation.eiccplegalstatus) = EIContractCustomerPresentation.eiccplegalstatus _
            And Precision.LegalStatus.Value <> "" Then
             CRP.FFormulas(2) = "FCCLegalStatus='" & Precision.LegalStatus.VBtoCR() & "'"
         Else
@@ -2088,7 +2088,7 @@ Public Class GInvoice
             CRP.FFormulas(9) = "FCCCountry='" & Precision.BCountry.VBtoCR() & "'"
         End If
 
-        If ((GGlobal.GII.IConfig.IContractCustomerPresentation And EContractCustomerPresentation.egcpSIREN) = EContractCustomerPresentation.egcpSIREN _
+        If ((GGlobal.GII.IConfig.IContractCustomerPresentation And EIContractCustomerPresentation.eiccpexternref) = EIContractCustomerPresentation.eiccpexternref _
            And Precision.ExternRef.Value <> "") Then
             CRP.FFormulas(10) = "FCCSiren='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(8, 24)) & " " & Precision.ExternRef.VBtoCR() & "'"
         Else
@@ -2113,14 +2113,14 @@ Public Class GInvoice
         If TotalAmount >= 0 Then ' Eviter les montants négatifs
 
 
-            If (GGlobal.GII.IConfig.IContractCustomerPresentation And EContractCustomerPresentation.egcpDateOfPayment) _
-                = EContractCustomerPresentation.egcpDateOfPayment _
+            If (GGlobal.GII.IConfig.IContractCustomerPresentation And EIContractCustomerPresentation.EICCPDateofpayment) _
+                = EIContractCustomerPresentation.EICCPDateofpayment _
                 And Precision.DateOfPayment.Value <> "" Then
 
                 NumberOfDate = True
 
                 OK = GDataGDGlobal_definst.GD.FindInfoListItem(mvarCompanyCode, New GBasic.GBString(GDataGDGlobal_definst.GD. _
-                    GetSystemInfoList(GData.GDeclaration.EInfoListType.EInfoListDayNumToPayment).Code), _
+                    GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysDateOfPayment).Code), _
                     Precision.DateOfPayment, TrouveRow)
 
                 If OK Then
@@ -2134,14 +2134,14 @@ Public Class GInvoice
                 CRP.FFormulas(EEdition.EFNumFac - 11) = "FGDateOfPaymentV =''"
             End If
 
-            If (GGlobal.GII.IConfig.IContractCustomerPresentation And EContractCustomerPresentation.egcpDateOfPaymentType) _
-                = EContractCustomerPresentation.egcpDateOfPaymentType _
+            If (GGlobal.GII.IConfig.IContractCustomerPresentation And EIContractCustomerPresentation.EICCPDateofpaymenttype) _
+                = EIContractCustomerPresentation.EICCPDateofpaymenttype _
                 And Precision.DateOfPaymentType.Value <> "" Then
 
                 NumberOfDate = True
 
                 OK = GDataGDGlobal_definst.GD.FindInfoListItem(mvarCompanyCode, New GBasic.GBString(GDataGDGlobal_definst.GD. _
-                    GetSystemInfoList(GData.GDeclaration.EInfoListType.EInfoListDateOfPaymentType).Code), _
+                    GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysDateOfPaymentType).Code), _
                     Precision.DateOfPaymentType, TrouveRow)
 
                 If OK Then
@@ -2153,14 +2153,14 @@ Public Class GInvoice
                 CRP.FFormulas(EEdition.EFNumFac - 10) = "FGDateOfPaymentTypeV =''"
             End If
 
-            If (GGlobal.GII.IConfig.IContractCustomerPresentation And EContractCustomerPresentation.egcpBillingPeriod) _
-                = EContractCustomerPresentation.egcpBillingPeriod _
+            If (GGlobal.GII.IConfig.IContractCustomerPresentation And EIContractCustomerPresentation.EICCPBillingperiod) _
+                = EIContractCustomerPresentation.EICCPBillingperiod _
                 And Precision.BillingPeriod.Value <> "" Then
 
                 NumberOfDate = True
 
                 OK = GDataGDGlobal_definst.GD.FindInfoListItem(mvarCompanyCode, New GBasic.GBString(GDataGDGlobal_definst.GD. _
-                    GetSystemInfoList(GData.GDeclaration.EInfoListType.EInfoListBillingPeriod).Code), _
+                    GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysBillingPeriod).Code), _
                     Precision.BillingPeriod, TrouveRow)
 
                 If OK Then
@@ -2188,7 +2188,7 @@ Public Class GInvoice
             CRP.SubreportToChange = "ILimitDateOfpayment"
 
             ' The limit date shows only once CalculatePaymentDate has set one.
-            If (GGlobal.GII.IConfig.IContractCustomerPresentation And EContractCustomerPresentation.egcpLimitDateOfPayment) = EContractCustomerPresentation.egcpLimitDateOfPayment _
+            If (GGlobal.GII.IConfig.IContractCustomerPresentation And EIContractCustomerPresentation.EICCPLimitdateofpayment) = EIContractCustomerPresentation.EICCPLimitdateofpayment _
                And Not mvarPaymentDate.DateIsNull Then
 
                 CRP.FFormulas(0) = "FGLimitDateOfPayment ='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(8, 27)) & "'"
@@ -2214,8 +2214,8 @@ Public Class GInvoice
             For DecimalPos = 0 To 1
                 CRP.FFormulas(DecimalPos) = "''"
             Next DecimalPos
-            If (GGlobal.GII.IConfig.IContractCustomerPresentation And EContractCustomerPresentation.egcpPaymentType) _
-               = EContractCustomerPresentation.egcpPaymentType _
+            If (GGlobal.GII.IConfig.IContractCustomerPresentation And EIContractCustomerPresentation.EICCPPaymenttype) _
+               = EIContractCustomerPresentation.EICCPPaymenttype _
                And Precision.DefaultPayment.Value <> "" Then
 
                 CRP.FFormulas(0) = "FGPaymentType ='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(8, 29)) & "'"
@@ -2241,7 +2241,7 @@ Public Class GInvoice
             CRP.SubreportToChange = "IAccount"
             ' Account lines need both the egpAccount flag and a configured account. An account
             ' that is not found blanks all four lines.
-            If (GGlobal.GII.IConfig.ICompanyPresentation And ECompanyPresentation.egpAccount) = ECompanyPresentation.egpAccount _
+            If (GGlobal.GII.IConfig.ICompanyPresentation And EICompanyPresentation.EICPAccountnumber) = EICompanyPresentation.EICPAccountnumber _
             And GGlobal.GII.IConfig.IAccount_Code.Value <> "" Then
 
                 CRP.FFormulas(0) = "FGAccount ='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(8, 30)) & "'"
@@ -2311,10 +2311,10 @@ Public Class GInvoice
         End If
 
         If Company.UseTax.Value Then
-            If (GGlobal.GII.IConfig.ICompanyPresentation And ECompanyPresentation.egpMasterTaxID) = ECompanyPresentation.egpMasterTaxID Then
+            If (GGlobal.GII.IConfig.ICompanyPresentation And EICompanyPresentation.EICPTaxID) = EICompanyPresentation.EICPTaxID Then
                 CRP.FFormulas(56) = "FCTaxID='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(8, 48)) & " " & Company.TaxID.VBtoCR() & "'"
             End If
-            If (GGlobal.GII.IConfig.IContractCustomerPresentation And EContractCustomerPresentation.egcpClientTaxID) = EContractCustomerPresentation.egcpClientTaxID Then
+            If (GGlobal.GII.IConfig.IContractCustomerPresentation And EIContractCustomerPresentation.EICCPTaxID) = EIContractCustomerPresentation.EICCPTaxID Then
                 CRP.FFormulas(57) = "FCCTaxID='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(8, 49)) & " " & Precision.TaxID.VBtoCR() & "'"
             End If
         End If

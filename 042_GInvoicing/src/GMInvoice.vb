@@ -64,7 +64,7 @@ Public Class GMInvoice
             ' company-wide counter moves.
             If Invoice.Group_Code.Value <> "" Then
                 group = New GGroup
-                ResultOK = UpgradeSupport.GDataGDGlobal_definst.GD.FindGroup(Invoice.CompanyCode, UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EGTCCustomer), Invoice.Group_Code, group)
+                ResultOK = UpgradeSupport.GDataGDGlobal_definst.GD.FindGroup(Invoice.CompanyCode, UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EGTCInvoice), Invoice.Group_Code, group)
             End If
             ' Passing False keeps AddNewInvoice inside this transaction. AddNewInvoice also
             ' resets the next number from NewCode; for example, NewCode "FA120" makes the
@@ -1028,7 +1028,7 @@ Public Class GMInvoice
         SqlCommand += " FROM Payment"
         SqlCommand += " WHERE ContractCustomer_Code" + New GBString(B2B.Code).VBtoSQLEgal
         SqlCommand += " AND ContractCustomer_CompanyCode" + New GBString(B2B.CompanyCode).VBtoSQLEgal
-        SqlCommand += " AND PType IN (" & EPaymentType.EPTCash & "," & EPaymentType.EPTCheck & ")"
+        SqlCommand += " AND PType IN (" & EPaymentType.EPTPayment & "," & EPaymentType.EPTRePayment & ")"
         SqlCommand += ")"
 
         ' Example: an invoice of 100 on the 1st, a payment of 60 on the 2nd and an invoice of
@@ -1784,7 +1784,7 @@ Public Class GMInvoice
             SqlCommand += " AND Group_Type " & group.GroupType_Code.VBtoSQLEgal
             SqlCommand += " AND Group_Code " & group.Code.VBtoSQLEgal
         End If
-        SqlCommand += " AND (Status=" & EInvoiceStatus.EISValidated & ")"
+        SqlCommand += " AND (Status=" & EInvoiceStatus.EISValid & ")"
         SqlCommand += " AND ((IType=" & CStr(InvType) & ")"
         ' A contract-discount search also counts ticket invoices, and a standard search also
         ' counts information invoices.
@@ -1806,7 +1806,7 @@ Public Class GMInvoice
             SqlCommand += " AND Group_Type " & group.GroupType_Code.VBtoSQLEgal
             SqlCommand += " AND Group_Code " & group.Code.VBtoSQLEgal
         End If
-        SqlCommand += " AND (Status=" & EInvoiceStatus.EISValidated & ")"
+        SqlCommand += " AND (Status=" & EInvoiceStatus.EISValid & ")"
         SqlCommand += " AND ((IType=" & CStr(InvType) & ") "
         If InvType = EInvoiceType.EITContractDiscount Then
             SqlCommand += " OR (IType=" & CStr(EInvoiceType.EITTicket) & ")"
@@ -2014,7 +2014,7 @@ Public Class GMInvoice
         SqlCmd += " WHERE ID.CompanyCode " + CompanyCode.VBtoSQLEgal
         SqlCmd += " AND ID.Invoice_Code = I.Code"
         SqlCmd += " AND I.Adjustment = " + New GBBoolean(False).VBtoSQL(GGlobal.MDB.BaseType)
-        If Validated Then SqlCmd += " AND Status=" + CStr(GDeclaration.EInvoiceStatus.EISValidated)
+        If Validated Then SqlCmd += " AND Status=" + CStr(GDeclaration.EInvoiceStatus.EISValid)
         ' Rows are ordered by customer code and then tax rate, so a caller can total per
         ' customer and rate by watching CustomerCode change.
         SqlCmd = SqlCmd + " ORDER BY I.ContractCustomer_Code,ID.TaxRate"
@@ -2325,7 +2325,7 @@ Public Class GMInvoice
         SqlCmd = SqlCmd + " AND I.CompanyCode = ID.CompanyCode"
         SqlCmd = SqlCmd + " AND ID.Invoice_Code = I.Code "
         SqlCmd = SqlCmd + " AND I.IType = " + CStr(AdjType)
-        SqlCmd = SqlCmd + " AND I.Status = " + CStr(EInvoiceStatus.EISValidated)
+        SqlCmd = SqlCmd + " AND I.Status = " + CStr(EInvoiceStatus.EISValid)
         SqlCmd = SqlCmd + " AND I.Adjustment =" + AfterOne.VBtoSQL(GGlobal.MDB.BaseType)
         SqlCmd = SqlCmd + " GROUP BY ID.CompanyCode,I.Code,I.IType,I.Adjustment,ID.UnitPrice,"
         SqlCmd = SqlCmd + " I.ContractCustomer_CompanyCode,I.ContractCustomer_Code,ID.TaxRate"
@@ -2621,7 +2621,7 @@ Public Class GMInvoice
         SqlCmd += " AND ID.Invoice_Code = IR.Invoice_Code"
         SqlCmd += " AND ID.Num = IR.InvoiceDetail_Num"
         SqlCmd += " AND I.Adjustment = " + FalseValue.VBtoSQL(MDB.BaseType)
-        SqlCmd += " AND I.Status = " + CStr(EInvoiceStatus.EISValidated)
+        SqlCmd += " AND I.Status = " + CStr(EInvoiceStatus.EISValid)
         SqlCmd += " AND I.IType = " + CStr(AdjType)
         SqlCmd += " ORDER BY I.ContractCustomer_Code,ID.Invoice_Code,ID.TaxRate"
 

@@ -27,7 +27,7 @@ Public Class GMPayment
         Myquery = Myquery & " AND ContractCustomer_Code " & ContractCustomer.Code.VBtoSQLEgal
         ' Payments and refunds are summed together. Guarantees are totalled separately by
         ' GetGuaranteeTotal.
-        Myquery = Myquery & " AND PType IN (" & GDeclaration.EPaymentType.EPTPayment & "," & GDeclaration.EPaymentType.EPTRefund & ")"
+        Myquery = Myquery & " AND PType IN (" & GDeclaration.EPaymentType.EPTPayment & "," & GDeclaration.EPaymentType.EPTRePayment & ")"
         Valid = GGlobal.MDB.ExecuteQueryWithResult(Myquery, MValues, Nbr)
         If Valid Then
             If Nbr > 0 Then
@@ -375,7 +375,7 @@ Public Class GMPayment
             Myquery = Myquery & " FROM Payment,PaymentInvoice"
             Myquery = Myquery & " WHERE Payment.CompanyCode=PaymentInvoice.CompanyCode "
             Myquery = Myquery & " AND Payment.Code=PaymentInvoice.Payment_Code "
-            Myquery = Myquery & " AND Payment.PType=" & GDeclaration.EPaymentType.EPTRefund
+            Myquery = Myquery & " AND Payment.PType=" & GDeclaration.EPaymentType.EPTRePayment
             Myquery = Myquery & " AND PaymentInvoice.CompanyCode " & Invoice.CompanyCode.VBtoSQLEgal
             Myquery = Myquery & " AND PaymentInvoice.Invoice_Code " & Invoice.Code.VBtoSQLEgal
         End If

@@ -337,7 +337,7 @@ Module GGlobal
     Public HMessage as Integer
 
     Public bllkd As BLLDevice
-    Private Config As GConfig
+    Private Config As GBasic.GConfig
     Private _ShowErrors As Boolean = True
 
     Public IsDtaConnected As Boolean
@@ -366,7 +366,7 @@ Private Function ShowCursor(ByVal bShow As Integer) As Integer
             GB.SetNoMsgBoxForError()
             If Not GB.Init(True) Then GoTo fail
 
-            Config = New GConfig(GB.GPath & "\Ini\GUIKDReader.ini")
+            Config = New GBasic.GConfig(GB.GPath & "\Ini\GUIKDReader.ini")
             ' ShowErrors is read early so init failures before the message database is open still
             ' honour it.
             Config.ReadBoolean("Param", "ShowErrors", True, _ShowErrors)
@@ -388,7 +388,7 @@ Private Function ShowCursor(ByVal bShow As Integer) As Integer
                 Return
             End If
 
-            Config = New GConfig(GB.GPath & "\Ini\GUIKDReader.ini")
+            Config = New GBasic.GConfig(GB.GPath & "\Ini\GUIKDReader.ini")
 
             Config.ReadBoolean("Param", "FullScreen", True, _FullScreen)
 

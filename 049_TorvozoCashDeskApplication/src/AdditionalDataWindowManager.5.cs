@@ -706,7 +706,7 @@ namespace Torvozo.CashDeskApplication
                     Attribute attribute = this._additionalMediumArray[i];
                     if (attribute != null)
                     {
-                        if ((attribute.AttributeTypeView != null) && ((attribute.AttributeTypeView.AttributeValueRestrictions & Torvozo.Services.AttributeTypeView.ValueRestrictions.NotApplicableValue) == Torvozo.Services.AttributeTypeView.ValueRestrictions.NotApplicableValue))
+                        if ((attribute.AttributeTypeView != null) && ((attribute.AttributeTypeView.AttributeValueRestrictions & Torvozo.Services.AttributeValueRestrictionsEnum.NotApplicableValue) == Torvozo.Services.AttributeValueRestrictionsEnum.NotApplicableValue))
                         {
                             attribute.ControlMustBeShow = true;
                         }

@@ -6,6 +6,7 @@ using Torvozo.Services;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
+using AttributeValueRestrictions = Torvozo.Services.AttributeValueRestrictionsEnum;
 
 #endregion
 

@@ -6,6 +6,7 @@ using Torvozo.CashDeskServices;
 using Torvozo.CashDeskPresentationLayer;
 using Torvozo.PresentationLayer;
 using Torvozo.Services;
+using AttributeValueRestrictionFlagEnum = Torvozo.Services.AttributeValueRestrictionsEnum;
 
 namespace Torvozo.CashDeskApplication
 {

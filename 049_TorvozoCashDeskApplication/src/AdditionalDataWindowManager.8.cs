@@ -4,6 +4,7 @@ using System.Collections.Generic;
 using Torvozo.CashDeskServices;
 using Torvozo.PresentationLayer;
 using Torvozo.Services;
+using AttributeValueRestrictions = Torvozo.Services.AttributeValueRestrictionsEnum;
 
 namespace Torvozo.CashDeskApplication
 {

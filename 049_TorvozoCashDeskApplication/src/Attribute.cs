@@ -10,6 +10,7 @@ using Application1 = Torvozo.Application;
 using PresentationLayer = Torvozo.PresentationLayer;
 using TorvoZo.Windows.Forms;
 using System.IO;
+using ValueRestrictionTypeEnum = Torvozo.Services.AttributeValueRestrictionsEnum;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -97,7 +97,7 @@ namespace Torvozo.CashDeskApplication
                 }
             }
             listAttributeTypeView.List = listItemViews;
-            listAttributeTypeView.MultiSelectionAuthorized = false;
+            listAttributeTypeView.MultiSelectionAllowed = false;
             listAttributeTypeView.StringRepresentation = FindMessage(LocalizationEnum.ConfigurationLevel);
             listAttributeTypeView.ValueOutsideList = null;
             listAttributeTypeView.ValueOutsideListAuthorized = false;

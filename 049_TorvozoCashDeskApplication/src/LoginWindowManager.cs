@@ -17,6 +17,7 @@ using LoginView = Torvozo.CashDeskServices.LoginView;
 using LoginServiceManager = Torvozo.CashDeskServices.LoginServiceManager;
 using LoginValidationValueEnum = Torvozo.CashDeskServices.LoginValidationValueEnum;
 using LoginValidationView = Torvozo.CashDeskServices.LoginValidationView;
+using AttributeValueRestrictionEnum = Torvozo.Services.AttributeValueRestrictionsEnum;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -653,7 +653,7 @@ namespace Torvozo.CashDeskApplication
                 ListAttributeTypeView listAttributeTypeView = new ListAttributeTypeView();
                 // The list is limited to the collected tickets, and several may be selected.
                 listAttributeTypeView.ValueOutsideListAuthorized = false;
-                listAttributeTypeView.MultiSelectionAuthorized = true;
+                listAttributeTypeView.MultiSelectionAllowed = true;
 
                 if ((_tickets != null) && (_tickets.Count > 0))
                     listAttributeTypeView.List = _tickets.ToArray();

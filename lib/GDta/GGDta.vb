@@ -76,7 +76,9 @@ Public Class GGDta
     End Function
 
     Public Shared Function ExecuteQueryWithResultNoNbr(ByVal Query As String, ByRef Result As GMDBResultSet) As Boolean
-        Return MDB.ExecuteQueryWithResultNoNbr(Query, Result)
+        If MDB.ExecuteQueryWithResultNoNbr(Query, Result) Then Return True
+        If mManageOfflineMode Then mIsConnected = MDB.TestConnection()
+        Return False
     End Function
 
     ''' <summary>

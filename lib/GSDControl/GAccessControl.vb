@@ -33,6 +33,7 @@ Public Class GAccessControl
         Counters = &H40
         BarcodePermission = &H80
         DTA = &H100
+        SupportsOpos = &H200
     End Enum
 
     Public Shared CurrentAccessControl As GAccessControl
@@ -51,6 +52,16 @@ Public Class GAccessControl
             Return CurrentAccessControl.AccessControlType
         End Get
     End Property
+
+    ''' <summary>A ticket whose product the current access control controls.</summary>
+    Public Shared Function IsTicketControlled(ByVal TicketCodeUsage As GBasic.GTicketCodeUsage) As Boolean
+        If CurrentAccessControl Is Nothing Then Return False
+        Dim filter As New GProductFilter
+        filter.Ticket = GData.GDataProxy.GetTicket(TicketCodeUsage)
+        If filter.Ticket Is Nothing Then Return False
+        filter.TicketUsage = TicketCodeUsage.Usage
+        Return CurrentAccessControl.IsProductControlled(filter)
+    End Function
 
     ''' <summary>Cards are read with their checksum checked.</summary>
     Public Shared Function GetBllReadFlags() As GKDLibCS.ReadFlags
@@ -173,6 +184,11 @@ Public Class GAccessControl
     End Function
 
     Public Overridable Function GetCounters(ByVal CompanyCode As String, ByVal flags As CounterTypeEnum) As CounterView()
+        Return Nothing
+    End Function
+
+    ''' <summary>The permission properties that encoding the product on these chip types gives.</summary>
+    Public Overridable Function GetEncodingProductProperties(ByVal ChipTypes As Integer(), ByVal Filter As GProductFilter) As GCollectionDTAProperty
         Return Nothing
     End Function
 

@@ -5,6 +5,7 @@ Imports System.Reflection
 Public Class GSDGlobal
     Private Shared ReadOnly m_GGSDC As New GGSDControl
     Private Shared ReadOnly m_GGSDHS2 As New GGSDHS2
+    Private Shared ReadOnly m_GGSD370 As New GGSD370
 
     Public ReadOnly Property GGSDC() As GGSDControl
         Get
@@ -17,6 +18,12 @@ Public Class GSDGlobal
             Return m_GGSDHS2
         End Get
     End Property
+
+    Public ReadOnly Property GGSD370() As GGSD370
+        Get
+            Return m_GGSD370
+        End Get
+    End Property
 End Class
 
 Public Class GDeclaration
@@ -26,6 +33,10 @@ Public Class GDeclaration
         UNITSTICKET_UNIT = 1
         POINTTICKET_POINT = 2
         TIME_TICKET = 3
+        ''' <summary>No law control (a ticket that is not controlled).</summary>
+        cNolaw = 4
+        PASSEIZEDEBUTANT = 5
+        PASSEIZEJEUNE = 6
     End Enum
 End Class
 

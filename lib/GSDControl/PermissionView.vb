@@ -26,7 +26,15 @@
         Public RemainingCredit As Integer
     End Class
 
+    ''' <summary>How the permission was read: valid, or a skipass that could not be read.</summary>
+    Public Enum StatusCodeEnum
+        CodeValid = 0
+        CodeInvalidSkipass = 1
+    End Enum
+
     Public ReadOnly DataCarrierId As DataCarrierIdView
+    Public StatusCode As StatusCodeEnum = StatusCodeEnum.CodeValid
+    Public StatusMsg As String = ""
     Public Id As String = ""
     Public AccessControlPermId As String = ""
     Public Label As String = ""

@@ -160,6 +160,9 @@ End Class
 Public Class LocationView
     Public Id As String = ""
     Public Name As String = ""
+    ''' <summary>"Gate" for a gate; anything else is an area.</summary>
+    Public Type As String = ""
+    Public Description As String = ""
 End Class
 
 Public Class GCollectionLocationView

@@ -18,6 +18,13 @@ namespace Torvozo.Services
         string GetApplicationCopyright();
         string GetApplicationVersion();
         string GetCopyrightText();
+        ValidationView GetApplicationRight(ApplicationFunctionEnum applicationFunction);
+        string GetHelpFilePath(LoginView login);
+        ValidationView IsApplicationConfigurationLevelChoiceAllowed();
+        ValidationView IsApplicationSoftwareUpdateAllowed(LoginView login);
+        ValidationView IsApplicationSoftwareUpdateAvailable();
+        ValidationView UpdateApplicationSoftware();
+        ValidationView DoNotUpdateApplicationSoftware();
     }
 
     /// <summary>
@@ -43,6 +50,13 @@ namespace Torvozo.Services
         public virtual string GetApplicationCopyright() { return (string)NotImplemented(MethodBase.GetCurrentMethod()); }
         public virtual string GetApplicationVersion() { return (string)NotImplemented(MethodBase.GetCurrentMethod()); }
         public virtual string GetCopyrightText() { return (string)NotImplemented(MethodBase.GetCurrentMethod()); }
+        public virtual ValidationView GetApplicationRight(ApplicationFunctionEnum applicationFunction) { return (ValidationView)NotImplemented(MethodBase.GetCurrentMethod()); }
+        public virtual string GetHelpFilePath(LoginView login) { return (string)NotImplemented(MethodBase.GetCurrentMethod()); }
+        public virtual ValidationView IsApplicationConfigurationLevelChoiceAllowed() { return (ValidationView)NotImplemented(MethodBase.GetCurrentMethod()); }
+        public virtual ValidationView IsApplicationSoftwareUpdateAllowed(LoginView login) { return (ValidationView)NotImplemented(MethodBase.GetCurrentMethod()); }
+        public virtual ValidationView IsApplicationSoftwareUpdateAvailable() { return (ValidationView)NotImplemented(MethodBase.GetCurrentMethod()); }
+        public virtual ValidationView UpdateApplicationSoftware() { return (ValidationView)NotImplemented(MethodBase.GetCurrentMethod()); }
+        public virtual ValidationView DoNotUpdateApplicationSoftware() { return (ValidationView)NotImplemented(MethodBase.GetCurrentMethod()); }
     }
 
     /// <summary>
@@ -96,5 +110,25 @@ namespace Torvozo.Services
         public string GetApplicationCopyright() { return (string)Call(MethodBase.GetCurrentMethod()); }
         public string GetApplicationVersion() { return (string)Call(MethodBase.GetCurrentMethod()); }
         public string GetCopyrightText() { return (string)Call(MethodBase.GetCurrentMethod()); }
+        public ValidationView GetApplicationRight(ApplicationFunctionEnum applicationFunction) { return (ValidationView)ServicesHelper.CallMethodWithIntersection(RegisteredServices, MethodBase.GetCurrentMethod(), applicationFunction); }
+        public string GetHelpFilePath(LoginView login) { return (string)ServicesHelper.CallMethod(RegisteredServices, MethodBase.GetCurrentMethod(), login); }
+        public ValidationView IsApplicationConfigurationLevelChoiceAllowed() { return (ValidationView)ServicesHelper.CallMethodWithIntersection(RegisteredServices, MethodBase.GetCurrentMethod()); }
+        public ValidationView IsApplicationSoftwareUpdateAllowed(LoginView login) { return (ValidationView)ServicesHelper.CallMethodWithIntersection(RegisteredServices, MethodBase.GetCurrentMethod(), login); }
+        public ValidationView IsApplicationSoftwareUpdateAvailable() { return (ValidationView)Call(MethodBase.GetCurrentMethod()); }
+        public ValidationView UpdateApplicationSoftware() { return (ValidationView)Call(MethodBase.GetCurrentMethod()); }
+        public ValidationView DoNotUpdateApplicationSoftware() { return (ValidationView)Call(MethodBase.GetCurrentMethod()); }
+    }
+}
+
+namespace Torvozo.Services
+{
+    /// <summary>
+    /// The application functions whose right is asked of the application service.
+    /// </summary>
+    public enum ApplicationFunctionEnum
+    {
+        ActionPad = 0,
+        CashDeskActionPadGenerateAllowEmptyListOfData,
+        BibCustomRightSet
     }
 }

@@ -16,6 +16,7 @@ namespace Torvozo.Services
         public string Password { get; set; }
         public bool UseSSLEncryption { get; set; }
         public string ShipperAddress { get; set; }
+        public string FeedbackEMailAddress { get; set; }
     }
 
     public interface IEMailService

@@ -8,6 +8,16 @@ namespace Torvozo.Services
     [Serializable]
     public class TimePeriodView : BaseView
     {
+        public TimePeriodView()
+        {
+        }
+
+        public TimePeriodView(DateTime startDate, DateTime endDate)
+        {
+            StartDate = startDate;
+            EndDate = endDate;
+        }
+
         public DateTime StartDate { get; set; }
         public DateTime EndDate { get; set; }
     }

@@ -37,6 +37,14 @@ namespace Torvozo.Services
         NotNull = 0x0800,
         Unchangeable = 0x1000,
         LimitedToValues = 0x2000,
+        Read = Readonly,
+        FixValue = Fixed,
+        NonOptional = Mandatory,
+        Protected = 0x4000,
+        Unique = 0x8000,
+        ParsingOfLineBarCode = 0x10000,
+        UseDefaultValue = 0x20000,
+        NotApplicableValue = 0x40000,
     }
 
     /// <summary>
@@ -168,6 +176,7 @@ namespace Torvozo.Services
     [Serializable]
     public class DateAttributeTypeView : AttributeTypeView
     {
+        public DateAttributeTypeEnum DateType { get; set; }
         public DateTime MinValue { get; set; }
         public DateTime MaxValue { get; set; }
     }
@@ -185,7 +194,26 @@ namespace Torvozo.Services
     [Serializable]
     public class StringAttributeTypeView : AttributeTypeView
     {
+        public StringAttributeTypeView()
+        {
+        }
+
+        public StringAttributeTypeView(string id, string stringRepresentation, object defaultValue, AttributeValueRestrictionsEnum attributeValueRestrictions,
+            int minLength, int maxLength, CharacterCasingEnum characterCasing)
+        {
+            Id = id;
+            StringRepresentation = stringRepresentation;
+            DefaultValue = defaultValue;
+            AttributeValueRestrictions = attributeValueRestrictions;
+            MinLength = minLength;
+            MaxLength = maxLength;
+            CharacterCasing = characterCasing;
+        }
+
         public int Length { get; set; }
+        public int MinLength { get; set; }
+        public int MaxLength { get; set; }
+        public CharacterCasingEnum CharacterCasing { get; set; }
     }
 
     [Serializable]
@@ -204,6 +232,20 @@ namespace Torvozo.Services
     [Serializable]
     public class AttributeView : BaseView
     {
+        public AttributeView()
+        {
+        }
+
+        public AttributeView(string id, string stringRepresentation, string attributeTypeId, object value, int index)
+        {
+            Id = id;
+            StringRepresentation = stringRepresentation;
+            AttributeTypeId = attributeTypeId;
+            Value = value;
+            Index = index;
+        }
+
+        public int Index { get; set; }
         public string AttributeTypeId { get; set; }
         public object Value { get; set; }
     }
