@@ -797,7 +797,7 @@ CREATE TABLE CustomerType (
   AgeMax integer DEFAULT 0,
   ExternalRef varchar,
   SortOrder integer DEFAULT 0,
-  InsertDate integer DEFAULT 0
+  InsertDate timestamp
 );
 CREATE TABLE ProductType (
   CompanyCode varchar,
@@ -1116,3 +1116,11 @@ CREATE TABLE Profile (
 INSERT INTO Company (Code) VALUES ('01');
 -- GGData.Init reads the date of the last update from the one row of Geski.
 INSERT INTO GESKI (LastUpdateDate) VALUES (NULL);
+-- The ski-control company of a G7 company and where its access-control data are (GSDControl
+-- GACSkiCompany; DAZDatabase is the DSN of its SD370 database).
+CREATE TABLE ACSkiCompany (
+  CompanyCode varchar(10) PRIMARY KEY,
+  SDCompanyCode varchar(10),
+  DAZServer varchar(100),
+  DAZDatabase varchar(100)
+);

@@ -31,3 +31,8 @@ CREATE OR REPLACE FUNCTION vbformat(a numeric, f text) RETURNS text LANGUAGE sql
 CREATE OR REPLACE FUNCTION vbformat(a double precision, f text) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT vbformat(a::numeric, f)';
 -- T-SQL RTRIM takes a number too (009 builds ids from RTRIM([DataType]) of an integer column).
 CREATE OR REPLACE FUNCTION rtrim(a integer) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT a::text';
+-- SQL Server bit columns compared with 0/1 (047: TicketItem.IsCanceled = 0).
+CREATE OR REPLACE FUNCTION g7_booleq(a boolean, b integer) RETURNS boolean LANGUAGE sql IMMUTABLE AS 'SELECT a = (b <> 0)';
+DO $$ BEGIN
+  CREATE OPERATOR = (LEFTARG = boolean, RIGHTARG = integer, FUNCTION = g7_booleq);
+EXCEPTION WHEN duplicate_function THEN NULL; END $$;

@@ -52,6 +52,7 @@ Public Module GGlobal
         With Applications
             .Add(GWSDTAServicePELVEVO.GApplication.GetApplication)
             .Add(GWSDTAService370.GApplication.GetApplication)
+            .Add(GWSDTAServiceHS2.GApplication.GetApplication)
         End With
         GWSDTAService.GApplication.Start(Applications, Settings)
     End Sub
@@ -86,10 +87,12 @@ Public Module GGlobal
             ' Only _370 selects the 370 service; every other control type, including unlisted
             ' values, falls through to PELVEVO.
             Select Case session.ControlType
-                Case EControlType._370
+                Case EControlType.WSDTr370
                     ' The cast needs a GSession. GetSession always returns one; any other ISession
                     ' would throw InvalidCastException.
                     Return New GWSDTAService370.GService(CType(session, GWSDTAService.GSession))
+                Case EControlType.HS2
+                    Return New GWSDTAServiceHS2.GService(CType(session, GWSDTAService.GSession))
             End Select
 
             Return New GWSDTAServicePELVEVO.GService(CType(session, GWSDTAService.GSession))

@@ -37,7 +37,7 @@ Public Class GApplication
         If startToEmisor And Not isStart Then
             ' Logs once per Start call, and only when an admission-control config was found; empty
             ' configs log nothing.
-            logMaker.AddNewSystemAuditLog(LogLevel.Full, "Application_Start: [PELVEVO] " & "System initialized", mdb)
+            logMaker.AddNewSystemAuditLog(LogLevel.Info, "Application_Start: [PELVEVO] " & "System initialized", mdb)
         End If
     End Sub
 End Class

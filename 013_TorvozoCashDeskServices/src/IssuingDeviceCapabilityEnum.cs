@@ -17,5 +17,7 @@ namespace Torvozo.CashDeskServices
 		CanCleanThermoHead = CleanThermoHead,
 		CanTestThermoHead = TestThermoHead,
 		CanUpdateFirmware = UpdateFirmware,
+		// No issuing device answers (the default service) or it reports no capability.
+		NotAvailable = None,
 	} //IssuingDeviceCapabilityEnum
 }

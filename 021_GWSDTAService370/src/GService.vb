@@ -44,7 +44,7 @@ Public Class GService
         Dim errors() As PermissionError = cdkService.UnblockPermissions(tac370PermSerialNos.ToArray())
 
         ' log the time until we received seats informations
-        session.Trace(LogLevel.Information, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
 
         session.TraceFromBookerFlow(requestId, errors)
 
@@ -73,7 +73,7 @@ Public Class GService
         Dim errors() As IdentificationError = cdkService.BlockIdentifications(BlockIdentificationCallItems)
 
         ' log the time until we received seats informations
-        session.Trace(LogLevel.Information, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
 
         session.TraceFromBookerFlow(requestId, errors)
 
@@ -108,7 +108,7 @@ Public Class GService
         Dim errors() As GWSDTACommon.PermissionError = cdkService.BlockPermissions(BlockPermissionCallItems)
 
         ' log the time until we received seats informations
-        session.Trace(LogLevel.Information, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
 
         ' output xml to log
         session.TraceFromBookerFlow(requestId, errors)
@@ -154,7 +154,7 @@ Public Class GService
             Dim propertySet As WPropertySet = New WPropertySet(publishedTicket)
 
             If publishedTicket Is Nothing Then
-                SetConfirmations(ticketOrderItem, GetErrorInfo(ErrorCodeEnum.OrderItemNotFound))
+                SetConfirmations(ticketOrderItem, GetErrorInfo(ErrorCodeEnum.PublishedTicketNotFound))
                 Continue For
             End If
 
@@ -164,7 +164,7 @@ Public Class GService
             End If
 
             If Not propertySet.IsValid Then
-                SetConfirmations(ticketOrderItem, GetErrorInfo(ErrorCodeEnum.PropertySet))
+                SetConfirmations(ticketOrderItem, GetErrorInfo(ErrorCodeEnum.PublishedPropertyIsMissing))
                 Continue For
             End If
 
@@ -329,7 +329,7 @@ Public Class GService
             orderConfirmations = cdkService.BookOrders(orderInfos)
 
             ' log the time until we received seats informations
-            session.Trace(LogLevel.Information, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+            session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
 
             session.TraceFromBookerFlow(requestId, domain.ToString, orderConfirmations)
         Catch ex As Exception
@@ -514,7 +514,7 @@ Public Class GService
                         newAttribute.AttributeTypeId = binaryAttribute.AttributeTypeId
                         newAttribute.Key = attr.Key
                         newAttribute.IsVariable = False
-                        newAttribute.Category = GWSDTACommon.AttributeCategoryEnum.TicketItem
+                        newAttribute.Category = GWSDTACommon.AttributeCategoryEnum.Permission
                         newAttribute.Value = New GWSDTACommon.BinaryAttributeValue
 
                         Dim binaryValue As GWSDTACommon.BinaryAttributeValue = CType(newAttribute.Value, GWSDTACommon.BinaryAttributeValue)
@@ -547,7 +547,7 @@ Public Class GService
             Return New GWSDTACommon.DataCarrierDescriptor(ident.ChipId, ident.SerialNumber, ident.LuhnNumber)
         ElseIf TypeOf identification Is GDTAPersist.BarcodeIdentification Then
             ' Barcodes are always sent with the TDC symbology.
-            Return New GWSDTACommon.BarcodeIdentification(CType(identification, GDTAPersist.BarcodeIdentification).Identificator, GWSDTACommon.BarcodeSymbologyEnum.TDC)
+            Return New GWSDTACommon.BarcodeIdentification(CType(identification, GDTAPersist.BarcodeIdentification).Identificator, GWSDTACommon.BarcodeSymbologyEnum.Other)
         Else
             ' Any other identification type, including Nothing, yields Nothing.
             Return Nothing
@@ -562,11 +562,11 @@ Public Class GService
         If publishedTicket Is Nothing Then
             ' Rejections built here use ReservationNumber, while the contractor request below uses
             ' ACReservationNumber.
-            Return GetRejectedCancelation(ticketOrderItem, GetErrorInfo(ErrorCodeEnum.OrderItemNotFound))
+            Return GetRejectedCancelation(ticketOrderItem, GetErrorInfo(ErrorCodeEnum.PublishedTicketNotFound))
         End If
 
         If Not propertySet.IsValid Then
-            Return GetRejectedCancelation(ticketOrderItem, GetErrorInfo(ErrorCodeEnum.PropertySet))
+            Return GetRejectedCancelation(ticketOrderItem, GetErrorInfo(ErrorCodeEnum.PublishedPropertyIsMissing))
         End If
 
         ' We only need one cashDesk so we find it for some TicketItem from ticketOrderItem
@@ -602,7 +602,7 @@ Public Class GService
         Dim errors() As GWSDTACommon.CancelationError = cdkService.CancelTicketItems(New GWSDTACommon.TicketItemIdentifier() {ticketItemIdentifier})
 
         ' log the time until we received seats informations
-        session.Trace(LogLevel.Information, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
 
         session.TraceFromBookerFlow(requestId, errors)
 
@@ -630,7 +630,7 @@ Public Class GService
         Dim errors() As AccessLocationItem = cdkService.CheckOnlineStatus()
 
         ' log the time until we received seats informations
-        session.Trace(LogLevel.Information, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
 
         session.TraceFromBookerFlow(requestId, errors)
 
@@ -656,7 +656,7 @@ Public Class GService
         Dim errors() As GWSDTACommon.ConsumptionItem = cdkService.CheckOrderConsumptionStatus(wsIdentifiers.ToArray())
 
         ' log the time until we received seats informations
-        session.Trace(LogLevel.Information, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
 
         session.TraceFromBookerFlow(requestId, errors)
 
@@ -681,7 +681,7 @@ Public Class GService
         Dim per As GWSDTACommon.Permission = cdkService.GetPermission(tacPermSerialNo)
 
         ' log the time until we received seats Informations
-        session.Trace(LogLevel.Information, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
 
         session.TraceFromBookerFlow(requestId, per)
 
@@ -703,13 +703,13 @@ Public Class GService
         ' Returns False when the permission matches no order item or a non-ticket one, after
         ' writing an audit log entry.
         If orderItem Is Nothing OrElse Not TypeOf orderItem Is GDTAPersist.TicketOrderItem Then
-            session.AddNewAuditLog(LogLevel.Error, GLogMaker.GetStateWithId(GetErrorInfo(ErrorCodeEnum.PermissionNotFound).ErrorMessage, permission.SerialNumber))
+            session.AddNewAuditLog(LogLevel.Error, GLogMaker.GetStateWithId(GetErrorInfo(ErrorCodeEnum.NoItemFoundWithPermissionId).ErrorMessage, permission.SerialNumber))
             'this should never happen, the permission it comes from an Item we sold
             Return False
         End If
         Dim publishedTicket As GDta.GDTAPersist.PublishedTicket = session.proxy.GetPublishedTicket(CType(orderItem, GDTAPersist.TicketOrderItem), PersistenceDepthEnum.DB_ReadOnlyDepth)
         If publishedTicket Is Nothing Then
-            session.AddNewAuditLog(LogLevel.Error, GetErrorInfo(ErrorCodeEnum.OrderItemNotFound).ErrorMessage)
+            session.AddNewAuditLog(LogLevel.Error, GetErrorInfo(ErrorCodeEnum.PublishedTicketNotFound).ErrorMessage)
             Return False
         End If
         ' other fields of the permission need not be modified
@@ -725,7 +725,7 @@ Public Class GService
         Dim permissions() As GWSDTACommon.Permission = cdkService.GetPermissions(Identification, StartDate, StartDateSpecified, EndDate, EndDateSpecified, OnlyValidOnes)
 
         ' log the time until we received seats Informations
-        session.Trace(LogLevel.Information, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
 
         session.TraceFromBookerFlow(requestId, permissions)
 
@@ -756,7 +756,7 @@ Public Class GService
         Dim IdenErrors() As GWSDTACommon.IdentificationError = cdkService.UnblockIdentifications(Identifications)
 
         ' log the time until we received seats information
-        session.Trace(LogLevel.Information, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
 
         ' output xml to log
         session.TraceFromBookerFlow(requestId, IdenErrors)

@@ -36,7 +36,7 @@ Public Class GService
       Dim validation As GDTASaleAPI.ValidationView = manager.UnblockPermission(comView, dataCarrier, permissionSerialNumber)
       ' The custom TimeSpan format shows only the seconds part. A call of 1 min 5.3 s is logged as
       ' "05.30".
-      session.Trace(LogLevel.Medium, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+      session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
       TraceToBookerFlow(requestId, permissionSerialNumber, validation)
       TraceFromBookerFlow(requestId, permissionSerialNumber, validation)
       ' Only failures are collected, so an empty array means every permission was unblocked.
@@ -60,7 +60,7 @@ Public Class GService
       ' Keycard blocks always run from now for one year. Unlike permission blocks, they take no
       ' requested start or end.
       Dim validation As GDTASaleAPI.ValidationView = manager.BlockDataCarrier(comView, identification, Now, Now.AddYears(1), GetBlockingMessage(bif))
-      session.Trace(LogLevel.Medium, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+      session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
       TraceToBookerFlow(requestId, identification.ToString, validation)
       TraceFromBookerFlow(requestId, identification.ToString, validation)
       If Not validation.Value Then
@@ -97,7 +97,7 @@ Public Class GService
       Dim blockEndDate As Date = GetBlockingEndDate(bpci)
       Dim sw As Stopwatch = Stopwatch.StartNew
       Dim validation As GDTASaleAPI.ValidationView = manager.BlockPermission(comView, dataCarrier, bpci.PermissionSerialNumber, blockStartDate, blockEndDate, GetBlockingMessage(bpci))
-      session.Trace(LogLevel.Medium, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+      session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
       TraceToBookerFlow(requestId, bpci.PermissionSerialNumber, validation)
       TraceFromBookerFlow(requestId, bpci.PermissionSerialNumber, validation)
       If Not validation.Value Then
@@ -164,7 +164,7 @@ Public Class GService
   Private Function GetOrderItemFromPermission(ByVal permissionSerialNumber As String, ByRef ticketOrderItem As GDTAPersist.TicketOrderItem) As Boolean
     ' The order item is retrieved without children. Its ticket items are read afterwards in
     ' GetDataCarrierFromPermission.
-    Dim orderItem As GDTAPersist.AbstractOrderItem = GDTAPersist.AbstractOrderItem.RetrieveFromPermission(session.partner, permissionSerialNumber, GDeclaration.EOperationType.InsertUpdate, GDTAPersist.PersistenceDepthEnum.WithoutChild, session.mdb)
+    Dim orderItem As GDTAPersist.AbstractOrderItem = GDTAPersist.AbstractOrderItem.RetrieveFromPermission(session.partner, permissionSerialNumber, GDeclaration.EOperationType.Sale, GDTAPersist.PersistenceDepthEnum.WithoutChild, session.mdb)
     ' Only ticket order items qualify. Any other order item type is reported to callers as if the
     ' permission did not exist.
     If (orderItem Is Nothing) OrElse Not (TypeOf orderItem Is GDTAPersist.TicketOrderItem) Then
@@ -190,7 +190,7 @@ Public Class GService
       If pt Is Nothing Then
         SetConfirmations(ti, GetErrorInfo(ErrorCodeEnum.InvalidProduct))
       ElseIf Not pt.IsControlled Then
-        SetConfirmations(ti, GetErrorInfo(ErrorCodeEnum.Success))
+        SetConfirmations(ti, GetErrorInfo(ErrorCodeEnum.OK))
       ElseIf pt.Properties.Count = 0 Then
         SetConfirmations(ti, GetErrorInfo(ErrorCodeEnum.InvalidForSale))
       Else
@@ -213,7 +213,7 @@ Public Class GService
       ' Items booked without identification are confirmed locally and never sent, so they do not
       ' count toward the unreachable check.
       If tif.IsBookingWithoutIdentification Then
-        SetConfirmation(tif, GetErrorInfo(ErrorCodeEnum.Success))
+        SetConfirmation(tif, GetErrorInfo(ErrorCodeEnum.OK))
         Continue For
       End If
       Try
@@ -225,7 +225,7 @@ Public Class GService
           TraceToBookerFlow(requestId, tif.Id, validation)
           TraceFromBookerFlow(requestId, tif.Id, validation)
           If .Value Then
-            SetConfirmation(tif, GetErrorInfo(ErrorCodeEnum.Success), .ValidationId)
+            SetConfirmation(tif, GetErrorInfo(ErrorCodeEnum.OK), .ValidationId)
             allFailedWithSocketError = False
           Else
             SetConfirmation(tif, New GWSDTACommon.ErrorInformation(.ErrorCode, .ErrorMessage))
@@ -287,7 +287,7 @@ Public Class GService
     Dim sw As Stopwatch = Stopwatch.StartNew
     'validation 
     Dim resultView As GDTASaleAPI.ValidationView = manager.BookOrderItem(comView, oiv)
-    session.Trace(LogLevel.Medium, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+    session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
     Return resultView
 
   End Function
@@ -307,9 +307,9 @@ Public Class GService
       ' same barcode.
       Dim luhnNumber As String = GBasic.GGBasic.LuhnCheck("12", serialNumber).ToString()
       Select Case barcodeId.Symbology
-        Case GDTAPersist.BarcodeSymbologyEnum.Code128
+        Case GDTAPersist.BarcodeSymbologyEnum.CODE_128
           Return New GDTASaleAPI.DataCarrierIdView(GDevice.GDeclaration.EChipType.Barcode, serialNumber, luhnNumber, GDTASaleAPI.SymbologyEnum.Code128)
-        Case GDTAPersist.BarcodeSymbologyEnum.Code39
+        Case GDTAPersist.BarcodeSymbologyEnum.CODE_39
           Return New GDTASaleAPI.DataCarrierIdView(GDevice.GDeclaration.EChipType.Barcode, serialNumber, luhnNumber, GDTASaleAPI.SymbologyEnum.Code39)
       End Select
     End If
@@ -406,7 +406,7 @@ Public Class GService
         End With
         Dim sw As Stopwatch = Stopwatch.StartNew
         validation = manager.CancelOrderItem(comView, oiv)
-        session.Trace(LogLevel.Medium, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+        session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
         TraceToBookerFlow(requestId, tif.Id, validation)
         TraceFromBookerFlow(requestId, tif.Id, validation)
         If Not validation.Value Then
@@ -437,7 +437,7 @@ Public Class GService
     Dim AccessLocationItemList As New List(Of GWSDTACommon.AccessLocationItem)
     Dim sw As Stopwatch = Stopwatch.StartNew
     Dim locList As List(Of GDTASaleAPI.LocationStatusView) = manager.CheckOnlineDTALocations(GDataProxy.GetComView(session.partner.CompanyCode.Value))
-    session.Trace(LogLevel.Medium, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+    session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
     session.TraceFromBookerFlow(requestId, locList)
     ' Only the first location status is reported, under the partner's company code. A null or
     ' empty list gives an empty array.
@@ -464,17 +464,17 @@ Public Class GService
       Dim itf As GDTAPersist.ConsumptionIdentifier = ci
       pt = session.proxy.GetPublishedTicket(itf.ProductId, itf.ConsumerCategoryId, itf.PriceCategoryId, GDTAPersist.PersistenceDepthEnum.WithoutChild)
       If pt Is Nothing Then
-        session.AddNewAuditLog(LogLevel.Low, GetErrorInfo(ErrorCodeEnum.InvalidProduct).ErrorMessage)
+        session.AddNewAuditLog(LogLevel.Error, GetErrorInfo(ErrorCodeEnum.InvalidProduct).ErrorMessage)
         Continue For
       End If
       If pt.Properties.Count = 0 Then
-        session.AddNewAuditLog(LogLevel.Low, GetErrorInfo(ErrorCodeEnum.InvalidForSale).ErrorMessage)
+        session.AddNewAuditLog(LogLevel.Error, GetErrorInfo(ErrorCodeEnum.InvalidForSale).ErrorMessage)
         Continue For
       End If
       ' Identifiers that are skipped get an audit log entry but no result item, so the returned
       ' array can be shorter than the input list.
       If Not Integer.TryParse(ci.ACReservationId, reservationId) Then
-        session.AddNewAuditLog(LogLevel.Low, GLogMaker.GetStateWithId("Invalid numeric reservation number", ci.ACReservationId))
+        session.AddNewAuditLog(LogLevel.Error, GLogMaker.GetStateWithId("Invalid numeric reservation number", ci.ACReservationId))
         Continue For
       End If
       Dim oiv As New GDTASaleAPI.OrderItemView
@@ -489,7 +489,7 @@ Public Class GService
       End With
       Dim sw As Stopwatch = Stopwatch.StartNew
       validation = manager.ValidateCancelOrderItem(comView, oiv)
-      session.Trace(LogLevel.Medium, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+      session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
       TraceToBookerFlow(requestId, ci.TicketItemId, validation)
       TraceFromBookerFlow(requestId, ci.TicketItemId, validation)
       ' Any failed validation is reported as Consumed, whatever the error code, including
@@ -503,7 +503,7 @@ Public Class GService
     If consumed Then
       Return GWSDTACommon.PermissionStatusEnum.Consumed
     End If
-    Return GWSDTACommon.PermissionStatusEnum.Valid
+    Return GWSDTACommon.PermissionStatusEnum.Issued
   End Function
 
   Protected Overrides Function GetPermission_Implementation(ByVal requestId As String, ByVal permissionSerialNumber As String) As GWSDTACommon.Permission
@@ -515,12 +515,12 @@ Public Class GService
 
     ' Every failure path returns Nothing and is visible only in the audit log.
     If Not GetDataCarrierFromPermission(permissionSerialNumber, ticketOrderItem, dataCarrier) OrElse Not GetOrderFromOrderItem(ticketOrderItem, order) Then
-      session.AddNewAuditLog(LogLevel.Low, GLogMaker.GetStateWithId(GetErrorInfo(ErrorCodeEnum.PermissionImmutable).ErrorMessage, permissionSerialNumber))
+      session.AddNewAuditLog(LogLevel.Error, GLogMaker.GetStateWithId(GetErrorInfo(ErrorCodeEnum.PermissionImmutable).ErrorMessage, permissionSerialNumber))
       Return Nothing
     End If
 
     If Not GetHandShakePermission(requestId, permissionSerialNumber, dataCarrier, validationView, permission) Then
-      session.AddNewAuditLog(LogLevel.Low, GLogMaker.GetStateWithId(validationView.ErrorMessage, permissionSerialNumber))
+      session.AddNewAuditLog(LogLevel.Error, GLogMaker.GetStateWithId(validationView.ErrorMessage, permissionSerialNumber))
       Return Nothing
     End If
     If permission Is Nothing Then
@@ -531,7 +531,7 @@ Public Class GService
     ' WithoutChild.
     Dim pt As GDTAPersist.PublishedTicket = session.proxy.GetPublishedTicket(ticketOrderItem, GDTAPersist.PersistenceDepthEnum.WithChild)
     If pt Is Nothing Then
-      session.AddNewAuditLog(LogLevel.Low, GetErrorInfo(ErrorCodeEnum.InvalidProduct).ErrorMessage)
+      session.AddNewAuditLog(LogLevel.Error, GetErrorInfo(ErrorCodeEnum.InvalidProduct).ErrorMessage)
       Return Nothing
     End If
 
@@ -544,7 +544,7 @@ Public Class GService
 
     Dim sw As Stopwatch = Stopwatch.StartNew
     validationView = manager.GetPermission(comView, dataCarrier, permissionSerialNumber, hshPermission)
-    session.Trace(LogLevel.Medium, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+    session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
     TraceToBookerFlow(requestId, validationView)
     TraceFromBookerFlow(requestId, validationView)
 
@@ -572,16 +572,16 @@ Public Class GService
     ' Only one unit is reported, in the priority days, then points, then time. If all three
     ' purchased values are 0, the result is Nothing rather than an empty array.
     If hshPermission.PurchasedDays > 0 Then
-      VPurchase = New GWSDTACommon.Value(hshPermission.PurchasedDays, GWSDTACommon.ValueUnitEnum.Days)
-      VRemaining = New GWSDTACommon.Value(hshPermission.RemainingDays, GWSDTACommon.ValueUnitEnum.Days)
+      VPurchase = New GWSDTACommon.Value(hshPermission.PurchasedDays, GWSDTACommon.ValueUnitEnum.Day)
+      VRemaining = New GWSDTACommon.Value(hshPermission.RemainingDays, GWSDTACommon.ValueUnitEnum.Day)
       vInfoList.Add(New GWSDTACommon.ValueInfo(VPurchase, Nothing, VRemaining))
     ElseIf hshPermission.PurchasedPoints > 0 Then
-      VPurchase = New GWSDTACommon.Value(hshPermission.PurchasedPoints, GWSDTACommon.ValueUnitEnum.Points)
-      VRemaining = New GWSDTACommon.Value(hshPermission.RemainingPoints, GWSDTACommon.ValueUnitEnum.Points)
+      VPurchase = New GWSDTACommon.Value(hshPermission.PurchasedPoints, GWSDTACommon.ValueUnitEnum.Point)
+      VRemaining = New GWSDTACommon.Value(hshPermission.RemainingPoints, GWSDTACommon.ValueUnitEnum.Point)
       vInfoList.Add(New GWSDTACommon.ValueInfo(VPurchase, Nothing, VRemaining))
     ElseIf hshPermission.PurchasedTime > 0 Then
-      VPurchase = New GWSDTACommon.Value(hshPermission.PurchasedTime, GWSDTACommon.ValueUnitEnum.Seconds)
-      VRemaining = New GWSDTACommon.Value(hshPermission.RemainingTime, GWSDTACommon.ValueUnitEnum.Seconds)
+      VPurchase = New GWSDTACommon.Value(hshPermission.PurchasedTime, GWSDTACommon.ValueUnitEnum.Minute)
+      VRemaining = New GWSDTACommon.Value(hshPermission.RemainingTime, GWSDTACommon.ValueUnitEnum.Minute)
       vInfoList.Add(New GWSDTACommon.ValueInfo(VPurchase, Nothing, VRemaining))
     End If
     ' A non-zero Count is treated as True.
@@ -595,12 +595,12 @@ Public Class GService
     Dim hist As New List(Of GWSDTACommon.HistoryEntry)
     ' The sale entry always comes first and uses the order insert date. After it comes one access
     ' entry per server transaction, in the order the server returns them.
-    hist.Add(New GWSDTACommon.SalesHistoryEntry(permissionSerialNumber, GWSDTACommon.UsageEnum.Sales, order.InsertDate.Value))
+    hist.Add(New GWSDTACommon.SalesHistoryEntry(permissionSerialNumber, GWSDTACommon.UsageEnum.Sale, order.InsertDate.Value))
     For Each t As GDTASaleAPI.TransactionView In hshPermission.colTransactions
       Dim entry As New GWSDTACommon.AccessHistoryEntry
       With entry
         .Id = t.TransactionId.ToString
-        .Usage = GWSDTACommon.UsageEnum.Access
+        .Usage = GWSDTACommon.UsageEnum.Passage
         .UsageTime = t.TransactionDate
         ' The location name is the same fixed English text for every entry. It does not come from
         ' the transaction.
@@ -623,12 +623,12 @@ Public Class GService
     Dim validationView As GDTASaleAPI.ValidationView = Nothing
 
     If identification Is Nothing Then
-      session.AddNewAuditLog(LogLevel.Low, GetErrorInfo(ErrorCodeEnum.InvalidIdentificationCoding).ErrorMessage)
+      session.AddNewAuditLog(LogLevel.Error, GetErrorInfo(ErrorCodeEnum.InvalidIdentificationCoding).ErrorMessage)
       Return Nothing
     End If
 
     If Not GetHandShakePermissions(requestId, identification, StartDate, StartDateSpecified, EndDate, EndDateSpecified, OnlyValidOnes, validationView, hshPermissions) Then
-      session.AddNewAuditLog(LogLevel.Low, validationView.ErrorMessage)
+      session.AddNewAuditLog(LogLevel.Error, validationView.ErrorMessage)
       Return Nothing
     End If
 
@@ -639,13 +639,13 @@ Public Class GService
       Dim order As GDTAPersist.Order = Nothing
 
       If Not GetOrderItemFromPermission(hshPermission.UPId, ticketOrderItem) OrElse Not GetOrderFromOrderItem(ticketOrderItem, order) Then
-        session.AddNewAuditLog(LogLevel.Low, GLogMaker.GetStateWithId(GetErrorInfo(ErrorCodeEnum.PermissionImmutable).ErrorMessage, hshPermission.UPId))
+        session.AddNewAuditLog(LogLevel.Error, GLogMaker.GetStateWithId(GetErrorInfo(ErrorCodeEnum.PermissionImmutable).ErrorMessage, hshPermission.UPId))
         Continue For
       End If
 
       Dim pt As GDTAPersist.PublishedTicket = session.proxy.GetPublishedTicket(ticketOrderItem, GDTAPersist.PersistenceDepthEnum.WithChild)
       If pt Is Nothing Then
-        session.AddNewAuditLog(LogLevel.Low, GetErrorInfo(ErrorCodeEnum.InvalidProduct).ErrorMessage)
+        session.AddNewAuditLog(LogLevel.Error, GetErrorInfo(ErrorCodeEnum.InvalidProduct).ErrorMessage)
         Continue For
       End If
 
@@ -675,7 +675,7 @@ Public Class GService
 
     Dim sw As Stopwatch = Stopwatch.StartNew
     validationView = manager.GetPermissions(comView, dataCarrier, sDate, eDate, onlyValidOnes, hshPermissions)
-    session.Trace(LogLevel.Medium, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+    session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
     TraceToBookerFlow(requestId, validationView)
     TraceFromBookerFlow(requestId, validationView)
 
@@ -698,7 +698,7 @@ Public Class GService
       identification = Me.GetDatacarrierIdView(GetPersistIdentification(i))
       Dim sw As Stopwatch = Stopwatch.StartNew
       Dim validation As GDTASaleAPI.ValidationView = manager.UnblockDataCarrier(comView, identification)
-      session.Trace(LogLevel.Medium, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+      session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
       TraceToBookerFlow(requestId, identification.ToString, validation)
       TraceFromBookerFlow(requestId, identification.ToString, validation)
       If Not validation.Value Then

@@ -1312,6 +1312,8 @@ Public Module GDeclaration
         zh
         'Zulu
         zu
+        ' The language the program shows; no label is stored under it, so the default language's is found.
+        Localized = -1
     End Enum
 
     ''' <summary>

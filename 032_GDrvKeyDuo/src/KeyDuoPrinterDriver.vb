@@ -225,7 +225,7 @@ ExitWhenError:
 
         If Not OpenPortUpdateRequest(kd, Request) Then Return Request.Status
 
-        If ACEncodeKeycard(kd, Request, False, bDeleteExpiredlevels, bExtAntenna, bBatchPrint).Result Then
+        If ACEncodeKeycard(kd, Request, False, bDeleteExpiredlevels, bExtAntenna, bBatchPrint).Value Then
           Request.NumberOfPrinted += 1
           Request.Status = ERequestStatus.Processing
         End If

@@ -467,7 +467,7 @@ done:
 						Dim resp = GKDEncode.ACEncodeKeycard(bll, Request, bAutoRecycleRearStack, bDeleteExpiredlevels, IsExternal(Request.PaperSource), bBatchPrint)
 						' A successful encode leaves the retry loop with the card still under the
 						' antenna.
-						If resp.Result Then Exit For
+						If resp.Value Then Exit For
 						Trace(TraceLevel.Error, "Edit Error DataEncode (step " & retry & "/" & MaxRetryEncode & ") status=" & Request.Status)
 					End Using
 
@@ -536,7 +536,7 @@ done:
 
 		Using bll
 			Dim respEnc = GKDEncode.ACEncodeKeycard(bll, Request, False, bDeleteExpiredlevels, IsExternal(Request.PaperSource), bBatchPrint)
-			If respEnc.Result Then
+			If respEnc.Value Then
 				Request.NumberOfPrinted += 1
                 Request.Status = ERequestStatus.eRSContactlessOK
             End If

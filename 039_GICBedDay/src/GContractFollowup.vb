@@ -483,7 +483,7 @@ Inherits GInvoicing.GAbstractContractFollowup
             VQuery = VQuery & " WHERE Ticket.CompanyCode" & GGlobal.GICBDI.Company.Code.VBtoSQLEgal
             VQuery = VQuery & " AND Ticket.CompanyCode=Unit.CompanyCode "
             VQuery = VQuery & " AND Ticket.Unit_Code=Unit.Code "
-            VQuery = VQuery & " AND Unit.RefUnit= " & Eunit.EunitNumber
+            VQuery = VQuery & " AND Unit.RefUnit= " & GData.GDeclaration.ERefUnit.ERUDay
             VQuery = VQuery & " AND Unit.NumberOfRefUnit<>0 "
             VRes = GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(VQuery, VSQLRS)
             While Not VSQLRS.EOF
@@ -503,7 +503,7 @@ Inherits GInvoicing.GAbstractContractFollowup
                 VQuery = " SELECT Group_Code,Ticket_Code,Ticket_MinUnit "
                 VQuery = VQuery & " FROM GroupTicket "
                 VQuery = VQuery & " WHERE CompanyCode" & GGlobal.GICBDI.Company.Code.VBtoSQLEgal
-                VQuery = VQuery & " AND Group_Type" & GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGroupTypeCity).VBtoSQLEgal
+                VQuery = VQuery & " AND Group_Type" & GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCGEO).VBtoSQLEgal
                 VQuery = VQuery & " AND Group_Code " & Invoice.Group_Code.VBtoSQLEgal
                 VRes = GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(VQuery, VSQLRS)
                 'UPGRADE_WARNING: Use of Null/IsNull() detected. Click for more: 'ms-help://MS.VSCC.10.0/commoner/redir/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'
@@ -768,7 +768,7 @@ Inherits GInvoicing.GAbstractContractFollowup
             VQuery = VQuery & " WHERE Ticket.CompanyCode" & GGlobal.GICBDI.Company.Code.VBtoSQLEgal
             VQuery = VQuery & " AND Ticket.CompanyCode=Unit.CompanyCode "
             VQuery = VQuery & " AND Ticket.Unit_Code=Unit.Code "
-            VQuery = VQuery & " AND Unit.RefUnit= " & Eunit.EunitNumber
+            VQuery = VQuery & " AND Unit.RefUnit= " & GData.GDeclaration.ERefUnit.ERUDay
             VQuery = VQuery & " AND Unit.NumberOfRefUnit<>0 "
             VRes = GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(VQuery, VSQLRS)
             'UPGRADE_WARNING: Use of Null/IsNull() detected. Click for more: 'ms-help://MS.VSCC.10.0/commoner/redir/redirect.htm?keyword="2EED02CB-5C0E-4DC1-AE94-4FAA3A30F51A"'

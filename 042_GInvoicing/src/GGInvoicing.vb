@@ -2754,6 +2754,24 @@ Public Class GGInvoicing
         Return Root + CompanyCode
     End Function
 
+    ''' <summary>
+    ''' For the back office: connects the invoicing of the company it works on (again when it
+    ''' changes company).
+    ''' </summary>
+    Public Function InitForInventory(ByVal CompanyCode As GBString) As Boolean
+        InitOK = False
+        Return Init(CompanyCode)
+    End Function
+
+    ''' <summary>
+    ''' True when the contract customer has invoices (the back office then keeps it and its
+    ''' critical settings).
+    ''' </summary>
+    Public Function ExistInvoicesForInventory(ByVal B2B As GContractCustomer) As Boolean
+        Dim Invoices As Generic.List(Of GInvoice) = GGlobal.MInvoice.GetAllInvoices(B2B)
+        Return Invoices IsNot Nothing AndAlso Invoices.Count > 0
+    End Function
+
     Public Function GetAllInvoices(ByVal B2B As GContractCustomer) As Generic.List(Of GInvoice)
         Return GGlobal.MInvoice.GetAllInvoices(B2B)
     End Function

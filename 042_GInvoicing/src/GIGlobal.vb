@@ -16,8 +16,9 @@ Public Class GIGlobal
 	''' <summary>
 	''' Every GIGlobal instance returns the same shared GII.
 	''' </summary>
-	Public ReadOnly Property GI() As GGInvoicing
+	Public Shared ReadOnly Property GI() As GGInvoicing
 		Get
+			If GII Is Nothing Then GII = New GGInvoicing : InitOK = False
 			GI = GII
 		End Get
 	End Property

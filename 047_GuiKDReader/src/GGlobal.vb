@@ -700,6 +700,7 @@ fail:
     Public Sub ShowMousePointer(ByVal bShow As Boolean)
         ' Win32 ShowCursor keeps a display counter and shows the cursor only while it is 0 or
         ' more, so hide and show calls must balance.
-        ShowCursor(IIf(bShow, 1, 0))
+        ' Mono has no user32: the pointer is shown and hidden through the Forms cursor.
+        If bShow Then Cursor.Show() Else Cursor.Hide()
     End Sub
 End Module

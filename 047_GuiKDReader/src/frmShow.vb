@@ -447,6 +447,53 @@ Public Class frmShow
 
     Private _random As New Random
 
+    ''' <summary>
+    ''' The bands of the screen between the design y positions of GUIKDReader.ini.
+    ''' </summary>
+    Private Sub InitRects()
+        Me.RcTicket = Me.MkRect(YTicket, YValidity)
+        Me.RcValidity = Me.MkRect(YValidity, YLastUsage)
+        Me.RcLastUsage = Me.MkRect(YLastUsage, YConso)
+        Me.RcConso = Me.MkRect(YConso, YAnnounceOther)
+        Me.RcAnnounceOther = Me.MkRect(YAnnounceOther, YDateTime)
+        Me.RcDateTime = Me.MkRect(YDateTime, YMaxValue)
+        Me.RcMessage = Me.MkRect(YMessage, YMessage + HMessage)
+        Me.GenerateRectWelcome()
+    End Sub
+
+    ''' <summary>
+    ''' Each welcome message gets a band of height HMessage at a random place above the date.
+    ''' </summary>
+    Private Sub GenerateRectWelcome()
+        Dim yStart As Integer = Me._random.Next(0, Math.Max(1, YDateTime - HMessage))
+        Me.RcWelcome = Me.MkRect(yStart, yStart + HMessage)
+    End Sub
+
+    Private Sub DisplayMessage(ByVal msg As String)
+        Me._messageValue = msg
+        Me._showState = ShowState.Message
+    End Sub
+
+    ''' <summary>
+    ''' nb bands of equal height, one under the other.
+    ''' </summary>
+    Private Function DivideRectHorizontally(ByVal rc As RectangleF, ByVal nb As Integer) As RectangleF()
+        Dim rcs(nb - 1) As RectangleF
+        Dim h As Single = rc.Height / nb
+        For n As Integer = 0 To nb - 1
+            rcs(n) = New RectangleF(rc.Left, rc.Top + n * h, rc.Width, h)
+        Next
+        Return rcs
+    End Function
+
+    ''' <summary>
+    ''' Two columns: the first takes ratio of the width, the second the rest.
+    ''' </summary>
+    Private Function DivideRectVertically(ByVal rc As RectangleF, ByVal ratio As Single) As RectangleF()
+        Dim w As Single = rc.Width * ratio
+        Return New RectangleF() {New RectangleF(rc.Left, rc.Top, w, rc.Height), New RectangleF(rc.Left + w, rc.Top, rc.Width - w, rc.Height)}
+    End Function
+
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
 
         Dim gr As Graphics

@@ -362,18 +362,18 @@ Public Class GLogMaker
         Return HeadToString(strLevel, 8)
     End Function
 
-    Private Shared Function ToLogType(level As LogLevel) As GDeclaration.ELogType
+    Private Shared Function ToLogType(level As LogLevel) As GDta.GDeclaration.ELogType
         Select Case level
             Case LogLevel.Verbose
-                Return GDeclaration.ELogType.Debug
+                Return GDta.GDeclaration.ELogType.Debug
             Case LogLevel.Info
-                Return GDeclaration.ELogType.Info
+                Return GDta.GDeclaration.ELogType.Info
             Case LogLevel.Warning
-                Return GDeclaration.ELogType.Warning
+                Return GDta.GDeclaration.ELogType.Warning
             Case LogLevel.Error
-                Return GDeclaration.ELogType.Error
+                Return GDta.GDeclaration.ELogType.Error
             Case Else
-                Return GDeclaration.ELogType.Info
+                Return GDta.GDeclaration.ELogType.Info
         End Select
     End Function
 

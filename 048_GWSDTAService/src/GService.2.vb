@@ -59,6 +59,14 @@ Partial Public Class GService
         TicketItemsAreMissing = 28
         TicketConsumptionNotFound = 29
         TicketItemAlreadyProduced = 30
+        ' Answers of the access control back ends (370, HS2).
+        ExternalOrderItem = 31
+        PermissionImmutable = 32
+        InvalidProduct = 33
+        InvalidForSale = 34
+        ExternalSystemError = 35
+        InvalidIdentificationCoding = 36
+        PriceChanged = 37
     End Enum
 
     Protected Function GetErrorInfo(ByVal errorCode As ErrorCodeEnum) As GWSDTACommon.ErrorInformation
@@ -111,6 +119,20 @@ Partial Public Class GService
                 message = "Ticket consumption could not be found"
             Case ErrorCodeEnum.TicketItemAlreadyProduced
                 message = "Ticket already produced"
+            Case ErrorCodeEnum.ExternalOrderItem
+                message = "Order item can not be booked in the access control"
+            Case ErrorCodeEnum.PermissionImmutable
+                message = "Permission can not be changed"
+            Case ErrorCodeEnum.InvalidProduct
+                message = "Product is not valid"
+            Case ErrorCodeEnum.InvalidForSale
+                message = "Product is not valid for sale"
+            Case ErrorCodeEnum.ExternalSystemError
+                message = "Access control error"
+            Case ErrorCodeEnum.InvalidIdentificationCoding
+                message = "Identification coding is not valid"
+            Case ErrorCodeEnum.PriceChanged
+                message = "Price has changed"
             ' UndefinedError has no case of its own and gets this message.
             Case Else
                 message = "Undefined error message"

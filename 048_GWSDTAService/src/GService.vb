@@ -683,7 +683,7 @@ Partial Public MustInherit Class GService
                 'ConsumptionIdentifier not found
                 Me.session.AddNewAuditLog(LogLevel.Warning, GLogMaker.GetStateWithId(Me.GetErrorInfo(ErrorCodeEnum.NoItemFoundWithId).ErrorMessage, identifier.TicketItemId))
                 ' An unknown ticket item is reported Free, not as an error.
-                consumptionItems.Add(New GWSDTACommon.ConsumptionItem(identifier.TicketItemId, identifier.ReservationId, GWSDTACommon.PermissionStatusEnum.Free))
+                consumptionItems.Add(New GWSDTACommon.ConsumptionItem(identifier.TicketItemId, identifier.ReservationId, GWSDTACommon.PermissionStatusEnum.Issued))
             ElseIf consumptionIdentifier.ReservationId <> identifier.ReservationId Then
                 'ConsumptionIdentifier has been changed
                 Me.session.AddNewAuditLog(LogLevel.Warning, GLogMaker.GetStateWithId(Me.GetErrorInfo(ErrorCodeEnum.NoItemFoundWithReservationId).ErrorMessage, identifier.ReservationId))
@@ -743,7 +743,7 @@ Partial Public MustInherit Class GService
                     Me.session.AddNewAuditLog(LogLevel.Warning, GLogMaker.GetStateWithId(Me.GetErrorInfo(ErrorCodeEnum.TicketConsumptionNotFound).ErrorMessage, consumptionIdentifiersIds(consumptionIdentifier.TicketItemId)))
                     ' A controlled ticket the implementation did not answer for is reported Free
                     ' with a warning.
-                    consumptionItems.Add(New GWSDTACommon.ConsumptionItem(consumptionIdentifier.TicketItemId, consumptionIdentifier.ReservationId, GWSDTACommon.PermissionStatusEnum.Free))
+                    consumptionItems.Add(New GWSDTACommon.ConsumptionItem(consumptionIdentifier.TicketItemId, consumptionIdentifier.ReservationId, GWSDTACommon.PermissionStatusEnum.Issued))
                 End If
             Next
         End If
@@ -770,11 +770,11 @@ Partial Public MustInherit Class GService
         With identifier
             Select Case .IntegrationStatus
                 Case GDta.GDeclaration.EIntegrationStatus.Reserved
-                    Return New GWSDTACommon.ConsumptionItem(.TicketItemId, .ReservationId, GWSDTACommon.PermissionStatusEnum.Free)
+                    Return New GWSDTACommon.ConsumptionItem(.TicketItemId, .ReservationId, GWSDTACommon.PermissionStatusEnum.Issued)
                 Case GDta.GDeclaration.EIntegrationStatus.Produced
                     Return New GWSDTACommon.ConsumptionItem(.TicketItemId, .ReservationId, GWSDTACommon.PermissionStatusEnum.Consumed)
                 Case GDta.GDeclaration.EIntegrationStatus.SubItem
-                    Return New GWSDTACommon.ConsumptionItem(.TicketItemId, .ReservationId, GWSDTACommon.PermissionStatusEnum.Free)
+                    Return New GWSDTACommon.ConsumptionItem(.TicketItemId, .ReservationId, GWSDTACommon.PermissionStatusEnum.Issued)
                 Case Else
                     Return New GWSDTACommon.ConsumptionItem(.TicketItemId, .ReservationId, GWSDTACommon.PermissionStatusEnum.Consumed)
             End Select
@@ -1164,9 +1164,9 @@ Partial Public MustInherit Class GService
     Private Function GetPersistDeliveryMode(ByVal order As GWSDTACommon.Order) As GDta.GDeclaration.EDeliveryMode
         If order.DeliveryModeSpecified Then
             Select Case order.DeliveryMode
-                Case GWSDTACommon.DeliveryModeEnum.Express
+                Case GWSDTACommon.DeliveryModeEnum.Mail
                     Return GDta.GDeclaration.EDeliveryMode.Express
-                Case GWSDTACommon.DeliveryModeEnum.Manual
+                Case GWSDTACommon.DeliveryModeEnum.Pickup
                     Return GDta.GDeclaration.EDeliveryMode.Manual
             End Select
         End If
@@ -1333,7 +1333,7 @@ Partial Public MustInherit Class GService
 
             ' Any symbology other than CODE_128 is stored as EAN_13. Validation lets only those
             ' two through.
-            If b.Symbology = GWSDTACommon.BarcodeSymbologyEnum.CODE_128 Then
+            If b.Symbology = GWSDTACommon.BarcodeSymbologyEnum.Code_128 Then
                 Return New GDta.GDTAPersist.BarcodeIdentification(b.Identificator, _
                                                                   GDta.GDTAPersist.BarcodeSymbologyEnum.CODE_128)
             Else
@@ -1347,11 +1347,11 @@ Partial Public MustInherit Class GService
 
     Private Function GetPersistOrderType(ByVal OrderType As GWSDTACommon.OrderTypeCode) As GDta.GDeclaration.EOrderType
         Select Case OrderType
-            Case GWSDTACommon.OrderTypeCode.Preorder
+            Case GWSDTACommon.OrderTypeCode.TICKET_RESERVATION
                 Return GDta.GDeclaration.EOrderType.Preorder
-            Case GWSDTACommon.OrderTypeCode.Both
+            Case GWSDTACommon.OrderTypeCode.PRODUCT_ORDER
                 Return GDta.GDeclaration.EOrderType.Both
-            Case GWSDTACommon.OrderTypeCode.Postorder
+            Case GWSDTACommon.OrderTypeCode.TICKET_PRODUCTION
                 Return GDta.GDeclaration.EOrderType.Postorder
         End Select
         ' Unknown order type codes default to Postorder, which BookOrderItems sends to the
@@ -1525,7 +1525,7 @@ Partial Public MustInherit Class GService
     End Function
     Private Function IsBarcodeSymbologyValid(ByVal barcodeIdentification As GWSDTACommon.BarcodeIdentification) As GWSDTACommon.OrderError
         Select Case barcodeIdentification.Symbology
-            Case GWSDTACommon.BarcodeSymbologyEnum.EAN_13, GWSDTACommon.BarcodeSymbologyEnum.CODE_128
+            Case GWSDTACommon.BarcodeSymbologyEnum.EAN, GWSDTACommon.BarcodeSymbologyEnum.Code_128
                 Return New GWSDTACommon.OrderError(True)
             Case Else
                 Return New GWSDTACommon.OrderError(False, Me.GetErrorInfo(ErrorCodeEnum.IdentificationNotSupported))

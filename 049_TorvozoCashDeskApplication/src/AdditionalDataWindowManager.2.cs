@@ -75,7 +75,7 @@ namespace Torvozo.CashDeskApplication
 
             case CurrentControlContext.MainMedium:
             case CurrentControlContext.AdditionalMedium:
-              _titleTexts[_currentControlContext] = Torvozo.CashDeskPresentationLayer.MediumTypeDisplay.MyInstanceForWriting.SingularText;
+              _titleTexts[_currentControlContext] = MediumTypeDisplay.MyInstanceForWriting.SingularText;
               break;
 
             case CurrentControlContext.PackageProducts:
@@ -344,9 +344,9 @@ namespace Torvozo.CashDeskApplication
               // the plain package bitmap.
               if (_productOperation != null && _productOperation.Type == ProductOperationTypeEnum.Cancelled)
               {
-                _definitionImages[_currentControlContext] = GHelpers.HelperClass.CombineIconsToBitmap(typeof(GResources.Object).Assembly.FullName,
+                _definitionImages[_currentControlContext] = HelperClass.CombineIconsToBitmap(typeof(GResources.ResourceAccessorNew).Assembly.FullName,
                                                                                                        "TorvoZo.Resources.Objects.Package",
-                                                                                                       typeof(GResources.Action).Assembly.FullName,
+                                                                                                       typeof(GResources.ResourceAccessorNew).Assembly.FullName,
                                                                                                        "TorvoZo.Resources.Actions.Cancel",
                                                                                                        GResources.CombinationRule.DifferentBitmaps);
               }
@@ -458,7 +458,7 @@ namespace Torvozo.CashDeskApplication
             case CurrentControlContext.AdditionalMedium:
               // Medium contexts take their definition from the shared medium type display, in step
               // with the singular title taken from the same display.
-              _definitionTexts[_currentControlContext] = Torvozo.CashDeskPresentationLayer.MediumTypeDisplay.MyInstanceForWriting.GlossaryDefinition;
+              _definitionTexts[_currentControlContext] = MediumTypeDisplay.MyInstanceForWriting.GlossaryDefinition;
               break;
 
             case CurrentControlContext.PackageProducts:

@@ -188,7 +188,7 @@ namespace Torvozo.CashDeskApplication
 
 		#region Methods
 
-		private static string FindMessage(LocalizationEnum localizationNumber)
+		private string FindMessage(LocalizationEnum localizationNumber)
 		{
 			return LocalizedText.MyInstance.GetLocalizedText(MyLocalization.MdbFileName, _cLocalizationDomain, (int)localizationNumber);
 		}
@@ -872,7 +872,7 @@ namespace Torvozo.CashDeskApplication
 							// is used.
 							if (_productOperation != null && _productOperation.Type == CD.ProductOperationTypeEnum.Cancellation)
 							{
-								_titleIcons[_currentControlContext] = HelperClass.CombineIcons(typeof(SD).Assembly.FullName, "TorvoZo.Resources.Objects.Package", typeof(TorvoZo.Resources.Action).Assembly.FullName, "TorvoZo.Resources.Actions.Cancel", CombinationRule.BottomRight);
+								_titleIcons[_currentControlContext] = HelperClass.CombineIcons(typeof(ResourceAccessorNew).Assembly.FullName, "TorvoZo.Resources.Objects.Package", typeof(TorvoZo.Resources.ResourceAccessorNew).Assembly.FullName, "TorvoZo.Resources.Actions.Cancel", CombinationRule.BottomRight);
 							}
 							else
 							{

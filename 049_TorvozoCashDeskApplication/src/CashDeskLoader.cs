@@ -19,6 +19,7 @@ using LoginValidationView = Torvozo.CashDeskServices.LoginValidationView;
 
 namespace Torvozo.CashDeskApplication
 {
+	using Application = System.Windows.Forms.Application;
 	public class CashDeskLoader : IDisposable
 	{
 		private const int _cLocalizationDomain = 26;

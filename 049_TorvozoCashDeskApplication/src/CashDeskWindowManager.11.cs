@@ -41,7 +41,7 @@ namespace Torvozo.CashDeskApplication
 
       if (orderPayment != null)
       {
-        B2CCustomerView tempPayer = B2CCustomerServiceManager.MyInstance.GetB2CCustomerShortView(_currentContext.Login, orderPayment.B2CCustomerId);
+        ShortView tempPayer = B2CCustomerServiceManager.MyInstance.GetB2CCustomerShortView(_currentContext.Login, orderPayment.B2CCustomerId);
 
         // Need to be loadad from the database because of possible B2BCustomerStatus change
         ShortView orderPaymentShortView = OrderServiceManager.MyInstance.GetOrderPaymentShortView(_currentContext.Login, orderPayment.Id);

@@ -606,7 +606,7 @@ namespace Torvozo.CashDeskApplication
       }
       else if (oldOrderVoucherProperty && !_currentContext.ProductOperation.OrderVoucher)
       {
-        UpdateInformationData(true);
+        UpdateInformationData(true, null, null);
         needToUpdateLightsMode = true;
       }
 

@@ -54,7 +54,7 @@ namespace Torvozo.CashDeskApplication
 
 				// Null when there is no context or login; StopOrderCapture below receives this
 				// value as it stands.
-				LoginView servicesLogin = _currentContext != null && _currentContext.Login != null ? _currentContext.Login.GetServicesLogin() : null;
+				Torvozo.Services.LoginView servicesLogin = _currentContext != null && _currentContext.Login != null ? _currentContext.Login.GetServicesLogin() : null;
 				ValidationView validationView = null;
 
 				// Defaults to true; cases that only open a window or leave state unchanged set it
@@ -305,7 +305,7 @@ namespace Torvozo.CashDeskApplication
 									HelperClass.UpdateActionPadButtonsGeneric(_currentContext.Login, this, CashDeskPad, HelperClass.UpdateActionPadButtonsEnum.Pressed | HelperClass.UpdateActionPadButtonsEnum.Blocked);
 
 									using (ValidityStartDateWindowManager validityStartDateWindowManager = new ValidityStartDateWindowManager(_currentContext.Login,
-											_currentContext.Shift, _currentContext.Transaction, _currentContext.ProductOperation))
+											_currentContext.Shift, _currentContext.Transaction, _currentContext.ProductOperation, false))
 									{
 										this.OnSecondaryWindowRequired(new SecondaryWindowEventArgs(validityStartDateWindowManager));
 

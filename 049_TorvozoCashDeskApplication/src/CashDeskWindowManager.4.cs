@@ -594,7 +594,7 @@ namespace Torvozo.CashDeskApplication
 
                     case ActionPadActionEnum.ShiftInventory:
                         // Inventory is available whenever any issuing device is present.
-                        return IssuingServiceManager.MyInstance.GetIssuingDeviceCapabilities() != IssuingDeviceCapabilitiesEnum.NotAvailable;
+                        return IssuingServiceManager.MyInstance.GetIssuingDeviceCapabilities() != IssuingDeviceCapabilityEnum.NotAvailable;
 
                     case ActionPadActionEnum.SoftwareUpdate:
                         ValidationView updateValidationView = ApplicationServiceManager.MyInstance.IsApplicationSoftwareUpdateAllowed(_currentContext.Login.GetServicesLogin());

@@ -171,8 +171,8 @@ namespace Torvozo.CashDeskApplication
         public CoderMaintenanceWindowManager(Context context)
             : base()
         {
-            _defaultIcon = Resources.CoderMaintenance;
-            _defaultImage = Resources.CoderMaintenance.ToBitmap();
+            _defaultIcon = Properties.Resources.CoderMaintenance;
+            _defaultImage = Properties.Resources.CoderMaintenance.ToBitmap();
 
             _currentContext = context;
 

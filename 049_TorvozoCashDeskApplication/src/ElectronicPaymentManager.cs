@@ -6,6 +6,7 @@ using Torvozo.Internationalization;
 using Torvozo.Services;
 using Torvozo.Application;
 using Torvozo.PresentationLayer;
+using QuestionButtonEnum = TorvoZo.Windows.Forms.StandardMessageBoxButtons;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -2570,9 +2570,24 @@ namespace Torvozo.CashDeskApplication
             return Torvozo.Application.HelperClass.ShowQuestionMessageBox(windowManagerOwner, text, caption);
         }
 
+        internal static OneToOneRelationStruct ShowQuestionMessageBox(IWindowManager windowManagerOwner, string text, string caption, List<OneToOneRelationStruct> buttons, OneToOneRelationStruct defaultButton)
+        {
+            return Torvozo.Application.HelperClass.ShowQuestionMessageBox(windowManagerOwner, text, caption, buttons, defaultButton);
+        }
+
+        internal static OneToOneRelationStruct ShowInformationMessageBox(IWindowManager windowManagerOwner, string text, string caption, List<OneToOneRelationStruct> buttons, OneToOneRelationStruct defaultButton)
+        {
+            return Torvozo.Application.HelperClass.ShowInformationMessageBox(windowManagerOwner, text, caption, buttons, defaultButton);
+        }
+
         internal static ValidationView ValidateEMailConfiguration(EMailConfigurationView eMailConfiguration)
         {
             return Torvozo.Application.HelperClass.ValidateEMailConfiguration(eMailConfiguration);
+        }
+
+        internal static IMultilineStringDataControlManager GetMultilineStringAttributeTypeViewControlManager(MultilineStringAttributeTypeView multilineStringAttributeType)
+        {
+            return Torvozo.Application.HelperClass.GetMultilineStringAttributeTypeViewControlManager(multilineStringAttributeType);
         }
 
         internal static IListDataControlManager GetListAttributeTypeViewControlManager(ListAttributeTypeView listAttributeType)

@@ -56,8 +56,8 @@ namespace Torvozo.CashDeskApplication
         /// <param name="additionalInfo">Some additional info displayed in the header of the corresponding window.</param>
         public IssuingConfigurationWindowManager(IssuingConfigurationView issuingConfiguration, bool setMainWindowLayout, string additionalInfo)
         {
-            _defaultIcon = ResourceAccessor.MyInstance.GetIcon(Pictograms.ActionCodingUnitConfiguration);
-            _defaultImage = ResourceAccessor.MyInstance.GetBitmap(Pictograms.ActionCodingUnitConfiguration, 32, 32);
+            _defaultIcon = ResourceAccessor.MyInstance.GetIcon(TorvoZo.Resources.CashDeskServices.Action.CodingUnitConfiguration);
+            _defaultImage = ResourceAccessor.MyInstance.GetBitmap(TorvoZo.Resources.CashDeskServices.Action.CodingUnitConfiguration, 32, 32);
 
             ValidationView validation = TouchScreenServiceManager.MyInstance.GetTouchScreenRight();
             UseTouchScreenExtension = validation == null || validation.Value;
@@ -109,7 +109,7 @@ namespace Torvozo.CashDeskApplication
                 EraseImprintBeforeIssuing = _issuingConfiguration.EraseImprintBeforeIssuing;
                 BarcodeInfraredRead = _issuingConfiguration.BarcodeInfraredRead;
                 BarcodeVerification = _issuingConfiguration.BarcodeVerification;
-                BatchPrintCut = _issuingConfiguration.BatchPrintCut;
+                BatchPrintCut = (Torvozo.CashDeskPresentationLayer.BatchPrintCutEnum)_issuingConfiguration.BatchPrintCut;
 
                 ListItemView[] availablePrinterTypes = IssuingServiceManager.MyInstance.GetIssuingConfigurationPrinterTypes();
 
@@ -498,7 +498,7 @@ namespace Torvozo.CashDeskApplication
             _issuingConfiguration.EraseImprintBeforeIssuing = EraseImprintBeforeIssuing;
             _issuingConfiguration.BarcodeInfraredRead = BarcodeInfraredRead;
             _issuingConfiguration.BarcodeVerification = BarcodeVerification;
-            _issuingConfiguration.BatchPrintCut = BatchPrintCut;
+            _issuingConfiguration.BatchPrintCut = (Torvozo.CashDeskServices.BatchPrintCutEnum)BatchPrintCut;
             _issuingConfiguration.FeedPositionsForBarcodes = GetFeedPositionFrom(FeedPositionsForBarcodes.RelatedObject);
             _issuingConfiguration.FeedPositionsForKeycards = GetFeedPositionFrom(FeedPositionsForKeycards.RelatedObject);
 
@@ -580,7 +580,7 @@ namespace Torvozo.CashDeskApplication
                 _issuingConfiguration.EraseImprintBeforeIssuing = EraseImprintBeforeIssuing;
                 _issuingConfiguration.BarcodeInfraredRead = BarcodeInfraredRead;
                 _issuingConfiguration.BarcodeVerification = BarcodeVerification;
-                _issuingConfiguration.BatchPrintCut = BatchPrintCut;
+                _issuingConfiguration.BatchPrintCut = (Torvozo.CashDeskServices.BatchPrintCutEnum)BatchPrintCut;
                 _issuingConfiguration.FeedPositionsForKeycards = GetFeedPositionFrom(FeedPositionsForKeycards.RelatedObject);
                 _issuingConfiguration.FeedPositionsForBarcodes = GetFeedPositionFrom(FeedPositionsForBarcodes.RelatedObject);
             }

@@ -36,7 +36,7 @@ namespace Torvozo.CashDeskApplication
                                            int maxSecondQuantity, int defaultSecondQuantity, decimal minUnitPrice, decimal maxUnitPrice, decimal defaultUnitPrice,
                                            bool unitPriceDecimalAllowed, EnabledActions4AdditionalProductWindowEnum enabledActions)
             : base(
-            displayQuantity, minFirstQuantity, maxFirstQuantity, defaultFirstQuantity, minSecondQuantity,
+            isSaleAdditionalProduct, displayQuantity, minFirstQuantity, maxFirstQuantity, defaultFirstQuantity, minSecondQuantity,
             maxSecondQuantity, defaultSecondQuantity, minUnitPrice, maxUnitPrice, defaultUnitPrice, unitPriceDecimalAllowed, enabledActions)
         {
             this.TitleText = PackageProductWindowManager.FindMessage(LocalizationEnum.TitleText);
@@ -51,10 +51,10 @@ namespace Torvozo.CashDeskApplication
             {
                 // For a return, the package and cancel icons are merged under the Return rule,
                 // taken from the two resource assemblies.
-                this.TitleIcon = HelperClass.CombineIcons(typeof(TorvoZo.Resources.Object).Assembly.FullName, "TorvoZo.Resources.Objects.Package", typeof(TorvoZo.Resources.Action).Assembly.FullName,
+                this.TitleIcon = HelperClass.CombineIcons(typeof(TorvoZo.Resources.ResourceAccessorNew).Assembly.FullName, "TorvoZo.Resources.Objects.Package", typeof(TorvoZo.Resources.ResourceAccessorNew).Assembly.FullName,
                                                           "TorvoZo.Resources.Actions.Cancel", CombinationRule.Return);
-                this.DefinitionImage = HelperClass.CombineIconsToBitmap(typeof(TorvoZo.Resources.Object).Assembly.FullName, "TorvoZo.Resources.Objects.Package",
-                                                                        typeof(TorvoZo.Resources.Action).Assembly.FullName, "TorvoZo.Resources.Actions.Cancel", CombinationRule.Return);
+                this.DefinitionImage = HelperClass.CombineIconsToBitmap(typeof(TorvoZo.Resources.ResourceAccessorNew).Assembly.FullName, "TorvoZo.Resources.Objects.Package",
+                                                                        typeof(TorvoZo.Resources.ResourceAccessorNew).Assembly.FullName, "TorvoZo.Resources.Actions.Cancel", CombinationRule.Return);
             }
         }
 

@@ -1031,7 +1031,7 @@ namespace Torvozo.CashDeskApplication
                 {
                     Transaction original = (Transaction)this.boundObjects[0];
                     // set the copy
-                    this.WorkingObject = original.Clone();
+                    this.WorkingObject = (TorvoZo.Windows.Forms.IStorableObject)original.Clone();
                 }
                 // Setting Transaction reloads the grid data through RefreshData, so this must come
                 // before the action pad is filled.

@@ -93,7 +93,7 @@ namespace Torvozo.CashDeskApplication
             // is false.
             UseTouchScreenExtension = touchScreenrRightView == null || touchScreenrRightView.Value;
 
-            ValidationLayout = ValidationLayoutEnum.OnlyRedButton;
+            ValidationLayout = SecondaryWindowForm.ValidationLayoutEnum.OnlyRedButton;
 
             // Back-office logins get a maximized window, while cash-desk logins get the standard
             // size.

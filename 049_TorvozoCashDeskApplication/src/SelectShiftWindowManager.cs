@@ -17,6 +17,7 @@ using Torvozo.CashDeskServices;
 using Torvozo.Services;
 using LoginView = Torvozo.CashDeskServices.LoginView;
 using FilterView = Torvozo.CashDeskServices.FilterView;
+using MessageBoxResultEnum = TorvoZo.Windows.Forms.StandardMessageBoxButtons;
 
 namespace Torvozo.CashDeskApplication
 {

@@ -47,7 +47,7 @@ namespace Torvozo.CashDeskApplication
 			this._filter = filter;
 			// With a null context this passes a null login, but the shift service calls below
 			// dereference _context and would throw first.
-			_mainCurrency = CurrencyServiceManager.MyInstance.GetMainCurrency(_context != null ? _context.Login : (ContextView)null);
+			_mainCurrency = CurrencyServiceManager.MyInstance.GetMainCurrency(_context != null ? _context.Login : (Torvozo.CashDeskServices.LoginView)null);
 
 			ValidationView validation = TouchScreenServiceManager.MyInstance.GetTouchScreenRight();
 			if (validation != null)

@@ -72,6 +72,14 @@ namespace Torvozo.CRMApplication
         public OrderObjectPadWindowManager(LoginView login): this(login, new OrderLimitationView(OrderLimitationEnum.None))
         { }
 
+        /// <summary>
+        /// The orders of one B2C customer (the holder of a card read at the cash desk). The flag
+        /// is the caller's; no use of it is known.
+        /// </summary>
+        public OrderObjectPadWindowManager(LoginView login, string b2CCustomerId, bool calledByCashDesk)
+            : this(login, new OrderLimitationView(OrderLimitationEnum.B2CCustomer, b2CCustomerId))
+        { }
+
         protected internal OrderObjectPadWindowManager(LoginView login, OrderLimitationView limitation)
             : base(login, limitation)
         { 

@@ -25,6 +25,22 @@ namespace TorvoZo.Windows.Forms
 		public Icon WaitingFormIcon { get; set; }
 		public string WaitingFormMessage { get; set; }
 
+		private readonly object _waitingFormLock = new object();
+		private int? _percentCompleted;
+
+		/// <summary>
+		/// Called by the work while it runs: the waiting window shows the message and, on its
+		/// progress bar, the percentage completed (0 to 100) from its next refresh on.
+		/// </summary>
+		public void UpdateWaitingForm(string message, int percentCompleted)
+		{
+			lock (_waitingFormLock)
+			{
+				WaitingFormMessage = message;
+				_percentCompleted = Math.Max(0, Math.Min(100, percentCompleted));
+			}
+		}
+
 		/// <summary>
 		/// Returns true when the user aborted the work, false when it ended. An exception of the
 		/// work is thrown again here.
@@ -102,6 +118,15 @@ namespace TorvoZo.Windows.Forms
 				timer.Interval = 100;
 				timer.Tick += (sender, e) =>
 				{
+					lock (_waitingFormLock)
+					{
+						label.Text = WaitingFormMessage ?? string.Empty;
+						if (_percentCompleted.HasValue)
+						{
+							bar.Style = ProgressBarStyle.Continuous;
+							bar.Value = _percentCompleted.Value;
+						}
+					}
 					if (!thread.IsAlive)
 					{
 						form.DialogResult = DialogResult.OK;

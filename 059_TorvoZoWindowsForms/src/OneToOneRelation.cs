@@ -14,6 +14,14 @@ namespace TorvoZo.Windows.Forms
 		private readonly object _relatedObject;
 		private readonly string _displayedName;
 
+		/// <summary>
+		/// The object named by its own text.
+		/// </summary>
+		public OneToOneRelationStruct(object relatedObject)
+			: this(relatedObject, relatedObject == null ? null : relatedObject.ToString())
+		{
+		}
+
 		public OneToOneRelationStruct(object relatedObject, string displayedName)
 		{
 			_relatedObject = relatedObject;

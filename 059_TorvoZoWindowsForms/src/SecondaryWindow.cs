@@ -171,6 +171,8 @@ namespace TorvoZo.Windows.Forms
 			ListValidation,
 			SelectionYesNo,
 			LaunchByValidationKey,
+			// Only the red button, which closes the window.
+			OnlyRedButton,
 		}
 
 		[Flags]
@@ -503,6 +505,7 @@ namespace TorvoZo.Windows.Forms
 				case ValidationLayoutEnum.Button3ApplyButton3Cancel:
 				case ValidationLayoutEnum.TaskLayout:
 				case ValidationLayoutEnum.vle1Button3Boxes:
+				case ValidationLayoutEnum.OnlyRedButton:
 					return ValidationButtonsEnum.ButtonClose;
 				case ValidationLayoutEnum.ButtonApplyButtonOKButtonCancel:
 				case ValidationLayoutEnum.Button2OK2ApplyButton2Cancel:

@@ -56,6 +56,10 @@ namespace TorvoZo.Windows.Forms
 		public StandardMessageBoxButtons StandardMessageBoxButtons { get; set; }
 		public StandardMessageBoxIcon StandardMessageBoxIcon { get; set; }
 		public StandardMessageBoxButtons StandardDefaultButton { get; set; }
+		/// <summary>
+		/// Names where the message comes from (e.g. the device); shown above the text.
+		/// </summary>
+		public string HeaderMessage { get; set; }
 	}
 
 	public delegate void StandardMessageBoxEventHandler(object sender, StandardMessageBoxEventArgs e);
@@ -65,9 +69,19 @@ namespace TorvoZo.Windows.Forms
 	/// </summary>
 	public class StandardMessageBoxEventArgs : EventArgs
 	{
+		public StandardMessageBoxEventArgs()
+			: this(new StandardMessageBoxParameter())
+		{
+		}
+
 		public StandardMessageBoxEventArgs(StandardMessageBoxParameter parameters)
 		{
 			Parameters = parameters;
+		}
+
+		public StandardMessageBoxEventArgs(string text, string caption)
+			: this(text, caption, StandardMessageBoxButtons.OK, StandardMessageBoxIcon.None)
+		{
 		}
 
 		public StandardMessageBoxEventArgs(string text, string caption, StandardMessageBoxButtons buttons, StandardMessageBoxIcon icon)
@@ -110,6 +124,10 @@ namespace TorvoZo.Windows.Forms
 		{
 			MessageBoxButtons buttons = ToMessageBoxButtons(parameters.StandardMessageBoxButtons);
 			string text = parameters.Text ?? string.Empty;
+			if (!string.IsNullOrEmpty(parameters.HeaderMessage))
+			{
+				text = parameters.HeaderMessage + Environment.NewLine + Environment.NewLine + text;
+			}
 			if (!string.IsNullOrEmpty(parameters.Details))
 			{
 				text += Environment.NewLine + Environment.NewLine + parameters.Details;
@@ -132,6 +150,11 @@ namespace TorvoZo.Windows.Forms
 		public static StandardMessageBoxButtons Show(string text, string caption, StandardMessageBoxButtons buttons, StandardMessageBoxIcon icon, string details)
 		{
 			return Show(null, text, caption, buttons, icon, details);
+		}
+
+		public static StandardMessageBoxButtons Show(string text, string caption, MessageBoxButtons buttons)
+		{
+			return Show(null, text, caption, buttons, MessageBoxIcon.None, string.Empty);
 		}
 
 		public static StandardMessageBoxButtons Show(IWin32Window owner, string text, string caption)

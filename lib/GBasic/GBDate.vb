@@ -126,6 +126,20 @@ Public Class GBDate
     End Function
 
     ''' <summary>
+    ''' True when this date's day comes after Other's (times of day ignored).
+    ''' </summary>
+    Public Function IsDaySupTo(ByVal Other As GBDate) As Boolean
+        Return Value.Date > Other.Value.Date
+    End Function
+
+    ''' <summary>
+    ''' The same time on the last day of the month.
+    ''' </summary>
+    Public Function EndOfMonth() As GBDate
+        Return New GBDate(Value.AddDays(Date.DaysInMonth(Value.Year, Value.Month) - Value.Day))
+    End Function
+
+    ''' <summary>
     ''' The value in a .NET date and time format.
     ''' </summary>
     Public Function FormatString(ByVal Format As String) As String

@@ -43,6 +43,14 @@ Public Module GDeclaration
         BNB = 1
     End Enum
 
+    ''' <summary>
+    ''' The kind of session a component runs in; the batch session's number is also the message
+    ''' domain of the errors it reports.
+    ''' </summary>
+    Public Enum ESession
+        EBatchSession = 2
+    End Enum
+
     Public Enum ESortDirection
         ASC = 0
         DESC = 1

@@ -5,7 +5,8 @@ Imports System.Text.RegularExpressions
 ''' <summary>
 ''' A connection to one database through its ODBC DSN. The databases run on PostgreSQL, which
 ''' takes the SQL Server dialect of the callers with the functions of db/tsql.sql; BaseType
-''' therefore reports SQL Server, and only [name] quoting and TOP n are rewritten here.
+''' therefore reports SQL Server, and only [name] quoting, TOP n and &lt;&gt; NULL are rewritten
+''' here.
 ''' </summary>
 Public Class GMDB
     Implements IDisposable
@@ -266,9 +267,9 @@ Public Class GMDB
     End Sub
 
     ''' <summary>
-    ''' The two rewrites that PostgreSQL can't be taught: [name] becomes "name" (in lower case, as
-    ''' PostgreSQL folds the unquoted names of the schema), and SELECT TOP n becomes LIMIT n at
-    ''' the end of that SELECT. Text in quotes is left alone.
+    ''' The rewrites that PostgreSQL can't be taught: [name] becomes "name" (in lower case, as
+    ''' PostgreSQL folds the unquoted names of the schema), SELECT TOP n becomes LIMIT n at the
+    ''' end of that SELECT, and x &lt;&gt; NULL becomes x IS NOT NULL. Text in quotes is left alone.
     ''' </summary>
     Public Shared Function ConvertSQL(ByVal Query As String) As String
         Dim sb As New StringBuilder(Query.Length)
@@ -319,8 +320,16 @@ Public Class GMDB
             If Not found.Groups("percent").Success Then limit = " LIMIT " & found.Groups("n").Value
             sql = sql.Substring(0, topGroup.Index) & sql.Substring(topGroup.Index + topGroup.Length, scopeEnd - topGroup.Index - topGroup.Length).TrimEnd() & limit & sql.Substring(scopeEnd)
         Loop
+        ' x <> NULL: true where x has a value, as SQL Server reads it without ANSI nulls.
+        Dim notNull As Match = NotNullPattern.Match(MaskStrings(sql))
+        While notNull.Success
+            sql = sql.Substring(0, notNull.Index) & " IS NOT NULL" & sql.Substring(notNull.Index + notNull.Length)
+            notNull = NotNullPattern.Match(MaskStrings(sql))
+        End While
         Return sql
     End Function
+
+    Private Shared ReadOnly NotNullPattern As New Regex("\s*(<>|!=)\s*NULL\b", RegexOptions.IgnoreCase)
 
     Private Shared ReadOnly TopPattern As New Regex("\bSELECT\s+(DISTINCT\s+)?(?<top>TOP\s+(?<n>\d+)(?<percent>\s+PERCENT)?\s+)", RegexOptions.IgnoreCase)
 

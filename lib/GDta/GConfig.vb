@@ -10,6 +10,8 @@ Public Class GConfig
     Public SupportedLanguages As New List(Of GSupportedLanguage)
     Public SupportedChipTypes As New List(Of GSupportedChipType)
     Public SupportedManufacturers As New List(Of GSupportedManufacturer)
+    ' The config with its access control details, as GGDta.GetAllConfigs reads it.
+    Friend Persist As GDTAPersist.Config
 
     Public Sub New()
     End Sub

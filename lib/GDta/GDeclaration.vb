@@ -87,21 +87,22 @@ Public Class GDeclaration
         Photo = 1
     End Enum
 
-    ''' <summary>The web methods of the ContractorService, as the audit log records them.</summary>
+    ''' <summary>The web methods of the ContractorService, as the audit log records them (the flow log folders
+    ''' are the names without their E).</summary>
     Public Enum EContractorService
-        Catalog = 0
-        OrderTicket = 1
-        OrderCancelation = 2
-        TicketCancelation = 3
-        IdentificationBlockage = 4
-        IdentificationUnblockage = 5
-        ConsumptionState = 6
-        SystemAvailability = 7
-        PermissionAccess = 8
-        PermissionListAccess = 9
-        PermissionBlockage = 10
-        PermissionUnblockage = 11
-        Version = 12
+        ECatalog = 0
+        EOrderTicket = 1
+        EOrderCancelation = 2
+        ETicketCancelation = 3
+        EIdentificationBlockage = 4
+        EIdentificationUnblockage = 5
+        EConsumptionState = 6
+        ESystemAvailability = 7
+        EPermissionAccess = 8
+        EPermissionListAccess = 9
+        EPermissionBlockage = 10
+        EPermissionUnblockage = 11
+        EVersion = 12
     End Enum
 
     Public Enum ELogType

@@ -109,6 +109,75 @@ Public Class GGDta
         Return GetPartners(New GBString(CompanyCode), MDB)
     End Function
 
+    ''' <summary>
+    ''' The configs of every company, each with its access control details (GDTAPersist.Config
+    ''' through Config.FromConfig).
+    ''' </summary>
+    Public Shared Function GetAllConfigs(ByVal mdb As GMDB) As List(Of GConfig)
+        Dim list As New List(Of GConfig)
+        Dim rs As GMDBResultSet = Nothing
+        If Not Query(mdb, "SELECT CompanyCode, ACType, PublishWarning FROM Config ORDER BY CompanyCode", rs) Then Return list
+        Do While Not rs.EOF
+            Dim c As New GConfig(GBString.ConvertFromSQL(Col(rs, "CompanyCode")))
+            c.ACType = CType(CInt(Col(rs, "ACType")), GDeclaration.EControlType)
+            c.PublishWarning = CType(CInt(Col(rs, "PublishWarning")), GDeclaration.EPublishWarning)
+            list.Add(c)
+            rs.MoveNext()
+        Loop
+        For Each c As GConfig In list
+            c.Persist = GDTAPersist.Config.Retrieve(c.CompanyCode.Value, mdb)
+        Next
+        list.RemoveAll(Function(c) c.Persist Is Nothing)
+        Return list
+    End Function
+
+    ''' <summary>
+    ''' The version of the GDta database (table DBVersion); "" when it has none.
+    ''' </summary>
+    Public Shared Function GetVersion(ByVal mdb As GMDB) As String
+        Dim rs As GMDBResultSet = Nothing
+        If Not Query(mdb, "SELECT Version FROM DBVersion", rs) OrElse rs.EOF Then Return ""
+        Return GBString.ConvertFromSQL(Col(rs, "Version"))
+    End Function
+
+    ''' <summary>
+    ''' The number of the last contact of the cash desk: contact ids are the cash desk code followed
+    ''' by a number of 7 digits (or more), e.g. "A10000042" gives 42; 0 when the desk has none.
+    ''' </summary>
+    Public Shared Function GetLastContactID(ByVal CompanyCode As GBString, ByVal CashDeskCode As GBString, ByVal mdb As GMDB) As Long
+        Dim last As Long = 0
+        Dim rs As GMDBResultSet = Nothing
+        If Not Query(mdb, "SELECT ContactID FROM Contact WHERE CompanyCode=? AND ContactID LIKE ?", rs, CompanyCode.Value, CashDeskCode.Value & "%") Then Return last
+        Do While Not rs.EOF
+            Dim number As String = GBString.ConvertFromSQL(Col(rs, "ContactID")).Substring(CashDeskCode.Value.Length)
+            Dim n As Long
+            If number.Length >= 7 AndAlso Long.TryParse(number, n) AndAlso n > last Then last = n
+            rs.MoveNext()
+        Loop
+        Return last
+    End Function
+
+    ''' <summary>
+    ''' The serial number that the access control (370) gave to the permission booked as
+    ''' PermissionSerialNumber; False when no booked ticket has it.
+    ''' </summary>
+    Public Shared Function GetACPermissionSerialNumber(ByVal PermissionSerialNumber As GBString, ByVal mdb As GMDB, ByRef ACPermissionSerialNumber As String) As Boolean
+        Dim rs As GMDBResultSet = Nothing
+        If Not Query(mdb, "SELECT ACPermissionSerialNumber FROM TicketItem WHERE PermissionSerialNumber=? AND ACPermissionSerialNumber IS NOT NULL AND ACPermissionSerialNumber<>''", rs, PermissionSerialNumber.Value) OrElse rs.EOF Then Return False
+        ACPermissionSerialNumber = GBString.ConvertFromSQL(Col(rs, "ACPermissionSerialNumber"))
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The reverse of GetACPermissionSerialNumber: the booked serial number of the access control's.
+    ''' </summary>
+    Public Shared Function GetPermissionSerialNumber(ByVal ACPermissionSerialNumber As GBString, ByVal mdb As GMDB, ByRef PermissionSerialNumber As String) As Boolean
+        Dim rs As GMDBResultSet = Nothing
+        If Not Query(mdb, "SELECT PermissionSerialNumber FROM TicketItem WHERE ACPermissionSerialNumber=?", rs, ACPermissionSerialNumber.Value) OrElse rs.EOF Then Return False
+        PermissionSerialNumber = GBString.ConvertFromSQL(Col(rs, "PermissionSerialNumber"))
+        Return True
+    End Function
+
 #Region "Rows"
 
     Friend Shared Function Connection(ByVal mdb As GMDB) As GMDB

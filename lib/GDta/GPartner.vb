@@ -4,13 +4,17 @@
 ''' </summary>
 Public Class GPartner
 
-    Friend Const Columns As String = "CompanyCode, Code, Label, Type, CashDeskCode"
+    Friend Const Columns As String = "CompanyCode, Code, Label, Type, CashDeskCode, CashDeskCompanyCode, Anonymous_CompanyCode, Anonymous_ContactID"
 
     Public CompanyCode As New GBString
     Public Code As New GBString
     Public Label As New GBString
     Public Type As GDeclaration.EPartnerType
     Public CashDeskCode As New GBString
+    Public CashDeskCompanyCode As New GBString
+    ' The contact that the web service books for when an order names none.
+    Public Anonymous_CompanyCode As New GBString
+    Public Anonymous_ContactID As New GBString
 
     Friend Sub Read(ByVal rs As GMDBResultSet)
         CompanyCode.SQLToVB(GGDta.Col(rs, "CompanyCode"))
@@ -18,6 +22,9 @@ Public Class GPartner
         Label.SQLToVB(GGDta.Col(rs, "Label"))
         Type = CType(CInt(GGDta.Col(rs, "Type")), GDeclaration.EPartnerType)
         CashDeskCode.SQLToVB(GGDta.Col(rs, "CashDeskCode"))
+        CashDeskCompanyCode.SQLToVB(GGDta.Col(rs, "CashDeskCompanyCode"))
+        Anonymous_CompanyCode.SQLToVB(GGDta.Col(rs, "Anonymous_CompanyCode"))
+        Anonymous_ContactID.SQLToVB(GGDta.Col(rs, "Anonymous_ContactID"))
     End Sub
 
     Public Function Find(ByVal CompanyCode As GBString, ByVal Code As GBString, Optional ByVal mdb As GMDB = Nothing) As Boolean
@@ -26,6 +33,12 @@ Public Class GPartner
         If rs.EOF Then Return False
         Read(rs)
         Return True
+    End Function
+
+    Public Function UpdateAnonymousContact(ByVal mdb As GMDB, ByVal WithTransaction As Boolean) As Boolean
+        Return GGDta.Execute(mdb, WithTransaction, New Object() { _
+            "UPDATE Partner SET Anonymous_CompanyCode=?, Anonymous_ContactID=? WHERE CompanyCode=? AND Code=?", _
+            Anonymous_CompanyCode.Value, Anonymous_ContactID.Value, CompanyCode.Value, Code.Value})
     End Function
 
 End Class

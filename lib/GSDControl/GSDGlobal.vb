@@ -115,6 +115,14 @@ Public Class GGSDControl
         Return True
     End Function
 
+    ''' <summary>GSDControl keeps no connection of its own (each lookup opens the GData database).</summary>
+    Public Function ConnectDB() As Boolean
+        Return True
+    End Function
+
+    Public Sub DisconnectDB()
+    End Sub
+
     Public Function ConnectDBAll() As Boolean
         Return GAccessControl.CurrentAccessControl Is Nothing OrElse GAccessControl.CurrentAccessControl.ConnectDB()
     End Function

@@ -42,6 +42,8 @@
     Public TicketNumber As Integer
     Public CashDeskCode As Integer
     Public TicketCode As String = ""
+    ''' <summary>The tickets of a permission that stands for several; Nothing otherwise.</summary>
+    Public TicketCodes As String()
     Public TicketUsage As Short
     Public TicketCompanyCode As String = ""
     Public PriceGroupCode As String = ""

@@ -126,4 +126,78 @@ Namespace GWSDTACommon
         End Sub
     End Class
 
+    Partial Public Class ValueInfo
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal DefinedValue As Value, ByVal ConsumedValue As Value, ByVal RemainingValue As Value)
+            Me.DefinedValue = DefinedValue
+            Me.ConsumedValue = ConsumedValue
+            Me.RemainingValue = RemainingValue
+        End Sub
+    End Class
+
+    Partial Public Class SalesHistoryEntry
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal Id As String, ByVal Usage As UsageEnum, ByVal UsageTime As Date)
+            Me.Id = Id
+            Me.Usage = Usage
+            Me.UsageTime = UsageTime
+        End Sub
+    End Class
+
+    Partial Public Class Money
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal Amount As Decimal, ByVal CurrencyCode As CurrencyCodeEnum)
+            Me.Amount = Amount
+            Me.CurrencyCode = CurrencyCode
+        End Sub
+    End Class
+
+    Partial Public Class DataCarrierDescriptor
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal ChipId As String, ByVal SerialNumber As String, ByVal LuhnNumber As Short)
+            Me.ChipId = ChipId
+            Me.SerialNumber = SerialNumber
+            Me.LuhnNumber = LuhnNumber
+        End Sub
+    End Class
+
+    Partial Public Class BarcodeIdentification
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal Identificator As String, ByVal Symbology As BarcodeSymbologyEnum)
+            Me.Identificator = Identificator
+            Me.Symbology = Symbology
+        End Sub
+    End Class
+
+    Partial Public Class TicketIdentifier
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal TicketItemID As String, ByVal ReservationNumber As String)
+            Me.TicketItemID = TicketItemID
+            Me.ReservationNumber = ReservationNumber
+        End Sub
+    End Class
+
+    Partial Public Class ConsumptionIdentifier
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal TicketItemId As String, ByVal ReservationId As String, ByVal PermissionSerialNumber As String)
+            Me.TicketItemId = TicketItemId
+            Me.ReservationId = ReservationId
+            Me.PermissionSerialNumber = PermissionSerialNumber
+        End Sub
+    End Class
+
 End Namespace

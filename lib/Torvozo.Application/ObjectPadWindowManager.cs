@@ -130,6 +130,21 @@ namespace Torvozo.Application
             }
         }
 
+        /// <summary>
+        /// The short view of the first object selected; null when none is selected.
+        /// </summary>
+        public ShortView FirstSelectedObjectShortView
+        {
+            get
+            {
+                if (_service == null || _selectedIds == null || _selectedIds.Length == 0 || _selectedIds[0] == null)
+                {
+                    return null;
+                }
+                return _service.GetShortView(_login, _selectedIds[0].ToString());
+            }
+        }
+
         public override bool OpenEnabled
         {
             get { return IsPadFunctionAllowed(ObjectPadFunctionEnum.Open); }

@@ -247,7 +247,9 @@ namespace Torvozo.CRMServices
         start,
         PurchaseOrderProductComplete,
         PurchaseOrderProductCompleteValidationDeadlineReached,
-        SaleOrderProductCompleteSubmitted
+        SaleOrderProductCompleteSubmitted,
+        // The orders of one B2C customer, whose id the limitation holds.
+        B2CCustomer
     }
 
     public enum OrderOperationStatusEnum

@@ -53,6 +53,11 @@ namespace Torvozo.CRMServices
             Deadline = deadline;
         }
 
+        public OrderLimitationView(OrderLimitationEnum limitation, string limitationId)
+            : base(limitation, limitationId == null ? null : new string[] { limitationId })
+        {
+        }
+
         new public OrderLimitationEnum LimitationType
         {
             get { return (OrderLimitationEnum)base.LimitationType; }

@@ -17,7 +17,7 @@ namespace Torvozo.Helpers
 
         public static void TraceMethodEntered(MethodBase method)
         {
-            TraceMethodEntered(method, null);
+            TraceMethodEntered(method, (string)null);
         }
 
         public static void TraceMethodEntered(MethodBase method, string details)
@@ -25,14 +25,32 @@ namespace Torvozo.Helpers
             Write(FormatMethod("Entered", method, details), TraceLevel.Verbose);
         }
 
+        /// <summary>
+        /// As above, the details being the values given, separated by commas.
+        /// </summary>
+        public static void TraceMethodEntered(MethodBase method, object[] parameters)
+        {
+            TraceMethodEntered(method, JoinParameters(parameters));
+        }
+
         public static void TraceMethodLeft(MethodBase method)
         {
-            TraceMethodLeft(method, null);
+            TraceMethodLeft(method, (string)null);
         }
 
         public static void TraceMethodLeft(MethodBase method, string details)
         {
             Write(FormatMethod("Left", method, details), TraceLevel.Verbose);
+        }
+
+        public static void TraceMethodLeft(MethodBase method, object[] parameters)
+        {
+            TraceMethodLeft(method, JoinParameters(parameters));
+        }
+
+        private static string JoinParameters(object[] parameters)
+        {
+            return parameters == null ? null : string.Join(", ", parameters);
         }
 
         public static void Write(string message, TraceLevel level)

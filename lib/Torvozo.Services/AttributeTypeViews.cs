@@ -62,6 +62,6 @@ namespace Torvozo.Services
     [Serializable]
     public class RegularStringAttributeTypeView : StringAttributeTypeView
     {
-        public string Expression { get; set; }
+        public System.Text.RegularExpressions.Regex Expression { get; set; }
     }
 }

@@ -11,6 +11,12 @@ namespace Torvozo.Services
         public string Id { get; set; }
         public string StringRepresentation { get; set; }
 
+        /// <summary>
+        /// The image that shows the object on a button, and where it stands beside the text.
+        /// </summary>
+        public System.Drawing.Image Image { get; set; }
+        public ImagePlacementEnum ImagePlacement { get; set; }
+
         public override string ToString()
         {
             return StringRepresentation;

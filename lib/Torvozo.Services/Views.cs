@@ -45,6 +45,7 @@ namespace Torvozo.Services
         ParsingOfLineBarCode = 0x10000,
         UseDefaultValue = 0x20000,
         NotApplicableValue = 0x40000,
+        DisplayedOnly = 0x80000,
     }
 
     /// <summary>
@@ -102,6 +103,10 @@ namespace Torvozo.Services
     [Serializable]
     public class CultureView : BaseView
     {
+        /// <summary>
+        /// The culture's IETF language tag (e.g. "fr-CH").
+        /// </summary>
+        public string IetfLanguageTag { get; set; }
     }
 
     /// <summary>
@@ -155,7 +160,7 @@ namespace Torvozo.Services
         }
 
         public ListAttributeTypeView(string id, string stringRepresentation, object defaultValue, AttributeValueRestrictionsEnum attributeValueRestrictions,
-            ListItemView[] list, bool valueOutsideListAuthorized, bool multiSelectionAllowed, AttributeTypeView valueOutsideList)
+            ListItemView[] list, bool valueOutsideListAuthorized, bool multiSelectionAllowed, StringAttributeTypeView valueOutsideList)
         {
             Id = id;
             StringRepresentation = stringRepresentation;
@@ -170,7 +175,7 @@ namespace Torvozo.Services
         public bool ValueOutsideListAuthorized { get; set; }
         public bool MultiSelectionAllowed { get; set; }
         public ListItemView[] List { get; set; }
-        public AttributeTypeView ValueOutsideList { get; set; }
+        public StringAttributeTypeView ValueOutsideList { get; set; }
     }
 
     [Serializable]
@@ -187,8 +192,6 @@ namespace Torvozo.Services
         public decimal MinValue { get; set; }
         public decimal MaxValue { get; set; }
         public NumericAttributeTypeEnum NumericType { get; set; }
-        public System.Drawing.Image Image { get; set; }
-        public ImagePlacementEnum ImagePlacement { get; set; }
     }
 
     [Serializable]
@@ -289,5 +292,11 @@ namespace Torvozo.Services
     [Serializable]
     public class EMailView : BaseView
     {
+        public string DisplayNameFrom { get; set; }
+        public string AddressTo { get; set; }
+        public string Subject { get; set; }
+        public string Body { get; set; }
+        public bool IsBodyHtml { get; set; }
+        public string[] Attachments { get; set; }
     }
 }

@@ -136,4 +136,9 @@ Public Class GMDBTests
         Assert.Equal(2, Count("SELECT COUNT(*) FROM [Order] WHERE Code IN (" & gb.PrepareTicketEnumCriteria("A101, C302") & ")"))
     End Sub
 
+    <Fact>
+    Public Sub NotEqualNullMeansHasAValueOutsideQuotes()
+        Assert.Equal(3, Count("SELECT COUNT(*) FROM [Order] WHERE Label<>NULL AND Label <> '<> NULL'"))
+    End Sub
+
 End Class

@@ -3,6 +3,7 @@ Imports GDta.GDTAPersist
 ''' <summary>
 ''' GDta on the database GDta (db/GDta.sql), reached by its ODBC DSN.
 ''' </summary>
+<Collection("GDta")>
 Public Class GDtaTests
     Implements IDisposable
 

@@ -61,13 +61,13 @@ Public Class ContractorService
         Try
             ' Open is inside the Try, so a failure while opening is also audit-logged and the
             ' session is still closed.
-            Session.Open(EContractorService.Catalog, AuthenticationHeaderValue)
+            Session.Open(EContractorService.ECatalog, AuthenticationHeaderValue)
             ' The first call may run Application_Start through GetService. An initialization
             ' failure throws here and is logged like any other error.
             value = GetService(Session).GetProductCatalog
         Catch Exc As Exception
             ' Logged through the session while it is still open; Finally runs after this block.
-            Session.AddNewAuditLog(ELogType.AuditLog, Exc)
+            Session.AddNewAuditLog(LogLevel.Error, Exc)
             ' Rethrown so ASMX returns a SOAP fault to the caller instead of an empty result.
             Throw Exc
         Finally
@@ -83,10 +83,10 @@ Public Class ContractorService
         Dim value As GWSDTACommon.Contractor = Nothing
         Dim Session As ISession = GetSession()
         Try
-            Session.Open(EContractorService.Catalog, AuthenticationHeaderValue)
+            Session.Open(EContractorService.ECatalog, AuthenticationHeaderValue)
             value = GetService(Session).GetContractorData
         Catch Exc As Exception
-            Session.AddNewAuditLog(ELogType.AuditLog, Exc)
+            Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
         Finally
             Session.Close()
@@ -103,12 +103,12 @@ Public Class ContractorService
     Public Overridable Function BookOrders(<XmlArrayItem("OrderInformationItem", Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/sales", IsNullable:=False)> ByVal OrderInformations() As GWSDTACommon.OrderInformation) As <XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/sales", IsNullable:=False), XmlArray("OrderConfirmations")> GWSDTACommon.OrderConfirmation() Implements IContractorService.BookOrders
         Dim Session As ISession = GetSession()
         Try
-            Session.Open(EContractorService.OrderTicket, AuthenticationHeaderValue)
+            Session.Open(EContractorService.EOrderTicket, AuthenticationHeaderValue)
             ' Returning inside the Try still runs Finally, so the session is closed before the
             ' result is serialized.
             Return GetService(Session).BookOrders(OrderInformations)
         Catch Exc As Exception
-            Session.AddNewAuditLog(ELogType.AuditLog, Exc)
+            Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
         Finally
             Session.Close()
@@ -120,10 +120,10 @@ Public Class ContractorService
     Public Overridable Function CancelItems(<XmlArrayItem(IsNullable:=False)> ByVal ItemIdentifiers() As ItemIdentifier) As <XmlArray("CancelationErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> CancelationError() Implements IContractorService.CancelItems
         Dim Session As ISession = GetSession()
         Try
-            Session.Open(EContractorService.OrderCancelation, AuthenticationHeaderValue)
+            Session.Open(EContractorService.EOrderCancelation, AuthenticationHeaderValue)
             Return GetService(Session).CancelItems(ItemIdentifiers)
         Catch Exc As Exception
-            Session.AddNewAuditLog(ELogType.AuditLog, Exc)
+            Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
         Finally
             Session.Close()
@@ -135,10 +135,10 @@ Public Class ContractorService
     Public Overridable Function CancelTicketItems(<XmlArrayItem(IsNullable:=False)> ByVal TicketItemIdentifiers() As TicketItemIdentifier) As <XmlArray("CancelationErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> CancelationError() Implements IContractorService.CancelTicketItems
         Dim Session As ISession = GetSession()
         Try
-            Session.Open(EContractorService.TicketCancelation, AuthenticationHeaderValue)
+            Session.Open(EContractorService.ETicketCancelation, AuthenticationHeaderValue)
             Return GetService(Session).CancelTicketItems(TicketItemIdentifiers)
         Catch Exc As Exception
-            Session.AddNewAuditLog(ELogType.AuditLog, Exc)
+            Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
         Finally
             Session.Close()
@@ -150,10 +150,10 @@ Public Class ContractorService
     Public Overridable Function BlockIdentifications(<XmlArrayItem(IsNullable:=False)> ByVal BlockIdentificationCallItems() As BlockIdentificationCallItem) As <XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False), XmlArray("IdentificationErrorList")> IdentificationError() Implements IContractorService.BlockIdentifications
         Dim Session As ISession = GetSession()
         Try
-            Session.Open(EContractorService.IdentificationBlockage, AuthenticationHeaderValue)
+            Session.Open(EContractorService.EIdentificationBlockage, AuthenticationHeaderValue)
             Return GetService(Session).BlockIdentifications(BlockIdentificationCallItems)
         Catch Exc As Exception
-            Session.AddNewAuditLog(ELogType.AuditLog, Exc)
+            Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
         Finally
             Session.Close()
@@ -165,10 +165,10 @@ Public Class ContractorService
     Public Overridable Function UnblockIdentifications(<XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> ByVal Identifications() As Identification) As <XmlArray("IdentificationErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> IdentificationError() Implements IContractorService.UnblockIdentifications
         Dim Session As ISession = GetSession()
         Try
-            Session.Open(EContractorService.IdentificationUnblockage, AuthenticationHeaderValue)
+            Session.Open(EContractorService.EIdentificationUnblockage, AuthenticationHeaderValue)
             Return GetService(Session).UnblockIdentifications(Identifications)
         Catch Exc As Exception
-            Session.AddNewAuditLog(ELogType.AuditLog, Exc)
+            Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
         Finally
             Session.Close()
@@ -180,10 +180,10 @@ Public Class ContractorService
     Public Overridable Function CheckOrderConsumptionStatus(<XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/sales", IsNullable:=False)> ByVal ConsumptionIdentifierList() As ConsumptionIdentifier) As <XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/sales", IsNullable:=False), XmlArray("ConsumptionList")> ConsumptionItem() Implements IContractorService.CheckOrderConsumptionStatus
         Dim Session As ISession = GetSession()
         Try
-            Session.Open(EContractorService.ConsumptionState, AuthenticationHeaderValue)
+            Session.Open(EContractorService.EConsumptionState, AuthenticationHeaderValue)
             Return GetService(Session).CheckOrderConsumptionStatus(ConsumptionIdentifierList)
         Catch Exc As Exception
-            Session.AddNewAuditLog(ELogType.AuditLog, Exc)
+            Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
         Finally
             Session.Close()
@@ -195,10 +195,10 @@ Public Class ContractorService
     Public Overridable Function CheckOnlineStatus() As <XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/contractor", IsNullable:=False), XmlArray("SystemAvailabilities")> AccessLocationItem() Implements IContractorService.CheckOnlineStatus
         Dim Session As ISession = GetSession()
         Try
-            Session.Open(EContractorService.SystemAvailability, AuthenticationHeaderValue)
+            Session.Open(EContractorService.ESystemAvailability, AuthenticationHeaderValue)
             Return GetService(Session).CheckOnlineStatus
         Catch Exc As Exception
-            Session.AddNewAuditLog(ELogType.AuditLog, Exc)
+            Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
         Finally
             Session.Close()
@@ -210,10 +210,10 @@ Public Class ContractorService
     Public Overridable Function GetPermission(ByVal PermissionSerialNumber As String) As <XmlElement("Permission")> GWSDTACommon.Permission Implements IContractorService.GetPermission
         Dim Session As ISession = GetSession()
         Try
-            Session.Open(EContractorService.PermissionAccess, AuthenticationHeaderValue)
+            Session.Open(EContractorService.EPermissionAccess, AuthenticationHeaderValue)
             Return GetService(Session).GetPermission(PermissionSerialNumber)
         Catch Exc As Exception
-            Session.AddNewAuditLog(ELogType.AuditLog, Exc)
+            Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
         Finally
             Session.Close()
@@ -235,10 +235,10 @@ Public Class ContractorService
     ) As <XmlArray("Permissions"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/permission", IsNullable:=False)> GWSDTACommon.Permission() Implements IContractorService.GetPermissions
         Dim Session As ISession = GetSession()
         Try
-            Session.Open(EContractorService.PermissionListAccess, AuthenticationHeaderValue)
+            Session.Open(EContractorService.EPermissionListAccess, AuthenticationHeaderValue)
             Return GetService(Session).GetPermissions(Identification, StartDate, StartDateSpecified, EndDate, EndDateSpecified, OnlyValidOnes)
         Catch Exc As Exception
-            Session.AddNewAuditLog(ELogType.AuditLog, Exc)
+            Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
         Finally
             Session.Close()
@@ -250,10 +250,10 @@ Public Class ContractorService
     Public Overridable Function BlockPermissions(<XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/permission", IsNullable:=False)> ByVal BlockPermissionCallItems() As BlockPermissionCallItem) As <XmlArray("PermissionErrorList"), XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False)> GWSDTACommon.PermissionError() Implements IContractorService.BlockPermissions
         Dim Session As ISession = GetSession()
         Try
-            Session.Open(EContractorService.PermissionBlockage, AuthenticationHeaderValue)
+            Session.Open(EContractorService.EPermissionBlockage, AuthenticationHeaderValue)
             Return GetService(Session).BlockPermissions(BlockPermissionCallItems)
         Catch Exc As Exception
-            Session.AddNewAuditLog(ELogType.AuditLog, Exc)
+            Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
         Finally
             Session.Close()
@@ -268,10 +268,10 @@ Public Class ContractorService
     Public Overridable Function UnblockPermissions(<XmlArrayItem("PermissionSerialNumber", Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/permission", IsNullable:=False)> ByVal PermissionSerialNumbers() As String) As <XmlArrayItem(Namespace:="http://www.torvozo.com/contractor/dtaservice/v9/common", IsNullable:=False), XmlArray("PermissionErrorList")> GWSDTACommon.PermissionError() Implements IContractorService.UnblockPermissions
         Dim Session As ISession = GetSession()
         Try
-            Session.Open(EContractorService.PermissionUnblockage, AuthenticationHeaderValue)
+            Session.Open(EContractorService.EPermissionUnblockage, AuthenticationHeaderValue)
             Return GetService(Session).UnblockPermissions(PermissionSerialNumbers)
         Catch Exc As Exception
-            Session.AddNewAuditLog(ELogType.AuditLog, Exc)
+            Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
         Finally
             Session.Close()
@@ -285,10 +285,10 @@ Public Class ContractorService
         Dim Session As ISession = GetSession()
         Try
             ' Unlike the other methods, the session is opened without the authentication header.
-            Session.Open(EContractorService.Version)
+            Session.Open(EContractorService.EVersion)
             value = GetService(Session).GetVersion
         Catch Exc As Exception
-            Session.AddNewAuditLog(ELogType.AuditLog, Exc)
+            Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
         Finally
             Session.Close()
@@ -304,7 +304,7 @@ Public Class ContractorService
     ''' </summary>
     Private _AuthenticationHeaderValue As AuthenticationHeader = New AuthenticationHeader
     <System.Xml.Serialization.XmlElementAttribute("AuthenticationHeaderValue")> _
-    Public Property AuthenticationHeaderValue() As AuthenticationHeader Implements IContractorService.AuthenticationHeaderValue
+    Public Property AuthenticationHeaderValue() As AuthenticationHeader
         Get
             Return Me._AuthenticationHeaderValue
         End Get

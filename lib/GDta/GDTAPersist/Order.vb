@@ -27,10 +27,12 @@ Namespace GDTAPersist
         Public ConfirmationNumber As String = ""
         Public DeliveryMode As GDeclaration.EDeliveryMode
         Public [Date] As Date
-        Public ContactId As Integer
+        Public ContactId As String = ""  ' the contact id (cash desk code and number)
         Public CanceledId As String = ""
         Public TicketSellerId As String = ""
         Public TicketSellerName As String = ""
+        ' When the order was stored (as read).
+        Public InsertDate As New GBDate(Date.MinValue)
         Public Attributes As New List(Of AbstractAttribute)
         Public OrderItems As New List(Of AbstractOrderItem)
 
@@ -78,9 +80,24 @@ Namespace GDTAPersist
                         partner.CompanyCode.Value, partner.Code.Value, orderItem.Id)
         End Function
 
+        ''' <summary>
+        ''' True when an item, a sub item or a ticket of the order was not booked successfully.
+        ''' </summary>
+        Public Function HasErrors() As Boolean
+            Return HasErrors(OrderItems)
+        End Function
+
+        Private Shared Function HasErrors(ByVal items As List(Of AbstractOrderItem)) As Boolean
+            For Each oi As AbstractOrderItem In items
+                If Not oi.SuccessfulFlag OrElse HasErrors(oi.OrderItems) Then Return True
+                If TypeOf oi Is TicketOrderItem AndAlso CType(oi, TicketOrderItem).TicketItems.Exists(Function(ti) Not ti.SuccessfulFlag) Then Return True
+            Next
+            Return False
+        End Function
+
         Private Shared Function Read(ByVal mdb As GMDB, ByVal Where As String, ByVal depth As PersistenceDepthEnum, ByVal ParamArray Values() As Object) As Order
             Dim rs As GMDBResultSet = Nothing
-            If Not GGDta.Query(mdb, "SELECT Id, PaymentTransactionCode, VoucherNumber, ConfirmationNumber, DeliveryMode, OrderDate, ContactId, CanceledId, TicketSellerId, TicketSellerName " & _
+            If Not GGDta.Query(mdb, "SELECT Id, PaymentTransactionCode, VoucherNumber, ConfirmationNumber, DeliveryMode, OrderDate, ContactId, CanceledId, TicketSellerId, TicketSellerName, InsertDate " & _
                                "FROM [Order] WHERE " & Where, rs, Values) OrElse rs.EOF Then Return Nothing
             Dim o As New Order
             o.Id = GBString.ConvertFromSQL(GGDta.Col(rs, "Id"))
@@ -89,14 +106,14 @@ Namespace GDTAPersist
             o.ConfirmationNumber = GBString.ConvertFromSQL(GGDta.Col(rs, "ConfirmationNumber"))
             o.DeliveryMode = CType(CInt(GGDta.Col(rs, "DeliveryMode")), GDeclaration.EDeliveryMode)
             o.Date = CDate(GGDta.Col(rs, "OrderDate"))
-            o.ContactId = CInt(GGDta.Col(rs, "ContactId"))
+            o.ContactId = GBString.ConvertFromSQL(GGDta.Col(rs, "ContactId"))
             o.CanceledId = GBString.ConvertFromSQL(GGDta.Col(rs, "CanceledId"))
             o.TicketSellerId = GBString.ConvertFromSQL(GGDta.Col(rs, "TicketSellerId"))
             o.TicketSellerName = GBString.ConvertFromSQL(GGDta.Col(rs, "TicketSellerName"))
-            If depth <> PersistenceDepthEnum.None Then
-                o.Attributes = AbstractAttribute.ReadAll(o.Id, mdb)
-                o.OrderItems = AbstractOrderItem.ReadAll(o.Id, "", mdb)
-            End If
+            o.InsertDate.SQLToVB(GGDta.Col(rs, "InsertDate"))
+            ' Every depth reads the items: the web service confirms and cancels from them.
+            o.Attributes = AbstractAttribute.ReadAll(o.Id, mdb)
+            o.OrderItems = AbstractOrderItem.ReadAll(o.Id, "", mdb)
             Return o
         End Function
 
