@@ -116,6 +116,15 @@ Module GGlobal
   Friend GSaleGSLGlobal_definst As New GSale.GSLGlobal
   Friend DallaBexGGCGlobal_definst As New DallaBex.GGCGlobal
   Friend GSDControlGSDGlobal_definst As New GSDControl.GSDGlobal
+  ' The short names the generator files use for the same objects.
+  Friend ReadOnly Property GBasicGBGlobal As GBasic.GBGlobal = GBasicGBGlobal_definst
+  Friend ReadOnly Property GDataGDGlobal As GData.GDGlobal = GDataGDGlobal_definst
+  Friend ReadOnly Property GSaleGSLGlobal As GSale.GSLGlobal = GSaleGSLGlobal_definst
+  Friend ReadOnly Property DallaBexGGCGlobal As DallaBex.GGCGlobal = DallaBexGGCGlobal_definst
+  Friend ReadOnly Property GSDControlGSDGlobal As GSDControl.GSDGlobal = GSDControlGSDGlobal_definst
+  Friend ReadOnly Property GD As GData.GGData = GDataGDGlobal_definst.GD
+  Friend ReadOnly Property GSL As GSale.GGSale = GSaleGSLGlobal_definst.GSL
+  Friend ReadOnly Property GGC As DallaBex.GDallaBex = DallaBexGGCGlobal_definst.GGC
 
   Friend MyGcard As New GCard.GCGlobal
   Friend config As New GBasic.GConfig

@@ -196,14 +196,14 @@ Partial Public Class GSaleGenerator
                         ' An open shift for this company, desk, model and user is continued. Only
                         ' when none exists is a new shift created and given its first start-shift
                         ' operation.
-                        ret = GSaleGSLGlobal_definst.GSL.GetCurrentSCashState(CompanyCode, CashDeskCode, CashDeskModelCode, UserCode)
+                        ret = GSaleGSLGlobal_definst.GSL.GetCurrentSCashState(CompanyCode, UserCode, CashDeskModelCode, CashDeskCode)
                         If Not ret Then
                             Message = CompanyCode.Value & "-" & CashDeskCode.Value & "-" & CashDeskModelCode.Value & "-" & UserCode.Value
                             RaiseEvent StartCashStateEvent(Message)
                             trace.Print(TraceLevel.Info, "Shift init : " & Message)
                             GGLobal.HistoryLog.Log("", True)
                             GGLobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 27) & " " & Message, True)
-                            ret = GSaleGSLGlobal_definst.GSL.CreateCurrentSCashState(CompanyCode, CashDeskCode, CashDeskModelCode, UserCode)
+                            ret = GSaleGSLGlobal_definst.GSL.CreateCurrentSCashState(CompanyCode, UserCode, CashDeskModelCode, CashDeskCode)
                             If Not ret Then
                                 GGLobal.HistoryLog.Log([Error].message.Message, True)
                                 trace.Print(TraceLevel.Error, [Error].message.Message)

@@ -241,7 +241,7 @@ Partial Public Class GSaleGenerator
         ' Every link is walked even after a match. The result is a flag, not a count, and it is
         ' True when any linked question is a picture carrying the configured photo control code.
         Do While nFound
-            If iMoreInfo.MIType = GData.GDeclaration.EMoreInfoType.Picture AndAlso GSDControlGSDGlobal_definst.GGSDC.MoreInfoPhotoControl = iMoreInfo.Code.Value Then
+            If iMoreInfo.MIType = GData.GDeclaration.EMoreInfoType.EMITPhoto AndAlso GSDControlGSDGlobal_definst.GGSDC.MoreInfoPhotoControl = iMoreInfo.Code.Value Then
                 isNeeded = True
             End If
             nFound = Ticket.FindNextLinkMoreInfoInPG(iMoreInfo,

@@ -17,19 +17,19 @@ Partial Public Class GSaleGenerator
     Private Function GetCRMMapping(ByVal cli As DallaBex.GClient, ByVal Info As DallaBex.GDeclaration.EInfoClient) As String
 
         Select Case Info
-            Case DallaBex.GDeclaration.EInfoClient.ADDRESS1
+            Case DallaBex.GDeclaration.EInfoClient.EICAddress1
 
                 Return cli.Address1.Value
-            Case DallaBex.GDeclaration.EInfoClient.ADDRESS2
+            Case DallaBex.GDeclaration.EInfoClient.EICAddress2
 
                 Return cli.Address2.Value
-            Case DallaBex.GDeclaration.EInfoClient.ADDRESS3
+            Case DallaBex.GDeclaration.EInfoClient.EICAddress3
 
                 Return cli.Address3.Value
-            Case DallaBex.GDeclaration.EInfoClient.ADDRESS4
+            Case DallaBex.GDeclaration.EInfoClient.EICAddress4
 
                 Return cli.Address4.Value
-            Case DallaBex.GDeclaration.EInfoClient.BIRTHDATE
+            Case DallaBex.GDeclaration.EInfoClient.EICBirthdayDate
 
                 If cli.BirthDate.DateIsNull Then
                     Return String.Empty
@@ -37,36 +37,36 @@ Partial Public Class GSaleGenerator
                     Return cli.BirthDate.DateFormatString()
                 End If
 
-            Case DallaBex.GDeclaration.EInfoClient.CODE
+            Case DallaBex.GDeclaration.EInfoClient.EICCode
 
                 Return cli.Code.Value
-            Case DallaBex.GDeclaration.EInfoClient.COUNTRY
+            Case DallaBex.GDeclaration.EInfoClient.EICCountry
 
                 Return cli.Country_ListCode.Value
-            Case DallaBex.GDeclaration.EInfoClient.NAME
+            Case DallaBex.GDeclaration.EInfoClient.EICName
 
                 Return cli.Name.Value
-            Case DallaBex.GDeclaration.EInfoClient.NATIONALITY
+            Case DallaBex.GDeclaration.EInfoClient.EICNationality
 
                 Return cli.Nationality_ListCode.Value
-            Case DallaBex.GDeclaration.EInfoClient.PHOTO
+            Case DallaBex.GDeclaration.EInfoClient.EICPhoto
 
                 ' PHOTO returns the photo folder plus the client code with no extension.
                 ' SendPhotoToControl reads the same folder with ".jpg" appended.
                 Return GGlobal.DallaBexGGCGlobal_definst.GGC.PathPhoto & "\" & cli.Code.Value
-            Case DallaBex.GDeclaration.EInfoClient.POSTCODE
+            Case DallaBex.GDeclaration.EInfoClient.EICPostCode
 
                 Return cli.PostCode.Value
-            Case DallaBex.GDeclaration.EInfoClient.SEX
+            Case DallaBex.GDeclaration.EInfoClient.EICSex
 
                 Return cli.Sex.Value
-            Case DallaBex.GDeclaration.EInfoClient.SURNAME
+            Case DallaBex.GDeclaration.EInfoClient.EICSurname
 
                 Return cli.SurName.Value
-            Case DallaBex.GDeclaration.EInfoClient.TOWN
+            Case DallaBex.GDeclaration.EInfoClient.EICTown
 
                 Return cli.Town.Value
-            Case DallaBex.GDeclaration.EInfoClient.MAIL
+            Case DallaBex.GDeclaration.EInfoClient.EICMail
 
                 Return cli.Mail.Value
 

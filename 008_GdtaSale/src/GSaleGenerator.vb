@@ -87,7 +87,7 @@ Partial Public Class GSaleGenerator
     Private Shared Function CalcDate(ByVal StartDate As Date, ByVal NumberOfUnit As Double, ByVal Unit As GData.GDeclaration.ERefUnit) As Date
         Dim dt As System.DateTime
         Select Case Unit
-            Case GData.GDeclaration.ERefUnit.Days
+            Case GData.GDeclaration.ERefUnit.ERUDay
                 dt = StartDate.AddDays(NumberOfUnit)
             Case GData.GDeclaration.ERefUnit.NightTime
                 ' One night counts as half a day. For example, 3 nights add 1.5 days, and the time
@@ -98,12 +98,12 @@ Partial Public Class GSaleGenerator
             GData.GDeclaration.ERefUnit.Relationship, _
             GData.GDeclaration.ERefUnit.TotDurationUnit
                 dt = StartDate
-            Case GData.GDeclaration.ERefUnit.Months
+            Case GData.GDeclaration.ERefUnit.ERUMonth
                 ' AddMonths and AddYears take whole numbers, so a fractional count is rounded.
                 dt = StartDate.AddMonths(NumberOfUnit)
-            Case GData.GDeclaration.ERefUnit.Weeks
+            Case GData.GDeclaration.ERefUnit.ERUWeek
                 dt = StartDate.AddDays(NumberOfUnit * 7)
-            Case GData.GDeclaration.ERefUnit.Years
+            Case GData.GDeclaration.ERefUnit.ERUYear
                 dt = StartDate.AddYears(NumberOfUnit)
         End Select
 

@@ -86,7 +86,7 @@ Public MustInherit Class GAbstractGDCComponent
             OK = False
         End If
         If OK Then
-            Contract = New GDCContract(Me)
+            Contract = NewContract()
             Contract.CompanyCode.SQLToVB(rs.rdoColumns("CompanyCode").Value)
             Contract.Code.SQLToVB(rs.rdoColumns("Code").Value)
             Contract.Label.SQLToVB(rs.rdoColumns("Label").Value)
@@ -96,7 +96,22 @@ Public MustInherit Class GAbstractGDCComponent
             Contract.UpdateDate.SQLToVB(rs.rdoColumns("UpdateDate").Value)
         End If
         If rs IsNot Nothing Then rs.Close()
+        If OK Then OK = FindContractDetail(Contract)
         Return OK
+    End Function
+
+    ''' <summary>
+    ''' The contract that FindContract fills: a module with its own kind of contract gives it here.
+    ''' </summary>
+    Protected Overridable Function NewContract() As GAbstractGContract
+        Return New GDCContract(Me)
+    End Function
+
+    ''' <summary>
+    ''' Reads what the module's kind of contract holds beyond the common columns.
+    ''' </summary>
+    Protected Overridable Function FindContractDetail(ByVal Contract As GAbstractGContract) As Boolean
+        Return True
     End Function
 
 End Class
@@ -104,10 +119,10 @@ End Class
 ''' <summary>
 ''' A contract of a contract module, written through the module's connection.
 ''' </summary>
-Friend Class GDCContract
+Public Class GDCContract
     Inherits GAbstractGContract
 
-    Private ReadOnly Component As GAbstractGDCComponent
+    Protected ReadOnly Component As GAbstractGDCComponent
 
     Public Sub New(ByVal Component As GAbstractGDCComponent)
         Me.Component = Component

@@ -715,6 +715,11 @@ Public Class GCashier
 
   End Sub
 
+  ''' <summary>Culture of the program's language (GBasic.ini), used for this cashier's session.</summary>
+  Public Function GetMyLanguage() As Globalization.CultureInfo
+    Return GDI.GetCultureInfoFromLanguage(GDI.GetLanguageFromString(GBasic.GB.Language))
+  End Function
+
 #End Region     ' Methodes INTERNES A LA CLASSE
 
 End Class

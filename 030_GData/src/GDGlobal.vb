@@ -6,8 +6,9 @@ Imports System.Runtime.InteropServices
 <ProgIdAttribute("GDGlobal_NET.GDGlobal")>
 Public Class GDGlobal
 
-    ReadOnly Property GD() As GGData
+    Public Shared ReadOnly Property GD() As GGData
         Get
+            If GGlobal.GDI Is Nothing Then GGlobal.GDI = New GGData : GGlobal.InitOK = False
             GD = GGlobal.GDI
         End Get
     End Property

@@ -159,7 +159,7 @@ Public Class GContractFollowup
             InvoiceRide.CompanyCode.Value = Invoice.CompanyCode.Value
             ' The ride date is kept only in the without-exception mode. The other mode saves a
             ' null date, which the key built in GetUnInvoicedSales relies on.
-            If Contract.InvoiceMode = GSDControl.IRide.RideForInvoicingModeEnum.RideInvoicingWithoutException Then
+            If Contract.InvoiceMode = GSDControl.IRide.RideForInvoicingModeEnum.DayEntry Then
                 InvoiceRide.RideDate.Value = RideDetail.RideDate.Value
             Else
                 InvoiceRide.RideDate.SetDateNull()
@@ -669,7 +669,7 @@ Public Class GContractFollowup
         ' In the with-exception mode, already invoiced sales are removed from the filters before
         ' querying. The without-exception mode checks each returned ride against InvoicedRides
         ' instead, further down.
-        If Contract.InvoiceMode = GSDControl.IRide.RideForInvoicingModeEnum.RideInvoicingWithException Then
+        If Contract.InvoiceMode = GSDControl.IRide.RideForInvoicingModeEnum.Entry Then
             If Not WithAlreadyInvoiced Then
                 RideFilters = GetUnInvoicedSales(RideFilters, InvoicedRides)
                 GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "GetRides _ UnInvoicedRideFilters : " & RideFilters.Count)
@@ -720,7 +720,7 @@ Public Class GContractFollowup
                 If WithAlreadyInvoiced = True Then
                     Found = True
                 Else
-                    If Contract.InvoiceMode = GSDControl.IRide.RideForInvoicingModeEnum.RideInvoicingWithoutException Then
+                    If Contract.InvoiceMode = GSDControl.IRide.RideForInvoicingModeEnum.DayEntry Then
                         RideDate = New GBasic.GBDate(Ride.RideDate)
 
                         If Not InvoicedRides Is Nothing Then

@@ -63,8 +63,8 @@ Friend Class frmConfig
         Me.Text = GGlobal.MMessage.FindMessage(1, EfrmConfig.ETitle)     'Form title
         Me.fraContractFollowup.Text = GGlobal.MMessage.FindMessage(1, EfrmConfig.EfraContractFollowup)   ' Label Form fraContractFollowup
         Me.chkPriceGroup.Text = GGlobal.MMessage.FindMessage(1, EfrmConfig.EchkPriceGroup) ' Label Form chkPriceGroup
-		Me.cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GGUI_GlbCmdOK)
-		Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GGUI_GlbCmdCancel)
+		Me.cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUOK)
+		Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
 	End Sub
 
     ' **************************************************************************************************
@@ -112,7 +112,7 @@ Friend Class frmConfig
 		' Cancel and the window's close button reach here with unsaved changes; No keeps the
 		' dialog open, Yes closes it without saving.
 		If Modify And AllowUpd Then
-			If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.MESSAGE_YESNO) = MsgBoxResult.No Then
+			If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
 				e.Cancel = True
 			End If
 		End If

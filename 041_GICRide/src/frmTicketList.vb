@@ -86,8 +86,8 @@ Friend Class frmTicketList
 	' **************************************************************************************************
 	Private Sub LoadMessage()
         Me.Text = GGlobal.MMessage.FindMessage(2, ELabel.ETitle)
-		Me.cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GGUI_GlbCmdOK)
-		Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GGUI_GlbCmdCancel)
+		Me.cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+		Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
 	End Sub
 
 	' **************************************************************************************************

@@ -412,7 +412,7 @@ Friend Class frmNewTicket
         UpdateContext()
     End Sub
 
-    Private Sub GComboProduct_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GComboProduct.Load
+    Private Sub GComboProduct_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) 
 
     End Sub
 End Class

@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports DallaBex.GGlobal
 Friend Class frmNewUser
 	Inherits System.Windows.Forms.Form
 	

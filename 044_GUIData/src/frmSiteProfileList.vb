@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports C1.Win.C1TrueDBGrid
-Imports GUI.GGlobal
 Imports GUI.GUtilGrid
 Imports GUI.GUtilForm
 Imports GUI.GDeclaration

@@ -1,6 +1,5 @@
 #Region "Imports"
 
-Imports GUI.GGlobal
 Imports GUI
 Imports System.IO
 

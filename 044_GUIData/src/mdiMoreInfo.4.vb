@@ -5,7 +5,6 @@ Imports GBasic.GGBasic
 Imports GData
 Imports GData.GData
 Imports GData.GDeclaration
-Imports GData.GGlobal
 Imports GUI.GDeclaration
 Imports GUI.GGUIDglobal
 Imports GUI.GGUIDtranslator

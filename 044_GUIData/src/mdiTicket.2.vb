@@ -13,11 +13,6 @@ Partial Friend Class mdiTicket
 	Inherits System.Windows.Forms.Form
 	
 	Private mTicket As GTicket
-	Private mFormat As GTicketFormat
-	Private mCFormat As GTicketFormat
-	Private mTransport As GTransportTariff
-	Private mSupportOut As GTicketSupport
-	Private mSupportIn As GTicketSupport
 	
 	Public myDevice As Object
 
@@ -97,17 +92,6 @@ Partial Friend Class mdiTicket
     ''' These check boxes mark which fields to change when many tickets are edited at once. They are
     ''' not declared WithEvents, so Handles clauses cannot bind to them.
     ''' </summary>
-    Public chkMultPrint As New GXCheckBox.GCheckBox
-    Public chkMultDuplicate As New GXCheckBox.GCheckBox
-    Public chkMultSupport As New GXCheckBox.GCheckBox
-    Public chkMultPrintable As New GXCheckBox.GCheckBox
-    Public chkMultRetraining As New GXCheckBox.GCheckBox
-    Public chkMultCSupport As New GXCheckBox.GCheckBox
-    Public chkMultCDuplicate As New GXCheckBox.GCheckBox
-    Public chkMultLinkTicket As New GXCheckBox.GCheckBox
-    Public chkMultMI As New GXCheckBox.GCheckBox
-    Public chkMultiRefundTicket As New GXCheckBox.GCheckBox
-    Public chkReloadTicketGroup As New GXCheckBox.GCheckBox
     ''' <summary>
     ''' Unlike the check boxes above, these two are WithEvents, so their events can be handled.
     ''' </summary>

@@ -3,7 +3,6 @@ Option Explicit On
 
 Imports System.Drawing
 Imports System.Windows.Forms
-Imports GUI.GGlobal
 Imports GUI.GErrorHandler
 Imports GUI.GTranslation
 Imports VB = Microsoft.VisualBasic

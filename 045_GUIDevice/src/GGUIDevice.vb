@@ -102,7 +102,7 @@ Class GGUIDevice
 
 
     Private Sub Class_Initialize_Renamed()
-        Config = New GConfig
+        Config = New GBasic.GConfig
         MMessage = New GMMessage
         MHelp = New GMHelp
     End Sub

@@ -21,8 +21,9 @@ Module GGlobal
           As Integer
 
     Public MMessage As GMMessage
-    Public Config As GConfig
+    Public Config As GBasic.GConfig
     Public ReadOnlyUser As Boolean = False
+    Public IsMDILoad As Boolean
     Public CurRows As Collection
     Public MHelp As GMHelp
     Public RetVal As Integer

@@ -24,7 +24,7 @@ Friend Class GSViewSupport
     _Reader = reader
 
     If reader IsNot Nothing Then
-      If reader.ReaderType.Code = GDeclaration.EReaderType.ERDPrinter Then
+      If reader.ReaderType.Code = GDevice.GDeclaration.EReaderType.ERDPrinter Then
         ' si en lector hay una impresora, se busca una fuente válida para el soporte
         Dim sources() As PrinterSource
         sources = reader.Printer.PrinterType.GetAllPrinterSourcesForMediaKind(_Support.MediaKind)
@@ -55,14 +55,14 @@ Friend Class GSViewSupport
 
     ' busco primero la fuente de retiro (disminuyendo la posibilidad de colisiones)
     For Each source As PrinterSource In sources
-      If source.Value = GDeclaration.EPaperSource.WithDrawal Then
+      If source.Value = GDevice.GDeclaration.EPaperSource.WithDrawal Then
         Return source
       End If
     Next
 
     ' luego busco la manual
     For Each source As PrinterSource In sources
-      If source.Value = GDeclaration.EPaperSource.Manual Then
+      If source.Value = GDevice.GDeclaration.EPaperSource.Manual Then
         Return source
       End If
     Next
@@ -95,13 +95,13 @@ Friend Class GSViewSupport
       Select Case reader.ReaderType.Code
         ' Smart-card readers are offered when the support has no media kind or its media kind is
         ' SmartCard.
-        Case GDeclaration.EReaderType.SmartCard ' lector de tarjeta inteligente (V1.0)
-          If _Support.MediaKind IsNot Nothing AndAlso _Support.MediaKind.Value <> GDeclaration.MediaKindEnum.SmartCard Then
+        Case GDevice.GDeclaration.EReaderType.SmartCard ' lector de tarjeta inteligente (V1.0)
+          If _Support.MediaKind IsNot Nothing AndAlso _Support.MediaKind.Value <> GDevice.GDeclaration.MediaKindEnum.SmartCard Then
             ' el soporte no lleva tarjeta inteligentes
             Continue For
           End If
           readers.Add(reader)
-        Case GDeclaration.EReaderType.ERDBarCode
+        Case GDevice.GDeclaration.EReaderType.ERDBarCode
           ' Barcode readers are offered only for supports with no media kind.
           If _Support.MediaKind Is Nothing Then ' No lleva ni banda magnetica ni chip
             readers.Add(reader)
@@ -130,9 +130,9 @@ Friend Class GSViewSupport
     ' Only printer readers have selectable sources; an empty array means the printer has none
     ' for this media kind.
     Select Case Reader.ReaderType.Code
-      Case GDeclaration.EReaderType.ERDBarCode, GDeclaration.EReaderType.SmartCard
+      Case GDevice.GDeclaration.EReaderType.ERDBarCode, GDevice.GDeclaration.EReaderType.SmartCard
         Return Nothing
-      Case GDeclaration.EReaderType.ERDPrinter
+      Case GDevice.GDeclaration.EReaderType.ERDPrinter
         Return _Reader.Printer.PrinterType.GetAllPrinterSourcesForMediaKind(_Support.MediaKind)
     End Select
     Return Nothing
@@ -164,7 +164,7 @@ Friend Class GSViewSupport
 
     ' Elimina todas las asociaciones a impresoras
     For Each reader As GReader In GReader.GetAllReaders
-      If reader.ReaderType.Code = GDeclaration.EReaderType.ERDPrinter Then
+      If reader.ReaderType.Code = GDevice.GDeclaration.EReaderType.ERDPrinter Then
         reader.Delete()
       End If
     Next
@@ -175,7 +175,7 @@ Friend Class GSViewSupport
         Continue For
       End If
       Dim reader As GReader = support.Reader
-      If reader.ReaderType.Code = GDeclaration.EReaderType.ERDPrinter Then
+      If reader.ReaderType.Code = GDevice.GDeclaration.EReaderType.ERDPrinter Then
         ' Reuse the reader already saved for this printer, so supports sharing one printer share
         ' a single reader record instead of adding duplicates.
         Dim oldReader As GReader = GReader.GetFirstReaderWithPrinter(reader.Printer)

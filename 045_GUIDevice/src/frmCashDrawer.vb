@@ -12,7 +12,7 @@ Public Class frmCashDrawer
 
     End Enum
     Private Shared Function FindMsg(ByVal num As ELabel) As String
-        Return MMessage.FindMessage(GDevice.EGGUIDMessage.GUIDev_Form, num)
+        Return MMessage.FindMessage(EUIDeviceDomain.EUIDfrmCashDrawer, num)
     End Function
 
     Private Modify As Boolean
@@ -49,8 +49,8 @@ Public Class frmCashDrawer
     End Sub
     Private Sub LoadMessages()
         Text = FindMsg(ELabel.Title)
-        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.cmdOK)
-        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.cmdCancel)
+        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUOK)
+        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
 
         chkUseCashDrawer.Text = FindMsg(ELabel.chkUseCashDrawer)
         lblPrinter.Text = FindMsg(ELabel.lblPrinter)
@@ -115,7 +115,7 @@ Public Class frmCashDrawer
     Private Sub frmCashDrawer_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If Modify And Not ReadOnlyUser Then
             ' Answering No keeps the dialog open.
-            If GUI.GMessageBox.Display(ETypeMessageBox.YesNo) = MsgBoxResult.No Then
+            If GUI.GMessageBox.Display(ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
                 e.Cancel = True
             End If
         End If

@@ -154,7 +154,7 @@ Friend Class frmConfig
 	Private Sub frmConfig_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 		'------------------------------------------------ 05/20/1999
 		If Modify And Cal And GGlobal.UI.Cashier.Allow("SGDConfigurationUpd") Then
-			If GUI.GMessageBox.Display(ETypeMessageBox.EMBConfirmResume) = MsgBoxResult.No Then
+			If GUI.GMessageBox.Display(ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
 				e.Cancel = True
 				' Cal is cleared so the dialog can still close from the title bar without asking
 				' again.
@@ -166,14 +166,14 @@ Friend Class frmConfig
 	
 	'Charging message in the current language
 	Private Sub LoadMessage()
-		Text = GGlobal.MMessage.FindMessage(EMessageDomain.EMDConfig, ELabel.ETitle)
-		cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECancel)
-		cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EOk)
-		cmdSearch.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EBrowse) & " ..."
-		lblLogo.Text = GGlobal.MMessage.FindMessage(EMessageDomain.EMDConfig, ELabel.Elbllogo)
-		chkReturnList.Text = GGlobal.MMessage.FindMessage(EMessageDomain.EMDConfig, ELabel.Echkreturnlist)
-		dt = GGlobal.MMessage.FindMessage(EMessageDomain.EMDConfig, ELabel.Edt)
-		cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EHelp)
+		Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ETitle)
+		cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
+		cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUOK)
+		cmdSearch.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUBrowse) & " ..."
+		lblLogo.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.Elbllogo)
+		chkReturnList.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.Echkreturnlist)
+		dt = GGlobal.MMessage.FindMessage(MyDomain, ELabel.Edt)
+		cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUHelp)
 	End Sub
 	
 	'In order to change the status of items

@@ -49,8 +49,8 @@ Partial Public Class frmConfigCamera
       Me.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.Title)
       Me.cmdFormat.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.cmdFormat)
       Me.cmdSource.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.cmdSource)
-      Me.cmdOk.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.eMsgOK)
-      Me.cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.eMsgCancel)
+      Me.cmdOk.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUOK)
+      Me.cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
    End Sub
 
    Private Sub frmConfigCamera_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -115,10 +115,10 @@ Friend Class frmConnect
     End Sub
 
     Private Sub LoadMessage()
-        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGGUIDmOK)
-        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGGUIDmCancel)
+        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUOK)
+        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
         fraUser.Text = GGlobal.MMessage.FindMessage(2, ELabel.ELfraUser)
-        lblUserCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGGUIDmUser)
+        lblUserCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUIdentification)
         lblPassword.Text = GGlobal.MMessage.FindMessage(2, ELabel.ELlblPassword)
         lblCompany.Text = GGlobal.MMessage.FindMessage(2, ELabel.ElblCompany)
     End Sub

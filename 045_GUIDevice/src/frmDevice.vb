@@ -90,7 +90,7 @@ Friend Class frmDevice
         End If
 
         'Vérification s'il faut utiliser le TouchScreen
-        mnuTouchScreen.Checked = GDev.TouchScreenIsUsed()
+        mnuTouchScreen.Checked = GDeviceGDevGlobal_definst.GDev.TouchScreenIsUsed()
 
         Me.Cursor = System.Windows.Forms.Cursors.Default
     End Sub
@@ -99,9 +99,9 @@ Friend Class frmDevice
         ' Cancel is a Short, so True is stored as -1 and read back as True when copied to
         ' eventArgs.Cancel.
         Dim Cancel As Short = eventArgs.Cancel
-        Dim Rep As GDeclaration.ETypeMessageBox
+        Dim Rep As GUI.GDeclaration.ETypeMessageBox
 
-        Rep = GDeclaration.ETypeMessageBox.EMsgYESNO
+        Rep = GUI.GDeclaration.ETypeMessageBox.ETMBExit
 
         ' Any answer other than Yes cancels the close and the cashier stays connected.
         If Not (GMessageBox.Display(Rep) = MsgBoxResult.Yes) Then
@@ -119,7 +119,7 @@ Friend Class frmDevice
 
 
     Public Sub mnuAbout_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuAbout.Click
-        GUIGlobal.GU.ShowAbout(GPLApplication.ApplicationEnum.gmGUIDevice)
+        GUIGUIGlobal_definst.GU.ShowAbout(GPLApplication.ApplicationEnum.gmGUIDevice)
 
     End Sub
 
@@ -173,7 +173,7 @@ Friend Class frmDevice
 
     Public Sub mnuPhotoDevice_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPhotoDevice.Click
         '--- Photo device list ---
-        Dim MyDialog As New frmPhotoDevice()
+        Dim MyDialog As New frmConfigCamera()
 
         MyDialog.ShowDialog()
     End Sub
@@ -280,7 +280,7 @@ Friend Class frmDevice
         '--- MAIN MENU FiscalDevice ---
         Me.mnuFiscalDevice.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuFiscalDevice)
 
-        With GUIGlobal.GU.Translator
+        With GUIGUIGlobal_definst.GU.Translator
             ' Tooltips reuse the same message ids as the matching menu items, so menu and toolbar
             ' texts stay in step. GetCleanMessage is applied only to the tooltips.
             Me.ToolStripButtonConfig.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(1, ELabel.EmnuOption))
@@ -331,7 +331,7 @@ Friend Class frmDevice
     End Sub
 
     Private Sub ToolStripButtonCamera_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonCamera.Click
-        Dim MyDialog As System.Windows.Forms.Form = New frmPhotoDevice()
+        Dim MyDialog As System.Windows.Forms.Form = New frmConfigCamera()
 
         MyDialog.ShowDialog()
     End Sub
@@ -359,7 +359,7 @@ Friend Class frmDevice
         If GGlobal.ReadOnlyUser Then Exit Sub
         ' The mark is flipped first so the new state is what gets saved.
         mnuTouchScreen.Checked = Not mnuTouchScreen.Checked
-        GDev.AddNewTouchScreen(mnuTouchScreen.Checked)
+        GDeviceGDevGlobal_definst.GDev.AddNewTouchScreen(mnuTouchScreen.Checked)
     End Sub
 
     Private Sub mnuCashDrawer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCashDrawer.Click

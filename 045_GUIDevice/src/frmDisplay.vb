@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports GDeclaration = GDevice.GDeclaration
-Imports GGlobal = GDevice.GGlobal
+Imports GGlobal = GUIDevice.GGlobal
 Imports System.Drawing.Printing
 Imports System.IO.Ports
 Imports Microsoft.VisualBasic.Compatibility
@@ -53,9 +53,9 @@ Friend Class frmDisplay
         ' With the display turned off, the port is not required and OK and Test stay enabled.
         Dim bIsPortConfigOK As Boolean = True
         If cmbPort.Enabled Then
-            bIsPortConfigOK = bIsPortConfigOK And GU.IsFieldValid(cmbPort.Text <> "", lblPort)
+            bIsPortConfigOK = bIsPortConfigOK And GUIGUIGlobal_definst.GU.IsFieldValid(cmbPort.Text <> "", lblPort)
         Else
-            GU.IsFieldValid(True, lblPort)
+            GUIGUIGlobal_definst.GU.IsFieldValid(True, lblPort)
         End If
 
         cmdTest.Enabled = bIsPortConfigOK
@@ -84,7 +84,7 @@ Friend Class frmDisplay
 	End Sub
 
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
-		Call GDev.AddNewDisplay(GetDisplay)
+		Call GDeviceGDevGlobal_definst.GDev.AddNewDisplay(GetDisplay)
         ' This must be set before Close so the Closing handler skips the save prompt.
         UserChooseCancel = False
         Me.Close()
@@ -95,7 +95,7 @@ Friend Class frmDisplay
         diFisDevice.ExistDisplay = (chkDisplay.CheckState = CheckState.Checked)
         diFisDevice.Param = cmbPort.Text
         diFisDevice.DisplayType.Code = CByte(cmbType.BoundText)
-        diFisDevice.DisplayType.Label.Value = GDev.GetDisplayTypeLabel(cmbType.BoundText)
+        diFisDevice.DisplayType.Label.Value = GDeviceGDevGlobal_definst.GDev.GetDisplayTypeLabel(cmbType.BoundText)
         diFisDevice.Message = txtMessage.Text
         Return diFisDevice
     End Function
@@ -105,14 +105,14 @@ Friend Class frmDisplay
     End Sub
 
 	Private Sub LoadMessage()
-        Me.Text = MMessage.FindMessage(GDeclaration.EGDeviceMessages.EMsgDisplay, ELabel.ETitle)
-        cmdOK.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGLStdOk)
-        cmdCancel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGLStdCancel)
-        chkDisplay.Text = MMessage.FindMessage(GDeclaration.EGDeviceMessages.EMsgDisplay, ELabel.EchkDisplay)
-        lblType.Text = MMessage.FindMessage(GDeclaration.EGDeviceMessages.EMsgDisplay, ELabel.ElblType)
-        lblPort.Text = MMessage.FindMessage(GDeclaration.EGDeviceMessages.EMsgDisplay, ELabel.ElblPort)
-        lblMessage.Text = MMessage.FindMessage(GDeclaration.EGDeviceMessages.EMsgDisplay, ELabel.ElblMess)
-        cmdHelp.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGLStdTtlHelp)
+        Me.Text = MMessage.FindMessage(MyDomain, ELabel.ETitle)
+        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        chkDisplay.Text = MMessage.FindMessage(MyDomain, ELabel.EchkDisplay)
+        lblType.Text = MMessage.FindMessage(MyDomain, ELabel.ElblType)
+        lblPort.Text = MMessage.FindMessage(MyDomain, ELabel.ElblPort)
+        lblMessage.Text = MMessage.FindMessage(MyDomain, ELabel.ElblMess)
+        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
     End Sub
 
 	Private Sub frmDisplay_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
@@ -122,7 +122,7 @@ Friend Class frmDisplay
         GGlobal.LoadSerialCom(cmbPort)
         loadTypes()
 
-        Call GDev.FindDisplay(lpFis)
+        Call GDeviceGDevGlobal_definst.GDev.FindDisplay(lpFis)
 
         chkDisplay.Checked = lpFis.ExistDisplay
         cmbType.BoundText = CType(lpFis.DisplayType.Code, String)
@@ -161,14 +161,14 @@ Friend Class frmDisplay
         ' prompt, answering No sets e.Cancel and keeps the form open.
         If Modify = True And GGlobal.ReadOnlyUser = False Then
             If UserChooseCancel = True Then
-                bAskSave = (GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETypeYesNoCancel) = MsgBoxResult.No)
+                bAskSave = (GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No)
                 If bAskSave = True Then
                     e.Cancel = True
                     Exit Sub
                 End If
             End If
             If bAskSave = True Then
-                bAskSave = GDev.Save()
+                bAskSave = GDeviceGDevGlobal_definst.GDev.Save()
             End If
         End If
     End Sub
@@ -186,15 +186,15 @@ Friend Class frmDisplay
     End Sub
 
     Private Sub loadTypes()
-        cmbType.Language = GB.Language
-        cmbType.DatabaseName = GB.G7Path & "\" & GDev.PathMessage
+        cmbType.Language = GBasicGBGlobal_definst.GB.Language
+        cmbType.DatabaseName = GBasicGBGlobal_definst.GB.G7Path & "\" & GDeviceGDevGlobal_definst.GDev.PathMessage
         cmbType.Domain = GDeclaration.EUIDeviceDomain.EUIDisplay
     End Sub
 
 
     Private Sub cmdTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdTest.Click
         Dim display As GDevice.GDisplay = GetDisplay()
-        Dim strDisplayName As String = cmbType.Label() + " - " + cmbPort.Text()
+        Dim strDisplayName As String = cmbType.GetSelectedLabel() + " - " + cmbPort.Text()
 
         ' The driver is kept between tests and recreated only when the port changes. A change of
         ' type alone reuses the existing driver.
@@ -209,15 +209,15 @@ Friend Class frmDisplay
             ' A failed Init disposes and clears the driver, so the next click tries again from
             ' scratch.
             If _displayDriver.Init() = False Then
-                MessageBox.Show(GB.Error.ToString(), strDisplayName)
+                MessageBox.Show(GBasicGBGlobal_definst.GB.Error.ToString(), strDisplayName)
                 _displayDriver.Dispose()
                 _displayDriver = Nothing
                 Return
             End If
         End If
 
-        If _displayDriver.Display(Date.Now.ToString(), display.Message()) = False Then
-            MessageBox.Show(GB.Error.ToString(), strDisplayName)
+        If _displayDriver.Display(Date.Now.ToString(), display.Message) = False Then
+            MessageBox.Show(GBasicGBGlobal_definst.GB.Error.ToString(), strDisplayName)
         End If
 
     End Sub

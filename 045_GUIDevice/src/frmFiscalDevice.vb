@@ -20,7 +20,7 @@ Partial Public Class frmFiscalDevice
 	Private Sub frmFiscalDevice_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 		LoadMessages()
 
-		With GDevice.GDevGlobal.GDev.FiscalDevice
+		With GDeviceGDevGlobal_definst.GDev.FiscalDevice
 			chkEnabled.Enabled = .IsAvailable
 			' An unavailable device always shows unchecked and locked, whatever the saved
 			' Enabled value.
@@ -42,8 +42,8 @@ Partial Public Class frmFiscalDevice
 
 	Private Sub LoadMessages()
 		Text = FindMsg(ELabel.Title)
-           cmdOK.Text = GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.cmdOK)
-           cmdCancel.Text = GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.cmdCancel)
+           cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+           cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
 
            chkEnabled.Text = FindMsg(ELabel.chkEnabled)
            lblCommunicationChannel.Text = FindMsg(ELabel.txtCommunicationChannel)
@@ -52,8 +52,8 @@ Partial Public Class frmFiscalDevice
        End Sub
 
        Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdOK.Click
-           GDevGlobal.GDev.FiscalDevice.Params = GetData()
-           GDevGlobal.GDev.Save()
+           GDeviceGDevGlobal_definst.GDev.FiscalDevice.Params = GetData()
+           GDeviceGDevGlobal_definst.GDev.Save()
            ' Cleared before Close so FormClosing does not ask to save what was just saved.
            Modify = False
            Me.Close()
@@ -82,13 +82,13 @@ Partial Public Class frmFiscalDevice
 		If enableCh Then
 			' And, not AndAlso, so both labels are always checked and marked, even when the
 			' first field is blank.
-			v = v And GUI.GUIGlobal.GU.IsFieldValid(txtCommunicationChannel.Text.Trim <> "", lblCommunicationChannel)
-			v = v And GUI.GUIGlobal.GU.IsFieldValid(txtDeviceId.Text.Trim <> "", lblDeviceId)
+			v = v And GUIGUIGlobal_definst.GU.IsFieldValid(txtCommunicationChannel.Text.Trim <> "", lblCommunicationChannel)
+			v = v And GUIGUIGlobal_definst.GU.IsFieldValid(txtDeviceId.Text.Trim <> "", lblDeviceId)
 
                cmdServiceDialog.Enabled = v
            Else
-               GUI.GUIGlobal.GU.IsFieldValid(True, lblCommunicationChannel)
-               GUI.GUIGlobal.GU.IsFieldValid(True, lblDeviceId)
+               GUIGUIGlobal_definst.GU.IsFieldValid(True, lblCommunicationChannel)
+               GUIGUIGlobal_definst.GU.IsFieldValid(True, lblDeviceId)
            End If
            ' Unchecked saves with any field contents; checked needs both fields non-blank after
            ' trimming.
@@ -99,7 +99,7 @@ Partial Public Class frmFiscalDevice
 	Private Sub frmCashDrawer_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
 		If Modify And Not GGlobal.ReadOnlyUser Then
                ' Only a No answer keeps the dialog open; nothing is saved here.
-               If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.SaveChanges) = MsgBoxResult.No Then e.Cancel = True
+               If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then e.Cancel = True
 
            End If
 
@@ -134,7 +134,7 @@ Partial Public Class frmFiscalDevice
                sl = ServiceLevel.Service
            End If
 
-           GDevGlobal.GDev.FiscalDevice.Adapter.StartServiceDialog(Handle, sl)
+           GDeviceGDevGlobal_definst.GDev.FiscalDevice.Adapter.StartServiceDialog(Handle, sl)
        End Sub
 
    End Class

@@ -105,7 +105,7 @@ Friend Class frmPhysicalPrinterList
         Dim ErrorMessage As String
         Dim Choice As GUI.GDeclaration.ETypeMessageBox
 
-        Choice = GUI.GDeclaration.ETypeMessageBox.EQuestionYesNo
+        Choice = GUI.GDeclaration.ETypeMessageBox.ETMBDelete
         If (GUI.GMessageBox.Display(Choice) = MsgBoxResult.Yes) Then
             ' The printer record is deleted first, but GMyPrinter is still read afterwards for its
             ' type and to build the driver.
@@ -194,17 +194,17 @@ Friend Class frmPhysicalPrinterList
     'Description:   It Loads Message of the Screen into the Current language
     'Modified Date: 12/06/01     Go Notes Update
     Private Sub LoadMessage()
-        Dim MyTranslator As GUI.Translator
+        Dim MyTranslator As GUI.GTranslator
 
         MyTranslator = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator
         Text = GGlobal.MMessage.FindMessage(MyDomain, CInt(ELabel.ETitle))
 
-        cmdOpen.Text = MyTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGBTBOpen)
+        cmdOpen.Text = MyTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOpen)
 
-        cmdNew.Text = MyTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGBTBNew)
-        cmdDelete.Text = MyTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGBTBDelete)
-        cmdPrint.Text = MyTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGBTBPrint)
-        cmdClose.Text = MyTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGBTBClose)
+        cmdNew.Text = MyTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNew)
+        cmdDelete.Text = MyTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDelete)
+        cmdPrint.Text = MyTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint)
+        cmdClose.Text = MyTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClose)
 
         'TDBGridPrinter Caption
         TDBGridPrinter.Columns(ColInt).Caption = GGlobal.MMessage.FindMessage(MyDomain, CInt(ELabel.ETDBGNumber))

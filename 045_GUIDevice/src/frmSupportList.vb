@@ -233,9 +233,9 @@ Friend Class frmSupportList
 
 	Private Sub LoadMessage()
 		Text = FindMsg(ELabel.ETitle)
-		cmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.Ok)
-		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.Cancel)
-        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.Help)
+		cmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
 		_tabPrint.Text = FindMsg(ELabel.tabPrint)
         _tabCancel.Text = FindMsg(ELabel.tabCancel)
         _tabView.Text = FindMsg(ELabel.tabView)
@@ -316,7 +316,7 @@ Friend Class frmSupportList
     Private Sub frmSupportList_Closing(ByVal sender As System.Object, ByVal e As CancelEventArgs) Handles Me.Closing
         If Modify Then
             Dim res As MsgBoxResult
-            res = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.Exclamation + GUI.GDeclaration.ETypeMessageBox.YesNo)
+            res = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel)
             If res = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub

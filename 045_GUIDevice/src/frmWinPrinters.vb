@@ -101,7 +101,7 @@ Friend Class frmWinPrinters
         ' saving.
         If Modify And Not ReadOnlyUser Then
             If UserChooseCancel Then
-                [Continue] = (GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EMsgBoxExclamationYesNo) = MsgBoxResult.No)
+                [Continue] = (GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No)
                 If [Continue] Then
                     e.Cancel = True
                     Exit Sub
@@ -132,8 +132,8 @@ Friend Class frmWinPrinters
 
     Private Sub LoadMessage()
         Me.Text = MMessage.FindMessage(21, EfrmWinPrinters.ETitle)
-        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMsgBtnOK)
-        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMsgBtnCancel)
+        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
         Me.lblDefaultPrinter.Text = MMessage.FindMessage(21, EfrmWinPrinters.ElblDefaultPrinter)
         Me.lblIWinPrinter.Text = MMessage.FindMessage(21, EfrmWinPrinters.ElblIWinPrinter)
     End Sub

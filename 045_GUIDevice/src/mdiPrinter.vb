@@ -317,7 +317,7 @@ Friend Class mdiPrinter
 		Me.Text = GGlobal.MMessage.FindMessage(6, 0)
 		CmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(5)
 		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(4)
-		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECGMcmdHelp)
+		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
 		FraId.Text = GGlobal.MMessage.FindMessage(6, 4)
 		lblLocal.Text = GGlobal.MMessage.FindMessage(6, 6)
 		lblType.Text = GGlobal.MMessage.FindMessage(6, 7)
@@ -334,7 +334,7 @@ Friend Class mdiPrinter
 		lblDecalX.Text = GGlobal.MMessage.FindMessage(6, 16)
 		lblDecalY.Text = GGlobal.MMessage.FindMessage(6, 17)
 		FrmCut.Text = GGlobal.MMessage.FindMessage(6, 18)
-		lblName.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECGMlblName)
+		lblName.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
 		optWithoutCut.Text = GGlobal.MMessage.FindMessage(6, 23)
 		optGroupCut.Text = GGlobal.MMessage.FindMessage(6, 24)
 		optAllCut.Text = GGlobal.MMessage.FindMessage(6, 25)
@@ -350,7 +350,7 @@ Friend Class mdiPrinter
 		cmdConfigureAndTest.Text = GGlobal.MMessage.FindMessage(6, 1)
         chkAutoSelectUSBDevice.Text = GGlobal.MMessage.FindMessage(6, ELabel.chkAutoSelectUSBDevice)
         fraUSBManualSelection.Text = GGlobal.MMessage.FindMessage(6, ELabel.fraUSBManualSelection)
-		cmdRefreshUSBDeviceList.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECGMcmdRefresh)
+		cmdRefreshUSBDeviceList.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGURefresh)
 	End Sub
 
 	Private Sub UpdateContext(Optional ByVal Index As Short = -1)
@@ -833,7 +833,7 @@ Friend Class mdiPrinter
 		bOk = True
 		If (Me.Modify Or Me.Create) And Not GGlobal.ReadOnlyUser Then
 			If UserChooseCancel Then
-                eButton = GUI.GDeclaration.ETypeMessageBox.EQuestionYesNo
+                eButton = GUI.GDeclaration.ETypeMessageBox.ETMBCancel
                 ' No keeps the dialog open. Yes closes without saving, because bOk is then False
                 ' and Save is skipped.
                 bOk = GUI.GMessageBox.Display(eButton) = MsgBoxResult.No

@@ -228,15 +228,15 @@ Partial Friend Class mdiPrinterDist
 		
 		' Message 0 is the title entry, ELabel.ETitle.
 		Text = MMessage.FindMessage(7, 0) & " " & Code
-		CmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDOK)
-		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDCancel)
-		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDHelp)
+		CmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
 		
 		FraId.Text = MMessage.FindMessage(7, ELabel.ELFraId)
 		lblNumero.Text = MMessage.FindMessage(7, ELabel.ELlblNumero)
 		lblLocal.Text = MMessage.FindMessage(7, ELabel.ELlblDistant)
 		
-		lblName.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDLabel)
+		lblName.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
 		LblDrive.Text = MMessage.FindMessage(7, ELabel.ELLblDrive)
 		LblNumDist.Text = MMessage.FindMessage(7, ELabel.ELlblNumDist)
 	End Sub
@@ -256,7 +256,7 @@ Partial Friend Class mdiPrinterDist
         If Modify And Not ReadOnlyUser Then
             If UserChooseCancel Then
                 ' Ask the user if wants to leave
-                DoClose = (GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBOKCancel) = MsgBoxResult.No)
+                DoClose = (GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No)
                 If DoClose Then
                     e.Cancel = True
                     Exit Sub
@@ -285,7 +285,7 @@ Partial Friend Class mdiPrinterDist
     ' load all the device type to display in combo list
     '------------------------------------------------------------
     Private Sub charg_combo()
-        Dim Printers As Collection
+        Dim Printers As GPrinter()
         Dim Printer As GPrinter
         Dim PrinterText As String
 

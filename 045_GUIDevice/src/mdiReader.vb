@@ -451,9 +451,9 @@ Friend Class mdiReader
         Me.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ETitle)
         ' Application des MDI
         'Les boutons d'actions
-        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGDOK)
-        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGDCancel)
-        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGDHelp)
+        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
         'Le cadre des identifications
         FraId.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELFraId)
         lblType.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELlblType)
@@ -581,7 +581,7 @@ Friend Class mdiReader
         ' Read-only users never get the prompt or the save.
         If (Modify Or Create) And Not (GGlobal.ReadOnlyUser) Then
             If UserChooseCancel Then
-                Result = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EModifiedContinue)
+                Result = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel)
                 ' Answering No keeps the form open; any other answer closes it.
                 ReturnStatus = (Result = MsgBoxResult.No)
                 If ReturnStatus Then

@@ -33,6 +33,9 @@ Public Class GLogMaker
         If String.IsNullOrEmpty(Me.__path) Then
             Me.__path = "C:\Ixnorel7\Log\DTA"
         End If
+        ' A relative folder is taken from the working directory once, so the flow checks below compare
+        ' full paths.
+        Me.__path = Path.GetFullPath(Me.__path)
 
         ' -1 keeps every archive. 0 disables daily rotation. N keeps the N newest dated archives.
         ' Unparsable values, or values below -1, become 0.
@@ -130,7 +133,7 @@ Public Class GLogMaker
 
             ' The trailing backslash stops a sibling folder with the same prefix from passing the
             ' StartsWith check below.
-            Dim serviceRoot As String = Path.GetFullPath(GetFlowPath() & "\" & service).TrimEnd("\"c) & "\"
+            Dim serviceRoot As String = Path.GetFullPath(GetFlowPath() & "\" & service).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
             Dim dirPath As String = Path.GetFullPath(serviceRoot & directoryName)
             Dim filePath As String = Path.GetFullPath(dirPath & "\" & fileName)
 

@@ -1,7 +1,11 @@
+Option Explicit On
+Option Strict On
+
 ''' <summary>
 ''' The cash desk back end: at start the cash desk asks it whether data from the server (GD) must
-''' be received for the login, and has it received.
-''' Shell only: the back end's own work is written into these members by its author.
+''' be received for the login, and has it received. Like 009's GGInventoryService it starts in
+''' stages (splash screen, before login) and registers its services with the managers; company,
+''' cash desk and cashier are filled in during login.
 ''' </summary>
 Public NotInheritable Class GGCashDeskService
 
@@ -19,17 +23,92 @@ Public NotInheritable Class GGCashDeskService
         End Get
     End Property
 
+    Private _initForSplashScreenOK As Boolean = False
+    Private _initBeforeLoginOK As Boolean = False
+
+    Private _company As New GData.GCompany()
+    Friend ReadOnly Property Company() As GData.GCompany
+        Get
+            Return _company
+        End Get
+    End Property
+
+    Private _cashDesk As New GData.GCashDesk()
+    Friend ReadOnly Property CashDesk() As GData.GCashDesk
+        Get
+            Return _cashDesk
+        End Get
+    End Property
+
+    Private _cashier As New GData.GCashier()
+    Friend Property Cashier() As GData.GCashier
+        Get
+            Return _cashier
+        End Get
+        Set(value As GData.GCashier)
+            _cashier = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' GBasic first (the message database path is built from its G7Path), then the messages; the
+    ''' application service is registered once, on success.
+    ''' </summary>
+    Public Function InitForSplashScreen() As Torvozo.Services.ValidationView
+        If _initForSplashScreenOK Then
+            Return New Torvozo.Services.ValidationView(True)
+        End If
+        If Not GGlobal.MyGBasic.Init(True) Then
+            Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+        End If
+        GGlobal.MyGBasic.SetNoMsgBoxForError()
+        ' The message database is <G7Path>\Message\GMGCashDeskService.mdb.
+        If (Not GGlobal.MyGPLApplication.IsInitOk AndAlso Not GGlobal.MyGPLApplication.Init()) OrElse
+                Not GGlobal.MyGMessage.Init(System.IO.Path.Combine(System.IO.Path.Combine(GGlobal.MyGBasic.G7Path, "Message"), "GMGCashDeskService.mdb")) Then
+            Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+        End If
+        Torvozo.Services.ApplicationServiceManager.MyInstance.RegisteredServices.Add(GApplicationService.MyInstance)
+        _initForSplashScreenOK = True
+        Return New Torvozo.Services.ValidationView(True)
+    End Function
+
+    ''' <summary>
+    ''' Opens GData and GSale, then registers the services the login, the shift and the cash desk
+    ''' window ask for. All registrations come after the last failure point.
+    ''' </summary>
+    Public Function InitBeforeLogin() As Torvozo.Services.ValidationView
+        If _initBeforeLoginOK Then
+            Return New Torvozo.Services.ValidationView(True)
+        End If
+        If Not _initForSplashScreenOK Then
+            Dim valView As Torvozo.Services.ValidationView = Me.InitForSplashScreen()
+            If valView IsNot Nothing AndAlso Not valView.Value Then
+                Return valView
+            End If
+        End If
+        If Not GGlobal.MyGData.Init() OrElse Not GGlobal.MyGSale.Init() Then
+            Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+        End If
+
+        Torvozo.Services.TouchScreenServiceManager.MyInstance.RegisteredServices.Add(GTouchScreenService.MyInstance)
+        LoginServiceManager.MyInstance.RegisteredServices.Add(GLoginService.MyInstance)
+        ShiftServiceManager.MyInstance.RegisteredServices.Add(GShiftService.MyInstance)
+        PaymentOperationServiceManager.MyInstance.RegisteredServices.Add(GPaymentOperationService.MyInstance)
+        _initBeforeLoginOK = True
+        Return New Torvozo.Services.ValidationView(True)
+    End Function
+
     ''' <summary>
     ''' True when data must be received from the server before the login goes on.
     ''' </summary>
-    Public Function CheckReceiveGD(ByVal login As Torvozo.CashDeskServices.LoginView) As Boolean
+    Public Function CheckReceiveGD(ByVal login As LoginView) As Boolean
         Return False
     End Function
 
     ''' <summary>
     ''' Receives the data from the server; the validation tells whether it was received and why not.
     ''' </summary>
-    Public Function ReceiveGD(ByVal login As Torvozo.CashDeskServices.LoginView) As Torvozo.Services.ValidationView
+    Public Function ReceiveGD(ByVal login As LoginView) As Torvozo.Services.ValidationView
         Return Nothing
     End Function
 

@@ -45,6 +45,7 @@ Public Class GDeclaration
         Sale = 1
         Positive = Sale
         Cancelation = 2
+        ReturnDTA = 3
     End Enum
 
     Public Enum EOrderType
@@ -74,6 +75,7 @@ Public Class GDeclaration
         Reserved = 2
         Produced = 3
         SubItem = 4
+        BackOfficeDone = 5
     End Enum
 
     Public Enum EIdentificationType
@@ -85,6 +87,7 @@ Public Class GDeclaration
 
     Public Enum EAttributeType
         Photo = 1
+        STExternalInfo = 2
     End Enum
 
     ''' <summary>The web methods of the ContractorService, as the audit log records them (the flow log folders

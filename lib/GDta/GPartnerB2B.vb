@@ -100,5 +100,5 @@ End Class
 ''' The order items of an order.
 ''' </summary>
 Public Class GCollectionGOrderItem
-    Inherits GGenericCollection(Of GDTAPersist.AbstractOrderItem)
+    Inherits GGenericCollection(Of GOrderItem)
 End Class

@@ -105,6 +105,12 @@ namespace GKDLibCS
             return string.Join(" ", Call("VERSION " + ((int)version).ToString(CultureInfo.InvariantCulture)));
         }
 
+        /// <summary>The unit's own number: telegram "ID", answer "OK number".</summary>
+        public UInt32 GetKeyDetectorID()
+        {
+            return UInt32.Parse(Call("ID")[0], CultureInfo.InvariantCulture);
+        }
+
         public virtual void Dispose()
         {
         }

@@ -14,6 +14,8 @@ namespace TorvoZo.Communications
 		public EDataBits DataBits { get; set; }
 		public EStopBits StopBits { get; set; }
 		public EFlowControl FlowControl { get; set; }
+		/// <summary>Size of the driver's receive buffer (SerialPort.ReadBufferSize); 0 keeps the default.</summary>
+		public int InputBufferSize { get; set; }
 
 		public override string ToString()
 		{
@@ -23,11 +25,27 @@ namespace TorvoZo.Communications
 
 	/// <summary>
 	/// A serial port (COMx, /dev/ttyX), read and written through System.IO.Ports.
+	/// A PortName of the form host:port reaches the device over TCP instead (a terminal server
+	/// or a stand-in for the device).
 	/// </summary>
 	public class SerialCommunication : Communication
 	{
 		private SerialProperties _props;
 		private SerialPort _port;
+		private TcpCommunication _tcp;
+
+		/// <summary>The TCP address in a PortName host:port, or null for a serial port.</summary>
+		private static TcpProperties TcpAddress(string portName)
+		{
+			int colon = portName == null ? -1 : portName.LastIndexOf(':');
+			int port;
+			if (colon <= 0 || !int.TryParse(portName.Substring(colon + 1), out port))
+				return null;
+			TcpProperties tcp = new TcpProperties();
+			tcp.Server = portName.Substring(0, colon);
+			tcp.Port = port;
+			return tcp;
+		}
 
 		public SerialCommunication(SerialProperties properties)
 		{
@@ -45,14 +63,31 @@ namespace TorvoZo.Communications
 		{
 			lock (this)
 			{
-				if (_port != null && _port.IsOpen)
+				if (IsConnected())
 					throw new CommunicationException("port already connected");
+				TcpProperties tcp = TcpAddress(_props.PortName);
+				if (tcp != null)
+				{
+					_tcp = new TcpCommunication(tcp);
+					try
+					{
+						_tcp.Connect();
+					}
+					catch (CommunicationException)
+					{
+						_tcp = null;
+						throw;
+					}
+					return;
+				}
 				_port = new SerialPort(_props.PortName, (int)_props.Baudrate,
 					_props.Parity == EParity.Odd ? System.IO.Ports.Parity.Odd : _props.Parity == EParity.Even ? System.IO.Ports.Parity.Even : System.IO.Ports.Parity.None,
 					(int)_props.DataBits,
 					_props.StopBits == EStopBits.StopBits2 ? System.IO.Ports.StopBits.Two : System.IO.Ports.StopBits.One);
 				_port.Handshake = _props.FlowControl == EFlowControl.HardwareFlowControl ? Handshake.RequestToSend
 					: _props.FlowControl == EFlowControl.eFlowXonXoff ? Handshake.XOnXOff : Handshake.None;
+				if (_props.InputBufferSize > 0)
+					_port.ReadBufferSize = _props.InputBufferSize;
 				try
 				{
 					_port.Open();
@@ -70,6 +105,11 @@ namespace TorvoZo.Communications
 		{
 			lock (this)
 			{
+				if (_tcp != null)
+				{
+					_tcp.Dispose();
+					_tcp = null;
+				}
 				if (_port != null)
 				{
 					_port.Close();
@@ -81,12 +121,14 @@ namespace TorvoZo.Communications
 
 		public override bool IsConnected()
 		{
-			return _port != null && _port.IsOpen;
+			return _tcp != null ? _tcp.IsConnected() : _port != null && _port.IsOpen;
 		}
 
 		public override void Purge()
 		{
-			if (IsConnected())
+			if (_tcp != null)
+				_tcp.Purge();
+			else if (IsConnected())
 			{
 				_port.DiscardInBuffer();
 				_port.DiscardOutBuffer();
@@ -100,6 +142,11 @@ namespace TorvoZo.Communications
 
 		public override void ReadOffset(ref byte[] data, int start, int maxBytesToRead, out int bytesRead, int timeout)
 		{
+			if (_tcp != null)
+			{
+				_tcp.ReadOffset(ref data, start, maxBytesToRead, out bytesRead, timeout);
+				return;
+			}
 			if (!IsConnected())
 				throw new CommunicationException("not connected");
 			_port.ReadTimeout = timeout <= 0 ? 1 : timeout;
@@ -120,6 +167,11 @@ namespace TorvoZo.Communications
 
 		public override void WriteOffset(byte[] data, int start, int bytesToWrite, out int bytesWritten, int timeout)
 		{
+			if (_tcp != null)
+			{
+				_tcp.WriteOffset(data, start, bytesToWrite, out bytesWritten, timeout);
+				return;
+			}
 			if (!IsConnected())
 				throw new CommunicationException("not connected");
 			_port.WriteTimeout = timeout <= 0 ? SerialPort.InfiniteTimeout : timeout;

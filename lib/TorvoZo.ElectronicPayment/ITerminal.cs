@@ -1,3 +1,6 @@
+using System;
+using System.Diagnostics;
+
 namespace TorvoZo.ElectronicPayment
 {
     /// <summary>
@@ -5,6 +8,63 @@ namespace TorvoZo.ElectronicPayment
     /// </summary>
     public interface ITerminal
     {
+        event EventHandler<TraceEventArgs> Trace;
+        bool BeginInstall(TerminalConfiguration configuration);
+        void EndInstall();
+        TransactionResult Debit(TransactionData transaction);
+        void Cancel();
+    }
+
+    /// <summary>Where a terminal is reached (port or address) and its device id.</summary>
+    public class TerminalConfiguration
+    {
+        public string CommunicationChannel { get; set; }
+        public string DeviceId { get; set; }
+    }
+
+    /// <summary>A trace line of the terminal, with its level.</summary>
+    public class TraceEventArgs : EventArgs
+    {
+        public TraceEventArgs(TraceLevel level, string message)
+        {
+            Level = level;
+            Message = message;
+        }
+
+        public TraceLevel Level { get; }
+        public string Message { get; }
+    }
+
+    /// <summary>A payment asked of the terminal.</summary>
+    public class TransactionData
+    {
+        public TransactionData(decimal amount)
+        {
+            Amount = amount;
+        }
+
+        public decimal Amount { get; }
+    }
+
+    /// <summary>What the terminal answers to a transaction.</summary>
+    public abstract class TransactionResult
+    {
+    }
+
+    /// <summary>The transaction went through.</summary>
+    public class TransactionDoneResult : TransactionResult
+    {
+    }
+
+    /// <summary>The transaction was refused, with the terminal's rejection code.</summary>
+    public class TransactionFailedResult : TransactionResult
+    {
+        public TransactionFailedResult(int rejectionCode)
+        {
+            RejectionCode = rejectionCode;
+        }
+
+        public int RejectionCode { get; }
     }
 
     /// <summary>

@@ -15,6 +15,16 @@ namespace TorvoZo.FiscalDevices
         event EventHandler<ErrorOccurredEventArgs> ErrorOccurred;
         event EventHandler<IrregularityDetectedEventArgs> IrregularityDetected;
         event EventHandler<JournalizeEventArgs> Journalize;
+
+        /// <summary>Opens the device's own service dialog over the owner window.</summary>
+        void StartServiceDialog(IntPtr owner, ServiceLevel level);
+    }
+
+    /// <summary>What the service dialog lets the user do.</summary>
+    public enum ServiceLevel
+    {
+        Service,
+        Administrator
     }
 
     /// <summary>

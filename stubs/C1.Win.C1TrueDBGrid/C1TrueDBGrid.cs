@@ -99,6 +99,17 @@ namespace C1.Win.C1TrueDBGrid
             set { RowHeadersVisible = value; }
         }
 
+        public int RecordSelectorWidth
+        {
+            get { return RowHeadersWidth; }
+        }
+
+        /// <summary>Top of the row in grid coordinates.</summary>
+        public int RowTop(int row)
+        {
+            return GetRowDisplayRectangle(row, false).Top;
+        }
+
         public bool AllowUpdate
         {
             get { return allowUpdate; }

@@ -64,7 +64,7 @@ Public Class ContractorService
             Session.Open(EContractorService.ECatalog, AuthenticationHeaderValue)
             ' The first call may run Application_Start through GetService. An initialization
             ' failure throws here and is logged like any other error.
-            value = GetService(Session).GetProductCatalog
+            value = GGlobal.GetService(Session).GetProductCatalog
         Catch Exc As Exception
             ' Logged through the session while it is still open; Finally runs after this block.
             Session.AddNewAuditLog(LogLevel.Error, Exc)
@@ -84,7 +84,7 @@ Public Class ContractorService
         Dim Session As ISession = GetSession()
         Try
             Session.Open(EContractorService.ECatalog, AuthenticationHeaderValue)
-            value = GetService(Session).GetContractorData
+            value = GGlobal.GetService(Session).GetContractorData
         Catch Exc As Exception
             Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
@@ -106,7 +106,7 @@ Public Class ContractorService
             Session.Open(EContractorService.EOrderTicket, AuthenticationHeaderValue)
             ' Returning inside the Try still runs Finally, so the session is closed before the
             ' result is serialized.
-            Return GetService(Session).BookOrders(OrderInformations)
+            Return GGlobal.GetService(Session).BookOrders(OrderInformations)
         Catch Exc As Exception
             Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
@@ -121,7 +121,7 @@ Public Class ContractorService
         Dim Session As ISession = GetSession()
         Try
             Session.Open(EContractorService.EOrderCancelation, AuthenticationHeaderValue)
-            Return GetService(Session).CancelItems(ItemIdentifiers)
+            Return GGlobal.GetService(Session).CancelItems(ItemIdentifiers)
         Catch Exc As Exception
             Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
@@ -136,7 +136,7 @@ Public Class ContractorService
         Dim Session As ISession = GetSession()
         Try
             Session.Open(EContractorService.ETicketCancelation, AuthenticationHeaderValue)
-            Return GetService(Session).CancelTicketItems(TicketItemIdentifiers)
+            Return GGlobal.GetService(Session).CancelTicketItems(TicketItemIdentifiers)
         Catch Exc As Exception
             Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
@@ -151,7 +151,7 @@ Public Class ContractorService
         Dim Session As ISession = GetSession()
         Try
             Session.Open(EContractorService.EIdentificationBlockage, AuthenticationHeaderValue)
-            Return GetService(Session).BlockIdentifications(BlockIdentificationCallItems)
+            Return GGlobal.GetService(Session).BlockIdentifications(BlockIdentificationCallItems)
         Catch Exc As Exception
             Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
@@ -166,7 +166,7 @@ Public Class ContractorService
         Dim Session As ISession = GetSession()
         Try
             Session.Open(EContractorService.EIdentificationUnblockage, AuthenticationHeaderValue)
-            Return GetService(Session).UnblockIdentifications(Identifications)
+            Return GGlobal.GetService(Session).UnblockIdentifications(Identifications)
         Catch Exc As Exception
             Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
@@ -181,7 +181,7 @@ Public Class ContractorService
         Dim Session As ISession = GetSession()
         Try
             Session.Open(EContractorService.EConsumptionState, AuthenticationHeaderValue)
-            Return GetService(Session).CheckOrderConsumptionStatus(ConsumptionIdentifierList)
+            Return GGlobal.GetService(Session).CheckOrderConsumptionStatus(ConsumptionIdentifierList)
         Catch Exc As Exception
             Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
@@ -196,7 +196,7 @@ Public Class ContractorService
         Dim Session As ISession = GetSession()
         Try
             Session.Open(EContractorService.ESystemAvailability, AuthenticationHeaderValue)
-            Return GetService(Session).CheckOnlineStatus
+            Return GGlobal.GetService(Session).CheckOnlineStatus
         Catch Exc As Exception
             Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
@@ -211,7 +211,7 @@ Public Class ContractorService
         Dim Session As ISession = GetSession()
         Try
             Session.Open(EContractorService.EPermissionAccess, AuthenticationHeaderValue)
-            Return GetService(Session).GetPermission(PermissionSerialNumber)
+            Return GGlobal.GetService(Session).GetPermission(PermissionSerialNumber)
         Catch Exc As Exception
             Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
@@ -236,7 +236,7 @@ Public Class ContractorService
         Dim Session As ISession = GetSession()
         Try
             Session.Open(EContractorService.EPermissionListAccess, AuthenticationHeaderValue)
-            Return GetService(Session).GetPermissions(Identification, StartDate, StartDateSpecified, EndDate, EndDateSpecified, OnlyValidOnes)
+            Return GGlobal.GetService(Session).GetPermissions(Identification, StartDate, StartDateSpecified, EndDate, EndDateSpecified, OnlyValidOnes)
         Catch Exc As Exception
             Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
@@ -251,7 +251,7 @@ Public Class ContractorService
         Dim Session As ISession = GetSession()
         Try
             Session.Open(EContractorService.EPermissionBlockage, AuthenticationHeaderValue)
-            Return GetService(Session).BlockPermissions(BlockPermissionCallItems)
+            Return GGlobal.GetService(Session).BlockPermissions(BlockPermissionCallItems)
         Catch Exc As Exception
             Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
@@ -269,7 +269,7 @@ Public Class ContractorService
         Dim Session As ISession = GetSession()
         Try
             Session.Open(EContractorService.EPermissionUnblockage, AuthenticationHeaderValue)
-            Return GetService(Session).UnblockPermissions(PermissionSerialNumbers)
+            Return GGlobal.GetService(Session).UnblockPermissions(PermissionSerialNumbers)
         Catch Exc As Exception
             Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc
@@ -286,7 +286,7 @@ Public Class ContractorService
         Try
             ' Unlike the other methods, the session is opened without the authentication header.
             Session.Open(EContractorService.EVersion)
-            value = GetService(Session).GetVersion
+            value = GGlobal.GetService(Session).GetVersion
         Catch Exc As Exception
             Session.AddNewAuditLog(LogLevel.Error, Exc)
             Throw Exc

@@ -60,4 +60,57 @@ namespace TorvoZo.CP.KeyProducts
         public TorvoZo.DataCarriers.CardFlags.Manufacturer ManufacturerInfo { get { return _manufacturer; } }
         public TorvoZo.DataCarriers.CardFlags.Format FormatInfo { get { return _format; } }
     }
+
+    /// <summary>
+    /// What the serial number (ISO 14443A UID, read as one big-endian number) tells about a chip:
+    /// a 4 byte UID is a single size UID (a first byte 0x08 marks a random one) and names no maker;
+    /// a 5 to 7 byte UID is a double size UID whose first byte is the maker's ISO/IEC 7816-6 code.
+    /// SizeInBytes is the length of the UID. An unreadable serial gives empty information.
+    /// </summary>
+    public class ChipInfo
+    {
+        private string _name = "";
+        private string _manufacturer = "";
+        private int _sizeInBytes;
+
+        public static ChipInfo ChipTypeInformation(string serial)
+        {
+            ChipInfo info = new ChipInfo();
+            ulong uid;
+            if (!ulong.TryParse(serial, out uid) || uid == 0 || uid > 0xFFFFFFFFFFFFFFUL)
+                return info;
+            byte first;
+            if (uid <= 0xFFFFFFFFUL)
+            {
+                info._sizeInBytes = 4;
+                first = (byte)(uid >> 24);
+                info._name = first == 0x08 ? "ISO 14443A random UID" : "ISO 14443A single size UID";
+            }
+            else
+            {
+                info._sizeInBytes = 7;
+                first = (byte)(uid >> 48);
+                info._name = "ISO 14443A double size UID";
+                info._manufacturer = ManufacturerName(first);
+            }
+            return info;
+        }
+
+        private static string ManufacturerName(byte code)
+        {
+            switch (code)
+            {
+                case 0x02: return "STMicroelectronics";
+                case 0x04: return "NXP Semiconductors";
+                case 0x05: return "Infineon Technologies";
+                case 0x07: return "Texas Instruments";
+                case 0x16: return "EM Microelectronic-Marin";
+                default: return "";
+            }
+        }
+
+        public string Name { get { return _name; } }
+        public string Manufacturer { get { return _manufacturer; } }
+        public int SizeInBytes { get { return _sizeInBytes; } }
+    }
 }

@@ -53,6 +53,12 @@ Namespace GDTAPersist
         Public Shared Function AddNew(ByVal partner As GPartner, ByVal pc As GPartnerContract, ByVal order As Order, ByVal mdb As GMDB, ByVal WithTransaction As Boolean) As Boolean
             Dim ok As Boolean = True
             If WithTransaction Then ok = mdb.BeginTransaction()
+            ' A booking stored with errors is booked again: its earlier rows give way to the new ones.
+            If ok And order.CanceledId = "" Then ok = GGDta.Execute(mdb, False, _
+                New Object() {"DELETE FROM OrderAttribute WHERE Owner_Id=? OR Owner_Id IN (SELECT Id FROM OrderItem WHERE Order_Id=?) OR Owner_Id IN (SELECT Id FROM TicketItem WHERE Order_Id=?)", order.Id, order.Id, order.Id}, _
+                New Object() {"DELETE FROM TicketItem WHERE Order_Id=?", order.Id}, _
+                New Object() {"DELETE FROM OrderItem WHERE Order_Id=?", order.Id}, _
+                New Object() {"DELETE FROM [Order] WHERE Id=? AND CanceledId=''", order.Id})
             If ok Then ok = mdb.ExecuteQuery("INSERT INTO [Order] (Id, Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, PaymentTransactionCode, VoucherNumber, " & _
                 "ConfirmationNumber, DeliveryMode, OrderDate, ContactId, CanceledId, TicketSellerId, TicketSellerName) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)", _
                 order.Id, partner.CompanyCode.Value, partner.Code.Value, pc.Contract_CompanyCode.Value, pc.Contract_Code.Value, order.PaymentTransactionCode, order.VoucherNumber, _
