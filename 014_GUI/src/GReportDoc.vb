@@ -14,6 +14,8 @@ Public Class GReportDoc
     Public ReportTitle As String = String.Empty
     Public Destination As DestinationEnum = DestinationEnum.ToWindow
     Public MarginBottom As Integer
+    ' The rows the report shows instead of reading them itself (a DataTable, a DataSet).
+    Public DataSource As Object
 
     ' The report whose settings are being given; String.Empty for the main report.
     Private _subreport As String = String.Empty
@@ -161,6 +163,7 @@ Public Class GReportDoc
         Dim doc As New ReportDocument
         doc.Load(ReportFileName)
         doc.SummaryInfo.ReportTitle = ReportTitle
+        If DataSource IsNot Nothing Then doc.SetDataSource(DataSource)
         For Each f As Formula In _formulas.Values
             If f.Report = String.Empty AndAlso f.name <> String.Empty Then doc.DataDefinition.FormulaFields(f.name).Text = f.value
         Next

@@ -172,7 +172,7 @@ Public Class GGDrvDTA
             .ProductId = Ticket.ProductId
             .ConsumerCategoryId = Ticket.ConsumerCategoryId
             .PriceCategoryId = Ticket.PriceCategoryId
-            .OrderType = OrderTypeCode.Ticket
+            .OrderType = OrderTypeCode.TICKET_PRODUCTION
             .UnitPrice = New Money(0D, CurrencyCodeEnum.CHF)
             .Quantity = 1
         End With

@@ -41,7 +41,7 @@ Public Class GGICBedDay
 
             If Ok Then
                 ' Load the configuration information
-                Config.Init(GBasicGBGlobal_definst.GB.GPath & "\ini\GICBedDay.ini")
+                Config.Init(GBasicGBGlobal_definst.GB.GPath & "\Ini\GICBedDay.ini")
             End If
 
             If Ok Then

@@ -418,21 +418,21 @@ Public Class GContractFollowup
                     RetLig = GDataGDGlobal_definst.GD.FindUnit(TicketTmp.CompanyCode, TicketTmp.Unit_Code, UnitTmp)
                     If RetLig Then
                         Select Case UnitTmp.RefUnit
-                            Case GData.GDeclaration.ERefUnit.ERefUnitDay
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitDay
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 24
-                            Case GData.GDeclaration.ERefUnit.ERefUnitMonth
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitMonth
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 12
-                            Case GData.GDeclaration.ERefUnit.ERefUnitWeek
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitWeek
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 60
-                            Case GData.GDeclaration.ERefUnit.ERefUnitHour
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitHour
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value
-                            Case GData.GDeclaration.ERefUnit.ERefUnitYear
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitYear
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 30 * 24
-                            Case GData.GDeclaration.ERefUnit.ERefUnitMinute
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitMinute
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value / 60
-                            Case GData.GDeclaration.ERefUnit.ERefUnitQuarter
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitQuarter
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 7 * 24
-                            Case GData.GDeclaration.ERefUnit.ERefUnitCentury
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitCentury
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 365 * 24
                         End Select
                         ' A unit factor of zero sets the quantity to zero instead of dividing by
@@ -863,21 +863,21 @@ Public Class GContractFollowup
                     Ret = GDataGDGlobal_definst.GD.FindUnit(TicketTmp.CompanyCode, TicketTmp.Unit_Code, UnitTmp)
                     If Ret Then
                         Select Case UnitTmp.RefUnit
-                            Case GData.GDeclaration.ERefUnit.ERefUnitDay
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitDay
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 24
-                            Case GData.GDeclaration.ERefUnit.ERefUnitMonth
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitMonth
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 12
-                            Case GData.GDeclaration.ERefUnit.ERefUnitWeek
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitWeek
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 60
-                            Case GData.GDeclaration.ERefUnit.ERefUnitHour
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitHour
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value
-                            Case GData.GDeclaration.ERefUnit.ERefUnitYear
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitYear
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 30 * 24
-                            Case GData.GDeclaration.ERefUnit.ERefUnitMinute
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitMinute
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value / 60
-                            Case GData.GDeclaration.ERefUnit.ERefUnitQuarter
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitQuarter
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 7 * 24
-                            Case GData.GDeclaration.ERefUnit.ERefUnitCentury
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitCentury
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 365 * 24
                         End Select
                         ' A unit factor of zero counts the booking as zero quantity instead of
@@ -945,21 +945,21 @@ Public Class GContractFollowup
                     Ret = GDataGDGlobal_definst.GD.FindUnit(TicketTmp.CompanyCode, TicketTmp.Unit_Code, UnitTmp)
                     If Ret Then
                         Select Case UnitTmp.RefUnit
-                            Case GData.GDeclaration.ERefUnit.ERefUnitDay
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitDay
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 24
-                            Case GData.GDeclaration.ERefUnit.ERefUnitMonth
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitMonth
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 12
-                            Case GData.GDeclaration.ERefUnit.ERefUnitWeek
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitWeek
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 60
-                            Case GData.GDeclaration.ERefUnit.ERefUnitHour
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitHour
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value
-                            Case GData.GDeclaration.ERefUnit.ERefUnitYear
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitYear
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 30 * 24
-                            Case GData.GDeclaration.ERefUnit.ERefUnitMinute
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitMinute
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value / 60
-                            Case GData.GDeclaration.ERefUnit.ERefUnitQuarter
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitQuarter
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 7 * 24
-                            Case GData.GDeclaration.ERefUnit.ERefUnitCentury
+                            Case GDCReservation.GDeclaration.ERefUnit.ERefUnitCentury
                                 NbMinByUnit = UnitTmp.NumberOfRefUnit.Value * 365 * 24
                         End Select
                         If NbMinByUnit = 0 Then

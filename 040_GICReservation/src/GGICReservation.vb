@@ -37,7 +37,7 @@ Public Class GGICReservation
     If Init Then Init = GInvoicingGIGlobal_definst.GI.Init(companyCode) ' get the context of the company
 
     ' The ini path is built from GB.GPath, which is available only after GB.Init above.
-    If Init Then Call Config.Init(GBasicGBGlobal_definst.GB.GPath & "\ini\GICReservation.ini")
+    If Init Then Call Config.Init(GBasicGBGlobal_definst.GB.GPath & "\Ini\GICReservation.ini")
     If Init Then
       ' PathFile is taken as relative to GB.G7Path; a missing key is reported as a missing
       ' value.

@@ -9,17 +9,18 @@ Public Class GDeclaration
     End Enum
 
     ''' <summary>
-    ''' The unit of a group contract's period (column DurationUnit).
+    ''' The unit of a group contract's period (column DurationUnit), numbered as GData's ERefUnit so
+    ''' that a ticket unit's RefUnit compares with it too.
     ''' </summary>
     Public Enum ERefUnit
-        ERefUnitMinute = 0
-        ERefUnitHour
-        ERefUnitDay
-        ERefUnitWeek
-        ERefUnitMonth
-        ERefUnitQuarter
-        ERefUnitYear
-        ERefUnitCentury
+        ERefUnitMinute = 2
+        ERefUnitHour = 3
+        ERefUnitDay = 5
+        ERefUnitWeek = 6
+        ERefUnitMonth = 7
+        ERefUnitYear = 8
+        ERefUnitQuarter = 9
+        ERefUnitCentury = 10
     End Enum
 
 End Class

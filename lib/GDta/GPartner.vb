@@ -41,4 +41,43 @@ Public Class GPartner
             Anonymous_CompanyCode.Value, Anonymous_ContactID.Value, CompanyCode.Value, Code.Value})
     End Function
 
+    ''' <summary>
+    ''' The contracts of the partner (empty when the query fails).
+    ''' </summary>
+    Public Function GetContracts() As List(Of GPartnerContract)
+        Dim rs As GMDBResultSet = Nothing
+        GetContracts = New List(Of GPartnerContract)
+        If Not GGDta.Query(GGDta.MDB, "SELECT " & GPartnerContract.Columns & " FROM PartnerContract WHERE Partner_CompanyCode=? AND Partner_Code=? ORDER BY Contract_CompanyCode, Contract_Code", rs, CompanyCode.Value, Code.Value) Then Exit Function
+        While Not rs.EOF
+            Dim pc As New GPartnerContract
+            pc.Read(rs)
+            GetContracts.Add(pc)
+            rs.MoveNext()
+        End While
+        rs.Close()
+    End Function
+
+    ''' <summary>
+    ''' The order item OrderItemId booked by the partner and its order; OrderItem is Nothing when the
+    ''' partner has no such item.
+    ''' </summary>
+    Public Function GetOrderItemData(ByVal OrderItemId As GBString, ByRef Order As GOrder, ByRef OrderItem As GOrderItem) As Boolean
+        Dim rs As GMDBResultSet = Nothing
+        OrderItem = Nothing
+        If Not GGDta.Query(GGDta.MDB, "SELECT " & GOrder.Columns & " FROM [Order] WHERE Partner_CompanyCode=? AND Partner_Code=? AND Id IN (SELECT Order_Id FROM OrderItem WHERE Id=?)", rs, _
+                           CompanyCode.Value, Code.Value, OrderItemId.Value) Then Return False
+        If rs.EOF Then Return True
+        If Order Is Nothing Then Order = New GOrder
+        Order.Read(rs)
+        rs.Close()
+        If Not GGDta.Query(GGDta.MDB, "SELECT " & GOrderItem.Columns & " FROM OrderItem WHERE Id=?", rs, OrderItemId.Value) Then Return False
+        If Not rs.EOF Then
+            OrderItem = New GOrderItem
+            OrderItem.Read(rs)
+            OrderItem.Order_InternalRef.Value = Order.InternalRef.Value
+        End If
+        rs.Close()
+        Return True
+    End Function
+
 End Class

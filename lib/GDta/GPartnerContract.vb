@@ -4,23 +4,30 @@
 ''' </summary>
 Public Class GPartnerContract
 
-    Private Const Columns As String = "Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, PublishType, DepotAllowed, LastPublishState, LastPublishDate"
+    Friend Const Columns As String = "Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, ClientId, UserName, Password, PublishType, DepotAllowed, LastPublishState, LastPublishDate"
 
     Public Partner_CompanyCode As New GBString
     Public Partner_Code As New GBString
     Public Contract_CompanyCode As New GBString
     Public Contract_Code As New GBString
+    ' The web service login of the contract.
+    Public ClientID As New GBString
+    Public Login As New GBString
+    Public Password As New GBString
     Public PublishType As GDeclaration.EPublishType
     Public DepotAllowed As New GBBoolean
     Public LastPublishState As GDeclaration.ELastPublishState
     Public LastPublishDate As New GBDate(Date.MinValue)
 
-    Private Function Read(ByVal rs As GMDBResultSet) As Boolean
+    Friend Function Read(ByVal rs As GMDBResultSet) As Boolean
         If rs.EOF Then Return False
         Partner_CompanyCode.SQLToVB(GGDta.Col(rs, "Partner_CompanyCode"))
         Partner_Code.SQLToVB(GGDta.Col(rs, "Partner_Code"))
         Contract_CompanyCode.SQLToVB(GGDta.Col(rs, "Contract_CompanyCode"))
         Contract_Code.SQLToVB(GGDta.Col(rs, "Contract_Code"))
+        ClientID.SQLToVB(GGDta.Col(rs, "ClientId"))
+        Login.SQLToVB(GGDta.Col(rs, "UserName"))
+        Password.SQLToVB(GGDta.Col(rs, "Password"))
         PublishType = CType(CInt(GGDta.Col(rs, "PublishType")), GDeclaration.EPublishType)
         DepotAllowed.SQLToVB(GGDta.Col(rs, "DepotAllowed"))
         LastPublishState = CType(CInt(GGDta.Col(rs, "LastPublishState")), GDeclaration.ELastPublishState)

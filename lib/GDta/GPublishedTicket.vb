@@ -24,6 +24,41 @@ Public Class GPublishedTicket
     Public PriceGroupCode As New GBString
     Public IsControlled As New GBBoolean
 
+    ''' <summary>
+    ''' The ticket TicketCode (usage TicketUsage) of price group PriceGroupCode as published for the
+    ''' contract of the partner.
+    ''' </summary>
+    Public Function Find(ByVal CompanyCode As GBString, ByVal Partner_CompanyCode As GBString, ByVal Partner_Code As GBString, ByVal Contract_CompanyCode As GBString, ByVal Contract_Code As GBString, _
+                         ByVal TicketCompanyCode As GBString, ByVal TicketCode As GBString, ByVal TicketUsage As Short, ByVal PriceGroupCompanyCode As GBString, ByVal PriceGroupCode As GBString) As Boolean
+        Dim rs As GMDBResultSet = Nothing
+        If Not GGDta.Query(GGDta.MDB, "SELECT CompanyCode, InternalRef, Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, ProductID, ConsumerCategoryID, PriceCategoryID, " & _
+                           "ProductCategoryID, ValidityCategoryID, TicketCompanyCode, TicketCode, TicketMinUnit, TicketUsage, PriceGroupCompanyCode, PriceGroupCode, IsControlled FROM PublishedTicket " & _
+                           "WHERE CompanyCode=? AND Partner_CompanyCode=? AND Partner_Code=? AND Contract_CompanyCode=? AND Contract_Code=? AND TicketCompanyCode=? AND TicketCode=? AND TicketUsage=? " & _
+                           "AND PriceGroupCompanyCode=? AND PriceGroupCode=?", rs, CompanyCode.Value, Partner_CompanyCode.Value, Partner_Code.Value, Contract_CompanyCode.Value, Contract_Code.Value, _
+                           TicketCompanyCode.Value, TicketCode.Value, TicketUsage, PriceGroupCompanyCode.Value, PriceGroupCode.Value) Then Return False
+        If rs.EOF Then Return False
+        Me.CompanyCode.SQLToVB(GGDta.Col(rs, "CompanyCode"))
+        InternalRef.SQLToVB(GGDta.Col(rs, "InternalRef"))
+        Me.Partner_CompanyCode.SQLToVB(GGDta.Col(rs, "Partner_CompanyCode"))
+        Me.Partner_Code.SQLToVB(GGDta.Col(rs, "Partner_Code"))
+        Me.Contract_CompanyCode.SQLToVB(GGDta.Col(rs, "Contract_CompanyCode"))
+        Me.Contract_Code.SQLToVB(GGDta.Col(rs, "Contract_Code"))
+        ProductID.SQLToVB(GGDta.Col(rs, "ProductID"))
+        ConsumerCategoryID.SQLToVB(GGDta.Col(rs, "ConsumerCategoryID"))
+        PriceCategoryID.SQLToVB(GGDta.Col(rs, "PriceCategoryID"))
+        ProductCategoryID.SQLToVB(GGDta.Col(rs, "ProductCategoryID"))
+        ValidityCategoryID.SQLToVB(GGDta.Col(rs, "ValidityCategoryID"))
+        Me.TicketCompanyCode.SQLToVB(GGDta.Col(rs, "TicketCompanyCode"))
+        Me.TicketCode.SQLToVB(GGDta.Col(rs, "TicketCode"))
+        TicketMinUnit = CShort(GGDta.Col(rs, "TicketMinUnit"))
+        Me.TicketUsage = CShort(GGDta.Col(rs, "TicketUsage"))
+        Me.PriceGroupCompanyCode.SQLToVB(GGDta.Col(rs, "PriceGroupCompanyCode"))
+        Me.PriceGroupCode.SQLToVB(GGDta.Col(rs, "PriceGroupCode"))
+        IsControlled.SQLToVB(GGDta.Col(rs, "IsControlled"))
+        rs.Close()
+        Return True
+    End Function
+
     Public Function AddNew(ByVal WithTransaction As Boolean) As Boolean
         Return GGDta.Execute(GGDta.MDB, WithTransaction, New Object() { _
             "INSERT INTO PublishedTicket (CompanyCode, InternalRef, Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, " & _

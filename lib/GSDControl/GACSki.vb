@@ -72,6 +72,34 @@ Public Class GACSkiPool
     End Function
 End Class
 
+''' <summary>
+''' The ski customer type (table ACSkiCustomerType of the GData database) that a G7 ticket of a
+''' company is linked to (table ACSkiCustomerTypeLink): SDDomainCode is the ski-control domain
+''' whose permission the ticket gives.
+''' </summary>
+Public Class GACSkiCustomerType
+    Public SDInternalRef As Integer
+    Public SDDomainCode As Integer
+
+    Public Function Find(ByVal CompanyCode As GBasic.GBString, ByVal TicketCode As String) As Boolean
+        Dim result As GBasic.GMDBResultSet = Nothing
+        If Not GACSkiDB.FindRow("SELECT t.SDInternalRef, t.SDDomainCode FROM ACSkiCustomerType t INNER JOIN ACSkiCustomerTypeLink l ON l.SDInternalRef = t.SDInternalRef " &
+                                "WHERE l.CompanyCode = ? AND l.TicketCode = ?", result, CompanyCode.Value, TicketCode) Then Return False
+        SDInternalRef = CInt(result.rdoColumns("SDInternalRef").Value)
+        SDDomainCode = CInt(result.rdoColumns("SDDomainCode").Value)
+        Return True
+    End Function
+End Class
+
+''' <summary>
+''' What the SD370 access control needs to control a ticket: its ski customer type and the
+''' ski-control company that issues the permission.
+''' </summary>
+Public Class GFindControlDataSki370Answer
+    Public ACSkiCustomerType As New GACSkiCustomerType
+    Public ACSkiDomainEmit As New GACSkiDomain
+End Class
+
 Friend Module GACSkiDB
     ''' <summary>Runs the query on the GData database; True when it gives a row.</summary>
     Friend Function FindRow(ByVal Query As String, ByRef Result As GBasic.GMDBResultSet, ByVal ParamArray Values() As Object) As Boolean

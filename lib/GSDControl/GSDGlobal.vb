@@ -132,6 +132,37 @@ Public Class GGSDControl
     End Sub
 
     ''' <summary>
+    ''' The SD370 control data of the ticket TicketCode of the request: the ski customer type it is
+    ''' linked to under the request's company, and the ski-control company that this company
+    ''' issues for. False (Answer unchanged) when either is missing.
+    ''' </summary>
+    Public Function FindControlData(ByVal Request As GDevice.GRequest, ByVal TicketCode As String, ByRef Answer As GFindControlDataSki370Answer) As Boolean
+        Dim found As New GFindControlDataSki370Answer
+        Dim company As New GACSkiCompany
+        If Not found.ACSkiCustomerType.Find(Request.CompanyCode, TicketCode) Then Return False
+        If Not company.Find(Request.CompanyCode) OrElse Not found.ACSkiDomainEmit.Find(company.SDCompanyCode) Then Return False
+        Answer = found
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' A keycard number written chip-serial-check (after an optional tag and _), e.g. 1-1234567-3:
+    ''' True when chip and serial are numbers and check is their Luhn digit; ChipId, SerialNumber
+    ''' and Luhn are then set from it.
+    ''' </summary>
+    Public Shared Function CheckSerialNumber(ByVal Value As String, ByRef ChipId As String, ByRef SerialNumber As String, ByRef Luhn As Integer) As Boolean
+        Dim parts() As String = If(Value, "").Substring(If(Value, "").LastIndexOf("_"c) + 1).Split("-"c)
+        Dim chip, serial As ULong
+        Dim check As Integer
+        If parts.Length <> 3 OrElse Not ULong.TryParse(parts(0).Trim, chip) OrElse Not ULong.TryParse(parts(1).Trim, serial) OrElse Not Integer.TryParse(parts(2).Trim, check) Then Return False
+        If check <> GBasic.GGBasic.LuhnCheck(chip.ToString(), serial.ToString()) Then Return False
+        ChipId = parts(0).Trim
+        SerialNumber = parts(1).Trim
+        Luhn = check
+        Return True
+    End Function
+
+    ''' <summary>
     ''' Where the HS2 barcode goes on a paper ticket: [BarCode] XPos, YPos, XDim, YDim and Style of
     ''' GSDControl.ini. False when no position is set.
     ''' </summary>

@@ -11,6 +11,7 @@ Namespace GDTAPersist
         WithChild = [Partial]
         BookingDepth = [Partial]
         DB_ReadOnlyDepth = [Partial]
+        AggregatesDepth = [Partial]
     End Enum
 
     ''' <summary>

@@ -72,8 +72,8 @@ Namespace GDTAPersist
         ''' The item Id as booked by partner (in an order that is no cancelation), with its ticket
         ''' items and sub items; Nothing when there is none.
         ''' </summary>
-        Public Shared Function Retrieve(ByVal partner As GPartner, ByVal Id As String, ByVal depth As PersistenceDepthEnum, ByVal mdb As GMDB) As AbstractOrderItem
-            Return Find(partner, "CanceledId=''", "SELECT Order_Id FROM OrderItem WHERE Id=?", Id, Id, mdb)
+        Public Shared Function Retrieve(ByVal partner As GPartner, ByVal Id As String, ByVal depth As PersistenceDepthEnum, Optional ByVal mdb As GMDB = Nothing) As AbstractOrderItem
+            Return Find(partner, "CanceledId=''", "SELECT Order_Id FROM OrderItem WHERE Id=?", Id, Id, GGDta.Connection(mdb))
         End Function
 
         ''' <summary>
