@@ -65,7 +65,7 @@ Partial Friend Class mdiCashDesk
 
             ' Only one central desk per company: if a central desk exists with another code, the
             ' save is refused before anything is written.
-            If GComboCDType.BoundText = UpgradeSupport.GDataGDGlobal_definst.GD.GetCDTCodeFromEnum(GData.GTemplate.GDeclaration.ECashDeskType.ReseauCentral).Value Then
+            If GComboCDType.BoundText = UpgradeSupport.GDataGDGlobal_definst.GD.GetCDTCodeFromEnum(GTemplate.GDeclaration.ECashDeskType.ReseauCentral).Value Then
                 result = UpgradeSupport.GDataGDGlobal_definst.GD.FindCentral(GGlobal.UI.Company.Code, CashDeskKey)
                 If result = True Then
                     If CashDeskKey.Code.Value <> CashDesk.Code.Value Then
@@ -109,7 +109,7 @@ Partial Friend Class mdiCashDesk
                 CashDesk.AutomatSendTransactionsHour.Value = CDate(mskSendTransactions.Text)
                 CashDesk.AutomatRestartHour.Value = CDate(mskRestartHour.Text)
                 CashDesk.AutomatStartHour.Value = CDate(mskStartHour.Text)
-                CashDesk.AutomatType.Value = GData.GTemplate.GDeclaration.ECashDeskType.DistributeurEnLigneAllemand
+                CashDesk.AutomatType.Value = GTemplate.GDeclaration.ECashDeskType.DistributeurEnLigneAllemand
                 CashDesk.AutomatForceDeposit.Value = (chkForceDeposit.CheckState = System.Windows.Forms.CheckState.Checked)
 
                 ' If neither the 3-screen nor the 4-screen option is checked, the mode is Unique.
@@ -144,7 +144,7 @@ Partial Friend Class mdiCashDesk
                     CashDesk.APayLaterFilter_GroupType.Value = UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.PayLaterGroup).Value
                 End If
             Else
-                CashDesk.AutomatType.Value = GData.GTemplate.GDeclaration.ECashDeskType.CaisseTraditionelle
+                CashDesk.AutomatType.Value = GTemplate.GDeclaration.ECashDeskType.CaisseTraditionelle
             End If
 
 

@@ -164,6 +164,16 @@ Public Class GConfig
         Return WriteString(Section, Key, Value.ToString(Globalization.CultureInfo.InvariantCulture))
     End Function
 
+    ''' <summary>
+    ''' Writes Keys(0 to Count-1) with Values(0 to Count-1) into Section.
+    ''' </summary>
+    Public Function WriteSection(ByVal Section As String, ByVal Count As Short, ByVal Keys() As String, ByVal Values() As String) As Boolean
+        For i As Integer = 0 To Count - 1
+            If Not WriteString(Section, Keys(i), Values(i)) Then Return False
+        Next
+        Return True
+    End Function
+
     Public Function DeleteKey(ByVal Section As String, ByVal Key As String) As Boolean
         Dim lines As List(Of String) = ReadLines()
         Dim index As Integer = FindKey(lines, Section, Key)

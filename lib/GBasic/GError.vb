@@ -24,6 +24,13 @@ Public Class GError
         message.Code = Code
     End Sub
 
+    ''' <summary>
+    ''' No error any more.
+    ''' </summary>
+    Public Sub Init()
+        InitWithString("", GDeclaration.EErrorLevel.ENone)
+    End Sub
+
     Public Sub InitWithString(ByRef Text As String, Optional ByVal Level As GDeclaration.EErrorLevel = GDeclaration.EErrorLevel.ELError, Optional ByVal ClassName As String = "", Optional ByVal Method As String = "", Optional ByVal Info As String = "", Optional ByVal System As String = "", Optional ByVal ErrNumber As Integer = 0, Optional ByVal Source As String = "")
         message = New GMessage
         message.Message = Text

@@ -17,9 +17,9 @@ Public Class GGenericCollection(Of T)
         If Not String.IsNullOrEmpty(Key) AndAlso IndexOfKey(Key) >= 0 Then Throw New ArgumentException("Key already exists: " & Key)
         Dim at As Integer = mItems.Count
         If Before IsNot Nothing Then
-            at = IndexOf(Before)
+            at = PositionOf(Before)
         ElseIf After IsNot Nothing Then
-            at = IndexOf(After) + 1
+            at = PositionOf(After) + 1
         End If
         mItems.Insert(at, Item)
         mKeys.Insert(at, If(String.IsNullOrEmpty(Key), Nothing, Key))
@@ -27,7 +27,7 @@ Public Class GGenericCollection(Of T)
 
     Default Public ReadOnly Property Item(ByVal Index As Object) As T
         Get
-            Return mItems(IndexOf(Index))
+            Return mItems(PositionOf(Index))
         End Get
     End Property
 
@@ -54,7 +54,7 @@ Public Class GGenericCollection(Of T)
 
     Public Sub Remove(ByVal Index As Object)
         SyncKeys()
-        Dim i As Integer = IndexOf(Index)
+        Dim i As Integer = PositionOf(Index)
         mItems.RemoveAt(i)
         mKeys.RemoveAt(i)
     End Sub
@@ -116,11 +116,18 @@ Public Class GGenericCollection(Of T)
         Next
     End Sub
 
+    ''' <summary>
+    ''' The position (from 1) of Item; 0 when it is not in the collection.
+    ''' </summary>
+    Public Function IndexOf(ByVal Item As T) As Integer
+        Return mItems.IndexOf(Item) + 1
+    End Function
+
     Public Function ToArray() As T()
         Return mItems.ToArray()
     End Function
 
-    Private Function IndexOf(ByVal Index As Object) As Integer
+    Private Function PositionOf(ByVal Index As Object) As Integer
         If TypeOf Index Is String Then
             Dim i As Integer = IndexOfKey(CStr(Index))
             If i < 0 Then Throw New ArgumentException("Key not found: " & CStr(Index))
@@ -225,4 +232,8 @@ End Class
 
 Public Class GCollectionGBDouble
     Inherits GGenericCollection(Of GBDouble)
+End Class
+
+Public Class GCollectionDouble
+    Inherits GGenericCollection(Of Double)
 End Class

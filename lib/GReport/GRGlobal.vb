@@ -22,14 +22,11 @@ Public Class GGReport
     Public ReportPath As String = ""
 
     ''' <summary>
-    ''' False when the folder of the report files does not exist.
+    ''' Sets the folder of the report files; GB must be initialised.
     ''' </summary>
     Public Function InitRessources() As Boolean
         ReportPath = GBGlobal.GB.ConcatDirectoryFile(GBGlobal.GB.G7Path, "DesignReport")
-        InitRessources = System.IO.Directory.Exists(ReportPath)
-        If Not InitRessources Then
-            GBGlobal.GB.ErrorInitMessage(GGBasic.MessageForInit(GGBasic.EInitMessages.EIMFile) & " " & ReportPath, Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, "")
-        End If
+        InitRessources = True
     End Function
 
     ''' <summary>
