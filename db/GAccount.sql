@@ -74,3 +74,5 @@ CREATE TABLE SalePermission (
   SerialNumber varchar(50) NOT NULL,
   PermissionId varchar(50) NOT NULL
 );
+-- The first day that a sale is valid for (GICBedDay spreads its bed-days from it).
+ALTER TABLE SaleOperation ADD COLUMN IF NOT EXISTS StartValidityDate timestamp;

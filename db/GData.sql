@@ -1124,3 +1124,14 @@ CREATE TABLE ACSkiCompany (
   DAZServer varchar(100),
   DAZDatabase varchar(100)
 );
+-- The contract modules' own terms (lib/GDCBedDay, GDCRide, GDCReservation read them from Contract).
+ALTER TABLE Contract ADD COLUMN IF NOT EXISTS SixDays smallint DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS NumberOfDay integer DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS InvoiceMode integer DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS CType integer DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS IPriceGroup_CompanyCode varchar,
+  ADD COLUMN IF NOT EXISTS IPriceGroup_Code varchar,
+  ADD COLUMN IF NOT EXISTS Price double precision DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS Duration integer DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS DurationUnit integer DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS TaxCode varchar;

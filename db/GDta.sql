@@ -298,3 +298,31 @@ ALTER TABLE TicketItem ALTER COLUMN ContactId DROP DEFAULT;
 ALTER TABLE TicketItem ALTER COLUMN ContactId TYPE varchar(20);
 ALTER TABLE TicketItem ALTER COLUMN ContactId SET DEFAULT '';
 ALTER TABLE "order" ADD COLUMN InsertDate timestamp NOT NULL DEFAULT now();
+-- The sale integration (008 GdtaSale) posts the orders into cash-desk shifts: an order is posted
+-- once its AccountingDate is set; InternalRef is the order's id; the contacts of an order are
+-- those of its contract's company. Per company, the payment types and more-infos it posts with
+-- and the time of day a sales day ends; per partner, the cash desk user of its sales.
+ALTER TABLE "order" ADD COLUMN InternalRef varchar(50) GENERATED ALWAYS AS (Id) STORED;
+ALTER TABLE "order" ADD COLUMN AccountingDate timestamp;
+ALTER TABLE "order" ADD COLUMN Contact_CompanyCode varchar(10) GENERATED ALWAYS AS (Contract_CompanyCode) STORED;
+ALTER TABLE OrderItem ADD COLUMN IntegrationStatus smallint NOT NULL DEFAULT 0;
+ALTER TABLE TicketItem ADD COLUMN TicketNumber integer NOT NULL DEFAULT 0;
+ALTER TABLE OrderAttribute ADD COLUMN Order_InternalRef varchar(50) GENERATED ALWAYS AS (Owner_Id) STORED;
+ALTER TABLE OrderAttribute ADD COLUMN AType smallint NOT NULL DEFAULT 0;
+ALTER TABLE OrderAttribute ADD COLUMN ImageValue bytea;
+ALTER TABLE Partner ADD COLUMN UserCode varchar(20);
+ALTER TABLE Contract ADD COLUMN Label varchar(100);
+ALTER TABLE Config ADD COLUMN B2CPaymentTypeCode varchar(20);
+ALTER TABLE Config ADD COLUMN B2CPaymentTypeCompanyCode varchar(10);
+ALTER TABLE Config ADD COLUMN B2CPaymentMoreInfoCode varchar(20);
+ALTER TABLE Config ADD COLUMN OrderPaymentTypeCode varchar(20);
+ALTER TABLE Config ADD COLUMN OrderPaymentTypeCompanyCode varchar(10);
+ALTER TABLE Config ADD COLUMN PITCash varchar(20);
+ALTER TABLE Config ADD COLUMN PITCreditCard varchar(20);
+ALTER TABLE Config ADD COLUMN AddPayment1 varchar(20);
+ALTER TABLE Config ADD COLUMN AddPayment2 varchar(20);
+ALTER TABLE Config ADD COLUMN AddPay1Attribute varchar(20);
+ALTER TABLE Config ADD COLUMN AddPay2Attribute varchar(20);
+ALTER TABLE Config ADD COLUMN SaleTimeLimit timestamp;
+-- The unposted orders are selected with "AccountingDate=NULL", which SQL Server reads as IS NULL.
+DO $$ BEGIN EXECUTE format('ALTER DATABASE %I SET transform_null_equals = on', current_database()); END $$;

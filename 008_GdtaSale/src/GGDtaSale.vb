@@ -39,7 +39,7 @@ Public Class GGDtaSale
     Init = MyGcard.GC.Init()
     If Init = False Then Return False
 
-    config.Init(GGlobal.GBasicGBGlobal_definst.GB.GPath & "\ini\GdtaSale.ini")
+    config.Init(GGlobal.GBasicGBGlobal_definst.GB.GPath & "\Ini\GdtaSale.ini")
     'Database '''''''''''''''''''''''''''''''''''''
 
     If Init = True Then

@@ -296,7 +296,7 @@ Partial Public Class GSaleGenerator
 
                     If WebLoginsHasLoyalty IsNot Nothing AndAlso WebLoginsHasLoyalty.Count > 0 Then
                         For Each oWebLogin As GWebLogin In WebLoginsHasLoyalty
-                            If oWebLogin.MilesManagement.Value() Then
+                            If oWebLogin.MilesManagement.Value Then
                                 MilesLoyaltyAllowed = False
                             End If
                         Next
@@ -501,9 +501,9 @@ Partial Public Class GSaleGenerator
         ' contract. Both records must exist.
         Dim ret As Boolean
         Dim CurrentPartner As GPartner
-        Dim CurrentContract As GContract
+        Dim CurrentContract As GDta.GContract
         CurrentPartner = New GPartner()
-        CurrentContract = New GContract()
+        CurrentContract = New GDta.GContract()
         ret = CurrentPartner.Find(ST.Partner_CompanyCode, ST.Partner_Code)
         If ret Then
             ' The output values are written only on success. On failure the caller's variables
@@ -590,8 +590,8 @@ Partial Public Class GSaleGenerator
         ' and no credit. Generate then treats it as B2C.
         If oWallet.Find(ST.Partner_CompanyCode, ST.Partner_Code, ST.TicketSellerID) Then
             ContractCustomerCode.Value = oWallet.ContractCustomer_Code.Value
-            B2BCompany.Value = oWallet.ContracCustomer_CompanyCode.Value
-            GetOnCreditSetting(oWallet.ContracCustomer_CompanyCode, oWallet.ContractCustomer_Code, OnCredit)
+            B2BCompany.Value = oWallet.ContractCustomer_CompanyCode.Value
+            GetOnCreditSetting(oWallet.ContractCustomer_CompanyCode, oWallet.ContractCustomer_Code, OnCredit)
         Else
             ContractCustomerCode.Value = ""
             B2BCompany.Value = ""

@@ -547,7 +547,7 @@ Partial Public Class GSaleGenerator
                             If String.IsNullOrEmpty(ValCir.CTNUM) = False Then
                                 MilesHisto = New DallaBex.GBadgeHisto()
                                 OK = GGlobal.DallaBexGGCGlobal.GGC.FindBadgeHistoFromSerialNumber(CompanyCode, New GBasic.GBString(ValCir.CTNUM), True, MilesHisto)
-                                If OK = True AndAlso MilesHisto.CardType = GData.GDeclaration.ECardType.CTFlyerMiles Then
+                                If OK = True AndAlso MilesHisto.CardType = GData.GDeclaration.ECardType.ELOYALTY_MILES Then
                                     ' Ajout GSM Miles
                                     LMBadgeSMI = Nothing
                                     QtyLMBadgeSMI = Nothing
@@ -608,7 +608,7 @@ Partial Public Class GSaleGenerator
                                             .InsertDate.Value = Now
                                             .Label.Value = GSO.Label.Value
                                             .OperationDate.Value = GSO.OperationDate.Value
-                                            .OperationType = DallaBex.GDeclaration.EMileOperationType.Credit
+                                            .OperationType = DallaBex.GDeclaration.EMileOperationType.EMOTAuto
                                             .Quantity = AllowedCredit
                                             ' Links the mile credit to this sale operation.
                                             ' InternalRef and TransactionCode were set before the
@@ -922,7 +922,7 @@ Partial Public Class GSaleGenerator
                 If Not SI.TicketItemID.Value = "" Then
                     SI.TicketNumber = GSO.NumFirstTicket
                     SI.TIntegrationStatus = GDta.GDeclaration.EIntegrationStatus.DTAIntegrated
-                    OK = SI.updateTicketItem()
+                    OK = SI.updateTicketItem(True)
                 Else
                     SI.IntegrationStatus = GDta.GDeclaration.EIntegrationStatus.DTAIntegrated
                     OK = SI.UpdateIntegrationStatus()

@@ -276,8 +276,8 @@ Partial Public Class GSaleGenerator
                     ' no ticket items the value stays unchanged and 0 is returned instead.
                     Dim IdRows As Integer = Integer.MaxValue
                     For Each ticketItem As GDta.GTicketItem In ticketItems
-                        If ticketItem.TicketNumber() < IdRows Then
-                            IdRows = ticketItem.TicketNumber()
+                        If ticketItem.TicketNumber < IdRows Then
+                            IdRows = ticketItem.TicketNumber
                         End If
                     Next
                     If IdRows <> Integer.MaxValue Then

@@ -196,7 +196,7 @@ Partial Public Class GSaleGenerator
         GCsorder.CancelDate.SetDateNull()
         GCsorder.CancelReason_ListCode.Value = "*"
         GCsorder.TotalAmount.Value = OrderAmount
-        GCsorder.WorkTable = EOrderWorkTable.Creation
+        GCsorder.WorkTable = EOrderWorkTable.EOWTCurrent
         GCsorder.ExternalRef.Value = ST.ConfirmationNumber.Value
         Dim expectedSaleDate As New GBasic.GBDate
         expectedSaleDate.Value = GGlobal.GDataGDGlobal_definst.GD.GDConfig.EndDate.Value
@@ -410,7 +410,7 @@ Partial Public Class GSaleGenerator
 
                 GCSSaleOrder.InsertNum = n
                 GCSSaleOrder.ExternalRef.Value = ST.ConfirmationNumber.Value
-                GCSSaleOrder.WorkTable = EOrderWorkTable.Creation
+                GCSSaleOrder.WorkTable = EOrderWorkTable.EOWTCurrent
 
                 result2 = GCSSaleOrder.AddNew(False)
                 If result2 = False Then
@@ -448,7 +448,7 @@ Partial Public Class GSaleGenerator
                             GCSMIOrder.NumOrder = i
                             GCSMIOrder.Order_Code.Value = OrderCode
                             GCSMIOrder.SOOrder_InternalRef = GCSSaleOrder.InternalRef
-                            GCSMIOrder.WorkTable = EOrderWorkTable.Creation
+                            GCSMIOrder.WorkTable = EOrderWorkTable.EOWTCurrent
                             GCSMIOrder.InternalRef = GBasicGBGlobal_definst.GB.InternalRef
 
                             result2 = GCSMIOrder.AddNew(False)
@@ -505,7 +505,7 @@ Partial Public Class GSaleGenerator
                                     GCSMIOrder.NumOrder = i
                                     GCSMIOrder.Order_Code.Value = OrderCode
                                     GCSMIOrder.SOOrder_InternalRef = GCSSaleOrder.InternalRef
-                                    GCSMIOrder.WorkTable = EOrderWorkTable.Creation
+                                    GCSMIOrder.WorkTable = EOrderWorkTable.EOWTCurrent
                                     GCSMIOrder.InternalRef = GBasicGBGlobal_definst.GB.InternalRef
 
                                     result2 = GCSMIOrder.AddNew(False)
@@ -572,7 +572,7 @@ Partial Public Class GSaleGenerator
             GCSPayOrder.CancelDate.SetDateNull()
             GCSPayOrder.PaymentTypeCode.Value = DTAConfig.OrderPaymentTypeCode.Value
             GCSPayOrder.Comment.Value = ST.PaymentTransactionCode.Value
-            GCSPayOrder.WorkTable = EPaymentOrderWorkTable.Integration
+            GCSPayOrder.WorkTable = EPaymentOrderWorkTable.EPOWTCurrent
             GCSPayOrder.ExternalRef.Value = ST.ConfirmationNumber.Value
             result2 = GCSPayOrder.AddNew(False)
 

@@ -55,23 +55,23 @@ Partial Public Class GSaleGenerator
         'Calcul de la date de fin de validité 
 
         Select Case (tick.ValidityDateType)
-            Case GData.GDeclaration.EValidityDateMode.NumberOfRefUnit
+            Case GData.GDeclaration.EValidityDateMode.EVDMUnit
                 Dim unit As New GData.GUnit
                 GGlobal.GDataGDGlobal_definst.GD.FindUnit(tick.Unit_CompanyCode, tick.Unit_Code, unit)
                 ' The span scales with usage. For example, usage 3 with a unit of 2 reference
                 ' units gives 6.
                 NumberOfUnit = Usage * unit.NumberOfRefUnit.Value
                 EndValidityDate = CalcDate(StartValidityDate, NumberOfUnit, unit.RefUnit)
-            Case GData.GDeclaration.EValidityDateMode.NumberOfDurationUnit
+            Case GData.GDeclaration.EValidityDateMode.EVDMTicket
                 NumberOfUnit = tick.Duration.Value
                 EndValidityDate = CalcDate(StartValidityDate, NumberOfUnit, tick.DurationUnit)
 
-            Case GData.GDeclaration.EValidityDateMode.ValidityDate
+            Case GData.GDeclaration.EValidityDateMode.EVDMFixedDate
                 ' IIf evaluates both branches, so ValidityDate is read even when the season end is
                 ' used.
                 EndValidityDate = IIf(tick.EndSeason.Value, GGlobal.GDataGDGlobal_definst.GD.GDConfig.EndDate.Value, tick.ValidityDate.Value)
 
-            Case GData.GDeclaration.EValidityDateMode.InfoListItem
+            Case GData.GDeclaration.EValidityDateMode.EVDMReferenceList
 
                 Dim iti As New GInfoListItem
 
@@ -93,7 +93,7 @@ Partial Public Class GSaleGenerator
                 ' One night counts as half a day. For example, 3 nights add 1.5 days, and the time
                 ' part is then dropped below.
                 dt = StartDate.AddDays(NumberOfUnit / 2)
-            Case GData.GDeclaration.ERefUnit.Undefined, _
+            Case GData.GDeclaration.ERefUnit.ERUNone, _
             GData.GDeclaration.ERefUnit.Ride, _
             GData.GDeclaration.ERefUnit.Relationship, _
             GData.GDeclaration.ERefUnit.TotDurationUnit

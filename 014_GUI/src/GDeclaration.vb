@@ -10,6 +10,8 @@ Imports GPLApplication
 ''' used to look up messages, so a member's value matters as well as its name.
 ''' </summary>
 Public Module GDeclaration
+    ' The key written in a database field for "no record" (the fields' empty value).
+    Public Const CstDB1EmptyKey As String = ""
 
     Public Enum EGUIObjectProperty
         EGUIOPValue = 1

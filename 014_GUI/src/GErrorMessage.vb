@@ -23,7 +23,7 @@ End Enum
 '
 '-------------------------------------------------------------------------------
 Public Shared Sub Display(ByVal Error_Renamed As GBasic.GError, Optional ByVal WithDetails As Boolean = True, _
-                   Optional ByVal LogPath As String = "")
+                   Optional ByVal LogPath As String = "", Optional ByVal Title As String = "", Optional ByVal Owner As System.Windows.Forms.IWin32Window = Nothing)
 
   Dim Frm As frmError
 
@@ -36,7 +36,9 @@ Public Shared Sub Display(ByVal Error_Renamed As GBasic.GError, Optional ByVal W
     Frm.LogPath = LogPath
     ' Affector l'objet Error a la Form
     Frm.ErrorObject = Error_Renamed
-    Frm.ShowDialog()
+    ' A title given replaces the window's caption; the window is modal to Owner when one is given.
+    If Title <> "" Then Frm.Text = Title
+    Frm.ShowDialog(Owner)
   Else
     Dim MessageTitle As String
     Dim MessageInfos As String

@@ -180,7 +180,7 @@ Public Module GGlobal
     ''' Returns the first text in the given language, or "Unknown name" when none matches.
     ''' </summary>
     Friend Function GetName(ByVal Names() As LocalizedText, ByVal lang As LanguageCodeEnum) As String
-        For Each name In Names
+        For Each name As LocalizedText In Names
             If name.LanguageCode = lang Then
                 Return name.Text
             End If
@@ -234,7 +234,7 @@ Public Module GGlobal
                 lbl.ForeColor = System.Drawing.SystemColors.ControlText
             End If
         Else
-            lbl.ForeColor = Color.Red
+            lbl.ForeColor = System.Drawing.Color.Red
         End If
         Return validity
     End Function

@@ -132,7 +132,7 @@ Partial Class frmMain
             .GenderSpecified = True,
             .Id = Guid.Empty.ToString(),
             .LastName = Me.txtName.Text,
-            .Nationality = GWSDTACommon.CountryCodeEnum.FRA,
+            .Nationality = GWSDTACommon.CountryCodeEnum.FR,
             .NationalitySpecified = True
         }
 
@@ -161,7 +161,7 @@ Partial Class frmMain
             attribute.Key = "WAITING_QUEUE"
 
             Dim attributeName As New GWSDTACommon.LocalizedText()
-            attributeName.LanguageCode = GWSDTACommon.LanguageCodeEnum.eng
+            attributeName.LanguageCode = GWSDTACommon.LanguageCodeEnum.en
             attributeName.Text = "WAITING_QUEUE"
             attribute.Name = New GWSDTACommon.LocalizedText() {attributeName}
 

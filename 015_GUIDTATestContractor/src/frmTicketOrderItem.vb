@@ -253,7 +253,7 @@ Public Class frmTicketOrderItem
 
         With orderItem
             .ProductId = prod.Id
-            .OrderType = OrderTypeCode.Order
+            .OrderType = OrderTypeCode.PRODUCT_ORDER
             If (cmbConsumerCategory.SelectedItem IsNot Nothing) Then
                 .ConsumerCategoryId = DirectCast(cmbConsumerCategory.SelectedItem, ListCategoryItem).category.Id
             End If
@@ -263,7 +263,7 @@ Public Class frmTicketOrderItem
             ' The price is always recorded in CHF.
             .UnitPrice = New Money(numPrice.Value, CurrencyCodeEnum.CHF)
             .Quantity = numQuantity.Value
-            .OrderItems = New List(Of OrderItem).ToArray
+            .OrderItems = New List(Of OrderItem)().ToArray
             Dim start As New List(Of OrderItem)
             For Each item As ListOrderItem In lstAdditionnalProducts.Items
                 start.Add(item.orderItem)

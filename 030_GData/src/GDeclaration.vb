@@ -606,6 +606,11 @@ Public Module GDeclaration
         ETSTSale = 1
         ''' <summary>Cancel Support</summary>
         ETSTCancel = 2
+        ' Names the back office gives them (Support_Code, CSupport_Code of a ticket).
+        Simple = ETSTSale
+        Concession = ETSTCancel
+        TST_Sale = ETSTSale
+        TST_Cancel = ETSTCancel
     End Enum
 
     ''' <summary>
@@ -1981,6 +1986,14 @@ Public Module GDeclaration
         ERUMonth
         ''' <summary>Year</summary>
         ERUYear
+        ''' <summary>Night (half a day); 9 and 10 are the quarter and century of GDCReservation's copy</summary>
+        NightTime = 11
+        ''' <summary>Ride</summary>
+        Ride
+        ''' <summary>Relationship</summary>
+        Relationship
+        ''' <summary>Total duration unit</summary>
+        TotDurationUnit
     End Enum
 
     ''' <summary>

@@ -55,6 +55,10 @@ Public Class GGroup
         Return GGlobal.MTicketGroup.DeleteAllLinkGroup(Me, GCommit, CompanyCode)
     End Function
 
+    Public Shared Function FindByExternalRef(ByVal ExternalRef As GBasic.GBString) As GBasic.GGenericCollection(Of GGroup)
+        Return GGlobal.MTicketGroup.FindGroupByExternalRef(ExternalRef)
+    End Function
+
     Public Function FindLinkTicket(ByVal Ticket As GTicket) As Boolean
         Return GGlobal.MTicketGroup.FindLinkTicket(Me, Ticket)
     End Function

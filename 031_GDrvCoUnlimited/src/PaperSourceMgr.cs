@@ -4,6 +4,7 @@ using GDevice;
 using TorvoZo;
 using TorvoZo.Devices;
 using static TorvoZo.Devices.Co460;
+using TransportOptions = TorvoZo.Devices.Co460.TransportOptions;
 using static GDevice.GDeclaration;
 
 namespace GDrvCoUnlimited

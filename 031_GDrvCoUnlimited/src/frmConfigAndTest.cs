@@ -15,7 +15,9 @@ using GSDControl;
 using TorvoZo.Communications;
 using TorvoZo.Devices;
 using GSDKeyD;
-using TorvoZo.Devices.Co460;
+using static TorvoZo.Devices.Co460;
+using TransportOptions = TorvoZo.Devices.Co460.TransportOptions;
+using GConfig = GBasic.GConfig;
 
 namespace GDrvCoUnlimited
 {
@@ -68,9 +70,9 @@ namespace GDrvCoUnlimited
 
         private void LoadMessages()
         {
-            cmdOK.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eMOk);
-            cmdCancel.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eMCancel);
-            cmdClear.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eMClear);
+            cmdOK.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK);
+            cmdCancel.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel);
+            cmdClear.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClear);
 
             Text = FindMsg(MsgEnum.Title);
 
@@ -522,7 +524,7 @@ namespace GDrvCoUnlimited
             if (ctrl == null) return;
 
             string str = GGlobal.GU.Translator.GetCleanMessage(ctrl.Text) + " : "
-                + GGlobal.GU.Translator.GetGlobalMessage(success ? GUI.GDeclaration.EGGUIDglobalMessages.eMOperationSuccessful : GUI.GDeclaration.EGGUIDglobalMessages.eMOperationFailed);
+                + GGlobal.GU.Translator.GetGlobalMessage(success ? GUI.GDeclaration.EGGUIDglobalMessages.EGUSucceeded : GUI.GDeclaration.EGGUIDglobalMessages.EGUFailed);
             if (!string.IsNullOrEmpty(info))
                 str += " - " + info;
 

@@ -15,7 +15,7 @@ Class DTicket
     Public PriceGroup_Code As String
     Public PriceGroup_CompanyCode As String
     Public MI_ExternalRefs As New GGenericCollection(Of ProductAttribute)
-    Public LinkedTickets As New GGenericCollection(Of GACDTA.InventoryService.AdditionalProductItem)
+    Public LinkedTickets As New GGenericCollection(Of GWSDTACommon.AdditionalProductItem)
 
     ''' <summary>
     ''' Copies every field by hand. A field added to GTicket or DTicket must be added here, or the
@@ -53,7 +53,7 @@ Class DTicket
             .Label.Value = Label.Value
             .LinkedCancelable.Value = LinkedCancelable.Value
             ' The linked items are added as they are, not rebuilt, unlike MI_ExternalRefs below.
-            For Each MyItem As GACDTA.InventoryService.AdditionalProductItem In LinkedTickets
+            For Each MyItem As GWSDTACommon.AdditionalProductItem In LinkedTickets
                 .LinkedTickets.Add(MyItem)
             Next
             .MaxUnit = MaxUnit

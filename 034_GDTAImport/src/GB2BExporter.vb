@@ -35,7 +35,7 @@ Public Class GB2BExporter
     ''' Transfert creates the address first, so its id can go into the new contact.
     ''' </summary>
     Private Function TransfertNew(ByVal B2B As GData.GContractCustomer) As Boolean
-        Dim MyB2B As ContactService.B2BContact = Transfert(B2B)
+        Dim MyB2B As GWSDTACommon.B2BContact = Transfert(B2B)
         Dim Request As New ContactService.CreateContactRequest()
         Request.Contact = MyB2B
         Dim Response As ContactService.CreateContactResponse
@@ -73,12 +73,12 @@ Public Class GB2BExporter
         End Try
         ' Transfert calls CreateContactAddress whenever the customer has any address field, so
         ' this line already makes a remote call before anything is compared.
-        Dim MyB2B As ContactService.B2BContact = Transfert(B2B)
+        Dim MyB2B As GWSDTACommon.B2BContact = Transfert(B2B)
         ' This path returns False without raising ErrorEvent.
-        If Not TypeOf ResponseForGet.Contact Is ContactService.B2BContact Then
+        If Not TypeOf ResponseForGet.Contact Is GWSDTACommon.B2BContact Then
             Return False
         End If
-        Dim ContactResponse As ContactService.B2BContact = ResponseForGet.Contact
+        Dim ContactResponse As GWSDTACommon.B2BContact = ResponseForGet.Contact
         ' Only the first remote address id is compared and updated. Any further ids are ignored.
         If ContactResponse.AddressIds IsNot Nothing Then
             ' CompareAddress also returns False when reading the address fails, so an update is
@@ -104,7 +104,7 @@ Public Class GB2BExporter
             ' With no remote address, one is created only when the customer has address data.
             ' NeedToUpdate then forces the contact update below, even if the compared fields
             ' match.
-            Dim MyAddress As ContactService.Address = BuildAddress(B2B)
+            Dim MyAddress As GWSDTACommon.Address = BuildAddress(B2B)
             If MyAddress IsNot Nothing Then
                 ContactResponse.AddressIds = TransfertAddress(B2B)
                 NeedToUpdate = True
@@ -135,8 +135,8 @@ Public Class GB2BExporter
     ''' Maps the customer to a B2BContact. Empty optional fields stay Nothing. Iban is set only when
     ''' both account codes are filled and the account is found.
     ''' </summary>
-    Private Function Transfert(ByVal B2B As GData.GContractCustomer) As ContactService.B2BContact
-        Dim MyB2B As New ContactService.B2BContact
+    Private Function Transfert(ByVal B2B As GData.GContractCustomer) As GWSDTACommon.B2BContact
+        Dim MyB2B As New GWSDTACommon.B2BContact
         MyB2B.Abbreviation = B2B.Code.Value
         MyB2B.AddressIds = TransfertAddress(B2B)
         If Not String.IsNullOrEmpty(B2B.Mail.Value) Then
@@ -165,7 +165,7 @@ Public Class GB2BExporter
     ''' comparison treats Nothing and "" as equal, so an unset local field matches an empty remote
     ''' one.
     ''' </summary>
-    Private Function CompareContact(ByVal NewOne As ContactService.B2BContact, ByVal OldOne As ContactService.B2BContact) As Boolean
+    Private Function CompareContact(ByVal NewOne As GWSDTACommon.B2BContact, ByVal OldOne As GWSDTACommon.B2BContact) As Boolean
         If NewOne.Abbreviation <> OldOne.Abbreviation Then
             Return False
         End If
@@ -187,10 +187,10 @@ Public Class GB2BExporter
         Return True
     End Function
 
-    Private Function MakeAttributes(ByVal Code As String) As ContactService.ContactAttribute()
+    Private Function MakeAttributes(ByVal Code As String) As GWSDTACommon.ContactAttribute()
         ' MyAttributes(1) has two slots, 0 and 1. Only slot 0 is filled, and slot 1 stays Nothing.
-        Dim MyAttributes(1) As ContactService.ContactAttribute
-        Dim MyAttribute As New ContactService.ContactAttribute
+        Dim MyAttributes(1) As GWSDTACommon.ContactAttribute
+        Dim MyAttribute As New GWSDTACommon.ContactAttribute
         MyAttribute.AttributeKey = "G7B2BCODE"
         MyAttribute.AttributeValue = Code
         MyAttributes(0) = MyAttribute
@@ -204,7 +204,7 @@ Public Class GB2BExporter
     Private Function TransfertAddress(ByVal B2B As GData.GContractCustomer) As String()
         ' Two slots as well, and only slot 0 receives the new id.
         Dim Addresses(1) As String
-        Dim MyAdress As ContactService.Address = BuildAddress(B2B)
+        Dim MyAdress As GWSDTACommon.Address = BuildAddress(B2B)
         If MyAdress Is Nothing Then
             Return Nothing
         End If
@@ -230,7 +230,7 @@ Public Class GB2BExporter
     ''' </summary>
     Private Function CompareAddress(ByVal B2B As GData.GContractCustomer, ByVal AddressId As String) As Boolean
 
-        Dim Builded As ContactService.Address = BuildAddress(B2B)
+        Dim Builded As GWSDTACommon.Address = BuildAddress(B2B)
         If Builded Is Nothing And String.IsNullOrEmpty(AddressId) Then
             Return True
         End If
@@ -278,9 +278,9 @@ Public Class GB2BExporter
     ''' <summary>
     ''' Returns Nothing when all five fields are empty. Otherwise only the filled fields are set.
     ''' </summary>
-    Private Function BuildAddress(ByVal B2B As GData.GContractCustomer) As ContactService.Address
+    Private Function BuildAddress(ByVal B2B As GData.GContractCustomer) As GWSDTACommon.Address
         Dim NeedToSet As Boolean = False
-        Dim MyAdress As New ContactService.Address
+        Dim MyAdress As New GWSDTACommon.Address
         If Not String.IsNullOrEmpty(B2B.Address1.Value) Then
             MyAdress.Address1stLine = B2B.Address1.Value
             NeedToSet = True

@@ -1,4 +1,4 @@
-Imports GACDTA.InventoryService
+Imports GWSDTACommon
 Imports GBasic
 Imports GData
 Imports GDevice

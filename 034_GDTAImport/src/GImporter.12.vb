@@ -14,7 +14,7 @@ Partial Public Class GImporter
     ''' usually after raising ErrorEvent and counting ErrCpt. Tickets are linked to groups only when
     ''' PersistanceDone is True.
     ''' </summary>
-    Private Function MakeTicketCodes(ByVal ContCat As ContractorCatalogue, ByVal cat As GACDTA.InventoryService.Catalog, ByVal Prod As GACDTA.InventoryService.Product, ByVal PersistanceDone As Boolean) As GGenericCollection(Of DTicket)
+    Private Function MakeTicketCodes(ByVal ContCat As ContractorCatalogue, ByVal cat As GWSDTACommon.Catalog, ByVal Prod As GWSDTACommon.Product, ByVal PersistanceDone As Boolean) As GGenericCollection(Of DTicket)
         Dim St As New GGenericCollection(Of DTicket)
         Dim StTemp As New GGenericCollection(Of DTicket)
         Dim CodeStr As New GBasic.GBString
@@ -41,19 +41,19 @@ Partial Public Class GImporter
         Dim PT As GProductType
         Dim DTicket2 As DTicket
 
-        Dim Pack As GACDTA.InventoryService.PackageProduct
-        Dim ticket As GACDTA.InventoryService.TicketProduct
-        Dim merch As GACDTA.InventoryService.MerchandizeProduct
+        Dim Pack As GWSDTACommon.PackageProduct
+        Dim ticket As GWSDTACommon.TicketProduct
+        Dim merch As GWSDTACommon.MerchandizeProduct
 
         ' Only a ticket product with its own product category takes this branch. Tickets without
         ' one fall back to the artificial default category.
-        If Not String.IsNullOrEmpty(Prod.ProductCategoryId) And TypeOf Prod Is GACDTA.InventoryService.TicketProduct Then    ' Ticketproduct, take from Product product category
+        If Not String.IsNullOrEmpty(Prod.ProductCategoryId) And TypeOf Prod Is GWSDTACommon.TicketProduct Then    ' Ticketproduct, take from Product product category
             CodeStr = New GBasic.GBString(GGBasic.FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(Prod.ProductCategoryId)))
             ColProdType = GProductType.FindByExternalRef(CodeStr)
         Else
-            If TypeOf Prod Is GACDTA.InventoryService.TicketProduct Then    ' Ticketproduct, take default product category
+            If TypeOf Prod Is GWSDTACommon.TicketProduct Then    ' Ticketproduct, take default product category
                 CodeStr = New GBasic.GBString(GGBasic.FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(DEFPROCAT)))
-            ElseIf TypeOf Prod Is GACDTA.InventoryService.PackageProduct Then
+            ElseIf TypeOf Prod Is GWSDTACommon.PackageProduct Then
                 Pack = Prod
                 ' A package that fails CheckPackage is rejected with the same message as an
                 ' unsupported product type.
@@ -67,7 +67,7 @@ Partial Public Class GImporter
                     Return New GGenericCollection(Of DTicket)
                 End If
                 CodeStr = New GBasic.GBString(GGBasic.FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(Prod.Id)))
-            ElseIf TypeOf Prod Is GACDTA.InventoryService.MerchandizeProduct Then
+            ElseIf TypeOf Prod Is GWSDTACommon.MerchandizeProduct Then
                 CodeStr = New GBasic.GBString(GGBasic.FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(Prod.Id)))
             Else
                 Dim errmsg As String = GGlobal.MMessage.FindMessage(MsgNumber.ImportMsg, 57) + " (" + Prod.GetType.FullName + ")" + " : " + Me.GetLocText(Prod.Name)
@@ -195,12 +195,12 @@ Partial Public Class GImporter
         Val = Nothing
         Fee = False
         JustManual = False
-        If TypeOf Prod Is GACDTA.InventoryService.MerchandizeProduct Then
+        If TypeOf Prod Is GWSDTACommon.MerchandizeProduct Then
             merch = Prod
             JustManual = merch.IsAdditionalProductOnly
         End If
         supp = Nothing
-        If TypeOf Prod Is GACDTA.InventoryService.TicketProduct Then
+        If TypeOf Prod Is GWSDTACommon.TicketProduct Then
             ticket = Prod
             ' Only a ticket with a validity category gets a validity. Without one, Val stays
             ' Nothing and the product is rejected below.
@@ -399,7 +399,7 @@ Partial Public Class GImporter
         ' Runs whether or not the tickets were persisted.
         AttributeManager(ContCat.CatalogId, Prod, St)
 
-        If TypeOf Prod Is GACDTA.InventoryService.TicketProduct Then
+        If TypeOf Prod Is GWSDTACommon.TicketProduct Then
             ticket = Prod
             If Not ticket.AdditionalProductItems Is Nothing AndAlso ticket.AdditionalProductItems.Length > 0 Then
                 For Each ap In ticket.AdditionalProductItems
@@ -426,7 +426,7 @@ Partial Public Class GImporter
         NoCoding = False
         Pap = False
         Fee = True
-        If TypeOf Prod Is GACDTA.InventoryService.TicketProduct Then
+        If TypeOf Prod Is GWSDTACommon.TicketProduct Then
             Fee = False
         End If
 
@@ -439,14 +439,14 @@ Partial Public Class GImporter
                 End If
             Next
         Else
-            If TypeOf Prod Is GACDTA.InventoryService.TicketProduct Then
+            If TypeOf Prod Is GWSDTACommon.TicketProduct Then
                 ticket = Prod
                 If Not ticket.Coding Then
                     NoCoding = True
                 End If
             End If
         End If
-        If TypeOf Prod Is GACDTA.InventoryService.PackageProduct Then
+        If TypeOf Prod Is GWSDTACommon.PackageProduct Then
             Pap = True
             Fee = False
 
@@ -484,7 +484,7 @@ Partial Public Class GImporter
     ''' test passes are skipped.
     ''' </summary>
     Public Function CheckContractors(ByVal WithVersionCheck As Boolean, ByRef NothingToDo As Boolean) As Boolean
-        Dim cat As GACDTA.InventoryService.Catalog
+        Dim cat As GWSDTACommon.Catalog
         ' NothingToDo starts True only with a version check, and any catalog whose version test
         ' fails clears it. With the check on and every catalog current, the result is False with
         ' NothingToDo True, meaning nothing to import rather than a failure.
@@ -527,7 +527,7 @@ Partial Public Class GImporter
         Return Not NothingToDo
     End Function
 
-    Private Function CheckCatalog(ByVal ContractorId As String, ByVal Cat As GACDTA.InventoryService.Catalog) As Boolean
+    Private Function CheckCatalog(ByVal ContractorId As String, ByVal Cat As GWSDTACommon.Catalog) As Boolean
 
         If Cat Is Nothing Then
             GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 9), GError.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
@@ -541,7 +541,7 @@ Partial Public Class GImporter
         If Cat.PrintMasks Is Nothing OrElse Cat.PrintMasks.Length = 0 Then
             If Not Cat.Products Is Nothing Then
                 For Each prod In Cat.Products
-                    If TypeOf prod Is GACDTA.InventoryService.TicketProduct Then
+                    If TypeOf prod Is GWSDTACommon.TicketProduct Then
                         hasticket = True
                     End If
                 Next

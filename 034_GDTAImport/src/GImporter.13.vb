@@ -1,4 +1,4 @@
-Imports GACDTA.InventoryService
+Imports GWSDTACommon
 Imports GData.GDeclaration
 
 Partial Public Class GImporter
@@ -180,10 +180,10 @@ Partial Public Class GImporter
         End If
     End Function
 #Region "Label"
-    Private Sub LabelTicket(ByVal Ticket As GData.GTicket, ByVal dtaProduct() As Global.GACDTA.InventoryService.LocalizedText)
+    Private Sub LabelTicket(ByVal Ticket As GData.GTicket, ByVal dtaProduct() As Global.GWSDTACommon.LocalizedText)
         Call LabelTicket(Ticket, dtaProduct, Nothing)
     End Sub
-    Private Sub LabelTicket(ByVal Ticket As GData.GTicket, ByVal dtaProduct() As Global.GACDTA.InventoryService.LocalizedText, ByVal dtaConsumer() As Global.GACDTA.InventoryService.LocalizedText)
+    Private Sub LabelTicket(ByVal Ticket As GData.GTicket, ByVal dtaProduct() As Global.GWSDTACommon.LocalizedText, ByVal dtaConsumer() As Global.GWSDTACommon.LocalizedText)
         If dtaProduct Is Nothing Then
             Return
         End If
@@ -214,7 +214,7 @@ Partial Public Class GImporter
             End If
         Next
     End Sub
-    Private Sub LabelCustomer(ByVal Consumer As GData.GCustomerType, ByVal dtaConsumer() As Global.GACDTA.InventoryService.LocalizedText)
+    Private Sub LabelCustomer(ByVal Consumer As GData.GCustomerType, ByVal dtaConsumer() As Global.GWSDTACommon.LocalizedText)
         If dtaConsumer Is Nothing Then
             Return
         End If
@@ -255,7 +255,7 @@ Partial Public Class GImporter
             End If
         Next
     End Sub
-    Private Sub LabelProductType(ByVal productType As GData.GProductType, ByVal loct1() As Global.GACDTA.InventoryService.LocalizedText)
+    Private Sub LabelProductType(ByVal productType As GData.GProductType, ByVal loct1() As Global.GWSDTACommon.LocalizedText)
         If loct1 Is Nothing Then
             Return
         End If
@@ -278,7 +278,7 @@ Partial Public Class GImporter
             End If
         Next
     End Sub
-    Private Sub LabelProductType(ByVal productType As GData.GProductType, ByVal loct1() As Global.GACDTA.InventoryService.LocalizedText, ByVal Loct2() As Global.GACDTA.InventoryService.LocalizedText)
+    Private Sub LabelProductType(ByVal productType As GData.GProductType, ByVal loct1() As Global.GWSDTACommon.LocalizedText, ByVal Loct2() As Global.GWSDTACommon.LocalizedText)
         If loct1 Is Nothing Then
             Return
         End If
@@ -326,8 +326,8 @@ Partial Public Class GImporter
         Next
     End Sub
 
-    Private Sub LabelPriceCategory(ByVal priceCategory As GData.GPriceGroup, ByVal dtaPrice() As Global.GACDTA.InventoryService.LocalizedText, ByVal dtaContractor() As Global.GACDTA.InventoryService.LocalizedText)
-        Dim locList() As Global.GACDTA.InventoryService.LocalizedText
+    Private Sub LabelPriceCategory(ByVal priceCategory As GData.GPriceGroup, ByVal dtaPrice() As Global.GWSDTACommon.LocalizedText, ByVal dtaContractor() As Global.GWSDTACommon.LocalizedText)
+        Dim locList() As Global.GWSDTACommon.LocalizedText
         ' With one price category it is named by the contractor's texts; with several, each
         ' category takes its own price texts. MultiplePriceCategories must be set before this is
         ' called.
@@ -339,7 +339,7 @@ Partial Public Class GImporter
 
         LabelPriceCategory(priceCategory, locList)
     End Sub
-    Private Sub LabelPriceCategory(ByVal priceCategory As GData.GPriceGroup, ByVal locn() As Global.GACDTA.InventoryService.LocalizedText)
+    Private Sub LabelPriceCategory(ByVal priceCategory As GData.GPriceGroup, ByVal locn() As Global.GWSDTACommon.LocalizedText)
         If locn Is Nothing Then
             Return
         End If
@@ -363,7 +363,7 @@ Partial Public Class GImporter
         Next
 
     End Sub
-    Private Sub LabelValidity(ByVal Validity As GData.GValidity, ByVal dtaValidity() As Global.GACDTA.InventoryService.LocalizedText)
+    Private Sub LabelValidity(ByVal Validity As GData.GValidity, ByVal dtaValidity() As Global.GWSDTACommon.LocalizedText)
         If dtaValidity Is Nothing Then
             Return
         End If
@@ -404,8 +404,8 @@ Partial Public Class GImporter
 #End Region
     Private Function GetPriceList(ByVal Id As String) As PriceList
         ' Obtains price list from DTA service
-        Dim reqPrice As New GACDTA.InventoryService.GetPriceListRequest
-        Dim respPrice As GACDTA.InventoryService.GetPriceListResponse
+        Dim reqPrice As New GWSDTACommon.GetPriceListRequest
+        Dim respPrice As GWSDTACommon.GetPriceListResponse
 
         reqPrice.PriceListId = Id
         ' Any exception, such as one caused by an unknown id, yields Nothing.
@@ -441,8 +441,8 @@ Partial Public Class GImporter
         Return (grCol.Item(1))
     End Function
     Private Function GetCatalog(ByVal CatalogId As String) As Catalog
-        Dim reqCat As New GACDTA.InventoryService.GetCatalogRequest
-        Dim respCat As New GACDTA.InventoryService.GetCatalogResponse
+        Dim reqCat As New GWSDTACommon.GetCatalogRequest
+        Dim respCat As New GWSDTACommon.GetCatalogResponse
         reqCat.ProductSearchCriteria = New ProductSearchCriteria
         reqCat.ProductSearchCriteria.CatalogId = CatalogId
 
@@ -459,15 +459,15 @@ Partial Public Class GImporter
 
         Return (respCat.Catalog)
     End Function
-    Private Function GetPrice(prod As GACDTA.InventoryService.Product, consumerId As String, priceId As String, ByRef UnitPrice As Decimal) As Boolean
+    Private Function GetPrice(prod As GWSDTACommon.Product, consumerId As String, priceId As String, ByRef UnitPrice As Decimal) As Boolean
         ' use calculate price web service to obtain the price
-        Dim req As New GACDTA.InventoryService.CalculatePriceRequest
+        Dim req As New GWSDTACommon.CalculatePriceRequest
         If Not String.IsNullOrEmpty(consumerId) Then
             req.ConsumerCategoryId = consumerId
         End If
         ' Enum.Parse throws when the stored ISO code is not a CurrencyCodeEnum name, and this line
         ' is outside the Try. The main currency must already be set, as CheckContractor does.
-        req.CurrencyCode = [Enum].Parse(GetType(GACDTA.InventoryService.CurrencyCodeEnum), GGlobal.MyGdata.GD.MainCurrency.CodeIso.Value)
+        req.CurrencyCode = [Enum].Parse(GetType(GWSDTACommon.CurrencyCodeEnum), GGlobal.MyGdata.GD.MainCurrency.CodeIso.Value)
         req.DepotTicket = False
         req.OrderDate = Now.ToUniversalTime
         req.OrderDateSpecified = True
@@ -484,7 +484,7 @@ Partial Public Class GImporter
 
         ' On any service failure the method returns False and leaves UnitPrice unchanged.
         Try
-            Dim resp As GACDTA.InventoryService.CalculatePriceResponse = GGlobal.InvServ.CalculatePrice(req)
+            Dim resp As GWSDTACommon.CalculatePriceResponse = GGlobal.InvServ.CalculatePrice(req)
             UnitPrice = resp.CalculatedPrice.BestPrice.Amount
             Return (True)
         Catch ex As Exception
@@ -492,7 +492,7 @@ Partial Public Class GImporter
             Return (False)
         End Try
     End Function
-    Private Function GetAttributeType(Catalog As GACDTA.InventoryService.Catalog, AttTypeId As String) As AttributeType
+    Private Function GetAttributeType(Catalog As GWSDTACommon.Catalog, AttTypeId As String) As AttributeType
 
         ' A catalogue without attribute types yields Nothing.
         If Catalog.AttributeTypes Is Nothing = False Then
@@ -548,7 +548,7 @@ Partial Public Class GImporter
         Return (Nothing)
     End Function
 
-    Private Function GetPrintMask(Catalog As GACDTA.InventoryService.Catalog, PrintMaskId As String) As PrintMask
+    Private Function GetPrintMask(Catalog As GWSDTACommon.Catalog, PrintMaskId As String) As PrintMask
 
         ' A catalogue without print masks yields Nothing.
         If Catalog.PrintMasks Is Nothing = False Then
@@ -611,7 +611,7 @@ Partial Public Class GImporter
             Return (False)
         End If
     End Function
-    Private Function GetLinkedProduct(ContCat As ContractorCatalogue, ap As GACDTA.InventoryService.AdditionalProductItem, ConsumerExternalRef As String) As GData.GTicket
+    Private Function GetLinkedProduct(ContCat As ContractorCatalogue, ap As GWSDTACommon.AdditionalProductItem, ConsumerExternalRef As String) As GData.GTicket
         Dim linkedProductRef As New GBasic.GBString(GBasic.GGBasic.FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(ap.ProductId)))
         ' When several products share the reference, the one returned is the one whose customer
         ' type external reference equals the catalogue id combined with ConsumerExternalRef.
@@ -659,7 +659,7 @@ Partial Public Class GImporter
 
         Return Nothing
     End Function
-    Private Function GetProduct(ContCat As ContractorCatalogue, prod As GACDTA.InventoryService.Product, ConsumerExternalRef As String) As GData.GTicket
+    Private Function GetProduct(ContCat As ContractorCatalogue, prod As GWSDTACommon.Product, ConsumerExternalRef As String) As GData.GTicket
         Dim catalogId As New GBasic.GBString(GBasic.GGBasic.FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(prod.Id)))
         Dim genericProdCol As GBasic.GGenericCollection(Of GData.GTicket) = GData.GTicket.FindByExternalRef(catalogId)
         Dim genericProd As GData.GTicket
@@ -686,7 +686,7 @@ Partial Public Class GImporter
         End If
         Return (Nothing)
     End Function
-    Private Function GetProductCategory(Cat As GACDTA.InventoryService.Catalog, Id As String) As GACDTA.InventoryService.Category
+    Private Function GetProductCategory(Cat As GWSDTACommon.Catalog, Id As String) As GWSDTACommon.Category
         If Cat Is Nothing Then
             Return (Nothing)
         End If

@@ -65,9 +65,9 @@ Partial Public Class GImporter
     ''' equals ConsumerId. Returns Nothing when the list is absent or nothing matches. Catalog
     ''' itself must not be Nothing.
     ''' </summary>
-    Private Function GetConsumer(ByVal Catalog As GACDTA.InventoryService.Catalog, ByVal ConsumerId As String) As GACDTA.InventoryService.Category
+    Private Function GetConsumer(ByVal Catalog As GWSDTACommon.Catalog, ByVal ConsumerId As String) As GWSDTACommon.Category
         If Catalog.ConsumerCategories IsNot Nothing Then
-            For Each consumer As GACDTA.InventoryService.Category In Catalog.ConsumerCategories
+            For Each consumer As GWSDTACommon.Category In Catalog.ConsumerCategories
                 If consumer.Id = ConsumerId Then
                     Return consumer
                 End If
@@ -81,11 +81,11 @@ Partial Public Class GImporter
     ''' Nothing. Every entry is cast to ValidityCategory, so an entry of another Category type
     ''' raises InvalidCastException instead of being skipped.
     ''' </summary>
-    Private Function GetValidity(ByVal Catalog As GACDTA.InventoryService.Catalog, ByVal ValidityId As String) As GACDTA.InventoryService.ValidityCategory
+    Private Function GetValidity(ByVal Catalog As GWSDTACommon.Catalog, ByVal ValidityId As String) As GWSDTACommon.ValidityCategory
         If Catalog.ValidityCategories IsNot Nothing Then
-            Dim validity As GACDTA.InventoryService.ValidityCategory
-            For Each category As GACDTA.InventoryService.Category In Catalog.ValidityCategories
-                validity = CType(CObj(category), GACDTA.InventoryService.ValidityCategory)
+            Dim validity As GWSDTACommon.ValidityCategory
+            For Each category As GWSDTACommon.Category In Catalog.ValidityCategories
+                validity = CType(CObj(category), GWSDTACommon.ValidityCategory)
                 If validity.Id = ValidityId Then
                     Return validity
                 End If
@@ -171,11 +171,11 @@ Partial Public Class GImporter
     ''' Resolves only the two placeholders filled from the main currency. Their text is taken from
     ''' the current main currency at call time. Every other placeholder yields an empty string.
     ''' </summary>
-    Private Function GetPlaceHolderValue(ByVal DtaPlaceHolder As GACDTA.InventoryService.TextPrintItemPlaceHolder) As String
+    Private Function GetPlaceHolderValue(ByVal DtaPlaceHolder As GWSDTACommon.TextPrintItemPlaceHolder) As String
         Select Case DtaPlaceHolder.PlaceHolder
-            Case CType(14, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(14, GWSDTACommon.TextPlaceHolderEnum)
                 Return GGlobal.MyGdata.GD.MainCurrency.CodeIso.Value
-            Case CType(15, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(15, GWSDTACommon.TextPlaceHolderEnum)
                 Return GGlobal.MyGdata.GD.MainCurrency.CodeAlpha.Value
             Case Else
                 Return ""
@@ -187,138 +187,138 @@ Partial Public Class GImporter
     ''' gets no field, and callers cannot tell a traced unsupported value from an unknown one.
     ''' Isdate is True only for 7, 45, 57, 58, 59 and 60.
     ''' </summary>
-    Private Function GetPlaceHolder(ByVal DtaPlaceHolder As GACDTA.InventoryService.TextPlaceHolderEnum, ByRef Isdate As Boolean) As GData.GDeclaration.EInfoCode
+    Private Function GetPlaceHolder(ByVal DtaPlaceHolder As GWSDTACommon.TextPlaceHolderEnum, ByRef Isdate As Boolean) As GData.GDeclaration.EInfoCode
         ' Reset first so that every path, including Case Else, leaves a defined value in the
         ' caller's variable.
         Isdate = False
         Select Case DtaPlaceHolder
-            Case CType(65, GACDTA.InventoryService.TextPlaceHolderEnum), CType(66, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(65, GWSDTACommon.TextPlaceHolderEnum), CType(66, GWSDTACommon.TextPlaceHolderEnum)
                 ' Known but unsupported placeholders are written to the trace at level 2 and
                 ' produce 0. Values that reach Case Else produce 0 without any trace.
                 GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
                 Return CType(0, GData.GDeclaration.EInfoCode)
-            Case CType(55, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(55, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(99, GData.GDeclaration.EInfoCode)
             ' Several external values share one local code: 21, 25 and 34 give 34; 23 and 24 give
             ' 37; 35 and 43 give 62; 5 and 12 give 104. The reverse mapping is therefore not
             ' unique.
-            Case CType(25, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(25, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(34, GData.GDeclaration.EInfoCode)
-            Case CType(24, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(24, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(37, GData.GDeclaration.EInfoCode)
-            Case CType(21, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(21, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(34, GData.GDeclaration.EInfoCode)
-            Case CType(23, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(23, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(37, GData.GDeclaration.EInfoCode)
-            Case CType(34, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(34, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(34, GData.GDeclaration.EInfoCode)
-            Case CType(26, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(26, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(83, GData.GDeclaration.EInfoCode)
-            Case CType(27, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(27, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(84, GData.GDeclaration.EInfoCode)
-            Case CType(28, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(28, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(85, GData.GDeclaration.EInfoCode)
-            Case CType(30, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(30, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(86, GData.GDeclaration.EInfoCode)
-            Case CType(31, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(31, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(87, GData.GDeclaration.EInfoCode)
-            Case CType(32, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(32, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(88, GData.GDeclaration.EInfoCode)
-            Case CType(43, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(43, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(62, GData.GDeclaration.EInfoCode)
-            Case CType(38, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(38, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(64, GData.GDeclaration.EInfoCode)
-            Case CType(35, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(35, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(62, GData.GDeclaration.EInfoCode)
-            Case CType(40, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(40, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(63, GData.GDeclaration.EInfoCode)
-            Case CType(19, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(19, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(6, GData.GDeclaration.EInfoCode)
-            Case CType(18, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(18, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(5, GData.GDeclaration.EInfoCode)
-            Case CType(17, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(17, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(4, GData.GDeclaration.EInfoCode)
-            Case CType(16, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(16, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(3, GData.GDeclaration.EInfoCode)
-            Case CType(9, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(9, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(12, GData.GDeclaration.EInfoCode)
             ' 7 and 60 both give 25, and 58 and 59 both give 23, always with Isdate set.
-            Case CType(7, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(7, GWSDTACommon.TextPlaceHolderEnum)
                 Isdate = True
                 Return CType(25, GData.GDeclaration.EInfoCode)
-            Case CType(6, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(6, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(105, GData.GDeclaration.EInfoCode)
-            Case CType(5, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(5, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(104, GData.GDeclaration.EInfoCode)
-            Case CType(12, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(12, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(104, GData.GDeclaration.EInfoCode)
-            Case CType(10, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(10, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(43, GData.GDeclaration.EInfoCode)
-            Case CType(11, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(11, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(44, GData.GDeclaration.EInfoCode)
-            Case CType(59, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(59, GWSDTACommon.TextPlaceHolderEnum)
                 Isdate = True
                 Return CType(23, GData.GDeclaration.EInfoCode)
-            Case CType(60, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(60, GWSDTACommon.TextPlaceHolderEnum)
                 Isdate = True
                 Return CType(25, GData.GDeclaration.EInfoCode)
-            Case CType(57, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(57, GWSDTACommon.TextPlaceHolderEnum)
                 Isdate = True
                 Return CType(22, GData.GDeclaration.EInfoCode)
-            Case CType(58, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(58, GWSDTACommon.TextPlaceHolderEnum)
                 Isdate = True
                 Return CType(23, GData.GDeclaration.EInfoCode)
-            Case CType(3, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(3, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(39, GData.GDeclaration.EInfoCode)
-            Case CType(0, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(0, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(10, GData.GDeclaration.EInfoCode)
-            Case CType(2, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(2, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(77, GData.GDeclaration.EInfoCode)
-            Case CType(4, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(4, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(82, GData.GDeclaration.EInfoCode)
-            Case CType(20, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(20, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(8, GData.GDeclaration.EInfoCode)
-            Case CType(47, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(47, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(89, GData.GDeclaration.EInfoCode)
-            Case CType(48, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(48, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(90, GData.GDeclaration.EInfoCode)
-            Case CType(49, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(49, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(91, GData.GDeclaration.EInfoCode)
-            Case CType(50, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(50, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(92, GData.GDeclaration.EInfoCode)
-            Case CType(45, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(45, GWSDTACommon.TextPlaceHolderEnum)
                 Isdate = True
                 Return CType(93, GData.GDeclaration.EInfoCode)
-            Case CType(51, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(51, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(94, GData.GDeclaration.EInfoCode)
-            Case CType(52, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(52, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(95, GData.GDeclaration.EInfoCode)
-            Case CType(37, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(37, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(96, GData.GDeclaration.EInfoCode)
-            Case CType(46, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(46, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(97, GData.GDeclaration.EInfoCode)
-            Case CType(53, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(53, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(98, GData.GDeclaration.EInfoCode)
-            Case CType(13, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(13, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(29, GData.GDeclaration.EInfoCode)
-            Case CType(70, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(70, GWSDTACommon.TextPlaceHolderEnum)
                 Return CType(79, GData.GDeclaration.EInfoCode)
-            Case CType(39, GACDTA.InventoryService.TextPlaceHolderEnum), CType(41, GACDTA.InventoryService.TextPlaceHolderEnum), CType(44, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(39, GWSDTACommon.TextPlaceHolderEnum), CType(41, GWSDTACommon.TextPlaceHolderEnum), CType(44, GWSDTACommon.TextPlaceHolderEnum)
                 GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
                 Return CType(0, GData.GDeclaration.EInfoCode)
-            Case CType(36, GACDTA.InventoryService.TextPlaceHolderEnum), CType(42, GACDTA.InventoryService.TextPlaceHolderEnum), CType(54, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(36, GWSDTACommon.TextPlaceHolderEnum), CType(42, GWSDTACommon.TextPlaceHolderEnum), CType(54, GWSDTACommon.TextPlaceHolderEnum)
                 GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
                 Return CType(0, GData.GDeclaration.EInfoCode)
-            Case CType(22, GACDTA.InventoryService.TextPlaceHolderEnum), CType(33, GACDTA.InventoryService.TextPlaceHolderEnum), CType(56, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(22, GWSDTACommon.TextPlaceHolderEnum), CType(33, GWSDTACommon.TextPlaceHolderEnum), CType(56, GWSDTACommon.TextPlaceHolderEnum)
                 GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
                 Return CType(0, GData.GDeclaration.EInfoCode)
-            Case CType(8, GACDTA.InventoryService.TextPlaceHolderEnum), CType(29, GACDTA.InventoryService.TextPlaceHolderEnum), CType(71, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(8, GWSDTACommon.TextPlaceHolderEnum), CType(29, GWSDTACommon.TextPlaceHolderEnum), CType(71, GWSDTACommon.TextPlaceHolderEnum)
                 GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
                 Return CType(0, GData.GDeclaration.EInfoCode)
-            Case CType(67, GACDTA.InventoryService.TextPlaceHolderEnum), CType(68, GACDTA.InventoryService.TextPlaceHolderEnum), CType(69, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(67, GWSDTACommon.TextPlaceHolderEnum), CType(68, GWSDTACommon.TextPlaceHolderEnum), CType(69, GWSDTACommon.TextPlaceHolderEnum)
                 GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
                 Return CType(0, GData.GDeclaration.EInfoCode)
-            Case CType(73, GACDTA.InventoryService.TextPlaceHolderEnum)
+            Case CType(73, GWSDTACommon.TextPlaceHolderEnum)
                 GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
                 Return CType(0, GData.GDeclaration.EInfoCode)
             Case Else
@@ -326,7 +326,7 @@ Partial Public Class GImporter
         End Select
     End Function
 
-    Private Function GetLocText(ByVal LocText As GACDTA.InventoryService.LocalizedText()) As String
+    Private Function GetLocText(ByVal LocText As GWSDTACommon.LocalizedText()) As String
         Return GGlobal.GetText(LocText)
     End Function
 
@@ -334,7 +334,7 @@ Partial Public Class GImporter
     ''' Always adds a leading space and brackets, even when the text is empty. "Adult" becomes "
     ''' (Adult)" and an empty text becomes " ()".
     ''' </summary>
-    Private Function GetLocBracedText(ByVal LocText As GACDTA.InventoryService.LocalizedText()) As String
+    Private Function GetLocBracedText(ByVal LocText As GWSDTACommon.LocalizedText()) As String
         Return " (" & GGlobal.GetText(LocText) & ")"
     End Function
 
@@ -350,7 +350,7 @@ Partial Public Class GImporter
     ''' means either no match or a match that cannot be returned as fixed text. VariableAttribute
     ''' tells these two cases apart.
     ''' </summary>
-    Private Function getAttributeValue(ByVal Product As GACDTA.InventoryService.Product, ByVal Key As String, ByVal ConsumerId As String, ByVal PriceCatId As String, ByRef VariableAttribute As Boolean) As String
+    Private Function getAttributeValue(ByVal Product As GWSDTACommon.Product, ByVal Key As String, ByVal ConsumerId As String, ByVal PriceCatId As String, ByRef VariableAttribute As Boolean) As String
         ' VariableAttribute is only assigned further down, so these early returns leave the
         ' caller's value unchanged.
         If Product Is Nothing Then
@@ -361,7 +361,7 @@ Partial Public Class GImporter
         End If
         VariableAttribute = False
         Dim matches As Boolean
-        For Each item As GACDTA.InventoryService.AttributeMapItem In Product.Attributes
+        For Each item As GWSDTACommon.AttributeMapItem In Product.Attributes
             If item.Value.Attribute.Key = Key Then
                 ' Each entry with the right key starts as a match and is ruled out only by a
                 ' conflicting category.
@@ -379,8 +379,8 @@ Partial Public Class GImporter
                     ' The first matching entry that is fixed and holds a StringAttributeValue
                     ' wins, so entry order in Product.Attributes decides between several such
                     ' matches. And evaluates both operands.
-                    If Not item.Value.Attribute.IsVariable And TypeOf item.Value.Attribute.Value Is GACDTA.InventoryService.StringAttributeValue Then
-                        Return CType(item.Value.Attribute.Value, GACDTA.InventoryService.StringAttributeValue).Value
+                    If Not item.Value.Attribute.IsVariable And TypeOf item.Value.Attribute.Value Is GWSDTACommon.StringAttributeValue Then
+                        Return CType(item.Value.Attribute.Value, GWSDTACommon.StringAttributeValue).Value
                     End If
                     ' A matching entry that is variable or not a string value only sets the flag,
                     ' and the search goes on. A later fixed string match still returns its value,

@@ -9,7 +9,7 @@ Imports GBasic.GGBasic
 Imports GData.GDeclaration
 Imports SelraLia
 
-Imports GACDTA.InventoryService
+Imports GWSDTACommon
 
 Partial Public Class GImporter
 
@@ -351,7 +351,7 @@ Partial Public Class GImporter
         Return True
     End Function
 
-    Private Function ImportValidityCalendar(ByVal Contcat As ContractorCatalogue, ByVal cat As GACDTA.InventoryService.Catalog) As Boolean
+    Private Function ImportValidityCalendar(ByVal Contcat As ContractorCatalogue, ByVal cat As GWSDTACommon.Catalog) As Boolean
         Dim ret As Boolean
 
         ' Each run adds new calendars without looking up existing ones by external reference.
@@ -420,7 +420,7 @@ Partial Public Class GImporter
 
     End Function
 
-    Private Function MakeFlexiblePeriods(ByVal tp As GACDTA.InventoryService.TimePeriod, ByVal Cat As Catalog) As List(Of TmpPeriod)
+    Private Function MakeFlexiblePeriods(ByVal tp As GWSDTACommon.TimePeriod, ByVal Cat As Catalog) As List(Of TmpPeriod)
 
         Dim periodList As List(Of TmpPeriod) = Nothing
 

@@ -45,8 +45,8 @@ Partial Public Class GImporter
     ''' Either referenced period that is missing or cannot be expanded makes the whole node
     ''' return Nothing. The node never falls back to one side.
     ''' </summary>
-    Private Function MakePeriodsFromOrNode(ByVal atn As GACDTA.InventoryService.OrTimePeriodNode, ByVal Cat As GACDTA.InventoryService.Catalog) As List(Of TmpPeriod)
-        Dim tp1 As GACDTA.InventoryService.TimePeriod = Me.GetTimePeriod(Cat, atn.TimePeriod1Id)
+    Private Function MakePeriodsFromOrNode(ByVal atn As GWSDTACommon.OrTimePeriodNode, ByVal Cat As GWSDTACommon.Catalog) As List(Of TmpPeriod)
+        Dim tp1 As GWSDTACommon.TimePeriod = Me.GetTimePeriod(Cat, atn.TimePeriod1Id)
         If tp1 Is Nothing Then
             Return Nothing
         End If
@@ -54,7 +54,7 @@ Partial Public Class GImporter
         If lst1 Is Nothing Then
             Return Nothing
         End If
-        Dim tp2 As GACDTA.InventoryService.TimePeriod = Me.GetTimePeriod(Cat, atn.TimePeriod2Id)
+        Dim tp2 As GWSDTACommon.TimePeriod = Me.GetTimePeriod(Cat, atn.TimePeriod2Id)
         If tp2 Is Nothing Then
             Return Nothing
         End If
@@ -132,7 +132,7 @@ Partial Public Class GImporter
     ''' harmless because the second Remove finds nothing. Only the keys matter, since every
     ''' value is True.
     ''' </summary>
-    Private Function GetForbidenDay(ByVal wp As GACDTA.InventoryService.WeekdayTimePeriodSeries) As Generic.Dictionary(Of DayOfWeek, Boolean)
+    Private Function GetForbidenDay(ByVal wp As GWSDTACommon.WeekdayTimePeriodSeries) As Generic.Dictionary(Of DayOfWeek, Boolean)
         Dim dctRes As New Generic.Dictionary(Of DayOfWeek, Boolean)
         dctRes.Add(DayOfWeek.Friday, True)
         dctRes.Add(DayOfWeek.Monday, True)
@@ -141,21 +141,21 @@ Partial Public Class GImporter
         dctRes.Add(DayOfWeek.Thursday, True)
         dctRes.Add(DayOfWeek.Tuesday, True)
         dctRes.Add(DayOfWeek.Wednesday, True)
-        For Each ds As GACDTA.InventoryService.DayOfWeekEnum In wp.Weekdays
+        For Each ds As GWSDTACommon.DayOfWeekEnum In wp.Weekdays
             Select Case ds
-                Case GACDTA.InventoryService.DayOfWeekEnum.Friday
+                Case GWSDTACommon.DayOfWeekEnum.Friday
                     dctRes.Remove(DayOfWeek.Friday)
-                Case GACDTA.InventoryService.DayOfWeekEnum.Monday
+                Case GWSDTACommon.DayOfWeekEnum.Monday
                     dctRes.Remove(DayOfWeek.Monday)
-                Case GACDTA.InventoryService.DayOfWeekEnum.Saturday
+                Case GWSDTACommon.DayOfWeekEnum.Saturday
                     dctRes.Remove(DayOfWeek.Saturday)
-                Case GACDTA.InventoryService.DayOfWeekEnum.Sunday
+                Case GWSDTACommon.DayOfWeekEnum.Sunday
                     dctRes.Remove(DayOfWeek.Sunday)
-                Case GACDTA.InventoryService.DayOfWeekEnum.Thursday
+                Case GWSDTACommon.DayOfWeekEnum.Thursday
                     dctRes.Remove(DayOfWeek.Thursday)
-                Case GACDTA.InventoryService.DayOfWeekEnum.Tuesday
+                Case GWSDTACommon.DayOfWeekEnum.Tuesday
                     dctRes.Remove(DayOfWeek.Tuesday)
-                Case GACDTA.InventoryService.DayOfWeekEnum.Wednesday
+                Case GWSDTACommon.DayOfWeekEnum.Wednesday
                     dctRes.Remove(DayOfWeek.Wednesday)
             End Select
         Next
@@ -167,19 +167,19 @@ Partial Public Class GImporter
     ''' period id. Callers must check for Nothing. Each id is resolved once, and ids with no
     ''' matching time period are left out.
     ''' </summary>
-    Private Function GetValidityPeriodList(ByVal cat As GACDTA.InventoryService.Catalog) As Generic.Dictionary(Of String, GACDTA.InventoryService.TimePeriod)
-        Dim Dct As Generic.Dictionary(Of String, GACDTA.InventoryService.TimePeriod) = Nothing
+    Private Function GetValidityPeriodList(ByVal cat As GWSDTACommon.Catalog) As Generic.Dictionary(Of String, GWSDTACommon.TimePeriod)
+        Dim Dct As Generic.Dictionary(Of String, GWSDTACommon.TimePeriod) = Nothing
         If cat.Products IsNot Nothing AndAlso cat.Products.Length > 0 Then
             Dim Lst As New List(Of String)
-            For Each prd As GACDTA.InventoryService.Product In cat.Products
-                If TypeOf prd Is GACDTA.InventoryService.MerchandizeProduct Then
-                    Dim mcp As GACDTA.InventoryService.MerchandizeProduct = DirectCast(prd, GACDTA.InventoryService.MerchandizeProduct)
+            For Each prd As GWSDTACommon.Product In cat.Products
+                If TypeOf prd Is GWSDTACommon.MerchandizeProduct Then
+                    Dim mcp As GWSDTACommon.MerchandizeProduct = DirectCast(prd, GWSDTACommon.MerchandizeProduct)
                     If Not String.IsNullOrEmpty(mcp.IssueValidityPeriodId) Then
                         If Dct Is Nothing Then
-                            Dct = New Generic.Dictionary(Of String, GACDTA.InventoryService.TimePeriod)
+                            Dct = New Generic.Dictionary(Of String, GWSDTACommon.TimePeriod)
                         End If
                         If Not Dct.ContainsKey(mcp.IssueValidityPeriodId) Then
-                            Dim tp As GACDTA.InventoryService.TimePeriod = Me.GetTimePeriod(cat, mcp.IssueValidityPeriodId)
+                            Dim tp As GWSDTACommon.TimePeriod = Me.GetTimePeriod(cat, mcp.IssueValidityPeriodId)
                             If tp IsNot Nothing Then
                                 Dct.Add(mcp.IssueValidityPeriodId, tp)
                             End If
@@ -195,10 +195,10 @@ Partial Public Class GImporter
     ''' Returns the first time period with that id. It returns Nothing when there is no match or
     ''' the catalogue has no time periods.
     ''' </summary>
-    Private Function GetTimePeriod(ByVal cat As GACDTA.InventoryService.Catalog, ByVal Id As String) As GACDTA.InventoryService.TimePeriod
-        Dim tp As GACDTA.InventoryService.TimePeriod = Nothing
+    Private Function GetTimePeriod(ByVal cat As GWSDTACommon.Catalog, ByVal Id As String) As GWSDTACommon.TimePeriod
+        Dim tp As GWSDTACommon.TimePeriod = Nothing
         If cat.TimePeriods IsNot Nothing AndAlso cat.TimePeriods.Length > 0 Then
-            For Each tpf As GACDTA.InventoryService.TimePeriod In cat.TimePeriods
+            For Each tpf As GWSDTACommon.TimePeriod In cat.TimePeriods
                 If tpf.Id = Id Then
                     Return tpf
                 End If
@@ -213,7 +213,7 @@ Partial Public Class GImporter
     ''' at the first failed lookup or code generation. Categories handled before that failure
     ''' stay saved.
     ''' </summary>
-    Private Function ImportPriceCategories(ByVal ContCat As ContractorCatalogue, ByVal Cat As GACDTA.InventoryService.Catalog) As Boolean
+    Private Function ImportPriceCategories(ByVal ContCat As ContractorCatalogue, ByVal Cat As GWSDTACommon.Catalog) As Boolean
         Dim Result As Boolean
         Dim pg As New GData.GPriceGroup
         Dim grp As New GData.GGroup
@@ -235,7 +235,7 @@ Partial Public Class GImporter
             If Cat.PriceCategories.Length > 0 Then
                 Me.MultiplePriceCategories = True
             End If
-            For Each cp As GACDTA.InventoryService.Category In Cat.PriceCategories
+            For Each cp As GWSDTACommon.Category In Cat.PriceCategories
                 ' Categories that no product references get no group and no price group.
                 If Not Me.IsPriceCategoryUsed(Cat, cp.Id) Then
                     Continue For
@@ -376,7 +376,7 @@ Partial Public Class GImporter
         ' and an empty array count the same. Without products, True is returned.
         Dim bDum As Boolean = False
         If Cat.Products IsNot Nothing AndAlso Cat.Products.Length > 0 Then
-            For Each pd As GACDTA.InventoryService.Product In Cat.Products
+            For Each pd As GWSDTACommon.Product In Cat.Products
                 If pd.PriceCategoryIds Is Nothing OrElse pd.PriceCategoryIds.Length = 0 Then
                     bDum = True
                     Exit For
@@ -393,9 +393,9 @@ Partial Public Class GImporter
     ''' Returns True on the first product that lists the id. The cost is products times ids for
     ''' each category checked.
     ''' </summary>
-    Private Function IsPriceCategoryUsed(ByVal cat As GACDTA.InventoryService.Catalog, ByVal PriCatId As String) As Boolean
+    Private Function IsPriceCategoryUsed(ByVal cat As GWSDTACommon.Catalog, ByVal PriCatId As String) As Boolean
         If cat.Products IsNot Nothing AndAlso cat.Products.Length > 0 Then
-            For Each prd As GACDTA.InventoryService.Product In cat.Products
+            For Each prd As GWSDTACommon.Product In cat.Products
                 If prd.PriceCategoryIds IsNot Nothing AndAlso prd.PriceCategoryIds.Length > 0 Then
                     For Each CatId As String In prd.PriceCategoryIds
                         If CatId = PriCatId Then
@@ -413,7 +413,7 @@ Partial Public Class GImporter
     ''' id and DEFPRICAT. Returns False only when no price group code can be generated. With
     ''' more than one match it does nothing and still returns True.
     ''' </summary>
-    Private Function CreateDummyPriceCategory(ByVal ContCat As ContractorCatalogue, ByVal Cat As GACDTA.InventoryService.Catalog) As Boolean
+    Private Function CreateDummyPriceCategory(ByVal ContCat As ContractorCatalogue, ByVal Cat As GWSDTACommon.Catalog) As Boolean
         Dim Result As Boolean
         Dim pg As New GData.GPriceGroup
         Dim colpg As GBasic.GGenericCollection(Of GData.GPriceGroup)
@@ -465,7 +465,7 @@ Partial Public Class GImporter
         Return True
     End Function
 
-    Private Sub TransfertPriceCategory(ByVal ContCat As ContractorCatalogue, ByVal Categ As GACDTA.InventoryService.Category, ByRef pg As GData.GPriceGroup)
+    Private Sub TransfertPriceCategory(ByVal ContCat As ContractorCatalogue, ByVal Categ As GWSDTACommon.Category, ByRef pg As GData.GPriceGroup)
         ' A Nothing category leaves ExternalRef unchanged.
         If Categ Is Nothing Then
             Exit Sub

@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Imports GACDTA.InventoryService
+Imports GWSDTACommon
 Imports GBasic.GBasicError
 Imports GDTAImport.GDCDeclaration
 Imports GDevice.GDeviceError
@@ -25,7 +25,7 @@ Partial Public Class GImporter
     ''' <param name="Cat">DTA INterface catalogue à synchroniser</param>
     ''' <returns>True si aucune erreur</returns>
     ''' ----------------------------------------------------------------------------------------------------
-    Private Function ImportProductCategories(ByVal ContCat As ContractorCatalogue, ByVal Cat As GACDTA.InventoryService.Catalog) As Boolean
+    Private Function ImportProductCategories(ByVal ContCat As ContractorCatalogue, ByVal Cat As GWSDTACommon.Catalog) As Boolean
         Dim mRet As Boolean
 
         Dim Proto As New GData.GProductType
@@ -47,7 +47,7 @@ Partial Public Class GImporter
             End If
 
             ' Parcours des catégories
-            For Each mCat As GACDTA.InventoryService.Category In Cat.ProductCategories
+            For Each mCat As GWSDTACommon.Category In Cat.ProductCategories
                 ' Test si la catégorie existe ou pas pour le catalogue donné. Utilisation d'un ExternalRef composé de {CatalogId}-{ProdCatId}
                 ExtRef = New GBasic.GBString(GBasic.GGBasic.FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(mCat.Id)))
                 ' The external ref combines CatalogId and the vendor Id. The same category Id in
@@ -285,7 +285,7 @@ Partial Public Class GImporter
     ''' <param name="Cat">DTA Catalogue origine</param>
     ''' <returns>True si aucune erreur</returns>
     ''' ----------------------------------------------------------------------------------------------------
-    Private Function ImportConsumerCategories(ByVal ContCat As ContractorCatalogue, ByVal Cat As GACDTA.InventoryService.Catalog) As Boolean
+    Private Function ImportConsumerCategories(ByVal ContCat As ContractorCatalogue, ByVal Cat As GWSDTACommon.Catalog) As Boolean
         Dim mRet As Boolean
 
         Dim Proto As New GData.GCustomerType
@@ -306,7 +306,7 @@ Partial Public Class GImporter
                 Return False
             End If
 
-            For Each mCat As GACDTA.InventoryService.Category In Cat.ConsumerCategories
+            For Each mCat As GWSDTACommon.Category In Cat.ConsumerCategories
                 ExtRef = New GBasic.GBString(GBasic.GGBasic.FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(mCat.Id)))
                 ProtoC = GData.GCustomerType.FindByExternalRef(ExtRef)
 
@@ -452,7 +452,7 @@ Partial Public Class GImporter
     ''' <param name="Cat">Catalogue DTA</param>
     ''' <returns>True si aucune erreur</returns>
     ''' ----------------------------------------------------------------------------------------------------
-    Private Function ImportValidityCategories(ByVal ContCat As ContractorCatalogue, ByVal Cat As GACDTA.InventoryService.Catalog) As Boolean
+    Private Function ImportValidityCategories(ByVal ContCat As ContractorCatalogue, ByVal Cat As GWSDTACommon.Catalog) As Boolean
         Dim mRet As Boolean
 
         Dim Proto As New GData.GUnit
@@ -473,11 +473,11 @@ Partial Public Class GImporter
                 Return False
             End If
 
-            Dim mVCat As GACDTA.InventoryService.ValidityCategory
+            Dim mVCat As GWSDTACommon.ValidityCategory
 
-            For Each mCat As GACDTA.InventoryService.Category In Cat.ValidityCategories
+            For Each mCat As GWSDTACommon.Category In Cat.ValidityCategories
                 ' The cast throws InvalidCastException if an element is not a ValidityCategory.
-                mVCat = CType(mCat, GACDTA.InventoryService.ValidityCategory)
+                mVCat = CType(mCat, GWSDTACommon.ValidityCategory)
                 ExtRef = New GBasic.GBString(GBasic.GGBasic.FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(mVCat.Id)))
                 ProtoC = GData.GUnit.FindByExternalRef(ExtRef)
 
@@ -608,15 +608,15 @@ Partial Public Class GImporter
     '''      * Tout accès
     '''      * Bureau
     ''' ----------------------------------------------------------------------------------------------------
-    Private Function CheckProductValidity(ByVal Cat As GACDTA.InventoryService.Catalog, ByVal ValCatId As String) As Integer
+    Private Function CheckProductValidity(ByVal Cat As GWSDTACommon.Catalog, ByVal ValCatId As String) As Integer
         ' Creation du ProdsByVal (Valeurs existantes en BD
-        ProdsByVal = New Dictionary(Of String, GACDTA.InventoryService.TicketProduct)
+        ProdsByVal = New Dictionary(Of String, GWSDTACommon.TicketProduct)
 
-        Dim myTicketProd As GACDTA.InventoryService.TicketProduct
+        Dim myTicketProd As GWSDTACommon.TicketProduct
 
         If Cat.Products IsNot Nothing AndAlso Cat.Products.Length > 0 Then
-            For Each MyProd As GACDTA.InventoryService.Product In Cat.Products
-                If TypeOf (MyProd) Is GACDTA.InventoryService.TicketProduct Then
+            For Each MyProd As GWSDTACommon.Product In Cat.Products
+                If TypeOf (MyProd) Is GWSDTACommon.TicketProduct Then
                     myTicketProd = CType(MyProd, TicketProduct)
                     ' Si la Category existe dans la liste de produit (cad ce n'est pas "absolute validity"
                     If String.IsNullOrEmpty(ValCatId) Then

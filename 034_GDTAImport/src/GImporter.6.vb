@@ -6,7 +6,7 @@ Imports GBasic
 Imports SelraLia
 Imports GData
 Imports GACDTA
-Imports GACDTA.InventoryService
+Imports GWSDTACommon
 Imports GDevice
 Imports GSDControl
 Imports System.Drawing

@@ -27,20 +27,20 @@ Partial Public Class GImporter
     ''' Creates the ticket field for a catalogue attribute unless one with the same external
     ''' reference exists. A missing attribute counts as success.
     ''' </summary>
-    Private Function ImportAttribute(ByVal ContCat As ContractorCatalogue, ByVal Cat As GACDTA.InventoryService.Catalog, ByVal Attr As GACDTA.InventoryService.Attribute) As Boolean
+    Private Function ImportAttribute(ByVal ContCat As ContractorCatalogue, ByVal Cat As GWSDTACommon.Catalog, ByVal Attr As GWSDTACommon.Attribute) As Boolean
         Dim result As Boolean
         Dim ExternalRef As New GBasic.GBString
-        Dim Attrtype As GACDTA.InventoryService.AttributeType
-        Dim attr_str As GACDTA.InventoryService.StringAttributeType
+        Dim Attrtype As GWSDTACommon.AttributeType
+        Dim attr_str As GWSDTACommon.StringAttributeType
         Dim reflist As GInfoList
-        Dim attr_enum As GACDTA.InventoryService.EnumAttributeType
-        Dim attr_int As GACDTA.InventoryService.IntAttributeType
-        Dim attr_long As GACDTA.InventoryService.LongAttributeType
-        Dim attr_ulong As GACDTA.InventoryService.UnsignedLongAttributeType
-        Dim attr_boolean As GACDTA.InventoryService.BooleanAttributeType
-        Dim attr_date As GACDTA.InventoryService.DateAttributeType
-        Dim attr_datetime As GACDTA.InventoryService.DateTimeAttributeType
-        Dim attrv_decimal As GACDTA.InventoryService.DecimalAttributeValue
+        Dim attr_enum As GWSDTACommon.EnumAttributeType
+        Dim attr_int As GWSDTACommon.IntAttributeType
+        Dim attr_long As GWSDTACommon.LongAttributeType
+        Dim attr_ulong As GWSDTACommon.UnsignedLongAttributeType
+        Dim attr_boolean As GWSDTACommon.BooleanAttributeType
+        Dim attr_date As GWSDTACommon.DateAttributeType
+        Dim attr_datetime As GWSDTACommon.DateTimeAttributeType
+        Dim attrv_decimal As GWSDTACommon.DecimalAttributeValue
         Dim MoreInfo As New GData.GMoreInfo
         Dim MoreInfos As New GBasic.GGenericCollection(Of GData.GMoreInfo)
         Dim key As String
@@ -91,20 +91,20 @@ Partial Public Class GImporter
             Attrtype = GetAttributeType(Cat, Attr.AttributeTypeId)
 
             If Not Attrtype Is Nothing Then
-                If TypeOf Attrtype Is GACDTA.InventoryService.StringAttributeType Then
+                If TypeOf Attrtype Is GWSDTACommon.StringAttributeType Then
                     attr_str = Attrtype
                     MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_String
                     MoreInfo.RegExp.Value = attr_str.RegularExpression
                     If Not (Attr.Value Is Nothing) Then
-                        MoreInfo.DefaultValue.Value = CType(Attr.Value, GACDTA.InventoryService.StringAttributeValue).Value
+                        MoreInfo.DefaultValue.Value = CType(Attr.Value, GWSDTACommon.StringAttributeValue).Value
                     End If
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.ImageAttributeType Then
+                ElseIf TypeOf Attrtype Is GWSDTACommon.ImageAttributeType Then
                     ' Image and binary types both become picture fields.
                     MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_Picture
 
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.BinaryAttributeType Then
+                ElseIf TypeOf Attrtype Is GWSDTACommon.BinaryAttributeType Then
                     MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_Picture
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.EnumAttributeType Then
+                ElseIf TypeOf Attrtype Is GWSDTACommon.EnumAttributeType Then
                     attr_enum = Attrtype
                     MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_InfoList
                     reflist = New GInfoList
@@ -115,7 +115,7 @@ Partial Public Class GImporter
                     MoreInfo.InfoList_CompanyCode.Value = reflist.CompanyCode.Value
                     MoreInfo.InfoListCode.Value = reflist.Code.Value
                     MoreInfo.FreeEdit.Value = False
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.IntAttributeType Then
+                ElseIf TypeOf Attrtype Is GWSDTACommon.IntAttributeType Then
                     attr_int = Attrtype
                     MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_Int
                     ' The Specified flag tells whether the bound was sent; without the check an
@@ -123,43 +123,43 @@ Partial Public Class GImporter
                     If attr_int.MinIncludedSpecified Then MoreInfo.MinValue.Value = GMoreInfo.GetStringValue(attr_int.MinIncluded)
                     If attr_int.MaxIncludedSpecified Then MoreInfo.MaxValue.Value = GMoreInfo.GetStringValue(attr_int.MaxIncluded)
                     If Not Attr.Value Is Nothing Then
-                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GACDTA.InventoryService.IntAttributeValue).Value)
+                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GWSDTACommon.IntAttributeValue).Value)
                     End If
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.LongAttributeType Then
+                ElseIf TypeOf Attrtype Is GWSDTACommon.LongAttributeType Then
                     attr_long = Attrtype
                     MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_Long
                     If attr_long.MinIncludedSpecified Then MoreInfo.MinValue.Value = GMoreInfo.GetStringValue(attr_long.MinIncluded)
                     If attr_long.MaxIncludedSpecified Then MoreInfo.MaxValue.Value = GMoreInfo.GetStringValue(attr_long.MaxIncluded)
                     If Not Attr.Value Is Nothing Then
-                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GACDTA.InventoryService.LongAttributeValue).Value)
+                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GWSDTACommon.LongAttributeValue).Value)
                     End If
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.UnsignedLongAttributeType Then
+                ElseIf TypeOf Attrtype Is GWSDTACommon.UnsignedLongAttributeType Then
                     attr_ulong = Attrtype
                     MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_ULong
                     If attr_ulong.MinIncludedSpecified Then MoreInfo.MinValue.Value = GMoreInfo.GetStringValue(attr_ulong.MinIncluded)
                     If attr_ulong.MaxIncludedSpecified Then MoreInfo.MaxValue.Value = GMoreInfo.GetStringValue(attr_ulong.MaxIncluded)
                     If Not Attr.Value Is Nothing Then
-                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GACDTA.InventoryService.UnsignedLongAttributeValue).Value)
+                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GWSDTACommon.UnsignedLongAttributeValue).Value)
                     End If
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.BooleanAttributeType Then
+                ElseIf TypeOf Attrtype Is GWSDTACommon.BooleanAttributeType Then
                     attr_boolean = Attrtype
                     MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_YesNo
                     If Not Attr.Value Is Nothing Then
-                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GACDTA.InventoryService.BooleanAttributeValue).Value)
+                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GWSDTACommon.BooleanAttributeValue).Value)
                     End If
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.DateAttributeType Then
+                ElseIf TypeOf Attrtype Is GWSDTACommon.DateAttributeType Then
                     attr_date = Attrtype
                     MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_Date
                     If Not Attr.Value Is Nothing Then
-                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GACDTA.InventoryService.DateAttributeValue).Value, EMoreInfoType.MoreInfoTyp_Date)
+                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GWSDTACommon.DateAttributeValue).Value, EMoreInfoType.MoreInfoTyp_Date)
                     End If
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.DateTimeAttributeType Then
+                ElseIf TypeOf Attrtype Is GWSDTACommon.DateTimeAttributeType Then
                     attr_datetime = Attrtype
                     MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_DateTime
                     If Not Attr.Value Is Nothing Then
-                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GACDTA.InventoryService.DateTimeAttributeValue).Value, EMoreInfoType.MoreInfoTyp_DateTime)
+                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GWSDTACommon.DateTimeAttributeValue).Value, EMoreInfoType.MoreInfoTyp_DateTime)
                     End If
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.DecimalAttributeType Then
+                ElseIf TypeOf Attrtype Is GWSDTACommon.DecimalAttributeType Then
                     ' Decimal values are kept as text: no min or max is set and the default is the
                     ' decimal's ToString.
                     MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_String
@@ -197,8 +197,8 @@ Partial Public Class GImporter
     ''' Converts an attribute's value to text plus the matching field type, using the attribute type
     ''' found in the catalogue.
     ''' </summary>
-    Private Function getAttributeValue(ByVal Cat As GACDTA.InventoryService.Catalog, ByVal attr As GACDTA.InventoryService.Attribute, ByRef atval As String, ByRef type As GData.GDeclaration.EMoreInfoType) As Boolean
-        Dim Attrtype As GACDTA.InventoryService.AttributeType
+    Private Function getAttributeValue(ByVal Cat As GWSDTACommon.Catalog, ByVal attr As GWSDTACommon.Attribute, ByRef atval As String, ByRef type As GData.GDeclaration.EMoreInfoType) As Boolean
+        Dim Attrtype As GWSDTACommon.AttributeType
         Dim ok As Boolean
 
         Attrtype = GetAttributeType(Cat, attr.AttributeTypeId)
@@ -210,35 +210,35 @@ Partial Public Class GImporter
         ok = True
         If Not Attrtype Is Nothing Then
             If Not attr.Value Is Nothing Then
-                If TypeOf Attrtype Is GACDTA.InventoryService.StringAttributeType Then
+                If TypeOf Attrtype Is GWSDTACommon.StringAttributeType Then
                     type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_String
-                    atval = CType(attr.Value, GACDTA.InventoryService.StringAttributeValue).Value
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.IntAttributeType Then
+                    atval = CType(attr.Value, GWSDTACommon.StringAttributeValue).Value
+                ElseIf TypeOf Attrtype Is GWSDTACommon.IntAttributeType Then
                     type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_Int
-                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GACDTA.InventoryService.IntAttributeValue).Value)
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.LongAttributeType Then
+                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GWSDTACommon.IntAttributeValue).Value)
+                ElseIf TypeOf Attrtype Is GWSDTACommon.LongAttributeType Then
                     type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_Long
-                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GACDTA.InventoryService.LongAttributeValue).Value)
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.UnsignedLongAttributeType Then
+                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GWSDTACommon.LongAttributeValue).Value)
+                ElseIf TypeOf Attrtype Is GWSDTACommon.UnsignedLongAttributeType Then
                     type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_ULong
-                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GACDTA.InventoryService.UnsignedLongAttributeValue).Value)
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.BooleanAttributeType Then
+                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GWSDTACommon.UnsignedLongAttributeValue).Value)
+                ElseIf TypeOf Attrtype Is GWSDTACommon.BooleanAttributeType Then
                     type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_YesNo
-                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GACDTA.InventoryService.BooleanAttributeValue).Value)
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.DateAttributeType Then
+                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GWSDTACommon.BooleanAttributeValue).Value)
+                ElseIf TypeOf Attrtype Is GWSDTACommon.DateAttributeType Then
                     type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_Date
-                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GACDTA.InventoryService.DateAttributeValue).Value, EMoreInfoType.MoreInfoTyp_Date)
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.DateTimeAttributeType Then
+                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GWSDTACommon.DateAttributeValue).Value, EMoreInfoType.MoreInfoTyp_Date)
+                ElseIf TypeOf Attrtype Is GWSDTACommon.DateTimeAttributeType Then
                     type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_DateTime
-                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GACDTA.InventoryService.DateTimeAttributeValue).Value, EMoreInfoType.MoreInfoTyp_DateTime)
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.EnumAttributeType Then
+                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GWSDTACommon.DateTimeAttributeValue).Value, EMoreInfoType.MoreInfoTyp_DateTime)
+                ElseIf TypeOf Attrtype Is GWSDTACommon.EnumAttributeType Then
                     type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_InfoList
                     ' An enum value is read as a string, the same value type ImportReferenceList
                     ' stores as each list item's external reference.
-                    atval = CType(attr.Value, GACDTA.InventoryService.StringAttributeValue).Value
-                ElseIf TypeOf Attrtype Is GACDTA.InventoryService.DecimalAttributeType Then
+                    atval = CType(attr.Value, GWSDTACommon.StringAttributeValue).Value
+                ElseIf TypeOf Attrtype Is GWSDTACommon.DecimalAttributeType Then
                     type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_String
-                    atval = CType(attr.Value, GACDTA.InventoryService.DecimalAttributeValue).Value.ToString
+                    atval = CType(attr.Value, GWSDTACommon.DecimalAttributeValue).Value.ToString
                 Else
                     ' unknwon datatype add an error message in the error container
                     GDTAI.Error.InitWithString(MMessage.FindMessage(4, 56), GBasic.GDeclaration.EErrorLevel.EHSmallWarning, Me.GetType.Name, Reflection.MethodBase.GetCurrentMethod.Name, GetLocText(Attrtype.Name) & attr.Value.ToString)
@@ -257,14 +257,14 @@ Partial Public Class GImporter
     ''' For each variable attribute of the product, adds a field reference to every ticket whose
     ''' consumer and price category match.
     ''' </summary>
-    Private Sub AttributeManager(ByVal contractorId As String, ByVal prod As GACDTA.InventoryService.Product, ByVal tickcol As GBasic.GGenericCollection(Of DTicket))
+    Private Sub AttributeManager(ByVal contractorId As String, ByVal prod As GWSDTACommon.Product, ByVal tickcol As GBasic.GGenericCollection(Of DTicket))
         Dim tick As DTicket
         Dim attrName As String
         Dim ProdAttr As ProductAttribute
 
         If Not (prod.Attributes Is Nothing) Then
             If prod.Attributes.Length > 0 Then
-                For Each att As GACDTA.InventoryService.AttributeMapItem In prod.Attributes
+                For Each att As GWSDTACommon.AttributeMapItem In prod.Attributes
                     ' Only variable attributes pass here, so the IsVariable test below is always
                     ' true.
                     If Me.AttributeToTake(att.Value.Attribute) Then
@@ -280,10 +280,10 @@ Partial Public Class GImporter
                                         ' ImportAttribute, so the reference built below finds the
                                         ' field created there only when contractorId equals the
                                         ' catalogue id used there.
-                                        If String.IsNullOrEmpty(CType(att.Value.Attribute, GACDTA.InventoryService.BaseAttribute).Key) Then
+                                        If String.IsNullOrEmpty(CType(att.Value.Attribute, GWSDTACommon.Attribute).Key) Then
                                             attrName = GetLocText(att.Value.Attribute.Name)
                                         Else
-                                            attrName = CType(att.Value.Attribute, GACDTA.InventoryService.BaseAttribute).Key
+                                            attrName = CType(att.Value.Attribute, GWSDTACommon.Attribute).Key
                                         End If
                                         ProdAttr = New ProductAttribute
                                         ProdAttr.Reference = CreateExternalRefForMoreInfo(contractorId, att.Value.Attribute.AttributeTypeId, attrName)
@@ -304,7 +304,7 @@ Partial Public Class GImporter
         End If
     End Sub
 
-    Private Function AttributeToTake(ByVal attr As GACDTA.InventoryService.Attribute) As Boolean
+    Private Function AttributeToTake(ByVal attr As GWSDTACommon.Attribute) As Boolean
         If attr.IsVariable = True Then
             Return True
         Else
@@ -316,7 +316,7 @@ Partial Public Class GImporter
     ''' Finds or creates the value list for an enum type and refills it from the catalogue. The list
     ''' is handed back through Reflist.
     ''' </summary>
-    Private Function ImportReferenceList(ByVal ContCat As ContractorCatalogue, ByVal attr As GACDTA.InventoryService.EnumAttributeType, ByRef Reflist As GInfoList) As Boolean
+    Private Function ImportReferenceList(ByVal ContCat As ContractorCatalogue, ByVal attr As GWSDTACommon.EnumAttributeType, ByRef Reflist As GInfoList) As Boolean
         Dim result As Boolean = False
         Dim ExternalRef As GBasic.GBString
         Dim RefLstItm As GInfoListItem
@@ -381,7 +381,7 @@ Partial Public Class GImporter
 
         If Not (attr.EnumAttributeItems Is Nothing) Then
             If (attr.EnumAttributeItems.Length > 0) Then
-                For Each itm As GACDTA.InventoryService.EnumAttributeItem In attr.EnumAttributeItems
+                For Each itm As GWSDTACommon.EnumAttributeItem In attr.EnumAttributeItems
                     RefLstItm = New GInfoListItem
                     RefLstItm.CompanyCode.Value = GDTAI.Company.Code.Value
                     RefLstItm.InfoList_Code.Value = Reflist.Code.Value
@@ -396,8 +396,8 @@ Partial Public Class GImporter
                     ' Only string item values can become the item's external reference; other
                     ' items are skipped with a counted warning, and the list import still returns
                     ' True. The item code has already been allocated by then.
-                    If TypeOf itm.Value Is GACDTA.InventoryService.StringAttributeValue Then
-                        RefLstItm.ExternalRef.Value = CType(itm.Value, GACDTA.InventoryService.StringAttributeValue).Value
+                    If TypeOf itm.Value Is GWSDTACommon.StringAttributeValue Then
+                        RefLstItm.ExternalRef.Value = CType(itm.Value, GWSDTACommon.StringAttributeValue).Value
                         RefLstItm.AddNew()
 
                     Else
@@ -420,12 +420,12 @@ Partial Public Class GImporter
     ''' Finds or creates the printing format for a print mask, then imports the mask and its bases
     ''' into it. Returns False when the printer type or support cannot be mapped.
     ''' </summary>
-    Private Function ManageBasePrintMasks(ByVal ContCat As ContractorCatalogue, ByVal Cat As GACDTA.InventoryService.Catalog, ByVal pmid As String, ByVal product As GACDTA.InventoryService.Product, ByVal ConsumerId As String, ByVal PriceCatId As String, ByVal TicketMediaId As String, ByVal Use As GACDTA.InventoryService.PrintMaskUsageEnum, ByRef Code As String, ByVal Tick As GData.GTicket) As Boolean
+    Private Function ManageBasePrintMasks(ByVal ContCat As ContractorCatalogue, ByVal Cat As GWSDTACommon.Catalog, ByVal pmid As String, ByVal product As GWSDTACommon.Product, ByVal ConsumerId As String, ByVal PriceCatId As String, ByVal TicketMediaId As String, ByVal Use As GWSDTACommon.PrintMaskUsageEnum, ByRef Code As String, ByVal Tick As GData.GTicket) As Boolean
         Dim result As Boolean
         Dim printfmt As New GData.GPrintingFormat
         Dim printfmts As New GBasic.GGenericCollection(Of GData.GPrintingFormat)
-        Dim printmask As GACDTA.InventoryService.PrintMask
-        Dim tickmedia As GACDTA.InventoryService.Category
+        Dim printmask As GWSDTACommon.PrintMask
+        Dim tickmedia As GWSDTACommon.Category
         Dim tickSupport As GSupport
 
         Dim ExternalRef As GBasic.GBString
@@ -554,8 +554,8 @@ Partial Public Class GImporter
 
     End Function
 
-    Private Function ImportBasePrintMasks(ByVal ContCat As ContractorCatalogue, ByVal Cat As GACDTA.InventoryService.Catalog, ByVal pm As GACDTA.InventoryService.PrintMask, ByVal product As GACDTA.InventoryService.Product, ByVal ConsumerId As String, ByVal PriceCatId As String, ByVal TicketMediaId As String, ByVal Use As GACDTA.InventoryService.PrintMaskUsageEnum, ByVal Tick As GData.GTicket, ByVal pf As GData.GPrintingFormat) As Boolean
-        Dim basepm As GACDTA.InventoryService.PrintMask
+    Private Function ImportBasePrintMasks(ByVal ContCat As ContractorCatalogue, ByVal Cat As GWSDTACommon.Catalog, ByVal pm As GWSDTACommon.PrintMask, ByVal product As GWSDTACommon.Product, ByVal ConsumerId As String, ByVal PriceCatId As String, ByVal TicketMediaId As String, ByVal Use As GWSDTACommon.PrintMaskUsageEnum, ByVal Tick As GData.GTicket, ByVal pf As GData.GPrintingFormat) As Boolean
+        Dim basepm As GWSDTACommon.PrintMask
 
         If String.IsNullOrEmpty(pm.BasePrintMask) = False Then
             basepm = GetPrintMask(Cat, pm.BasePrintMask)

@@ -12,13 +12,13 @@ Partial Public Class GImporter
 
 
     Private Function ImportPrintMasks(ByVal ContCat As ContractorCatalogue,
-                               ByVal Cat As GACDTA.InventoryService.Catalog,
-                               ByVal pm As GACDTA.InventoryService.PrintMask,
-                               ByVal product As GACDTA.InventoryService.Product,
+                               ByVal Cat As GWSDTACommon.Catalog,
+                               ByVal pm As GWSDTACommon.PrintMask,
+                               ByVal product As GWSDTACommon.Product,
                                ByVal ConsumerId As String,
                                ByVal PriceCatId As String,
                                ByVal TicketMediaId As String,
-                               ByVal Use As GACDTA.InventoryService.PrintMaskUsageEnum,
+                               ByVal Use As GWSDTACommon.PrintMaskUsageEnum,
                                ByVal Tick As GTicket,
                                ByVal pf As GPrintingFormat) As Boolean
         ' The additional-product fields are added after the mask's own fields, and True is always
@@ -43,12 +43,12 @@ Partial Public Class GImporter
     ''' Import the print mask from an additional product that belongs to the product.
     ''' </summary>
     Private Sub PrintMaskInAdditionalProduct(ByVal ContCat As ContractorCatalogue,
-                                             ByVal Cat As GACDTA.InventoryService.Catalog,
-                                             ByVal product As GACDTA.InventoryService.Product,
+                                             ByVal Cat As GWSDTACommon.Catalog,
+                                             ByVal product As GWSDTACommon.Product,
                                              ByVal ConsumerId As String,
                                              ByVal PriceCatId As String,
                                              ByVal TicketMediaId As String,
-                                             ByVal Use As GACDTA.InventoryService.PrintMaskUsageEnum,
+                                             ByVal Use As GWSDTACommon.PrintMaskUsageEnum,
                                              ByVal pf As GPrintingFormat)
         ' Cashier and shelf masks never get additional-product texts, and only merchandise
         ' products are looked at.
@@ -67,13 +67,13 @@ Partial Public Class GImporter
         If Not oProduct.AdditionalProductItems Is Nothing Then
             If oProduct.AdditionalProductItems.Length = 0 Then Exit Sub
 
-            For Each oItm As GACDTA.InventoryService.AdditionalProductItemMapItem In oProduct.AdditionalProductItems
+            For Each oItm As GWSDTACommon.AdditionalProductItemMapItem In oProduct.AdditionalProductItems
                 ' An item must match both the consumer and the price category. Every mask entry
                 ' for the same ticket medium adds its fields, so several matches add several
                 ' fields.
                 If TestStringEqualWithNothing(oItm.Key.ConsumerCategoryId, ConsumerId) AndAlso TestStringEqualWithNothing(oItm.Key.PriceCategoryId, PriceCatId) Then
                     If Not oItm.Value.AdditionalProductItem.PrintMaskMap Is Nothing AndAlso oItm.Value.AdditionalProductItem.PrintMaskMap.Length <> 0 Then
-                        For Each oPM As GACDTA.InventoryService.PrintMaskMapItem In oItm.Value.AdditionalProductItem.PrintMaskMap
+                        For Each oPM As GWSDTACommon.PrintMaskMapItem In oItm.Value.AdditionalProductItem.PrintMaskMap
                             If TestStringEqualWithNothing(oPM.Value.TicketMediaId, TicketMediaId) Then
                                 Call AddAdditionalProductFields(ContCat, Cat, oItm.Value.AdditionalProductItem.ProductId, oPM.Value.PrintMaskId, pf)
                             End If
@@ -88,12 +88,12 @@ Partial Public Class GImporter
     ''' Add the fields that represent additionnal product fields.
     ''' </summary>
     Private Sub AddAdditionalProductFields(ByVal ContCat As ContractorCatalogue,
-                                           ByVal Cat As GACDTA.InventoryService.Catalog,
+                                           ByVal Cat As GWSDTACommon.Catalog,
                                            ByVal productId As String,
                                            ByVal printmaskId As String,
                                            ByVal pf As GPrintingFormat)
 
-        Dim pm As GACDTA.InventoryService.PrintMask = GetPrintMask(Cat, printmaskId)
+        Dim pm As GWSDTACommon.PrintMask = GetPrintMask(Cat, printmaskId)
 
         If pm Is Nothing Then Exit Sub
 
@@ -108,30 +108,30 @@ Partial Public Class GImporter
 
         Dim OrX As Integer = 0
         Dim OrY As Integer = 0
-        Dim PlaceHolder As GACDTA.InventoryService.TextPlaceHolderEnum = InventoryService.TextPlaceHolderEnum.NameWithNumberAndSellingUnit
+        Dim PlaceHolder As GWSDTACommon.TextPlaceHolderEnum = InventoryService.TextPlaceHolderEnum.NameWithNumberAndSellingUnit
         Dim FixText As String = String.Empty
 
-        For Each pit As GACDTA.InventoryService.PrintMaskItem In pm.PrintMaskItems
+        For Each pit As GWSDTACommon.PrintMaskItem In pm.PrintMaskItems
             MustBeInTheFirstZone = False
 
-            If TypeOf pit Is GACDTA.InventoryService.TextPrintMaskItem Then
-                Dim txtmaskitm As GACDTA.InventoryService.TextPrintMaskItem = CType(pit, GACDTA.InventoryService.TextPrintMaskItem)
+            If TypeOf pit Is GWSDTACommon.TextPrintMaskItem Then
+                Dim txtmaskitm As GWSDTACommon.TextPrintMaskItem = CType(pit, GWSDTACommon.TextPrintMaskItem)
                 If (Not txtmaskitm.TextPrintItems Is Nothing) AndAlso (txtmaskitm.TextPrintItems.Length > 0) Then
                     For i As Integer = 0 To txtmaskitm.TextPrintItems.Length - 1
 
-                        If TypeOf txtmaskitm.TextPrintItems(i) Is GACDTA.InventoryService.TextPrintItemPlaceHolder Then
-                            Dim tph As GACDTA.InventoryService.TextPrintItemPlaceHolder = DirectCast(txtmaskitm.TextPrintItems(i), GACDTA.InventoryService.TextPrintItemPlaceHolder)
+                        If TypeOf txtmaskitm.TextPrintItems(i) Is GWSDTACommon.TextPrintItemPlaceHolder Then
+                            Dim tph As GWSDTACommon.TextPrintItemPlaceHolder = DirectCast(txtmaskitm.TextPrintItems(i), GWSDTACommon.TextPrintItemPlaceHolder)
                             ' Only short-version placeholders are imported, and they fill the
                             ' description of the additional product's ticket. Other placeholders
                             ' and other item kinds add nothing.
-                            If tph.PlaceHolder = GACDTA.InventoryService.TextPlaceHolderEnum.ShortVersionUseRuleWithSellingUnit Or tph.PlaceHolder = GACDTA.InventoryService.TextPlaceHolderEnum.ShortVersion Then
+                            If tph.PlaceHolder = GWSDTACommon.TextPlaceHolderEnum.ShortVersionUseRuleWithSellingUnit Or tph.PlaceHolder = GWSDTACommon.TextPlaceHolderEnum.ShortVersion Then
                                 PlaceHolder = tph.PlaceHolder
                                 MustBeInTheFirstZone = True
                             Else
                                 Continue For
                             End If
-                        ElseIf TypeOf txtmaskitm.TextPrintItems(i) Is GACDTA.InventoryService.TextPrintItemFixText Then
-                            Dim fx As GACDTA.InventoryService.TextPrintItemFixText = DirectCast(txtmaskitm.TextPrintItems(i), GACDTA.InventoryService.TextPrintItemFixText)
+                        ElseIf TypeOf txtmaskitm.TextPrintItems(i) Is GWSDTACommon.TextPrintItemFixText Then
+                            Dim fx As GWSDTACommon.TextPrintItemFixText = DirectCast(txtmaskitm.TextPrintItems(i), GWSDTACommon.TextPrintItemFixText)
                             FixText = fx.Text
                         Else
                             Continue For
@@ -176,7 +176,7 @@ Partial Public Class GImporter
                         TextField.Ticket_CompanyCode.Value = Tick.CompanyCode.Value
                         TextField.Ticket_MinUnit.Value = Tick.MinUnit
                         If MustBeInTheFirstZone Then
-                            If PlaceHolder = GACDTA.InventoryService.TextPlaceHolderEnum.ShortVersion Then
+                            If PlaceHolder = GWSDTACommon.TextPlaceHolderEnum.ShortVersion Then
                                 TextField.TicketInfoType = GData.GDeclaration.ETicketInfoType.Description
                             Else
                                 TextField.TicketInfoType = GData.GDeclaration.ETicketInfoType.DescriptionWithUseRuleAndUC
@@ -260,13 +260,13 @@ Partial Public Class GImporter
     ''' )
     ''' </summary>
     Private Sub ImportLayoutFields(ByVal ContCat As ContractorCatalogue,
-                               ByVal Cat As GACDTA.InventoryService.Catalog,
-                               ByVal product As GACDTA.InventoryService.Product,
+                               ByVal Cat As GWSDTACommon.Catalog,
+                               ByVal product As GWSDTACommon.Product,
                                ByVal ConsumerId As String,
                                ByVal PriceCatId As String,
                                ByVal TicketMediaId As String,
-                               ByVal Use As GACDTA.InventoryService.PrintMaskUsageEnum,
-                               ByVal pm As GACDTA.InventoryService.PrintMask,
+                               ByVal Use As GWSDTACommon.PrintMaskUsageEnum,
+                               ByVal pm As GWSDTACommon.PrintMask,
                                ByVal pf As GPrintingFormat,
                                ByVal Tick As GTicket)
 
@@ -276,9 +276,9 @@ Partial Public Class GImporter
 
         If pm.PrintMaskItems IsNot Nothing AndAlso pm.PrintMaskItems.Length > 0 Then
 
-            For Each pit As GACDTA.InventoryService.PrintMaskItem In pm.PrintMaskItems
-                If TypeOf pit Is GACDTA.InventoryService.TextPrintMaskItem Then
-                    Dim txtmask As GACDTA.InventoryService.TextPrintMaskItem = CType(pit, GACDTA.InventoryService.TextPrintMaskItem)
+            For Each pit As GWSDTACommon.PrintMaskItem In pm.PrintMaskItems
+                If TypeOf pit Is GWSDTACommon.TextPrintMaskItem Then
+                    Dim txtmask As GWSDTACommon.TextPrintMaskItem = CType(pit, GWSDTACommon.TextPrintMaskItem)
                     If Not txtmask.TextPrintItems Is Nothing Then
                         If txtmask.TextPrintItems.Length > 0 Then
                             Call TranslateFrameOrigin(txtmask,
@@ -293,7 +293,7 @@ Partial Public Class GImporter
                             ' all fields of a print mask item = 1 zone
                             For i As Integer = 0 To txtmask.TextPrintItems.Length - 1
 
-                                Dim ktxt As GACDTA.InventoryService.TextPrintItem = txtmask.TextPrintItems(i)
+                                Dim ktxt As GWSDTACommon.TextPrintItem = txtmask.TextPrintItems(i)
                                 activate = True
 
                                 ' Items with a text condition (TextExist, TextNotExist or Text)
@@ -316,12 +316,12 @@ Partial Public Class GImporter
                                 End If
 
                                 If activate Then
-                                    If TypeOf ktxt Is GACDTA.InventoryService.TextPrintItemPlaceHolder Then
-                                        Dim kTx As GACDTA.InventoryService.TextPrintItemPlaceHolder = CType(ktxt, GACDTA.InventoryService.TextPrintItemPlaceHolder)
+                                    If TypeOf ktxt Is GWSDTACommon.TextPrintItemPlaceHolder Then
+                                        Dim kTx As GWSDTACommon.TextPrintItemPlaceHolder = CType(ktxt, GWSDTACommon.TextPrintItemPlaceHolder)
                                         ' A part-number placeholder becomes a Code 39 barcode at
                                         ' the position and direction the text field would have
                                         ' had, and no text field is made for it.
-                                        If (kTx.PlaceHolder = GACDTA.InventoryService.TextPlaceHolderEnum.PartNumber) Then
+                                        If (kTx.PlaceHolder = GWSDTACommon.TextPlaceHolderEnum.PartNumber) Then
                                             Dim fld As GTextField = GetFieldProperties(txtmask,
                                                                                        i,
                                                                                        0,
@@ -392,8 +392,8 @@ Partial Public Class GImporter
                             Next
                         End If
                     End If
-                ElseIf TypeOf pit Is GACDTA.InventoryService.BitmapPrintMaskItem Then
-                    Dim bitmask As GACDTA.InventoryService.BitmapPrintMaskItem = CType(pit, GACDTA.InventoryService.BitmapPrintMaskItem)
+                ElseIf TypeOf pit Is GWSDTACommon.BitmapPrintMaskItem Then
+                    Dim bitmask As GWSDTACommon.BitmapPrintMaskItem = CType(pit, GWSDTACommon.BitmapPrintMaskItem)
                     PictureField = New GPictureField
                     PictureField.CompanyCode.Value = GDTAI.Company.Code.Value
                     PictureField.PrintingFormat_Code.Value = pf.Code.Value
@@ -420,9 +420,9 @@ Partial Public Class GImporter
                     PictureField.ZoomX = Decimal.ToInt16(bitmask.Size.X)
 
                     If Not bitmask.BitmapPrintItem Is Nothing Then
-                        If TypeOf (bitmask.BitmapPrintItem) Is GACDTA.InventoryService.BitmapPrintItemPlaceHolder Then
-                            Dim bph As GACDTA.InventoryService.BitmapPrintItemPlaceHolder = CType(bitmask.BitmapPrintItem, GACDTA.InventoryService.BitmapPrintItemPlaceHolder)
-                            If bph.PlaceHolder = GACDTA.InventoryService.BitmapPlaceHolderEnum.LargeImage Then
+                        If TypeOf (bitmask.BitmapPrintItem) Is GWSDTACommon.BitmapPrintItemPlaceHolder Then
+                            Dim bph As GWSDTACommon.BitmapPrintItemPlaceHolder = CType(bitmask.BitmapPrintItem, GWSDTACommon.BitmapPrintItemPlaceHolder)
+                            If bph.PlaceHolder = GWSDTACommon.BitmapPlaceHolderEnum.LargeImage Then
                                 PictureField.AddNew()
                             End If
                         End If
@@ -435,7 +435,7 @@ Partial Public Class GImporter
     ''' <summary>
     ''' return the origine coordinates of the print item that is supposed to be the first in the zone
     ''' </summary>
-    Private Sub TranslateFrameOrigin(ByVal pit As GACDTA.InventoryService.TextPrintMaskItem,
+    Private Sub TranslateFrameOrigin(ByVal pit As GWSDTACommon.TextPrintMaskItem,
                                      ByVal pm As InventoryService.PrintMask,
                                      ByRef OrX As Integer,
                                      ByRef OrY As Integer)
@@ -661,7 +661,7 @@ Partial Public Class GImporter
     ''' <summary>
     ''' Fill the text field with all data
     ''' </summary>
-    Private Function GetFieldProperties(ByVal pit As GACDTA.InventoryService.TextPrintMaskItem, _
+    Private Function GetFieldProperties(ByVal pit As GWSDTACommon.TextPrintMaskItem, _
                                         ByVal index As Integer, _
                                         ByVal maxZone As Integer, _
                                         ByVal OrX As Integer, ByVal OrY As Integer) As GTextField

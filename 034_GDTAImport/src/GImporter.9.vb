@@ -1,5 +1,5 @@
 Imports GACDTA
-Imports GACDTA.InventoryService
+Imports GWSDTACommon
 Imports GBasic
 Imports SelraLia
 Imports GData

@@ -164,15 +164,15 @@ Partial Public Class GImporter
 			.BusinessRound.Value = CDbl(DTACurrency.RoundingPrecision)
 
 			Select Case DTACurrency.RoundingRule
-				Case InventoryService.RoundingRuleEnum.Down
+				Case InventoryService.RoundingRuleCodeEnum.ROUND_LOWER_PRECISION
 					.BusinessRoundRule = GBasic.GDeclaration.ERoundDoubleMode.ERDMLowest
-				Case InventoryService.RoundingRuleEnum.Up
+				Case InventoryService.RoundingRuleCodeEnum.ROUND_HIGHER_PRECISION
 					.BusinessRoundRule = GBasic.GDeclaration.ERoundDoubleMode.ERDMNearest
-				Case InventoryService.RoundingRuleEnum.ToNextEven
+				Case InventoryService.RoundingRuleCodeEnum.ROUND_NEAREST_PRECISION_DOWN
 					.BusinessRoundRule = GBasic.GDeclaration.ERoundDoubleMode.ERDMNearest
-				Case InventoryService.RoundingRuleEnum.ToNextOdd
+				Case InventoryService.RoundingRuleCodeEnum.ROUND_NEAREST_PRECISION_UP
 					.BusinessRoundRule = GBasic.GDeclaration.ERoundDoubleMode.ERDMNearest
-				Case InventoryService.RoundingRuleEnum.ToNearest
+				Case InventoryService.RoundingRuleCodeEnum.NONE
 					.BusinessRoundRule = GBasic.GDeclaration.ERoundDoubleMode.ERDMNearest
 			End Select
 

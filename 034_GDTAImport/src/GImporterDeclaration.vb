@@ -1,5 +1,5 @@
 Imports GACDTA
-Imports GACDTA.InventoryService
+Imports GWSDTACommon
 
 Partial Public Class GImporter
 

@@ -1,4 +1,4 @@
-Imports GACDTA.InventoryService
+Imports GWSDTACommon
 ''' <summary>
 ''' Code is paired with CompanyCode, and SupportTypeCode with SupportTypeCompanyCode.
 ''' </summary>
@@ -18,7 +18,7 @@ Class MediaLink
     ''' <summary>
     ''' media: Type of the media
     ''' </summary>
-    Public MediaType As GACDTA.InventoryService.TicketMediaTypeEnum
+    Public MediaType As GWSDTACommon.TicketMediaTypeEnum
 
     ''' <summary>
     ''' Company of the media type
@@ -44,7 +44,7 @@ End Class
 ''' A product together with the consumer and price category codes it is recorded under.
 ''' </summary>
 Class DepositProd
-    Public Prod As GACDTA.InventoryService.Product
+    Public Prod As GWSDTACommon.Product
     Public Consumer As String
     Public PriceCat As String
 End Class

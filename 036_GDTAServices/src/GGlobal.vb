@@ -82,5 +82,5 @@ Module GGlobal
     ''' Shared by all tickets: SetProductUnitPrice resets it to Nothing and GetDTAUnitPrice sets it
     ''' only after a successful price call, so it stays Nothing for non-DTA products and failures.
     ''' </summary>
-    Public lastPriceRule As GACDTA.InventoryService.Rule ' Regel für den aktuell berechneten Preis
+    Public lastPriceRule As GWSDTACommon.Rule ' Regel für den aktuell berechneten Preis
 End Module

@@ -110,15 +110,15 @@ Public Class GProductOperationService
 
     Private Function GetDTAUnitPrice(ByVal productOperation As ProductOperationView) As Decimal
         logFile.LogChapter("CalculatePrice Request")
-        Dim request As GACDTA.InventoryService.CalculatePriceRequest = GetCalculatePriceRequest(productOperation)
+        Dim request As GWSDTACommon.CalculatePriceRequest = GetCalculatePriceRequest(productOperation)
         logFile.Log(SelraLia.TraceLevel.Info, request)
 
         logFile.LogChapter("CalculatePrice Response")
         Dim startTime As DateTime = Now
-        Dim response As GACDTA.InventoryService.CalculatePriceResponse = GACDTA.GAccessControlDTA.GetInventoryService().CalculatePrice(request)
+        Dim response As GWSDTACommon.CalculatePriceResponse = GACDTA.GAccessControlDTA.GetInventoryService().CalculatePrice(request)
         logFile.Log(SelraLia.TraceLevel.Info, response, startTime)
         If (Not response.CalculatedPrice.Attributes Is Nothing) AndAlso (response.CalculatedPrice.Attributes.Length > 0) Then
-            For Each attrib As GACDTA.InventoryService.Attribute In response.CalculatedPrice.Attributes
+            For Each attrib As GWSDTACommon.Attribute In response.CalculatedPrice.Attributes
                 GTransactionService.storeAttrib(attrib, productOperation)
             Next
         End If
@@ -147,7 +147,7 @@ Public Class GProductOperationService
         Return CDec(Price.Value)
     End Function
 
-    Private Function GetCalculatePriceRequest(ByVal productOperation As ProductOperationView) As GACDTA.InventoryService.CalculatePriceRequest
+    Private Function GetCalculatePriceRequest(ByVal productOperation As ProductOperationView) As GWSDTACommon.CalculatePriceRequest
         ' -- Coded by Codebeautifier - Do not edit with disabling of code modification protection -- >>>
         '<CBCodeProtection:Activated>
         'Important note
@@ -155,7 +155,7 @@ Public Class GProductOperationService
 
         'Code generation and pre- and post-method CodePoints<-Tag is not allowed here; for use in pre/post only
 
-        Dim nResult As New GACDTA.InventoryService.CalculatePriceRequest()
+        Dim nResult As New GWSDTACommon.CalculatePriceRequest()
         Dim dtaItem As Boolean = MapperModule.getProductObjectType(productOperation) = GACDTA.GAccessControlDTA.ProductObjectTypeEnum.DTA_Product
         With nResult
             ' ProductId is mandatory
@@ -210,7 +210,7 @@ Public Class GProductOperationService
         ' <<< Coded by Codebeautifier - Do not edit with disabling of code modification protection --
     End Function
 
-    Private Function GetValueForPrice(ByVal productOperation As ProductOperationView) As GACDTA.InventoryService.Value
+    Private Function GetValueForPrice(ByVal productOperation As ProductOperationView) As GWSDTACommon.Value
         'Punkte in inventory speichern. Erstes gefundenes More Info mit dem Label PUNKTE wird verwendet.
         Dim dtaItemTicket As GData.GTicket = GData.GDataProxy.GetTicket(productOperation.PriceCategoryId, productOperation.ProductId)
         If dtaItemTicket Is Nothing Then
@@ -241,8 +241,8 @@ Public Class GProductOperationService
         End While
 
         If hasPUNKTE Then
-            Dim nResult As New GACDTA.InventoryService.Value()
-            nResult.Unit = GACDTA.InventoryService.ValueUnitEnum.Counts
+            Dim nResult As New GWSDTACommon.Value()
+            nResult.Unit = GWSDTACommon.ValueUnitEnum.Counts
             If productOperation.VariableValue <> 0 Then
                 nResult.Amount = productOperation.VariableValue
             Else

@@ -11,7 +11,7 @@ Imports GData.GDeclaration
 Imports DallaBex
 Imports GSDControl.GSDControl
 Imports GACDTA.GAccessControlDTA
-Imports GACDTA.SalesService
+Imports GACDTA.SalesService, GWSDTACommon
 Imports GBasic
 Imports GDevice
 Imports GSDControl
@@ -493,7 +493,7 @@ Public Class GTransactionService
 
                 Case Else
                     If GGlobal.MyGSDControl.CommonConfig.ReadOnlyModeForCoder Then
-                        Dim tmpgencarrid As New GACDTA.SalesService.GenericIdentification
+                        Dim tmpgencarrid As New GWSDTACommon.GenericIdentification
                         ' A value containing "-" is parsed as a data carrier id and its serial
                         ' number supplies the generic identification. Any other value is sent raw
                         ' as a "Keycard".
@@ -506,7 +506,7 @@ Public Class GTransactionService
                             tmpgencarrid.Identificator = ctnum
                             tmpgencarrid.Type = "Keycard"
                         End If
-                        Return New GACDTA.SalesService.GenericIdentification() {tmpgencarrid}
+                        Return New GWSDTACommon.GenericIdentification() {tmpgencarrid}
                     Else
                         Dim dci As New GSDControl.DataCarrierIdView(ctnum)
                         ' The chip type is sent as its numeric value in text form, together with
@@ -614,7 +614,7 @@ Public Class GTransactionService
 
     ''' <summary>we have a dictionnary of attributes of price used during the selection of transactionTicket
     '''   we take this value depending on the fact that they are relative to the same product and at the same date </summary>
-    Friend Shared Sub storeAttrib(ByVal att As GACDTA.InventoryService.Attribute, ByVal prod As ProductOperationView)
+    Friend Shared Sub storeAttrib(ByVal att As GWSDTACommon.Attribute, ByVal prod As ProductOperationView)
         ' The dictionary is created before the argument checks, so it exists even when nothing is
         ' stored.
         If AttribFromPrice Is Nothing Then AttribFromPrice = New Dictionary(Of String, Attribute)
@@ -752,7 +752,7 @@ Public Class GTransactionService
         End If
         ' The attribute type is resolved from the catalog of the first operation and applies to
         ' the whole order.
-        Dim attrType As GACDTA.InventoryService.AttributeType = GetSystemStringAttributeType(GetCatalogId(tmpTrans.tmpOperations(0).operation))
+        Dim attrType As GWSDTACommon.AttributeType = GetSystemStringAttributeType(GetCatalogId(tmpTrans.tmpOperations(0).operation))
         attr.Key = "ETC_CARDISSUER"
         attr.Value = New StringAttributeValue(value)
         attr.IsVariable = False
@@ -1051,7 +1051,7 @@ Public Class GTransactionService
         Dim dtStart As Date = Now
         Dim response As GACDTA.ContactService.CreateContactResponse = GetContactService.CreateContact(req)
         GGlobal.logFile.Log(SelraLia.TraceLevel.Info, response, dtStart)
-        If TypeOf req.Contact Is GACDTA.ContactService.B2CContact AndAlso Not response Is Nothing AndAlso Not String.IsNullOrEmpty(response.ContactId) Then
+        If TypeOf req.Contact Is GWSDTACommon.B2CContact AndAlso Not response Is Nothing AndAlso Not String.IsNullOrEmpty(response.ContactId) Then
             savePhoto(client, response.ContactId)
         End If
         Return response
@@ -1060,7 +1060,7 @@ Public Class GTransactionService
 
     Private Sub savePhoto(ByVal client As GClient, ByVal contactId As String)
         '-------- save photo of client ------------
-        Dim ci As GACDTA.ContactService.Image = GetPhoto(client)
+        Dim ci As GWSDTACommon.Image = GetPhoto(client)
         If Not ci Is Nothing Then
             ' An image with no data is not sent.
             If (ci.Data.Length = 0) Then
@@ -1129,7 +1129,7 @@ Public Class GTransactionService
         Dim response As GACDTA.ContactService.UpdateContactResponse = GetContactService.UpdateContact(req)
         GGlobal.logFile.Log(SelraLia.TraceLevel.Info, response, dtStart)
         If Not response Is Nothing AndAlso Not String.IsNullOrEmpty(response.ContactId) Then
-            If TypeOf req.Contact Is GACDTA.ContactService.B2CContact Then
+            If TypeOf req.Contact Is GWSDTACommon.B2CContact Then
                 ' With a B2C contact the photo is always deleted and then saved again, so a
                 ' contact whose client has no photo loses its stored image.
                 deletePhoto(client, response.ContactId) 'necessary because without it, if a gif image is replace by a jpg image, the SavePhoto is refused
@@ -1180,8 +1180,8 @@ Public Class GTransactionService
         Return req
     End Function
 
-    Private Function GetB2CContact(ByVal client As GClient, ByVal addressId As String) As GACDTA.ContactService.B2CContact
-        Dim b2c As New GACDTA.ContactService.B2CContact
+    Private Function GetB2CContact(ByVal client As GClient, ByVal addressId As String) As GWSDTACommon.B2CContact
+        Dim b2c As New GWSDTACommon.B2CContact
         With b2c
             .AcceptsMailing = client.Mailing.Value
             .AddressIds = GetAddressIds(client, addressId)
@@ -1207,8 +1207,8 @@ Public Class GTransactionService
         If String.IsNullOrEmpty(client.SurName.Value) Then Return "." Else Return GetString(client.SurName.Value)
     End Function
 
-    Private Function GetPhoto(ByVal client As GClient) As GACDTA.ContactService.Image
-        Dim ci As GACDTA.ContactService.Image = Nothing
+    Private Function GetPhoto(ByVal client As GClient) As GWSDTACommon.Image
+        Dim ci As GWSDTACommon.Image = Nothing
         If client.IsPhotoExist Then
             Return MapperModule.GetContactImage(client.PhotoPath)
         End If
@@ -1224,8 +1224,8 @@ Public Class GTransactionService
         Return ids
     End Function
 
-    Private Function GetAddress(ByVal client As GClient) As GACDTA.ContactService.Address
-        Dim address As New GACDTA.ContactService.Address
+    Private Function GetAddress(ByVal client As GClient) As GWSDTACommon.Address
+        Dim address As New GWSDTACommon.Address
         With address
             .Address1stLine = CStr(IIf(client.Address1.Value = "", ".", client.Address1.Value))
             .Address2ndLine = GetString(client.Address2.Value)
@@ -1239,7 +1239,7 @@ Public Class GTransactionService
                     ' A translated code that is not a member of CountryCodeEnum leaves the country
                     ' unset instead of failing the contact.
                     Try
-                        .CountryCode = CType([Enum].Parse(GetType(GACDTA.ContactService.CountryCodeEnum), dta.DCode.Value), GACDTA.ContactService.CountryCodeEnum)
+                        .CountryCode = CType([Enum].Parse(GetType(GWSDTACommon.CountryCodeEnum), dta.DCode.Value), GWSDTACommon.CountryCodeEnum)
                     Catch ex As Exception
                     End Try
                 End If
@@ -1262,8 +1262,8 @@ Public Class GTransactionService
         End With
     End Function
 
-    Private Function GetGender(ByVal sex As String) As GACDTA.ContactService.GenderTypeEnum
-        If sex = "F" Then Return GACDTA.ContactService.GenderTypeEnum.Female Else Return GACDTA.ContactService.GenderTypeEnum.Male
+    Private Function GetGender(ByVal sex As String) As GWSDTACommon.GenderTypeEnum
+        If sex = "F" Then Return GWSDTACommon.GenderTypeEnum.Female Else Return GWSDTACommon.GenderTypeEnum.Male
     End Function
 
 #End Region

@@ -19,7 +19,7 @@ Module MapperModule
   ''' Holds one system string attribute type for all catalogues. The first successful find is
   ''' returned for any CatalogId passed later.
   ''' </summary>
-  Private systemAttributeType As GACDTA.InventoryService.AttributeType = Nothing
+  Private systemAttributeType As GWSDTACommon.AttributeType = Nothing
 
   Function GetProductObjectType(ByVal productOperation As Torvozo.CashDeskServices.ProductOperationView) As GACDTA.GAccessControlDTA.ProductObjectTypeEnum
     Return GACDTA.GDataProxy.GetProductObjectType(GetProduct(productOperation))
@@ -79,19 +79,19 @@ Module MapperModule
     Return GACDTA.GAccessControlDTA.GetIdFromExternalRef(pricegroup.ExternalRef.Value)
   End Function
 
-  Function GetMainCurrencyCode() As GACDTA.SalesService.CurrencyCodeEnum
+  Function GetMainCurrencyCode() As GWSDTACommon.CurrencyCodeEnum
     If GGlobal.MyGData.MainCurrency Is Nothing Then Throw New Exception("MainCurrency is nothing")
     ' Enum.Parse needs the ISO code to match a member name exactly, such as "EUR". An unknown code
     ' throws ArgumentException.
-    Return [Enum].Parse(GetType(GACDTA.InventoryService.CurrencyCodeEnum), GGlobal.MyGData.MainCurrency.CodeIso.Value)
+    Return [Enum].Parse(GetType(GWSDTACommon.CurrencyCodeEnum), GGlobal.MyGData.MainCurrency.CodeIso.Value)
   End Function
 
-  Function GetCurrencyCode(ByVal productOperation As Torvozo.CashDeskServices.ProductOperationView) As GACDTA.InventoryService.CurrencyCodeEnum
+  Function GetCurrencyCode(ByVal productOperation As Torvozo.CashDeskServices.ProductOperationView) As GWSDTACommon.CurrencyCodeEnum
     If productOperation Is Nothing Then Throw New Exception("ProductOperation is nothing")
     Dim gcurrency As GData.GCurrency = GData.GDataProxy.GetCurrency(productOperation.CurrencyId)
     If gcurrency Is Nothing Then Throw New Exception("Currency is nothing")
     ' Same parsing rule as the main currency. An unknown CurrencyId throws before parsing.
-    Return [Enum].Parse(GetType(GACDTA.InventoryService.CurrencyCodeEnum), gcurrency.CodeIso.Value)
+    Return [Enum].Parse(GetType(GWSDTACommon.CurrencyCodeEnum), gcurrency.CodeIso.Value)
   End Function
 
   Function GetProduct(ByVal saleOperation As GSale.GSOperation) As GData.GTicket
@@ -105,12 +105,12 @@ Module MapperModule
     Return GetProduct(PriceCategoryId, ProductId)
   End Function
 
-  Function GetContactImage(ByVal path As String) As GACDTA.ContactService.Image
+  Function GetContactImage(ByVal path As String) As GWSDTACommon.Image
     ' A missing file, an unreadable file or one that does not decode as an image all yield
     ' Nothing.
     If Not File.Exists(path) Then Return Nothing
-    Dim contactImage As New GACDTA.ContactService.Image
-    contactImage.ImageType = GACDTA.ContactService.ImageTypeEnum.JPEG
+    Dim contactImage As New GWSDTACommon.Image
+    contactImage.ImageType = GWSDTACommon.ImageTypeEnum.JPEG
     GetImageData(path, contactImage.Data, contactImage.Length, contactImage.Width, contactImage.Height)
     If contactImage.Data Is Nothing Or contactImage.Length = 0 Then
       Return Nothing
@@ -143,48 +143,48 @@ Module MapperModule
     Return key
   End Function
 
-  Function GetAttributeValue(ByVal smi As GSale.GSSaleMoreInfo) As GACDTA.SalesService.AttributeValue
+  Function GetAttributeValue(ByVal smi As GSale.GSSaleMoreInfo) As GWSDTACommon.AttributeValue
     Dim mi As GData.GMoreInfo = GetMoreInfo(smi)
     If mi Is Nothing Then Return Nothing
     ' A list item that is not found or text that does not parse falls through to Nothing, and
     ' GetAttribute then drops the attribute.
     Select Case mi.MIType
       Case EMoreInfoType.madString
-        Return New GACDTA.SalesService.StringAttributeValue(smi.Info.Value)
+        Return New GWSDTACommon.StringAttributeValue(smi.Info.Value)
       Case EMoreInfoType.madList
         Dim infolistitem As GData.GInfoListItem = New GData.GInfoListItem
         If GGlobal.MyGData.FindInfoListItem(mi.InfoList_CompanyCode, mi.InfoListCode, smi.Info, infolistitem) Then
-          Return New GACDTA.SalesService.StringAttributeValue(infolistitem.ExternalRef.Value)
+          Return New GWSDTACommon.StringAttributeValue(infolistitem.ExternalRef.Value)
         End If
       Case EMoreInfoType.madDate
         Dim tmp As Date
         If GData.GMoreInfo.GetValue(smi.Info.Value, EMoreInfoType.madDate, tmp) Then
-          Return New GACDTA.SalesService.DateAttributeValue(tmp)
+          Return New GWSDTACommon.DateAttributeValue(tmp)
         End If
       Case EMoreInfoType.madDateTime
         Dim tmp As Date
         If GData.GMoreInfo.GetValue(smi.Info.Value, EMoreInfoType.madDateTime, tmp) Then
-          Return New GACDTA.SalesService.DateTimeAttributeValue(tmp)
+          Return New GWSDTACommon.DateTimeAttributeValue(tmp)
         End If
       Case EMoreInfoType.madIdent
         Dim tmp As Integer
         If GData.GMoreInfo.GetValue(smi.Info.Value, tmp) Then
-          Return New GACDTA.SalesService.IntAttributeValue(tmp)
+          Return New GWSDTACommon.IntAttributeValue(tmp)
         End If
       Case EMoreInfoType.madLong
         Dim tmp As Long
         If GData.GMoreInfo.GetValue(smi.Info.Value, tmp) Then
-          Return New GACDTA.SalesService.LongAttributeValue(tmp)
+          Return New GWSDTACommon.LongAttributeValue(tmp)
         End If
       Case EMoreInfoType.madULong
         Dim tmp As ULong
         If GData.GMoreInfo.GetValue(smi.Info.Value, tmp) Then
-          Return New GACDTA.SalesService.UnsignedLongAttributeValue(tmp)
+          Return New GWSDTACommon.UnsignedLongAttributeValue(tmp)
         End If
       Case EMoreInfoType.madYesNo
         Dim tmp As Boolean
         If GData.GMoreInfo.GetValue(smi.Info.Value, tmp) Then
-          Return New GACDTA.SalesService.BooleanAttributeValue(tmp)
+          Return New GWSDTACommon.BooleanAttributeValue(tmp)
         End If
       Case EMoreInfoType.madImagePath
         ' The photo path is GLocalPath\TempPhoto\<Info>.jpg. For example, Info "123" with
@@ -198,10 +198,10 @@ Module MapperModule
   ''' Returns Nothing both for a Nothing list and when no entry yields an attribute, never an empty
   ''' array.
   ''' </summary>
-  Public Function GetAttributes(ByVal smiList As List(Of GSale.GSSaleMoreInfo)) As GACDTA.SalesService.Attribute()
+  Public Function GetAttributes(ByVal smiList As List(Of GSale.GSSaleMoreInfo)) As GWSDTACommon.Attribute()
     If smiList Is Nothing Then Return Nothing
-    Dim attList As New List(Of GACDTA.SalesService.Attribute)
-    Dim att As GACDTA.SalesService.Attribute
+    Dim attList As New List(Of GWSDTACommon.Attribute)
+    Dim att As GWSDTACommon.Attribute
     For Each smi As GSale.GSSaleMoreInfo In smiList
       att = GetAttribute(smi)
       If Not att Is Nothing Then attList.Add(att)
@@ -210,12 +210,12 @@ Module MapperModule
     Return attList.ToArray
   End Function
 
-  Public Function GetFixedAttributes(ByVal CatalogId As String, ByVal ProductId As String, ByVal ConsumerId As String, ByVal PriceCatId As String) As GACDTA.SalesService.Attribute()
-    Dim attDic As New Dictionary(Of String, GACDTA.SalesService.Attribute)
+  Public Function GetFixedAttributes(ByVal CatalogId As String, ByVal ProductId As String, ByVal ConsumerId As String, ByVal PriceCatId As String) As GWSDTACommon.Attribute()
+    Dim attDic As New Dictionary(Of String, GWSDTACommon.Attribute)
     Dim attList As List(Of GTicketAttributes) = GTicketAttributes.GetAllAttributes(CatalogId, ProductId, ConsumerId, PriceCatId)
-    Dim att As GACDTA.SalesService.Attribute
+    Dim att As GWSDTACommon.Attribute
     For Each fixedatt As GTicketAttributes In attList
-      att = New GACDTA.SalesService.Attribute
+      att = New GWSDTACommon.Attribute
       att.AttributeTypeId = fixedatt.AttributeTypeId.Value
       att.IsVariable = False
       att.Key = fixedatt.Key.Value
@@ -228,7 +228,7 @@ Module MapperModule
     If attDic.Count = 0 Then Return Nothing
 
     ' The VB bound is the upper index, so 3 entries give retVal(2) with 3 slots.
-    Dim retVal(attDic.Count - 1) As GACDTA.SalesService.Attribute
+    Dim retVal(attDic.Count - 1) As GWSDTACommon.Attribute
     attDic.Values.CopyTo(retVal, 0)
     Return retVal
   End Function
@@ -238,46 +238,46 @@ Module MapperModule
   ''' text such as "" for a Boolean throws instead of returning Nothing. A type that is Nothing or
   ''' not listed gives Nothing.
   ''' </summary>
-  Private Function GetAttributeValue(ByVal strval As String, ByVal type As InventoryService.AttributeType) As SalesService.AttributeValue
+  Private Function GetAttributeValue(ByVal strval As String, ByVal type As InventoryService.AttributeType) As GWSDTACommon.AttributeValue
 
-    If TypeOf type Is GACDTA.InventoryService.BooleanAttributeType Then
-      Dim value As New SalesService.BooleanAttributeValue
+    If TypeOf type Is GWSDTACommon.BooleanAttributeType Then
+      Dim value As New GWSDTACommon.BooleanAttributeValue
       value.Value = CType(strval, Boolean)
       Return value
-    ElseIf TypeOf type Is GACDTA.InventoryService.DateAttributeType Then
-      Dim value As New SalesService.DateAttributeValue
+    ElseIf TypeOf type Is GWSDTACommon.DateAttributeType Then
+      Dim value As New GWSDTACommon.DateAttributeValue
       value.Value = CType(strval, Date)
       Return value
-    ElseIf TypeOf type Is GACDTA.InventoryService.DateTimeAttributeType Then
-      Dim value As New SalesService.DateTimeAttributeValue
+    ElseIf TypeOf type Is GWSDTACommon.DateTimeAttributeType Then
+      Dim value As New GWSDTACommon.DateTimeAttributeValue
       value.Value = CType(strval, Date)
       Return value
-    ElseIf TypeOf type Is GACDTA.InventoryService.IntAttributeType Then
-      Dim value As New SalesService.IntAttributeValue
+    ElseIf TypeOf type Is GWSDTACommon.IntAttributeType Then
+      Dim value As New GWSDTACommon.IntAttributeValue
       value.Value = CType(strval, Integer)
       Return value
-    ElseIf TypeOf type Is GACDTA.InventoryService.StringAttributeType Then
-      Dim value As New SalesService.StringAttributeValue
+    ElseIf TypeOf type Is GWSDTACommon.StringAttributeType Then
+      Dim value As New GWSDTACommon.StringAttributeValue
       value.Value = strval
       Return value
 
-    ElseIf TypeOf type Is GACDTA.InventoryService.EnumAttributeType Then
-      Dim value As New SalesService.StringAttributeValue
+    ElseIf TypeOf type Is GWSDTACommon.EnumAttributeType Then
+      Dim value As New GWSDTACommon.StringAttributeValue
       value.Value = strval
       Return value
 
-    ElseIf TypeOf type Is GACDTA.InventoryService.UnsignedLongAttributeType Then
-      Dim value As New SalesService.UnsignedLongAttributeValue
+    ElseIf TypeOf type Is GWSDTACommon.UnsignedLongAttributeType Then
+      Dim value As New GWSDTACommon.UnsignedLongAttributeValue
       value.Value = CType(strval, ULong)
       Return value
 
-    ElseIf TypeOf type Is GACDTA.InventoryService.LongAttributeType Then
-      Dim value As New SalesService.LongAttributeValue
+    ElseIf TypeOf type Is GWSDTACommon.LongAttributeType Then
+      Dim value As New GWSDTACommon.LongAttributeValue
       value.Value = CType(strval, Long)
       Return value
 
-    ElseIf TypeOf type Is GACDTA.InventoryService.DecimalAttributeType Then
-      Dim value As New SalesService.DecimalAttributeValue
+    ElseIf TypeOf type Is GWSDTACommon.DecimalAttributeType Then
+      Dim value As New GWSDTACommon.DecimalAttributeValue
       value.Value = CType(strval, Decimal)
       Return value
     Else
@@ -290,51 +290,51 @@ Module MapperModule
   ''' Copies an inventory value into the matching sales value type. Any value type not listed, or
   ''' Nothing, maps to Nothing.
   ''' </summary>
-  Private Function GetAttributeValue(ByVal InvAtt As InventoryService.AttributeValue) As SalesService.AttributeValue
+  Private Function GetAttributeValue(ByVal InvAtt As InventoryService.AttributeValue) As GWSDTACommon.AttributeValue
 
-    If TypeOf InvAtt Is GACDTA.InventoryService.BooleanAttributeValue Then
-      Dim boolattval As GACDTA.InventoryService.BooleanAttributeValue = CType(InvAtt, GACDTA.InventoryService.BooleanAttributeValue)
-      Dim value As New SalesService.BooleanAttributeValue
+    If TypeOf InvAtt Is GWSDTACommon.BooleanAttributeValue Then
+      Dim boolattval As GWSDTACommon.BooleanAttributeValue = CType(InvAtt, GWSDTACommon.BooleanAttributeValue)
+      Dim value As New GWSDTACommon.BooleanAttributeValue
       value.Value = boolattval.Value
       Return value
-    ElseIf TypeOf InvAtt Is GACDTA.InventoryService.DateAttributeValue Then
-      Dim dateattval As GACDTA.InventoryService.DateAttributeValue = CType(InvAtt, GACDTA.InventoryService.DateAttributeValue)
-      Dim value As New SalesService.DateAttributeValue
+    ElseIf TypeOf InvAtt Is GWSDTACommon.DateAttributeValue Then
+      Dim dateattval As GWSDTACommon.DateAttributeValue = CType(InvAtt, GWSDTACommon.DateAttributeValue)
+      Dim value As New GWSDTACommon.DateAttributeValue
       value.Value = dateattval.Value
       Return value
 
-    ElseIf TypeOf InvAtt Is GACDTA.InventoryService.DateTimeAttributeValue Then
-      Dim dateattval As GACDTA.InventoryService.DateTimeAttributeValue = CType(InvAtt, GACDTA.InventoryService.DateTimeAttributeValue)
-      Dim value As New SalesService.DateTimeAttributeValue
+    ElseIf TypeOf InvAtt Is GWSDTACommon.DateTimeAttributeValue Then
+      Dim dateattval As GWSDTACommon.DateTimeAttributeValue = CType(InvAtt, GWSDTACommon.DateTimeAttributeValue)
+      Dim value As New GWSDTACommon.DateTimeAttributeValue
       value.Value = dateattval.Value
       Return value
-    ElseIf TypeOf InvAtt Is GACDTA.InventoryService.IntAttributeValue Then
-      Dim intattval As GACDTA.InventoryService.IntAttributeValue = CType(InvAtt, GACDTA.InventoryService.IntAttributeValue)
-      Dim value As New SalesService.IntAttributeValue
+    ElseIf TypeOf InvAtt Is GWSDTACommon.IntAttributeValue Then
+      Dim intattval As GWSDTACommon.IntAttributeValue = CType(InvAtt, GWSDTACommon.IntAttributeValue)
+      Dim value As New GWSDTACommon.IntAttributeValue
       value.Value = intattval.Value
       Return value
 
-    ElseIf TypeOf InvAtt Is GACDTA.InventoryService.StringAttributeValue Then
-      Dim stringattval As GACDTA.InventoryService.StringAttributeValue = CType(InvAtt, GACDTA.InventoryService.StringAttributeValue)
-      Dim value As New SalesService.StringAttributeValue
+    ElseIf TypeOf InvAtt Is GWSDTACommon.StringAttributeValue Then
+      Dim stringattval As GWSDTACommon.StringAttributeValue = CType(InvAtt, GWSDTACommon.StringAttributeValue)
+      Dim value As New GWSDTACommon.StringAttributeValue
       value.Value = stringattval.Value
       Return value
 
-    ElseIf TypeOf InvAtt Is GACDTA.InventoryService.UnsignedLongAttributeValue Then
-      Dim ulattval As GACDTA.InventoryService.UnsignedLongAttributeValue = CType(InvAtt, GACDTA.InventoryService.UnsignedLongAttributeValue)
-      Dim value As New SalesService.UnsignedLongAttributeValue
+    ElseIf TypeOf InvAtt Is GWSDTACommon.UnsignedLongAttributeValue Then
+      Dim ulattval As GWSDTACommon.UnsignedLongAttributeValue = CType(InvAtt, GWSDTACommon.UnsignedLongAttributeValue)
+      Dim value As New GWSDTACommon.UnsignedLongAttributeValue
       value.Value = ulattval.Value
       Return value
 
-    ElseIf TypeOf InvAtt Is GACDTA.InventoryService.LongAttributeValue Then
-      Dim lattval As GACDTA.InventoryService.LongAttributeValue = CType(InvAtt, GACDTA.InventoryService.LongAttributeValue)
-      Dim value As New SalesService.LongAttributeValue
+    ElseIf TypeOf InvAtt Is GWSDTACommon.LongAttributeValue Then
+      Dim lattval As GWSDTACommon.LongAttributeValue = CType(InvAtt, GWSDTACommon.LongAttributeValue)
+      Dim value As New GWSDTACommon.LongAttributeValue
       value.Value = lattval.Value
       Return value
 
-    ElseIf TypeOf InvAtt Is GACDTA.InventoryService.DecimalAttributeValue Then
-      Dim lattval As GACDTA.InventoryService.DecimalAttributeValue = CType(InvAtt, GACDTA.InventoryService.DecimalAttributeValue)
-      Dim value As New SalesService.DecimalAttributeValue
+    ElseIf TypeOf InvAtt Is GWSDTACommon.DecimalAttributeValue Then
+      Dim lattval As GWSDTACommon.DecimalAttributeValue = CType(InvAtt, GWSDTACommon.DecimalAttributeValue)
+      Dim value As New GWSDTACommon.DecimalAttributeValue
       value.Value = lattval.Value
       Return value
     Else
@@ -346,12 +346,12 @@ Module MapperModule
   ''' <summary>
   ''' Keeps the order of the texts. An empty input gives an empty array, and Nothing gives Nothing.
   ''' </summary>
-  Private Function tranferLocalisedText(ByVal invName() As InventoryService.LocalizedText) As SalesService.LocalizedText()
+  Private Function tranferLocalisedText(ByVal invName() As InventoryService.LocalizedText) As GWSDTACommon.LocalizedText()
     If invName Is Nothing Then Return Nothing
-    Dim locTexts As New List(Of SalesService.LocalizedText)
-    Dim locTextSales As SalesService.LocalizedText
+    Dim locTexts As New List(Of GWSDTACommon.LocalizedText)
+    Dim locTextSales As GWSDTACommon.LocalizedText
     For Each locTextInv As InventoryService.LocalizedText In invName
-      locTextSales = New SalesService.LocalizedText
+      locTextSales = New GWSDTACommon.LocalizedText
       locTextSales.LanguageCode = locTextInv.LanguageCode
       locTextSales.Text = locTextInv.Text
       locTexts.Add(locTextSales)
@@ -363,9 +363,9 @@ Module MapperModule
   ''' Inventory and sales attributes are distinct proxy types, so each field is copied by hand. The
   ''' value goes through the type-by-type mapping.
   ''' </summary>
-  Friend Function transferAttribute(ByVal invatt As InventoryService.Attribute) As SalesService.Attribute
+  Friend Function transferAttribute(ByVal invatt As InventoryService.Attribute) As GWSDTACommon.Attribute
     If invatt Is Nothing Then Return Nothing
-    Dim satt As New SalesService.Attribute
+    Dim satt As New GWSDTACommon.Attribute
     satt.AttributeTypeId = invatt.AttributeTypeId
     satt.IsVariable = invatt.IsVariable
     satt.Key = invatt.Key
@@ -375,7 +375,7 @@ Module MapperModule
     Return satt
   End Function
 
-  Private Function GetAttributeType(ByVal attributeTypeId As String) As GACDTA.InventoryService.AttributeType
+  Private Function GetAttributeType(ByVal attributeTypeId As String) As GWSDTACommon.AttributeType
     If Not _attributeType.ContainsKey(attributeTypeId) Then
       Dim at As InventoryService.AttributeType = GetAttributeTypeForProxy(attributeTypeId)
       ' Stores whatever the proxy returned, including Nothing after a service error.
@@ -384,7 +384,7 @@ Module MapperModule
     Return _attributeType.Item(attributeTypeId)
   End Function
 
-  Private Function GetAttributeTypeForProxy(ByVal attributeTypeId As String) As GACDTA.InventoryService.AttributeType
+  Private Function GetAttributeTypeForProxy(ByVal attributeTypeId As String) As GWSDTACommon.AttributeType
     GGlobal.logFile.LogChapter("GetAttributeType Request")
     Dim req As New InventoryService.GetAttributeTypeRequest
     req.AttributeTypeId = attributeTypeId
@@ -403,7 +403,7 @@ Module MapperModule
     End Try
   End Function
 
-  Friend Function GetSystemStringAttributeType(ByVal CatalogId As String) As GACDTA.InventoryService.AttributeType
+  Friend Function GetSystemStringAttributeType(ByVal CatalogId As String) As GWSDTACommon.AttributeType
     If systemAttributeType Is Nothing Then
       GGlobal.logFile.LogChapter("GetAttributeTypes Request")
       Dim req As New InventoryService.GetAttributeTypesRequest
@@ -419,7 +419,7 @@ Module MapperModule
 
           ' The first type whose Tag matches wins. If none matches, the cache stays Nothing and
           ' the next call repeats the request.
-          For Each at As GACDTA.InventoryService.AttributeType In res.AttributeTypes
+          For Each at As GWSDTACommon.AttributeType In res.AttributeTypes
             If Not String.IsNullOrEmpty(at.Tag) AndAlso at.Tag = "DTA_String_Attribute_Type" Then
               systemAttributeType = at
               Exit For
@@ -480,11 +480,11 @@ Module MapperModule
     Return product
   End Function
 
-  Private Function GetImageAttributeValue(ByVal path As String) As GACDTA.SalesService.ImageAttributeValue
+  Private Function GetImageAttributeValue(ByVal path As String) As GWSDTACommon.ImageAttributeValue
     If Not File.Exists(path) Then Return Nothing
-    Dim returnVal As GACDTA.SalesService.ImageAttributeValue = Nothing
-    Dim img As New GACDTA.SalesService.Image
-    img.ImageType = GACDTA.SalesService.ImageTypeEnum.JPEG
+    Dim returnVal As GWSDTACommon.ImageAttributeValue = Nothing
+    Dim img As New GWSDTACommon.Image
+    img.ImageType = GWSDTACommon.ImageTypeEnum.JPEG
     GetImageData(path, img.Data, img.Length, img.Width, img.Height)
     If img.Data Is Nothing Or img.Length = 0 Then
       Return Nothing
@@ -538,9 +538,9 @@ Module MapperModule
   ''' The value is resolved first so that unusable entries are dropped before the type ID and key
   ''' are decoded. Sale attributes are variable, while fixed ticket attributes are not.
   ''' </summary>
-  Private Function GetAttribute(ByVal smi As GSale.GSSaleMoreInfo) As GACDTA.SalesService.Attribute
-    Dim att As New GACDTA.SalesService.Attribute
-    Dim attval As GACDTA.SalesService.AttributeValue = GetAttributeValue(smi)
+  Private Function GetAttribute(ByVal smi As GSale.GSSaleMoreInfo) As GWSDTACommon.Attribute
+    Dim att As New GWSDTACommon.Attribute
+    Dim attval As GWSDTACommon.AttributeValue = GetAttributeValue(smi)
     If attval Is Nothing Then Return Nothing
     With att
       .AttributeTypeId = GetAttributeTypeId(smi)

@@ -103,7 +103,7 @@ Public Class GGInvoicing
         If String.IsNullOrEmpty(d) Then
             Dim IniConfig As GBasic.GConfig
             IniConfig = New GBasic.GConfig
-            IniConfig.Init(GBasicGBGlobal_definst.GB.GPath + "\INI\" + "GInvoicing.ini")
+            IniConfig.Init(GBasicGBGlobal_definst.GB.GPath + "\Ini\" + "GInvoicing.ini")
             IniConfig.ReadString("Database", "GInvoicing", "GInvoicing", d)
             d = GetDSNName(d, CompanyCode)
         End If
@@ -355,7 +355,7 @@ Public Class GGInvoicing
                 Init = GAccountGAGlobal_definst.GA.Init(CompanyCode)
             End If
             If Init Then
-                config.Init(GBasicGBGlobal_definst.GB.GPath + "\ini\" + "GInvoicing.ini")
+                config.Init(GBasicGBGlobal_definst.GB.GPath + "\Ini\" + "GInvoicing.ini")
             End If
             If Init Then
                 Init = config.ReadString("Database", "Message", "", d)

@@ -690,9 +690,9 @@ Public Class GMInvoice
         ' picture\blanc.bmp under the G7Path folder and written back at once, and
         ' Image.FromFile throws if that file is absent.
         If InvoiceConfig.Logo Is Nothing OrElse InvoiceConfig.Logo.Length = 0 Then
-            Dim Path As String = UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\picture\blanc.bmp"
+            Dim Path As String = UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\Picture\blanc.bmp"
             Dim Image As System.Drawing.Image
-            Image = System.Drawing.Image.FromFile(Path)
+            Image = System.Drawing.Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(Path)))
             InvoiceConfig.Logo = UpgradeSupport.GBasicGBGlobal_definst.GB.ImageToBytes(Image)
             ' Image.FromFile keeps the file locked while the image lives, so the image is
             ' disposed right after it has been converted to bytes.

@@ -102,6 +102,121 @@ Friend Module GDeclaration
     End Enum
 
     ''' <summary>
+    ''' Message domains of the paper list and its report, as in EUIDataDomain.
+    ''' </summary>
+    Enum EGGUIDypeMessageFiles
+        EMFPaperList = EUIDataDomain.EUIDDPaperList
+        EMFPaperReport = EUIDataDomain.EUIDDReportPaper
+    End Enum
+
+    ''' <summary>
+    ''' Message domains of the more-info and info-list editors, as in EUIDataDomain.
+    ''' </summary>
+    Enum EMessage
+        EMoreInfo = EUIDataDomain.EUIDDMoreInfo
+        EMoreInfoRegExpr = EUIDataDomain.EUIDDMoreInfoRegExprLabels
+        EMInfoList = EUIDataDomain.EUIDDNewInfoList
+    End Enum
+
+    ''' <summary>
+    ''' The message domain of each form, as in EUIDataDomain.
+    ''' </summary>
+    Enum EGFormName
+        _Ticket = EUIDataDomain.EUIDDTicket
+    End Enum
+
+    ''' <summary>
+    ''' Message numbers of the ticket editor (domain EGFormName._Ticket).
+    ''' </summary>
+    Enum EGTicket
+        TicketLabel
+        LinkTypeLabel
+        NoPrintLabel
+        FreeLabel
+        QuantityDeductedLabel
+        QuantityLabel
+        MoreInfoLabel
+        MinUnitLabel
+        InfoCodeLabel
+        InfoLinkTypeLabel
+        TicketOneLabel
+        OptionalLabel
+        BlockingLabel
+        ExtendedCodeLabel
+        FreeDeductedLabel
+        InfoNoPrintLabel
+        TicketPrintLabel
+        PrintSupportLabel
+        PrintCodeLabel
+        PrintLabel
+        PrinterLabel
+        ActionFormTitle1
+        TicketMinUnitLabel
+        ActionFormTitle2
+        ParamTicketMinUnitLabel
+        FrameTariff1Label
+        FrameTariff2Label
+        CustomerTabInfoLabel
+        FrameTariff3Label
+        FrameTariff4Label
+        FrameTariff7Label
+        PrintableLabel
+        TariffingGroupLabel
+        DiscountLabel
+        DefaultPriceLabel
+        UsedForStockLabel
+        PriceModeLabel
+        AutoPriceLabel
+        ManualUnitLabel
+        ManualPriceLabel
+        ProrataPriceLabel
+        ValidGroupLabel
+        ValidLabel
+        TomorrowSaleAllowedLabel
+        DuplicateLabel
+        RetrainingNeededLabel
+        CalendarLabel
+        CalculModeGroupLabel
+        WithoutUsageLabel
+        EndSeasonLabel
+        LinkTicketLabel
+        TicketCustomerTabInfoLabel
+        TicketsLabel
+        PTicketsLabel
+        TicketPrintinFormatLabel
+        PrintingFormatLabel
+        CTicketPrintinFormatLabel
+        CPrintingFormatLabel
+        MaxUnitLabel
+        IdGroupLabel
+        CodesLabel
+        CodeLabel
+        TaxLabel
+        SaleValidityRuleLabel
+        SameOrder
+        SameOrderTitle
+        SupportAllLabel
+        SupportInLabel
+        RefundTicketLabel
+        RefundTicketGroupLabel
+        ReloadingGroupLabel
+        ReloadTicketGroupTypeLabel
+        PermissionTypeGroupLabel
+        PermissionDeposit
+        PermissionDepositAmount
+        PermissionTypeLabel
+        UnitsOnCard
+        PaylaterContractOverLabel
+        PaylaterContractRefundLabel
+        DuplicatePrintFormatLabel
+        ValidityDurationLabel
+        CalculModeLabel
+        Deposit
+        B2CRequired
+        LinkedCancelable
+    End Enum
+
+    ''' <summary>
     ''' Implicit members count on from the previous one. Adding or removing a member shifts every
     ''' implicit value up to the next explicit one.
     ''' </summary>

@@ -19,6 +19,19 @@ Friend Module GGlobal
 
     Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
 
+    ''' <summary>
+    ''' Message domains by the name of their list: GUIData's (EUIDataDomain) and, for
+    ''' LinkTicketType, GData's (read through GD.MMessage).
+    ''' </summary>
+    Public Enum EMessageList
+        ParamTicket = EUIDataDomain.EUIDDParamTicket
+        mdiTicketPrintList = EUIDataDomain.EUIDDPrintParamTicketList
+        mdiTicketReport = EUIDataDomain.EUIDDReportTicketDetail
+        mdiLinkTicketReport = EUIDataDomain.EUIDDReportLinkTicketDetail
+        mdiLinkMoreInfoReport = EUIDataDomain.EUIDDReportLinkMoreInfoDetail
+        LinkTicketType = GData.GDeclaration.EGDDomain.EGDDLinkTicketType
+    End Enum
+
     Public Enum EShowAction
         ECloseList = 0
         EShowList

@@ -625,11 +625,11 @@ L0:
             ' Each following step runs only while Rep is still True. The first failure skips the
             ' rest, and EndTransaction then receives False.
             GDataGDGlobal_definst.GD.BeginTransaction()
-            Rep = CashDeskModel.Update
+            Rep = CashDeskModel.Update(False)
 
             ' Every existing link is deleted first and then rebuilt from the lists. Anything not
             ' in an "in" list at save time is no longer linked.
-            If Rep Then Rep = CashDeskModel.DeleteAllLink()
+            If Rep Then Rep = CashDeskModel.DeleteAllLink(False)
             If Rep Then
                 ' Done on group of customers
                 Dim vItemIndex As Integer = 0
@@ -648,7 +648,7 @@ L0:
                     NbrCct.Add(IsExcludedCompany, ConfigCompanyCode.Value)
                     Dim comp As New GData.GCompany
                     Rep = GDataGDGlobal_definst.GD.FindCompany(ConfigCompanyCode, comp)
-                    If Rep Then Rep = CashDeskModel.LinkCompany(comp, New GBasic.GBBoolean(IsExcludedCompany))
+                    If Rep Then Rep = CashDeskModel.LinkCompany(comp, New GBasic.GBBoolean(IsExcludedCompany), False)
                     If Not Rep Then Exit For
                     vItemIndex = vItemIndex + 1
                 Next
@@ -673,7 +673,7 @@ L0:
                     If NbrCct.Item(PriceGroupCodeSuffix) Then
                         cs = New GData.GContractCustomer
                         Rep = GDataGDGlobal_definst.GD.FindContractCustomer(PriceGroupCode, CompanyCode, cs)
-                        If Rep Then Rep = CashDeskModel.LinkContractCustomer(cs)
+                        If Rep Then Rep = CashDeskModel.LinkContractCustomer(cs, False)
                         cs = Nothing
                     End If
                     If Not Rep Then Exit For
@@ -689,7 +689,7 @@ L0:
 
                     pg = New GData.GPriceGroup
                     Rep = GDataGDGlobal_definst.GD.FindPriceGroup(PriceGroupCode, CompanyCode, pg)
-                    If Rep Then Rep = CashDeskModel.LinkPriceGroup(pg)
+                    If Rep Then Rep = CashDeskModel.LinkPriceGroup(pg, False)
 
                     If Not Rep Then Exit For
                 Next
@@ -704,7 +704,7 @@ L0:
                     gr = New GData.GGroup
                     ' Find the principal Group to link to
                     Rep = GDataGDGlobal_definst.GD.FindGroup(PriceGroupCode, GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EPrincipalGroup), CompanyCode, gr)
-                    If Rep Then Rep = CashDeskModel.LinkGroup(gr)
+                    If Rep Then Rep = CashDeskModel.LinkGroup(gr, False)
 
                     If Not Rep Then Exit For
                 Next
@@ -855,7 +855,7 @@ L0:
 
         If LinkOK Then
             ' Add or Update CashDeskModelPaper
-            OK = CashDeskModel.LinkPaper(Collect_Renamed, CInt(Y.Value(StRow, CSTNUM)), CInt(Y.Value(StRow, CENNUM)), CInt(Y.Value(StRow, CQTY)), Paper)
+            OK = CashDeskModel.LinkPaper(Collect_Renamed, CInt(Y.Value(StRow, CSTNUM)), CInt(Y.Value(StRow, CENNUM)), CInt(Y.Value(StRow, CQTY)), Paper, False)
         End If
 
         If OK And LinkOK Then

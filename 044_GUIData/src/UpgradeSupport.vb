@@ -25,4 +25,6 @@ Friend Module UpgradeSupport
     Friend GGPLApplication_definst As GPLApplication.GGPLApplication = New GPLApplication.GGPLApplication()
     Friend GReportGRGlobal_definst As GReport.GRGlobal = New GReport.GRGlobal()
     Friend GInvoicingGIGlobal_definst As GInvoicing.GIGlobal = New GInvoicing.GIGlobal()
+    Friend GD As GData.GGData = GDataGDGlobal_definst.GD
+    Friend GU As GUI.GGUI = GUIGUIGlobal_definst.GU
 End Module

@@ -101,7 +101,7 @@ Friend Class frmAccountList
                             OK = Account.Delete(True)
                             
                         Else
-                            GData.GDGlobal.GD.Error.InitWithString(GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EDeleteImpossible), GBasic.GDeclaration.EErrorLevel.ELError, "", "", Account.Code.Value & " " & Account.Label.Value, "", 0, "")
+                            GData.GDGlobal.GD.Error.InitWithString(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EDeleteImpossible), GBasic.GDeclaration.EErrorLevel.ELError, "", "", Account.Code.Value & " " & Account.Label.Value, "", 0, "")
                             GUI.GErrorMessage.Display(GData.GDGlobal.GD.Error, True, "", "", Nothing)
                         End If
                     End If
@@ -227,11 +227,11 @@ Friend Class frmAccountList
         Dim MyReport As New GUI.GReportDoc
 
         'Init csv fileName/report title
-        Dim Title As String = GGlobal.MMessage.FindMessage(EGMessage.EGAccount, ELabel.EReportTitle)
+        Dim Title As String = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.EReportTitle)
         ' The alias text is added to the title only when an item was picked from the list. Text
         ' typed into the combo still filters the report but leaves the title unchanged.
         If GCombo.SelectedIndex <> -1 Then
-            Title = Title & " " & GBasic.GBGlobal.GB.VBtoCR(GUI.GUIGlobal.GU.Translator.GetCleanMessage(GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EAlias)))
+            Title = Title & " " & GBasic.GBGlobal.GB.VBtoCR(GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EAlias)))
         End If
 
         'Parameters
@@ -253,11 +253,11 @@ Friend Class frmAccountList
         End While
 
         'Time
-        MyReport.Formulas(0) = "FRHNow='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(EGMessage.EGAccount, ELabel.EFRHNow)) & " " & CStr(Now) & " - " & GBasic.GBGlobal.GB.VBtoCR(GBasic.GBGlobal.GB.ActiveSeasonLabel) & "'"
-        MyReport.Formulas(1) = "FRHCode='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(EGMessage.EGAccount, ELabel.EFRHCode)) & "'"
-        MyReport.Formulas(2) = "FRHLabel='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(EGMessage.EGAccount, ELabel.EFRHLabel)) & "'"
-        MyReport.Formulas(3) = "FRHNum='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(EGMessage.EGAccount, ELabel.EFRHNum)) & "'"
-        MyReport.Formulas(4) = "FRHLanguage='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(EGMessage.EGAccount, ELabel.EFRHLanguage)) & "'"
+        MyReport.Formulas(0) = "FRHNow='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.EFRHNow)) & " " & CStr(Now) & " - " & GBasic.GBGlobal.GB.VBtoCR(GBasic.GBGlobal.GB.ActiveSeasonLabel) & "'"
+        MyReport.Formulas(1) = "FRHCode='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.EFRHCode)) & "'"
+        MyReport.Formulas(2) = "FRHLabel='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.EFRHLabel)) & "'"
+        MyReport.Formulas(3) = "FRHNum='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.EFRHNum)) & "'"
+        MyReport.Formulas(4) = "FRHLanguage='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.EFRHLanguage)) & "'"
         'Country
         MyReport.Formulas(5) = "Langague = SELECT {Account.Country}" & sqlCountry
 
@@ -372,23 +372,23 @@ Friend Class frmAccountList
 
     Private Sub LoadMessage()
 
-        TDBGrid1.Columns(0).Caption = GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECode)
-        TDBGrid1.Columns(1).Caption = GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECompanyCode)
-        TDBGrid1.Columns(2).Caption = GGlobal.MMessage.FindMessage(EGMessage.EGAccount, ELabel.ELblCLabel)
-        TDBGrid1.Columns(3).Caption = GGlobal.MMessage.FindMessage(EGMessage.EGAccount, ELabel.ElblCNum)
+        TDBGrid1.Columns(0).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECode)
+        TDBGrid1.Columns(1).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECompanyCode)
+        TDBGrid1.Columns(2).Caption = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.ELblCLabel)
+        TDBGrid1.Columns(3).Caption = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.ElblCNum)
 
-        Me.Text = GGlobal.MMessage.FindMessage(EGMessage.EGAccount, ELabel.EFormTitle)
-        FrameSelection.Text = GGlobal.MMessage.FindMessage(EGMessage.EGAccount, ELabel.EFrameTitle)
-        Label.Text = GGlobal.MMessage.FindMessage(EGMessage.EGAccount, ELabel.ELabelSelection)
-        CmdList.Text = GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EList)
-        cmdOpen.Text = GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EOpen)
-        cmdNew.Text = GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ENew)
-        cmdDel.Text = GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EDel)
-        cmdPrint.Text = GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EPrint)
-        cmdClose.Text = GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EClose)
-        cmdClear.Text = GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EClear)
+        Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.EFormTitle)
+        FrameSelection.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.EFrameTitle)
+        Label.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.ELabelSelection)
+        CmdList.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EList)
+        cmdOpen.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EOpen)
+        cmdNew.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ENew)
+        cmdDel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EDel)
+        cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EPrint)
+        cmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EClose)
+        cmdClear.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EClear)
 
-        StatusMessage = GGlobal.MMessage.FindMessage(EGMessage.EGAccount, ELabel.EStatus)
+        StatusMessage = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.EStatus)
 
     End Sub
 

@@ -402,7 +402,7 @@ LocalError:
 		SQL = SQL & " AND Background.PrinterType_Code= PrinterType.Code "
 		
 		'ToExecute
-		Result = GDataGDGlobal_definst.GD.ExecuteQueryWithResult(SQL, Rs)
+		Result = GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(SQL, Rs)
 		
 		If Result Then
 			CountReq = CInt(Rs.rdoColumns("Nbr").Value)

@@ -97,7 +97,7 @@ Friend Class frmCashDeskList
 		Dim WithinList As Object
 		
 		Ok = True
-		If GUI.GMessageBox.Display() = MsgBoxResult.Yes Then
+		If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
 			'loading with disable the cursor
 			Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 			
@@ -112,7 +112,7 @@ Friend Class frmCashDeskList
 						' A desk with an external reference is not deleted. Its message is shown
 						' but Ok stays True, so the loop goes on.
 						If String.IsNullOrEmpty(MyCashDesk.ExternalRef.Value) Then
-							Ok = MyCashDesk.Delete()
+							Ok = MyCashDesk.Delete(True)
 						Else
 							GDataGDGlobal_definst.GD.Error.InitWithString(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMDatas59), GBasic.GDeclaration.EErrorLevel.ELError, "", "", MyCashDesk.Code.Value & " " & MyCashDesk.Label.Value)
 							GUI.GErrorMessage.Display(GDataGDGlobal_definst.GD.Error)
@@ -132,7 +132,7 @@ Friend Class frmCashDeskList
 			End If
 			
 			' The bookmark is stored before the refresh so RefreshList can return to it.
-			GGlobal.ChangeCurRows(CStr(GData.GDayList.ECashDesk), CStr(TL.Bookmark))
+			GGlobal.ChangeCurRows(CStr(EUIDataDomain.EUIDDCashdeskList), CStr(TL.Bookmark))
 			
 			RefreshList()
 			UpdateContext()
@@ -283,14 +283,14 @@ Friend Class frmCashDeskList
         GGlobal.mdiMainForm.MyStatusBar.State(GUI.GStatusBar.EStatusPanelNumber.ECount, CStr(MyList.RowCount) & " " & StatusMessage)
 		If MyList.RowCount > 0 Then
 			'If No ActiveRow For the grid then MoveFirst
-			If GetCurRows(GData.GDayList.ECashDesk) = "" Then
+			If GetCurRows(EUIDataDomain.EUIDDCashdeskList) = "" Then
 				TL.MoveFirst()
 			Else
 				'Test for bookmarks too not
 				On Error GoTo bad_bookmark
 				' Moves to the saved bookmark itself. If that row no longer exists, the handler
 				' steps to the previous row.
-				TL.MoveRelative(0, GetCurRows(GData.GDayList.ECashDesk))
+				TL.MoveRelative(0, GetCurRows(EUIDataDomain.EUIDDCashdeskList))
 				' Leaves before the label so a valid bookmark does not also run MovePrevious.
 				Exit Sub
 bad_bookmark: 
@@ -305,7 +305,7 @@ bad_bookmark:
 	''' </summary>
 	Private Sub frmCashDeskList_Deactivate(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Deactivate
 		'To Save the Current Rows
-		SaveCurRows(GData.GDayList.ECashDesk, CShort(MyList.RowCount), CStr(TL.Bookmark))
+		SaveCurRows(EUIDataDomain.EUIDDCashdeskList, CShort(MyList.RowCount), CStr(TL.Bookmark))
         GGlobal.mdiMainForm.MyStatusBar.State(GUI.GStatusBar.EStatusPanelNumber.ECount, "")
 	End Sub
 	
@@ -350,11 +350,11 @@ bad_bookmark:
 	End Sub'LoadIcon
 	
 	Private Sub LoadMessage()
-        TL.Columns(CCODE).Caption = GGlobal.MMessage.FindMessage(GData.GDayList.ECashDesk, ELabel.EColCode)
-        TL.Columns(CLABEL).Caption = GGlobal.MMessage.FindMessage(GData.GDayList.ECashDesk, ELabel.EColLabel)
-        TL.Columns(CTYPE_Renamed).Caption = GGlobal.MMessage.FindMessage(GData.GDayList.ECashDesk, ELabel.EColType)
-        Me.Text = GGlobal.MMessage.FindMessage(GData.GDayList.ECashDesk, ELabel.ETitle)
-        StatusMessage = GGlobal.MMessage.FindMessage(GData.GDayList.ECashDesk, ELabel.EStatus)
+        TL.Columns(CCODE).Caption = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashdeskList, ELabel.EColCode)
+        TL.Columns(CLABEL).Caption = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashdeskList, ELabel.EColLabel)
+        TL.Columns(CTYPE_Renamed).Caption = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashdeskList, ELabel.EColType)
+        Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashdeskList, ELabel.ETitle)
+        StatusMessage = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashdeskList, ELabel.EStatus)
 
         cmdOpen.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMOpen)
         cmdNew.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMNewButton)
@@ -362,9 +362,9 @@ bad_bookmark:
         cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMPrint)
         cmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMQuit)
 
-        Frame.Text = GGlobal.MMessage.FindMessage(GData.GDayList.ECashDesk, ELabel.ELFrame)
-        lblCode.Text = GGlobal.MMessage.FindMessage(GData.GDayList.ECashDesk, ELabel.ELCashDesk)
-        lblType.Text = GGlobal.MMessage.FindMessage(GData.GDayList.ECashDesk, ELabel.ElblType)
+        Frame.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashdeskList, ELabel.ELFrame)
+        lblCode.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashdeskList, ELabel.ELCashDesk)
+        lblType.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashdeskList, ELabel.ElblType)
 
         cmdList.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMPrg07)
         cmdClear.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMPrg08)
@@ -432,7 +432,7 @@ bad_bookmark:
         Req = Req & " FROM CashDesk"
         Req = Req & " WHERE CompanyCode" & ui.Company.Code.VBtoSQLEgal
 
-        If GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Req, MyRS) Then
+        If GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(Req, MyRS) Then
             CountReq = CInt(MyRS.rdoColumns("Nbr").Value)
         Else
             CountReq = 0
@@ -452,11 +452,11 @@ bad_bookmark:
         Dim Central As New GData.GCashDesk
 
         If NewOrOpen = False AndAlso GDataGDGlobal_definst.GD.FindCentral(ui.Company.Code, Central) = False Then
-            MsgBox(GGlobal.MMessage.FindMessage(GData.GDayList.ECashDesk, ELabel.EWarnNoCentral), MsgBoxStyle.Exclamation)
+            MsgBox(GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashdeskList, ELabel.EWarnNoCentral), MsgBoxStyle.Exclamation)
             Cancel = 1
         Else
             'To Save the Current Rows
-            SaveCurRows(GData.GDayList.ECashDesk, CShort(MyList.RowCount), CStr(TL.Bookmark))
+            SaveCurRows(EUIDataDomain.EUIDDCashdeskList, CShort(MyList.RowCount), CStr(TL.Bookmark))
         End If
 
         eventArgs.Cancel = Cancel

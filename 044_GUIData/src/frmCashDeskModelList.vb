@@ -114,7 +114,7 @@ Friend Class frmCashDeskModelList
         rep = True
 
         ' Ask to the user
-        If GUI.GMessageBox.Display() = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
             ' Set a local Path Ctl
@@ -585,7 +585,7 @@ Deplacement:
         ' Condition
         sqlReq = sqlReq & " WHERE CompanyCode " & GGlobal.UI.Company.Code.VBtoSQLEgal
 
-        If GD.ExecuteQueryWithResult(sqlReq, rs) Then
+        If GD.ExecuteQueryWithResultNoNbr(sqlReq, rs) Then
             CountReq = rs.rdoColumns("Nbr").Value
         Else
             CountReq = 0

@@ -464,7 +464,7 @@ ErrorNoCurRows:
         Req = Req & " FROM Contract "
         Req = Req + " WHERE CompanyCode " + GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
 
-		If Component.ExecuteQueryWithResult(Req, Status) Then
+		If Component.ExecuteQueryWithResultNoNbr(Req, Status) Then
             ' CountReq returns 0 when the query fails.
             CountReq = Status.rdoColumns("Nbr").Value
 		Else

@@ -129,7 +129,7 @@ Friend Class frmCustomerTypeList
 		' Starts True so that a selection made only of skipped rows shows no error.
 		ForSure = True
 
-		If GUI.GMessageBox.Display() = MsgBoxResult.Yes Then
+		If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
 
 			Me.Cursor = Cursors.WaitCursor
 
@@ -446,7 +446,7 @@ PasBM:
     SQLQuery = SQLQuery & " WHERE CompanyCode" & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
 
 
-    If UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(SQLQuery, MyRs) Then
+    If UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(SQLQuery, MyRs) Then
       CountReq = MyRs.rdoColumns("Nbr").Value
       MyRs.Close()
     Else

@@ -56,11 +56,11 @@ Partial Friend Class frmNewCashDeskModel
             Me.CashDeskModel.Calendar_Code.Value = Me.CopyCashDeskModel.Calendar_Code.Value
             Me.CashDeskModel.Calendar_Type.Value = Me.CopyCashDeskModel.Calendar_Type.Value
 
-            Cancel = Me.CashDeskModel.AddNew()
+            Cancel = Me.CashDeskModel.AddNew(False)
 
             If Cancel Then
                 ' Links are copied only after the new record was added.
-                Cancel = Me.CashDeskModel.CopyLink(Me.CopyCashDeskModel)
+                Cancel = Me.CashDeskModel.CopyLink(Me.CopyCashDeskModel, False)
             End If
 
             ' The flag passed here combines the results of AddNew and CopyLink.
@@ -83,13 +83,13 @@ Partial Friend Class frmNewCashDeskModel
 
             GData.GDGlobal.GD.BeginTransaction()
 
-            Cancel = Me.CashDeskModel.AddNew()
+            Cancel = Me.CashDeskModel.AddNew(False)
 
             Cancel = GData.GDGlobal.GD.FindCompany(GGlobal.UI.Company.Code, Company)
             If Cancel Then
                 Flag.Value = True
 
-                Cancel = Me.CashDeskModel.LinkCompany(Company, Flag)
+                Cancel = Me.CashDeskModel.LinkCompany(Company, Flag, False)
             End If
 
             GData.GDGlobal.GD.EndTransaction(Cancel)
@@ -136,12 +136,12 @@ Partial Friend Class frmNewCashDeskModel
             Me.Text = GGlobal.MMessage.FindMessage(82, ELabel.ETitleCopy) & " " & Me.CashDeskModelCode.Value
         End If
 
-        Me.cmdCancel.Text = GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMCancelButton)
-        Me.cmdOK.Text = GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMOkButton)
+        Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMCancelButton)
+        Me.cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMOkButton)
 
         Me.fraId.Text = GGlobal.MMessage.FindMessage(82, ELabel.ELFraId)
-        Me.lblCode.Text = GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMCode)
-        Me.lblLabel.Text = GUI.GUIGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMLabel)
+        Me.lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMCode)
+        Me.lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMLabel)
 
     End Sub
     Private Sub UpdateContext()
@@ -151,9 +151,9 @@ Partial Friend Class frmNewCashDeskModel
 
         ' And does not short-circuit here, so IsFieldValid runs for both fields and each label
         ' gets its own valid or invalid state.
-        Valid = Valid And GUI.GUIGlobal.GU.IsFieldValid(VB.Trim(Me.mskCode.Text) <> "", Me.lblCode)
+        Valid = Valid And GUIGUIGlobal_definst.GU.IsFieldValid(VB.Trim(Me.mskCode.Text) <> "", Me.lblCode)
 
-        Valid = Valid And GUI.GUIGlobal.GU.IsFieldValid(VB.Trim(Me.mskLabel.Text) <> "", Me.lblLabel)
+        Valid = Valid And GUIGUIGlobal_definst.GU.IsFieldValid(VB.Trim(Me.mskLabel.Text) <> "", Me.lblLabel)
 
         Me.cmdOK.Enabled = Valid
 

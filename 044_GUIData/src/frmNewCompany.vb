@@ -67,12 +67,12 @@ Friend Class frmNewCompany
         UpgradeSupport.GDataGDGlobal_definst.GD.BeginTransaction()
 
         'Company
-        Error_Renamed = Company.AddNew()
+        Error_Renamed = Company.AddNew(False)
 
         ' Error_Renamed holds success, not failure: True means AddNew worked, and only then is
         ' Init run and the company count raised.
         If Error_Renamed Then
-            Error_Renamed = Company.Init()
+            Error_Renamed = Company.Init(False)
             UpgradeSupport.GDataGDGlobal_definst.GD.NumberOfCompany = CShort(UpgradeSupport.GDataGDGlobal_definst.GD.NumberOfCompany + 1)
         End If
 
@@ -148,7 +148,7 @@ Friend Class frmNewCompany
             ' The key is locked before Update is called on the central record.
             UpgradeSupport.GBasicGBGlobal_definst.GB.LockKey(template.lockKey)
 
-            If Not .Update() Then
+            If Not .Update(True) Then
                 Return False
             End If
 
@@ -164,7 +164,7 @@ Friend Class frmNewCompany
             ' The template receives only the code, so the label is written here on the company
             ' record it created.
             .Name.Value = companyLabel
-            If Not .Update() Then
+            If Not .Update(True) Then
                 Return False
             End If
         End With

@@ -82,7 +82,7 @@ Friend Class frmNewPriceGroupDiscount
                 ' from the dialog fields.
                 PriceGroup.Sale.Value = CopyPriceGroup.Sale.Value
                 PriceGroup.Loyalty.Value = CopyPriceGroup.Loyalty.Value
-                Ret = PriceGroup.AddNew()
+                Ret = PriceGroup.AddNew(False)
                 If CopyPriceGroup.BPriceGroup_Code.Value <> PriceGroup.BPriceGroup_Code.Value And CopyPriceGroup.BPriceGroup_CompanyCode.Value <> PriceGroup.BPriceGroup_CompanyCode.Value Then
                     Ret = UpgradeSupport.GDataGDGlobal_definst.GD.FindPriceGroup(CopyPriceGroup.BPriceGroup_CompanyCode, CopyPriceGroup.BPriceGroup_Code, priceGroup1)
                     If Ret Then
@@ -99,7 +99,7 @@ Friend Class frmNewPriceGroupDiscount
                     CopyPrice = True
                 End If
                 If Ret And CopyPrice Then
-                    Ret = PriceGroup.CopyPrices(CopyPriceGroup)
+                    Ret = PriceGroup.CopyPrices(CopyPriceGroup, False)
                 End If
                 UpgradeSupport.GDataGDGlobal_definst.GD.EndTransaction(Ret)
             Else

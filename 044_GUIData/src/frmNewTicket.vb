@@ -198,7 +198,7 @@ Friend Class frmNewTicket
 
             ' The ticket row must exist before its printing formats, extra infos, linked tickets
             ' and supports are copied to it.
-            vResult = Ticket.AddNew
+            vResult = Ticket.AddNew(False)
 
             ' Each copy step runs only if every earlier step succeeded, so the first failure stops
             ' the chain.
@@ -220,7 +220,7 @@ Friend Class frmNewTicket
         Else
 
             If vTransactionBegun Then
-                vResult = Ticket.AddNew
+                vResult = Ticket.AddNew(False)
             End If
         End If
 

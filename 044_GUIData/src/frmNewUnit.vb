@@ -24,7 +24,7 @@ Public Class frmNewUnit
 	
 	Private Sub LoadMessage()		
 		Me.Text = GetMessage(EfrmNewUnit.ETitle)						
-		With GUIGlobal.GU.Translator
+		With GUIGUIGlobal_definst.GU.Translator
 			Me.cmdOK.Text = .GetGlobalMessage(EGGUIDglobalMessages.EGUICommonOK)
                Me.cmdCancel.Text = .GetGlobalMessage(EGGUIDglobalMessages.EGUICommonCancel)
 			'Field
@@ -77,7 +77,7 @@ Public Class frmNewUnit
                .RefUnit = GData.GDeclaration.ERefUnit.EUHundred
                ' The dialog only closes when saving succeeds; on failure it stays open with the
                ' entered values so the user can correct them.
-               If .AddNew() Then
+               If .AddNew(True) Then
 
                    Dim mdiUnit As New mdiUnit
                    ' The saved unit is handed over before Show so the editing window has it from

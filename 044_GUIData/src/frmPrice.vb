@@ -69,9 +69,9 @@ Friend Class frmPrice
 
         If PriceFound Then
             If mskPrice.Text = "" Then
-                Updated = Price.Delete()
+                Updated = Price.Delete(True)
             Else
-                Updated = Price.Update()
+                Updated = Price.Update(True)
             End If
         Else
             ' These key fields must match the ones FindPrice searches with, or the new row will
@@ -93,7 +93,7 @@ Friend Class frmPrice
             Price.Ticket_MinUnit = MinUnit
             Price.Ticket_CompanyCode.Value = GComboTicket.GetSelectedSuffix()
 
-            Updated = Price.AddNew()
+            Updated = Price.AddNew(True)
         End If
 
         ' The dialog closes only on success; on failure the error is shown and the entries stay
@@ -170,7 +170,7 @@ Friend Class frmPrice
 
         Req = "SELECT Code,Label,CompanyCode"
         Req = Req & " FROM PriceGroup "
-        Req = Req & " WHERE CompanyCode " & UI.Company.ConfigCodeToSQLEgal
+        Req = Req & " WHERE CompanyCode " & UI.Company.ConfigCodeToSQLEgal(True)
         Req = Req & " AND Type= " & 1
         Req = Req & " ORDER BY Code,CompanyCode"
 
@@ -186,7 +186,7 @@ Friend Class frmPrice
         If PriceGroup.Group_Code.Value = "" Then
             Req = " SELECT Code,MinUnit,MaxUnit,Label,CompanyCode"
             Req = Req & " FROM Ticket"
-            Req = Req & " WHERE CompanyCode " & UI.Company.ConfigCodeToSQLEgal()
+            Req = Req & " WHERE CompanyCode " & UI.Company.ConfigCodeToSQLEgal(True)
             ' Sorting uses the code joined to MinUnit as text, so tickets with the same code are
             ' ordered by MinUnit as a string.
             Req = Req & " ORDER BY Code +" & UpgradeSupport.GBasicGBGlobal_definst.GB.SQLConverter.GCStr(UpgradeSupport.GDataGDGlobal_definst.GD.BaseType, "MinUnit") & " , Ticket.CompanyCode, MaxUnit, Label "
@@ -196,7 +196,7 @@ Friend Class frmPrice
             Req = Req & " WHERE GroupTicket.Group_CompanyCode " & PriceGroup.Group_CompanyCode.VBtoSQLEgal
             Req = Req & " AND GroupTicket.Group_Type " & PriceGroup.Group_Type.VBtoSQLEgal
             Req = Req & " AND GroupTicket.Group_Code " & PriceGroup.Group_Code.VBtoSQLEgal
-            Req = Req & " AND Ticket.CompanyCode " & UI.Company.ConfigCodeToSQLEgal
+            Req = Req & " AND Ticket.CompanyCode " & UI.Company.ConfigCodeToSQLEgal(True)
             Req = Req & " AND Ticket.CompanyCode=GroupTicket.Ticket_CompanyCode"
             Req = Req & " AND Ticket.Code=GroupTicket.Ticket_Code"
             Req = Req & " AND Ticket.MinUnit=GroupTicket.Ticket_MinUnit"

@@ -117,7 +117,7 @@ End Function
 		Ok = True
         
         ' Nothing is deleted unless the user answers Yes. The combo is reloaded either way.
-        If Msg.Display() = MsgBoxResult.Yes Then
+        If Msg.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             ' Execute la purge de toutes les lignes selectionnées
             For Each O In MyList.SelBookmarks

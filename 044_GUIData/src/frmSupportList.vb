@@ -77,7 +77,7 @@ Partial Friend Class frmSupportList
         Dim MyError As New GUI.GErrorMessage
 
         Res = True
-        Select Case GUI.GMessageBox.Display
+        Select Case GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete)
             Case MsgBoxResult.Yes
                 Me.Cursor = Cursors.WaitCursor
                 For Each MySelBookmark In MyList.SelBookmarks
@@ -196,7 +196,7 @@ Partial Friend Class frmSupportList
 
 		' This selection must keep the same company and code filter as MakeReq and CountReq, so
 		' the report shows the same rows as the grid.
-		CReportDoc.SelectionFormula = "{Support.CompanyCode} " & GGlobal.UI.Company.ConfigCodeToSQLEgal & MakeReportLimit()
+		CReportDoc.SelectionFormula = "{Support.CompanyCode} " & GGlobal.UI.Company.ConfigCodeToSQLEgal(True) & MakeReportLimit()
 		
 		Index = 0
 		For	Each MySelection In MakeQueryOrderByForReport
@@ -349,7 +349,7 @@ SetFirst:
 
         MakeReq = "SELECT Code, CompanyCode, Label" & _
                   " FROM Support" & _
-                  " WHERE CompanyCode " & GGlobal.UI.Company.ConfigCodeToSQLEgal() & MakeQueryLimit() & " ORDER BY " & MakeQueryOrderBy()
+                  " WHERE CompanyCode " & GGlobal.UI.Company.ConfigCodeToSQLEgal(True) & MakeQueryLimit() & " ORDER BY " & MakeQueryOrderBy()
 
     End Function
 
@@ -438,11 +438,11 @@ SetFirst:
 
         Req = "SELECT count(*) as Nbr "
         Req &= " FROM Support "
-        Req &= " WHERE CompanyCode " & GGlobal.UI.Company.ConfigCodeToSQLEgal()
+        Req &= " WHERE CompanyCode " & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
         Req &= MakeQueryLimit()
         ' If the count query fails, the list reports zero rows.
         CountReq = 0
-		If UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Req, rs) Then
+		If UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(Req, rs) Then
 			CountReq = CInt(rs.rdoColumns("Nbr").Value)
 			rs.Close()
 		End If
@@ -570,7 +570,7 @@ SetFirst:
 
         Req = "SELECT Code, CompanyCode, Label "
         Req &= "FROM Support"
-        Req &= " WHERE CompanyCode " & GGlobal.UI.Company.ConfigCodeToSQLEgal
+        Req &= " WHERE CompanyCode " & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
         Req &= " ORDER BY Code, CompanyCode"
 
         GComboFormat.SetItemList(GData.GGData.MakeItemList(True, GGlobal.UI.Company.IsOtherConfigSuppliers, Req, "Code", "CompanyCode", "Label"))

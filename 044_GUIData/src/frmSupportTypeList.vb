@@ -184,7 +184,7 @@ Public Class frmSupportTypeList
         MyReportForm.ReportTitle = Title
 
         With MyReportForm
-            .Formulas(0) = "FRHNow='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.NowRead) & " ") & Now() & " - " & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(GBasic.GGBasic.ActiveSeasonLabel) & "'"
+            .Formulas(0) = "FRHNow='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.NowRead) & " ") & Now() & " - " & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(GBasicGBGlobal_definst.GB.ActiveSeasonLabel) & "'"
             .Formulas(1) = "FHCashDesk='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(FindMsgReport(EReport.FHCashDesk)) & "'"
             .Formulas(2) = "FHCoderFamily='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(FindMsgReport(EReport.FHCoderFamily)) & "'"
             .Formulas(3) = "FHEraseStrobe='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(FindMsgReport(EReport.FHEraseStrobe)) & "'"

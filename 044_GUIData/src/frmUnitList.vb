@@ -443,7 +443,7 @@ Err_Restore:
         sSQL = sSQL & " FROM Unit "
         sSQL = sSQL & " WHERE CompanyCode " + GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
 		'
-		If UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(sSQL, MyRdo) Then
+		If UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(sSQL, MyRdo) Then
 			'
 			'    On recupere le nombre
 			'

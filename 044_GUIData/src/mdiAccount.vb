@@ -107,8 +107,8 @@ Friend Class mdiAccount
 				Findok = GDataGDGlobal_definst.GD.FindAccount(GGlobal.UI.Company.Code, AccountCodeTest, AccountVerif)
 				' A new code must be non-empty and not already used in the current company.
 				If Findok = True Or VB.Trim(mskCode.Text) = "" Then
-					titre = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 21)
-					msg = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 22)
+					titre = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 21)
+					msg = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 22)
 					GMessageBox.Exclamation(titre, msg)
 				Else
 					CurrentIban.Num.Value = GetIBAN(Length)
@@ -117,8 +117,8 @@ Friend Class mdiAccount
 					If CurrentIban.CheckIbanValidity And CurrentIban.IsASingleKey Then
 						Findok = CurrentIban.AddNew(True)
 					Else
-						msg = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 16)
-						titre = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 17)
+						msg = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 16)
+						titre = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 17)
 						If GMessageBox.Question(msg, titre, MsgBoxStyle.Question) = MsgBoxResult.Yes Then
 							Findok = CurrentIban.AddNew(True)
 						End If
@@ -129,8 +129,8 @@ Friend Class mdiAccount
 				If CurrentIban.CheckIbanValidity And CurrentIban.IsASingleKey Then
 					Findok = CurrentIban.Update(True)
 				Else
-					titre = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 16)
-					msg = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 17)
+					titre = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 16)
+					msg = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 17)
 					If GMessageBox.Question(titre, msg, MsgBoxStyle.Question) = MsgBoxResult.Yes Then
 						Findok = CurrentIban.Update(True)
 					End If
@@ -306,30 +306,30 @@ Friend Class mdiAccount
 	
 	Private Sub LoadMessage()
 		If Create = True Then
-			Text = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 7)
+			Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 7)
 		Else
-			Text = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 0) & " " & AccountCode.Value
+			Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 0) & " " & AccountCode.Value
 		End If
 		If Not IsOwner Or Not Me.AllowUpd Then
-			Text = Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.efReadOnly)
+			Text = Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.efReadOnly)
 		End If
-		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.ebCancel)
-		cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.ebOk)
-		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.eBhelp)
-		fraId.Text = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 6)
-		lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.elblCode)
-		lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.elblLabel)
-		lblCompanyCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.eCompanyCode)
-		lblKey.Text = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 11)
-		lblLand.Text = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 10)
-		fraKey.Text = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 9)
-		fraBank.Text = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 23)
-		lblBankName.Text = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 24)
-		lblBankBIC.Text = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 25)
-		lblBankAddress.Text = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 26)
-		lblBankPost.Text = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 27)
-		lblbankTown.Text = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 28)
-		lblBankCountry.Text = GGlobal.MMessage.FindMessage(GMessage.EMessageSources.ESGAccount, 29)
+		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ebCancel)
+		cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ebOk)
+		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eBhelp)
+		fraId.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 6)
+		lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.elblCode)
+		lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.elblLabel)
+		lblCompanyCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eCompanyCode)
+		lblKey.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 11)
+		lblLand.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 10)
+		fraKey.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 9)
+		fraBank.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 23)
+		lblBankName.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 24)
+		lblBankBIC.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 25)
+		lblBankAddress.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 26)
+		lblBankPost.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 27)
+		lblbankTown.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 28)
+		lblBankCountry.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 29)
 		FillLandCombo()
 	End Sub
 	

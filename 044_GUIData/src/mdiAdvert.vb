@@ -132,14 +132,14 @@ LError:
 			RT = UpgradeSupport.GDataGDGlobal_definst.GD.BeginTransaction()
 			If RT Then
 				If Create Then 
-					RT = Advert.AddNew()
+					RT = Advert.AddNew(False)
 				Else 
-					RT = Advert.Update()
+					RT = Advert.Update(False)
 					If RT Then
 						' Periods are rewritten wholesale: the stored ones are dropped and every
 						' grid row is inserted again in grid order, so the reference and end date
 						' columns never reach the save.
-						Advert.DeleteAllPeriod()
+						Advert.DeleteAllPeriod(False)
 					End If
 				End If
 				If RT Then
@@ -154,7 +154,7 @@ LError:
 						
 						DTMessage.Value = CStr(Y.Value(i, CMESSAGE))
 						If RT Then
-							RT = Advert.AddNewPeriod(DTDate, DTMessage)
+							RT = Advert.AddNewPeriod(DTDate, DTMessage, False)
 						End If
 						' Stops at the first period that fails; later rows are not attempted.
 						If Not RT Then Exit For
@@ -291,9 +291,9 @@ LError:
 	
 	Private Sub LoadMessage()
 		If Create Then
-            Me.Text = GGlobal.MMessage.FindMessage(GData.GSMessages.EGMMessages.EMAdvert, CShort(ELabel.ETitleNew))
+            Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAdvert, CShort(ELabel.ETitleNew))
 		Else 
-            Me.Text = GGlobal.MMessage.FindMessage(GData.GSMessages.EGMMessages.EMAdvert, CShort(ELabel.ETitle)) & " " & Advert.Code.Value
+            Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAdvert, CShort(ELabel.ETitle)) & " " & Advert.Code.Value
 		End If
 		
 		' Read-only windows get an extra word appended to the title.
@@ -303,16 +303,16 @@ LError:
         cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(((4)))
         cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(((5)))
 		
-        fraId.Text = GGlobal.MMessage.FindMessage(GData.GSMessages.EGMMessages.EMAdvert, CShort(ELabel.ELFraId))
+        fraId.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAdvert, CShort(ELabel.ELFraId))
 		lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(((9)))
 		lblCompanyCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(((GUI.GDeclaration.EGGUIDglobalMessages.EGMCompanyCode)))
 		lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(((10)))
 		
-        List.Columns(1).Caption = GGlobal.MMessage.FindMessage(GData.GSMessages.EGMMessages.EMAdvert, CShort(ELabel.EColStartDate))
-        List.Columns(2).Caption = GGlobal.MMessage.FindMessage(GData.GSMessages.EGMMessages.EMAdvert, CShort(ELabel.EColEndDate))
-        List.Columns(3).Caption = GGlobal.MMessage.FindMessage(GData.GSMessages.EGMMessages.EMAdvert, CShort(ELabel.EColMessage))
+        List.Columns(1).Caption = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAdvert, CShort(ELabel.EColStartDate))
+        List.Columns(2).Caption = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAdvert, CShort(ELabel.EColEndDate))
+        List.Columns(3).Caption = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAdvert, CShort(ELabel.EColMessage))
 		
-        FraPeriod.Text = GGlobal.MMessage.FindMessage(GData.GSMessages.EGMMessages.EMAdvert, CShort(ELabel.ELfraper))
+        FraPeriod.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAdvert, CShort(ELabel.ELfraper))
 		cmdDelete.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(((11)))
 		CmdNew.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(((12)))
 	End Sub

@@ -76,9 +76,9 @@ Friend Class mdiBackground
                    ' InsertDate is set only on create, so an update keeps the date loaded with
                    ' the record.
                    Background.InsertDate.Value = Now
-                   Succeeded = Background.AddNew()
+                   Succeeded = Background.AddNew(True)
                Else
-                   Succeeded = Background.Update()
+                   Succeeded = Background.Update(True)
                End If
            End If
 

@@ -53,8 +53,8 @@ Friend Class mdiCalendarDayCode
 			GGlobal.mdiMainForm.Cursor = System.Windows.Forms.Cursors.WaitCursor
 			GD.BeginTransaction()
 			Calendar.Label.Value = mskLabel.Text
-			bRes = Calendar.Update
-			If bRes Then bRes = Calendar.DeleteAllPeriodTypes()
+			bRes = Calendar.Update(False)
+			If bRes Then bRes = Calendar.DeleteAllPeriodTypes(False)
 			If bRes Then
 				
 				For	Each DayCode In DayCodes
@@ -70,7 +70,7 @@ Friend Class mdiCalendarDayCode
 						PeriodType.Calendar_Type = Calendar.CType
 						PeriodType.Code.Value = DayCode.DayCode.Value
 						PeriodType.Label.Value = DayCode.DayCode.Value
-						bRes = PeriodType.AddNew
+						bRes = PeriodType.AddNew(False)
 						If Not bRes Then
 							Exit For
 						End If
@@ -85,7 +85,7 @@ Friend Class mdiCalendarDayCode
 						Period.EndDate.Value = DateAdd(Microsoft.VisualBasic.DateInterval.Day, 1, DayCode.DateDay.Value)
 						Period.EndDate.Value = DateAdd(Microsoft.VisualBasic.DateInterval.Second, -1, Period.EndDate.Value)
 						Period.StartDate.Value = DayCode.DateDay.Value
-						bRes = Period.AddNew
+						bRes = Period.AddNew(False)
                         Period = Nothing : PeriodType = Nothing
                         If Not bRes Then
                             Exit For

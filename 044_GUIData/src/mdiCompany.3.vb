@@ -213,12 +213,12 @@ Partial Friend Class mdiCompany
 
 		Me.Text = MMessage.FindMessage(MyDomain, 0) & " " & Company.Code.Value
 
-		Me.cmdHelp.Text = GUI.GUIGlobal.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.gHelp)
+		Me.cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.gHelp)
 
 		Me.lblLabel.Text = MMessage.FindMessage(MyDomain, 8)
 
-		Me.cmdCancel.Text = GUI.GUIGlobal.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.gCancel)
-		Me.cmdOk.Text = GUI.GUIGlobal.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.gOk)
+		Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.gCancel)
+		Me.cmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.gOk)
         Me.cmdSearch.Text = MMessage.FindMessage(MyDomain, 136)
         Me.cmdDelete.Text = MMessage.FindMessage(MyDomain, 138)
 		Me.lblFormat.Text = MMessage.FindMessage(MyDomain, 137)
@@ -273,7 +273,7 @@ Partial Friend Class mdiCompany
 
 		Me.lblLogo.Text = MMessage.FindMessage(MyDomain, 42)
 
-		Me.CmdPrint.Text = GUIGlobal.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.gPrint)
+		Me.CmdPrint.Text = GUIGlobal.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.gPrint)
 		dt = MMessage.FindMessage(MyDomain, 44)
 
 		Me.TDBGridIBAN.Columns(0).Caption = MMessage.FindMessage(MyDomain, 105)
@@ -356,39 +356,39 @@ Partial Friend Class mdiCompany
 		End If
 
 		isTrue = UI.Cashier.Allow("SGDCompanyUpd")
-        isTrue = isTrue And GUI.GUIGlobal.IsFieldValid(Trim(Me.mskLabel.Text) <> "", lblLabel)
+        isTrue = isTrue And GUIGUIGlobal_definst.GU.IsFieldValid(Trim(Me.mskLabel.Text) <> "", lblLabel)
 
 		If UI.Cashier.IsSuperAdmin() Then
 			' A cash desk limit is required unless the dongle option is chosen.
-			isTrue = isTrue And GUI.GUIGlobal.IsFieldValid(Trim(Me.mskCashDeskLimit.Text) <> "" Or Me.optWithDongle.Checked = True, optCashDeskLimit)
-			isTrue = isTrue And GUI.GUIGlobal.IsFieldValid(Trim(Me.MskCDK_WithOrder.Text) <> "", LblCDK_WithOrder)
+			isTrue = isTrue And GUIGUIGlobal_definst.GU.IsFieldValid(Trim(Me.mskCashDeskLimit.Text) <> "" Or Me.optWithDongle.Checked = True, optCashDeskLimit)
+			isTrue = isTrue And GUIGUIGlobal_definst.GU.IsFieldValid(Trim(Me.MskCDK_WithOrder.Text) <> "", LblCDK_WithOrder)
 		End If
 
 		' A contact mail address is required only when a mail server name is entered. The server
 		' name is not trimmed, so a name made only of spaces counts as entered.
 		If Not String.IsNullOrEmpty(Me.txtServerName.Text) Then
-			isTrue = isTrue And GUI.GUIGlobal.IsFieldValid(Trim(Me.mskMail.Text) <> "", lblMail)
+			isTrue = isTrue And GUIGUIGlobal_definst.GU.IsFieldValid(Trim(Me.mskMail.Text) <> "", lblMail)
 		Else
 			' The result is ignored. The call only clears the invalid marking on the label.
-			GUI.GUIGlobal.IsFieldValid(True, lblMail)
+			GUIGUIGlobal_definst.GU.IsFieldValid(True, lblMail)
 		End If
 
 		If Me.chkMultilingual.Checked Then
 			' Multilingual mode requires a language to be selected.
-			isTrue = isTrue And GUI.GUIGlobal.IsFieldValid(cmbLanguages.SelectedIndex <> -1, chkMultilingual)
+			isTrue = isTrue And GUIGUIGlobal_definst.GU.IsFieldValid(cmbLanguages.SelectedIndex <> -1, chkMultilingual)
 		End If
 
 		Me.panelFtp.Enabled = Me.chkFtpEnabled.Checked
 		' The FTP host, user and password are required only while FTP is enabled. Otherwise their
 		' labels are reset to valid so no old marking remains.
 		If Me.chkFtpEnabled.Checked Then
-			isTrue = isTrue And GUI.GUIGlobal.IsFieldValid(Me.txtFtpHost.Text.Trim <> "", Me.lblFtpHost)
-			isTrue = isTrue And GUI.GUIGlobal.IsFieldValid(Me.txtFtpUser.Text.Trim <> "", Me.lblFtpUser)
-			isTrue = isTrue And GUI.GUIGlobal.IsFieldValid(Me.txtFtpPassword.Text.Trim <> "", Me.lblFtpPassword)
+			isTrue = isTrue And GUIGUIGlobal_definst.GU.IsFieldValid(Me.txtFtpHost.Text.Trim <> "", Me.lblFtpHost)
+			isTrue = isTrue And GUIGUIGlobal_definst.GU.IsFieldValid(Me.txtFtpUser.Text.Trim <> "", Me.lblFtpUser)
+			isTrue = isTrue And GUIGUIGlobal_definst.GU.IsFieldValid(Me.txtFtpPassword.Text.Trim <> "", Me.lblFtpPassword)
 		Else
-			GUI.GUIGlobal.IsFieldValid(True, Me.lblFtpHost)
-			GUI.GUIGlobal.IsFieldValid(True, Me.lblFtpUser)
-			GUI.GUIGlobal.IsFieldValid(True, Me.lblFtpPassword)
+			GUIGUIGlobal_definst.GU.IsFieldValid(True, Me.lblFtpHost)
+			GUIGUIGlobal_definst.GU.IsFieldValid(True, Me.lblFtpUser)
+			GUIGUIGlobal_definst.GU.IsFieldValid(True, Me.lblFtpPassword)
 		End If
 
 		Me.cmdOk.Enabled = isTrue
@@ -558,11 +558,11 @@ Partial Friend Class mdiCompany
 
 		Me.cmbSecondCurrency.SetItemList(_items)
 
-		With GUI.GUIGlobal.Translator
+		With GUIGUIGlobal_definst.GU.Translator
 			' The order of these two items defines the index mapping used for B2BOrderBy when the
 			' form loads.
-			Me.cmbB2BOrderBy.Items.Add(.GetCleanMessage(.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.gFrom)))
-			Me.cmbB2BOrderBy.Items.Add(.GetCleanMessage(.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.gTo)))
+			Me.cmbB2BOrderBy.Items.Add(.GetCleanMessage(.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.gFrom)))
+			Me.cmbB2BOrderBy.Items.Add(.GetCleanMessage(.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.gTo)))
 		End With
 
     End Sub

@@ -40,7 +40,7 @@ Partial Friend Class mdiMoreInfo
         TableLayoutCaptureAttribute.Visible = False
         SetAllEnabled(False)
       Else
-        Dim miSelectedType As GDeclaration.EMoreInfoType = GDeclaration.EMoreInfoType.None
+        Dim miSelectedType As GData.GDeclaration.EMoreInfoType = GData.GDeclaration.EMoreInfoType.None
         ' An empty BoundText means no type is chosen, and it is treated as None.
         Dim bef = GEComboType.BoundText <> "" ' BoundText n'est pas vide
         If bef Then
@@ -70,7 +70,7 @@ Partial Friend Class mdiMoreInfo
                 lblType)
       End If ' Lors de la creation
       If lb_Valid Then
-        Dim miSelectedType As GDeclaration.EMoreInfoType = GDeclaration.EMoreInfoType.None
+        Dim miSelectedType As GData.GDeclaration.EMoreInfoType = GData.GDeclaration.EMoreInfoType.None
         Dim bef = GEComboType.BoundText <> "" ' BoundText n'est pas vide
         If bef Then
           miSelectedType = GEComboType.BoundText
@@ -102,36 +102,36 @@ Partial Friend Class mdiMoreInfo
                 ' An empty limit or default is accepted without checking, but its empty text is
                 ' still stored on moreInfo.
                 lb_NoMin = (gNumMinValue.Text = "")
-                validateValue = moreInfo.IsValidStringValue(gNumMinValue.Text) = GMoreInfo.EMIValidationStatus.Valid
+                validateValue = moreInfo.IsValidStringValue(gNumMinValue.Text) = GMoreInfo.EMIValidationStatus.OK
                 lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid(If(lb_NoMin, True, validateValue), lblMinNum)
                 moreInfo.MinValue.Value = gNumMinValue.Text
                 '
                 lb_NoMax = (gNumMaxValue.Text = "")
-                validateValue = moreInfo.IsValidStringValue(gNumMaxValue.Text) = GMoreInfo.EMIValidationStatus.Valid
+                validateValue = moreInfo.IsValidStringValue(gNumMaxValue.Text) = GMoreInfo.EMIValidationStatus.OK
                 lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid(If(lb_NoMax, True, validateValue), lblMaxNum)
                 moreInfo.MaxValue.Value = gNumMaxValue.Text
                 '
                 lb_NoDefault = (gNumDefaultValue.Text = "")
-                validateValue = moreInfo.IsValidStringValue(gNumDefaultValue.Text) = GMoreInfo.EMIValidationStatus.Valid
+                validateValue = moreInfo.IsValidStringValue(gNumDefaultValue.Text) = GMoreInfo.EMIValidationStatus.OK
                 lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid(If(lb_NoDefault, True, validateValue), lblDefaultNum)
                 moreInfo.DefaultValue.Value = gNumDefaultValue.Text
             Case EMoreInfoType.[Date], EMoreInfoType.DateTime
                 ' A date field is treated as empty when blank or equal to NODATE. NODATE is also
                 ' the value EraseControls writes.
                 lb_NoMin = (gMskMinDate.Text = "" OrElse gMskMinDate.Text = GUIGUIGlobal_definst.GU.NODATE)
-                validateValue = moreInfo.IsValidStringValue(gMskMinDate.Text) = GMoreInfo.EMIValidationStatus.Valid _
+                validateValue = moreInfo.IsValidStringValue(gMskMinDate.Text) = GMoreInfo.EMIValidationStatus.OK _
                                 And GUIGUIGlobal_definst.GU.IsDateFieldValid(gMskMinDate.Text)
                 lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid(If(lb_NoMin, True, validateValue), lblMinDateTime)
                 moreInfo.MinValue.Value = gMskMinDate.Text
                 '
                 lb_NoMax = (gMskMaxDate.Text = "" OrElse gMskMaxDate.Text = GUIGUIGlobal_definst.GU.NODATE)
-                validateValue = moreInfo.IsValidStringValue(gMskMaxDate.Text) = GMoreInfo.EMIValidationStatus.Valid _
+                validateValue = moreInfo.IsValidStringValue(gMskMaxDate.Text) = GMoreInfo.EMIValidationStatus.OK _
                                 And GUIGUIGlobal_definst.GU.IsDateFieldValid(gMskMaxDate.Text)
                 lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid(If(lb_NoMax, True, validateValue), lblMaxDateTime)
                 moreInfo.MaxValue.Value = gMskMaxDate.Text
                 '
                 lb_NoDefault = (gMskDefaultDate.Text = "" OrElse gMskDefaultDate.Text = GUIGUIGlobal_definst.GU.NODATE)
-                validateValue = moreInfo.IsValidStringValue(gMskDefaultDate.Text) = GMoreInfo.EMIValidationStatus.Valid _
+                validateValue = moreInfo.IsValidStringValue(gMskDefaultDate.Text) = GMoreInfo.EMIValidationStatus.OK _
                                 And GUIGUIGlobal_definst.GU.IsDateFieldValid(gMskDefaultDate.Text)
                 lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid(If(lb_NoDefault, True, validateValue), lblDefaultDateTime)
                 moreInfo.DefaultValue.Value = gMskDefaultDate.Text
@@ -146,19 +146,19 @@ Partial Friend Class mdiMoreInfo
                     lb_NoMin = lb_NoMin And (gMskMinTime.Text = "" OrElse gMskMinTime.Text = GUIGUIGlobal_definst.GU.NOHOURMINSEC)
                     ' The value checked and stored is the date, a space, then the time. Its
                     ' failure marks the same label as the date part.
-                    validateValue = moreInfo.IsValidStringValue(gMskMinDate.Text & " " & gMskMinTime.Text) = GMoreInfo.EMIValidationStatus.Valid _
+                    validateValue = moreInfo.IsValidStringValue(gMskMinDate.Text & " " & gMskMinTime.Text) = GMoreInfo.EMIValidationStatus.OK _
                                     And GUIGUIGlobal_definst.GU.IsTimeFieldValid(gMskMinTime.Text, "00:00:00")
                     lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid(If(lb_NoMin, True, validateValue), lblMinDateTime)
                     moreInfo.MinValue.Value = gMskMinDate.Text & " " & gMskMinTime.Text
                     '
                     lb_NoMax = lb_NoMax And (gMskMaxTime.Text = "" OrElse gMskMaxTime.Text = GUIGUIGlobal_definst.GU.NOHOURMINSEC)
-                    validateValue = moreInfo.IsValidStringValue(gMskMaxDate.Text & " " & gMskMaxTime.Text) = GMoreInfo.EMIValidationStatus.Valid _
+                    validateValue = moreInfo.IsValidStringValue(gMskMaxDate.Text & " " & gMskMaxTime.Text) = GMoreInfo.EMIValidationStatus.OK _
                                     And GUIGUIGlobal_definst.GU.IsTimeFieldValid(gMskMaxTime.Text, "00:00:00")
                     lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid(If(lb_NoMax, True, validateValue), lblMaxDateTime)
                     moreInfo.MaxValue.Value = gMskMaxDate.Text & " " & gMskMaxTime.Text
                     '
                     lb_NoDefault = lb_NoDefault And (gMskDefaultTime.Text = "" OrElse gMskDefaultTime.Text = GUIGUIGlobal_definst.GU.NOHOURMINSEC)
-                    validateValue = moreInfo.IsValidStringValue(gMskDefaultDate.Text & " " & gMskDefaultTime.Text) = GMoreInfo.EMIValidationStatus.Valid _
+                    validateValue = moreInfo.IsValidStringValue(gMskDefaultDate.Text & " " & gMskDefaultTime.Text) = GMoreInfo.EMIValidationStatus.OK _
                                     And GUIGUIGlobal_definst.GU.IsTimeFieldValid(gMskDefaultTime.Text, "00:00:00")
                     lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid(If(lb_NoDefault, True, validateValue), lblDefaultDateTime)
                     moreInfo.DefaultValue.Value = gMskDefaultDate.Text & " " & gMskDefaultTime.Text
@@ -212,7 +212,7 @@ Partial Friend Class mdiMoreInfo
 
                 '
                 lb_NoDefault = (gMskDefaultText.Text = "")
-                validateValue = moreInfo.IsValidStringValue(gMskDefaultText.Text) = GMoreInfo.EMIValidationStatus.Valid
+                validateValue = moreInfo.IsValidStringValue(gMskDefaultText.Text) = GMoreInfo.EMIValidationStatus.OK
                 lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid(If(lb_NoDefault, True, validateValue), lblDefaultText)
                 moreInfo.DefaultValue.Value = gMskDefaultText.Text
             Case EMoreInfoType.None
@@ -262,7 +262,7 @@ Partial Friend Class mdiMoreInfo
       ' GBFalse for Picture and Calendar.
       GEComboProcess.GEnabled = (moreInfoType <> MoreInfoType.None _
                              And moreInfoType <> MoreInfoType.Picture _
-                             And moreInfoType <> GDeclaration.EMoreInfoType.Calendar)
+                             And moreInfoType <> GData.GDeclaration.EMoreInfoType.Calendar)
       ' Lengths apply to single-line strings, and to lists that accept entries outside the list.
       Dim length_enabled As Boolean = (moreInfoType = MoreInfoType.String AndAlso chkStringMultiLine.Checked = False) _
                                       OrElse (moreInfoType = MoreInfoType.List AndAlso chkListOutside.Checked = True)
@@ -341,9 +341,9 @@ Partial Friend Class mdiMoreInfo
     Private Sub EraseControls(ByRef p_MIType As GData.GDeclaration.EMoreInfoType)
 
         'Numeric
-        If p_MIType <> GDeclaration.EMoreInfoType.Numeric _
-      And p_MIType <> GDeclaration.EMoreInfoType.NumericPerformance _
-      And p_MIType <> GDeclaration.EMoreInfoType.Performance Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.Numeric _
+      And p_MIType <> GData.GDeclaration.EMoreInfoType.NumericPerformance _
+      And p_MIType <> GData.GDeclaration.EMoreInfoType.Performance Then
             If gNumMinValue.Text <> "" Then
                 gNumMinValue.Text = ""
             End If
@@ -356,15 +356,15 @@ Partial Friend Class mdiMoreInfo
         End If
 
         'Calendar
-        If p_MIType <> GDeclaration.EMoreInfoType.Calendar Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.Calendar Then
             If gComboCalendar.Text <> "" Then
                 gComboCalendar.Text = ""
             End If
         End If
 
         'Date/Time
-        If p_MIType <> GDeclaration.EMoreInfoType.Date _
-      And p_MIType <> GDeclaration.EMoreInfoType.DateTime Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.Date _
+      And p_MIType <> GData.GDeclaration.EMoreInfoType.DateTime Then
             ' Empty dates and times are represented by NODATE and NOHOURMINSEC, not by "". The
             ' validation in UpdateContext treats these values as empty.
             If gMskMinDate.Text <> GUIGUIGlobal_definst.GU.NODATE Then
@@ -376,7 +376,7 @@ Partial Friend Class mdiMoreInfo
             If gMskDefaultDate.Text <> GUIGUIGlobal_definst.GU.NODATE Then
                 gMskDefaultDate.Text = GUIGUIGlobal_definst.GU.NODATE
             End If
-            If p_MIType <> GDeclaration.EMoreInfoType.DateTime Then
+            If p_MIType <> GData.GDeclaration.EMoreInfoType.DateTime Then
                 If gMskMinTime.Text <> GUIGUIGlobal_definst.GU.NOHOURMINSEC Then
                     gMskMinTime.Text = GUIGUIGlobal_definst.GU.NOHOURMINSEC
                 End If
@@ -390,14 +390,14 @@ Partial Friend Class mdiMoreInfo
         End If
 
         'Boolean
-        If p_MIType <> GDeclaration.EMoreInfoType.Boolean Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.Boolean Then
             If chkDefaultBoolean.Checked Then
                 chkDefaultBoolean.Checked = False
             End If
         End If
 
         'List
-        If p_MIType <> GDeclaration.EMoreInfoType.List Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.List Then
             If gComboList.Text <> "" Then
                 gComboList.Text = ""
             End If
@@ -407,7 +407,7 @@ Partial Friend Class mdiMoreInfo
         End If
 
         'String
-        If p_MIType <> GDeclaration.EMoreInfoType.String Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.String Then
             If chkStringMultiLine.Checked Then
                 chkStringMultiLine.Checked = False
             End If
@@ -422,8 +422,8 @@ Partial Friend Class mdiMoreInfo
         End If
 
         'Text Length
-        If p_MIType <> GDeclaration.EMoreInfoType.String _
-      And p_MIType <> GDeclaration.EMoreInfoType.List Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.String _
+      And p_MIType <> GData.GDeclaration.EMoreInfoType.List Then
             ' These are the defaults the length validation accepts: minimum 0, maximum
             ' MAX_STORABLE_LENGTH.
             If gNumMinLength.Text <> "0" Then
@@ -435,15 +435,15 @@ Partial Friend Class mdiMoreInfo
         End If
 
         'Text
-        If p_MIType <> GDeclaration.EMoreInfoType.String _
-      And p_MIType <> GDeclaration.EMoreInfoType.List Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.String _
+      And p_MIType <> GData.GDeclaration.EMoreInfoType.List Then
             If gMskDefaultText.Text <> "" Then
                 gMskDefaultText.Text = ""
             End If
         End If
 
-        If p_MIType = GDeclaration.EMoreInfoType.Picture _
-      Or p_MIType = GDeclaration.EMoreInfoType.Calendar Then
+        If p_MIType = GData.GDeclaration.EMoreInfoType.Picture _
+      Or p_MIType = GData.GDeclaration.EMoreInfoType.Calendar Then
             ' This matches UpdateEnabledControlContext, which disables the process combo for these
             ' two types.
             If GEComboProcess.BoundText <> CStr(GDeclaration.EGBasicBoolean.GBFalse) Then

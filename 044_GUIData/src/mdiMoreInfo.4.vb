@@ -79,7 +79,7 @@ Partial Friend Class mdiMoreInfo
 		QuerySelect = QuerySelect & " FROM InfoList"
 		' ConfigCodeToSQLEgal supplies the comparison after the column name, so the trailing space
 		' before it is needed.
-		QuerySelect = QuerySelect & " WHERE CompanyCode " & UI.Company.ConfigCodeToSQLEgal
+		QuerySelect = QuerySelect & " WHERE CompanyCode " & UI.Company.ConfigCodeToSQLEgal(True)
 		QuerySelect = QuerySelect & " ORDER BY Code, CompanyCode"
 		gComboList.SetItemList(GGData.MakeItemList(True, UI.Company.IsOtherConfigSuppliers, QuerySelect, "Code", "CompanyCode", "Label"))
 
@@ -88,7 +88,7 @@ Partial Friend Class mdiMoreInfo
 		'
 		QuerySelect = " SELECT Code, CompanyCode, Label"
 		QuerySelect = QuerySelect & " FROM Calendar"
-		QuerySelect = QuerySelect & " WHERE CompanyCode " & UI.Company.ConfigCodeToSQLEgal
+		QuerySelect = QuerySelect & " WHERE CompanyCode " & UI.Company.ConfigCodeToSQLEgal(True)
 		' Only calendars of the Dates type are listed.
 		QuerySelect = QuerySelect & " AND Type= " & CInt(GData.GDeclaration.ECalendarType.Dates)
 		QuerySelect = QuerySelect & " ORDER BY Code, CompanyCode"
@@ -230,14 +230,14 @@ Partial Friend Class mdiMoreInfo
 		' The old translations are deleted and the non-empty ones are re-added in one transaction.
 		' EndTransaction gets bOK, so a failure at any step is not kept as a partial set.
 		GDataGDGlobal_definst.GD.BeginTransaction()
-		bOK = MoreInfo.DeleteLocalizedLabels
+		bOK = MoreInfo.DeleteLocalizedLabels(False)
 		
 		If bOK Then
 			For Each labelLanguage In LanguageLabels
 				' A language with an empty or Nothing label gets no row, so clearing a translation
 				' removes it.
 				If Not String.IsNullOrEmpty(labelLanguage.Label) Then
-					bOK = MoreInfo.AddNewLocalizedLabel(labelLanguage)
+					bOK = MoreInfo.AddNewLocalizedLabel(labelLanguage, False)
 					' Stops at the first failed insert; the remaining labels are not attempted.
 					If Not bOK Then
 						Exit For

@@ -143,17 +143,17 @@ Partial Friend Class mdiMoreInfo
 
             ' An empty default is not validated. A non-empty one is checked against the limits and
             ' type set above, so those assignments must come before this check.
-            Dim res As GMoreInfo.EMIValidationStatus = GMoreInfo.EMIValidationStatus.Valid
+            Dim res As GMoreInfo.EMIValidationStatus = GMoreInfo.EMIValidationStatus.OK
             If MoreInfo.DefaultValue.Value <> "" Then
                 res = MoreInfo.IsValidStringValue(MoreInfo.DefaultValue.Value)
             End If
 
             ' Any status other than Valid leaves bValid False, so the window stays open and the
             ' user's edits are kept after the message.
-            bValid = res = GMoreInfo.EMIValidationStatus.Valid
+            bValid = res = GMoreInfo.EMIValidationStatus.OK
             Select Case res
 
-                Case GMoreInfo.EMIValidationStatus.Valid
+                Case GMoreInfo.EMIValidationStatus.OK
                     If Create Then
                         bValid = MoreInfo.AddNew(True)
                     Else

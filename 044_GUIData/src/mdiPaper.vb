@@ -271,13 +271,13 @@ L2:
             Call GD.BeginTransaction()
 
             If Create Then
-                Success = Paper.AddNew
+                Success = Paper.AddNew(False)
             Else
-                Success = Paper.Update
+                Success = Paper.Update(False)
             End If
 
             ' The grid rows below are linked again one by one with LinkStock after this call.
-            Success = Paper.DeleteLinkStock
+            Success = Paper.DeleteLinkStock(False)
 
             If Success Then
 
@@ -359,7 +359,7 @@ L2:
                                 End If
 
                                 If Valid Then
-                                    Success = Paper.LinkStock(DateTmp, CInt(Y.Value(Counter, 2)), CInt(Y.Value(Counter, 3)), CInt(Y.Value(Counter, 4)))
+                                    Success = Paper.LinkStock(DateTmp, CInt(Y.Value(Counter, 2)), CInt(Y.Value(Counter, 3)), CInt(Y.Value(Counter, 4)), False)
                                 Else
                                     GUI.GErrorMessage.DisplaySingleMessage(e2)
                                 End If

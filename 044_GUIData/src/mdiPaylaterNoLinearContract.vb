@@ -525,7 +525,7 @@ Friend Class mdiPaylaterNoLinearContract
             ' loop with valid False.
             If valid And UpdLink Then
 
-                valid = Contract.DeleteAllLink()
+                valid = Contract.DeleteAllLink(True)
 
                 If valid Then
 
@@ -541,7 +541,7 @@ Friend Class mdiPaylaterNoLinearContract
 
                         If valid Then
 
-                            valid = Contract.LinkTicket(ticket)
+                            valid = Contract.LinkTicket(ticket, True)
 
                         End If
 

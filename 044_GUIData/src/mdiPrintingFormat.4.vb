@@ -195,10 +195,10 @@ Partial Friend Class mdiPrintingFormat
 		' This saves the format, then replaces its backgrounds, text, barcode and picture fields
 		' by deleting all and adding them again. Each step runs only if the ones before it
 		' succeeded. Nothing here undoes an earlier step when a later one fails.
-		OK = PF.Update
+		OK = PF.Update(True)
 		
 		If OK Then
-			OK = PF.DeleteAllBackground
+			OK = PF.DeleteAllBackground(True)
 			
 			If OK Then
 				' Backgrounds are only added again for a nonzero printer type. With type 0 the
@@ -215,14 +215,14 @@ Partial Friend Class mdiPrintingFormat
 						' narrowed to Byte, and the item's code.
 						OK = GDataGDGlobal_definst.Gd.FindBackground(b_LblSuffix, CType(PF.PrinterType_Code, Byte), b_LblValue, Background)
 						'Not cross the company to modify the printing format
-						If OK Then OK = PF.AddNewBackground(Background)
+						If OK Then OK = PF.AddNewBackground(Background, True)
 					Next 
 				End If
 			End If
 		End If
 		
 		If OK Then
-			OK = PF.DeleteAllTextField
+			OK = PF.DeleteAllTextField(True)
 			If OK Then
 				' Fields are built with the saved format's code so they attach to it.
 				FieldCollection = GetTextFields(PF.Code.Value)
@@ -230,32 +230,32 @@ Partial Friend Class mdiPrintingFormat
 				' The first failed AddNew stops this loop. The barcode and picture steps are then
 				' skipped as well.
 				For	Each Field In FieldCollection
-					OK = Field.AddNew
+					OK = Field.AddNew(True)
 					If Not OK Then Exit For
 				Next Field
 			End If
 		End If
 		
 		If OK Then
-			OK = PF.DeleteAllBarCodeField
+			OK = PF.DeleteAllBarCodeField(True)
 			If OK Then
 				BarCodeCollection = GetBarcodeFields(PF.Code.Value)
 				Dim Field As GData.GBarCodeField
 				For	Each Field In BarCodeCollection
-					OK = Field.AddNew
+					OK = Field.AddNew(True)
 					If Not OK Then Exit For
 				Next Field
 			End If
 		End If
 
 		If OK Then
-			OK = PF.DeleteAllPictureField
+			OK = PF.DeleteAllPictureField(True)
 			If OK Then
 				' Unlike text and barcode fields, picture fields also depend on the printer type.
 				PictureCollection = GetPictureFields(PF.Code.Value, PF.PrinterType_Code)
 				Dim Field As GData.GPictureField
 				For	Each Field In PictureCollection
-					OK = Field.AddNew
+					OK = Field.AddNew(True)
 					If Not OK Then Exit For
 				Next Field
 			End If

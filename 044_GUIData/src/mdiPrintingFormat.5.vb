@@ -193,11 +193,11 @@ Partial Friend Class mdiPrintingFormat
             If chkWidth.CheckState And IsNumeric(mskWidth.Text) Then oPrintingFormat.XDim = mskWidth.Text
 
             ' update PrintingFormat
-            ret = oPrintingFormat.Update()
+            ret = oPrintingFormat.Update(True)
 
             'if new background, delete old background
             If ret And chkPrinter.CheckState And (OldPrinterCode <> oPrintingFormat.PrinterType_Code) And chkSupport.CheckState And (OldSupportCode.Value <> oPrintingFormat.Support_Code.Value) And (OldSupportSuffix.Value <> oPrintingFormat.Support_CompanyCode.Value) Then
-                ret = oPrintingFormat.DeleteAllBackground()
+                ret = oPrintingFormat.DeleteAllBackground(True)
             End If
 
         Next

@@ -73,6 +73,50 @@ Partial Friend Class mdiPrintingFormat
 	''' </summary>
 	Const CLABEL As Short = 1
     Public TXT As New GUI.GXArray
+	''' <summary>
+	''' Column indices into TXT (lstText), as the new-zone defaults and the zone copy lay them out.
+	''' </summary>
+	Const TL_Label As Short = 0
+	Const TL_XPos As Short = 1
+	Const TL_YPos As Short = 2
+	Const TL_InfoCode As Short = 3
+	Const TL_TicketInfoType As Short = 4
+	Const TL_Info As Short = 5
+	Const TL_XDim As Short = 6
+	Const TL_YDim As Short = 7
+	Const TL_WritingDirection As Short = 8
+	Const TL_DisplayFormat As Short = 9
+	Const TL_FirstChar As Short = 10
+	Const TL_NumberOfChar As Short = 11
+	Const TL_ULCase As Short = 12
+	Const TL_Style As Short = 13
+	Const TL_BackColor As Short = 14
+	Const TL_TextColor As Short = 15
+	Const TL_Editable As Short = 16
+	Const TL_AutoInc As Short = 17
+	Const TL_Font As Short = 18
+	''' <summary>
+	''' The same TXT columns, as the grid events name them.
+	''' </summary>
+	Enum TCol
+		XPOS = TL_XPos
+		YPOS = TL_YPos
+		INFO = TL_InfoCode
+		TICKETTYPE = TL_TicketInfoType
+		TEXT = TL_Info
+		XDIM = TL_XDim
+		YDIM = TL_YDim
+		SENS = TL_WritingDirection
+		DISPLAYFORMAT = TL_DisplayFormat
+		FIRSTCHAR = TL_FirstChar
+		NBCHAR = TL_NumberOfChar
+		CASSE = TL_ULCase
+		STYLE = TL_Style
+		BACKCOLOR = TL_BackColor
+		TEXTCOLOR = TL_TextColor
+		EDIT = TL_Editable
+		FONT = TL_Font
+	End Enum
 
 	''' <summary>
 	''' Column indices into Pic, from 0 to 9; every read and write of a picture zone goes through

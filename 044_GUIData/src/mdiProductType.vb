@@ -99,14 +99,14 @@ Friend Class mdiProductType
 				' AddNew outside it and never saves translated names, because the names button is
 				' disabled while creating.
 				GDataGDGlobal_definst.GD.BeginTransaction()
-				Result = ProductType.Update()
+				Result = ProductType.Update(False)
 				
 				If Result And UpdLabel Then
 					Dim AllTickets As GData.GCollectionGTicket
                     AllTickets = ProductType.GetAllTickets
 					If AllTickets.Count > 0 Then
 						If GUI.GMessageBox.Question(STicketUp, TTicketUp, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
-							Result = GDataGDGlobal_definst.GD.RebuildAllTicketLabelFromCategories(AllTickets)
+							Result = GDataGDGlobal_definst.GD.RebuildAllTicketLabelFromCategories(AllTickets, False)
 							' Once a rebuild has been attempted the form closes even if it fails,
 							' after the error has been shown.
 							CloseForm = True
@@ -371,12 +371,12 @@ Friend Class mdiProductType
 		
 		GDataGDGlobal_definst.GD.BeginTransaction()
 		
-		OK = ProductType.DeleteLocalizedLabels()
+		OK = ProductType.DeleteLocalizedLabels(False)
 		
 		If OK Then
 			For	Each LanguageLabel In LanguageLabels
 				If Not String.IsNullOrEmpty(LanguageLabel.Label) Then
-					OK = ProductType.AddNewLocalizedLabel(LanguageLabel)
+					OK = ProductType.AddNewLocalizedLabel(LanguageLabel, False)
 					If Not OK Then
 						UpdateLanguageLabels = False
 						Exit Function

@@ -223,14 +223,14 @@ L0:
 		
 		UI.Company.ReceiptSupport_Code.Value = GcmbRSupport.GetSelectedCode
 		UI.Company.ReceiptSupport_CompanyCode.Value = GcmbRSupport.GetSelectedSuffix
-		IsSQLSuccesful = UI.Company.Update
+		IsSQLSuccesful = UI.Company.Update(False)
 		
 		
 		If IsSQLSuccesful Then
 			' All receipt links are deleted and then rebuilt from XR, so the stored set matches
 			' the grid row for row. A relink that fails midway leaves a half-rebuilt set, which
 			' the single transaction opened in cmdOk_Click is there to discard.
-			IsSQLSuccesful = UI.Company.DeleteAllLinkReceiptPrintingFormat
+			IsSQLSuccesful = UI.Company.DeleteAllLinkReceiptPrintingFormat(False)
 		End If
 		
 		If IsSQLSuccesful Then
@@ -246,7 +246,7 @@ L0:
 				IsSQLSuccesful = UpgradeSupport.GDataGDGlobal_definst.GD.FindPrintingFormat(csup, cpf, ipf)
 				
 				
-				If IsSQLSuccesful Then IsSQLSuccesful = UI.Company.LinkReceiptPrintingFormat(ipf)
+				If IsSQLSuccesful Then IsSQLSuccesful = UI.Company.LinkReceiptPrintingFormat(ipf, False)
 				If Not IsSQLSuccesful Then Exit For
 			Next 
 		End If
@@ -268,10 +268,10 @@ L0:
 		UI.Company.DuplicateSupport_CompanyCode.Value = GcmbDSupport.GetSelectedSuffix
 		
 		UI.Company.DuplicateSupport_Code.Value = GcmbDSupport.GetSelectedCode
-		IsSQLSuccesful = UI.Company.Update
+		IsSQLSuccesful = UI.Company.Update(False)
 		
 		If IsSQLSuccesful Then
-			IsSQLSuccesful = UI.Company.DeleteAllLinkDuplicatePrintingFormat(EDuplicateSale)
+			IsSQLSuccesful = UI.Company.DeleteAllLinkDuplicatePrintingFormat(EDuplicateSale, False)
 		End If
 		If IsSQLSuccesful Then
 			For i = 0 To nbrD - 1
@@ -282,7 +282,7 @@ L0:
 				csup.Value = CStr(XD.Value(i, 1))
 				'Recherche du format d'imprime
 				IsSQLSuccesful = UpgradeSupport.GDataGDGlobal_definst.GD.FindPrintingFormat(csup, cpf, ipf)
-				If IsSQLSuccesful Then IsSQLSuccesful = UI.Company.LinkDuplicatePrintingFormat(ipf, GData.GDeclaration.EPFType.EDuplicateSale)
+				If IsSQLSuccesful Then IsSQLSuccesful = UI.Company.LinkDuplicatePrintingFormat(ipf, GData.GDeclaration.EPFType.EDuplicateSale, False)
 				
 				If Not IsSQLSuccesful Then Exit For
 			Next 
@@ -307,10 +307,10 @@ L0:
 		' Same steps for the cancel duplicate, with EDuplicateCancel links and the XC rows.
 		UI.Company.CDuplicateSupport_CompanyCode.Value = GcmbCSupport.GetSelectedSuffix
 		UI.Company.CDuplicateSupport_Code.Value = GcmbCSupport.GetSelectedCode
-		IsSQLSuccesful = UI.Company.Update
+		IsSQLSuccesful = UI.Company.Update(False)
 		
 		If IsSQLSuccesful Then
-			IsSQLSuccesful = UI.Company.DeleteAllLinkDuplicatePrintingFormat(EDuplicateCancel)
+			IsSQLSuccesful = UI.Company.DeleteAllLinkDuplicatePrintingFormat(EDuplicateCancel, False)
 		End If
 		If IsSQLSuccesful Then
 			For i = 0 To nbrC - 1
@@ -325,7 +325,7 @@ L0:
 				'Recherche du format d'imprime
 				'UPGRADE_WARNING: Couldn't resolve default property of object csup. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 				IsSQLSuccesful = UpgradeSupport.GDataGDGlobal_definst.GD.FindPrintingFormat(csup_Renamed, cpf, ipf)
-				If IsSQLSuccesful Then IsSQLSuccesful = UI.Company.LinkDuplicatePrintingFormat(ipf, GData.GDeclaration.EPFType.EDuplicateCancel)
+				If IsSQLSuccesful Then IsSQLSuccesful = UI.Company.LinkDuplicatePrintingFormat(ipf, GData.GDeclaration.EPFType.EDuplicateCancel, False)
 				If Not IsSQLSuccesful Then Exit For
 			Next 
 		End If

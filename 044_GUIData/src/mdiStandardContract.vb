@@ -121,7 +121,7 @@ Friend Class mdiStandardContract
                             ' The link table is rebuilt rather than compared: every link is
                             ' deleted, then each group in lstPGCustomer is added back. This step
                             ' must stay inside the transaction opened above.
-                            Res = Contract.DeleteAllPG
+                            Res = Contract.DeleteAllPG(False)
                             If Res Then
                                 For Index = 0 To CShort(lstPGCustomer.Items.Count - 1)
                                     PG = New GPriceGroup
@@ -137,7 +137,7 @@ Friend Class mdiStandardContract
                                     ' before linking. A lookup failure counts as a save failure.
                                     Res = GDataGDGlobal_definst.GD.FindPriceGroup(GBSuffix, GBCCode, PG)
                                     If Res Then
-                                        Res = Contract.AddLinkPG(PG)
+                                        Res = Contract.AddLinkPG(PG, False)
                                     End If
                                     PG = Nothing
 

@@ -167,13 +167,13 @@ LError:
 			If ReturnTransaction Then
 				If Create Then
 					'UPGRADE_WARNING: Couldn't resolve default property of object Tax.AddNew(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-					ReturnTransaction = Tax.AddNew
+					ReturnTransaction = Tax.AddNew(False)
 				Else
 					'UPGRADE_WARNING: Couldn't resolve default property of object Tax.Update(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-					ReturnTransaction = Tax.Update
+					ReturnTransaction = Tax.Update(False)
 					If ReturnTransaction Then
 						'UPGRADE_WARNING: Couldn't resolve default property of object Tax.DeleteAllPeriod(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-						Tax.DeleteAllPeriod()
+						Tax.DeleteAllPeriod(False)
 					End If
 				End If
 				
@@ -194,7 +194,7 @@ LError:
 							
 							If ReturnTransaction Then
 								'UPGRADE_WARNING: Couldn't resolve default property of object Tax.AddNewPeriod(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-								ReturnTransaction = Tax.AddNewPeriod(StartDate, Rate)
+								ReturnTransaction = Tax.AddNewPeriod(StartDate, Rate, False)
 							End If
 							
 							' The first failed period stops the loop. The False result goes to

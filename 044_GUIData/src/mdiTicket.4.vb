@@ -25,7 +25,7 @@ Partial Friend Class mdiTicket
         Dim ArrayValue4 As String
         Dim ArrayValue3 As String
         ss = ListCPrint.Bookmark
-        If GUI.GMessageBox.Display() = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
             Modify = True
             ss = ListCPrint.Bookmark
             ArrayValue = ListCPrint.Columns(3).Text
@@ -69,7 +69,7 @@ ErrHandler:
         Dim ss As Integer
 
         ss = TDBGridLinkTicket.Bookmark
-        If GUI.GMessageBox.Display() = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
             Modify = True
             ss = TDBGridLinkTicket.Bookmark
             NbrLinkTicket = NbrLinkTicket - 1
@@ -111,7 +111,7 @@ ErrHandler:
 
         On Error GoTo ErrHandler
         pp = ListMoreInfo.Bookmark
-        If GUI.GMessageBox.Display() = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
             pp = ListMoreInfo.Bookmark
             ' Code, label and suffix come from grid columns 0, 9 and 1. They must be read
             ' before the delete, which shifts the rows under the bookmark.
@@ -156,7 +156,7 @@ ErrHandler:
         Dim ArrayValue4 As String
         Dim ArrayValue3 As String
         ss = ListPrint.Bookmark
-        If GUI.GMessageBox.Display() = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
             Modify = True
             ss = ListPrint.Bookmark
             ArrayValue = ListPrint.Columns(3).Text

@@ -526,7 +526,7 @@ Partial Friend Class mdiTicket
 
         chkLinkedCancelable.Enabled = IsOwner And Simple
 
-        GUIGlobal.GU.SetEnabled(lstMoreInfo, IsOwner And Simple)
+        GUIGUIGlobal_definst.GU.SetEnabled(lstMoreInfo, IsOwner And Simple)
         picInfo.Visible = IsOwner And Simple
         cmdAddMoreInfo.Enabled = IsOwner And Simple And Not lstMoreInfo.SelectedIndex = -1
         cmdDeleteMoreInfo.Enabled = IsOwner And Simple

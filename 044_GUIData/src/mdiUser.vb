@@ -137,7 +137,7 @@ Friend Partial Class mdiUser
                     End If
 
 
-                    If Success Then Success = Cashier.Update
+                    If Success Then Success = Cashier.Update(False)
 
                     GDataGDGlobal_definst.GD.EndTransaction(Success)
                 Next Cashier
@@ -196,7 +196,7 @@ Friend Partial Class mdiUser
 
                 '01/04/2004 1.7.14
                 Cashier.StartCash.Value = CDbl(mskStartCash.Text)
-                Success = Cashier.Update
+                Success = Cashier.Update(False)
 
 
                 GDataGDGlobal_definst.GD.EndTransaction(Success)

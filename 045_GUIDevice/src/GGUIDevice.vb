@@ -45,7 +45,7 @@ Class GGUIDevice
         End If
 
         If Init Then
-            EventName = GBasicGBGlobal_definst.GB.ConcatDirectoryFile(GBasicGBGlobal_definst.GB.GPath, "ini\GUIDevice.ini")
+            EventName = GBasicGBGlobal_definst.GB.ConcatDirectoryFile(GBasicGBGlobal_definst.GB.GPath, "Ini\GUIDevice.ini")
             Config.Init(EventName)
         End If
 

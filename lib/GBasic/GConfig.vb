@@ -19,6 +19,11 @@ Public Class GConfig
         Init(FileName)
     End Sub
 
+    Public Sub New(ByVal FileName As String, ByVal UseOpenFile As Boolean)
+        Init(FileName)
+        bUseOpenFile = UseOpenFile
+    End Sub
+
     Public Sub Init(ByVal FileName As String)
         mFileName = FileName
     End Sub

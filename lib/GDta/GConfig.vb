@@ -10,6 +10,22 @@ Public Class GConfig
     Public SupportedLanguages As New List(Of GSupportedLanguage)
     Public SupportedChipTypes As New List(Of GSupportedChipType)
     Public SupportedManufacturers As New List(Of GSupportedManufacturer)
+    ' What the sale integration (008 GdtaSale) posts with: the payment types (code and company) of
+    ' B2C sales and of CRM orders, the sale more-info that takes the payment transaction, the
+    ' payment types of the order attributes PIT_CASH, PIT_CREDITCARD and of two more payments
+    ' (with the more-info of their attribute), and the time of day a sales day ends.
+    Public B2CPaymentTypeCode As New GBString
+    Public B2CPaymentTypeCompanyCode As New GBString
+    Public B2CPaymentMoreInfoCode As New GBString
+    Public OrderPaymentTypeCode As New GBString
+    Public OrderPaymentTypeCompanyCode As New GBString
+    Public PITCash As New GBString
+    Public PITCreditCard As New GBString
+    Public AddPayment1 As New GBString
+    Public AddPayment2 As New GBString
+    Public AddPay1Attribute As New GBString
+    Public AddPay2Attribute As New GBString
+    Public SaleTimeLimit As New GBDate(Date.MinValue)
     ' The config with its access control details, as GGDta.GetAllConfigs reads it.
     Friend Persist As GDTAPersist.Config
 
@@ -32,6 +48,21 @@ Public Class GConfig
         End If
         ACType = CType(CInt(GGDta.Col(rs, "ACType")), GDeclaration.EControlType)
         PublishWarning = CType(CInt(GGDta.Col(rs, "PublishWarning")), GDeclaration.EPublishWarning)
+
+        If Not GGDta.Query(GGDta.MDB, "SELECT B2CPaymentTypeCode, B2CPaymentTypeCompanyCode, B2CPaymentMoreInfoCode, OrderPaymentTypeCode, OrderPaymentTypeCompanyCode, " & _
+                           "PITCash, PITCreditCard, AddPayment1, AddPayment2, AddPay1Attribute, AddPay2Attribute, SaleTimeLimit FROM Config WHERE CompanyCode=?", rs, CompanyCode.Value) Then Return False
+        B2CPaymentTypeCode.SQLToVB(GGDta.Col(rs, "B2CPaymentTypeCode"))
+        B2CPaymentTypeCompanyCode.SQLToVB(GGDta.Col(rs, "B2CPaymentTypeCompanyCode"))
+        B2CPaymentMoreInfoCode.SQLToVB(GGDta.Col(rs, "B2CPaymentMoreInfoCode"))
+        OrderPaymentTypeCode.SQLToVB(GGDta.Col(rs, "OrderPaymentTypeCode"))
+        OrderPaymentTypeCompanyCode.SQLToVB(GGDta.Col(rs, "OrderPaymentTypeCompanyCode"))
+        PITCash.SQLToVB(GGDta.Col(rs, "PITCash"))
+        PITCreditCard.SQLToVB(GGDta.Col(rs, "PITCreditCard"))
+        AddPayment1.SQLToVB(GGDta.Col(rs, "AddPayment1"))
+        AddPayment2.SQLToVB(GGDta.Col(rs, "AddPayment2"))
+        AddPay1Attribute.SQLToVB(GGDta.Col(rs, "AddPay1Attribute"))
+        AddPay2Attribute.SQLToVB(GGDta.Col(rs, "AddPay2Attribute"))
+        SaleTimeLimit.SQLToVB(GGDta.Col(rs, "SaleTimeLimit"))
 
         SupportedLanguages.Clear()
         If Not GGDta.Query(GGDta.MDB, "SELECT LanguageCode FROM SupportedLanguage WHERE CompanyCode=? ORDER BY LanguageCode", rs, CompanyCode.Value) Then Return False

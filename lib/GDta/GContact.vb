@@ -53,6 +53,11 @@ Public MustInherit Class GContact
         Return GGDta.Execute(GGDta.Connection(mdb), WithTransaction, values.ToArray())
     End Function
 
+    ''' <summary>Writes the data of the contact in the GDta database of the library.</summary>
+    Public Function Update(ByVal WithTransaction As Boolean) As Boolean
+        Return UpdateContactData(Nothing, WithTransaction)
+    End Function
+
     Public Function DeleteAllAddresses(ByVal mdb As GMDB, ByVal WithTransaction As Boolean) As Boolean
         Return GGDta.Execute(GGDta.Connection(mdb), WithTransaction, New Object() {"DELETE FROM ContactAddress WHERE Contact_CompanyCode=? AND Contact_ContactID=?", CompanyCode.Value, ContactID.Value})
     End Function
@@ -141,6 +146,29 @@ Public Class GB2CContact
         If TypeOf p Is Byte() Then Photo = CType(p, Byte())
         ClientCode.SQLToVB(GGDta.Col(rs, "ClientCode"))
     End Sub
+
+    ''' <summary>
+    ''' The address of the contact with the highest position (the one given last); False when it has none.
+    ''' </summary>
+    Public Function FindLastAddress(ByRef Address As GAddress) As Boolean
+        Dim rs As GMDBResultSet = Nothing
+        If Not GGDta.Query(GGDta.MDB, "SELECT TOP 1 Position, FirstAddress, SecondAddress, ThirdAddress, FourthAddress, City, PostalCode, Region, Country FROM ContactAddress " & _
+                           "WHERE Contact_CompanyCode=? AND Contact_ContactID=? ORDER BY Position DESC", rs, CompanyCode.Value, ContactID.Value) OrElse rs.EOF Then Return False
+        If Address Is Nothing Then Address = New GAddress
+        Address.Contact_CompanyCode.Value = CompanyCode.Value
+        Address.Contact_ContactID.Value = ContactID.Value
+        Address.Position = CInt(GGDta.Col(rs, "Position"))
+        Address.FirstAddress.SQLToVB(GGDta.Col(rs, "FirstAddress"))
+        Address.SecondAddress.SQLToVB(GGDta.Col(rs, "SecondAddress"))
+        Address.ThirdAddress.SQLToVB(GGDta.Col(rs, "ThirdAddress"))
+        Address.FourthAddress.SQLToVB(GGDta.Col(rs, "FourthAddress"))
+        Address.City.SQLToVB(GGDta.Col(rs, "City"))
+        Address.PostalCode.SQLToVB(GGDta.Col(rs, "PostalCode"))
+        Address.Region.SQLToVB(GGDta.Col(rs, "Region"))
+        Address.Country.SQLToVB(GGDta.Col(rs, "Country"))
+        rs.Close()
+        Return True
+    End Function
 
 End Class
 
@@ -247,6 +275,19 @@ Public Class GContactAttribute
         Return GGDta.Execute(GGDta.Connection(mdb), WithTransaction, New Object() { _
             "INSERT INTO ContactAttribute (Contact_CompanyCode, Contact_ContactID, AKey, StringValue) VALUES (?, ?, ?, ?)", _
             Contact_CompanyCode.Value, Contact_ContactID.Value, AKey.Value, StringValue.Value})
+    End Function
+
+    ''' <summary>The attribute AKey of the contact; False when the contact has none.</summary>
+    Public Function Find(ByVal Contact As GContact, ByVal AKey As GBString) As Boolean
+        Dim rs As GMDBResultSet = Nothing
+        If Not GGDta.Query(GGDta.MDB, "SELECT StringValue FROM ContactAttribute WHERE Contact_CompanyCode=? AND Contact_ContactID=? AND AKey=?", rs, _
+                           Contact.CompanyCode.Value, Contact.ContactID.Value, AKey.Value) OrElse rs.EOF Then Return False
+        Contact_CompanyCode.Value = Contact.CompanyCode.Value
+        Contact_ContactID.Value = Contact.ContactID.Value
+        Me.AKey.Value = AKey.Value
+        StringValue.SQLToVB(GGDta.Col(rs, "StringValue"))
+        rs.Close()
+        Return True
     End Function
 
 End Class

@@ -68,6 +68,8 @@ Public Class GOrder
             Dim oi As New GOrderItem
             oi.Read(rs)
             oi.Order_InternalRef.Value = InternalRef.Value
+            ' The contacts of an order are those of its contact company.
+            oi.Contact_CompanyCode.Value = Contact_CompanyCode.Value
             Items.Add(oi)
             rs.MoveNext()
         End While
@@ -149,11 +151,12 @@ Public Class GOrderItem
     Public Function GetAllTicketItems(ByRef TicketItems As GGenericCollection(Of GTicketItem)) As Boolean
         Dim rs As GMDBResultSet = Nothing
         If TicketItems Is Nothing Then TicketItems = New GGenericCollection(Of GTicketItem)
-        If Not GGDta.Query(GGDta.MDB, "SELECT " & GTicketItem.Columns & " FROM TicketItem WHERE OrderItem_Id=? ORDER BY Id", rs, OrderItemID.Value) Then Return False
+        If Not GGDta.Query(GGDta.MDB, "SELECT " & GTicketItem.Columns & " FROM TicketItem WHERE Order_Id=? AND OrderItem_Id=? ORDER BY Id", rs, Order_InternalRef.Value, OrderItemID.Value) Then Return False
         While Not rs.EOF
             Dim ti As New GTicketItem
             ti.Read(rs)
             ti.Order_InternalRef.Value = Order_InternalRef.Value
+            ti.Contact_CompanyCode.Value = Contact_CompanyCode.Value
             TicketItems.Add(ti)
             rs.MoveNext()
         End While
@@ -170,7 +173,7 @@ Public Class GOrderItem
     ''' </summary>
     Public Function UpdateIntegrationStatus(Optional ByVal GCommit As Boolean = True) As Boolean
         Return GGDta.Execute(GGDta.MDB, GCommit, New Object() { _
-            "UPDATE OrderItem SET IntegrationStatus=? WHERE Id=?", CInt(IntegrationStatus), OrderItemID.Value})
+            "UPDATE OrderItem SET IntegrationStatus=? WHERE Order_Id=? AND Id=?", CInt(IntegrationStatus), Order_InternalRef.Value, OrderItemID.Value})
     End Function
 
     Public Function Clone() As GOrderItem
@@ -184,7 +187,7 @@ End Class
 ''' </summary>
 Public Class GTicketItem
 
-    Friend Const Columns As String = "Id, OrderItem_Id, PermissionSerialNumber, ContactId, Contact_CompanyCode, TicketNumber, Identification, IdentificationType, IntegrationStatus, " & _
+    Friend Const Columns As String = "Id, OrderItem_Id, PermissionSerialNumber, ContactId, TicketNumber, Identification, IdentificationType, IntegrationStatus, " & _
         "IsCanceled, ReservationNumber, ACReservationNumber, ACPermissionSerialNumber, ErrorCode, ErrorMessage"
 
     Public Order_InternalRef As New GBString
@@ -215,7 +218,6 @@ Public Class GTicketItem
         OrderItemID.SQLToVB(GGDta.Col(rs, "OrderItem_Id"))
         PermissionSerialNumber.SQLToVB(GGDta.Col(rs, "PermissionSerialNumber"))
         Contact_ContactID.SQLToVB(GGDta.Col(rs, "ContactId"))
-        Contact_CompanyCode.SQLToVB(GGDta.Col(rs, "Contact_CompanyCode"))
         TicketNumber = CInt(GGDta.Col(rs, "TicketNumber"))
         Identification.SQLToVB(GGDta.Col(rs, "Identification"))
         IdentificationType = CType(CInt(GGDta.Col(rs, "IdentificationType")), GDeclaration.EIdentificationType)
@@ -237,10 +239,10 @@ Public Class GTicketItem
     ''' </summary>
     Public Function Update(Optional ByVal GCommit As Boolean = True) As Boolean
         Return GGDta.Execute(GGDta.MDB, GCommit, New Object() { _
-            "UPDATE TicketItem SET IntegrationStatus=?, IsCanceled=?, TicketNumber=?, Identification=?, IdentificationType=?, ReservationNumber=?, ACReservationNumber=?, " & _
-            "ACPermissionSerialNumber=?, PermissionSerialNumber=?, ErrorCode=?, ErrorMessage=? WHERE Id=?", _
-            CInt(IntegrationStatus), IsCanceled.Value, TicketNumber, Identification.Value, CInt(IdentificationType), ReservationNumber.Value, ACReservationNumber.Value, _
-            ACPermissionSerialNumber.Value, PermissionSerialNumber.Value, ErrorCode, ErrorMessage.Value, TicketItemID.Value})
+            "UPDATE TicketItem SET IntegrationStatus=?, IsCanceled=?, TicketNumber=?, IdentificationType=?, ReservationNumber=?, ACReservationNumber=?, " & _
+            "ACPermissionSerialNumber=?, PermissionSerialNumber=?, ErrorCode=?, ErrorMessage=? WHERE Order_Id=? AND Id=?", _
+            CInt(IntegrationStatus), IsCanceled.Value, TicketNumber, CInt(IdentificationType), ReservationNumber.Value, ACReservationNumber.Value, _
+            ACPermissionSerialNumber.Value, PermissionSerialNumber.Value, ErrorCode, ErrorMessage.Value, Order_InternalRef.Value, TicketItemID.Value})
     End Function
 
 End Class

@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class GPartner
 
-    Friend Const Columns As String = "CompanyCode, Code, Label, Type, CashDeskCode, CashDeskCompanyCode, Anonymous_CompanyCode, Anonymous_ContactID"
+    Friend Const Columns As String = "CompanyCode, Code, Label, Type, CashDeskCode, CashDeskCompanyCode, Anonymous_CompanyCode, Anonymous_ContactID, UserCode"
 
     Public CompanyCode As New GBString
     Public Code As New GBString
@@ -15,6 +15,8 @@ Public Class GPartner
     ' The contact that the web service books for when an order names none.
     Public Anonymous_CompanyCode As New GBString
     Public Anonymous_ContactID As New GBString
+    ' The cash desk user that the partner's sales are posted under (008 GdtaSale).
+    Public UserCode As New GBString
 
     Friend Sub Read(ByVal rs As GMDBResultSet)
         CompanyCode.SQLToVB(GGDta.Col(rs, "CompanyCode"))
@@ -25,6 +27,7 @@ Public Class GPartner
         CashDeskCompanyCode.SQLToVB(GGDta.Col(rs, "CashDeskCompanyCode"))
         Anonymous_CompanyCode.SQLToVB(GGDta.Col(rs, "Anonymous_CompanyCode"))
         Anonymous_ContactID.SQLToVB(GGDta.Col(rs, "Anonymous_ContactID"))
+        UserCode.SQLToVB(GGDta.Col(rs, "UserCode"))
     End Sub
 
     Public Function Find(ByVal CompanyCode As GBString, ByVal Code As GBString, Optional ByVal mdb As GMDB = Nothing) As Boolean

@@ -68,6 +68,21 @@ Public Class GPartnerContract
         Return TicketCatalogue.Read(Me, mdb)
     End Function
 
+    ''' <summary>
+    ''' The ticket published for this contract under the product and categories that an order item
+    ''' names; False when the catalogue has none.
+    ''' </summary>
+    Public Function GetPublishedTicket(ByVal ProductID As GBString, ByVal ConsumerCategoryID As GBString, ByVal PriceCategoryID As GBString, ByRef PublishedTicket As GPublishedTicket) As Boolean
+        Dim rs As GMDBResultSet = Nothing
+        If Not GGDta.Query(GGDta.MDB, "SELECT " & GPublishedTicket.Columns & " FROM PublishedTicket WHERE Partner_CompanyCode=? AND Partner_Code=? AND Contract_CompanyCode=? AND Contract_Code=? " & _
+                           "AND ProductID=? AND ConsumerCategoryID=? AND PriceCategoryID=?", rs, Partner_CompanyCode.Value, Partner_Code.Value, Contract_CompanyCode.Value, Contract_Code.Value, _
+                           ProductID.Value, ConsumerCategoryID.Value, PriceCategoryID.Value) OrElse rs.EOF Then Return False
+        If PublishedTicket Is Nothing Then PublishedTicket = New GPublishedTicket
+        PublishedTicket.Read(rs)
+        rs.Close()
+        Return True
+    End Function
+
     Public Function GetContractor(ByVal mdb As GMDB, ByRef Contractor As GContractor) As Boolean
         Return Contractor.Read(Me, mdb)
     End Function

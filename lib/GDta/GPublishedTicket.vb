@@ -59,6 +59,30 @@ Public Class GPublishedTicket
         Return True
     End Function
 
+    Friend Const Columns As String = "CompanyCode, InternalRef, Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, ProductID, ConsumerCategoryID, PriceCategoryID, " & _
+        "ProductCategoryID, ValidityCategoryID, TicketCompanyCode, TicketCode, TicketMinUnit, TicketUsage, PriceGroupCompanyCode, PriceGroupCode, IsControlled"
+
+    Friend Sub Read(ByVal rs As GMDBResultSet)
+        CompanyCode.SQLToVB(GGDta.Col(rs, "CompanyCode"))
+        InternalRef.SQLToVB(GGDta.Col(rs, "InternalRef"))
+        Partner_CompanyCode.SQLToVB(GGDta.Col(rs, "Partner_CompanyCode"))
+        Partner_Code.SQLToVB(GGDta.Col(rs, "Partner_Code"))
+        Contract_CompanyCode.SQLToVB(GGDta.Col(rs, "Contract_CompanyCode"))
+        Contract_Code.SQLToVB(GGDta.Col(rs, "Contract_Code"))
+        ProductID.SQLToVB(GGDta.Col(rs, "ProductID"))
+        ConsumerCategoryID.SQLToVB(GGDta.Col(rs, "ConsumerCategoryID"))
+        PriceCategoryID.SQLToVB(GGDta.Col(rs, "PriceCategoryID"))
+        ProductCategoryID.SQLToVB(GGDta.Col(rs, "ProductCategoryID"))
+        ValidityCategoryID.SQLToVB(GGDta.Col(rs, "ValidityCategoryID"))
+        TicketCompanyCode.SQLToVB(GGDta.Col(rs, "TicketCompanyCode"))
+        TicketCode.SQLToVB(GGDta.Col(rs, "TicketCode"))
+        TicketMinUnit = CShort(GGDta.Col(rs, "TicketMinUnit"))
+        TicketUsage = CShort(GGDta.Col(rs, "TicketUsage"))
+        PriceGroupCompanyCode.SQLToVB(GGDta.Col(rs, "PriceGroupCompanyCode"))
+        PriceGroupCode.SQLToVB(GGDta.Col(rs, "PriceGroupCode"))
+        IsControlled.SQLToVB(GGDta.Col(rs, "IsControlled"))
+    End Sub
+
     Public Function AddNew(ByVal WithTransaction As Boolean) As Boolean
         Return GGDta.Execute(GGDta.MDB, WithTransaction, New Object() { _
             "INSERT INTO PublishedTicket (CompanyCode, InternalRef, Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, " & _
@@ -85,6 +109,42 @@ Public Class GPublishedProperty
         Return GGDta.Execute(GGDta.MDB, WithTransaction, New Object() { _
             "INSERT INTO PublishedProperty (PublishedTicket_CompanyCode, PublishedTicket_InternalRef, PKey, PValue) VALUES (?, ?, ?, ?)", _
             PublishedTicket_CompanyCode.Value, PublishedTicket_InternalRef.Value, PKey.Value, PValue.Value})
+    End Function
+
+    ''' <summary>The property PKey of a published ticket; False when it has none.</summary>
+    Public Function Find(ByVal CompanyCode As GBString, ByVal InternalRef As GBString, ByVal PKey As GBString) As Boolean
+        Dim rs As GMDBResultSet = Nothing
+        If Not GGDta.Query(GGDta.MDB, "SELECT PValue FROM PublishedProperty WHERE PublishedTicket_CompanyCode=? AND PublishedTicket_InternalRef=? AND PKey=?", rs, _
+                           CompanyCode.Value, InternalRef.Value, PKey.Value) OrElse rs.EOF Then Return False
+        PublishedTicket_CompanyCode.Value = CompanyCode.Value
+        PublishedTicket_InternalRef.Value = InternalRef.Value
+        Me.PKey.Value = PKey.Value
+        PValue.SQLToVB(GGDta.Col(rs, "PValue"))
+        rs.Close()
+        Return True
+    End Function
+
+End Class
+
+''' <summary>
+''' A web cash desk of the 370 access control (table WebCashDesk370): the client id that the
+''' access control knows the bookings of a domain (ContractorId) under.
+''' </summary>
+Public Class G370WebCashDesk
+
+    Public CompanyCode As New GBString
+    Public ContractorId As Integer
+    Public ClientID As New GBString
+
+    ''' <summary>The first web cash desk of the domain; False when it has none.</summary>
+    Public Function Find(ByVal CompanyCode As GBString, ByVal ContractorId As Integer) As Boolean
+        Dim rs As GMDBResultSet = Nothing
+        If Not GGDta.Query(GGDta.MDB, "SELECT TOP 1 ClientID FROM WebCashDesk370 WHERE CompanyCode=? AND ContractorId=? ORDER BY TicketSellerId", rs, CompanyCode.Value, ContractorId) OrElse rs.EOF Then Return False
+        Me.CompanyCode.Value = CompanyCode.Value
+        Me.ContractorId = ContractorId
+        ClientID.SQLToVB(GGDta.Col(rs, "ClientID"))
+        rs.Close()
+        Return True
     End Function
 
 End Class

@@ -20,6 +20,7 @@ Public Class GAccessControl
     Public Enum EncodingModeEnum
         ManualLoading = 0
         AutomaticLoading = 1
+        Barcode = 2
     End Enum
 
     ''' <summary>Bits of GetAccessControlFeatures.</summary>

@@ -123,6 +123,16 @@ Public Class GGSDControl
     Public Sub DisconnectDB()
     End Sub
 
+    ''' <summary>
+    ''' The permission serial number of a permission on a data carrier: its UPID and the carrier
+    ''' (chip-serial) joined by "_", e.g. "D_C_5" on "12-34567" gives "D_C_5_12-34567"; "" when
+    ''' either is missing.
+    ''' </summary>
+    Public Function MakePSNR(ByVal UPID As String, ByVal CTNUM As String) As String
+        If String.IsNullOrEmpty(UPID) OrElse String.IsNullOrEmpty(CTNUM) Then Return ""
+        Return UPID & "_" & CTNUM
+    End Function
+
     Public Function ConnectDBAll() As Boolean
         Return GAccessControl.CurrentAccessControl Is Nothing OrElse GAccessControl.CurrentAccessControl.ConnectDB()
     End Function

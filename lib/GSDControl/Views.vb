@@ -239,11 +239,14 @@ End Class
 ''' <summary>A partner reservation: the client (cash desk) that made it.</summary>
 Public Class DTAReservationIdView
     Public ClientId As String = ""
+    Public TicketItemId As String = ""
 End Class
 
 Public Class G7PermissionIdView
     Public CashDeskCode As String = ""
     Public SerialNumber As Integer
+    ''' <summary>The company (domain) that issued the permission.</summary>
+    Public CompanyCode As String = ""
 End Class
 
 ''' <summary>What a later payment of a used stored-value permission costs.</summary>

@@ -74,6 +74,18 @@ namespace TorvoZo.Devices
             {
                 return positions != null && positions.Slot != CardType.NoCard;
             }
+
+            /// <summary>True when a ticket lies in the fanfold position 1.</summary>
+            public static bool IsTicketInLeporello1Position(CardPositions positions)
+            {
+                return positions != null && positions.Leporello1 != CardType.NoCard;
+            }
+
+            /// <summary>True when a ticket lies in the fanfold position 2.</summary>
+            public static bool IsTicketInLeporello2Position(CardPositions positions)
+            {
+                return positions != null && positions.Leporello2 != CardType.NoCard;
+            }
         }
 
         /// <summary>The units the coder is fitted with and its print resolution in dpi.</summary>
@@ -264,6 +276,7 @@ namespace TorvoZo.Devices
         [Flags]
         public enum CleanOutOptions
         {
+            None = 0,
             AllTickets = 0x1,
             MainTicketPathOnly = 0x2
         }
@@ -273,6 +286,7 @@ namespace TorvoZo.Devices
         public enum CodingErrorOption
         {
             NoCheck = 0,
+            Normal = NoCheck,
             StayInPosition = 0x1
         }
 
@@ -280,12 +294,17 @@ namespace TorvoZo.Devices
         [Flags]
         public enum CodingOptions
         {
+            None = 0,
+            Normal = None,
             CutOneCard = 0x1,
             CutTwoCards = 0x2,
             KeepBuffer = 0x4,
             PrepareNextCard = 0x8,
             TrwClear = 0x10,
-            TrwMetamorphose = 0x20
+            TrwMetamorphose = 0x20,
+            Metamorphose = TrwMetamorphose,
+            OneSided = 0x40,
+            CutNoIssue = 0x80
         }
 
         /// <summary>Error of the Co460 protocol.</summary>
@@ -332,6 +351,7 @@ namespace TorvoZo.Devices
         [Flags]
         public enum PrintOptions
         {
+            None = 0,
             ClearBuffer = 0x1,
             KeepBuffer = 0x2,
             OverwriteBuffer = 0x4
@@ -366,7 +386,8 @@ namespace TorvoZo.Devices
             MagneticReader = 0x20,
             MagneticStandard = 0x40,
             AllBarcodeReaders = CrossWiseBarcodeReader | LengthWiseBarcodeReader,
-            AllBllAntenna = InternalBllAntenna | ExternalBllAntenna
+            AllBllAntenna = InternalBllAntenna | ExternalBllAntenna,
+            BarcodeReader = AllBarcodeReaders
         }
 
         /// <summary>TicketSide of the Co460 protocol.</summary>
@@ -384,7 +405,10 @@ namespace TorvoZo.Devices
             None = 0,
             CutOneCard = 0x1,
             FastRetract = 0x2,
-            PrepareNextCard = 0x4
+            PrepareNextCard = 0x4,
+            Leporello = 0x8,
+            Normal = None,
+            AsLeporello = Leporello
         }
 
         /// <summary>TransportPosition of the Co460 protocol.</summary>
@@ -403,7 +427,24 @@ namespace TorvoZo.Devices
             ParkPosition2 = 0x100,
             Retract = 0x200,
             Slot = 0x400,
-            SlotEject = 0x800
+            SlotEject = 0x800,
+            RecycleUp = 0x1000,
+            Invalid = 0x2000,
+            // The names of the driver (031): stackers, fanfold pages, front, inside and out.
+            None = Unknown,
+            In = Internal,
+            Out = SlotEject,
+            FromFront = External,
+            Stack1 = CardTower1,
+            Stack2 = CardTower2,
+            Stack3 = CardTower3,
+            ToStackerA = CardTower1,
+            ToStackerB = CardTower2,
+            ToStackerC = CardTower3,
+            Paper1 = Leporello1,
+            Paper2 = Leporello2,
+            ToLeporello1 = Leporello1,
+            ToLeporello2 = Leporello2
         }
 
         /// <summary>UtilisationBits of the Co460 protocol.</summary>
@@ -426,9 +467,17 @@ namespace TorvoZo.Devices
             ParkPosition2 = 0x2000,
             PrintHead = 0x4000,
             TicketTower1 = 0x8000,
-            TicketTower3 = 0x10000,
+            // Three towers include the bit of the first: masked with TicketTower3, one tower
+            // gives TicketTower1 and three give TicketTower3.
+            TicketTower3 = 0x18000,
             ValidationHoleDetector = 0x20000,
-            AllKnownComponents = 0x3FFFF
+            AllKnownComponents = 0x3FFFF,
+            RecycleUpper = 0x40000,
+            Coder = BllAntennaIntern,
+            Printer1 = Leporello1,
+            Printer2 = Leporello2,
+            Stack1 = TicketTower1,
+            Stack3 = TicketTower3
         }
     }
 }
@@ -532,6 +581,7 @@ namespace TorvoZo.Devices
         public void RescanUtilisation() { throw CommandNotAvailable("RescanUtilisation"); }
         public CardPositions GetCardPositions() { throw CommandNotAvailable("GetCardPositions"); }
         public void Transport(TransportPosition source, TransportPosition target, TransportOptions options) { throw CommandNotAvailable("Transport"); }
+        public void Transport(TransportPosition source, TransportPosition target) { Transport(source, target, TransportOptions.None); }
         public void CleanOut(TransportPosition target) { throw CommandNotAvailable("CleanOut"); }
         public void CleanOut(TransportPosition target, CleanOutOptions options) { throw CommandNotAvailable("CleanOut"); }
         public void StartCleaningCycle() { throw CommandNotAvailable("StartCleaningCycle"); }

@@ -1,0 +1,27 @@
+''' <summary>
+''' The caller's part of the sale integration: starts the libraries, then posts the unposted
+''' partner orders of a company into cash-desk shifts on an accounting date.
+''' Usage: GdtaSaleExample [company [yyyy-MM-dd]] (company 01, today by default).
+''' </summary>
+Module Program
+
+    Function Main(ByVal args As String()) As Integer
+        Dim company As String = If(args.Length > 0, args(0), "01")
+        Dim day As Date = If(args.Length > 1, Date.Parse(args(1)), Date.Today)
+
+        If Not GGDtaSale.Init() Then
+            Console.WriteLine("Init failed: " & New GBGlobal().GB.Error.message.Message)
+            Return 1
+        End If
+
+        Dim generator As New GSaleGenerator(New GBString(company), False)
+        AddHandler generator.MessageEvent, Sub(m) Console.WriteLine(m)
+        AddHandler generator.ProgressEvent, Sub(total, current) Console.WriteLine("Order " & current & "/" & total)
+        AddHandler generator.ErrorEvent, Sub(e) Console.WriteLine("Error: " & e.message.Message & " (" & e.Info & ")")
+
+        Dim ok As Boolean = generator.Generate(New GBDate(day))
+        Console.WriteLine(If(ok, "Done", "Done with errors") & "; log: " & generator.GetLogFilePath())
+        Return If(ok, 0, 2)
+    End Function
+
+End Module
