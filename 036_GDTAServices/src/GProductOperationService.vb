@@ -49,7 +49,7 @@ Public Class GProductOperationService
     End Property
     '********************************************************************************************************************************
 #Region "GetProductRight"
-    Public Overrides Function GetProductRight(ByVal login As LoginView, ByVal shift As ShiftView, ByVal transaction As TransactionView, ByVal productOperation As ProductOperationView, ByVal [function] As ProductFunctionEnum) As ValidationView
+    Public Overrides Function GetProductRight(ByVal login As Torvozo.CashDeskServices.LoginView, ByVal shift As ShiftView, ByVal transaction As TransactionView, ByVal productOperation As ProductOperationView, ByVal [function] As ProductFunctionEnum) As ValidationView
         ' -- Coded by Codebeautifier - Do not edit with disabling of code modification protection -- >>>
         '<CBCodeProtection:Activated>
         'Code generation and pre- and post-method CodePoints<-Tag is not allowed here; for use in pre/post only
@@ -63,7 +63,7 @@ Public Class GProductOperationService
 #End Region
     '********************************************************************************************************************************
 #Region "SetProductUnitPrice"
-    Public Overrides Function SetProductUnitPrice(login As LoginView, shift As ShiftView, transaction As TransactionView, ByVal productOperation As ProductOperationView) As ValidationView
+    Public Overrides Function SetProductUnitPrice(login As Torvozo.CashDeskServices.LoginView, shift As ShiftView, transaction As TransactionView, ByVal productOperation As ProductOperationView) As ValidationView
         ' -- Coded by Codebeautifier - Do not edit with disabling of code modification protection -- >>>
         '<CBCodeProtection:Activated>
         'Code generation and pre- and post-method CodePoints<-Tag is not allowed here; for use in pre/post only

@@ -640,17 +640,17 @@ Public Class GTransactionService
         End Get
     End Property
 
-    Public Overloads Overrides Function CloseTransaction(ByVal login As LoginView, _
+    Public Overloads Overrides Function CloseTransaction(ByVal login As Torvozo.CashDeskServices.LoginView, _
                                                          ByVal shift As ShiftView, _
-                                                         ByVal transaction As TransactionView) As ValidationView
+                                                         ByVal transaction As TransactionView) As Torvozo.Services.ValidationView
 
         Return CloseTransactionWithAttributes(login, shift, transaction, String.Empty)
     End Function
 
-    Public Overloads Function CloseTransactionWithAttributes(ByVal login As LoginView, _
+    Public Overloads Function CloseTransactionWithAttributes(ByVal login As Torvozo.CashDeskServices.LoginView, _
                                                              ByVal shift As ShiftView, _
                                                              ByVal transaction As TransactionView, _
-                                                             ByVal CardIssuer As String) As ValidationView
+                                                             ByVal CardIssuer As String) As Torvozo.Services.ValidationView
         Try
             GGlobal.logFile.LogSection("CloseTransaction: Start")
             Dim tmpTrans As TmpTransaction = GetTmpTransaction(transaction, TypeFilterEnum.Sale)

@@ -21,6 +21,14 @@ Public Class GGBasic
         ParameterFile = 6
     End Enum
 
+    ''' <summary>
+    ''' Message domains of a component's catalogue. M_Catalogue: the texts of the catalogue import
+    ''' (GMGDTAImport domain 4, where the importer finds its other texts by number).
+    ''' </summary>
+    Public Enum EError
+        M_Catalogue = 4
+    End Enum
+
     Private Shared mLastInternalRef As Double
 
     ''' <summary>

@@ -9,6 +9,7 @@ Public Class GInvoicingTests
     Implements IDisposable
 
     Private Shared ReadOnly Company01 As New GBString("01")
+    Private Shared ReadOnly SeasonStart As New Date(2024, 1, 1)
     Private ReadOnly Inserted As New List(Of String())
 
     Shared Sub New()
@@ -23,6 +24,13 @@ Public Class GInvoicingTests
         Next
         IO.File.AppendAllText(IO.Path.Combine(Root, "Ini", "GData.ini"), "GDCBedDay=GData" & vbLf & "GDCReservation=GData" & vbLf)
         Environment.SetEnvironmentVariable("G7PATH", Root)
+        ' The season that GData's Config row starts (invoicing starts there), read by GGData.Init.
+        Using cn As New OdbcConnection("DSN=GData"), cmd As New OdbcCommand("INSERT INTO Config (StartDate, EndDate) VALUES (?, ?)", cn)
+            cmd.Parameters.AddWithValue("", SeasonStart)
+            cmd.Parameters.AddWithValue("", New Date(2099, 12, 31))
+            cn.Open()
+            cmd.ExecuteNonQuery()
+        End Using
         GBGlobal.GB.SetNoMsgBoxForError()
     End Sub
 
@@ -41,7 +49,7 @@ Public Class GInvoicingTests
         Inserted.Add({DSN, Table, Columns.Split(","c)(0).Trim(), CStr(Values(0))})
     End Sub
 
-    Private Shared Sub Delete(ByVal DSN As String, ByVal Query As String, ByVal Key As String)
+    Private Shared Sub Delete(ByVal DSN As String, ByVal Query As String, ByVal Key As Object)
         Using cn As New OdbcConnection("DSN=" & DSN), cmd As New OdbcCommand(Query, cn)
             cmd.Parameters.AddWithValue("", Key)
             cn.Open()
@@ -58,6 +66,7 @@ Public Class GInvoicingTests
             Delete("GInvoicing01", "DELETE FROM " & Table & " WHERE Invoice_Code IN (SELECT Code FROM Invoice WHERE ContractCustomer_Code LIKE ?)", "TGI%")
         Next
         Delete("GInvoicing01", "DELETE FROM Invoice WHERE ContractCustomer_Code LIKE ?", "TGI%")
+        Delete("GData", "DELETE FROM Config WHERE StartDate=?", SeasonStart)
         Delete("GInvoicing01", "DELETE FROM ContractCustomerFollowUp WHERE ContractCustomer_Code LIKE ?", "TGI%")
     End Sub
 
@@ -68,7 +77,8 @@ Public Class GInvoicingTests
     Private Sub AddPricedTicket()
         Insert("GData", "Unit", "Code,CompanyCode,Label,RefUnit,NumberOfRefUnit", "TGIU", "01", "Day", CInt(GData.GDeclaration.ERefUnit.ERUDay), 1)
         Insert("GData", "Ticket", "Code,CompanyCode,MinUnit,MaxUnit,Label,Unit_CompanyCode,Unit_Code", "TGIT", "01", 1, 1, "Bed-day", "01", "TGIU")
-        Insert("GData", "ParamTicket", "Ticket_Code,CompanyCode,PriceGroup_CompanyCode,PriceGroup_Code,Ticket_CompanyCode,Ticket_MinUnit", "TGIT", "01", "01", "GESKI", "01", 1)
+        Insert("GData", "ParamTicket", "Ticket_Code,CompanyCode,PriceGroup_CompanyCode,PriceGroup_Code,Ticket_CompanyCode,Ticket_MinUnit,TaxCode", "TGIT", "01", "01", "GESKI", "01", 1, "TGITX")
+        Insert("GData", "TaxPeriod", "Tax_Code,CompanyCode,InternalRef,StartDate,Rate", "TGITX", "01", 990001, New Date(2000, 1, 1), 20.0)
         ' The calendar, price group and price through GData, as its back office writes them.
         Dim Calendar As New GData.GCalendar
         Calendar.CompanyCode.Value = "01"
@@ -145,7 +155,7 @@ Public Class GInvoicingTests
 
         Dim NbInvoice As Short = 0
         Dim Day As New GBDate(New Date(2024, 7, 1))
-        Assert.True(CF.AddNewInvoice(New GBDate, Day, Day, Nothing, New GCollectionGBString, GInvoicing.GDeclaration.EIDateMode.EIDMFixedDate, NbInvoice), GData.GDGlobal.GD.Error.ToString() & " | " & GInvoicing.GIGlobal.GI.Error_Renamed.ToString())
+        Assert.True(CF.AddNewInvoice(New GBDate, Day, Day, Nothing, New GCollectionGBString, GInvoicing.GDeclaration.EIDateMode.EIDMFixedDate, NbInvoice), GBGlobal.GB.Error.ToString())
         Assert.Equal(1, NbInvoice)
         Dim Invoice As New GInvoicing.GInvoice
         Assert.True(GInvoicing.GIGlobal.GI.FindInvoiceWithContractCustomer(Company01, New GBString("TGIC1"), Nothing, GInvoicing.GDeclaration.EInvoiceType.EITExceeding, Invoice))

@@ -39,6 +39,7 @@ Public Class GdtaSaleTests
     Private Sub CleanUp()
         Exec(Data, "DELETE FROM PaymentType WHERE Code='T8CB'")
         Exec(Crm, "DELETE FROM Client WHERE CExternalRef='T8X1'")
+        Exec(Dta, "UPDATE Config SET B2CPaymentTypeCode=NULL, B2CPaymentTypeCompanyCode=NULL WHERE CompanyCode='01'")
         For Each t As String In New String() {"TicketItem WHERE Order_Id LIKE 'T8%'", "OrderItem WHERE Order_Id LIKE 'T8%'", "[Order] WHERE Id LIKE 'T8%'", "PublishedTicket WHERE Partner_Code='T8'", _
                                               "Contact WHERE ContactID='T80000001'", "PartnerContract WHERE Partner_Code='T8'", "Contract WHERE Code='T8'", "Partner WHERE Code='T8'"}
             Exec(Dta, "DELETE FROM " & t)
@@ -65,21 +66,29 @@ Public Class GdtaSaleTests
         Return rs.rdoColumns(0).Value
     End Function
 
+    ''' <summary>
+    ''' The first order names a published ticket that the price group of GData lacks, the second a
+    ''' product that is not published: each fails and is rolled back, the run goes on to the next
+    ''' order, both stay unposted for a later run, and Generate reports the failure.
+    ''' </summary>
     <Fact>
-    Public Sub GeneratePostsAnOrderAndRollsBackTheOneThatFails()
+    Public Sub GenerateRollsBackEachFailingOrderAndGoesOn()
         Assert.True(GGDtaSale.Init(), New GBGlobal().GB.Error.message.Message)
         Dim pc As New GDta.GPartnerContract
         Assert.True(pc.Find(New GBString("01"), New GBString("T8"), New GBString("01"), New GBString("T8")))
         Dim errors As New List(Of String)
+        Dim progress As Integer = 0
         Dim generator As New GSaleGenerator(New GBString("01"), True)
         AddHandler generator.ErrorEvent, Sub(e) errors.Add(e.message.Message & " " & e.Info)
+        AddHandler generator.ProgressEvent, Sub(total, current) progress = total
 
-        Dim ok As Boolean = generator.Generate(New GBDate(Date.Today), pc)
+        Assert.False(generator.Generate(New GBDate(Date.Today), pc))
 
-        Console.WriteLine(String.Join(Environment.NewLine, errors))
-        Assert.False(ok)
-        Assert.False(IsDBNull(Value(Dta, "SELECT AccountingDate FROM [Order] WHERE Id='T8O1'")))
+        Assert.Equal(2, progress)
+        Assert.Equal(2, errors.Count)
+        Assert.True(IsDBNull(Value(Dta, "SELECT AccountingDate FROM [Order] WHERE Id='T8O1'")))
         Assert.True(IsDBNull(Value(Dta, "SELECT AccountingDate FROM [Order] WHERE Id='T8O2'")))
+        Assert.Equal(0, CInt(Value(Dta, "SELECT COUNT(*) FROM OrderItem WHERE Order_Id LIKE 'T8%' AND IntegrationStatus<>0")))
     End Sub
 
 End Class
