@@ -136,7 +136,7 @@ Module MapperModule
     If Not mi Is Nothing Then
       ' The key is decoded only for stored values or image paths, otherwise the attribute key
       ' stays empty. Or evaluates both sides, so Store.Value is always read.
-      If smi.Store.Value Or mi.MIType = GData.GDeclaration.EMoreInfoType.madImagePath Then
+      If smi.Store.Value Or mi.MIType = GData.GDeclaration.EMoreInfoType.EMITPhoto Then
         GAccessControlDTA.DecodeMoreInfoExternalRef(mi.ExternalRef, Nothing, typeid, key)
       End If
     End If
@@ -149,44 +149,44 @@ Module MapperModule
     ' A list item that is not found or text that does not parse falls through to Nothing, and
     ' GetAttribute then drops the attribute.
     Select Case mi.MIType
-      Case EMoreInfoType.madString
+      Case EMoreInfoType.EMITText
         Return New GWSDTACommon.StringAttributeValue(smi.Info.Value)
-      Case EMoreInfoType.madList
+      Case EMoreInfoType.EMITList
         Dim infolistitem As GData.GInfoListItem = New GData.GInfoListItem
         If GGlobal.MyGData.FindInfoListItem(mi.InfoList_CompanyCode, mi.InfoListCode, smi.Info, infolistitem) Then
           Return New GWSDTACommon.StringAttributeValue(infolistitem.ExternalRef.Value)
         End If
-      Case EMoreInfoType.madDate
+      Case EMoreInfoType.EMITDate
         Dim tmp As Date
-        If GData.GMoreInfo.GetValue(smi.Info.Value, EMoreInfoType.madDate, tmp) Then
+        If GData.GMoreInfo.GetValue(smi.Info.Value, EMoreInfoType.EMITDate, tmp) Then
           Return New GWSDTACommon.DateAttributeValue(tmp)
         End If
-      Case EMoreInfoType.madDateTime
+      Case EMoreInfoType.EMITDateTime
         Dim tmp As Date
-        If GData.GMoreInfo.GetValue(smi.Info.Value, EMoreInfoType.madDateTime, tmp) Then
+        If GData.GMoreInfo.GetValue(smi.Info.Value, EMoreInfoType.EMITDateTime, tmp) Then
           Return New GWSDTACommon.DateTimeAttributeValue(tmp)
         End If
-      Case EMoreInfoType.madIdent
+      Case EMoreInfoType.EMITInteger
         Dim tmp As Integer
         If GData.GMoreInfo.GetValue(smi.Info.Value, tmp) Then
           Return New GWSDTACommon.IntAttributeValue(tmp)
         End If
-      Case EMoreInfoType.madLong
+      Case EMoreInfoType.EMITLong
         Dim tmp As Long
         If GData.GMoreInfo.GetValue(smi.Info.Value, tmp) Then
           Return New GWSDTACommon.LongAttributeValue(tmp)
         End If
-      Case EMoreInfoType.madULong
+      Case EMoreInfoType.EMITUlong
         Dim tmp As ULong
         If GData.GMoreInfo.GetValue(smi.Info.Value, tmp) Then
           Return New GWSDTACommon.UnsignedLongAttributeValue(tmp)
         End If
-      Case EMoreInfoType.madYesNo
+      Case EMoreInfoType.EMITBoolean
         Dim tmp As Boolean
         If GData.GMoreInfo.GetValue(smi.Info.Value, tmp) Then
           Return New GWSDTACommon.BooleanAttributeValue(tmp)
         End If
-      Case EMoreInfoType.madImagePath
+      Case EMoreInfoType.EMITPhoto
         ' The photo path is GLocalPath\TempPhoto\<Info>.jpg. For example, Info "123" with
         ' GLocalPath "C:\G" gives C:\G\TempPhoto\123.jpg.
         Return GetImageAttributeValue(Path.Combine(GGlobal.MyGBasic.GLocalPath, "TempPhoto") + "\" + smi.Info.Value & ".jpg")

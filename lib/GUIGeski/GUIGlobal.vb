@@ -51,7 +51,7 @@ Public Class GGUIGeski
             frm.Controls.AddRange(New Control() {dtpStart, dtpEnd, cmdOK, cmdCancel})
             frm.AcceptButton = cmdOK
             frm.CancelButton = cmdCancel
-            Canceled.Value = frm.ShowDialog() <> DialogResult.OK OrElse dtpStart.Value.Date > dtpEnd.Value.Date
+            Canceled.Value = frm.ShowDialog() <> DialogResult.OK
             If Not Canceled.Value Then
                 StartDate.Value = dtpStart.Value.Date
                 EndDate.Value = dtpEnd.Value.Date.AddDays(1).AddSeconds(-1)

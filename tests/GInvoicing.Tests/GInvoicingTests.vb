@@ -67,6 +67,7 @@ Public Class GInvoicingTests
         Next
         Delete("GInvoicing01", "DELETE FROM Invoice WHERE ContractCustomer_Code LIKE ?", "TGI%")
         Delete("GData", "DELETE FROM Config WHERE StartDate=?", SeasonStart)
+        Delete("GData", "UPDATE Company SET PriceGroup_CompanyCode=NULL, PriceGroup_Code=NULL WHERE PriceGroup_Code=?", "TGIPG")
         Delete("GInvoicing01", "DELETE FROM ContractCustomerFollowUp WHERE ContractCustomer_Code LIKE ?", "TGI%")
     End Sub
 
