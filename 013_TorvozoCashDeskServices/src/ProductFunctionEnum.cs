@@ -16,5 +16,6 @@ namespace Torvozo.CashDeskServices
 		UnitPriceVariation,
 		Deposit,
 		OutOfValidityProductsSale,
+		IsOpen,
 	} //ProductFunctionEnum
 }

@@ -242,7 +242,7 @@ Public Class GProductOperationService
 
         If hasPUNKTE Then
             Dim nResult As New GWSDTACommon.Value()
-            nResult.Unit = GWSDTACommon.ValueUnitEnum.Counts
+            nResult.Unit = GWSDTACommon.ValueUnitEnum.Point
             If productOperation.VariableValue <> 0 Then
                 nResult.Amount = productOperation.VariableValue
             Else

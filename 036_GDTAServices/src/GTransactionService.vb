@@ -668,10 +668,10 @@ Public Class GTransactionService
         Catch ex As Exception
             GGlobal.logFile.Log(SelraLia.TraceLevel.Error, ex.ToString)
             GGlobal.logFile.LogSection("CloseTransaction: End")
-            Return New ValidationView(False, ex.Message)
+            Return New Torvozo.Services.ValidationView(False, ex.Message)
         End Try
         GGlobal.logFile.LogSection("CloseTransaction: End")
-        Return New ValidationView(True)
+        Return New Torvozo.Services.ValidationView(True)
     End Function
 
     ''' <summary> Add SSale_moreinfo to keep all the possibilities </summary>
@@ -690,7 +690,7 @@ Public Class GTransactionService
             Next
         End If
 
-        Return New ValidationView(True)
+        Return New Torvozo.Services.ValidationView(True)
     End Function
 
     Public Overrides Function BeginPersistence(ByVal login As Torvozo.CashDeskServices.LoginView, _
@@ -699,13 +699,13 @@ Public Class GTransactionService
                                         As Torvozo.Services.ValidationView
 
         _BeginPersistenceWasCalled = True
-        Return New ValidationView(True)
+        Return New Torvozo.Services.ValidationView(True)
     End Function
 
     Public Overrides Function EndPersistence(ByVal commit As Boolean) As Torvozo.Services.ValidationView
         ' The flag is cleared whether or not the persistence was committed.
         _BeginPersistenceWasCalled = False
-        Return New ValidationView(True)
+        Return New Torvozo.Services.ValidationView(True)
     End Function
 
 #Region " Private "
@@ -794,7 +794,7 @@ Public Class GTransactionService
             ' when it is a GUID; otherwise no contact is attached.
             If op.ContractCustomerCode.Value <> "" Then ' no need to create a contact for a contractCustomer
                 ' we obtain a contact entity with the ExternalRef  as assignated entity in our  SIBO
-                Dim contractCustomer As GContractCustomer = GDataProxy.GetContractCustomer(FormatId(op.CompanyCode, op.ContractCustomerCode))
+                Dim contractCustomer As GContractCustomer = GData.GDataProxy.GetContractCustomer(FormatId(op.CompanyCode, op.ContractCustomerCode))
                 If Not contractCustomer Is Nothing AndAlso IsGuid(contractCustomer.ExternalRef.Value) Then
                     Return contractCustomer.ExternalRef.Value
                 End If
@@ -887,7 +887,7 @@ Public Class GTransactionService
         Dim productTicketMain As GTicket = GetProduct(tmpOpMain.operation)
         Dim productTicket As GTicket = GetProduct(tmpOp.operation)
         '------------- Get pricegroup
-        Dim priceGroup As GPriceGroup = GDataProxy.GetPriceGroup(tmpOp.operation.TicketCompanyCode, tmpOp.operation.PriceGroupCode)
+        Dim priceGroup As GPriceGroup = GData.GDataProxy.GetPriceGroup(tmpOp.operation.TicketCompanyCode, tmpOp.operation.PriceGroupCode)
 
         '-------------- Get associated Ticket in pricegroup
         Dim linkedTicket As New GTicket

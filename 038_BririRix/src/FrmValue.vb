@@ -36,10 +36,10 @@ Friend Class frmValue
 	'======================== MODULE CONST END ==============================================
 	Private Sub  LoadMessage()
 		
-		cmdOK.Text = GGlobal.MMessage.FindMessage(ModMain.EMessageType.EValue, EfrmValue.EcmdOK)
-		cmdCancel.Text = GGlobal.MMessage.FindMessage(ModMain.EMessageType.EValue, EfrmValue.EcmdCancel)
-		cmdSearch.Text = GGlobal.MMessage.FindMessage(ModMain.EMessageType.EValue, EfrmValue.EcmdSearch)
-		lblSearch.Text = GGlobal.MMessage.FindMessage(ModMain.EMessageType.EValue, EfrmValue.ElblSearch)
+		cmdOK.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmValue, EfrmValue.EcmdOK)
+		cmdCancel.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmValue, EfrmValue.EcmdCancel)
+		cmdSearch.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmValue, EfrmValue.EcmdSearch)
+		lblSearch.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmValue, EfrmValue.ElblSearch)
 		
 	End Sub
 	
@@ -239,10 +239,10 @@ Friend Class frmValue
 				
 				Found = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(SQLQuery, rsData)
 				Do While Not rsData.EOF
-					ValCode = CStr(rsData.get_rdoColumns("TCode").Value)
-					ValLabel = CStr(rsData.get_rdoColumns("TLabel").Value)
-					MinValue = CShort(rsData.get_rdoColumns("MinUnit").Value)
-					MaxValue = CShort(rsData.get_rdoColumns("MaxUnit").Value)
+					ValCode = CStr(rsData.rdoColumns("TCode").Value)
+					ValLabel = CStr(rsData.rdoColumns("TLabel").Value)
+					MinValue = CShort(rsData.rdoColumns("MinUnit").Value)
+					MaxValue = CShort(rsData.rdoColumns("MaxUnit").Value)
 					' Each ticket row becomes one entry per unit. Code "AB" with units 1 to 3
 					' gives AB01, AB02 and AB03. If MinUnit is greater than MaxUnit, the row adds
 					' nothing.
@@ -380,8 +380,8 @@ Friend Class frmValue
 				' as TCode and TLabel.
 				If Found Then
 					Do While Not rsData.EOF
-						ValCode = CStr(rsData.get_rdoColumns("tCode").Value)
-						ValLabel = CStr(rsData.get_rdoColumns("tLabel").Value)
+						ValCode = CStr(rsData.rdoColumns("tCode").Value)
+						ValLabel = CStr(rsData.rdoColumns("tLabel").Value)
 						
 						AddItemInList(ValCode, ValCode, ValLabel)
 						

@@ -342,7 +342,7 @@ Friend Class GMColExp
     End Sub
 
     ''' <summary>
-    ''' These values are the error numbers passed to Error.Init under EModule.EGMColExp. Renumbering
+    ''' These values are the error numbers passed to Error.Init under GDeclaration.EGGEXPDomain.EGGEXPDGMColExp. Renumbering
     ''' changes what is reported.
     ''' </summary>
     Private Enum EGMColExp
@@ -404,23 +404,23 @@ Friend Class GMColExp
             If ColExp.SizeMax > 0 And Len(ColExp.Val.Value) > ColExp.SizeMax Then
                 Select Case ColExp.RefInfo.DataType
                     Case rdoDataType.eText
-                        GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, EModule.EGMColExp, EGMColExp.ETextTruncated, EErrorLevel.EInfo, "GMColExp", "FormatVal", ColExp.Val.Value)
+                        GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGMColExp, EGMColExp.ETextTruncated, EErrorLevel.EInfo, "GMColExp", "FormatVal", ColExp.Val.Value)
                         ColExp.Val.Value = Left(ColExp.Val.Value, ColExp.SizeMax)
                         Call ColExp.Trace(ErrMessage)
                         bOK = True
 
                     Case rdoDataType.eCurr, rdoDataType.eNum
-                        GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, EModule.EGMColExp, EGMColExp.ENumberTruncated, EErrorLevel.ELError, "GMColExp", "FormatVal", ColExp.Val.Value)
+                        GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGMColExp, EGMColExp.ENumberTruncated, EErrorLevel.ELError, "GMColExp", "FormatVal", ColExp.Val.Value)
                         Call ColExp.Trace(ErrMessage)
                         bOK = False
 
                     Case rdoDataType.eDate
-                        GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, EModule.EGMColExp, EGMColExp.EDateTruncated, EErrorLevel.ELError, "GMColExp", "FormatVal", ColExp.Val.Value)
+                        GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGMColExp, EGMColExp.EDateTruncated, EErrorLevel.ELError, "GMColExp", "FormatVal", ColExp.Val.Value)
                         Call ColExp.Trace(ErrMessage)
                         bOK = False
 
                     Case Else
-                        GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, EModule.EGMColExp, EGMColExp.EDataTruncated, EErrorLevel.ELError, "GMColExp", "FormatVal", ColExp.Val.Value)
+                        GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGMColExp, EGMColExp.EDataTruncated, EErrorLevel.ELError, "GMColExp", "FormatVal", ColExp.Val.Value)
                         Call ColExp.Trace(ErrMessage)
                         bOK = False
                 End Select
@@ -447,7 +447,7 @@ Friend Class GMColExp
             ' already become "   " and passes. It is rejected only when SizeMin is 0 or its type
             ' is not padded.
             If Not ColExp.AllowEmpty.Value And ColExp.Val.Value = "" Then
-                GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, EModule.EGMColExp, EGMColExp.EEmptyZoneNotAllowed, EErrorLevel.ELError, "GMLine", "Run", " " & MMessage.FindMessage(32, 4) & " " & CStr(ColExp.NumOrder) & " [" & MMessage.FindMessage(0, CInt(ColExp.RefInfo_Code)) & "]")
+                GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGMColExp, EGMColExp.EEmptyZoneNotAllowed, EErrorLevel.ELError, "GMLine", "Run", " " & MMessage.FindMessage(32, 4) & " " & CStr(ColExp.NumOrder) & " [" & MMessage.FindMessage(0, CInt(ColExp.RefInfo_Code)) & "]")
                 bOK = False
             End If
         End If
@@ -467,7 +467,7 @@ Friend Class GMColExp
         Return True
 
 ErrorHandler:
-        GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, EModule.EGMColExp, EGMColExp.EFormatNotValid, EErrorLevel.ELError, "GMColExp", "BasicFormat", SFormat)
+        GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGMColExp, EGMColExp.EFormatNotValid, EErrorLevel.ELError, "GMColExp", "BasicFormat", SFormat)
         BasicFormat = False
 
     End Function
@@ -566,7 +566,7 @@ ErrorHandler:
         End If
 
         If Not bOK Then
-            GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, EModule.EGMColExp, EGMColExp.EExpandTsInvalid, EErrorLevel.ELError, "GMColExp", "ExpandTicket", ColExp.Val.Value)
+            GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGMColExp, EGMColExp.EExpandTsInvalid, EErrorLevel.ELError, "GMColExp", "ExpandTicket", ColExp.Val.Value)
             Call ColExp.Trace(ErrMessage)
         End If
 
@@ -595,7 +595,7 @@ ErrorHandler:
         End If
 
         If Not bOK Then
-            GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, EModule.EGMColExp, EGMColExp.EExpandAccsInvalid, EErrorLevel.ELError, "GMColExp", "ExpandAccs", ColExp.Val.Value)
+            GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGMColExp, EGMColExp.EExpandAccsInvalid, EErrorLevel.ELError, "GMColExp", "ExpandAccs", ColExp.Val.Value)
             Call ColExp.Trace(ErrMessage)
         End If
 
@@ -624,7 +624,7 @@ ErrorHandler:
         End If
 
         If Not bOK Then
-            GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, EModule.EGMColExp, EGMColExp.EExpandTTypesInvalid, EErrorLevel.ELError, "GMColExp", "ExpandTTypes", ColExp.Val.Value)
+            GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGMColExp, EGMColExp.EExpandTTypesInvalid, EErrorLevel.ELError, "GMColExp", "ExpandTTypes", ColExp.Val.Value)
             Call ColExp.Trace(ErrMessage)
         End If
 
@@ -730,7 +730,7 @@ ErrorHandler:
             ' ERI_NbTicketRefUnit the 3 is first reduced to 1, giving 3.
             ColExp.Val.Value = CStr(iCount * lNbTickets * lRefUnit.Value)
         Else
-            GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, EModule.EGMColExp, EGMColExp.ENbRefUnitNotCalculated, EErrorLevel.EInfo, "GMColExp", "ExpandNbRefUnit", ColExp.Val.Value)
+            GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGMColExp, EGMColExp.ENbRefUnitNotCalculated, EErrorLevel.EInfo, "GMColExp", "ExpandNbRefUnit", ColExp.Val.Value)
             Call ColExp.Trace(ErrMessage)
             ColExp.Val.Value = CStr(0)
         End If
@@ -759,7 +759,7 @@ ErrorHandler:
         ' Anything else, including a second hyphen, is reported without a trace entry and leaves
         ' Val unchanged.
         If tString.Length <> 2 OrElse Not IsNumeric(tString(0)) OrElse Not IsNumeric(tString(1)) Then
-            GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, EModule.EGMColExp, EGMColExp.EInvalidDataCarrier, EErrorLevel.ELError, "GMColExp", "ExpandLuhnKey", ColExp.Val.Value)
+            GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGMColExp, EGMColExp.EInvalidDataCarrier, EErrorLevel.ELError, "GMColExp", "ExpandLuhnKey", ColExp.Val.Value)
             Return False
         End If
 

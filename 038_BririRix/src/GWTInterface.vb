@@ -20,6 +20,27 @@ Friend Module UpgradeSupport
     Friend GSaleGSLGlobal_definst As New GSale.GSLGlobal
     Friend GSDControlGSDGlobal_definst As New GSDControl.GSDGlobal
     Friend GGPLApplication_definst As New GPLApplication.GGPLApplication
+    ' The global objects under the short names that the query builders use.
+    Friend ReadOnly Property GB() As GBasic.GGBasic
+        Get
+            Return GBasicGBGlobal_definst.GB
+        End Get
+    End Property
+    Friend ReadOnly Property GA() As GAccount.GGAccount
+        Get
+            Return GAccount.GAGlobal.GA
+        End Get
+    End Property
+    Friend ReadOnly Property GD() As GData.GGData
+        Get
+            Return GDataGDGlobal_definst.GD
+        End Get
+    End Property
+    Friend ReadOnly Property GGC() As DallaBex.GDallaBex
+        Get
+            Return DallaBexGGCGlobal_definst.GGC
+        End Get
+    End Property
 
 
 End Module

@@ -50,26 +50,26 @@ Friend Class frmColExp
 	Private Sub LoadMessage()
 
     ' The title ends with the column's order number.
-    Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.ETitle) & " n°" & ColExp.NumOrder
+    Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.ETitle) & " n°" & ColExp.NumOrder
 
-    cmdOK.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.EcmdOK)
-    cmdCancel.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.EcmdCancel)
+    cmdOK.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.EcmdOK)
+    cmdCancel.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.EcmdCancel)
 
-    lblRefInfo.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.ElblRefInfo)
-    lblOperation.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.ElblOperation)
-    lblTranslation.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.ElblTranslation)
-    lblValue.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.ElblValue)
-    lblSizeMin.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.ElblSizeMin)
-    lblSizeMax.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.ElblSizeMax)
-    lblFormat.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.ElblFormat)
-    lblSort.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.ElblSort)
-    lblComment.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.ElblComment)
+    lblRefInfo.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.ElblRefInfo)
+    lblOperation.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.ElblOperation)
+    lblTranslation.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.ElblTranslation)
+    lblValue.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.ElblValue)
+    lblSizeMin.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.ElblSizeMin)
+    lblSizeMax.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.ElblSizeMax)
+    lblFormat.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.ElblFormat)
+    lblSort.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.ElblSort)
+    lblComment.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.ElblComment)
 
-    chkVisible.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.EchkVisible)
-    chkAllowEmpty.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.EchkAllowEmpty)
-    chkAllowZero.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.EchkAllowZero)
-    lblNumCounter.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.ElblNumCounter)
-    chkBalancingGroup.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.EMGroupExp, EfrmBatchList.EchkBalancing)
+    chkVisible.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.EchkVisible)
+    chkAllowEmpty.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.EchkAllowEmpty)
+    chkAllowZero.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.EchkAllowZero)
+    lblNumCounter.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.ElblNumCounter)
+    chkBalancingGroup.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmColExp, EfrmBatchList.EchkBalancing)
 
 	End Sub
 	
@@ -161,7 +161,7 @@ Friend Class frmColExp
     ' Setting this text raises txtRefInfo_TextChanged, which clears the translation and counter
     ' codes. That is why they are loaded from ColExp only further down, and why RefInfo and
     ' IsLateFunctionSign must be set before this line.
-    txtRefInfo.Text = GGlobal.MMessage.FindMessage(GDeclaration.EModule.ERefInfo, ColExp.RefInfo_Code)
+    txtRefInfo.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDRefInfo, ColExp.RefInfo_Code)
     RefInfo.Label = txtRefInfo.Text
 
     GcmbOperation.BoundText = ColExp.Operation

@@ -107,15 +107,15 @@ Friend Class frmNumCounterList
     End Sub
 
     Private Sub LoadMessage()
-        Me.Text = GGlobal.MMessage.FindMessage(ETypeMessage.Title, EfrmNumCounterList.ETitle)
+        Me.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmNumCounterList, EfrmNumCounterList.ETitle)
         ' GSelect must be set before the form loads, because the Open caption is chosen here.
-        cmdOpen.Text = GGlobal.MMessage.FindMessage(ETypeMessage.Title, CInt(IIf(Me.GSelect, EfrmNumCounterList.EcmdSelect, EfrmNumCounterList.EcmdOpen)))
-        cmdNew.Text = GGlobal.MMessage.FindMessage(ETypeMessage.Title, EfrmNumCounterList.EcmdNew)
-        cmdDelete.Text = GGlobal.MMessage.FindMessage(ETypeMessage.Title, EfrmNumCounterList.EcmdDelete)
-        cmdClose.Text = GGlobal.MMessage.FindMessage(ETypeMessage.Title, EfrmNumCounterList.EcmdClose)
+        cmdOpen.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmNumCounterList, CInt(IIf(Me.GSelect, EfrmNumCounterList.EcmdSelect, EfrmNumCounterList.EcmdOpen)))
+        cmdNew.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmNumCounterList, EfrmNumCounterList.EcmdNew)
+        cmdDelete.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmNumCounterList, EfrmNumCounterList.EcmdDelete)
+        cmdClose.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmNumCounterList, EfrmNumCounterList.EcmdClose)
         'Grille
-        TDBGrid1.Columns.Item(0).Caption = GGlobal.MMessage.FindMessage(ETypeMessage.Title, EfrmNumCounterList.ECCode)
-        TDBGrid1.Columns.Item(1).Caption = GGlobal.MMessage.FindMessage(ETypeMessage.Title, EfrmNumCounterList.ECLabel)
+        TDBGrid1.Columns.Item(0).Caption = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmNumCounterList, EfrmNumCounterList.ECCode)
+        TDBGrid1.Columns.Item(1).Caption = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmNumCounterList, EfrmNumCounterList.ECLabel)
     End Sub
 
     Private Sub cmdClose_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClose.Click

@@ -577,6 +577,14 @@ Public Class GGBasic
         Return ""
     End Function
 
+    ''' <summary>
+    ''' True when Value is a GUID (an id given by the partner's services).
+    ''' </summary>
+    Public Shared Function IsGuid(ByVal Value As String) As Boolean
+        Dim g As Guid
+        Return Guid.TryParse(Value, g)
+    End Function
+
     Public Shared Function IsParentChildId(ByVal Id As String) As Boolean
         Return IdParts(Id).Length = 6
     End Function

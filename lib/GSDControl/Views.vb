@@ -45,6 +45,13 @@ End Enum
         End If
     End Sub
 
+    ''' <summary>The Luhn check digit of chip type and serial number.</summary>
+    Public ReadOnly Property LuhnNumber() As Integer
+        Get
+            Return GBasic.GGBasic.LuhnCheck(CInt(ChipType).ToString(), SerialNumber)
+        End Get
+    End Property
+
     Public Function ToHandshakeUTID() As String
         Return MakeUTID(CInt(ChipType), SerialNumber)
     End Function
@@ -61,6 +68,16 @@ End Enum
     Public Overrides Function GetHashCode() As Integer
         Return ToString().GetHashCode()
     End Function
+End Class
+
+''' <summary>A data carrier known by its serial number alone, as the coder's read-only mode sends it.</summary>
+Public Class GenericIdentification
+    Public Identificator As String
+    Public Type As String = "Keycard"
+
+    Public Sub New(ByVal SerialNumber As String)
+        Identificator = SerialNumber
+    End Sub
 End Class
 
 <Serializable()> Public Class GPermissionCollection

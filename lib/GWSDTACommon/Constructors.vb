@@ -200,4 +200,40 @@ Namespace GWSDTACommon
         End Sub
     End Class
 
+    Partial Public Class DateAttributeValue
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal Value As Date)
+            Me.Value = Value
+        End Sub
+    End Class
+
+    Partial Public Class DateTimeAttributeValue
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal Value As Date)
+            Me.Value = Value
+        End Sub
+    End Class
+
+    Partial Public Class LongAttributeValue
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal Value As Long)
+            Me.Value = Value
+        End Sub
+    End Class
+
+    Partial Public Class UnsignedLongAttributeValue
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal Value As ULong)
+            Me.Value = Value
+        End Sub
+    End Class
+
 End Namespace

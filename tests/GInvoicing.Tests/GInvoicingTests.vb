@@ -156,7 +156,10 @@ Public Class GInvoicingTests
 
         Dim NbInvoice As Short = 0
         Dim Day As New GBDate(New Date(2024, 7, 1))
-        Assert.True(CF.AddNewInvoice(New GBDate, Day, Day, Nothing, New GCollectionGBString, GInvoicing.GDeclaration.EIDateMode.EIDMFixedDate, NbInvoice), GBGlobal.GB.Error.ToString())
+        ' No start date of the caller's own (a new GBDate is the present moment): the period starts at the season's start.
+        Dim NoStart As New GBDate
+        NoStart.SetDateNull()
+        Assert.True(CF.AddNewInvoice(NoStart, Day, Day, Nothing, New GCollectionGBString, GInvoicing.GDeclaration.EIDateMode.EIDMFixedDate, NbInvoice), GBGlobal.GB.Error.ToString())
         Assert.Equal(1, NbInvoice)
         Dim Invoice As New GInvoicing.GInvoice
         Assert.True(GInvoicing.GIGlobal.GI.FindInvoiceWithContractCustomer(Company01, New GBString("TGIC1"), Nothing, GInvoicing.GDeclaration.EInvoiceType.EITExceeding, Invoice))
