@@ -48,7 +48,9 @@ CREATE TABLE PaymentOperation (
   ContractCustomerCompanyCode varchar(10),
   ContractCustomerCode varchar(20),
   Amount double precision NOT NULL DEFAULT 0,
-  Difference double precision NOT NULL DEFAULT 0
+  Difference double precision NOT NULL DEFAULT 0,
+  Voucher varchar(50),
+  OperationDate timestamp
 );
 -- The sales and orders an invoice took (GAccount's Invoicing/UnInvoicing members).
 CREATE TABLE SaleOperationInvoice (

@@ -44,7 +44,7 @@ Public Class GBririRix
             Init = UpgradeSupport.GUIGeskiGUIGlobal_definst.GUG.Init()
         End If
         If Init Then
-            GGlobal.Config.Init(UpgradeSupport.GBasicGBGlobal_definst.GB.GPath + "\INI\BririRix.ini")
+            GGlobal.Config.Init(UpgradeSupport.GBasicGBGlobal_definst.GB.GPath + "\Ini\BririRix.ini")
         End If
         ' Runs whether or not the library initialisation succeeded, so Error is always replaced by
         ' GB.Error here.

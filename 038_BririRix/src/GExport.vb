@@ -3,6 +3,22 @@
 ''' GGlobal.MExport and GGlobal.MTableExp.
 ''' </summary>
 Public Class GExport
+    ''' <summary>
+    ''' Message numbers of the line report's column heads (domain EGGEXPDReportLine), in the order
+    ''' of the report formulas.
+    ''' </summary>
+    Public Enum EReportLine
+        ERLNow = 0
+        ERLRefInfo = 1
+        ERLTranslation = 2
+        ERLOperation = 3
+        ERLSort = 4
+        ERLValue = 5
+        ERLFormatCol = 6
+        ERLSizeMin = 7
+        ERLSizeMax = 8
+        ERLComment = 9
+    End Enum
     Private mvarCompanyCode As New GBasic.GBString
     Private mvarCode As New GBasic.GBString
     Private mvarLabel As New GBasic.GBString

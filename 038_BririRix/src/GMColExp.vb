@@ -376,7 +376,7 @@ Friend Class GMColExp
         ' A null date is exported as empty, so the later steps treat it as an empty value. A
         ' non-empty value that CDate cannot read raises here, because this function has no error
         ' handler.
-        If ColExp.RefInfo.DataType = rdoDataType.eDate And ColExp.Val.Value <> "" Then
+        If ColExp.RefInfo.DataType = GDeclaration.EDataType.EDTDate And ColExp.Val.Value <> "" Then
             dateVal.Value = CDate(ColExp.Val.Value)
             If dateVal.DateIsNull Then
                 ColExp.Val.Value = ""
@@ -387,7 +387,7 @@ Friend Class GMColExp
         If ColExp.FormatCol.Value <> "" Then
             ' The batch culture is used only for numbers and dates. Every other case, including a
             ' batch with no culture set, goes through VB6.Format with the current culture.
-            If CStr(GGlobal.MBatch.RunningBatch.CultureName.Value) <> "" And (ColExp.RefInfo.DataType = rdoDataType.eNum Or ColExp.RefInfo.DataType = rdoDataType.eDate) Then
+            If CStr(GGlobal.MBatch.RunningBatch.CultureName.Value) <> "" And (ColExp.RefInfo.DataType = GDeclaration.EDataType.EDTNum Or ColExp.RefInfo.DataType = GDeclaration.EDataType.EDTDate) Then
                 bOK = Me.FormatWithCulture(ColExp, ColExp.FormatCol.Value, sFormatedVal)
             Else
                 bOK = Me.BasicFormat(ColExp.Val.Value, ColExp.FormatCol.Value, sFormatedVal)
@@ -403,18 +403,18 @@ Friend Class GMColExp
             ' are too long fail and stay uncut.
             If ColExp.SizeMax > 0 And Len(ColExp.Val.Value) > ColExp.SizeMax Then
                 Select Case ColExp.RefInfo.DataType
-                    Case rdoDataType.eText
+                    Case GDeclaration.EDataType.EDTText
                         GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGMColExp, EGMColExp.ETextTruncated, EErrorLevel.EInfo, "GMColExp", "FormatVal", ColExp.Val.Value)
                         ColExp.Val.Value = Left(ColExp.Val.Value, ColExp.SizeMax)
                         Call ColExp.Trace(ErrMessage)
                         bOK = True
 
-                    Case rdoDataType.eCurr, rdoDataType.eNum
+                    Case GDeclaration.EDataType.EDTAmount, GDeclaration.EDataType.EDTNum
                         GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGMColExp, EGMColExp.ENumberTruncated, EErrorLevel.ELError, "GMColExp", "FormatVal", ColExp.Val.Value)
                         Call ColExp.Trace(ErrMessage)
                         bOK = False
 
-                    Case rdoDataType.eDate
+                    Case GDeclaration.EDataType.EDTDate
                         GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGMColExp, EGMColExp.EDateTruncated, EErrorLevel.ELError, "GMColExp", "FormatVal", ColExp.Val.Value)
                         Call ColExp.Trace(ErrMessage)
                         bOK = False
@@ -432,7 +432,7 @@ Friend Class GMColExp
                 ' Text, dates and sign columns are left-aligned and padded on the right, so "AB"
                 ' with SizeMin 5 becomes "AB   ". Numeric types are right-aligned, so "42" becomes
                 ' "   42". Other types stay short.
-                If ColExp.RefInfo.DataType = rdoDataType.eText Or ColExp.RefInfo.DataType = rdoDataType.eDate Or ColExp.LateFunction = ELateFunction.ELFSign Then
+                If ColExp.RefInfo.DataType = GDeclaration.EDataType.EDTText Or ColExp.RefInfo.DataType = GDeclaration.EDataType.EDTDate Or ColExp.LateFunction = ELateFunction.ELFSign Then
                     ColExp.Val.Value = Left(ColExp.Val.Value & Space(ColExp.SizeMin), ColExp.SizeMin)
                 Else
                     If ColExp.RefInfo.IsNumeric Then
@@ -483,7 +483,7 @@ ErrorHandler:
         Dim dateValue As System.DateTime
 
         Select Case Col.RefInfo.DataType
-            Case rdoDataType.eNum
+            Case GDeclaration.EDataType.EDTNum
                 ' A value that does not parse as a number (or below, as a date) is passed through
                 ' unchanged and counts as success.
                 If Not IsNumeric(Col.Val.Value) Then
@@ -497,7 +497,7 @@ ErrorHandler:
                     Return False
                 End Try
 
-            Case rdoDataType.eDate
+            Case GDeclaration.EDataType.EDTDate
                 If Not IsDate(Col.Val.Value) Then
                     FormatedVal = Col.Val.Value
                     Return True
@@ -511,7 +511,7 @@ ErrorHandler:
 
             ' Booleans and all other types have no culture formatting and return False. FormatVal
             ' only calls this for numbers and dates.
-            Case rdoDataType.eBool
+            Case GDeclaration.EDataType.EDTBoolean
                 Return False
 
             Case Else

@@ -72,7 +72,7 @@ Friend Class GMLine
 
         Success = MTableExp.FindFirstTableExpUsingLine(Line, TableExp)
         Do While Success
-            Present.Add(MMessage.FindMessage(EGMessage.EGMCObject, EGMObject.EMOTableExp) _
+            Present.Add(MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDObjectNames, GDeclaration.EObjectName.EONTableExp) _
                 & " " _
                 & TableExp.Code.Value _
                 & " " _
@@ -82,7 +82,7 @@ Friend Class GMLine
 
         Success = MBatch.FindFirstBatchUsingLine(Line, Batch)
         Do While Success
-            Present.Add(MMessage.FindMessage(EGMessage.EGMCObject, EGMObject.EMOBatch) _
+            Present.Add(MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDObjectNames, GDeclaration.EObjectName.EONBatch) _
                 & " " _
                 & Batch.Code.Value _
                 & " " _
@@ -269,7 +269,7 @@ Friend Class GMLine
         DBDate = New GBasic.GBDate
         BalancingDiff = New GBasic.GBString
 
-        Line.Trace(MMessage.FindMessage(EGMessageTrace.EMTGeneration, EGMTraceGeneration.EMTRunLine))
+        Line.Trace(MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDTrace, GDeclaration.ETraceMessage.ETMStartWork))
 
         SQLQuery = MakeQueryRun(Line)
         CR = WMDB.ExecuteQueryWithResultNoNbr(SQLQuery, Result)
@@ -433,7 +433,7 @@ NextRecord:
 
         If Not CR Then Line.Trace(GGlobal.ErrMessage())
 
-        Line.Trace(MMessage.FindMessage(EGMessageTrace.EMTGeneration, EGMTraceGeneration.EMTRunLineOk))
+        Line.Trace(MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDTrace, GDeclaration.ETraceMessage.ETMEndWork))
 
         Run = CR
 
@@ -676,7 +676,7 @@ NextRecord:
                     GDeclaration.ERefInfoCode.ERI_RunningBatch_Label, GDeclaration.ERefInfoCode.ERI_VersionG7
                     Line.ColExpList(I).SetNoDBVal()
                 Case Else
-                    GGlobal.GGEXPI.Error.Init(MMessage, 1, EGMLine.EFieldNotValid, 0, "GMLine", "RunToFilePath", MMessage.FindMessage(EGMessageRefInfo.EMRIRefInfo, Line.ColExpList(I).RefInfo_Code), "", 0, "")
+                    GGlobal.GGEXPI.Error.Init(MMessage, 1, EGMLine.EFieldNotValid, 0, "GMLine", "RunToFilePath", MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDRefInfo, Line.ColExpList(I).RefInfo_Code), "", 0, "")
                     Line.Trace(GGlobal.ErrMessage())
                     ReportLine = ""
                     Exit For
@@ -723,11 +723,11 @@ NextRecord:
 
         If CR Then
             For I = 1 To LineExp.ColExpList.Count
-                ColumnName.Value = MMessage.FindMessage(EGMessageRefInfo.EMRIRefInfo, LineExp.ColExpList(I).RefInfo_Code)
-                Operation.Value = MMessage.FindMessage(EGMessage.EGMCOperation, LineExp.ColExpList(I).Operation)
-                LateFunction.Value = MMessage.FindMessage(EGMessage.EGMCLateFunction, LineExp.ColExpList(I).LateFunction)
-                EarlyFunction.Value = MMessage.FindMessage(EGMessage.EGMCEarlyFunction, LineExp.ColExpList(I).EarlyFunction)
-                Sort.Value = MMessage.FindMessage(EGMessage.EGMCSort, LineExp.ColExpList(I).Sort)
+                ColumnName.Value = MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDRefInfo, LineExp.ColExpList(I).RefInfo_Code)
+                Operation.Value = MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDOperation, LineExp.ColExpList(I).Operation)
+                LateFunction.Value = MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDLateFunction, LineExp.ColExpList(I).LateFunction)
+                EarlyFunction.Value = MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDEarlyFunction, LineExp.ColExpList(I).EarlyFunction)
+                Sort.Value = MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDSort, LineExp.ColExpList(I).Sort)
                 Val.Value = CrlfToVB(LineExp.ColExpList(I).Val.Value)
                 SQLQuery = "INSERT INTO ReportLine (NumOrder,RefInfo_Code,RefInfo_Label" _
                     & ", Translation_Code, Operation_Label, LateFunction_Label, EarlyFunction_Label" _
@@ -766,7 +766,7 @@ NextRecord:
 
             ' The formula indexes and names must match the formulas defined in the report file.
             ReportDoc.FFormulas(0) = "FRHNow='" _
-                & GB.VBtoCR(MMessage.FindMessage(EGMessage.EGMCReportLine, GExport.EReportLine.ERLNow)) _
+                & GB.VBtoCR(MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDReportLine, GExport.EReportLine.ERLNow)) _
                 & " " _
                 & Now() _
                 & " - " & GB.ActiveSeasonLabel _
@@ -776,7 +776,7 @@ NextRecord:
                 & " (" _
                 & Company.Code.VBtoCR() _
                 & ")'"
-            ReportDoc.ReportTitle = MMessage.FindMessage(EGMessage.EGMCObject, EGMObject.EMOLine) & " " _
+            ReportDoc.ReportTitle = MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDObjectNames, GDeclaration.EObjectName.EONLine) & " " _
                 & LineExp.Code.Value & " - " _
                 & LineExp.Label.Value
 
@@ -784,15 +784,15 @@ NextRecord:
 
             ReportDoc.WindowState = System.Windows.Forms.FormWindowState.Maximized
             ReportDoc.Destination = GUI.GReportViewer.DestinationEnum.Window
-            ReportDoc.FFormulas(2) = "FRHRefInfoLabel='" & GB.VBtoCR(MMessage.FindMessage(EGMessage.EGMCReportLine, GExport.EReportLine.ERLRefInfo)) & "'"
-            ReportDoc.FFormulas(3) = "FRHTranslation='" & GB.VBtoCR(MMessage.FindMessage(EGMessage.EGMCReportLine, GExport.EReportLine.ERLTranslation)) & "'"
-            ReportDoc.FFormulas(4) = "FRHOperation='" & GB.VBtoCR(MMessage.FindMessage(EGMessage.EGMCReportLine, GExport.EReportLine.ERLOperation)) & "'"
-            ReportDoc.FFormulas(5) = "FRHSort='" & GB.VBtoCR(MMessage.FindMessage(EGMessage.EGMCReportLine, GExport.EReportLine.ERLSort)) & "'"
-            ReportDoc.FFormulas(6) = "FRHValue='" & GB.VBtoCR(MMessage.FindMessage(EGMessage.EGMCReportLine, GExport.EReportLine.ERLValue)) & "'"
-            ReportDoc.FFormulas(7) = "FRHFormatCol='" & GB.VBtoCR(MMessage.FindMessage(EGMessage.EGMCReportLine, GExport.EReportLine.ERLFormatCol)) & "'"
-            ReportDoc.FFormulas(8) = "FRHSizeMin='" & GB.VBtoCR(MMessage.FindMessage(EGMessage.EGMCReportLine, GExport.EReportLine.ERLSizeMin)) & "'"
-            ReportDoc.FFormulas(9) = "FRHSizeMax='" & GB.VBtoCR(MMessage.FindMessage(EGMessage.EGMCReportLine, GExport.EReportLine.ERLSizeMax)) & "'"
-            ReportDoc.FFormulas(10) = "FRHComment='" & GB.VBtoCR(MMessage.FindMessage(EGMessage.EGMCReportLine, GExport.EReportLine.ERLComment)) & "'"
+            ReportDoc.FFormulas(2) = "FRHRefInfoLabel='" & GB.VBtoCR(MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDReportLine, GExport.EReportLine.ERLRefInfo)) & "'"
+            ReportDoc.FFormulas(3) = "FRHTranslation='" & GB.VBtoCR(MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDReportLine, GExport.EReportLine.ERLTranslation)) & "'"
+            ReportDoc.FFormulas(4) = "FRHOperation='" & GB.VBtoCR(MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDReportLine, GExport.EReportLine.ERLOperation)) & "'"
+            ReportDoc.FFormulas(5) = "FRHSort='" & GB.VBtoCR(MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDReportLine, GExport.EReportLine.ERLSort)) & "'"
+            ReportDoc.FFormulas(6) = "FRHValue='" & GB.VBtoCR(MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDReportLine, GExport.EReportLine.ERLValue)) & "'"
+            ReportDoc.FFormulas(7) = "FRHFormatCol='" & GB.VBtoCR(MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDReportLine, GExport.EReportLine.ERLFormatCol)) & "'"
+            ReportDoc.FFormulas(8) = "FRHSizeMin='" & GB.VBtoCR(MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDReportLine, GExport.EReportLine.ERLSizeMin)) & "'"
+            ReportDoc.FFormulas(9) = "FRHSizeMax='" & GB.VBtoCR(MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDReportLine, GExport.EReportLine.ERLSizeMax)) & "'"
+            ReportDoc.FFormulas(10) = "FRHComment='" & GB.VBtoCR(MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDReportLine, GExport.EReportLine.ERLComment)) & "'"
 
             ' The report file name comes from the Report/Line setting, relative to GB.G7Path, and
             ' its read result becomes the return value.

@@ -38,7 +38,7 @@ Friend Class GMTranslation
 		' next call.
 		Found = GGlobal.MColExp.FindFirstColExpUsingTranslation(Translation, ColExp)
 		While Found
-			MsgList.Add(GGlobal.MMessage.FindMessage(EMMessage.EMColExp, 3) & " " & ColExp.Line_Code.Value & " - " & GGlobal.MMessage.FindMessage(EMMessage.EMColExp, 4) & " " & VB6.Format(ColExp.NumOrder, "00"))
+			MsgList.Add(GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDObjectNames, 3) & " " & ColExp.Line_Code.Value & " - " & GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDObjectNames, 4) & " " & VB6.Format(ColExp.NumOrder, "00"))
 			Found = GGlobal.MColExp.FindNextColExpUsingTranslation(ColExp)
 		End While
 		
@@ -234,7 +234,7 @@ Friend Class GMTranslation
 				End If
 				Translate = Not (TItem Is Nothing)
 				If Not Translate Then
-					GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, EMMessage.EMTranslation, EGMTranslation.EValTransNotFound, GBasic.GDeclaration.EErrorLevel.ELError, "GMTranslation", "Translate", Translation.Code.Value & " " & Val & "->?", "", 0, "")
+					GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, GDeclaration.EGGEXPDomain.EGGEXPDGMTranslation, EGMTranslation.EValTransNotFound, GBasic.GDeclaration.EErrorLevel.ELError, "GMTranslation", "Translate", Translation.Code.Value & " " & Val & "->?", "", 0, "")
 				End If
 			End If
 			If Translate Then
@@ -281,19 +281,19 @@ Friend Class GMTranslation
 		Found = GDataGDGlobal_definst.GD.FindCompany(GGlobal.GGEXPI.Company.Code, Co)
 		' Formula values go through VBtoCR and are wrapped in single quotes, because the report
 		' reads them as string literals.
-		Report.FFormulas(0) = "FRHNow='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(EMMessage.EMMDates, 0)) & " " & Now & " - " & GBasicGBGlobal_definst.GB.ActiveSeasonLabel & "'"
+		Report.FFormulas(0) = "FRHNow='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDReportTranslation, 0)) & " " & Now & " - " & GBasicGBGlobal_definst.GB.ActiveSeasonLabel & "'"
 		Report.FFormulas(1) = "FRHEditComp='" & Co.Name.VBtoCR & " (" & Co.Code.VBtoCR & ")'"
-		Report.ReportTitle = GGlobal.MMessage.FindMessage(EMMessage.EMColExp, 6) & " " & Translation.Code.Value & " - " & Translation.Label.Value
+		Report.ReportTitle = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDObjectNames, 6) & " " & Translation.Code.Value & " - " & Translation.Label.Value
 		Report.WindowTitle = Report.ReportTitle
 		' The source-value column title is the message indexed by RefInfo_Code, so it follows the
 		' translation's reference info.
-		Report.FFormulas(2) = "FRHVal='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(EMMessage.EMRefInfo, Translation.RefInfo_Code)) & "'"
-		Report.FFormulas(3) = "FRHValTrans='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(EMMessage.EMMDates, 1)) & "'"
-		Report.FFormulas(4) = "FSTCOMM='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(EMMessage.EMMovExp, 0)) & "'"
-		Report.FFormulas(5) = "FSTBED='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(EMMessage.EMMovExp, 1)) & "'"
-		Report.FFormulas(6) = "FSTSepVal='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(EMMessage.EMMovExp, 4)) & "'"
-		Report.FFormulas(7) = "FSTSignP='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(EMMessage.EMMovExp, 2)) & "'"
-		Report.FFormulas(8) = "FSTSignN='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(EMMessage.EMMovExp, 3)) & "'"
+		Report.FFormulas(2) = "FRHVal='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDRefInfo, Translation.RefInfo_Code)) & "'"
+		Report.FFormulas(3) = "FRHValTrans='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDReportTranslation, 1)) & "'"
+		Report.FFormulas(4) = "FSTCOMM='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDSpecialTranslation, 0)) & "'"
+		Report.FFormulas(5) = "FSTBED='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDSpecialTranslation, 1)) & "'"
+		Report.FFormulas(6) = "FSTSepVal='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDSpecialTranslation, 4)) & "'"
+		Report.FFormulas(7) = "FSTSignP='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDSpecialTranslation, 2)) & "'"
+		Report.FFormulas(8) = "FSTSignN='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDSpecialTranslation, 3)) & "'"
 		
 		Report.WindowState = System.Windows.Forms.FormWindowState.Maximized
 		Report.Destination = 0

@@ -137,7 +137,7 @@ Public Class GTableExp
 	''' </summary>
 	Public Sub Trace(ByRef s As String)
 		
-		GGlobal.TraceFile.TraceLine("  " & GGlobal.MMessage.FindMessage(EMMessage.EMColExp, 2) & " " & mvarCode.Value & " - " & s, GDeclaration.ETraceLevel.ETLTableExp)
+		GGlobal.TraceFile.TraceLine("  " & GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDObjectNames, 2) & " " & mvarCode.Value & " - " & s, GDeclaration.ETraceLevel.ETLTableExp)
 		
 	End Sub
 

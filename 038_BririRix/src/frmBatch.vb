@@ -669,17 +669,17 @@ RowError:
     Private Sub LoadGcmbDefaultRunningDates()
         GcmbDefaultStartDate.DatabaseName = GGEXPI.MMessage.Source
         GcmbDefaultStartDate.Language = GBasicGBGlobal_definst.GB.Language
-        GcmbDefaultStartDate.Domain = CStr(GDeclaration.EMessage.EDefaultRunningDates)
+        GcmbDefaultStartDate.Domain = CStr(GDeclaration.EGGEXPDomain.EGGEXPDDefaultRunningDates)
 
         ' The end-date combo does not offer ELastExportedDateMinusN.
         GcmbDefaultEndDate.CodeLimit = "Code NOT IN (" & CStr(GDeclaration.EDefaultRunningDate.ELastExportedDateMinusN) & ")"
         GcmbDefaultEndDate.DatabaseName = GGEXPI.MMessage.Source
         GcmbDefaultEndDate.Language = GBasicGBGlobal_definst.GB.Language
-        GcmbDefaultEndDate.Domain = CStr(GDeclaration.EMessage.EDefaultRunningDates)
+        GcmbDefaultEndDate.Domain = CStr(GDeclaration.EGGEXPDomain.EGGEXPDDefaultRunningDates)
 
         GcmbTraceLevel.DatabaseName = GGEXPI.MMessage.Source
         GcmbTraceLevel.Language = GBasicGBGlobal_definst.GB.Language
-        GcmbTraceLevel.Domain = CStr(GDeclaration.EMessage.ETraceLevels)
+        GcmbTraceLevel.Domain = CStr(GDeclaration.EGGEXPDomain.EGGEXPDTraceLevel)
     End Sub
 
     Private Sub LoadlstHistory()
@@ -727,19 +727,19 @@ RowError:
         ' The three archive files are checked in a fixed order. That order sets their positions in
         ' lstFiles, Files and FileTypes alike.
         If Dir(txtArchivePath.Text & "\" & Batch.Code.Value & "-" & ArchiveTitle & "\Batch.txt", FileAttribute.Normal) <> "" Then
-            FileTypes.Add(GDeclaration.EBatchFile, Nothing, Nothing, Nothing)
+            FileTypes.Add(GDeclaration.EFileType.EFTBatch, Nothing, Nothing, Nothing)
             Files.Add(txtArchivePath.Text & "\" & Batch.Code.Value & "-" & ArchiveTitle & "\Batch.txt", Nothing, Nothing, Nothing)
             lstFiles.Items.Add(BatchFileMessage)
         End If
 
         If Dir(txtArchivePath.Text & "\" & Batch.Code.Value & "-" & ArchiveTitle & "\Trace.txt", FileAttribute.Normal) <> "" Then
-            FileTypes.Add(GDeclaration.ETraceFile, Nothing, Nothing, Nothing)
+            FileTypes.Add(GDeclaration.EFileType.EFTTrace, Nothing, Nothing, Nothing)
             Files.Add(txtArchivePath.Text & "\" & Batch.Code.Value & "-" & ArchiveTitle & "\Trace.txt", Nothing, Nothing, Nothing)
             lstFiles.Items.Add(TraceFileMessage)
         End If
 
         If Dir(txtArchivePath.Text & "\" & Batch.Code.Value & "-" & ArchiveTitle & "\Summary.txt", FileAttribute.Normal) <> "" Then
-            FileTypes.Add(GDeclaration.ESummaryFile, Nothing, Nothing, Nothing)
+            FileTypes.Add(GDeclaration.EFileType.EFTSummary, Nothing, Nothing, Nothing)
             Files.Add(txtArchivePath.Text & "\" & Batch.Code.Value & "-" & ArchiveTitle & "\Summary.txt", Nothing, Nothing, Nothing)
             lstFiles.Items.Add(SummaryFileMessage)
         End If

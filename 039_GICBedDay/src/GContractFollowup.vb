@@ -81,7 +81,6 @@ Inherits GInvoicing.GAbstractContractFollowup
                 VNewInvoice = AddNewInvoiceExceeding(StartDate, EndDate, Inv, Group, Invoice, NbInvoice)
                 
                 Invoice = Nothing
-                Console.WriteLine("TRACE exc=" & VNewInvoice)
             End If
             'create a invoice type normal
             'UPGRADE_WARNING: Couldn't resolve default property of object ContractCustomer.Code. Click for more: 'ms-help://MS.VSCC.10.0/commoner/redir/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -230,7 +229,6 @@ Inherits GInvoicing.GAbstractContractFollowup
 
         End If
 
-        Console.WriteLine("TRACE FindCCFollowup=" & VReturn & " XBDate=" & XBDate.Value & " cfgStart=" & GDataGDGlobal_definst.GD.GDConfig.StartDate.Value & " null=" & XBDate.DateIsNull & " StartDate=" & StartDate.Value & " EndDate=" & EndDate.Value)
         'new invoice exist 
         'check with date of input
         If Not StartDate.DateIsNull Then
@@ -332,7 +330,6 @@ Inherits GInvoicing.GAbstractContractFollowup
             End If
         End If
 
-        Console.WriteLine("TRACE end VNewInvoice=" & VNewInvoice & " VCalc=" & VCalculateInvoice & " VReturn=" & VReturn & " amount=" & Invoice.InvoiceAmount.Value & " details=" & Invoice.InvoiceDetails.Count & " err=" & GBasic.GBGlobal.GB.Error.ToString())
         'If invoice null decrease NumberOfInvoice-1
         If VCalculateInvoice Then NbInvoice = NbInvoice - 1
 

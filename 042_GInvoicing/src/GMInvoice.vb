@@ -538,8 +538,8 @@ Public Class GMInvoice
             SqlCommand = SqlCommand + " AND Group_Type " & group.GroupType_Code.VBtoSQLEgal
             SqlCommand = SqlCommand + " AND Group_Code " & group.Code.VBtoSQLEgal
         End If
-        ' Only status EISCancel is accepted here.
-        SqlCommand = SqlCommand + " AND (Status=" & EInvoiceStatus.EISCancel & ")"
+        ' Only invoices still at control status are accepted here.
+        SqlCommand = SqlCommand + " AND (Status=" & EInvoiceStatus.EISControl & ")"
         SqlCommand = SqlCommand + " AND (IType=" & CStr(InvType) & ")"
         ResultOK = GGlobal.MDB.ExecuteQueryWithResult(SqlCommand, MyResult, NbR)
         If ResultOK Then

@@ -18,6 +18,11 @@ Namespace GWSDTACommon
             Return CType(Invoke("GetCatalog", New Object() {GetCatalogRequest})(0), GetCatalogResponse)
         End Function
 
+        <SoapDocumentMethod(Ns & "/GetCatalogInfos", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Bare)> _
+        Public Function GetCatalogInfos(<XmlElement([Namespace]:=Ns)> ByVal GetCatalogInfosRequest As GetCatalogInfosRequest) As <XmlElement([Namespace]:=Ns)> GetCatalogInfosResponse
+            Return CType(Invoke("GetCatalogInfos", New Object() {GetCatalogInfosRequest})(0), GetCatalogInfosResponse)
+        End Function
+
         <SoapDocumentMethod(Ns & "/GetCatalogVersion", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Bare)> _
         Public Function GetCatalogVersion(<XmlElement([Namespace]:=Ns)> ByVal GetCatalogVersionRequest As GetCatalogVersionRequest) As <XmlElement([Namespace]:=Ns)> GetCatalogVersionResponse
             Return CType(Invoke("GetCatalogVersion", New Object() {GetCatalogVersionRequest})(0), GetCatalogVersionResponse)
@@ -54,6 +59,16 @@ Namespace GWSDTACommon
 
     Public Class GetCatalogResponse
         Public Catalog As Catalog
+    End Class
+
+    ''' <summary>The catalogues offered to a sales channel and their contractors.</summary>
+    Public Class GetCatalogInfosRequest
+        Public SalesChannelName As String
+    End Class
+
+    Public Class GetCatalogInfosResponse
+        Public CatalogInfos As CatalogInfo()
+        Public Contractors As Contractor()
     End Class
 
     Public Class GetCatalogVersionRequest

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Contract-customer invoicing (042) driven as its caller does: a contract type's plug-in (039/040)
 ''' is initialised, finds the customer's follow-up, generates it and adds the invoices. The data are
-''' inserted into GData, GAccount01 and GInvoicing01_S1 here and deleted afterwards. The contract
+''' inserted into GData, GAccount01 and GInvoicing01 here and deleted afterwards. The contract
 ''' modules are enabled in a copy of g7 whose Ini\GData.ini names their DSN (tests/GData.Tests
 ''' expects them off in g7 itself).
 ''' </summary>
@@ -165,5 +165,32 @@ Public Class GInvoicingTests
         Assert.True(GInvoicing.GIGlobal.GI.FindInvoiceWithContractCustomer(Company01, New GBString("TGIC1"), Nothing, GInvoicing.GDeclaration.EInvoiceType.EITExceeding, Invoice))
         Assert.Equal(90.0, Invoice.InvoiceAmount.Value)
         Assert.False(GInvoicing.GIGlobal.GI.FindInvoiceWithContractCustomer(Company01, New GBString("TGIC1"), Nothing, GInvoicing.GDeclaration.EInvoiceType.EITStandard, New GInvoicing.GInvoice))
+    End Sub
+
+    ''' <summary>
+    ''' Two bed-days, no more than the contract includes: the exceeding invoice is null and is not
+    ''' made, and the customer's standard invoicing still goes on (AddNewInvoice succeeds).
+    ''' </summary>
+    <Fact>
+    Public Sub BedDaysWithinTheContractMakeNoInvoiceAndNoError()
+        Dim Plugin As New GICBedDay.GGICBedDay
+        Assert.True(Plugin.Init(Company01), GBGlobal.GB.Error.ToString())
+        AddPricedTicket()
+        Insert("GData", "Contract", "Code,CompanyCode,Label,Ticket_Code,Ticket_MinUnit,SixDays,NumberOfDay", "TGIBD", "01", "Bed-days", "TGIT", 1, 0, 2)
+        Insert("GData", "ContractCustomer", "Code,CompanyCode,Name,Contract_CompanyCode,Contract_Code,InvoicingWithGroup", "TGIC2", "01", "Guest house", "01", "TGIBD", 0)
+        Insert("GAccount01", "SaleOperation", "InternalRef,CompanyCode,CashState_InternalRef,OperationType,OperationDate,StartValidityDate,TicketCompanyCode,TicketCode,TicketMinUnit,TicketUsage,TicketQuantity,Amount,ContractCustomerCode", 990002, "01", 990002, 0, New Date(2024, 7, 1), New Date(2024, 7, 1), "01", "TGIT", 1, 1, 2, 0, "TGIC2")
+
+        Dim CF As New GICBedDay.GContractFollowup
+        Assert.True(Plugin.FindContractFollowup(Company01, New GBString("TGIC2"), CF), GBGlobal.GB.Error.ToString())
+        Assert.True(CF.Generate(), GBGlobal.GB.Error.ToString())
+        Assert.Equal(0.0, CF.DTurnOver.Value)
+
+        Dim NbInvoice As Short = 0
+        Dim Day As New GBDate(New Date(2024, 7, 1))
+        Dim NoStart As New GBDate
+        NoStart.SetDateNull()
+        Assert.True(CF.AddNewInvoice(NoStart, Day, Day, Nothing, New GCollectionGBString, GInvoicing.GDeclaration.EIDateMode.EIDMFixedDate, NbInvoice), GBGlobal.GB.Error.ToString())
+        Assert.Equal(0, NbInvoice)
+        Assert.False(GInvoicing.GIGlobal.GI.FindInvoiceWithContractCustomer(Company01, New GBString("TGIC2"), Nothing, GInvoicing.GDeclaration.EInvoiceType.EITExceeding, New GInvoicing.GInvoice))
     End Sub
 End Class
