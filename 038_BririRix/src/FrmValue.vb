@@ -179,7 +179,7 @@ Friend Class frmValue
 		Select Case LimitCriteria.RefCriteria.Code 
 			
 			Case 21 ''' ** ComReasonCancel
-				Found = UpgradeSupport.GDataGDGlobal_definst.GD.MMessage.FindFirstMessage(ModMain.EMessageType.ECancelReason, TmpMessage)
+				Found = UpgradeSupport.GDataGDGlobal_definst.GD.MMessage.FindFirstMessage(GData.GDeclaration.EGDDomain.EGDDCardType, TmpMessage)
 				
 				' FindNextMessage is called on the same message source as FindFirstMessage in each
 				' loop.
@@ -189,7 +189,7 @@ Friend Class frmValue
 				Loop 
 			
 			Case 17, 28 ''' ** *CallMediaType , *ActionCodeDefault 
-				Found = GGlobal.MMessage.FindFirstMessage(ModMain.EMessageType.ECommunicationMediaType, TmpMessage)
+				Found = GGlobal.MMessage.FindFirstMessage(GDeclaration.EGGEXPDomain.EGGEXPDSystemLimit, TmpMessage)
 				
 				Do While Found
 					' The returned code carries the SYS_LIMIT prefix but the displayed code is
@@ -200,7 +200,7 @@ Friend Class frmValue
 				Loop 
 			
 			Case 10, 22, 24 ''' ** *Do Status, *Do Process, *Do Type
-				Found = GGlobal.MMessage.FindFirstMessage(ModMain.EMessageType.ECommunicationAction, TmpMessage)
+				Found = GGlobal.MMessage.FindFirstMessage(GDeclaration.EGGEXPDomain.EGGEXPDBooleanValue, TmpMessage)
 				
 				Do While Found
 					AddItemInList(CStr(TmpMessage.Code), CStr(TmpMessage.Code), TmpMessage.Message)
@@ -208,7 +208,7 @@ Friend Class frmValue
 				Loop 
 			
 			Case 9 ''' ** SaleBlock
-				Found = GGlobal.MMessage.FindFirstMessage(ModMain.EMessageType.EContractSaleBlock, TmpMessage)
+				Found = GGlobal.MMessage.FindFirstMessage(GDeclaration.EGGEXPDomain.EGGEXPDSaleOperationType, TmpMessage)
 				
 				Do While Found
 					AddItemInList(CStr(TmpMessage.Code), CStr(TmpMessage.Code), TmpMessage.Message)
@@ -216,7 +216,7 @@ Friend Class frmValue
 				Loop 
 			
 			Case 8 ''' ** ReservationStatus
-				Found = UpgradeSupport.GDataGDGlobal_definst.GD.MMessage.FindFirstMessage(ModMain.EMessageType.EReservationStatus, TmpMessage)
+				Found = UpgradeSupport.GDataGDGlobal_definst.GD.MMessage.FindFirstMessage(GData.GDeclaration.EGDDomain.EGDDContractType, TmpMessage)
 				
 				Do While Found
 					AddItemInList(CStr(TmpMessage.Code), CStr(TmpMessage.Code), TmpMessage.Message)
@@ -224,7 +224,7 @@ Friend Class frmValue
 				Loop 
 			
 			Case 15
-				Found = UpgradeSupport.GInvoicingGIGlobal_definst.GI.MMessage.FindFirstMessage(ModMain.EMessageType.EPaymentCommission, TmpMessage)
+				Found = UpgradeSupport.GInvoicingGIGlobal_definst.GI.MMessage.FindFirstMessage(GInvoicing.GDeclaration.EGIDomain.EGIDPaymentType, TmpMessage)
 				
 				Do While Found
 					AddItemInList(CStr(TmpMessage.Code), CStr(TmpMessage.Code), TmpMessage.Message)
@@ -283,7 +283,7 @@ Friend Class frmValue
 						SQLQuery = "SELECT LTRIM(RTRIM(Code)) AS TCode,Code+' '+Label AS TLabel"
 						SQLQuery = SQLQuery & " FROM InfoListItem"
 						SQLQuery = SQLQuery & " WHERE CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal()
-						SQLQuery = SQLQuery & " AND InfoList_Code" & New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.REMARKSACCOUNTINGDOCUMENT).Code).VBtoSQLEgal()
+						SQLQuery = SQLQuery & " AND InfoList_Code" & New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysClientType).Code).VBtoSQLEgal()
 						SQLQuery = SQLQuery & " ORDER BY Label"
 						
 						Found = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(SQLQuery, rsData)
@@ -292,7 +292,7 @@ Friend Class frmValue
 						SQLQuery = "SELECT ltrim(rtrim(Code)) as TCode,ltrim(rtrim(Label)) as TLabel"
 						SQLQuery = SQLQuery & " FROM InfoListItem"
 						SQLQuery = SQLQuery & " WHERE CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal()
-						SQLQuery = SQLQuery & " AND InfoList_Code" & New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.Compta_1AnaPlanPoste1).Code).VBtoSQLEgal()
+						SQLQuery = SQLQuery & " AND InfoList_Code" & New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysContractCustomerType).Code).VBtoSQLEgal()
 						SQLQuery = SQLQuery & " ORDER BY Code"
 						
 						Found = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(SQLQuery, rsData)
@@ -301,7 +301,7 @@ Friend Class frmValue
 						SQLQuery = "SELECT ltrim(rtrim(Code)) as TCode,ltrim(rtrim(Label)) as TLabel"
 						SQLQuery = SQLQuery & " FROM TGroup"
 						SQLQuery = SQLQuery & " WHERE CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal()
-						SQLQuery = SQLQuery & " AND GroupType_Code" & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.UnionGroup3).VBtoSQLEgal()
+						SQLQuery = SQLQuery & " AND GroupType_Code" & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCCOMPT).VBtoSQLEgal()
 						SQLQuery = SQLQuery & " ORDER BY Code"
 						
 						Found = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(SQLQuery, rsData)
@@ -310,7 +310,7 @@ Friend Class frmValue
 						SQLQuery = "SELECT ltrim(rtrim(Code)) as TCode,ltrim(rtrim(Label)) as TLabel"
 						SQLQuery = SQLQuery & " FROM TGroup"
 						SQLQuery = SQLQuery & " WHERE CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal()
-						SQLQuery = SQLQuery & " AND GroupType_Code" & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.Unions).VBtoSQLEgal()
+						SQLQuery = SQLQuery & " AND GroupType_Code" & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCInvoice).VBtoSQLEgal()
 						SQLQuery = SQLQuery & " ORDER BY Code"
 						
 						Found = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(SQLQuery, rsData)
@@ -319,7 +319,7 @@ Friend Class frmValue
 						SQLQuery = "SELECT ltrim(rtrim(Code)) as TCode,ltrim(rtrim(Label)) as TLabel"
 						SQLQuery = SQLQuery & " FROM TGroup"
 						SQLQuery = SQLQuery & " WHERE CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal()
-						SQLQuery = SQLQuery & " AND GroupType_Code" & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.AllotmentGroup).VBtoSQLEgal()
+						SQLQuery = SQLQuery & " AND GroupType_Code" & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCTYPE).VBtoSQLEgal()
 						SQLQuery = SQLQuery & " ORDER BY Code"
 						
 						Found = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(SQLQuery, rsData)

@@ -310,7 +310,7 @@ Friend Class GColExp
         If mvarTranslation_Code.Value <> "" Then
 
             ' Modify val as for Translation
-            If mvarRefInfo_Code = GDeclaration.ERefInfoCode.ESeparator Then
+            If mvarRefInfo_Code = GDeclaration.ERefInfoCode.ERISeparator Then
                 ' A separator column is always looked up under the literal SEP, whatever Val held.
                 mvarVal.Value = "SEP"
             End If

@@ -94,6 +94,7 @@ Public Class GDeclaration
         EWDInvoiceDate = 7
         EWDEncashDate = 8
         EWDStartValidityDate = 9
+        EWDEndValidityDate = 10
     End Enum
     Public Enum ERunGlobalErrMsg
         ERGEMFieldNotValid = 0
@@ -576,5 +577,7 @@ Public Class GDeclaration
         ERI_I_DetailLine = 225
         ERI_Client_CommercialMailing = 226
         ERI_Client_ThirdPartMailing = 227
+        ERITicketTypeGroup_Code2 = 228
+        ERITicketTypeGroup_Code3 = 229
     End Enum
 End Class

@@ -103,19 +103,19 @@ Friend Class GMTableExp
 			End If
 			
 			If Not Company.Allow("SEPFreeTimeCard") Then
-				GetForbiddenTypeExpList = GetForbiddenTypeExpList & "," & CStr(EExportType.EETFreeTimeCard)
+				GetForbiddenTypeExpList = GetForbiddenTypeExpList & "," & CStr(EExportType.EEFreeTimeTickets)
 			End If
 			
 			If Not Company.Allow("SCustomerRelationshipManagement") Then
-				GetForbiddenTypeExpList = GetForbiddenTypeExpList & "," & CStr(EExportType.EETCustomerCollection)
-				GetForbiddenTypeExpList = GetForbiddenTypeExpList & "," & CStr(EExportType.EETCustomerContact)
+				GetForbiddenTypeExpList = GetForbiddenTypeExpList & "," & CStr(EExportType.EEClientPayment)
+				GetForbiddenTypeExpList = GetForbiddenTypeExpList & "," & CStr(EExportType.EEClient)
 				GetForbiddenTypeExpList = GetForbiddenTypeExpList & "," & CStr(EExportType.EETContractCustomer)
-				GetForbiddenTypeExpList = GetForbiddenTypeExpList & "," & CStr(EExportType.EETTranxOperation)
+				GetForbiddenTypeExpList = GetForbiddenTypeExpList & "," & CStr(EExportType.EEClientSale)
 				
 				' Agreement cards are hidden only when both CRM and loyalty cards are not allowed;
 				' allowing either one keeps them.
 				If Not Company.Allow("SEPLoyaltyMilesCard") Then
-					GetForbiddenTypeExpList = GetForbiddenTypeExpList & "," & CStr(EExportType.EETAgreementCard)
+					GetForbiddenTypeExpList = GetForbiddenTypeExpList & "," & CStr(EExportType.EETMileHisto)
 				End If
 			End If
 		End If
@@ -584,7 +584,7 @@ Friend Class GMTableExp
 		
 		' Every export using this table export is listed for the user.
 		Do While UsedObj
-			strObjects.Add(MMessage.FindMessage(CInt(EGMExport.EMc_Export), CShort(EGMExport.EEc_Export_Label)) & " " & Export.Code.Value & " " & Export.Label.Value)
+			strObjects.Add(MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDObjectNames, GDeclaration.EObjectName.EONExport) & " " & Export.Code.Value & " " & Export.Label.Value)
 			UsedObj = MExport.FindNextExportUsingTableExp(Export)
 		Loop
 		

@@ -45,7 +45,7 @@ Friend Class GRefInfo
 	''' </summary>
 	Public Function IsNumeric() As Boolean
 		
-		IsNumeric = (DataType = GDeclaration.EDataType.EDTReal Or DataType = GDeclaration.EDataType.EDTLong)
+		IsNumeric = (DataType = GDeclaration.EDataType.EDTAmount Or DataType = GDeclaration.EDataType.EDTNum)
 		
 	End Function
 	

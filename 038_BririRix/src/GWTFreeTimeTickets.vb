@@ -276,12 +276,12 @@ L99:
 
             If (Res) Then
                 Select Case Line.ColExpList.Item(i).RefInfo.DataType
-                    Case EDataType.EDTChar
+                    Case EDataType.EDTText
                         Val = New GBasic.GBString
                         Val.Value = Line.ColExpList.Item(i).Val.Value
                         SQL = SQL & GGlobal.VBToSQLWithPipe(Val)
 
-                    Case EDataType.EDTDbl, EDataType.EDTCur
+                    Case EDataType.EDTNum, EDataType.EDTAmount
                         SQL = SQL & GGlobal.DblVBToSQL(Line.ColExpList.Item(i).Val.Value)
 
                     Case EDataType.EDTDate
@@ -294,7 +294,7 @@ L99:
                         End If
                         SQL = SQL & DateVal.DateTimeVBtoSQL(GGlobal.WMDB.BaseType)
 
-                    Case EDataType.EDTBool
+                    Case EDataType.EDTBoolean
                         BIsNum = New GBasic.GBBoolean
                         BIsNum.Value = CBool(Line.ColExpList.Item(i).Val.Value)
                         SQL = SQL & BIsNum.VBtoSQL(GGlobal.WMDB.BaseType)

@@ -22,7 +22,7 @@ Partial Friend Class GWTStandard
 		
 		'-- No need
 		If Limit.UseCriteria(ERefCriteria.ERCTicketAcc) OrElse Line.UseRefInfo(ERefInfoCode.ERITicketAccGroup_Code) Then
-			BuildAccs = BuildGroupList(Limit, ERefCriteria.ERCTicketAcc, GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EGTCTicketAcc), Accs)
+			BuildAccs = BuildGroupList(Limit, ERefCriteria.ERCTicketAcc, GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EGTCCOMPT), Accs)
 		End If
 		
 		'-- End of the function
@@ -40,7 +40,7 @@ Partial Friend Class GWTStandard
 		
 		'-- No need
 		If Limit.UseCriteria(ERefCriteria.ERCTicketType) OrElse Line.UseRefInfo(ERefInfoCode.ERITicketTypeGroup_Code) Then
-			BuildTTypes = BuildGroupList(Limit, ERefCriteria.ERCTicketType, GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EGTCTicket), TTypes)
+			BuildTTypes = BuildGroupList(Limit, ERefCriteria.ERCTicketType, GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EGTCTYPE), TTypes)
 		End If '-- End of Ticket type
 		
 		'-- End of the function

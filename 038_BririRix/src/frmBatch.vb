@@ -496,7 +496,7 @@ Friend Class frmBatch
 
     Private Function DefaultStartDateOffsetVisible() As Boolean
         Select Case GcmbDefaultStartDate.BoundText()
-            Case GDeclaration.EDefaultRunningDate.ELastExportedDateMinusN, GDeclaration.EDefaultRunningDate.ENextUnprocessedDateMinusN, GDeclaration.EDefaultRunningDate.ELastRunMinusDDays
+            Case GDeclaration.EDefaultRunningDate.EDRDEndDateMinusOffset, GDeclaration.EDefaultRunningDate.EDRDTodayPlusOffset, GDeclaration.EDefaultRunningDate.EDRDTodayMinusOffset
                 Return True
         End Select
         Return False
@@ -504,9 +504,9 @@ Friend Class frmBatch
 
     Private Function DefaultEndDateOffsetVisible() As Boolean
         Select Case GcmbDefaultEndDate.BoundText()
-            ' ELastExportedDateMinusN is missing here because the end-date combo excludes that
+            ' EDRDEndDateMinusOffset is missing here because the end-date combo excludes that
             ' code (see LoadGcmbDefaultRunningDates).
-            Case GDeclaration.EDefaultRunningDate.ENextUnprocessedDateMinusN, GDeclaration.EDefaultRunningDate.ELastRunMinusDDays
+            Case GDeclaration.EDefaultRunningDate.EDRDTodayPlusOffset, GDeclaration.EDefaultRunningDate.EDRDTodayMinusOffset
                 Return True
         End Select
         Return False
@@ -672,7 +672,7 @@ RowError:
         GcmbDefaultStartDate.Domain = CStr(GDeclaration.EGGEXPDomain.EGGEXPDDefaultRunningDates)
 
         ' The end-date combo does not offer ELastExportedDateMinusN.
-        GcmbDefaultEndDate.CodeLimit = "Code NOT IN (" & CStr(GDeclaration.EDefaultRunningDate.ELastExportedDateMinusN) & ")"
+        GcmbDefaultEndDate.CodeLimit = "Code NOT IN (" & CStr(GDeclaration.EDefaultRunningDate.EDRDEndDateMinusOffset) & ")"
         GcmbDefaultEndDate.DatabaseName = GGEXPI.MMessage.Source
         GcmbDefaultEndDate.Language = GBasicGBGlobal_definst.GB.Language
         GcmbDefaultEndDate.Domain = CStr(GDeclaration.EGGEXPDomain.EGGEXPDDefaultRunningDates)
@@ -806,7 +806,7 @@ RowError:
 
         ' Only a No answer keeps the form open. Any other answer closes the form without saving.
         If Me.Modify And Me.AllowUpd Then
-            rep = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EMesQuestion3YesNoCancel)
+            rep = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel)
             If rep = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub

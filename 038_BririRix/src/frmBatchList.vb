@@ -50,7 +50,7 @@ Friend Class frmBatchList
         cmdRun.Text = GGlobal.MMessage.FindMessage(12, EfrmBatchList.EcmdRun)
         cmdDelete.Text = GGlobal.MMessage.FindMessage(12, EfrmBatchList.EcmdDelete)
         cmdClose.Text = GGlobal.MMessage.FindMessage(12, EfrmBatchList.EcmdClose)
-        cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.Print)
+        cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint)
         TDBGrid1.Columns(0).Caption = GGlobal.MMessage.FindMessage(12, EfrmBatchList.ECCode)
         TDBGrid1.Columns(1).Caption = GGlobal.MMessage.FindMessage(12, EfrmBatchList.ECLabel)
     End Sub
@@ -70,7 +70,7 @@ Friend Class frmBatchList
         Dim b As Integer
 		
 		
-        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.DELETEBATCH) = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
             ' Batches are deleted one at a time. The loop stops at the first failure, so batches

@@ -325,7 +325,7 @@ Friend Class frmColExp
     If GcmbOperation.BoundText <> "" Then
       ' "#0.00" is filled in only for a numeric field with an operation and an empty format. A
       ' format the user typed is never overwritten.
-      If txtFormatCol.Text = "" And RefInfo.DataType = GDeclaration.EDataType.EDNumeric Then txtFormatCol.Text = "#0.00"
+      If txtFormatCol.Text = "" And RefInfo.DataType = GDeclaration.EDataType.EDTNum Then txtFormatCol.Text = "#0.00"
     End If
 
     ' Translation tables are tied to the field, so any field change resets the code and reloads
@@ -490,7 +490,7 @@ Friend Class frmColExp
   ''' </summary>
   Private Sub frmColExp_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
     If Modify Then
-      If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EMBYesNoCancel) = MsgBoxResult.No Then
+      If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
         e.Cancel = True
         Exit Sub
       End If

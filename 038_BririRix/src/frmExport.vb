@@ -450,7 +450,7 @@ ErrorHandler:
         If Modify And AllowUpd Then
             ' Only a No answer keeps the dialog open. Any other answer lets the close go on
             ' without saving here.
-            If GUI.GMessageBox.Display(ETypeMessageBox.EMsgBoxSaveCancel) = MsgBoxResult.No Then
+            If GUI.GMessageBox.Display(ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub
             End If

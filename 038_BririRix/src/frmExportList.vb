@@ -63,7 +63,7 @@ Friend Class frmExportList
 		Dim Result As Boolean = True
 		Dim BokNo As Integer
 		
-		If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EMsgDeleteElement) = MsgBoxResult.Yes Then
+		If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
 			Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 			With MyList
 				' Deletion stops at the first failed Find or Delete, and rows already deleted stay

@@ -418,7 +418,7 @@ L0:
 
         If Modify And AllowUpd Then
 
-            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EYNMessage) = MsgBoxResult.No Then
+            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub
             End If

@@ -840,7 +840,7 @@ ErrorHandler:
 		' The user is asked only when something changed and updates are allowed. Answering No
 		' keeps the dialog open. A successful OK clears Modify first, so it closes without asking.
 		If (Me.Modify) And (Me.AllowUpd) Then
-			If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EYesNo) = MsgBoxResult.No Then
+			If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
 				e.Cancel = True
 				Exit Sub
 			End If

@@ -305,7 +305,7 @@ Friend Class frmLineList
 		
 		Ok = True
 		
-		Rsp = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EMBDeleteConfirm)
+		Rsp = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete)
 		
 		If Rsp = MsgBoxResult.Yes Then
 			Me.Cursor = System.Windows.Forms.Cursors.WaitCursor

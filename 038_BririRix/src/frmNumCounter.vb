@@ -202,7 +202,7 @@ Friend Class frmNumCounter
     Private Sub frmNumCounter_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         If Modify Then
             ' Answering No cancels the close and keeps the edits.
-            If GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EConfirmationNoSave) = MsgBoxResult.No Then
+            If GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub
             End If

@@ -225,7 +225,7 @@ Friend Class frmNumCounterList
         Dim Bookmark As Integer
 
         'Msg de la Box
-        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EDelete) = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             ' Deletion stops at the first failure, and counters already deleted stay deleted. When
             ' IsDeleteValid refuses a counter, Ok stays True, so it is skipped without an error.

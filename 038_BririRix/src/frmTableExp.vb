@@ -498,7 +498,7 @@ Friend Class frmTableExp
         If Modify And AllowUpd Then
             ' Answering No keeps the dialog open; any other answer lets it close without saving.
             ' Without the update right there is never a prompt.
-            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EYesNo) = MsgBoxResult.No Then e.Cancel = True : Exit Sub
+            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then e.Cancel = True : Exit Sub
         End If
 
         ' Errors while releasing the combo and selector connections are ignored so the form can

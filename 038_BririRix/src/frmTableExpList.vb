@@ -71,7 +71,7 @@ Partial Friend Class frmTableExpList
         Dim Res As Boolean = True
         Dim LruBookmark As Integer
 
-        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.QYes) = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
             ' The loop stops at the first failure, and rows deleted before it stay deleted. A
             ' definition refused by IsDeleteValid is skipped without an error, because Res stays

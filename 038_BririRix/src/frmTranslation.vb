@@ -53,18 +53,18 @@ Friend Class frmTranslation
 	Private Sub  LoadMessage()
 		' The title shows the code, or the ENew message when the code is empty (a new
 		' translation).
-		Me.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EfrmTranslation, EfrmTranslation.ETitle) & " - " & IIf(Translation.Code.Value = "", GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EfrmTranslation, EfrmTranslation.ENew), Translation.Code.Value)
-		fraIdentification.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EfrmTranslation, EfrmTranslation.EfraIdentification)
-		lblCode.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EfrmTranslation, EfrmTranslation.ElblCode)
-		lblLabel.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EfrmTranslation, EfrmTranslation.ElblLabel)
-		lblRefInfo.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EfrmTranslation, EfrmTranslation.ElblRefInfo)
+		Me.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmTranslation, EfrmTranslation.ETitle) & " - " & IIf(Translation.Code.Value = "", GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmTranslation, EfrmTranslation.ENew), Translation.Code.Value)
+		fraIdentification.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmTranslation, EfrmTranslation.EfraIdentification)
+		lblCode.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmTranslation, EfrmTranslation.ElblCode)
+		lblLabel.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmTranslation, EfrmTranslation.ElblLabel)
+		lblRefInfo.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmTranslation, EfrmTranslation.ElblRefInfo)
 		' Column 0 gets no caption.
-		List.Columns(CVAL).Caption = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EfrmTranslation, EfrmTranslation.ECVal)
-		List.Columns(CVALTRANS).Caption = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EfrmTranslation, EfrmTranslation.ECValTrans)
+		List.Columns(CVAL).Caption = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmTranslation, EfrmTranslation.ECVal)
+		List.Columns(CVALTRANS).Caption = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmTranslation, EfrmTranslation.ECValTrans)
 
-		cmdOK.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EfrmTranslation, EfrmTranslation.EcmdOK)
-		cmdCancel.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EfrmTranslation, EfrmTranslation.EcmdCancel)
-		cmdPrint.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EfrmTranslation, EfrmTranslation.EcmdPrint)
+		cmdOK.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmTranslation, EfrmTranslation.EcmdOK)
+		cmdCancel.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmTranslation, EfrmTranslation.EcmdCancel)
+		cmdPrint.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDfrmTranslation, EfrmTranslation.EcmdPrint)
 	End Sub
 	
 	'UPGRADE_WARNING: Event cmdPrint.Click may fire when form is initialized. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="88B12AE1-6DE0-48A0-86F1-60C0686C026A"'
@@ -192,7 +192,7 @@ Friend Class frmTranslation
         Find = RefInfo.Find(Translation.RefInfo_Code)
 
 		If Find Then
-            RefInfo.Label = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.ERefInfo, Translation.RefInfo_Code)
+            RefInfo.Label = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDRefInfo, Translation.RefInfo_Code)
 
 			' Setting the text raises txtRefInfo_TextChanged, which builds XTab through
 			' LoadGridVal. It must come before loadGridValTrans, which reads XTab and nbList.
@@ -203,7 +203,7 @@ Friend Class frmTranslation
         Else
             ' No stored reference type (a new translation): defaults to Translation until the user
             ' picks one. The grid stays empty until txtRefInfo changes.
-            RefInfo.Code = GData.GDeclaration.ERefInfoCode.Translation
+            RefInfo.Code = GDeclaration.ERefInfoCode.ERISeparator
         End If
 		
 		If GCreate Then
@@ -287,22 +287,22 @@ Friend Class frmTranslation
 		nbList = 0
 		
         Select Case RefInfo.DataType
-            Case GData.GDeclaration.EDataType.TSign
+            Case GDeclaration.EDataType.EDTSign
 				' Sign and boolean types have fixed rows: "+" and "-", or "0" and "1" as stored
 				' keys, with localized labels.
 				nbList = 2
 				XTab.Redim(0, nbList - 1, 0, NBCOL - 1)
-                XTab.Value(0, CVAL) = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EValueLabel, GData.GDeclaration.EMessagesValueLabel.PlusSign)
+                XTab.Value(0, CVAL) = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDSpecialTranslation, GDeclaration.EAccSystem.ESTSignP)
 				XTab.Value(0, CVALBOUND) = "+"
-                XTab.Value(1, CVAL) = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EValueLabel, GData.GDeclaration.EMessagesValueLabel.MinusSign)
+                XTab.Value(1, CVAL) = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDSpecialTranslation, GDeclaration.EAccSystem.ESTSignN)
 				XTab.Value(1, CVALBOUND) = "-"
 				XTab.BindToGrid(List)
-            Case GData.GDeclaration.EDataType.TBoolean
+            Case GDeclaration.EDataType.EDTBoolean
 				nbList = 2
 				XTab.Redim(0, nbList - 1, 0, NBCOL - 1)
-                XTab.Value(0, CVAL) = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EPrompt, GData.GDeclaration.EMessagesPromptType.Negative)
+                XTab.Value(0, CVAL) = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDBooleanValue, GDeclaration.EBooleanValue.EBVNo)
                 XTab.Value(0, CVALBOUND) = "0"
-                XTab.Value(1, CVAL) = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EPrompt, GData.GDeclaration.EMessagesPromptType.Affirmative)
+                XTab.Value(1, CVAL) = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDBooleanValue, GDeclaration.EBooleanValue.EBVYes)
                 XTab.Value(1, CVALBOUND) = "1"
 				XTab.BindToGrid(List)
 			Case Else
@@ -310,9 +310,9 @@ Friend Class frmTranslation
 
                 ' Other types are chosen by RefInfo.Code, not by data type.
                 Select Case RefInfo.Code
-                    Case GData.GDeclaration.ERefInfoCode.TabImportation
+                    Case GDeclaration.ERefInfoCode.ERI_BH_ContractType
                         'Find all Tab function
-                        Find = UpgradeSupport.GDataGDGlobal_definst.GD.MMessage.FindFirstMessage(GData.GDeclaration.MessagesType.ETabFunction, Message)
+                        Find = UpgradeSupport.GDataGDGlobal_definst.GD.MMessage.FindFirstMessage(GData.GDeclaration.EGDDomain.EGDDCardType, Message)
                         While Find
                             nbList = nbList + 1
 
@@ -322,9 +322,9 @@ Friend Class frmTranslation
 
                             Find = UpgradeSupport.GDataGDGlobal_definst.GD.MMessage.FindNextMessage(Message)
                         End While
-                    Case GData.GDeclaration.ERefInfoCode.PereqLine
+                    Case GDeclaration.ERefInfoCode.ERI_OperationType
                         'Find all line
-                        Find = GGlobal.MMessage.FindFirstMessage(GData.GDeclaration.MessagesType.ELine, Message)
+                        Find = GGlobal.MMessage.FindFirstMessage(GDeclaration.EGGEXPDomain.EGGEXPDSaleOperationType, Message)
                         While Find
                             nbList = nbList + 1
 
@@ -334,7 +334,7 @@ Friend Class frmTranslation
 
                             Find = GGlobal.MMessage.FindNextMessage(Message)
                         End While
-                    Case GData.GDeclaration.ERefInfoCode.Ticket
+                    Case GDeclaration.ERefInfoCode.ERI_Ticket_FullCode
                         'PS_Ticket
                         Querystring = "SELECT lTrim(rtrim(Code)) as TCode,MinUnit,MaxUnit,ltrim(rtrim(label)) as TLabel"
                         Querystring = Querystring & " FROM Ticket"
@@ -371,7 +371,7 @@ Friend Class frmTranslation
                         Loop
 
                         SortParamTable = True
-                    Case GData.GDeclaration.ERefInfoCode.UnitTicket
+                    Case GDeclaration.ERefInfoCode.ERIDuration
                         'PS_Unit
                         Querystring = "SELECT rtrim(Unit_Code) as TCode,T.MinUnit,MaxUnit,ltrim(rtrim(U.Label)) as TLabel"
                         Querystring = Querystring & " FROM Ticket as T, Unit as U"
@@ -414,15 +414,15 @@ Friend Class frmTranslation
                         Loop
 
                         SortParamTable = True
-                    Case GData.GDeclaration.ERefInfoCode.Translation
+                    Case GDeclaration.ERefInfoCode.ERISeparator
                         ' The Translation reference type has a single row with the key "SEP".
                         nbList = 1
                         XTab.Redim(0, nbList - 1, 0, NBCOL - 1)
-                        XTab.Value(0, CVAL) = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EValueLabel, GData.GDeclaration.EMessagesValueLabel.Separator)
+                        XTab.Value(0, CVAL) = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDSpecialTranslation, GDeclaration.EAccSystem.ESTSepVal)
                         XTab.Value(0, CVALBOUND) = "SEP"
                     Case Else
                         Select Case RefInfo.Code
-                            Case GData.GDeclaration.ERefInfoCode.Country
+                            Case GDeclaration.ERefInfoCode.ERI_Client_Country
                                 'PS_Country
                                 If Not String.IsNullOrEmpty(UpgradeSupport.DallaBexGGCGlobal_definst.GGC.CConfig.InfoListCountry.Value) Then
                                     'Find all Country
@@ -440,7 +440,7 @@ Friend Class frmTranslation
                                     Find = False
                                 End If
                                 SortParamTable = True
-                            Case GData.GDeclaration.ERefInfoCode.PaymentCode
+                            Case GDeclaration.ERefInfoCode.ERI_IP_Code
                                 'PS_PaymentCode
                                 Querystring = "SELECT count(IPaymentCode) as nbr FROM Config"
 
@@ -474,7 +474,7 @@ Friend Class frmTranslation
                                 End If
 
                                 TranslationTable = True
-                            Case GData.GDeclaration.ERefInfoCode.InvoiceCode
+                            Case GDeclaration.ERefInfoCode.ERI_I_Code
                                 'PS_InvoiceCode
                                 Querystring = "SELECT count(IInvoiceCode) as nbr FROM Config"
 
@@ -506,7 +506,7 @@ Friend Class frmTranslation
                                 End If
 
                                 TranslationTable = True
-                            Case GData.GDeclaration.ERefInfoCode.PriceGroup
+                            Case GDeclaration.ERefInfoCode.ERIPriceGroupCode
                                 'PS_PriceGroup
                                 Querystring = "SELECT LTRIM(rtrim(Code)) AS SCode,ltrim(rtrim(Code))+' '+ltrim(rtrim(Label)) AS SLabel"
                                 Querystring = Querystring & " FROM PriceGroup"
@@ -517,7 +517,7 @@ Friend Class frmTranslation
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
 
                                 SortParamTable = True
-                            Case GData.GDeclaration.ERefInfoCode.Unit
+                            Case GDeclaration.ERefInfoCode.ERIUnit
                                 'PS_Unit
                                 Querystring = "SELECT ltrim(rtrim(Code)) as SCode,ltrim(rtrim(Code))+' '+ltrim(rtrim(Label)) as SLabel"
                                 Querystring = Querystring & " FROM Unit"
@@ -526,18 +526,18 @@ Friend Class frmTranslation
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
 
                                 SortParamTable = True
-                            Case GData.GDeclaration.ERefInfoCode.Religion
+                            Case GDeclaration.ERefInfoCode.ERI_Client_Type
                                 'PS_Religion
                                 Querystring = "SELECT ltrim(rtrim(Code)) as SCode,ltrim(rtrim(Code))+' '+ltrim(rtrim(Label)) as SLabel"
                                 Querystring = Querystring & " FROM InfoListItem"
                                 Querystring = Querystring & " WHERE CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal()
-                                Querystring = Querystring & " AND InfoList_Code" & New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.Religion).Code).VBtoSQLEgal()
+                                Querystring = Querystring & " AND InfoList_Code" & New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysClientType).Code).VBtoSQLEgal()
                                 Querystring = Querystring & " ORDER BY Code"
 
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
 
                                 SortParamTable = True
-                            Case GData.GDeclaration.ERefInfoCode.CustomerCategory
+                            Case GDeclaration.ERefInfoCode.ERICustomerType
                                 'PS_CustomerCategory
                                 Querystring = "SELECT ltrim(rtrim(Code)) as SCode,ltrim(rtrim(Code))+' '+ltrim(rtrim(Label)) as SLabel"
                                 Querystring = Querystring & " FROM CustomerType"
@@ -545,7 +545,7 @@ Friend Class frmTranslation
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
 
                                 SortParamTable = True
-                            Case GData.GDeclaration.ERefInfoCode.Civil
+                            Case GDeclaration.ERefInfoCode.ERIProductType
                                 'PS_Civil
                                 Querystring = "SELECT ltrim(rtrim(Code)) as SCode,ltrim(rtrim(Code))+' '+ltrim(rtrim(Label)) as SLabel"
                                 Querystring = Querystring & " FROM ProductType"
@@ -553,44 +553,44 @@ Friend Class frmTranslation
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
 
                                 SortParamTable = True
-                            Case GData.GDeclaration.ERefInfoCode.SupplierCompany
+                            Case GDeclaration.ERefInfoCode.ERICompanyCode
                                 'PS_Company
                                 Querystring = "SELECT ltrim(rtrim(Code)) as SCode,ltrim(rtrim(Code))+' '+ltrim(rtrim(Name)) as SLabel"
                                 Querystring = Querystring & " FROM Company"
                                 Querystring = Querystring & " ORDER BY Code"
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
-                            Case GData.GDeclaration.ERefInfoCode.Currency
+                            Case GDeclaration.ERefInfoCode.ERI_Currency_Code
                                 'PS_Currency
                                 Querystring = "SELECT ltrim(rtrim(Code)) as SCode,ltrim(rtrim(Code))+' '+ltrim(rtrim(Label)) as SLabel"
                                 Querystring = Querystring & " FROM TCurrency "
                                 Querystring = Querystring & " ORDER BY Code"
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
-                            Case GData.GDeclaration.ERefInfoCode.AOContr
+                            Case GDeclaration.ERefInfoCode.ERI_CC_Code
                                 'PS_AOContr
                                 Querystring = "SELECT ltrim(rtrim(Code)) as SCode,ltrim(rtrim(Code))+' '+ltrim(rtrim(Name)) as SLabel"
                                 Querystring = Querystring & " FROM ContractCustomer"
                                 Querystring = Querystring & " WHERE CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal()
                                 Querystring = Querystring & " ORDER BY Code"
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
-                            Case GData.GDeclaration.ERefInfoCode.Cashier
+                            Case GDeclaration.ERefInfoCode.ERIUserCode
                                 'PS_Cashier
                                 Querystring = "SELECT ltrim(rtrim(Code)) as SCode,ltrim(rtrim(Code))+' '+ltrim(rtrim(Name)) as SLabel"
                                 Querystring = Querystring & " FROM Cashier"
                                 Querystring = Querystring & " WHERE CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal()
                                 Querystring = Querystring & " ORDER BY Code"
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
-                            Case GData.GDeclaration.ERefInfoCode.TAXRATE, GData.GDeclaration.ERefInfoCode.TAXRATE2
+                            Case GDeclaration.ERefInfoCode.ERITaxRate, GDeclaration.ERefInfoCode.ERI_ID_TaxRate
                                 'PS_TaxPeriod
                                 Querystring = "SELECT DISTINCT Rate as SCode, Rate as SLabel"
                                 Querystring = Querystring & " FROM TaxPeriod"
                                 Querystring = Querystring & " WHERE CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal()
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
-                            Case GData.GDeclaration.ERefInfoCode.ACCOUNTINGGROUP
+                            Case GDeclaration.ERefInfoCode.ERITicketAccGroup_Code
                                 'PS_AccountingGroup
                                 Querystring = "SELECT Code as SCode, ltrim(rtrim(Code))+' '+Label as SLabel"
                                 Querystring = Querystring & " FROM TGroup as TG"
                                 Querystring = Querystring & " WHERE TG.CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal()
-                                Querystring = Querystring & " AND TG.GroupType_Code" & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.Accounting).VBtoSQLEgal()
+                                Querystring = Querystring & " AND TG.GroupType_Code" & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCCOMPT).VBtoSQLEgal()
 
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
 
@@ -599,25 +599,25 @@ Friend Class frmTranslation
                                 nbList = nbList + 2
 
                                 SortParamTable = True
-                            Case GData.GDeclaration.ERefInfoCode.PaymentLabelGroup
+                            Case GDeclaration.ERefInfoCode.ERIInvoicingGroup_Code
                                 'PS_PaymentLabelGroup
                                 Querystring = "SELECT Code as SCode, ltrim(rtrim(Code))+' '+Label as SLabel"
                                 Querystring = Querystring & " FROM TGroup as TG"
                                 Querystring = Querystring & " WHERE TG.CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal()
-                                Querystring = Querystring & " AND TG.GroupType_Code" & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.Payment).VBtoSQLEgal()
+                                Querystring = Querystring & " AND TG.GroupType_Code" & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCInvoice).VBtoSQLEgal()
 
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
                                 SortParamTable = True
-                            Case GData.GDeclaration.ERefInfoCode.SupplierLabelGroup
+                            Case GDeclaration.ERefInfoCode.ERITicketTypeGroup_Code
                                 'PS_SupplierLabelGroup
                                 Querystring = "SELECT Code as SCode, ltrim(rtrim(Code))+' '+Label as SLabel"
                                 Querystring = Querystring & " FROM TGroup as TG"
                                 Querystring = Querystring & " WHERE TG.CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal()
-                                Querystring = Querystring & " AND TG.GroupType_Code" & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.Supplier).VBtoSQLEgal()
+                                Querystring = Querystring & " AND TG.GroupType_Code" & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCTYPE).VBtoSQLEgal()
 
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
                                 SortParamTable = True
-                            Case GData.GDeclaration.ERefInfoCode.PaymentType, GData.GDeclaration.ERefInfoCode.PaymentType2
+                            Case GDeclaration.ERefInfoCode.ERI_PaymentType_Code, GDeclaration.ERefInfoCode.ERI_PaymentType_Code
                                 'PS_PaymentType
                                 Querystring = "SELECT Code as SCode, ltrim(rtrim(Code))+' '+Label as SLabel"
                                 Querystring = Querystring & " FROM PaymentType"
@@ -625,7 +625,7 @@ Friend Class frmTranslation
 
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
                                 SortParamTable = True
-                            Case GData.GDeclaration.ERefInfoCode.CashdeskMod
+                            Case GDeclaration.ERefInfoCode.ERICashDeskModel_Code
                                 'PS_CashDeskModel
                                 Querystring = "SELECT Code as SCode, ltrim(rtrim(Code))+' '+Label as SLabel"
                                 Querystring = Querystring & " FROM CashDeskModel"
@@ -634,7 +634,7 @@ Friend Class frmTranslation
 
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
                                 SortParamTable = True
-                            Case GData.GDeclaration.ERefInfoCode.Cashdesk
+                            Case GDeclaration.ERefInfoCode.ERICashDesk_Code
                                 'PS_CashDesk
                                 Querystring = "SELECT Code as SCode, ltrim(rtrim(Code))+' '+Label as SLabel"
                                 Querystring = Querystring & " FROM CashDesk"
@@ -643,12 +643,12 @@ Friend Class frmTranslation
 
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
                                 SortParamTable = True
-                            Case GData.GDeclaration.ERefInfoCode.TAXNUM
+                            Case GDeclaration.ERefInfoCode.ERI_CC_Nationality
                                 'PS_BankInfoList
                                 Querystring = "SELECT Code as SCode, ltrim(rtrim(Code))+' '+Label as SLabel"
                                 Querystring = Querystring & " FROM InfoListItem"
                                 Querystring = Querystring & " WHERE CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal()
-                                Querystring = Querystring & " AND InfoList_Code" & New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.Bank).Code).VBtoSQLEgal()
+                                Querystring = Querystring & " AND InfoList_Code" & New GBasic.GBString(UpgradeSupport.GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysNationality).Code).VBtoSQLEgal()
                                 Querystring = Querystring & " ORDER BY Code"
 
                                 Find = UpgradeSupport.GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Querystring, ResultSet, nbList)
@@ -697,20 +697,20 @@ Friend Class frmTranslation
                                 ' The "<DEFAULT>" key always follows the query rows and the "*"
                                 ' row.
                                 XTab.Value(j, CVALBOUND) = "<DEFAULT>"
-                                XTab.Value(j, CVAL) = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EValueLabel, GData.GDeclaration.EMessagesValueLabel.Default)
+                                XTab.Value(j, CVAL) = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDSpecialTranslation, GDeclaration.EAccSystem.ESTDefaultValue)
                                 j = j + 1
                             End If
                         End If
 
                         ' For 5 accounting groups nbList is 5 + 2 + 1 = 8. Rows 0 to 4 are groups,
                         ' row 5 is "<DEFAULT>", rows 6 and 7 are SYS_ACC_COM and SYS_ACC_BED.
-                        If RefInfo.Code = GData.GDeclaration.ERefInfoCode.ACCOUNTINGGROUP Then
+                        If RefInfo.Code = GDeclaration.ERefInfoCode.ERITicketAccGroup_Code Then
                             XTab.Redim(0, nbList - 1, 0, NBCOL - 1)
                             XTab.Value(j, CVALBOUND) = "SYS_ACC_COM"
-                            XTab.Value(j, CVAL) = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EValueLabel, GData.GDeclaration.EMessagesValueLabel.CompleteAccount)
+                            XTab.Value(j, CVAL) = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDSpecialTranslation, GDeclaration.EAccSystem.ESTComm)
                             j = j + 1
                             XTab.Value(j, CVALBOUND) = "SYS_ACC_BED"
-                            XTab.Value(j, CVAL) = GGlobal.MMessage.FindMessage(GData.GDeclaration.MessagesType.EValueLabel, GData.GDeclaration.EMessagesValueLabel.BedId)
+                            XTab.Value(j, CVAL) = GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDSpecialTranslation, GDeclaration.EAccSystem.ESTBed)
                         End If
 
                         If TranslationTable Then
@@ -828,7 +828,7 @@ Friend Class frmTranslation
 	Private Sub frmTranslation_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 		If Modify Then
 			' Answering No cancels the close and keeps the form open with its edits.
-			If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.TYesNo) = MsgBoxResult.No Then
+			If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
 				e.Cancel = True
 				Exit Sub
 			End If

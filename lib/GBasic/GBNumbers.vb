@@ -40,6 +40,14 @@ Public Class GBDouble
         Return mIsNull
     End Function
 
+    ''' <summary>
+    ''' Value read as a number of the culture CultureName (its separators, sign and currency
+    ''' symbol); text that is no number there throws.
+    ''' </summary>
+    Public Shared Function StringToDouble(ByVal Value As String, ByVal CultureName As String) As Double
+        Return Double.Parse(Value, NumberStyles.Any, CultureInfo.GetCultureInfo(CultureName))
+    End Function
+
     Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         If DoubleIsNull() Then Return "NULL"
         Return Value.ToString("R", CultureInfo.InvariantCulture)

@@ -16,7 +16,7 @@ Public Class GError
     ''' <summary>
     ''' The error whose text is message Code of Domain in the catalogue MMessage.
     ''' </summary>
-    Public Sub Init(ByVal MMessage As GMMessage, ByVal Domain As Integer, ByVal Code As Integer, Optional ByVal Level As GDeclaration.EErrorLevel = GDeclaration.EErrorLevel.ELError, Optional ByVal ClassName As String = "", Optional ByVal Method As String = "", Optional ByVal Info As String = "", Optional ByVal System As String = "", Optional ByVal ErrNumber As Integer = 0, Optional ByVal Source As String = "")
+    Public Sub Init(ByVal MMessage As GMMessage, ByVal Domain As Integer, Optional ByVal Code As Integer = 0, Optional ByVal Level As GDeclaration.EErrorLevel = GDeclaration.EErrorLevel.ELError, Optional ByVal ClassName As String = "", Optional ByVal Method As String = "", Optional ByVal Info As String = "", Optional ByVal System As String = "", Optional ByVal ErrNumber As Integer = 0, Optional ByVal Source As String = "")
         Dim text As String = ""
         If MMessage IsNot Nothing Then text = MMessage.FindMessage(Domain, Code)
         InitWithString(text, Level, ClassName, Method, Info, System, ErrNumber, Source)
