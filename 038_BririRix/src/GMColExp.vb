@@ -787,7 +787,7 @@ ErrorHandler:
         ' connection used by the rest of this class.
         SQLQuery = "SELECT Code, NumberOfRefUnit FROM Unit"
         SQLQuery = SQLQuery & " WHERE CompanyCode " & company.VBtoSQLEgal
-        SQLQuery = SQLQuery & " AND RefUnit=" & CStr(EGRefUnit.eEquival)
+        SQLQuery = SQLQuery & " AND RefUnit=" & CStr(GData.GDeclaration.ERefUnit.Relationship)
         bOK = GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(SQLQuery, Result)
 
         If bOK Then

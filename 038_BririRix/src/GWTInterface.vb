@@ -26,6 +26,11 @@ Friend Module UpgradeSupport
             Return GBasicGBGlobal_definst.GB
         End Get
     End Property
+    Friend ReadOnly Property GU() As GUI.GGUI
+        Get
+            Return GUIGUIGlobal_definst.GU
+        End Get
+    End Property
     Friend ReadOnly Property GA() As GAccount.GGAccount
         Get
             Return GAccount.GAGlobal.GA

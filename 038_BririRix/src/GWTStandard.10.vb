@@ -242,7 +242,7 @@ Partial Class GWTStandard
       req = req & ", SalePaymentDetail as SPD"
     End If
 
-    req = req & " WHERE I.CompanyCode" & VBtoSQLEgal(Line.CompanyCode)
+    req = req & " WHERE I.CompanyCode" & Line.CompanyCode.VBtoSQLEgal()
     req = req & " AND I.Status=" & 2
     ' Without these conditions the added table would form a full cross product with Invoice.
     If InvoiceDetail Then

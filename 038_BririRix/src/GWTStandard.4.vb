@@ -206,7 +206,7 @@ Partial Friend Class GWTStandard
                 Case Else
                     ' On an unknown column the error is recorded and False is returned with req
                     ' only partly built, so the caller must not run it.
-                    GGlobal.GGEXPI.Error.InitWithString(GGlobal.MMsg.GetGlobalErrMessage(ERunGlobalErrMsg.ERGEMFieldNotValid, True), GBasic.GDeclaration.EErrorLevel.ENone, "GWTStandard", "MakeQueryMileHisto", GGlobal.MMessage.FindMessage(GBasic.GDeclaration.EMessageTable.EMTError, Col.RefInfo_Code))
+                    GGlobal.GGEXPI.Error.InitWithString(GGlobal.MMsg.GetGlobalErrMessage(ERunGlobalErrMsg.ERGEMFieldNotValid, True), GBasic.GDeclaration.EErrorLevel.ENone, "GWTStandard", "MakeQueryMileHisto", GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDRefInfo, Col.RefInfo_Code))
                     MakeQueryMileHisto = False
                     Exit Function
             End Select

@@ -108,7 +108,7 @@ Partial Friend Class GWTStandard
                         GGlobal.MMsg.GetGlobalErrMessage( _
                             ERunGlobalErrMsg.ERGEMFieldNotValid, True), , "GWTStandard", _
                         "MakeQueryClient", _
-                        GGlobal.MMessage.FindMessage(GDeclaration.EReturnMessageCategory.ERMCRefInfoCode, ColExp.RefInfo_Code))
+                        GGlobal.MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDRefInfo, ColExp.RefInfo_Code))
                     Exit Function
             End Select
             If GGlobal.MRefInfo.IsDBRefInfo(ColExp.RefInfo_Code) Then

@@ -142,6 +142,7 @@ Partial Friend Class GWTStandard
 						If [Return] Then
 							[Return] = BuildCCs(Line, Limit, GDataGDGlobal_definst.GD.BaseType, GroupCCList)
 						End If
+#If AccountingVersion Then
 					Case GDeclaration.EExportType.EETSaleCTNum
 						[Return] = MakeQuerySaleCTNum(Line, Limit, TableExp.WorkingDate, Query)
 						If [Return] Then
@@ -159,6 +160,7 @@ Partial Friend Class GWTStandard
 						If [Return] Then
 							[Return] = BuildCCs(Line, Limit, GDataGDGlobal_definst.GD.BaseType, GroupCCList)
 						End If
+#End If
 					Case GDeclaration.EExportType.EEVoucher
 						[Return] = MakeQueryVoucher(Line, Limit, TableExp.WorkingDate, Query)
 						If [Return] Then

@@ -428,28 +428,28 @@ Friend Class frmColExp
 
     GcmbOperation.DatabaseName = GGlobal.GGEXPI.MMessage.Source
     GcmbOperation.Language = UpgradeSupport.GBasicGBGlobal_definst.GB.Language
-    GcmbOperation.Domain = GDeclaration.EDomain.EDOperation
+    GcmbOperation.Domain = GDeclaration.EGGEXPDomain.EGGEXPDOperation
   End Sub
 
   Private Sub loadGcmbSort()
 
     GcmbSort.DatabaseName = GGlobal.GGEXPI.MMessage.Source
     GcmbSort.Language = UpgradeSupport.GBasicGBGlobal_definst.GB.Language
-    GcmbSort.Domain = GDeclaration.EDomain.EDSort
+    GcmbSort.Domain = GDeclaration.EGGEXPDomain.EGGEXPDSort
   End Sub
 
   Private Sub loadGcmbLateFunction()
 
     GcmbLateFunction.DatabaseName = GGlobal.GGEXPI.MMessage.Source
     GcmbLateFunction.Language = UpgradeSupport.GBasicGBGlobal_definst.GB.Language
-    GcmbLateFunction.Domain = GDeclaration.EDomain.EDLateFunction
+    GcmbLateFunction.Domain = GDeclaration.EGGEXPDomain.EGGEXPDLateFunction
   End Sub
 
   Private Sub loadGcmbEarlyFunction()
     
     GcmbEarlyFunction.DatabaseName = GGlobal.GGEXPI.MMessage.Source
     GcmbEarlyFunction.Language = UpgradeSupport.GBasicGBGlobal_definst.GB.Language
-    GcmbEarlyFunction.Domain = GDeclaration.EDomain.EDEarlyFunction
+    GcmbEarlyFunction.Domain = GDeclaration.EGGEXPDomain.EGGEXPDEarlyFunction
   End Sub
 
   Private Sub UpdateContext()

@@ -271,7 +271,7 @@ Partial Class frmLimit
         'mskCode
         '
         Me.mskCode.BackColor = System.Drawing.SystemColors.Window
-        Me.mskCode.BorderStyle = CType(1, Short)
+        Me.mskCode.BorderStyle = CType(1, System.Windows.Forms.BorderStyle)
         Me.mskCode.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.mskCode.FontBold = False
         Me.mskCode.FontSize = CType(10, Short)

@@ -197,21 +197,21 @@ L0:
                 Limit.CompanyCode.Value = GGlobal.GGEXPI.Company.Code.Value
                 Limit.Code.Value = Me.mskCode.Text
 
-                Rst = Limit.AddNew()
+                Rst = Limit.AddNew(False)
             Else
-                Rst = Limit.Update()
+                Rst = Limit.Update(False)
             End If
 
         End If
 
-        If Rst Then Rst = GGlobal.MLimitCriteria.DeleteAllCriteriaFromLimit(Limit)
+        If Rst Then Rst = GGlobal.MLimitCriteria.DeleteAllCriteriaFromLimit(Limit, False)
 
         If Rst Then
             For i = 1 To Limit.CriteriaList.Count
                 ' Each criterion takes the limit's code here, so criteria added while creating are
                 ' linked to the code that was just entered.
                 Limit.CriteriaList.Item(i).Limit_Code.Value = Limit.Code.Value
-                Rst = GGlobal.MLimitCriteria.AddNew(Limit.CriteriaList.Item(i))
+                Rst = GGlobal.MLimitCriteria.AddNew(Limit.CriteriaList.Item(i), False)
                 If Not Rst Then Exit For
             Next i
         End If
@@ -352,14 +352,9 @@ L0:
     Private Sub FillGridLine(ByRef i As Short)
 
         XTab.Value(i, CCRITERIA) = GGlobal.MMessage.FindMessage(3, Limit.CriteriaList.Item(i + 1).Criteria)
-        XTab.Value(i, CCOMPARISON) = CInt(GGlobal.MLimitCriteria.ConversionComparison(Limit.CriteriaList.Item(i + 1).Comparison))
+        XTab.Value(i, CCOMPARISON) = CInt(Limit.CriteriaList.Item(i + 1).Comparison)
 
-        ' Cash criteria store a limit type that is converted for display. The CVAL value items
-        ' built in InitGrid translate it to text. Other criteria show the raw value.
-        Select Case Limit.CriteriaList.Item(i + 1).RefCriteria.Criteria
-
-            Case ERefCriteria.ERCCashIn, ERefCriteria.ERCCashOut, ERefCriteria.ERCCash
-                XTab.Value(i, CVAL) = GGlobal.MLimitCriteria.ConversionLimitType(Limit.CriteriaList.Item(i + 1).Val.Value)
+        Select Case Limit.CriteriaList.Item(i + 1).Criteria
 
             Case Else
                 XTab.Value(i, CVAL) = Limit.CriteriaList.Item(i + 1).Val.Value

@@ -54,7 +54,7 @@ Public Class GUIDeviceTests
                 Threading.Thread.Sleep(100)
             Next
             Assert.Equal(expected, File.ReadAllText(output))
-            box.Close()
+            box.Dispose()
         Finally
             printer.Stop()
             Directory.Delete(root, True)
