@@ -56,13 +56,13 @@ Friend Class GWTFreeTimeTickets
         End If
 
         If (Res) Then
-            ContractCard = GCardGCGlobal_definst.GC.GetCardComponent(GData.GDeclaration.ECardType.ECTContract)
+            ContractCard = GCardGCGlobal_definst.GC.GetCardComponent(GData.GDeclaration.ECardType.EFREETIME)
             Res = (Not ContractCard Is Nothing)
         End If
 
         'Creates a local managed tariffs cursor
         If (Res) Then
-            Res = ContractCard.GetAllManagementModel(GGlobal.GGEXPI.Company.Code.Value, GData.GDeclaration.ECardType.ECTContract, ManModels)
+            Res = ContractCard.GetAllManagementModel(GGlobal.GGEXPI.Company.Code.Value, GData.GDeclaration.ECardType.EFREETIME, ManModels)
         End If
 
         If (Res) Then

@@ -91,7 +91,7 @@ Partial Friend Class GWTStandard
 				frmWorking.DefInstance.DisplayStatus(GGlobal.MMessage.FindMessage(33, 6) & "...")
 				Select Case TableExp.TypeExp
 					Case GDeclaration.EExportType.EETPaymentOrder
-						[Return] = MakeQueryPaymentOrder(Line, Limit, TableExp.WorkingDate, DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTOperation, Query)
+						[Return] = MakeQueryPaymentOrder(Line, Limit, TableExp.WorkingDate, DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTEncash, Query)
 						If [Return] Then
 							[Return] = DallaBexGGCGlobal_definst.GGC.ExecuteQueryWithResultNoNbr(Query, rds)
 						End If

@@ -88,6 +88,7 @@ Public Module GDeclaration
         EITRide = 5
         EITTicket = 6
         EITInvoiceInfo = 7
+        EITBehalfOfCustomer = 8
     End Enum
 
     Public Enum EIDateMode

@@ -98,6 +98,23 @@ End Class
 Public Class GFindControlDataSki370Answer
     Public ACSkiCustomerType As New GACSkiCustomerType
     Public ACSkiDomainEmit As New GACSkiDomain
+    Public ACSkiValidity As New GACSkiValidity
+End Class
+
+''' <summary>
+''' The ski validity (table ACSkiValidity of the GData database) that a G7 ticket of a company is
+''' linked to (table ACSkiValidityLink).
+''' </summary>
+Public Class GACSkiValidity
+    Public SDInternalRef As Integer
+
+    Public Function Find(ByVal CompanyCode As GBasic.GBString, ByVal TicketCode As String) As Boolean
+        Dim result As GBasic.GMDBResultSet = Nothing
+        If Not GACSkiDB.FindRow("SELECT v.SDInternalRef FROM ACSkiValidity v INNER JOIN ACSkiValidityLink l ON l.SDInternalRef = v.SDInternalRef " &
+                                "WHERE l.CompanyCode = ? AND l.TicketCode = ?", result, CompanyCode.Value, TicketCode) Then Return False
+        SDInternalRef = CInt(result.rdoColumns("SDInternalRef").Value)
+        Return True
+    End Function
 End Class
 
 Friend Module GACSkiDB

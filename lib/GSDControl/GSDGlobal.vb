@@ -156,6 +156,19 @@ Public Class GGSDControl
     End Function
 
     ''' <summary>
+    ''' The SD370 control data of a G7 ticket code (code and usage, e.g. AB1) of a company: its
+    ''' ski customer type and its ski validity. False (Answer unchanged) when either is missing.
+    ''' The four answers of the other control systems are not filled here.
+    ''' </summary>
+    Public Function FindControlDataFromG7(ByVal CompanyCode As GBasic.GBString, ByVal TicketCode As GBasic.GBString, ByRef Answer1 As Object, ByRef Answer2 As Object, ByRef Answer3 As Object, ByRef Answer4 As Object, ByRef Answer As GFindControlDataSki370Answer) As Boolean
+        Dim found As New GFindControlDataSki370Answer
+        If Not found.ACSkiCustomerType.Find(CompanyCode, TicketCode.Value) Then Return False
+        If Not found.ACSkiValidity.Find(CompanyCode, TicketCode.Value) Then Return False
+        Answer = found
+        Return True
+    End Function
+
+    ''' <summary>
     ''' A keycard number written chip-serial-check (after an optional tag and _), e.g. 1-1234567-3:
     ''' True when chip and serial are numbers and check is their Luhn digit; ChipId, SerialNumber
     ''' and Luhn are then set from it.

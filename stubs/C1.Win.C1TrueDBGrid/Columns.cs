@@ -16,7 +16,7 @@ namespace C1.Win.C1TrueDBGrid
         HighlightRowRaiseCell = 4, NoMarquee = 5, FloatingEditor = 6, DottedRowBorder = 7
     }
 
-    public enum RowSizingEnum { None = 0, AllRows = 1, IndividualRows = 2 }
+    public enum RowSizingEnum { None = 0, False = 0, AllRows = 1, IndividualRows = 2 }
 
     public enum PresentationEnum { Normal = 0, RadioButton = 1, ComboBox = 2, SortedComboBox = 3, CheckBox = 4 }
 
