@@ -163,6 +163,7 @@ Public Module GDeclaration
         EGUNewValue
         EGUOldValue
         EGUPrintingFailed
+        EGUDeleteImpossible
     End Enum
 
 

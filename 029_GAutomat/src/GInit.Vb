@@ -8,7 +8,7 @@ Friend Class GInit
     Public Function Init(ByVal ConfigAutomat As GConfigAutomat) As Boolean
         Dim bOK As Boolean
 
-        MyTrace = New SelraLia.GTrace(SelraLia.TraceSourceEnum.GGAutomat)
+        MyTrace = New SelraLia.GTrace(SelraLia.TraceSourceEnum.GAutomat)
 
         Trace(SelraLia.TraceLevel.Info, "GAutomat is starting")
 

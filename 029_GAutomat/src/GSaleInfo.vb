@@ -1252,7 +1252,7 @@ Public Class GSaleInfo
 
         UpgradeSupport.GC.GetMoreInfoCode(CardMoreInfo, CodeMoreInfo)
 
-        Request.AddMoreInfo(UpgradeSupport.GD.Ui.CompanyCode.Value, CodeMoreInfo.Value, Info)
+        Request.AddMoreInfo(GGlobal.UI.CompanyCode.Value, CodeMoreInfo.Value, Info)
     End Sub
 
     Private Function AddMoreInfoCard(ByVal SOpe As GSOperation) As Boolean

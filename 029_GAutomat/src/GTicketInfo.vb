@@ -534,7 +534,7 @@ Public Class GTicketInfo
         ' The deposit flag comes from the cash desk setting, not from the product.
         _Deposit = UI.CashDesk.AutomatForceDeposit.Value
 
-        If _Ticket.PriceMode <> GD.GDeclaration.ETicketPriceMode.IdAutomaticTicketPrice Then
+        If _Ticket.PriceMode <> GData.GDeclaration.ETicketPriceMode.IdAutomaticTicketPrice Then
             LogError("Ticket price mode is not automatic " & PriceGroupTicketId)
             Return False
         End If
@@ -633,7 +633,7 @@ Public Class GTicketInfo
             Return False
         End If
 
-        defaultSupport = GD.GPrintSupport.FindValidPrintSupport(ticket.Support_CompanyCode.Value, ticket.Support_Code.Value, 0)
+        defaultSupport = GData.GPrintSupport.FindValidPrintSupport(ticket.Support_CompanyCode.Value, ticket.Support_Code.Value, 0)
 
         ' An unknown support counts as a keycard, so the product is not refused for it.
         If defaultSupport Is Nothing Then
@@ -822,7 +822,7 @@ Public Class GTicketInfo
                 ._Ticket = tkTicket
                 ' Reduction links are treated as optional, so they may be dropped rather than
                 ' blocking the sale.
-                ._LinkOptional = (tkType = GD.GDeclaration.ELinkTicketType.LTTOptional Or tkType = GD.GDeclaration.ELinkTicketType.LTTReduction)
+                ._LinkOptional = (tkType = GData.GDeclaration.ELinkTicketType.LTTOptional Or tkType = GData.GDeclaration.ELinkTicketType.LTTReduction)
                 ' The flag returned by the lookup is inverted here: when it is set the product is
                 ' not printed apart, and a non-printable product is never printed apart.
                 ._bPrintApart = Not bPrintApart.Value And tkTicket.Printable.Value
@@ -1015,7 +1015,7 @@ Public Class GTicketInfo
             ' Keeps scanning after a photo entry: the first photo entry whose code equals
             ' MoreInfoPhotoControl wins, otherwise the last photo entry found is returned.
             If Not bMIPhoto Then
-                If MoreInfo.MIType = GD.GDeclaration.EMoreInfoType.EMITPhoto Then
+                If MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.EMITPhoto Then
                     bMIPhoto = MoreInfo.Code.Value = MoreInfoPhotoControl
                     result = MoreInfo.Code.Value
                     mandatory = miOptional.Value
@@ -1044,11 +1044,11 @@ Public Class GTicketInfo
         ' The rule picks which date the sale is checked against: the requested validity start, the
         ' computed validity end, or the current date and hour.
         Select Case _Ticket.SaleValidityRule
-            Case GD.GDeclaration.ESaleValidityRule.SVRStart
+            Case GData.GDeclaration.ESaleValidityRule.SVRStart
                 result = _Ticket.ValidateSale(d)
                 traceS = "StartValidityDate=" & d.Value
 
-            Case GD.GDeclaration.ESaleValidityRule.SVREnd
+            Case GData.GDeclaration.ESaleValidityRule.SVREnd
                 ' If the end date cannot be computed or is null, result stays True and the sale is
                 ' allowed.
                 bStatus = _Ticket.CalculateStopValidityDateInPG(_PriceGroup, d, _Usage, dateS)

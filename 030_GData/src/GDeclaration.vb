@@ -767,6 +767,10 @@ Public Module GDeclaration
         EMITDateTime
         ''' <summary>Boolean</summary>
         EMITBoolean
+        EMITAddress
+        EMITCity
+        EMITState
+        EMITKeyCardNumber
     End Enum
 
     ''' <summary>

@@ -97,7 +97,7 @@ Partial Public Class GImporter
                             GTick.Tax_CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                             GTick.TaxCode.Value = DEFTAXCODE
                         End If
-                        GTick.TType = GData.GDeclaration.ETicketType.Product
+                        GTick.TType = GData.GDeclaration.ETicketType.ETTSimpleTicket
                         GTick.Unit_Code.Value = DTick.Unit_Code.Value
                         GTick.Unit_CompanyCode.Value = DTick.Unit_CompanyCode.Value
                         GTick.Valid.Value = Prod.Active
@@ -118,7 +118,7 @@ Partial Public Class GImporter
                                     GTick.Calendar_Code.Value = GCalendar.Code.Value
                                     GTick.Calendar_CompanyCode.Value = GCalendar.CompanyCode.Value
                                     GTick.Calendar_Type.Value = GCalendar.CType
-                                    GTick.SaleValidityRule = GData.GDeclaration.ESaleValidityRule.Date
+                                    GTick.SaleValidityRule = GData.GDeclaration.ESaleValidityRule.ESVRSaleDate
                                 End If
                             End If
                         End If
@@ -127,13 +127,13 @@ Partial Public Class GImporter
                         If TypeOf Prod Is InventoryService.TicketProduct Then
                             Dim GUnit As New GData.GUnit
                             GTick.EndSeason.Value = True ' end of calendar season
-                            GTick.ValidityDateType = GData.GDeclaration.EValidityDateMode.AbsoluteDate
+                            GTick.ValidityDateType = GData.GDeclaration.EValidityDateMode.EVDMFixedDate
                             If GGlobal.MyGdata.GD.FindUnit(GTick.Unit_CompanyCode, GTick.Unit_Code, GUnit) Then
                                 ' A unit with a reference unit makes validity relative. For
                                 ' example, RefUnit day with NumberOfRefUnit 3 gives a 3-day
                                 ' duration.
-                                If GUnit.RefUnit <> GData.GDeclaration.ERefUnit.None Then
-                                    GTick.ValidityDateType = GData.GDeclaration.EValidityDateMode.RelativeDate ' relative date
+                                If GUnit.RefUnit <> GData.GDeclaration.ERefUnit.ERUNone Then
+                                    GTick.ValidityDateType = GData.GDeclaration.EValidityDateMode.EVDMUnit ' relative date
                                     GTick.Duration = GUnit.NumberOfRefUnit
                                     GTick.DurationUnit = GUnit.RefUnit
                                 End If
@@ -162,8 +162,8 @@ Partial Public Class GImporter
                             ' The first product with a usable sort order switches sorting on for
                             ' the company's presentation and saves it once. Later products find it
                             ' already on.
-                            If Not DataPres.SortOrder = GData.GDeclaration.ESortOrder.On Then
-                                DataPres.SortOrder = GData.GDeclaration.ESortOrder.On
+                            If Not DataPres.SortOrder = GData.GDeclaration.ESortOrder.ESOCustom Then
+                                DataPres.SortOrder = GData.GDeclaration.ESortOrder.ESOCustom
                                 DataPres.Update(True)
                             End If
                             GTick.SortOrder = Prod.SortOrder
@@ -242,17 +242,17 @@ Partial Public Class GImporter
                                         GTick.Calendar_Code.Value = GCalendar.Code.Value
                                         GTick.Calendar_CompanyCode.Value = GCalendar.CompanyCode.Value
                                         GTick.Calendar_Type.Value = GCalendar.CType
-                                        GTick.SaleValidityRule = GData.GDeclaration.ESaleValidityRule.Date
+                                        GTick.SaleValidityRule = GData.GDeclaration.ESaleValidityRule.ESVRSaleDate
                                     End If
                                 End If
                             End If
                             If TypeOf Prod Is InventoryService.TicketProduct Then
                                 Dim GUnit As New GData.GUnit
                                 GTick.EndSeason.Value = True ' end of calendar season
-                                GTick.ValidityDateType = GData.GDeclaration.EValidityDateMode.AbsoluteDate
+                                GTick.ValidityDateType = GData.GDeclaration.EValidityDateMode.EVDMFixedDate
                                 If GGlobal.MyGdata.GD.FindUnit(GTick.Unit_CompanyCode, GTick.Unit_Code, GUnit) Then
-                                    If GUnit.RefUnit <> GData.GDeclaration.ERefUnit.None Then
-                                        GTick.ValidityDateType = GData.GDeclaration.EValidityDateMode.RelativeDate ' relative date
+                                    If GUnit.RefUnit <> GData.GDeclaration.ERefUnit.ERUNone Then
+                                        GTick.ValidityDateType = GData.GDeclaration.EValidityDateMode.EVDMUnit ' relative date
                                         GTick.Duration = GUnit.NumberOfRefUnit
                                         GTick.DurationUnit = GUnit.RefUnit
                                     End If
@@ -279,8 +279,8 @@ Partial Public Class GImporter
                             End If
 
                             If Prod.SortOrderSpecified AndAlso Prod.SortOrder < 2147483647L Then
-                                If Not DataPres.SortOrder = GData.GDeclaration.ESortOrder.On Then
-                                    DataPres.SortOrder = GData.GDeclaration.ESortOrder.On
+                                If Not DataPres.SortOrder = GData.GDeclaration.ESortOrder.ESOCustom Then
+                                    DataPres.SortOrder = GData.GDeclaration.ESortOrder.ESOCustom
                                     DataPres.Update(True)
                                 End If
                                 GTick.SortOrder = Prod.SortOrder
@@ -364,7 +364,7 @@ Partial Public Class GImporter
                 Return GData.GDeclaration.ETicketPriceMode.Iso
             End If
         End If
-        Return GData.GDeclaration.ETicketPriceMode.Undefined
+        Return GData.GDeclaration.ETicketPriceMode.ETPMNone
     End Function
 
     ''' <summary>Import of package products and saving package informations</summary>
@@ -479,7 +479,7 @@ Partial Public Class GImporter
                     ' Items are linked as free, with the quantity taken from the package item. A
                     ' link failure stops the import through the caller.
                     Dim ret As Boolean = GTicket.LinkTicket(GLinkedTicket, _
-                                                           GData.GDeclaration.ELinkTicketType.Free, _
+                                                           GData.GDeclaration.ELinkTicketType.ELTTOptional, _
                                                            New GBasic.GBBoolean(False), _
                                                            New GBasic.GBBoolean(DefPriceFlag), _
                                                            New GBasic.GBBoolean(False), _
@@ -568,7 +568,7 @@ Partial Public Class GImporter
     Private Function AdditionalProductType(ByVal DTAType As InventoryService.AdditionalProductUsageEnum) As GData.GDeclaration.ELinkTicketType
         Select Case DTAType
             Case InventoryService.AdditionalProductUsageEnum.Free
-                Return GData.GDeclaration.ELinkTicketType.Free
+                Return GData.GDeclaration.ELinkTicketType.ELTTOptional
             Case InventoryService.AdditionalProductUsageEnum.Merchandize
                 Return GData.GDeclaration.ELinkTicketType.Merchandize
             Case InventoryService.AdditionalProductUsageEnum.TicketProduct

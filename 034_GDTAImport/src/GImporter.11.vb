@@ -42,7 +42,7 @@ Partial Public Class GImporter
                     If actualLtick.Ltick.CompanyCode.Value = loopSupport.Ticket_CompanyCode.Value AndAlso
                       actualLtick.Ltick.Code.Value = loopSupport.Ticket_Code.Value AndAlso
                         actualLtick.Ltick.MinUnit = loopSupport.Ticket_MinUnit.Value And
-                        actualLtick.Loptional <> GDeclaration.ELinkTicketType.Fixed Then
+                        actualLtick.Loptional <> GData.GDeclaration.ELinkTicketType.ELTTMandatory Then
                         ' When several links match, the last matching support in Supports is used.
                         SupportServer = loopSupport
                         isAdditionalProduct = False
@@ -96,18 +96,18 @@ Partial Public Class GImporter
                         'Se lo trovo verifico che lo scontrino ce l'abbia altrimenti lo linko
                         listVarSupp = New List(Of GSupport)
                         foundSup = False
-                        LTB = supp.FindAllSupports(GDeclaration.ETicketSupportType.VariableQuestion, listVarSupp)
+                        LTB = supp.FindAllSupports(GData.GDeclaration.ETicketSupportType.VariableQuestion, listVarSupp)
                         For Each l1 As GSupport In listVarSupp
                             If l1.Code.Value = codSupp Then foundSup = True
                         Next
                         ' Link the variable question only if the ticket lacks it, to avoid a
                         ' duplicate link.
                         If foundSup = False Then
-                            supp.LinkSupport(GDeclaration.ETicketSupportType.VariableQuestion, New GBasic.GBString(codCom), New GBasic.GBString(codSupp), False)
+                            supp.LinkSupport(GData.GDeclaration.ETicketSupportType.VariableQuestion, New GBasic.GBString(codCom), New GBasic.GBString(codSupp), False)
                         End If
                         supp.Support_Code.Value = codSupp
                         supp.Support_CompanyCode.Value = codCom
-                        supp.Update()
+                        supp.Update(True)
                     End If
                 End If
             End If

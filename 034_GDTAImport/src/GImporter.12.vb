@@ -59,7 +59,7 @@ Partial Public Class GImporter
                 ' unsupported product type.
                 If Not CheckPackage(ContCat, cat, Pack, True) Then
                     Dim errmsg As String = GGlobal.MMessage.FindMessage(MsgNumber.ImportMsg, 57) + " (" + Prod.GetType.FullName + ")" + " : " + Me.GetLocText(Prod.Name)
-                    GGlobal.GDTAI.Error.InitWithString(errmsg, GError.EErrorLevel.ELError, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
+                    GGlobal.GDTAI.Error.InitWithString(errmsg, GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
                     RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                     GGlobal.Trace.Print(SelraLia.TraceLevel.Error, errmsg)
                     RaiseEvent MessageEvent(errmsg)
@@ -71,7 +71,7 @@ Partial Public Class GImporter
                 CodeStr = New GBasic.GBString(GGBasic.FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(Prod.Id)))
             Else
                 Dim errmsg As String = GGlobal.MMessage.FindMessage(MsgNumber.ImportMsg, 57) + " (" + Prod.GetType.FullName + ")" + " : " + Me.GetLocText(Prod.Name)
-                GGlobal.GDTAI.Error.InitWithString(errmsg, GError.EErrorLevel.ELError, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
+                GGlobal.GDTAI.Error.InitWithString(errmsg, GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
                 RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                 GGlobal.Trace.Print(SelraLia.TraceLevel.Error, errmsg)
                 RaiseEvent MessageEvent(errmsg)
@@ -94,7 +94,7 @@ Partial Public Class GImporter
         ' Exactly one product type must match; none or several reject the product. These
         ' collections are indexed from 1.
         If ColProdType.Count <> 1 Then
-            GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 4), GError.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
+            GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 4), GBasic.GDeclaration.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
             GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             ErrCpt = ErrCpt + 1
@@ -135,7 +135,7 @@ Partial Public Class GImporter
                 End If
                 T = New DTicket
                 If GCT.Count = 0 Then
-                    GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 5), GError.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
+                    GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 5), GBasic.GDeclaration.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
                     GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                     ErrCpt = ErrCpt + 1
@@ -172,7 +172,7 @@ Partial Public Class GImporter
                 End If
             End If
             If GCT.Count = 0 Then
-                GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 5), GError.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
+                GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 5), GBasic.GDeclaration.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
                 GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                 RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                 ErrCpt = ErrCpt + 1
@@ -236,14 +236,14 @@ Partial Public Class GImporter
         End If
 
         If Val Is Nothing Then
-            GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 55), GError.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
+            GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 55), GBasic.GDeclaration.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
             GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message + " (" + Me.GetLocText(Prod.Name) + ")")
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             ErrCpt = ErrCpt + 1
             Return New GGenericCollection(Of DTicket)
         End If
         If Val.Count <> 1 Then
-            GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 6), GError.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
+            GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 6), GBasic.GDeclaration.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
             GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             ErrCpt = ErrCpt + 1
@@ -314,7 +314,7 @@ Partial Public Class GImporter
                         Return New GGenericCollection(Of DTicket)
                     End If
                     If PG.Count = 0 Then
-                        GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 7), GError.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
+                        GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 7), GBasic.GDeclaration.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
                         GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                         RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                         ErrCpt = ErrCpt + 1
@@ -341,7 +341,7 @@ Partial Public Class GImporter
                     Return New GGenericCollection(Of DTicket)
                 End If
                 If PG.Count = 0 Then
-                    GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 7), GError.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
+                    GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 7), GBasic.GDeclaration.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, Me.GetLocText(Prod.Name), "", 0)
                     GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
                     ErrCpt = ErrCpt + 1
@@ -383,13 +383,13 @@ Partial Public Class GImporter
                     ' Every ticket in St, whatever its own price category, is linked to each price
                     ' category's group.
                     For Each T In St
-                        G.LinkTicket(T)
+                        G.LinkTicket(T, True)
                     Next
                 Next
             Else
                 If (GetMainProductGroup(ContCat, G)) Then
                     For Each T1 In St
-                        G.LinkTicket(T1)
+                        G.LinkTicket(T1, True)
                     Next
                 End If
             End If
@@ -473,7 +473,7 @@ Partial Public Class GImporter
         ' Tickets are returned even when not persisted; only the linking is skipped.
         If PersistanceDone Then
             For Each T1 In St
-                G.LinkTicket(T1)
+                G.LinkTicket(T1, True)
             Next
         End If
         Return St
@@ -530,7 +530,7 @@ Partial Public Class GImporter
     Private Function CheckCatalog(ByVal ContractorId As String, ByVal Cat As GWSDTACommon.Catalog) As Boolean
 
         If Cat Is Nothing Then
-            GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 9), GError.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
+            GGlobal.GDTAI.Error.InitWithString(MMessage.FindMessage(MsgNumber.ImportMsg, 9), GBasic.GDeclaration.EErrorLevel.EHSmallWarning, Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name)
             GGlobal.Trace.Print(SelraLia.TraceLevel.Error, MMessage.FindMessage(MsgNumber.ImportMsg, 9))
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             Return False

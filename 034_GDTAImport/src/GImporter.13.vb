@@ -72,7 +72,7 @@ Partial Public Class GImporter
                     End If
                     curr.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                     TransfertCurrency(con, curr)
-                    curr.AddNew()
+                    curr.AddNew(True)
                 Else
                     TransfertCurrency(con, curr)
                 End If
@@ -80,14 +80,14 @@ Partial Public Class GImporter
                 GGlobal.MyGdata.GD.MainCurrency = curr
                 ' Also stored in the configuration so the choice persists.
                 GGlobal.MyGdata.GD.GDConfig.MainCurrency_Code.Value = curr.Code.Value
-                GGlobal.MyGdata.GD.GDConfig.Update()
+                GGlobal.MyGdata.GD.GDConfig.Update(True)
 
                 ' This external reference is what sends later runs into the ElseIf branch below.
                 ' It is built from the contractor id and the ISO code, and it must be saved with
                 ' the currency.
                 GGlobal.MyGdata.GD.MainCurrency.ExternalRef.Value = GBasic.GGBasic.FormatId(New GBasic.GBString(Contractor.Id), GGlobal.MyGdata.GD.MainCurrency.CodeIso)
 
-                ret = GGlobal.MyGdata.GD.MainCurrency.Update
+                ret = GGlobal.MyGdata.GD.MainCurrency.Update(True)
                 If ret = False Then
                     GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
@@ -97,7 +97,7 @@ Partial Public Class GImporter
                 Me.DefaultCurrency = CurrCode.Value
             ElseIf con.CurrencyCode.ToString = GGlobal.MyGdata.GD.MainCurrency.CodeIso.Value Then
                 TransfertCurrency(con, GGlobal.MyGdata.GD.MainCurrency)
-                ret = GGlobal.MyGdata.GD.MainCurrency.Update()
+                ret = GGlobal.MyGdata.GD.MainCurrency.Update(True)
                 If ret = False Then
                     GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                     RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
@@ -207,9 +207,9 @@ Partial Public Class GImporter
                 End If
                 ' The existing label for the language is removed first, so the label is replaced
                 ' rather than duplicated. If removal fails, no new label is added.
-                ret = Ticket.DeleteLocalizedLabel(lang)
+                ret = Ticket.DeleteLocalizedLabel(lang, True)
                 If ret Then
-                    ret = Ticket.AddNewLocalizedLabel(New GData.GLabelView(label, lang))
+                    ret = Ticket.AddNewLocalizedLabel(New GData.GLabelView(label, lang), True)
                 End If
             End If
         Next
@@ -230,16 +230,16 @@ Partial Public Class GImporter
             lang = Nothing
             If GGlobal.TryGetG7Lang(loct2.LanguageCode, lang) Then
                 label = loct2.Text
-                ret = Consumer.DeleteLocalizedLabel(lang)
+                ret = Consumer.DeleteLocalizedLabel(lang, True)
                 If ret Then
-                    ret = Consumer.AddNewLocalizedLabel(New GData.GLabelView(label, lang))
+                    ret = Consumer.AddNewLocalizedLabel(New GData.GLabelView(label, lang), True)
                 End If
             End If
         Next
     End Sub
     Private Sub LabelCustomer(ByVal Consumer As GData.GCustomerType)
         ' If clearing all labels fails, the existing labels are kept and nothing is added.
-        If Consumer.DeleteLocalizedLabels = False Then
+        If Consumer.DeleteLocalizedLabels(True) = False Then
             Return
         End If
 
@@ -251,7 +251,7 @@ Partial Public Class GImporter
             ' unlabelled.
             msg = GetMessage(GImporter_Text.LblNone, lang)
             If msg <> "" Then
-                ret = Consumer.AddNewLocalizedLabel(New GData.GLabelView(msg, lang))
+                ret = Consumer.AddNewLocalizedLabel(New GData.GLabelView(msg, lang), True)
             End If
         Next
     End Sub
@@ -271,9 +271,9 @@ Partial Public Class GImporter
             lang = Nothing
             If GGlobal.TryGetG7Lang(loct.LanguageCode, lang) Then
                 label = loct.Text
-                ret = productType.DeleteLocalizedLabel(lang)
+                ret = productType.DeleteLocalizedLabel(lang, True)
                 If ret Then
-                    ret = productType.AddNewLocalizedLabel(New GData.GLabelView(label, lang))
+                    ret = productType.AddNewLocalizedLabel(New GData.GLabelView(label, lang), True)
                 End If
             End If
         Next
@@ -301,16 +301,16 @@ Partial Public Class GImporter
                 End If
                 label &= loct.Text
 
-                ret = productType.DeleteLocalizedLabel(lang)
+                ret = productType.DeleteLocalizedLabel(lang, True)
                 If ret Then
-                    ret = productType.AddNewLocalizedLabel(New GData.GLabelView(label, lang))
+                    ret = productType.AddNewLocalizedLabel(New GData.GLabelView(label, lang), True)
                 End If
             End If
         Next
     End Sub
 
     Private Sub LabelProductType(ByVal productType As GData.GProductType)
-        If productType.DeleteLocalizedLabels = False Then
+        If productType.DeleteLocalizedLabels(True) = False Then
             Return
         End If
 
@@ -321,7 +321,7 @@ Partial Public Class GImporter
             ' Same pattern with the LblProductType text.
             msg = GetMessage(GImporter_Text.LblProductType, lang)
             If msg <> "" Then
-                ret = productType.AddNewLocalizedLabel(New GData.GLabelView(msg, lang))
+                ret = productType.AddNewLocalizedLabel(New GData.GLabelView(msg, lang), True)
             End If
         Next
     End Sub
@@ -355,9 +355,9 @@ Partial Public Class GImporter
             lang = Nothing
             If GGlobal.TryGetG7Lang(loct.LanguageCode, lang) Then
                 label = loct.Text
-                ret = priceCategory.DeleteLocalizedLabel(lang)
+                ret = priceCategory.DeleteLocalizedLabel(lang, True)
                 If ret Then
-                    ret = priceCategory.AddNewLocalizedLabel(New GData.GLabelView(label, lang))
+                    ret = priceCategory.AddNewLocalizedLabel(New GData.GLabelView(label, lang), True)
                 End If
             End If
         Next
@@ -379,15 +379,15 @@ Partial Public Class GImporter
             lang = Nothing
             If GGlobal.TryGetG7Lang(loct.LanguageCode, lang) Then
                 label = loct.Text
-                ret = Validity.DeleteLocalizedLabel(lang)
+                ret = Validity.DeleteLocalizedLabel(lang, True)
                 If ret Then
-                    ret = Validity.AddNewLocalizedLabel(New GData.GLabelView(label, lang))
+                    ret = Validity.AddNewLocalizedLabel(New GData.GLabelView(label, lang), True)
                 End If
             End If
         Next
     End Sub
     Private Sub LabelValidity(ByVal Validity As GData.GValidity)
-        If Validity.DeleteLocalizedLabels = False Then
+        If Validity.DeleteLocalizedLabels(True) = False Then
             Return
         End If
 
@@ -397,7 +397,7 @@ Partial Public Class GImporter
         For Each lang In [Enum].GetValues(GetType(EListLanguage))
             msg = GetMessage(GImporter_Text.LblNone, lang)
             If msg <> "" Then
-                ret = Validity.AddNewLocalizedLabel(New GData.GLabelView(msg, lang))
+                ret = Validity.AddNewLocalizedLabel(New GData.GLabelView(msg, lang), True)
             End If
         Next
     End Sub

@@ -57,11 +57,11 @@ Partial Public Class GImporter
                 csm.LockContractCustomer.Value = False
                 csm.Valid.Value = True
 
-                Dim ret As Boolean = csm.AddNew()
+                Dim ret As Boolean = csm.AddNew(True)
                 GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MsgSet.Common, Common.EntitiesBase.MsgNr.DefSaleProfile) & " " & csm.Label.Value & " ==> " & ret.ToString)
 
                 ' The company link is made whatever AddNew returned; ret is only traced.
-                csm.LinkCompany(GGlobal.GDTAI.Company, New GBBoolean(True))
+                csm.LinkCompany(GGlobal.GDTAI.Company, New GBBoolean(True), True)
             Else
                 GGlobal.Trace.Print(TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                 RaiseEvent [ErrorEvent](GGlobal.GDTAI.Error)
@@ -106,7 +106,7 @@ Partial Public Class GImporter
         If String.IsNullOrEmpty(CompanyLabel) Then Return False
 
         GGlobal.GDTAI.Company.Name.Value = CompanyLabel
-        Return GGlobal.GDTAI.Company.Update()
+        Return GGlobal.GDTAI.Company.Update(True)
 
     End Function
 
@@ -118,7 +118,7 @@ Partial Public Class GImporter
         ' Returns False when this computer has no cash desk record.
         If cad IsNot Nothing Then
             cad.Label.Value = POS_Name
-            Return cad.Update()
+            Return cad.Update(True)
         Else
             Return False
         End If
@@ -217,10 +217,10 @@ Partial Public Class GImporter
             If gcol.Count = 0 Then
                 ' A code generator failure reports GDTAI.Error, while a lookup failure above
                 ' reports GD.Error.
-                If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.Product, ggr.Code) Then
+                If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.EGTCTYPE, ggr.Code) Then
                     ggr.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                     ggr.ExternalRef.Value = extref.Value
-                    ggr.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GDeclaration.EGroupTypeCode.Product)
+                    ggr.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCTYPE)
                     ggr.Label.Value = GGlobal.MMessage.FindMessage(MsgSet.Common, Common.EntitiesBase.MsgNr.MainProductsGrLabel)
                     ' With several contractors, the contractor name is appended so the main
                     ' product groups can be told apart.
@@ -228,7 +228,7 @@ Partial Public Class GImporter
                         ggr.Label.Value &= GetBracedText(ContCat.Name)
                     End If
                     ' An AddNew failure is only traced and does not stop the import.
-                    Dim res As Boolean = ggr.AddNew()
+                    Dim res As Boolean = ggr.AddNew(True)
                     GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MsgSet.Common, Common.EntitiesBase.MsgNr.MainProductsGr) & " " & ggr.Label.Value & " ==> " & res.ToString)
 
                 Else
@@ -245,7 +245,7 @@ Partial Public Class GImporter
                 If NumberOfContractors > 1 Then
                     ggr.Label.Value &= GetBracedText(ContCat.Name)
                 End If
-                Dim res As Boolean = ggr.Update()
+                Dim res As Boolean = ggr.Update(True)
                 GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MsgSet.Common, Common.EntitiesBase.MsgNr.UpdMainProductsGr) & " " & ggr.Label.Value & " ==> " & res.ToString)
 
             End If
@@ -265,9 +265,9 @@ Partial Public Class GImporter
             If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.ProductInfo, ggr.Code) Then
                 ggr.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                 ggr.ExternalRef.Value = extref.Value
-                ggr.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GDeclaration.EGroupTypeCode.ProductInfo)
+                ggr.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.ProductInfo)
                 ggr.Label.Value = GGlobal.MMessage.FindMessage(MsgSet.Common, Common.EntitiesBase.MsgNr.ProductsInfoGrLabel)
-                Dim res As Boolean = ggr.AddNew()
+                Dim res As Boolean = ggr.AddNew(True)
                 GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MsgSet.Common, Common.EntitiesBase.MsgNr.MainProductsGr) & " " & ggr.Label.Value & " ==> " & res.ToString)
 
             Else
@@ -288,9 +288,9 @@ Partial Public Class GImporter
             If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.ProductInfo, ggr.Code) Then
                 ggr.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                 ggr.ExternalRef.Value = extref.Value
-                ggr.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GDeclaration.EGroupTypeCode.ProductInfo)
+                ggr.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.ProductInfo)
                 ggr.Label.Value = GGlobal.MMessage.FindMessage(MsgSet.Common, Common.EntitiesBase.MsgNr.PaperTicketsGrLabel)
-                Dim res As Boolean = ggr.AddNew()
+                Dim res As Boolean = ggr.AddNew(True)
                 GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MsgSet.Common, Common.EntitiesBase.MsgNr.MainProductsGr) & " " & ggr.Label.Value & " ==> " & res.ToString)
 
             Else
@@ -312,9 +312,9 @@ Partial Public Class GImporter
             If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.ProductInfo, ggr.Code) Then
                 ggr.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                 ggr.ExternalRef.Value = extref.Value
-                ggr.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GDeclaration.EGroupTypeCode.ProductInfo)
+                ggr.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.ProductInfo)
                 ggr.Label.Value = GGlobal.MMessage.FindMessage(MsgSet.Common, Common.EntitiesBase.MsgNr.ControlledGrLabel)
-                Dim res As Boolean = ggr.AddNew()
+                Dim res As Boolean = ggr.AddNew(True)
                 GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MsgSet.Common, Common.EntitiesBase.MsgNr.MainProductsGr) & " " & ggr.Label.Value & " ==> " & res.ToString)
 
             Else
@@ -335,9 +335,9 @@ Partial Public Class GImporter
             If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.ProductInfo, ggr.Code) Then
                 ggr.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                 ggr.ExternalRef.Value = extref.Value
-                ggr.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GDeclaration.EGroupTypeCode.ProductInfo)
+                ggr.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.ProductInfo)
                 ggr.Label.Value = GGlobal.MMessage.FindMessage(MsgSet.Common, Common.EntitiesBase.MsgNr.PackageGrLabel)
-                Dim res As Boolean = ggr.AddNew()
+                Dim res As Boolean = ggr.AddNew(True)
                 GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MsgSet.Common, Common.EntitiesBase.MsgNr.MainProductsGr) & " " & ggr.Label.Value & " ==> " & res.ToString)
 
             Else
@@ -381,7 +381,7 @@ Partial Public Class GImporter
                 gcal.ExternalRef.Value = extref.Value
                 gcal.Label.Value = GetLocText(tp.Name)
                 If String.IsNullOrEmpty(gcal.Label.Value) Then gcal.Label.Value = "Validity Calendar"
-                ret = gcal.AddNew()
+                ret = gcal.AddNew(True)
                 If Not ret Then
                     GGlobal.Trace.Print(TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                     RaiseEvent [ErrorEvent](GGlobal.GDTAI.Error)
@@ -405,7 +405,7 @@ Partial Public Class GImporter
                     period.PeriodType_Code.Value = pt.Code.Value
                     ' A failed period aborts the import; the calendar and any periods already
                     ' added stay in place.
-                    ret = period.AddNew()
+                    ret = period.AddNew(True)
                     If Not ret Then
                         GGlobal.Trace.Print(TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                         RaiseEvent [ErrorEvent](GGlobal.GDTAI.Error)

@@ -224,7 +224,7 @@ Partial Public Class GImporter
             Dim dtp As New GDataPresentation
             ' The price presentation must load first, because its sort direction may be
             ' changed and saved inside the loop.
-            If dtp.Find(GGlobal.GDTAI.Company.Code.Value, GDeclaration.EDataType.PRPRICE) = False Then 'we init the dta instance of presentation 
+            If dtp.Find(GGlobal.GDTAI.Company.Code.Value, GData.GDeclaration.EDataType.EDTPriceCategory) = False Then 'we init the dta instance of presentation 
                 GGlobal.Trace.Print(TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                 RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                 Return False
@@ -253,10 +253,10 @@ Partial Public Class GImporter
                     Return False
                 End If
                 If colg.Count = 0 Then
-                    If GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GDeclaration.EGroupTypeCode.PRICE, grp.Code.Value) = True Then
+                    If GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.EGTCTARIF, grp.Code.Value) = True Then
                         grp.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                         grp.ExternalRef.Value = ExtRefTmp.Value
-                        grp.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.PRICE)
+                        grp.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCTARIF)
                         If Me.MultiplePriceCategories Then
                             grp.Label.Value = GetLocText(cp.Name)
                             ' With several contractors, the catalogue name in braces keeps the
@@ -267,7 +267,7 @@ Partial Public Class GImporter
                         Else
                             grp.Label.Value = ContCat.Name
                         End If
-                        Result = grp.AddNew
+                        Result = grp.AddNew(True)
                         GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 24) + " " + grp.Label.Value + " ==> " + Result.ToString)
                     Else
                         GGlobal.Trace.Print(TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
@@ -285,7 +285,7 @@ Partial Public Class GImporter
                     Else
                         grp.Label.Value = ContCat.Name
                     End If
-                    Result = grp.Update
+                    Result = grp.Update(True)
                     GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 25) + " " + grp.Label.Value + " ==> " + Result.ToString)
                 End If
                 colpg = GPriceGroup.FindByExternalRef(ExtRefTmp)
@@ -316,15 +316,15 @@ Partial Public Class GImporter
                     Else
                         pg.Label.Value = ContCat.Name
                     End If
-                    pg.Calendar_Type = GData.GDeclaration.ECalendarType.STANDARD
-                    pg.PGType = GDeclaration.EPriceGroupType.RETAILS
+                    pg.Calendar_Type = GData.GDeclaration.ECalendarType.ECATPrice
+                    pg.PGType = GData.GDeclaration.EPriceGroupType.EPGDescribed
                     pg.SortOrder = 0
                     ' A sort order of Integer.MaxValue is treated like an unspecified one, and
                     ' the price group keeps 0. The first real sort order switches the
                     ' presentation to ascending and saves it.
                     If cp.SortOrderSpecified AndAlso cp.SortOrder < Integer.MaxValue Then
-                        If dtp.SortOrder <> GDeclaration.ESortOrder.UP Then
-                            dtp.SortOrder = GDeclaration.ESortOrder.UP
+                        If dtp.SortOrder <> GData.GDeclaration.ESortOrder.ESOCustom Then
+                            dtp.SortOrder = GData.GDeclaration.ESortOrder.ESOCustom
                             dtp.Update(True)
                         End If
                         pg.SortOrder = cp.SortOrder
@@ -333,13 +333,13 @@ Partial Public Class GImporter
                     ' Update after it is what stores the ref. Without that Update, the lookup
                     ' by ref on the next import would find nothing and a second price group
                     ' would be created.
-                    Result = pg.AddNew()
+                    Result = pg.AddNew(True)
                     GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 42) + " " + pg.Label.Value + " [" + cp.Id + "] ==> " + Result.ToString)
                     LabelPriceCategory(pg, cp.Name, ContCat.contractor.Name)
                     Me.TransfertPriceCategory(ContCat, cp, pg)
-                    pg.Update()
+                    pg.Update(True)
                     If Me.GetDefaultSaleProfile(Sp) = True Then
-                        Sp.LinkPriceGroup(pg)
+                        Sp.LinkPriceGroup(pg, True)
                     End If
                 ElseIf colpg.Count = 1 Then
                     pg = colpg(1)
@@ -354,16 +354,16 @@ Partial Public Class GImporter
                     End If
                     pg.SortOrder = 0
                     If cp.SortOrderSpecified AndAlso cp.SortOrder < Integer.MaxValue Then
-                        If dtp.SortOrder <> GDeclaration.ESortOrder.UP Then
-                            dtp.SortOrder = GDeclaration.ESortOrder.UP
+                        If dtp.SortOrder <> GData.GDeclaration.ESortOrder.ESOCustom Then
+                            dtp.SortOrder = GData.GDeclaration.ESortOrder.ESOCustom
                             dtp.Update(True)
                         End If
                         pg.SortOrder = cp.SortOrder
                     End If
-                    Result = pg.Update()
+                    Result = pg.Update(True)
                     LabelPriceCategory(pg, cp.Name, ContCat.contractor.Name)
                     If Me.GetDefaultSaleProfile(Sp) = True Then
-                        Sp.LinkPriceGroup(pg)
+                        Sp.LinkPriceGroup(pg, True)
                     End If
                     GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 43) + " " + pg.Label.Value + " ==> " + Result.ToString)
                 End If
@@ -438,17 +438,17 @@ Partial Public Class GImporter
             pg.Calendar_CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
             pg.Calendar_Code.Value = "STAND"
             pg.Label.Value = ContCat.Name
-            pg.Calendar_Type = GData.GDeclaration.ECalendarType.STANDARD
-            pg.PGType = GDeclaration.EPriceGroupType.RETAILS
+            pg.Calendar_Type = GData.GDeclaration.ECalendarType.ECATPrice
+            pg.PGType = GData.GDeclaration.EPriceGroupType.EPGDescribed
             pg.ExternalRef.Value = GBasic.GGBasic.FormatId(New GBString(ContCat.CatalogId), New GBString(DEFPRICAT))
             pg.SortOrder = 0
-            Result = pg.AddNew()
+            Result = pg.AddNew(True)
             LabelPriceCategory(pg, ContCat.contractor.Name)
             ' Only a catalogue without real price categories gets its default price group
             ' linked to the cash-desk profile.
             If Me.MultiplePriceCategories = False Then
                 If GetDefaultSaleProfile(Sp) = True Then
-                    Sp.LinkPriceGroup(pg)
+                    Sp.LinkPriceGroup(pg, True)
                 End If
             End If
             GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 42) + " " + pg.Label.Value + " ==> " + Result.ToString)
@@ -457,7 +457,7 @@ Partial Public Class GImporter
             LabelPriceCategory(pg, ContCat.contractor.Name)
             If Me.MultiplePriceCategories = False Then
                 If Me.GetDefaultSaleProfile(Sp) = True Then
-                    Sp.LinkPriceGroup(pg)
+                    Sp.LinkPriceGroup(pg, True)
                 End If
             End If
             GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(MSG_USAGE.PRODUCT_MANAGEMENT, 43) + " " + pg.Label.Value + " ==> " + Result.ToString)

@@ -40,7 +40,7 @@ Partial Public Class GImporter
             Dp = New GData.GDataPresentation
             ' Failing to load the company's product-type presentation aborts before any category
             ' is touched.
-            If Not Dp.Find(GGlobal.GDTAI.Company.Code.Value, GData.GDeclaration.EDataType.D_ProductType) Then
+            If Not Dp.Find(GGlobal.GDTAI.Company.Code.Value, GData.GDeclaration.EDataType.EDTProductCategory) Then
                 GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                 RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                 Return False
@@ -94,15 +94,15 @@ Partial Public Class GImporter
                     ' Int32.MaxValue. Otherwise an existing record keeps its stored order.
                     If mCat.SortOrderSpecified AndAlso mCat.SortOrder < Int32.MaxValue Then
                         ' Mise ) jour du Categories Data Presentation
-                        If Dp.SortOrder <> GData.GDeclaration.ESortOrder.S_Categories Then
-                            Dp.SortOrder = GData.GDeclaration.ESortOrder.S_Categories
+                        If Dp.SortOrder <> GData.GDeclaration.ESortOrder.ESOCustom Then
+                            Dp.SortOrder = GData.GDeclaration.ESortOrder.ESOCustom
                             Dp.Update(True)
                         End If
                         Proto.SortOrder = mCat.SortOrder
                     End If
                     ' The AddNew result is only traced. The loop moves on and the function still
                     ' returns True.
-                    mRet = Proto.AddNew
+                    mRet = Proto.AddNew(True)
                     GGlobal.Trace.Print(SelraLia.TraceLevel.Info, GGlobal.MMessage.FindMessage(GBasic.GGBasic.EError.M_Catalogue, 38) & " " & Proto.Label.Value & " [" & mCat.Id & "] ==> " & mRet.ToString)
 
                     ' Labels are written after AddNew, once the record and its code exist.
@@ -116,13 +116,13 @@ Partial Public Class GImporter
                     End If
                     If mCat.SortOrderSpecified AndAlso mCat.SortOrder < Int32.MaxValue Then
                         ' Validate Categories Data Presentation
-                        If Dp.SortOrder <> GData.GDeclaration.ESortOrder.S_Categories Then
-                            Dp.SortOrder = GData.GDeclaration.ESortOrder.S_Categories
+                        If Dp.SortOrder <> GData.GDeclaration.ESortOrder.ESOCustom Then
+                            Dp.SortOrder = GData.GDeclaration.ESortOrder.ESOCustom
                             Dp.Update(True)
                         End If
                         Proto.SortOrder = mCat.SortOrder
                     End If
-                    mRet = Proto.Update
+                    mRet = Proto.Update(True)
                     GGlobal.Trace.Print(SelraLia.TraceLevel.Info, GGlobal.MMessage.FindMessage(GBasic.GGBasic.EError.M_Catalogue, 46) & " " & Proto.Label.Value & " [" & mCat.Id & "] ==> " & mRet.ToString)
 
                     LabelProductType(Proto, mCat.Name)
@@ -157,7 +157,7 @@ Partial Public Class GImporter
                 End If
                 ' The default product type always sorts at 0.
                 Proto.SortOrder = 0
-                mRet = Proto.AddNew
+                mRet = Proto.AddNew(True)
                 GGlobal.Trace.Print(SelraLia.TraceLevel.Info, GGlobal.MMessage.FindMessage(GBasic.GGBasic.EError.M_Catalogue, 38) & " " & Proto.Label.Value & " ==> " & mRet.ToString)
 
                 LabelProductType(Proto)
@@ -169,7 +169,7 @@ Partial Public Class GImporter
                     Proto.Label.Value &= GetBracedText(ContCat.Name)
                 End If
 
-                mRet = Proto.Update
+                mRet = Proto.Update(True)
                 GGlobal.Trace.Print(SelraLia.TraceLevel.Info, GGlobal.MMessage.FindMessage(GBasic.GGBasic.EError.M_Catalogue, 46) & " " & Proto.Label.Value & " ==> " & mRet.ToString)
 
                 LabelProductType(Proto)
@@ -239,7 +239,7 @@ Partial Public Class GImporter
                         End If
                         Proto.SortOrder = 0
 
-                        mRet = Proto.AddNew
+                        mRet = Proto.AddNew(True)
                         GGlobal.Trace.Print(SelraLia.TraceLevel.Info, GGlobal.MMessage.FindMessage(GBasic.GGBasic.EError.M_Catalogue, 38) & " " & Proto.Label.Value & " [" & mProd.Id & "] ==> " & mRet.ToString)
 
                         If cartCat Is Nothing Then
@@ -258,7 +258,7 @@ Partial Public Class GImporter
                             Proto.Label.Value &= GetBracedText(ContCat.Name)
                         End If
 
-                        mRet = Proto.Update
+                        mRet = Proto.Update(True)
                         GGlobal.Trace.Print(SelraLia.TraceLevel.Info, GGlobal.MMessage.FindMessage(GBasic.GGBasic.EError.M_Catalogue, 46) & " " & Proto.Label.Value & " [" & mProd.Id & "] ==> " & mRet.ToString)
 
                         LabelProductType(Proto, mProd.Name)
@@ -300,7 +300,7 @@ Partial Public Class GImporter
             ' Il y a des catégories de consommateurs
             Dp = New GData.GDataPresentation
             ' Failing to load the customer presentation aborts before any consumer category.
-            If Not Dp.Find(GGlobal.GDTAI.Company.Code.Value, GData.GDeclaration.EDataType.D_Customer) Then
+            If Not Dp.Find(GGlobal.GDTAI.Company.Code.Value, GData.GDeclaration.EDataType.EDTConsumerCategory) Then
                 GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                 RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                 Return False
@@ -353,14 +353,14 @@ Partial Public Class GImporter
                     Proto.SortOrder = 0
                     If mCat.SortOrderSpecified AndAlso mCat.SortOrder < Int32.MaxValue Then
                         ' Mise ) jour du Categories Data Presentation
-                        If Dp.SortOrder <> GData.GDeclaration.ESortOrder.S_Categories Then
-                            Dp.SortOrder = GData.GDeclaration.ESortOrder.S_Categories
+                        If Dp.SortOrder <> GData.GDeclaration.ESortOrder.ESOCustom Then
+                            Dp.SortOrder = GData.GDeclaration.ESortOrder.ESOCustom
                             Dp.Update(True)
                         End If
                         Proto.SortOrder = mCat.SortOrder
                     End If
 
-                    mRet = Proto.AddNew
+                    mRet = Proto.AddNew(True)
                     GGlobal.Trace.Print(SelraLia.TraceLevel.Info, GGlobal.MMessage.FindMessage(GBasic.GGBasic.EError.M_Catalogue, 35) & " " & Proto.Label.Value & " [" & mCat.Id & "] ==> " & mRet.ToString)
 
                     LabelCustomer(Proto, mCat.Name)
@@ -376,14 +376,14 @@ Partial Public Class GImporter
                     Proto.SortOrder = 0
                     If mCat.SortOrderSpecified AndAlso mCat.SortOrder < Int32.MaxValue Then
                         ' Update Categories Data Presentation
-                        If Dp.SortOrder <> GData.GDeclaration.ESortOrder.S_Categories Then
-                            Dp.SortOrder = GData.GDeclaration.ESortOrder.S_Categories
+                        If Dp.SortOrder <> GData.GDeclaration.ESortOrder.ESOCustom Then
+                            Dp.SortOrder = GData.GDeclaration.ESortOrder.ESOCustom
                             Dp.Update(True)
                         End If
                         Proto.SortOrder = mCat.SortOrder
                     End If
 
-                    mRet = Proto.Update
+                    mRet = Proto.Update(True)
                     GGlobal.Trace.Print(SelraLia.TraceLevel.Info, GGlobal.MMessage.FindMessage(GBasic.GGBasic.EError.M_Catalogue, 45) & " " & Proto.Label.Value & " [" & mCat.Id & "] ==> " & mRet.ToString)
 
                     LabelCustomer(Proto, mCat.Name)
@@ -432,7 +432,7 @@ Partial Public Class GImporter
             Proto.Label.Value &= GetBracedText(ContCat.Name)
         End If
         Proto.SortOrder = 0
-        mRet = Proto.AddNew
+        mRet = Proto.AddNew(True)
         LabelCustomer(Proto)
         GGlobal.Trace.Print(SelraLia.TraceLevel.Info, GGlobal.MMessage.FindMessage(GBasic.GGBasic.EError.M_Catalogue, 35) & " " & Proto.Label.Value & " ==> " & mRet.ToString)
 
@@ -467,7 +467,7 @@ Partial Public Class GImporter
         If Cat.ValidityCategories IsNot Nothing AndAlso Cat.ValidityCategories.Length > 0 Then
             ' Il y a des catégories de validité
             Dp = New GData.GDataPresentation
-            If Not Dp.Find(GGlobal.GDTAI.Company.Code.Value, GData.GDeclaration.EDataType.D_Validity) Then
+            If Not Dp.Find(GGlobal.GDTAI.Company.Code.Value, GData.GDeclaration.EDataType.EDTValidityCategory) Then
                 GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                 RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                 Return False
@@ -507,7 +507,7 @@ Partial Public Class GImporter
                     Proto.NumberOfRefUnit.Value = Convert.ToDouble(mVCat.ValidityValue)
                     Proto.RefUnit = GetValidityUnit(mVCat.ValueUnit)
 
-                    mRet = Proto.AddNew
+                    mRet = Proto.AddNew(True)
                     GGlobal.Trace.Print(SelraLia.TraceLevel.Info, GGlobal.MMessage.FindMessage(GBasic.GGBasic.EError.M_Catalogue, 33) & " " & Proto.Label.Value & " ==> " & mRet.ToString)
 
                     ' Alimente le ProdsByVal (product ayant la méme validity Cat)
@@ -566,7 +566,7 @@ Partial Public Class GImporter
                     Proto.NumberOfRefUnit.Value = Convert.ToDouble(mVCat.ValidityValue)
                     Proto.RefUnit = GetValidityUnit(mVCat.ValueUnit)
 
-                    Proto.Update()
+                    Proto.Update(True)
                     ' This lookup uses the unit's own ref. It can only match the single validity
                     ' created when no ticket product used the category, so per-product validities
                     ' are not relabelled here.

@@ -99,22 +99,22 @@ Partial Public Class GImporter
     Private Function GetValidityUnit(ByVal DTAunit As ValueUnitEnum) As GData.GDeclaration.ERefUnit
         Select Case DTAunit
             Case ValueUnitEnum.Years
-                Return GDeclaration.ERefUnit.Year
+                Return GData.GDeclaration.ERefUnit.ERUYear
             Case ValueUnitEnum.Months
-                Return GDeclaration.ERefUnit.Month
+                Return GData.GDeclaration.ERefUnit.ERUMonth
             Case ValueUnitEnum.Days
-                Return GDeclaration.ERefUnit.Day
+                Return GData.GDeclaration.ERefUnit.ERUDay
             Case ValueUnitEnum.Hours
-                Return GDeclaration.ERefUnit.Unit
+                Return GData.GDeclaration.ERefUnit.ERUHour
             Case ValueUnitEnum.Minutes
-                Return GDeclaration.ERefUnit.Undefined
+                Return GData.GDeclaration.ERefUnit.ERUNone
             Case ValueUnitEnum.Seconds
-                Return GDeclaration.ERefUnit.Second
+                Return GData.GDeclaration.ERefUnit.ERUSecond
             Case ValueUnitEnum.MeasureUnits
-                Return GDeclaration.ERefUnit.Meter
+                Return GData.GDeclaration.ERefUnit.Meter
             ' Values not listed map to Undefined.
             Case Else
-                Return GDeclaration.ERefUnit.Undefined
+                Return GData.GDeclaration.ERefUnit.ERUNone
         End Select
 
     End Function
@@ -140,15 +140,15 @@ Partial Public Class GImporter
 
         ' Zero years of reference unit.
         unt.NumberOfRefUnit.Value = 0
-        unt.RefUnit = GDeclaration.ERefUnit.Year
-        Dim ris As Boolean = unt.AddNew()
+        unt.RefUnit = GData.GDeclaration.ERefUnit.ERUYear
+        Dim ris As Boolean = unt.AddNew(True)
         GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(CInt(MMessageTopic.trace), CInt(MMessageTrace.ValidityForMerchandiseUnit)) & " " & CStr(unt.Label.Value) & " ==> " & ris.ToString)
 
         Dim val As New GData.GValidity()
         ' The validity reuses the unit's code, which pairs the two records.
         val.Code.Value = unt.Code.Value
         val.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
-        val.Usage = GDeclaration.EValidityUsage.Ticket
+        val.Usage = GData.GDeclaration.EValidityUsage.Ticket
         val.ExternalRef.Value = GGBasic.FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(VALFORMERC))
 
         If ValidityLabel = "" Then
@@ -166,7 +166,7 @@ Partial Public Class GImporter
             End If
         End If
 
-        ris = val.AddNew()
+        ris = val.AddNew(True)
 
         GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(CInt(MMessageTopic.trace), CInt(MMessageTrace.ValidityForMerchandizeValidity)) & " " & val.Label.Value & " ==> " & ris.ToString)
         ' Failures of either AddNew are only traced; True is returned once the code is reserved.
@@ -210,7 +210,7 @@ Partial Public Class GImporter
                     End If
                     ' Periods are added only after AddNew, so the tax record exists before its
                     ' periods. The result of AddNew is only traced.
-                    ris = tax.AddNew()
+                    ris = tax.AddNew(True)
                     GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(CInt(MMessageTopic.trace), CInt(MMessageTrace.DiplayTax)) & " " & tax.Label.Value & " [" & Rate.Id & "] ==> " & ris.ToString)
 
                     For Each RItem As TaxRateItem In Rate.TaxRateItems
@@ -222,7 +222,7 @@ Partial Public Class GImporter
                         Else
                             BNum = New GBasic.GBDouble(CDbl(RItem.TaxRatePercentage * 100))
                         End If
-                        tax.AddNewPeriod(BDate, BNum)
+                        tax.AddNewPeriod(BDate, BNum, True)
                     Next
                 ElseIf TKcol.Count = 1 Then
                     ' The collection is indexed from 1. With more than one tax for the same
@@ -231,7 +231,7 @@ Partial Public Class GImporter
                     tax = TKcol(1)
                     ' Existing periods are deleted and rebuilt from the catalogue, so local edits
                     ' to the periods of an imported tax do not survive a re-import.
-                    ris = tax.DeleteAllPeriod()
+                    ris = tax.DeleteAllPeriod(True)
                     For Each RItem As TaxRateItem In Rate.TaxRateItems
                         BDate = New GBasic.GBDate(RItem.ValidFrom)
                         If RItem.TaxRatePercentage > 1 Then
@@ -239,7 +239,7 @@ Partial Public Class GImporter
                         Else
                             BNum = New GBasic.GBDouble(CDbl(RItem.TaxRatePercentage * 100))
                         End If
-                        tax.AddNewPeriod(BDate, BNum)
+                        tax.AddNewPeriod(BDate, BNum, True)
                     Next
 
                     tax.Label.Value = GetLocText(Rate.Description)
@@ -249,7 +249,7 @@ Partial Public Class GImporter
                     End If
                     ' Periods are replaced before Update, so the label change and the new periods
                     ' go out together.
-                    ris = tax.Update()
+                    ris = tax.Update(True)
                     GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(CInt(MMessageTopic.trace), CInt(MMessageTrace.UpdateTax)) & " " & tax.Label.Value & " [" & Rate.Id & "] ==> " & ris.ToString)
 
                 End If
@@ -308,7 +308,7 @@ Partial Public Class GImporter
                         If NumberOfContractors > 1 Then
                             sup.Label.Value &= GetBracedText(ContCat.Name)
                         End If
-                        ris = sup.AddNew()
+                        ris = sup.AddNew(True)
                         GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(CInt(MMessageTopic.trace), CInt(MMessageTrace.DisplayMedium)) & " " & sup.Label.Value & " [" & TMed.Id & "] ==> " & ris.ToString)
                     ElseIf MedKcol.Count = 1 Then
                         sup = MedKcol(1)
@@ -320,7 +320,7 @@ Partial Public Class GImporter
                         If TMed.Erasable Then
                             DefaultSupport = sup
                         End If
-                        ris = sup.Update()
+                        ris = sup.Update(True)
                     End If
                     ' MakeMediaList copies the support type codes from sup as they stand after
                     ' linkMediaToMediaType, so this order is kept.
@@ -354,7 +354,7 @@ Partial Public Class GImporter
                 sup.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                 sup.ExternalRef.Value = ExtRef.Value
                 sup.Label.Value = DEFMEDIUM
-                ris = sup.AddNew()
+                ris = sup.AddNew(True)
                 DefaultSupport = sup
                 GGlobal.Trace.Print(TraceLevel.Info, GGlobal.MMessage.FindMessage(CInt(MMessageTopic.trace), CInt(MMessageTrace.DisplayMedium)) & " " & sup.Label.Value & " ==> " & ris.ToString)
             ElseIf MedKcol.Count = 1 Then
@@ -400,7 +400,7 @@ Partial Public Class GImporter
             If MediaList.ContainsKey(sid) Then
                 Dim m As MediaLink = MediaList(sid)
 
-                ris = Tick.LinkSupport(GDeclaration.ETicketSupportType.Array, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
+                ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.Array, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
 
                 ' With several media, the primary support is the one of the product's default
                 ' type, or the default medium when no type is given. If several match, the last
@@ -431,7 +431,7 @@ Partial Public Class GImporter
                         ' MediaList is keyed by external medium id, so only entries whose id
                         ' equals their local code are linked here.
                         If curm.Key = curm.Value.Code Then
-                            ris = Tick.LinkSupport(GDeclaration.ETicketSupportType.Array, New GBasic.GBString(curm.Value.CompanyCode), New GBasic.GBString(curm.Value.Code), False)
+                            ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.Array, New GBasic.GBString(curm.Value.CompanyCode), New GBasic.GBString(curm.Value.Code), False)
                         End If
                     Next
                 End If
@@ -448,7 +448,7 @@ Partial Public Class GImporter
         For Each sid As String In mdsupid
             If MediaList.ContainsKey(sid) Then
                 Dim m As MediaLink = MediaList(sid)
-                ris = Tick.LinkSupport(GDeclaration.ETicketSupportType.UsedSupport, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
+                ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.UsedSupport, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
                 ' Unlike sale media, there is no single-medium shortcut: with one medium that
                 ' matches neither the type nor the default, CSupport is not set.
                 If mediatype <> TicketMediaTypeEnum.NONE Then
@@ -464,7 +464,7 @@ Partial Public Class GImporter
         Next
         If mdsupid.Count > 0 Then
             Tick.CRetraining.Value = True
-            Tick.CRetrainingType = GDeclaration.ERetrainingType.Undefined
+            Tick.CRetrainingType = GData.GDeclaration.ERetrainingType.Undefined
             If mdsupid.Count = 1 Then
                 Tick.CVariableSupport.Value = False
             Else
@@ -497,7 +497,7 @@ Partial Public Class GImporter
             If MediaList.ContainsKey(sid) Then
                 Dim m As MediaLink = MediaList(sid)
 
-                ris = Tick.LinkSupport(GDeclaration.ETicketSupportType.Array, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
+                ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.Array, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
 
                 If mdsupid.Count > 1 Then
                     If mediatype <> TicketMediaTypeEnum.NONE Then
@@ -521,7 +521,7 @@ Partial Public Class GImporter
                 If IsReloadMedia Then
                     For Each curm As KeyValuePair(Of String, MediaLink) In MediaList
                         If curm.Key = curm.Value.Code Then
-                            ris = Tick.LinkSupport(GDeclaration.ETicketSupportType.Array, New GBasic.GBString(curm.Value.CompanyCode), New GBasic.GBString(curm.Value.Code), False)
+                            ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.Array, New GBasic.GBString(curm.Value.CompanyCode), New GBasic.GBString(curm.Value.Code), False)
                         End If
                     Next
                 End If
@@ -537,7 +537,7 @@ Partial Public Class GImporter
         For Each sid As String In mdsupid
             If MediaList.ContainsKey(sid) Then
                 Dim m As MediaLink = MediaList(sid)
-                ris = Tick.LinkSupport(GDeclaration.ETicketSupportType.UsedSupport, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
+                ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.UsedSupport, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
                 If mediatype <> TicketMediaTypeEnum.NONE Then
                     If mediatype = m.MediaType Then
                         Tick.CSupport_Code.Value = m.Code
@@ -551,7 +551,7 @@ Partial Public Class GImporter
         Next
         If mdsupid.Count > 0 Then
             Tick.CRetraining.Value = True
-            Tick.CRetrainingType = GDeclaration.ERetrainingType.Undefined
+            Tick.CRetrainingType = GData.GDeclaration.ERetrainingType.Undefined
             If mdsupid.Count = 1 Then
                 Tick.CVariableSupport.Value = False
             Else

@@ -306,7 +306,7 @@ Partial Public Class GImporter
             If Not mi Is Nothing Then
                 ' Photo items are linked as not mandatory, and every other item as mandatory.
                 mandatoryMerch.Value = True
-                If mi.MIType = GData.GDeclaration.EMoreInfoType.Photo Then
+                If mi.MIType = GData.GDeclaration.EMoreInfoType.EMITPhoto Then
                     photoFound = True
                     mandatoryMerch.Value = False
                 End If
@@ -433,7 +433,7 @@ Partial Public Class GImporter
             mi = GetMoreInfo(pa.Reference)
             If Not mi Is Nothing Then
                 mandatoryMerch.Value = True
-                If mi.MIType = GData.GDeclaration.EMoreInfoType.Photo Then
+                If mi.MIType = GData.GDeclaration.EMoreInfoType.EMITPhoto Then
                     photoFound = True
                     mandatoryMerch.Value = False
                 End If
@@ -515,7 +515,7 @@ Partial Public Class GImporter
         mi.FreeEdit.Value = False
         mi.ProcessType = GData.GDeclaration.EMoreInfoProcess.TextField
         mi.Visible.Value = True
-        mi.MIType = GData.GDeclaration.EMoreInfoType.Photo
+        mi.MIType = GData.GDeclaration.EMoreInfoType.EMITPhoto
         r = mi.AddNew(False)
         Trace.Print(TraceLevel.Verbose, MMessage.FindMessage(4, 28) & " " & mi.Label.Value & " ==> " & r.ToString())
         Return r

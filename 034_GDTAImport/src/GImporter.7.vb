@@ -93,20 +93,20 @@ Partial Public Class GImporter
             If Not Attrtype Is Nothing Then
                 If TypeOf Attrtype Is GWSDTACommon.StringAttributeType Then
                     attr_str = Attrtype
-                    MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_String
+                    MoreInfo.MIType = EMoreInfoType.EMITText
                     MoreInfo.RegExp.Value = attr_str.RegularExpression
                     If Not (Attr.Value Is Nothing) Then
                         MoreInfo.DefaultValue.Value = CType(Attr.Value, GWSDTACommon.StringAttributeValue).Value
                     End If
                 ElseIf TypeOf Attrtype Is GWSDTACommon.ImageAttributeType Then
                     ' Image and binary types both become picture fields.
-                    MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_Picture
+                    MoreInfo.MIType = EMoreInfoType.EMITPhoto
 
                 ElseIf TypeOf Attrtype Is GWSDTACommon.BinaryAttributeType Then
-                    MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_Picture
+                    MoreInfo.MIType = EMoreInfoType.EMITPhoto
                 ElseIf TypeOf Attrtype Is GWSDTACommon.EnumAttributeType Then
                     attr_enum = Attrtype
-                    MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_InfoList
+                    MoreInfo.MIType = EMoreInfoType.EMITList
                     reflist = New GInfoList
                     ' The value list is created or refreshed first, since the field stores the
                     ' list's company and code.
@@ -117,7 +117,7 @@ Partial Public Class GImporter
                     MoreInfo.FreeEdit.Value = False
                 ElseIf TypeOf Attrtype Is GWSDTACommon.IntAttributeType Then
                     attr_int = Attrtype
-                    MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_Int
+                    MoreInfo.MIType = EMoreInfoType.EMITInteger
                     ' The Specified flag tells whether the bound was sent; without the check an
                     ' absent bound would be stored as 0.
                     If attr_int.MinIncludedSpecified Then MoreInfo.MinValue.Value = GMoreInfo.GetStringValue(attr_int.MinIncluded)
@@ -127,7 +127,7 @@ Partial Public Class GImporter
                     End If
                 ElseIf TypeOf Attrtype Is GWSDTACommon.LongAttributeType Then
                     attr_long = Attrtype
-                    MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_Long
+                    MoreInfo.MIType = EMoreInfoType.EMITLong
                     If attr_long.MinIncludedSpecified Then MoreInfo.MinValue.Value = GMoreInfo.GetStringValue(attr_long.MinIncluded)
                     If attr_long.MaxIncludedSpecified Then MoreInfo.MaxValue.Value = GMoreInfo.GetStringValue(attr_long.MaxIncluded)
                     If Not Attr.Value Is Nothing Then
@@ -135,7 +135,7 @@ Partial Public Class GImporter
                     End If
                 ElseIf TypeOf Attrtype Is GWSDTACommon.UnsignedLongAttributeType Then
                     attr_ulong = Attrtype
-                    MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_ULong
+                    MoreInfo.MIType = EMoreInfoType.EMITUlong
                     If attr_ulong.MinIncludedSpecified Then MoreInfo.MinValue.Value = GMoreInfo.GetStringValue(attr_ulong.MinIncluded)
                     If attr_ulong.MaxIncludedSpecified Then MoreInfo.MaxValue.Value = GMoreInfo.GetStringValue(attr_ulong.MaxIncluded)
                     If Not Attr.Value Is Nothing Then
@@ -143,26 +143,26 @@ Partial Public Class GImporter
                     End If
                 ElseIf TypeOf Attrtype Is GWSDTACommon.BooleanAttributeType Then
                     attr_boolean = Attrtype
-                    MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_YesNo
+                    MoreInfo.MIType = EMoreInfoType.EMITBoolean
                     If Not Attr.Value Is Nothing Then
                         MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GWSDTACommon.BooleanAttributeValue).Value)
                     End If
                 ElseIf TypeOf Attrtype Is GWSDTACommon.DateAttributeType Then
                     attr_date = Attrtype
-                    MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_Date
+                    MoreInfo.MIType = EMoreInfoType.EMITDate
                     If Not Attr.Value Is Nothing Then
-                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GWSDTACommon.DateAttributeValue).Value, EMoreInfoType.MoreInfoTyp_Date)
+                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GWSDTACommon.DateAttributeValue).Value, EMoreInfoType.EMITDate)
                     End If
                 ElseIf TypeOf Attrtype Is GWSDTACommon.DateTimeAttributeType Then
                     attr_datetime = Attrtype
-                    MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_DateTime
+                    MoreInfo.MIType = EMoreInfoType.EMITDateTime
                     If Not Attr.Value Is Nothing Then
-                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GWSDTACommon.DateTimeAttributeValue).Value, EMoreInfoType.MoreInfoTyp_DateTime)
+                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(CType(Attr.Value, GWSDTACommon.DateTimeAttributeValue).Value, EMoreInfoType.EMITDateTime)
                     End If
                 ElseIf TypeOf Attrtype Is GWSDTACommon.DecimalAttributeType Then
                     ' Decimal values are kept as text: no min or max is set and the default is the
                     ' decimal's ToString.
-                    MoreInfo.MIType = EMoreInfoType.MoreInfoTyp_String
+                    MoreInfo.MIType = EMoreInfoType.EMITText
                     If Not Attr.Value Is Nothing Then
                         attrv_decimal = Attr.Value
                         MoreInfo.DefaultValue.Value = attrv_decimal.Value.ToString
@@ -184,7 +184,7 @@ Partial Public Class GImporter
 
             ' Only a failed lookup, code allocation or an unknown type returns False; the outcome
             ' of AddNew goes to the trace only.
-            result = MoreInfo.AddNew()
+            result = MoreInfo.AddNew(True)
 
             Trace.Print(TraceLevel.Verbose, MMessage.FindMessage(4, 28) & " " & MoreInfo.Label.Value & " [" & Attr.AttributeTypeId & "] ==> " & result.ToString)
         End If
@@ -204,40 +204,40 @@ Partial Public Class GImporter
         Attrtype = GetAttributeType(Cat, attr.AttributeTypeId)
         ' Outputs are reset first, so a type not found in the catalogue or an attribute without a
         ' value gives NotDefined and an empty string while still returning True.
-        type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_NotDefined
+        type = GData.GDeclaration.EMoreInfoType.EMITNone
         atval = String.Empty
 
         ok = True
         If Not Attrtype Is Nothing Then
             If Not attr.Value Is Nothing Then
                 If TypeOf Attrtype Is GWSDTACommon.StringAttributeType Then
-                    type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_String
+                    type = GData.GDeclaration.EMoreInfoType.EMITText
                     atval = CType(attr.Value, GWSDTACommon.StringAttributeValue).Value
                 ElseIf TypeOf Attrtype Is GWSDTACommon.IntAttributeType Then
-                    type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_Int
+                    type = GData.GDeclaration.EMoreInfoType.EMITInteger
                     atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GWSDTACommon.IntAttributeValue).Value)
                 ElseIf TypeOf Attrtype Is GWSDTACommon.LongAttributeType Then
-                    type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_Long
+                    type = GData.GDeclaration.EMoreInfoType.EMITLong
                     atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GWSDTACommon.LongAttributeValue).Value)
                 ElseIf TypeOf Attrtype Is GWSDTACommon.UnsignedLongAttributeType Then
-                    type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_ULong
+                    type = GData.GDeclaration.EMoreInfoType.EMITUlong
                     atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GWSDTACommon.UnsignedLongAttributeValue).Value)
                 ElseIf TypeOf Attrtype Is GWSDTACommon.BooleanAttributeType Then
-                    type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_YesNo
+                    type = GData.GDeclaration.EMoreInfoType.EMITBoolean
                     atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GWSDTACommon.BooleanAttributeValue).Value)
                 ElseIf TypeOf Attrtype Is GWSDTACommon.DateAttributeType Then
-                    type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_Date
-                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GWSDTACommon.DateAttributeValue).Value, EMoreInfoType.MoreInfoTyp_Date)
+                    type = GData.GDeclaration.EMoreInfoType.EMITDate
+                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GWSDTACommon.DateAttributeValue).Value, EMoreInfoType.EMITDate)
                 ElseIf TypeOf Attrtype Is GWSDTACommon.DateTimeAttributeType Then
-                    type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_DateTime
-                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GWSDTACommon.DateTimeAttributeValue).Value, EMoreInfoType.MoreInfoTyp_DateTime)
+                    type = GData.GDeclaration.EMoreInfoType.EMITDateTime
+                    atval = GData.GMoreInfo.GetStringValue(CType(attr.Value, GWSDTACommon.DateTimeAttributeValue).Value, EMoreInfoType.EMITDateTime)
                 ElseIf TypeOf Attrtype Is GWSDTACommon.EnumAttributeType Then
-                    type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_InfoList
+                    type = GData.GDeclaration.EMoreInfoType.EMITList
                     ' An enum value is read as a string, the same value type ImportReferenceList
                     ' stores as each list item's external reference.
                     atval = CType(attr.Value, GWSDTACommon.StringAttributeValue).Value
                 ElseIf TypeOf Attrtype Is GWSDTACommon.DecimalAttributeType Then
-                    type = GData.GDeclaration.EMoreInfoType.MoreInfoTyp_String
+                    type = GData.GDeclaration.EMoreInfoType.EMITText
                     atval = CType(attr.Value, GWSDTACommon.DecimalAttributeValue).Value.ToString
                 Else
                     ' unknwon datatype add an error message in the error container
@@ -346,7 +346,7 @@ Partial Public Class GImporter
 
             Reflist.Type = GData.GDeclaration.EInfoListType.InfoListTy_ReferenceList
 
-            result = Reflist.AddNew()
+            result = Reflist.AddNew(True)
 
             Trace.Print(TraceLevel.Verbose, MMessage.FindMessage(4, 29) & " " & Reflist.Label.Value & " ==> " & result.ToString)
 
@@ -375,7 +375,7 @@ Partial Public Class GImporter
             End While
 
             For Each RefLstItm In RefLstItms
-                RefLstItm.Delete()
+                RefLstItm.Delete(True)
             Next
         End If
 
@@ -398,7 +398,7 @@ Partial Public Class GImporter
                     ' True. The item code has already been allocated by then.
                     If TypeOf itm.Value Is GWSDTACommon.StringAttributeValue Then
                         RefLstItm.ExternalRef.Value = CType(itm.Value, GWSDTACommon.StringAttributeValue).Value
-                        RefLstItm.AddNew()
+                        RefLstItm.AddNew(True)
 
                     Else
                         GDTAI.Error.InitWithString(MMessage.FindMessage(4, 56), GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType.Name, Reflection.MethodBase.GetCurrentMethod.Name, itm.Value.GetType().ToString())
@@ -450,7 +450,7 @@ Partial Public Class GImporter
         If printfmts.Count = 0 Then
             printfmt.CompanyCode.Value = GDTAI.Company.Code.Value
             printfmt.ExternalRef.Value = ExternalRef.Value
-            printfmt.OPOSUsage = GData.GDeclaration.EOPOSUsage.OPOSNotUse
+            printfmt.OPOSUsage = GData.GDeclaration.EOPOSUsage.ENone
             ' An empty printer type falls back to the generic virtual printer; an unmapped one
             ' stops this layout before any code is allocated.
             If String.IsNullOrEmpty(printmask.PrinterType) Then
@@ -505,7 +505,7 @@ Partial Public Class GImporter
             printfmt.XDim = Convert.ToInt16(printmask.Height)
             printfmt.YDim = Convert.ToInt16(printmask.Width)
 
-            result = printfmt.AddNew()
+            result = printfmt.AddNew(True)
 
             Trace.Print(TraceLevel.Verbose, MMessage.FindMessage(4, 32) & " " & printfmt.Label.Value & "[" & printfmt.Code.Value & "] ==> " & result.ToString)
 
@@ -531,19 +531,19 @@ Partial Public Class GImporter
                 printfmt.Label.Value = GetLocText(product.Name) & "-" & tickSupport.Label.Value
             End If
 
-            result = printfmt.Update()
+            result = printfmt.Update(True)
             ' An existing layout keeps its code but loses all backgrounds and barcode, picture and
             ' text fields, which the import below adds again. The chain stops at the first failed
             ' deletion; neither Update nor these results decide the return value.
-            result = printfmt.DeleteAllBackground()
+            result = printfmt.DeleteAllBackground(True)
             If result = True Then
-                result = printfmt.DeleteAllBarCodeField()
+                result = printfmt.DeleteAllBarCodeField(True)
             End If
             If result = True Then
-                result = printfmt.DeleteAllPictureField()
+                result = printfmt.DeleteAllPictureField(True)
             End If
             If result = True Then
-                result = printfmt.DeleteAllTextField()
+                result = printfmt.DeleteAllTextField(True)
             End If
 
             Trace.Print(TraceLevel.Verbose, "Printing layout already exists " & printfmt.Label.Value & "[" & printfmt.Code.Value & "]")

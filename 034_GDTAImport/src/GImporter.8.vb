@@ -204,7 +204,7 @@ Partial Public Class GImporter
 
 
                         TextField.InternalRef = MyGbasic.GB.InternalRef
-                        TextField.AddNew()
+                        TextField.AddNew(True)
 
 
                     Next
@@ -354,7 +354,7 @@ Partial Public Class GImporter
                                                 bc.YDim = 10
                                             End If
                                             bc.YPos = CShort(fld.YPos)
-                                            bc.AddNew()
+                                            bc.AddNew(True)
                                             Continue For
                                         End If
 
@@ -388,7 +388,7 @@ Partial Public Class GImporter
                             ' stored as a single field.
                             ConcatenateTextFields(tflist)
                             For Each tf As GTextField In tflist
-                                tf.AddNew()
+                                tf.AddNew(True)
                             Next
                         End If
                     End If
@@ -404,7 +404,7 @@ Partial Public Class GImporter
                     PictureField.YPos = Decimal.ToInt16(bitmask.Location.X)
                     PictureField.XPos = Convert.ToInt16(pf.XDim - bitmask.Location.Y - bitmask.Size.Y)
                     PictureField.CompanyCode.Value = GDTAI.Company.Code.Value
-                    PictureField.Format_Renamed = GData.GDeclaration.EPictureFormat.JPEG
+                    PictureField.Format_Renamed = GData.GDeclaration.EPictureFormat.EPFJpeg
                     PictureField.InfoCode.Value = ""
                     PictureField.InternalRef = MyGbasic.GB.InternalRef
                     PictureField.Label.Value = pf.Label.Value
@@ -423,7 +423,7 @@ Partial Public Class GImporter
                         If TypeOf (bitmask.BitmapPrintItem) Is GWSDTACommon.BitmapPrintItemPlaceHolder Then
                             Dim bph As GWSDTACommon.BitmapPrintItemPlaceHolder = CType(bitmask.BitmapPrintItem, GWSDTACommon.BitmapPrintItemPlaceHolder)
                             If bph.PlaceHolder = GWSDTACommon.BitmapPlaceHolderEnum.LargeImage Then
-                                PictureField.AddNew()
+                                PictureField.AddNew(True)
                             End If
                         End If
                     End If
@@ -548,7 +548,7 @@ Partial Public Class GImporter
             ' iteration wins.
             Do
                 ' must be a photo
-                If MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.GPhoto Then
+                If MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.EMITPhoto Then
                     FindMoreInfoPhotoCode = MoreInfo.Code.Value
                 End If
 
@@ -610,7 +610,7 @@ Partial Public Class GImporter
                 For k As Integer = 0 To ValidCount - 1
                     Dim v As GTextField = tflist(i + k)
 
-                    If v.InfoCode = GData.GDeclaration.EInfoCode.EmptyFieldCode Then
+                    If v.InfoCode = GData.GDeclaration.EInfoCode.EICNone Then
                         ' Fixed text is wrapped by MakeFixedText, except text already starting
                         ' with "^{", which is appended unchanged. Data fields are added as a macro
                         ' with their display format.
@@ -629,7 +629,7 @@ Partial Public Class GImporter
                 ' NumberOfChar 0 drop any character range of the first field.
                 With tflist(i)
                     .Info.Value = t
-                    .InfoCode = GData.GDeclaration.EInfoCode.EmptyFieldCode
+                    .InfoCode = GData.GDeclaration.EInfoCode.EICNone
                     .FirstChar = 1
                     .NumberOfChar = 0
                 End With
@@ -722,7 +722,7 @@ Partial Public Class GImporter
             GetFieldProperties.Style += 1
         End If
 
-        GetFieldProperties.ULCase = GData.GDeclaration.EFieldULCase.Regular
+        GetFieldProperties.ULCase = GData.GDeclaration.EFieldULCase.EFULCNone
 
         GetFieldProperties.FrameWidth = Convert.ToDouble(Math.Round(pit.Size.X, 1)) 'To be compatible with Prism Import
         GetFieldProperties.FrameHeight = Convert.ToDouble(Math.Round(pit.Size.Y, 1)) 'To be compatible with Prism Import

@@ -354,7 +354,7 @@ Partial Public Class GImporter
             pf.XDim = 86
             pf.YDim = 54
             ' The AddNew result is only traced, and execution continues either way.
-            Dim res2 As Boolean = pf.AddNew
+            Dim res2 As Boolean = pf.AddNew(True)
             GGlobal.Trace.Print(TraceLevel.Verbose, GGlobal.MMessage.FindMessage(4, 32) & " " & pf.Label.Value & " ==> " & res2.ToString)
 
             Dim curField As New GData.GTextField
@@ -390,7 +390,7 @@ Partial Public Class GImporter
             curField.XPos = 1
             curField.YDim = 1
             curField.YPos = 1
-            curField.AddNew()
+            curField.AddNew(True)
         ElseIf col.Count = 1 Then
             pf = col.Item(1)
         End If

@@ -58,7 +58,7 @@ Partial Public Class GImporter
 		' The trace file is cleared at the start of every import run.
 		Trace.DeleteTraceFile()
 
-		ACDTAConfig = GDataProxy.GetConfig()
+		ACDTAConfig = GACDTA.GDataProxy.GetConfig()
 
 		If Not catalogInfoList Is Nothing Then
 			Dim ContcatImp As ContractorCatalogue = Nothing
@@ -197,7 +197,7 @@ Partial Public Class GImporter
 				.CFormat.Value += "." + New String("0"c, iStr.Length)
 			End If
 			.CodeIso.Value = DTACurrency.CurrencyCode.ToString()
-			.CurrencyType = GData.GDeclaration.ECurrencyType.CASH
+			.CurrencyType = GData.GDeclaration.ECurrencyType.ECTIn
 			If String.IsNullOrEmpty(.Label.Value) Then
 				.Label.Value = MMessage.FindMessage(4, 19) + " " + DTACurrency.CurrencyCode.ToString()
 			End If
@@ -387,11 +387,11 @@ Partial Public Class GImporter
 			MyTicket.Calendar_Code.Value = ""
 			MyTicket.Calendar_CompanyCode.Value = ""
 			MyTicket.Calendar_Type.Value = 0
-			Ret = MyTicket.DeleteAllLinkTicketsForTicket()
-			If Ret Then Ret = MyTicket.DeleteAllMIForTicket()
-			If Ret Then Ret = MyTicket.DeleteAllPrintMaskForTicket()
-			If Ret Then Ret = MyTicket.DeleteAllMediaForTicket()
-			If Ret Then Ret = MyTicket.Update()
+			Ret = MyTicket.DeleteAllLinkTicketsForTicket(True)
+			If Ret Then Ret = MyTicket.DeleteAllMIForTicket(True)
+			If Ret Then Ret = MyTicket.DeleteAllPrintMaskForTicket(True)
+			If Ret Then Ret = MyTicket.DeleteAllMediaForTicket(True)
+			If Ret Then Ret = MyTicket.Update(True)
 			Trace.Print(SelraLia.TraceLevel.Info, MMessage.FindMessage(4, 21) + " " + MyTicket.Label.Value + " [" + FpCN.Value + "] ==> " + Ret.ToString())
 		Next
 
@@ -421,7 +421,7 @@ Partial Public Class GImporter
 					FpCN = New GBString
 				End If
 				If FpCN.Value = ContCat.CatalogId Then
-					Ret = MyCal.Delete()
+					Ret = MyCal.Delete(True)
 				End If
 			Next
 		End If
@@ -465,7 +465,7 @@ Partial Public Class GImporter
 		End While
 
 		For Each supp In suppCol
-			supp.Delete()
+			supp.Delete(True)
 		Next
 
 	End Sub
@@ -489,7 +489,7 @@ Partial Public Class GImporter
 		If grpCol.Count = 1 Then
 			grp = grpCol.Item(1)
 			For Each tick In tickCol
-				ret = grp.UnLinkTicket(tick)
+				ret = grp.UnLinkTicket(tick, True)
 				If Not ret Then Return False
 			Next
 		End If

@@ -88,10 +88,10 @@ Partial Public Class GImporter
                             ' ticket is refreshed with the current ticket values before Update.
                             If GGlobal.MyGdata.GD.FindParamTicket(New GBasic.GBString(dt.PriceGroup_CompanyCode), New GBasic.GBString(dt.PriceGroup_Code), dt.CompanyCode, dt.Code, dt.MinUnit, ParamTick) Then
                                 CopyTicketToParamTicket(Tick, dt.PriceGroup_Code, dt.PriceGroup_CompanyCode, ParamTick)
-                                retour = ParamTick.Update()
+                                retour = ParamTick.Update(True)
                             Else
                                 CopyTicketToParamTicket(Tick, dt.PriceGroup_Code, dt.PriceGroup_CompanyCode, ParamTick)
-                                retour = ParamTick.AddNew()
+                                retour = ParamTick.AddNew(True)
                             End If
 
                             ' When the param ticket could not be saved, its format, price and
@@ -120,10 +120,10 @@ Partial Public Class GImporter
                                                     ptypeprod = AdditionalProductType(sapiprod.UsageType)
                                                     iotsprod = New GBasic.GBBoolean(sapiprod.IssueOnSameTicket)
 
-                                                    ParamTick.LinkTicket(cusedprod, ptypeprod, iotsprod, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), sapiprod.Quantity, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False))
+                                                    ParamTick.LinkTicket(cusedprod, ptypeprod, iotsprod, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), sapiprod.Quantity, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), True)
                                                     ' Each link is saved right away, so links added
                                                     ' before a later failure stay.
-                                                    ParamTick.Update()
+                                                    ParamTick.Update(True)
                                                 End If
 
                                             Next
@@ -147,8 +147,8 @@ Partial Public Class GImporter
                                                     ptypeprod = AdditionalProductType(sapiprod.UsageType)
                                                     iotsprod = New GBasic.GBBoolean(sapiprod.IssueOnSameTicket)
 
-                                                    ParamTick.LinkTicket(cusedprod, ptypeprod, iotsprod, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), sapiprod.Quantity, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False))
-                                                    ParamTick.Update()
+                                                    ParamTick.LinkTicket(cusedprod, ptypeprod, iotsprod, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), sapiprod.Quantity, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), True)
+                                                    ParamTick.Update(True)
 
                                                 Else
                                                     detid = New GBasic.GBString(GBasic.GGBasic.FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(dt.Consumer_ExternalRef)))
@@ -164,8 +164,8 @@ Partial Public Class GImporter
                                                             ptypeprod = AdditionalProductType(sapiprod.UsageType)
                                                             iotsprod = New GBasic.GBBoolean(sapiprod.IssueOnSameTicket)
 
-                                                            ParamTick.LinkTicket(cusedprod, ptypeprod, iotsprod, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), sapiprod.Quantity, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False))
-                                                            ParamTick.Update()
+                                                            ParamTick.LinkTicket(cusedprod, ptypeprod, iotsprod, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), sapiprod.Quantity, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), True)
+                                                            ParamTick.Update(True)
                                                         End If
                                                     End If
                                                 End If
@@ -195,8 +195,8 @@ Partial Public Class GImporter
                                                 ptypecons = AdditionalProductType(sapicons.UsageType)
                                                 iotscons = New GBasic.GBBoolean(sapicons.IssueOnSameTicket)
 
-                                                Tick.LinkTicket(cusedcons, ptypecons, iotscons, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), sapicons.Quantity, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False))
-                                                Tick.Update()
+                                                Tick.LinkTicket(cusedcons, ptypecons, iotscons, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), sapicons.Quantity, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), True)
+                                                Tick.Update(True)
                                             End If
 
                                         Next
@@ -216,8 +216,8 @@ Partial Public Class GImporter
                                                 ptypecons = AdditionalProductType(sapicons.UsageType)
                                                 iotscons = New GBasic.GBBoolean(sapicons.IssueOnSameTicket)
 
-                                                Tick.LinkTicket(cusedcons, ptypecons, iotscons, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), sapicons.Quantity, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False))
-                                                Tick.Update()
+                                                Tick.LinkTicket(cusedcons, ptypecons, iotscons, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), sapicons.Quantity, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), True)
+                                                Tick.Update(True)
 
                                             Else
                                                 detid = New GBasic.GBString(GBasic.GGBasic.FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(dt.Consumer_ExternalRef)))
@@ -233,8 +233,8 @@ Partial Public Class GImporter
                                                         ptypecons = AdditionalProductType(sapicons.UsageType)
                                                         iotscons = New GBasic.GBBoolean(sapicons.IssueOnSameTicket)
 
-                                                        Tick.LinkTicket(cusedcons, ptypecons, iotscons, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), sapicons.Quantity, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False))
-                                                        Tick.Update()
+                                                        Tick.LinkTicket(cusedcons, ptypecons, iotscons, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), sapicons.Quantity, New GBasic.GBBoolean(False), New GBasic.GBBoolean(False), True)
+                                                        Tick.Update(True)
                                                     End If
                                                 End If
                                             End If
@@ -309,7 +309,7 @@ Partial Public Class GImporter
                             ' An existing price only gets its amount changed. The key fields are
                             ' set only for a new record.
                             If GGlobal.MyGdata.GD.FindPrice(pgrp.CompanyCode, pgrp.Code, dt.CompanyCode, dt.Code, dt.MinUnit, cal.CompanyCode, cal.Code, cal.CType, periodTypeCode, GGlobal.MyGdata.GD.MainCurrency.CompanyCode, GGlobal.MyGdata.GD.MainCurrency.Code, pri) Then
-                                pri.Update()
+                                pri.Update(True)
                             Else
                                 pri.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                                 pri.PriceGroup_Code.Value = pgrp.Code.Value
@@ -323,7 +323,7 @@ Partial Public Class GImporter
                                 pri.PeriodType_CalType = cal.CType
                                 pri.PeriodType_CompanyCode.Value = cal.CompanyCode.Value
                                 pri.PeriodType_Code.Value = periodTypeCode.Value
-                                pri.AddNew()
+                                pri.AddNew(True)
                             End If
                         End If
                     End If
@@ -424,7 +424,7 @@ Partial Public Class GImporter
                                                         pm.Key.PrintMaskUsage, PFCode, Tick) Then
                                     ' add printing format to the ticket
                                     If GGlobal.MyGdata.GD.FindPrintingFormat(GGlobal.GDTAI.Company.Code, New GBasic.GBString(PFCode), PF) Then
-                                        Tick.LinkPrintingFormat(GData.GDeclaration.EPFType.TicketOp, PF.CompanyCode, PF.Code)
+                                        Tick.LinkPrintingFormat(GData.GDeclaration.EPFType.EPFTSale, PF.CompanyCode, PF.Code, True)
                                     End If
                                 End If
                             End If
@@ -433,7 +433,7 @@ Partial Public Class GImporter
                                                         pm.Value.TicketMediaId,
                                                         pm.Key.PrintMaskUsage, PFCode, Tick) Then
                                     If GGlobal.MyGdata.GD.FindPrintingFormat(GGlobal.GDTAI.Company.Code, New GBasic.GBString(PFCode), PF) Then
-                                        Tick.LinkPrintingFormat(GData.GDeclaration.EPFType.ReceiptOp, PF.CompanyCode, PF.Code)
+                                        Tick.LinkPrintingFormat(GData.GDeclaration.EPFType.ReceiptOp, PF.CompanyCode, PF.Code, True)
                                     End If
                                 End If
                             End If
@@ -443,13 +443,13 @@ Partial Public Class GImporter
                 Next
             Else
                 ' no price then price desc --> link with default Printing Format
-                Tick.LinkPrintingFormat(GData.GDeclaration.EPFType.TicketOp, DefaultPrintingFormat.CompanyCode, DefaultPrintingFormat.Code)
+                Tick.LinkPrintingFormat(GData.GDeclaration.EPFType.EPFTSale, DefaultPrintingFormat.CompanyCode, DefaultPrintingFormat.Code, True)
             End If
             ' One Update saves every printing format link made above.
-            Tick.Update()
+            Tick.Update(True)
         Else
             Tick.Printable.Value = False
-            Tick.Update()
+            Tick.Update(True)
         End If
     End Sub
 
@@ -511,7 +511,7 @@ Partial Public Class GImporter
                                                         pm.Key.PrintMaskUsage, PFCode, myTick) Then
                                     ' add printing format to the Param ticket
                                     If GGlobal.MyGdata.GD.FindPrintingFormat(GGlobal.GDTAI.Company.Code, New GBasic.GBString(PFCode), PF) Then
-                                        Tick.LinkPrintingFormat(GData.GDeclaration.EPFType.TicketOp, PF.CompanyCode, PF.Code)
+                                        Tick.LinkPrintingFormat(GData.GDeclaration.EPFType.EPFTSale, PF.CompanyCode, PF.Code, True)
                                     End If
                                 End If
                             End If
@@ -520,7 +520,7 @@ Partial Public Class GImporter
                                                         pm.Value.TicketMediaId,
                                                         pm.Key.PrintMaskUsage, PFCode, myTick) Then
                                     If GGlobal.MyGdata.GD.FindPrintingFormat(GGlobal.GDTAI.Company.Code, New GBasic.GBString(PFCode), PF) Then
-                                        Tick.LinkPrintingFormat(GData.GDeclaration.EPFType.ReceiptOp, PF.CompanyCode, PF.Code)
+                                        Tick.LinkPrintingFormat(GData.GDeclaration.EPFType.ReceiptOp, PF.CompanyCode, PF.Code, True)
                                     End If
                                 End If
                             End If
@@ -530,12 +530,12 @@ Partial Public Class GImporter
                 Next
             Else
                 ' no price then price desc --> link with default Printing Format
-                Tick.LinkPrintingFormat(GData.GDeclaration.EPFType.TicketOp, DefaultPrintingFormat.CompanyCode, DefaultPrintingFormat.Code)
+                Tick.LinkPrintingFormat(GData.GDeclaration.EPFType.EPFTSale, DefaultPrintingFormat.CompanyCode, DefaultPrintingFormat.Code, True)
             End If
-            Tick.Update()
+            Tick.Update(True)
         Else
             Tick.Printable.Value = False
-            Tick.Update()
+            Tick.Update(True)
         End If
     End Sub
 
@@ -698,7 +698,7 @@ Partial Public Class GImporter
                     sup.Ticket_Code.Value = prodtcol.Code.Value
                     sup.Ticket_CompanyCode.Value = prodtcol.CompanyCode.Value
                     sup.Ticket_MinUnit.Value = prodtcol.MinUnit
-                    retour = sup.Update()
+                    retour = sup.Update(True)
                     If retour Then
                         ' Supports are keyed by the deposit's product id.
                         Supports.Add(sup, dep.Prod.Id)
@@ -711,7 +711,7 @@ Partial Public Class GImporter
                         newSup.Ticket_Code.Value = prodtcol.Code.Value
                         newSup.Ticket_CompanyCode.Value = prodtcol.CompanyCode.Value
                         newSup.Ticket_MinUnit.Value = prodtcol.MinUnit
-                        retour = newSup.AddNew()
+                        retour = newSup.AddNew(True)
                         If retour Then
                             Supports.Add(newSup, dep.Prod.Id)
                         End If

@@ -59,7 +59,7 @@ Friend Class GMLimit
 		'Begin the transaction
 		If GCommit Then ReturnValue = GGlobal.MDB.BeginTransaction
 		If ReturnValue Then
-			SQL = "INSERT INTO Limit (CompanyCode,Code,Label,Comment)"
+			SQL = "INSERT INTO [Limit] (CompanyCode,Code,Label,Comment)"
 			SQL = SQL & "VALUES (" & Limit.CompanyCode.VBtoSQL()
 			SQL = SQL & "," & Limit.Code.VBtoSQL()
 			SQL = SQL & "," & Limit.Label.VBtoSQL()
@@ -96,7 +96,7 @@ Friend Class GMLimit
 		If ReturnValue Then ReturnValue = GGlobal.MTableExp.UnlinkAllTableExpFromLimit(Limit, False)
 		
 		If ReturnValue Then
-			SQL = "DELETE FROM Limit WHERE Code" & Limit.Code.VBtoSQLEgal
+			SQL = "DELETE FROM [Limit] WHERE Code" & Limit.Code.VBtoSQLEgal
 			SQL = SQL & " AND CompanyCode" & Limit.CompanyCode.VBtoSQLEgal
 			ReturnValue = GGlobal.MDB.ExecuteQuery(SQL)
 		End If
@@ -120,7 +120,7 @@ Friend Class GMLimit
 		If GCommit Then ReturnValue = GGlobal.MDB.BeginTransaction
 		
 		If ReturnValue Then
-			SQL = "UPDATE Limit SET Label=" & Limit.Label.VBtoSQL
+			SQL = "UPDATE [Limit] SET Label=" & Limit.Label.VBtoSQL
 			SQL = SQL & ", Comment=" & Limit.Comment.VBtoSQL
 			SQL = SQL & " WHERE Code" & Limit.Code.VBtoSQLEgal
 			SQL = SQL & " AND CompanyCode" & Limit.CompanyCode.VBtoSQLEgal
@@ -141,7 +141,7 @@ Friend Class GMLimit
 		Dim nbRow As Integer
 		
 		SQL = "SELECT CompanyCode, Code, Label, Comment"
-		SQL = SQL & " FROM Limit WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
+		SQL = SQL & " FROM [Limit] WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
 		SQL = SQL & " AND Code" & Code.VBtoSQLEgal
 		
 		ReturnValue = GGlobal.MDB.ExecuteQueryWithResult(SQL, result, nbRow)

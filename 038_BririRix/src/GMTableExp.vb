@@ -749,7 +749,7 @@ Friend Class GMTableExp
 			Query = Query & ", Line_Code=" & TableExp.Line_Code.VBtoSQL
 			Query = Query & ", Limit_Code=" & TableExp.Limit_Code.VBtoSQL
 			Query = Query & ", WorkingDate=" & CStr(TableExp.WorkingDate)
-			Query = Query & ", Offset=" & CStr(TableExp.Offset)
+			Query = Query & ", [Offset]=" & CStr(TableExp.Offset)
 			Query = Query & ", HeadLineType=" & CStr(TableExp.HeadLineType)
 			Query = Query & ", StartSectionTag=" & TableExp.StartSectionTag.VBtoSQL
 			Query = Query & ", EndSectionTag=" & TableExp.EndSectionTag.VBtoSQL
@@ -784,7 +784,7 @@ Friend Class GMTableExp
 			
 			' The column list and the values below must stay in the same order.
 			Query = "INSERT INTO TableExp (CompanyCode,Code,Label,TypeExp,WorkingDate"
-			Query = Query & ",Offset,Line_Code,Limit_Code,HeadLineType,StartSectionTag,EndSectionTag)"
+			Query = Query & ",[Offset],Line_Code,Limit_Code,HeadLineType,StartSectionTag,EndSectionTag)"
 			Query = Query & "VALUES(" & TableExp.CompanyCode.VBtoSQL
 			Query = Query & "," & TableExp.Code.VBtoSQL
 			Query = Query & "," & TableExp.Label.VBtoSQL

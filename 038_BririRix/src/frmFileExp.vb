@@ -33,7 +33,7 @@ Friend Class frmFileExp
   Private Sub cmdPrint_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdPrint.Click
     Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
     ' The title heads the printout, in the box's fixed-width font.
-    GUI.GGUI.PrintText(Me.Text & vbCrLf & vbCrLf & txtFileExp.Text, txtFileExp.Font, Nothing, False)
+    GUI.GGUI.PrintText(Me.Text & vbCrLf & vbCrLf & txtFileExp.Text, txtFileExp.Font, "", False)
     Me.Cursor = System.Windows.Forms.Cursors.Default
   End Sub
   Private Sub cmdSaveAs_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSaveAs.Click

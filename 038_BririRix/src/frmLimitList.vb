@@ -167,7 +167,7 @@ Friend Class frmLimitList
 		Dim SQLstring As String
 		
         SQLstring = "SELECT Code, Label"
-        SQLstring = SQLstring & " FROM Limit"
+        SQLstring = SQLstring & " FROM [Limit]"
         SQLstring = SQLstring & " WHERE CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal
         SQLstring = SQLstring & " ORDER BY "
 

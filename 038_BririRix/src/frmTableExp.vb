@@ -459,7 +459,7 @@ Friend Class frmTableExp
 		' Codes are trimmed in the query so they compare equal to the trimmed codes set from the
 		' list dialogs.
 		Filter = "SELECT ltrim(rtrim(Code)) as SCode, ltrim(rtrim(Code)) + ' ' + ltrim(rtrim(Label)) as SLabel"
-		Filter = Filter & " FROM Limit WHERE CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal
+		Filter = Filter & " FROM [Limit] WHERE CompanyCode" & GGlobal.GGEXPI.Company.Code.VBtoSQLEgal
 		GSelLimit.DSN = GGlobal.GGEXPI.DSN
 		GSelLimit.SQL = Filter
 		GSelLimit.CodeField = "SCode"

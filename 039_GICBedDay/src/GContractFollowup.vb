@@ -228,6 +228,8 @@ Inherits GInvoicing.GAbstractContractFollowup
 
 
         End If
+        ' The look-ups above only chose the start; the result starts True again, as set above.
+        VReturn = True
 
         'new invoice exist 
         'check with date of input
@@ -755,7 +757,6 @@ Inherits GInvoicing.GAbstractContractFollowup
 
         If VRes Then
             'Generate ALready Invoicing
-            Console.WriteLine("TRACE gen " & VRes & " company pg=" & VCompany.PriceGroup_Code.Value & " ticket=" & VTicket.Code.Value)
             VRes = GenerateAlreadyInvoicing(VVouchers)
         End If
 
@@ -912,7 +913,6 @@ Inherits GInvoicing.GAbstractContractFollowup
 
                 'find price for ticket
                 VRes = VPMaturityFromTicket.FindPriceWithDate(VTicket, VTicket.MinUnit, GDataGDGlobal_definst.GD.MainCurrency.Code, VTurnOverDetail.OpDate, VPriceInfo, False)
-                Console.WriteLine("TRACE price " & VRes & " " & VPriceInfo.Value & " q=" & VTurnOverDetail.Quantity & " nd=" & Contract.NumberOfDay & " pg=" & VPMaturityFromTicket.Code.Value & " err=" & GBasic.GBGlobal.GB.Error.ToString())
                 If Not VRes Then
                     VPriceInfo.Value = 0
                 End If

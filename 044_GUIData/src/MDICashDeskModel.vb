@@ -317,7 +317,7 @@ L0:
         ' Any error ends the handler silently, leaving Y and the grid as they are at that point.
         On Error GoTo L0
         I = TDBStock.Bookmark
-        If MSG.Display(ETypeMessageBox.EYesNo) = MsgBoxResult.Yes Then
+        If MSG.Display(ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
             I = TDBStock.Bookmark
             NbrP = NbrP - 1
             ' A pending cell edit is committed before the row goes. With no rows left there is
@@ -1010,7 +1010,7 @@ L0:
         ' Only a No answer keeps the form open, while Yes and Cancel both go on closing.
         ' cmdOk_Click clears Modify before closing, so a saved form is not asked about.
         If Modify And AllowUpd Then
-            Reponse = MSG.Display(ETypeMessageBox.EYesNoCancel)
+            Reponse = MSG.Display(ETypeMessageBox.ETMBCancel)
             If Reponse = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub
@@ -1043,14 +1043,14 @@ L0:
         Me.Text = MMessage.FindMessage(81, 0) & " " & CashDeskModel.Code.Value
         ' The read-only suffix appears whenever ownership or rights keep OK disabled.
         If Not IsOwner Or Not AllowUpd Then
-            Me.Text = Me.Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ELblRead)
+            Me.Text = Me.Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUReadOnly)
         End If
-        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECmdHelp)
-        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECmdCancel)
-        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECmdOK)
+        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUHelp)
+        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
+        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUOK)
         fraId.Text = MMessage.FindMessage(81, 4)
         lblCode.Text = MMessage.FindMessage(81, 5)
-        lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ELblLabel)
+        lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGULabel)
         _SSTab1_TabPage0.Text = MMessage.FindMessage(81, 7)
         _SSTab1_TabPage1.Text = MMessage.FindMessage(81, 9)
         _SSTab1_TabPage2.Text = MMessage.FindMessage(81, 34)
@@ -1068,8 +1068,8 @@ L0:
         lblOutCC.Text = MMessage.FindMessage(81, 28)
         lblInCC.Text = MMessage.FindMessage(81, 29)
         ChkGeographic.Text = MMessage.FindMessage(81, 36)
-        CmndAddPap.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECmdAdd)
-        CmndDelPap.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECmdDelete)
+        CmndAddPap.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUAdd)
+        CmndDelPap.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUDelete)
         ' Grid column n takes message n + 39, so column 1 gets 40 and column 5 gets 44.
         TDBStock.Columns(1).Caption = MMessage.FindMessage(81, 40)
         TDBStock.Columns(2).Caption = MMessage.FindMessage(81, 41)
@@ -1077,12 +1077,12 @@ L0:
         TDBStock.Columns(4).Caption = MMessage.FindMessage(81, 43)
         TDBStock.Columns(5).Caption = MMessage.FindMessage(81, 44)
 
-        ToolTip1.SetToolTip(cmdAddCC, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECmdAdd)))
-        ToolTip1.SetToolTip(cmdDelCC, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECmdDelete)))
-        ToolTip1.SetToolTip(cmdAddPG, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECmdAdd)))
-        ToolTip1.SetToolTip(CmdDelPG, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECmdDelete)))
-        ToolTip1.SetToolTip(cmdAddG, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECmdAdd)))
-        ToolTip1.SetToolTip(cmdDelG, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECmdDelete)))
+        ToolTip1.SetToolTip(cmdAddCC, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUAdd)))
+        ToolTip1.SetToolTip(cmdDelCC, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUDelete)))
+        ToolTip1.SetToolTip(cmdAddPG, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUAdd)))
+        ToolTip1.SetToolTip(CmdDelPG, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUDelete)))
+        ToolTip1.SetToolTip(cmdAddG, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUAdd)))
+        ToolTip1.SetToolTip(cmdDelG, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUDelete)))
         chkLockContractCustomer.Text = MMessage.FindMessage(81, 48)
 
 

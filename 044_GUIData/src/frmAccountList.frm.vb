@@ -75,7 +75,7 @@ Friend Class frmAccountList
 
         ' Open accounts in the selection are skipped silently. The loop stops at the first failed
         ' lookup or delete, and that error is shown once after the loop.
-        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.Question) = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
 
             Me.Cursor = Windows.Forms.Cursors.WaitCursor
 
@@ -101,7 +101,7 @@ Friend Class frmAccountList
                             OK = Account.Delete(True)
                             
                         Else
-                            GData.GDGlobal.GD.Error.InitWithString(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EDeleteImpossible), GBasic.GDeclaration.EErrorLevel.ELError, "", "", Account.Code.Value & " " & Account.Label.Value, "", 0, "")
+                            GData.GDGlobal.GD.Error.InitWithString(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDeleteImpossible), GBasic.GDeclaration.EErrorLevel.ELError, "", "", Account.Code.Value & " " & Account.Label.Value, "", 0, "")
                             GUI.GErrorMessage.Display(GData.GDGlobal.GD.Error, True, "", "", Nothing)
                         End If
                     End If
@@ -231,7 +231,7 @@ Friend Class frmAccountList
         ' The alias text is added to the title only when an item was picked from the list. Text
         ' typed into the combo still filters the report but leaves the title unchanged.
         If GCombo.SelectedIndex <> -1 Then
-            Title = Title & " " & GBasic.GBGlobal.GB.VBtoCR(GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EAlias)))
+            Title = Title & " " & GBasic.GBGlobal.GB.VBtoCR(GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUFiltered)))
         End If
 
         'Parameters
@@ -372,21 +372,21 @@ Friend Class frmAccountList
 
     Private Sub LoadMessage()
 
-        TDBGrid1.Columns(0).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECode)
-        TDBGrid1.Columns(1).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECompanyCode)
+        TDBGrid1.Columns(0).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColCode)
+        TDBGrid1.Columns(1).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColCompanyCode)
         TDBGrid1.Columns(2).Caption = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.ELblCLabel)
         TDBGrid1.Columns(3).Caption = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.ElblCNum)
 
         Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.EFormTitle)
         FrameSelection.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.EFrameTitle)
         Label.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.ELabelSelection)
-        CmdList.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EList)
-        cmdOpen.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EOpen)
-        cmdNew.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ENew)
-        cmdDel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EDel)
-        cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EPrint)
-        cmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EClose)
-        cmdClear.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EClear)
+        CmdList.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUList)
+        cmdOpen.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOpen)
+        cmdNew.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNew)
+        cmdDel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDelete)
+        cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint)
+        cmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClose)
+        cmdClear.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClear)
 
         StatusMessage = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, ELabel.EStatus)
 

@@ -153,8 +153,8 @@ Friend Class frmCalendarDayCodes
         ' But     : Charge les messages d'erreur ou d'informations
         '============================================================
         cmdNext.Text = GGlobal.MMessage.FindMessage(51, 0) & " >"
-        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EcmdOk)
-        lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ElblCode)
+        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+        lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
         lblCodeAlreadyUsed.Text = GGlobal.MMessage.FindMessage(51, 1)
     End Sub
 

@@ -361,17 +361,17 @@ Friend Class frmCalendarDays
 		myTranslator = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator
 		
 		' Each day label is the translated day name followed by the shared EGMuse text.
-		lblSunday.Text = myTranslator.GetDayLabel(GUI.GDeclaration.EGUIDaylabel.EGDSunday) & myTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGMuse) 
-		lblMonday.Text = myTranslator.GetDayLabel(GUI.GDeclaration.EGUIDaylabel.EGDmonday) & myTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGMuse)
-		lblTuesday.Text = myTranslator.GetDayLabel(GUI.GDeclaration.EGUIDaylabel.EGDtuesday) & myTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGMuse)
-		lblWed.Text = myTranslator.GetDayLabel(GUI.GDeclaration.EGUIDaylabel.EGDWednesday) & myTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGMuse)
-		lblthursday.Text = myTranslator.GetDayLabel(GUI.GDeclaration.EGUIDaylabel.EGDthursday) & myTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGMuse)
-		lblFriday.Text = myTranslator.GetDayLabel(GUI.GDeclaration.EGUIDaylabel.EGDfriday) & myTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGMuse)
-		lblSaturday.Text = myTranslator.GetDayLabel(GUI.GDeclaration.EGUIDaylabel.EGDSaturday) & myTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGMuse)
+		lblSunday.Text = myTranslator.GetDayLabel(GUI.GDeclaration.EGUIDaylabel.EGUIEDLSunday) & myTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColon) 
+		lblMonday.Text = myTranslator.GetDayLabel(GUI.GDeclaration.EGUIDaylabel.EGUIEDLMonday) & myTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColon)
+		lblTuesday.Text = myTranslator.GetDayLabel(GUI.GDeclaration.EGUIDaylabel.EGUIEDLTuesday) & myTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColon)
+		lblWed.Text = myTranslator.GetDayLabel(GUI.GDeclaration.EGUIDaylabel.EGUIEDLWednesday) & myTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColon)
+		lblthursday.Text = myTranslator.GetDayLabel(GUI.GDeclaration.EGUIDaylabel.EGUIEDLThursday) & myTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColon)
+		lblFriday.Text = myTranslator.GetDayLabel(GUI.GDeclaration.EGUIDaylabel.EGUIEDLFriday) & myTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColon)
+		lblSaturday.Text = myTranslator.GetDayLabel(GUI.GDeclaration.EGUIDaylabel.EGUIEDLSaturday) & myTranslator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColon)
 		myTranslator = Nothing
         lblDeb.Text = GGlobal.MMessage.FindMessage(44, ELabel.EDlbldeb)
         lblEnd.Text = GGlobal.MMessage.FindMessage(44, ELabel.EDlblend)
-        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGMCancel)
+        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
         cmdOK.Text = GGlobal.MMessage.FindMessage(44, ELabel.ELOK)
         fraDate.Text = GGlobal.MMessage.FindMessage(44, ELabel.ELFraDate)
         ' The question and error texts are kept for cmdOk_Click, so LoadMessage must run before OK

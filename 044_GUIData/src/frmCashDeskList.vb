@@ -114,7 +114,7 @@ Friend Class frmCashDeskList
 						If String.IsNullOrEmpty(MyCashDesk.ExternalRef.Value) Then
 							Ok = MyCashDesk.Delete(True)
 						Else
-							GDataGDGlobal_definst.GD.Error.InitWithString(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMDatas59), GBasic.GDeclaration.EErrorLevel.ELError, "", "", MyCashDesk.Code.Value & " " & MyCashDesk.Label.Value)
+							GDataGDGlobal_definst.GD.Error.InitWithString(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDeleteImpossible), GBasic.GDeclaration.EErrorLevel.ELError, "", "", MyCashDesk.Code.Value & " " & MyCashDesk.Label.Value)
 							GUI.GErrorMessage.Display(GDataGDGlobal_definst.GD.Error)
 						End If
 					End If
@@ -192,7 +192,7 @@ Friend Class frmCashDeskList
         Dim Titles As String = GGlobal.MMessage.FindMessage(114, ECashDeskList.ERTitle)
         ' The title gets the selection suffix when either combo has a chosen entry.
         If (gcmbCode.SelectedIndex <> -1) OrElse (gcmbType.SelectedIndex <> -1) Then
-            Titles &= " " & GBasicGBGlobal_definst.GB.VBtoCR(GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMSelection)))
+            Titles &= " " & GBasicGBGlobal_definst.GB.VBtoCR(GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUSelectionCriteria)))
         End If
 
         MyReport.WindowTitle = Titles
@@ -356,18 +356,18 @@ bad_bookmark:
         Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashdeskList, ELabel.ETitle)
         StatusMessage = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashdeskList, ELabel.EStatus)
 
-        cmdOpen.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMOpen)
-        cmdNew.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMNewButton)
-        cmdDelete.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMDeleteButton)
-        cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMPrint)
-        cmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMQuit)
+        cmdOpen.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOpen)
+        cmdNew.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNew)
+        cmdDelete.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDelete)
+        cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint)
+        cmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUQuit)
 
         Frame.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashdeskList, ELabel.ELFrame)
         lblCode.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashdeskList, ELabel.ELCashDesk)
         lblType.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashdeskList, ELabel.ElblType)
 
-        cmdList.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMPrg07)
-        cmdClear.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMPrg08)
+        cmdList.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUList)
+        cmdClear.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClear)
 	End Sub'LoadMessage
 	
 	''' <summary>

@@ -151,7 +151,7 @@ Friend Class frmCashDeskModelList
 
                             ' Shown at once, for this model only. This error does not reach the
                             ' common display after the loop.
-                            GD.Error.InitWithString(GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eGUIMsg4CantDeleteReasonExternalRef), GBasic.GDeclaration.EErrorLevel.ENone, "", "", CashDeskModel.Code.Value & " " & CashDeskModel.Label.Value)
+                            GD.Error.InitWithString(GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDeleteImpossible), GBasic.GDeclaration.EErrorLevel.ENone, "", "", CashDeskModel.Code.Value & " " & CashDeskModel.Label.Value)
                             GUI.GErrorMessage.Display(GD.Error)
 
                         End If
@@ -277,7 +277,7 @@ Friend Class frmCashDeskModelList
 
             ' Adds a note to the title when a code is chosen in the filter.
             If GCombo.SelectedIndex <> -1 Then _
-            MyMessage = MyMessage & " " & GB.VBtoCR(GU.Translator.GetCleanMessage(GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eGUIMsg0BeginningOfMySelection)))
+            MyMessage = MyMessage & " " & GB.VBtoCR(GU.Translator.GetCleanMessage(GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUSelectionCriteria)))
 
             MyReport.WindowTitle = MyMessage
             MyReport.ReportTitle = MyMessage
@@ -322,7 +322,7 @@ Friend Class frmCashDeskModelList
             MyMessage = MMessage.FindMessage(115, ECashDeskModelList.ERTitlePaper)
 
             If GCombo.SelectedIndex <> -1 Then _
-            MyMessage = MyMessage & " " & GB.VBtoCR(GU.Translator.GetCleanMessage(GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eGUIMsg0BeginningOfMySelection)))
+            MyMessage = MyMessage & " " & GB.VBtoCR(GU.Translator.GetCleanMessage(GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUSelectionCriteria)))
 
             MyReport.WindowTitle = MyMessage
             MyReport.ReportTitle = MyMessage
@@ -484,18 +484,18 @@ Deplacement:
         Me.Text = MMessage.FindMessage(80, ELabel.ETitle)
         StatusMessage = MMessage.FindMessage(80, ELabel.EStatus)
 
-        cmdOpen.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eGUIMsg2OpenCapt)
-        cmdNew.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eGUIMsg0NewCapt)
-        cmdDelete.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eGUIMsg1DeleteCapt)
-        cmdPrint.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eGUIMsg6PrintCapt)
-        cmdClose.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eGUIMsg9Close)
-        cmdNewCopy.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eGUIMsg11Copy)
+        cmdOpen.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOpen)
+        cmdNew.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNew)
+        cmdDelete.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDelete)
+        cmdPrint.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint)
+        cmdClose.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClose)
+        cmdNewCopy.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCreateFrom)
 
         Frame.Text = MMessage.FindMessage(80, ELabel.ELFrame)
         LabelUser.Text = MMessage.FindMessage(80, ELabel.ELCashDeskModel)
 
-        CommandList.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eGUIMsg17List)
-        cmdClear.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eGUIMsg24Clear)
+        CommandList.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUList)
+        cmdClear.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClear)
 
     End Sub
     '------------------------------------------------------------------------------------------------

@@ -60,7 +60,7 @@ Friend Class frmCompanyList
 		Dim Code As New GBasic.GBString
 		Dim ErrorCode As Boolean = True
 		
-		If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EMB_INFO) = MsgBoxResult.Yes Then
+		If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
 			Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 			Code.Value = TL.Columns(ELabel.EColCode).Text
 			

@@ -298,7 +298,7 @@ Friend Class frmConfig
     Private Sub frmConfig_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         ' Asks only when there are changes the user had the right to save.
         If (Modify And AllowUpd) Then
-            If GUI.GMessageBox.Display(ETypeMessageBox.EYESNOCANCEL) = MsgBoxResult.No Then
+            If GUI.GMessageBox.Display(ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
                 e.Cancel = True
             End If
         End If
@@ -309,11 +309,11 @@ Friend Class frmConfig
         ' Adds "(Lecture seule)" if the user does not have the updating rights.
         Me.Text = GGlobal.MMessage.FindMessage(108, ELabel.ETitle)
         If Not AllowUpd Then
-            Me.Text = Me.Text & " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EReadOnly)
+            Me.Text = Me.Text & " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUReadOnly)
         End If
-        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECancelButtonCaption)
-        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EOKButtonCaption)
-        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EHelpButtonCaption)
+        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
+        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUOK)
+        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUHelp)
 
         ' SSTAB
         TabPageGeneral.Text = GGlobal.MMessage.FindMessage(108, ELabel.Etabge)

@@ -109,10 +109,10 @@ Friend Class frmConnect
 	End Sub
 	
 	Private Sub LoadMessage()
-        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDGM_OK)
-        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDGM_CANCEL)
+        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
 		lblPassword.Text = GGlobal.MMessage.FindMessage(2, ELabel.ELlblPassword)
-        lblUserCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDGM_USERCODELABEL)
+        lblUserCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
 		lblCompanyCode.Text = GGlobal.MMessage.FindMessage(2, ELabel.ELlblCompanyCode)
 		fraUser.Text = GGlobal.MMessage.FindMessage(2, ELabel.ELFraUser)
 		

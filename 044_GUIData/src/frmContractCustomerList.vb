@@ -194,7 +194,7 @@ Friend Class frmContractCustomerList
         Dim mymessagebox As New GUI.GMessageBox
 
         Ok = True
-        If GUI.GMessageBox.Display(ETypeMessageBox.EMBQuestion) = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
 
             Me.Cursor = Cursors.WaitCursor
             For Each itm In MyList.SelBookmarks
@@ -363,7 +363,7 @@ Friend Class frmContractCustomerList
                     OrElse Me.GEcboCType.BoundText <> "" _
                     OrElse Me.cmbValid.BoundText <> "" _
                     OrElse cmbContract.SelectedIndex <> -1 Then
-                    titre1 = titre1 & " " & GBasicGBGlobal_definst.GB.VBtoCR(GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGGRUserFilter)))
+                    titre1 = titre1 & " " & GBasicGBGlobal_definst.GB.VBtoCR(GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUSelectionCriteria)))
                 End If
                 CR1.WindowTitle = titre1
                 CR1.ReportTitle = titre1
@@ -647,7 +647,7 @@ knownRowNotFound:
         cmdList.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(18)
         cmdClear.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(19)
 
-        lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGGRUserCode)
+        lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCode)
         lblCType.Text = GGlobal.MMessage.FindMessage(68, ELabel.ELCType)
         lblCustomerType.Text = GGlobal.MMessage.FindMessage(68, ELabel.ElblCustomerType)
         lblContract.Text = GGlobal.MMessage.FindMessage(68, ELabel.ElblContract)

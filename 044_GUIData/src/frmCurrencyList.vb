@@ -92,7 +92,7 @@ Friend Class frmCurrencyList
         Dim Company As New GBasic.GBString
 		
         Status = True
-		If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.GTMSgQuestionYesNo) = MsgBoxResult.Yes Then
+		If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
 			
 			Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 			
@@ -344,15 +344,15 @@ RestoreFirst:
 	Private Sub LoadMessage()
 		
 		TL.Columns(CCODEA).Caption = GGlobal.MMessage.FindMessage(55, 0)
-        TL.Columns(CCOMPANY).Caption = GU.Translator.GetCleanMessage(GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGCompany))
+        TL.Columns(CCOMPANY).Caption = GU.Translator.GetCleanMessage(GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColCompanyCode))
 		TL.Columns(CLABEL).Caption = GGlobal.MMessage.FindMessage(55, 1)
 		Me.Text = GGlobal.MMessage.FindMessage(55, 2)
 		StatusMessage = GGlobal.MMessage.FindMessage(55, 3)
-        cmdOpen.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGOkButton)
-        cmdNew.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGNewButton)
-        cmdDelete.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGDeleteButton)
-        cmdPrint.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGPrintButton)
-        cmdClose.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGCancelButtonUpper)
+        cmdOpen.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+        cmdNew.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNew)
+        cmdDelete.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDelete)
+        cmdPrint.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint)
+        cmdClose.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
 
 	End Sub
 	

@@ -155,7 +155,7 @@ Friend Class frmInfoListItem
         ' Confirmation is asked only when Cancel was pressed after an edit of an existing entry.
         ' Other ways of closing, and any close while creating, skip it.
         If (Modify And Cal And (Not Create)) Then
-            If (GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.TMBoKCancel) = MsgBoxResult.No) Then
+            If (GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No) Then
                 e.Cancel = True
                 ' Cal is cleared so a later close does not reuse this Cancel request.
                 Cal = False
@@ -172,14 +172,14 @@ Friend Class frmInfoListItem
             Text = GGlobal.MMessage.FindMessage(106, ELabel.ETitle) & " " & InfoListItem.Code.Value
         End If
 
-        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GmLclCancel)
-        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GmLclOk)
+        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
 
         fraId.Text = GGlobal.MMessage.FindMessage(106, ELabel.ELFraId)
 
-        lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GmLclCode)
-        lblCompanyCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GmLclCompanyCode)
-        lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GmLclLabel)
+        lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
+        lblCompanyCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)
+        lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
 
     End Sub
 

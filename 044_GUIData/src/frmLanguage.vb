@@ -86,8 +86,8 @@ Friend Class frmLanguage
     Private Sub LoadMessage()
         ' set form caption
         Me.Text = MMessage.FindMessage(157)
-        cmdCancel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGCancel)
-        cmdOK.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGOk)
+        cmdCancel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        cmdOK.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
     End Sub
 
     ' ###########################################################################################

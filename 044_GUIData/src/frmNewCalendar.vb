@@ -97,7 +97,7 @@ Friend Class frmNewCalendar
 			Else
 				' Types not listed above get a warning, and the dialog closes without saving. The
 				' cursor is reset first because the form is gone after Close.
-				Message.Display(GUI.GDeclaration.ETypeMessageBox.EMsgWarning)
+				Message.Display(GUI.GDeclaration.ETypeMessageBox.ETMBNoImplemented)
 				Me.Cursor = System.Windows.Forms.Cursors.Default
 				Me.Close()
 				Exit Sub
@@ -127,7 +127,7 @@ Friend Class frmNewCalendar
 				frmCalendar.CalendarType = Calendar.CType
 				frmCalendar.Show()
 			Else
-				Message.Display(GUI.GDeclaration.ETypeMessageBox.EMsgWarning)
+				Message.Display(GUI.GDeclaration.ETypeMessageBox.ETMBNoImplemented)
 			End If
 			Me.Close()
 		Else
@@ -192,11 +192,11 @@ Friend Class frmNewCalendar
 		
 		fraId.Text = GGlobal.MMessage.FindMessage(36, 2)
 		
-		lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMsgCode)
-		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMsgCancel)
-		cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMsgOK)
+		lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
+		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+		cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
 		lblType.Text = GGlobal.MMessage.FindMessage(36, 6)
-		lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EMsgLabel)
+		lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
 		
 	End Sub
 	

@@ -213,18 +213,18 @@ Friend Class frmNewCompany
 
     Private Sub LoadMessage()
         Me.Text = GGlobal.MMessage.FindMessage(88, ELabel.ETitle)
-        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUIDCancelButton) 'Cancel
-        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUIDOKButton) 'OK
+        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel) 'Cancel
+        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUOK) 'OK
 
         ' General information 
         fraId.Text = GGlobal.MMessage.FindMessage(88, ELabel.ELFraId)
 
-        lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUIDCode) 'Code
+        lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCode) 'Code
 
         lblLabel.Text = GGlobal.MMessage.FindMessage(88, ELabel.ELlblLabel)
 
         fraTemplate.Text = GGlobal.MMessage.FindMessage(88, ELabel.fraTemplate)
-        lblTemplateName.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUIDCode)
+        lblTemplateName.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCode)
         lblTemplateDescription.Text = GGlobal.MMessage.FindMessage(88, ELabel.lblTemplateDescription)
 
     End Sub

@@ -115,10 +115,10 @@ Friend Class frmNewContractCustomer
 			Me.Text = MMessage.FindMessage(70, 1) + " " + ContractCustomerCode.Value
 		End If
 		
-		Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECancel)
-		Me.cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EOK)
+		Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
+		Me.cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUOK)
 		Me.fraId.Text = MMessage.FindMessage(70, 4)
-		Me.lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECode)
+		Me.lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCode)
 		Me.lblLabel.Text = MMessage.FindMessage(70, 6)
 	End Sub
 	

@@ -54,8 +54,8 @@ Friend Class frmNewPriceGroup
     Private Sub LoadMessage()
 
         Me.Text = GGlobal.MMessage.FindMessage(GGlobal.MT.EMPriceGroup, ELabel.ETitle)
-        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUICancel)
-        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIOk)
+        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
         fraType.Text = GGlobal.MMessage.FindMessage(GGlobal.MT.EMPriceGroup, ELabel.ELfraType)
         optDiscount.Text = GGlobal.MMessage.FindMessage(GGlobal.MT.EMPriceGroup, ELabel.ELoptDiscount)
         optDescribed.Text = GGlobal.MMessage.FindMessage(GGlobal.MT.EMPriceGroup, ELabel.ELoptDescribed)

@@ -182,15 +182,15 @@ Friend Class frmNewPriceGroupDescribed
 		End If
 		
 		'Display label on form in the selected language
-		cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGui0007)
-		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGui0006)
+		cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
 		
 		fraId.Text = GGlobal.MMessage.FindMessage(GUIMMessage.EDataGUI.EdgPriceGroupDescribed, ELabel.ELFraId)
 
-		lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGui0011)
+		lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
 		lblGroup.Text = GGlobal.MMessage.FindMessage(GUIMMessage.EDataGUI.EdgPriceGroupDescribed, ELabel.ELlblGroup)
 		lblCalendar.Text = GGlobal.MMessage.FindMessage(GUIMMessage.EDataGUI.EdgPriceGroupDescribed, ELabel.ELlblCalendar)
-		lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGui0012)
+		lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
 	End Sub
 	
 	Private Sub UpdateContext()

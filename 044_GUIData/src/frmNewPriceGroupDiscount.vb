@@ -200,13 +200,13 @@ Friend Class frmNewPriceGroupDiscount
         Else
             Me.Text = GGlobal.MMessage.FindMessage(16, ELabel.ETitleCopy) & " " & PriceGroupCode.Value
         End If
-        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EExtCancel)
-        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EExtOK)
+        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
         fraId.Text = GGlobal.MMessage.FindMessage(16, ELabel.ELFraId)
-        lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EField)
+        lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
         lblPriceGroup.Text = GGlobal.MMessage.FindMessage(16, ELabel.ELlblPriceGroup)
         lblCalendar.Text = GGlobal.MMessage.FindMessage(16, ELabel.ELlblCalendar)
-        lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EName)
+        lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
         lblGroup.Text = GGlobal.MMessage.FindMessage(16, ELabel.ElblGroup)
     End Sub
 

@@ -25,13 +25,13 @@ Public Class frmNewUnit
 	Private Sub LoadMessage()		
 		Me.Text = GetMessage(EfrmNewUnit.ETitle)						
 		With GUIGUIGlobal_definst.GU.Translator
-			Me.cmdOK.Text = .GetGlobalMessage(EGGUIDglobalMessages.EGUICommonOK)
-               Me.cmdCancel.Text = .GetGlobalMessage(EGGUIDglobalMessages.EGUICommonCancel)
+			Me.cmdOK.Text = .GetGlobalMessage(EGGUIDglobalMessages.EGUOK)
+               Me.cmdCancel.Text = .GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
 			'Field
-               Me.lblCode.Text = .GetGlobalMessage(EGGUIDglobalMessages.EGUIUnitCode)
-               Me.lblLabel.Text = .GetGlobalMessage(EGGUIDglobalMessages.EGUIUnitLabel)
+               Me.lblCode.Text = .GetGlobalMessage(EGGUIDglobalMessages.EGUCode)
+               Me.lblLabel.Text = .GetGlobalMessage(EGGUIDglobalMessages.EGULabel)
                'Group box
-               Me.fraId.Text = .GetGlobalMessage(EGGUIDglobalMessages.EGUIUnit)				
+               Me.fraId.Text = .GetGlobalMessage(EGGUIDglobalMessages.EGUIdentification)				
 		End With
 	End Sub
 			

@@ -318,17 +318,17 @@ L0:
     End Sub
 
     Private Sub LoadMessage()
-        TL.Columns.Item(CCODE).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.CommonCode)
-        TL.Columns.Item(CCOMPANY).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.CommonCompany)
+        TL.Columns.Item(CCODE).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUColCode)
+        TL.Columns.Item(CCOMPANY).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUColCompanyCode)
         TL.Columns.Item(CLABEL).Caption = MMessage.FindMessage(EGGUIDypeMessageFiles.EMFPaperList, ELabel.EColLabel)
 
         Text = MMessage.FindMessage(EGGUIDypeMessageFiles.EMFPaperList, ELabel.ETitle)
         StatusMessage = MMessage.FindMessage(EGGUIDypeMessageFiles.EMFPaperList, ELabel.EStatus)
-        cmdOpen.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.CommonOpen)
-        cmdNew.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.CommonNew)
-        cmdDelete.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.CommonDelete)
-        cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.CommonPrint)
-        cmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.CommonCancel)
+        cmdOpen.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUOpen)
+        cmdNew.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUNew)
+        cmdDelete.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUDelete)
+        cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUPrint)
+        cmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
     End Sub
 
     Private Function MakeReq() As String

@@ -198,7 +198,7 @@ Friend Class frmParamTicketList
 		
 		nResult = True
 
-		If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EDeleteConfirm) = MsgBoxResult.Yes Then
+		If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
 			Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
 			For Each i As Object In MyList.SelBookmarks
@@ -341,7 +341,7 @@ Friend Class frmParamTicketList
         ' The title suffix is added when any filter is set; the per-duplicate report does not use
         ' it.
         If GComboPG.SelectedIndex <> -1 OrElse mskCode.Text <> "" OrElse mskMinUnit.Text <> "" OrElse mskMaxUnit.Text <> "" Then
-            Avecura += " " + GBasicGBGlobal_definst.GB.VBtoCR(GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.Selection_CriteriaApply)))
+            Avecura += " " + GBasicGBGlobal_definst.GB.VBtoCR(GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUSelectionCriteria)))
         End If
 
 	' This branch runs its own report and exits, so the TIK settings after the other branches do
@@ -674,25 +674,25 @@ Err_MoveLast:
 	
 	Private Sub LoadMessage()
 		TL.Columns(CCODE).Caption = GGlobal.MMessage.FindMessage(GGlobal.EMessageList.ParamTicket, 0)
-        TL.Columns(CTCOMPANY).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.CompanyCodeLabel)
+        TL.Columns(CTCOMPANY).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColCompanyCode)
         TL.Columns(CPRICEGROUPCODE).Caption = GGlobal.MMessage.FindMessage(GGlobal.EMessageList.ParamTicket, 1)
-        TL.Columns(CPRICEGROUPCOMPANY).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.CompanyCodeLabel)
+        TL.Columns(CPRICEGROUPCOMPANY).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColCompanyCode)
 		TL.Columns(CMINUNIT).Caption = GGlobal.MMessage.FindMessage(GGlobal.EMessageList.ParamTicket, 2)
-        TL.Columns(CLABEL).Caption = GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.LabelLabel))
+        TL.Columns(CLABEL).Caption = GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColLabel))
 
 		Me.Text = GGlobal.MMessage.FindMessage(GGlobal.EMessageList.ParamTicket, 3)
 
 		StatusMessage = GGlobal.MMessage.FindMessage(GGlobal.EMessageList.ParamTicket, 4)
 		
-		cmdOpen.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.OpenIcon)
-		cmdNew.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.NewIcon)
-		cmdDelete.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.DeleteIcon)
-		cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.PrintIcon)
-		cmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.CloseIcon)
-        cmdNewCopy.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.NewCopyIcon)
+		cmdOpen.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOpen)
+		cmdNew.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNew)
+		cmdDelete.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDelete)
+		cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint)
+		cmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClose)
+        cmdNewCopy.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCreateFrom)
         fraList.Text = GGlobal.MMessage.FindMessage(GGlobal.EMessageList.ParamTicket, 11)
-        cmdList.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ListIcon)
-        cmdClean.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.CleanIcon)
+        cmdList.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUList)
+        cmdClean.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClear)
     End Sub
 	
 	''' <summary>

@@ -187,13 +187,13 @@ Friend Class frmPeriodType
             Me.Text = Me.Text & " " & PeriodTypeCode.Value
         End If
 
-        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECancel)
-        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECreate)
+        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNew)
 
         fraId.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.EResourceId.ECalendarEdition, ELabel.ELFraId)
-        lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECode)
-        lblCompanyCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECompanyCode)
-        lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ELabel)
+        lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
+        lblCompanyCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)
+        lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
 
     End Sub
 
@@ -232,7 +232,7 @@ Friend Class frmPeriodType
         ' the close and clears Cal, so the next close does not ask again unless Cancel is pressed
         ' again.
         If Modify = True And Cal = True And Create = False Then
-            Answer = TempMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EConfirmation)
+            Answer = TempMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel)
 
             ' Do you want to save ?
             If Answer = MsgBoxResult.No Then

@@ -144,7 +144,7 @@ Friend Class frmPrice
         ' The title shows the not-allowed notice whenever editing is blocked by ownership or by
         ' permission.
         If Not IsOwner Or Not AllowUpd Then
-            Text = Text & " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGMNotAllowUpd)
+            Text = Text & " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly)
         End If
 
         cmdOK.Enabled = UpdateContext_Renamed
@@ -159,9 +159,9 @@ Friend Class frmPrice
         lblPeriodType.Text = GGlobal.MMessage.FindMessage(29, ELabel.ELlblPeriodType)
         lblPriceGroup.Text = GGlobal.MMessage.FindMessage(29, ELabel.ELlblPriceGroup)
 
-        cmdClose.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGMClose)
-        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGMHelp)
-        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGMOK)
+        cmdClose.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClose)
+        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
+        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
     End Sub
 
     Private Sub LoadCombo()

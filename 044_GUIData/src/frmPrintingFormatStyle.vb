@@ -100,7 +100,7 @@ Friend Class frmPrintingFormatStyle
         chkBold.Text = MMessage.FindMessage(40, ELabel.ELchkBold)
         chkReverse.Text = MMessage.FindMessage(40, ELabel.ELchkReverse)
         chkSideBar.Text = MMessage.FindMessage(40, ELabel.ELchkSideBar)
-        cmdcancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.MNo)
-        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.MYes)
+        cmdcancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNo)
+        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUYes)
 	End Sub
 End Class

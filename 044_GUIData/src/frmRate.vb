@@ -173,7 +173,7 @@ Friend Class frmRate
         Rep = Modify And GGlobal.UI.Cashier.Allow("SGDRateUpd")
         If Rep Then
             'Message de sauvegarde
-            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.Question) = MsgBoxResult.No Then
+            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub
             End If
@@ -183,16 +183,16 @@ Friend Class frmRate
     End Sub
     Private Sub LoadMessage()
         Text = GGlobal.MMessage.FindMessage(66, 0)
-        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGClose)
-        cmdcancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGCancel)
-        CmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGPrint)
-        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGHelp)
+        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClose)
+        cmdcancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        CmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint)
+        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
 
         List.Columns(0).Caption = GGlobal.MMessage.FindMessage(66, ELabel.ELColdev1)
         List.Columns(2).Caption = GGlobal.MMessage.FindMessage(66, ELabel.ELColrate)
         List.Columns(3).Caption = GGlobal.MMessage.FindMessage(66, ELabel.ELColdev2)
-        List.Columns(4).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGCompany)
-        List.Columns(1).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGCompany)
+        List.Columns(4).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColCompanyCode)
+        List.Columns(1).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColCompanyCode)
 
     End Sub
     Private Sub LoadList()

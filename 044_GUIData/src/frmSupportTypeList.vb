@@ -77,7 +77,7 @@ Public Class frmSupportTypeList
 		Dim Code, CompanyCode As String
 		Dim SupportType As GData.GSupportType
 
-		response = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EMBDelete)
+		response = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete)
 
 		' Anything other than Yes deletes nothing and only reloads the filter combo.
 		If response <> MsgBoxResult.Yes Then
@@ -184,7 +184,7 @@ Public Class frmSupportTypeList
         MyReportForm.ReportTitle = Title
 
         With MyReportForm
-            .Formulas(0) = "FRHNow='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.NowRead) & " ") & Now() & " - " & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(GBasicGBGlobal_definst.GB.ActiveSeasonLabel) & "'"
+            .Formulas(0) = "FRHNow='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUEditionDate) & " ") & Now() & " - " & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(GBasicGBGlobal_definst.GB.ActiveSeasonLabel) & "'"
             .Formulas(1) = "FHCashDesk='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(FindMsgReport(EReport.FHCashDesk)) & "'"
             .Formulas(2) = "FHCoderFamily='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(FindMsgReport(EReport.FHCoderFamily)) & "'"
             .Formulas(3) = "FHEraseStrobe='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(FindMsgReport(EReport.FHEraseStrobe)) & "'"
@@ -332,25 +332,25 @@ UseDefault:
 	Private Sub LoadMessage()
 		Text = FindMsg(ELabel.ELCaption)
 
-        TL.Columns(CCODE).Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.CodeRead)
-        TL.Columns(CCOMPANY).Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.StructureRead)
-        TL.Columns(CLABEL).Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.old_label3)
+        TL.Columns(CCODE).Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColCode)
+        TL.Columns(CCOMPANY).Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColCompanyCode)
+        TL.Columns(CLABEL).Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColLabel)
 
 		' buttons load
-		cmdOpen.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages._Open)
-		cmdNew.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages._New)
-		cmdDelete.Text =  UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages._Delete)
-		cmdPrint.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages._Print)
-		cmdClose.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages._Close)
+		cmdOpen.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOpen)
+		cmdNew.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNew)
+		cmdDelete.Text =  UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDelete)
+		cmdPrint.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint)
+		cmdClose.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClose)
 
 		' labels load
 		StatusMessage = FindMsg(ELabel.ELStatus)
-		Frame.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.FilterRead)
+		Frame.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUSelectionCriteria)
         lblSupportTypeFilter.Text = FindMsg(ELabel.SupportTypeFilter)
 
 		' buttons load
-		CommandList.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ListRead)
-		cmdClear.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ClearRead)
+		CommandList.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUList)
+		cmdClear.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClear)
 	End Sub
 
 	''' <summary>

@@ -96,7 +96,7 @@ Friend Class frmUserList
         Dim NoError As Boolean = True
         Dim UserConfigPath As String
 
-        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EDelete) = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
 
             Me.Cursor = Cursors.WaitCursor
 
@@ -230,7 +230,7 @@ ErrorProcedure:
         'Set report title
         Title = GGlobal.MMessage.FindMessage(147, EUserList.ERTitle)
         ' When a combo entry is selected, a status caption is added to the title.
-        If GCombo.SelectedIndex <> -1 Then Title = Title & " " & GBasicGBGlobal_definst.GB.VBtoCR(GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EVoucherStatus)))
+        If GCombo.SelectedIndex <> -1 Then Title = Title & " " & GBasicGBGlobal_definst.GB.VBtoCR(GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUFiltered)))
         Report.WindowTitle = Title
         Report.ReportTitle = Title
 
@@ -251,8 +251,8 @@ ErrorProcedure:
         Report.Formulas(11) = "FDComment='" + GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(147, EUserList.EPFDComment)) & "'"
         Report.Formulas(12) = "FDProfile='" + GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(147, EUserList.EPFDProfile)) & "'"
         With GUIGUIGlobal_definst.GU.Translator
-            Report.Formulas(13) = "No='" + GBasicGBGlobal_definst.GB.VBtoCR(.GetCleanMessage(.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ENo))) & "'"
-            Report.Formulas(14) = "Yes='" + GBasicGBGlobal_definst.GB.VBtoCR(.GetCleanMessage(.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EYes))) & "'"
+            Report.Formulas(13) = "No='" + GBasicGBGlobal_definst.GB.VBtoCR(.GetCleanMessage(.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNo))) & "'"
+            Report.Formulas(14) = "Yes='" + GBasicGBGlobal_definst.GB.VBtoCR(.GetCleanMessage(.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUYes))) & "'"
         End With
 
         'Set default parameters fields
@@ -399,20 +399,20 @@ PreviousRecord:
         LabelUser.Text = GGlobal.MMessage.FindMessage(89, ELabel.ELUser)
 
         'Load grid title
-        TL.Columns(CCODE).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECode)
+        TL.Columns(CCODE).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColCode)
         TL.Columns(CLABEL).Caption = GGlobal.MMessage.FindMessage(89, ELabel.EColLabel)
         TL.Columns(CSURNAME).Caption = GGlobal.MMessage.FindMessage(89, ELabel.EColSURNAME)
         TL.Columns(CPROFILE).Caption = GGlobal.MMessage.FindMessage(89, ELabel.EColPROFILE)
 
         'Load command button
-        CommandList.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EList)
-        cmdClear.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EClear)
-        cmdOpen.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EOpenItem)
-        cmdNew.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ENew)
-        cmdDelete.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EDelete)
-        cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EPrint)
-        cmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EClose)
-        cmdNewCopy.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ENewCopy)
+        CommandList.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUList)
+        cmdClear.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClear)
+        cmdOpen.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOpen)
+        cmdNew.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNew)
+        cmdDelete.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDelete)
+        cmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint)
+        cmdClose.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClose)
+        cmdNewCopy.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCreateFrom)
 
     End Sub
 

@@ -69,18 +69,18 @@ Public Class frmValidity
         Text = GetMessage(EfrmValidity.ETitle) & " - "
 
         If Create Then
-            Text = Text & Mt.GetCleanMessage(Mt.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUMNew))
+            Text = Text & Mt.GetCleanMessage(Mt.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNew))
         Else
             Text = Text & Validity.Code.Value & Validity.Usage.ToString("00")
         End If
 
         If Not (IsOwner And Me.AllowUpd) Then
-            Text = Text & " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUMRO)
+            Text = Text & " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly)
         End If
 
-        Me.cmdOK.Text = Mt.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUMOK)
-        Me.cmdCancel.Text = Mt.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUMCancel)
-        Me.lblLabel.Text = Mt.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUMLabel)
+        Me.cmdOK.Text = Mt.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+        Me.cmdCancel.Text = Mt.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        Me.lblLabel.Text = Mt.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
         Me.lblCode.Text = GetMessage(EfrmValidity.EUsage)
         Me.lblRefUnit.Text = GetMessage(EfrmValidity.ERefUnit)
 

@@ -287,7 +287,7 @@ Friend Class mdiAccount
 		' Asks only for edits to existing records by users with update rights. Answering No keeps
 		' the form open.
 		If Modify = True And Create = False And AllowUpd Then
-			wok = GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ESaveModify)
+			wok = GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel)
 			If wok = MsgBoxResult.No Then
 				e.Cancel = True
 				Exit Sub
@@ -311,15 +311,15 @@ Friend Class mdiAccount
 			Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 0) & " " & AccountCode.Value
 		End If
 		If Not IsOwner Or Not Me.AllowUpd Then
-			Text = Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.efReadOnly)
+			Text = Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly)
 		End If
-		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ebCancel)
-		cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ebOk)
-		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eBhelp)
+		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+		cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
 		fraId.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 6)
-		lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.elblCode)
-		lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.elblLabel)
-		lblCompanyCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.eCompanyCode)
+		lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
+		lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
+		lblCompanyCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)
 		lblKey.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 11)
 		lblLand.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 10)
 		fraKey.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 9)

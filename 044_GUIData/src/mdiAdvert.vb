@@ -52,7 +52,7 @@ Friend Class mdiAdvert
 		On Error GoTo LError
 		
 		NRec = List.Bookmark
-		If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ENormal) = MsgBoxResult.Yes Then
+		If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
 			NRec = List.Bookmark
 			' The count drops before Y loses the row, so the grid is only flushed while rows
 			' remain. Example: deleting row 2 of 3 leaves the bookmark on row 1; deleting row 0
@@ -270,7 +270,7 @@ LError:
 		' Only edits to an existing record by a user with update rights ask before closing; new
 		' records close without asking.
 		If Modify And Not Create And AllowUpd Then
-			If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ECancel) = MsgBoxResult.No Then
+			If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
 				e.Cancel = True
 				Exit Sub
 			End If
@@ -305,7 +305,7 @@ LError:
 		
         fraId.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAdvert, CShort(ELabel.ELFraId))
 		lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(((9)))
-		lblCompanyCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(((GUI.GDeclaration.EGGUIDglobalMessages.EGMCompanyCode)))
+		lblCompanyCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(((GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)))
 		lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(((10)))
 		
         List.Columns(1).Caption = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAdvert, CShort(ELabel.EColStartDate))

@@ -202,7 +202,7 @@ Friend Class mdiBackground
 		' Only edits of an existing record by a cashier with update rights ask for
 		' confirmation. Answering No cancels the close.
 		If Modify = True And Create = False And AllowUpd = True Then
-			If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.Question) = MsgBoxResult.No Then
+			If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.No Then
 				e.Cancel = True
 				Exit Sub
 			End If
@@ -255,18 +255,18 @@ Friend Class mdiBackground
 		End If
 
 		If AllowUpd = False Then
-			Me.Text = Me.Text & " " & GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GFlagVisualisation)
+			Me.Text = Me.Text & " " & GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly)
 		End If
 
            Me.fraId.Text = GGlobal.MMessage.FindMessage(21, 3) ' Identify
-		Me.lblCode.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GFlagCode)
-		Me.lblCompanyCode.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GFlagCompanyCode)
+		Me.lblCode.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
+		Me.lblCompanyCode.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)
            Me.lblPrinter.Text = GGlobal.MMessage.FindMessage(21, 5) ' Printer
 
-		Me.lblLabel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GFlagLabel)
+		Me.lblLabel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
 
-		Me.cmdOK.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GFlagOK)
-		Me.cmdCancel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.GFlagCancel)
+		Me.cmdOK.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+		Me.cmdCancel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
 
            ' Load Status Bar message
            StatusMessage = GGlobal.MMessage.FindMessage(21, 2)

@@ -670,7 +670,7 @@ Friend Class mdiCalendar
         ' Unsaved changes are only asked about when the user has the right to save them; answering
         ' No keeps the form open.
         If Modify And AllowUpd Then
-            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETypeModify) = MsgBoxResult.No Then
+            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub
             End If
@@ -705,7 +705,7 @@ Friend Class mdiCalendar
             Me.Text = GGlobal.MMessage.FindMessage(37, ELabel.ETitleShowCalendar) & " " & Calendar.Code.Value
         End If
         If Not IsOwner Or Not AllowUpd Then
-            Me.Text &= " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGuiReadOnly)
+            Me.Text &= " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly)
         End If
         If Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypePrice Then
             frmPT.Text = GGlobal.MMessage.FindMessage(37, ELabel.ELlblPricePT) 'Filtre des caracteristiques
@@ -752,7 +752,7 @@ Friend Class mdiCalendar
         PeriodNoOverlap = GGlobal.MMessage.FindMessage(37, ELabel.EPeriodNoOverlap)
         PeriodOverlapPeriod = GGlobal.MMessage.FindMessage(37, ELabel.EPeriodOverlapPeriod)
 
-        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGuiHelp)
+        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
         SSTab1.TabPages(0).Text = GGlobal.MMessage.FindMessage(37, ELabel.ELTabCar) 'Caracteristique
         SSTab1.TabPages(1).Text = GGlobal.MMessage.FindMessage(37, ELabel.ELTabDat)
         cmdOverlap.Text = GGlobal.MMessage.FindMessage(37, ELabel.ELOverlap) 'Controle des chevauchements
@@ -760,13 +760,13 @@ Friend Class mdiCalendar
         fraControl.Text = GGlobal.MMessage.FindMessage(37, ELabel.ELfracontrol)
         lblDefaultPeriod.Text = GGlobal.MMessage.FindMessage(37, ELabel.ELlblDefaultPeriod) 'CC Default Period
         lblView.Text = GGlobal.MMessage.FindMessage(37, ELabel.ELlblView) 'View
-        lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGuiLabel)
+        lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
         lblType.Text = GGlobal.MMessage.FindMessage(37, ELabel.ELlblType)
-        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGuiCancel)
-        cmdOk.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGuiOk)
+        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        cmdOk.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
         fraId.Text = GGlobal.MMessage.FindMessage(37, ELabel.ELFraId)
-        lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGuiCode)
-        lblCompanyCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGuiCompanyCode)
+        lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
+        lblCompanyCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)
 
         Dim Msg As String
         Msg = GGlobal.MMessage.FindMessage(37, ELabel.EViewSaison) 'Saison1 Libelle
@@ -785,9 +785,9 @@ Friend Class mdiCalendar
         TL.Columns(CCODE).Caption = GGlobal.MMessage.FindMessage(37, ELabel.ElColptCode) 'Type de periode code
         TL.Columns(CLABEL).Caption = GGlobal.MMessage.FindMessage(37, ELabel.ElColptLabel) 'Type de periode label
 
-        cmdOpen.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGuiOpen)
-        cmdNew.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGuiNew)
-        cmdDelete.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGuiDelete)
+        cmdOpen.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOpen)
+        cmdNew.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNew)
+        cmdDelete.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDelete)
     End Sub
     Private Sub LoadListPeriodType()
         Dim req As String
@@ -1006,7 +1006,7 @@ Friend Class mdiCalendar
     End Sub
     Private Sub Delete()
         Dim MyGUIMessageBox As New GUI.GMessageBox
-        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETypeDelete) = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
             schCalendar.TBDelete(ToDelete) = 1
             schCalendar.TBMax = schCalendar.TBMax - 1
             Modify = True
@@ -1019,7 +1019,7 @@ Friend Class mdiCalendar
     Private Sub DeleteAll()
         Dim MyGUIMessageBox As New GUI.GMessageBox
         Dim i As Short
-        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETypeDelete) = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
             Dim DataNumber As Short
             If schCalendar.TBNextEmpty = -1 Then
                 DataNumber = schCalendar.TBMax
@@ -1050,7 +1050,7 @@ Friend Class mdiCalendar
         Dim MyErrorMessage As New GUI.GErrorMessage
         Dim i As Short
         B = True
-        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETypeDelete) = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
             PeriodTypeCode.Value = TL.Columns(CCODE).Text
             B = UpgradeSupport.GDataGDGlobal_definst.GD.FindPeriodType(Calendar.CompanyCode, Calendar.Code, Calendar.CType, PeriodTypeCode, PeriodTypeDer)
             If B Then B = PeriodTypeDer.Delete(True)

@@ -243,7 +243,7 @@ Friend Class mdiCalendarDayCode
 		Dim GMessageBox As New GUI.GMessageBox
 		' Asks only users who hold the update right. Answering No cancels the close.
 		If Modify And GGlobal.UI.Cashier.Allow("SGDDayCodeCalendarUpd") Then
-			Rep = GUI.GDeclaration.ETypeMessageBox.EOKCancel
+			Rep = GUI.GDeclaration.ETypeMessageBox.ETMBCancel
 			If GMessageBox.display(Rep) = MsgBoxResult.No Then
 				e.Cancel = True
 			End If
@@ -288,14 +288,14 @@ Friend Class mdiCalendarDayCode
 		fpCalendar.LongDayName(6) = GGlobal.MMessage.FindMessage(39, 24)
 		fpCalendar.LongDayName(7) = GGlobal.MMessage.FindMessage(39, 25)
 		
-		Me.cmdHelp.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EHelp)
-		Me.lblLabel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ELabel)
-		Me.cmdCancel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECancel)
-		Me.cmdOk.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EOK)
+		Me.cmdHelp.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
+		Me.lblLabel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
+		Me.cmdCancel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+		Me.cmdOk.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
 		
 		fraId.Text = GGlobal.MMessage.FindMessage(50, ELabel.ELFraId)
-		lblCode.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECode)
-		lblCompanyCode.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECompanyCode)
+		lblCode.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
+		lblCompanyCode.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)
 	End Sub
 	
 	Private Sub UpdateContext()

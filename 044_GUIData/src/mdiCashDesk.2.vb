@@ -515,7 +515,7 @@ Partial Friend Class mdiCashDesk
 		' The prompt appears only when editing an existing desk that was changed and may be
 		' updated. Answering No keeps the form open.
 		If Modify = True And Create = False And AllowUpd = True Then
-			If GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.gcQuestionYesNo) = MsgBoxResult.No Then
+			If GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
 				e.Cancel = True
 				Exit Sub
 			End If

@@ -168,7 +168,7 @@ Partial Friend Class mdiCompany
 		' The save prompt appears only when something changed and the user is allowed to update.
 		' Only the answer No keeps the form open; any other answer closes it.
 		If Modify And UI.Cashier.Allow("SGDCompanyUpd") Then
-			If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.Question_Save) = MsgBoxResult.No Then
+			If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
 				e.Cancel = True
 				Exit Sub
 			End If
@@ -213,12 +213,12 @@ Partial Friend Class mdiCompany
 
 		Me.Text = MMessage.FindMessage(MyDomain, 0) & " " & Company.Code.Value
 
-		Me.cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.gHelp)
+		Me.cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
 
 		Me.lblLabel.Text = MMessage.FindMessage(MyDomain, 8)
 
-		Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.gCancel)
-		Me.cmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.gOk)
+		Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+		Me.cmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
         Me.cmdSearch.Text = MMessage.FindMessage(MyDomain, 136)
         Me.cmdDelete.Text = MMessage.FindMessage(MyDomain, 138)
 		Me.lblFormat.Text = MMessage.FindMessage(MyDomain, 137)
@@ -273,7 +273,7 @@ Partial Friend Class mdiCompany
 
 		Me.lblLogo.Text = MMessage.FindMessage(MyDomain, 42)
 
-		Me.CmdPrint.Text = GUIGlobal.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.gPrint)
+		Me.CmdPrint.Text = GUIGlobal.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint)
 		dt = MMessage.FindMessage(MyDomain, 44)
 
 		Me.TDBGridIBAN.Columns(0).Caption = MMessage.FindMessage(MyDomain, 105)
@@ -561,8 +561,8 @@ Partial Friend Class mdiCompany
 		With GUIGUIGlobal_definst.GU.Translator
 			' The order of these two items defines the index mapping used for B2BOrderBy when the
 			' form loads.
-			Me.cmbB2BOrderBy.Items.Add(.GetCleanMessage(.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.gFrom)))
-			Me.cmbB2BOrderBy.Items.Add(.GetCleanMessage(.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.gTo)))
+			Me.cmbB2BOrderBy.Items.Add(.GetCleanMessage(.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUStart)))
+			Me.cmbB2BOrderBy.Items.Add(.GetCleanMessage(.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUEnd)))
 		End With
 
     End Sub

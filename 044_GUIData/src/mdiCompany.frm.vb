@@ -514,7 +514,7 @@ Partial Friend Class mdiCompany
 		Dim GMessageBox As New GUI.GMessageBox
 		
 		If TDBGridIBAN.VisibleRows > 0 Then
-			If GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.YesNoBox) = MsgBoxResult.Yes Then
+			If GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
 				TextValue = CType(CType(TDBGridIBAN.Bookmark, Object), String)
 				' Rebuilds the list line from the code, label and number, padded with Tabul to
 				' widths 7 and 15, so that the account can be added again.

@@ -405,7 +405,7 @@ Partial Friend Class mdiContractCustomer
 
         'Test if the Modify is because of click on . In that way, Modify=FALSE and we are not asked any question
         If Modify And AllowUpd Then
-            If MB.Display(GUI.GDeclaration.ETypeMessageBox.msgModifyOK) = MsgBoxResult.No Then
+            If MB.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub
             End If

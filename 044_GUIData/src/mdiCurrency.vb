@@ -336,7 +336,7 @@ Friend Class mdiCurrency
         ' Asks to save only when an existing record changed and the user holds the update right. A
         ' No answer cancels the close and leaves the edits on screen.
         If Modify And Not Create And AllowUpd Then
-            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ESave) = MsgBoxResult.No Then
+            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub
             End If
@@ -370,16 +370,16 @@ Friend Class mdiCurrency
 
         ' Marked read-only when the user is not the owner or lacks the update right.
         If Not IsOwner Or Not AllowUpd Then
-            Me.Text += " " + GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EReadOnly)
+            Me.Text += " " + GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly)
         End If
 
-        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EHelp)
-        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECancel)
-        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EOK)
+        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
+        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
 
         Me.fraId.Text = MMessage.FindMessage(56, ELabel.ELFraId)
         Me.lblCode.Text = MMessage.FindMessage(56, ELabel.ELlblCode)
-        Me.lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ELblLabel)
+        Me.lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
         Me.lblCodeAlpha.Text = MMessage.FindMessage(56, ELabel.ELlblCodeAlpha)
 
         chkIn.Text = MMessage.FindMessage(56, ELabel.ELfraType)
@@ -396,7 +396,7 @@ Friend Class mdiCurrency
         Me.fraPrecision.Text = MMessage.FindMessage(56, ELabel.ElblFraPrecision)
 
         Me.LblCodeISO.Text = MMessage.FindMessage(56, ELabel.ELblCodeIso)
-        Me.lblCompany.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ELabelCompany)
+        Me.lblCompany.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)
         Me.chkWithBlank.Text = MMessage.FindMessage(56, ELabel.EchkWithBlank)
         Me.chkSymbolFisrt.Text = MMessage.FindMessage(56, ELabel.EchkAfter)
         Me.lblDisplay.Text = MMessage.FindMessage(56, ELabel.ElblDisplay)

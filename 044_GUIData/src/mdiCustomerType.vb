@@ -236,7 +236,7 @@ Friend Class mdiCustomerType
         ' The quit prompt appears only for edits to an existing category by a user with update
         ' rights.
         If Modify And Not Create And AllowUpd Then
-            If GMessageBox.Display(ETypeMessageBox.EQuit) = MsgBoxResult.No Then
+            If GMessageBox.Display(ETypeMessageBox.ETMBExit) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub
             End If
@@ -274,18 +274,18 @@ Friend Class mdiCustomerType
 
         ' Not owning the category or lacking update rights adds the read-only marker to the title.
         If Not IsOwner Or Not AllowUpd Then
-            Me.Text = Me.Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGRO)
+            Me.Text = Me.Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUReadOnly)
         End If
 
-        Me.cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EHelp)
-        Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EEscape)
-        Me.cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EConfirm)
+        Me.cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUHelp)
+        Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
+        Me.cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUConfirm)
         Me.fraId.Text = gGlobal.MMessage.FindMessage(19, ELabel.ELFraId)
-        Me.lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ECode)
+        Me.lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCode)
 
-        Me.lblCompanyCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EPFCompanyCodeID)
+        Me.lblCompanyCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCompanyCode)
 
-        Me.lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.ELabel)
+        Me.lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGULabel)
         Me.lblAgeMin.Text = gGlobal.MMessage.FindMessage(19, ELabel.ELAgeMin)
         Me.lblAgeMax.Text = gGlobal.MMessage.FindMessage(19, ELabel.ELAgeMax)
 

@@ -163,7 +163,7 @@ Friend Class mdiGroup
                 End If
 			End If
 		Next li
-		ToolTip1.SetToolTip(chkFilterOUT, GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(IIf(chkFilterOUT.CheckState = CheckState.Unchecked, GUI.GDeclaration.EGGUIDglobalMessages.EFilterDesactive, GUI.GDeclaration.EGGUIDglobalMessages.EFilterActive)))
+		ToolTip1.SetToolTip(chkFilterOUT, GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(IIf(chkFilterOUT.CheckState = CheckState.Unchecked, GUI.GDeclaration.EGGUIDglobalMessages.EGURemoveFilter, GUI.GDeclaration.EGGUIDglobalMessages.EGUApplyFilter)))
 		Me.AcceptButton = cmdOk
 	End Sub
 	
@@ -188,7 +188,7 @@ Friend Class mdiGroup
 				lstIn.Items.Add(li)
 			End If
 		Next li
-		ToolTip1.SetToolTip(chkFilterIN, GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(IIf(chkFilterIN.CheckState = CheckState.Unchecked, GUI.GDeclaration.EGGUIDglobalMessages.EFilterDesactive, GUI.GDeclaration.EGGUIDglobalMessages.EFilterActive)))
+		ToolTip1.SetToolTip(chkFilterIN, GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(IIf(chkFilterIN.CheckState = CheckState.Unchecked, GUI.GDeclaration.EGGUIDglobalMessages.EGURemoveFilter, GUI.GDeclaration.EGGUIDglobalMessages.EGUApplyFilter)))
 		Me.AcceptButton = cmdOk
 	End Sub
 	
@@ -335,7 +335,7 @@ Friend Class mdiGroup
 		' Only asks when there is something to save and the cashier may update. Answering No
 		' cancels the close; any other answer closes without saving here.
 		If Modify And AllowUpd Then
-			R = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ESaveData)
+			R = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel)
 			If R = MsgBoxResult.No Then
                 e.Cancel = True
 				Exit Sub
@@ -359,26 +359,26 @@ Friend Class mdiGroup
         Me.Text = GGlobal.MMessage.FindMessage(31, 0) & " " & LCase(GroupType.Label.Value) & " - " & Group.Code.Value
 
         If (Not IsOwner) Or (Not AllowUpd) Then
-            Me.Text = Me.Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EEReadOnly)
+            Me.Text = Me.Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly)
         End If
 
-        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EEHelp)
+        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
 		
-        ToolTip1.SetToolTip(cmdAdd, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EAddTicket)))
-        ToolTip1.SetToolTip(cmdDelete, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EDeleteTicket)))
+        ToolTip1.SetToolTip(cmdAdd, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUAdd)))
+        ToolTip1.SetToolTip(cmdDelete, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDelete)))
 
         lblOut.Text = GGlobal.MMessage.FindMessage(31, ELabel.ELlblOut)
         lblIn.Text = GGlobal.MMessage.FindMessage(31, ELabel.ELlblIn)
 
-        cmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EEOK)
-        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EECancel)
+        cmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
 
         fraId.Text = GGlobal.MMessage.FindMessage(31, ELabel.ELFraId)
         lblCode.Text = GGlobal.MMessage.FindMessage(31, ELabel.ELlblCode)
-        lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EELbllabel)
-        ToolTip1.SetToolTip(chkFilterOUT, GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EFilterDesactive))
-        ToolTip1.SetToolTip(chkFilterIN, GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EFilterDesactive))
-        lblCompany.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECompany)
+        lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
+        ToolTip1.SetToolTip(chkFilterOUT, GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGURemoveFilter))
+        ToolTip1.SetToolTip(chkFilterIN, GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGURemoveFilter))
+        lblCompany.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)
 	End Sub
 	
 	Private Sub UpdateContext()

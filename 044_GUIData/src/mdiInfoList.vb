@@ -182,7 +182,7 @@ L0:
 		' The prompt appears only when the label changed and the user may update. Answering No
 		' cancels the close and leaves the window registered.
 		If Modify And UI.Cashier.Allow("SGDInfoListUpd") Then
-			Res = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.gbYesNo)
+			Res = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel)
 			If Res = MsgBoxResult.No Then
 				e.Cancel = True
 				Exit Sub
@@ -255,7 +255,7 @@ L0:
         Dim V As Object
 
         Res = True
-        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.gbDelete) = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
             ' Deletion stops at the first entry that cannot be found or deleted. Entries already
             ' deleted stay deleted, and the grid is refreshed either way.
             For Each V In MyList.SelBookmarks

@@ -40,7 +40,7 @@ Partial Friend Class mdiMoreInfo
         TableLayoutCaptureAttribute.Visible = False
         SetAllEnabled(False)
       Else
-        Dim miSelectedType As GData.GDeclaration.EMoreInfoType = GData.GDeclaration.EMoreInfoType.None
+        Dim miSelectedType As GData.GDeclaration.EMoreInfoType = GData.GDeclaration.EMoreInfoType.EMITNone
         ' An empty BoundText means no type is chosen, and it is treated as None.
         Dim bef = GEComboType.BoundText <> "" ' BoundText n'est pas vide
         If bef Then
@@ -66,11 +66,11 @@ Partial Friend Class mdiMoreInfo
         ' The type must be non-blank and must not be the string form of None.
         lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid( _
                 Trim(GEComboType.BoundText) <> "" And _
-                GEComboType.BoundText <> CStr(EMoreInfoType.None), _
+                GEComboType.BoundText <> CStr(EMoreInfoType.EMITNone), _
                 lblType)
       End If ' Lors de la creation
       If lb_Valid Then
-        Dim miSelectedType As GData.GDeclaration.EMoreInfoType = GData.GDeclaration.EMoreInfoType.None
+        Dim miSelectedType As GData.GDeclaration.EMoreInfoType = GData.GDeclaration.EMoreInfoType.EMITNone
         Dim bef = GEComboType.BoundText <> "" ' BoundText n'est pas vide
         If bef Then
           miSelectedType = GEComboType.BoundText
@@ -98,7 +98,7 @@ Partial Friend Class mdiMoreInfo
         moreInfo.MIType = miSelectedType
         '
         Select Case miSelectedType
-            Case EMoreInfoType.Numeric, EMoreInfoType.Performance, EMoreInfoType.NumericPerformance
+            Case EMoreInfoType.EMITInteger, EMoreInfoType.EMITUlong, EMoreInfoType.EMITLong
                 ' An empty limit or default is accepted without checking, but its empty text is
                 ' still stored on moreInfo.
                 lb_NoMin = (gNumMinValue.Text = "")
@@ -115,7 +115,7 @@ Partial Friend Class mdiMoreInfo
                 validateValue = moreInfo.IsValidStringValue(gNumDefaultValue.Text) = GMoreInfo.EMIValidationStatus.OK
                 lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid(If(lb_NoDefault, True, validateValue), lblDefaultNum)
                 moreInfo.DefaultValue.Value = gNumDefaultValue.Text
-            Case EMoreInfoType.[Date], EMoreInfoType.DateTime
+            Case EMoreInfoType.EMITDate, EMoreInfoType.EMITDateTime
                 ' A date field is treated as empty when blank or equal to NODATE. NODATE is also
                 ' the value EraseControls writes.
                 lb_NoMin = (gMskMinDate.Text = "" OrElse gMskMinDate.Text = GUIGUIGlobal_definst.GU.NODATE)
@@ -138,7 +138,7 @@ Partial Friend Class mdiMoreInfo
                 ' The time parts are checked only if every date part passed. The date-only values
                 ' are cleared and rebuilt below from date and time.
                 If lb_Valid Then
-                  If miSelectedType = EMoreInfoType.DateTime Then
+                  If miSelectedType = EMoreInfoType.EMITDateTime Then
                     moreInfo.MinValue.Value = ""
                     moreInfo.MaxValue.Value = ""
                     moreInfo.DefaultValue.Value = ""
@@ -164,14 +164,14 @@ Partial Friend Class mdiMoreInfo
                     moreInfo.DefaultValue.Value = gMskDefaultDate.Text & " " & gMskDefaultTime.Text
                   End If
                 End If
-            Case EMoreInfoType.Calendar
+            Case EMoreInfoType.EMITShow
                 ' SelectedIndex -1 means no calendar is chosen.
                 lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid(gComboCalendar.SelectedIndex <> -1, lblCalendar)
-            Case EMoreInfoType.Boolean
+            Case EMoreInfoType.EMITBoolean
                 ' A checkbox default has no invalid state.
                 lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid(True, lblDefaultBoolean)
-            Case EMoreInfoType.List, EMoreInfoType.String
-                If miSelectedType = EMoreInfoType.List Then
+            Case EMoreInfoType.EMITList, EMoreInfoType.EMITText
+                If miSelectedType = EMoreInfoType.EMITList Then
                   lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid(gComboList.SelectedIndex <> -1, lblList)
                   ' A list field stores the company code suffix and the code of the chosen list.
                   moreInfo.InfoList_CompanyCode.Value = Me.gComboList.GetSelectedSuffix()
@@ -215,7 +215,7 @@ Partial Friend Class mdiMoreInfo
                 validateValue = moreInfo.IsValidStringValue(gMskDefaultText.Text) = GMoreInfo.EMIValidationStatus.OK
                 lb_Valid = lb_Valid And GUIGUIGlobal_definst.GU.IsFieldValid(If(lb_NoDefault, True, validateValue), lblDefaultText)
                 moreInfo.DefaultValue.Value = gMskDefaultText.Text
-            Case EMoreInfoType.None
+            Case EMoreInfoType.EMITNone
                 'Default case : no control enabled
         End Select
       End If
@@ -223,24 +223,24 @@ Partial Friend Class mdiMoreInfo
       cmdOK.Enabled = lb_Valid
     End Sub
     Private Sub UpdateVisibleControlContext(ByVal moreInfoType As GData.GDeclaration.EMoreInfoType)
-        TableLayoutCaptureAttribute.Visible = moreInfoType <> MoreInfoType.None
-        panelNumeric.Visible = (moreInfoType = MoreInfoType.Numeric _
-                          Or moreInfoType = MoreInfoType.NumericPerformance _
-                          Or moreInfoType = MoreInfoType.Performance)
+        TableLayoutCaptureAttribute.Visible = moreInfoType <> MoreInfoType.EMITNone
+        panelNumeric.Visible = (moreInfoType = MoreInfoType.EMITInteger _
+                          Or moreInfoType = MoreInfoType.EMITLong _
+                          Or moreInfoType = MoreInfoType.EMITUlong)
         ' panelPerformance is shown only for Calendar.
-        panelPerformance.Visible = (moreInfoType = MoreInfoType.Calendar)
-        panelDateTime.Visible = (moreInfoType = MoreInfoType.DateTime _
-                          Or moreInfoType = MoreInfoType.Date)
-        gMskMinTime.Visible = moreInfoType = MoreInfoType.DateTime
-        gMskMaxTime.Visible = moreInfoType = MoreInfoType.DateTime
-        gMskDefaultTime.Visible = moreInfoType = MoreInfoType.DateTime
-        panelBoolean.Visible = (moreInfoType = MoreInfoType.Boolean)
-        TableLayoutText.Visible = (moreInfoType = MoreInfoType.String Or moreInfoType = MoreInfoType.List)
+        panelPerformance.Visible = (moreInfoType = MoreInfoType.EMITShow)
+        panelDateTime.Visible = (moreInfoType = MoreInfoType.EMITDateTime _
+                          Or moreInfoType = MoreInfoType.EMITDate)
+        gMskMinTime.Visible = moreInfoType = MoreInfoType.EMITDateTime
+        gMskMaxTime.Visible = moreInfoType = MoreInfoType.EMITDateTime
+        gMskDefaultTime.Visible = moreInfoType = MoreInfoType.EMITDateTime
+        panelBoolean.Visible = (moreInfoType = MoreInfoType.EMITBoolean)
+        TableLayoutText.Visible = (moreInfoType = MoreInfoType.EMITText Or moreInfoType = MoreInfoType.EMITList)
         If TableLayoutText.Visible Then
-            panelListHeader.Visible = (moreInfoType = MoreInfoType.List)
-            panelStringHeader.Visible = (moreInfoType = MoreInfoType.String)
-            TableLayoutTextLength.Visible = (moreInfoType = MoreInfoType.String Or moreInfoType = MoreInfoType.List)
-            panelStringFormat.Visible = (moreInfoType = MoreInfoType.String)
+            panelListHeader.Visible = (moreInfoType = MoreInfoType.EMITList)
+            panelStringHeader.Visible = (moreInfoType = MoreInfoType.EMITText)
+            TableLayoutTextLength.Visible = (moreInfoType = MoreInfoType.EMITText Or moreInfoType = MoreInfoType.EMITList)
+            panelStringFormat.Visible = (moreInfoType = MoreInfoType.EMITText)
             If panelStringFormat.Visible AndAlso comboFormatType.SelectedItem IsNot Nothing Then
                 Select Case CInt(CType(comboFormatType.SelectedItem, GBasic.GItem).Code)
                     Case EConstraintType.Format
@@ -254,18 +254,18 @@ Partial Friend Class mdiMoreInfo
                         gMskConstraint.Size = New System.Drawing.Size(Me.comboFormatType.Size.Width - 43, Me.comboFormatType.Size.Height - 1)
                 End Select
             End If
-            panelTextDefault.Visible = (moreInfoType = MoreInfoType.String Or moreInfoType = MoreInfoType.List)
+            panelTextDefault.Visible = (moreInfoType = MoreInfoType.EMITText Or moreInfoType = MoreInfoType.EMITList)
         End If
     End Sub
     Private Sub UpdateEnabledControlContext(ByVal moreInfoType As GData.GDeclaration.EMoreInfoType)
       ' The process combo is disabled for None, Picture and Calendar. EraseControls sets it to
       ' GBFalse for Picture and Calendar.
-      GEComboProcess.GEnabled = (moreInfoType <> MoreInfoType.None _
-                             And moreInfoType <> MoreInfoType.Picture _
-                             And moreInfoType <> GData.GDeclaration.EMoreInfoType.Calendar)
+      GEComboProcess.GEnabled = (moreInfoType <> MoreInfoType.EMITNone _
+                             And moreInfoType <> MoreInfoType.EMITPhoto _
+                             And moreInfoType <> GData.GDeclaration.EMoreInfoType.EMITShow)
       ' Lengths apply to single-line strings, and to lists that accept entries outside the list.
-      Dim length_enabled As Boolean = (moreInfoType = MoreInfoType.String AndAlso chkStringMultiLine.Checked = False) _
-                                      OrElse (moreInfoType = MoreInfoType.List AndAlso chkListOutside.Checked = True)
+      Dim length_enabled As Boolean = (moreInfoType = MoreInfoType.EMITText AndAlso chkStringMultiLine.Checked = False) _
+                                      OrElse (moreInfoType = MoreInfoType.EMITList AndAlso chkListOutside.Checked = True)
       gNumMaxLength.GEnabled = length_enabled
       gNumMinLength.GEnabled = length_enabled
       comboFormatType.Enabled = Not chkStringMultiLine.Checked
@@ -283,9 +283,9 @@ Partial Friend Class mdiMoreInfo
     Private Sub UpdateControlContext(ByVal moreInfoType As GData.GDeclaration.EMoreInfoType)
       ' Negative values are allowed only for Numeric and NumericPerformance. Performance stays
       ' non-negative.
-      gNumMinValue.Negative = ((moreInfoType = EMoreInfoType.Numeric) Or (moreInfoType = EMoreInfoType.NumericPerformance))
-      gNumMaxValue.Negative = ((moreInfoType = EMoreInfoType.Numeric) Or (moreInfoType = EMoreInfoType.NumericPerformance))
-      gNumDefaultValue.Negative = ((moreInfoType = EMoreInfoType.Numeric) Or (moreInfoType = EMoreInfoType.NumericPerformance))
+      gNumMinValue.Negative = ((moreInfoType = EMoreInfoType.EMITInteger) Or (moreInfoType = EMoreInfoType.EMITLong))
+      gNumMaxValue.Negative = ((moreInfoType = EMoreInfoType.EMITInteger) Or (moreInfoType = EMoreInfoType.EMITLong))
+      gNumDefaultValue.Negative = ((moreInfoType = EMoreInfoType.EMITInteger) Or (moreInfoType = EMoreInfoType.EMITLong))
     End Sub
     ''' <summary>
     ''' GEnabled is set on every control before Enabled is copied from it. The checkboxes,
@@ -341,9 +341,9 @@ Partial Friend Class mdiMoreInfo
     Private Sub EraseControls(ByRef p_MIType As GData.GDeclaration.EMoreInfoType)
 
         'Numeric
-        If p_MIType <> GData.GDeclaration.EMoreInfoType.Numeric _
-      And p_MIType <> GData.GDeclaration.EMoreInfoType.NumericPerformance _
-      And p_MIType <> GData.GDeclaration.EMoreInfoType.Performance Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.EMITInteger _
+      And p_MIType <> GData.GDeclaration.EMoreInfoType.EMITLong _
+      And p_MIType <> GData.GDeclaration.EMoreInfoType.EMITUlong Then
             If gNumMinValue.Text <> "" Then
                 gNumMinValue.Text = ""
             End If
@@ -356,15 +356,15 @@ Partial Friend Class mdiMoreInfo
         End If
 
         'Calendar
-        If p_MIType <> GData.GDeclaration.EMoreInfoType.Calendar Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.EMITShow Then
             If gComboCalendar.Text <> "" Then
                 gComboCalendar.Text = ""
             End If
         End If
 
         'Date/Time
-        If p_MIType <> GData.GDeclaration.EMoreInfoType.Date _
-      And p_MIType <> GData.GDeclaration.EMoreInfoType.DateTime Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.EMITDate _
+      And p_MIType <> GData.GDeclaration.EMoreInfoType.EMITDateTime Then
             ' Empty dates and times are represented by NODATE and NOHOURMINSEC, not by "". The
             ' validation in UpdateContext treats these values as empty.
             If gMskMinDate.Text <> GUIGUIGlobal_definst.GU.NODATE Then
@@ -376,7 +376,7 @@ Partial Friend Class mdiMoreInfo
             If gMskDefaultDate.Text <> GUIGUIGlobal_definst.GU.NODATE Then
                 gMskDefaultDate.Text = GUIGUIGlobal_definst.GU.NODATE
             End If
-            If p_MIType <> GData.GDeclaration.EMoreInfoType.DateTime Then
+            If p_MIType <> GData.GDeclaration.EMoreInfoType.EMITDateTime Then
                 If gMskMinTime.Text <> GUIGUIGlobal_definst.GU.NOHOURMINSEC Then
                     gMskMinTime.Text = GUIGUIGlobal_definst.GU.NOHOURMINSEC
                 End If
@@ -390,14 +390,14 @@ Partial Friend Class mdiMoreInfo
         End If
 
         'Boolean
-        If p_MIType <> GData.GDeclaration.EMoreInfoType.Boolean Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.EMITBoolean Then
             If chkDefaultBoolean.Checked Then
                 chkDefaultBoolean.Checked = False
             End If
         End If
 
         'List
-        If p_MIType <> GData.GDeclaration.EMoreInfoType.List Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.EMITList Then
             If gComboList.Text <> "" Then
                 gComboList.Text = ""
             End If
@@ -407,7 +407,7 @@ Partial Friend Class mdiMoreInfo
         End If
 
         'String
-        If p_MIType <> GData.GDeclaration.EMoreInfoType.String Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.EMITText Then
             If chkStringMultiLine.Checked Then
                 chkStringMultiLine.Checked = False
             End If
@@ -422,8 +422,8 @@ Partial Friend Class mdiMoreInfo
         End If
 
         'Text Length
-        If p_MIType <> GData.GDeclaration.EMoreInfoType.String _
-      And p_MIType <> GData.GDeclaration.EMoreInfoType.List Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.EMITText _
+      And p_MIType <> GData.GDeclaration.EMoreInfoType.EMITList Then
             ' These are the defaults the length validation accepts: minimum 0, maximum
             ' MAX_STORABLE_LENGTH.
             If gNumMinLength.Text <> "0" Then
@@ -435,15 +435,15 @@ Partial Friend Class mdiMoreInfo
         End If
 
         'Text
-        If p_MIType <> GData.GDeclaration.EMoreInfoType.String _
-      And p_MIType <> GData.GDeclaration.EMoreInfoType.List Then
+        If p_MIType <> GData.GDeclaration.EMoreInfoType.EMITText _
+      And p_MIType <> GData.GDeclaration.EMoreInfoType.EMITList Then
             If gMskDefaultText.Text <> "" Then
                 gMskDefaultText.Text = ""
             End If
         End If
 
-        If p_MIType = GData.GDeclaration.EMoreInfoType.Picture _
-      Or p_MIType = GData.GDeclaration.EMoreInfoType.Calendar Then
+        If p_MIType = GData.GDeclaration.EMoreInfoType.EMITPhoto _
+      Or p_MIType = GData.GDeclaration.EMoreInfoType.EMITShow Then
             ' This matches UpdateEnabledControlContext, which disables the process combo for these
             ' two types.
             If GEComboProcess.BoundText <> CStr(GDeclaration.EGBasicBoolean.GBFalse) Then

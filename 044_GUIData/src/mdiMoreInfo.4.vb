@@ -102,11 +102,11 @@ Partial Friend Class mdiMoreInfo
 		' key-card-number attribute keeps its own type in the list so the current value can still
 		' be shown.
 		If GGBasic.IsNewCashDesk Then
-			strType = strType & CInt(EMoreInfoType.EAddress) & "," & CInt(EMoreInfoType.ECity) & "," & CInt(EMoreInfoType.EState) & "," & CInt(EMoreInfoType.EList) & "," & CInt(EMoreInfoType.ENumeric) & "," & CInt(EMoreInfoType.EDateTime) & "," & CInt(EMoreInfoType.EBoolean) & "," & CInt(EMoreInfoType.EString) & "," & CInt(EMoreInfoType.ECalendar)
+			strType = strType & CInt(EMoreInfoType.EMITAddress) & "," & CInt(EMoreInfoType.EMITCity) & "," & CInt(EMoreInfoType.EMITState) & "," & CInt(EMoreInfoType.EMITList) & "," & CInt(EMoreInfoType.EMITInteger) & "," & CInt(EMoreInfoType.EMITDateTime) & "," & CInt(EMoreInfoType.EMITBoolean) & "," & CInt(EMoreInfoType.EMITText) & "," & CInt(EMoreInfoType.EMITShow)
 			' When Create is False, MoreInfo must be set before LoadCombo runs, because its type,
 			' format and regular expression are read here.
 			If Not Create Then
-				If MoreInfo.MIType = EMoreInfoType.EKeyCardNumber Then
+				If MoreInfo.MIType = EMoreInfoType.EMITKeyCardNumber Then
 					strType = strType & "," & CInt(MoreInfo.MIType)
 				End If
 			End If
@@ -114,9 +114,9 @@ Partial Friend Class mdiMoreInfo
 			' On the older cash desk the address, city, state and key-card types are never offered
 			' for a new attribute. An existing attribute that already has one of them keeps it
 			' selectable.
-			strType = strType & CInt(EMoreInfoType.EList) & "," & CInt(EMoreInfoType.ENumeric) & "," & CInt(EMoreInfoType.EDateTime) & "," & CInt(EMoreInfoType.EBoolean) & "," & CInt(EMoreInfoType.EString) & "," & CInt(EMoreInfoType.ECalendar)
+			strType = strType & CInt(EMoreInfoType.EMITList) & "," & CInt(EMoreInfoType.EMITInteger) & "," & CInt(EMoreInfoType.EMITDateTime) & "," & CInt(EMoreInfoType.EMITBoolean) & "," & CInt(EMoreInfoType.EMITText) & "," & CInt(EMoreInfoType.EMITShow)
 			If Create = False Then
-				If MoreInfo.MIType = EMoreInfoType.EAddress Or MoreInfo.MIType = EMoreInfoType.ECity Or MoreInfo.MIType = EMoreInfoType.EState Or MoreInfo.MIType = EMoreInfoType.EKeyCardNumber Then
+				If MoreInfo.MIType = EMoreInfoType.EMITAddress Or MoreInfo.MIType = EMoreInfoType.EMITCity Or MoreInfo.MIType = EMoreInfoType.EMITState Or MoreInfo.MIType = EMoreInfoType.EMITKeyCardNumber Then
 					strType = strType & "," & CInt(MoreInfo.MIType)
 				End If
 			End If
@@ -182,19 +182,19 @@ Partial Friend Class mdiMoreInfo
 		End If
 		
 		If Not IsOwner Or Not AllowUpd Then
-			Me.Text = Me.Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUIDReadOnly)
+			Me.Text = Me.Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUReadOnly)
 		End If
 		
-		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUIDbtnHELP)
-		cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUIDbtnOK)
-		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUIDbtnCancel)
+		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUHelp)
+		cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUOK)
+		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
 
-		fraId.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUIDfraId)
+		fraId.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUIdentification)
 		'-Page 1
-		lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUIDlblCode)
-		lblCompanyCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUIDCompanyCode)
+		lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCode)
+		lblCompanyCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCompanyCode)
 		SSTab1.TabPages(0).Text = MMessage.FindMessage(EMessage.EMoreInfo, ELabel.ELTabCar)
-		lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUIDlblLabel)
+		lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGULabel)
 		lblType.Text = MMessage.FindMessage(EMessage.EMoreInfo, ELabel.ELlblType)
 		chkVisible.Text = MMessage.FindMessage(EMessage.EMoreInfo, ELabel.ELchkVisible)
 		chkPersonalData.Text = MMessage.FindMessage(EMessage.EMoreInfo, ELabel.ELblPersonalData)

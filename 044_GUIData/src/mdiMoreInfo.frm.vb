@@ -37,7 +37,7 @@ Partial Friend Class mdiMoreInfo
             'Saving
             Select Case MoreInfo.MIType
 
-                Case GData.GDeclaration.EMoreInfoType.eLong
+                Case GData.GDeclaration.EMoreInfoType.EMITInteger
 
                     ' Limits and default are cleared first, so a blank or unparseable entry is
                     ' saved as an empty string instead of keeping the previous value.
@@ -49,7 +49,7 @@ Partial Friend Class mdiMoreInfo
                     If Integer.TryParse(gNumMaxValue.Text, i) Then MoreInfo.MaxValue.Value = GMoreInfo.GetStringValue(i)
                     If Integer.TryParse(gNumDefaultValue.Text, i) Then MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(i)
 
-                Case GData.GDeclaration.EMoreInfoType.eCurrency
+                Case GData.GDeclaration.EMoreInfoType.EMITLong
 
                     MoreInfo.MinValue.Value = ""
                     MoreInfo.MaxValue.Value = ""
@@ -59,7 +59,7 @@ Partial Friend Class mdiMoreInfo
                     If Long.TryParse(gNumMaxValue.Text, i) Then MoreInfo.MaxValue.Value = GMoreInfo.GetStringValue(i)
                     If Long.TryParse(gNumDefaultValue.Text, i) Then MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(i)
 
-                Case GData.GDeclaration.EMoreInfoType.eDecimal
+                Case GData.GDeclaration.EMoreInfoType.EMITUlong
 
                     MoreInfo.MinValue.Value = ""
                     MoreInfo.MaxValue.Value = ""
@@ -69,13 +69,13 @@ Partial Friend Class mdiMoreInfo
                     If ULong.TryParse(gNumMaxValue.Text, i) Then MoreInfo.MaxValue.Value = GMoreInfo.GetStringValue(i)
                     If ULong.TryParse(gNumDefaultValue.Text, i) Then MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(i)
 
-                Case GData.GDeclaration.EMoreInfoType.eList
+                Case GData.GDeclaration.EMoreInfoType.EMITShow
 
                     MoreInfo.InfoList_CompanyCode.Value = gComboCalendar.GetSelectedSuffix()
                     MoreInfo.InfoListCode.Value = gComboCalendar.GetSelectedCode()
                     MoreInfo.DefaultValue.Value = ""
 
-                Case GData.GDeclaration.EMoreInfoType.eDate, GData.GDeclaration.EMoreInfoType.eDateTime
+                Case GData.GDeclaration.EMoreInfoType.EMITDate, GData.GDeclaration.EMoreInfoType.EMITDateTime
 
                     MoreInfo.MinValue.Value = ""
                     MoreInfo.MaxValue.Value = ""
@@ -85,26 +85,26 @@ Partial Friend Class mdiMoreInfo
                     ' milliseconds are dropped.
                     Dim tm_Date, tm_Time As Date
                     If Date.TryParse(gMskMinDate.Text, tm_Date) Then
-                        MoreInfo.MinValue.Value = GMoreInfo.GetStringValue(New Date(tm_Date.Year, tm_Date.Month, tm_Date.Day), GData.GDeclaration.EMoreInfoType.eDate)
+                        MoreInfo.MinValue.Value = GMoreInfo.GetStringValue(New Date(tm_Date.Year, tm_Date.Month, tm_Date.Day), GData.GDeclaration.EMoreInfoType.EMITDate)
                         ' The date-only string is written first. It is replaced by the date-time
                         ' form only when the time box also parses, so a blank time still keeps the
                         ' date limit.
-                        If Date.TryParse(gMskMinTime.Text, tm_Time) Then MoreInfo.MinValue.Value = GMoreInfo.GetStringValue(New Date(tm_Date.Year, tm_Date.Month, tm_Date.Day, tm_Time.Hour, tm_Time.Minute, tm_Time.Second), GData.GDeclaration.EMoreInfoType.eDateTime)
+                        If Date.TryParse(gMskMinTime.Text, tm_Time) Then MoreInfo.MinValue.Value = GMoreInfo.GetStringValue(New Date(tm_Date.Year, tm_Date.Month, tm_Date.Day, tm_Time.Hour, tm_Time.Minute, tm_Time.Second), GData.GDeclaration.EMoreInfoType.EMITDateTime)
                     End If
                     If Date.TryParse(gMskMaxDate.Text, tm_Date) Then
-                        MoreInfo.MaxValue.Value = GMoreInfo.GetStringValue(New Date(tm_Date.Year, tm_Date.Month, tm_Date.Day), GData.GDeclaration.EMoreInfoType.eDate)
-                        If Date.TryParse(gMskMaxTime.Text, tm_Time) Then MoreInfo.MaxValue.Value = GMoreInfo.GetStringValue(New Date(tm_Date.Year, tm_Date.Month, tm_Date.Day, tm_Time.Hour, tm_Time.Minute, tm_Time.Second), GData.GDeclaration.EMoreInfoType.eDateTime)
+                        MoreInfo.MaxValue.Value = GMoreInfo.GetStringValue(New Date(tm_Date.Year, tm_Date.Month, tm_Date.Day), GData.GDeclaration.EMoreInfoType.EMITDate)
+                        If Date.TryParse(gMskMaxTime.Text, tm_Time) Then MoreInfo.MaxValue.Value = GMoreInfo.GetStringValue(New Date(tm_Date.Year, tm_Date.Month, tm_Date.Day, tm_Time.Hour, tm_Time.Minute, tm_Time.Second), GData.GDeclaration.EMoreInfoType.EMITDateTime)
                     End If
                     If Date.TryParse(gMskDefaultDate.Text, tm_Date) Then
-                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(New Date(tm_Date.Year, tm_Date.Month, tm_Date.Day), GData.GDeclaration.EMoreInfoType.eDate)
-                        If Date.TryParse(gMskDefaultTime.Text, tm_Time) Then MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(New Date(tm_Date.Year, tm_Date.Month, tm_Date.Day, tm_Time.Hour, tm_Time.Minute, tm_Time.Second), GData.GDeclaration.EMoreInfoType.eDateTime)
+                        MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(New Date(tm_Date.Year, tm_Date.Month, tm_Date.Day), GData.GDeclaration.EMoreInfoType.EMITDate)
+                        If Date.TryParse(gMskDefaultTime.Text, tm_Time) Then MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(New Date(tm_Date.Year, tm_Date.Month, tm_Date.Day, tm_Time.Hour, tm_Time.Minute, tm_Time.Second), GData.GDeclaration.EMoreInfoType.EMITDateTime)
                     End If
 
-                Case GData.GDeclaration.EMoreInfoType.eBoolean
+                Case GData.GDeclaration.EMoreInfoType.EMITBoolean
 
                     MoreInfo.DefaultValue.Value = GMoreInfo.GetStringValue(chkDefaultBoolean.Checked)
 
-                Case GData.GDeclaration.EMoreInfoType.eString, GData.GDeclaration.EMoreInfoType.eStringList
+                Case GData.GDeclaration.EMoreInfoType.EMITText, GData.GDeclaration.EMoreInfoType.EMITList
 
                     ' CShort throws on empty or non-numeric text and on values above 32767. Load
                     ' fills both length boxes, so they start out non-empty.
@@ -112,7 +112,7 @@ Partial Friend Class mdiMoreInfo
                     MoreInfo.MaxLength = CShort(gNumMaxLength.Text)
                     MoreInfo.DefaultValue.Value = gMskDefaultText.Text
 
-                    If MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.eStringList Then
+                    If MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.EMITList Then
 
                         MoreInfo.InfoList_CompanyCode.Value = gComboList.GetSelectedSuffix()
                         MoreInfo.InfoListCode.Value = gComboList.GetSelectedCode()
@@ -137,7 +137,7 @@ Partial Friend Class mdiMoreInfo
 
                     End If
 
-                Case GData.GDeclaration.EMoreInfoType.eFile
+                Case GData.GDeclaration.EMoreInfoType.EMITPhoto
                     MoreInfo.DefaultValue.Value = ""
             End Select
 
@@ -285,46 +285,46 @@ Partial Friend Class mdiMoreInfo
             LanguageLabels = GMoreInfo.FindAllLabels(MoreInfo.CompanyCode, MoreInfo.Code)
 
             Select Case MoreInfo.MIType
-                Case GData.GDeclaration.EMoreInfoType.eBoolean
+                Case GData.GDeclaration.EMoreInfoType.EMITBoolean
                     Dim tm_Check As Boolean
                     ' If the stored default does not convert, the checkbox keeps its designer
                     ' state.
                     If GMoreInfo.GetValue(MoreInfo.DefaultValue.Value, tm_Check) Then chkDefaultBoolean.Checked = tm_Check
 
-                Case GData.GDeclaration.EMoreInfoType.eDate, GData.GDeclaration.EMoreInfoType.eDateTime
+                Case GData.GDeclaration.EMoreInfoType.EMITDate, GData.GDeclaration.EMoreInfoType.EMITDateTime
 
                     Dim tm_Date As Date
                     If GMoreInfo.GetValue(MoreInfo.MinValue.Value, MoreInfo.MIType, tm_Date) Then
                         gMskMinDate.Text = New GBDate(tm_Date).DateFormatString
-                        If MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.eDateTime Then gMskMinTime.Text = New GBDate(tm_Date).TimeFormatString
+                        If MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.EMITDateTime Then gMskMinTime.Text = New GBDate(tm_Date).TimeFormatString
                     End If
                     If GMoreInfo.GetValue(MoreInfo.MaxValue.Value, MoreInfo.MIType, tm_Date) Then
                         gMskMaxDate.Text = New GBDate(tm_Date).DateFormatString
-                        If MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.eDateTime Then gMskMaxTime.Text = New GBDate(tm_Date).TimeFormatString
+                        If MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.EMITDateTime Then gMskMaxTime.Text = New GBDate(tm_Date).TimeFormatString
                     End If
                     If GMoreInfo.GetValue(MoreInfo.DefaultValue.Value, MoreInfo.MIType, tm_Date) Then
                         gMskDefaultDate.Text = New GBDate(tm_Date).DateFormatString
-                        If MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.eDateTime Then gMskDefaultTime.Text = New GBDate(tm_Date).TimeFormatString
+                        If MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.EMITDateTime Then gMskDefaultTime.Text = New GBDate(tm_Date).TimeFormatString
                     End If
 
-                Case GData.GDeclaration.EMoreInfoType.eList
+                Case GData.GDeclaration.EMoreInfoType.EMITShow
                     gComboCalendar.SelectItemByCodeAndSuffix(MoreInfo.InfoListCode.Value, MoreInfo.InfoList_CompanyCode.Value)
 
-                Case GData.GDeclaration.EMoreInfoType.eLong
+                Case GData.GDeclaration.EMoreInfoType.EMITInteger
                     Dim tm_Value As Integer = 0
                     If GMoreInfo.GetValue(MoreInfo.MinValue.Value, tm_Value) Then gNumMinValue.Text = CStr(tm_Value)
                     tm_Value = 0
                     If GMoreInfo.GetValue(MoreInfo.MaxValue.Value, tm_Value) Then gNumMaxValue.Text = CStr(tm_Value)
                     tm_Value = 0
                     If GMoreInfo.GetValue(MoreInfo.DefaultValue.Value, tm_Value) Then gNumDefaultValue.Text = CStr(tm_Value)
-                Case GData.GDeclaration.EMoreInfoType.eCurrency
+                Case GData.GDeclaration.EMoreInfoType.EMITLong
                     Dim tm_Value As Long = 0
                     If GMoreInfo.GetValue(MoreInfo.MinValue.Value, tm_Value) Then gNumMinValue.Text = CStr(tm_Value)
                     tm_Value = 0
                     If GMoreInfo.GetValue(MoreInfo.MaxValue.Value, tm_Value) Then gNumMaxValue.Text = CStr(tm_Value)
                     tm_Value = 0
                     If GMoreInfo.GetValue(MoreInfo.DefaultValue.Value, tm_Value) Then gNumDefaultValue.Text = CStr(tm_Value)
-                Case GData.GDeclaration.EMoreInfoType.eDecimal
+                Case GData.GDeclaration.EMoreInfoType.EMITUlong
                     Dim tm_Value As ULong = 0
                     If GMoreInfo.GetValue(MoreInfo.MinValue.Value, tm_Value) Then gNumMinValue.Text = CStr(tm_Value)
                     tm_Value = 0
@@ -332,12 +332,12 @@ Partial Friend Class mdiMoreInfo
                     tm_Value = 0
                     If GMoreInfo.GetValue(MoreInfo.DefaultValue.Value, tm_Value) Then gNumDefaultValue.Text = CStr(tm_Value)
 
-                Case GData.GDeclaration.EMoreInfoType.eString, GData.GDeclaration.EMoreInfoType.eStringList
+                Case GData.GDeclaration.EMoreInfoType.EMITText, GData.GDeclaration.EMoreInfoType.EMITList
 
-                    If MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.eStringList Then
+                    If MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.EMITList Then
                         gComboList.SelectItemByCodeAndSuffix(MoreInfo.InfoListCode.Value, MoreInfo.InfoList_CompanyCode.Value)
                         chkListOutside.Checked = MoreInfo.FreeEdit.Value
-                    ElseIf MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.eString Then
+                    ElseIf MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.EMITText Then
                         chkStringMultiLine.Checked = MoreInfo.MultiLine.Value
                         ' When both Format and RegExp are stored, Format wins. When neither is
                         ' stored, the format constraint type is preselected.
@@ -402,7 +402,7 @@ Partial Friend Class mdiMoreInfo
             lblCompanyCodeValue.Visible = False
 
             ' New definitions start as a string type processed through the interface.
-            GEComboType.BoundText = CStr(GData.GDeclaration.EMoreInfoType.eString)
+            GEComboType.BoundText = CStr(GData.GDeclaration.EMoreInfoType.EMITText)
 
             GEComboProcess.BoundText = CStr(GData.GDeclaration.EMoreInfoProcess.eInterface)
             mb_isSysMI = False
@@ -439,7 +439,7 @@ Partial Friend Class mdiMoreInfo
         ' definition never asks. Answering No cancels the close and keeps the window open.
         If Modify And Not Create And AllowUpd Then
 
-            If GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.eModification) = MsgBoxResult.No Then
+            If GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
 
                 e.Cancel = True
                 Exit Sub

@@ -519,7 +519,7 @@ L2:
         ModifyOK = (Modify And Not Create) And UI.Cashier.Allow("SGDPaperUpd")
 
         If ModifyOK Then
-            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EClosing) = MsgBoxResult.No Then
+            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub
             End If
@@ -548,18 +548,18 @@ L2:
         Else
             Me.Text = MMessage.FindMessage(153, ELabel.ETitle) & " " & Paper.Code.Value
         End If
-        cmdHelp.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.vbHelpCaption)
-        cmdCancel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.vbCancelCaption)
-        cmdOK.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.vbOKCaption)
+        cmdHelp.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
+        cmdCancel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        cmdOK.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
         fraId.Text = MMessage.FindMessage(153, ELabel.ELFraId)
-        lblCode.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.vbCode)
-        lblCompanyCode.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.vbCompanyCode)
-        lblLabel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.vbLabel)
+        lblCode.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
+        lblCompanyCode.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)
+        lblLabel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
         lblQte.Text = MMessage.FindMessage(153, ELabel.ElblPrice)
         chkStock.Text = MMessage.FindMessage(153, ELabel.Echksequential)
         ChkCashDeskStock.Text = MMessage.FindMessage(153, ELabel.Echkstock)
-        cmdDelStk.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.vbDelete)
-        cmdNewStk.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.vbNew)
+        cmdDelStk.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDelete)
+        cmdNewStk.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNew)
         FrmStock.Text = MMessage.FindMessage(153, ELabel.ELFrmStock)
         TDBStock.Columns(1).Caption = MMessage.FindMessage(153, ELabel.ELTDStdate)
         TDBStock.Columns(2).Caption = MMessage.FindMessage(153, ELabel.ELTDStNum)

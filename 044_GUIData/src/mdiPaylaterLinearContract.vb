@@ -70,14 +70,14 @@ Friend Class mdiPaylaterLinearContract
         ' Message 235 entry 0 supplies the title prefix, and the ELabel values select the other
         ' entries of message 235.
         Me.Text = GGlobal.MMessage.FindMessage(235, 0) & Title & " " & Contract.Code.Value
-        If Not AllowUpd Then Me.Text = Me.Text & " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUI_INFO_READ_ONLY)
-        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUI_HELP)
-        cmdOk.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUI_OK)
-        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUI_CANCEL)
-        fraId.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUI_IDENT)
-        lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUI_CODE)
-        lblCompanyCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUI_COMPANY_CODE)
-        lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUI_LABEL)
+        If Not AllowUpd Then Me.Text = Me.Text & " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly)
+        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
+        cmdOk.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        fraId.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIdentification)
+        lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
+        lblCompanyCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)
+        lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
         lblDefaultTicket.Text = GGlobal.MMessage.FindMessage(235, ELabel.EDefaultTicket)
         lblMaxTicket.Text = GGlobal.MMessage.FindMessage(235, ELabel.EMaxTicket)
 
@@ -274,7 +274,7 @@ Friend Class mdiPaylaterLinearContract
         If GCreate Then
 
             lblCodevalue.Visible = False
-            Me.Title = " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(IIf(GCreateFrom, GUI.GDeclaration.EGGUIDglobalMessages.EGGUI_COPY_OF, GUI.GDeclaration.EGGUIDglobalMessages.EGGUI_NEW))) & " "
+            Me.Title = " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(IIf(GCreateFrom, GUI.GDeclaration.EGGUIDglobalMessages.EGUCreateFrom, GUI.GDeclaration.EGGUIDglobalMessages.EGUNew))) & " "
 
             lblCompanyCode.Visible = False
             Me.lblCompanyCodeValue.Visible = False
@@ -327,7 +327,7 @@ Friend Class mdiPaylaterLinearContract
 
         ' Answering No cancels the close, and the window stays registered under its key.
         If Modify And AllowUpd Then
-            Rep = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EGUIMsgBoxQuestion)
+            Rep = GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel)
             If Rep = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub

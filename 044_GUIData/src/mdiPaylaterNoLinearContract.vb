@@ -124,17 +124,17 @@ Friend Class mdiPaylaterNoLinearContract
         Me.Text = GGlobal.MMessage.FindMessage(238, ELabel.ETitle) + Title + " " + Contract.Code.Value
 
         If Not AllowUpd Then
-            Me.Text = Me.Text + " " + UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.SMNoUpd)
+            Me.Text = Me.Text + " " + UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly)
         End If
 
-        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.SMHelp)
-        cmdOk.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.SMOK)
-        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.SMCancel)
-        fraId.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.SMIdentification)
-        lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.SMCode)
+        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
+        cmdOk.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        fraId.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIdentification)
+        lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
 
-        lblCompanyCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.SMCompany)
-        lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.SMName)
+        lblCompanyCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)
+        lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
 
         LabelTicketsToSelect.Text = GGlobal.MMessage.FindMessage(238, ELabel.ETickets)
         LabelSelectedTickets.Text = GGlobal.MMessage.FindMessage(238, ELabel.ESelectedTickets)
@@ -191,7 +191,7 @@ Friend Class mdiPaylaterNoLinearContract
         GridViewToSelect.Columns(CUNTIL_DISPLAYED).Visible = False
 
         With GridViewToSelect.Columns(CCOMPANY)
-            .Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.SMSupplier)
+            .Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColCompanyCode)
             .Width = 25
             .AppearanceCell.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Default
             .AppearanceCell.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Center
@@ -200,7 +200,7 @@ Friend Class mdiPaylaterNoLinearContract
         End With
 
         With GridViewToSelect.Columns(CCODE)
-            .Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.SMColumnCode)
+            .Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColCode)
             .Width = 25
             .AppearanceCell.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Default
             .AppearanceCell.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Center
@@ -209,7 +209,7 @@ Friend Class mdiPaylaterNoLinearContract
         End With
 
         With GridViewToSelect.Columns(CLABEL)
-            .Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.SMColumnName)
+            .Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColLabel)
             .AppearanceCell.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Default
             .AppearanceCell.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Center
             .SortOrder = DevExpress.Data.ColumnSortOrder.None
@@ -257,7 +257,7 @@ Friend Class mdiPaylaterNoLinearContract
 
 
         With GridViewSelected.Columns(CCOMPANY)
-            .Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.SMSupplier)
+            .Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColCompanyCode)
             .Width = 25
             .AppearanceCell.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Default
             .AppearanceCell.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Center
@@ -267,7 +267,7 @@ Friend Class mdiPaylaterNoLinearContract
         End With
 
         With GridViewSelected.Columns(CCODE)
-            .Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.SMColumnCode)
+            .Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColCode)
             .Width = 25
             .AppearanceCell.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Default
             .AppearanceCell.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Center
@@ -276,7 +276,7 @@ Friend Class mdiPaylaterNoLinearContract
         End With
 
         With GridViewSelected.Columns(CLABEL)
-            .Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.SMColumnName)
+            .Caption = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUColLabel)
             .AppearanceCell.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Default
             .AppearanceCell.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Center
             .SortOrder = DevExpress.Data.ColumnSortOrder.None
@@ -669,7 +669,7 @@ Friend Class mdiPaylaterNoLinearContract
             lblCodevalue.Visible = False
 
             ' Padded with spaces so it sits between the base title and the code.
-            Title = " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage((IIf(GCreateFrom, GUI.GDeclaration.EGGUIDglobalMessages.SMCreateFrom, GUI.GDeclaration.EGGUIDglobalMessages.SMCreate)))) & " "
+            Title = " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage((IIf(GCreateFrom, GUI.GDeclaration.EGGUIDglobalMessages.EGUCreateFrom, GUI.GDeclaration.EGGUIDglobalMessages.EGUNew)))) & " "
 
             lblCompanyCode.Visible = False
             lblCompanyCodeValue.Visible = False
@@ -731,7 +731,7 @@ Friend Class mdiPaylaterNoLinearContract
         ' The question is asked only for unsaved, editable changes. Answering No cancels the close
         ' before the window is unregistered, so it stays in the MDI list.
         If Modify And AllowUpd Then
-            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EYesNoQuestion) = MsgBoxResult.No Then
+            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub
             End If

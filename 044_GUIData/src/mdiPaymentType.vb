@@ -413,7 +413,7 @@ Friend Class mdiPaymentType
         ' Only edits by a user with update rights prompt. Answering No cancels the close and keeps
         ' the form registered.
         If Modify And Not Create And AllowUpd Then
-            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ePaymentTypeModif) = MsgBoxResult.No Then
+            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub
             End If
@@ -453,15 +453,15 @@ Friend Class mdiPaymentType
             Me.Text = GGlobal.MMessage.FindMessage(59, ELabel.ETitle) & " " & PaymentType.Code.Value
         End If
         If Not IsOwner Or Not AllowUpd Then
-            Me.Text = Me.Text & " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EReadOnly)
+            Me.Text = Me.Text & " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly)
         End If
-        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EHelp)
-        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECancel)
-        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EOk)
+        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
+        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
 
         fraId.Text = GGlobal.MMessage.FindMessage(59, ELabel.ELFraId)
-        lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EpictureType)
-        lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.Elabel)
+        lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUType)
+        lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
 
         lblTape.Text = GGlobal.MMessage.FindMessage(59, ELabel.ElblTape)
         lblOrder.Text = GGlobal.MMessage.FindMessage(59, ELabel.ElblOrder)
@@ -479,8 +479,8 @@ Friend Class mdiPaymentType
         SSTab1.TabPages(1).Text = GGlobal.MMessage.FindMessage(59, ELabel.EssTabMoreInfo)
 
         With Me
-            cmdAddMoreInfo.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EAdd)
-            cmdDeleteMoreInfo.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EDelete)
+            cmdAddMoreInfo.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUAdd)
+            cmdDeleteMoreInfo.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUDelete)
 
             lblMoreInfos.Text = GGlobal.MMessage.FindMessage(59, ELabel.ElblMoreInfos)
             lblMorenfoLink.Text = GGlobal.MMessage.FindMessage(59, ELabel.ElblMorenfoLink)
@@ -492,7 +492,7 @@ Friend Class mdiPaymentType
             .ListMoreInfo.Columns(CMILABEL).Caption = GGlobal.MMessage.FindMessage(59, ELabel.EColMILabel)
         End With
 
-        lblCompany.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ECompanyCode)
+        lblCompany.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)
     End Sub
 
     Private Sub UpdateContext()
@@ -619,7 +619,7 @@ Friend Class mdiPaymentType
         ' removes it, so the field can go back to the list.
         MoreInfoB = Me.ListMoreInfo.Bookmark
 
-        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.eQueryDeleteMI) = MsgBoxResult.Yes Then
+        If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
 
             MoreInfoB = Me.ListMoreInfo.Bookmark
             Dim aItem As New GBasic.GItem

@@ -385,14 +385,14 @@ Friend Class mdiPriceGroupDescribed
         End If
         Me.Text = GGlobal.MMessage.FindMessage(14, 2) & " " & PriceGroup.Code.Value
         If (Not IsOwner) Or (Not AllowUpd) Then
-            Me.Text = Me.Text & " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDglobalMessages60)
+            Me.Text = Me.Text & " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly)
         End If
-        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDglobalMessages15)
+        cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
         chkMorePrice.Text = GGlobal.MMessage.FindMessage(14, 6)
         chkExclusive.Text = GGlobal.MMessage.FindMessage(14, 5)
-        lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDglobalMessages10)
-        cmdOk.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDglobalMessages5)
-        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDglobalMessages4)
+        lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
+        cmdOk.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+        cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
         fraId.Text = GGlobal.MMessage.FindMessage(14, 13)
         lblGroup.Text = GGlobal.MMessage.FindMessage(14, 14)
         lblCalendar.Text = GGlobal.MMessage.FindMessage(14, 15)
@@ -401,7 +401,7 @@ Friend Class mdiPriceGroupDescribed
         Me.ToolTip1.SetToolTip(Me.cmdCalcul, GGlobal.MMessage.FindMessage(14, 3))
         Me.ToolTip1.SetToolTip(Me.cmdSearchTicket, GGlobal.MMessage.FindMessage(14, 4))
         lblcboReserved.Text = GGlobal.MMessage.FindMessage(14, 25)
-        lblCompany.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDglobalMessages52)
+        lblCompany.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)
         cmdCopy.Text = GGlobal.MMessage.FindMessage(14, 26)
         cmdPaste.Text = GGlobal.MMessage.FindMessage(14, 27)
     End Sub
@@ -789,7 +789,7 @@ NotAccess:
         ' No keeps the form open.
         If Modify And AllowUpd Then
 
-            If GMessageBox.Display(ETypeMessageBox.ETypeMessageBoxCloseModify) = MsgBoxResult.No Then
+            If GMessageBox.Display(ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
                 e.Cancel = True
                 Return
             End If

@@ -173,7 +173,7 @@ Partial Friend Class mdiPrintingFormat
         On Error GoTo err_cmdDeleteBarCode_Click
 
         posr = lstBarCode.Bookmark
-        reply = GUI.GDeclaration.ETypeMessageBox.gNULL
+        reply = GUI.GDeclaration.ETypeMessageBox.ETMBDelete
         If GUI.GMessageBox.Display(reply) = MsgBoxResult.Yes Then
 
             ' The count is lowered before the row is removed. A nonzero Short counts as True, so
@@ -209,7 +209,7 @@ err_cmdDeleteBarCode_Click:
         On Error GoTo err_cmdDeletePicture_Click
 
         posr = lstPicture.Bookmark
-        reply = GUI.GDeclaration.ETypeMessageBox.gNULL
+        reply = GUI.GDeclaration.ETypeMessageBox.ETMBDelete
         If GUI.GMessageBox.Display(reply) = MsgBoxResult.Yes Then
 
             posr = lstPicture.Bookmark
@@ -242,7 +242,7 @@ err_cmdDeletePicture_Click:
         On Error GoTo err_cmdDeleteText_Click
 
         posr = lstText.Bookmark
-        reply = GUI.GDeclaration.ETypeMessageBox.gNULL
+        reply = GUI.GDeclaration.ETypeMessageBox.ETMBDelete
         If GUI.GMessageBox.Display(reply) = MsgBoxResult.Yes Then
 
             NbrText = NbrText - 1

@@ -212,7 +212,7 @@ Partial Friend Class mdiPrintingFormat
 		' The question is only asked for an existing format that was modified by a user with
 		' update rights. Answering No cancels the close; any other answer lets it go on.
 		If Modify And Not Create And AllowUpd Then
-			If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EMBT_SAVEMODIFICATIONS) = MsgBoxResult.No Then
+			If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
 				e.Cancel = True
 				Exit Sub
 			End If
@@ -328,18 +328,18 @@ Partial Friend Class mdiPrintingFormat
 		
 		' Read-only is shown when the user is not the owner or lacks the update right.
 		If Not IsOwner Or Not AllowUpd Then
-			Me.Text = Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGM_READONLYACCESS)
+			Me.Text = Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUReadOnly)
 		End If
 		
 		fraId.Text = GGlobal.MMessage.FindMessage(23, 2)
 		lblSupport.Text = GGlobal.MMessage.FindMessage(23, 138)
-		lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGM_CODE)
-		lblCompanyCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGM_COMPANYCODE)
+		lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCode)
+		lblCompanyCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCompanyCode)
 		lblCodes.Text = GGlobal.MMessage.FindMessage(23, 4)
-		cmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGM_OK)
-		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGM_CANCEL)
+		cmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUOK)
+		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
 		cmdTest.Text = GGlobal.MMessage.FindMessage(23, 7)
-		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGM_HELP)
+		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUHelp)
 		chkPreview.Text = GGlobal.MMessage.FindMessage(23, 8)
 		SSTab1.TabPages(0).Text = GGlobal.MMessage.FindMessage(23, 9)
 		SSTab1.TabPages(1).Text = GGlobal.MMessage.FindMessage(23, 10)
@@ -354,9 +354,9 @@ Partial Friend Class mdiPrintingFormat
 		cmdSelectAll.Text = GGlobal.MMessage.FindMessage(23, 21)
 		cmdUnselectAll.Text = GGlobal.MMessage.FindMessage(23, 22)
 		cmdUnselect.Text = GGlobal.MMessage.FindMessage(23, 23)
-		cmdNewText.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGM_NEW)
+		cmdNewText.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUNew)
 		cmdCopyText.Text = GGlobal.MMessage.FindMessage(23, 25)
-		cmdDeleteText.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGM_DELETE)
+		cmdDeleteText.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUDelete)
 		lstText.Columns(0).Caption = GGlobal.MMessage.FindMessage(23, 27)
 		lstText.Columns(1).Caption = GGlobal.MMessage.FindMessage(23, 28)
 		lstText.Columns(2).Caption = GGlobal.MMessage.FindMessage(23, 29)
@@ -392,10 +392,10 @@ Partial Friend Class mdiPrintingFormat
 		lstBarCode.Columns(6).Caption = GGlobal.MMessage.FindMessage(23, 36)
 		lstBarCode.Columns(9).Caption = GGlobal.MMessage.FindMessage(23, 40)
 		
-		cmdNewBarCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGM_NEW)
+		cmdNewBarCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUNew)
 		cmdInsertBarCode.Text = GGlobal.MMessage.FindMessage(23, 54)
 		cmdCopyBarCode.Text = GGlobal.MMessage.FindMessage(23, 129)
-		cmdDeleteBarCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGM_DELETE)
+		cmdDeleteBarCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUDelete)
 		lstPicture.Columns(0).Caption = GGlobal.MMessage.FindMessage(23, 27)
 		lstPicture.Columns(1).Caption = GGlobal.MMessage.FindMessage(23, 28)
 		lstPicture.Columns(2).Caption = GGlobal.MMessage.FindMessage(23, 29)
@@ -406,10 +406,10 @@ Partial Friend Class mdiPrintingFormat
 		lstPicture.Columns(7).Caption = GGlobal.MMessage.FindMessage(23, 125)
 		lstPicture.Columns(8).Caption = GGlobal.MMessage.FindMessage(23, 40)
 		lstPicture.Columns(9).Caption = GGlobal.MMessage.FindMessage(23, 126)
-		cmdNewPicture.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGM_NEW)
+		cmdNewPicture.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUNew)
 		cmdInsertPicture.Text = GGlobal.MMessage.FindMessage(23, 54)
 		cmdCopyPicture.Text = GGlobal.MMessage.FindMessage(23, 129)
-		cmdDeletePicture.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGM_DELETE)
+		cmdDeletePicture.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUDelete)
 		lblOPOSUsage.Text = GGlobal.MMessage.FindMessage(23, 139)
 		
 		StatusMessage = GGlobal.MMessage.FindMessage(23, 100)

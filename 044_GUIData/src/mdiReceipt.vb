@@ -124,7 +124,7 @@ Friend Class mdiReceipt
 		Dim Ind As Integer
 		
 		' Nothing changes unless the user confirms.
-		If GMessageBox.Display(ETypeMessageBox.EWantDeleteLine) = MsgBoxResult.Yes Then
+		If GMessageBox.Display(ETypeMessageBox.ETMBDelete) = MsgBoxResult.Yes Then
 			Modify = True
 			
 			'UPGRADE_WARNING: Couldn't resolve default property of object TDBGrid.Bookmark. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -445,7 +445,7 @@ L0:
 		' Only a No answer keeps the form open, and without update rights no question is asked.
 		' Saving happens only in cmdOk_Click.
 		If Modify And AllowUpd Then
-			If GMessageBox.Display(ETypeMessageBox.EWantSaveModif) = MsgBoxResult.No Then
+			If GMessageBox.Display(ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
 				e.Cancel = True
 				Exit Sub
 			End If

@@ -142,7 +142,7 @@ Public Class mdiSiteProfile
     ' Only an edited existing profile, with update rights, asks for confirmation. Changes to a new
     ' profile are dropped without asking.
     If Modify And Not Create And AllowUpd Then
-      If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.Confirmation) = MsgBoxResult.No Then
+      If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBCancel) = MsgBoxResult.No Then
         e.Cancel = True
         Exit Sub
       End If
@@ -171,16 +171,16 @@ Public Class mdiSiteProfile
       Text = FindMsg(ELabel.Caption) + " - " + SiteProfile.Code
     End If
     If Not AllowUpd Then
-      Text = Text + " " + GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.ReadOnlyHint)
+      Text = Text + " " + GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly)
     End If
 
-    lblCode.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.Code)
-    lblLabel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.Label)
+    lblCode.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
+    lblLabel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
 
-    cmdOK.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.OK)
-    cmdCancel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.Cancel)
+    cmdOK.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+    cmdCancel.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
 
-    fraId.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.Identifier)
+    fraId.Text = GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIdentification)
     fraSHR.Text = FindMsg(ELabel.fraSHR)
 
     lblCRMPhoto.Text = FindMsg(ELabel.lblPhotoPath)

@@ -201,7 +201,7 @@ Friend Class mdiStandardContract
         ' contract's price groups, so they are carried over to the new code.
         If GCreate Then ' Nouveau contrat standard
             lblCodevalue.Visible = False
-            Title = " " & GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(IIf(GCreateFrom, EGGUIDglobalMessages.EGGDCopyingMessage, EGGUIDglobalMessages.EGGDCreatingMessage))) & " "
+            Title = " " & GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(IIf(GCreateFrom, EGGUIDglobalMessages.EGUCreateFrom, EGGUIDglobalMessages.EGUNew))) & " "
             lblCompanyCode.Visible = False
             lblCompanyCodeValue.Visible = False
         Else
@@ -282,19 +282,19 @@ Friend Class mdiStandardContract
         ' Title is empty when editing, so the caption is the message text followed by the code.
         Text = MMessage.FindMessage(EGDFixedCash.EGDStandardContract, ELabel.ETitle) & Title & " " & Contract.Code.Value
         If Not AllowUpd Then
-            Text = Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGGDAllowUpd)
+            Text = Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUReadOnly)
         End If
-        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGGDHelp)
-        cmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGGDConfirm)
-        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGGDCancel)
+        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUHelp)
+        cmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUConfirm)
+        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
         fraId.Text = MMessage.FindMessage(EGDFixedCash.EGDStandardContract, ELabel.ELFraId)
-        lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGGDCode)
-        lblCompanyCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGGDCompanyCode)
+        lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCode)
+        lblCompanyCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCompanyCode)
         lblLabel.Text = MMessage.FindMessage(EGDFixedCash.EGDStandardContract, ELabel.ElblLabel)
         lblPG.Text = MMessage.FindMessage(EGDFixedCash.EGDStandardContract, ELabel.ElblPG)
         lblPGCustomer.Text = MMessage.FindMessage(EGDFixedCash.EGDStandardContract, ELabel.ElblPGCustomer)
-        ToolTip1.SetToolTip(cmdAddPG, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGGDAddObject)))
-        ToolTip1.SetToolTip(cmdDeletePG, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGGDDeleteObject)))
+        ToolTip1.SetToolTip(cmdAddPG, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUAdd)))
+        ToolTip1.SetToolTip(cmdDeletePG, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUDelete)))
         fraSale.Text = MMessage.FindMessage(EGDFixedCash.EGDStandardContract, ELabel.EfraSale)
     End Sub
 

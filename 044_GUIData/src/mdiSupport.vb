@@ -188,7 +188,7 @@ Friend Class mdiSupport
         ' Only an edit with update permission asks before discarding changes. An unsaved new
         ' medium closes silently.
         If Me.Modify And (Not Create) And AllowUpd Then
-            msgBox = GUI.GDeclaration.ETypeMessageBox.EMBConfirmCancelModification
+            msgBox = GUI.GDeclaration.ETypeMessageBox.ETMBCancel
             If GUI.GMessageBox.Display(msgBox) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub
@@ -223,14 +223,14 @@ Friend Class mdiSupport
         End If
         ' The read-only notice is added when the company is not the owner or the cashier lacks
         ' update permission.
-        If Not (Me.IsOwner And AllowUpd) Then Me.Text = Me.Text & " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDglobalCompanyReadOnly)
+        If Not (Me.IsOwner And AllowUpd) Then Me.Text = Me.Text & " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly)
         Me.fraId.Text = GGlobal.MMessage.FindMessage(9, ELabel.ELIdentify)
-        Me.lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDglobalCode)
-        Me.lblCompanyCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDglobalCompanyCode)
-        Me.lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDglobalCompanyLabel)
-        Me.cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDglobalOk)
-        Me.cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDglobalCancel)
-        Me.cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGGUIDglobalHelp)
+        Me.lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
+        Me.lblCompanyCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)
+        Me.lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
+        Me.cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+        Me.cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        Me.cmdHelp.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
         Me.lblTicket.Text = GGlobal.MMessage.FindMessage(9, ELabel.ElblTicket)
         Me.chkDuplicate.Text = GGlobal.MMessage.FindMessage(9, ELabel.echkduplicata)
         Me.lblSupportType.Text = GGlobal.MMessage.FindMessage(9, ELabel.lblSupportType)

@@ -635,7 +635,7 @@ Partial Friend Class mdiTicket
         ' The question is asked only when there are changes and updates are allowed. Answering No
         ' cancels the close and leaves the window open.
         If Modify And AllowUpd Then
-            indBtn = GUI.GMessageBox.Display(EtypeMessageBox.eDontSaveModif)
+            indBtn = GUI.GMessageBox.Display(EtypeMessageBox.ETMBCancel)
             If indBtn = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub

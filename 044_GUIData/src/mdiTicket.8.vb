@@ -97,8 +97,8 @@ Partial Friend Class mdiTicket
 
         'Caption for MoreInfo Lists
         TDBGridLinkTicket.Columns(1).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.TicketLabel)
-        TDBGridLinkTicket.Columns(3).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GCode)
-        TDBGridLinkTicket.Columns(2).Caption = GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GLabel))
+        TDBGridLinkTicket.Columns(3).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUColCode)
+        TDBGridLinkTicket.Columns(2).Caption = GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUColLabel))
         TDBGridLinkTicket.Columns(5).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.LinkTypeLabel)
         TDBGridLinkTicket.Columns(6).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.NoPrintLabel)
         TDBGridLinkTicket.Columns(7).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.FreeLabel)
@@ -108,7 +108,7 @@ Partial Friend Class mdiTicket
         TDBGridLinkTicket.Columns(9).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.MinUnitLabel)
 
         ListMoreInfo.Columns(0).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.InfoCodeLabel)
-        ListMoreInfo.Columns(1).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GCode)
+        ListMoreInfo.Columns(1).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUColCode)
         ListMoreInfo.Columns(2).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.InfoLinkTypeLabel)
         ListMoreInfo.Columns(4).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.TicketOneLabel)
         ListMoreInfo.Columns(5).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.OptionalLabel)
@@ -122,13 +122,13 @@ Partial Friend Class mdiTicket
         ListPrint.Columns(3).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.PrintSupportLabel)
         ListPrint.Columns(2).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.PrintCodeLabel)
         ListPrint.Columns(0).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.PrintLabel)
-        ListPrint.Columns(1).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GCode)
+        ListPrint.Columns(1).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUColCode)
         ListPrint.Columns(4).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.PrinterLabel)
 
         ListCPrint.Columns(3).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.PrintSupportLabel)
         ListCPrint.Columns(2).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.PrintCodeLabel)
         ListCPrint.Columns(0).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.PrintLabel)
-        ListCPrint.Columns(1).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GCode)
+        ListCPrint.Columns(1).Caption = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUColCode)
         ListCPrint.Columns(4).Caption = MMessage.FindMessage(EGFormName._Ticket, EGTicket.PrinterLabel)
 
         ' TicketOrParamTicket selects which collection drives the title. Either collection is read
@@ -157,7 +157,7 @@ Partial Friend Class mdiTicket
             lblMinUnit.Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.ParamTicketMinUnitLabel)
         End If
 
-        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.MFHelp)
+        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUHelp)
 
         SSTab1.TabPages(0).Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.FrameTariff1Label)
         SSTab1.TabPages(1).Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.FrameTariff2Label)
@@ -167,10 +167,10 @@ Partial Friend Class mdiTicket
         SSTab1.TabPages(5).Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.FrameTariff7Label)
 
         'cmdMoreInfo
-        cmdAddMoreInfo.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GNew)
-        cmdDeleteMoreInfo.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GDelete)
-        cmdDeleteLink.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GDelete)
-        cmdAddLink.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GNew)
+        cmdAddMoreInfo.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUNew)
+        cmdDeleteMoreInfo.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUDelete)
+        cmdDeleteLink.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUDelete)
+        cmdAddLink.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUNew)
 
         'TAB TARIFFING
 
@@ -212,9 +212,9 @@ Partial Friend Class mdiTicket
         'End of Tab without Support
         lblMaxUnit.Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.MaxUnitLabel)
 
-        lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GLabel)
-        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GCancel)
-        cmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GOK)
+        lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGULabel)
+        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
+        cmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUOK)
 
         fraId.Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.IdGroupLabel)
         lblCodes.Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.CodesLabel)
@@ -227,18 +227,18 @@ Partial Friend Class mdiTicket
         SameOrderTitle = MMessage.FindMessage(EGFormName._Ticket, EGTicket.SameOrderTitle)
 
         ToolTip1.SetToolTip(cmdNamesManager, MMessage.FindMessage(EGFormName._Ticket, EGMessageTicket.NamesManager))
-        ToolTip1.SetToolTip(chkFilterOUT, GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.FilterInfos))
+        ToolTip1.SetToolTip(chkFilterOUT, GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUFiltered))
         lblSupportAll.Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.SupportAllLabel)
         lblSupportIn.Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.SupportInLabel)
-        ToolTip1.SetToolTip(cmdAddSupport, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GNew)))
-        ToolTip1.SetToolTip(cmdDelSupport, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GDelete)))
-        ToolTip1.SetToolTip(cmdDeletePrint, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GDelete)))
-        ToolTip1.SetToolTip(cmdAddPrint, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GNew)))
+        ToolTip1.SetToolTip(cmdAddSupport, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUNew)))
+        ToolTip1.SetToolTip(cmdDelSupport, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUDelete)))
+        ToolTip1.SetToolTip(cmdDeletePrint, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUDelete)))
+        ToolTip1.SetToolTip(cmdAddPrint, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUNew)))
 
-        ToolTip1.SetToolTip(cmdAddCSupport, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GNew)))
-        ToolTip1.SetToolTip(cmdDelCSupport, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GDelete)))
-        ToolTip1.SetToolTip(cmdAddCPrint, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GNew)))
-        ToolTip1.SetToolTip(CmdDeleteCPrint, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GDelete)))
+        ToolTip1.SetToolTip(cmdAddCSupport, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUNew)))
+        ToolTip1.SetToolTip(cmdDelCSupport, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUDelete)))
+        ToolTip1.SetToolTip(cmdAddCPrint, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUNew)))
+        ToolTip1.SetToolTip(CmdDeleteCPrint, GUIGUIGlobal_definst.GU.Translator.GetCleanMessage(GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUDelete)))
 
         lblRefundTicket.Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.RefundTicketLabel)
         fraRefundTicket.Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.RefundTicketGroupLabel)
@@ -255,7 +255,7 @@ Partial Friend Class mdiTicket
         lblPaylaterContractOver.Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.PaylaterContractOverLabel)
         lblPaylaterContractRefund.Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.PaylaterContractRefundLabel)
 
-        lblCompany.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.GCompany)
+        lblCompany.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCompanyCode)
         lblDuplicatePrintingFormat.Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.DuplicatePrintFormatLabel)
         lblValidityDuration.Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.ValidityDurationLabel)
         lblCalculMode.Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.CalculModeLabel)
@@ -267,12 +267,12 @@ Partial Friend Class mdiTicket
         ' Runs after the title is built above, so the consultation suffix lands on the final
         ' title. It applies when the user is not the owner or lacks update rights.
         If Not IsOwner Or Not AllowUpd Then
-            Me.Text = Me.Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.Consultation)
+            Me.Text = Me.Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUReadOnly)
         End If
 
         With GUIGUIGlobal_definst.GU.Translator
-            lblValidityFixedDate.Text = .GetGlobalMessage(EGGUIDglobalMessages.Date)
-            lblRefDate.Text = .GetGlobalMessage(EGGUIDglobalMessages.Date)
+            lblValidityFixedDate.Text = .GetGlobalMessage(EGGUIDglobalMessages.EGUDate)
+            lblRefDate.Text = .GetGlobalMessage(EGGUIDglobalMessages.EGUDate)
         End With
     End Sub
     ''' <summary>

@@ -31,7 +31,7 @@ Partial Friend Class mdiTicket
 			txtFilterOut.Text = ""
 		End If
 		LoadListTicket()
-		ToolTip1.SetToolTip(chkFilterOUT, GU.Translator.GetGlobalMessage(IIf(chkFilterOUT.CheckState = CheckState.Unchecked, EGGUIDglobalMessages.GGUIDGlobalMessagesNONE, EGGUIDglobalMessages.GGUIGlobalMessagesBACK)))
+		ToolTip1.SetToolTip(chkFilterOUT, GU.Translator.GetGlobalMessage(IIf(chkFilterOUT.CheckState = CheckState.Unchecked, EGGUIDglobalMessages.EGURemoveFilter, EGGUIDglobalMessages.EGUApplyFilter)))
 		
 		Cursor = Cursors.Default
 	End Sub

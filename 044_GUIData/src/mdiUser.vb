@@ -365,7 +365,7 @@ Friend Partial Class mdiUser
 
     Private Sub mdiUser_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         If Modify And Me.AllowUpd Then
-            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.EQuitWithoutSave) = MsgBoxResult.No Then
+            If GUI.GMessageBox.Display(GUI.GDeclaration.ETypeMessageBox.ETMBExit) = MsgBoxResult.No Then
                 e.Cancel = True
                 Exit Sub
             End If
@@ -394,7 +394,7 @@ Friend Partial Class mdiUser
         'Initialisation des libellés de la forme
         Me.Text = GGlobal.MMessage.FindMessage(91, 0) & " " & IIf(Simple, Cashiers.Item(1).Code.Value, "...")
         '20/02/2004 1.7.12 Mode consult
-        If Not Me.AllowUpd Then Me.Text = Me.Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGLabelRO)
+        If Not Me.AllowUpd Then Me.Text = Me.Text & " " & GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly)
         lblProfile.Text = GGlobal.MMessage.FindMessage(91, ELabel.ELlblProfile)
         lbllabel.Text = GGlobal.MMessage.FindMessage(91, ELabel.ELlblLabel)
         lblSurname.Text = GGlobal.MMessage.FindMessage(91, ELabel.ELlblSurName)
@@ -413,14 +413,14 @@ Friend Partial Class mdiUser
         LblStartCash.Text = GGlobal.MMessage.FindMessage(91, ELabel.ELlblStartCash)
         chkAmountMonitoring.Text = GGlobal.MMessage.FindMessage(91, ELabel.EChkAmountMonitoring)
 
-        groupBoxFeatures.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGLabelFeatures)
+        groupBoxFeatures.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUFeatures)
 
-        lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGLabelCode)
+        lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
 
-        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGLabelHelp)
-        cmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGLabelOK)
-        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGLabelCancel)
-        fraId.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGLabelIdentity)
+        cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
+        cmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
+        cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
+        fraId.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUIdentification)
 
     End Sub
 

@@ -4,10 +4,3 @@
 ''' </summary>
 Public Class GACSkiTicket
 End Class
-
-''' <summary>
-''' The ski-control validity that a reloaded ticket is written with (the kiosk's reload tickets
-''' hold one); no member of it is read yet.
-''' </summary>
-Public Class GACSkiValidity
-End Class

@@ -10,6 +10,8 @@ Public Class GInvoicingTests
 
     Private Shared ReadOnly Company01 As New GBString("01")
     Private Shared ReadOnly SeasonStart As New Date(2024, 1, 1)
+    ' One plug-in object, as its host holds: a second one starts with an empty company.
+    Private Shared ReadOnly Plugin As New GICBedDay.GGICBedDay
     Private ReadOnly Inserted As New List(Of String())
 
     Shared Sub New()
@@ -142,7 +144,6 @@ Public Class GInvoicingTests
     ''' </summary>
     <Fact>
     Public Sub BedDayContractBillsTheBedDaysBeyondTheIncludedOnes()
-        Dim Plugin As New GICBedDay.GGICBedDay
         Assert.True(Plugin.Init(Company01), GBGlobal.GB.Error.ToString())
         AddPricedTicket()
         Insert("GData", "Contract", "Code,CompanyCode,Label,Ticket_Code,Ticket_MinUnit,SixDays,NumberOfDay", "TGIBD", "01", "Bed-days", "TGIT", 1, 0, 2)
@@ -173,7 +174,6 @@ Public Class GInvoicingTests
     ''' </summary>
     <Fact>
     Public Sub BedDaysWithinTheContractMakeNoInvoiceAndNoError()
-        Dim Plugin As New GICBedDay.GGICBedDay
         Assert.True(Plugin.Init(Company01), GBGlobal.GB.Error.ToString())
         AddPricedTicket()
         Insert("GData", "Contract", "Code,CompanyCode,Label,Ticket_Code,Ticket_MinUnit,SixDays,NumberOfDay", "TGIBD", "01", "Bed-days", "TGIT", 1, 0, 2)

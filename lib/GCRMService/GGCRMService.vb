@@ -1,0 +1,46 @@
+Option Explicit On
+Option Strict On
+
+''' <summary>
+''' The CRM back end of the cash desk: opens DallaBex (the customer database) and registers the
+''' customer, family, order and currency services with the CRM managers, as GCashDeskService
+''' registers its own. The cash desk's start calls Init after GCashDeskService's InitBeforeLogin.
+''' </summary>
+Public NotInheritable Class GGCRMService
+
+    Private Shared _myInstance As GGCRMService
+
+    Private Sub New()
+    End Sub
+
+    Public Shared ReadOnly Property MyInstance() As GGCRMService
+        Get
+            If _myInstance Is Nothing Then
+                _myInstance = New GGCRMService()
+            End If
+            Return _myInstance
+        End Get
+    End Property
+
+    Private _initOK As Boolean = False
+
+    ''' <summary>
+    ''' DallaBex first (it runs GBasic's and GData's Init itself); the services are registered
+    ''' once, on success.
+    ''' </summary>
+    Public Function Init() As Torvozo.Services.ValidationView
+        If _initOK Then
+            Return New Torvozo.Services.ValidationView(True)
+        End If
+        If Not GGlobal.MyGGC.Init(False, "") Then
+            Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+        End If
+        B2CCustomerServiceManager.MyInstance.RegisteredServices.Add(GB2CCustomerService.MyInstance)
+        FamilyServiceManager.MyInstance.RegisteredServices.Add(GFamilyService.MyInstance)
+        OrderServiceManager.MyInstance.RegisteredServices.Add(GOrderService.MyInstance)
+        CurrencyServiceManager.MyInstance.RegisteredServices.Add(GCurrencyService.MyInstance)
+        _initOK = True
+        Return New Torvozo.Services.ValidationView(True)
+    End Function
+
+End Class
