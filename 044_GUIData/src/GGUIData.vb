@@ -23,12 +23,12 @@ Friend Class GGUIData
 
     Public Languages() As GData.GDeclaration.EListLanguage = {GData.GDeclaration.EListLanguage.français, _
           GData.GDeclaration.EListLanguage.español, _
-          GData.GDeclaration.EListLanguage.anglais, _
-          GData.GDeclaration.EListLanguage.deutsch, _
-          GData.GDeclaration.EListLanguage.italiano, _
-          GData.GDeclaration.EListLanguage.nederlands, _
-          GData.GDeclaration.EListLanguage.portugues, _
-          GData.GDeclaration.EListLanguage.danish}
+          GData.GDeclaration.EListLanguage.en, _
+          GData.GDeclaration.EListLanguage.de, _
+          GData.GDeclaration.EListLanguage.it, _
+          GData.GDeclaration.EListLanguage.nl, _
+          GData.GDeclaration.EListLanguage.pt, _
+          GData.GDeclaration.EListLanguage.da}
 
     ' Copy in Excel
     Friend CopyBuffer As New GUI.GXArray

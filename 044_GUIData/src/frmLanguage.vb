@@ -118,13 +118,13 @@ Friend Class frmLanguage
         ListViewLang.HeaderStyle = ColumnHeaderStyle.None
 
         ' Sorting is None, so the items appear in this order.
-        AddLanguageItem(EListLanguage.EFrench)
-        AddLanguageItem(EListLanguage.ESpanish)
-        AddLanguageItem(EListLanguage.EEnglish)
-        AddLanguageItem(EListLanguage.EGerman)
-        AddLanguageItem(EListLanguage.EPortuguese)
-        AddLanguageItem(EListLanguage.EDanish)
-        AddLanguageItem(EListLanguage.EItalian)
+        AddLanguageItem(EListLanguage.fr)
+        AddLanguageItem(EListLanguage.es)
+        AddLanguageItem(EListLanguage.en)
+        AddLanguageItem(EListLanguage.de)
+        AddLanguageItem(EListLanguage.pt)
+        AddLanguageItem(EListLanguage.da)
+        AddLanguageItem(EListLanguage.it)
     End Sub
 
     Private Sub AddLanguageItem(ByVal lang As EListLanguage)

@@ -107,13 +107,13 @@ Friend Class frmNamesManager
 		For Each Lang In [Enum].GetValues(GetType(GData.GDeclaration.EListLanguage))
 			Select Case Lang
 				Case GData.GDeclaration.EListLanguage.Langdefault
-				Case GData.GDeclaration.EListLanguage.LangEnglish
-				Case GData.GDeclaration.EListLanguage.LangFrench
-				Case GData.GDeclaration.EListLanguage.LangGerman
-				Case GData.GDeclaration.EListLanguage.LangItalian
-				Case GData.GDeclaration.EListLanguage.LangSpanish
-				Case GData.GDeclaration.EListLanguage.LangGreek
-				Case GData.GDeclaration.EListLanguage.LangSwedish
+				Case GData.GDeclaration.EListLanguage.en
+				Case GData.GDeclaration.EListLanguage.fr
+				Case GData.GDeclaration.EListLanguage.de
+				Case GData.GDeclaration.EListLanguage.it
+				Case GData.GDeclaration.EListLanguage.es
+				Case GData.GDeclaration.EListLanguage.el
+				Case GData.GDeclaration.EListLanguage.sv
 				Case Else
 					TDBGrid1.Columns(Col.CLANGCODE).ValueItems.Values.Add(New C1.Win.C1TrueDBGrid.ValueItem(CInt(Lang).ToString, ""))
 			End Select

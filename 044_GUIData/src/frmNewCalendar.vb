@@ -92,7 +92,7 @@ Friend Class frmNewCalendar
 			'   - Day code (display)
 			' Which will be created with a different management (Based on years)
 			'
-			If Calendar.CType = GData.GDeclaration.ECalendarType.CalendarDayCode Or Calendar.CType = GData.GDeclaration.ECalendarType.CalendarDefault Or Calendar.CType = GData.GDeclaration.ECalendarType.CalendarAction Or Calendar.CType = GData.GDeclaration.ECalendarType.CalendarEventAllocation Or Calendar.CType = GData.GDeclaration.ECalendarType.CalendarList Then
+			If Calendar.CType = GData.GDeclaration.ECalendarType.ECATDayCode Or Calendar.CType = GData.GDeclaration.ECalendarType.CalendarDefault Or Calendar.CType = GData.GDeclaration.ECalendarType.ECATActivity Or Calendar.CType = GData.GDeclaration.ECalendarType.CalendarEventAllocation Or Calendar.CType = GData.GDeclaration.ECalendarType.CalendarList Then
 				Rslt = Calendar.AddNew(True)
 			Else
 				' Types not listed above get a warning, and the dialog closes without saving. The
@@ -114,13 +114,13 @@ Friend Class frmNewCalendar
 				frmCalendar.CalendarCompanyCode.Value = Calendar.CompanyCode.Value
 				frmCalendar.CalendarType = Calendar.CType
 				frmCalendar.Show()
-			ElseIf Calendar.CType = GData.GDeclaration.ECalendarType.CalendarAction Or Calendar.CType = GData.GDeclaration.ECalendarType.CalendarEventAllocation Then 
+			ElseIf Calendar.CType = GData.GDeclaration.ECalendarType.ECATActivity Or Calendar.CType = GData.GDeclaration.ECalendarType.CalendarEventAllocation Then 
 				Dim frmCalendar As New mdiCalendarAuto()
 				frmCalendar.CalendarCode.Value = Calendar.Code.Value
 				frmCalendar.CalendarCompanyCode.Value = Calendar.CompanyCode.Value
 				frmCalendar.CalendarType = Calendar.CType
 				frmCalendar.Show()
-			ElseIf Calendar.CType = GData.GDeclaration.ECalendarType.CalendarDayCode Then 
+			ElseIf Calendar.CType = GData.GDeclaration.ECalendarType.ECATDayCode Then 
 				Dim frmCalendar As New mdiCalendarDayCode()
 				frmCalendar.CalendarCode.Value = Calendar.Code.Value
 				frmCalendar.CalendarCompanyCode.Value = Calendar.CompanyCode.Value
@@ -164,11 +164,11 @@ Friend Class frmNewCalendar
 	Private Sub LoadMessage()
 		
 		' Types not matched here keep the designer title, and the suffix below is still appended.
-		If CalendarType = GData.GDeclaration.ECalendarType.CalendarDayCode Then
+		If CalendarType = GData.GDeclaration.ECalendarType.ECATDayCode Then
 			Me.Text = GGlobal.MMessage.FindMessage(36, 8)
 		End If
 		
-		If CalendarType = GData.GDeclaration.ECalendarType.CalendarAction Then
+		If CalendarType = GData.GDeclaration.ECalendarType.ECATActivity Then
 			Me.Text = GGlobal.MMessage.FindMessage(36, 9)
 		End If
 		

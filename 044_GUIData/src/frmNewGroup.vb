@@ -71,7 +71,7 @@ Friend Class frmNewGroup
 
     ' Contract links are added only when the new group has the invoicing type, and only after
     ' AddNew succeeded. The type code is still looked up when AddNew fails.
-    If lContinue And Group.GroupType_Code.Value = UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EGTCInvoicing).Value Then
+    If lContinue And Group.GroupType_Code.Value = UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EGTCInvoice).Value Then
 
       lGroupLink = GData.GContractCustomer.MakeItemListWithInvoicingWithGroup(GGlobal.UI.Company, True)
 

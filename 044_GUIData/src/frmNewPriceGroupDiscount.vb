@@ -59,7 +59,7 @@ Friend Class frmNewPriceGroupDiscount
         If GComboCalendar.SelectedIndex <> -1 Then
             PriceGroup.Calendar_Code.Value = GComboCalendar.GetSelectedCode()
             PriceGroup.Calendar_CompanyCode.Value = GComboCalendar.GetSelectedSuffix()
-            PriceGroup.Calendar_Type = GData.GDeclaration.ECalendarType.EDay
+            PriceGroup.Calendar_Type = GData.GDeclaration.ECalendarType.ECATDayCode
         End If
 
         ' The ticket group is optional. Clearing all three fields matters because PriceGroup is
@@ -161,7 +161,7 @@ Friend Class frmNewPriceGroupDiscount
 
         GComboGroup.SetItemList(GData.GGData.MakeItemList(True, GGlobal.UI.Company.IsOtherConfigSuppliers(), QueryGroupType, "Code", "CompanyCode", "Label"))
 
-        Type = GData.GDeclaration.ECalendarType.EDay
+        Type = GData.GDeclaration.ECalendarType.ECATDayCode
         QueryCalendar = "SELECT Code,Label,CompanyCode"
         QueryCalendar = QueryCalendar & " FROM Calendar "
         QueryCalendar = QueryCalendar & " WHERE CompanyCode " & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)

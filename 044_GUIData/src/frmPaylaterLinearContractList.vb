@@ -74,7 +74,7 @@ Friend Class frmPaylaterLinearContractList
 				CompanyCode.Value = TL.Columns(CCOMPANY).CellText(CInt(RowIndex))
 				' The lookup result is And-ed with the running flag, so once one lookup fails the
 				' result stays False.
-				OwnPaylaterCon = GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.EPaylaterLinear, CompanyCode, Code, PaylaterLinear) And OwnPaylaterCon
+				OwnPaylaterCon = GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.ETPCTLinear, CompanyCode, Code, PaylaterLinear) And OwnPaylaterCon
 				If OwnPaylaterCon And GGlobal.UI.Company.Code.Value <> PaylaterLinear.CompanyCode.Value Then
 					OwnPaylaterCon = False
 					Exit For
@@ -112,7 +112,7 @@ Friend Class frmPaylaterLinearContractList
 				Code.Value = TL.Columns(CCODE).CellText(CInt(RowIndex))
 				CompanyCode.Value = TL.Columns(CCOMPANY).CellText(CInt(RowIndex))
 				If IsOpen(CompanyCode.Value, Code.Value) Is Nothing Then
-					Stat = GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.EPaylaterLinear, CompanyCode, Code, Paylater)
+					Stat = GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.ETPCTLinear, CompanyCode, Code, Paylater)
 					If Stat Then
 						Stat = Paylater.Delete(True)
 					End If
@@ -152,7 +152,7 @@ Friend Class frmPaylaterLinearContractList
 		Dim PaylaterLinear As GData.GPaylaterLinearContract = Nothing
 		
 		' If the source contract is not found, nothing happens and the list stays open.
-		If GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.EPaylaterLinear, New GBasic.GBString(TL.Columns(CCOMPANY).Text), New GBasic.GBString(TL.Columns(CCODE).Text), PaylaterLinear) Then
+		If GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.ETPCTLinear, New GBasic.GBString(TL.Columns(CCOMPANY).Text), New GBasic.GBString(TL.Columns(CCODE).Text), PaylaterLinear) Then
 			Dim PaylaterEditor As New mdiPaylaterLinearContract
 			PaylaterEditor.Init(PaylaterLinear, True)
 			Me.Cursor = Cursors.Default
@@ -173,7 +173,7 @@ Friend Class frmPaylaterLinearContractList
 			Me.Close()
 		Else
 			Dim PaylaterLinear As GData.GPaylaterLinearContract = Nothing
-			If GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.EPaylaterLinear, New GBasic.GBString(TL.Columns(CCOMPANY).Text), New GBasic.GBString(TL.Columns(CCODE).Text), PaylaterLinear) Then
+			If GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.ETPCTLinear, New GBasic.GBString(TL.Columns(CCOMPANY).Text), New GBasic.GBString(TL.Columns(CCODE).Text), PaylaterLinear) Then
 				Dim PaylaterEditor As New mdiPaylaterLinearContract
 				PaylaterEditor.Init(PaylaterLinear)
 				Me.Cursor = Cursors.Default

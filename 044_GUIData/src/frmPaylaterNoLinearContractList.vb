@@ -86,7 +86,7 @@ Friend Class frmPaylaterNoLinearContractList
                 ' A failed lookup sets the result to False, but the next selected row's lookup
                 ' overwrites it.
                 OwnPaylaterNoLinearContract = _
-                    (UpgradeSupport.GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.TPCTNoLinear, _
+                    (UpgradeSupport.GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.ETPCTNoLinear, _
                                                           CompanyCodeAux, CountAux,
                                                           ABPaylaterNoLinearContract))
                 If OwnPaylaterNoLinearContract And _
@@ -123,7 +123,7 @@ Friend Class frmPaylaterNoLinearContractList
                 AuxLabel.Value = TL.Columns(CCODE).CellText(i)
                 AuxCompanyCode.Value = TL.Columns(CCOMPANY).CellText(i)
                 If (IsOpen(AuxCompanyCode.Value, AuxLabel.Value)) Is Nothing Then
-                    OK = (UpgradeSupport.GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.TPCTNoLinear, _
+                    OK = (UpgradeSupport.GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.ETPCTNoLinear, _
                                                               AuxCompanyCode,
                                                               AuxLabel,
                                                               PaylaterNoLinearContract))
@@ -171,7 +171,7 @@ Friend Class frmPaylaterNoLinearContractList
 
     Private Sub cmdNewCopy_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdNewCopy.Click
         Dim ABPaylaterNoLinearContract As GData.GPaylaterNoLinearContract = Nothing
-        If (UpgradeSupport.GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.TPCTNoLinear, _
+        If (UpgradeSupport.GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.ETPCTNoLinear, _
                                                  New GBasic.GBString(TL.Columns(CCOMPANY).Text), _
                                                  New GBasic.GBString(TL.Columns(CCODE).Text),
                                                  ABPaylaterNoLinearContract)) Then
@@ -202,7 +202,7 @@ Friend Class frmPaylaterNoLinearContractList
         End If
         'End check
         Dim ABPaylaterNoLinearContract As GData.GPaylaterNoLinearContract = Nothing
-        If (UpgradeSupport.GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.TPCTNoLinear, _
+        If (UpgradeSupport.GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.ETPCTNoLinear, _
                                                  New GBasic.GBString(TL.Columns(CCOMPANY).Text), _
                                                  New GBasic.GBString(TL.Columns(CCODE).Text),
                                                  ABPaylaterNoLinearContract)) Then

@@ -171,13 +171,13 @@ Friend Class frmPeriodType
     Private Sub LoadMessage()
         ' Form's labels initialization
         If Create = True Then
-            If Calendar.CType = GData.GDeclaration.ECalendarType.EPrice Then
+            If Calendar.CType = GData.GDeclaration.ECalendarType.ECATPrice Then
                 Me.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.EResourceId.ECalendarEdition, ELabel.ETitleNewPriceCalendar)
             Else
                 Me.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.EResourceId.ECalendarEdition, ELabel.ETitleNewShowCalendar)
             End If
         Else
-            If Calendar.CType = GData.GDeclaration.ECalendarType.EPrice Then
+            If Calendar.CType = GData.GDeclaration.ECalendarType.ECATPrice Then
                 Me.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.EResourceId.ECalendarEdition, ELabel.ETitlePriceCalendar)
             Else
                 Me.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.EResourceId.ECalendarEdition, ELabel.ETitleShowCalendar)

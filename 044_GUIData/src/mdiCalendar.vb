@@ -94,7 +94,7 @@ Friend Class mdiCalendar
     Private Sub cmdDayWeek_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDayWeek.Click
         Dim calendarDaysForm As IfrmCalendarDays
 
-        If Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypeShow Then
+        If Calendar.CType = GData.GDeclaration.ECalendarType.ECATShow Then
             calendarDaysForm = New frmCalendarAutoDays
             CType(calendarDaysForm, frmCalendarAutoDays).m_CalendarType = Calendar.CType
         Else
@@ -142,7 +142,7 @@ Friend Class mdiCalendar
             GGlobal.mdiMainForm.Cursor = Windows.Forms.Cursors.WaitCursor
             ' Show calendars are only cleaned up. Other types must pass the overlap check, and a
             ' failure returns here before any transaction is opened, leaving the form open.
-            If Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypeShow Then
+            If Calendar.CType = GData.GDeclaration.ECalendarType.ECATShow Then
                 Ajustement()
             Else
                 If Not Overlap() Then
@@ -563,29 +563,29 @@ Friend Class mdiCalendar
         If Found Then
             lblCodeValue.Text = Calendar.Code.Value
             mskLabel.Text = Calendar.Label.Value
-            If Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypeActivity Then
+            If Calendar.CType = GData.GDeclaration.ECalendarType.ECATActivity Then
                 ' AllowUpd depends on the right for this calendar type. A calendar that is not
                 ' found keeps it False, so OK stays disabled.
                 AllowUpd = GGlobal.UI.Cashier.Allow("SGDActivityCalendarUpd")
                 mskType.Text = GGlobal.MMessage.FindMessage(34, 2)
             End If
-            If Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypePrice Then
+            If Calendar.CType = GData.GDeclaration.ECalendarType.ECATPrice Then
                 AllowUpd = GGlobal.UI.Cashier.Allow("SGDPriceCalendarUpd")
                 mskType.Text = GGlobal.MMessage.FindMessage(34, 3)
             End If
-            If Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypeSale Then
+            If Calendar.CType = GData.GDeclaration.ECalendarType.ECATSale Then
                 AllowUpd = GGlobal.UI.Cashier.Allow("SGDSaleCalendarUpd")
                 mskType.Text = GGlobal.MMessage.FindMessage(34, 2)
             End If
-            If Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypeWeather Then
+            If Calendar.CType = GData.GDeclaration.ECalendarType.ECATWeather Then
                 AllowUpd = GGlobal.UI.Cashier.Allow("SGDWeatherCalendarUpd")
                 mskType.Text = GGlobal.MMessage.FindMessage(34, 2)
             End If
-            If Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypeDayCode Then
+            If Calendar.CType = GData.GDeclaration.ECalendarType.ECATDayCode Then
                 AllowUpd = GGlobal.UI.Cashier.Allow("SGDDayCodeCalendarUpd")
                 mskType.Text = GGlobal.MMessage.FindMessage(34, 5)
             End If
-            If Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypeShow Then
+            If Calendar.CType = GData.GDeclaration.ECalendarType.ECATShow Then
                 AllowUpd = GGlobal.UI.Cashier.Allow("SGDShowCalendarUpd")
                 mskType.Text = GGlobal.MMessage.FindMessage(34, 6)
             End If
@@ -614,12 +614,12 @@ Friend Class mdiCalendar
         schCalendar.TSMinorFormat(0) = 0
         ' Price and show calendars lock the weekday dialog without the update right; other types
         ' leave it enabled here.
-        If (Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypePrice Or Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypeShow) And Not AllowUpd Then
+        If (Calendar.CType = GData.GDeclaration.ECalendarType.ECATPrice Or Calendar.CType = GData.GDeclaration.ECalendarType.ECATShow) And Not AllowUpd Then
             cmdDayWeek.Enabled = False
         Else
             cmdDayWeek.Enabled = True
         End If
-        If Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypeShow Then
+        If Calendar.CType = GData.GDeclaration.ECalendarType.ECATShow Then
             lblDefaultPeriod.Visible = False
             GComboPT.Visible = False
             cmdOverlap.Visible = False
@@ -699,17 +699,17 @@ Friend Class mdiCalendar
     End Sub
 
     Private Sub LoadMessage()
-        If Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypePrice Then
+        If Calendar.CType = GData.GDeclaration.ECalendarType.ECATPrice Then
             Me.Text = GGlobal.MMessage.FindMessage(37, ELabel.ETitlePriceCalendar) & " " & Calendar.Code.Value
-        ElseIf Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypeShow Then
+        ElseIf Calendar.CType = GData.GDeclaration.ECalendarType.ECATShow Then
             Me.Text = GGlobal.MMessage.FindMessage(37, ELabel.ETitleShowCalendar) & " " & Calendar.Code.Value
         End If
         If Not IsOwner Or Not AllowUpd Then
             Me.Text &= " " & UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly)
         End If
-        If Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypePrice Then
+        If Calendar.CType = GData.GDeclaration.ECalendarType.ECATPrice Then
             frmPT.Text = GGlobal.MMessage.FindMessage(37, ELabel.ELlblPricePT) 'Filtre des caracteristiques
-        ElseIf Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypeShow Then
+        ElseIf Calendar.CType = GData.GDeclaration.ECalendarType.ECATShow Then
             frmPT.Text = GGlobal.MMessage.FindMessage(37, ELabel.ELblShowPT) 'Filtre des caracteristiques
         End If
         schCalendar.ResColLabel(1) = GGlobal.MMessage.FindMessage(37, ELabel.ECalColPeriodType) 'CC period type
@@ -776,7 +776,7 @@ Friend Class mdiCalendar
         comboCalendar.Items.Insert(1, Msg)
         Msg = GGlobal.MMessage.FindMessage(37, ELabel.EViewDay)
         comboCalendar.Items.Insert(2, Msg)
-        If Calendar.CType = GData.GDeclaration.ECalendarType.ECalTypeShow Then
+        If Calendar.CType = GData.GDeclaration.ECalendarType.ECATShow Then
             Msg = GGlobal.MMessage.FindMessage(37, ELabel.EViewHour) 'Heure
             comboCalendar.Items.Insert(3, Msg)
         End If

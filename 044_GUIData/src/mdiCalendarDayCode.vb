@@ -256,7 +256,7 @@ Friend Class mdiCalendarDayCode
 		' open.
 		If GGlobal.UI.ReturnList AndAlso Not GGlobal.mdiMainForm.IsOpen(Me.GetType) Then
 			Me.Hide()
-			frmCalendarList.CalendarType = GData.GDeclaration.ECalendarType.ETDayCode
+			frmCalendarList.CalendarType = GData.GDeclaration.ECalendarType.ECATDayCode
 			Call GGlobal.ShowFormList(GetType(frmCalendarList))
 		End If
 	End Sub

@@ -141,7 +141,7 @@ Partial Friend Class mdiCashDesk
                 If String.IsNullOrEmpty(CashDesk.APayLaterFilter_Code.Value) Then
                     CashDesk.APayLaterFilter_GroupType.Value = String.Empty
                 Else
-                    CashDesk.APayLaterFilter_GroupType.Value = UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.PayLaterGroup).Value
+                    CashDesk.APayLaterFilter_GroupType.Value = UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCPayLater).Value
                 End If
             Else
                 CashDesk.AutomatType.Value = GTemplate.GDeclaration.ECashDeskType.CaisseTraditionelle
@@ -462,7 +462,7 @@ Partial Friend Class mdiCashDesk
         For Each lang As Integer In New Integer() {CashDesk.AutomatLanguage1, CashDesk.AutomatLanguage2, CashDesk.AutomatLanguage3, CashDesk.AutomatLanguage4, CashDesk.AutomatLanguage5}
             Dim language As GData.GDeclaration.EListLanguage = CType(lang, GData.GDeclaration.EListLanguage)
             ' -1 marks an empty slot.
-            If language > -1 AndAlso language <> GData.GDeclaration.EListLanguage.TURQUE Then
+            If language > -1 AndAlso language <> GData.GDeclaration.EListLanguage.tr Then
                 AddLanguage(language, True)
                 ' Dictionary.Add raises if the same language is stored in two slots.
                 langages.Add(language.ToString(), language)
@@ -470,7 +470,7 @@ Partial Friend Class mdiCashDesk
         Next
 
         ' Add language not yet inserted
-        For Each language As GData.GDeclaration.EListLanguage In New GData.GDeclaration.EListLanguage() {GData.GDeclaration.EListLanguage.ANGLAIS, GData.GDeclaration.EListLanguage.FRANCAIS, GData.GDeclaration.EListLanguage.ALLEMAND, GData.GDeclaration.EListLanguage.ITALIEN, GData.GDeclaration.EListLanguage.ESPAGNOL}
+        For Each language As GData.GDeclaration.EListLanguage In New GData.GDeclaration.EListLanguage() {GData.GDeclaration.EListLanguage.en, GData.GDeclaration.EListLanguage.fr, GData.GDeclaration.EListLanguage.de, GData.GDeclaration.EListLanguage.it, GData.GDeclaration.EListLanguage.es}
             If Not langages.ContainsValue(language) Then
                 AddLanguage(language, False)
             End If

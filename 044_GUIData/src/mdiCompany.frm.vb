@@ -246,7 +246,7 @@ Partial Friend Class mdiCompany
 						' The day calendar and price group are always stored under this company's
 						' own code.
 						Company.DayCalendar_CompanyCode.Value = Company.Code.Value
-						Company.DayCalendar_Type.Value = GData.GDeclaration.ECalendarType.DailyCalendar
+						Company.DayCalendar_Type.Value = GData.GDeclaration.ECalendarType.ECATDayCode
 					Else
 						Company.DayCalendar_Code.Value = ""
 						Company.DayCalendar_CompanyCode.Value = ""

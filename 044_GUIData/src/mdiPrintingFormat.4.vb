@@ -325,7 +325,7 @@ Partial Friend Class mdiPrintingFormat
 				Field.Ticket_CompanyCode.Value = ""
 				Field.Ticket_Code.Value = ""
 				Field.Ticket_MinUnit.Value = CShort(0)
-				Field.TicketInfoType = ETicketInfoType.TITYP_NONE
+				Field.TicketInfoType = ETicketInfoType.ETITNone
 			Else
 				'UPGRADE_WARNING: Couldn't resolve default property of object TXT.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 				Info = CInt(TXT.Value(i, TL_InfoCode))
@@ -348,21 +348,21 @@ Partial Friend Class mdiPrintingFormat
 					Field.Ticket_CompanyCode.Value = ""
 					Field.Ticket_Code.Value = ""
 					Field.Ticket_MinUnit.Value = 0
-					Field.TicketInfoType = ETicketInfoType.TITYP_NONE
+					Field.TicketInfoType = ETicketInfoType.ETITNone
 					
 					' A reservation field keeps the grid's type only when it is NAME or CODE, and
 					' defaults to NAME otherwise.
 					If Info = INFO_COD_RESERV Then
 						'UPGRADE_WARNING: Couldn't resolve default property of object TXT.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 						Dim tempVar As Object = TXT.Value(i, TL_TicketInfoType)
-						If (tempVar = ETicketInfoType.TITYP_NAME) OrElse (tempVar = ETicketInfoType.TITYP_CODE) Then
+						If (tempVar = ETicketInfoType.ETITLabel) OrElse (tempVar = ETicketInfoType.ETITCode) Then
 							'UPGRADE_WARNING: Couldn't resolve default property of object TXT.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 							Field.TicketInfoType = CInt(TXT.Value(i, TL_TicketInfoType))
 						Else
-							Field.TicketInfoType = ETicketInfoType.TITYP_NAME
+							Field.TicketInfoType = ETicketInfoType.ETITLabel
 						End If
-					ElseIf (Info = INFO_OFFSAL_LABEL) And (TXT.Value(i, TL_TicketInfoType) = ETicketInfoType.TITYP_CODE) Then 
-						Field.TicketInfoType = ETicketInfoType.TITYP_CODE
+					ElseIf (Info = INFO_OFFSAL_LABEL) And (TXT.Value(i, TL_TicketInfoType) = ETicketInfoType.ETITCode) Then 
+						Field.TicketInfoType = ETicketInfoType.ETITCode
 					End If
 					
 				ElseIf Info <= (NbrRef + NbrMI) Then
@@ -379,7 +379,7 @@ Partial Friend Class mdiPrintingFormat
 				
 					'UPGRADE_WARNING: Couldn't resolve default property of object TXT.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 					Select Case TXT.Value(i, TL_TicketInfoType)
-						Case ETicketInfoType.TITYP_CODE, ETicketInfoType.TITYP_NAME, ETicketInfoType.TITYP_RES
+						Case ETicketInfoType.ETITCode, ETicketInfoType.ETITLabel, ETicketInfoType.TITYP_RES
 							'UPGRADE_WARNING: Couldn't resolve default property of object TXT.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 							Field.TicketInfoType = CInt(TXT.Value(i, TL_TicketInfoType))
 						'UPGRADE_WARNING: Couldn't resolve default property of object TXT.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -387,7 +387,7 @@ Partial Friend Class mdiPrintingFormat
 							'UPGRADE_WARNING: Couldn't resolve default property of object TXT.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 							Field.TicketInfoType = CInt(TXT.Value(i, TL_TicketInfoType))
 						Case Else
-							Field.TicketInfoType = ETicketInfoType.TITYP_NONE
+							Field.TicketInfoType = ETicketInfoType.ETITNone
 					End Select
 				
 				ElseIf Info <= (NbrRef + NbrMI + NbrAd) Then 
@@ -401,7 +401,7 @@ Partial Friend Class mdiPrintingFormat
 					Field.Ticket_CompanyCode.Value = ""
 					Field.Ticket_Code.Value = ""
 					Field.Ticket_MinUnit.Value = 0
-					Field.TicketInfoType = ETicketInfoType.TITYP_NONE
+					Field.TicketInfoType = ETicketInfoType.ETITNone
 				Else
 					TmpItm_Depl = CType(CType(ListTicket, System.Collections.Generic.List(Of GBasic.GItem)).Item(Info - 1 - NbrRef - NbrMI - NbrAd), GBasic.GItem)
 
@@ -421,8 +421,8 @@ Partial Friend Class mdiPrintingFormat
 					Field.TicketInfoType = CInt(TXT.Value(i, TL_TicketInfoType))
 					' A ticket field always ends with a type other than NONE, because NAME is used
 					' when none was chosen.
-					If Field.TicketInfoType = ETicketInfoType.TITYP_NONE Then
-						Field.TicketInfoType = ETicketInfoType.TITYP_NAME
+					If Field.TicketInfoType = ETicketInfoType.ETITNone Then
+						Field.TicketInfoType = ETicketInfoType.ETITLabel
 					End If
 				End If
 			End If

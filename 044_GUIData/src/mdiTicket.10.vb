@@ -478,13 +478,13 @@ Partial Friend Class mdiTicket
                     gcmbPermissionType.SelectedIndex = Ticket.PermissionType
 
                     ' An hour permission stores its units as minutes and shows them as hh:mm.
-                    SetNumberOfUnits(Ticket.PermissionType = EticketPermissionType.ETPTxHour, Ticket.PermissionNumberOfUnits)
+                    SetNumberOfUnits(Ticket.PermissionType = EticketPermissionType.ETPTHour, Ticket.PermissionNumberOfUnits)
                     chkDeposit.Checked = Ticket.DepositAllowed.Value
 
                 Else
                     gcmbPermissionType.SelectedIndex = ParamTicket.PermissionType
 
-                    SetNumberOfUnits(ParamTicket.PermissionType = EticketPermissionType.ETPTxHour, ParamTicket.PermissionNumberOfUnits)
+                    SetNumberOfUnits(ParamTicket.PermissionType = EticketPermissionType.ETPTHour, ParamTicket.PermissionNumberOfUnits)
                     chkDeposit.Checked = ParamTicket.DepositAllowed.Value
                 End If
 
@@ -594,10 +594,10 @@ Partial Friend Class mdiTicket
 
         Select Case GetPaylaterContractOverType()
 
-            Case ETicketPaylaterContractType.ETPCLinear
+            Case ETicketPaylaterContractType.ETPCTLinear
 
                 gcmbPaylaterContractOver.SetItemList(GData.GPaylaterLinearContract.MakeItemList(UI.Company))
-            Case ETicketPaylaterContractType.ETPCNoLinear
+            Case ETicketPaylaterContractType.ETPCTNoLinear
 
                 gcmbPaylaterContractOver.SetItemList(GData.GPaylaterNoLinearContract.MakeItemList(UI.Company))
 
@@ -616,10 +616,10 @@ Partial Friend Class mdiTicket
 
         Select Case GetPaylaterContractRefundType()
 
-            Case ETicketPaylaterContractType.ETPCLinear
+            Case ETicketPaylaterContractType.ETPCTLinear
 
                 gcmbPaylaterContractRefund.SetItemList(GData.GPaylaterLinearContract.MakeItemList(UI.Company))
-            Case ETicketPaylaterContractType.ETPCNoLinear
+            Case ETicketPaylaterContractType.ETPCTNoLinear
 
                 gcmbPaylaterContractRefund.SetItemList(GData.GPaylaterNoLinearContract.MakeItemList(UI.Company))
 

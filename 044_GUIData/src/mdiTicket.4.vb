@@ -256,16 +256,16 @@ ErrHandler:
                     ' Exactly one option is expected to be checked. If none is checked, the
                     ' ticket keeps its previous price mode.
                     If optManualUnit.Checked = True Then
-                        t.PriceMode = GData.GDeclaration.ETicketPriceMode.TPM_None
+                        t.PriceMode = GData.GDeclaration.ETicketPriceMode.ETPMNone
                     End If
                     If optAutoPrice.Checked = True Then
-                        t.PriceMode = GData.GDeclaration.ETicketPriceMode.TPM_Auto
+                        t.PriceMode = GData.GDeclaration.ETicketPriceMode.ETPMAutomaticPrice
                     End If
                     If optManualPrice.Checked = True Then
-                        t.PriceMode = GData.GDeclaration.ETicketPriceMode.TPM_Manual
+                        t.PriceMode = GData.GDeclaration.ETicketPriceMode.ETPMManualPrice
                     End If
                     ' A number of units is kept only when a price mode is set.
-                    If t.PriceMode = GData.GDeclaration.ETicketPriceMode.TPM_None Then
+                    If t.PriceMode = GData.GDeclaration.ETicketPriceMode.ETPMNone Then
                         t.PermissionNumberOfUnits.SetNull()
                     End If
 
@@ -313,7 +313,7 @@ ErrHandler:
                     t.ValidityDateType = cmbCalculMode.SelectedIndex
                     Select Case t.ValidityDateType
                         ' These modes need no further fields.
-                        Case GData.GDeclaration.EValidityDateMode.VDM_Unknown, GData.GDeclaration.EValidityDateMode.VDM_ValidSeasonCode
+                        Case GData.GDeclaration.EValidityDateMode.EVDMNone, GData.GDeclaration.EValidityDateMode.VDM_ValidSeasonCode
                         Case GData.GDeclaration.EValidityDateMode.VDM_DurationAtFirstUse
 
                             ' A blank duration keeps the previous stored duration, but the
@@ -323,7 +323,7 @@ ErrHandler:
                             End If
                             t.DurationUnit = CInt(GEComboDuration.BoundText)
                             t.WithoutUsage.Value = IIf(chkWithoutUsage.CheckState = CheckState.Unchecked, False, True)
-                        Case GData.GDeclaration.EValidityDateMode.VDM_FixedDate
+                        Case GData.GDeclaration.EValidityDateMode.EVDMFixedDate
                             ' "/  /" is the text of the unfilled date mask. A date is stored
                             ' only when one was typed and end of season is unchecked.
                             ' EndSeason is written either way.
@@ -331,7 +331,7 @@ ErrHandler:
                                 t.ValidityDate.Value = CDate(mskDate.Text)
                             End If
                             t.EndSeason.Value = IIf(chkEndSeason.CheckState = CheckState.Unchecked, False, True)
-                        Case GData.GDeclaration.EValidityDateMode.VDM_EndValidityList
+                        Case GData.GDeclaration.EValidityDateMode.EVDMReferenceList
                             ' The company code comes from the global configuration, not from
                             ' the form. Only the reference code is picked here.
                             t.EndValidityReference_CompanyCode.Value = UpgradeSupport.GDataGDGlobal_definst.GD.GDConfig.EndValidityList_CompanyCode.Value
@@ -422,7 +422,7 @@ ErrHandler:
                             ' indexes are cast to ETicketPermissionType, so the combo order
                             ' must match that enum.
                             If gcmbPermissionType.SelectedIndex <= 0 Then
-                                t.PermissionType = GData.GDeclaration.ETicketPermissionType.TPT_None
+                                t.PermissionType = GData.GDeclaration.ETicketPermissionType.ETPTNone
                             Else
                                 t.PermissionType = gcmbPermissionType.SelectedIndex
                             End If
@@ -443,10 +443,10 @@ ErrHandler:
                                 t.PaylaterContractRefund_CompanyCode.Value = gcmbPaylaterContractRefund.GetSelectedSuffix
                             End If
                         Else
-                            t.PaylaterContractOver_Type = GData.GDeclaration.ETicketPaylaterContractType.PTC_None
+                            t.PaylaterContractOver_Type = GData.GDeclaration.ETicketPaylaterContractType.ETPCTNone
                             t.PaylaterContractOver_Code.Value = ""
                             t.PaylaterContractOver_CompanyCode.Value = ""
-                            t.PaylaterContractRefund_Type = GData.GDeclaration.ETicketPaylaterContractType.PTC_None
+                            t.PaylaterContractRefund_Type = GData.GDeclaration.ETicketPaylaterContractType.ETPCTNone
                             t.PaylaterContractRefund_Code.Value = ""
                             t.PaylaterContractRefund_CompanyCode.Value = ""
                         End If
@@ -455,7 +455,7 @@ ErrHandler:
                             Dim numberOfUnits As Integer = GetNumberOfUnits(t.PermissionType = GData.GDeclaration.ETicketPermissionType.TPT_PayLaterContract)
                             ' A negative count from GetNumberOfUnits, or the None price mode,
                             ' stores null instead of a number.
-                            If t.PriceMode = GData.GDeclaration.ETicketPriceMode.TPM_None OrElse numberOfUnits < 0 Then
+                            If t.PriceMode = GData.GDeclaration.ETicketPriceMode.ETPMNone OrElse numberOfUnits < 0 Then
                                 t.PermissionNumberOfUnits.SetNull()
                             Else
                                 t.PermissionNumberOfUnits.Value = numberOfUnits
@@ -469,7 +469,7 @@ ErrHandler:
                     Else
                         ' Without HS2 permissions, every ticket gets no permission type and no
                         ' unit count.
-                        t.PermissionType = GData.GDeclaration.ETicketPermissionType.TPT_None
+                        t.PermissionType = GData.GDeclaration.ETicketPermissionType.ETPTNone
                         t.PermissionNumberOfUnits.SetNull()
 
                     End If
@@ -538,7 +538,7 @@ ErrHandler:
         Dim MIEnd As New GBasic.GBDate
         Dim ApplyToAllColumns As Boolean = True
         NoError = True
-        If MoreInfoLinkEditionMode = GUI.GDeclaration.ELinkEditionMode.LEM_Delete Then
+        If MoreInfoLinkEditionMode = GUI.GDeclaration.ELinkEditionMode.ClearOldAndAddNew Then
             If DeleteAllMoreInfoLinks(t, False) = False Then
                 Return False
             End If
@@ -548,16 +548,16 @@ ErrHandler:
             ' Cells 0 and 1 give the code and the company code that key the link.
             CodeAndCompany = New GBasic.GCodeAndCompany(CStr(Y.Value(_short, 0)), CStr(Y.Value(_short, 1)))
             Select Case MoreInfoLinkEditionMode
-                Case GUI.GDeclaration.ELinkEditionMode.LEM_Delete
+                Case GUI.GDeclaration.ELinkEditionMode.ClearOldAndAddNew
                     'No Need to Read
                     ApplyToAllColumns = True
-                Case GUI.GDeclaration.ELinkEditionMode.LEM_Modify
+                Case GUI.GDeclaration.ELinkEditionMode.AddNewAndUpdateOld
                     NoError = DeleteMoreInfoLink(t, CodeAndCompany, False)
                     If NoError = False Then
                         Return False
                     End If
                     ApplyToAllColumns = True
-                Case GUI.GDeclaration.ELinkEditionMode.LEM_OnlyNew
+                Case GUI.GDeclaration.ELinkEditionMode.AddNewAndPreserveOld
                     ' A row already linked to this ticket is skipped, and its stored settings
                     ' stay unchanged.
                     ApplyToAllColumns = Not IsExistMoreInfo(t, CodeAndCompany)
@@ -675,7 +675,7 @@ ErrHandler:
         Dim linkLimitMax As New GBasic.GBBoolean
         Dim linkUsePermissionTypeCancel As New GBasic.GBBoolean
 
-        If LinkTicketLinkEditionMode = GUI.GDeclaration.ELinkEditionMode.LEM_Delete Then
+        If LinkTicketLinkEditionMode = GUI.GDeclaration.ELinkEditionMode.ClearOldAndAddNew Then
             If DeleteAllLinkTickets(t, False) = False Then
                 Return False
             End If
@@ -686,15 +686,15 @@ ErrHandler:
             ' the refund key.
             Dim linkTicketKey As New GBasic.GTicketCodeUsage(CStr(X.Value(iCount, 3)), CStr(X.Value(iCount, 1)))
             Select Case LinkTicketLinkEditionMode
-                Case GUI.GDeclaration.ELinkEditionMode.LEM_Delete
+                Case GUI.GDeclaration.ELinkEditionMode.ClearOldAndAddNew
                     linkTicketModify = True
-                Case GUI.GDeclaration.ELinkEditionMode.LEM_Modify
+                Case GUI.GDeclaration.ELinkEditionMode.AddNewAndUpdateOld
                     linkTicketEnable = DeleteLinkTicket(t, linkTicketKey, False)
                     If linkTicketEnable = False Then
                         Return False
                     End If
                     linkTicketModify = True
-                Case GUI.GDeclaration.ELinkEditionMode.LEM_OnlyNew
+                Case GUI.GDeclaration.ELinkEditionMode.AddNewAndPreserveOld
                     ' In OnlyNew mode an existing link is left as it is, and the loop goes on
                     ' to the next row.
                     linkTicketModify = Not IsExistLinkTicket(t, linkTicketKey)

@@ -82,7 +82,7 @@ Partial Friend Class mdiTicket
         ' so the stored state comes only from the list. Clearing the preferred fields before
         ' NormalizeSupportDataBegin keeps the old preferred support from being put back into
         ' the links.
-        If EditionMode = GUI.GDeclaration.ELinkEditionMode.leAddNew Then
+        If EditionMode = GUI.GDeclaration.ELinkEditionMode.ClearOldAndAddNew Then
 
             DeletePreferredSupport(t, SupportType)
 
@@ -138,11 +138,11 @@ Partial Friend Class mdiTicket
             ' support; insert only fills it when none is stored yet.
             Select Case EditionMode
 
-                Case GUI.GDeclaration.ELinkEditionMode.leAddNew
+                Case GUI.GDeclaration.ELinkEditionMode.ClearOldAndAddNew
 
                     AddNewPreferredSupport(t, SupportType, New GBasic.GBString(oPreferredSupportItem.Suffix), New GBasic.GBString(oPreferredSupportItem.Code), False)
 
-                Case GUI.GDeclaration.ELinkEditionMode.leUpdate
+                Case GUI.GDeclaration.ELinkEditionMode.AddNewAndUpdateOld
 
                     If IsExistPreferredSupport(t, SupportType) Then
                         DeletePreferredSupport(t, SupportType)
@@ -150,7 +150,7 @@ Partial Friend Class mdiTicket
 
                     AddNewPreferredSupport(t, SupportType, New GBasic.GBString(oPreferredSupportItem.Suffix), New GBasic.GBString(oPreferredSupportItem.Code), False)
 
-                Case GUI.GDeclaration.ELinkEditionMode.leInsert
+                Case GUI.GDeclaration.ELinkEditionMode.AddNewAndPreserveOld
 
                     If Not IsExistPreferredSupport(t, SupportType) Then
                         AddNewPreferredSupport(t, SupportType, New GBasic.GBString(oPreferredSupportItem.Suffix), New GBasic.GBString(oPreferredSupportItem.Code), False)
@@ -732,7 +732,7 @@ Partial Friend Class mdiTicket
 
         Dim EditionMode As GUI.GDeclaration.ELinkEditionMode
 
-        If (FormatType = GData.GDeclaration.EPFType.Characteristic AndAlso FormatEditionMode = GUI.GDeclaration.ELinkEditionMode.leAddNew) OrElse (FormatType = GData.GDeclaration.EPFType.Concession AndAlso CFormatEditionMode = GUI.GDeclaration.ELinkEditionMode.leAddNew) Then
+        If (FormatType = GData.GDeclaration.EPFType.Characteristic AndAlso FormatEditionMode = GUI.GDeclaration.ELinkEditionMode.ClearOldAndAddNew) OrElse (FormatType = GData.GDeclaration.EPFType.Concession AndAlso CFormatEditionMode = GUI.GDeclaration.ELinkEditionMode.ClearOldAndAddNew) Then
 
             If Not DeleteAllFormats(t, FormatType, False) Then
 
@@ -770,7 +770,7 @@ Partial Friend Class mdiTicket
 
             ' In insert mode a format that is already linked is left alone; in every other
             ' mode the row is linked without a lookup.
-            If EditionMode = GUI.GDeclaration.ELinkEditionMode.leInsert AndAlso IsExistFormat(t, FormatType, oFormatCode, oFormatCompanyCode) Then
+            If EditionMode = GUI.GDeclaration.ELinkEditionMode.AddNewAndPreserveOld AndAlso IsExistFormat(t, FormatType, oFormatCode, oFormatCompanyCode) Then
 
             Else
 

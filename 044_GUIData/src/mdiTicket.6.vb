@@ -86,11 +86,11 @@ Partial Friend Class mdiTicket
 
             'Price
             If chkMultPrice.Checked = True Or Simple Then
-                If optAutoPrice.Checked Then o.PriceMode = ETicketPriceMode.AutoPrice
-                If optManualPrice.Checked Then o.PriceMode = ETicketPriceMode.ManualPrice
-                If optManualUnit.Checked Then o.PriceMode = ETicketPriceMode.OnlyUnit
+                If optAutoPrice.Checked Then o.PriceMode = ETicketPriceMode.ETPMAutomaticPrice
+                If optManualPrice.Checked Then o.PriceMode = ETicketPriceMode.ETPMManualPrice
+                If optManualUnit.Checked Then o.PriceMode = ETicketPriceMode.ETPMManualUnit
                 ' OnlyUnit pricing and a permission unit count are mutually exclusive.
-                If o.PriceMode = ETicketPriceMode.OnlyUnit Then
+                If o.PriceMode = ETicketPriceMode.ETPMManualUnit Then
                     o.PermissionNumberOfUnits.SetNull()
                 End If
             End If
@@ -166,7 +166,7 @@ Partial Friend Class mdiTicket
                         End If
                         o.DurationUnit = CInt(GEComboDuration.BoundText)
                         o.WithoutUsage.Value = IIf(chkWithoutUsage.CheckState = 0, False, True)
-                    Case EValidityDateMode.vdmFixedDate
+                    Case EValidityDateMode.EVDMFixedDate
                         ' The date is kept unchanged when the mask is blank or end of season is
                         ' checked.
                         If ((Not ((Trim(mskDate.Text) = "/  /") Or (Trim(mskDate.Text) = ""))) And (chkEndSeason.CheckState = System.Windows.Forms.CheckState.Unchecked)) Then
@@ -257,7 +257,7 @@ Partial Friend Class mdiTicket
                 If bEnablePermissionTypeHS2 Then
                     If CType(chkPermissionType.CheckState, System.Windows.Forms.CheckState) = System.Windows.Forms.CheckState.Checked Or Simple Then
                         If gcmbPermissionType.SelectedIndex = 0 Then
-                            o.PermissionType = ETicketPermissionType.ptNone
+                            o.PermissionType = ETicketPermissionType.ETPTNone
                         Else
                             ' A non-zero list index is cast straight to ETicketPermissionType, so
                             ' the gcmbPermissionType order must match the enum values.
@@ -295,7 +295,7 @@ Partial Friend Class mdiTicket
                         ' OnlyUnit pricing never keeps a unit count, matching the reset at the
                         ' price step. A negative value from GetNumberOfUnits is also stored as
                         ' null.
-                        If o.PriceMode = ETicketPriceMode.OnlyUnit OrElse v < 0 Then
+                        If o.PriceMode = ETicketPriceMode.ETPMManualUnit OrElse v < 0 Then
                             o.PermissionNumberOfUnits.SetNull()
                         Else
                             o.PermissionNumberOfUnits.Value = v
@@ -308,7 +308,7 @@ Partial Friend Class mdiTicket
                 Else
                     ' Without the HS2 permission, every item is forced to no permission type and
                     ' no unit count, whatever the check boxes say.
-                    o.PermissionType = ETicketPermissionType.ptNone
+                    o.PermissionType = ETicketPermissionType.ETPTNone
 
                     o.PermissionNumberOfUnits.SetNull()
                 End If

@@ -50,11 +50,11 @@ Partial Friend Class mdiTicket
             GComboTax.GEnabled = (IsOwner And Simple) And GGlobal.UI.Company.UseTax.Value()
 
             'Init Price Mode
-            If ParamTicket.PriceMode = GData.GDeclaration.ETicketPriceMode.Auto Then
+            If ParamTicket.PriceMode = GData.GDeclaration.ETicketPriceMode.ETPMAutomaticPrice Then
                 optAutoPrice.Checked = True
-            ElseIf ParamTicket.PriceMode = GData.GDeclaration.ETicketPriceMode.Manual Then
+            ElseIf ParamTicket.PriceMode = GData.GDeclaration.ETicketPriceMode.ETPMManualPrice Then
                 optManualPrice.Checked = True
-            ElseIf ParamTicket.PriceMode = GData.GDeclaration.ETicketPriceMode.ManualUnit Then
+            ElseIf ParamTicket.PriceMode = GData.GDeclaration.ETicketPriceMode.ETPMManualUnit Then
                 optManualUnit.Checked = True
             End If
 
@@ -116,11 +116,11 @@ Partial Friend Class mdiTicket
 
             ' The contract is looked up only when a contract type is set. With None the combo
             ' stays empty.
-            If ParamTicket.PaylaterContractOver_Type <> GData.GDeclaration.ETicketPaylaterContractType.None Then
+            If ParamTicket.PaylaterContractOver_Type <> GData.GDeclaration.ETicketPaylaterContractType.ETPCTNone Then
                 gcmbPaylaterContractOver.SelectItemByCodeAndSuffix(ParamTicket.PaylaterContractOver_Code.Value, ParamTicket.PaylaterContractOver_CompanyCode.Value)
             End If
 
-            If ParamTicket.PaylaterContractRefund_Type <> GData.GDeclaration.ETicketPaylaterContractType.None Then
+            If ParamTicket.PaylaterContractRefund_Type <> GData.GDeclaration.ETicketPaylaterContractType.ETPCTNone Then
                 gcmbPaylaterContractRefund.SelectItemByCodeAndSuffix(ParamTicket.PaylaterContractRefund_Code.Value, ParamTicket.PaylaterContractRefund_CompanyCode.Value)
             End If
 
@@ -132,7 +132,7 @@ Partial Friend Class mdiTicket
                     GEComboDuration.BoundText = ParamTicket.DurationUnit
 
                     If ParamTicket.WithoutUsage.Value = True Then chkWithoutUsage.CheckState = System.Windows.Forms.CheckState.Checked
-                Case GData.GDeclaration.EValidityDateMode.byDate
+                Case GData.GDeclaration.EValidityDateMode.EVDMFixedDate
                     If ParamTicket.EndSeason.Value = True Then
                         ' An end-of-season ticket shows the configured season end date, not its
                         ' own ValidityDate, and the date field is locked.
@@ -144,7 +144,7 @@ Partial Friend Class mdiTicket
 
                     If ParamTicket.EndSeason.Value = True Then chkEndSeason.CheckState = System.Windows.Forms.CheckState.Checked
 
-                Case GData.GDeclaration.EValidityDateMode.byReference
+                Case GData.GDeclaration.EValidityDateMode.EVDMReferenceList
                     GcmbRefDate.BoundText = ParamTicket.EndValidityReference_Code.Value
                 Case GData.GDeclaration.EValidityDateMode.byForeverDay
                     'nop
@@ -318,11 +318,11 @@ Partial Friend Class mdiTicket
                 GComboTax.SelectItemByCodeAndSuffix(.TaxCode.Value, .Tax_CompanyCode.Value) 'Tax Code
 
                 'Init Price Mode
-                If .PriceMode = GData.GDeclaration.ETicketPriceMode.Auto Then
+                If .PriceMode = GData.GDeclaration.ETicketPriceMode.ETPMAutomaticPrice Then
                     optAutoPrice.Checked = True
-                ElseIf .PriceMode = GData.GDeclaration.ETicketPriceMode.Manual Then
+                ElseIf .PriceMode = GData.GDeclaration.ETicketPriceMode.ETPMManualPrice Then
                     optManualPrice.Checked = True
-                ElseIf .PriceMode = GData.GDeclaration.ETicketPriceMode.ManualUnit Then
+                ElseIf .PriceMode = GData.GDeclaration.ETicketPriceMode.ETPMManualUnit Then
                     optManualUnit.Checked = True
                 End If
 
@@ -386,11 +386,11 @@ Partial Friend Class mdiTicket
 
                 ' The contract is looked up only when a contract type is set. With None the combo
                 ' stays empty.
-                If .PaylaterContractOver_Type <> GData.GDeclaration.ETicketPaylaterContractType.None Then
+                If .PaylaterContractOver_Type <> GData.GDeclaration.ETicketPaylaterContractType.ETPCTNone Then
                     gcmbPaylaterContractOver.SelectItemByCodeAndSuffix(.PaylaterContractOver_Code.Value, .PaylaterContractOver_CompanyCode.Value)
                 End If
 
-                If .PaylaterContractRefund_Type <> GData.GDeclaration.ETicketPaylaterContractType.None Then
+                If .PaylaterContractRefund_Type <> GData.GDeclaration.ETicketPaylaterContractType.ETPCTNone Then
                     gcmbPaylaterContractRefund.SelectItemByCodeAndSuffix(.PaylaterContractRefund_Code.Value, .PaylaterContractRefund_CompanyCode.Value)
                 End If
 
@@ -402,7 +402,7 @@ Partial Friend Class mdiTicket
                         GEComboDuration.BoundText = .DurationUnit
 
                         If .WithoutUsage.Value = True Then chkWithoutUsage.CheckState = System.Windows.Forms.CheckState.Checked
-                    Case GData.GDeclaration.EValidityDateMode.byDate
+                    Case GData.GDeclaration.EValidityDateMode.EVDMFixedDate
                         If .EndSeason.Value = True Then
                             ' An end-of-season ticket shows the configured season end date, not
                             ' its own ValidityDate, and the date field is locked.
@@ -414,7 +414,7 @@ Partial Friend Class mdiTicket
 
                         If .EndSeason.Value = True Then chkEndSeason.CheckState = System.Windows.Forms.CheckState.Checked
 
-                    Case GData.GDeclaration.EValidityDateMode.byReference
+                    Case GData.GDeclaration.EValidityDateMode.EVDMReferenceList
                         GcmbRefDate.BoundText = .EndValidityReference_Code.Value
                     Case GData.GDeclaration.EValidityDateMode.byForeverDay
                         'nop

@@ -192,13 +192,13 @@ Partial Friend Class mdiTicket
 		If cmbCalculMode.Enabled Then
 			Select Case GetValidityDateMode()
 				' NoCalcul and AutoCalculTurnOvers need no extra field.
-				Case GData.GDeclaration.EValidityDateMode.ValidityDateMode_NoCalcul
+				Case GData.GDeclaration.EValidityDateMode.EVDMNone
 				Case GData.GDeclaration.EValidityDateMode.ValidityDateMode_AutoCalculTurnOvers
 				Case GData.GDeclaration.EValidityDateMode.ValidityDateMode_AutoCalculFromDuration
 					DB_Ok = DB_Ok And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid((Trim(mskDuration.Text) <> "") And (Trim(GEComboDuration.BoundText) <> ""), lblValidityDuration)
-				Case GData.GDeclaration.EValidityDateMode.ValidityDateMode_AutoCalculFromFixedDate
+				Case GData.GDeclaration.EValidityDateMode.EVDMFixedDate
 					DB_Ok = DB_Ok And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(UpgradeSupport.GUIGUIGlobal_definst.GU.IsDateFieldValid(mskDate.Text), lblValidityFixedDate)
-				Case GData.GDeclaration.EValidityDateMode.ValidityDateMode_AutoCalculFromSiteReference
+				Case GData.GDeclaration.EValidityDateMode.EVDMReferenceList
 					DB_Ok = DB_Ok And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(Not String.IsNullOrEmpty(GcmbRefDate.BoundText), lblRefDate)
 			End Select
 		End If
@@ -224,8 +224,8 @@ Partial Friend Class mdiTicket
 		' The validity panels show only for the owner, and only when validity is edited (single
 		' item or multi-edit box checked).
 		pnlValidityTicket.Visible = GetValidityDateMode() = GData.GDeclaration.EValidityDateMode.ValidityDateMode_AutoCalculFromDuration And IsOwner And (chkMultValidDate.Checked Or Simple)
-		pnlValidityFixedDate.Visible = GetValidityDateMode() = GData.GDeclaration.EValidityDateMode.ValidityDateMode_AutoCalculFromFixedDate And IsOwner And (chkMultValidDate.Checked Or Simple)
-		pnlReferenceList.Visible = GetValidityDateMode() = GData.GDeclaration.EValidityDateMode.ValidityDateMode_AutoCalculFromSiteReference And IsOwner And (chkMultValidDate.Checked Or Simple)
+		pnlValidityFixedDate.Visible = GetValidityDateMode() = GData.GDeclaration.EValidityDateMode.EVDMFixedDate And IsOwner And (chkMultValidDate.Checked Or Simple)
+		pnlReferenceList.Visible = GetValidityDateMode() = GData.GDeclaration.EValidityDateMode.EVDMReferenceList And IsOwner And (chkMultValidDate.Checked Or Simple)
 
 		mskDate.GEnabled = IIf(chkEndSeason.CheckState = System.Windows.Forms.CheckState.Unchecked, IsOwner And (chkMultValidDate.Checked Or Simple), False)
 

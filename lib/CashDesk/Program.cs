@@ -4,6 +4,7 @@ using TorvoZo.Windows.Forms;
 using Torvozo.CashDeskApplication;
 using Torvozo.Services;
 using GCashDeskService;
+using GCRMService;
 
 namespace Torvozo.CashDesk
 {
@@ -23,6 +24,7 @@ namespace Torvozo.CashDesk
             // the application service for the splash texts when it is created.
             ValidationView v = GGCashDeskService.MyInstance.InitForSplashScreen();
             if (v == null || v.Value) v = GGCashDeskService.MyInstance.InitBeforeLogin();
+            if (v == null || v.Value) v = GGCRMService.MyInstance.Init();
             if (v != null && !v.Value) { StandardMessageBox.Show(v.Message, "CashDesk"); return; }
 
             RunCashDesk();

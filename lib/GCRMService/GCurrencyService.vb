@@ -39,8 +39,8 @@ Public Class GCurrencyService
     End Function
 
     ''' <summary>
-    ''' The amount at GData's exchange rate between the two currencies; Nothing when either is
-    ''' unknown or no rate links them (the manager then keeps the amount).
+    ''' The amount at GData's exchange rate between the two currencies; when either is
+    ''' unknown or no rate links them, the amount as it is.
     ''' </summary>
     Public Function Convert(ByVal sourceAmount As Decimal, ByVal sourceCurrency As CurrencyView, ByVal destinationCurrency As CurrencyView) As Decimal Implements ICurrencyService.Convert
         Dim source As GData.GCurrency = FindCurrency(If(sourceCurrency Is Nothing, Nothing, sourceCurrency.Id))
