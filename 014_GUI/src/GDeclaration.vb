@@ -13,6 +13,11 @@ Public Module GDeclaration
     ' The key written in a database field for "no record" (the fields' empty value).
     Public Const CstDB1EmptyKey As String = ""
 
+    ''' <summary>Status bar panel that shows a list's row count (GStatusBar.State).</summary>
+    Public Enum EStatusInfo
+        RowCount = 1
+    End Enum
+
     Public Enum EGUIObjectProperty
         EGUIOPValue = 1
         EGUIOPSupportLabel = 6

@@ -3,6 +3,11 @@ Public Class GForm
 
 Public Frm As System.Windows.Forms.Form
 
+''' <summary>Status bar panel that shows a list's row count (GStatusBar.State).</summary>
+Public Enum EStatusBar
+  ESBInfo = 1
+End Enum
+
 ''' <summary>
 ''' Frm must be set before this call.
 ''' </summary>

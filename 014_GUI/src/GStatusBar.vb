@@ -10,6 +10,10 @@ Public Class GStatusBar
     Delegate Sub SetPanelTextCallback(ByVal NumPanel As Int16, ByVal Text As String)
 
     Private StatBar As StatusBar
+    ''' <summary>Panel numbers callers pass to State: the row count of a list.</summary>
+    Public Enum EStatusPanelNumber
+        ECount = 1
+    End Enum
     ''' <summary>
     ''' A System.Timers.Timer raises Elapsed on a thread-pool thread, so every panel write goes
     ''' through SetPanelText and its Invoke path.

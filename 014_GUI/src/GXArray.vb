@@ -209,6 +209,23 @@ Public Class GXArray
         End Get
     End Property
 
+    ''' <summary>The nDim of Delete, Insert, UpperBound and LowerBound.</summary>
+    Public Enum EDirection
+        Line = 1
+    End Enum
+
+    Public ReadOnly Property UBound(ByVal nDim As Integer) As Integer
+        Get
+            Return UpperBound(nDim)
+        End Get
+    End Property
+
+    Public ReadOnly Property LBound(ByVal nDim As Integer) As Integer
+        Get
+            Return LowerBound(nDim)
+        End Get
+    End Property
+
     Public ReadOnly Property LowerBound(ByVal nDim As Integer) As Integer
         Get
             Select Case nDim

@@ -392,6 +392,10 @@ Public Module GDeclaration
         EICOrderCurrencyCode
         ''' <summary>Client code given at entry</summary>
         EICEntryClientCode
+        Code128
+        CustomerName_Bold
+        Number_Bold
+        GCX_ValueDate
     End Enum
 
     ''' <summary>
@@ -429,6 +433,7 @@ Public Module GDeclaration
         EGTCLoyalMileDeb
         ''' <summary>Contingent Isolated Group</summary>
         EGTCContingent
+        ProductInfo
     End Enum
 
     ''' <summary>
@@ -446,6 +451,7 @@ Public Module GDeclaration
         EVDMFixedDate
         ''' <summary>Info List mode</summary>
         EVDMReferenceList
+        ActualDate
     End Enum
 
     ''' <summary>
@@ -576,6 +582,10 @@ Public Module GDeclaration
         ETITUnitTaxAmount
         ''' <summary>Any ticket child type display a fix text at creation time</summary>
         ETITFixText
+        DescriptionWithUseRuleAndUC
+        InfoCode
+        QualifierCode
+        UssCode3
     End Enum
 
     ''' <summary>
@@ -846,6 +856,7 @@ Public Module GDeclaration
         EPFTSale
         ''' <summary>Cancel</summary>
         EPFTCancel
+        ReceiptOp
     End Enum
 
     ''' <summary>
@@ -1642,6 +1653,9 @@ Public Module GDeclaration
         ECATDayCode
         ''' <summary>Show</summary>
         ECATShow
+        FREE
+        Instance
+        Validity
     End Enum
 
     ''' <summary>
@@ -1878,6 +1892,7 @@ Public Module GDeclaration
         EDTPayment
         ''' <summary>Sale profile</summary>
         EDTSaleProfile
+        Conf
     End Enum
 
     ''' <summary>
@@ -1998,6 +2013,7 @@ Public Module GDeclaration
         Relationship
         ''' <summary>Total duration unit</summary>
         TotDurationUnit
+        Meter
     End Enum
 
     ''' <summary>
@@ -2022,6 +2038,7 @@ Public Module GDeclaration
         ERTTicket
         ''' <summary>Badge</summary>
         ERTBadge
+        Undefined
     End Enum
 
     ''' <summary>

@@ -17,6 +17,10 @@ Public Class GInfoList
         Return GGData.MakeDefaultItemList("InfoList", Company, WithSuppliers)
     End Function
 
+    Public Shared Function FindByExternalRef(ByVal ExternalRef As GBasic.GBString) As GBasic.GGenericCollection(Of GInfoList)
+        Return GGlobal.MMoreInfo.FindInfoListByExternalRef(ExternalRef)
+    End Function
+
     Public Function AddNew(ByVal GCommit As Boolean) As Boolean
         Return GGlobal.MMoreInfo.AddNewInfoList(Me, GCommit)
     End Function

@@ -15,6 +15,29 @@ Public Enum MsgNumber
     ImportMsg = 4
 End Enum
 
+''' <summary>The catalogue domain (4) under the names GImporter.3 and GImporter.5 use.</summary>
+Public Enum MSG_USAGE
+    PRODUCT_MANAGEMENT = 4
+End Enum
+
+Public Enum MMessageTopic
+    trace = 4
+End Enum
+
+''' <summary>Numbers of the texts in GImporter_Text (domain 4).</summary>
+Public Enum MMessageConfirmation
+    CreateValidityForMerchandise = 54 ' Merchandize
+End Enum
+
+''' <summary>Numbers of the texts in GImporter_Text (domain 4).</summary>
+Public Enum MMessageTrace
+    ValidityForMerchandiseUnit = 15 ' Unit
+    DisplayMedium = 31 ' Create media
+    ValidityForMerchandizeValidity = 34 ' Create validity
+    DiplayTax = 36 ' Create tax
+    UpdateTax = 37 ' Update tax
+End Enum
+
 Namespace Common
     Public Class EntitiesBase
         ''' <summary>The texts of domain MsgSet.Common.</summary>

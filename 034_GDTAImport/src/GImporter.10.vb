@@ -134,7 +134,7 @@ Partial Public Class GImporter
                                 ' duration.
                                 If GUnit.RefUnit <> GData.GDeclaration.ERefUnit.ERUNone Then
                                     GTick.ValidityDateType = GData.GDeclaration.EValidityDateMode.EVDMUnit ' relative date
-                                    GTick.Duration = GUnit.NumberOfRefUnit
+                                    GTick.Duration.Value = GUnit.NumberOfRefUnit.Value
                                     GTick.DurationUnit = GUnit.RefUnit
                                 End If
                             End If
@@ -253,7 +253,7 @@ Partial Public Class GImporter
                                 If GGlobal.MyGdata.GD.FindUnit(GTick.Unit_CompanyCode, GTick.Unit_Code, GUnit) Then
                                     If GUnit.RefUnit <> GData.GDeclaration.ERefUnit.ERUNone Then
                                         GTick.ValidityDateType = GData.GDeclaration.EValidityDateMode.EVDMUnit ' relative date
-                                        GTick.Duration = GUnit.NumberOfRefUnit
+                                        GTick.Duration.Value = GUnit.NumberOfRefUnit.Value
                                         GTick.DurationUnit = GUnit.RefUnit
                                     End If
                                 End If
@@ -352,7 +352,7 @@ Partial Public Class GImporter
                 End If
                 If item.Value.Attribute.Key = "PUNKTE" AndAlso _
                        item.Value.Attribute.IsVariable Then
-                    Return GData.GDeclaration.ETicketPriceMode.Iso
+                    Return GData.GDeclaration.ETicketPriceMode.ETPMManualUnit
                 End If
             Next
         End If
@@ -361,7 +361,7 @@ Partial Public Class GImporter
             Dim vc As InventoryService.ValidityCategory = GetValidity(cat, tp.ValidityCategoryId)
             ' Variable counts only when its Specified flag was set by the service.
             If vc.VariableSpecified AndAlso vc.Variable Then
-                Return GData.GDeclaration.ETicketPriceMode.Iso
+                Return GData.GDeclaration.ETicketPriceMode.ETPMManualUnit
             End If
         End If
         Return GData.GDeclaration.ETicketPriceMode.ETPMNone
@@ -567,7 +567,7 @@ Partial Public Class GImporter
     ''' </summary>
     Private Function AdditionalProductType(ByVal DTAType As InventoryService.AdditionalProductUsageEnum) As GData.GDeclaration.ELinkTicketType
         Select Case DTAType
-            Case InventoryService.AdditionalProductUsageEnum.Free
+            Case InventoryService.AdditionalProductUsageEnum.[Optional]
                 Return GData.GDeclaration.ELinkTicketType.ELTTOptional
             Case InventoryService.AdditionalProductUsageEnum.Merchandize
                 Return GData.GDeclaration.ELinkTicketType.Merchandize

@@ -96,14 +96,14 @@ Partial Public Class GImporter
                         'Se lo trovo verifico che lo scontrino ce l'abbia altrimenti lo linko
                         listVarSupp = New List(Of GSupport)
                         foundSup = False
-                        LTB = supp.FindAllSupports(GData.GDeclaration.ETicketSupportType.VariableQuestion, listVarSupp)
+                        LTB = supp.FindAllSupports(GData.GDeclaration.ETicketSupportType.Simple, listVarSupp)
                         For Each l1 As GSupport In listVarSupp
                             If l1.Code.Value = codSupp Then foundSup = True
                         Next
                         ' Link the variable question only if the ticket lacks it, to avoid a
                         ' duplicate link.
                         If foundSup = False Then
-                            supp.LinkSupport(GData.GDeclaration.ETicketSupportType.VariableQuestion, New GBasic.GBString(codCom), New GBasic.GBString(codSupp), False)
+                            supp.LinkSupport(GData.GDeclaration.ETicketSupportType.Simple, New GBasic.GBString(codCom), New GBasic.GBString(codSupp), False)
                         End If
                         supp.Support_Code.Value = codSupp
                         supp.Support_CompanyCode.Value = codCom

@@ -46,7 +46,7 @@ Partial Public Class GImporter
         End If
 
         If mylist.Count = 0 Then
-            If GData.GCodeGenerator.GetNextCashDeskModelCode(GGlobal.GDTAI.Company, csm.Code) Then
+            If GData.GCodeGenerator.GetNextCashDeskModelCode(GGlobal.GDTAI.Company, csm.Code.Value) Then
                 csm.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                 csm.ExternalRef.Value = extref.Value
                 csm.Label.Value = GetSaleChanelName
@@ -217,7 +217,7 @@ Partial Public Class GImporter
             If gcol.Count = 0 Then
                 ' A code generator failure reports GDTAI.Error, while a lookup failure above
                 ' reports GD.Error.
-                If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.EGTCTYPE, ggr.Code) Then
+                If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.EGTCTYPE, ggr.Code.Value) Then
                     ggr.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                     ggr.ExternalRef.Value = extref.Value
                     ggr.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCTYPE)
@@ -262,7 +262,7 @@ Partial Public Class GImporter
             Return False
         End If
         If gcol.Count = 0 Then
-            If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.ProductInfo, ggr.Code) Then
+            If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.ProductInfo, ggr.Code.Value) Then
                 ggr.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                 ggr.ExternalRef.Value = extref.Value
                 ggr.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.ProductInfo)
@@ -285,7 +285,7 @@ Partial Public Class GImporter
             Return False
         End If
         If gcol.Count = 0 Then
-            If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.ProductInfo, ggr.Code) Then
+            If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.ProductInfo, ggr.Code.Value) Then
                 ggr.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                 ggr.ExternalRef.Value = extref.Value
                 ggr.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.ProductInfo)
@@ -309,7 +309,7 @@ Partial Public Class GImporter
             Return False
         End If
         If gcol.Count = 0 Then
-            If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.ProductInfo, ggr.Code) Then
+            If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.ProductInfo, ggr.Code.Value) Then
                 ggr.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                 ggr.ExternalRef.Value = extref.Value
                 ggr.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.ProductInfo)
@@ -332,7 +332,7 @@ Partial Public Class GImporter
             Return False
         End If
         If gcol.Count = 0 Then
-            If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.ProductInfo, ggr.Code) Then
+            If GData.GCodeGenerator.GetNextGroupCode(GGlobal.GDTAI.Company, GData.GDeclaration.EGroupTypeCode.ProductInfo, ggr.Code.Value) Then
                 ggr.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
                 ggr.ExternalRef.Value = extref.Value
                 ggr.GroupType_Code = GGlobal.MyGdata.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.ProductInfo)
@@ -367,7 +367,7 @@ Partial Public Class GImporter
             If periods IsNot Nothing AndAlso periods.Count > 0 Then
 
                 Dim gcal As New GCalendar
-                If Not GCodeGenerator.GetNextCalendarCode(GGlobal.GDTAI.Company, gcal.Code) Then
+                If Not GCodeGenerator.GetNextCalendarCode(GGlobal.GDTAI.Company, gcal.Code.Value) Then
                     GGlobal.Trace.Print(TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                     RaiseEvent [ErrorEvent](GGlobal.GDTAI.Error)
                     Return False

@@ -163,6 +163,32 @@ Partial Public Class GImporter
     End Function
 
     ''' <summary>
+    ''' One period a day from the series' ValidFrom to its ValidTo, from StartTime to EndTime of
+    ''' that day; the days found in ForbidenDays are left out. An unset window runs from today
+    ''' to the configured end date, as for a plain range.
+    ''' </summary>
+    Private Function MakePeriodsFromTimeSeries(ByVal ts As GWSDTACommon.TimePeriodSeriesBase, ByVal ForbidenDays As Generic.Dictionary(Of DayOfWeek, Boolean)) As List(Of TmpPeriod)
+        Dim lstres As New List(Of TmpPeriod)()
+        Dim vfrom As Date = Today
+        Dim vto As Date = GGlobal.MyGdata.GD.GDConfig.EndDate.Value
+        If ts.ValidFromSpecified Then vfrom = ts.ValidFrom.Date
+        If ts.ValidToSpecified Then vto = ts.ValidTo.Date
+        Dim d As Date = vfrom
+        While DateTime.Compare(d, vto) <= 0
+            If Not ForbidenDays.ContainsKey(d.DayOfWeek) Then
+                Dim p As New TmpPeriod
+                p.ValidFrom = vfrom
+                p.ValidTo = vto
+                p.StartDate.Value = d.Add(ts.StartTime.TimeOfDay)
+                p.EndDate.Value = d.Add(ts.EndTime.TimeOfDay)
+                lstres.Add(p)
+            End If
+            d = d.AddDays(1)
+        End While
+        Return lstres
+    End Function
+
+    ''' <summary>
     ''' Returns Nothing, not an empty dictionary, when no merchandise product carries a validity
     ''' period id. Callers must check for Nothing. Each id is resolved once, and ids with no
     ''' matching time period are left out.

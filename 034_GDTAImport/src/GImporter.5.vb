@@ -98,15 +98,15 @@ Partial Public Class GImporter
 
     Private Function GetValidityUnit(ByVal DTAunit As ValueUnitEnum) As GData.GDeclaration.ERefUnit
         Select Case DTAunit
-            Case ValueUnitEnum.Years
+            Case ValueUnitEnum.Year
                 Return GData.GDeclaration.ERefUnit.ERUYear
-            Case ValueUnitEnum.Months
+            Case ValueUnitEnum.Month
                 Return GData.GDeclaration.ERefUnit.ERUMonth
-            Case ValueUnitEnum.Days
+            Case ValueUnitEnum.Day
                 Return GData.GDeclaration.ERefUnit.ERUDay
-            Case ValueUnitEnum.Hours
+            Case ValueUnitEnum.Hour
                 Return GData.GDeclaration.ERefUnit.ERUHour
-            Case ValueUnitEnum.Minutes
+            Case ValueUnitEnum.Minute
                 Return GData.GDeclaration.ERefUnit.ERUNone
             Case ValueUnitEnum.Seconds
                 Return GData.GDeclaration.ERefUnit.ERUSecond
@@ -268,11 +268,11 @@ Partial Public Class GImporter
 
         If Cat.TicketMedias IsNot Nothing AndAlso Cat.TicketMedias.Length > 0 Then
             For Each TMed As TicketMedia In Cat.TicketMedias
-                If TMed.TicketMediaType = TicketMediaTypeEnum.BarCodeMedia Then
+                If TMed.TicketMediaType = TicketMediaTypeEnum.Barcode Then
                     ' Set for every barcode or keycard medium, even one that is not stored below;
                     ' the last medium of each type wins.
                     BarCodeMediumId = TMed.Id
-                ElseIf TMed.TicketMediaType = TicketMediaTypeEnum.KeycardMedia Then
+                ElseIf TMed.TicketMediaType = TicketMediaTypeEnum.Keycard Then
                     KeycardMediumId = TMed.Id
                 Else
                     ' Media other than barcode and keycard are ignored altogether.
@@ -281,7 +281,7 @@ Partial Public Class GImporter
 
                 ' A barcode medium is stored only when the encoding mode is Barcode. Keycard media
                 ' are always stored.
-                If TMed.TicketMediaType <> TicketMediaTypeEnum.BarCodeMedia OrElse ACDTAConfig.EncodingMode = GAccessControl.EncodingModeEnum.Barcode Then
+                If TMed.TicketMediaType <> TicketMediaTypeEnum.Barcode OrElse ACDTAConfig.EncodingMode = GSDControl.GAccessControl.EncodingModeEnum.Barcode Then
                     ExtRef = New GBasic.GBString(GGBasic.FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(TMed.Id)))
 
                     MedKcol = GData.GSupport.FindByExternalRef(ExtRef)
@@ -383,7 +383,7 @@ Partial Public Class GImporter
 
     Private Function AssignMediaToTicket(ByVal prod As Product, ByVal ConsumerId As String, ByVal PriceId As String, ByRef Tick As GData.GTicket) As Boolean
         Dim ris As Boolean
-        Dim mediatype As TicketMediaTypeEnum = TicketMediaTypeEnum.NONE
+        Dim mediatype As TicketMediaTypeEnum = TicketMediaTypeEnum.Undefined
         Dim mdl As MediaLink = Nothing
 
         If TypeOf (prod) Is TicketProduct Then
@@ -394,19 +394,19 @@ Partial Public Class GImporter
         ' Ids missing from MediaList are skipped when linking but still count in mdsupid.Count, so
         ' the single or multiple tests below follow the product's list, not the links actually
         ' made.
-        Dim mdsupid As List(Of String) = GetProductMediaList(prod, ConsumerId, PriceId, PrintMaskUsageEnum.Sale)
+        Dim mdsupid As List(Of String) = GetProductMediaList(prod, ConsumerId, PriceId, PrintMaskUsageEnum.[Default])
         CheckMediaConsistency(mdsupid, mediatype, Tick.Label.Value)
         For Each sid As String In mdsupid
             If MediaList.ContainsKey(sid) Then
                 Dim m As MediaLink = MediaList(sid)
 
-                ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.Array, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
+                ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.Simple, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
 
                 ' With several media, the primary support is the one of the product's default
                 ' type, or the default medium when no type is given. If several match, the last
                 ' one wins. If none match, the primary support is left as it was.
                 If mdsupid.Count > 1 Then
-                    If mediatype <> TicketMediaTypeEnum.NONE Then
+                    If mediatype <> TicketMediaTypeEnum.Undefined Then
                         If mediatype = m.MediaType Then
                             Tick.Support_Code.Value = m.Code
                             Tick.Support_CompanyCode.Value = m.CompanyCode
@@ -425,13 +425,13 @@ Partial Public Class GImporter
         Next
         If mdsupid.Count > 0 Then
             ' A ticket whose only medium is a barcode keeps its VariableSupport value untouched.
-            If mdl Is Nothing OrElse mdl.MediaType <> TicketMediaTypeEnum.BarCodeMedia Then
+            If mdl Is Nothing OrElse mdl.MediaType <> TicketMediaTypeEnum.Barcode Then
                 If IsReloadMedia Then
                     For Each curm As KeyValuePair(Of String, MediaLink) In MediaList
                         ' MediaList is keyed by external medium id, so only entries whose id
                         ' equals their local code are linked here.
                         If curm.Key = curm.Value.Code Then
-                            ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.Array, New GBasic.GBString(curm.Value.CompanyCode), New GBasic.GBString(curm.Value.Code), False)
+                            ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.Simple, New GBasic.GBString(curm.Value.CompanyCode), New GBasic.GBString(curm.Value.Code), False)
                         End If
                     Next
                 End If
@@ -444,14 +444,14 @@ Partial Public Class GImporter
             End If
         End If
 
-        mdsupid = GetProductMediaList(prod, ConsumerId, PriceId, PrintMaskUsageEnum.Retraining)
+        mdsupid = GetProductMediaList(prod, ConsumerId, PriceId, PrintMaskUsageEnum.Renewal)
         For Each sid As String In mdsupid
             If MediaList.ContainsKey(sid) Then
                 Dim m As MediaLink = MediaList(sid)
-                ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.UsedSupport, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
+                ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.Concession, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
                 ' Unlike sale media, there is no single-medium shortcut: with one medium that
                 ' matches neither the type nor the default, CSupport is not set.
-                If mediatype <> TicketMediaTypeEnum.NONE Then
+                If mediatype <> TicketMediaTypeEnum.Undefined Then
                     If mediatype = m.MediaType Then
                         Tick.CSupport_Code.Value = m.Code
                         Tick.CSupport_CompanyCode.Value = m.CompanyCode
@@ -478,7 +478,7 @@ Partial Public Class GImporter
     End Function
     Private Function AssignMediaToTicket(ByVal prod As Product, ByVal ConsumerId As String, ByVal PriceId As String, ByRef Tick As GData.GParamTicket) As Boolean
         Dim ris As Boolean
-        Dim mediatype As TicketMediaTypeEnum = TicketMediaTypeEnum.NONE
+        Dim mediatype As TicketMediaTypeEnum = TicketMediaTypeEnum.Undefined
         Dim mdl As MediaLink = Nothing
 
         If TypeOf (prod) Is TicketProduct Then
@@ -486,7 +486,7 @@ Partial Public Class GImporter
             mediatype = MediaTypeFromString(GetDefaultMediaTypeId(TickeProd, ConsumerId, PriceId))
         End If
 
-        Dim mdsupid As List(Of String) = GetProductMediaList(prod, ConsumerId, PriceId, PrintMaskUsageEnum.Sale)
+        Dim mdsupid As List(Of String) = GetProductMediaList(prod, ConsumerId, PriceId, PrintMaskUsageEnum.[Default])
         Dim gticket As New GData.GTicket
         ' The GTicket is loaded only to give CheckMediaConsistency a label. The rest mirrors the
         ' GTicket overload, so a change to one belongs in both.
@@ -497,10 +497,10 @@ Partial Public Class GImporter
             If MediaList.ContainsKey(sid) Then
                 Dim m As MediaLink = MediaList(sid)
 
-                ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.Array, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
+                ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.Simple, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
 
                 If mdsupid.Count > 1 Then
-                    If mediatype <> TicketMediaTypeEnum.NONE Then
+                    If mediatype <> TicketMediaTypeEnum.Undefined Then
                         If mediatype = m.MediaType Then
                             Tick.Support_Code.Value = m.Code
                             Tick.Support_CompanyCode.Value = m.CompanyCode
@@ -517,11 +517,11 @@ Partial Public Class GImporter
             End If
         Next
         If mdsupid.Count > 0 Then
-            If mdl Is Nothing OrElse mdl.MediaType <> TicketMediaTypeEnum.BarCodeMedia Then
+            If mdl Is Nothing OrElse mdl.MediaType <> TicketMediaTypeEnum.Barcode Then
                 If IsReloadMedia Then
                     For Each curm As KeyValuePair(Of String, MediaLink) In MediaList
                         If curm.Key = curm.Value.Code Then
-                            ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.Array, New GBasic.GBString(curm.Value.CompanyCode), New GBasic.GBString(curm.Value.Code), False)
+                            ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.Simple, New GBasic.GBString(curm.Value.CompanyCode), New GBasic.GBString(curm.Value.Code), False)
                         End If
                     Next
                 End If
@@ -533,12 +533,12 @@ Partial Public Class GImporter
             End If
         End If
 
-        mdsupid = GetProductMediaList(prod, ConsumerId, PriceId, PrintMaskUsageEnum.Retraining)
+        mdsupid = GetProductMediaList(prod, ConsumerId, PriceId, PrintMaskUsageEnum.Renewal)
         For Each sid As String In mdsupid
             If MediaList.ContainsKey(sid) Then
                 Dim m As MediaLink = MediaList(sid)
-                ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.UsedSupport, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
-                If mediatype <> TicketMediaTypeEnum.NONE Then
+                ris = Tick.LinkSupport(GData.GDeclaration.ETicketSupportType.Concession, New GBasic.GBString(m.CompanyCode), New GBasic.GBString(m.Code), False)
+                If mediatype <> TicketMediaTypeEnum.Undefined Then
                     If mediatype = m.MediaType Then
                         Tick.CSupport_Code.Value = m.Code
                         Tick.CSupport_CompanyCode.Value = m.CompanyCode

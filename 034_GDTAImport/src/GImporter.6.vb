@@ -139,9 +139,9 @@ Partial Public Class GImporter
         If Value.ToLower() = "keycard" Then
             Return TicketMediaTypeEnum.KeyCard
         ElseIf Value.ToLower() = "barcode" Then
-            Return TicketMediaTypeEnum.MagneticStripe
+            Return TicketMediaTypeEnum.Barcode
         ElseIf Value.ToLower() = "swatch" Then
-            Return TicketMediaTypeEnum.SwissPass
+            Return TicketMediaTypeEnum.Swatch
         Else
             Return TicketMediaTypeEnum.undefined
         End If
@@ -250,11 +250,11 @@ Partial Public Class GImporter
     Private Function GetKind(ByVal DtaType As TicketMediaTypeEnum) As MediaKind
 
         Select Case DtaType
-            Case TicketMediaTypeEnum.MagneticStripe
+            Case TicketMediaTypeEnum.Barcode
                 Return New MediaKind(GDevice.GDeclaration.MediaKindEnum.Barcode)
             Case TicketMediaTypeEnum.KeyCard
                 Return New MediaKind(GDevice.GDeclaration.MediaKindEnum.Keycard)
-            Case TicketMediaTypeEnum.SwissPass
+            Case TicketMediaTypeEnum.Swatch
                 Return New MediaKind(GDevice.GDeclaration.MediaKindEnum.RF)
             Case Else
                 Return Nothing
@@ -273,9 +273,9 @@ Partial Public Class GImporter
             Case GDevice.GDeclaration.MediaKindEnum.Keycard
                 Return TicketMediaTypeEnum.KeyCard
             Case GDevice.GDeclaration.MediaKindEnum.Barcode
-                Return TicketMediaTypeEnum.MagneticStripe
+                Return TicketMediaTypeEnum.Barcode
             Case GDevice.GDeclaration.MediaKindEnum.RF
-                Return TicketMediaTypeEnum.SwissPass
+                Return TicketMediaTypeEnum.Swatch
             Case Else
                 Return TicketMediaTypeEnum.undefined
         End Select
@@ -379,7 +379,7 @@ Partial Public Class GImporter
         mandatory = False
 
         'first check the PhotoRequired value
-        If tpr.PhotoRequired <> NoOptionalMandatoryEnum.NoValue Then
+        If tpr.PhotoRequired <> NoOptionalMandatoryEnum.no Then
             If tpr.PhotoRequired = NoOptionalMandatoryEnum.Mandatory Then
                 mandatory = True
             End If
@@ -513,7 +513,7 @@ Partial Public Class GImporter
         mi.Label.Value = "Photo"
         mi.MultiLine.Value = False
         mi.FreeEdit.Value = False
-        mi.ProcessType = GData.GDeclaration.EMoreInfoProcess.TextField
+        mi.ProcessType = GData.GDeclaration.EMoreInfoProcess.EMIPSingle
         mi.Visible.Value = True
         mi.MIType = GData.GDeclaration.EMoreInfoType.EMITPhoto
         r = mi.AddNew(False)

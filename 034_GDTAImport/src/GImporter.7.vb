@@ -69,7 +69,7 @@ Partial Public Class GImporter
         ' Only a missing field is created; an existing one, or several with the same reference, is
         ' left unchanged and True is returned.
         If MoreInfos.Count = 0 Then
-            If GDTAI.Company.GetNextMoreInfoCode(MoreInfo.Code.Value) = False Then
+            If GCodeGenerator.GetNextMoreInfoCode(GDTAI.Company, MoreInfo.Code.Value) = False Then
                 Trace.Print(TraceLevel.Error, GDTAI.Error.message.Message)
                 RaiseEvent ErrorEvent(GDTAI.Error)
                 Return False
@@ -85,7 +85,7 @@ Partial Public Class GImporter
             MoreInfo.DefaultValue.Value = ""
             MoreInfo.MultiLine.Value = False
             MoreInfo.FreeEdit.Value = False
-            MoreInfo.ProcessType = EMoreInfoProcess.MoreInfoPro_Ticket
+            MoreInfo.ProcessType = EMoreInfoProcess.EMIPSingle
             MoreInfo.Visible.Value = True
 
             Attrtype = GetAttributeType(Cat, Attr.AttributeTypeId)
@@ -334,7 +334,7 @@ Partial Public Class GImporter
         End If
         If RefLsts.Count = 0 Then
             Reflist = New GInfoList
-            If GDTAI.Company.GetNextInfoListCode(Reflist.Code.Value) = False Then
+            If GCodeGenerator.GetNextInfoListCode(GDTAI.Company, Reflist.Code.Value) = False Then
                 Trace.Print(TraceLevel.Error, GDTAI.Error.message.Message)
                 RaiseEvent ErrorEvent(GDTAI.Error)
                 Return False
@@ -344,7 +344,7 @@ Partial Public Class GImporter
             Reflist.Label.Value = GetLocText(attr.Name)
             If NumberOfContractors > 1 Then Reflist.Label.Value = Reflist.Label.Value & GetBracedText(ContCat.Name)
 
-            Reflist.Type = GData.GDeclaration.EInfoListType.InfoListTy_ReferenceList
+            Reflist.Type = GData.GDeclaration.EInfoListType.EDefault
 
             result = Reflist.AddNew(True)
 
@@ -387,7 +387,7 @@ Partial Public Class GImporter
                     RefLstItm.InfoList_Code.Value = Reflist.Code.Value
                     RefLstItm.Label.Value = GetLocText(itm.Name)
 
-                    If GDTAI.Company.GetNextInfoListItemCode(Reflist.Code.Value, RefLstItm.Code.Value) = False Then
+                    If GCodeGenerator.GetNextInfoListItemCode(GDTAI.Company, Reflist.Code.Value, RefLstItm.Code.Value) = False Then
                         Trace.Print(TraceLevel.Error, GDTAI.Error.message.Message)
                         RaiseEvent ErrorEvent(GDTAI.Error)
                         Return False
@@ -464,7 +464,7 @@ Partial Public Class GImporter
                 End If
             End If
 
-            If GDTAI.Company.GetNextPrintingFormatCode(printfmt.Code.Value) = False Then
+            If GCodeGenerator.GetNextPrintingFormatCode(GDTAI.Company, printfmt.Code.Value) = False Then
                 Trace.Print(TraceLevel.Error, GDTAI.Error.message.Message)
                 RaiseEvent ErrorEvent(GDTAI.Error)
                 ErrCpt += 1

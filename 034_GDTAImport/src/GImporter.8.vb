@@ -177,12 +177,12 @@ Partial Public Class GImporter
                         TextField.Ticket_MinUnit.Value = Tick.MinUnit
                         If MustBeInTheFirstZone Then
                             If PlaceHolder = GWSDTACommon.TextPlaceHolderEnum.ShortVersion Then
-                                TextField.TicketInfoType = GData.GDeclaration.ETicketInfoType.Description
+                                TextField.TicketInfoType = GData.GDeclaration.ETicketInfoType.ETITLabel
                             Else
                                 TextField.TicketInfoType = GData.GDeclaration.ETicketInfoType.DescriptionWithUseRuleAndUC
                             End If
                         Else
-                            TextField.TicketInfoType = GData.GDeclaration.ETicketInfoType.FixedParameter
+                            TextField.TicketInfoType = GData.GDeclaration.ETicketInfoType.ETITFixText
                             TextField.Info.Value = FixText
                             ' A fixed text records its width in TakenSize.
                             Me.TakenSize = GiveWidth(TextField, TextField.Info.Value)
@@ -588,7 +588,7 @@ Partial Public Class GImporter
                 If Not (String.IsNullOrEmpty(VALUE.MoreInfo_Code.Value) And _
                         String.IsNullOrEmpty(VALUE.Advert_Code.Value) And _
                         String.IsNullOrEmpty(VALUE.Ticket_Code.Value) And _
-                        VALUE.TicketInfoType = GData.GDeclaration.ETicketInfoType.Empty) Then
+                        VALUE.TicketInfoType = GData.GDeclaration.ETicketInfoType.ETITNone) Then
 
                     Exit For
                 End If

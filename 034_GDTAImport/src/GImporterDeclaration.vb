@@ -415,7 +415,7 @@ Partial Public Class GImporter
                             ' gives "ABC2". Ticket and receipt masks share this code.
                             PFCode = Tick.Code.Value & Tick.MinUnit.ToString
                             ' An Unknown usage is handled as a ticket mask.
-                            If pm.Key.PrintMaskUsage = PrintMaskUsageEnum.Ticket OrElse pm.Key.PrintMaskUsage = PrintMaskUsageEnum.Unknown Then
+                            If pm.Key.PrintMaskUsage = PrintMaskUsageEnum.[Default] OrElse pm.Key.PrintMaskUsage = PrintMaskUsageEnum.Undefined Then
                                 ' *********************************
                                 ' The price description mask
                                 ' *********************************
@@ -505,7 +505,7 @@ Partial Public Class GImporter
                             ' Built from the base ticket's code and min unit, so a param ticket
                             ' uses the same format code as its ticket.
                             PFCode = Tick.Ticket_Code.Value & Tick.Ticket_MinUnit.ToString
-                            If pm.Key.PrintMaskUsage = PrintMaskUsageEnum.Ticket OrElse pm.Key.PrintMaskUsage = PrintMaskUsageEnum.Unknown Then
+                            If pm.Key.PrintMaskUsage = PrintMaskUsageEnum.[Default] OrElse pm.Key.PrintMaskUsage = PrintMaskUsageEnum.Undefined Then
                                 If ManageBasePrintMasks(ContCat, Cat, pm.Value.PrintMaskId, prod, pm.Key.ConsumerCategoryId, pm.Key.PriceCategoryId,
                                                         pm.Value.TicketMediaId,
                                                         pm.Key.PrintMaskUsage, PFCode, myTick) Then
@@ -582,7 +582,7 @@ Partial Public Class GImporter
                 End If
 
                 ' encaissement ? et pas de pricemap !!!
-                If (Not FoundDeposit) AndAlso pr.NatureSpecified AndAlso pr.Nature = ProductNatureEnum.Deposit Then
+                If (Not FoundDeposit) AndAlso pr.NatureSpecified AndAlso pr.Nature = ProductNatureEnum.KEYCARD_DEPOSIT Then
                     Dim depbis As DepositProd = New DepositProd
                     If (pr.ConsumerCategoryIds Is Nothing AndAlso pr.PriceCategoryIds Is Nothing) Then
                         depbis.Consumer = String.Empty

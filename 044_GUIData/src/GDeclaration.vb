@@ -110,6 +110,29 @@ Friend Module GDeclaration
     End Enum
 
     ''' <summary>
+    ''' Keys of the saved current rows (GGlobal.CurRows) and message domains of single forms, as in EUIDataDomain.
+    ''' </summary>
+    Enum EGGUIDypeForm
+        ETFPaperList = EUIDataDomain.EUIDDPaperList
+    End Enum
+
+    Enum EGGlobalGrid
+        EGAlias = EUIDataDomain.EUIDDAccount
+    End Enum
+
+    Enum EGDFixedCash
+        EGDStandardContract = EUIDataDomain.EUIDDStandardContract
+    End Enum
+
+    Enum EModelCode
+        EMCompany = EUIDataDomain.EUIDDCompanyList
+    End Enum
+
+    Enum EModule
+        EGroup = EUIDataDomain.EUIDDNewGroup
+    End Enum
+
+    ''' <summary>
     ''' Message domains of the more-info and info-list editors, as in EUIDataDomain.
     ''' </summary>
     Enum EMessage

@@ -30,6 +30,26 @@ Friend Module GGlobal
         mdiLinkTicketReport = EUIDataDomain.EUIDDReportLinkTicketDetail
         mdiLinkMoreInfoReport = EUIDataDomain.EUIDDReportLinkMoreInfoDetail
         LinkTicketType = GData.GDeclaration.EGDDomain.EGDDLinkTicketType
+        DurationUnit = GData.GDeclaration.EGDDomain.EGDDRefUnit
+    End Enum
+
+    ''' <summary>
+    ''' Keys of the saved current rows (CurRows) and message domains of single forms, as in EUIDataDomain.
+    ''' </summary>
+    Public Enum EChangeIn
+        EComp = EUIDataDomain.EUIDDCompanyList
+    End Enum
+
+    Public Enum EDArea
+        EDListMoreInfo = EUIDataDomain.EUIDDMoreInfoList
+    End Enum
+
+    Public Enum EStatusBar
+        EStatusBarMid = 1
+    End Enum
+
+    Public Enum MT
+        EMPriceGroup = EUIDataDomain.EUIDDNewPriceGroup
     End Enum
 
     Public Enum EShowAction

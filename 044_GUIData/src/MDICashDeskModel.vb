@@ -601,11 +601,11 @@ L0:
             If GComboAct.BoundText <> "" Then
                 CashDeskModel.Calendar_CompanyCode.Value = UI.Company.Code.Value
                 CashDeskModel.Calendar_Code.Value = GComboAct.BoundText
-                CashDeskModel.Calendar_Type.Value = CInt(GCalendarType.ECCAct)
+                CashDeskModel.Calendar_Type.Value = CInt(GData.GDeclaration.ECalendarType.ECATActivity)
             Else
                 CashDeskModel.Calendar_CompanyCode.Value = ""
                 CashDeskModel.Calendar_Code.Value = ""
-                CashDeskModel.Calendar_Type.Value = CInt(GCalendarType.ECCNone)
+                CashDeskModel.Calendar_Type.Value = CInt(GData.GDeclaration.ECalendarType.ECATNone)
             End If
 
             If chkValid.CheckState = CheckState.Checked Then
@@ -1298,13 +1298,13 @@ L0:
         ' The contract customer lists are not sorted, so this clause sets the order the user sees.
         ' A non-alphabetic presentation drops the company prefix and orders by SortOrder alone.
         orderByClause = " ORDER BY ContractCustomer.CompanyCode,"
-        If Presentation.SortOrder = ESortOrder.EALPHA Then
+        If Presentation.SortOrder = ESortOrder.ESORepresentation Then
             Select Case Presentation.Representation
-                Case ERepresentation.ECODELABEL
+                Case ERepresentation.ERCodeName
                     orderByClause = orderByClause & " ContractCustomer.Code, ContractCustomer.Name"
-                Case ERepresentation.ELABELCODE
+                Case ERepresentation.ERNameCode
                     orderByClause = orderByClause & " ContractCustomer.Name"
-                Case ERepresentation.ELABELONLY
+                Case ERepresentation.ERName
                     orderByClause = orderByClause & " ContractCustomer.Name, ContractCustomer.Code"
             End Select
         Else

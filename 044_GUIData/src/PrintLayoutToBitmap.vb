@@ -140,11 +140,11 @@ Public Class PrintLayoutToBitmap
 		End If
 
 		Select Case f.ULCase
-			Case GData.GDeclaration.EFieldULCase.EULCUppercase
+			Case GData.GDeclaration.EFieldULCase.EFULCUpper
 				st = UCase(st)
-			Case GData.GDeclaration.EFieldULCase.EULCLowercase
+			Case GData.GDeclaration.EFieldULCase.EFULCLower
 				st = LCase(st)
-			Case GData.GDeclaration.EFieldULCase.EULCFirstUppercase
+			Case GData.GDeclaration.EFieldULCase.EFULFirstUpper
 				If Len(st) > 1 Then
 					' First character upper, rest lower: "pARIS" becomes "Paris".
 					st = VB6.Format(st, "<")
@@ -152,7 +152,7 @@ Public Class PrintLayoutToBitmap
 				Else
 					st = VB6.Format(st, ">")
 				End If
-			Case GData.GDeclaration.EFieldULCase.EULCAll
+			Case GData.GDeclaration.EFieldULCase.EFULCNone
 		End Select
 
 		Dim param As New PrintTextParam()

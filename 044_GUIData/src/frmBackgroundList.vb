@@ -218,11 +218,11 @@ Friend Class frmBackgroundList
 	Private Sub RefreshList()
 		MyList.Refresh()
 		' -1 means the row count is not known yet, so it is taken from CountReq.
-		If MyList.RowCount() = -1 Then
-			MyList.RowCount() = CountReq()
+		If MyList.RowCount = -1 Then
+			MyList.RowCount = CountReq()
 		End If
-		GGlobal.mdiMainForm.MyStatusBar.State(1, CStr(MyList.RowCount()) & " " & StatusMessage)
-		If MyList.RowCount() > 0 Then
+		GGlobal.mdiMainForm.MyStatusBar.State(1, CStr(MyList.RowCount) & " " & StatusMessage)
+		If MyList.RowCount > 0 Then
 			
 			If GGlobal.GetCurRows("20") = "" Then
 				TL.MoveFirst()

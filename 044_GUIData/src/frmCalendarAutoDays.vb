@@ -299,12 +299,12 @@ Friend Class frmCalendarAutoDays
 					If mskStartDayList(i).Text = "" Or mskStartDayList(i).Text = UpgradeSupport.GUIGUIGlobal_definst.GU.NOHOURMIN Then
 						BegTime = 0
 					Else
-                        BegTime = DateDiff(Microsoft.VisualBasic.DateInterval.Second, "00:00", CDate(mskStartDayList(i).Text))
+                        BegTime = DateDiff(Microsoft.VisualBasic.DateInterval.Second, CDate("00:00"), CDate(mskStartDayList(i).Text))
 					End If
                     If mskEndDayList(i).Text = "" Or mskEndDayList(i).Text = UpgradeSupport.GUIGUIGlobal_definst.GU.NOHOURMIN Then
-                        EndTime = DateDiff(Microsoft.VisualBasic.DateInterval.Second, "00:00", "23:59")
+                        EndTime = DateDiff(Microsoft.VisualBasic.DateInterval.Second, CDate("00:00"), CDate("23:59"))
                     Else
-                        EndTime = DateDiff(Microsoft.VisualBasic.DateInterval.Second, "00:00", CDate(mskEndDayList(i).Text))
+                        EndTime = DateDiff(Microsoft.VisualBasic.DateInterval.Second, CDate("00:00"), CDate(mskEndDayList(i).Text))
                     End If
 					calcul(suite, col, BegTime, EndTime, EndDate)
 				Else

@@ -287,7 +287,7 @@ Friend Class frmCashDeskModelList
             MyReport.Formulas(0) = "FRHNow='" & GB.VBtoCR(MMessage.FindMessage(115, ECashDeskModelList.EREdit)) & " " & Now & " - " & GB.VBtoCR(GB.ActiveSeasonLabel) & "'"
             MyReport.Formulas(1) = "FHRCode='" & GB.VBtoCR(MMessage.FindMessage(115, ECashDeskModelList.EPGRCode)) & "'"
             MyReport.Formulas(2) = "FHRLabel='" & GB.VBtoCR(MMessage.FindMessage(115, ECashDeskModelList.EPGRLabel)) & "'"
-            MyReport.Formulas(3) = "FPFCopyRight='" & GB.VBtoCR(GetCopyright()) & "'"
+            MyReport.Formulas(3) = "FPFCopyRight='" & GB.VBtoCR(GGPLApplication_definst.GetCopyright()) & "'"
             MyReport.Formulas(4) = "FHRActivity='" & GB.VBtoCR(MMessage.FindMessage(115, ECashDeskModelList.EPGActivity)) & "'"
             MyReport.Formulas(5) = "FHRAccount='" & GB.VBtoCR(MMessage.FindMessage(115, ECashDeskModelList.EPGAccount)) & "'"
             MyReport.Formulas(6) = "FHRCompanyName='" & GB.VBtoCR(MMessage.FindMessage(115, ECashDeskModelList.EPGCompanyName)) & "'"
@@ -328,7 +328,7 @@ Friend Class frmCashDeskModelList
             MyReport.ReportTitle = MyMessage
 
             MyReport.Formulas(0) = "FRHNow='" & GB.VBtoCR(MMessage.FindMessage(115, ECashDeskModelList.EREdit)) & " " & Now & " - " & GB.VBtoCR(GB.ActiveSeasonLabel) & "'"
-            MyReport.Formulas(1) = "FPFCopyRight='" & GB.VBtoCR(GetCopyright()) & "'"
+            MyReport.Formulas(1) = "FPFCopyRight='" & GB.VBtoCR(GGPLApplication_definst.GetCopyright()) & "'"
             MyReport.Formulas(2) = "FHRStockDate='" & GB.VBtoCR(MMessage.FindMessage(115, ECashDeskModelList.ERStockDate)) & "'"
             MyReport.Formulas(3) = "FHRLastNum='" & GB.VBtoCR(MMessage.FindMessage(115, ECashDeskModelList.ERLastNum)) & "'"
             MyReport.Formulas(4) = "FHRQty='" & GB.VBtoCR(MMessage.FindMessage(115, ECashDeskModelList.ERQty)) & "'"

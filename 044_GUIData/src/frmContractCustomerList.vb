@@ -456,10 +456,10 @@ Friend Class frmContractCustomerList
                 ' loop pass prints that customer.
                 CR1.ParameterFields(0) = "PCompanyCode;" & Trim(TL.Columns(CCOMPANY).CellText(itm)) & ";TRUE"
                 CR1.ParameterFields(1) = "PInfoListCC;" & GDataGDGlobal_definst.GD.GetSystemInfoList(EInfoListType.EILTContractCustomerADReview).Code & ";TRUE"
-                CR1.ParameterFields(2) = "PInfoListNat;" & GDataGDGlobal_definst.GD.GetSystemInfoList(EInfoListType.EILTNationality).Code & ";TRUE"
-                CR1.ParameterFields(3) = "PInfoListDatePay;" & GDataGDGlobal_definst.GD.GetSystemInfoList(EInfoListType.EILTDateOfPayment).Code & ";TRUE"
-                CR1.ParameterFields(4) = "PInfoListDatePayTyp;" & GDataGDGlobal_definst.GD.GetSystemInfoList(EInfoListType.EILTDateOfPaymentType).Code & ";TRUE"
-                CR1.ParameterFields(5) = "PInfoListBillPeriod;" & GDataGDGlobal_definst.GD.GetSystemInfoList(EInfoListType.EILTBillingPeriod).Code & ";TRUE"
+                CR1.ParameterFields(2) = "PInfoListNat;" & GDataGDGlobal_definst.GD.GetSystemInfoList(EInfoListType.ESysNationality).Code & ";TRUE"
+                CR1.ParameterFields(3) = "PInfoListDatePay;" & GDataGDGlobal_definst.GD.GetSystemInfoList(EInfoListType.ESysDateOfPayment).Code & ";TRUE"
+                CR1.ParameterFields(4) = "PInfoListDatePayTyp;" & GDataGDGlobal_definst.GD.GetSystemInfoList(EInfoListType.ESysDateOfPaymentType).Code & ";TRUE"
+                CR1.ParameterFields(5) = "PInfoListBillPeriod;" & GDataGDGlobal_definst.GD.GetSystemInfoList(EInfoListType.ESysBillingPeriod).Code & ";TRUE"
                 CR1.ParameterFields(6) = "PContractCustomerCode;" & Trim(TL.Columns(CCODE).CellText(itm)) & ";TRUE"
                 CR1.ParameterFields(7) = "PIsOtherConfigSuppliers;" + GGlobal.UI.Company.IsOtherConfigSuppliers.ToString() + ";TRUE"
                 ' Single quotes are doubled so a code stays inside the Crystal string literal.

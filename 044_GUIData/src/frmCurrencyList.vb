@@ -191,7 +191,7 @@ Friend Class frmCurrencyList
 		MyDoc.Formulas(0) = "FRHNow='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(132, 1)) & " " & CStr(Now) & " - " & GBasic.GBGlobal.GB.VBtoCR(GBasic.GBGlobal.GB.ActiveSeasonLabel) & "'"
 		MyDoc.Formulas(1) = "FHRCode='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(132, 3)) & "'"
 		MyDoc.Formulas(2) = "FHRLabel='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(132, 4)) & "'"
-        MyDoc.Formulas(3) = "FPFCopyRight='" & GBasic.GBGlobal.GB.VBtoCR(GGPLApplication.GetCopyright) & "'"
+        MyDoc.Formulas(3) = "FPFCopyRight='" & GBasic.GBGlobal.GB.VBtoCR(GGPLApplication_definst.GetCopyright) & "'"
         MyDoc.Formulas(4) = "FHRFormat='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(132, 5)) & "'"
         MyDoc.Formulas(5) = "FHRType='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(132, 6)) & "'"
         MyDoc.Formulas(6) = "FHRPrecision='" & GBasic.GBGlobal.GB.VBtoCR(GGlobal.MMessage.FindMessage(132, 7)) & "'"

@@ -48,7 +48,7 @@ Friend Class frmLanguage
     Private Sub cmdOK_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles cmdOK.Click
         Dim lang As String
         ' Save new language
-        Dim ini As New GConfig
+        Dim ini As New GBasic.GConfig
         ' OK is only enabled while an item is selected, so SelectedItems always has an item 0
         ' here. Tag holds the GItem whose Code is the language number as text, which is converted
         ' back to EListLanguage.

@@ -125,11 +125,11 @@ Friend Class frmNewCompany
 
         Dim template As GCashDesk
         Dim c As GCompany
-        Dim config As GConfig
+        Dim config As GData.GConfig
 
         ' A missing configuration is not a failure. When present, its period runs from today to
         ' the same day one year later.
-        config = GConfig.Find()
+        config = GData.GConfig.Find()
         If Not config Is Nothing Then
             config.StartDate.Value = DateTime.Today
             config.EndDate.Value = DateTime.Today.AddYears(1)

@@ -55,13 +55,13 @@ Friend Class frmNewPriceGroupDescribed
 		PriceGroup.CompanyCode.Value = GGlobal.UI.Company.Code.Value
 		PriceGroup.Code.Value = CStr(mskCode.Text)
 		PriceGroup.Label.Value = mskLabel.Text
-		PriceGroup.PGType = GData.GDeclaration.EPriceGroupType.Described
+		PriceGroup.PGType = GData.GDeclaration.EPriceGroupType.EPGDescribed
 		
 		'Le calendrier existe forcément
 		If GComboCalendar.SelectedIndex <> - 1 Then
 			PriceGroup.Calendar_Code.Value = GComboCalendar.GetSelectedCode
 			PriceGroup.Calendar_CompanyCode.Value = GComboCalendar.GetSelectedSuffix
-			PriceGroup.Calendar_Type = GData.GDeclaration.ECalendarType.Described
+			PriceGroup.Calendar_Type = GData.GDeclaration.ECalendarType.ECATPrice
 		End If
 
 		' The ticket group is optional. With no selection, the Group_ fields stay unset.
@@ -136,7 +136,7 @@ Friend Class frmNewPriceGroupDescribed
 		Dim SQL As String
 		Dim GTypeCalendar As GData.GDeclaration.ECalendarType
 		
-		GTypeCalendar = GData.GDeclaration.ECalendarType.Described
+		GTypeCalendar = GData.GDeclaration.ECalendarType.ECATPrice
 		SQL = "SELECT Code,Label,CompanyCode"
 		SQL = SQL & " FROM Calendar"
 		' Only described calendars of the current company configuration are listed. This matches
@@ -176,20 +176,20 @@ Friend Class frmNewPriceGroupDescribed
 	Private Sub LoadMessage()
 		'Display form caption in the selected language
 		If Not Copy Then
-			Me.Text = GGlobal.MMessage.FindMessage(GUIMMessage.EDataGUI.EdgPriceGroupDescribed, ELabel.ETitle)
+			Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDNewPriceGroupDescribed, ELabel.ETitle)
 		Else
-			Me.Text = GGlobal.MMessage.FindMessage(GUIMMessage.EDataGUI.EdgPriceGroupDescribed, ELabel.ETitleCopy) & " " & PriceGroupCode.Value
+			Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDNewPriceGroupDescribed, ELabel.ETitleCopy) & " " & PriceGroupCode.Value
 		End If
 		
 		'Display label on form in the selected language
 		cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
 		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
 		
-		fraId.Text = GGlobal.MMessage.FindMessage(GUIMMessage.EDataGUI.EdgPriceGroupDescribed, ELabel.ELFraId)
+		fraId.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDNewPriceGroupDescribed, ELabel.ELFraId)
 
 		lblCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
-		lblGroup.Text = GGlobal.MMessage.FindMessage(GUIMMessage.EDataGUI.EdgPriceGroupDescribed, ELabel.ELlblGroup)
-		lblCalendar.Text = GGlobal.MMessage.FindMessage(GUIMMessage.EDataGUI.EdgPriceGroupDescribed, ELabel.ELlblCalendar)
+		lblGroup.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDNewPriceGroupDescribed, ELabel.ELlblGroup)
+		lblCalendar.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDNewPriceGroupDescribed, ELabel.ELlblCalendar)
 		lblLabel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
 	End Sub
 	

@@ -51,7 +51,7 @@ Friend Class frmNewPriceGroupDiscount
         PriceGroup.CompanyCode.Value = GGlobal.UI.Company.Code.Value
         PriceGroup.Code.Value = mskCode.Text
         PriceGroup.Label.Value = mskLabel.Text
-        PriceGroup.PGType = GData.GDeclaration.EPriceGroupType.EDiscount
+        PriceGroup.PGType = GData.GDeclaration.EPriceGroupType.EPGDiscount
         PriceGroup.BPriceGroup_Code.Value = GComboPriceGroup.GetSelectedCode()
         PriceGroup.BPriceGroup_CompanyCode.Value = GComboPriceGroup.GetSelectedSuffix()
         ' UpdateContext keeps OK disabled until a calendar is chosen. The type is fixed to EDay

@@ -44,7 +44,7 @@ Public Class frmNewUnit
            Dim Context As Boolean = True
            ' Uses And rather than AndAlso so IsFieldValid runs for both fields even when the code
            ' is empty, and both labels reflect their own state.
-           With GUIGlobal.GU
+           With GUIGUIGlobal_definst.GU
                '-----------------------------------------
                'UnitCode
                '-----------------------------------------
@@ -86,7 +86,7 @@ Public Class frmNewUnit
                    mdiUnit.Show()
                    Me.Close()
                Else
-                   GUI.GErrorMessage.Display(GDataGDGlobal.GD.Error, True)
+                   GUI.GErrorMessage.Display(GDataGDGlobal_definst.GD.Error, True)
                End If
 
            End With
@@ -95,7 +95,7 @@ Public Class frmNewUnit
 	Private Sub frmValidity_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
            ' This replaces the mask set in the designer, so the designer value has no effect at
            ' run time.
-           If GDataGDGlobal.GD.IsLongProductCode Then
+           If GDataGDGlobal_definst.GD.IsLongProductCode Then
                Me.mskCode.Mask = "AAAAA"
            Else
                Me.mskCode.Mask = "?"

@@ -368,12 +368,12 @@ Friend Class frmParamTicketList
         ReportFormula.Add("FUnit='" & GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(GGlobal.EMessageList.mdiTicketReport, ETicketReport.ETRUnit)) & "'")
         ReportFormula.Add("FNone='" & GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(GGlobal.EMessageList.mdiTicketReport, ETicketReport.ETRNone)) & "'")
         ReportFormula.Add("FEndSeason='" & GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(GGlobal.EMessageList.mdiTicketReport, ETicketReport.ETREndSeason)) & "'")
-        ReportFormula.Add("FDUMinute='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GDeclaration.EMessageList.DurationUnit, GDeclaration.EDurationUnit.EDUMinute)) & "'")
-        ReportFormula.Add("FDUHour='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GDeclaration.EMessageList.DurationUnit, GDeclaration.EDurationUnit.EDUHour)) & "'")
-        ReportFormula.Add("FDUDay='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GDeclaration.EMessageList.DurationUnit, GDeclaration.EDurationUnit.EDUDay)) & "'")
-        ReportFormula.Add("FDUWeek='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GDeclaration.EMessageList.DurationUnit, GDeclaration.EDurationUnit.EDUWeek)) & "'")
-        ReportFormula.Add("FDUMonth='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GDeclaration.EMessageList.DurationUnit, GDeclaration.EDurationUnit.EDUMonth)) & "'")
-        ReportFormula.Add("FDUYear='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GDeclaration.EMessageList.DurationUnit, GDeclaration.EDurationUnit.EDUYear)) & "'")
+        ReportFormula.Add("FDUMinute='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GGlobal.EMessageList.DurationUnit, GData.GDeclaration.ERefUnit.ERUMinute)) & "'")
+        ReportFormula.Add("FDUHour='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GGlobal.EMessageList.DurationUnit, GData.GDeclaration.ERefUnit.ERUHour)) & "'")
+        ReportFormula.Add("FDUDay='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GGlobal.EMessageList.DurationUnit, GData.GDeclaration.ERefUnit.ERUDay)) & "'")
+        ReportFormula.Add("FDUWeek='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GGlobal.EMessageList.DurationUnit, GData.GDeclaration.ERefUnit.ERUWeek)) & "'")
+        ReportFormula.Add("FDUMonth='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GGlobal.EMessageList.DurationUnit, GData.GDeclaration.ERefUnit.ERUMonth)) & "'")
+        ReportFormula.Add("FDUYear='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GGlobal.EMessageList.DurationUnit, GData.GDeclaration.ERefUnit.ERUYear)) & "'")
         ReportFormula.Add("FGH1Company='" & UI.Company.Name.VBtoCR & " (" & UI.Company.Code.VBtoCR & ")'")
         ReportFormula.Add("FPrintable='" & GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(GGlobal.EMessageList.mdiTicketReport, ETicketReport.ETRPrintable)) & "'")
         ReportFormula.Add("FDuplicate='" & GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(GGlobal.EMessageList.mdiTicketReport, ETicketReport.ETRDuplicate)) & "'")
@@ -462,9 +462,9 @@ Friend Class frmParamTicketList
         TIK.Formulas(10) = "FYes='" & GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(GGlobal.EMessageList.mdiLinkTicketReport, ELinkTicketReport.ELTRYes)) & "'"
         TIK.Formulas(11) = "FPFCopyRight='" & GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(GGlobal.EMessageList.mdiTicketReport, ETicketReport.ERCopyRight)) & "'"
         TIK.Formulas(12) = "FGH1Company='" & UI.Company.Name.VBtoCR & " (" & UI.Company.Code.VBtoCR & ")'"
-        TIK.Formulas(13) = "FMandatory='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GGlobal.EMessageList.LinkTicketType, GDeclaration.ELinkTicketType.ELTTMandatory)) & "'"
-        TIK.Formulas(14) = "FRecommended='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GGlobal.EMessageList.LinkTicketType, GDeclaration.ELinkTicketType.ELTTRecommended)) & "'"
-        TIK.Formulas(15) = "FOptional='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GGlobal.EMessageList.LinkTicketType, GDeclaration.ELinkTicketType.ELTTOptional)) & "'"
+        TIK.Formulas(13) = "FMandatory='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GGlobal.EMessageList.LinkTicketType, GData.GDeclaration.ELinkTicketType.ELTTMandatory)) & "'"
+        TIK.Formulas(14) = "FRecommended='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GGlobal.EMessageList.LinkTicketType, GData.GDeclaration.ELinkTicketType.ELTTRecommended)) & "'"
+        TIK.Formulas(15) = "FOptional='" & GBasicGBGlobal_definst.GB.VBtoCR(GDataGDGlobal_definst.GD.MMessage.FindMessage(GGlobal.EMessageList.LinkTicketType, GData.GDeclaration.ELinkTicketType.ELTTOptional)) & "'"
         ' A report selection formula rather than SQL. MakeReportFilter gives it the same criteria
         ' as the on-screen list.
         TIK.SelectionFormula = "{LTicket.CompanyCode} " & UI.Company.ConfigCodeToSQLEgal(True) & MakeReportFilter()

@@ -114,11 +114,11 @@ Partial Friend Class mdiCashDesk
 
                 ' If neither the 3-screen nor the 4-screen option is checked, the mode is Unique.
                 If optAutomatDisplayMode3Screen.Checked Then
-                    CashDesk.AutomatDisplayMode = GData.GDeclaration.EAutomatDisplayMode._3Screens
+                    CashDesk.AutomatDisplayMode = GData.GDeclaration.EAutomatDisplayMode.ThreeScreen
                 ElseIf optAutomatDisplayMode4Screen.Checked Then
-                    CashDesk.AutomatDisplayMode = GData.GDeclaration.EAutomatDisplayMode._4Screens
+                    CashDesk.AutomatDisplayMode = GData.GDeclaration.EAutomatDisplayMode.FourScreen
                 Else
-                    CashDesk.AutomatDisplayMode = GData.GDeclaration.EAutomatDisplayMode.Unique
+                    CashDesk.AutomatDisplayMode = GData.GDeclaration.EAutomatDisplayMode.SingleScreen
                 End If
 
                 CashDesk.AutomatDisplayTermAmount.Value = (chkDisplayTermAmount.CheckState = System.Windows.Forms.CheckState.Checked)
@@ -215,7 +215,7 @@ Partial Friend Class mdiCashDesk
                 KeyCode.Value = GComboACC.BoundText
                 result = UpgradeSupport.GDataGDGlobal_definst.GD.FindCashDesk(GGlobal.UI.Company.Code, KeyCode, CashDeskKey)
                 If result = True Then
-                    result = CashDesk.LinkMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.gcAccounting), False)
+                    result = CashDesk.LinkMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.ETDAccountingData), False)
                 End If
             End If
 
@@ -223,7 +223,7 @@ Partial Friend Class mdiCashDesk
                 KeyCode.Value = GComboPartAccInv.BoundText
                 result = UpgradeSupport.GDataGDGlobal_definst.GD.FindCashDesk(GGlobal.UI.Company.Code, KeyCode, CashDeskKey)
                 If result = True Then
-                    result = CashDesk.LinkMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.gcAccounting), False)
+                    result = CashDesk.LinkMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.ETDAccountingData), False)
                 End If
             End If
 
@@ -341,11 +341,11 @@ Partial Friend Class mdiCashDesk
                 If CashDesk.FindMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.gcGreenLine)) = True Then
                     GComboDG.BoundText = CashDeskKey.Code.Value
                 End If
-                If CashDesk.FindMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.gcAccounting)) = True Then
+                If CashDesk.FindMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.ETDAccountingData)) = True Then
                     GComboACC.BoundText = CashDeskKey.Code.Value
                 End If
 
-                If CashDesk.FindMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.gcAccounting)) = True Then
+                If CashDesk.FindMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.ETDAccountingData)) = True Then
                     Me.GComboPartAccInv.BoundText = CashDeskKey.Code.Value
                 End If
 
@@ -390,9 +390,9 @@ Partial Friend Class mdiCashDesk
                 optAutomatDisplayMode4Screen.Enabled = Not GGlobal.UI.Company.Allow("SDTAControl")
 
                 Select Case CashDesk.AutomatDisplayMode
-                    Case GData.GDeclaration.EAutomatDisplayMode._3Screens
+                    Case GData.GDeclaration.EAutomatDisplayMode.ThreeScreen
                         optAutomatDisplayMode3Screen.Checked = True
-                    Case GData.GDeclaration.EAutomatDisplayMode._4Screens
+                    Case GData.GDeclaration.EAutomatDisplayMode.FourScreen
                         If optAutomatDisplayMode4Screen.Enabled Then
                             optAutomatDisplayMode4Screen.Checked = True
                         Else

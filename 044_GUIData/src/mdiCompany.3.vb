@@ -273,7 +273,7 @@ Partial Friend Class mdiCompany
 
 		Me.lblLogo.Text = MMessage.FindMessage(MyDomain, 42)
 
-		Me.CmdPrint.Text = GUIGlobal.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint)
+		Me.CmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint)
 		dt = MMessage.FindMessage(MyDomain, 44)
 
 		Me.TDBGridIBAN.Columns(0).Caption = MMessage.FindMessage(MyDomain, 105)
@@ -526,7 +526,7 @@ Partial Friend Class mdiCompany
 		stSQL = "SELECT DISTINCT Code, CompanyCode, Label"
 		stSQL = stSQL & " FROM MoreInfo"
 		' The discount list is limited to the system info list of the RabateSales type.
-		stSQL = stSQL & " WHERE InfoListCode" & New GBasic.GBString(GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.RabateSales).Code).VBtoSQLEgal
+		stSQL = stSQL & " WHERE InfoListCode" & New GBasic.GBString(GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysSaleDiscount).Code).VBtoSQLEgal
 
 		Me.cmbFreeBookSaleDiscount.SetItemList(GData.GGData.MakeItemList(True, Me.Company.IsOtherConfigSuppliers, stSQL, "Code", "CompanyCode", "Label"))
 

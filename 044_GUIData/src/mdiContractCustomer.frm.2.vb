@@ -184,19 +184,19 @@ Partial Friend Class mdiContractCustomer
     ''' </summary>
     Private Function isRideContractOk() As Boolean
         If Simple Then
-            If String.IsNullOrEmpty(GEComboDiscountType.BoundText) OrElse CInt(GEComboDiscountType.BoundText) = EContractCUType.None Then
+            If String.IsNullOrEmpty(GEComboDiscountType.BoundText) OrElse CInt(GEComboDiscountType.BoundText) = EContractCUType.ECCUTNone Then
                 Return True
             End If
             ' Reached only with a non-empty BoundText that is not None, and it must hold the
             ' numeric enum value for this conversion.
             Select Case CType(GEComboDiscountType.BoundText, EContractCUType)
-                Case EContractCUType.Campaign, EContractCUType.GroupInvoice, EContractCUType.RideContract
+                Case EContractCUType.Campaign, EContractCUType.GroupInvoice, EContractCUType.ECCUTRideContract
                     Return False
             End Select
         Else
             For Each contract As GContractCustomer In Contracts
                 Select Case contract.ContractType
-                    Case EContractCUType.Campaign, EContractCUType.GroupInvoice, EContractCUType.RideContract
+                    Case EContractCUType.Campaign, EContractCUType.GroupInvoice, EContractCUType.ECCUTRideContract
                         Return False
                 End Select
             Next
@@ -430,12 +430,12 @@ Partial Friend Class mdiContractCustomer
         GComboAct.SetItemList(GGData.MakeItemList(True, GGlobal.UI.Company.IsOtherConfigSuppliers, sSQL, "Code", "CompanyCode", "Label"))
 
         GComboNat.SetItemList(GInfoList.MakeSystemItemList(GGlobal.UI.Company, EInfoListType.Nature))
-        GComboType.SetItemList(GInfoList.MakeSystemItemList(GGlobal.UI.Company, EInfoListType.CustomerType))
-        GComboDateOfPayment.SetItemList(GInfoList.MakeSystemItemList(GGlobal.UI.Company, EInfoListType.DateOfPayment))
+        GComboType.SetItemList(GInfoList.MakeSystemItemList(GGlobal.UI.Company, EInfoListType.ESysContractCustomerType))
+        GComboDateOfPayment.SetItemList(GInfoList.MakeSystemItemList(GGlobal.UI.Company, EInfoListType.ESysDateOfPayment))
         ' The dunning date is chosen from the same list as the date of payment.
-        GcomboDunningDate.SetItemList(GInfoList.MakeSystemItemList(GGlobal.UI.Company, EInfoListType.DateOfPayment))
-        GComboDateOfPaymentType.SetItemList(GInfoList.MakeSystemItemList(GGlobal.UI.Company, EInfoListType.DateOfPaymentType))
-        GComboBillingPeriod.SetItemList(GInfoList.MakeSystemItemList(GGlobal.UI.Company, EInfoListType.BillingPeriod))
+        GcomboDunningDate.SetItemList(GInfoList.MakeSystemItemList(GGlobal.UI.Company, EInfoListType.ESysDateOfPayment))
+        GComboDateOfPaymentType.SetItemList(GInfoList.MakeSystemItemList(GGlobal.UI.Company, EInfoListType.ESysDateOfPaymentType))
+        GComboBillingPeriod.SetItemList(GInfoList.MakeSystemItemList(GGlobal.UI.Company, EInfoListType.ESysBillingPeriod))
         GComboDefaultPayment.SetItemList(GData.GPaymentType.MakeItemList(GGlobal.UI.Company, GGlobal.UI.Company.IsOtherConfigSuppliers))
         sSQL = "SELECT Code, CompanyCode, Label"
         sSQL = sSQL & " FROM TGroup "
@@ -512,7 +512,7 @@ Partial Friend Class mdiContractCustomer
         sSQL = sSQL & " ORDER BY Code,CompanyCode"
 
         ' None clears and locks the contract choice.
-        If GEComboDiscountType.BoundText = CStr(EContractCUType.None) Then
+        If GEComboDiscountType.BoundText = CStr(EContractCUType.ECCUTNone) Then
             GComboContract.Text = ""
             GComboContract.GEnabled = False
         Else
@@ -520,7 +520,7 @@ Partial Friend Class mdiContractCustomer
             ' Only the Contract type reads the Contract table directly. Other types get their list
             ' from the component registered for that type, given the same query. When no component
             ' is found, the list keeps its previous items.
-            If GEComboDiscountType.BoundText = CStr(EContractCUType.Contract) Then
+            If GEComboDiscountType.BoundText = CStr(EContractCUType.ECCUTContract) Then
                 GComboContract.SetItemList(GGData.MakeItemList(True, GGlobal.UI.Company.IsOtherConfigSuppliers, sSQL, "Code", "CompanyCode", "Label"))
             Else
                 Dim comp As GAbstractGDCComponent
@@ -532,7 +532,7 @@ Partial Friend Class mdiContractCustomer
         End If
 
         'GcmbRideContract
-        Dim cRideCont As GAbstractGDCComponent = GDataGDGlobal_definst.GD.GetGDCComponentFromEnum(EContractCUType.RideContract)
+        Dim cRideCont As GAbstractGDCComponent = GDataGDGlobal_definst.GD.GetGDCComponentFromEnum(EContractCUType.ECCUTRideContract)
         If cRideCont IsNot Nothing Then
             GcmbRideContract.SetItemList(cRideCont.MakeItemList(True, GGlobal.UI.Company.IsOtherConfigSuppliers, sSQL, "Code", "CompanyCode", "Label"))
         End If

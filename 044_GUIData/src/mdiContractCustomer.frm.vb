@@ -18,7 +18,7 @@ Partial Friend Class mdiContractCustomer
         Dim CustomerContract As GData.GContractCustomer
 
         AllowUpd = UI.Cashier.Allow("SGDContractCustomerUpd")
-        GMdiMainForm.Cursor = System.Windows.Forms.Cursors.WaitCursor
+        mdiMainForm.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
         ' Exactly one contract gives the full single-customer view. Zero or several contracts give
         ' the multi view, where only the codes list is filled.
@@ -254,7 +254,7 @@ Partial Friend Class mdiContractCustomer
 
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
 
-        GMdiMainForm.Cursor = System.Windows.Forms.Cursors.Default
+        mdiMainForm.Cursor = System.Windows.Forms.Cursors.Default
 
     End Sub
 
@@ -430,13 +430,13 @@ Partial Friend Class mdiContractCustomer
         On Error GoTo 0
 
         ' The key is removed only if present, so closing twice does not fail.
-        If (GMdiMainForm.MDIs.Contains(MDIKey)) Then
-            GMdiMainForm.MDIs.Remove(MDIKey)
+        If (mdiMainForm.MDIs.Contains(MDIKey)) Then
+            mdiMainForm.MDIs.Remove(MDIKey)
         End If
 
         ' The customer list is reopened only when no other window of this type is still open.
         If (UI.ReturnList) Then
-            If (Not (GMdiMainForm.IsOpen(Me.GetType))) Then
+            If (Not (mdiMainForm.IsOpen(Me.GetType))) Then
                 Me.Hide()
                 Call ShowFormList(GetType(GUIData.frmContractCustomerList))
             End If

@@ -7,6 +7,17 @@ Imports GData.GDeclaration
 Imports GUI.GConstantes
 
 Partial Friend Class mdiInfoList
+	' Global messages (GTranslator.GetGlobalMessage) of the form's captions and buttons.
+	Private Const CMListReadOnly_USRI As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly
+	Private Const CMHelp_USRI As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp
+	Private Const CMCancel_USRI As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel
+	Private Const CMOK_USRI As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUOK
+	Private Const CMCode_USRI As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUCode
+	Private Const CMCompanyCode_USRI As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode
+	Private Const CMLabel_USRI As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGULabel
+	Private Const CMNew_USRI As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUNew
+	Private Const CMOpen_USRI As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUOpen
+	Private Const CMDelete_USRI As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUDelete
 
 	''' <summary>
 	''' The caller sets these keys before Load. They select both the list and its entries.

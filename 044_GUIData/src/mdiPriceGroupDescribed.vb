@@ -800,7 +800,7 @@ NotAccess:
         End If
         GCalculate.Hide()
 
-        If GGlobal.UI.ReturnList() AndAlso Not GGlobal.mdiMainForm.IsOpen(Me.GetType()) Then
+        If GGlobal.UI.ReturnList AndAlso Not GGlobal.mdiMainForm.IsOpen(Me.GetType()) Then
             Me.Hide()
             GGlobal.ShowFormList(GetType(frmPriceGroupList))
         End If

@@ -673,7 +673,7 @@ err_cmdDeleteText_Click:
             ' gDONE. While it still waits for Tsk printing, polling goes on until the time limit.
             If GDeviceGDevGlobal_definst.GDev.FindRequestInProcess((Request.CashDeskCode), (Request.Code), (Request.LocalPrinterCode), (Request.DistantPrinterCode), Request) Then
                 If Not Request.WaitForTskPrinting Then
-                    If Request.Status = GDeclaration.ERequestStatus.ERSSuccess Then
+                    If Request.Status = GDevice.GDeclaration.ERequestStatus.ERSSuccess Then
                         Return (True)
                     Else
                         Return (False)

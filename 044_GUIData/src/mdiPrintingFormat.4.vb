@@ -436,7 +436,7 @@ Partial Friend Class mdiPrintingFormat
 
 			'UPGRADE_WARNING: Couldn't resolve default property of object TXT.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 			If Not IsNumeric(TXT.Value(i, TL_WritingDirection)) Then
-				lTmp = EFieldWritingDirection.EFWDLeftToRight
+				lTmp = GDevice.GDeclaration.EFieldWritingDirection.EFWDLeftToRight
 			Else
 				lTmp = CInt(TXT.Value(i, TL_WritingDirection))
 			End If
@@ -613,7 +613,7 @@ Partial Friend Class mdiPrintingFormat
 
 			'UPGRADE_WARNING: Couldn't resolve default property of object BAR.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 			If Not IsNumeric(BAR.Value(i, BL_WritingDirection)) Then
-				lTmp = EFieldWritingDirection.EFWDLeftToRight
+				lTmp = GDevice.GDeclaration.EFieldWritingDirection.EFWDLeftToRight
 			Else
 				'UPGRADE_WARNING: Couldn't resolve default property of object BAR.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 				lTmp = CInt(BAR.Value(i, BL_WritingDirection))

@@ -147,6 +147,17 @@ Partial Friend Class mdiPrintingFormat
 	Const CBARSENS As Short = 7
 	Const CBARFORMAT As Short = 8
 	Const CBARSTYLE As Short = 9
+	' The same BAR columns, as the bar-code zone save names them.
+	Const BL_Label As Short = CBARLABEL
+	Const BL_XPos As Short = CBARXPOS
+	Const BL_YPos As Short = CBARYPOS
+	Const BL_InfoCode As Short = CBARINFO
+	Const BL_Info As Short = CBARTEXT
+	Const BL_XDim As Short = CBARXDIM
+	Const BL_YDim As Short = CBARYDIM
+	Const BL_WritingDirection As Short = CBARSENS
+	Const BL_Format As Short = CBARFORMAT
+	Const BL_Style As Short = CBARSTYLE
     Public BAR As New GUI.GXArray
 	' usage of OCAR: (col, j)
 	Const OCARACT As Short = 0

@@ -19,6 +19,14 @@ Imports GUI.GDeclaration.EGGUIDglobalMessages
 Friend Class mdiReceipt
 	Inherits System.Windows.Forms.Form
 	Public Receipt As Boolean 'True -> receipt; False -> duplicate
+	' Global messages (GTranslator.GetGlobalMessage) of the receipt grids' captions and buttons.
+	Private Const EMNLNCompany As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUColCompanyCode
+	Private Const ELSAddButton As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUAdd
+	Private Const ELSDeleteButton As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUDelete
+	Private Const EMNLReadOnly As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUReadOnly
+	Private Const EMNLValid As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUOK
+	Private Const EMNLCancelButton As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel
+	Private Const EMNLHelpButton As GUI.GDeclaration.EGGUIDglobalMessages = GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp
 	Dim MDIKey As String
 	Dim Modify As Boolean
 	Const REC As Short = 0

@@ -249,7 +249,7 @@ ErrHandler:
                     Else
                         t.Calendar_CompanyCode.Value = ""
                         t.Calendar_Type.Value = GData.GDeclaration.EValidityCalendarType.VCT_Unknown
-                        t.SaleValidityRule = GData.GDeclaration.ESaleValidityRule.SVTR_None
+                        t.SaleValidityRule = GData.GDeclaration.ESaleValidityRule.ESVRNone
                     End If
                 End If
                 If (chkMultPrice.Checked = True) Or Simple Then
@@ -287,7 +287,7 @@ ErrHandler:
                 If (chkMultRetraining.Checked = True) Or Simple Then
                     t.CRetraining.Value = chkRetraining.CheckState = CheckState.Checked
                     ' The retraining type is reset whenever the retraining flag is written.
-                    t.CRetrainingType = GData.GDeclaration.ERetrainingType.RT_Unknown
+                    t.CRetrainingType = GData.GDeclaration.ERetrainingType.Undefined
                 End If
                 If (chkMultCDuplicate.Checked = True) Or Simple Then
                     t.CDuplicate.Value = chkCDuplicate.Checked
@@ -370,7 +370,7 @@ ErrHandler:
                 End If
 
                 If (((chkMultPrint.Checked = True) Or Simple) And NoError And TabPrintLoaded) Then
-                    NoError = StoreFormats(t, GData.GDeclaration.EPFType.PFT_Sale)
+                    NoError = StoreFormats(t, GData.GDeclaration.EPFType.EPFTSale)
                 End If
 
                 If (((chkMultCSupport.Checked = True) Or Simple) And NoError And TabCancelLoaded) Then
@@ -378,7 +378,7 @@ ErrHandler:
                 End If
 
                 If (((chkMultCPrint.Checked = True) Or Simple) And NoError And TabCancelLoaded) Then
-                    NoError = StoreFormats(t, GData.GDeclaration.EPFType.PFT_Cancel)
+                    NoError = StoreFormats(t, GData.GDeclaration.EPFType.EPFTCancel)
                 End If
 
                 ' Refund, reload and permission settings are applied only when the access

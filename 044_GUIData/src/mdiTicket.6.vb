@@ -201,22 +201,22 @@ Partial Friend Class mdiTicket
 
             'Store the Supports
             If ((chkMultSupport.Checked = True) Or (Simple)) And (NoError = True) And (TabPrintLoaded = True) Then
-                NoError = StoreSupports(o, ETicketSupportType.tstPrint)
+                NoError = StoreSupports(o, ETicketSupportType.ETSTSale)
             End If
 
             'Store the Formats
             If (chkMultPrint.Checked = True Or Simple) And (NoError = True) And (TabPrintLoaded = True) Then
-                NoError = StoreFormats(o, EPFType.pfPrint)
+                NoError = StoreFormats(o, EPFType.EPFTSale)
             End If
 
             'Store the CSupports
             If ((chkMultCSupport.Checked = True) Or (Simple)) And (NoError = True) And (TabCancelLoaded = True) Then
-                NoError = StoreSupports(o, ETicketSupportType.tstCPrint)
+                NoError = StoreSupports(o, ETicketSupportType.ETSTCancel)
             End If
 
             'Store the CFormats
             If (chkMultCPrint.Checked = True Or Simple) And (NoError = True) And (TabCancelLoaded = True) Then
-                NoError = StoreFormats(o, EPFType.pfCPrint)
+                NoError = StoreFormats(o, EPFType.EPFTCancel)
             End If
 
             ' Refund, reload and permission settings are written only after the access control tab
@@ -281,11 +281,11 @@ Partial Friend Class mdiTicket
                             o.PaylaterContractRefund_CompanyCode.Value = gcmbPaylaterContractRefund.GetSelectedSuffix
                         End If
                     Else
-                        o.PaylaterContractOver_Type = GDeclaration.ETicketPaylaterContractType.ptNone
+                        o.PaylaterContractOver_Type = GData.GDeclaration.ETicketPaylaterContractType.ETPCTNone
                         o.PaylaterContractOver_Code.Value = ""
                         o.PaylaterContractOver_CompanyCode.Value = ""
 
-                        o.PaylaterContractRefund_Type = GDeclaration.ETicketPaylaterContractType.ptNone
+                        o.PaylaterContractRefund_Type = GData.GDeclaration.ETicketPaylaterContractType.ETPCTNone
                         o.PaylaterContractRefund_Code.Value = ""
                         o.PaylaterContractRefund_CompanyCode.Value = ""
                     End If

@@ -47,7 +47,7 @@ Partial Friend Class mdiTicket
 
             GComboTax.SelectItemByCodeAndSuffix(ParamTicket.TaxCode.Value, ParamTicket.Tax_CompanyCode.Value)
             ' Tax can be edited only when the company uses tax, even for the owner.
-            GComboTax.GEnabled = (IsOwner And Simple) And GGlobal.UI.Company.UseTax.Value()
+            GComboTax.GEnabled = (IsOwner And Simple) And GGlobal.UI.Company.UseTax.Value
 
             'Init Price Mode
             If ParamTicket.PriceMode = GData.GDeclaration.ETicketPriceMode.ETPMAutomaticPrice Then
@@ -314,7 +314,7 @@ Partial Friend Class mdiTicket
 
                 mskMaxUnit.GEnabled = (IsOwner And Simple)
 
-                GComboTax.GEnabled = (IsOwner And Simple) And GGlobal.UI.Company.UseTax.Value()
+                GComboTax.GEnabled = (IsOwner And Simple) And GGlobal.UI.Company.UseTax.Value
                 GComboTax.SelectItemByCodeAndSuffix(.TaxCode.Value, .Tax_CompanyCode.Value) 'Tax Code
 
                 'Init Price Mode

@@ -148,7 +148,7 @@ Public Class GB2CCustomerService
         view.HeadingId = client.Heading_ListCode.Value.Trim()
         view.LastName = client.Name.Value.Trim()
         view.FirstName = client.SurName.Value.Trim()
-        view.BirthDateUnknown = client.BirthDate.DateIsNull()
+        view.BirthDateUnknown = client.BirthDate.Value <= GGlobal.UnknownDate
         If Not view.BirthDateUnknown Then view.BirthDate = client.BirthDate.Value
         view.NationalityId = client.Nationality_ListCode.Value.Trim()
         view.Address1 = client.Address1.Value.Trim()
@@ -196,7 +196,7 @@ Public Class GB2CCustomerService
         client.Name.Value = If(view.LastName, "")
         client.SurName.Value = If(view.FirstName, "")
         If view.BirthDateUnknown Then
-            client.BirthDate.SetDateNull()
+            client.BirthDate.Value = GGlobal.UnknownDate
         Else
             client.BirthDate.Value = view.BirthDate
         End If

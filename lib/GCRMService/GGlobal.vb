@@ -47,6 +47,12 @@ Friend Module GGlobal
     End Function
 
     ''' <summary>
+    ''' The date stored for a date not known: DallaBex's views read every date up to 1900-01-01 as
+    ''' none (GReplaceDateNullByNull), and its readers of clients and orders take no NULL date.
+    ''' </summary>
+    Friend ReadOnly UnknownDate As New Date(1900, 1, 1)
+
+    ''' <summary>
     ''' A new code of this cash desk: its two-character code and the next counter on seven digits
     ''' (desk AB after 41 gives AB0000042), as DallaBex numbers clients, families and orders.
     ''' </summary>

@@ -120,7 +120,7 @@ Public Class GOrderService
             view.B2BCustomerId = GBasic.GGBasic.FormatId(order.ContractCustomer_CompanyCode.Value.Trim(), order.ContractCustomer_Code.Value.Trim())
         End If
         view.DeliveryMode = If(order.SendToHome.Value, OrderDeliveryModeEnum.DELIVERY, OrderDeliveryModeEnum.COLLECT)
-        view.DeliveryDateUnknown = order.ExpectedSaleDate.DateIsNull()
+        view.DeliveryDateUnknown = order.ExpectedSaleDate.Value <= GGlobal.UnknownDate
         If Not view.DeliveryDateUnknown Then view.DeliveryDate = order.ExpectedSaleDate.Value
         view.LocationId = order.SaleCashDeskModel.Value.Trim()
         view.Address1 = order.Address1.Value.Trim()
@@ -146,7 +146,7 @@ Public Class GOrderService
         order.ContractCustomer_Code.Value = If(String.IsNullOrEmpty(view.B2BCustomerId), "", GBasic.GGBasic.GetCodeFromId(view.B2BCustomerId).Value)
         order.SendToHome.Value = (view.DeliveryMode = OrderDeliveryModeEnum.DELIVERY)
         If view.DeliveryDateUnknown Then
-            order.ExpectedSaleDate.SetDateNull()
+            order.ExpectedSaleDate.Value = GGlobal.UnknownDate
         Else
             order.ExpectedSaleDate.Value = view.DeliveryDate
         End If

@@ -115,4 +115,47 @@ Namespace GWSDTACommon
             End Set
         End Property
     End Class
+    Partial Public Class NotTimePeriodNode
+
+        <System.Xml.Serialization.XmlIgnoreAttribute()> _
+        Public ReadOnly Property TimePeriodId() As String
+            Get
+                Return Me.OperandID
+            End Get
+        End Property
+    End Class
+
+    Partial Public Class OrTimePeriodNode
+
+        <System.Xml.Serialization.XmlIgnoreAttribute()> _
+        Public ReadOnly Property TimePeriod1Id() As String
+            Get
+                Return Me.Operand1ID
+            End Get
+        End Property
+
+        <System.Xml.Serialization.XmlIgnoreAttribute()> _
+        Public ReadOnly Property TimePeriod2Id() As String
+            Get
+                Return Me.Operand2ID
+            End Get
+        End Property
+    End Class
+
+    Partial Public Class AndTimePeriodNode
+
+        <System.Xml.Serialization.XmlIgnoreAttribute()> _
+        Public ReadOnly Property TimePeriod1Id() As String
+            Get
+                Return Me.Operand1ID
+            End Get
+        End Property
+
+        <System.Xml.Serialization.XmlIgnoreAttribute()> _
+        Public ReadOnly Property TimePeriod2Id() As String
+            Get
+                Return Me.Operand2ID
+            End Get
+        End Property
+    End Class
 End Namespace

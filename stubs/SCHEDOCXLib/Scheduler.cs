@@ -167,6 +167,8 @@ namespace AxSCHEDOCXLib
         public string get_TBEnd(int Index) => TBEnd[Index];
         public void set_TBEnd(int Index, string Value) { TBEnd[Index] = Value; }
         public void set_TBBeg(int Index, string Value) { TBBeg[Index] = Value; }
+        public string get_TBBeg(int Index) => TBBeg[Index];
+        public bool get_TBIsEmpty(int Index) => TBIsEmpty[Index];
         public int get_TBResource(int Index) => TBResource[Index];
         public void set_TBResource(int Index, int Value) { TBResource[Index] = Value; }
         public void set_TBDelete(int Index, int Value) { TBDelete[Index] = Value; }

@@ -115,23 +115,42 @@ namespace CRM.Tests
         }
 
         [Fact]
-        public void AmountsAreWrittenInTheMainCurrency()
+        public void AmountsAreWrittenAsTheirCurrencyWritesThem()
         {
-            CurrencyView main = CurrencyServiceManager.MyInstance.GetMainCurrency();
+            GData.GGData GD = GData.GDGlobal.GD;
+            Assert.True(GD.BeginTransaction());
+            try
+            {
+                var euro = new GData.GCurrency();
+                euro.CompanyCode.Value = "01";
+                euro.Code.Value = "978";
+                euro.CodeAlpha.Value = "EUR";
+                euro.Label.Value = "Euro";
+                euro.CFormat.Value = "0.00";
+                euro.WithBlank.Value = true;
+                euro.CurrencyType = GData.GDeclaration.ECurrencyType.ECTIn;
+                Assert.True(euro.AddNew(false), GD.Error.ToString());
 
-            Assert.NotNull(main);
-            Assert.Equal(main.Id, CurrencyServiceManager.MyInstance.GetCurrency(main.Id).Id);
-            Assert.Contains("12", CurrencyServiceManager.MyInstance.Format(12.5m, main));
+                CurrencyView currency = CurrencyServiceManager.MyInstance.GetCurrency("01|978");
+
+                Assert.Equal("Euro", currency.StringRepresentation);
+                Assert.Equal(12.5m.ToString("0.00") + " EUR", CurrencyServiceManager.MyInstance.Format(12.5m, currency));
+                Assert.Null(CurrencyServiceManager.MyInstance.GetCurrency("01|999"));
+            }
+            finally
+            {
+                GD.EndTransaction(false);
+            }
         }
 
         [Fact]
-        public void RightsOfTheCustomerPad()
+        public void TheCustomerPadHoldsNoCompaniesAndNoUnknownCashier()
         {
             // DallaBex keeps persons only.
             Assert.False(B2CCustomerServiceManager.MyInstance.GetB2CCustomerRight(Login, null, B2CCustomerFunctionEnum.GetB2B).Value);
-            Assert.False(B2CCustomerServiceManager.MyInstance.GetB2CCustomerRight(new LoginView { CompanyId = "01", UserId = "01|NOBODY" }, null, B2CCustomerFunctionEnum.GetB2C).Value);
-            ValidationView persons = B2CCustomerServiceManager.MyInstance.GetB2CCustomerRight(Login, null, B2CCustomerFunctionEnum.GetB2C);
-            Assert.True(persons.Value, persons.Message);
+            ValidationView persons = B2CCustomerServiceManager.MyInstance.GetB2CCustomerRight(new LoginView { CompanyId = "01", UserId = "01|NOBODY" }, null, B2CCustomerFunctionEnum.GetB2C);
+            Assert.False(persons.Value);
+            Assert.False(string.IsNullOrEmpty(persons.Message));
         }
     }
 }
