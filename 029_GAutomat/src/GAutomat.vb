@@ -183,7 +183,7 @@ Public Class ReadKCView
         If kcview.Status = CheckKCStatus.Success Then
             ' In DTA mode, a carrier with no layers gets no permission request and no layer
             ' scan. Init still runs with an empty list.
-            If Not (GSDControl.GAccessControl.CurrentAccessControlType = GSDControl.GAccessControl.AccessControlTypeEnum.DTA And _kcview.DataCarrier.Layers.Length = 0) Then
+            If Not (GSDControl.GAccessControl.CurrentAccessControlType = GSDControl.GAccessControl.AccessControlTypeEnum.DTA And _kcview.DataCarrier.Layers.Count = 0) Then
                 Dim response As GSDControl.PermissionResponseView = GSDControl.GAccessControl.CurrentAccessControl.GetKeycardPermissions(GGlobal.UI.CompanyCode.Value, _kcview.DataCarrier)
                 LoadPermissions(response, datetimeCheckValid)
                 CheckExistingLayers()
@@ -429,7 +429,7 @@ Public Class ReadKCView
                 End If
                 ticket = GData.GDataProxy.GetTicket(priceGroupKey, New GBasic.GTicketCodeUsage(permissionView.IssuerG7CompanyCode, permissionView.TicketCode, permissionView.TicketUsage))
                 ' Only tickets that have a pay-later contract type take part in pay-later.
-                If ticket.PaylaterContractOver_Type <> GData.GDeclaration.ETicketPaylaterContractType.None Then
+                If ticket.PaylaterContractOver_Type <> GData.GDeclaration.ETicketPaylaterContractType.ETPCTNone Then
                     If GGlobal.PayLaterFilter IsNot Nothing AndAlso Not GGlobal.PayLaterFilter.FindLinkTicket(ticket) Then
                         Continue For
                     End If
@@ -533,7 +533,7 @@ Public Class ReadKCView
             isFull = False
             dataCarrier = _kcview.DataCarrier
             ' A carrier without layers is treated as neither single-use nor full.
-            If dataCarrier IsNot Nothing AndAlso dataCarrier.Layers.Length > 0 Then
+            If dataCarrier IsNot Nothing AndAlso dataCarrier.Layers.Count > 0 Then
                 If GGlobal.bDTAMode Then
                     isSingleUse = dataCarrier.Descriptor.IsSingleUse
                 Else

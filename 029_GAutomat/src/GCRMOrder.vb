@@ -108,9 +108,9 @@ ErrorError:
         bOK = True
         ' An order still in the Nite table moves to Pay before its lines are marked. The in-memory
         ' WorkTable follows, so later Find calls use the new table.
-        If Order.WorkTable = EOrderWorkTable.EOrderNite Then
-            If Not Order.Transfer(EOrderWorkTable.EOrderPay, False) Then GoTo ErrorError
-            Order.WorkTable = EOrderWorkTable.EOrderPay
+        If Order.WorkTable = EOrderWorkTable.EOWTEdit Then
+            If Not Order.Transfer(EOrderWorkTable.EOWTCurrent, False) Then GoTo ErrorError
+            Order.WorkTable = EOrderWorkTable.EOWTCurrent
         End If
 
         For Each SInfo As GSaleInfo In GGlobal.SaleInfos
@@ -178,7 +178,7 @@ ErrorError:
 
         sot = saleope._OrderItem.Operation
 
-        sot.WorkTable = EOrderWorkTable.EOrderPay
+        sot.WorkTable = EOrderWorkTable.EOWTCurrent
         ' Marking the line as fully printed makes CheckSOOrder on another desk see a count
         ' mismatch and refuse the line.
         sot.RealNumberOfPrinted = sot.Quantity
@@ -240,11 +240,11 @@ ErrorError:
         reservationRef = New GBasic.GBString(reservationNumber)
         ' Order of the search matters. A match in Nite or Pay keeps the found Order (the branches
         ' are empty). Canceled and History end the lookup with their own status.
-        If Order.FindFromRef(EOrderWorkTable.EOrderNite, GGlobal.UI.CompanyCode, reservationRef) Then
-        ElseIf Order.FindFromRef(EOrderWorkTable.EOrderPay, GGlobal.UI.CompanyCode, reservationRef) Then
-        ElseIf Order.FindFromRef(EOrderWorkTable.EOrderCanceled, GGlobal.UI.CompanyCode, reservationRef) Then
+        If Order.FindFromRef(EOrderWorkTable.EOWTEdit, GGlobal.UI.CompanyCode, reservationRef) Then
+        ElseIf Order.FindFromRef(EOrderWorkTable.EOWTCurrent, GGlobal.UI.CompanyCode, reservationRef) Then
+        ElseIf Order.FindFromRef(EOrderWorkTable.EOWTCancel, GGlobal.UI.CompanyCode, reservationRef) Then
             Return GetReservationsStatus.ErrCanceled
-        ElseIf Order.FindFromRef(EOrderWorkTable.EOrderHistory, GGlobal.UI.CompanyCode, reservationRef) Then
+        ElseIf Order.FindFromRef(EOrderWorkTable.EOWTArchive, GGlobal.UI.CompanyCode, reservationRef) Then
             Return GetReservationsStatus.ErrAlreadyProduced
         Else
             ' The connection is checked again because it may have dropped during the searches. A
@@ -280,7 +280,7 @@ ErrorError:
         End If
 
         ' An order already in Pay is prepared for reprinting, and its reprint lines are used.
-        If Order.WorkTable = EOrderWorkTable.EOrderPay Then
+        If Order.WorkTable = EOrderWorkTable.EOWTCurrent Then
             If Not Order.PrepareOrderForReedition(True) Then
                 GGlobal.LogGError("Error PrepareOrderForReedition")
                 Return GetReservationsStatus.ErrProductNotFound
@@ -302,7 +302,7 @@ ErrorError:
 
         If orders.Count = 0 Then
             ' No lines remain. For an order in Pay this means everything was already produced.
-            If Order.WorkTable = EOrderWorkTable.EOrderPay Then
+            If Order.WorkTable = EOrderWorkTable.EOWTCurrent Then
                 Return GetReservationsStatus.ErrAlreadyProduced
             Else
                 Return GetReservationsStatus.ErrEmptyReservedOrder

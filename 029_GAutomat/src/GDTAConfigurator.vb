@@ -555,7 +555,7 @@ L0:
                 Case EAutPrinterType.EPTEvolisSB
                     .Param = "LPT1,"
                     '  dans GEvoSbt.ini on doit avoir sans le print, la section [GEvosb] et Port=integer et RotatePrint=Boolean et KDModel=EvoKDModel ONITCOLECTEUR COM3 = 1 KDGate=2 
-                    Dim GEvoSBIni As New GConfig
+                    Dim GEvoSBIni As New GBasic.GConfig
                     ' The Evolis SB settings go to GEvoSB.ini directly under LocalIni, not under
                     ' the season folder that CopyModelLocalIni writes to.
                     GEvoSBIni.Init(GB.GLocalPath & "\LocalIni\GEvoSB.ini")
@@ -696,13 +696,13 @@ L0:
     Private Shared Function GetAllSupports() As List(Of GData.GSupport)
         ' A missing company yields an empty list, so no supports are configured. Items whose
         ' support cannot be loaded are skipped one by one.
-        Dim company = GDataProxy.GetCompany(GD.CompanyCode)
+        Dim company = GData.GDataProxy.GetCompany(GD.CompanyCode)
         If company Is Nothing Then
             Return New List(Of GData.GSupport)
         End If
         Dim supports As New List(Of GData.GSupport)
         For Each item In GData.GSupport.MakeItemList(company, True)
-            Dim support = GDataProxy.GetSupport(New GCodeAndCompany(item.Code, item.Suffix))
+            Dim support = GData.GDataProxy.GetSupport(New GCodeAndCompany(item.Code, item.Suffix))
             If support IsNot Nothing Then
                 supports.Add(support)
             End If
@@ -820,8 +820,8 @@ L0:
         End If
 
         ' Forcer le G.C.
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
+        System.GC.Collect()
+        System.GC.WaitForPendingFinalizers()
     End Sub
 
     ''' <summary>

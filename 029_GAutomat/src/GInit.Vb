@@ -204,7 +204,7 @@ InitError:
         PrintSupportForExternal = Nothing
         ViewSupportForExternal = Nothing
         bKDDuoStandAlone = False
-        For Each PrintSupport In GData.GPrintSupport.GetSupports(GDevice.GDeclaration.SupportTypeEnum.EST_Printer)
+        For Each PrintSupport In GData.GPrintSupport.GetSupports(GDevice.GDeclaration.SupportTypeEnum.Print)
             If PrintSupport.Printer.PrinterTypeCode = GDevice.GDeclaration.EPrinterType.PTE_GraphKD Then
                 PrintSupportForExternal = PrintSupport
                 NumPortKd = CShort(Mid(Left(PrintSupport.Printer.Param, InStr(PrintSupport.Printer.Param, ",") - 1), 4))
@@ -217,7 +217,7 @@ InitError:
             End If
         Next PrintSupport
 
-        For Each PrintSupport In GData.GPrintSupport.GetSupports(GDevice.GDeclaration.SupportTypeEnum.EST_Printer)
+        For Each PrintSupport In GData.GPrintSupport.GetSupports(GDevice.GDeclaration.SupportTypeEnum.Print)
             If PrintSupport.Printer.PrinterTypeCode = GDevice.GDeclaration.EPrinterType.PTE_InternetPrinter _
                 AndAlso PrintSupport.PrinterSource.IsSwatchGloves Then
                 PrintSupportForExternal = PrintSupport
@@ -234,7 +234,7 @@ InitError:
             End If
         Next PrintSupport
 
-        For Each PrintSupport In GData.GPrintSupport.GetSupports(GDevice.GDeclaration.SupportTypeEnum.EST_Printer)
+        For Each PrintSupport In GData.GPrintSupport.GetSupports(GDevice.GDeclaration.SupportTypeEnum.Print)
             If PrintSupport.PrinterSource.IsSwatchGloves Then
                 PrintSupportForExternal = PrintSupport
                 ViewSupportForExternal = FindViewSupportForExternal()
@@ -406,7 +406,7 @@ ConnectError:
         Call CheckReloadExtension()
 
         If Not GSDControl.GAccessControl.CurrentAccessControl Is Nothing Then
-            If GSDControl.GAccessControl.CurrentAccessControl.IsAccessControlFeatureSupported(GSDControl.GAccessControl.AccessControlFeaturesEnum.ServerConnection) Then
+            If GSDControl.GAccessControl.CurrentAccessControl.IsAccessControlFeatureSupported(GSDControl.GAccessControl.AccessControlFeaturesEnum.CheckOnlineServer) Then
                 Dim CheckOnlineServerResultValue As GSDControl.ValidationView = Nothing
                 For i As Integer = 1 To 2
                     CheckOnlineServerResultValue = GSDControl.GAccessControl.CurrentAccessControl.CheckOnlineServer(MyCompany.Code.Value)
@@ -415,7 +415,7 @@ ConnectError:
                     End If
                 Next
                 If (CheckOnlineServerResultValue.Value = False) Then
-                    GB.Error.InitWithString("CheckOnlineServer: " & CheckOnlineServerResultValue.ErrorMessage, GBasic.GDeclaration.EErrorLevel.GERR_Error, Me.GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod.Name, "", "", 0, "")
+                    GB.Error.InitWithString("CheckOnlineServer: " & CheckOnlineServerResultValue.ErrorMessage, GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod.Name, "", "", 0, "")
                     GoTo InitSaleError
                 End If
             End If
@@ -504,7 +504,7 @@ InitSaleError:
 
         Call GB.DeleteFilesInDirectory(GB.GLocalPath & "\PRINT\INPROCESS", "*.*", Nothing)
         Call GB.DeleteFilesInDirectory(GB.GLocalPath & "\PRINT\WAIT", "*.*", Nothing)
-        If Not GDevice.GTskPrinting.StartTskPrinting(GDevice.GTskPrinting.StartModeEnum.EStart) Then
+        If Not GDevice.GTskPrinting.StartTskPrinting(GDevice.GTskPrinting.StartModeEnum.Normal) Then
             GoTo InitError
         End If
 

@@ -143,15 +143,15 @@ InitError:
     CardInfo.mvarCardType = CardType
 
     'Check Type of Card
-    If (CardType <> GData.GDeclaration.ECardType.ECT_UNLIMITED_CLUB) And _
-        (CardType <> GData.GDeclaration.ECardType.ECT_COUPON) Then
+    If (CardType <> GData.GDeclaration.ECardType.ECLUB) And _
+        (CardType <> GData.GDeclaration.ECardType.ECMQ) Then
       CheckMagCard = GDeclaration.ECheckMagCard.EMC_INVALID_CARD_TYPE
       Exit Function
     End If
 
     With CardInfo
       Select Case CardType
-        Case GData.GDeclaration.ECardType.ECT_UNLIMITED_CLUB
+        Case GData.GDeclaration.ECardType.ECLUB
           Dim GCRDRClub As GClub.GType
           Dim GCMCLM As GClub.GManagementModel
           GCRDRClub = CType(GC.MPrivateCard.Card, GClub.GType)
@@ -166,7 +166,7 @@ InitError:
           CardTotQuantity = GCRDRClub.TotQuantity
           CardMaxQuantity = GCMCLM.MaxQuantity
 
-        Case GData.GDeclaration.ECardType.ECT_COUPON
+        Case GData.GDeclaration.ECardType.ECMQ
           Dim GCRDRClub As GCMQ.GType
           Dim GCMCLM As GCMQ.GManagementModel
           GCRDRClub = CType(GC.MPrivateCard.Card, GCMQ.GType)
@@ -227,7 +227,7 @@ InitError:
 
     ' A coupon card allows one ticket only, keyed by the first ticket code joined with the first
     ' usage, e.g. "T10" and 2 give "T102". Other cards take every ticket of the price group.
-    If CardType = GData.GDeclaration.ECardType.ECT_COUPON Then
+    If CardType = GData.GDeclaration.ECardType.ECMQ Then
       If (MySaleParameter.TicketCodes.Count = 0) Or (MySaleParameter.TicketUsages.Count = 0) Then
         CheckMagCard = GDeclaration.ECheckMagCard.EMC_NO_VALID_TICKETS
         Exit Function

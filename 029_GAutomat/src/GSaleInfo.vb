@@ -1014,10 +1014,10 @@ Public Class GSaleInfo
         UpgradeSupport.GD.OrderNumberToEdit = SaleOpebase.OrderCode.Value
         UpgradeSupport.GD.DiscountRateToEdit = 0
 
-        PriceGroupSale = GDataProxy.GetPriceGroup(SaleOpebase.CompanyCode, SaleOpebase.PriceGroupCode)
+        PriceGroupSale = GData.GDataProxy.GetPriceGroup(SaleOpebase.CompanyCode, SaleOpebase.PriceGroupCode)
         ' A discount rate is sent only for a discount price group whose period matches the start
         ' date and whose price defines a discount.
-        If PriceGroupSale IsNot Nothing AndAlso PriceGroupSale.PGType = GData.GDeclaration.EPriceGroupType.EPGTypeDiscount Then
+        If PriceGroupSale IsNot Nothing AndAlso PriceGroupSale.PGType = GData.GDeclaration.EPriceGroupType.EPGDiscount Then
             PriceGroupPeriod = New GData.GPeriodType
             If PriceGroupSale.FindPeriodType(SaleOpebase.StartValidityDate, PriceGroupPeriod) Then
                 PriceSale = New GData.GPrice

@@ -534,7 +534,7 @@ Public Class GTicketInfo
         ' The deposit flag comes from the cash desk setting, not from the product.
         _Deposit = UI.CashDesk.AutomatForceDeposit.Value
 
-        If _Ticket.PriceMode <> GData.GDeclaration.ETicketPriceMode.IdAutomaticTicketPrice Then
+        If _Ticket.PriceMode <> GData.GDeclaration.ETicketPriceMode.ETPMAutomaticPrice Then
             LogError("Ticket price mode is not automatic " & PriceGroupTicketId)
             Return False
         End If
@@ -708,7 +708,7 @@ Public Class GTicketInfo
         If _priceCategory.Context = GDeclaration.EContext.EContextPayLater Then
             ticketPrice = _priceCategory.KCView.PayLaterData.Amount
         Else
-            If Not FindPriceMainTicket(_PriceGroup, _Ticket, _Usage, _StartValidityDate, quantity, ticketPrice) Then
+            If Not GDTA.FindPriceMainTicket(_PriceGroup, _Ticket, _Usage, _StartValidityDate, quantity, ticketPrice) Then
                 LogError("Ticket cannot be sold: no price " & PriceGroupTicketId)
                 Return False
             End If
@@ -727,7 +727,7 @@ Public Class GTicketInfo
 
             If Not caution Is Nothing Then
                 Dim CautionPrice As Double
-                If Not FindPriceLinkTicket(_PriceGroup, Nothing, 0, caution, caution.MinUnit, _StartValidityDate, quantity, 1, CautionPrice) Then
+                If Not GDTA.FindPriceLinkTicket(_PriceGroup, Nothing, 0, caution, caution.MinUnit, _StartValidityDate, quantity, 1, CautionPrice) Then
                     LogError("Ticket cannot be sold (caution has no price)" & PriceGroupTicketId)
                     Return False
                 End If
@@ -735,7 +735,7 @@ Public Class GTicketInfo
                 Dim TauxTVA As New GBDouble
                 ' The tax rate is looked up for the current time, not for the start validity date
                 ' used for the price.
-                FindTaxRate(caution.Tax_CompanyCode, caution.TaxCode, New GBDate(Now), TauxTVA)
+                UpgradeSupport.GD.FindTaxRate(caution.Tax_CompanyCode, caution.TaxCode, New GBDate(Now), TauxTVA)
                 _CautionPrice = CautionPrice
                 _CautionTaxRate = TauxTVA.Value
                 ' The main ticket deposit is added once, not multiplied by quantity.
@@ -920,7 +920,7 @@ Public Class GTicketInfo
                     Dim caution As GD.GTicket = MTicket.GetCaution(._SSupport.Support.Code.Value)
                     If Not caution Is Nothing Then
                         Dim CautionPrice As Double
-                        bStatus = FindPriceLinkTicket(_PriceGroup, Nothing, 0, caution, caution.MinUnit, _StartValidityDate, quantity, 1, CautionPrice)
+                        bStatus = GDTA.FindPriceLinkTicket(_PriceGroup, Nothing, 0, caution, caution.MinUnit, _StartValidityDate, quantity, 1, CautionPrice)
                         ' And binds tighter than Or: this fails when no price was found, or when
                         ' the price is positive and neither the card nor a payment terminal can
                         ' take it.
@@ -935,7 +935,7 @@ Public Class GTicketInfo
                         End If
 
                         Dim TauxTVA As New GBDouble
-                        FindTaxRate(caution.Tax_CompanyCode, caution.TaxCode, New GBDate(Now), TauxTVA)
+                        UpgradeSupport.GD.FindTaxRate(caution.Tax_CompanyCode, caution.TaxCode, New GBDate(Now), TauxTVA)
                         ._CautionPrice = CautionPrice
                         ._CautionTaxRate = TauxTVA.Value
                         ' Optional products keep their own prices but are never added to the
@@ -952,7 +952,7 @@ Public Class GTicketInfo
                 If Not ._FreeLink Then
                     ' tkt.TicketPrice()value stores the unit Price
                     ' Get Price for Usage = 1
-                    bStatus = FindPriceLinkTicket(_PriceGroup, _Ticket, _Usage, ._Ticket, ._Usage, _StartValidityDate, quantity, .LinkQuantity, ltPrice)
+                    bStatus = GDTA.FindPriceLinkTicket(_PriceGroup, _Ticket, _Usage, ._Ticket, ._Usage, _StartValidityDate, quantity, .LinkQuantity, ltPrice)
 
                     If Not bStatus Or ltPrice > 0 And Not ._bCustomerPay And Not bUseTPE Then
                         If Not bStatus Then
@@ -1016,7 +1016,7 @@ Public Class GTicketInfo
             ' MoreInfoPhotoControl wins, otherwise the last photo entry found is returned.
             If Not bMIPhoto Then
                 If MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.EMITPhoto Then
-                    bMIPhoto = MoreInfo.Code.Value = MoreInfoPhotoControl
+                    bMIPhoto = MoreInfo.Code.Value = GSDControlGSDGlobal_definst.GGSDC.MoreInfoPhotoControl
                     result = MoreInfo.Code.Value
                     mandatory = miOptional.Value
                 End If
@@ -1044,11 +1044,11 @@ Public Class GTicketInfo
         ' The rule picks which date the sale is checked against: the requested validity start, the
         ' computed validity end, or the current date and hour.
         Select Case _Ticket.SaleValidityRule
-            Case GData.GDeclaration.ESaleValidityRule.SVRStart
+            Case GData.GDeclaration.ESaleValidityRule.ESVRStartValidityDate
                 result = _Ticket.ValidateSale(d)
                 traceS = "StartValidityDate=" & d.Value
 
-            Case GData.GDeclaration.ESaleValidityRule.SVREnd
+            Case GData.GDeclaration.ESaleValidityRule.ESVREndValidityDate
                 ' If the end date cannot be computed or is null, result stays True and the sale is
                 ' allowed.
                 bStatus = _Ticket.CalculateStopValidityDateInPG(_PriceGroup, d, _Usage, dateS)

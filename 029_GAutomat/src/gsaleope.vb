@@ -634,7 +634,7 @@ Friend Class GSCashStateControl
         Dim FileNameT As String
         FileNameT = Me.mvarCompanyCode.Value + "-" + mvarUserCode.Value + "-" + mvarCashDeskModelCode.Value + "-" + Me.CashDeskCode.Value
 
-        If Me.mvarStatus = EStateControl.ESTC_CURRENT Then
+        If Me.mvarStatus = GSale.GDeclaration.ECashStateStatus.ECSSCurrent Then
             FileNameT = UpgradeSupport.GB.GPath + "\DB\" + Me.mvarCompanyCode.Value + "\" + FileNameT
         Else
             FileNameT = UpgradeSupport.GB.GPath + "\DB\" + Me.mvarCompanyCode.Value + "\" + mvarAccountingDate.DateFormatStringRevDB + "\" + FileNameT + "-" + CStr(Me.mvarPositionNumber)
@@ -649,7 +649,7 @@ Friend Class GSCashStateControl
     Public Function GetFileNameWithOutPath() As String
         Dim FileNameT As String
         FileNameT = Me.mvarCompanyCode.Value + "-" + mvarUserCode.Value + "-" + mvarCashDeskModelCode.Value + "-" + Me.CashDeskCode.Value
-        If Me.mvarStatus <> EStateControl.ESTC_CURRENT Then
+        If Me.mvarStatus <> GSale.GDeclaration.ECashStateStatus.ECSSCurrent Then
             FileNameT = FileNameT + "-" + CStr(Me.mvarPositionNumber)
         End If
         FileNameT = FileNameT + ".mdb"
