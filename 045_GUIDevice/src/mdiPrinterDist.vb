@@ -294,7 +294,7 @@ Partial Friend Class mdiPrinterDist
         End If
 
         Dim Config As New GBasic.GConfig
-        Config.Init(IO.Path.Combine(Connect, "INI\GSeason.ini"))
+        Config.Init(IO.Path.Combine(Connect, "Ini\GSeason.ini"))
         Dim strCodeSeason As String = ""
         Config.ReadString("Season", "Code", "", strCodeSeason, False)
         ' A folder with no season code, or with the active season's code, is refused. The combo

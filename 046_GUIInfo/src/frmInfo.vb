@@ -188,7 +188,7 @@ Friend Partial Class frmInfo
             GGlobal.Config = New GBasic.GConfig
             ' Settings come from ini\GUIInfo.ini under GPath. The message database defaults to
             ' Message\GMGUIInfo.mdb, taken relative to G7Path below.
-            GGlobal.Config.Init(CStr(GBasicGBGlobal_definst.GB.ConcatDirectoryFile((GBasicGBGlobal_definst.GB.GPath), "ini\GUIInfo.ini")))
+            GGlobal.Config.Init(CStr(GBasicGBGlobal_definst.GB.ConcatDirectoryFile((GBasicGBGlobal_definst.GB.GPath), "Ini\GUIInfo.ini")))
 
             GGlobal.Config.ReadString("Database", "Message", "Message\GMGUIInfo.mdb", GGlobal.MDataBaseName, False)
             GGlobal.MDataBaseName = GBasicGBGlobal_definst.GB.ConcatDirectoryFile(GBasicGBGlobal_definst.GB.G7Path, GGlobal.MDataBaseName)
@@ -929,7 +929,7 @@ Friend Partial Class frmInfo
                                 DisplayFilesInfo(GBasicGBGlobal_definst.GB.ConcatDirectoryFile(GBasicGBGlobal_definst.GB.GPath, "DB"), "*.*")
 
                             Case "TI"
-                                DisplayFilesInfo(GBasicGBGlobal_definst.GB.ConcatDirectoryFile(GBasicGBGlobal_definst.GB.GPath, "INI"), "*.INI")
+                                DisplayFilesInfo(GBasicGBGlobal_definst.GB.ConcatDirectoryFile(GBasicGBGlobal_definst.GB.GPath, "Ini"), "*.ini")
 
                             Case "TW"
                                 DisplayFilesInfo(GBasicGBGlobal_definst.GB.ConcatDirectoryFile(GBasicGBGlobal_definst.GB.G7Path, "WorkDB"), "*.*")
@@ -1234,7 +1234,7 @@ Friend Partial Class frmInfo
         Dim sDTAConfigFile As String
         Dim oGConfig As GBasic.GConfig
 
-        sDTAConfigFile = GBasicGBGlobal_definst.GB.GPath + "\ini\Guidta.ini"
+        sDTAConfigFile = GBasicGBGlobal_definst.GB.GPath + "\Ini\Guidta.ini"
         oGConfig = New GBasic.GConfig
         oGConfig.Init(sDTAConfigFile)
         Res01 = oGConfig.ReadString("VersionDTA", "Version", "", sDTAVersion, False)
@@ -1261,7 +1261,7 @@ Friend Partial Class frmInfo
 
         Cursor = Windows.Forms.Cursors.WaitCursor
 
-        sDTAConfigFile = GBasicGBGlobal_definst.GB.GPath + "\ini\Guidta.ini"
+        sDTAConfigFile = GBasicGBGlobal_definst.GB.GPath + "\Ini\Guidta.ini"
         oGConfig = New GBasic.GConfig
         oGConfig.Init(sDTAConfigFile)
         Res01 = oGConfig.WriteString("VersionDTA", "Version", DTAVer)

@@ -121,6 +121,21 @@ Public Class GBString
         Return Text().Trim().Replace(";", ",").Replace(vbCrLf, " ")
     End Function
 
+    ''' <summary>
+    ''' The bitwise AND, hexadecimal digit by digit, of the value with Other (flags written as hex
+    ''' digits); the shorter one is padded on the right with "0".
+    ''' </summary>
+    Public Function LogicAnd(ByVal Other As String) As String
+        Dim a As String = Text(), b As String = If(Other, "")
+        Dim n As Integer = Math.Max(a.Length, b.Length)
+        a = a.PadRight(n, "0"c) : b = b.PadRight(n, "0"c)
+        Dim result As New System.Text.StringBuilder(n)
+        For i As Integer = 0 To n - 1
+            result.Append((Convert.ToInt32(a(i).ToString(), 16) And Convert.ToInt32(b(i).ToString(), 16)).ToString("X"))
+        Next
+        Return result.ToString()
+    End Function
+
     Public Shared Widening Operator CType(ByVal Text As GBString) As String
         If Text Is Nothing Then Return Nothing
         Return Text.Value

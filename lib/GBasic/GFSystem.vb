@@ -54,10 +54,14 @@ End Class
 Public Class GFSpecialFolder
 
     Public Function GetDesktopDirectoryCommon(ByVal WithSeparator As Boolean) As String
+        ' A system without an all-users desktop (Mono on Linux answers "") gets the user's own.
+        If Environment.GetFolderPath(Environment.SpecialFolder.CommonDesktopDirectory) = "" Then Return Folder(Environment.SpecialFolder.DesktopDirectory, WithSeparator)
         Return Folder(Environment.SpecialFolder.CommonDesktopDirectory, WithSeparator)
     End Function
 
     Public Function GetProgramsCommon(ByVal WithSeparator As Boolean) As String
+        ' Likewise the user's Start menu programs folder under the application data folder.
+        If Environment.GetFolderPath(Environment.SpecialFolder.CommonPrograms) = "" Then Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Microsoft\Windows\Start Menu\Programs") & If(WithSeparator, Path.DirectorySeparatorChar, "")
         Return Folder(Environment.SpecialFolder.CommonPrograms, WithSeparator)
     End Function
 

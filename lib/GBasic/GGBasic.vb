@@ -93,6 +93,26 @@ Public Class GGBasic
     ''' Copies Source to Target; False (and GB.Error) when it can't, or when Target exists and
     ''' Overwrite is not set.
     ''' </summary>
+    ''' <summary>
+    ''' Deletes the files of DirName that match Pattern, except those named in Except (a file name
+    ''' or an array of them); a missing folder has nothing to delete.
+    ''' </summary>
+    Public Function DeleteFilesInDirectory(ByVal DirName As String, ByVal Pattern As String, ByVal Except As Object) As Boolean
+        If Not Directory.Exists(DirName) Then Return True
+        Dim kept As New List(Of String)
+        If TypeOf Except Is String Then kept.Add(CStr(Except)) Else If TypeOf Except Is IEnumerable(Of String) Then kept.AddRange(CType(Except, IEnumerable(Of String)))
+        For Each f As String In Directory.GetFiles(DirName, Pattern)
+            If kept.Contains(Path.GetFileName(f), StringComparer.OrdinalIgnoreCase) Then Continue For
+            Try
+                File.Delete(f)
+            Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException
+                [Error].InitWithString(ex.Message, GDeclaration.EErrorLevel.ELError, "GGBasic", "DeleteFilesInDirectory", f)
+                Return False
+            End Try
+        Next
+        Return True
+    End Function
+
     Public Function CopyFile(ByVal Source As String, ByVal Target As String, Optional ByVal Overwrite As Boolean = False) As Boolean
         Try
             File.Copy(Source, Target, Overwrite)

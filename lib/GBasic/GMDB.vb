@@ -281,6 +281,13 @@ Public Class GMDB
                 If j < 0 Then j = Query.Length - 1
                 sb.Append(Query, i, j - i + 1)
                 i = j + 1
+            ElseIf c = "#"c AndAlso AccessDatePattern.Match(Query, i).Success Then
+                ' An Access date literal #MM/dd/yyyy[ HH:mm:ss]# becomes a timestamp literal.
+                Dim d As Match = AccessDatePattern.Match(Query, i)
+                sb.Append("'").Append(d.Groups("y").Value).Append("-").Append(d.Groups("m").Value).Append("-").Append(d.Groups("d").Value)
+                If d.Groups("t").Success Then sb.Append(" ").Append(d.Groups("t").Value)
+                sb.Append("'")
+                i += d.Length
             ElseIf c = "["c AndAlso Query.IndexOf("]"c, i) > i Then
                 Dim j As Integer = Query.IndexOf("]"c, i)
                 sb.Append(""""c).Append(Query.Substring(i + 1, j - i - 1).ToLowerInvariant()).Append(""""c)
@@ -328,6 +335,8 @@ Public Class GMDB
         End While
         Return sql
     End Function
+
+    Private Shared ReadOnly AccessDatePattern As New Regex("\G#(?<m>\d{2})/(?<d>\d{2})/(?<y>\d{4})( (?<t>\d{2}:\d{2}:\d{2}))?#")
 
     Private Shared ReadOnly NotNullPattern As New Regex("\s*(<>|!=)\s*NULL\b", RegexOptions.IgnoreCase)
 

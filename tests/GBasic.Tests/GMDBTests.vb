@@ -102,6 +102,9 @@ Public Class GMDBTests
     Public Sub AccessDateFormatIsUsedForAccess()
         Dim d As New GBDate(New Date(2024, 3, 5, 14, 7, 9))
         Assert.Equal("#03/05/2024 00:00:00#", d.DateVBtoSQL(GDeclaration.EDBDriverType.EDBDriverTypeAccess))
+        ' A query written in the Access dialect still runs here, the literal read as that date.
+        Assert.True(MDB.ExecuteQuery("INSERT INTO Note VALUES ('#1', " & d.DateTimeVBtoSQL(GDeclaration.EDBDriverType.EDBDriverTypeAccess) & ")"))
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM Note WHERE Txt = '#1' AND Created > #03/05/2024 14:07:08# AND Created < #03/06/2024#"))
     End Sub
 
     <Fact>
