@@ -123,6 +123,8 @@ CREATE TABLE NumCounter (
   Comment varchar(255),
   PRIMARY KEY (CompanyCode, Code)
 );
+-- GMLine.CreateTmpTable and CreateSortTable declare the date columns of Tmp and Sort as Datetime.
+CREATE DOMAIN Datetime AS timestamp;
 -- Filled by GMLine.RunToFilePath for the line report.
 CREATE TABLE ReportLine (
   NumOrder integer DEFAULT 0,

@@ -40,3 +40,9 @@ CREATE TABLE TicketAttributes (
   StrValue varchar(4000) NOT NULL DEFAULT '',
   MIType smallint NOT NULL DEFAULT 0
 );
+-- The sales channel and notification configuration of this installation: the DTA services are
+-- the stand-in of stubs/TorvozoDTAServices on 127.0.0.1:8090.
+INSERT INTO Config (ShortName, UserName, Password, InventoryServiceURL, PermissionServiceURL, SalesServiceURL, ContactServiceURL, EncodingMode, PointOfSaleName, WorkingClient)
+VALUES ('G7', 'g7', 'g7', 'http://127.0.0.1:8090/InventoryService.asmx', '', 'http://127.0.0.1:8090/SalesService.asmx', 'http://127.0.0.1:8090/ContactService.asmx', 0, 'G7', '');
+INSERT INTO NotificationConfig (ShortName, UserName, Password, ConfigurationServiceURL)
+VALUES ('G7', 'g7', 'g7', 'http://127.0.0.1:8090/ConfigurationService.asmx');

@@ -235,7 +235,7 @@ CREATE TABLE ContactAttribute (
   AKey varchar(100) NOT NULL,
   StringValue text
 );
--- A cancelation order repeats the ids of the items and tickets it cancels.
+-- A cancelation order repeats the ids of the tickets it cancels; its items take the canceled item's id followed by "-C".
 ALTER TABLE OrderItem DROP CONSTRAINT orderitem_pkey;
 ALTER TABLE OrderItem ADD PRIMARY KEY (Order_Id, Id);
 ALTER TABLE OrderItem ADD COLUMN ReservationNumber varchar(50);

@@ -75,6 +75,11 @@ CREATE TABLE InvoiceDetail (
   PriceGroup_Code varchar(50),
   IDType smallint NOT NULL DEFAULT 0
 );
+-- The report views of the invoice layouts (GInvoice.Edition reads Invoice1, Invoice2 or Invoice3 as
+-- its detail presentation names them): one row per invoice line, QTE being its quantity.
+CREATE VIEW Invoice1 AS SELECT CompanyCode, Invoice_Code, Num, IDType, AccountingDate, OperationDate, Reference, Label, Voucher, Quantity AS QTE, UnitPrice, TaxRate, Amount FROM InvoiceDetail;
+CREATE VIEW Invoice2 AS SELECT * FROM Invoice1;
+CREATE VIEW Invoice3 AS SELECT * FROM Invoice1;
 CREATE TABLE InvoiceVoucher (
   CompanyCode varchar(50),
   Invoice_Code varchar(50),

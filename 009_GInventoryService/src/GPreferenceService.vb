@@ -284,7 +284,8 @@ Public Class GPreferenceService
     End Function
 
     ''' <summary>
-    ''' NewObject only needs a shortObject. Duplicate and remove reload the object through
+    ''' NewObject and Update only need a shortObject (the inventory and cash-desk services grant Update
+    ''' by the cashier's rights once this passes it). Duplicate and remove reload the object through
     ''' PreferenceServiceManager so the decision uses the full view. ObjectEdition and every
     ''' other function fall through to the refusal at the end.
     ''' </summary>
@@ -293,7 +294,7 @@ Public Class GPreferenceService
         If login Is Nothing Then Return New ValidationView(False, FindMessage(LocalizationEnum.NullLoginIsNotAllowed))
 
         Select Case [function]
-            Case ObjectFunctionEnum.Create
+            Case ObjectFunctionEnum.Create, ObjectFunctionEnum.Update
                 If shortObject Is Nothing Then Return New ValidationView(False, FindMessage(LocalizationEnum.NullPreferenceIsNotAllowed))
                 Return New ValidationView(True)
             Case ObjectFunctionEnum.Duplicate
@@ -1373,7 +1374,7 @@ Public Class GPreferenceService
         preference.Depot = gCDPreferences.Favorites_Deposit
         preference.DuplicateTicket = gCDPreferences.TicketIssuing_DuplicateTicket
         preference.ImmediatIssuing = gCDPreferences.TicketIssuing_Immediat
-        preference.OwnerId = GBasic.GGBasic.FormatId(MyGData.CompanyCode, New GBasic.GBString(gCDPreferences.Owner))
+        If Not String.IsNullOrEmpty(gCDPreferences.Owner) Then preference.OwnerId = GBasic.GGBasic.FormatId(MyGData.CompanyCode, New GBasic.GBString(gCDPreferences.Owner))
         preference.PriceCategoryId = GetPriceCategoryId(gCDPreferences.Favorites_PriceCategory)
         preference.ProductId = GetTicketId(gCDPreferences.Favorites_PriceCategory, gCDPreferences.Favorites_Product)
         preference.PaymentId = GetPaymentId(gCDPreferences.Favorites_Payment)

@@ -25,6 +25,11 @@ Public Class GReportDoc
     Private ReadOnly _selections As New Dictionary(Of String, String)
     Private ReadOnly _connectors As New Dictionary(Of String, ReportConnector)
 
+    Public Sub New()
+        ' One copy to the printer, as the Crystal control prints unless told otherwise.
+        CopiesToPrinter = 1
+    End Sub
+
     Public Property SubreportToChange() As String
         Get
             Return _subreport
@@ -38,7 +43,7 @@ Public Class GReportDoc
         Set(ByVal value As String)
             ' The name is what stands before the first "=", the formula text what follows.
             Dim f As New Formula(_subreport, index, Mid(value, InStr(value, "=") + 1).Trim)
-            f.name = Left(value, InStr(value, "=") - 1).Trim
+            f.name = Left(value, Math.Max(InStr(value, "=") - 1, 0)).Trim
             _formulas(f.GetKey) = f
         End Set
     End Property

@@ -58,6 +58,13 @@ Public Class GTDBGrid
 
     End Sub
 
+    ''' <summary>
+    ''' Draws the column titles flat, without the visual style of the system.
+    ''' </summary>
+    Public Shared Sub SetFlatStyle(ByVal TGrid As C1TrueDBGrid)
+        TGrid.EnableHeadersVisualStyles = False
+    End Sub
+
     Private Shared Sub SetStandardStyle(ByVal TGrid As C1TrueDBGrid, ByVal FontSize As Integer)
 
         Dim HeadFont As New System.Drawing.Font("Tahoma", FontSize, System.Drawing.FontStyle.Bold)
@@ -144,7 +151,7 @@ Public Class GTDBGrid
 
         ' The connection string is rebuilt on every refresh from the DSN and the current GB user
         ' name and password.
-        Dim da As OdbcDataAdapter = New OdbcDataAdapter(mvarReq, "DSN=" & DataConnection & ";UID=" & GBasicGBGlobal_definst.GB.UserName & ";PWD=" & GBasicGBGlobal_definst.GB.Password)
+        Dim da As OdbcDataAdapter = New OdbcDataAdapter(GBasic.GMDB.ConvertSQL(mvarReq), "DSN=" & DataConnection & ";UID=" & GBasicGBGlobal_definst.GB.UserName & ";PWD=" & GBasicGBGlobal_definst.GB.Password)
         ' A timeout of 0 waits indefinitely, so a long query blocks the caller until it ends.
         da.SelectCommand.CommandTimeout = 0
 

@@ -58,7 +58,7 @@ Partial Public Class GMClient
         Client.Name.SQLToVB(result.rdoColumns("Name").Value)
         Client.SurName.SQLToVB(result.rdoColumns("SurName").Value)
         Client.Sex.SQLToVB(result.rdoColumns("Sex").Value)
-        Client.BirthDate.Value = result.rdoColumns("BirthDate").Value
+        Client.BirthDate.SQLToVB(result.rdoColumns("BirthDate").Value)
         ' Mailing, CommercialMailing, ThirdPartMailing, Valid and NPAI are passed the column
         ' itself with GGCI.BaseType, not its Value. Their conversion depends on the database type.
         Client.Mailing.SQLToVB(result.rdoColumns("Mailing"), GGCI.BaseType)

@@ -451,11 +451,11 @@ L0:
         If bNoAccount Then Return 0
         Dim rst As DAO.Recordset
         Dim nb As Integer
-        Dim sqlStr As String = "SELECT NumFirstTicket, NumLastTicket FROM SCashState"
+        Dim sqlStr As String = "SELECT NumFirstTicket, NumLastTicket FROM SCashState WHERE InternalRef = ?"
         rst = Nothing
         ' Exactly one SCashState row is required, otherwise 0. For example, first 101 and last 150
         ' give 50 tickets.
-        If (GSL.ExecuteQueryWithResult(sqlStr, rst, nb) AndAlso (nb = 1)) Then
+        If (GSL.ExecuteQueryWithResult(sqlStr, rst, nb, GSL.SCashState.InternalRef.Value) AndAlso (nb = 1)) Then
             Dim first As Integer = rst.Fields("NumFirstTicket").Value
             Dim last As Integer = rst.Fields("NumLastTicket").Value
             Return last - first + 1
@@ -472,10 +472,10 @@ L0:
                                 0 & "," & _
                                 7 & "," & _
                                 4 & "," & _
-                                10 & ")"
+                                10 & ") AND SCashState_InternalRef = ?"
 
         rst = Nothing
-        If (GSL.ExecuteQueryWithResult(sqlStr, rst, nb) AndAlso (nb = 1)) Then
+        If (GSL.ExecuteQueryWithResult(sqlStr, rst, nb, GSL.SCashState.InternalRef.Value) AndAlso (nb = 1)) Then
             ' The sum is NULL when no operation matches, and that is returned as 0.
             If IsDBNull(rst.Fields("Qty").Value) Then Return 0
             Return rst.Fields("Qty").Value

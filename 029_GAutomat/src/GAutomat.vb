@@ -715,10 +715,10 @@ Public Class SaleChannelConfig
     Friend ReadOnly Property EncodingMode As GSDControl.GAccessControl.EncodingModeEnum
         Get
             If EncodeAtReader Then
-                Return GSDControl.GAccessControl.EncodingModeEnum.EncodeAtReader
+                Return GSDControl.GAccessControl.EncodingModeEnum.AutomaticLoading
             End If
 
-            Return GSDControl.GAccessControl.EncodingModeEnum.EncodeAtComputer
+            Return GSDControl.GAccessControl.EncodingModeEnum.ManualLoading
         End Get
     End Property
 

@@ -200,7 +200,7 @@ Friend Class GDTA
             .SaleProfileId = GBasic.GGBasic.FormatId(GGlobal.UI.CashDeskModel.CompanyCode, GGlobal.UI.CashDeskModel.Code)
             .UserId = GBasic.GGBasic.FormatId(GGlobal.UI.Cashier.CompanyCode, GGlobal.UI.Cashier.Code)
             .CultureId = GB.Language
-            .LoginMode = Torvozo.CashDeskServices.LoginModeEnum.Login
+            .LoginMode = Torvozo.CashDeskServices.LoginModeEnum.CashDeskAutomaton
         End With
         Return loginView
     End Function
@@ -258,7 +258,7 @@ Friend Class GDTA
                                                      quantity As Short, linkQuantity As Short) As Torvozo.CashDeskServices.ProductOperationView
         Dim prodOpe = New Torvozo.CashDeskServices.ProductOperationView()
         With prodOpe
-            .Type = Torvozo.CashDeskServices.ProductOperationTypeEnum.Issued
+            .Type = Torvozo.CashDeskServices.ProductOperationTypeEnum.Issue
             .Id = Guid.NewGuid().ToString()
             .StringRepresentation = "noname"
             .PriceCategoryId = GBasic.GGBasic.FormatId(priceGroup.CompanyCode, priceGroup.Code)

@@ -413,7 +413,7 @@ L0:
             End If
             ' The loop stops at the first failed update. Contractors updated before it keep their
             ' new flag.
-            If Not pContractor.Update(True) Then
+            If Not pContractor.Update() Then
                 LogGError("Contractor Update failed")
                 GoTo L0
             End If

@@ -399,4 +399,9 @@ Public Class GDeclaration
         Valid_Permission_on_same_Pool
         ExceptionHasOccured
     End Enum
+
+    ''' <summary>Texts of domain 2 of the kiosk's message catalogue (GMGAutomat).</summary>
+    Public Enum EReferential
+        EPayLabel = 1
+    End Enum
 End Class

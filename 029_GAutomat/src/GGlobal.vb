@@ -187,7 +187,7 @@ Friend Module GGlobal
         GetLanguageString = GD.GetLanguageString(ConvertLanguageToGData(Language))
 
         If GetLanguageString = "" Then 'in case of error >> switch to up message
-            GetLanguageString = GD.GetLanguageString(GData.GDeclaration.EListLanguage.EUPMessage)
+            GetLanguageString = GD.GetLanguageString(GData.GDeclaration.EListLanguage.en)
         End If
     End Function
     ''' <summary>

@@ -205,12 +205,12 @@ InitError:
         ViewSupportForExternal = Nothing
         bKDDuoStandAlone = False
         For Each PrintSupport In GData.GPrintSupport.GetSupports(GDevice.GDeclaration.SupportTypeEnum.Print)
-            If PrintSupport.Printer.PrinterTypeCode = GDevice.GDeclaration.EPrinterType.PTE_GraphKD Then
+            If PrintSupport.Printer.PrinterTypeCode = GDevice.GDeclaration.EPrinterType.EPTKeyDuo Then
                 PrintSupportForExternal = PrintSupport
                 NumPortKd = CShort(Mid(Left(PrintSupport.Printer.Param, InStr(PrintSupport.Printer.Param, ",") - 1), 4))
                 bKDDuoStandAlone = True
                 Exit Sub
-            ElseIf PrintSupport.Printer.PrinterTypeCode = GDevice.GDeclaration.EPrinterType.PTE_PrinterTicketInfo Then
+            ElseIf PrintSupport.Printer.PrinterTypeCode = GDevice.GDeclaration.EPrinterType.TICKETREADER Then
                 PrintSupportForExternal = PrintSupport
                 ViewSupportForExternal = FindViewSupportForExternal()
                 Exit Sub
@@ -218,7 +218,7 @@ InitError:
         Next PrintSupport
 
         For Each PrintSupport In GData.GPrintSupport.GetSupports(GDevice.GDeclaration.SupportTypeEnum.Print)
-            If PrintSupport.Printer.PrinterTypeCode = GDevice.GDeclaration.EPrinterType.PTE_InternetPrinter _
+            If PrintSupport.Printer.PrinterTypeCode = GDevice.GDeclaration.EPrinterType.EPTEvolisSB _
                 AndAlso PrintSupport.PrinterSource.IsSwatchGloves Then
                 PrintSupportForExternal = PrintSupport
 
@@ -347,7 +347,7 @@ ConnectError:
         CashDesk = New GData.GCashDesk
         TCAutomat = New GTransmission.GTransmissionConfig
 
-        bOK = UI.CashDesk.FindMaster(CashDesk, GData.GDeclaration.ETransmissionDirection.ETD_Sender)
+        bOK = UI.CashDesk.FindMaster(CashDesk, GData.GDeclaration.ETransmissionDirection.ETDGeneralData)
 
         If bOK Then
             bOK = GT.FindTransmissionConfig(CashDesk.CompanyCode, CashDesk.Code, TCAutomat)

@@ -822,7 +822,7 @@ Public Class GTicketInfo
                 ._Ticket = tkTicket
                 ' Reduction links are treated as optional, so they may be dropped rather than
                 ' blocking the sale.
-                ._LinkOptional = (tkType = GData.GDeclaration.ELinkTicketType.LTTOptional Or tkType = GData.GDeclaration.ELinkTicketType.LTTReduction)
+                ._LinkOptional = (tkType = GData.GDeclaration.ELinkTicketType.ELTTOptional Or tkType = GData.GDeclaration.ELinkTicketType.ELTTRecommended)
                 ' The flag returned by the lookup is inverted here: when it is set the product is
                 ' not printed apart, and a non-printable product is never printed apart.
                 ._bPrintApart = Not bPrintApart.Value And tkTicket.Printable.Value
@@ -1016,7 +1016,7 @@ Public Class GTicketInfo
             ' MoreInfoPhotoControl wins, otherwise the last photo entry found is returned.
             If Not bMIPhoto Then
                 If MoreInfo.MIType = GData.GDeclaration.EMoreInfoType.EMITPhoto Then
-                    bMIPhoto = MoreInfo.Code.Value = GSDControlGSDGlobal_definst.GGSDC.MoreInfoPhotoControl
+                    bMIPhoto = MoreInfo.Code.Value = GGSDC.MoreInfoPhotoControl
                     result = MoreInfo.Code.Value
                     mandatory = miOptional.Value
                 End If

@@ -10,7 +10,8 @@ Option Explicit On
 Public MustInherit Class GAbstractGDCComponent
 
     Protected MDB As GBasic.GMDB
-    Protected DSN As String = ""
+    ' Read by 044's contract list, which binds its grid to the module's database.
+    Public DSN As String = ""
 
     ''' <summary>
     ''' The module's name: the name of its assembly.
@@ -103,6 +104,49 @@ Public MustInherit Class GAbstractGDCComponent
     ''' <summary>
     ''' The contract that FindContract fills: a module with its own kind of contract gives it here.
     ''' </summary>
+    ''' <summary>
+    ''' An empty contract of the module, for a new one or for FindContract to fill.
+    ''' </summary>
+    Public Function CreateContract() As GAbstractGContract
+        Return NewContract()
+    End Function
+
+    ''' <summary>
+    ''' The contract type under which GGData.GetGDCComponentFromEnum gives this module; None when
+    ''' it gives it under none.
+    ''' </summary>
+    Public Function GetContractType() As GDeclaration.EContractCUType
+        For Each ContractType As GDeclaration.EContractCUType In [Enum].GetValues(GetType(GDeclaration.EContractCUType))
+            If GGlobal.GDI.GetGDCComponentFromEnum(ContractType) Is Me Then Return ContractType
+        Next
+        Return GDeclaration.EContractCUType.ECCUTNone
+    End Function
+
+    Public Function GetContractTypeName() As String
+        Return Name
+    End Function
+
+    ''' <summary>
+    ''' The icon of the module's windows; Nothing leaves a window its default icon.
+    ''' </summary>
+    Public Overridable Function GetIcon() As System.Drawing.Icon
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Contracts are edited under the right that contract customers are edited under.
+    ''' </summary>
+    Public Overridable Function IsUpdateAllowed(ByVal Cashier As GCashier) As Boolean
+        Return Cashier.Allow("SGDContractCustomerUpd")
+    End Function
+
+    ''' <summary>
+    ''' Prints the listed contracts (code like CodeLike, in Sort order). A module with a contract
+    ''' report overrides this; the base module has none and prints nothing.
+    ''' </summary>
+    Public Overridable Sub PrintReport(ByVal Company As GCompany, ByVal Contracts As GBasic.GCollectionGCodeAndCompany, ByVal CodeLike As String, ByVal Sort As String)
+    End Sub
+
     Protected Overridable Function NewContract() As GAbstractGContract
         Return New GDCContract(Me)
     End Function

@@ -465,6 +465,8 @@ Public Module GDeclaration
         ETTSimpleTicket
         ''' <summary>Package Ticket with link or main </summary>
         ETTPackage
+        ''' <summary>Refund ticket (offered as a ticket's refund ticket, 044)</summary>
+        ETTRefund
     End Enum
 
     ''' <summary>
@@ -586,6 +588,11 @@ Public Module GDeclaration
         InfoCode
         QualifierCode
         UssCode3
+        ''' <summary>Reservation, draw finish and start dates, and name kept by a more-info field of a print layout (044)</summary>
+        TITYP_RES
+        TITYP_DRAW_FINISH_DATE
+        TITYP_DRAW_START_DATE
+        TITYP_PB_NAME
     End Enum
 
     ''' <summary>
@@ -781,6 +788,16 @@ Public Module GDeclaration
         EMITCity
         EMITState
         EMITKeyCardNumber
+        ''' <summary>Kinds of more info that 044's company and configuration forms list (free, sale, user, distribution, deal, free sale, free added day, mandatory, ticket info)</summary>
+        Free
+        Sale
+        User
+        Distribution
+        Deal
+        SaleFree
+        User_DayAddFree
+        EMandatoryInfo
+        ETicketInfo
     End Enum
 
     ''' <summary>
@@ -874,6 +891,11 @@ Public Module GDeclaration
     '''Verificate contract Update Type Enumeration
     ''' </summary>
     ''' <remarks></remarks>
+    ''' <summary>Kinds of window that 044 keys in its MDI list (frmContractList.GetFrmKey)</summary>
+    Public Enum EInstanceType
+        eInstCntList
+    End Enum
+
     Public Enum EContractCUType
         ''' <summary>None</summary>
         ECCUTNone
@@ -893,6 +915,10 @@ Public Module GDeclaration
         ECCUTRideContract
         ''' <summary>Green card (the control list leaves its zero-price tickets out)</summary>
         ECCUTGreenCardContract
+        ''' <summary>Campaign, group invoice and lease contracts (044's contract customer and contract list)</summary>
+        Campaign
+        GroupInvoice
+        eLeaseContract
     End Enum
 
     ''' <summary>
@@ -928,6 +954,17 @@ Public Module GDeclaration
         ''' Implicit value 2, the highest in ELinkTicketType.
         ''' </summary>
         ELTTOptional
+        ''' <summary>Merchandise added to a partner's product (034)</summary>
+        Merchandize
+        ''' <summary>Ticket product added to a partner's product (034)</summary>
+        Product
+    End Enum
+
+    ''' <summary>
+    ''' Usage (number of units) of a validity: a merchandise validity counts one ticket (034)
+    ''' </summary>
+    Public Enum EValidityUsage
+        Ticket = 1
     End Enum
 
     ''' <summary>
@@ -1656,6 +1693,12 @@ Public Module GDeclaration
         FREE
         Instance
         Validity
+        ''' <summary>Company calendar with period types (044: default, a ticket's own calendar)</summary>
+        CalendarDefault
+        ''' <summary>Calendar of listed dates with period types</summary>
+        CalendarList
+        ''' <summary>Automatic calendar of event allocations</summary>
+        CalendarEventAllocation
     End Enum
 
     ''' <summary>

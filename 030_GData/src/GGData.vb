@@ -1375,6 +1375,8 @@ Partial Public Class GGData
                 Return New GBasic.GBString("LOMID")
             Case GDeclaration.EGroupTypeCode.EGTCContingent
                 Return New GBasic.GBString("CNTGT")
+            Case GDeclaration.EGroupTypeCode.ProductInfo
+                Return New GBasic.GBString("PINFO")
             Case Else
                 Return Nothing
         End Select

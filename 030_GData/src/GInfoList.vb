@@ -17,6 +17,15 @@ Public Class GInfoList
         Return GGData.MakeDefaultItemList("InfoList", Company, WithSuppliers)
     End Function
 
+    ''' <summary>
+    ''' The items of the system list of this type (GGData.GetSystemInfoList), of the company and its
+    ''' configuration suppliers.
+    ''' </summary>
+    Public Shared Function MakeSystemItemList(ByVal Company As GCompany, ByVal Type As GDeclaration.EInfoListType) As GBasic.GItemList
+        Dim SystemList As GBasic.GCodeAndCompany = GGlobal.GDI.GetSystemInfoList(Type)
+        Return GBasic.GItemList.MakeDefaultListCodeAndCompany(GGlobal.MDB, Company.IsOtherConfigSuppliers, "InfoListItem", "WHERE CompanyCode" & Company.ConfigCodeToSQLEgal(True) & " AND InfoList_Code" & New GBasic.GBString(SystemList.Code).VBtoSQLEgal)
+    End Function
+
     Public Shared Function FindByExternalRef(ByVal ExternalRef As GBasic.GBString) As GBasic.GGenericCollection(Of GInfoList)
         Return GGlobal.MMoreInfo.FindInfoListByExternalRef(ExternalRef)
     End Function

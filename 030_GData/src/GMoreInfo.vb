@@ -62,6 +62,8 @@ Public Class GMoreInfo
     LengthLowerThanMin
     ValueNotMatchRegExp
     ValueNotInList
+    ' A multi-line text where the field takes one line (044's mdiMoreInfo warns of it).
+    MultiLine
   End Enum
   ''' <summary>
   ''' This is a shared field, not a constant. IsValidStringValue rejects any longer string for every

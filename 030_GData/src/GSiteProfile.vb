@@ -33,6 +33,13 @@ Public Class GSiteProfile
         Return Find(CashDesk.SiteProfileCode.Value)
     End Function
 
+    ''' <summary>
+    ''' Every site profile, by code.
+    ''' </summary>
+    Public Shared Function MakeItemList() As GBasic.GItemList
+        Return GBasic.GItemList.MakeListCodeOnly(GGlobal.MDB, "SELECT Code, Label FROM SiteProfile ORDER BY Code", "Code", "Label", 5)
+    End Function
+
     Public Function FindItem(ByVal ItemType As GDeclaration.EDatabaseDescriptor) As GSiteProfileItem
         For Each Item As GSiteProfileItem In Items
             If Item.ItemType = ItemType Then Return Item

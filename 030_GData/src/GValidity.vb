@@ -47,6 +47,10 @@ Public Class GValidity
         End If
     End Function
 
+    Public Shared Function FindAllLabels(ByVal CompanyCode As GBasic.GBString, ByVal Code As GBasic.GBString, ByVal Usage As Integer) As GLabelView()
+        Return MLocalizedLabel.FindAll(CompanyCode, Code, Usage, GDeclaration.ELocalizationObjectType.EValidity)
+    End Function
+
     Public Shared Function FindByExternalRef(ByVal ExternalRef As GBasic.GBString) As GBasic.GGenericCollection(Of GValidity)
         Return GGlobal.MTicket.FindValidityByExternalRef(ExternalRef)
     End Function

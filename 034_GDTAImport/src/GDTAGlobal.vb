@@ -36,7 +36,7 @@ Public Class GGDTAImport
             Res = GGlobal.MyGSDControl.GGSDC.Init()
         End If
         If Res Then
-            GGlobal.Config.Init(GGlobal.MyGbasic.GB.GPath & "\INI\GDTAImport.ini")
+            GGlobal.Config.Init(GGlobal.MyGbasic.GB.GPath & "\Ini\GDTAImport.ini")
         End If
         'Function to read the configuration information 
         'from the configuration file

@@ -364,7 +364,7 @@ Partial Public Class GImporter
                 Return GData.GDeclaration.ETicketPriceMode.ETPMManualUnit
             End If
         End If
-        Return GData.GDeclaration.ETicketPriceMode.ETPMNone
+        Return GData.GDeclaration.ETicketPriceMode.ETPMAutomaticPrice
     End Function
 
     ''' <summary>Import of package products and saving package informations</summary>

@@ -375,7 +375,7 @@ Friend Class GMBatch
         Batch.AllowAutomatic.Value = result.rdoColumns("AllowAutomatic").Value
         Batch.ArchivePath.SQLToVB(result.rdoColumns("ArchivePath").Value)
         Batch.TraceLevel = CType(result.rdoColumns("TraceLevel").Value, GDeclaration.ETraceLevel)
-        Batch.LastEndDate.Value = result.rdoColumns("LastEndDate").Value
+        Batch.LastEndDate.SQLToVB(result.rdoColumns("LastEndDate").Value)
         Batch.DefaultStartDate = CType(result.rdoColumns("DefaultStartDate").Value, GDeclaration.EDefaultRunningDate)
         Batch.DefaultEndDate = CType(result.rdoColumns("DefaultEndDate").Value, GDeclaration.EDefaultRunningDate)
         Batch.DefaultStartDateOffset = result.rdoColumns("DefaultStartDateOffset").Value

@@ -440,7 +440,7 @@ Public Class GContractFollowup
                         If NbMinByUnit = 0 Then
                             InvoiceDetail.Quantity.Value = 0
                         Else
-                            InvoiceDetail.Quantity.Value = InvoiceDetail.Quantity.Value / NbMinByUnit
+                            InvoiceDetail.Quantity.Value = InvoiceDetail.Quantity.Value / 60 / NbMinByUnit
                         End If
 
                     End If
@@ -580,7 +580,7 @@ Public Class GContractFollowup
 
                     ' The quantity is the group count scaled by booking length over the contract
                     ' period.
-                    InvoiceDetail.Quantity.Value = InvoiceDetail.Quantity.Value * (NbMinByUnit / PeriodValueSale)
+                    InvoiceDetail.Quantity.Value = InvoiceDetail.Quantity.Value * (NbMinByUnit / 60 / PeriodValueSale)
                 End If
 
                 InvoiceDetail.Amount.Value = InvoiceDetail.Quantity.Value * InvoiceDetail.UnitPrice.Value
@@ -705,7 +705,7 @@ Public Class GContractFollowup
                     End Select
 
 
-                    Qte.Value = Qte.Value * (NbMinByUnit / PeriodValueSale)
+                    Qte.Value = Qte.Value * (NbMinByUnit / 60 / PeriodValueSale)
                 End If
 
                 ' Each day's amount is rounded after every addition, while DTurnOver adds the
@@ -774,7 +774,7 @@ Public Class GContractFollowup
                             PeriodValueSale = PeriodValueSale * 365 * 24
                     End Select
 
-                    Qte.Value = Qte.Value * (NbMinByUnit / PeriodValueSale)
+                    Qte.Value = Qte.Value * (NbMinByUnit / 60 / PeriodValueSale)
                 End If
 
                 TurnOverDetail.AmountInvoice.Value = TurnOverDetail.AmountInvoice.Value + (Qte.Value * Contract.Price.Value)
@@ -885,7 +885,7 @@ Public Class GContractFollowup
                         If NbMinByUnit = 0 Then
                             Qte.Value = 0
                         Else
-                            Qte.Value = Qte.Value / NbMinByUnit
+                            Qte.Value = Qte.Value / 60 / NbMinByUnit
                         End If
                     End If
                     TurnOverDetail.Amount.Value = TurnOverDetail.Amount.Value + (Qte.Value * TicketPrice.Value)
@@ -965,7 +965,7 @@ Public Class GContractFollowup
                         If NbMinByUnit = 0 Then
                             Qte.Value = 0
                         Else
-                            Qte.Value = Qte.Value / NbMinByUnit
+                            Qte.Value = Qte.Value / 60 / NbMinByUnit
                         End If
                     End If
                     TurnOverDetail.AmountInvoice.Value = TurnOverDetail.AmountInvoice.Value + (Qte.Value * TicketPrice.Value)

@@ -237,6 +237,34 @@ Friend Module GDeclaration
         Deposit
         B2CRequired
         LinkedCancelable
+        NamesManager
+        ''' <summary>
+        ''' Labels of the validity calculation modes, in cmbCalculMode's order.
+        ''' </summary>
+        CalculModeCorrecting
+        CalculModeHebdo
+        CalculModeEvent
+        CalculModeInfinite
+        CalculModeByDateRange
+    End Enum
+
+    Enum EGTicketCalculMode
+        Correcting = EGTicket.CalculModeCorrecting
+        Hebdo = EGTicket.CalculModeHebdo
+        [Event] = EGTicket.CalculModeEvent
+        Infinite = EGTicket.CalculModeInfinite
+        ByDateRange = EGTicket.CalculModeByDateRange
+    End Enum
+
+    ''' <summary>
+    ''' mdiTicket's tab pages by index (0 is the identification tab).
+    ''' </summary>
+    Enum EGGUIDmdiTicketTab
+        GGUIDmdiTicketTabTLPrint = 1
+        GGUIDmdiTicketTabTLCancel
+        GGUIDmdiTicketTabTLLinkTicket
+        GGUIDmdiTicketTabMoreInfo
+        GGUIDmdiTicketTabTLAccessControl
     End Enum
 
     ''' <summary>

@@ -21,8 +21,8 @@ Friend Class GGUIData
     Public GCompany As String
     Const CGCOMPANY As String = "ADMIN"
 
-    Public Languages() As GData.GDeclaration.EListLanguage = {GData.GDeclaration.EListLanguage.français, _
-          GData.GDeclaration.EListLanguage.español, _
+    Public Languages() As GData.GDeclaration.EListLanguage = {GData.GDeclaration.EListLanguage.fr, _
+          GData.GDeclaration.EListLanguage.es, _
           GData.GDeclaration.EListLanguage.en, _
           GData.GDeclaration.EListLanguage.de, _
           GData.GDeclaration.EListLanguage.it, _
@@ -73,7 +73,7 @@ Friend Class GGUIData
         ' Init Config
         ' -------------
         If Init Then
-            Config.Init(UpgradeSupport.GBasicGBGlobal_definst.GB.GPath & "\ini\GUIData.ini")
+            Config.Init(UpgradeSupport.GBasicGBGlobal_definst.GB.GPath & "\Ini\GUIData.ini")
         End If
 
         Dim TmpStr As String

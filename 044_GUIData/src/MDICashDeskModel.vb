@@ -703,7 +703,7 @@ L0:
                     PriceGroupCode.Value = PriceGroupCodeSuffix
                     gr = New GData.GGroup
                     ' Find the principal Group to link to
-                    Rep = GDataGDGlobal_definst.GD.FindGroup(PriceGroupCode, GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EPrincipalGroup), CompanyCode, gr)
+                    Rep = GDataGDGlobal_definst.GD.FindGroup(PriceGroupCode, GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EGTCTARIF), CompanyCode, gr)
                     If Rep Then Rep = CashDeskModel.LinkGroup(gr, False)
 
                     If Not Rep Then Exit For
@@ -1292,7 +1292,7 @@ L0:
         Dim RSOut As GBasic.GMDBResultSet = Nothing
 
         Dim Presentation As New GData.GDataPresentation
-        Presentation.Find(UI.Company.Code.Value, EDataType.EContractCustomer)
+        Presentation.Find(UI.Company.Code.Value, EDataType.EDTB2BCustomer)
         Dim Nbrs As Integer
         Dim orderByClause As String
         ' The contract customer lists are not sorted, so this clause sets the order the user sees.
@@ -1429,7 +1429,7 @@ L0:
         SQLQuery = SQLQuery & " and CashDeskModelCompany.CashDeskModel_CompanyCode " & UI.Company.Code.VBtoSQLEgal()
         SQLQuery = SQLQuery & " and CashDeskModelCompany.CashDeskModel_Code " & CashDeskModel.Code.VBtoSQLEgal()
         ' Only principal groups are offered, the type cmdOk_Click links them as.
-        SQLQuery = SQLQuery & " and TGroup.GroupType_Code " & GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EPrincipalGroup).VBtoSQLEgal()
+        SQLQuery = SQLQuery & " and TGroup.GroupType_Code " & GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EGTCTARIF).VBtoSQLEgal()
         SQLQuery = SQLQuery & " order by TGroup.CompanyCode,TGroup.Code "
         GDataGDGlobal_definst.GD.ExecuteQueryWithResult(SQLQuery, RSOut, Nbrs)
 

@@ -124,7 +124,7 @@ Public Class PrintLayoutToBitmap
 		End If
 
 
-		If f.InfoCode <> GData.GDeclaration.EInfoCode.EICParam Then
+		If f.InfoCode <> GData.GDeclaration.EInfoCode.EICNone Then
 
 			' Mid is 1-based; a zero start is written back to the field itself as 1.
 			If f.FirstChar = 0 Then

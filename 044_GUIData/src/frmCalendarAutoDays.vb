@@ -190,7 +190,7 @@ Friend Class frmCalendarAutoDays
         MakeMskLists()
 		
 		GComboPT.Visible = False
-		If m_CalendarType = GData.GDeclaration.ECalendarType.TMLitterals Then
+		If m_CalendarType = GData.GDeclaration.ECalendarType.CalendarList Then
 			LoadCombo()
 			GComboPT.Visible = True
 			' For TMLitterals, OK stays disabled until a period type is chosen.
@@ -454,7 +454,7 @@ Friend Class frmCalendarAutoDays
                 End If
             Next index
             ' A period type is required only for TMLitterals calendars.
-            Ok = Ok And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(Not ((m_CalendarType = GData.GDeclaration.ECalendarType.TMLitterals) And GComboPT.BoundText = ""), lblPeriod)
+            Ok = Ok And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(Not ((m_CalendarType = GData.GDeclaration.ECalendarType.CalendarList) And GComboPT.BoundText = ""), lblPeriod)
             cmdOk.Enabled = Ok
         End If
 	End Sub

@@ -29,7 +29,7 @@ Friend Class frmConnect
 		Dim oPassword As New GBasic.GBString
         Dim bOK As Boolean = True
 
-        GGlobal.UI.Company.Code.Value = GComboExp.Text
+        GGlobal.UI.Company.Code.Value = GComboExp.BoundText
         GGlobal.UI.Cashier.Code.Value = Trim(mskUserCode.Text)
 		oPassword.Value = Trim(mskPassword.Text)
         ' Only a company other than the general one is looked up and initialised. For the general

@@ -455,7 +455,7 @@ Friend Class frmContractCustomerList
                 ' The parameters and selection formula come from the row passed in itm, so each
                 ' loop pass prints that customer.
                 CR1.ParameterFields(0) = "PCompanyCode;" & Trim(TL.Columns(CCOMPANY).CellText(itm)) & ";TRUE"
-                CR1.ParameterFields(1) = "PInfoListCC;" & GDataGDGlobal_definst.GD.GetSystemInfoList(EInfoListType.EILTContractCustomerADReview).Code & ";TRUE"
+                CR1.ParameterFields(1) = "PInfoListCC;" & GDataGDGlobal_definst.GD.GetSystemInfoList(EInfoListType.ESysContractCustomerType).Code & ";TRUE"
                 CR1.ParameterFields(2) = "PInfoListNat;" & GDataGDGlobal_definst.GD.GetSystemInfoList(EInfoListType.ESysNationality).Code & ";TRUE"
                 CR1.ParameterFields(3) = "PInfoListDatePay;" & GDataGDGlobal_definst.GD.GetSystemInfoList(EInfoListType.ESysDateOfPayment).Code & ";TRUE"
                 CR1.ParameterFields(4) = "PInfoListDatePayTyp;" & GDataGDGlobal_definst.GD.GetSystemInfoList(EInfoListType.ESysDateOfPaymentType).Code & ";TRUE"
@@ -978,19 +978,19 @@ knownRowNotFound:
 
         Me.GEcboCType.Language = GBasicGBGlobal_definst.GB.Language
         Me.GEcboCType.DatabaseName = GDataGDGlobal_definst.GD.MMessage.Source
-        Me.GEcboCType.Domain = CShort(GDeclaration.EDomain.EDCContractCUType)
+        Me.GEcboCType.Domain = CShort(GData.GDeclaration.EGDDomain.EGDDContractType)
 
         req = " SELECT Code, CompanyCode, Label"
         req = req & " FROM InfoListItem"
         req = req & " WHERE CompanyCode" & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
-        req = req & " AND InfoList_Code" & New GBasic.GBString(GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.EILTContractCustomerADReview).Code).VBtoSQLEgal
+        req = req & " AND InfoList_Code" & New GBasic.GBString(GDataGDGlobal_definst.GD.GetSystemInfoList(GData.GDeclaration.EInfoListType.ESysContractCustomerType).Code).VBtoSQLEgal
         req = req & " ORDER BY Code, CompanyCode"
 
         GcmbCustomerType.SetItemList(GData.GGData.MakeItemList(True, GGlobal.UI.Company.IsOtherConfigSuppliers(), req, "Code", "CompanyCode", "Label"))
 
         Me.cmbValid.Language = GBasicGBGlobal_definst.GB.Language
         Me.cmbValid.DatabaseName = GGlobal.UI.MDataBaseName
-        Me.cmbValid.Domain = CShort(GUI.GDeclaration.EDomain.EDCDUIBooleanString)
+        Me.cmbValid.Domain = CShort(EUIDataDomain.EUIDDValidOrNot)
     End Sub
 
     Private Sub InitGrid()
@@ -1021,7 +1021,7 @@ knownRowNotFound:
             TL.Splits(0).DisplayColumns(CCOMPANY).Visible = False
         End If
 
-        found = GDataGDGlobal_definst.GD.MMessage.FindFirstMessage(EMessageCode.EMTCustomerType, message)
+        found = GDataGDGlobal_definst.GD.MMessage.FindFirstMessage(GData.GDeclaration.EGDDomain.EGDDGCustomerType, message)
 
         ' Each customer type message becomes a value item. Translate then shows the message text
         ' instead of the stored code.
@@ -1096,7 +1096,7 @@ knownRowNotFound:
 
 
         For i = 0 To (ItemList.Count) - 1
-            ItemList.Item(i) = vTab2(i + 1)
+            ItemList.Collection(i) = vTab2(i + 1)
         Next i
 
     End Sub

@@ -28,6 +28,24 @@ Partial Class frmData
     Friend WithEvents mnuSiteProfileList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuTicketing As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuTicketList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProfileList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProductList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProductTypeList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPriceGroupList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuGroupList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInfoListList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCalendars As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCalendarDayCode As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCalendarActivity As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCalendarPrice As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCalendarSale As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCalendarWeather As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCalendarShow As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCalendarDefault As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCalendarList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCalendarEventAllocation As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPrintingFormatList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPictureLoadedList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuCustomerTypeList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuUnitList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuMoreInfoList As System.Windows.Forms.ToolStripMenuItem
@@ -71,6 +89,24 @@ Partial Class frmData
         Me.mnuSiteProfileList = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuTicketing = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuTicketList = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuProfileList = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuProductList = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuProductTypeList = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuPriceGroupList = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuGroupList = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuInfoListList = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuCalendars = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuCalendarDayCode = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuCalendarActivity = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuCalendarPrice = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuCalendarSale = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuCalendarWeather = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuCalendarShow = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuCalendarDefault = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuCalendarList = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuCalendarEventAllocation = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuPrintingFormatList = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuPictureLoadedList = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuCustomerTypeList = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuUnitList = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuMoreInfoList = New System.Windows.Forms.ToolStripMenuItem()
@@ -108,7 +144,7 @@ Partial Class frmData
         Me.mnuConfig.Text = "&Options..."
         Me.mnuFileExit.Name = "mnuFileExit"
         Me.mnuFileExit.Text = "E&xit"
-        Me.mnuCompanies.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuCompanyList, Me.mnuUserList, Me.mnuCashDeskList, Me.mnuCashDeskModelList, Me.mnuSiteProfileList})
+        Me.mnuCompanies.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuCompanyList, Me.mnuUserList, Me.mnuCashDeskList, Me.mnuCashDeskModelList, Me.mnuSiteProfileList, Me.mnuProfileList})
         Me.mnuCompanies.Name = "mnuCompanies"
         Me.mnuCompanies.Text = "&Companies"
         Me.mnuCompanyList.Name = "mnuCompanyList"
@@ -121,9 +157,46 @@ Partial Class frmData
         Me.mnuCashDeskModelList.Text = "Cash desk &models"
         Me.mnuSiteProfileList.Name = "mnuSiteProfileList"
         Me.mnuSiteProfileList.Text = "&Site profiles"
-        Me.mnuTicketing.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuTicketList, Me.mnuCustomerTypeList, Me.mnuUnitList, Me.mnuMoreInfoList, Me.mnuSupportList, Me.mnuSupportTypeList, Me.mnuPaperList, Me.mnuTicketingTax})
+        Me.mnuTicketing.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuProductList, Me.mnuTicketList, Me.mnuProductTypeList, Me.mnuPriceGroupList, Me.mnuGroupList, Me.mnuCalendars, Me.mnuInfoListList, Me.mnuCustomerTypeList, Me.mnuUnitList, Me.mnuMoreInfoList, Me.mnuSupportList, Me.mnuSupportTypeList, Me.mnuPaperList, Me.mnuTicketingTax})
         Me.mnuTicketing.Name = "mnuTicketing"
         Me.mnuTicketing.Text = "&Ticketing"
+        Me.mnuProfileList.Name = "mnuProfileList"
+        Me.mnuProfileList.Text = "Pro&files"
+        Me.mnuProductList.Name = "mnuProductList"
+        Me.mnuProductList.Text = "&Products"
+        Me.mnuProductTypeList.Name = "mnuProductTypeList"
+        Me.mnuProductTypeList.Text = "Product t&ypes"
+        Me.mnuPriceGroupList.Name = "mnuPriceGroupList"
+        Me.mnuPriceGroupList.Text = "P&rice groups"
+        Me.mnuGroupList.Name = "mnuGroupList"
+        Me.mnuGroupList.Text = "&Groups"
+        Me.mnuInfoListList.Name = "mnuInfoListList"
+        Me.mnuInfoListList.Text = "&Lists of values"
+        Me.mnuCalendars.Name = "mnuCalendars"
+        Me.mnuCalendars.Text = "C&alendars"
+        Me.mnuCalendarDayCode.Name = "mnuCalendarDayCode"
+        Me.mnuCalendarDayCode.Text = "&Day codes"
+        Me.mnuCalendarActivity.Name = "mnuCalendarActivity"
+        Me.mnuCalendarActivity.Text = "&Activity"
+        Me.mnuCalendarPrice.Name = "mnuCalendarPrice"
+        Me.mnuCalendarPrice.Text = "&Prices"
+        Me.mnuCalendarSale.Name = "mnuCalendarSale"
+        Me.mnuCalendarSale.Text = "&Sale"
+        Me.mnuCalendarWeather.Name = "mnuCalendarWeather"
+        Me.mnuCalendarWeather.Text = "&Weather"
+        Me.mnuCalendarShow.Name = "mnuCalendarShow"
+        Me.mnuCalendarShow.Text = "S&hows"
+        Me.mnuCalendarDefault.Name = "mnuCalendarDefault"
+        Me.mnuCalendarDefault.Text = "Compan&y"
+        Me.mnuCalendarList.Name = "mnuCalendarList"
+        Me.mnuCalendarList.Text = "&Lists of dates"
+        Me.mnuCalendarEventAllocation.Name = "mnuCalendarEventAllocation"
+        Me.mnuCalendarEventAllocation.Text = "&Event allocations"
+        Me.mnuPrintingFormatList.Name = "mnuPrintingFormatList"
+        Me.mnuPrintingFormatList.Text = "&Print layouts"
+        Me.mnuPictureLoadedList.Name = "mnuPictureLoadedList"
+        Me.mnuPictureLoadedList.Text = "Printer p&ictures"
+        Me.mnuCalendars.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuCalendarDayCode, Me.mnuCalendarActivity, Me.mnuCalendarPrice, Me.mnuCalendarSale, Me.mnuCalendarWeather, Me.mnuCalendarShow, Me.mnuCalendarDefault, Me.mnuCalendarList, Me.mnuCalendarEventAllocation})
         Me.mnuTicketList.Name = "mnuTicketList"
         Me.mnuTicketList.Text = "&Tickets"
         Me.mnuCustomerTypeList.Name = "mnuCustomerTypeList"
@@ -162,7 +235,7 @@ Partial Class frmData
         Me.mnuPaylaterLinearContractList.Text = "Pay later &linear contracts"
         Me.mnuPaylaterNoLinearContractList.Name = "mnuPaylaterNoLinearContractList"
         Me.mnuPaylaterNoLinearContractList.Text = "Pay later &non linear contracts"
-        Me.mnuDisplay.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuAdvertList, Me.mnuBackgroundList})
+        Me.mnuDisplay.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuAdvertList, Me.mnuBackgroundList, Me.mnuPrintingFormatList, Me.mnuPictureLoadedList})
         Me.mnuDisplay.Name = "mnuDisplay"
         Me.mnuDisplay.Text = "&Display"
         Me.mnuAdvertList.Name = "mnuAdvertList"

@@ -31,6 +31,8 @@ Friend Class frmData
         MyForm.Title(GPLApplication.ApplicationEnum.GUIData, GGlobal.UI.Company.Name.Value, "", GGlobal.UI.Cashier.Surname.Value & " " & GGlobal.UI.Cashier.Name.Value)
         MDIKey = 0
         MyStatusBar = New GStatusBar(StatusBar1)
+        ' The lists keep their current row here from one opening to the next.
+        GGlobal.CurRows = New Collection
 
         mnuCompanyList.Enabled = Create
         mnuTicketingTax.Enabled = GGlobal.UI.Company.UseTax.Value
@@ -219,4 +221,54 @@ Friend Class frmData
     Private Sub mnuBackgroundList_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuBackgroundList.Click
         GGlobal.ShowFormList(GetType(frmBackgroundList))
     End Sub
+    Private Sub mnuProfileList_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuProfileList.Click
+        GGlobal.ShowFormList(GetType(frmProfileList))
+    End Sub
+
+    Private Sub mnuProductList_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuProductList.Click
+        GGlobal.ShowFormList(GetType(frmTicketList))
+    End Sub
+
+    Private Sub mnuProductTypeList_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuProductTypeList.Click
+        GGlobal.ShowFormList(GetType(frmProductTypeList))
+    End Sub
+
+    Private Sub mnuPriceGroupList_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPriceGroupList.Click
+        GGlobal.ShowFormList(GetType(frmPriceGroupList))
+    End Sub
+
+    Private Sub mnuGroupList_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuGroupList.Click
+        GGlobal.ShowFormList(GetType(frmGroupList))
+    End Sub
+
+    Private Sub mnuInfoListList_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuInfoListList.Click
+        GGlobal.ShowFormList(GetType(frmInfoListList))
+    End Sub
+
+    Private Sub mnuPrintingFormatList_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPrintingFormatList.Click
+        GGlobal.ShowFormList(GetType(frmPrintingFormatList))
+    End Sub
+
+    Private Sub mnuPictureLoadedList_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPictureLoadedList.Click
+        GGlobal.ShowFormList(GetType(frmPictureLoadedList))
+    End Sub
+
+    ''' <summary>
+    ''' Each calendar item lists the calendars of its type.
+    ''' </summary>
+    Private Sub mnuCalendar_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuCalendarDayCode.Click, mnuCalendarActivity.Click, mnuCalendarPrice.Click, mnuCalendarSale.Click, mnuCalendarWeather.Click, mnuCalendarShow.Click, mnuCalendarDefault.Click, mnuCalendarList.Click, mnuCalendarEventAllocation.Click
+        Select Case True
+            Case eventSender Is mnuCalendarDayCode : frmCalendarList.CalendarType = GData.GDeclaration.ECalendarType.ECATDayCode
+            Case eventSender Is mnuCalendarActivity : frmCalendarList.CalendarType = GData.GDeclaration.ECalendarType.ECATActivity
+            Case eventSender Is mnuCalendarPrice : frmCalendarList.CalendarType = GData.GDeclaration.ECalendarType.ECATPrice
+            Case eventSender Is mnuCalendarSale : frmCalendarList.CalendarType = GData.GDeclaration.ECalendarType.ECATSale
+            Case eventSender Is mnuCalendarWeather : frmCalendarList.CalendarType = GData.GDeclaration.ECalendarType.ECATWeather
+            Case eventSender Is mnuCalendarShow : frmCalendarList.CalendarType = GData.GDeclaration.ECalendarType.ECATShow
+            Case eventSender Is mnuCalendarDefault : frmCalendarList.CalendarType = GData.GDeclaration.ECalendarType.CalendarDefault
+            Case eventSender Is mnuCalendarList : frmCalendarList.CalendarType = GData.GDeclaration.ECalendarType.CalendarList
+            Case eventSender Is mnuCalendarEventAllocation : frmCalendarList.CalendarType = GData.GDeclaration.ECalendarType.CalendarEventAllocation
+        End Select
+        GGlobal.ShowFormList(GetType(frmCalendarList))
+    End Sub
+
 End Class

@@ -106,7 +106,7 @@ Friend Class frmNamesManager
 		' text. The listed languages are left as the grid already has them.
 		For Each Lang In [Enum].GetValues(GetType(GData.GDeclaration.EListLanguage))
 			Select Case Lang
-				Case GData.GDeclaration.EListLanguage.Langdefault
+				Case GData.GDeclaration.EListLanguage.Localized
 				Case GData.GDeclaration.EListLanguage.en
 				Case GData.GDeclaration.EListLanguage.fr
 				Case GData.GDeclaration.EListLanguage.de

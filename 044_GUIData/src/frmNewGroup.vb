@@ -213,7 +213,7 @@ Friend Class frmNewGroup
 
     If GGlobal.UI.Company.Allow("SFSectorContract") = False Then
 
-      lSQL = lSQL & " AND Code" & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EGTCService).VBtoSQLDiff
+      lSQL = lSQL & " AND Code" & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EGTCSector).VBtoSQLDiff
 
     End If
 

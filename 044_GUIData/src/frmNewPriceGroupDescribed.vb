@@ -67,7 +67,7 @@ Friend Class frmNewPriceGroupDescribed
 		' The ticket group is optional. With no selection, the Group_ fields stay unset.
 		If GComboGroup.SelectedIndex <> - 1 Then
 			PriceGroup.Group_Code.Value = GComboGroup.GetSelectedCode
-			PriceGroup.Group_Type.Value = GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.Described).Value
+			PriceGroup.Group_Type.Value = GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCTARIF).Value
 			PriceGroup.Group_CompanyCode.Value = GComboGroup.GetSelectedSuffix
 		End If
 	
@@ -150,7 +150,7 @@ Friend Class frmNewPriceGroupDescribed
 		SQL = "SELECT Code,Label,CompanyCode"
 		SQL = SQL & " FROM TGroup"
 		SQL = SQL & " WHERE CompanyCode " & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
-		SQL = SQL & " AND GroupType_Code " & GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.Described).VBtoSQLEgal()
+		SQL = SQL & " AND GroupType_Code " & GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCTARIF).VBtoSQLEgal()
 		SQL = SQL & " ORDER BY Code,CompanyCode"
 
 		GComboGroup.SetItemList(GData.GGData.MakeItemList(True, GGlobal.UI.Company.IsOtherConfigSuppliers, SQL, "Code", "CompanyCode", "Label"))

@@ -66,7 +66,7 @@ Friend Class frmNewPriceGroupDiscount
         ' kept on the form and reused if an earlier OK failed.
         If GComboGroup.SelectedIndex <> -1 Then
             PriceGroup.Group_Code.Value = GComboGroup.GetSelectedCode()
-            PriceGroup.Group_Type.Value = UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.ETitles).Value
+            PriceGroup.Group_Type.Value = UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCTARIF).Value
             PriceGroup.Group_CompanyCode.Value = GComboGroup.GetSelectedSuffix()
         Else
             PriceGroup.Group_Code.Value = ""
@@ -155,7 +155,7 @@ Friend Class frmNewPriceGroupDiscount
         QueryGroupType = "SELECT Code,Label,CompanyCode"
         QueryGroupType = QueryGroupType & " FROM TGroup "
         QueryGroupType = QueryGroupType & " WHERE CompanyCode " & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
-        QueryGroupType = QueryGroupType & " AND GroupType_Code " & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.ETitles).VBtoSQLEgal()
+        QueryGroupType = QueryGroupType & " AND GroupType_Code " & UpgradeSupport.GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCTARIF).VBtoSQLEgal()
         QueryGroupType = QueryGroupType & " ORDER BY Code,CompanyCode"
 
 
@@ -172,7 +172,7 @@ Friend Class frmNewPriceGroupDiscount
 
         ' Only EPrice groups are offered as reference, while the group being created is typed
         ' EDiscount.
-        Type1 = GData.GDeclaration.EPriceGroupType.EPrice
+        Type1 = GData.GDeclaration.EPriceGroupType.EPGDescribed
         Query = " Select Code,Label,CompanyCode"
         Query = Query & " from PriceGroup "
         Query = Query & " where CompanyCode " & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)

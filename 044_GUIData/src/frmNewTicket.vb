@@ -62,7 +62,7 @@ Friend Class frmNewTicket
         Ticket.Unit_Code.Value = GComboUnit.GetSelectedCode()
         Ticket.Unit_CompanyCode.Value = GComboUnit.GetSelectedSuffix()
 
-        Ticket.TType = GData.GDeclaration.ETicketType.ETTCheck
+        Ticket.TType = GData.GDeclaration.ETicketType.ETTSimpleTicket
         Ticket.MinUnit = mskMinUnit.Text
         ' A new ticket covers a single usage unit, so the maximum equals the minimum. With 3
         ' entered, the range is 3..3.

@@ -36,7 +36,7 @@ Public Class frmNewUnit
 	End Sub
 			
 	Private Function GetMessage(ByVal code As EfrmNewUnit) As String						
-		GetMessage = GGlobal.MMessage.FindMessage(EMessageCategory.EMCfrmNewUnit, code)
+		GetMessage = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDfrmNewUnit, code)
 	End Function
 	
 	
@@ -74,7 +74,7 @@ Public Class frmNewUnit
                .Code.Value = Me.mskCode.Text
                .Label.Value = Me.mskLabel.Text
                .NumberOfRefUnit.Value = 0
-               .RefUnit = GData.GDeclaration.ERefUnit.EUHundred
+               .RefUnit = GData.GDeclaration.ERefUnit.ERUNone
                ' The dialog only closes when saving succeeds; on failure it stays open with the
                ' entered values so the user can correct them.
                If .AddNew(True) Then

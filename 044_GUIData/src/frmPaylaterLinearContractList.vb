@@ -175,7 +175,7 @@ Friend Class frmPaylaterLinearContractList
 			Dim PaylaterLinear As GData.GPaylaterLinearContract = Nothing
 			If GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.ETPCTLinear, New GBasic.GBString(TL.Columns(CCOMPANY).Text), New GBasic.GBString(TL.Columns(CCODE).Text), PaylaterLinear) Then
 				Dim PaylaterEditor As New mdiPaylaterLinearContract
-				PaylaterEditor.Init(PaylaterLinear)
+				PaylaterEditor.Init(PaylaterLinear, False)
 				Me.Cursor = Cursors.Default
 				PaylaterEditor.Show()
 				Me.Close()
@@ -241,7 +241,7 @@ Friend Class frmPaylaterLinearContractList
 		If MyList.RowCount = -1 Then
 			MyList.RowCount = CountReq
 		End If
-		GGlobal.mdiMainForm.MyStatusBar.State(GUI.GEnumDeclaration.EPanel.EPNumHotel, CStr(MyList.RowCount) & " " & StatusMessage)
+		GGlobal.mdiMainForm.MyStatusBar.State(GUI.GDeclaration.EStatusInfo.RowCount, CStr(MyList.RowCount) & " " & StatusMessage)
 		UpdateContext()
 	End Sub
 	
@@ -266,7 +266,7 @@ Friend Class frmPaylaterLinearContractList
 		If MyList.RowCount = -1 Then
 			MyList.RowCount = CountReq
 		End If
-		GGlobal.mdiMainForm.MyStatusBar.State(GUI.GEnumDeclaration.EPanel.EPNumHotel, CStr(MyList.RowCount) & " " & StatusMessage)
+		GGlobal.mdiMainForm.MyStatusBar.State(GUI.GDeclaration.EStatusInfo.RowCount, CStr(MyList.RowCount) & " " & StatusMessage)
 		If MyList.RowCount > 0 Then
 			If GGlobal.GetCurRows(CStr(236)) = "" Then
 				TL.MoveFirst()
@@ -287,7 +287,7 @@ AfterLast:
 		' Saving the position on deactivate and on closing lets a later reopening land on the same
 		' row.
 		GGlobal.SaveCurRows(CStr(236), MyList.RowCount, CStr(TL.Bookmark))
-		GGlobal.mdiMainForm.MyStatusBar.State(GUI.GEnumDeclaration.EPanel.EPNumHotel)
+		GGlobal.mdiMainForm.MyStatusBar.State(GUI.GDeclaration.EStatusInfo.RowCount, "")
 	End Sub
 	
 	Private Sub frmPaylaterLinearContractList_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
@@ -453,7 +453,7 @@ AfterLast:
 	End Sub
 	
 	Private Sub frmPaylaterLinearContractList_Closed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Closed
-		GGlobal.mdiMainForm.MyStatusBar.State(GUI.GEnumDeclaration.EPanel.EPNumHotel)
+		GGlobal.mdiMainForm.MyStatusBar.State(GUI.GDeclaration.EStatusInfo.RowCount, "")
 	End Sub
 	
 	Private Sub GComboContract_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles GComboContract.Enter

@@ -172,15 +172,15 @@ Friend Class frmPeriodType
         ' Form's labels initialization
         If Create = True Then
             If Calendar.CType = GData.GDeclaration.ECalendarType.ECATPrice Then
-                Me.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.EResourceId.ECalendarEdition, ELabel.ETitleNewPriceCalendar)
+                Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDPeriodType, ELabel.ETitleNewPriceCalendar)
             Else
-                Me.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.EResourceId.ECalendarEdition, ELabel.ETitleNewShowCalendar)
+                Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDPeriodType, ELabel.ETitleNewShowCalendar)
             End If
         Else
             If Calendar.CType = GData.GDeclaration.ECalendarType.ECATPrice Then
-                Me.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.EResourceId.ECalendarEdition, ELabel.ETitlePriceCalendar)
+                Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDPeriodType, ELabel.ETitlePriceCalendar)
             Else
-                Me.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.EResourceId.ECalendarEdition, ELabel.ETitleShowCalendar)
+                Me.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDPeriodType, ELabel.ETitleShowCalendar)
             End If
             ' Edit titles end with the period code, for example the price title followed by a
             ' space and the code.
@@ -190,7 +190,7 @@ Friend Class frmPeriodType
         cmdCancel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
         cmdOK.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUNew)
 
-        fraId.Text = GGlobal.MMessage.FindMessage(GData.GDeclaration.EResourceId.ECalendarEdition, ELabel.ELFraId)
+        fraId.Text = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDPeriodType, ELabel.ELFraId)
         lblCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCode)
         lblCompanyCode.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCompanyCode)
         lblLabel.Text = UpgradeSupport.GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)

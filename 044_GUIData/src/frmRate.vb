@@ -268,8 +268,8 @@ Friend Class frmRate
             CurrencyType = DevRS.rdoColumns("CurrencyType").Value
             ' With a monetary main currency, monetary currencies are quoted as 1 euro = rate, and
             ' the others as 1 unit = rate in the main currency.
-            If GDataGDGlobal_definst.GD.MainCurrency.CurrencyType = GData.GDeclaration.ECurrencyType.ECTMonetary Then
-                If CurrencyType = GData.GDeclaration.ECurrencyType.ECTMonetary Then
+            If GDataGDGlobal_definst.GD.MainCurrency.CurrencyType = GData.GDeclaration.ECurrencyType.ECTIn Then
+                If CurrencyType = GData.GDeclaration.ECurrencyType.ECTIn Then
                     X.Value(I, CDEV1Code) = GDataGDGlobal_definst.GD.EuroCurrency.Code.Value
                     X.Value(I, CDEV1COMPANY) = GDataGDGlobal_definst.GD.EuroCurrency.CompanyCode.Value
                     X.Value(I, CDEV1) = "1" & " " & GDataGDGlobal_definst.GD.EuroCurrency.Label.Value & " ="

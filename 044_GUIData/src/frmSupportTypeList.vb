@@ -202,7 +202,7 @@ Public Class frmSupportTypeList
             GGlobal.Config.ReadString("SupportTypeList", "Report", "DesignReport\SupportTypeList.rpt", FileName, False)
             .ReportFileName = UpgradeSupport.GBasicGBGlobal_definst.GB.G7Path & "\" & FileName
             .WindowState = System.Windows.Forms.FormWindowState.Maximized
-            .Destination = GUI.GDeclaration.EReportDestination.RptToWindow
+            .Destination = GUI.GReportViewer.DestinationEnum.crptToWindow
 
             .Connect = "DSN=" & UpgradeSupport.GDataGDGlobal_definst.GD.DSN & ";UID=" & UpgradeSupport.GBasicGBGlobal_definst.GB.UserName & ";PWD=" & UpgradeSupport.GBasicGBGlobal_definst.GB.Password & ";"
             .Action = 1

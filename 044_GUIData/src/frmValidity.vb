@@ -141,7 +141,7 @@ Public Class frmValidity
             If Not String.IsNullOrEmpty(Me.GEComboRef.BoundText) Then
                 Me.Validity.RefUnit = CInt(Me.GEComboRef.BoundText)
             Else
-                Me.Validity.RefUnit = GData.GDeclaration.ERefUnit.EDuration7
+                Me.Validity.RefUnit = GData.GDeclaration.ERefUnit.ERUMonth
             End If
 
             If Not String.IsNullOrEmpty(Me.mskRef.Text) Then

@@ -207,7 +207,7 @@ Partial Friend Class mdiCashDesk
                 ' CashDeskKey before each LinkMaster.
                 result = UpgradeSupport.GDataGDGlobal_definst.GD.FindCashDesk(GGlobal.UI.Company.Code, KeyCode, CashDeskKey)
                 If result = True Then
-                    result = CashDesk.LinkMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.gcGreenLine), False)
+                    result = CashDesk.LinkMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.ETDGeneralData), False)
                 End If
             End If
 
@@ -338,7 +338,7 @@ Partial Friend Class mdiCashDesk
                 Me.chkAutoSendShift.Checked = CashDesk.AutoSendShift
                 Me.chkUseFtp.Checked = CashDesk.UseFtp
 
-                If CashDesk.FindMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.gcGreenLine)) = True Then
+                If CashDesk.FindMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.ETDGeneralData)) = True Then
                     GComboDG.BoundText = CashDeskKey.Code.Value
                 End If
                 If CashDesk.FindMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.ETDAccountingData)) = True Then

@@ -489,7 +489,7 @@ Partial Friend Class mdiCompany
 		stSQL = "Select ltrim(rtrim(Code)) as CalCode,Code+' '+Label As CodeLabel"
 		stSQL = stSQL & " from Calendar "
 		stSQL = stSQL & " where CompanyCode " & Company.Code.VBtoSQLEgal
-		stSQL = stSQL & " and Type=" & CalendarType.DaySale
+		stSQL = stSQL & " and Type=" & GData.GDeclaration.ECalendarType.ECATDayCode
 		stSQL = stSQL & " order by Code,Label"
 
 		GComboDay.DSN = GD.DSN

@@ -156,7 +156,7 @@ Partial Friend Class mdiContractCustomer
                                 mCustomer.PaymentGroup_Type.Value = ""
                             Else
                                 mCustomer.PaymentGroup_CompanyCode.Value = GComboPay.GetSelectedSuffix
-                                mCustomer.PaymentGroup_Type.Value = GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.CustomerPaymentGroup).Value
+                                mCustomer.PaymentGroup_Type.Value = GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCPayLater).Value
                             End If
                         Else
                             mCustomer.PaymentGroup_CompanyCode.Value = ""
@@ -170,11 +170,11 @@ Partial Friend Class mdiContractCustomer
                         If GComboAct.SelectedIndex <> -1 Then
                             mCustomer.ActCalendar_CompanyCode.Value = GComboAct.GetSelectedSuffix
                             mCustomer.ActCalendar_Code.Value = GComboAct.GetSelectedCode
-                            mCustomer.ActCalendar_Type.Value = GData.GDeclaration.ERCONFTypeEnum.TypeCustomerCalendar
+                            mCustomer.ActCalendar_Type.Value = GData.GDeclaration.ECalendarType.ECATActivity
                         Else
                             mCustomer.ActCalendar_CompanyCode.Value = ""
                             mCustomer.ActCalendar_Code.Value = ""
-                            mCustomer.ActCalendar_Type.Value = GData.GDeclaration.ERCONFTypeEnum.NONE
+                            mCustomer.ActCalendar_Type.Value = GData.GDeclaration.ECalendarType.ECATNone
                         End If
                     End If
 
@@ -183,7 +183,7 @@ Partial Friend Class mdiContractCustomer
                     ' to 0.
                     If Me.chkMultiDeliveryNoteValid.Checked Then
                         mCustomer.DeliveryNoteValid.Value = Me.chkDeliveryNoteValid.Checked
-                        If Me.GEComboFormat.BoundText = GData.GDeclaration.EDeliveryNoteDisplayType.Small Then
+                        If Me.GEComboFormat.BoundText = CStr(0) Then
                             mCustomer.BigDeliveryNote = Me.GetDeliveryNoteFlags()
                             mCustomer.SmallDeliveryNote = CType(0, GData.GDeclaration.EDeliveryNoteProperties)
                         Else
@@ -223,7 +223,7 @@ Partial Friend Class mdiContractCustomer
                         If mCustomer.InvoicingWithGroup.Value = True And Not (GComboGroup.SelectedIndex = -1) Then
                             mCustomer.Group_CompanyCode.Value = GComboGroup.GetSelectedSuffix
                             mCustomer.Group_Code.Value = GComboGroup.GetSelectedCode
-                            mCustomer.Group_Type.Value = GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.CustomerPaymentGroup).Value
+                            mCustomer.Group_Type.Value = GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCPayLater).Value
                         Else
                             mCustomer.Group_CompanyCode.Value = ""
                             mCustomer.Group_Code.Value = ""
@@ -252,7 +252,7 @@ Partial Friend Class mdiContractCustomer
                             mGroup = lstInG.Items.Item(i)
                             GrpCode.Value = mGroup.Code
                             GrpSuffix.Value = mGroup.Suffix
-                            Bok = GDataGDGlobal_definst.GD.FindGroup(GrpSuffix, GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.CustomerPaymentGroup), GrpCode, DefaultGroup)
+                            Bok = GDataGDGlobal_definst.GD.FindGroup(GrpSuffix, GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCPayLater), GrpCode, DefaultGroup)
                             If Bok Then
                                 Bok = mCustomer.AddLinkInvoiceGroup(DefaultGroup, False)
                             End If
@@ -347,7 +347,7 @@ Partial Friend Class mdiContractCustomer
                 If mCustomer.InvoicingWithGroup.Value = True And Not (GComboGroup.SelectedIndex = -1) Then
                     mCustomer.Group_CompanyCode.Value = GComboGroup.GetSelectedSuffix
                     mCustomer.Group_Code.Value = GComboGroup.GetSelectedCode
-                    mCustomer.Group_Type.Value = GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.CustomerPaymentGroup).Value
+                    mCustomer.Group_Type.Value = GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCPayLater).Value
                 Else
                     mCustomer.Group_CompanyCode.Value = ""
                     mCustomer.Group_Code.Value = ""
@@ -360,7 +360,7 @@ Partial Friend Class mdiContractCustomer
                     If (GComboPay.SelectedIndex <> -1) Then
                         mCustomer.PaymentGroup_CompanyCode.Value = GComboPay.GetSelectedSuffix
                         mCustomer.PaymentGroup_Code.Value = GComboPay.GetSelectedCode
-                        mCustomer.PaymentGroup_Type.Value = GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.CustomerPaymentGroup).Value
+                        mCustomer.PaymentGroup_Type.Value = GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCPayLater).Value
                     Else
                         mCustomer.PaymentGroup_CompanyCode.Value = ""
                         mCustomer.PaymentGroup_Code.Value = ""
@@ -379,11 +379,11 @@ Partial Friend Class mdiContractCustomer
                 If GComboAct.SelectedIndex <> -1 Then
                     mCustomer.ActCalendar_CompanyCode.Value = GComboAct.GetSelectedSuffix
                     mCustomer.ActCalendar_Code.Value = GComboAct.GetSelectedCode
-                    mCustomer.ActCalendar_Type.Value = GData.GDeclaration.ERCONFTypeEnum.TypeCustomerCalendar
+                    mCustomer.ActCalendar_Type.Value = GData.GDeclaration.ECalendarType.ECATActivity
                 Else
                     mCustomer.ActCalendar_CompanyCode.Value = ""
                     mCustomer.ActCalendar_Code.Value = ""
-                    mCustomer.ActCalendar_Type.Value = GData.GDeclaration.ERCONFTypeEnum.NONE
+                    mCustomer.ActCalendar_Type.Value = GData.GDeclaration.ECalendarType.ECATNone
                 End If
                 mCustomer.BAddress1.Value = CStr(mskBAd1.Text)
                 mCustomer.BAddress2.Value = CStr(mskBAd2.Text)
@@ -400,7 +400,7 @@ Partial Friend Class mdiContractCustomer
 
                 mCustomer.DeliveryNoteValid.Value = chkDeliveryNoteValid.Checked
                 ' Only one of the two flag sets is kept nonzero; the other is reset to 0.
-                If Me.GEComboFormat.BoundText = GData.GDeclaration.EDeliveryNoteDisplayType.Small Then
+                If Me.GEComboFormat.BoundText = CStr(0) Then
                     mCustomer.BigDeliveryNote = Me.GetDeliveryNoteFlags()
                     mCustomer.SmallDeliveryNote = CType(0, GData.GDeclaration.EDeliveryNoteProperties)
                 Else
@@ -423,7 +423,7 @@ Partial Friend Class mdiContractCustomer
                         mGroup = lstInG.Items.Item(i)
                         GrpCode.Value = mGroup.Code
                         GrpSuffix.Value = mGroup.Suffix
-                        Bok = GDataGDGlobal_definst.GD.FindGroup(GrpSuffix, GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.CustomerPaymentGroup), GrpCode, DefaultGroup)
+                        Bok = GDataGDGlobal_definst.GD.FindGroup(GrpSuffix, GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCPayLater), GrpCode, DefaultGroup)
                         If Bok Then
                             Bok = mCustomer.AddLinkInvoiceGroup(DefaultGroup, False)
                         End If
@@ -459,58 +459,58 @@ Partial Friend Class mdiContractCustomer
         ' BoundText is converted to the enum at run time under Option Strict Off. Paper and EMail
         ' are tested separately, so both, either or neither may be added.
         mode = Me.cmbDeliveryNoteMode.BoundText
-        flags = GData.GDeclaration.EDeliveryNoteProperties.Grid_customers
+        flags = GData.GDeclaration.EDeliveryNoteProperties.EDNPEnabled
 
         If Me.chkCorporateName.Checked Then
-            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.Company_customers
+            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.EDNPCompanyCorporateName
         End If
 
         If Me.chkLogo.Checked Then
-            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.Biller
+            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.EDNPCompanyLogo
         End If
 
         If Me.chkAddress.Checked Then
-            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.Address_customers
+            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.EDNPCompanyAddress
         End If
 
         If Me.chkSiret.Checked Then
-            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.Siret_customers
+            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.EDNPCompanySiret
         End If
 
         If Me.chkTaxId.Checked Then
-            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.Intracom_customers
+            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.EDNPCompanyTaxId
         End If
 
         If Me.chkAddressee.Checked Then
-            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.Addresse_customers
+            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.EDNPAddresseeAddress
         End If
 
         If Me.chkOverwrite.Checked Then
-            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.Overwrite_Address_customers
+            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.EDNPOverwriteAddress
         End If
 
         If Me.chkKeycardNumber.Checked Then
-            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.Print_card_num
+            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.EDNPInvoiceKeycardOnEachLine
         End If
 
         If Me.chkOnCredit.Checked Then
-            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.Price_invoice_delivery_customers
+            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.EDNPInvoiceShowOnCreditInformation
         End If
 
         If Me.chkAutomatic.Checked Then
-            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.Automatic_delivery_note
+            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.EDNPProductionAutomatic
         End If
 
         If Me.chkDeliveryNoteConfirmation.Checked Then
-            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.Confirm_delivery_note_print
+            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.EDNPConfirmation
         End If
 
         If mode.HasFlag(EDeliveryNoteMode.Paper) Then
-            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.Print_customers
+            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.EDNPPaper
         End If
 
         If mode.HasFlag(EDeliveryNoteMode.EMail) Then
-            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.Mail_customers
+            flags = flags + GData.GDeclaration.EDeliveryNoteProperties.EDNPEmail
         End If
 
         Return flags

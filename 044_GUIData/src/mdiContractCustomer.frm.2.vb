@@ -429,7 +429,7 @@ Partial Friend Class mdiContractCustomer
 
         GComboAct.SetItemList(GGData.MakeItemList(True, GGlobal.UI.Company.IsOtherConfigSuppliers, sSQL, "Code", "CompanyCode", "Label"))
 
-        GComboNat.SetItemList(GInfoList.MakeSystemItemList(GGlobal.UI.Company, EInfoListType.Nature))
+        GComboNat.SetItemList(GInfoList.MakeSystemItemList(GGlobal.UI.Company, EInfoListType.ESysNationality))
         GComboType.SetItemList(GInfoList.MakeSystemItemList(GGlobal.UI.Company, EInfoListType.ESysContractCustomerType))
         GComboDateOfPayment.SetItemList(GInfoList.MakeSystemItemList(GGlobal.UI.Company, EInfoListType.ESysDateOfPayment))
         ' The dunning date is chosen from the same list as the date of payment.
@@ -440,7 +440,7 @@ Partial Friend Class mdiContractCustomer
         sSQL = "SELECT Code, CompanyCode, Label"
         sSQL = sSQL & " FROM TGroup "
         sSQL = sSQL & " WHERE CompanyCode " & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
-        sSQL = sSQL & " AND GroupType_Code " & GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.EGroupTypeCode.Payment).VBtoSQLEgal
+        sSQL = sSQL & " AND GroupType_Code " & GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.EGroupTypeCode.EGTCPayLater).VBtoSQLEgal
         sSQL = sSQL & " ORDER BY Code,CompanyCode"
         GComboGroup.SetItemList(GGData.MakeItemList(True, GGlobal.UI.Company.IsOtherConfigSuppliers, sSQL, "Code", "CompanyCode", "Label"))
 
@@ -449,7 +449,7 @@ Partial Friend Class mdiContractCustomer
         sSQL = "SELECT Code, CompanyCode, Label"
         sSQL = sSQL & " FROM TGroup "
         sSQL = sSQL & " WHERE CompanyCode " & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
-        sSQL = sSQL & " AND GroupType_Code " & GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.EGroupTypeCode.Payment).VBtoSQLEgal
+        sSQL = sSQL & " AND GroupType_Code " & GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.EGroupTypeCode.EGTCPayLater).VBtoSQLEgal
         sSQL = sSQL & " ORDER BY Code,CompanyCode"
         ' GComboPay is filled by the same payment-group query as GComboGroup.
         GComboPay.SetItemList(GGData.MakeItemList(True, GGlobal.UI.Company.IsOtherConfigSuppliers, sSQL, "Code", "CompanyCode", "Label"))
@@ -465,12 +465,12 @@ Partial Friend Class mdiContractCustomer
         ' language, message database and domain, each with its own domain.
         GEComboFormat.Language = GBasicGBGlobal_definst.GB.Language
         GEComboFormat.DatabaseName = GGlobal.MMessage.Source
-        GEComboFormat.Domain = CInt(EDoMessageCode.EDmContractCu)
+        GEComboFormat.Domain = CInt(EUIDataDomain.EUIDDDeliveryNoteFormat)
 
         ' Delivery note NEW
         cmbDeliveryNoteMode.Language = GBasicGBGlobal_definst.GB.Language
         cmbDeliveryNoteMode.DatabaseName = GGlobal.MMessage.Source
-        cmbDeliveryNoteMode.Domain = CInt(EDoMessageCode.EDmContractCuDeliveryNote)
+        cmbDeliveryNoteMode.Domain = CInt(EUIDataDomain.EUIDDDeliveryNoteMode)
     End Sub
 
 
@@ -553,7 +553,7 @@ Partial Friend Class mdiContractCustomer
         sSQL = "SELECT Code, CompanyCode, Label "
         sSQL = sSQL & " FROM TGroup "
         sSQL = sSQL & " WHERE TGroup.CompanyCode " & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
-        sSQL = sSQL & " AND TGroup.GroupType_Code " & GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.EGroupTypeCode.Payment).VBtoSQLEgal
+        sSQL = sSQL & " AND TGroup.GroupType_Code " & GDataGDGlobal_definst.GD.GetGroupTypeCode(GData.EGroupTypeCode.EGTCPayLater).VBtoSQLEgal
         sSQL = sSQL & " AND " & " NOT EXISTS (SELECT ContractCustomerGroup.Group_Code,ContractCustomerGroup.Group_Type FROM ContractCustomerGroup"
         sSQL = sSQL & " WHERE ContractCustomerGroup.CompanyCode " & Contracts(1).CompanyCode.VBtoSQLEgal
         sSQL = sSQL & " AND ContractCustomerGroup.ContractCustomer_Code " & Contracts(1).Code.VBtoSQLEgal

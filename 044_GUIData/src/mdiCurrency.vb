@@ -90,7 +90,7 @@ Friend Class mdiCurrency
             TCurrency.WithBlank.Value = chkWithBlank.Checked
             TCurrency.CodeIso.Value = cmbCodeIsoList.Text.Trim
             ' Checked means a local currency, and unchecked means an external one.
-            TCurrency.CurrencyType = IIf(chkIn.Checked, GData.GDeclaration.ECurrencyType.ECurrencyLocalType, GData.GDeclaration.ECurrencyType.ECurrencyExternalType)
+            TCurrency.CurrencyType = IIf(chkIn.Checked, GData.GDeclaration.ECurrencyType.ECTIn, GData.GDeclaration.ECurrencyType.ECTout)
             TCurrency.SymbolFirst.Value = chkSymbolFisrt.Checked
 
             mdiMainForm.Cursor = Cursors.WaitCursor
@@ -248,7 +248,7 @@ Friend Class mdiCurrency
 
                 mskCashPrecision.Text = CStr(TCurrency.CashPrecision.Value)
 
-                chkIn.Checked = TCurrency.CurrencyType = GData.GDeclaration.ECurrencyType.ECurrencyLocalType
+                chkIn.Checked = TCurrency.CurrencyType = GData.GDeclaration.ECurrencyType.ECTIn
                 GEComboRound.BoundText = CStr(TCurrency.BusinessRoundRule)
                 GECmbCashRoundRule.BoundText = CStr(TCurrency.CashRoundRule)
                 cmbCodeIsoList.Text = TCurrency.CodeIso.Value

@@ -253,7 +253,7 @@ L0:
         TL = MyList.List
 		MyList.MultipleSelect = True
 		MyList.Req = req
-		MyList.Init(GDataGDGlobal_definst.GD.DSN, GTDBGridAlignment.gbList, 0.3)
+		MyList.Init(GDataGDGlobal_definst.GD.DSN, 3, 0.3)
 		TL.Columns(CCODE).DataField = "Code"
 		TL.Columns(CLABEL).DataField = "Label"
     End Sub

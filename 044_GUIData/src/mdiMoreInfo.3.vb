@@ -411,7 +411,7 @@ Partial Friend Class mdiMoreInfo
             If chkStringMultiLine.Checked Then
                 chkStringMultiLine.Checked = False
             End If
-            If comboFormatType.SelectedItem IsNot Nothing AndAlso CDbl(CType(comboFormatType.SelectedItem, GBasic.GItem).Code) <> EConstraintType.None Then
+            If comboFormatType.SelectedItem IsNot Nothing AndAlso CDbl(CType(comboFormatType.SelectedItem, GBasic.GItem).Code) <> EConstraintType.Format Then
                 ' For any type other than String, the format selection falls back to
                 ' constraintFormatItem.
                 comboFormatType.SelectedItem = constraintFormatItem
@@ -446,8 +446,8 @@ Partial Friend Class mdiMoreInfo
       Or p_MIType = GData.GDeclaration.EMoreInfoType.EMITShow Then
             ' This matches UpdateEnabledControlContext, which disables the process combo for these
             ' two types.
-            If GEComboProcess.BoundText <> CStr(GDeclaration.EGBasicBoolean.GBFalse) Then
-                GEComboProcess.BoundText = CStr(GDeclaration.EGBasicBoolean.GBFalse)
+            If GEComboProcess.BoundText <> CStr(GData.GDeclaration.EMoreInfoProcess.EMIPNone) Then
+                GEComboProcess.BoundText = CStr(GData.GDeclaration.EMoreInfoProcess.EMIPNone)
             End If
         End If
 

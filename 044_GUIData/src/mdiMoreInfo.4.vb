@@ -90,7 +90,7 @@ Partial Friend Class mdiMoreInfo
 		QuerySelect = QuerySelect & " FROM Calendar"
 		QuerySelect = QuerySelect & " WHERE CompanyCode " & UI.Company.ConfigCodeToSQLEgal(True)
 		' Only calendars of the Dates type are listed.
-		QuerySelect = QuerySelect & " AND Type= " & CInt(GData.GDeclaration.ECalendarType.Dates)
+		QuerySelect = QuerySelect & " AND Type= " & CInt(GData.GDeclaration.ECalendarType.CalendarList)
 		QuerySelect = QuerySelect & " ORDER BY Code, CompanyCode"
 		gComboCalendar.SetItemList(GGData.MakeItemList(True, UI.Company.IsOtherConfigSuppliers, QuerySelect, "Code", "CompanyCode", "Label"))
 
@@ -126,11 +126,11 @@ Partial Friend Class mdiMoreInfo
 		GEComboType.OrderBy = "Label"
 		GEComboType.Language = GBasicGBGlobal_definst.GB.Language
 		GEComboType.DatabaseName = UI.MDataBaseName
-		GEComboType.Domain = EDomainLabel.EMIType
+		GEComboType.Domain = EUIDataDomain.EUIDDEMoreInfoType
 		
 		GEComboProcess.Language = GBasicGBGlobal_definst.GB.Language
 		GEComboProcess.DatabaseName = UI.MDataBaseName
-		GEComboProcess.Domain = GData.GDeclaration.EDbDomain.EProcessType
+		GEComboProcess.Domain = EUIDataDomain.EUIDDEMoreInfoProcess
 		
 		' Both items are created once and kept, so the same instances are re-added on every reload
 		' and SelectedItem can match them by reference.

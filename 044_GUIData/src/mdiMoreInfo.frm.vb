@@ -404,7 +404,7 @@ Partial Friend Class mdiMoreInfo
             ' New definitions start as a string type processed through the interface.
             GEComboType.BoundText = CStr(GData.GDeclaration.EMoreInfoType.EMITText)
 
-            GEComboProcess.BoundText = CStr(GData.GDeclaration.EMoreInfoProcess.eInterface)
+            GEComboProcess.BoundText = CStr(GData.GDeclaration.EMoreInfoProcess.EMIPSingle)
             mb_isSysMI = False
         Else
             Me.lblCodeValue.BackColor = System.Drawing.SystemColors.Control

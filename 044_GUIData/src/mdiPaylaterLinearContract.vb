@@ -113,14 +113,14 @@ Friend Class mdiPaylaterLinearContract
         ' have a linear permission in the reserved price group are offered.
         Sql = "SELECT DISTINCT Ticket.Code,Ticket.MinUnit,Ticket.MaxUnit,Ticket.Label,Ticket.CompanyCode"
         Sql = Sql & " FROM Ticket,ParamTicket"
-        Sql = Sql & " WHERE ParamTicket.PermissionType=" & GData.GTicketPermission.EGLinear
+        Sql = Sql & " WHERE ParamTicket.PermissionType=" & CInt(GData.GDeclaration.ETicketPermissionType.ETPTHour)
         Sql = Sql & " AND ParamTicket.CompanyCode" & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
         Sql = Sql & " AND ParamTicket.PriceGroup_Code" & UpgradeSupport.GDataGDGlobal_definst.GD.ReservedPriceGroup.VBtoSQLEgal
         Sql = Sql & " AND ParamTicket.Ticket_CompanyCode=Ticket.CompanyCode"
         Sql = Sql & " AND ParamTicket.Ticket_Code=Ticket.Code"
         Sql = Sql & " AND ParamTicket.Ticket_MinUnit=Ticket.MinUnit"
         Sql = Sql & " AND Ticket.CompanyCode" & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
-        Sql = Sql & " AND Ticket.Type= " & GData.GTicketType.EGLinear
+        Sql = Sql & " AND Ticket.Type= " & CInt(GData.GDeclaration.ETicketType.ETTSimpleTicket)
         Sql = Sql & " ORDER BY Ticket.Code,Ticket.MinUnit,Ticket.CompanyCode"
 
         GcmbDefaultTicket.SetItemList(GData.GTicket.MakeItemList(True, GGlobal.UI.Company.IsOtherConfigSuppliers, Sql, "Code", "CompanyCode", "Label", "MinUnit", "MaxUnit"))
@@ -143,7 +143,7 @@ Friend Class mdiPaylaterLinearContract
         Sql = "SELECT Code,MinUnit,MaxUnit,Label,CompanyCode"
         Sql = Sql & " FROM Ticket"
         Sql = Sql & " WHERE CompanyCode" & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
-        Sql = Sql & " AND Type= " & GData.GTicketType.EGLinear
+        Sql = Sql & " AND Type= " & CInt(GData.GDeclaration.ETicketType.ETTSimpleTicket)
         ' MinUnit is converted to text for the current database type so that it can be
         ' concatenated with Code in the sort.
         Sql = Sql & " ORDER BY Code +" & UpgradeSupport.GBasicGBGlobal_definst.GB.SQLConverter.GCStr(UpgradeSupport.GDataGDGlobal_definst.GD.BaseType, "MinUnit") & " , CompanyCode "

@@ -515,9 +515,9 @@ Friend Class mdiPaylaterNoLinearContract
             If GCreate Then
                 Contract.Code.Value = mskCode.Text
                 Contract.CompanyCode.Value = GGlobal.UI.Company.Code.Value
-                valid = Contract.AddNew
+                valid = Contract.AddNew(True)
             Else
-                valid = Contract.Update()
+                valid = Contract.Update(True)
             End If
 
             ' Links are rewritten only when the lists changed: all existing links are deleted,

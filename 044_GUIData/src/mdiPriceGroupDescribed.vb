@@ -897,7 +897,7 @@ InvalidValue:
                     ' UpperBound(2) - 1. Three selected columns give an upper bound of 3, and
                     ' paste writes columns 0..2.
                     UI.CopyBuffer.Redim(0, Me.List.SelectedRows.Count - 1, 0, Me.List.SelectedCols.Count)
-                    UI.CopyBufferType = EPriceGroupType.EPriceGroupPrice
+                    UI.CopyBufferType = EPriceGroupType.EPGDescribed
                     For i As Integer = 0 To Me.List.SelectedRows.Count - 1
                         For j As Integer = 0 To Me.List.SelectedCols.Count - 1
                             UI.CopyBuffer.Value(i, j) = Me.List.SelectedCols.Item(j).CellValue(Me.List.SelectedRows.Item(i))
@@ -908,7 +908,7 @@ InvalidValue:
                 UI.CopyBuffer = New GXArray
                 ' The upper bound is 1 for the same reason, so paste writes exactly one cell.
                 UI.CopyBuffer.Redim(0, 0, 0, 1)
-                UI.CopyBufferType = EPriceGroupType.EPriceGroupPrice
+                UI.CopyBufferType = EPriceGroupType.EPGDescribed
                 UI.CopyBuffer.Value(0, 0) = Me.List(Me.List.Bookmark, Me.List.Col)
             End If
         End If
@@ -918,7 +918,7 @@ InvalidValue:
         If Me.IsOwner Then
             ' The type check stops a buffer copied from another kind of grid from being pasted
             ' here.
-            If Not UI.CopyBuffer Is Nothing AndAlso UI.CopyBuffer.NumberOfRows <> 0 AndAlso UI.CopyBufferType = EPriceGroupType.EPriceGroupPrice Then
+            If Not UI.CopyBuffer Is Nothing AndAlso UI.CopyBuffer.NumberOfRows <> 0 AndAlso UI.CopyBufferType = EPriceGroupType.EPGDescribed Then
                 Dim row As Integer = Me.List.Row
                 Dim col As Integer = Me.List.Col
 

@@ -352,7 +352,7 @@ Partial Friend Class mdiPrintingFormat
 					
 					' A reservation field keeps the grid's type only when it is NAME or CODE, and
 					' defaults to NAME otherwise.
-					If Info = INFO_COD_RESERV Then
+					If Info = GData.GDeclaration.EInfoCode.EICOrderNumber Then
 						'UPGRADE_WARNING: Couldn't resolve default property of object TXT.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 						Dim tempVar As Object = TXT.Value(i, TL_TicketInfoType)
 						If (tempVar = ETicketInfoType.ETITLabel) OrElse (tempVar = ETicketInfoType.ETITCode) Then
@@ -361,12 +361,12 @@ Partial Friend Class mdiPrintingFormat
 						Else
 							Field.TicketInfoType = ETicketInfoType.ETITLabel
 						End If
-					ElseIf (Info = INFO_OFFSAL_LABEL) And (TXT.Value(i, TL_TicketInfoType) = ETicketInfoType.ETITCode) Then 
+					ElseIf (Info = GData.GDeclaration.EInfoCode.EICTicketLabel) And (TXT.Value(i, TL_TicketInfoType) = ETicketInfoType.ETITCode) Then 
 						Field.TicketInfoType = ETicketInfoType.ETITCode
 					End If
 					
 				ElseIf Info <= (NbrRef + NbrMI) Then
-					TmpItm_Depl = CType(CType(ListMoreInfo, System.Collections.Generic.List(Of GBasic.GItem)).Item(Info - 1 - NbrRef), GBasic.GItem)
+					TmpItm_Depl = CType(ListMoreInfo.Collection.Item(Info - 1 - NbrRef), GBasic.GItem)
 
 					Field.InfoCode = 0
 					Field.MoreInfo_CompanyCode.Value = TmpItm_Depl.Suffix
@@ -391,7 +391,7 @@ Partial Friend Class mdiPrintingFormat
 					End Select
 				
 				ElseIf Info <= (NbrRef + NbrMI + NbrAd) Then 
-					TmpItm_Depl = CType(CType(ListAdvert, System.Collections.Generic.List(Of GBasic.GItem)).Item(Info - 1 - NbrRef - NbrMI), GBasic.GItem)
+					TmpItm_Depl = CType(ListAdvert.Collection.Item(Info - 1 - NbrRef - NbrMI), GBasic.GItem)
 
 					Field.InfoCode = 0
 					Field.MoreInfo_CompanyCode.Value = ""
@@ -403,7 +403,7 @@ Partial Friend Class mdiPrintingFormat
 					Field.Ticket_MinUnit.Value = 0
 					Field.TicketInfoType = ETicketInfoType.ETITNone
 				Else
-					TmpItm_Depl = CType(CType(ListTicket, System.Collections.Generic.List(Of GBasic.GItem)).Item(Info - 1 - NbrRef - NbrMI - NbrAd), GBasic.GItem)
+					TmpItm_Depl = CType(ListTicket.Collection.Item(Info - 1 - NbrRef - NbrMI - NbrAd), GBasic.GItem)
 
 					Field.InfoCode = 0
 					Field.MoreInfo_CompanyCode.Value = ""

@@ -279,7 +279,7 @@ L0:
 		IsSQLSuccesful = UI.Company.Update(False)
 		
 		If IsSQLSuccesful Then
-			IsSQLSuccesful = UI.Company.DeleteAllLinkDuplicatePrintingFormat(EDuplicateSale, False)
+			IsSQLSuccesful = UI.Company.DeleteAllLinkDuplicatePrintingFormat(GData.GDeclaration.EPFType.EPFTSale, False)
 		End If
 		If IsSQLSuccesful Then
 			For i = 0 To nbrD - 1
@@ -290,7 +290,7 @@ L0:
 				csup.Value = CStr(XD.Value(i, 1))
 				'Recherche du format d'imprime
 				IsSQLSuccesful = UpgradeSupport.GDataGDGlobal_definst.GD.FindPrintingFormat(csup, cpf, ipf)
-				If IsSQLSuccesful Then IsSQLSuccesful = UI.Company.LinkDuplicatePrintingFormat(ipf, GData.GDeclaration.EPFType.EDuplicateSale, False)
+				If IsSQLSuccesful Then IsSQLSuccesful = UI.Company.LinkDuplicatePrintingFormat(ipf, GData.GDeclaration.EPFType.EPFTSale, False)
 				
 				If Not IsSQLSuccesful Then Exit For
 			Next 
@@ -318,7 +318,7 @@ L0:
 		IsSQLSuccesful = UI.Company.Update(False)
 		
 		If IsSQLSuccesful Then
-			IsSQLSuccesful = UI.Company.DeleteAllLinkDuplicatePrintingFormat(EDuplicateCancel, False)
+			IsSQLSuccesful = UI.Company.DeleteAllLinkDuplicatePrintingFormat(GData.GDeclaration.EPFType.EPFTCancel, False)
 		End If
 		If IsSQLSuccesful Then
 			For i = 0 To nbrC - 1
@@ -333,7 +333,7 @@ L0:
 				'Recherche du format d'imprime
 				'UPGRADE_WARNING: Couldn't resolve default property of object csup. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 				IsSQLSuccesful = UpgradeSupport.GDataGDGlobal_definst.GD.FindPrintingFormat(csup_Renamed, cpf, ipf)
-				If IsSQLSuccesful Then IsSQLSuccesful = UI.Company.LinkDuplicatePrintingFormat(ipf, GData.GDeclaration.EPFType.EDuplicateCancel, False)
+				If IsSQLSuccesful Then IsSQLSuccesful = UI.Company.LinkDuplicatePrintingFormat(ipf, GData.GDeclaration.EPFType.EPFTCancel, False)
 				If Not IsSQLSuccesful Then Exit For
 			Next 
 		End If

@@ -263,10 +263,10 @@ Public Class mdiSiteProfile
   Private Sub InitFrames()
     _frames = New List(Of SPFrame)
 
-    _frames.Add(New SPFrame(GData.GDeclaration.EDatabaseDescriptor.CRM, fraCRM, chkCRM, lblCRMServer, cmbCRMServer, lblCRMPhoto, txtCRMPhoto, cmdCRMPhotoBrowse))
-    _frames.Add(New SPFrame(GData.GDeclaration.EDatabaseDescriptor.GSL, fraGSL, chkGSL, lblGSLServer, cmbGSLServer))
-    _frames.Add(New SPFrame(GData.GDeclaration.EDatabaseDescriptor.STK, fraSTK, chkSTK, lblSTKServer, cmbSTKServer))
-    _frames.Add(New SPFrame(GData.GDeclaration.EDatabaseDescriptor.DTA, fraDTA, chkDTA, lblDTAServer, cmbDTAServer))
+    _frames.Add(New SPFrame(GData.GDeclaration.EDatabaseDescriptor.DallaBex, fraCRM, chkCRM, lblCRMServer, cmbCRMServer, lblCRMPhoto, txtCRMPhoto, cmdCRMPhotoBrowse))
+    _frames.Add(New SPFrame(GData.GDeclaration.EDatabaseDescriptor.GSale, fraGSL, chkGSL, lblGSLServer, cmbGSLServer))
+    _frames.Add(New SPFrame(GData.GDeclaration.EDatabaseDescriptor.GStock, fraSTK, chkSTK, lblSTKServer, cmbSTKServer))
+    _frames.Add(New SPFrame(GData.GDeclaration.EDatabaseDescriptor.GDTA, fraDTA, chkDTA, lblDTAServer, cmbDTAServer))
     _frames.Add(SPFrame.MakeSpecial(SPFrame.ESpecial.SharedPhoto, fraSHR, chkSHR, lblSHRPhoto, txtSHRPhoto, cmdSHRPhotoBrowse))
 
     ' InitFrame sets the captions before UpdateFrame fills the values. Setting Checked here fires
@@ -340,10 +340,10 @@ Public Class mdiSiteProfile
     ' disabled in the new profile.
     If dsn IsNot Nothing AndAlso dsn.Type = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
       Dim item As New GData.GSiteProfileItem
-      item.ItemType = GData.GDeclaration.EDatabaseDescriptor.DTA
+      item.ItemType = GData.GDeclaration.EDatabaseDescriptor.GDTA
       item.ServerName = dsn.SQLServer
       item.Enabled = True
-      item.DatabaseType = GData.GDeclaration.EProfileItemDatabaseType.Production
+      item.DatabaseType = GData.GDeclaration.EProfileItemDatabaseType.SQLServer
 
       SiteProfile.Items.Add(item)
     End If
@@ -352,10 +352,10 @@ Public Class mdiSiteProfile
     dsn = GStock.GGStock.GetDatabaseConfigurator().GetDSN(GGlobal.UI.Company.Code.Value)
     If dsn IsNot Nothing AndAlso dsn.Type = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
       Dim item As New GData.GSiteProfileItem
-      item.ItemType = GData.GDeclaration.EDatabaseDescriptor.STK
+      item.ItemType = GData.GDeclaration.EDatabaseDescriptor.GStock
       item.ServerName = dsn.SQLServer
       item.Enabled = True
-      item.DatabaseType = GData.GDeclaration.EProfileItemDatabaseType.Production
+      item.DatabaseType = GData.GDeclaration.EProfileItemDatabaseType.SQLServer
 
       SiteProfile.Items.Add(item)
     End If
@@ -365,10 +365,10 @@ Public Class mdiSiteProfile
     dsn = conf.GetDSN(GGlobal.UI.Company.Code.Value)
     If dsn IsNot Nothing AndAlso dsn.Type = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
       Dim item As New GData.GSiteProfileItem
-      item.ItemType = GData.GDeclaration.EDatabaseDescriptor.CRM
+      item.ItemType = GData.GDeclaration.EDatabaseDescriptor.DallaBex
       item.ServerName = dsn.SQLServer
       item.Enabled = True
-      item.DatabaseType = GData.GDeclaration.EProfileItemDatabaseType.Production
+      item.DatabaseType = GData.GDeclaration.EProfileItemDatabaseType.SQLServer
 
       ' The CRM photo path is copied only when the CRM connection qualifies. Otherwise it keeps
       ' its default.
@@ -381,10 +381,10 @@ Public Class mdiSiteProfile
     dsn = CType((New GSale.GSLGlobal).GSL, GBasic.IDatabaseConfigurator).GetDSN(GGlobal.UI.Company.Code.Value)
     If dsn IsNot Nothing AndAlso dsn.Type = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
       Dim item As New GData.GSiteProfileItem
-      item.ItemType = GData.GDeclaration.EDatabaseDescriptor.GSL
+      item.ItemType = GData.GDeclaration.EDatabaseDescriptor.GSale
       item.ServerName = dsn.SQLServer
       item.Enabled = True
-      item.DatabaseType = GData.GDeclaration.EProfileItemDatabaseType.Production
+      item.DatabaseType = GData.GDeclaration.EProfileItemDatabaseType.SQLServer
 
       SiteProfile.Items.Add(item)
     End If
@@ -496,7 +496,7 @@ Public Class mdiSiteProfile
           item.ItemType = _itemType
           item.ServerName = _cmbServer.Text.Trim
           item.Enabled = True
-          item.DatabaseType = GData.GDeclaration.EProfileItemDatabaseType.Production
+          item.DatabaseType = GData.GDeclaration.EProfileItemDatabaseType.SQLServer
         Else
           If item IsNot Nothing Then
             siteProfile.Items.Remove(item)
@@ -504,7 +504,7 @@ Public Class mdiSiteProfile
         End If
 
         ' The CRM photo path goes with the CRM database and is cleared when CRM is unchecked.
-        If _itemType = GData.GDeclaration.EDatabaseDescriptor.CRM Then
+        If _itemType = GData.GDeclaration.EDatabaseDescriptor.DallaBex Then
           If _chk.Checked Then
             siteProfile.CRMPhotoPath = GGlobal.CleanPath(_txtPhoto.Text)
           Else
@@ -529,7 +529,7 @@ Public Class mdiSiteProfile
           _chk.Checked = item.Enabled
           _cmbServer.Text = item.ServerName
 
-          If _itemType = GData.GDeclaration.EDatabaseDescriptor.CRM Then
+          If _itemType = GData.GDeclaration.EDatabaseDescriptor.DallaBex Then
             ' The photo path is loaded only when a CRM item exists, so a profile without CRM shows
             ' the text box as the designer left it.
             _txtPhoto.Text = siteProfile.CRMPhotoPath

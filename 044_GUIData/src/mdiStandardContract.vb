@@ -112,9 +112,9 @@ Friend Class mdiStandardContract
             If GCreate Then
                 Contract.Code.Value = mskCode.Text
                 Contract.CompanyCode.Value = UI.Company.Code.Value
-                Res = Contract.AddNew()
+                Res = Contract.AddNew(True)
             Else
-                Res = Contract.Update
+                Res = Contract.Update(True)
             End If
 
             If Res Then

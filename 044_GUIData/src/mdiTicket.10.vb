@@ -219,7 +219,7 @@ Partial Friend Class mdiTicket
                     sSQL = sSQL & " AND TS.PriceGroup_Code " & GDataGDGlobal_definst.GD.ReservedPriceGroup.VBtoSQLEgal()
                     sSQL = sSQL & " AND TS.Ticket_Code " & Ticket.Code.VBtoSQLEgal()
                     sSQL = sSQL & " AND TS.Ticket_MinUnit=" & CStr(Ticket.MinUnit)
-                    sSQL = sSQL & " AND TS.TicketSupportType=" & IIf(bSale, EticketSupportType.ETSupplierForSale, EticketSupportType.ETSupplier)
+                    sSQL = sSQL & " AND TS.TicketSupportType=" & IIf(bSale, EticketSupportType.ETSTSale, EticketSupportType.ETSTCancel)
                     sSQL = sSQL & " AND S.CompanyCode=TS.Support_CompanyCode AND S.Code = TS.Support_Code"
                     sSQL = sSQL & " ORDER BY S.Code, S.CompanyCode"
 
@@ -239,7 +239,7 @@ Partial Friend Class mdiTicket
                     sSQL = sSQL & " AND TS.Ticket_Code " & ParamTicket.Ticket_Code.VBtoSQLEgal()
                     sSQL = sSQL & " AND TS.Ticket_MinUnit=" & CStr(ParamTicket.Ticket_MinUnit)
 
-                    sSQL = sSQL & " AND TS.TicketSupportType=" & IIf(bSale, EticketSupportType.ETSupplierForSale, EticketSupportType.ETSupplier)
+                    sSQL = sSQL & " AND TS.TicketSupportType=" & IIf(bSale, EticketSupportType.ETSTSale, EticketSupportType.ETSTCancel)
                     sSQL = sSQL & " AND S.CompanyCode=TS.CompanyCode AND S.Code = TS.Support_Code"
                     sSQL = sSQL & " ORDER BY S.Code, S.CompanyCode"
 
@@ -460,7 +460,7 @@ Partial Friend Class mdiTicket
             Dim MPermission As GBasic.GCollectionGMessage
             gcmbPermissionType.Items.Clear()
             MPermission = New GBasic.GCollectionGMessage
-            MMessage.GetList(EMessageNumber.eMsgTicketPermission, MPermission)
+            MMessage.GetList(EUIDataDomain.EUIDDPermissionType, MPermission)
 
 
             Dim Message As GBasic.GMessage
@@ -507,7 +507,7 @@ Partial Friend Class mdiTicket
 
             sSQL = "SELECT Code,Label,CompanyCode"
             sSQL = sSQL & " FROM TGroup"
-            sSQL = sSQL & " WHERE GroupType_Code=" & GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EGTCTicket).VBtoSQL()
+            sSQL = sSQL & " WHERE GroupType_Code=" & GDataGDGlobal_definst.GD.GetGroupTypeCode(EGroupTypeCode.EGTCReloading).VBtoSQL()
             sSQL = sSQL & " AND CompanyCode" & UI.Company.ConfigCodeToSQLEgal(True)
             sSQL = sSQL & " ORDER BY Code,CompanyCode"
             gcmbReloadTicketGroup.SetItemList(GData.GGData.MakeItemList(True, UI.Company.IsOtherConfigSuppliers(), sSQL, "Code", "CompanyCode", "Label"))

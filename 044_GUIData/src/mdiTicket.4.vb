@@ -245,10 +245,10 @@ ErrHandler:
                     If t.Calendar_Code.Value <> "" Then
                         t.SaleValidityRule = CShort(GEcmbSaleValidityRule.BoundText)
                         t.Calendar_CompanyCode.Value = GComboCalendar.GetSelectedSuffix
-                        t.Calendar_Type.Value = GData.GDeclaration.EValidityCalendarType.VCT_CalendarCompany
+                        t.Calendar_Type.Value = GData.GDeclaration.ECalendarType.CalendarDefault
                     Else
                         t.Calendar_CompanyCode.Value = ""
-                        t.Calendar_Type.Value = GData.GDeclaration.EValidityCalendarType.VCT_Unknown
+                        t.Calendar_Type.Value = GData.GDeclaration.ECalendarType.ECATNone
                         t.SaleValidityRule = GData.GDeclaration.ESaleValidityRule.ESVRNone
                     End If
                 End If
@@ -313,8 +313,8 @@ ErrHandler:
                     t.ValidityDateType = cmbCalculMode.SelectedIndex
                     Select Case t.ValidityDateType
                         ' These modes need no further fields.
-                        Case GData.GDeclaration.EValidityDateMode.EVDMNone, GData.GDeclaration.EValidityDateMode.VDM_ValidSeasonCode
-                        Case GData.GDeclaration.EValidityDateMode.VDM_DurationAtFirstUse
+                        Case GData.GDeclaration.EValidityDateMode.EVDMNone, GData.GDeclaration.EValidityDateMode.EVDMTicket
+                        Case GData.GDeclaration.EValidityDateMode.EVDMUnit
 
                             ' A blank duration keeps the previous stored duration, but the
                             ' unit and the without-usage flag are always written.
@@ -431,7 +431,7 @@ ErrHandler:
                         ' Pay-later contract targets are kept only for pay-later tickets. For
                         ' any other type, all six fields are cleared, whatever the Mult boxes
                         ' say.
-                        If t.PermissionType = GData.GDeclaration.ETicketPermissionType.TPT_PayLaterContract Then
+                        If t.PermissionType = GData.GDeclaration.ETicketPermissionType.ETPTHour Then
                             If (chkPaylaterContractOver.Checked = True) Or Simple Then
                                 t.PaylaterContractOver_Type = GetPaylaterContractOverType()
                                 t.PaylaterContractOver_Code.Value = gcmbPaylaterContractOver.GetSelectedCode
@@ -452,7 +452,7 @@ ErrHandler:
                         End If
 
                         If (chkNumberOfUnits.Checked = True) Or Simple Then
-                            Dim numberOfUnits As Integer = GetNumberOfUnits(t.PermissionType = GData.GDeclaration.ETicketPermissionType.TPT_PayLaterContract)
+                            Dim numberOfUnits As Integer = GetNumberOfUnits(t.PermissionType = GData.GDeclaration.ETicketPermissionType.ETPTHour)
                             ' A negative count from GetNumberOfUnits, or the None price mode,
                             ' stores null instead of a number.
                             If t.PriceMode = GData.GDeclaration.ETicketPriceMode.ETPMNone OrElse numberOfUnits < 0 Then
@@ -668,7 +668,7 @@ ErrHandler:
         Dim linkTicketModify As Boolean = True
         Dim iCount As Integer
         Dim linkMinUnit As Short
-        Dim linkType As GData.GDeclaration.ELinkTicketType = GData.GDeclaration.ELinkTicketType.LKT_Sale
+        Dim linkType As GData.GDeclaration.ELinkTicketType = GData.GDeclaration.ELinkTicketType.ELTTMandatory
         Dim linkAutoAdd As New GBasic.GBBoolean
         Dim linkAutoSelect As New GBasic.GBBoolean
         Dim linkIsPrimary As New GBasic.GBBoolean
@@ -747,7 +747,7 @@ ErrHandler:
     Private Function IsExistLinkTicket(ByVal t As Object, ByVal linkTicketKey As GBasic.GTicketCodeUsage) As Boolean
         Dim NoError As Boolean
         Dim MinUnit, MaxUnit As Short
-        Dim linkType As GData.GDeclaration.ELinkTicketType = GData.GDeclaration.ELinkTicketType.LKT_Sale
+        Dim linkType As GData.GDeclaration.ELinkTicketType = GData.GDeclaration.ELinkTicketType.ELTTMandatory
         Dim linkAutoAdd As New GBasic.GBBoolean
         Dim linkAutoSelect As New GBasic.GBBoolean
         Dim linkIsPrimary As New GBasic.GBBoolean

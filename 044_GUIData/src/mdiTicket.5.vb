@@ -732,7 +732,7 @@ Partial Friend Class mdiTicket
 
         Dim EditionMode As GUI.GDeclaration.ELinkEditionMode
 
-        If (FormatType = GData.GDeclaration.EPFType.Characteristic AndAlso FormatEditionMode = GUI.GDeclaration.ELinkEditionMode.ClearOldAndAddNew) OrElse (FormatType = GData.GDeclaration.EPFType.Concession AndAlso CFormatEditionMode = GUI.GDeclaration.ELinkEditionMode.ClearOldAndAddNew) Then
+        If (FormatType = GData.GDeclaration.EPFType.EPFTSale AndAlso FormatEditionMode = GUI.GDeclaration.ELinkEditionMode.ClearOldAndAddNew) OrElse (FormatType = GData.GDeclaration.EPFType.EPFTCancel AndAlso CFormatEditionMode = GUI.GDeclaration.ELinkEditionMode.ClearOldAndAddNew) Then
 
             If Not DeleteAllFormats(t, FormatType, False) Then
 
@@ -745,7 +745,7 @@ Partial Friend Class mdiTicket
         ' Rows 0 to NbrPrint - 1 (or NbrCPrint - 1) are read, so the count must not exceed the
         ' rows in the array; a count of zero runs no pass. Column 0 holds the company code and
         ' column 1 the format code.
-        For i As Integer = 0 To CInt(IIf(FormatType = GData.GDeclaration.EPFType.Characteristic, NbrPrint - 1, NbrCPrint - 1))
+        For i As Integer = 0 To CInt(IIf(FormatType = GData.GDeclaration.EPFType.EPFTSale, NbrPrint - 1, NbrCPrint - 1))
 
             Dim oFormatCompanyCode, oFormatCode As GBasic.GBString
 
@@ -754,13 +754,13 @@ Partial Friend Class mdiTicket
 
             Select Case FormatType
 
-                Case GData.GDeclaration.EPFType.Characteristic
+                Case GData.GDeclaration.EPFType.EPFTSale
 
                     EditionMode = FormatEditionMode
                     oFormatCode.Value = CStr(ArrayPrint.Value(i, 1))
                     oFormatCompanyCode.Value = CStr(ArrayPrint.Value(i, 0))
 
-                Case GData.GDeclaration.EPFType.Concession
+                Case GData.GDeclaration.EPFType.EPFTCancel
 
                     EditionMode = CFormatEditionMode
                     oFormatCode.Value = CStr(ArrayCPrint.Value(i, 1))

@@ -156,9 +156,9 @@ Partial Friend Class mdiTicket
                 ' cmbCalculMode must match EValidityDateMode.
                 o.ValidityDateType = cmbCalculMode.SelectedIndex
                 Select Case (CInt(o.ValidityDateType))
-                    Case EValidityDateMode.vdmSpecificDate, EValidityDateMode.vdmOnUsageDate
+                    Case EValidityDateMode.EVDMNone, EValidityDateMode.EVDMTicket
                         'Do nothing
-                    Case EValidityDateMode.vdmAfterDuration
+                    Case EValidityDateMode.EVDMUnit
                         ' An empty duration leaves the stored duration unchanged, but the unit and
                         ' the without-usage flag are always written.
                         If mskDuration.Text <> "" Then
@@ -173,7 +173,7 @@ Partial Friend Class mdiTicket
                             o.ValidityDate.Value = CDate(mskDate.Text)
                         End If
                         o.EndSeason.Value = IIf(chkEndSeason.CheckState = 0, False, True)
-                    Case EValidityDateMode.vdmOnDueTime
+                    Case EValidityDateMode.EVDMReferenceList
                         o.EndValidityReference_CompanyCode.Value = GD.GDConfig.EndValidityList_CompanyCode.Value
                         o.EndValidityReference_Code.Value = GcmbRefDate.BoundText
                 End Select
@@ -268,7 +268,7 @@ Partial Friend Class mdiTicket
                     ' This check uses the item's current PermissionType, which keeps its stored
                     ' value when the permission check box is unchecked. Any type other than
                     ' pay-later clears both contracts.
-                    If o.PermissionType = ETicketPermissionType.ptPayLater Then
+                    If o.PermissionType = ETicketPermissionType.ETPTHour Then
                         If CType(chkPaylaterContractOver.CheckState, System.Windows.Forms.CheckState) = System.Windows.Forms.CheckState.Checked Or Simple Then
                             o.PaylaterContractOver_Type = GetPaylaterContractOverType()
                             o.PaylaterContractOver_Code.Value = CStr(gcmbPaylaterContractOver.GetSelectedCode)
@@ -291,7 +291,7 @@ Partial Friend Class mdiTicket
                     End If
 
                     If chkNumberOfUnits.Checked Or Simple Then
-                        Dim v As Integer = GetNumberOfUnits(o.PermissionType = ETicketPermissionType.ptPayLater)
+                        Dim v As Integer = GetNumberOfUnits(o.PermissionType = ETicketPermissionType.ETPTHour)
                         ' OnlyUnit pricing never keeps a unit count, matching the reset at the
                         ' price step. A negative value from GetNumberOfUnits is also stored as
                         ' null.

@@ -127,7 +127,7 @@ Partial Friend Class mdiTicket
             ' Only the fields of the active validity mode are filled. byForeverDay and byForever
             ' carry no extra data.
             Select Case ParamTicket.ValidityDateType
-                Case GData.GDeclaration.EValidityDateMode.byDuration
+                Case GData.GDeclaration.EValidityDateMode.EVDMUnit
                     mskDuration.Text = CStr(ParamTicket.Duration.Value)
                     GEComboDuration.BoundText = ParamTicket.DurationUnit
 
@@ -146,9 +146,9 @@ Partial Friend Class mdiTicket
 
                 Case GData.GDeclaration.EValidityDateMode.EVDMReferenceList
                     GcmbRefDate.BoundText = ParamTicket.EndValidityReference_Code.Value
-                Case GData.GDeclaration.EValidityDateMode.byForeverDay
+                Case GData.GDeclaration.EValidityDateMode.EVDMNone
                     'nop
-                Case GData.GDeclaration.EValidityDateMode.byForever
+                Case GData.GDeclaration.EValidityDateMode.EVDMTicket
                     'nop
             End Select
 
@@ -397,7 +397,7 @@ Partial Friend Class mdiTicket
                 ' Only the fields of the active validity mode are filled. byForeverDay and
                 ' byForever carry no extra data.
                 Select Case .ValidityDateType
-                    Case GData.GDeclaration.EValidityDateMode.byDuration
+                    Case GData.GDeclaration.EValidityDateMode.EVDMUnit
                         mskDuration.Text = CStr(.Duration.Value)
                         GEComboDuration.BoundText = .DurationUnit
 
@@ -416,9 +416,9 @@ Partial Friend Class mdiTicket
 
                     Case GData.GDeclaration.EValidityDateMode.EVDMReferenceList
                         GcmbRefDate.BoundText = .EndValidityReference_Code.Value
-                    Case GData.GDeclaration.EValidityDateMode.byForeverDay
+                    Case GData.GDeclaration.EValidityDateMode.EVDMNone
                         'nop
-                    Case GData.GDeclaration.EValidityDateMode.byForever
+                    Case GData.GDeclaration.EValidityDateMode.EVDMTicket
                         'nop
                 End Select
 

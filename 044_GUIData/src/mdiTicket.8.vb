@@ -23,7 +23,7 @@ Partial Friend Class mdiTicket
         SQL = "SELECT Code,Label,CompanyCode"
         SQL = SQL & " FROM Calendar "
         SQL = SQL & " WHERE CompanyCode " & UI.Company.ConfigCodeToSQLEgal(True)
-        SQL = SQL & " AND Type=" & EGCalendarType.Company
+        SQL = SQL & " AND Type=" & GData.GDeclaration.ECalendarType.CalendarDefault
         SQL = SQL & " ORDER BY Code,CompanyCode"
         GComboCalendar.SetItemList(GGData.MakeItemList(True, UI.Company.IsOtherConfigSuppliers, SQL, "Code", "CompanyCode", "Label"))
 
@@ -38,7 +38,7 @@ Partial Friend Class mdiTicket
         ' the form shows it.
         GEcmbSaleValidityRule.Language = GBasicGBGlobal_definst.GB.Language
         GEcmbSaleValidityRule.DatabaseName = GDataGDGlobal_definst.GD.MMessage.Source
-        GEcmbSaleValidityRule.Domain = CInt(EGGDomain.FeeDomain)
+        GEcmbSaleValidityRule.Domain = CInt(GData.GDeclaration.EGDDomain.EGDDSaleValidityRule)
         ' The reference-date combo gets its DSN and query only when an end-of-validity list is
         ' configured; otherwise it has no source.
         If Not String.IsNullOrEmpty(GDataGDGlobal_definst.GD.GDConfig.EndValidityList_Code.Value) Then
@@ -226,7 +226,7 @@ Partial Friend Class mdiTicket
         SameOrder = MMessage.FindMessage(EGFormName._Ticket, EGTicket.SameOrder)
         SameOrderTitle = MMessage.FindMessage(EGFormName._Ticket, EGTicket.SameOrderTitle)
 
-        ToolTip1.SetToolTip(cmdNamesManager, MMessage.FindMessage(EGFormName._Ticket, EGMessageTicket.NamesManager))
+        ToolTip1.SetToolTip(cmdNamesManager, MMessage.FindMessage(EGFormName._Ticket, EGTicket.NamesManager))
         ToolTip1.SetToolTip(chkFilterOUT, GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUFiltered))
         lblSupportAll.Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.SupportAllLabel)
         lblSupportIn.Text = MMessage.FindMessage(EGFormName._Ticket, EGTicket.SupportInLabel)
@@ -346,11 +346,11 @@ Partial Friend Class mdiTicket
         Dim iQty, iTicketMinUnit, iTicketMaxUnit As Short
         Dim i As Integer
         Dim label2 As String = GDataGDGlobal_definst.GD.MMessage.FindMessage(78, 0)
-        Dim Not_ As New C1.Win.C1TrueDBGrid.ValueItem(CStr(LExcludeBehaviour.GExclude), label2)
+        Dim Not_ As New C1.Win.C1TrueDBGrid.ValueItem(CStr(GData.GDeclaration.ELinkTicketType.ELTTMandatory), label2)
         label2 = GDataGDGlobal_definst.GD.MMessage.FindMessage(78, 1)
-        Dim Normal As New C1.Win.C1TrueDBGrid.ValueItem(CStr(LExcludeBehaviour.GNormal), label2)
+        Dim Normal As New C1.Win.C1TrueDBGrid.ValueItem(CStr(GData.GDeclaration.ELinkTicketType.ELTTRecommended), label2)
         label2 = GDataGDGlobal_definst.GD.MMessage.FindMessage(78, 2)
-        Dim Reload As New C1.Win.C1TrueDBGrid.ValueItem(CStr(LExcludeBehaviour.GReload), label2)
+        Dim Reload As New C1.Win.C1TrueDBGrid.ValueItem(CStr(GData.GDeclaration.ELinkTicketType.ELTTOptional), label2)
 
         ' The value list is cleared first so a repeated LoadList does not append the three link
         ' types again. With Translate on, the cell keeps the enum value as text and displays the

@@ -130,7 +130,7 @@ Partial Friend Class mdiTicket
 		If GComboCalendar.SelectedIndex = -1 Then
 			GEcmbSaleValidityRule.BoundText = ""
 		Else 
-			GEcmbSaleValidityRule.BoundText = CStr(GData.GSaleValidityRule.WithRunFromCalendar)
+			GEcmbSaleValidityRule.BoundText = CStr(GData.GDeclaration.ESaleValidityRule.ESVRStartValidityDate)
 		End If
 		
 		UpdateContext()
@@ -564,7 +564,7 @@ ListMoreInfo_BeforeColUpdate_err:
 				Rac = Rac & " AND TPF.PrintingFormat_Code=PF.Code "
 				Rac = Rac & " AND TPF.PrintingFormat_CompanyCode=PF.CompanyCode "
 				Rac = Rac & " AND PF.PrinterType_Code=PT.Code "
-				Rac = Rac & " AND TPF.PFType=" & GData.GPFType.GPTBarC
+				Rac = Rac & " AND TPF.PFType=" & CInt(GData.GDeclaration.EPFType.EPFTSale)
 				Rac = Rac & " ORDER BY PT.Label,PF.Code "
 				
 			Else 
@@ -580,7 +580,7 @@ ListMoreInfo_BeforeColUpdate_err:
 				Rac = Rac & " AND TPF.PrintingFormat_Code=PF.Code"
 				Rac = Rac & " AND TPF.PrintingFormat_CompanyCode=PF.CompanyCode "
 				Rac = Rac & " AND PF.PrinterType_Code=PT.Code"
-				Rac = Rac & " AND TPF.PFType=" & GData.GPFType.GPTBarC
+				Rac = Rac & " AND TPF.PFType=" & CInt(GData.GDeclaration.EPFType.EPFTSale)
 				Rac = Rac & " ORDER BY PT.Label,PF.Code"
 			End If
 			

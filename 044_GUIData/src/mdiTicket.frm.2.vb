@@ -193,8 +193,8 @@ Partial Friend Class mdiTicket
 			Select Case GetValidityDateMode()
 				' NoCalcul and AutoCalculTurnOvers need no extra field.
 				Case GData.GDeclaration.EValidityDateMode.EVDMNone
-				Case GData.GDeclaration.EValidityDateMode.ValidityDateMode_AutoCalculTurnOvers
-				Case GData.GDeclaration.EValidityDateMode.ValidityDateMode_AutoCalculFromDuration
+				Case GData.GDeclaration.EValidityDateMode.EVDMTicket
+				Case GData.GDeclaration.EValidityDateMode.EVDMUnit
 					DB_Ok = DB_Ok And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid((Trim(mskDuration.Text) <> "") And (Trim(GEComboDuration.BoundText) <> ""), lblValidityDuration)
 				Case GData.GDeclaration.EValidityDateMode.EVDMFixedDate
 					DB_Ok = DB_Ok And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(UpgradeSupport.GUIGUIGlobal_definst.GU.IsDateFieldValid(mskDate.Text), lblValidityFixedDate)
@@ -207,23 +207,23 @@ Partial Friend Class mdiTicket
 			' A paylater type must be chosen. RankA and RankB also need a contract.
 			DB_Ok = DB_Ok And GEcmbPaylaterContractOverType.BoundText <> ""
 			Select Case GetPaylaterContractOverType()
-				Case GData.GDeclaration.ETicketPaylaterContractType.ticketpctNoChanged
-				Case GData.GDeclaration.ETicketPaylaterContractType.ticketpctRankA, GData.GDeclaration.ETicketPaylaterContractType.ticketpctRankB
+				Case GData.GDeclaration.ETicketPaylaterContractType.ETPCTNone
+				Case GData.GDeclaration.ETicketPaylaterContractType.ETPCTLinear, GData.GDeclaration.ETicketPaylaterContractType.ETPCTNoLinear
 					DB_Ok = DB_Ok And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(Trim(gcmbPaylaterContractOver.GetSelectedCode) <> "", lblPaylaterContractOver)
 			End Select
 		End If
 		If GEcmbPaylaterContractRefundType.GEnabled Then
 			DB_Ok = DB_Ok And GEcmbPaylaterContractRefundType.BoundText <> ""
 			Select Case GetPaylaterContractRefundType()
-				Case GData.GDeclaration.ETicketPaylaterContractType.ticketpctNoChanged
-				Case GData.GDeclaration.ETicketPaylaterContractType.ticketpctRankA, GData.GDeclaration.ETicketPaylaterContractType.ticketpctRankB
+				Case GData.GDeclaration.ETicketPaylaterContractType.ETPCTNone
+				Case GData.GDeclaration.ETicketPaylaterContractType.ETPCTLinear, GData.GDeclaration.ETicketPaylaterContractType.ETPCTNoLinear
 					DB_Ok = DB_Ok And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(Trim(gcmbPaylaterContractRefund.GetSelectedCode) <> "", lblPaylaterContractRefund)
 			End Select
 		End If
 
 		' The validity panels show only for the owner, and only when validity is edited (single
 		' item or multi-edit box checked).
-		pnlValidityTicket.Visible = GetValidityDateMode() = GData.GDeclaration.EValidityDateMode.ValidityDateMode_AutoCalculFromDuration And IsOwner And (chkMultValidDate.Checked Or Simple)
+		pnlValidityTicket.Visible = GetValidityDateMode() = GData.GDeclaration.EValidityDateMode.EVDMUnit And IsOwner And (chkMultValidDate.Checked Or Simple)
 		pnlValidityFixedDate.Visible = GetValidityDateMode() = GData.GDeclaration.EValidityDateMode.EVDMFixedDate And IsOwner And (chkMultValidDate.Checked Or Simple)
 		pnlReferenceList.Visible = GetValidityDateMode() = GData.GDeclaration.EValidityDateMode.EVDMReferenceList And IsOwner And (chkMultValidDate.Checked Or Simple)
 
@@ -235,7 +235,7 @@ Partial Friend Class mdiTicket
 			' An index of 0 or none maps to pmNoChanged. Other indexes are cast straight to the
 			' enum, so the combo order must match the enum values.
 			If gcmbPermissionType.SelectedIndex <= 0 Then
-				l_ETicketPermissionType = GData.GDeclaration.ETicketPermissionType.pmNoChanged
+				l_ETicketPermissionType = GData.GDeclaration.ETicketPermissionType.ETPTNone
 			Else
 				l_ETicketPermissionType = CType(gcmbPermissionType.SelectedIndex, GData.GDeclaration.ETicketPermissionType)
 			End If
@@ -245,20 +245,20 @@ Partial Friend Class mdiTicket
 			If Not IsPermAuto Then
 				' Blank unit fields are filled with zero so GetNumberOfUnits has something to
 				' parse. "  :  " is the empty state of the minutes mask.
-				If l_ETicketPermissionType <> GData.GDeclaration.ETicketPermissionType.pmMinutes AndAlso mskNumberOfUnits.Text = "" Then
+				If l_ETicketPermissionType <> GData.GDeclaration.ETicketPermissionType.ETPTHour AndAlso mskNumberOfUnits.Text = "" Then
 					mskNumberOfUnits.Text = "0"
-				ElseIf l_ETicketPermissionType = GData.GDeclaration.ETicketPermissionType.pmMinutes AndAlso mskNumberOfMinuteUnits.Text = "  :  " Then
+				ElseIf l_ETicketPermissionType = GData.GDeclaration.ETicketPermissionType.ETPTHour AndAlso mskNumberOfMinuteUnits.Text = "  :  " Then
 					mskNumberOfMinuteUnits.Text = "00:00"
 				End If
 			End If
 
 			lblNumberOfUnits.Visible = Not IsPermAuto
-			mskNumberOfUnits.Visible = Not IsPermAuto AndAlso l_ETicketPermissionType <> GData.GDeclaration.ETicketPermissionType.pmMinutes
-			mskNumberOfMinuteUnits.Visible = Not IsPermAuto AndAlso l_ETicketPermissionType = GData.GDeclaration.ETicketPermissionType.pmMinutes
+			mskNumberOfUnits.Visible = Not IsPermAuto AndAlso l_ETicketPermissionType <> GData.GDeclaration.ETicketPermissionType.ETPTHour
+			mskNumberOfMinuteUnits.Visible = Not IsPermAuto AndAlso l_ETicketPermissionType = GData.GDeclaration.ETicketPermissionType.ETPTHour
 
 
 			If bEnablePermissionTypeHS2 AndAlso Not IsPermAuto Then
-				Dim nb As Integer = GetNumberOfUnits(l_ETicketPermissionType = GData.GDeclaration.ETicketPermissionType.pmMinutes)
+				Dim nb As Integer = GetNumberOfUnits(l_ETicketPermissionType = GData.GDeclaration.ETicketPermissionType.ETPTHour)
 				DB_Ok = DB_Ok And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(nb >= 0, lblNumberOfUnits)
 			End If
 		Else
@@ -277,7 +277,7 @@ Partial Friend Class mdiTicket
 			End If
 		End If
 		If ((chkPaylaterContractOver.CheckState = System.Windows.Forms.CheckState.Checked Or Simple) And bEnablePermissionTypeHS2) Then
-			If GetPaylaterContractOverType() <> GData.GDeclaration.ETicketPaylaterContractType.ticketpctNoChanged Then
+			If GetPaylaterContractOverType() <> GData.GDeclaration.ETicketPaylaterContractType.ETPCTNone Then
 				DB_Ok = DB_Ok And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(gcmbPaylaterContractOver.GetSelectedCode() <> "", lblPaylaterContractOver)
 			Else
 				' Called only to reset the label. The result is not folded into DB_Ok.
@@ -285,7 +285,7 @@ Partial Friend Class mdiTicket
 			End If
 		End If
 		If ((chkPaylaterContractRefund.CheckState = System.Windows.Forms.CheckState.Checked Or Simple) And bEnablePermissionTypeHS2) Then
-			If GetPaylaterContractRefundType() <> GData.GDeclaration.ETicketPaylaterContractType.ticketpctNoChanged Then
+			If GetPaylaterContractRefundType() <> GData.GDeclaration.ETicketPaylaterContractType.ETPCTNone Then
 				DB_Ok = DB_Ok And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(gcmbPaylaterContractRefund.GetSelectedCode() <> "", lblPaylaterContractRefund)
 			Else
 				UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(True, lblPaylaterContractRefund)
@@ -320,7 +320,7 @@ Partial Friend Class mdiTicket
 		Return GEcmbPaylaterContractOverType.BoundText
 
 L0:
-		Return GData.GDeclaration.ETicketPaylaterContractType.ticketpctNoChanged
+		Return GData.GDeclaration.ETicketPaylaterContractType.ETPCTNone
 		
 	End Function
 	
@@ -330,7 +330,7 @@ L0:
 		On Error GoTo L0
 		Return GEcmbPaylaterContractRefundType.BoundText
 L0:
-		Return GData.GDeclaration.ETicketPaylaterContractType.ticketpctNoChanged
+		Return GData.GDeclaration.ETicketPaylaterContractType.ETPCTNone
 		
 	End Function
 	

@@ -252,15 +252,15 @@ Partial Friend Class mdiTicket
 	Private Function Ask3LinkEditionMode(ByVal title As String, ByRef mode As ELinkEditionMode) As System.Windows.Forms.DialogResult
 		Dim lp_Mode As GUI.GDeclaration.ELinkEditionMode
 		
-		lp_Mode = ELinkEditionMode.GExceptTicketLink + ELinkEditionMode.GExceptTicketSale + ELinkEditionMode.GExceptInReservationCycle
-		Ask3LinkEditionMode = GU.AskLinkEditionMode(lp_Mode, title, Icon, ELinkEditionMode.GCurrent, mode)
+		lp_Mode = ELinkEditionMode.ClearOldAndAddNew + ELinkEditionMode.AddNewAndUpdateOld + ELinkEditionMode.AddNewAndPreserveOld
+		Ask3LinkEditionMode = GU.AskLinkEditionMode(lp_Mode, title, Icon, ELinkEditionMode.AddNewAndPreserveOld, mode)
 		
 	End Function
 	Private Function Ask2LinkEditionMode(ByVal title As String, ByRef mode As ELinkEditionMode) As System.Windows.Forms.DialogResult
 		Dim lp_Mode2 As GUI.GDeclaration.ELinkEditionMode
 		
-		lp_Mode2 = ELinkEditionMode.GExceptTicketSale + ELinkEditionMode.GExceptInReservationCycle
-		Ask2LinkEditionMode = GU.AskLinkEditionMode(lp_Mode2, title, Icon, ELinkEditionMode.GCurrent, mode)
+		lp_Mode2 = ELinkEditionMode.AddNewAndUpdateOld + ELinkEditionMode.AddNewAndPreserveOld
+		Ask2LinkEditionMode = GU.AskLinkEditionMode(lp_Mode2, title, Icon, ELinkEditionMode.AddNewAndPreserveOld, mode)
 		
 	End Function
 	Private Sub chkMultMI_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkMultMI.CheckStateChanged

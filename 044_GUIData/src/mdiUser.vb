@@ -118,7 +118,7 @@ Friend Partial Class mdiUser
                         If gComboAct.BoundText <> "" Then
                             Cashier.Calendar_CompanyCode.Value = GGlobal.UI.Company.Code.Value
                             Cashier.Calendar_Code.Value = gComboAct.BoundText
-                            Cashier.Calendar_Type.Value = GData.GCalendar.EType.EValidCashier
+                            Cashier.Calendar_Type.Value = GData.GDeclaration.ECalendarType.ECATActivity
                         Else
                             Cashier.Calendar_CompanyCode.Value = ""
                             Cashier.Calendar_Code.Value = ""
@@ -187,7 +187,7 @@ Friend Partial Class mdiUser
                     Cashier.Calendar_CompanyCode.Value = GGlobal.UI.Company.Code.Value
                     Cashier.Calendar_Code.Value = gComboAct.BoundText
                     '1.6.0 S009 [17/05/2006]
-                    Cashier.Calendar_Type.Value = GData.GCalendar.EType.EValidCashier
+                    Cashier.Calendar_Type.Value = GData.GDeclaration.ECalendarType.ECATActivity
                 Else
                     Cashier.Calendar_CompanyCode.Value = ""
                     Cashier.Calendar_Code.Value = ""
@@ -497,7 +497,7 @@ Friend Partial Class mdiUser
         SQL = " SELECT ltrim(rtrim(Code)) AS CalCode,Code+' '+Label AS CodeLabel"
         SQL = SQL & " FROM Calendar "
         SQL = SQL & " WHERE CompanyCode " & UI.Company.Code.VBtoSQLEgal
-        SQL = SQL & " AND Type=" & GData.GCalendar.EType.EValidCashier
+        SQL = SQL & " AND Type=" & GData.GDeclaration.ECalendarType.ECATActivity
         SQL = SQL & " ORDER BY Code,Label"
 
         gComboAct.DSN = GDataGDGlobal_definst.GD.DSN

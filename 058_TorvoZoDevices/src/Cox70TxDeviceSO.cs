@@ -2598,7 +2598,7 @@ namespace TorvoZo.Devices {
         /// </summary>
         /// <param name="configRecords">list of config record items</param>
         public void SetConfigRecords(List<Bll4ConfigRecord> configRecords) {
-
+            Bll4.SetConfigRecordsToBll4Device(_theDevice.Bll4Device, configRecords);
         }
 
         /// <summary>
@@ -2606,7 +2606,7 @@ namespace TorvoZo.Devices {
         /// this method is obsolete use DeviceConfig instead
         /// </summary>
         public void ClearConfigRecords() {
-
+            _theDevice.Bll4Device.ClearConfigRecords();
         }
         #endregion
 

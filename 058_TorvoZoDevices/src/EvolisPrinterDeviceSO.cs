@@ -2438,13 +2438,35 @@ namespace TorvoZo.Devices {
         /// <param name="imprint">Bitmap to print.</param>
         /// <param name="printParams">Specifies the printing parameters.</param>
         /// <summary>
-        /// The Evolis printer has no built-in test card; a test print is a PrintTicket with a test image.
+        /// The Evolis printer has no built-in test card; a test print is a PrintTicket with a test image
+        /// of the printable area (a grid unless the parameters name another pattern).
         /// </summary>
         public void PrintTestCard(TicketTestCardParams printParams) {
             if (InProductionMode()) {
                 throw new DeviceException(DeviceErrorCode.TicketProductionInterference);
             }
-            throw new NotSupportedException("the Evolis printer has no test card");
+            using (Bitmap testCard = new Bitmap(_theEvolisDevice.Width, _theEvolisDevice.Height)) {
+                using (Graphics g = Graphics.FromImage(testCard)) {
+                    g.Clear(Color.White);
+                    TestCardPattern pattern = printParams.TestPattern ?? TestCardPattern.Grid;
+                    int step = pattern == TestCardPattern.NarrowGrid || pattern == TestCardPattern.VerticalLines ? 10 : 50;
+                    if (pattern == TestCardPattern.Black) {
+                        g.FillRectangle(Brushes.Black, 0, 0, testCard.Width, testCard.Height);
+                    } else if (pattern == TestCardPattern.Text) {
+                        using (Font font = new Font(FontFamily.GenericSansSerif, 24f)) {
+                            g.DrawString("Test " + _theEvolisDevice.Width + " x " + _theEvolisDevice.Height, font, Brushes.Black, 20f, 20f);
+                        }
+                    } else {
+                        for (int x = 0; x < testCard.Width; x += step) {
+                            g.DrawLine(Pens.Black, x, 0, x, testCard.Height - 1);
+                        }
+                        for (int y = 0; pattern != TestCardPattern.VerticalLines && y < testCard.Height; y += step) {
+                            g.DrawLine(Pens.Black, 0, y, testCard.Width - 1, y);
+                        }
+                    }
+                }
+                PrintTicket(testCard, printParams);
+            }
         }
 
         public void PrintTicket(Bitmap imprint, TicketPrintParams printParams) {

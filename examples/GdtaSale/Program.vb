@@ -1,7 +1,8 @@
 ''' <summary>
 ''' The caller's part of the sale integration: starts the libraries, then posts the unposted
-''' partner orders of a company into cash-desk shifts on an accounting date.
-''' Usage: GdtaSaleExample [company [yyyy-MM-dd]] (company 01, today by default).
+''' partner orders of a company (or of one partner contract of it) into cash-desk shifts on an
+''' accounting date.
+''' Usage: GdtaSaleExample [company [yyyy-MM-dd [partner contract]]] (company 01, today by default).
 ''' </summary>
 Module Program
 
@@ -19,7 +20,15 @@ Module Program
         AddHandler generator.ProgressEvent, Sub(total, current) Console.WriteLine("Order " & current & "/" & total)
         AddHandler generator.ErrorEvent, Sub(e) Console.WriteLine("Error: " & e.message.Message & " (" & e.Info & ")")
 
-        Dim ok As Boolean = generator.Generate(New GBDate(day))
+        Dim contract As GDta.GPartnerContract = Nothing
+        If args.Length > 3 Then
+            contract = New GDta.GPartnerContract
+            If Not contract.Find(New GBString(company), New GBString(args(2)), New GBString(company), New GBString(args(3))) Then
+                Console.WriteLine("Unknown partner contract " & args(2) & " " & args(3))
+                Return 1
+            End If
+        End If
+        Dim ok As Boolean = generator.Generate(New GBDate(day), contract)
         Console.WriteLine(If(ok, "Done", "Done with errors") & "; log: " & generator.GetLogFilePath())
         Return If(ok, 0, 2)
     End Function

@@ -25,6 +25,7 @@ Namespace GACDTA
     ''' ErrorCode Success and its items, or the reason it can't be sold.
     ''' </summary>
     Public Class GOrder
+        Public OrderId As String
         Public ErrorCode As GetOrderError
         Public OrderItems As New List(Of GOrderItem)
     End Class
@@ -35,6 +36,7 @@ Namespace GACDTA
     ''' it, and once issued the barcodes written on its tickets.
     ''' </summary>
     Public Class GOrderItem
+        Public OrderItemId As String
         Public Operation As DallaBex.GSOOrder
         Public Client As DallaBex.GClient
         Public PhotoPath As String

@@ -10,11 +10,41 @@ Public Class GGCard
 
     Private CompanyCode As New GBString
     Private Cashier As GData.GCashier
+    Private MDB As GMDB
 
     Public Function Init() As Boolean
         [Error] = GB.Error
         Return (New GData.GDGlobal).GD.Init()
     End Function
+
+    ''' <summary>
+    ''' Opens the card database: the GData database, by the DSN that Ini\GData.ini names under
+    ''' [Database] GData.
+    ''' </summary>
+    Public Function ConnectDB() As Boolean
+        Dim Config As New GConfig(GB.ConcatDirectoryFile(GB.GPath, "Ini\GData.ini"))
+        Dim DSN As String = ""
+        Config.ReadString("Database", "GData", "GData", DSN, False)
+        MDB = New GMDB
+        Return MDB.Init(DSN)
+    End Function
+
+    Public Sub DisconnectDB()
+        If MDB Is Nothing Then Return
+        MDB.Dispose()
+        MDB = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' Connects the card component of every card type; no card component is installed with the
+    ''' suite, so there is none to connect.
+    ''' </summary>
+    Public Function ConnectAllCardComponents() As Boolean
+        Return True
+    End Function
+
+    Public Sub DisconnectAllCardComponents()
+    End Sub
 
     Public Sub InitAfterConnect(ByVal Cashier As GData.GCashier)
         Me.Cashier = Cashier

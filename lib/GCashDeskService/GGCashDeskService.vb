@@ -94,6 +94,10 @@ Public NotInheritable Class GGCashDeskService
         LoginServiceManager.MyInstance.RegisteredServices.Add(GLoginService.MyInstance)
         ShiftServiceManager.MyInstance.RegisteredServices.Add(GShiftService.MyInstance)
         PaymentOperationServiceManager.MyInstance.RegisteredServices.Add(GPaymentOperationService.MyInstance)
+        TransactionServiceManager.MyInstance.RegisteredServices.Add(GTransactionService.MyInstance)
+        ProductOperationServiceManager.MyInstance.RegisteredServices.Add(GProductOperationService.MyInstance)
+        IssuingServiceManager.MyInstance.RegisteredServices.Add(GIssuingService.MyInstance)
+        MoneyServiceManager.MyInstance.RegisteredServices.Add(GMoneyService.MyInstance)
         _initBeforeLoginOK = True
         Return New Torvozo.Services.ValidationView(True)
     End Function

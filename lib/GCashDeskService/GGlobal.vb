@@ -55,6 +55,16 @@ Friend Module GGlobal
         End Get
     End Property
 
+    Private _myGDevice As GDevice.GDevGlobal
+    Public ReadOnly Property MyGDevice() As GDevice.GGDevice
+        Get
+            If _myGDevice Is Nothing Then
+                _myGDevice = New GDevice.GDevGlobal()
+            End If
+            Return _myGDevice.GDev
+        End Get
+    End Property
+
     Friend Function GetExceptionString() As String
         Return MyGBasic.Error.message.Message
     End Function

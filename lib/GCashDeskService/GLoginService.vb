@@ -149,6 +149,17 @@ Public Class GLoginService
     End Function
 
     ''' <summary>
+    ''' The machine's cash desk, known once the login has connected.
+    ''' </summary>
+    Public Overrides Function GetCashDesk(login As LoginView) As Torvozo.Services.ShortView
+        Dim desk As GData.GCashDesk = GGCashDeskService.MyInstance.CashDesk
+        If desk.Code.Value = "" Then
+            Return Nothing
+        End If
+        Return New Torvozo.Services.ShortView(GBasic.GGBasic.FormatId(desk.CompanyCode, desk.Code), desk.Label.Value)
+    End Function
+
+    ''' <summary>
     ''' The login is taken once it validates; a refusal says why.
     ''' </summary>
     Public Overrides Function SetLogin(login As LoginView) As Torvozo.Services.ValidationView

@@ -29,9 +29,28 @@ Public Class GPaymentOperationService
         paymentTypes.Sort(Function(a, b) a.DisplayOrder.CompareTo(b.DisplayOrder))
         Dim views As New List(Of PaymentTypeView)()
         For Each paymentType As GData.GPaymentType In paymentTypes
-            views.Add(New PaymentTypeView(GBasic.GGBasic.FormatId(paymentType.CompanyCode, paymentType.Code), paymentType.Label.Value,
-                GBasic.GGBasic.FormatId(paymentType.DefaultCurrency_CompanyCode, paymentType.DefaultCurrency), paymentType.UseCashDrawer.Value))
+            views.Add(GetPaymentTypeView(paymentType))
         Next
         Return views.ToArray()
+    End Function
+
+    Private Shared Function GetPaymentTypeView(paymentType As GData.GPaymentType) As PaymentTypeView
+        Return New PaymentTypeView(GBasic.GGBasic.FormatId(paymentType.CompanyCode, paymentType.Code), paymentType.Label.Value,
+            GBasic.GGBasic.FormatId(paymentType.DefaultCurrency_CompanyCode, paymentType.DefaultCurrency), paymentType.UseCashDrawer.Value)
+    End Function
+
+    Public Overrides Function GetPaymentType(login As LoginView, paymentTypeId As String) As PaymentTypeView
+        Dim paymentType As New GData.GPaymentType()
+        If Not GGlobal.MyGData.FindPaymentType(GBasic.GGBasic.GetCompanyCodeFromId(paymentTypeId), GBasic.GGBasic.GetCodeFromId(paymentTypeId), paymentType) Then
+            Return Nothing
+        End If
+        Return GetPaymentTypeView(paymentType)
+    End Function
+
+    ''' <summary>
+    ''' Cash is the payment type that GData's configuration names for it.
+    ''' </summary>
+    Public Overrides Function GetPaymentTypeForCash(login As LoginView, shift As ShiftView, transaction As TransactionView, additionnalReferenceId As String) As PaymentTypeView
+        Return GetPaymentType(login, GBasic.GGBasic.FormatId(GGlobal.MyGData.GDConfig.CashPayment_CompanyCode, GGlobal.MyGData.GDConfig.CashPayment_Code))
     End Function
 End Class

@@ -68,4 +68,42 @@ Public Class GShiftService
         End If
         Return New Torvozo.Services.ValidationView(current.Id = shift.Id)
     End Function
+
+    ''' <summary>
+    ''' The shift can be closed while it is the cashier's open cash state.
+    ''' </summary>
+    Public Overrides Function ValidateCloseShift(login As LoginView, shift As ShiftView) As Torvozo.Services.ValidationView
+        Return OpenShift(login, shift)
+    End Function
+
+    ''' <summary>
+    ''' The accounting date the shift will be closed on.
+    ''' </summary>
+    Public Overrides Function SetShiftAccountingDate(login As LoginView, shift As ShiftView, accountingDate As Date) As Torvozo.Services.ValidationView
+        Dim validation As Torvozo.Services.ValidationView = OpenShift(login, shift)
+        If Not validation.Value Then
+            Return validation
+        End If
+        GGlobal.MyGSale.SCashState.AccountingDate.Value = accountingDate.Date
+        If Not GGlobal.MyGSale.SCashState.Update() Then
+            Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+        End If
+        Return New Torvozo.Services.ValidationView(True)
+    End Function
+
+    ''' <summary>
+    ''' Stops the cash state on its accounting date: GSale hands it and its sales to the accounting
+    ''' database of the company.
+    ''' </summary>
+    Public Overrides Function CloseShift(login As LoginView, shift As ShiftView, skipTransmission As Boolean) As Torvozo.Services.ValidationView
+        Dim validation As Torvozo.Services.ValidationView = OpenShift(login, shift)
+        If Not validation.Value Then
+            Return validation
+        End If
+        If Not GGlobal.MyGSale.StopCashDesk(GGlobal.MyGSale.SCashState.AccountingDate) Then
+            Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+        End If
+        GGlobal.MyGSale.DisconnectSCashState()
+        Return New Torvozo.Services.ValidationView(True)
+    End Function
 End Class

@@ -85,7 +85,7 @@ End Class
 
 ''' <summary>
 ''' An item of an order as the sale integration reads it (table OrderItem); MainOrderItemID is the
-''' main item of a sub item.
+''' main item of a sub item, "0" for a main item.
 ''' </summary>
 Public Class GOrderItem
 
@@ -94,7 +94,7 @@ Public Class GOrderItem
         PACKAGE = 1
     End Enum
 
-    Friend Const Columns As String = "Id, Parent_Id, IsTicket, ProductId, ContactId, ConsumerCategoryId, PriceCategoryId, Quantity, TicketPrice, CurrencyCode, " & _
+    Friend Const Columns As String = "Id, MainOrderItemID, IsTicket, ProductId, ContactId, ConsumerCategoryId, PriceCategoryId, Quantity, TicketPrice, CurrencyCode, " & _
         "OrderType, OperationType, ValidFrom, IsDepotTicket, IntegrationStatus, ReservationNumber, ErrorCode, ErrorMessage, CanceledQuantity"
 
     Public Order_InternalRef As New GBString
@@ -127,7 +127,7 @@ Public Class GOrderItem
 
     Friend Sub Read(ByVal rs As GMDBResultSet)
         OrderItemID.SQLToVB(GGDta.Col(rs, "Id"))
-        MainOrderItemID.SQLToVB(GGDta.Col(rs, "Parent_Id"))
+        MainOrderItemID.SQLToVB(GGDta.Col(rs, "MainOrderItemID"))
         ' A ticket item is a ticket; an item that is none is a package of sub items.
         OrderItemType = If(CBool(GGDta.Col(rs, "IsTicket")), OrderItemTypeEnum.enTicket, OrderItemTypeEnum.PACKAGE)
         ProductID.SQLToVB(GGDta.Col(rs, "ProductId"))

@@ -64,6 +64,10 @@
     Public IsKnownStartValididityDate As Boolean
     Public StartValididityDate As Date
     Public EndValidityDate As Date
+    ''' <summary>The key-detector domain of the permission; 0 when it is not known.</summary>
+    Public DomainNumber As Integer
+    ''' <summary>The data carrier was sold with a deposit.</summary>
+    Public IsDeposit As Boolean
 
     Public Sub New(ByVal DataCarrierId As DataCarrierIdView)
         Me.DataCarrierId = DataCarrierId
@@ -142,6 +146,16 @@
     Public Overridable Function FindPaylaterData(ByVal Ticket As GData.GTicket, ByVal PriceGroup As GData.GPriceGroup) As PaylaterView
         Return Nothing
     End Function
+
+    ''' <summary>
+    ''' The ticket RTicketCode is written onto this permission (extension, pay later): it takes the
+    ''' permission's type, id and domain.
+    ''' </summary>
+    Public Overridable Sub UpdateRTicket(ByVal RTicketCode As GDevice.GRTicketCode)
+        RTicketCode.PermissionType = TicketPermissionType
+        RTicketCode.PermissionUPID = AccessControlPermId
+        RTicketCode.DomainNumber = DomainNumber
+    End Sub
 
     Public Overridable Function GetDisplayProperties() As DisplayProperty()
         Return New DisplayProperty() {}

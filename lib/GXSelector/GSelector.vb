@@ -245,7 +245,7 @@ Public Class GSelector
             mConnection.Open()
         End If
         Dim table As New DataTable
-        Using adapter As New OdbcDataAdapter(mSQL, mConnection)
+        Using adapter As New OdbcDataAdapter(GBasic.GMDB.ConvertSQL(mSQL), mConnection)
             adapter.Fill(table)
         End Using
         mSyncing = True

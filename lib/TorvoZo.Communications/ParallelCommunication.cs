@@ -28,12 +28,14 @@ namespace TorvoZo.Communications
 
 	/// <summary>
 	/// A parallel printer port (LPTx, /dev/lpX), written as a file. The port sends nothing back,
-	/// so reads return no bytes; its status lines can't be read through a file.
+	/// so reads return no bytes; its status lines can't be read through a file. A PortName of the
+	/// form host:port reaches a bidirectional device over TCP instead (a stand-in for the device).
 	/// </summary>
 	public class ParallelCommunication : Communication
 	{
 		private ParallelProperties _props;
 		private FileStream _port;
+		private TcpCommunication _tcp;
 
 		public ParallelCommunication(ParallelProperties properties)
 		{
@@ -51,6 +53,21 @@ namespace TorvoZo.Communications
 		{
 			if (IsConnected())
 				return;
+			TcpProperties tcp = SerialCommunication.TcpAddress(_props.PortName);
+			if (tcp != null)
+			{
+				_tcp = new TcpCommunication(tcp);
+				try
+				{
+					_tcp.Connect();
+				}
+				catch (CommunicationException)
+				{
+					_tcp = null;
+					throw;
+				}
+				return;
+			}
 			try
 			{
 				_port = new FileStream(_props.PortName, FileMode.Open, FileAccess.Write);
@@ -64,6 +81,11 @@ namespace TorvoZo.Communications
 
 		public override void Disconnect()
 		{
+			if (_tcp != null)
+			{
+				_tcp.Dispose();
+				_tcp = null;
+			}
 			if (_port != null)
 			{
 				_port.Close();
@@ -73,20 +95,27 @@ namespace TorvoZo.Communications
 
 		public override bool IsConnected()
 		{
-			return _port != null;
+			return _tcp != null ? _tcp.IsConnected() : _port != null;
 		}
 
 		public override void Purge()
 		{
+			if (_tcp != null)
+				_tcp.Purge();
 		}
 
 		public override void Read(ref byte[] data, int maxBytesToRead, out int bytesRead, int timeout)
 		{
-			bytesRead = 0;
+			ReadOffset(ref data, 0, maxBytesToRead, out bytesRead, timeout);
 		}
 
 		public override void ReadOffset(ref byte[] data, int start, int maxBytesToRead, out int bytesRead, int timeout)
 		{
+			if (_tcp != null)
+			{
+				_tcp.ReadOffset(ref data, start, maxBytesToRead, out bytesRead, timeout);
+				return;
+			}
 			bytesRead = 0;
 		}
 
@@ -97,6 +126,11 @@ namespace TorvoZo.Communications
 
 		public override void WriteOffset(byte[] data, int start, int bytesToWrite, out int bytesWritten, int timeout)
 		{
+			if (_tcp != null)
+			{
+				_tcp.WriteOffset(data, start, bytesToWrite, out bytesWritten, timeout);
+				return;
+			}
 			if (!IsConnected())
 				throw new CommunicationException("not connected");
 			_port.Write(data, start, bytesToWrite);

@@ -35,7 +35,7 @@ namespace TorvoZo.Communications
 		private TcpCommunication _tcp;
 
 		/// <summary>The TCP address in a PortName host:port, or null for a serial port.</summary>
-		private static TcpProperties TcpAddress(string portName)
+		internal static TcpProperties TcpAddress(string portName)
 		{
 			int colon = portName == null ? -1 : portName.LastIndexOf(':');
 			int port;

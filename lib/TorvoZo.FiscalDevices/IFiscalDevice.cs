@@ -18,6 +18,15 @@ namespace TorvoZo.FiscalDevices
 
         /// <summary>Opens the device's own service dialog over the owner window.</summary>
         void StartServiceDialog(IntPtr owner, ServiceLevel level);
+
+        /// <summary>Starts a receipt; items and payments follow, CloseTransaction ends it.</summary>
+        MethodResult OpenTransaction(TransactionData data);
+        MethodResult AddItem(SkiItem item);
+        MethodResult AddPayment(Payment payment);
+        MethodResult CloseTransaction();
+
+        /// <summary>Closes the fiscal day on the device.</summary>
+        MethodResult EndOfDay();
     }
 
     /// <summary>What the service dialog lets the user do.</summary>
@@ -32,6 +41,8 @@ namespace TorvoZo.FiscalDevices
     /// </summary>
     public interface IShift
     {
+        MethodResult OpenShift(Cashier cashier);
+        MethodResult CloseShift();
     }
 
     /// <summary>A trace line of the device, with its level.</summary>

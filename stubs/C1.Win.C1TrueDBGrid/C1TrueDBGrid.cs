@@ -99,6 +99,12 @@ namespace C1.Win.C1TrueDBGrid
             set { RowHeadersVisible = value; }
         }
 
+        public bool ColumnHeaders
+        {
+            get { return ColumnHeadersVisible; }
+            set { ColumnHeadersVisible = value; }
+        }
+
         public int RecordSelectorWidth
         {
             get { return RowHeadersWidth; }

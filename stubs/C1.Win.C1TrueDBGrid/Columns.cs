@@ -315,6 +315,12 @@ namespace C1.Win.C1TrueDBGrid
 
         public bool AllowVerticalSizing { get; set; } = true;
 
+        public bool RecordSelectors
+        {
+            get { return grid.RecordSelectors; }
+            set { grid.RecordSelectors = value; }
+        }
+
         public RowSizingEnum AllowRowSizing
         {
             get { return grid.AllowRowSizing; }
@@ -453,7 +459,8 @@ namespace C1.Win.C1TrueDBGrid
 
     public class BeforeColUpdateEventArgs : ColEventArgs
     {
-        public object OldValue { get; }
+        /// <summary>The cell's value before the edit; a handler may set it to the value to keep.</summary>
+        public object OldValue { get; set; }
         public bool Cancel { get; set; }
         public BeforeColUpdateEventArgs(int colIndex, C1DataColumn column, object oldValue) : base(colIndex, column) { OldValue = oldValue; }
     }

@@ -1,5 +1,7 @@
 using System;
 using System.Data;
+using System.IO;
+using System.Linq;
 using GBasic;
 using GInventoryService;
 using Torvozo.ConfiguratorServices;
@@ -10,17 +12,50 @@ namespace Configurator.Tests
 {
     // The configurator's back end (009) joined to the service managers as Program.Main joins it,
     // on the databases made by db/setup (company 01 of GData).
-    public class ConfiguratorTests
+    public class ConfiguratorTests : IClassFixture<ConfiguratorTests.Services>
     {
-        static readonly ValidationView Started;
-
-        static ConfiguratorTests()
+        // The services started once for all tests, as Program.Main starts them. The preference
+        // service reads its owners and price categories when it is registered, so the rows it needs
+        // are seeded before that and removed after the last test.
+        public sealed class Services : IDisposable
         {
-            Started = GGInventoryService.MyInstance.InitForSplashScreen();
-            if (Started == null || Started.Value) Started = GGInventoryService.MyInstance.InitBeforeLogin_ForInventoryUsing();
+            internal readonly ValidationView Started;
+
+            public Services()
+            {
+                Started = GGInventoryService.MyInstance.InitForSplashScreen();
+                if (Started == null || Started.Value) Exec(SeedDelete.Concat(SeedInsert).ToArray());
+                if (Started == null || Started.Value) Started = GGInventoryService.MyInstance.InitBeforeLogin_ForInventoryUsing();
+            }
+
+            public void Dispose() => Exec(SeedDelete);
         }
 
-        static CompanyView Company()
+        static readonly string[] SeedDelete = { "DELETE FROM Cashier WHERE Code = 'PREF'", "DELETE FROM PriceGroup WHERE Code = 'CFGPG'", "DELETE FROM Ticket WHERE Code = 'CFGDAY'", "DELETE FROM ParamTicket WHERE Ticket_Code = 'CFGDAY'", "DELETE FROM CompanyLink WHERE CompanyCode = '01'",
+            "DELETE FROM Profile WHERE Code = 'PREF'", "DELETE FROM ProfileService WHERE Profile_Code = 'PREF'", "DELETE FROM Service WHERE Code LIKE 'SCDIPreference%'" };
+        static readonly string[] SeedInsert =
+        {
+            // Every company supplies its own configuration data (GCompany.AddNew links it to itself).
+            "INSERT INTO CompanyLink (CompanyCode, SupplierCompany_Code, UseConfigData, UseExploitationData) VALUES ('01', '01', 1, 1)",
+            // A cashier whose profile may edit preferences (and not action pads).
+            "INSERT INTO Service (Code) VALUES ('SCDIPreference'), ('SCDIPreferenceUpdate')",
+            "INSERT INTO Profile (CompanyCode, Code) VALUES ('01', 'PREF')",
+            "INSERT INTO ProfileService (Profile_CompanyCode, Profile_Code, Service_Code) VALUES ('01', 'PREF', 'SCDIPreference'), ('01', 'PREF', 'SCDIPreferenceUpdate')",
+            "INSERT INTO Cashier (CompanyCode, Code, Name, Surname, Valid, Profile_CompanyCode, Profile_Code) VALUES ('01', 'PREF', 'Anna', 'Berg', 1, '01', 'PREF')",
+            // A price category on sale and a product sold in it.
+            "INSERT INTO PriceGroup (CompanyCode, Code, Label, Sale, Loyalty) VALUES ('01', 'CFGPG', 'Adults', 1, 0)",
+            "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('01', 'CFGDAY', 1, 1, 'Day pass')",
+            "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit) VALUES ('01', '01', 'CFGPG', '01', 'CFGDAY', 1)",
+        };
+
+        readonly ValidationView Started;
+
+        public ConfiguratorTests(Services services)
+        {
+            Started = services.Started;
+        }
+
+        CompanyView Company()
         {
             Assert.True(Started.Value, Started.Message);
             return Array.Find(LoginServiceManager.MyInstance.GetCompanies(), c => c.Id == "01");
@@ -102,6 +137,44 @@ namespace Configurator.Tests
             DataRow row = pad.ObjectTable.Rows[0];
             Assert.Equal("Favourites", row["Label"]);
             Assert.Equal(GGBasic.FormatId(new GBString("01"), new GBString("PAD")), row[pad.ObjectIdProperty]);
+        }
+
+        [Fact]
+        public void UserPreferenceIsSavedWithThePriceCategoryAndProductPickedFromItsLists()
+        {
+            LoginView login = Login(Company(), "PREF", out _);
+
+            // The preference sheet's steps: a new user preference, its owner, price category and
+            // product picked from the lists the service offers, then Preference.Save.
+            PreferenceView preference = PreferenceServiceManager.MyInstance.CreateNewUserPreference(login);
+            preference.OwnerId = PreferenceServiceManager.MyInstance.GetListItem(login, preference, PreferenceDataListEnum.Owner).Single(o => o.Id.EndsWith("PREF")).Id;
+            preference.PriceCategoryId = PreferenceServiceManager.MyInstance.GetListItem(login, preference, PreferenceDataListEnum.PriceCategory).Single(o => o.StringRepresentation == "Adults").Id;
+            preference.ProductId = PreferenceServiceManager.MyInstance.GetListItem(login, preference, PreferenceDataListEnum.Product).Single(o => o.StringRepresentation == "Day pass").Id;
+
+            ValidationView right = PreferenceServiceManager.MyInstance.GetObjectRight(login, new ShortView(preference.Id, preference.StringRepresentation), ObjectFunctionEnum.Update);
+            Assert.True(right.Value, right.Message);
+            ValidationView saved = PreferenceServiceManager.MyInstance.UpdateObject(login, preference);
+            Assert.True(saved.Value, saved.Message);
+
+            Assert.Equal("Anna Berg", preference.StringRepresentation);
+            string file = Directory.GetFiles(Environment.GetEnvironmentVariable("G7PATH"), "PREF.ini", SearchOption.AllDirectories).Single();
+            string text = File.ReadAllText(file);
+            Assert.Contains("=CFGPG", text);
+            Assert.Contains("=CFGDAY1", text);
+            File.Delete(file);
+        }
+
+        [Fact]
+        public void CashDeskTopicShowsOnlyTheLeavesTheCashiersProfileAllows()
+        {
+            LoginView login = Login(Company(), "PREF", out _);
+
+            // The configurator window builds its tree from the root topics down.
+            TopicView ticketing = GTopicService.MyInstance.GetRootTopics(login).Single();
+            TopicView cashDesk = GTopicService.MyInstance.GetSubTopics(login, ticketing).Single();
+            TopicView leaf = GTopicService.MyInstance.GetSubTopics(login, cashDesk).Single();
+
+            Assert.Equal(ObjectPadTypeEnum.Preference, ((ObjectPadTopicView)leaf).ObjectPadType);
         }
     }
 }

@@ -1,7 +1,8 @@
 ''' <summary>
-''' Contract-customer invoicing (042) driven as its caller does: a contract type's plug-in (039/040)
-''' is initialised, finds the customer's follow-up, generates it and adds the invoices. The data are
-''' inserted into GData, GAccount01 and GInvoicing01 here and deleted afterwards. The contract
+''' Contract-customer invoicing (042) driven as its caller does: a contract type's plug-in
+''' (039/040/041) is initialised, finds the customer's follow-up, generates it and adds the invoices.
+''' The data are inserted into GData, GAccount01, GResource and GInvoicing01 here and deleted
+''' afterwards; the rides come from the access control (Gates below). The contract
 ''' modules are enabled in a copy of g7 whose Ini\GData.ini names their DSN (tests/GData.Tests
 ''' expects them off in g7 itself).
 ''' </summary>
@@ -12,6 +13,8 @@ Public Class GInvoicingTests
     Private Shared ReadOnly SeasonStart As New Date(2024, 1, 1)
     ' One plug-in object, as its host holds: a second one starts with an empty company.
     Private Shared ReadOnly Plugin As New GICBedDay.GGICBedDay
+    Private Shared ReadOnly ReservationPlugin As New GICReservation.GGICReservation
+    Private Shared ReadOnly RidePlugin As New GICRide.GGICRide
     Private ReadOnly Inserted As New List(Of String())
 
     Shared Sub New()
@@ -24,7 +27,7 @@ Public Class GInvoicingTests
                 IO.File.Copy(f, Target, True)
             Next
         Next
-        IO.File.AppendAllText(IO.Path.Combine(Root, "Ini", "GData.ini"), "GDCBedDay=GData" & vbLf & "GDCReservation=GData" & vbLf)
+        IO.File.AppendAllText(IO.Path.Combine(Root, "Ini", "GData.ini"), "GDCBedDay=GData" & vbLf & "GDCReservation=GData" & vbLf & "GDCRide=GData" & vbLf)
         Environment.SetEnvironmentVariable("G7PATH", Root)
         ' The season that GData's Config row starts (invoicing starts there), read by GGData.Init.
         Using cn As New OdbcConnection("DSN=GData"), cmd As New OdbcCommand("INSERT INTO Config (StartDate, EndDate) VALUES (?, ?)", cn)
@@ -64,7 +67,7 @@ Public Class GInvoicingTests
             Delete(Row(0), "DELETE FROM " & Row(1) & " WHERE " & Row(2) & "=?", Row(3))
         Next
         ' What the invoicing wrote for the test customers.
-        For Each Table As String In {"InvoiceDetail", "SalePaymentDetail", "InformationDetail"}
+        For Each Table As String In {"InvoiceDetail", "SalePaymentDetail", "InformationDetail", "InvoiceRide"}
             Delete("GInvoicing01", "DELETE FROM " & Table & " WHERE Invoice_Code IN (SELECT Code FROM Invoice WHERE ContractCustomer_Code LIKE ?)", "TGI%")
         Next
         Delete("GInvoicing01", "DELETE FROM Invoice WHERE ContractCustomer_Code LIKE ?", "TGI%")
@@ -80,7 +83,7 @@ Public Class GInvoicingTests
     Private Sub AddPricedTicket()
         Insert("GData", "Unit", "Code,CompanyCode,Label,RefUnit,NumberOfRefUnit", "TGIU", "01", "Day", CInt(GData.GDeclaration.ERefUnit.ERUDay), 1)
         Insert("GData", "Ticket", "Code,CompanyCode,MinUnit,MaxUnit,Label,Unit_CompanyCode,Unit_Code", "TGIT", "01", 1, 1, "Bed-day", "01", "TGIU")
-        Insert("GData", "ParamTicket", "Ticket_Code,CompanyCode,PriceGroup_CompanyCode,PriceGroup_Code,Ticket_CompanyCode,Ticket_MinUnit,TaxCode", "TGIT", "01", "01", "GESKI", "01", 1, "TGITX")
+        Insert("GData", "ParamTicket", "Ticket_Code,CompanyCode,PriceGroup_CompanyCode,PriceGroup_Code,Ticket_CompanyCode,Ticket_MinUnit,Tax_CompanyCode,TaxCode", "TGIT", "01", "01", "GESKI", "01", 1, "01", "TGITX")
         Insert("GData", "TaxPeriod", "Tax_Code,CompanyCode,InternalRef,StartDate,Rate", "TGITX", "01", 990001, New Date(2000, 1, 1), 20.0)
         ' The calendar, price group and price through GData, as its back office writes them.
         Dim Calendar As New GData.GCalendar
@@ -192,5 +195,139 @@ Public Class GInvoicingTests
         Assert.True(CF.AddNewInvoice(NoStart, Day, Day, Nothing, New GCollectionGBString, GInvoicing.GDeclaration.EIDateMode.EIDMFixedDate, NbInvoice), GBGlobal.GB.Error.ToString())
         Assert.Equal(0, NbInvoice)
         Assert.False(GInvoicing.GIGlobal.GI.FindInvoiceWithContractCustomer(Company01, New GBString("TGIC2"), Nothing, GInvoicing.GDeclaration.EInvoiceType.EITExceeding, New GInvoicing.GInvoice))
+    End Sub
+
+    ''' <summary>
+    ''' A group-reservation contract at 25 per group and hour: three groups booked for two hours on
+    ''' 1 July 2024 make a reservation invoice of 150, tax included at 20 %.
+    ''' </summary>
+    <Fact>
+    Public Sub ReservationContractBillsGroupsPerHourBooked()
+        Assert.True(ReservationPlugin.Init(Company01), GBGlobal.GB.Error.ToString())
+        Insert("GData", "TaxPeriod", "Tax_Code,CompanyCode,InternalRef,StartDate,Rate", "TGITX", "01", 990001, New Date(2000, 1, 1), 20.0)
+        Insert("GData", "Contract", "Code,CompanyCode,Label,CType,Price,Duration,DurationUnit,TaxCode", "TGIRS", "01", "Groups", 0, 25.0, 1, CInt(GDCReservation.GDeclaration.ERefUnit.ERefUnitHour), "TGITX")
+        Insert("GData", "ContractCustomer", "Code,CompanyCode,Name,Contract_CompanyCode,Contract_Code,InvoicingWithGroup", "TGIC3", "01", "School", "01", "TGIRS", 0)
+        Insert("GResource", "Reservation", "InternalRef,CompanyCode,Customer_Code,StartDate,EndDate,GroupNumber", "TGIR1", "01", "TGIC3", New Date(2024, 7, 1, 10, 0, 0), New Date(2024, 7, 1, 12, 0, 0), 3)
+
+        Dim CF As New GICReservation.GContractFollowup
+        Assert.True(ReservationPlugin.FindContractFollowup(Company01, New GBString("TGIC3"), CF), GBGlobal.GB.Error.ToString())
+        Assert.True(CF.Generate(), GBGlobal.GB.Error.ToString())
+        Assert.Equal(150.0, CF.DTurnOver.Value)
+
+        Dim NbInvoice As Short = 0
+        Dim Day As New GBDate(New Date(2024, 7, 1))
+        Dim NoStart As New GBDate
+        NoStart.SetDateNull()
+        Assert.True(CF.AddNewInvoice(NoStart, Day, Day, Nothing, New GCollectionGBString, GInvoicing.GDeclaration.EIDateMode.EIDMFixedDate, NbInvoice), GBGlobal.GB.Error.ToString())
+        Assert.Equal(1, NbInvoice)
+        Dim Invoice As New GInvoicing.GInvoice
+        Assert.True(GInvoicing.GIGlobal.GI.FindInvoiceWithContractCustomer(Company01, New GBString("TGIC3"), Nothing, GInvoicing.GDeclaration.EInvoiceType.EITReservation, Invoice))
+        Assert.Equal(150.0, Invoice.InvoiceAmount.Value)
+        Assert.Equal(25.0, Invoice.TaxAmount.Value)
+    End Sub
+
+    ''' <summary>
+    ''' The access control's gates: each card of the ride filters that GICRide asks about entered
+    ''' on the given days (first entry of the day).
+    ''' </summary>
+    Private Class Gates
+        Inherits GSDControl.GAccessControl
+
+        Private ReadOnly Days() As Date
+
+        Public Sub New(ByVal ParamArray Days() As Date)
+            Me.Days = Days
+        End Sub
+
+        Public Overrides Function GetRideForInvoicing(ByVal CompanyCode As String, ByVal StartDate As Date, ByVal EndDate As Date, ByVal Mode As GSDControl.IRide.RideForInvoicingModeEnum, ByVal RideFilters As GSDControl.GCollectionGRideFilter) As GSDControl.GCollectionGRideView
+            Dim Rides As New GSDControl.GCollectionGRideView
+            For Each Filter As GSDControl.GRideFilter In RideFilters
+                For Each Day As Date In Days
+                    If Day < StartDate OrElse Day > EndDate Then Continue For
+                    Rides.Add(New GSDControl.GRideView With {.CompanyCode = CompanyCode, .CardSerialNumber = Filter.CardSerialNumber, .PermissionId = Filter.PermissionId,
+                        .PriceGroupCompanyCode = Filter.PriceGroupCompanyCode, .PriceGroupCode = Filter.PriceGroupCode, .TicketCompanyCode = Filter.TicketCompanyCode,
+                        .TicketCode = Filter.TicketCode, .Usage = Filter.Usage, .Voucher = Filter.Voucher, .RideDate = Day})
+                Next
+            Next
+            Return Rides
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' A ride contract whose sale price group TGISALE is valued at the prices of TGIPG (30 a ride):
+    ''' a card sold to the customer enters on 1 and 2 July 2024, so the ride invoice bills two
+    ''' rides, 60 with 10 of tax at 20 %, and records both rides as billed.
+    ''' </summary>
+    <Fact>
+    Public Sub RideContractBillsEachDayEntryAtTheValuationPrice()
+        Assert.True(RidePlugin.Init(Company01), GBGlobal.GB.Error.ToString())
+        AddPricedTicket()
+        ' The valuation price group's tickets: TGIT, in its ticket group TGIG.
+        Dim GroupType As String = GData.GDGlobal.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCTARIF).Value
+        Insert("GData", "GroupTicket", "Group_Code,Group_CompanyCode,Group_Type,Ticket_CompanyCode,Ticket_Code,Ticket_MinUnit", "TGIG", "01", GroupType, "01", "TGIT", 1)
+        Using cn As New OdbcConnection("DSN=GData"), cmd As New OdbcCommand("UPDATE PriceGroup SET Group_CompanyCode='01', Group_Type=?, Group_Code='TGIG' WHERE Code='TGIPG'", cn)
+            cmd.Parameters.AddWithValue("", GroupType)
+            cn.Open()
+            cmd.ExecuteNonQuery()
+        End Using
+        Insert("GData", "Contract", "Code,CompanyCode,Label,InvoiceMode", "TGIRD", "01", "Rides", CInt(GSDControl.IRide.RideForInvoicingModeEnum.DayEntry))
+        Insert("GData", "ContractPriceGroup", "Contract_Code,CompanyCode,PriceGroup_CompanyCode,PriceGroup_Code", "TGIRD", "01", "01", "TGISALE")
+        Insert("GData", "ContractPriceGroupLink", "Contract_Code,CompanyCode,IPriceGroup_CompanyCode,IPriceGroup_Code,RPriceGroup_CompanyCode,RPriceGroup_Code", "TGIRD", "01", "01", "TGIPG", "01", "TGISALE")
+        Insert("GData", "ContractCustomer", "Code,CompanyCode,Name,Contract_CompanyCode,Contract_Code,InvoicingWithGroup", "TGIC4", "01", "Ski club", "01", "TGIRD", 0)
+        Insert("GAccount01", "SaleOperation", "InternalRef,CompanyCode,CashState_InternalRef,OperationType,OperationDate,TicketCompanyCode,TicketCode,TicketMinUnit,TicketUsage,TicketQuantity,Amount,ContractCustomerCode,PriceGroupCompanyCode,PriceGroupCode", 990004, "01", 990004, 0, New Date(2024, 7, 1), "01", "TGIT", 1, 1, 1, 0, "TGIC4", "01", "TGISALE")
+        Insert("GAccount01", "SalePermission", "SaleOperation_InternalRef,CompanyCode,CashState_InternalRef,SerialNumber,PermissionId", 990004, "01", "990004", "1-2345678-4", "TGIP1")
+        Dim Driver As GSDControl.GAccessControl = GSDControl.GAccessControl.CurrentAccessControl
+        GSDControl.GAccessControl.CurrentAccessControl = New Gates(New Date(2024, 7, 1, 10, 0, 0), New Date(2024, 7, 2, 9, 30, 0))
+        Dim CF As New GICRide.GContractFollowup
+        Try
+            Assert.True(RidePlugin.FindContractFollowup(Company01, New GBString("TGIC4"), CF), GBGlobal.GB.Error.ToString())
+            Dim NbInvoice As Short = 0
+            Dim Day As New GBDate(New Date(2024, 7, 2))
+            Dim NoStart As New GBDate
+            NoStart.SetDateNull()
+            Assert.True(CF.AddNewInvoice(NoStart, Day, Day, Nothing, New GCollectionGBString, GInvoicing.GDeclaration.EIDateMode.EIDMFixedDate, NbInvoice), GBGlobal.GB.Error.ToString())
+            Assert.Equal(1, NbInvoice)
+        Finally
+            GSDControl.GAccessControl.CurrentAccessControl = Driver
+        End Try
+        Dim Invoice As New GInvoicing.GInvoice
+        Assert.True(GInvoicing.GIGlobal.GI.FindInvoiceWithContractCustomer(Company01, New GBString("TGIC4"), Nothing, GInvoicing.GDeclaration.EInvoiceType.EITRide, Invoice))
+        Assert.Equal(60.0, Invoice.InvoiceAmount.Value)
+        Assert.Equal(10.0, Invoice.TaxAmount.Value)
+        Assert.Equal(2, GInvoicing.GGInvoicing.GetAllInvoiceRides(CF.ContractCustomer).Count)
+    End Sub
+
+    ''' <summary>
+    ''' An adjustment of 24 (tax 20 %) booked on 1 July 2024 for a bed-day customer who has no
+    ''' sale: the standard invoice carries it as an adjustment line, and validating the invoice
+    ''' marks the adjustment as invoiced by it, so the next invoice does not take it again.
+    ''' </summary>
+    <Fact>
+    Public Sub AdjustmentIsBilledOnTheStandardInvoiceAndMarkedAtValidation()
+        Assert.True(Plugin.Init(Company01), GBGlobal.GB.Error.ToString())
+        AddPricedTicket()
+        Insert("GData", "Contract", "Code,CompanyCode,Label,Ticket_Code,Ticket_MinUnit,SixDays,NumberOfDay", "TGIBD", "01", "Bed-days", "TGIT", 1, 0, 2)
+        Insert("GData", "ContractCustomer", "Code,CompanyCode,Name,Contract_CompanyCode,Contract_Code,InvoicingWithGroup", "TGIC5", "01", "Campsite", "01", "TGIBD", 0)
+        Insert("GInvoicing01", "AdjustmentOperation", "InternalRef,CompanyCode,ContractCustomerCode,AccountingDate,Reference,Label,TaxRate,Amount", 990005, "01", "TGIC5", New Date(2024, 7, 1), "ADJ", "Late check-out", 20.0, 24.0)
+
+        Dim CF As New GICBedDay.GContractFollowup
+        Assert.True(Plugin.FindContractFollowup(Company01, New GBString("TGIC5"), CF), GBGlobal.GB.Error.ToString())
+        Assert.True(CF.Generate(), GBGlobal.GB.Error.ToString())
+        Dim NbInvoice As Short = 0
+        Dim Day As New GBDate(New Date(2024, 7, 1))
+        Dim NoStart As New GBDate
+        NoStart.SetDateNull()
+        Assert.True(CF.AddNewInvoice(NoStart, Day, Day, Nothing, New GCollectionGBString, GInvoicing.GDeclaration.EIDateMode.EIDMFixedDate, NbInvoice), GBGlobal.GB.Error.ToString())
+        Assert.Equal(1, NbInvoice)
+        Dim Invoice As New GInvoicing.GInvoice
+        Assert.True(GInvoicing.GIGlobal.GI.FindInvoiceWithContractCustomer(Company01, New GBString("TGIC5"), Nothing, GInvoicing.GDeclaration.EInvoiceType.EITStandard, Invoice))
+        Assert.Equal(24.0, Invoice.AdjustmentAmount.Value)
+        Assert.Equal(24.0, Invoice.InvoiceAmount.Value)
+        Assert.Equal(4.0, Invoice.TaxAmount.Value)
+
+        Assert.True(CF.ValidateInvoice(Invoice, True), GBGlobal.GB.Error.ToString())
+        Dim Adjustment As New GInvoicing.GAdjustmentOperation
+        Assert.True(GInvoicing.GIGlobal.GI.FindAdjustmentOperation(Company01, 990005, Adjustment), GBGlobal.GB.Error.ToString())
+        Assert.Equal(Invoice.Code.Value, Adjustment.Invoice_Code.Value)
     End Sub
 End Class

@@ -17,15 +17,23 @@ Public Class GdtaSaleTests
         Assert.True(Crm.Init("DallaBex"), "DSN DallaBex: run db/setup")
         CleanUp()
         Exec(Data, "INSERT INTO PaymentType (CompanyCode, Code, Label, Sale) VALUES ('01', 'T8CB', 'Card', 1)")
-        Exec(Dta, "UPDATE Config SET B2CPaymentTypeCode='T8CB', B2CPaymentTypeCompanyCode='01' WHERE CompanyCode='01'")
+        Exec(Data, "INSERT INTO TCurrency (CompanyCode, Code, CodeAlpha, Label, CodeIso, CurrencyPrecision, CashPrecision, BusinessRound) VALUES ('01', 'T8E', 'EUR', 'Euro', 'EUR', 0.01, 0.01, 0.01)")
+        Exec(Data, "INSERT INTO Config (MainCurrency_CompanyCode, MainCurrency_Code, StartDate, EndDate) VALUES ('01', 'T8E', '2000-01-01', '2099-12-31')")
+        Exec(Data, "INSERT INTO PriceGroup (CompanyCode, Code, Label, Sale) VALUES ('01', 'T8', 'Web', 1)")
+        Exec(Data, "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('01', 'T8', 1, 1, 'Day pass')")
+        Exec(Data, "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, ValidityDateType, Duration, DurationUnit, Printable, Valid, Tax_CompanyCode, TaxCode) " & _
+                   "VALUES ('01', '01', 'T8', '01', 'T8', 1, 2, 1, 5, 1, 1, '01', 'T8')")
+        Exec(Data, "INSERT INTO TaxPeriod (CompanyCode, InternalRef, Tax_Code, StartDate, Rate) VALUES ('01', 8, 'T8', '2000-01-01', 8)")
+        Exec(Dta, "UPDATE Config SET ACType=2, B2CPaymentTypeCode='T8CB', B2CPaymentTypeCompanyCode='01' WHERE CompanyCode='01'")
         Exec(Dta, "INSERT INTO Partner (CompanyCode, Code, Label, Type, CashDeskCode, UserCode) VALUES ('01', 'T8', 'Test partner', 2, 'T8', 'T8')")
         Exec(Dta, "INSERT INTO Contract (CompanyCode, Code, Label, CashDeskModelCompanyCode, CashDeskModelCode) VALUES ('01', 'T8', 'Test contract', '01', 'T8')")
         Exec(Dta, "INSERT INTO PartnerContract (Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code) VALUES ('01', 'T8', '01', 'T8')")
-        Exec(Dta, "INSERT INTO Contact (CompanyCode, ContactID, ContactType, DTAContactID, FirstName, LastName, BirthDate, ClientCode) VALUES ('01', 'T80000001', 1, 'T8X1', 'Ann', 'Test', '1990-05-01', '')")
+        Exec(Dta, "INSERT INTO Contact (CompanyCode, ContactID, ContactType, DTAContactID, FirstName, LastName, BirthDate, ClientCode) VALUES ('01', 'T80000001', 1, 'T8X1', 'Ann', 'Test', NULL, '')")
         Exec(Dta, "INSERT INTO PublishedTicket (CompanyCode, InternalRef, Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, ProductID, ConsumerCategoryID, PriceCategoryID, " & _
                   "TicketCompanyCode, TicketCode, TicketMinUnit, TicketUsage, PriceGroupCompanyCode, PriceGroupCode) VALUES ('01', 'T8PT', '01', 'T8', '01', 'T8', 'DAY', 'ADULT', 'STD', '01', 'T8', 1, 1, '01', 'T8')")
-        Order("T8O1", "DAY")
-        Order("T8O2", "NOTPUBLISHED")
+        ' T8O1 posts; the second item of T8O2 is in a currency that GData lacks.
+        Order("T8O1", "EUR")
+        Order("T8O2", "EUR", "XTS")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -37,9 +45,16 @@ Public Class GdtaSaleTests
     End Sub
 
     Private Sub CleanUp()
+        Const Shifts As String = " WHERE SCashState_InternalRef IN (SELECT InternalRef FROM SCashState WHERE UserCode='T8')"
+        For Each t As String In New String() {"SSaleMoreInfo" & Shifts, "SPaymentMoreInfo" & Shifts, "SSaleSupport" & Shifts, "SError" & Shifts, "SOperation" & Shifts, "SCashState WHERE UserCode='T8'"}
+            Exec(Sale, "DELETE FROM " & t)
+        Next
         Exec(Data, "DELETE FROM PaymentType WHERE Code='T8CB'")
+        For Each t As String In New String() {"TCurrency WHERE Code='T8E'", "Config WHERE MainCurrency_Code='T8E'", "PriceGroup WHERE Code='T8'", "Ticket WHERE Code='T8'", "ParamTicket WHERE Ticket_Code='T8'", "TaxPeriod WHERE Tax_Code='T8'"}
+            Exec(Data, "DELETE FROM " & t)
+        Next
         Exec(Crm, "DELETE FROM Client WHERE CExternalRef='T8X1'")
-        Exec(Dta, "UPDATE Config SET B2CPaymentTypeCode=NULL, B2CPaymentTypeCompanyCode=NULL WHERE CompanyCode='01'")
+        Exec(Dta, "UPDATE Config SET ACType=0, B2CPaymentTypeCode=NULL, B2CPaymentTypeCompanyCode=NULL WHERE CompanyCode='01'")
         For Each t As String In New String() {"TicketItem WHERE Order_Id LIKE 'T8%'", "OrderItem WHERE Order_Id LIKE 'T8%'", "[Order] WHERE Id LIKE 'T8%'", "PublishedTicket WHERE Partner_Code='T8'", _
                                               "Contact WHERE ContactID='T80000001'", "PartnerContract WHERE Partner_Code='T8'", "Contract WHERE Code='T8'", "Partner WHERE Code='T8'"}
             Exec(Dta, "DELETE FROM " & t)
@@ -50,13 +65,15 @@ Public Class GdtaSaleTests
         Assert.True(DB.ExecuteQuery(Sql), Sql)
     End Sub
 
-    ''' <summary>An order of one ticket of ProductID for the contact.</summary>
-    Private Sub Order(ByVal Id As String, ByVal ProductID As String)
+    ''' <summary>An order of the contact with one ticket of 25 of the published product DAY per currency.</summary>
+    Private Sub Order(ByVal Id As String, ByVal ParamArray Currencies As String())
         Exec(Dta, "INSERT INTO [Order] (Id, Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, ConfirmationNumber, OrderDate, ContactId) " & _
                   "VALUES ('" & Id & "', '01', 'T8', '01', 'T8', 'CONF" & Id & "', now(), 'T80000001')")
-        Exec(Dta, "INSERT INTO OrderItem (Id, Order_Id, IsTicket, ProductId, ContactId, ConsumerCategoryId, PriceCategoryId, Quantity, TicketPrice, CurrencyCode, OrderType, OperationType, ValidFrom) " & _
-                  "VALUES ('" & Id & "I', '" & Id & "', true, '" & ProductID & "', 'T80000001', 'ADULT', 'STD', 1, 25, 'EUR', 0, 1, now())")
-        Exec(Dta, "INSERT INTO TicketItem (Id, Order_Id, OrderItem_Id, ContactId) VALUES ('" & Id & "T', '" & Id & "', '" & Id & "I', 'T80000001')")
+        For i As Integer = 1 To Currencies.Length
+            Exec(Dta, "INSERT INTO OrderItem (Id, Order_Id, IsTicket, ProductId, ContactId, ConsumerCategoryId, PriceCategoryId, Quantity, TicketPrice, CurrencyCode, OrderType, OperationType, ValidFrom) " & _
+                      "VALUES ('" & Id & "I" & i & "', '" & Id & "', true, 'DAY', 'T80000001', 'ADULT', 'STD', 1, 25, '" & Currencies(i - 1) & "', 0, 1, now())")
+            Exec(Dta, "INSERT INTO TicketItem (Id, Order_Id, OrderItem_Id, ContactId) VALUES ('" & Id & "T" & i & "', '" & Id & "', '" & Id & "I" & i & "', 'T80000001')")
+        Next
     End Sub
 
     Private Function Value(ByVal DB As GMDB, ByVal Sql As String) As Object
@@ -67,12 +84,13 @@ Public Class GdtaSaleTests
     End Function
 
     ''' <summary>
-    ''' The first order names a published ticket that the price group of GData lacks, the second a
-    ''' product that is not published: each fails and is rolled back, the run goes on to the next
-    ''' order, both stay unposted for a later run, and Generate reports the failure.
+    ''' The first order posts into a shift of the partner's cash desk: its ticket and its payment
+    ''' appear in GSale, its ticket is marked integrated and the order gets the accounting date.
+    ''' The second fails on its second item after its first was written: that sale is rolled back,
+    ''' the order stays unposted for a later run, and Generate reports the failure.
     ''' </summary>
     <Fact>
-    Public Sub GenerateRollsBackEachFailingOrderAndGoesOn()
+    Public Sub GeneratePostsAnOrderAndRollsBackTheFailingOne()
         Assert.True(GGDtaSale.Init(), New GBGlobal().GB.Error.message.Message)
         Dim pc As New GDta.GPartnerContract
         Assert.True(pc.Find(New GBString("01"), New GBString("T8"), New GBString("01"), New GBString("T8")))
@@ -85,10 +103,14 @@ Public Class GdtaSaleTests
         Assert.False(generator.Generate(New GBDate(Date.Today), pc))
 
         Assert.Equal(2, progress)
-        Assert.Equal(2, errors.Count)
-        Assert.True(IsDBNull(Value(Dta, "SELECT AccountingDate FROM [Order] WHERE Id='T8O1'")))
+        Assert.True(errors.Count = 1, String.Join(" | ", errors))
+        Assert.Equal(Date.Today, CDate(Value(Dta, "SELECT AccountingDate FROM [Order] WHERE Id='T8O1'")))
+        Assert.Equal(1, CInt(Value(Dta, "SELECT IntegrationStatus FROM TicketItem WHERE Id='T8O1T1'")))
+        Assert.Equal("T8", Value(Sale, "SELECT TicketCode FROM SOperation WHERE ExternalRef='CONFT8O1' AND OperationType=0"))
+        Assert.Equal(25.0, CDbl(Value(Sale, "SELECT Amount FROM SOperation WHERE ExternalRef='CONFT8O1' AND PaymentTypeCode='T8CB'")))
         Assert.True(IsDBNull(Value(Dta, "SELECT AccountingDate FROM [Order] WHERE Id='T8O2'")))
-        Assert.Equal(0, CInt(Value(Dta, "SELECT COUNT(*) FROM OrderItem WHERE Order_Id LIKE 'T8%' AND IntegrationStatus<>0")))
+        Assert.Equal(0, CInt(Value(Dta, "SELECT COUNT(*) FROM TicketItem WHERE Order_Id='T8O2' AND IntegrationStatus<>0")))
+        Assert.Equal(0, CInt(Value(Sale, "SELECT COUNT(*) FROM SOperation WHERE ExternalRef='CONFT8O2'")))
     End Sub
 
 End Class

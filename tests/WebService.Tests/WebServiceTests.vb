@@ -2,11 +2,14 @@ Imports ContractorService = GWSDTA.GWSDTA.ContractorService
 
 ''' <summary>
 ''' The partner web service as its host calls it (001's ContractorService), on the database GDta
-''' with the partner of Partner.sql, booking through the Handshake-2 stand-in.
+''' with the partners of Partner.sql (booking through the Handshake-2 stand-in) and Partner370.sql
+''' (PELVEVO, and '370' forwarding to the service hosted by stubs/xsp4 on 127.0.0.1:8080).
 ''' </summary>
 Public Class WebServiceTests
 
+    Private Const HostedUrl As String = "http://127.0.0.1:8080/GWSDTA.asmx"
     Private Shared ReadOnly Hs2 As HS2Server.Server = Start()
+    Private Shared ReadOnly Host As Process = StartHost()
     Private ReadOnly mdb As New GMDB
 
     ''' <summary>The HS2 stand-in, the partner, and the service started as Global.asax starts it.</summary>
@@ -15,24 +18,44 @@ Public Class WebServiceTests
         s.Start("127.0.0.1", 0)
         Dim m As New GMDB
         Assert.True(m.Init("GDta"), "DSN GDta: run db/setup")
-        Dim sql As String = IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "tests", "WebService.Tests", "Partner.sql"))
-        For Each statement As String In sql.Split(";"c)
-            Dim lines = statement.Split(ControlChars.Lf).Where(Function(l) Not l.TrimStart().StartsWith("--"))
-            If String.Join("", lines).Trim() <> "" Then Assert.True(m.ExecuteQuery(String.Join(ControlChars.Lf, lines)), statement)
+        For Each file As String In {"Partner.sql", "Partner370.sql"}
+            Dim sql As String = IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "tests", "WebService.Tests", file))
+            For Each statement As String In sql.Split(";"c)
+                Dim lines = statement.Split(ControlChars.Lf).Where(Function(l) Not l.TrimStart().StartsWith("--"))
+                If String.Join("", lines).Trim() <> "" Then Assert.True(m.ExecuteQuery(String.Join(ControlChars.Lf, lines)), statement)
+            Next
         Next
         Assert.True(m.ExecuteQuery("UPDATE ConfigHS2 SET PortNumber=? WHERE CompanyCode='C1'", s.Port))
+        Assert.True(m.ExecuteQuery("UPDATE Config370 SET Url=? WHERE CompanyCode='C3'", HostedUrl))
         m.Dispose()
         GWSDTA.GGlobal.Application_Start()
         Return s
+    End Function
+
+    ''' <summary>The service as README hosts it, stopped when the tests end.</summary>
+    Private Shared Function StartHost() As Process
+        Dim root As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, ".."))
+        Dim p As Process = Process.Start(New ProcessStartInfo("mono", "bin/xsp4.exe --address 127.0.0.1 --port 8080 --root web --nonstop") With {.WorkingDirectory = root, .UseShellExecute = False})
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() If Not p.HasExited Then p.Kill()
+        For i As Integer = 1 To 100
+            Try
+                Using c As New Net.Sockets.TcpClient("127.0.0.1", 8080)
+                End Using
+                Exit For
+            Catch ex As Net.Sockets.SocketException
+                Threading.Thread.Sleep(200)
+            End Try
+        Next
+        Return p
     End Function
 
     Public Sub New()
         Assert.True(mdb.Init("GDta"))
     End Sub
 
-    Private Shared Function Service(ByVal Password As String) As ContractorService
+    Private Shared Function Service(ByVal Password As String, Optional ByVal ContractorId As String = "C1", Optional ByVal Login As String = "1") As ContractorService
         Dim ws As New ContractorService
-        ws.AuthenticationHeaderValue = New AuthenticationHeader With {.ContractorId = "C1", .ClientId = "cl1", .UserName = "user1", .Password = Password}
+        ws.AuthenticationHeaderValue = New AuthenticationHeader With {.ContractorId = ContractorId, .ClientId = "cl" & Login, .UserName = "user" & Login, .Password = Password}
         Return ws
     End Function
 
@@ -42,10 +65,11 @@ Public Class WebServiceTests
         Return rs.rdoColumns(0).Value
     End Function
 
-    Private Shared Function NewOrder(ByVal Id As String, ByVal Serial As String) As OrderInformation
-        Dim ticket As New TicketOrderItem With {.Id = Id & "-T", .ProductId = "PR1", .ConsumerCategoryId = "AD", .PriceCategoryId = "STD", .Quantity = 1,
+    Private Shared Function NewOrder(ByVal Id As String, ByVal Serial As String, Optional ByVal ProductId As String = "PR1", Optional ByVal Consumer As String = "AD",
+                                     Optional ByVal Price As String = "STD", Optional ByVal Permission As String = Nothing) As OrderInformation
+        Dim ticket As New TicketOrderItem With {.Id = Id & "-T", .ProductId = ProductId, .ConsumerCategoryId = Consumer, .PriceCategoryId = Price, .Quantity = 1,
             .OrderType = OrderTypeCode.TICKET_PRODUCTION, .UnitPrice = New Money(40D, CurrencyCodeEnum.EUR),
-            .TicketItems = {New TicketItem With {.Id = Id & "-T1", .PermissionSerialNumber = Id & "-S1",
+            .TicketItems = {New TicketItem With {.Id = Id & "-T1", .PermissionSerialNumber = If(Permission, Id & "-S1"),
                 .Identifications = {New DataCarrierDescriptor("1", Serial, 3)}}}}
         Dim product As New OrderItem With {.Id = Id & "-P", .ProductId = "PR2", .Quantity = 2, .OrderType = OrderTypeCode.PRODUCT_ORDER,
             .UnitPrice = New Money(5D, CurrencyCodeEnum.EUR)}
@@ -82,10 +106,53 @@ Public Class WebServiceTests
         Assert.Empty(Service("pw1").UnblockPermissions({id & "-S1"}))
     End Sub
 
+    ''' <summary>
+    ''' A real SOAP round trip with the hosted service, on the PELVEVO back end of partner 7.
+    ''' </summary>
+    <Fact>
+    Public Sub HostedServiceBooksAndCancelsOverSoap()
+        Dim ws As New GWSDTACommon.ContractorService With {.Url = HostedUrl,
+            .AuthenticationHeaderValue = New AuthenticationHeader With {.ContractorId = "7", .ClientId = "cl7", .UserName = "user7", .Password = "pw7"}}
+        Dim id As String = "V" & Now.Ticks
+        Dim confirmation As OrderConfirmation = Assert.Single(ws.BookOrders({NewOrder(id, "902" & id.Substring(id.Length - 6), "V1", "A1", "")}))
+        Dim ticket = Assert.IsType(Of TicketOrderItemConfirmation)(confirmation.OrderItemConfirmations(0))
+        Assert.True(Assert.Single(ticket.TicketItemConfirmations).OrderError.SuccessfulFlag, ticket.TicketItemConfirmations(0).OrderError.ErrorMessage)
+        Dim product = Assert.IsType(Of OrderItemConfirmation)(confirmation.OrderItemConfirmations(1))
+
+        Assert.Empty(ws.CancelItems({New ItemIdentifier With {.OrderItemID = id & "-P", .ReservationNumber = product.ReservationNumber, .Quantity = 2}}))
+        Assert.Equal(2, CInt(Scalar("SELECT CanceledQuantity FROM OrderItem WHERE Order_Id=? AND Id=?", id, id & "-P")))
+    End Sub
+
+    ''' <summary>
+    ''' The '370' back end books and cancels the ticket through the remote ContractorService of its
+    ''' config (the hosted service, as partner 7): the remote booking's reservation is kept as the
+    ''' access-control reservation, and the cancelation reaches the remote ticket.
+    ''' </summary>
+    <Fact>
+    Public Sub The370BackEndForwardsToTheRemoteService()
+        Dim id As String = "W" & Now.Ticks
+        Dim remote As String = "C3-K3-7-" & id
+        Dim confirmation As OrderConfirmation = Assert.Single(Service("pw3", "C3", "3").BookOrders({NewOrder(id, "903" & id.Substring(id.Length - 6), "PR3", "AD", "STD", "S-7-5-" & id)}))
+        Dim ticket = Assert.IsType(Of TicketOrderItemConfirmation)(confirmation.OrderItemConfirmations(0))
+        Assert.True(Assert.Single(ticket.TicketItemConfirmations).OrderError.SuccessfulFlag, ticket.TicketItemConfirmations(0).OrderError.ErrorMessage)
+        Assert.Equal(Scalar("SELECT ReservationNumber FROM TicketItem WHERE Order_Id=?", remote), Scalar("SELECT ACReservationNumber FROM TicketItem WHERE Order_Id=?", id))
+
+        Assert.Empty(Service("pw3", "C3", "3").CancelTicketItems({New TicketItemIdentifier With {.TicketOrderItemID = id & "-T",
+            .TicketItems = {New TicketIdentifier(id & "-T1", ticket.TicketItemConfirmations(0).ReservationNumber)}}}))
+        Assert.True(CBool(Scalar("SELECT IsCanceled FROM TicketItem WHERE Order_Id=? AND Id=?", remote, id & "-T1")))
+        Assert.True(CBool(Scalar("SELECT IsCanceled FROM TicketItem WHERE Order_Id=? AND Id=?", id, id & "-T1")))
+    End Sub
+
     <Fact>
     Public Sub WrongPasswordIsRefused()
         Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Function() Service("bad").GetProductCatalog())
         Assert.Contains("Login error", ex.Message)
+    End Sub
+
+    <Fact>
+    Public Sub LoginOfAnotherContractorIsRefused()
+        Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Function() Service("pw1", "C3").GetProductCatalog())
+        Assert.Contains("invalid contractorId C3", ex.Message)
     End Sub
 
 End Class

@@ -1070,6 +1070,9 @@ Namespace GWSDTACommon
         Mandatory
         Recommended
         [Optional]
+        Merchandize
+        TicketProduct
+        Additional
     End Enum
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
@@ -1078,6 +1081,7 @@ Namespace GWSDTACommon
     Public Enum BitmapPlaceHolderEnum
         B2BImage
         B2CImage
+        LargeImage
     End Enum
     
     ''' <summary>
@@ -1101,5 +1105,7 @@ Namespace GWSDTACommon
         SubsPayment
         Refund
         AddOn
+        Cashier
+        Shelf
     End Enum
 End Namespace

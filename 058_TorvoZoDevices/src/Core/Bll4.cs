@@ -231,13 +231,28 @@ namespace TorvoZo.Devices
                 FWVersion = String.Empty;
             }
 
-            /// <summary>Reads the record from a GetNewVersion reply; its field layout is not part of this build.</summary>
+            /// <summary>
+            /// Reads the record from a GetNewVersion reply: command, request, then ASCII product id
+            /// (8), firmware type (1), version (6), hardware version (4) and firmware version (rest).
+            /// </summary>
             public SioVersionInfo(byte[] response)
                 : this()
             {
                 if (response == null)
                     throw new ArgumentNullException("response");
-                throw new NotSupportedException("SIO version record layout is not available in this build");
+                string text = System.Text.Encoding.ASCII.GetString(response, 2, Math.Max(0, response.Length - 2));
+                ProductID = Field(text, 0, 8);
+                FwType = Field(text, 8, 1);
+                Version = Field(text, 9, 6);
+                HWVersion = Field(text, 15, 4);
+                FWVersion = Field(text, 19, text.Length);
+            }
+
+            private static string Field(string text, int start, int length)
+            {
+                if (start >= text.Length)
+                    return String.Empty;
+                return text.Substring(start, Math.Min(length, text.Length - start)).Trim();
             }
 
             public string ProductID { get; set; }

@@ -6,10 +6,9 @@ using TorvoZo.DataCarriers;
 
 namespace TorvoZo.Devices
 {
-    // The chip command set of the BLL4 module (message codes and layouts) is not part of this
-    // build: every operation that needs a module command says so with NotSupportedException,
-    // after its preconditions. Version data, chip id whitelist and records kept on the host side
-    // work as the callers expect.
+    // Module commands: a message is the command letter followed by its arguments (numbers big
+    // endian); the reply echoes the letter, followed by its data. An error reply is 'F' and the
+    // error code (0x80: no error). A chip is addressed by chip id, serial number and read unit.
     public partial class Bll4
     {
         private ApplicationVersionInfo _applicationVersionInfo;
@@ -28,9 +27,75 @@ namespace TorvoZo.Devices
             get { return _synchronizer; }
         }
 
-        private static NotSupportedException CommandNotAvailable(string command)
+        /// <summary>Command letters of the module.</summary>
+        internal static class Command
         {
-            return new NotSupportedException("BLL4 command '" + command + "' is not available in this build");
+            public const byte Error = (byte)'F';
+            public const byte GetId = (byte)'i';
+            public const byte GetStatusInfo = (byte)'s';
+            public const byte GetSetupParam = (byte)'g';
+            public const byte Read = (byte)'r';
+            public const byte ReadDirectory = (byte)'d';
+            public const byte ReadLayer = (byte)'e';
+            public const byte CreateLayer = (byte)'n';
+            public const byte WriteLayer = (byte)'w';
+            public const byte DeleteLayer = (byte)'k';
+            public const byte ReadFreeSpaceDirectory = (byte)'h';
+            public const byte ReadFreeSpaceLayer = (byte)'j';
+            public const byte CreateFreeSpaceLayer = (byte)'m';
+            public const byte WriteFreeSpaceLayer = (byte)'o';
+            public const byte DeleteFreeSpaceLayer = (byte)'q';
+            public const byte SpecifyChipIds = (byte)'z';
+            public const byte SetPermissionTable = (byte)'P';
+            public const byte GetConfigRecords = (byte)'G';
+            public const byte SetConfigRecords = (byte)'R';
+            public const byte SendIsoCommand = (byte)'b';
+            public const byte ReadTransactionCounter = (byte)'C';
+            public const byte ReadOnlineId = (byte)'O';
+            public const byte GetNewVersion = 10;
+            public const byte PrintSpecificCommandGroup = 0xFE;
+            public const byte NoError = 0x80;
+        }
+
+        private const int CommandTimeout = 3000;
+
+        /// <summary>Sends the message and returns the checked reply (after the echoed letter).</summary>
+        private Bll4Reader Execute(Bll4Writer message)
+        {
+            byte[] msg = message.ToArray();
+            byte[] response;
+            lock (Synchronizer)
+            {
+                response = MsgCommunication.SendMessage(msg, msg.Length, CommandTimeout);
+            }
+            CheckResponse(response);
+            if (response[0] != msg[0])
+                throw new DeviceException(DeviceErrorCode.MessageUnexpectedResponse);
+            return new Bll4Reader(response, 1);
+        }
+
+        private static Bll4Writer Chip(byte command, uint chipId, ulong serialNumber, ReadUnit readUnit)
+        {
+            return new Bll4Writer(command).U32(chipId).U64(serialNumber).U8((int)readUnit);
+        }
+
+        private static T ReadChip<T>(Bll4Reader reader, T chip) where T : ChipData
+        {
+            chip.ChipId = reader.U32();
+            chip.SerialNumber = reader.U64();
+            chip.ReadUnit = (ReadUnit)reader.U8();
+            chip.ChipFlagsVersion = reader.U8();
+            chip.ChipFlagsBytes = reader.Bytes(reader.U8());
+            return chip;
+        }
+
+        private static void CopyChip(ChipData source, ChipData target)
+        {
+            target.ChipId = source.ChipId;
+            target.SerialNumber = source.SerialNumber;
+            target.ReadUnit = source.ReadUnit;
+            target.ChipFlagsVersion = source.ChipFlagsVersion;
+            target.ChipFlagsBytes = source.ChipFlagsBytes;
         }
 
         #region version information
@@ -124,12 +189,18 @@ namespace TorvoZo.Devices
         {
             if (chipIds == null)
                 throw new ArgumentNullException("chipIds");
-            throw CommandNotAvailable("SpecifyChipIds");
+            Bll4Writer message = new Bll4Writer(Command.SpecifyChipIds).U8(chipIds.Count);
+            foreach (ChipId chipId in chipIds)
+                message.U32(chipId);
+            Execute(message);
+            _enabledChipIds = new ChipIdCollection();
+            foreach (ChipId chipId in chipIds)
+                _enabledChipIds.Add(chipId);
         }
 
         public void ClearPermissionTable()
         {
-            throw CommandNotAvailable("ClearPermissionTable");
+            SetPermissionTable(new Bll4PermissionTable(), true);
         }
 
         public void SetPermissionTable(Bll4PermissionTable table)
@@ -141,24 +212,34 @@ namespace TorvoZo.Devices
         {
             if (table == null)
                 throw new ArgumentNullException("table");
-            throw CommandNotAvailable("SetPermissionTable");
+            Bll4Writer message = new Bll4Writer(Command.SetPermissionTable).U8(apply ? 1 : 0).U8(table.Entries.Count);
+            foreach (byte[] entry in table.Entries)
+                message.U8(entry.Length).Bytes(entry);
+            Execute(message);
         }
 
         public void ClearConfigRecords()
         {
-            throw CommandNotAvailable("ClearConfigRecords");
+            SetConfigRecords();
         }
 
         public void SetConfigRecords(params Bll4ConfigRecord[] configRecords)
         {
             if (configRecords == null)
                 throw new ArgumentNullException("configRecords");
-            throw CommandNotAvailable("SetConfigRecords");
+            Bll4Writer message = new Bll4Writer(Command.SetConfigRecords).U8(configRecords.Length);
+            foreach (Bll4ConfigRecord record in configRecords)
+                message.U8(record.Data.Length).Bytes(record.Data);
+            Execute(message);
         }
 
         public Bll4ConfigRecord[] GetConfigRecords()
         {
-            throw CommandNotAvailable("GetConfigRecords");
+            Bll4Reader reply = Execute(new Bll4Writer(Command.GetConfigRecords));
+            Bll4ConfigRecord[] records = new Bll4ConfigRecord[reply.U8()];
+            for (int i = 0; i < records.Length; i++)
+                records[i] = new Bll4ConfigRecord(reply.Bytes(reply.U8()));
+            return records;
         }
 
         /// <summary>The configuration records of the device's module as a list.</summary>
@@ -197,27 +278,43 @@ namespace TorvoZo.Devices
         {
             if (response == null || response.Length == 0)
                 throw new DeviceException(DeviceErrorCode.MessageNoResponse);
+            if (response[0] == Command.Error && response.Length >= 2 && response[1] != Command.NoError)
+                throw new Bll4DeviceException((Bll4ErrorCode)response[1]);
         }
 
         public uint GetId()
         {
-            throw CommandNotAvailable("GetId");
+            return Execute(new Bll4Writer(Command.GetId)).U32();
         }
 
         public string GetStatusInfo()
         {
-            throw CommandNotAvailable("GetStatusInfo");
+            return Execute(new Bll4Writer(Command.GetStatusInfo)).Ascii();
         }
 
         public int GetSetupParam(int parameter)
         {
-            throw CommandNotAvailable("GetSetupParam");
+            return (int)Execute(new Bll4Writer(Command.GetSetupParam).U8(parameter)).U32();
         }
 
         /// <summary>Waits until the module answers, at most <paramref name="timeout"/> ms.</summary>
         public void WaitUntilReady(int timeout)
         {
-            throw CommandNotAvailable("WaitUntilReady");
+            DateTime start = DateTime.Now;
+            while (true)
+            {
+                try
+                {
+                    GetId();
+                    return;
+                }
+                catch (DeviceException)
+                {
+                    if ((DateTime.Now - start).TotalMilliseconds >= timeout)
+                        throw;
+                    System.Threading.Thread.Sleep(100);
+                }
+            }
         }
 
         public virtual bool IsDataCarrierPresent(ReadUnit readUnit)
@@ -227,46 +324,80 @@ namespace TorvoZo.Devices
 
         public PhysicalCardDataCollection Read(ReadUnit readUnit, ReadFlags readFlags)
         {
-            throw CommandNotAvailable("Read");
+            Bll4Reader reply = Execute(new Bll4Writer(Command.Read).U8((int)readUnit).U8((int)readFlags));
+            PhysicalCardDataCollection result = new PhysicalCardDataCollection();
+            for (int count = reply.U8(); count > 0; count--)
+                result.Add(ReadChip(reply, new Directory(0, 0, readUnit)));
+            return result;
         }
 
         public byte[] SendIsoCommand(byte[] isoCommand)
         {
             if (isoCommand == null)
                 throw new ArgumentNullException("isoCommand");
-            throw CommandNotAvailable("SendIsoCommand");
+            return Execute(new Bll4Writer(Command.SendIsoCommand).Bytes(isoCommand)).Rest();
         }
 
         public TransactionCounter ReadTransactionCounter(ReadUnit readUnit)
         {
-            throw CommandNotAvailable("ReadTransactionCounter");
+            return ReadChip(Execute(new Bll4Writer(Command.ReadTransactionCounter).U8((int)readUnit)), new TransactionCounter());
         }
 
         public OnlineId ReadOnlineId(ReadUnit readUnit, OnlineIdReadFlags options)
         {
-            throw CommandNotAvailable("ReadOnlineId");
+            return ReadChip(Execute(new Bll4Writer(Command.ReadOnlineId).U8((int)readUnit).U8((int)options)), new OnlineId());
         }
 
         public List<Directory> ReadDirectories(ReadUnit readUnit, ReadFlags readFlags)
         {
-            throw CommandNotAvailable("ReadDirectories");
+            List<Directory> directories = new List<Directory>();
+            directories.Add(ReadDirectory(readUnit, readFlags));
+            return directories;
         }
 
         public Directory ReadDirectory(ReadUnit readUnit, ReadFlags readFlags)
         {
-            throw CommandNotAvailable("ReadDirectory");
+            Bll4Reader reply = Execute(new Bll4Writer(Command.ReadDirectory).U8((int)readUnit).U8((int)readFlags));
+            Directory directory = ReadChip(reply, new Directory(0, 0, readUnit));
+            for (int count = reply.U8(); count > 0; count--)
+            {
+                DirectoryEntry entry = new DirectoryEntry();
+                entry.LayerNumber = reply.U8();
+                entry.ApplicationNumber = reply.U16();
+                entry.CompanyNumber = reply.U16();
+                directory.DirectoryEntries.Add(entry);
+            }
+            return directory;
         }
 
         public Layer ReadLayer(Directory directory, byte layerNumber)
         {
             if (directory == null)
                 throw new ArgumentNullException("directory");
-            throw CommandNotAvailable("ReadLayer");
+            Bll4Reader reply = Execute(Chip(Command.ReadLayer, directory.ChipId, directory.SerialNumber, directory.ReadUnit).U8(layerNumber));
+            Layer layer = new Layer();
+            CopyChip(directory, layer);
+            layer.LayerNumber = reply.U8();
+            layer.ApplicationNumber = reply.U16();
+            layer.CompanyNumber = reply.U16();
+            System.Collections.BitArray fixedBits = reply.Bits();
+            layer.LevelData = new LayerData(fixedBits, reply.Bits());
+            return layer;
         }
 
         public PhysicalCardDataCollection ReadTorvoZo(ReadUnit readUnit, ReadFlags readFlags)
         {
-            throw CommandNotAvailable("ReadTorvoZo");
+            return ReadLayers(ReadDirectory(readUnit, readFlags));
+        }
+
+        /// <summary>The directory and then each of its layers.</summary>
+        private PhysicalCardDataCollection ReadLayers(Directory directory)
+        {
+            PhysicalCardDataCollection result = new PhysicalCardDataCollection();
+            result.Add(directory);
+            foreach (DirectoryEntry entry in directory.DirectoryEntries)
+                result.Add(ReadLayer(directory, (byte)entry.LayerNumber));
+            return result;
         }
 
         /// <summary>Reads again the chip the given card data came from.</summary>
@@ -274,12 +405,19 @@ namespace TorvoZo.Devices
         {
             if (cardDatas == null)
                 throw new ArgumentNullException("cardDatas");
-            throw CommandNotAvailable("ReadTorvoZo");
+            Directory directory = PhysicalCardDataUtils.CardDataListExtractBll4Directory(cardDatas);
+            if (directory == null)
+                return cardDatas;
+            return ReadTorvoZo(directory.ReadUnit, ReadFlags.ChipFlags);
         }
 
         public PhysicalCardDataCollection ReadFreeSpace(uint chipId, ulong serialNumber, ReadUnit readUnit)
         {
-            throw CommandNotAvailable("ReadFreeSpace");
+            FreeSpaceDirectory directory = ReadFreeSpaceDirectory(chipId, serialNumber, readUnit);
+            PhysicalCardDataCollection result = new PhysicalCardDataCollection();
+            foreach (FreeSpaceDirectoryEntry entry in directory.DirectoryEntries)
+                result.Add(ReadFreeSpaceLayer(directory, entry));
+            return result;
         }
 
         /// <summary>Adds the free-space layers of the chip the given card data came from.</summary>
@@ -287,61 +425,93 @@ namespace TorvoZo.Devices
         {
             if (cardDatas == null)
                 throw new ArgumentNullException("cardDatas");
-            throw CommandNotAvailable("ReadFreeSpace");
+            foreach (PhysicalCardData cardData in cardDatas)
+            {
+                ChipData chip = cardData as ChipData;
+                if (chip != null)
+                    return ReadFreeSpace(chip.ChipId, chip.SerialNumber, chip.ReadUnit);
+            }
+            return cardDatas;
         }
 
         public FreeSpaceDirectory ReadFreeSpaceDirectory(uint chipId, ulong serialNumber, ReadUnit readUnit)
         {
-            throw CommandNotAvailable("ReadFreeSpaceDirectory");
+            Bll4Reader reply = Execute(Chip(Command.ReadFreeSpaceDirectory, chipId, serialNumber, readUnit));
+            FreeSpaceDirectory directory = new FreeSpaceDirectory(chipId, serialNumber, readUnit);
+            for (int count = reply.U8(); count > 0; count--)
+            {
+                FreeSpaceDirectoryEntry entry = new FreeSpaceDirectoryEntry();
+                entry.LayerNumber = reply.U8();
+                entry.DirectoryFlags = (byte)reply.U8();
+                entry.ExpirationDate = reply.Date();
+                directory.DirectoryEntries.Add(entry);
+            }
+            return directory;
         }
 
         public FreeSpaceLayer ReadFreeSpaceLayer(FreeSpaceDirectory directory, FreeSpaceDirectoryEntry directoryEntry)
         {
             if (directory == null)
                 throw new ArgumentNullException("directory");
-            throw CommandNotAvailable("ReadFreeSpaceLayer");
+            Bll4Reader reply = Execute(Chip(Command.ReadFreeSpaceLayer, directory.ChipId, directory.SerialNumber, directory.ReadUnit).U8(directoryEntry.LayerNumber));
+            FreeSpaceLayer layer = new FreeSpaceLayer();
+            CopyChip(directory, layer);
+            layer.LayerNumber = reply.U8();
+            layer.ErrorCode = reply.U8();
+            layer.LayerFlags = (byte)reply.U8();
+            layer.DirectoryFlags = (byte)reply.U8();
+            layer.ExpirationDate = reply.Date();
+            layer.LevelHeaderData = reply.Bytes(reply.U8());
+            layer.LevelData = reply.Bytes(reply.U16());
+            return layer;
         }
 
         public int CreateLayer(Directory directory, int applicationNumber, int companyNumber, LayerData layerData, WriteFlags writeFlags)
         {
             if (directory == null)
                 throw new ArgumentNullException("directory");
-            throw CommandNotAvailable("CreateLayer");
+            Bll4Writer message = Chip(Command.CreateLayer, directory.ChipId, directory.SerialNumber, directory.ReadUnit).U8((int)writeFlags)
+                .U16(applicationNumber).U16(companyNumber).Bits(layerData.FixedBits).Bits(layerData.VariableBits);
+            return Execute(message).U8();
         }
 
         public int CreateLayer(FreeSpaceDirectory directory, byte directoryFlags, DateTime? expirationDate, byte[] layerData)
         {
             if (directory == null)
                 throw new ArgumentNullException("directory");
-            throw CommandNotAvailable("CreateLayer");
+            Bll4Writer message = Chip(Command.CreateFreeSpaceLayer, directory.ChipId, directory.SerialNumber, directory.ReadUnit).U8(directoryFlags)
+                .Date(expirationDate).U16(layerData.Length).Bytes(layerData);
+            return Execute(message).U8();
         }
 
         public void WriteLayer(Directory directory, int layerNumber, int applicationNumber, int companyNumber, LayerData layerData, WriteFlags writeFlags)
         {
             if (directory == null)
                 throw new ArgumentNullException("directory");
-            throw CommandNotAvailable("WriteLayer");
+            Execute(Chip(Command.WriteLayer, directory.ChipId, directory.SerialNumber, directory.ReadUnit).U8((int)writeFlags).U8(layerNumber)
+                .U16(applicationNumber).U16(companyNumber).Bits(layerData.FixedBits).Bits(layerData.VariableBits));
         }
 
         public void WriteLayer(FreeSpaceDirectory directory, byte directoryFlags, int layerNumber, DateTime? expirationDate, byte[] layerData)
         {
             if (directory == null)
                 throw new ArgumentNullException("directory");
-            throw CommandNotAvailable("WriteLayer");
+            Execute(Chip(Command.WriteFreeSpaceLayer, directory.ChipId, directory.SerialNumber, directory.ReadUnit).U8(directoryFlags).U8(layerNumber)
+                .Date(expirationDate).U16(layerData.Length).Bytes(layerData));
         }
 
         public void DeleteLayer(FreeSpaceDirectory directory, int layerNumber)
         {
             if (directory == null)
                 throw new ArgumentNullException("directory");
-            throw CommandNotAvailable("DeleteLayer");
+            Execute(Chip(Command.DeleteFreeSpaceLayer, directory.ChipId, directory.SerialNumber, directory.ReadUnit).U8(layerNumber));
         }
 
         public virtual void DeleteLayer(Directory directory, int layerNumber)
         {
             if (directory == null)
                 throw new ArgumentNullException("directory");
-            throw CommandNotAvailable("DeleteLayer");
+            Execute(Chip(Command.DeleteLayer, directory.ChipId, directory.SerialNumber, directory.ReadUnit).U8(layerNumber));
         }
 
         #endregion
@@ -395,13 +565,44 @@ namespace TorvoZo.Devices
         /// <summary>The bootloader version of the module, read from the module.</summary>
         public BootloaderVersionInfo CreateBootloaderVersionInfo(string deviceType, string serialNumber, DateTime changeDate)
         {
-            throw new NotSupportedException("BLL4 command 'GetNewVersion' is not available in this build");
+            // GetNewVersion (10) for the bootloader (2); the reply echoes both bytes.
+            SioVersionInfo sio = new SioVersionInfo(Execute(new Bll4Writer(Command.GetNewVersion).U8(2)).Data);
+            BootloaderVersionInfo bvi = new BootloaderVersionInfo();
+            bvi.DeviceType = deviceType;
+            bvi.BoardId = deviceType;
+            bvi.SerialNumber = serialNumber;
+            bvi.HwVersion = byte.Parse(sio.HWVersion, System.Globalization.CultureInfo.InvariantCulture);
+            bvi.Release = bvi.HwVersion;
+            bvi.Update = byte.Parse(sio.FWVersion.Substring(0, 2), System.Globalization.CultureInfo.InvariantCulture);
+            bvi.Revision = byte.Parse(sio.FWVersion.Substring(2, 2), System.Globalization.CultureInfo.InvariantCulture);
+            bvi.VersionDate = changeDate;
+            bvi.VersionString = "V" + bvi.FwVersion.ToString();
+            return bvi;
         }
 
         /// <summary>The script package version of the module, read from the module.</summary>
         public ScriptPackageVersionInfo CreateScriptPackageVersionInfo(string deviceType, string serialNumber, DateTime changeDate)
         {
-            throw new NotSupportedException("BLL4 command 'GetScriptPackageIdentifier' is not available in this build");
+            // Scripting (0x13) GetPackageId (0x49) in the print specific group (0xFE); the reply
+            // echoes the three bytes, then the id: chip id prefix (6), release, update, revision
+            // (two decimal digits each). No package: no id, and null is returned.
+            Bll4Reader reply = Execute(new Bll4Writer(Command.PrintSpecificCommandGroup).U8(0x13).U8(0x49));
+            if (reply.U8() != 0x13 || reply.U8() != 0x49)
+                throw new DeviceException(DeviceErrorCode.MessageUnexpectedResponse);
+            string id = reply.Ascii();
+            if (id.Length < 12)
+                return null;
+            ScriptPackageVersionInfo vi = new ScriptPackageVersionInfo();
+            vi.DeviceType = deviceType;
+            vi.BoardId = deviceType;
+            vi.SerialNumber = serialNumber;
+            vi.PackagePrefix = id.Substring(0, 6);
+            vi.Release = byte.Parse(id.Substring(6, 2), System.Globalization.CultureInfo.InvariantCulture);
+            vi.Update = byte.Parse(id.Substring(8, 2), System.Globalization.CultureInfo.InvariantCulture);
+            vi.Revision = byte.Parse(id.Substring(10, 2), System.Globalization.CultureInfo.InvariantCulture);
+            vi.VersionDate = changeDate;
+            vi.VersionString = "V" + vi.FwVersion.ToString();
+            return vi;
         }
 
         /// <summary>

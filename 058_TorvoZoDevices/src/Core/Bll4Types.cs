@@ -7,6 +7,13 @@ namespace TorvoZo.Devices
     /// <summary>One configuration record of a BLL4 module.</summary>
     public class Bll4ConfigRecord
     {
+        public Bll4ConfigRecord(byte[] data)
+        {
+            Data = data;
+        }
+
+        /// <summary>The record as the module stores it.</summary>
+        public byte[] Data { get; private set; }
     }
 
     /// <summary>The configuration records of a BLL4 module.</summary>

@@ -13,6 +13,7 @@ namespace TorvoZo.Devices
     public partial class Co460 : BaseDevice
     {
         private Co460Bll4Device _bll4Device;
+        private TicketReaderFamilyIO _io;
 
         private Co460()
         {
@@ -23,7 +24,8 @@ namespace TorvoZo.Devices
         {
             // The chip unit shares this device's Synchronizer, so its traffic and the coder
             // commands never interleave.
-            _bll4Device = new Co460Bll4Device(new Cox70TxIO(comm), Synchronizer);
+            _io = new TicketReaderFamilyIO(comm);
+            _bll4Device = new Co460Bll4Device(_io, Synchronizer);
         }
 
         /// <summary>Gets the BLL4 chip unit of the coder.</summary>
@@ -484,13 +486,21 @@ namespace TorvoZo.Devices
 
 namespace TorvoZo.Devices
 {
-    // The Co460 command set (message codes and layouts) is not part of this build: connecting
-    // opens the link and then fails, so no command is ever sent.
+    // Connecting opens the link and reads the version record; a boot kernel puts the device in
+    // download state.
     public partial class Co460
     {
         public override bool IsAlive()
         {
-            return false;
+            try
+            {
+                GetCardPositions();
+                return true;
+            }
+            catch (DeviceException)
+            {
+                return false;
+            }
         }
 
         public override void Connect()
@@ -499,11 +509,19 @@ namespace TorvoZo.Devices
             {
                 if (ConnectionState == ConnectionState.Connected)
                     return;
-                Communication.Connect();
-                Communication.Disconnect();
-                SetConnectionState(ConnectionState.Failed);
-                throw new DeviceException(DeviceErrorCode.DeviceConnectError,
-                    new NotSupportedException("Co460 command set is not available in this build"));
+                try
+                {
+                    Communication.Connect();
+                    Communication.Purge();
+                    RefreshVersionInformation();
+                    SetConnectionState(ConnectionState.Connected);
+                }
+                catch (Exception ex)
+                {
+                    Communication.Disconnect();
+                    SetConnectionState(ConnectionState.Failed);
+                    throw new DeviceException(DeviceErrorCode.DeviceConnectError, ex);
+                }
             }
         }
 
@@ -528,22 +546,66 @@ namespace TorvoZo.Devices
 
 namespace TorvoZo.Devices
 {
-    // Commands of the Co460 protocol: their message codes and layouts are not part of this
-    // build, so each says so after its argument checks.
+    // Commands of the Co460 protocol. A message is the command code followed by its arguments
+    // (numbers big endian, positions as 16 bit, flags as 8 bit unless wider); the reply echoes the
+    // code, followed by its data. An error reply is 'F' and the error code (0x80: no error). The
+    // messages go through the USB device protocol, which frames each one; the BLL4 chip unit
+    // shares the link with its own command letters.
     public partial class Co460
     {
         public event EventHandler<AsyncMessageEventArgs> AsyncMessage;
         public event EventHandler<FirmwareUpdateChangedEventArgs> FirmwareUpdateChanged;
 
-        private static NotSupportedException CommandNotAvailable(string command)
+        private const int CommandTimeout = 5000;
+        private Utilisation _utilisation;
+
+        /// <summary>Command codes of the coder.</summary>
+        private static class Code
         {
-            return new NotSupportedException("Co460 command '" + command + "' is not available in this build");
+            public const byte GetVersion = 0x01, GetSubDeviceVersion = 0x02, InitPrinter = 0x03, InitBll4 = 0x04,
+                EnableExtendedCommands = 0x05, GetConfiguration = 0x06, SetConfiguration = 0x07, SetDateTime = 0x08,
+                SetInputMode = 0x09, GetInputStatus = 0x0A, SetOutput = 0x0B, GetUtilisation = 0x0C, RescanUtilisation = 0x0D,
+                GetCardPositions = 0x0E, Transport = 0x0F, CleanOut = 0x10, StartCleaningCycle = 0x11, MoveTicket = 0x12,
+                MoveTicketExt = 0x13, MoveTicketStep = 0x14, Shutter = 0x15, ReadCardData = 0x16, StartTicketDataDownload = 0x17,
+                WriteCard = 0x18, SetBitmapData = 0x19, RestrictGraphicsArea = 0x1A, DrawLine = 0x1B, DrawTestPattern = 0x1C,
+                SetBarcodeData = 0x1D, SetKeycardData = 0x1E, SetMagneticData = 0x20, EraseAllMagnetTracks = 0x21,
+                GetMagneticDataSettings = 0x22, GetMagneticDataSample = 0x23, GetHeatingStatus = 0x24, SwitchHeating = 0x25,
+                SetHeatingLevel = 0x26, SetFreshAirLevel = 0x27, SwitchLed = 0x28, SetLedIntensity = 0x29, UpdateFirmware = 0x2A;
+            public const byte Error = (byte)'F', NoError = 0x80;
+        }
+
+        private Bll4Reader Execute(Bll4Writer message)
+        {
+            return Execute(message, CommandTimeout);
+        }
+
+        /// <summary>Sends the message and returns the checked reply (after the echoed code).</summary>
+        private Bll4Reader Execute(Bll4Writer message, int timeout)
+        {
+            byte[] msg = message.ToArray();
+            byte[] response;
+            lock (Synchronizer)
+            {
+                response = _io.SendMessage(msg, msg.Length, timeout);
+            }
+            if (response == null || response.Length == 0)
+                throw new DeviceException(DeviceErrorCode.MessageNoResponse);
+            if (response[0] == Code.Error && response.Length >= 2 && response[1] != Code.NoError)
+                throw new DeviceException(DeviceErrorCode.DeviceError, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Co460 error 0x{0:X2}", response[1]));
+            if (response[0] != msg[0])
+                throw new DeviceException(DeviceErrorCode.MessageUnexpectedResponse);
+            return new Bll4Reader(response, 1);
+        }
+
+        private static Bll4Writer Command(byte code)
+        {
+            return new Bll4Writer(code);
         }
 
         /// <summary>The units of the coder, as last read.</summary>
         public Utilisation Utilization
         {
-            get { throw CommandNotAvailable("GetUtilisation"); }
+            get { return _utilisation ?? GetUtilisation(); }
         }
 
         /// <summary>
@@ -566,58 +628,334 @@ namespace TorvoZo.Devices
             return bits;
         }
 
-        public void RefreshVersionInformation() { throw CommandNotAvailable("GetVersion"); }
-        public string GetSubDeviceVersionString(int subDeviceId) { throw CommandNotAvailable("GetSubDeviceVersion"); }
-        public void InitPrinter() { throw CommandNotAvailable("InitPrinter"); }
-        public void InitBll4() { throw CommandNotAvailable("InitBll4"); }
-        public void EnableExtendedCommands(string activationKey) { throw CommandNotAvailable("EnableExtendedCommands"); }
-        public Configuration GetConfiguration() { throw CommandNotAvailable("GetConfiguration"); }
-        public void SetConfiguration(Configuration configuration) { throw CommandNotAvailable("SetConfiguration"); }
-        public void SetDateTime(DateTime dateTime) { throw CommandNotAvailable("SetDateTime"); }
-        public void SetInputMode(byte[] timings) { throw CommandNotAvailable("SetInputMode"); }
-        public InputStatus GetInputStatus() { throw CommandNotAvailable("GetInputStatus"); }
-        public void SetOutput(OutputPort port, OutputMode mode, int duration, bool inverted) { throw CommandNotAvailable("SetOutput"); }
-        public Utilisation GetUtilisation() { throw CommandNotAvailable("GetUtilisation"); }
-        public void RescanUtilisation() { throw CommandNotAvailable("RescanUtilisation"); }
-        public CardPositions GetCardPositions() { throw CommandNotAvailable("GetCardPositions"); }
-        public void Transport(TransportPosition source, TransportPosition target, TransportOptions options) { throw CommandNotAvailable("Transport"); }
+        /// <summary>
+        /// Reads the version record "version;date;serial number;board id;firmware type" (type B:
+        /// boot kernel, the device is then in download state).
+        /// </summary>
+        public void RefreshVersionInformation()
+        {
+            string[] fields = Execute(Command(Code.GetVersion)).Ascii().Split(';');
+            if (fields.Length < 5)
+                throw new DeviceException(DeviceErrorCode.MessageNotComplete);
+            bool bootKernel = fields[4].Equals("B", StringComparison.OrdinalIgnoreCase);
+            Version version = new Version(fields[0]);
+            DateTime date = DateTime.ParseExact(fields[1], "yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture);
+            ApplyVersionInformation("Co460", fields[3], fields[2], version, date,
+                "Co460 " + fields[0] + " / " + fields[1] + (bootKernel ? " / Bootkernel" : String.Empty), CreateTypeInformation(), bootKernel);
+            SetDeviceState(bootKernel);
+        }
+
+        public string GetSubDeviceVersionString(int subDeviceId)
+        {
+            return Execute(Command(Code.GetSubDeviceVersion).U8(subDeviceId)).Ascii();
+        }
+
+        public void InitPrinter() { Execute(Command(Code.InitPrinter)); }
+        public void InitBll4() { Execute(Command(Code.InitBll4)); }
+
+        public void EnableExtendedCommands(string activationKey)
+        {
+            if (activationKey == null)
+                throw new ArgumentNullException("activationKey");
+            Execute(Command(Code.EnableExtendedCommands).Bytes(System.Text.Encoding.ASCII.GetBytes(activationKey)));
+        }
+
+        public Configuration GetConfiguration()
+        {
+            Bll4Reader reply = Execute(Command(Code.GetConfiguration));
+            Configuration configuration = new Configuration();
+            configuration.Co460ConfigType = (Co460ConfigType)reply.U8();
+            configuration.TransportOptions = (byte)reply.U8();
+            configuration.BarcodeFilter = (BarcodeFilter)reply.U8();
+            configuration.EjectionDirection = (byte)reply.U8();
+            configuration.BlockingFlags = (byte)reply.U8();
+            configuration.StackerCleanInterval = (byte)reply.U8();
+            return configuration;
+        }
+
+        public void SetConfiguration(Configuration configuration)
+        {
+            if (configuration == null)
+                throw new ArgumentNullException("configuration");
+            Execute(Command(Code.SetConfiguration).U8((int)configuration.Co460ConfigType).U8(configuration.TransportOptions)
+                .U8((int)configuration.BarcodeFilter).U8(configuration.EjectionDirection).U8(configuration.BlockingFlags)
+                .U8(configuration.StackerCleanInterval));
+        }
+
+        public void SetDateTime(DateTime dateTime)
+        {
+            Execute(Command(Code.SetDateTime).U8(dateTime.Year - 2000).U8(dateTime.Month).U8(dateTime.Day)
+                .U8(dateTime.Hour).U8(dateTime.Minute).U8(dateTime.Second));
+        }
+
+        public void SetInputMode(byte[] timings)
+        {
+            if (timings == null)
+                throw new ArgumentNullException("timings");
+            Execute(Command(Code.SetInputMode).Bytes(timings));
+        }
+
+        public InputStatus GetInputStatus() { return (InputStatus)Execute(Command(Code.GetInputStatus)).U8(); }
+
+        public void SetOutput(OutputPort port, OutputMode mode, int duration, bool inverted)
+        {
+            Execute(Command(Code.SetOutput).U8((int)port).U8((int)mode).U16(duration).U8(inverted ? 1 : 0));
+        }
+
+        /// <summary>Reads the units of the coder: the unit bits and the print resolution.</summary>
+        public Utilisation GetUtilisation()
+        {
+            Bll4Reader reply = Execute(Command(Code.GetUtilisation));
+            Utilisation utilisation = new Utilisation();
+            utilisation.Bits = (UtilisationBits)reply.U32();
+            utilisation.PrinterResolutionX = reply.U16();
+            utilisation.PrinterResolutionY = reply.U16();
+            _utilisation = utilisation;
+            return utilisation;
+        }
+
+        /// <summary>Lets the coder detect its units again and reads them.</summary>
+        public void RescanUtilisation()
+        {
+            Execute(Command(Code.RescanUtilisation), 20000);
+            GetUtilisation();
+        }
+
+        public CardPositions GetCardPositions()
+        {
+            Bll4Reader reply = Execute(Command(Code.GetCardPositions));
+            CardPositions positions = new CardPositions();
+            positions.Slot = (CardType)reply.U8();
+            positions.ReadPos = (CardType)reply.U8();
+            positions.Leporello1 = (CardType)reply.U8();
+            positions.Leporello2 = (CardType)reply.U8();
+            positions.ParkPosition1 = (CardType)reply.U8();
+            positions.ParkPosition2 = (CardType)reply.U8();
+            return positions;
+        }
+
+        public void Transport(TransportPosition source, TransportPosition target, TransportOptions options)
+        {
+            Execute(Command(Code.Transport).U16((int)source).U16((int)target).U8((int)options), 20000);
+        }
+
         public void Transport(TransportPosition source, TransportPosition target) { Transport(source, target, TransportOptions.None); }
-        public void CleanOut(TransportPosition target) { throw CommandNotAvailable("CleanOut"); }
-        public void CleanOut(TransportPosition target, CleanOutOptions options) { throw CommandNotAvailable("CleanOut"); }
-        public void StartCleaningCycle() { throw CommandNotAvailable("StartCleaningCycle"); }
-        public void MoveTicket(float velocity, float distance) { throw CommandNotAvailable("MoveTicket"); }
-        public void MoveTicketExt(float velocity, float distance) { throw CommandNotAvailable("MoveTicketExt"); }
-        public void MoveTicketForward(TicketMovementStep step) { throw CommandNotAvailable("MoveTicketForward"); }
-        public void MoveTicketBackward(TicketMovementStep step) { throw CommandNotAvailable("MoveTicketBackward"); }
-        public void OpenShutter() { throw CommandNotAvailable("OpenShutter"); }
-        public void CloseShutter() { throw CommandNotAvailable("CloseShutter"); }
-        public PhysicalCardDataCollection ReadCardData(TransportPosition source, SensorFlags sensors, Bll4.ReadFlags readFlags) { throw CommandNotAvailable("ReadCardData"); }
-        public PhysicalCardDataCollection ReadCardData(PhysicalCardDataCollection cardDatas) { throw CommandNotAvailable("ReadCardData"); }
-        public void StartTicketDataDownload(TransportPosition source, TransportPosition target, SensorFlags sensors, PrintOptions options) { throw CommandNotAvailable("StartTicketDataDownload"); }
-        public void WriteCard(SensorFlags sensors, CodingOptions options, CodingErrorOption errorOption, int printIntensity, int printPressure, int eraseIntensity) { throw CommandNotAvailable("WriteCard"); }
-        public void WriteCard(SensorFlags sensors, CodingOptions options, CodingErrorOption errorOption, int printSpeed, int printHeadPressure) { throw CommandNotAvailable("WriteCard"); }
-        public void SetBitmapData(int x, int y, int width, int height, int color, BitmapAttributes attributes, byte[] data) { throw CommandNotAvailable("SetBitmapData"); }
-        public void RestrictGraphicsArea(int fromRow, int toRow) { throw CommandNotAvailable("RestrictGraphicsArea"); }
-        public void DrawLine(Point from, Point to) { throw CommandNotAvailable("DrawLine"); }
-        public void DrawTestPattern(byte cardNumber) { throw CommandNotAvailable("DrawTestPattern"); }
-        public void SetBarcodeData(Co460BarcodeBlock barcode) { throw CommandNotAvailable("SetBarcodeData"); }
-        public void SetKeycardData(byte[] data) { throw CommandNotAvailable("SetKeycardData"); }
-        public void SetMagneticData(Co460MagneticTrack track) { throw CommandNotAvailable("SetMagneticData"); }
-        public void SetMagneticStripeData(List<Co460MagneticTrack> tracks) { throw CommandNotAvailable("SetMagneticStripeData"); }
-        public void EraseAllMagnetTracks() { throw CommandNotAvailable("EraseAllMagnetTracks"); }
-        public MagneticDataSettings GetMagneticDataSettings() { throw CommandNotAvailable("GetMagneticDataSettings"); }
-        public MagneticDataSettings GetMagneticDataSettingsExt() { throw CommandNotAvailable("GetMagneticDataSettingsExt"); }
-        public MagneticDataSample GetMagneticDataSample(int offset, int size) { throw CommandNotAvailable("GetMagneticDataSample"); }
-        public MagneticDataSample GetMagneticDataSampleExt(int offset, int size) { throw CommandNotAvailable("GetMagneticDataSampleExt"); }
-        public HeatingStatus GetHeatingStatus() { throw CommandNotAvailable("GetHeatingStatus"); }
-        public void SwitchHeating(HeatingOption option, bool on) { throw CommandNotAvailable("SwitchHeating"); }
-        public void SetHeatingLevel(int onTemperature, int offTemperature) { throw CommandNotAvailable("SetHeatingLevel"); }
-        public void SetFreshAirLevel(int offTemperature, int onTemperature) { throw CommandNotAvailable("SetFreshAirLevel"); }
-        public void SwitchInfraredLed(bool on) { throw CommandNotAvailable("SwitchInfraredLed"); }
-        public void SwitchBarcodeScannerIRLed(bool on) { throw CommandNotAvailable("SwitchBarcodeScannerIRLed"); }
-        public void SetScannerLedLightIntensity(ScannerLedPosition position, int visibleIntensity, int infraredIntensity) { throw CommandNotAvailable("SetScannerLedLightIntensity"); }
-        public void SetLedIntensity(UtilisationBits reader, int visibleIntensity, int infraredIntensity) { throw CommandNotAvailable("SetLedIntensity"); }
-        public void UpdateFirmwareMain(string fileName) { throw CommandNotAvailable("UpdateFirmware"); }
-        public void UpdateFirmwareBll4(string fileName) { throw CommandNotAvailable("UpdateFirmwareBll4"); }
+        public void CleanOut(TransportPosition target) { CleanOut(target, CleanOutOptions.None); }
+
+        public void CleanOut(TransportPosition target, CleanOutOptions options)
+        {
+            Execute(Command(Code.CleanOut).U16((int)target).U8((int)options), 30000);
+        }
+
+        public void StartCleaningCycle() { Execute(Command(Code.StartCleaningCycle), 60000); }
+
+        /// <summary>Moves the ticket by distance (mm) at velocity (mm/s); the values are sent in hundredths.</summary>
+        public void MoveTicket(float velocity, float distance)
+        {
+            Execute(Command(Code.MoveTicket).U16((int)(velocity * 100)).U16((int)(distance * 100)), 20000);
+        }
+
+        public void MoveTicketExt(float velocity, float distance)
+        {
+            Execute(Command(Code.MoveTicketExt).U16((int)(velocity * 100)).U16((int)(distance * 100)), 20000);
+        }
+
+        public void MoveTicketForward(TicketMovementStep step) { Execute(Command(Code.MoveTicketStep).U8(1).U8((int)step)); }
+        public void MoveTicketBackward(TicketMovementStep step) { Execute(Command(Code.MoveTicketStep).U8(0).U8((int)step)); }
+        public void OpenShutter() { Execute(Command(Code.Shutter).U8(1)); }
+        public void CloseShutter() { Execute(Command(Code.Shutter).U8(0)); }
+
+        /// <summary>
+        /// Reads the ticket at the source with the given sensors: the barcode and magnetic data the
+        /// coder reports, then the chip through the BLL4 unit when an antenna is named.
+        /// </summary>
+        public PhysicalCardDataCollection ReadCardData(TransportPosition source, SensorFlags sensors, Bll4.ReadFlags readFlags)
+        {
+            Bll4Reader reply = Execute(Command(Code.ReadCardData).U16((int)source).U8((int)sensors), 20000);
+            PhysicalCardDataCollection cardDatas = new PhysicalCardDataCollection();
+            for (int count = reply.U8(); count > 0; count--)
+            {
+                Co460BarcodeBlock barcode = new Co460BarcodeBlock();
+                barcode.RecordingType = (RecordingType)reply.U16();
+                barcode.ReadSide = (TicketSide)reply.U8();
+                barcode.PositionX = reply.U16();
+                barcode.PositionY = reply.U16();
+                barcode.BlockData = reply.Bytes(reply.U8());
+                cardDatas.Add(barcode);
+            }
+            for (int count = reply.U8(); count > 0; count--)
+            {
+                Co460MagneticTrack track = new Co460MagneticTrack();
+                track.RecordingType = (RecordingType)reply.U16();
+                track.TrackNumber = (byte)reply.U8();
+                track.TrackData = reply.Bytes(reply.U8());
+                cardDatas.Add(track);
+            }
+            Bll4.ReadUnit readUnit = Bll4.ReadUnit.None;
+            if ((sensors & SensorFlags.InternalBllAntenna) != 0)
+                readUnit |= Bll4.ReadUnit.InternalAntenna;
+            if ((sensors & SensorFlags.ExternalBllAntenna) != 0)
+                readUnit |= Bll4.ReadUnit.ExternalAntenna;
+            if (readUnit != Bll4.ReadUnit.None)
+            {
+                foreach (PhysicalCardData chipData in _bll4Device.ReadTorvoZo(readUnit, readFlags))
+                    cardDatas.Add(chipData);
+            }
+            return cardDatas;
+        }
+
+        /// <summary>
+        /// The TorvoZo chip data (directory and layers) of the given card data. The chip unit has
+        /// read on-card compatible layers in the first read already (ReadFlags.OnCardCompatibility),
+        /// so nothing is left to read again.
+        /// </summary>
+        public PhysicalCardDataCollection ReadCardData(PhysicalCardDataCollection cardDatas)
+        {
+            if (cardDatas == null)
+                throw new ArgumentNullException("cardDatas");
+            PhysicalCardDataCollection result = new PhysicalCardDataCollection();
+            foreach (PhysicalCardData cardData in cardDatas)
+                if (cardData is Bll4.Directory || cardData is Bll4.Layer)
+                    result.Add(cardData);
+            return result;
+        }
+
+        public void StartTicketDataDownload(TransportPosition source, TransportPosition target, SensorFlags sensors, PrintOptions options)
+        {
+            Execute(Command(Code.StartTicketDataDownload).U16((int)source).U16((int)target).U8((int)sensors).U8((int)options));
+        }
+
+        public void WriteCard(SensorFlags sensors, CodingOptions options, CodingErrorOption errorOption, int printIntensity, int printPressure, int eraseIntensity)
+        {
+            Execute(Command(Code.WriteCard).U8((int)sensors).U8((int)options).U8((int)errorOption)
+                .U8(printIntensity).U8(printPressure).U8(eraseIntensity), 30000);
+        }
+
+        public void WriteCard(SensorFlags sensors, CodingOptions options, CodingErrorOption errorOption, int printSpeed, int printHeadPressure)
+        {
+            WriteCard(sensors, options, errorOption, printSpeed, printHeadPressure, 0);
+        }
+
+        public void SetBitmapData(int x, int y, int width, int height, int color, BitmapAttributes attributes, byte[] data)
+        {
+            if (data == null)
+                throw new ArgumentNullException("data");
+            Execute(Command(Code.SetBitmapData).U16(x).U16(y).U16(width).U16(height).U8(color).U8((int)attributes).Bytes(data));
+        }
+
+        public void RestrictGraphicsArea(int fromRow, int toRow) { Execute(Command(Code.RestrictGraphicsArea).U16(fromRow).U16(toRow)); }
+        public void DrawLine(Point from, Point to) { Execute(Command(Code.DrawLine).U16(from.X).U16(from.Y).U16(to.X).U16(to.Y)); }
+        public void DrawTestPattern(byte cardNumber) { Execute(Command(Code.DrawTestPattern).U8(cardNumber)); }
+
+        public void SetBarcodeData(Co460BarcodeBlock barcode)
+        {
+            if (barcode == null)
+                throw new ArgumentNullException("barcode");
+            Execute(Command(Code.SetBarcodeData).U16((int)barcode.RecordingType).U8((int)barcode.Direction).U16(barcode.PositionX)
+                .U16(barcode.PositionY).U16(barcode.Height).U8(barcode.Thickness).U8(barcode.Border ? 1 : 0)
+                .U8(barcode.BlockData.Length).Bytes(barcode.BlockData));
+        }
+
+        public void SetKeycardData(byte[] data)
+        {
+            if (data == null)
+                throw new ArgumentNullException("data");
+            Execute(Command(Code.SetKeycardData).U16(data.Length).Bytes(data));
+        }
+
+        public void SetMagneticData(Co460MagneticTrack track)
+        {
+            if (track == null)
+                throw new ArgumentNullException("track");
+            Execute(Command(Code.SetMagneticData).U16((int)track.RecordingType).U8(track.TrackNumber).U8(track.BitDensity)
+                .U8(track.TrackData.Length).Bytes(track.TrackData));
+        }
+
+        public void SetMagneticStripeData(List<Co460MagneticTrack> tracks)
+        {
+            if (tracks == null)
+                throw new ArgumentNullException("tracks");
+            foreach (Co460MagneticTrack track in tracks)
+                SetMagneticData(track);
+        }
+
+        public void EraseAllMagnetTracks() { Execute(Command(Code.EraseAllMagnetTracks)); }
+        public MagneticDataSettings GetMagneticDataSettings() { return ReadMagneticDataSettings(0); }
+        public MagneticDataSettings GetMagneticDataSettingsExt() { return ReadMagneticDataSettings(1); }
+
+        private MagneticDataSettings ReadMagneticDataSettings(int extended)
+        {
+            Bll4Reader reply = Execute(Command(Code.GetMagneticDataSettings).U8(extended));
+            MagneticDataSettings settings = new MagneticDataSettings();
+            settings.Samples = reply.U16();
+            settings.TimeFilter = (byte)reply.U8();
+            settings.Noise = (byte)reply.U8();
+            settings.SignalFilter = (byte)reply.U8();
+            settings.ADTrigger = reply.U16();
+            settings.Speed = (byte)reply.U8();
+            settings.Acceleration = (byte)reply.U8();
+            settings.Tracks = reply.U8();
+            settings.Track05 = (byte)reply.U8();
+            settings.Track16 = (byte)reply.U8();
+            settings.Track27 = (byte)reply.U8();
+            settings.Track38 = (byte)reply.U8();
+            settings.Track49 = (byte)reply.U8();
+            return settings;
+        }
+
+        public MagneticDataSample GetMagneticDataSample(int offset, int size) { return ReadMagneticDataSample(0, offset, size); }
+        public MagneticDataSample GetMagneticDataSampleExt(int offset, int size) { return ReadMagneticDataSample(1, offset, size); }
+
+        private MagneticDataSample ReadMagneticDataSample(int extended, int offset, int size)
+        {
+            Bll4Reader reply = Execute(Command(Code.GetMagneticDataSample).U8(extended).U16(offset).U16(size));
+            return new MagneticDataSample(offset, reply.Rest());
+        }
+
+        /// <summary>The ten heating and fresh-air values, one byte each.</summary>
+        public HeatingStatus GetHeatingStatus()
+        {
+            Bll4Reader reply = Execute(Command(Code.GetHeatingStatus));
+            int[] values = new int[10];
+            for (int i = 0; i < values.Length; i++)
+                values[i] = reply.U8();
+            return new HeatingStatus(values);
+        }
+
+        public void SwitchHeating(HeatingOption option, bool on) { Execute(Command(Code.SwitchHeating).U8((int)option).U8(on ? 1 : 0)); }
+        public void SetHeatingLevel(int onTemperature, int offTemperature) { Execute(Command(Code.SetHeatingLevel).U8(onTemperature).U8(offTemperature)); }
+        public void SetFreshAirLevel(int offTemperature, int onTemperature) { Execute(Command(Code.SetFreshAirLevel).U8(offTemperature).U8(onTemperature)); }
+        public void SwitchInfraredLed(bool on) { Execute(Command(Code.SwitchLed).U8(0).U8(on ? 1 : 0)); }
+        public void SwitchBarcodeScannerIRLed(bool on) { Execute(Command(Code.SwitchLed).U8(1).U8(on ? 1 : 0)); }
+
+        public void SetScannerLedLightIntensity(ScannerLedPosition position, int visibleIntensity, int infraredIntensity)
+        {
+            Execute(Command(Code.SetLedIntensity).U32((uint)UtilisationBits.BarcodeReader1).U8((int)position).U8(visibleIntensity).U8(infraredIntensity));
+        }
+
+        public void SetLedIntensity(UtilisationBits reader, int visibleIntensity, int infraredIntensity)
+        {
+            Execute(Command(Code.SetLedIntensity).U32((uint)reader).U8(0).U8(visibleIntensity).U8(infraredIntensity));
+        }
+
+        /// <summary>Sends the lines of a firmware file to the coder (0) or its BLL4 unit (1).</summary>
+        private void UpdateFirmware(int subDevice, string fileName)
+        {
+            if (String.IsNullOrEmpty(fileName))
+                throw new ArgumentNullException("fileName");
+            string[] lines = System.IO.File.ReadAllLines(fileName);
+            for (int i = 0; i < lines.Length; i++)
+            {
+                Execute(Command(Code.UpdateFirmware).U8(subDevice).Bytes(System.Text.Encoding.ASCII.GetBytes(lines[i])), 10000);
+                FirmwareUpdateChangedEventArgs args = new FirmwareUpdateChangedEventArgs();
+                args.UpdateProgress = (i + 1) * 100 / lines.Length;
+                EventHandler<FirmwareUpdateChangedEventArgs> handler = FirmwareUpdateChanged;
+                if (handler != null)
+                    handler(this, args);
+            }
+        }
+
+        public void UpdateFirmwareMain(string fileName) { UpdateFirmware(0, fileName); }
+        public void UpdateFirmwareBll4(string fileName) { UpdateFirmware(1, fileName); }
     }
 }

@@ -5,12 +5,12 @@ namespace TorvoZo.Devices
     /// <summary>Error codes reported by a BLL4 module (byte values as the module sends them).</summary>
     public enum Bll4ErrorCode : byte
     {
-        NoError = 0x00,
-        ReadError,
-        LayoutNotDecodable,
-        NoApplicationNumber,
-        FreeSpaceMemoryErrorOrNoFreeSpaceDirectory,
+        NoError = 0x80,
+        ReadError = 0x8D,
         LayerNotFound = 0x8D,
+        LayoutNotDecodable = 0xB1,
+        NoApplicationNumber = 0xB2,
+        FreeSpaceMemoryErrorOrNoFreeSpaceDirectory = 0xB3,
         ProtocolNotSupported = 0x9F,
         Timeout = 0xFF
     }

@@ -33,7 +33,7 @@ namespace TorvoZo.Devices
     /// <summary>Response type of a Cox70Tx status code (the status code modulo 100).</summary>
     public enum Cox70TxResponseType
     {
-        Message = 0,
+        Message = 4,
         NoTicket = 1,
         MechanicalError = 2,
         OtherError = 3

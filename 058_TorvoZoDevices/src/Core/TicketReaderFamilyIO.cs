@@ -4,9 +4,10 @@ using TorvoZo.Communications;
 namespace TorvoZo.Devices
 {
 	/// <summary>
-	/// Message channel of the ticket reader family. The SIO 450 protocol layer of the
-	/// communication stack frames, addresses and acknowledges each message, so a message here is
-	/// the bare command or response.
+	/// Message channel of the ticket reader family (and of the Co460 coders). The protocol layer
+	/// of the communication stack (SIO 450, USB device protocol) frames each message, and
+	/// addresses and acknowledges it where the protocol does, so a message here is the bare
+	/// command or response.
 	/// </summary>
 	public class TicketReaderFamilyIO : IBll4MessageCommunication
 	{

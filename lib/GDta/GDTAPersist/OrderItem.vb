@@ -55,10 +55,13 @@ Namespace GDTAPersist
 
         ''' <summary>
         ''' The item of a cancelation order that cancels this one (its Quantity, its ticket items):
-        ''' same ids, operation Cancelation, the given result, without attributes and sub items.
+        ''' operation Cancelation, the given result, without attributes and sub items. Its id is this
+        ''' one's followed by two characters, which the sale integration (GdtaSale) drops to find the
+        ''' item it cancels; its ticket items keep their ids.
         ''' </summary>
         Public Overridable Function CreateCancelationItem(ByVal ErrorCode As Integer, ByVal ErrorMessage As String) As AbstractOrderItem
             Dim oi As AbstractOrderItem = Clone()
+            oi.Id = Id & "-C"
             oi.OperationType = GDeclaration.EOperationType.Cancelation
             oi.ErrorCode = ErrorCode
             oi.ErrorMessage = ErrorMessage

@@ -71,6 +71,8 @@ Namespace Global.GWSDTACommon
         Hour = 7
         Minute = 8
         Season = 9
+        Seconds = 10
+        MeasureUnits = 11
     End Enum
 
 End Namespace

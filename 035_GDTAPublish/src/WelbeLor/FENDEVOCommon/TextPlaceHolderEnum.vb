@@ -99,5 +99,17 @@ Namespace Global.GWSDTACommon
         ''' This is the last member; new placeholders go after it, starting at 83.
         ''' </summary>
         ValidatedTaxAmount = 82
+        NameWithNumberAndSellingUnit = 83
+        ShortVersion = 84
+        ShortVersionUseRuleWithSellingUnit = 85
+        PartNumber = 86
+        DeliveryDate = 87
+        DeliveryEndDate = 88
+        KeyCardFormat = 89
+        KeyCardFormatCodeSupplier = 90
+        KeyCardFormatCodeUMR = 91
+        KeyCardFormatCodeItem = 92
+        GenericUssCode3 = 93
+        SupplierCode = 94
     End Enum
 End Namespace

@@ -16,5 +16,8 @@ Namespace Global.GWSDTACommon
         Predating = 1
         Depot = 2
         NonDepot = 3
+        TextExist = 4
+        TextNotExist = 5
+        Text = 6
     End Enum
 End Namespace

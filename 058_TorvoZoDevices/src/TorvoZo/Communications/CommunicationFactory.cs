@@ -51,7 +51,7 @@ namespace TorvoZo.Communications
 		private static Communication CreateProtocolLayer(CommunicationConfig config, Communication inner)
 		{
 			if (config is TorvoZoSIO450SimpleProtocolConfig)
-				return new TorvoZoSIO450SimpleProtocol(inner);
+				return new TorvoZoSIO450SimpleProtocol(inner, (TorvoZoSIO450SimpleProtocolConfig)config);
 			if (config is TorvoZoKeyDetectorProtocolConfig)
 				return new TorvoZoKeyDetectorProtocol(inner);
 			if (config is TorvoZoUsbDeviceProtocolConfig)
@@ -91,6 +91,21 @@ namespace TorvoZo.Communications
 				props.PortName = parallelConfig.PortName;
 				props.ReadTimeInterval = parallelConfig.ReadTimeInterval;
 				return new ParallelCommunication(props);
+			}
+			// No USB driver of the devices can be had here: a device whose serial number is
+			// host:port (a stand-in for it) is reached over TCP instead.
+			UsbCommunicationConfig usbConfig = config as UsbCommunicationConfig;
+			if (usbConfig != null)
+			{
+				string address = usbConfig.DeviceSerialNumber;
+				int colon = address.LastIndexOf(':');
+				int port;
+				if (colon <= 0 || !int.TryParse(address.Substring(colon + 1), out port))
+					throw new CommunicationException("USB device '" + address + "' can't be reached on this machine");
+				TcpProperties props = new TcpProperties();
+				props.Server = address.Substring(0, colon);
+				props.Port = port;
+				return new TcpCommunication(props);
 			}
 			DummyCommunicationConfig dummyConfig = config as DummyCommunicationConfig;
 			if (dummyConfig != null)

@@ -1,0 +1,75 @@
+Option Explicit On
+Option Strict On
+
+''' <summary>
+''' The products of the cash desk are GData's tickets (id: company, code and unit), the price
+''' categories its price groups that sell (id: company and code); a line's unit price is the
+''' ticket's price in its price group on the line's first validity day, in the main currency.
+''' </summary>
+Public Class GProductOperationService
+    Inherits ProductOperationService
+
+    Private Shared _myInstance As GProductOperationService
+    Public Shared ReadOnly Property MyInstance() As GProductOperationService
+        Get
+            If _myInstance Is Nothing Then
+                _myInstance = New GProductOperationService()
+            End If
+            Return _myInstance
+        End Get
+    End Property
+
+    Private Sub New()
+        MyBase.New()
+    End Sub
+
+    Public Overrides Function GetProduct(login As LoginView, productId As String) As ProductView
+        Dim ticket As New GData.GTicket()
+        If Not GGlobal.MyGData.FindTicket(GBasic.GGBasic.GetCompanyCodeFromId(productId), GBasic.GGBasic.GetCodeFromId(productId), GBasic.GGBasic.GetValidityUnitFromId(productId), ticket) Then
+            Return Nothing
+        End If
+        Return New ProductView(GBasic.GGBasic.FormatId(ticket.CompanyCode, ticket.Code, ticket.MinUnit), ticket.Label.Value, ProductTypeEnum.Ticket)
+    End Function
+
+    Public Overrides Function GetPriceCategories(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As PriceCategoryView()
+        Dim priceGroups As New List(Of GData.GPriceGroup)()
+        If Not GGlobal.MyGData.FindAllPriceGroup(New GBasic.GBString(login.CompanyId), priceGroups) Then
+            Return Nothing
+        End If
+        Dim views As New List(Of PriceCategoryView)()
+        For Each priceGroup As GData.GPriceGroup In priceGroups
+            If priceGroup.Sale.Value Then
+                views.Add(New PriceCategoryView(GBasic.GGBasic.FormatId(priceGroup.CompanyCode, priceGroup.Code), priceGroup.Label.Value))
+            End If
+        Next
+        Return views.ToArray()
+    End Function
+
+    Public Overrides Function GetPriceCategory(login As LoginView, priceCategoryId As String) As PriceCategoryView
+        Dim priceGroup As New GData.GPriceGroup()
+        If Not GGlobal.MyGData.FindPriceGroup(GBasic.GGBasic.GetCompanyCodeFromId(priceCategoryId), GBasic.GGBasic.GetCodeFromId(priceCategoryId), priceGroup) Then
+            Return Nothing
+        End If
+        Return New PriceCategoryView(GBasic.GGBasic.FormatId(priceGroup.CompanyCode, priceGroup.Code), priceGroup.Label.Value)
+    End Function
+
+    ''' <summary>
+    ''' A ticket with no price in the price group that day gets no unit price.
+    ''' </summary>
+    Public Overrides Function SetProductUnitPrice(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As Torvozo.Services.ValidationView
+        Dim ticket As New GData.GTicket()
+        Dim priceGroup As New GData.GPriceGroup()
+        Dim price As New GBasic.GBDouble()
+        Dim usage As Short = GBasic.GGBasic.GetValidityUnitFromId(productOperation.ProductId)
+        If GGlobal.MyGData.FindTicket(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductId), usage, ticket) AndAlso
+                GGlobal.MyGData.FindPriceGroup(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.PriceCategoryId), GBasic.GGBasic.GetCodeFromId(productOperation.PriceCategoryId), priceGroup) AndAlso
+                priceGroup.FindPriceWithDate(ticket, usage, GGlobal.MyGData.MainCurrency.Code, New GBasic.GBDate(productOperation.ValidityStartDate), price, False) Then
+            productOperation.UnitPrice = CDec(price.Value)
+            productOperation.NoUnitPrice = False
+            Return New Torvozo.Services.ValidationView(True)
+        End If
+        productOperation.UnitPrice = 0
+        productOperation.NoUnitPrice = True
+        Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+    End Function
+End Class

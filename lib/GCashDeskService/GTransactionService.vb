@@ -1,0 +1,287 @@
+Option Explicit On
+Option Strict On
+
+''' <summary>
+''' The sale of the cash desk: the basket (product operations) and its payments are kept with
+''' the open transaction; closing it writes them into the cashier's cash state of GSale as 029's
+''' kiosk does (one sale operation per line, one payment operation per payment, then the
+''' transaction operation), in one database transaction, under the shift's next transaction code.
+''' </summary>
+Public Class GTransactionService
+    Inherits TransactionService
+
+    Private Enum LocalizationEnum As Integer
+        NoProductOperation
+        PaymentIsShort
+        ShiftIsNotOpen
+    End Enum
+
+    Private Const _cLocalizationDomain As Integer = 9
+
+    Private Shared Function FindMessage(localizationNumber As LocalizationEnum) As String
+        Return GGlobal.MyGMessage.FindMessage(_cLocalizationDomain, CInt(localizationNumber))
+    End Function
+
+    ''' <summary>
+    ''' An open transaction: its view, its lines and its payments in the order they were added.
+    ''' </summary>
+    Private Class OpenTransaction
+        Public View As TransactionView
+        Public ReadOnly ProductOperations As New List(Of ProductOperationView)()
+        Public ReadOnly PaymentOperations As New List(Of PaymentOperationView)()
+    End Class
+
+    Private ReadOnly _transactions As New Dictionary(Of String, OpenTransaction)()
+
+    Private Shared _myInstance As GTransactionService
+    Public Shared ReadOnly Property MyInstance() As GTransactionService
+        Get
+            If _myInstance Is Nothing Then
+                _myInstance = New GTransactionService()
+            End If
+            Return _myInstance
+        End Get
+    End Property
+
+    Private Sub New()
+        MyBase.New()
+    End Sub
+
+    Private Function Find(transaction As TransactionView) As OpenTransaction
+        Dim open As OpenTransaction = Nothing
+        If transaction IsNot Nothing Then
+            _transactions.TryGetValue(transaction.Id, open)
+        End If
+        Return open
+    End Function
+
+    ''' <summary>
+    ''' The amount of the basket and what is left to pay, in the main currency.
+    ''' </summary>
+    Private Shared Sub UpdateAmounts(open As OpenTransaction)
+        Dim amount As Decimal = 0
+        For Each productOperation As ProductOperationView In open.ProductOperations
+            amount += productOperation.Amount
+        Next
+        Dim paid As Decimal = 0
+        For Each paymentOperation As PaymentOperationView In open.PaymentOperations
+            paid += paymentOperation.AmountInMainCurrency + paymentOperation.AmountDifferenceInMainCurrency
+        Next
+        open.View.Amount = amount
+        open.View.RemainingAmount = amount - paid
+    End Sub
+
+    Public Overrides Function CreateTransaction(login As LoginView, shift As ShiftView) As TransactionView
+        Dim open As New OpenTransaction()
+        open.View = New TransactionView()
+        open.View.UserId = login.UserId
+        open.View.SaleProfileId = login.SaleProfileId
+        open.View.CashDeskId = GBasic.GGBasic.FormatId(GGCashDeskService.MyInstance.CashDesk.CompanyCode, GGCashDeskService.MyInstance.CashDesk.Code)
+        _transactions(open.View.Id) = open
+        Return open.View
+    End Function
+
+    Public Overrides Function GetTransaction(login As LoginView, transactionId As String) As TransactionView
+        Dim open As OpenTransaction = Nothing
+        If transactionId IsNot Nothing AndAlso _transactions.TryGetValue(transactionId, open) Then
+            Return open.View
+        End If
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' A line of the basket: its amount is its unit price times its quantity; adding a line that
+    ''' is already in the basket takes its new values.
+    ''' </summary>
+    Public Overrides Function AddProductOperation(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As Torvozo.Services.ValidationView
+        Dim open As OpenTransaction = Find(transaction)
+        If open Is Nothing Then
+            Return Nothing
+        End If
+        productOperation.Amount = productOperation.UnitPrice * productOperation.Quantity
+        open.ProductOperations.RemoveAll(Function(p) p.Id = productOperation.Id)
+        open.ProductOperations.Add(productOperation)
+        UpdateAmounts(open)
+        Return New Torvozo.Services.ValidationView(True)
+    End Function
+
+    Public Overrides Function RemoveProductOperation(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As Torvozo.Services.ValidationView
+        Dim open As OpenTransaction = Find(transaction)
+        If open Is Nothing Then
+            Return Nothing
+        End If
+        open.ProductOperations.RemoveAll(Function(p) p.Id = productOperation.Id)
+        UpdateAmounts(open)
+        Return New Torvozo.Services.ValidationView(True)
+    End Function
+
+    ''' <summary>
+    ''' A line of the open basket is taken out; the others are not this transaction's to delete.
+    ''' </summary>
+    Public Overrides Function GetProductOperationDeletionMode(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As ProductOperationDeletionModeEnum?
+        Dim open As OpenTransaction = Find(transaction)
+        If open IsNot Nothing AndAlso open.ProductOperations.Exists(Function(p) p.Id = productOperation.Id) Then
+            Return ProductOperationDeletionModeEnum.Remove
+        End If
+        Return Nothing
+    End Function
+
+    Public Overrides Function GetProductOperations(login As LoginView, shift As ShiftView, transaction As TransactionView) As ProductOperationView()
+        Dim open As OpenTransaction = Find(transaction)
+        If open Is Nothing Then
+            Return Nothing
+        End If
+        Return open.ProductOperations.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' A payment; one given in the payment type's currency only is taken at that amount in the
+    ''' main currency.
+    ''' </summary>
+    Public Overrides Function AddPaymentOperation(login As LoginView, shift As ShiftView, transaction As TransactionView, paymentOperation As PaymentOperationView) As Torvozo.Services.ValidationView
+        Dim open As OpenTransaction = Find(transaction)
+        If open Is Nothing Then
+            Return Nothing
+        End If
+        If paymentOperation.AmountInMainCurrency = 0 Then
+            paymentOperation.AmountInMainCurrency = paymentOperation.Amount
+        End If
+        open.PaymentOperations.RemoveAll(Function(p) p.Id = paymentOperation.Id)
+        open.PaymentOperations.Add(paymentOperation)
+        UpdateAmounts(open)
+        Return New Torvozo.Services.ValidationView(True)
+    End Function
+
+    Public Overrides Function RemovePaymentOperation(login As LoginView, shift As ShiftView, transaction As TransactionView, paymentOperation As PaymentOperationView) As Torvozo.Services.ValidationView
+        Dim open As OpenTransaction = Find(transaction)
+        If open Is Nothing Then
+            Return Nothing
+        End If
+        open.PaymentOperations.RemoveAll(Function(p) p.Id = paymentOperation.Id)
+        UpdateAmounts(open)
+        Return New Torvozo.Services.ValidationView(True)
+    End Function
+
+    Public Overrides Function GetPaymentOperations(login As LoginView, shift As ShiftView, transaction As TransactionView) As PaymentOperationView()
+        Dim open As OpenTransaction = Find(transaction)
+        If open Is Nothing Then
+            Return Nothing
+        End If
+        Return open.PaymentOperations.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Writes the transaction into the shift. A basket with no line and payments short of its
+    ''' amount are refused and nothing is written; the transaction then stays open.
+    ''' </summary>
+    Public Overrides Function CloseTransaction(login As LoginView, shift As ShiftView, transaction As TransactionView) As Torvozo.Services.ValidationView
+        Dim open As OpenTransaction = Find(transaction)
+        If open Is Nothing Then
+            Return Nothing
+        End If
+        If open.ProductOperations.Count = 0 Then
+            Return New Torvozo.Services.ValidationView(False, FindMessage(LocalizationEnum.NoProductOperation))
+        End If
+        If open.View.RemainingAmount > 0 Then
+            Return New Torvozo.Services.ValidationView(False, FindMessage(LocalizationEnum.PaymentIsShort))
+        End If
+        Dim current As ShiftView = GShiftService.MyInstance.GetCurrentShift(login)
+        If current Is Nothing OrElse shift Is Nothing OrElse current.Id <> shift.Id Then
+            Return New Torvozo.Services.ValidationView(False, FindMessage(LocalizationEnum.ShiftIsNotOpen))
+        End If
+        If Not WriteTransaction(open) Then
+            Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+        End If
+        _transactions.Remove(open.View.Id)
+        Return New Torvozo.Services.ValidationView(True)
+    End Function
+
+    Private Function WriteTransaction(open As OpenTransaction) As Boolean
+        Dim sale As GSale.GGSale = GGlobal.MyGSale
+        Dim state As GSale.GSCashState = sale.SCashState
+        Dim last As GSale.GSOperation = Nothing
+        Dim transactionCode As Integer = 1
+        If sale.FindLastOperation(last) Then
+            transactionCode = last.TransactionCode + 1
+        End If
+        Dim mainCurrency As String = GGlobal.MyGData.MainCurrency.Code.Value
+        Dim numLastTicket As Integer = state.NumLastTicket
+
+        If Not sale.BeginTransaction() Then
+            Return False
+        End If
+        Dim ok As Boolean = True
+        For Each productOperation As ProductOperationView In open.ProductOperations
+            Dim ope As GSale.GSOperation = NewOperation(GSale.GDeclaration.EOperation.EOpeSale, transactionCode, mainCurrency)
+            ope.TicketCompanyCode.Value = GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId).Value
+            ope.TicketCode.Value = GBasic.GGBasic.GetCodeFromId(productOperation.ProductId).Value
+            ope.TicketMinUnit = GBasic.GGBasic.GetValidityUnitFromId(productOperation.ProductId)
+            ope.TicketLabel.Value = productOperation.StringRepresentation
+            ope.Label.Value = productOperation.StringRepresentation
+            ope.TicketPrice.Value = CDbl(productOperation.UnitPrice)
+            ope.CurrencyTicketPrice.Value = CDbl(productOperation.UnitPrice)
+            ope.Quantity = productOperation.Quantity
+            ope.Amount.Value = CDbl(productOperation.Amount)
+            ope.CurrencyAmount.Value = CDbl(productOperation.Amount)
+            ope.PriceGroupCode.Value = GBasic.GGBasic.GetCodeFromId(productOperation.PriceCategoryId).Value
+            ope.StartValidityDate.Value = productOperation.ValidityStartDate
+            If Not productOperation.NoValidityEndDate Then
+                ope.EndValidityDate.Value = productOperation.ValidityEndDate
+            End If
+            ope.Deposit.Value = productOperation.Deposit
+            ope.NumFirstTicket = numLastTicket + 1
+            numLastTicket += productOperation.Quantity
+            ok = ope.AddNew(False)
+            If Not ok Then Exit For
+        Next
+        If ok Then
+            For Each paymentOperation As PaymentOperationView In open.PaymentOperations
+                Dim ope As GSale.GSOperation = NewOperation(GSale.GDeclaration.EOperation.EOpePayment, transactionCode, mainCurrency)
+                Dim paymentType As New GData.GPaymentType()
+                If GGlobal.MyGData.FindPaymentType(GBasic.GGBasic.GetCompanyCodeFromId(paymentOperation.PaymentTypeId), GBasic.GGBasic.GetCodeFromId(paymentOperation.PaymentTypeId), paymentType) Then
+                    ope.CurrencyCode.Value = paymentType.DefaultCurrency.Value
+                    ope.TicketLabel.Value = paymentType.Label.Value
+                End If
+                ope.PaymentTypeCode.Value = GBasic.GGBasic.GetCodeFromId(paymentOperation.PaymentTypeId).Value
+                ope.Amount.Value = CDbl(paymentOperation.AmountInMainCurrency)
+                ope.Difference.Value = CDbl(paymentOperation.AmountDifferenceInMainCurrency)
+                ope.CurrencyAmount.Value = CDbl(paymentOperation.Amount)
+                ope.Amountlabel.Value = GGlobal.MyGData.MainCurrency.FormatCurr(ope.Amount.Value)
+                ope.Label.Value = paymentOperation.StringRepresentation
+                ok = ope.AddNew(False)
+                If Not ok Then Exit For
+            Next
+        End If
+        If ok Then
+            Dim ope As GSale.GSOperation = NewOperation(GSale.GDeclaration.EOperation.EOpeTransaction, transactionCode, mainCurrency)
+            ope.Amount.Value = CDbl(open.View.Amount)
+            ope.Amountlabel.Value = GGlobal.MyGData.MainCurrency.FormatCurr(ope.Amount.Value)
+            ope.MakeTransactionLabel(True, True)
+            ok = ope.AddNew(False)
+        End If
+        If ok Then
+            Dim numLastBefore As Integer = state.NumLastTicket
+            state.NumLastTicket = numLastTicket
+            ok = state.Update(False)
+            If Not ok Then state.NumLastTicket = numLastBefore
+        End If
+        sale.EndTransaction(ok)
+        If ok Then
+            open.View.TransactionNumber = CStr(transactionCode)
+        End If
+        Return ok
+    End Function
+
+    ''' <summary>
+    ''' An operation of the cash state, in the main currency, now.
+    ''' </summary>
+    Friend Shared Function NewOperation(operationType As GSale.GDeclaration.EOperation, transactionCode As Integer, mainCurrency As String) As GSale.GSOperation
+        Dim ope As New GSale.GSOperation()
+        ope.OperationType = operationType
+        ope.TransactionCode = transactionCode
+        ope.InternalRef = GGlobal.MyGBasic.InternalRef()
+        ope.MainCurrencyCode.Value = mainCurrency
+        ope.CurrencyCode.Value = mainCurrency
+        Return ope
+    End Function
+End Class

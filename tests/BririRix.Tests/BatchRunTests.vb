@@ -1,0 +1,167 @@
+Imports System.Data.Odbc
+Imports System.IO
+Imports BririRix.GDeclaration
+
+''' <summary>
+''' Runs export batches of contract customers (GData) through the export component's own run code,
+''' as frmWorking does when a user runs a batch: definitions saved as the forms save them, then
+''' GBatch.Run into ArchivePath\Code-yyyymmddhhmmss\Batch.txt, Trace.txt and Summary.txt (needs a
+''' display: run under xvfb-run). The definitions and rows use the company "BX", which no other
+''' test uses.
+''' </summary>
+Public Class BatchRunTests
+
+    Private Const Company As String = "BX"
+    Private Shared ReadOnly Archive As String = Path.Combine(Path.GetTempPath(), "BririRix.Tests")
+    Private Shared ReadOnly Ready As Boolean = Prepare()
+
+    ''' <summary>
+    ''' Initialises the component as Start.Main does and puts the known rows in place: three contract
+    ''' customers of company BX, and no export definitions of BX.
+    ''' </summary>
+    Private Shared Function Prepare() As Boolean
+        If Not BririRix.UpgradeSupport.BririRixGlobal_definst.GGEXP.Init(False) Then Return False
+        BririRix.GGlobal.GGEXPI.Company.Code.Value = Company
+        Exec("GData", "DELETE FROM ContractCustomer WHERE CompanyCode = ?", Company)
+        For Each row As String() In {New String() {"BX1", "Alpine Tours", "Paris", "1"},
+                                     New String() {"BX2", "Snow Club", "Lyon", "0"},
+                                     New String() {"BX3", "Peak Travel", "Nice", "1"}}
+            Exec("GData", "INSERT INTO ContractCustomer (CompanyCode, Code, Name, Town, OrderEntry) VALUES (?, ?, ?, ?, ?)", Company, row(0), row(1), row(2), CShort(row(3)))
+        Next
+        For Each table As String In {"Batch", "BatchExport", "Export", "ExportTableExp", "TableExp", "Line", "ColExp", "Translation", "TranslationItem", """limit""", "LimitCriteria"}
+            Exec("BririRix", "DELETE FROM " & table & " WHERE CompanyCode = ?", Company)
+        Next
+        If Directory.Exists(Archive) Then Directory.Delete(Archive, True)
+        Return True
+    End Function
+
+    Private Shared Sub Exec(ByVal Dsn As String, ByVal Sql As String, ByVal ParamArray Values As Object())
+        Using cn As New OdbcConnection("DSN=" & Dsn)
+            cn.Open()
+            Using cmd As New OdbcCommand(Sql, cn)
+                For Each v As Object In Values
+                    cmd.Parameters.AddWithValue("?", v)
+                Next
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Private Shared Function S(ByVal Value As String) As GBString
+        Return New GBString(Value)
+    End Function
+
+    ''' <summary>
+    ''' A line of the columns given (RefInfo code, fixed value, translation code), as frmLine saves
+    ''' it.
+    ''' </summary>
+    Private Shared Sub DefineLine(ByVal Code As String, ByVal ParamArray Cols As Object())
+        Dim Line As New BririRix.GLine
+        Line.CompanyCode = S(Company)
+        Line.Code = S(Code)
+        Line.Label = S(Code)
+        Line.TypeExp = EExportType.EETContractCustomer
+        Assert.True(Line.AddNew(True))
+        For i As Integer = 0 To Cols.Length - 1 Step 3
+            Dim ColExp As New BririRix.GColExp
+            ColExp.CompanyCode = S(Company)
+            ColExp.Line_Code = S(Code)
+            ColExp.RefInfo_Code = CType(Cols(i), ERefInfoCode)
+            ColExp.Val = S(CStr(Cols(i + 1)))
+            ColExp.Translation_Code = S(CStr(Cols(i + 2)))
+            ColExp.Visible.Value = True
+            ColExp.AllowEmpty.Value = True
+            ColExp.NumOrder = CShort(i \ 3 + 1)
+            Assert.True(BririRix.GGlobal.MColExp.AddNew(ColExp, True))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A batch with one export of one table export of contract customers, as frmBatch, frmExport
+    ''' and frmTableExp save them.
+    ''' </summary>
+    Private Shared Function DefineBatch(ByVal Code As String, ByVal Line_Code As String, ByVal Limit_Code As String) As BririRix.GBatch
+        Dim TableExp As New BririRix.GTableExp
+        TableExp.CompanyCode = S(Company)
+        TableExp.Code = S(Code)
+        TableExp.Label = S(Code)
+        TableExp.TypeExp = EExportType.EETContractCustomer
+        TableExp.Line_Code = S(Line_Code)
+        TableExp.Limit_Code = S(Limit_Code)
+        Assert.True(TableExp.AddNew(True))
+        Dim Export As New BririRix.GExport
+        Export.CompanyCode = S(Company)
+        Export.Code = S(Code)
+        Export.Label = S(Code)
+        Assert.True(Export.AddNew(True))
+        Assert.True(BririRix.GGlobal.MExport.LinkTableExpToExport(Export, TableExp.Code, 1, True))
+        Dim Batch As New BririRix.GBatch
+        Batch.CompanyCode = S(Company)
+        Batch.Code = S(Code)
+        Batch.Label = S(Code)
+        Batch.ArchivePath = S(Archive)
+        Batch.TraceLevel = ETraceLevel.ETLLine
+        Assert.True(Batch.AddNew(True))
+        Assert.True(BririRix.GGlobal.MBatch.LinkExportToBatch(Batch, Export.Code, 1, True))
+        Assert.True(Batch.Find(S(Company), Batch.Code))
+        Return Batch
+    End Function
+
+    ''' <summary>
+    ''' Runs the batch and returns the folder of this run (the only one of the batch).
+    ''' </summary>
+    Private Shared Function RunBatch(ByVal Batch As BririRix.GBatch) As String
+        Assert.True(Ready)
+        Assert.True(Batch.Run(), BririRix.GGlobal.ErrMessage)
+        Dim runs As String() = Directory.GetDirectories(Archive, Batch.Code.Value & "-*")
+        Assert.Single(runs)
+        Return runs(0)
+    End Function
+
+    <Fact>
+    Public Sub BatchRunWritesOneLinePerContractCustomer()
+        Assert.True(Ready)
+        DefineLine("LALL", ERefInfoCode.ERI_CC_Code, "", "", ERefInfoCode.ERIFixedText, ";", "", ERefInfoCode.ERI_CC_Name, "", "")
+        Dim folder As String = RunBatch(DefineBatch("ALL", "LALL", ""))
+        Assert.Equal({"BX1;Alpine Tours", "BX2;Snow Club", "BX3;Peak Travel"}, File.ReadAllLines(Path.Combine(folder, "Batch.txt")).OrderBy(Function(l) l).ToArray())
+        Assert.NotEmpty(File.ReadAllLines(Path.Combine(folder, "Trace.txt")))
+        Assert.NotEmpty(File.ReadAllLines(Path.Combine(folder, "Summary.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub TranslationAndLimitAreApplied()
+        Assert.True(Ready)
+        ' The town goes out through a translation table; the limit keeps the customers that take
+        ' orders (BX1 and BX3).
+        Dim Translation As New BririRix.GTranslation
+        Translation.CompanyCode = S(Company)
+        Translation.Code = S("TOWN")
+        Translation.Label = S("Town codes")
+        Translation.RefInfo_Code = ERefInfoCode.ERI_CC_Town
+        Assert.True(Translation.AddNew(True))
+        For Each item As String() In {New String() {"Paris", "PAR"}, New String() {"Nice", "NCE"}, New String() {"Lyon", "LYS"}}
+            Dim TranslationItem As New BririRix.GTranslationItem
+            TranslationItem.CompanyCode = S(Company)
+            TranslationItem.Translation_Code = S("TOWN")
+            TranslationItem.Val = S(item(0))
+            TranslationItem.ValTrans = S(item(1))
+            Assert.True(BririRix.GGlobal.MTranslationItem.AddNew(TranslationItem, True))
+        Next
+        Dim Limit As New BririRix.GLimit
+        Limit.CompanyCode = S(Company)
+        Limit.Code = S("ORD")
+        Limit.Label = S("Takes orders")
+        Assert.True(Limit.AddNew(True))
+        Dim Criteria As New BririRix.GLimitCriteria
+        Criteria.CompanyCode = S(Company)
+        Criteria.Limit_Code = S("ORD")
+        Criteria.Criteria = ERefCriteria.ERCCCOrderEntry
+        Criteria.Comparison = EComparison.ECEgal
+        Criteria.Val = S("1")
+        Assert.True(BririRix.GGlobal.MLimitCriteria.AddNew(Criteria, True))
+        DefineLine("LTOWN", ERefInfoCode.ERI_CC_Code, "", "", ERefInfoCode.ERIFixedText, ";", "", ERefInfoCode.ERI_CC_Town, "", "TOWN")
+        Dim folder As String = RunBatch(DefineBatch("TOWN", "LTOWN", "ORD"))
+        Assert.Equal({"BX1;PAR", "BX3;NCE"}, File.ReadAllLines(Path.Combine(folder, "Batch.txt")).OrderBy(Function(l) l).ToArray())
+    End Sub
+
+End Class
