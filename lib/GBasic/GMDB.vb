@@ -492,4 +492,12 @@ End Class
 ''' </summary>
 Public Class GMDBDAO
     Inherits GMDB
+
+    ''' <summary>
+    ''' An Access file (…\Name.mdb) is the database of its base name here; a DSN stays as it is.
+    ''' </summary>
+    Public Shadows Function Init(ByVal DSN As String, Optional ByVal Job As GDeclaration.EDBJob = GDeclaration.EDBJob.EDBJobRW, Optional ByVal WithMessage As Boolean = True, Optional ByVal Exclusive As Boolean = False) As Boolean
+        If DSN.EndsWith(".mdb", StringComparison.OrdinalIgnoreCase) Then DSN = Path.GetFileNameWithoutExtension(DSN.Replace("\"c, "/"c))
+        Return MyBase.Init(DSN, Job, WithMessage, Exclusive)
+    End Function
 End Class
