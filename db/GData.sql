@@ -1113,7 +1113,9 @@ CREATE TABLE Profile (
   UpdateDate timestamp
 );
 -- The installation's company; its accounting database is GAccount01 (db/GAccount.sql).
-INSERT INTO Company (Code) VALUES ('01');
+INSERT INTO Company (Code, Name) VALUES ('01', 'Company 01');
+-- Company 01 takes its configuration and exploitation data from itself (the lists of GuiData read them through the link).
+INSERT INTO CompanyLink (CompanyCode, SupplierCompany_Code, UseConfigData, UseExploitationData) VALUES ('01', '01', 1, 1);
 -- GGData.Init reads the date of the last update from the one row of Geski.
 INSERT INTO GESKI (LastUpdateDate) VALUES (NULL);
 -- The ski-control company of a G7 company and where its access-control data are (GSDControl

@@ -416,7 +416,7 @@ ErrorHandler:
         Dim Nb As DataTable = Nothing
         Dim SQL As String
 
-        If Not familyCodeAndCompany Is Nothing AndAlso Not String.IsNullOrEmpty(familyCodeAndCompany.Code) AndAlso Not String.IsNullOrEmpty(familyCodeAndCompany.CompanyCode) AndAlso isMilesAccountLimitation Then
+        If Not familyCodeAndCompany Is Nothing AndAlso Not String.IsNullOrEmpty(familyCodeAndCompany.Code) AndAlso Not String.IsNullOrEmpty(familyCodeAndCompany.CompanyCode) Then
             If isMilesAccountLimitation Then
                 SQL = "SELECT COUNT(*) FROM Client WHERE CompanyCode" & companyCode.VBtoSQL()
                 SQL = SQL & " AND NOT EXISTS (SELECT * FROM BadgeHisto"
@@ -434,7 +434,7 @@ ErrorHandler:
                 SQL = SQL & " AND m.Family_Code" & New GBasic.GBString(familyCodeAndCompany.Code).VBtoSQLEgal()
             End If
         Else
-            ' Without a family selection, or when the miles limitation is off, every client of the
+            ' Without a family selection every client of the
             ' company is counted.
             SQL = "SELECT COUNT(*) FROM Client WHERE CompanyCode" & companyCode.VBtoSQLEgal()
         End If

@@ -36,6 +36,21 @@ Public Class GViewSupport
     End Property
 
     ''' <summary>
+    ''' The view supports that read permissions: one per reader support of the device configuration
+    ''' (GDevice.GDSupportView) whose support the data layer knows; empty when there is none.
+    ''' </summary>
+    Public Shared ReadOnly Property ViewPermissionSupports As GViewSupport()
+        Get
+            Dim supports As New List(Of GViewSupport)
+            For Each deviceSupport As GDevice.GDSupportView In GDevice.GDSupportView.GetAll()
+                Dim support As GSupport = GDataProxy.GetSupport(New GBasic.GBString(deviceSupport.CompanyCode), New GBasic.GBString(deviceSupport.SupportCode))
+                If support IsNot Nothing Then supports.Add(New GViewSupport(support, deviceSupport.Reader, deviceSupport.ReaderSource))
+            Next
+            Return supports.ToArray()
+        End Get
+    End Property
+
+    ''' <summary>
     ''' Called with GPrintSupport.ResetCache when GData disconnects. View supports are made by
     ''' their callers and kept by GDevice (GDSupportView), so GData has none cached to drop.
     ''' </summary>

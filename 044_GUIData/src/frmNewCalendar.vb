@@ -57,7 +57,7 @@ Friend Class frmNewCalendar
 		' The owner is the company currently in the UI, not CalendarCompanyCode.
 		' CalendarCompanyCode only locates the copy source.
 		Calendar.CompanyCode.Value = GGlobal.UI.Company.Code.Value
-		Calendar.Code.Value = mskCode.Text
+		Calendar.Code.Value = Trim(mskCode.Text)
 		Calendar.Label.Value = mskLabel.Text
 		Calendar.CType = CalendarType
 		

@@ -179,4 +179,64 @@ Partial Friend Class mdiCashDesk
         _insideUpdateContext = False
     End Sub
 
+    ''' <summary>
+    ''' Any change of a field marks the desk changed, so closing asks before losing it.
+    ''' </summary>
+    Private Sub Field_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mskCode.Change, mskLabel.Change, mskLockKey.Change, mskChangeValidity.Change, mskStopCashDesk.Change, mskSendTransactions.Change, mskRestartHour.Change, mskStartHour.Change, GComboCDType.Change, GComboGeo.Change, GComboDG.Change, GComboACC.Change, GComboPartAccInv.Change, GComboUser.Change, GComboCashDeskModel.Change, GComboPaymentType.Change, GComboCashPaymentType.Change, GComboBoxSiteProfile.Change, GComboReloadPriceGroup.Change, GComboExtensionPriceGroup.Change, GComboPayLaterFilter.Change, txtNetworkPath.TextChanged
+        Modify = True
+        UpdateContext()
+    End Sub
+
+    Private Sub Check_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkSale.CheckedChanged, chkKeepPermissionData.CheckedChanged, chkReceiptRequired.CheckedChanged, chkForceDeposit.CheckedChanged, chkDisplayTermAmount.CheckedChanged, chkAutomatSendOnDisk.CheckedChanged, chkAReloadEnabled.CheckedChanged, chkAExtensionEnabled.CheckedChanged, chkAPayLaterEnabled.CheckedChanged, chkAutoSendShift.CheckedChanged, chkAutoReceiveInventory.CheckedChanged, chkUseFtp.CheckedChanged, optAutomatDisplayModeSingle.CheckedChanged, optAutomatDisplayMode3Screen.CheckedChanged, optAutomatDisplayMode4Screen.CheckedChanged
+        Modify = True
+        UpdateContext()
+    End Sub
+
+    Private Sub chkIsAutomat_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkIsAutomat.CheckedChanged
+        bIsAutomat = chkIsAutomat.Checked
+        Modify = True
+        UpdateContext()
+    End Sub
+
+    Private Sub lstLanguages_ItemCheck(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles lstLanguages.ItemCheck
+        Modify = True
+    End Sub
+
+    Private Sub List_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lstLanguages.SelectedIndexChanged, lstSaleProfSrc.SelectedIndexChanged, LstSaleProfDst.SelectedIndexChanged
+        UpdateContext()
+    End Sub
+
+    ''' <summary>
+    ''' Moves the chosen cash desk model into the desk's sale profiles.
+    ''' </summary>
+    Private Sub cmdAdd_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAdd.Click, lstSaleProfSrc.DoubleClick
+        Dim Item As GBasic.GItem = TryCast(lstSaleProfSrc.SelectedItem, GBasic.GItem)
+        If Item Is Nothing Or Not IsOwner Then Exit Sub
+        CashDeskModelsOUT.Collection.Remove(Item)
+        CashDeskModelsIN.Add(Item)
+        ShowSaleProfiles()
+        Modify = True
+        UpdateContext()
+    End Sub
+
+    ''' <summary>
+    ''' Moves the chosen sale profile back among the other cash desk models.
+    ''' </summary>
+    Private Sub cmdDel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDel.Click, LstSaleProfDst.DoubleClick
+        Dim Item As GBasic.GItem = TryCast(LstSaleProfDst.SelectedItem, GBasic.GItem)
+        If Item Is Nothing Or Not IsOwner Then Exit Sub
+        CashDeskModelsIN.Collection.Remove(Item)
+        CashDeskModelsOUT.Add(Item)
+        ShowSaleProfiles()
+        Modify = True
+        UpdateContext()
+    End Sub
+
+    Private Sub cmdBrowseNetworkPath_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBrowseNetworkPath.Click
+        Using Dialog As New System.Windows.Forms.FolderBrowserDialog
+            Dialog.SelectedPath = txtNetworkPath.Text
+            If Dialog.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then txtNetworkPath.Text = Dialog.SelectedPath
+        End Using
+    End Sub
+
 End Class

@@ -244,4 +244,32 @@ Partial Friend Class mdiPrintingFormat
 		Pic.BindToGrid(lstPicture)
 	End Sub
 
+	Private Sub mskWidth_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mskWidth.Change, mskHeight.Change
+		Modify = True
+		UpdateContext()
+		RefreshPreview()
+	End Sub
+
+	Private Sub GEcboOPOSUsage_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles GEcboOPOSUsage.Change
+		Modify = True
+		UpdateContext()
+	End Sub
+
+	''' <summary>
+	''' With several formats, the OPOS usage is written only when its box is checked, as the other
+	''' fields are.
+	''' </summary>
+	Private Sub chkOPOSUsage_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkOPOSUsage.CheckStateChanged
+		Modify = True
+		GEcboOPOSUsage.Enabled = chkOPOSUsage.Checked
+	End Sub
+
+	Private Sub chkPreview_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkPreview.CheckedChanged
+		If chkPreview.Checked Then
+			RefreshPreview()
+		Else
+			pictPreview.Image = Nothing
+		End If
+	End Sub
+
 End Class

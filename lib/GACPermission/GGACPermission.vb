@@ -20,4 +20,14 @@ Public Class GGACPermission
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' Reads the key card at PaperSource through the reader; with WithEject the card is given back
+    ''' at once, otherwise the caller ends the read with EndReadPermission.
+    ''' </summary>
+    Public Shared Function ReadPermissions(ByVal Reader As IReaderPermission, ByVal CompanyCode As String, ByVal PaperSource As GDevice.GDeclaration.EPaperSource, ByVal WithEject As Boolean) As IReaderPermission.ReadPermissionData
+        Dim Data As IReaderPermission.ReadPermissionData = Reader.ReadPermission(CompanyCode, PaperSource)
+        If WithEject Then Reader.EndReadPermission(PaperSource)
+        Return Data
+    End Function
 End Class

@@ -73,16 +73,17 @@ Public Class GTicketCodeUsage
     End Sub
 
     ''' <summary>
-    ''' From a ticket code followed by its usage in two digits (Code + Right('0' + Usage, 2)).
+    ''' From a ticket code followed by its usage: the digits (two at most) that end CodeUsage, as
+    ''' Code + Right('0' + Usage, 2) and Code + Usage (GTicket.MakeItemList) write it.
     ''' </summary>
     Public Sub New(ByVal CompanyCode As String, ByVal CodeUsage As String)
         Me.CompanyCode = CompanyCode
-        If CodeUsage.Length > 2 Then
-            Code = CodeUsage.Substring(0, CodeUsage.Length - 2)
-            Usage = CShort(CodeUsage.Substring(CodeUsage.Length - 2))
-        Else
-            Code = CodeUsage
-        End If
+        Dim n As Integer = 0
+        While n < 2 AndAlso n < CodeUsage.Length - 1 AndAlso Char.IsDigit(CodeUsage(CodeUsage.Length - 1 - n))
+            n += 1
+        End While
+        Code = CodeUsage.Substring(0, CodeUsage.Length - n)
+        If n > 0 Then Usage = CShort(CodeUsage.Substring(CodeUsage.Length - n))
     End Sub
 
     Public Function GetKey() As String

@@ -145,12 +145,13 @@ Public Class GGenericCollection(Of T)
         Return -1
     End Function
 
+    ' A copy is walked, so that a For Each may remove items as it goes, as a VB Collection allows.
     Public Function GetEnumerator() As IEnumerator(Of T) Implements IEnumerable(Of T).GetEnumerator
-        Return mItems.GetEnumerator()
+        Return New List(Of T)(mItems).GetEnumerator()
     End Function
 
     Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-        Return mItems.GetEnumerator()
+        Return GetEnumerator()
     End Function
 
     Private Sub CopyTo(ByVal Target As Array, ByVal Index As Integer) Implements ICollection.CopyTo

@@ -327,6 +327,9 @@ Public Class GMDB
             If Not found.Groups("percent").Success Then limit = " LIMIT " & found.Groups("n").Value
             sql = sql.Substring(0, topGroup.Index) & sql.Substring(topGroup.Index + topGroup.Length, scopeEnd - topGroup.Index - topGroup.Length).TrimEnd() & limit & sql.Substring(scopeEnd)
         Loop
+        ' DELETE * FROM (Access) deletes the rows as DELETE FROM does.
+        Dim deleteAll As Match = DeleteAllPattern.Match(MaskStrings(sql))
+        If deleteAll.Success Then sql = sql.Substring(0, deleteAll.Index) & "DELETE FROM" & sql.Substring(deleteAll.Index + deleteAll.Length)
         ' x <> NULL: true where x has a value, as SQL Server reads it without ANSI nulls.
         Dim notNull As Match = NotNullPattern.Match(MaskStrings(sql))
         While notNull.Success
@@ -337,6 +340,8 @@ Public Class GMDB
     End Function
 
     Private Shared ReadOnly AccessDatePattern As New Regex("\G#(?<m>\d{2})/(?<d>\d{2})/(?<y>\d{4})( (?<t>\d{2}:\d{2}:\d{2}))?#")
+
+    Private Shared ReadOnly DeleteAllPattern As New Regex("\bDELETE\s+\*\s+FROM\b", RegexOptions.IgnoreCase)
 
     Private Shared ReadOnly NotNullPattern As New Regex("\s*(<>|!=)\s*NULL\b", RegexOptions.IgnoreCase)
 

@@ -83,6 +83,95 @@ Public Class GB2CCustomerService
         End Select
     End Function
 
+    ''' <summary>
+    ''' DallaBex keeps no groups, so a person's window has no groups page (its links to the groups it
+    ''' belongs to or to its members).
+    ''' </summary>
+    Public Function GetHiddenProperties(ByVal login As LoginView, ByVal b2cCustomer As B2CCustomerView) As AvailableProperties4B2CCustomerWindow
+        Return AvailableProperties4B2CCustomerWindow.Groups
+    End Function
+
+    ''' <summary>
+    ''' The customer of the card number (valid or blocked; the warnings come after).
+    ''' </summary>
+    Public Function GetB2CCustomerFromCard(ByVal login As LoginView, ByVal cardId As String) As B2CCustomerView
+        Dim companyCode As New GBasic.GBString(login.CompanyId)
+        Dim clientCode As New GBasic.GBString()
+        If String.IsNullOrEmpty(cardId) OrElse Not GGlobal.MyGGC.FindClientFromSerialNumber(companyCode, New GBasic.GBString(cardId), clientCode, False) Then
+            Return Nothing
+        End If
+        Return TryCast(GetFullView(login, GBasic.GGBasic.FormatId(companyCode, clientCode)), B2CCustomerView)
+    End Function
+
+    ' The limitation each cashier's pad is set to: only the members of a family are served.
+    Private ReadOnly _familyLimitations As New Dictionary(Of String, GBasic.GCodeAndCompany)
+
+    Public Overrides Function SetLimitation(ByVal login As LoginView, ByVal limitation As Torvozo.Services.ObjectPadLimitationView) As ValidationView
+        Dim customerLimitation As B2CCustomerLimitationView = TryCast(limitation, B2CCustomerLimitationView)
+        _familyLimitations.Remove(login.UserId)
+        If customerLimitation IsNot Nothing AndAlso customerLimitation.LimitationType = B2CCustomerLimitationEnum.FamilyMembers AndAlso customerLimitation.LimitationIds IsNot Nothing Then
+            Dim familyId As String = customerLimitation.LimitationIds(0)
+            _familyLimitations(login.UserId) = New GBasic.GCodeAndCompany(GBasic.GGBasic.GetCodeFromId(familyId).Value, GBasic.GGBasic.GetCompanyCodeFromId(familyId).Value)
+        End If
+        Return New ValidationView(True)
+    End Function
+
+    ' The text filters of each cashier's pad, by column (DallaBex's client pad takes * as joker).
+    Private ReadOnly _textFilters As New Dictionary(Of String, Dictionary(Of String, GBasic.GBString))
+
+    ''' <summary>
+    ''' Keeps the text filters given (an empty text lifts the filter of its column); without filter
+    ''' DallaBex's pad lists no client.
+    ''' </summary>
+    Public Overrides Function SetFilters(ByVal login As LoginView, ByVal filters As Torvozo.Services.FilterView()) As ValidationView
+        Dim textFilters As New Dictionary(Of String, GBasic.GBString)
+        If filters IsNot Nothing Then
+            For Each filter As Torvozo.Services.FilterView In filters
+                Dim text As String = TryCast(filter.Value, String)
+                If Not String.IsNullOrEmpty(text) Then textFilters(filter.Id) = New GBasic.GBString(text)
+            Next
+        End If
+        _textFilters(login.UserId) = textFilters
+        Return New ValidationView(True)
+    End Function
+
+    ''' <summary>
+    ''' The columns of DallaBex's client pad; the id is the key.
+    ''' </summary>
+    Public Overrides Function GetColumnsToDisplay() As Torvozo.Services.ColumnToDisplayView()
+        Return New Torvozo.Services.ColumnToDisplayView() { _
+            New Torvozo.Services.ColumnToDisplayView("Id", "Id", GetType(String), Nothing, True), _
+            New Torvozo.Services.ColumnToDisplayView("Name", "Name", GetType(String), Nothing, False), _
+            New Torvozo.Services.ColumnToDisplayView("SurName", "SurName", GetType(String), Nothing, False), _
+            New Torvozo.Services.ColumnToDisplayView("Town", "Town", GetType(String), Nothing, False)}
+    End Function
+
+    ''' <summary>
+    ''' Pages of 50 clients, as DallaBex's pad reads them; at least one.
+    ''' </summary>
+    Public Overrides Function GetPagesQuantity(ByVal login As LoginView) As Integer
+        Dim total As Integer = GGlobal.MyGGC.GetTotalClientsNumber(New GBasic.GBString(login.CompanyId), GetFamilyLimitation(login), False)
+        Return Math.Max(1, (total + 49) \ 50)
+    End Function
+
+    Public Overrides Function GetDataTable(ByVal login As LoginView, ByVal currentPageNumber As Integer) As System.Data.DataTable
+        Dim table As System.Data.DataTable = Nothing
+        Dim filteredObjectsNumber As Integer
+        Dim textFilters As Dictionary(Of String, GBasic.GBString) = Nothing
+        If Not _textFilters.TryGetValue(login.UserId, textFilters) Then textFilters = New Dictionary(Of String, GBasic.GBString)
+        If Not GGlobal.MyGGC.UpdateClientsPadTable(New GBasic.GBString(login.CompanyId), textFilters, New Dictionary(Of String, GBasic.GBString), _
+                New Dictionary(Of String, GBasic.GBTimePeriod), New Dictionary(Of String, GBasic.GDeclaration.ESortDirection), currentPageNumber, table, filteredObjectsNumber, GetFamilyLimitation(login), False) Then
+            Return Nothing
+        End If
+        Return table
+    End Function
+
+    Private Function GetFamilyLimitation(ByVal login As LoginView) As GBasic.GCodeAndCompany
+        Dim family As GBasic.GCodeAndCompany = Nothing
+        _familyLimitations.TryGetValue(login.UserId, family)
+        Return family
+    End Function
+
     Public Overrides Function GetFullView(ByVal login As LoginView, ByVal id As String) As BaseView
         Dim client As New DallaBex.GClient()
         If String.IsNullOrEmpty(id) OrElse Not GGlobal.MyGGC.FindClient(GBasic.GGBasic.GetCompanyCodeFromId(id), GBasic.GGBasic.GetCodeFromId(id), client) Then
@@ -118,12 +207,13 @@ Public Class GB2CCustomerService
                 view.Id = GBasic.GGBasic.FormatId(client.CompanyCode, client.Code)
                 view.InternalReference = client.Code.Value
                 view.StringRepresentation = ToView(client).StringRepresentation
+                ok = SaveMember(view, client)
             End If
         Else
             ok = GGlobal.MyGGC.FindClient(GBasic.GGBasic.GetCompanyCodeFromId(view.Id), GBasic.GGBasic.GetCodeFromId(view.Id), client)
             If ok Then
                 FromView(view, client)
-                ok = client.Update(True)
+                ok = client.Update(True) AndAlso SaveMember(view, client)
             End If
         End If
         Return New ValidationView(ok, If(ok, String.Empty, GGlobal.GetExceptionString()))
@@ -173,10 +263,39 @@ Public Class GB2CCustomerService
         Dim family As New DallaBex.GFamily()
         If GGlobal.MyGGC.FindFamilyFromClient(client.CompanyCode, client.Code, family) Then
             view.FamilyId = GBasic.GGBasic.FormatId(New GBasic.GBString(family.CompanyCode.Value.Trim()), New GBasic.GBString(family.Code.Value.Trim()))
+            Dim member As New DallaBex.GMember()
+            If GGlobal.MyGGC.FindMember(client.CompanyCode, family.Code, client.Code, member) Then
+                view.FamilyHead = member.FamilyChef.Value
+                view.FiliationBondId = member.FamilyLink_ListCode.Value.Trim()
+            End If
         End If
         ' As DallaBex's lists show a client: name, then first name.
         view.StringRepresentation = (view.LastName & " " & view.FirstName).Trim()
         Return view
+    End Function
+
+    ''' <summary>
+    ''' Makes the client a member of the family the view names (head or not, with its bond), and no
+    ''' longer a member of the family it was in before.
+    ''' </summary>
+    Private Shared Function SaveMember(ByVal view As B2CCustomerView, ByVal client As DallaBex.GClient) As Boolean
+        Dim familyCode As String = If(String.IsNullOrEmpty(view.FamilyId), "", GBasic.GGBasic.GetCodeFromId(view.FamilyId).Value)
+        Dim family As New DallaBex.GFamily()
+        Dim member As New DallaBex.GMember()
+        If GGlobal.MyGGC.FindFamilyFromClient(client.CompanyCode, client.Code, family) AndAlso family.Code.Value.Trim() <> familyCode Then
+            If GGlobal.MyGGC.FindMember(client.CompanyCode, family.Code, client.Code, member) AndAlso Not member.Delete(True) Then Return False
+        End If
+        If familyCode = "" Then Return True
+        Dim isNew As Boolean = Not GGlobal.MyGGC.FindMember(client.CompanyCode, New GBasic.GBString(familyCode), client.Code, member)
+        If isNew Then
+            member = New DallaBex.GMember()
+            member.CompanyCode.Value = client.CompanyCode.Value
+            member.Family_Code.Value = familyCode
+            member.Client_Code.Value = client.Code.Value
+        End If
+        member.FamilyChef.Value = view.FamilyHead
+        member.FamilyLink_ListCode.Value = If(view.FiliationBondId, "")
+        Return If(isNew, member.AddNew(True), member.Update(True))
     End Function
 
     Private Shared Sub FromView(ByVal view As B2CCustomerView, ByVal client As DallaBex.GClient)

@@ -3,7 +3,7 @@ Option Strict On
 
 ''' <summary>
 ''' The CRM back end of the cash desk: opens DallaBex (the customer database) and registers the
-''' customer, family, order and currency services with the CRM managers, as GCashDeskService
+''' customer, family, order, currency, card and letter services with the CRM managers, as GCashDeskService
 ''' registers its own. The cash desk's start calls Init after GCashDeskService's InitBeforeLogin.
 ''' </summary>
 Public NotInheritable Class GGCRMService
@@ -39,6 +39,8 @@ Public NotInheritable Class GGCRMService
         FamilyServiceManager.MyInstance.RegisteredServices.Add(GFamilyService.MyInstance)
         OrderServiceManager.MyInstance.RegisteredServices.Add(GOrderService.MyInstance)
         CurrencyServiceManager.MyInstance.RegisteredServices.Add(GCurrencyService.MyInstance)
+        CardServiceManager.MyInstance.RegisteredServices.Add(GCardService.MyInstance)
+        LetterServiceManager.MyInstance.RegisteredServices.Add(GLetterService.MyInstance)
         _initOK = True
         Return New Torvozo.Services.ValidationView(True)
     End Function

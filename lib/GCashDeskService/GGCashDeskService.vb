@@ -98,6 +98,20 @@ Public NotInheritable Class GGCashDeskService
         ProductOperationServiceManager.MyInstance.RegisteredServices.Add(GProductOperationService.MyInstance)
         IssuingServiceManager.MyInstance.RegisteredServices.Add(GIssuingService.MyInstance)
         MoneyServiceManager.MyInstance.RegisteredServices.Add(GMoneyService.MyInstance)
+        ElectronicPaymentServiceManager.MyInstance.RegisteredServices.Add(GElectronicPaymentService.MyInstance)
+        Torvozo.Services.EMailServiceManager.MyInstance.RegisteredServices.Add(GEMailService.MyInstance)
+        PaymentTerminalConfigurationServiceManager.MyInstance.RegisteredServices.Add(GPaymentTerminalConfigurationService.MyInstance)
+        ReportServiceManager.MyInstance.RegisteredServices.Add(GReportService.MyInstance)
+        DataCarrierServiceManager.MyInstance.RegisteredServices.Add(GDataCarrierService.MyInstance)
+        FiscalDeviceConfigurationServiceManager.MyInstance.RegisteredServices.Add(GFiscalDeviceConfigurationService.MyInstance)
+        CustomerDisplayConfigurationServiceManager.MyInstance.RegisteredServices.Add(GCustomerDisplayConfigurationService.MyInstance)
+        ReceiptConfigurationServiceManager.MyInstance.RegisteredServices.Add(GReceiptConfigurationService.MyInstance)
+        ' 036 prices and closes the DTA products first, when the access control is the DTA sales
+        ' channel; for the other products it gives no answer and the services above go on.
+        If GDTAServices.GGDTAServices.MyInstance.Init() AndAlso GSDControl.GAccessControl.CurrentAccessControlType = GSDControl.GAccessControl.AccessControlTypeEnum.DTA Then
+            ProductOperationServiceManager.MyInstance.RegisteredServices.Insert(0, GDTAServices.GProductOperationService.MyInstance)
+            TransactionServiceManager.MyInstance.RegisteredServices.Insert(0, GDTAServices.GTransactionService.MyInstance)
+        End If
         _initBeforeLoginOK = True
         Return New Torvozo.Services.ValidationView(True)
     End Function

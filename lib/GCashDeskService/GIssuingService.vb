@@ -139,4 +139,183 @@ Public Class GIssuingService
         issuing.Status = IssuingStatusEnum.Finish
         _requests.Remove(issuing.Id)
     End Sub
+
+    ''' <summary>
+    ''' The tray of a paper source: its stacks 1 to 3 (a stack of its own is stack 1), the front slot
+    ''' fed by hand and the fanfold paper; any other source is no tray.
+    ''' </summary>
+    Private Shared Function GetFeedPosition(source As GDevice.GDeclaration.EPaperSource) As FeedPositionEnum
+        Select Case source
+            Case GDevice.GDeclaration.EPaperSource.EPSPaper, GDevice.GDeclaration.EPaperSource.EPSKeyCardStack, GDevice.GDeclaration.EPaperSource.EPSPaperStack1, GDevice.GDeclaration.EPaperSource.EPSKeyCardStack1
+                Return FeedPositionEnum.Tray1
+            Case GDevice.GDeclaration.EPaperSource.EPSPaperStack2, GDevice.GDeclaration.EPaperSource.EPSKeyCardStack2
+                Return FeedPositionEnum.Tray2
+            Case GDevice.GDeclaration.EPaperSource.EPSPaperStack3, GDevice.GDeclaration.EPaperSource.EPSKeycardStack3
+                Return FeedPositionEnum.Tray3
+            Case GDevice.GDeclaration.EPaperSource.EPSPaperStack1_2, GDevice.GDeclaration.EPaperSource.EPSKeyCardStack1_2
+                Return FeedPositionEnum.Tray1 Or FeedPositionEnum.Tray2
+            Case GDevice.GDeclaration.EPaperSource.EPSPaperStack1_3, GDevice.GDeclaration.EPaperSource.EPSKeyCardStack1_3
+                Return FeedPositionEnum.Tray1 Or FeedPositionEnum.Tray3
+            Case GDevice.GDeclaration.EPaperSource.EPSPaperStack2_3, GDevice.GDeclaration.EPaperSource.EPSKeyCardStack2_3
+                Return FeedPositionEnum.Tray2 Or FeedPositionEnum.Tray3
+            Case GDevice.GDeclaration.EPaperSource.EPSPaperStack1_2_3, GDevice.GDeclaration.EPaperSource.EPSKeyCardStack1_2_3
+                Return FeedPositionEnum.Tray1 Or FeedPositionEnum.Tray2 Or FeedPositionEnum.Tray3
+            Case GDevice.GDeclaration.EPaperSource.EPSFrontPaper, GDevice.GDeclaration.EPaperSource.EPSFrontKeyCard
+                Return FeedPositionEnum.Manual
+            Case GDevice.GDeclaration.EPaperSource.EPSPaper1, GDevice.GDeclaration.EPaperSource.EPSKeyTicketFanfold1
+                Return FeedPositionEnum.Leporello1
+            Case GDevice.GDeclaration.EPaperSource.EPSPaper2
+                Return FeedPositionEnum.Leporello2
+            Case Else
+                Return FeedPositionEnum.Undefined
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' The printer type of an id of GetIssuingConfigurationPrinterTypes, Nothing for none.
+    ''' </summary>
+    Private Shared Function FindPrinterType(printerTypeId As String) As GDevice.GPrinterType
+        Dim code As Integer
+        If Not Integer.TryParse(printerTypeId, code) Then
+            Return Nothing
+        End If
+        Return GDevice.GPrinterType.GetKnownPrinterType(CType(code, GDevice.GDeclaration.EPrinterType))
+    End Function
+
+    ''' <summary>
+    ''' The issuing device is GDevice's first printer: its type, its port (Param) and the media
+    ''' (papers, "company-code") in its trays.
+    ''' </summary>
+    Public Overrides Function GetIssuingConfiguration() As IssuingConfigurationView
+        Dim configuration As New IssuingConfigurationView(Torvozo.Services.SettingsLevelEnum.CashDesk)
+        Dim printers As GDevice.GPrinter() = Nothing
+        If GGlobal.MyGDevice.Init() Then
+            printers = GDevice.GPrinter.GetAllPrinters()
+        End If
+        If printers Is Nothing OrElse printers.Length = 0 Then
+            configuration.IssuingMediaConfigurations = New IssuingMediaConfigurationView() {}
+            Return configuration
+        End If
+        Dim printer As GDevice.GPrinter = printers(0)
+        configuration.PrinterTypeId = CStr(CInt(printer.PrinterTypeCode))
+        configuration.PrinterPortId = printer.Param
+        configuration.UseLocalPrinter = printer.IsLocal
+        Dim media As New List(Of IssuingMediaConfigurationView)()
+        For Each paper As GDevice.GDevPaper In printer.Papers
+            Dim id As String = paper.CompanyCode.Value & "-" & paper.PaperCode.Value
+            Dim medium As New IssuingMediaConfigurationView(id, id)
+            medium.FeedPositions = GetFeedPosition(paper.PaperSourceCode)
+            media.Add(medium)
+        Next
+        configuration.IssuingMediaConfigurations = media.ToArray()
+        Return configuration
+    End Function
+
+    Public Overrides Function GetIssuingConfiguration(levelToUpdate As Torvozo.Services.SettingsLevelEnum) As IssuingConfigurationView
+        Return GetIssuingConfiguration()
+    End Function
+
+    Public Overrides Function GetIssuingConfigurationPrinterTypes() As Torvozo.Services.ListItemView()
+        Dim printerTypes As New List(Of Torvozo.Services.ListItemView)()
+        If GGlobal.MyGDevice.Init() Then
+            For Each printerType As GDevice.GPrinterType In GDevice.GPrinterType.GetAllPrinterTypes(True)
+                printerTypes.Add(New Torvozo.Services.ListItemView(CStr(CInt(printerType.Code)), printerType.ToString()))
+            Next
+        End If
+        Return printerTypes.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' The trays of the printer type chosen.
+    ''' </summary>
+    Public Overrides Function GetIssuingConfigurationFeedPositions(issuingConfiguration As IssuingConfigurationView) As Torvozo.Services.ListItemView()
+        Dim feedPositions As New List(Of Torvozo.Services.ListItemView)()
+        Dim printerType As GDevice.GPrinterType = FindPrinterType(issuingConfiguration.PrinterTypeId)
+        If printerType IsNot Nothing Then
+            For Each source As GDevice.PrinterSource In printerType.PrinterSources
+                Dim feedPosition As FeedPositionEnum = GetFeedPosition(source.Value)
+                If feedPosition <> FeedPositionEnum.Undefined AndAlso Not feedPositions.Exists(Function(item) item.Id = feedPosition.ToString()) Then
+                    feedPositions.Add(New Torvozo.Services.ListItemView(feedPosition.ToString(), feedPosition.ToString()))
+                End If
+            Next
+        End If
+        Return feedPositions.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' The papers of the company logged in.
+    ''' </summary>
+    Public Overrides Function GetAvailableIssuingMedias(issuingConfiguration As IssuingConfigurationView) As Torvozo.Services.ListItemView()
+        Dim media As New List(Of Torvozo.Services.ListItemView)()
+        Dim papers As GBasic.GItemList = GData.GPaper.MakeItemList(GGCashDeskService.MyInstance.Company, False)
+        If papers IsNot Nothing Then
+            For Each paper As GBasic.GItem In papers
+                media.Add(New Torvozo.Services.ListItemView(paper.CompanyCode & "-" & paper.Code, paper.Label))
+            Next
+        End If
+        Return media.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' A printer type is needed, and each medium in a tray of that type.
+    ''' </summary>
+    Public Overrides Function ValidateIssuingConfiguration(issuingConfiguration As IssuingConfigurationView) As IssuingConfigurationValidationView
+        If String.IsNullOrEmpty(issuingConfiguration.PrinterTypeId) Then
+            Return New IssuingConfigurationValidationView(IssuingConfigurationValidationValueEnum.NoPrinterProvided)
+        End If
+        Dim printerType As GDevice.GPrinterType = FindPrinterType(issuingConfiguration.PrinterTypeId)
+        If printerType Is Nothing Then
+            Return New IssuingConfigurationValidationView(IssuingConfigurationValidationValueEnum.BadPrinterType)
+        End If
+        If issuingConfiguration.IssuingMediaConfigurations IsNot Nothing Then
+            For Each medium As IssuingMediaConfigurationView In issuingConfiguration.IssuingMediaConfigurations
+                If Array.Find(printerType.PrinterSources, Function(source) GetFeedPosition(source.Value) = medium.FeedPositions) Is Nothing Then
+                    Return New IssuingConfigurationValidationView(IssuingConfigurationValidationValueEnum.BadPrinterType)
+                End If
+            Next
+        End If
+        Return New IssuingConfigurationValidationView(IssuingConfigurationValidationValueEnum.IsValid)
+    End Function
+
+    ''' <summary>
+    ''' The first printer takes the type, port and media given, each medium in the first source of
+    ''' the type that is its tray. The device settings are written at once.
+    ''' </summary>
+    Public Overrides Function SetIssuingConfiguration(issuingConfiguration As IssuingConfigurationView) As CashDeskLoadingValidationView
+        Dim validation As IssuingConfigurationValidationView = ValidateIssuingConfiguration(issuingConfiguration)
+        If validation.Value <> IssuingConfigurationValidationValueEnum.IsValid Then
+            Return New CashDeskLoadingValidationView(OnLineConfigurationValidationValueEnum.AllIsOK, LoginValidationValueEnum.AllIsOK, validation.Value)
+        End If
+        Dim printers As GDevice.GPrinter() = Nothing
+        If GGlobal.MyGDevice.Init() Then
+            printers = GDevice.GPrinter.GetAllPrinters()
+        End If
+        If printers Is Nothing OrElse printers.Length = 0 Then
+            Return New CashDeskLoadingValidationView(OnLineConfigurationValidationValueEnum.AllIsOK, LoginValidationValueEnum.AllIsOK, IssuingConfigurationValidationValueEnum.NoPrinterProvided, FindMessage(LocalizationEnum.NoPrinter))
+        End If
+        Dim printer As New GDevice.GPrinter()
+        printer.Update(printers(0))
+        printer.PrinterType = FindPrinterType(issuingConfiguration.PrinterTypeId)
+        printer.Param = issuingConfiguration.PrinterPortId
+        printer.Papers = New GDevice.GCollectionGDevPaper()
+        If issuingConfiguration.IssuingMediaConfigurations IsNot Nothing Then
+            For Each medium As IssuingMediaConfigurationView In issuingConfiguration.IssuingMediaConfigurations
+                Dim paper As New GDevice.GDevPaper()
+                Dim codes As String() = medium.Id.Split(New Char() {"-"c}, 2)
+                paper.CompanyCode.Value = codes(0)
+                paper.PaperCode.Value = codes(1)
+                paper.PaperSourceCode = Array.Find(printer.PrinterType.PrinterSources, Function(source) GetFeedPosition(source.Value) = medium.FeedPositions).Value
+                printer.Papers.Add(paper, paper.CompanyCode.Value & Trim(CStr(paper.PaperSourceCode)))
+            Next
+        End If
+        printers(0).Update(printer)
+        If Not GGlobal.MyGDevice.Save() Then
+            Return New CashDeskLoadingValidationView(OnLineConfigurationValidationValueEnum.AllIsOK, LoginValidationValueEnum.AllIsOK, IssuingConfigurationValidationValueEnum.AllIsOK, GetExceptionString())
+        End If
+        Return New CashDeskLoadingValidationView()
+    End Function
+
+    Public Overrides Function IsIssuingConfigurationModificationAllowed(login As LoginView) As Torvozo.Services.ValidationView
+        Return New Torvozo.Services.ValidationView(GGCashDeskService.MyInstance.Cashier.IsAdmin())
+    End Function
 End Class

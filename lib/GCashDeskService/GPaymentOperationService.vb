@@ -48,6 +48,37 @@ Public Class GPaymentOperationService
     End Function
 
     ''' <summary>
+    ''' The payment screen starts with the first payment type in display order.
+    ''' </summary>
+    Public Overrides Function GetPreferredPaymentType(login As LoginView, shift As ShiftView, transaction As TransactionView, additionnalReferenceId As String) As PaymentTypeView
+        Dim views As PaymentTypeView() = GetPaymentTypes(login, shift, transaction)
+        If views Is Nothing OrElse views.Length = 0 Then
+            Return Nothing
+        End If
+        Return views(0)
+    End Function
+
+    ''' <summary>
+    ''' The card payment type is the one the action names, else the first one linked to the
+    ''' payment terminal in the machine's device settings.
+    ''' </summary>
+    Public Overrides Function GetPaymentTypeForCreditCard(login As LoginView, shift As ShiftView, transaction As TransactionView, additionnalReferenceId As String) As PaymentTypeView
+        If Not String.IsNullOrEmpty(additionnalReferenceId) Then
+            Return GetPaymentType(login, additionnalReferenceId)
+        End If
+        If Not GGlobal.MyGDevice.Init() Then
+            Return Nothing
+        End If
+        For Each link As GDevice.GPTLink In GDevice.GPT.FindPT().PaymentLinks
+            Dim paymentType As PaymentTypeView = GetPaymentType(login, GBasic.GGBasic.FormatId(login.CompanyId, link.G7Type))
+            If paymentType IsNot Nothing Then
+                Return paymentType
+            End If
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
     ''' Cash is the payment type that GData's configuration names for it.
     ''' </summary>
     Public Overrides Function GetPaymentTypeForCash(login As LoginView, shift As ShiftView, transaction As TransactionView, additionnalReferenceId As String) As PaymentTypeView

@@ -3,7 +3,8 @@ Option Strict On
 
 ''' <summary>
 ''' The products of the cash desk are GData's tickets (id: company, code and unit), the price
-''' categories its price groups that sell (id: company and code); a line's unit price is the
+''' categories its price groups that sell, the product categories its product types (ids: company
+''' and code); GData holds no catalogs, so the sales screen goes without one. A line's unit price is the
 ''' ticket's price in its price group on the line's first validity day, in the main currency.
 ''' </summary>
 Public Class GProductOperationService
@@ -28,7 +29,70 @@ Public Class GProductOperationService
         If Not GGlobal.MyGData.FindTicket(GBasic.GGBasic.GetCompanyCodeFromId(productId), GBasic.GGBasic.GetCodeFromId(productId), GBasic.GGBasic.GetValidityUnitFromId(productId), ticket) Then
             Return Nothing
         End If
-        Return New ProductView(GBasic.GGBasic.FormatId(ticket.CompanyCode, ticket.Code, ticket.MinUnit), ticket.Label.Value, ProductTypeEnum.Ticket)
+        Return GetProductView(ticket)
+    End Function
+
+    ''' <summary>
+    ''' A ticket's categories: its product type, its unit (validity) and its customer type (consumer).
+    ''' </summary>
+    Private Shared Function GetProductView(ticket As GData.GTicket) As ProductView
+        Return New ProductView(GBasic.GGBasic.FormatId(ticket.CompanyCode, ticket.Code, ticket.MinUnit), ticket.Label.Value,
+            GBasic.GGBasic.FormatId(ticket.ProductType_CompanyCode, ticket.ProductType_Code), GBasic.GGBasic.FormatId(ticket.Unit_CompanyCode, ticket.Unit_Code),
+            GBasic.GGBasic.FormatId(ticket.CustomerType_CompanyCode, ticket.CustomerType_Code), ProductTypeEnum.Ticket)
+    End Function
+
+    ''' <summary>
+    ''' The product categories are the company's product types, in their sort order.
+    ''' </summary>
+    Public Overrides Function GetProductCategories(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As ProductCategoryView()
+        Dim productTypes As New List(Of GData.GProductType)()
+        If Not GGlobal.MyGData.FindAllProductTypes(New GBasic.GBString(login.CompanyId), productTypes) Then
+            Return Nothing
+        End If
+        Dim views As New List(Of ProductCategoryView)()
+        For Each productType As GData.GProductType In productTypes
+            views.Add(New ProductCategoryView(GBasic.GGBasic.FormatId(productType.CompanyCode, productType.Code), productType.Label.Value))
+        Next
+        Return views.ToArray()
+    End Function
+
+    Public Overrides Function GetProductCategory(login As LoginView, productCategoryId As String) As ProductCategoryView
+        Dim productType As New GData.GProductType()
+        If Not productType.Find(GBasic.GGBasic.GetCompanyCodeFromId(productCategoryId), GBasic.GGBasic.GetCodeFromId(productCategoryId)) Then
+            Return Nothing
+        End If
+        Return New ProductCategoryView(GBasic.GGBasic.FormatId(productType.CompanyCode, productType.Code), productType.Label.Value)
+    End Function
+
+    ''' <summary>
+    ''' The first product category is the one the sales screen starts with.
+    ''' </summary>
+    Public Overrides Function GetPreferredProductCategory(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As ProductCategoryView
+        Dim views As ProductCategoryView() = GetProductCategories(login, shift, transaction, productOperation)
+        If views Is Nothing OrElse views.Length = 0 Then
+            Return Nothing
+        End If
+        Return views(0)
+    End Function
+
+    ''' <summary>
+    ''' The tickets of the line's product category, of its validity and consumer categories when
+    ''' the line has them. Every ticket is a single product.
+    ''' </summary>
+    Public Overrides Function GetProductsFromCategories(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView, typesFilter As ProductTypeFilterEnum) As ProductView()
+        Dim productType As New GData.GProductType()
+        If Not productType.Find(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductCategoryId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductCategoryId)) Then
+            Return New ProductView() {}
+        End If
+        Dim views As New List(Of ProductView)()
+        For Each ticket As GData.GTicket In productType.GetAllTickets()
+            Dim view As ProductView = GetProductView(ticket)
+            If (String.IsNullOrEmpty(productOperation.ValidityCategoryId) OrElse view.ValidityCategoryId = productOperation.ValidityCategoryId) AndAlso
+                    (String.IsNullOrEmpty(productOperation.ConsumerCategoryId) OrElse view.ConsumerCategoryId = productOperation.ConsumerCategoryId) Then
+                views.Add(view)
+            End If
+        Next
+        Return views.ToArray()
     End Function
 
     Public Overrides Function GetPriceCategories(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As PriceCategoryView()

@@ -92,6 +92,78 @@ Public Class GShiftService
     End Function
 
     ''' <summary>
+    ''' The takings of the open shift in the main currency, as GSale counts them (its payments).
+    ''' </summary>
+    Public Overrides Function GetShiftTurnoverInMainCurrency(login As LoginView, shift As ShiftView) As Decimal
+        If Not OpenShift(login, shift).Value Then
+            Return 0
+        End If
+        Dim turnover As Double
+        Dim cashAmount As Double
+        GGlobal.MyGSale.CalculateTurnOver(Nothing, Nothing, turnover, cashAmount)
+        Return CDec(turnover)
+    End Function
+
+    ''' <summary>
+    ''' The transactions written into the shift (each has its transaction operation).
+    ''' </summary>
+    Public Overrides Function GetFinishedTransactionCount(login As LoginView, shift As ShiftView) As Integer
+        Dim rs As GBasic.GMDBResultSet = Nothing
+        If shift Is Nothing OrElse Not GGlobal.MyGSale.ExecuteQueryWithResult("SELECT COUNT(*) AS Number FROM SOperation WHERE SCashState_InternalRef=? AND OperationType=?", rs, 0, shift.Id, CInt(GSale.GDeclaration.EOperation.EOpeTransaction)) Then
+            Return 0
+        End If
+        Dim count As Integer = CInt(rs.rdoColumns("Number").Value)
+        rs.Close()
+        Return count
+    End Function
+
+    ''' <summary>
+    ''' The lines and payments of the shift, one row each, with the label of their transaction
+    ''' ("code #@# label") for the grouping of the history window; the rows of a filter are marked
+    ''' Filtered, and with no filter none is. Returns the number of transactions shown.
+    ''' </summary>
+    Public Overrides Function GetShiftHistory(login As LoginView, shift As ShiftView, filter As FilterView, attributes As Torvozo.Services.AttributeView(), objectTable As DataTable) As Integer
+        If objectTable.Columns.Count = 0 Then
+            For Each column As String In New String() {"Filtered:Int32", "Qty:Int16", "B2BCustomer:String", "TransactionIdentifier:String", "TransactionLabel:String", "TransactionCode:Int32", "InternalRef:Double",
+                    "Identifier:String", "Status:Int16", "Quantity:Int16", "Type:Byte", "OperationData:String", "UnitPrice:Double", "Price:Double", "Amount:Double"}
+                objectTable.Columns.Add(column.Split(":"c)(0), Type.GetType("System." & column.Split(":"c)(1)))
+            Next
+        End If
+        Dim rs As GBasic.GMDBResultSet = Nothing
+        If shift Is Nothing OrElse Not GGlobal.MyGSale.ExecuteQueryWithResult("SELECT o.InternalRef, o.TransactionCode, o.OperationType, o.Quantity, o.TicketPrice, o.Amount, o.Label, o.NumberOfPrinted, t.Label AS TransactionLabel" &
+                " FROM SOperation o LEFT JOIN SOperation t ON t.SCashState_InternalRef=o.SCashState_InternalRef AND t.TransactionCode=o.TransactionCode AND t.OperationType=?" &
+                " WHERE o.SCashState_InternalRef=? AND o.OperationType<>? ORDER BY o.TransactionCode, o.InternalRef", rs, 0,
+                CInt(GSale.GDeclaration.EOperation.EOpeTransaction), shift.Id, CInt(GSale.GDeclaration.EOperation.EOpeTransaction)) Then
+            Return 0
+        End If
+        Dim transactions As New HashSet(Of Integer)()
+        Do While Not rs.EOF
+            Dim code As Integer = CInt(rs.rdoColumns("TransactionCode").Value)
+            Dim quantity As Short = CShort(rs.rdoColumns("Quantity").Value)
+            Dim row As DataRow = objectTable.NewRow()
+            row("Filtered") = 0
+            row("Qty") = quantity
+            row("TransactionIdentifier") = GBasic.GGBasic.FormatId(shift.Id, code)
+            row("TransactionLabel") = CStr(code) & " #@# " & GBasic.GBString.ConvertFromSQL(rs.rdoColumns("TransactionLabel").Value)
+            row("TransactionCode") = code
+            row("InternalRef") = CDbl(rs.rdoColumns("InternalRef").Value)
+            row("Identifier") = CStr(rs.rdoColumns("InternalRef").Value)
+            row("Status") = CShort(rs.rdoColumns("NumberOfPrinted").Value)
+            row("Quantity") = quantity
+            row("Type") = CByte(rs.rdoColumns("OperationType").Value)
+            row("OperationData") = GBasic.GBString.ConvertFromSQL(rs.rdoColumns("Label").Value)
+            row("UnitPrice") = CDbl(rs.rdoColumns("TicketPrice").Value)
+            row("Price") = CDbl(rs.rdoColumns("Amount").Value)
+            row("Amount") = CDbl(rs.rdoColumns("Amount").Value)
+            objectTable.Rows.Add(row)
+            transactions.Add(code)
+            rs.MoveNext()
+        Loop
+        rs.Close()
+        Return transactions.Count
+    End Function
+
+    ''' <summary>
     ''' Stops the cash state on its accounting date: GSale hands it and its sales to the accounting
     ''' database of the company.
     ''' </summary>

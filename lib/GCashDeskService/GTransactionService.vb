@@ -273,6 +273,66 @@ Public Class GTransactionService
     End Function
 
     ''' <summary>
+    ''' The invoice of a closed transaction: its lines and payments in the shift (GSale), listed
+    ''' under the invoice's name, the company and the transaction number.
+    ''' </summary>
+    Public Overrides Function GetInvoiceReport(login As LoginView, shift As ShiftView, transaction As TransactionView, attributes As Torvozo.Services.AttributeView(), invoiceReport As InvoiceReportView) As CrystalDecisions.CrystalReports.Engine.ReportDocument
+        Dim rs As GBasic.GMDBResultSet = Nothing
+        If Not GGlobal.MyGSale.ExecuteQueryWithResult("SELECT Label, Quantity, TicketPrice, Amount FROM SOperation WHERE SCashState_InternalRef=? AND TransactionCode=? AND OperationType IN (?,?) ORDER BY InternalRef", rs, 0,
+                shift.Id, CInt(transaction.TransactionNumber), CInt(GSale.GDeclaration.EOperation.EOpeSale), CInt(GSale.GDeclaration.EOperation.EOpePayment)) Then
+            Return Nothing
+        End If
+        Dim lines As New DataTable("Invoice")
+        For Each column As String In New String() {"Label", "Quantity", "TicketPrice", "Amount"}
+            lines.Columns.Add(column, GetType(Object))
+        Next
+        Do While Not rs.EOF
+            lines.Rows.Add(rs.rdoColumns("Label").Value, rs.rdoColumns("Quantity").Value, rs.rdoColumns("TicketPrice").Value, rs.rdoColumns("Amount").Value)
+            rs.MoveNext()
+        Loop
+        rs.Close()
+        Dim report As New CrystalDecisions.CrystalReports.Engine.ReportDocument()
+        report.SummaryInfo.ReportTitle = invoiceReport.StringRepresentation
+        report.SetParameterValue("Company", GGCashDeskService.MyInstance.Company.Name.Value)
+        report.SetParameterValue("Transaction", transaction.TransactionNumber)
+        report.SetDataSource(lines)
+        Return report
+    End Function
+
+    Public Overrides Function PrintInvoiceReport(login As LoginView, shift As ShiftView, transaction As TransactionView, attributes As Torvozo.Services.AttributeView(), invoiceReport As InvoiceReportView) As Torvozo.Services.ValidationView
+        Dim report As CrystalDecisions.CrystalReports.Engine.ReportDocument = GetInvoiceReport(login, shift, transaction, attributes, invoiceReport)
+        If report Is Nothing Then
+            Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+        End If
+        report.PrintToPrinter(Math.Max(1, invoiceReport.CopiesQuantity), True, 0, 0)
+        Return New Torvozo.Services.ValidationView(True)
+    End Function
+
+    ''' <summary>
+    ''' The invoice goes as a PDF attachment through the company's mail server.
+    ''' </summary>
+    Public Overrides Function SendInvoiceReport(login As LoginView, shift As ShiftView, transaction As TransactionView, attributes As Torvozo.Services.AttributeView(), invoiceReport As InvoiceReportView, emailAddress As String) As Torvozo.Services.ValidationView
+        Dim report As CrystalDecisions.CrystalReports.Engine.ReportDocument = GetInvoiceReport(login, shift, transaction, attributes, invoiceReport)
+        If report Is Nothing Then
+            Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+        End If
+        Dim attachment As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".pdf")
+        report.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.PortableDocFormat, attachment)
+        Dim mail As New Torvozo.Services.EMailView()
+        mail.DisplayNameFrom = GGCashDeskService.MyInstance.Company.Name.Value
+        mail.AddressTo = emailAddress
+        mail.Subject = invoiceReport.StringRepresentation & " " & transaction.TransactionNumber
+        mail.Attachments = New String() {attachment}
+        Try
+            Return Torvozo.Services.EMailServiceManager.MyInstance.SendEMail(GEMailService.MyInstance.GetEMailConfiguration(), mail)
+        Catch ex As Exception When TypeOf ex Is System.Net.Mail.SmtpException OrElse TypeOf ex Is FormatException
+            Return New Torvozo.Services.ValidationView(False, ex.Message)
+        Finally
+            System.IO.File.Delete(attachment)
+        End Try
+    End Function
+
+    ''' <summary>
     ''' An operation of the cash state, in the main currency, now.
     ''' </summary>
     Friend Shared Function NewOperation(operationType As GSale.GDeclaration.EOperation, transactionCode As Integer, mainCurrency As String) As GSale.GSOperation

@@ -109,8 +109,8 @@ Public Class GGSale
         Return MDB.EndTransaction(Result)
     End Function
 
-    Public Function ExecuteQueryWithResult(ByVal Query As String, ByRef Result As GMDBResultSet, ByRef Nbr As Integer) As Boolean
-        Return MDB.ExecuteQueryWithResult(Query, Result, Nbr)
+    Public Function ExecuteQueryWithResult(ByVal Query As String, ByRef Result As GMDBResultSet, ByRef Nbr As Integer, ByVal ParamArray Values() As Object) As Boolean
+        Return MDB.ExecuteQueryWithResult(Query, Result, Nbr, Values)
     End Function
 
     Friend Function Execute(ByVal Query As String, ByVal ParamArray Values() As Object) As Boolean

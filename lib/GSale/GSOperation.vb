@@ -208,6 +208,33 @@ Public Class GSOperation
         Return True
     End Function
 
+    ''' <summary>
+    ''' The payment more-infos of this operation; Code (when given) keeps the ones of that code.
+    ''' </summary>
+    Public Function FindAllSPaymentMoreInfos(ByRef MoreInfos As List(Of GSPaymentMoreInfo), ByVal Code As GBString) As Boolean
+        Dim rs As GMDBResultSet = Nothing
+        Dim Sql As String = "SELECT SCashState_InternalRef,SOperation_InternalRef,InternalRef,CompanyCode,Code,Info FROM SPaymentMoreInfo WHERE SCashState_InternalRef=? AND SOperation_InternalRef=?"
+        Dim Values As New List(Of Object)(New Object() {SCashState_InternalRef.Value, InternalRef})
+        If Code IsNot Nothing Then
+            Sql &= " AND Code=?"
+            Values.Add(Code.Value)
+        End If
+        If Not GSL.Query(Sql & " ORDER BY InternalRef", rs, Values.ToArray()) Then Return False
+        MoreInfos = New List(Of GSPaymentMoreInfo)
+        Do While Not rs.EOF
+            Dim MoreInfo As New GSPaymentMoreInfo
+            MoreInfo.SCashState_InternalRef.SQLToVB(rs.rdoColumns("SCashState_InternalRef").Value)
+            MoreInfo.SOperation_InternalRef = CDbl(rs.rdoColumns("SOperation_InternalRef").Value)
+            MoreInfo.InternalRef = CDbl(rs.rdoColumns("InternalRef").Value)
+            MoreInfo.CompanyCode.SQLToVB(rs.rdoColumns("CompanyCode").Value)
+            MoreInfo.Code.SQLToVB(rs.rdoColumns("Code").Value)
+            MoreInfo.Info.SQLToVB(rs.rdoColumns("Info").Value)
+            MoreInfos.Add(MoreInfo)
+            rs.MoveNext()
+        Loop
+        Return True
+    End Function
+
 End Class
 
 Public Class GCollectionGSOperation

@@ -47,7 +47,8 @@ Public Class GMask
     End Property
 
     ''' <summary>
-    ''' Kept as set; free positions are spaces either way.
+    ''' Whether Text holds the free placeholders (as spaces); False leaves them out, so an untouched
+    ''' field reads "".
     ''' </summary>
     Public Property PromptInclude() As Boolean
         Get
@@ -116,7 +117,12 @@ Public Class GMask
 
     Public Overrides Property Text() As String
         Get
-            Return MyBase.Text
+            If mSlots.Count = 0 OrElse mPromptInclude Then Return MyBase.Text
+            Dim chars As New System.Text.StringBuilder
+            For i As Integer = 0 To MyBase.Text.Length - 1
+                If i >= mSlots.Count OrElse mSlots(i) Is Nothing OrElse MyBase.Text.Chars(i) <> " "c Then chars.Append(MyBase.Text.Chars(i))
+            Next
+            Return chars.ToString()
         End Get
         Set(ByVal value As String)
             If mSlots.Count > 0 Then value = Format(value)
@@ -237,7 +243,12 @@ Public Class GMask
             e.Handled = False
             Return
         End If
-        position = NextSlot(position)
+        ' A caret in the blank after the last character typed (a click there) types after it.
+        Dim last As Integer = mSlots.Count - 1
+        While last >= 0 AndAlso (mSlots(last) Is Nothing OrElse chars(last) = " "c)
+            last -= 1
+        End While
+        position = NextSlot(Math.Min(position, last + 1))
         If position >= mSlots.Count Then Return
         Dim accepted As String = Accept(mSlots(position), e.KeyChar)
         If accepted Is Nothing Then Return

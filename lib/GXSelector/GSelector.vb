@@ -177,6 +177,14 @@ Public Class GSelector
         MyBase.OnResize(e)
         LayoutParts()
     End Sub
+
+    ''' <summary>
+    ''' The parts read as hidden while the form is not shown yet: they are laid out again once it is.
+    ''' </summary>
+    Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+        MyBase.OnVisibleChanged(e)
+        LayoutParts()
+    End Sub
 #End Region
 
 #Region "Code and rows"

@@ -229,6 +229,9 @@ namespace C1.Win.C1TrueDBGrid
             building = true;
             try
             {
+                // An edit open on the old columns is dropped: committing it while they go fails.
+                if (IsCurrentCellInEditMode) CancelEdit();
+                CurrentCell = null;
                 base.Columns.Clear();
                 foreach (C1DataColumn c in Columns)
                 {
@@ -557,7 +560,8 @@ namespace C1.Win.C1TrueDBGrid
         protected override void OnCellValidating(DataGridViewCellValidatingEventArgs e)
         {
             base.OnCellValidating(e);
-            if (!IsCurrentCellInEditMode || !IsCurrentCellDirty || e.ColumnIndex >= Columns.Count) return;
+            // An edit that changed nothing raises nothing (Mono's grid never marks the cell dirty).
+            if (!IsCurrentCellInEditMode || e.ColumnIndex >= Columns.Count || Equals(e.FormattedValue, this[e.ColumnIndex, e.RowIndex].FormattedValue)) return;
             ValueItems items = Columns[e.ColumnIndex].ValueItems;
             if (items.Validate && items.Values.Count > 0 && !items.Contains(e.FormattedValue))
             {

@@ -110,7 +110,7 @@ Public Class AccessControlTests
         Assert.Equal("HA12 Pass HA1", Permission.Label)
         Assert.Equal(1005, Permission.TicketNumber)
         Assert.Equal(2, Permission.RemainingCredit)
-        Assert.True(Permission.IsValid(Now))
+        Assert.True(Permission.IsValid(Date.Today.AddHours(12)))
         Assert.False(Permission.IsValid(Date.Today.AddDays(3)))
     End Sub
 

@@ -152,6 +152,8 @@ Public Class BatchRunTests
         Limit.Code = S("ORD")
         Limit.Label = S("Takes orders")
         Assert.True(Limit.AddNew(True))
+        ' frmLimit replaces the criteria of the limit it saves.
+        Assert.True(BririRix.GGlobal.MLimitCriteria.DeleteAllCriteriaFromLimit(Limit, True), BririRix.GGlobal.ErrMessage)
         Dim Criteria As New BririRix.GLimitCriteria
         Criteria.CompanyCode = S(Company)
         Criteria.Limit_Code = S("ORD")

@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using DallaBex;
 using GCashDeskService;
 using GCRMService;
@@ -38,8 +39,25 @@ namespace CRM.Tests
             Assert.True(GGC.BeginTransaction());
         }
 
+        bool SeededClientTypes;
+
+        // The client pads join the client types: a system list of GData (seeded in a GData
+        // transaction rolled back at the end), copied by DallaBex.
+        void SeedClientTypes()
+        {
+            Assert.True(GData.GDGlobal.GD.BeginTransaction());
+            SeededClientTypes = true;
+            var clientTypes = new GData.GInfoList();
+            clientTypes.CompanyCode.Value = "01";
+            clientTypes.Code.Value = "CTYPE";
+            clientTypes.Type = GData.GDeclaration.EInfoListType.ESysClientType;
+            Assert.True(clientTypes.AddNew(false), GData.GDGlobal.GD.Error.ToString());
+            Assert.True(GGC.CopyInfoLabel(new GBasic.GBString("01")));
+        }
+
         public void Dispose()
         {
+            if (SeededClientTypes) GData.GDGlobal.GD.EndTransaction(false);
             bool rollBack = false;
             GGC.EndTransaction(ref rollBack);
             GGC.LastClientCode = LastClientCode;
@@ -67,6 +85,12 @@ namespace CRM.Tests
 
             Assert.Equal("ZZ" + (LastClientCode + 1).ToString("0000000"), customer.InternalReference);
             Assert.Equal("01|" + customer.InternalReference, customer.Id);
+            // The customer pad finds it by its name.
+            SeedClientTypes();
+            B2CCustomerServiceManager.MyInstance.SetFilters(Login, new FilterView[] { new StringFilterView { Id = "Name", Value = "Mart*" } });
+            var rows = B2CCustomerServiceManager.MyInstance.GetDataTable(Login, 1).Rows;
+            B2CCustomerServiceManager.MyInstance.SetFilters(Login, null);
+            Assert.Equal(customer.Id, (string)Assert.Single(rows.Cast<System.Data.DataRow>())["Id"]);
             var found = (B2CCustomerView)B2CCustomerServiceManager.MyInstance.GetFullView(Login, customer.Id);
             Assert.Equal("Martin Anne", found.StringRepresentation);
             Assert.Equal(B2CCustomerKindEnum.Female, found.Kind);
@@ -112,6 +136,158 @@ namespace CRM.Tests
             Assert.Equal("WEB-42", found.ExternalReference);
             Assert.Equal(OrderDeliveryModeEnum.DELIVERY, found.DeliveryMode);
             Assert.Equal(OrderStatusEnum.Pending, found.Status);
+        }
+
+        // The order pad's "new payment" for the customer of an order, then the payment sheet's save.
+        [Fact]
+        public void APaymentOfACustomerIsNumberedAndReadBack()
+        {
+            double lastPaymentCode = GGC.LastPayOrderCode;
+            try
+            {
+                B2CCustomerView customer = SaveNewCustomer("Martin");
+                OrderPaymentView payment = OrderServiceManager.MyInstance.CreateNewOrderPayment(Login);
+                Assert.Equal(OrderStatusEnum.Captured, payment.Status);
+                payment.B2CCustomerId = customer.Id;
+                payment.PaymentTypeId = "01|CHQ";
+                payment.CurrencyAmount = 25.5m;
+                payment.ExternalReference = "WEB-42";
+
+                ValidationView saved = OrderServiceManager.MyInstance.UpdateObject(Login, payment);
+
+                Assert.True(saved.Value, saved.Message);
+                Assert.Equal("OrderPayment|Pending|01|ZZ" + ((long)lastPaymentCode + 1).ToString("0000000"), payment.Id);
+                var found = (OrderPaymentView)OrderServiceManager.MyInstance.GetFullView(Login, payment.Id);
+                Assert.Equal(customer.Id, found.B2CCustomerId);
+                Assert.Equal("01|CHQ", found.PaymentTypeId);
+                Assert.Equal(25.5m, found.CurrencyAmount);
+                Assert.Equal(DateTime.Today, found.OrderPaymentDate);
+                Assert.True(found.ValidityEndDateUnknown);
+                Assert.Equal(OrderStatusEnum.Pending, found.Status);
+            }
+            finally
+            {
+                GGC.LastPayOrderCode = lastPaymentCode;
+            }
+        }
+
+        // The labels pad's "produce" for the delivery letter of an order: the letter configuration's
+        // template is filled with the order and printed through the report engine.
+        [Fact]
+        public void ADeliveryLetterOfAnOrderGoesToThePrinter()
+        {
+            LetterConfigurationView configuration = LetterServiceManager.MyInstance.GetLetterConfiguration();
+            string template = System.IO.Path.GetTempFileName();
+            try
+            {
+                B2CCustomerView customer = SaveNewCustomer("Martin");
+                OrderView order = OrderServiceManager.MyInstance.CreateNewOrder(Login);
+                order.B2CCustomerId = customer.Id;
+                Assert.True(OrderServiceManager.MyInstance.UpdateObject(Login, order).Value);
+                Assert.True(LetterServiceManager.MyInstance.SetLetterConfiguration(new LetterConfigurationView { ReservationLetterTemplate = template }).Value);
+                Assert.Equal(template, LetterServiceManager.MyInstance.GetLetterConfiguration().ReservationLetterTemplate);
+
+                ValidationView printed = OrderServiceManager.MyInstance.ProduceLettersAndLabels(Login, OrderLetterAndLabelEnum.DeliveryLetter, new[] { order.Id }, true);
+
+                // Where no printer is installed the letter reaches the engine, which says so.
+                Assert.True(printed.Value || printed.Message.Contains("printer"), printed.Message);
+
+                // A label without its template is refused with the engine's message.
+                ValidationView labels = OrderServiceManager.MyInstance.ProduceLettersAndLabels(Login, OrderLetterAndLabelEnum.Label, new[] { order.Id }, true);
+                Assert.False(labels.Value);
+                Assert.Contains("Load report failed", labels.Message);
+            }
+            finally
+            {
+                LetterServiceManager.MyInstance.SetLetterConfiguration(configuration);
+                System.IO.File.Delete(template);
+            }
+        }
+
+        // The card list's "add" on a customer sheet: the card read at the desk, then the card panel's
+        // save; the cash desk then finds the customer by that card.
+        [Fact]
+        public void ACardReadAtTheDeskIsAttachedAndFindsItsCustomer()
+        {
+            B2CCustomerView customer = SaveNewCustomer("Martin");
+            ShortView shortCustomer = B2CCustomerServiceManager.MyInstance.GetShortView(Login, customer.Id);
+            CardServiceManager.MyInstance.SetCapturedCardId(Login, "ZZ-CARD-1");
+            CardView card = CardServiceManager.MyInstance.CreateCard(Login, shortCustomer);
+            card.ValidityEndDate = new DateTime(2030, 6, 30);
+
+            ValidationView saved = CardServiceManager.MyInstance.UpdateCard(Login, shortCustomer, card, true);
+
+            Assert.True(saved.Value, saved.Message);
+            CardView found = Assert.Single(CardServiceManager.MyInstance.GetCards(Login, shortCustomer));
+            Assert.Equal("ZZ-CARD-1", found.Id);
+            Assert.Equal(new DateTime(2030, 6, 30), found.ValidityEndDate);
+            Assert.True(found.Favourite);
+            Assert.Null(found.BlockingReasonId);
+            Assert.Equal(customer.Id, B2CCustomerServiceManager.MyInstance.GetB2CCustomerFromCard(Login, "ZZ-CARD-1").Id);
+
+            // Blocked from the card panel: still found, with its reason.
+            found.BlockingReasonId = "LOST";
+            found.BlockingDate = new DateTime(2026, 12, 1);
+            Assert.True(CardServiceManager.MyInstance.UpdateCard(Login, shortCustomer, found, false).Value);
+            Assert.Equal("LOST", CardServiceManager.MyInstance.GetCard(Login, shortCustomer, "ZZ-CARD-1").BlockingReasonId);
+            Assert.Equal(customer.Id, B2CCustomerServiceManager.MyInstance.GetB2CCustomerFromCard(Login, "ZZ-CARD-1").Id);
+        }
+
+        [Fact]
+        public void NoCardIsCreatedWhenNoneWasRead()
+        {
+            B2CCustomerView customer = SaveNewCustomer("Martin");
+            CardServiceManager.MyInstance.SetCapturedCardId(Login, string.Empty);
+
+            Assert.Null(CardServiceManager.MyInstance.CreateCard(Login, B2CCustomerServiceManager.MyInstance.GetShortView(Login, customer.Id)));
+        }
+
+        // The family pad's "new family", then two customers joined to it from their sheets; the
+        // family's members pad lists them.
+        [Fact]
+        public void AFamilyIsStoredAndListsItsMembers()
+        {
+            int lastFamilyCode = GGC.LastFamilyCode;
+            SeedClientTypes();
+            try
+            {
+
+                FamilyView family = FamilyServiceManager.MyInstance.CreateNewFamily(Login);
+                family.Name = "Martin";
+                ValidationView saved = FamilyServiceManager.MyInstance.UpdateObject(Login, family);
+                Assert.True(saved.Value, saved.Message);
+                Assert.Equal("01|ZZ" + (lastFamilyCode + 1).ToString("0000000"), family.Id);
+                Assert.Equal("Martin", ((FamilyView)FamilyServiceManager.MyInstance.GetFullView(Login, family.Id)).Name);
+
+                B2CCustomerView head = SaveNewCustomer("Martin");
+                head.FamilyId = family.Id;
+                head.FamilyHead = true;
+                Assert.True(B2CCustomerServiceManager.MyInstance.UpdateObject(Login, head).Value);
+                B2CCustomerView child = B2CCustomerServiceManager.MyInstance.CreateNewB2CCustomer(Login);
+                child.LastName = "Martin";
+                child.FirstName = "Louis";
+                child.FamilyId = family.Id;
+                Assert.True(B2CCustomerServiceManager.MyInstance.UpdateObject(Login, child).Value);
+
+                var read = (B2CCustomerView)B2CCustomerServiceManager.MyInstance.GetFullView(Login, head.Id);
+                Assert.Equal(family.Id, read.FamilyId);
+                Assert.True(read.FamilyHead);
+                B2CCustomerServiceManager.MyInstance.SetLimitation(Login, new B2CCustomerLimitationView(B2CCustomerLimitationEnum.FamilyMembers, family.Id));
+                Assert.Equal(1, B2CCustomerServiceManager.MyInstance.GetPagesQuantity(Login));
+                var members = B2CCustomerServiceManager.MyInstance.GetDataTable(Login, 1);
+                Assert.Equal(new[] { head.Id, child.Id }.OrderBy(i => i), members.Rows.Cast<System.Data.DataRow>().Select(r => (string)r["Id"]).OrderBy(i => i).ToArray());
+
+                // Leaving the family.
+                child.FamilyId = null;
+                Assert.True(B2CCustomerServiceManager.MyInstance.UpdateObject(Login, child).Value);
+                Assert.Null(((B2CCustomerView)B2CCustomerServiceManager.MyInstance.GetFullView(Login, child.Id)).FamilyId);
+                Assert.Single(B2CCustomerServiceManager.MyInstance.GetDataTable(Login, 1).Rows.Cast<System.Data.DataRow>());
+            }
+            finally
+            {
+                B2CCustomerServiceManager.MyInstance.SetLimitation(Login, null);
+                GGC.LastFamilyCode = lastFamilyCode;
+            }
         }
 
         [Fact]

@@ -19,8 +19,14 @@ namespace CashDesk.Tests
     {
         public readonly string Root = Path.Combine(Path.GetTempPath(), "CashDeskTests" + System.Diagnostics.Process.GetCurrentProcess().Id);
         public readonly ValidationView Started;
+        // The card terminal (PaymentTerminal stand-in) reached through the Concert plug-in, with a card limit of 100.
+        public readonly System.Net.Sockets.TcpListener Terminal = PaymentTerminal.Program.Listen(0, 100m);
+        // Company 01's mail server (SmtpServer stand-in, mails in <root>/Mail) and its mail settings before the tests.
+        public readonly System.Net.Sockets.TcpListener MailServer;
+        readonly object[] _companyMail;
         // GData reads its configuration only from a sole Config row.
         public readonly bool SoleConfig;
+        public readonly System.Diagnostics.Process Coder;
 
         public CashDeskFixture()
         {
@@ -28,21 +34,38 @@ namespace CashDesk.Tests
             Copy(Path.Combine(g7, "Ini"), Path.Combine(Root, "Ini"));
             Copy(Path.Combine(g7, "LocalIni"), Path.Combine(Root, "LocalIni"));
             string device = "[Ixnorel]\nVersion=7\n[Database]\nGDevice=GDevice\nMessage=Message\\GMGDevice.mdb\n" +
-                "[Device]\nNumberOfCompany=0\nNumberOfPrinter=1\nNumberOfReader=0\n" +
+                "[Device]\nNumberOfCompany=0\nNumberOfPrinter=2\nNumberOfReader=1\n" +
                 "[Printer1]\nType=" + (int)GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter + "\nName=Ticket printer\nParam=\n" +
-                "PaperSource_" + (int)GDevice.GDeclaration.EPaperSource.EPSPaper + "=01-PAPER\n";
+                "PaperSource_" + (int)GDevice.GDeclaration.EPaperSource.EPSPaper + "=01-PAPER\n" +
+                "[Printer2]\nType=" + (int)GDevice.GDeclaration.EPrinterType.EPTKeyDuo + "\nName=Card desk\nParam=COM1,19200\n" +
+                "[Reader1]\nType=" + (int)GDevice.GDeclaration.EReaderType.ERDPrinter + "\nParam=Printer,2\n" +
+                "[PaymentTerminal]\nPTType_Code=1\nParam=127.0.0.1:" + ((System.Net.IPEndPoint)Terminal.LocalEndpoint).Port + "\nNbPayments=1\nPayment1=CDCB,1\n";
             File.WriteAllText(Path.Combine(Root, "LocalIni", "GDevice.ini"), device);
             Directory.CreateDirectory(Path.Combine(Root, "LocalIni", "S1"));
             File.WriteAllText(Path.Combine(Root, "LocalIni", "S1", "GDevice.ini"), device);
             Environment.SetEnvironmentVariable("G7PATH", Root);
+            // The key-card desk's coder (KDReader stand-in, card 12-34567) as COM1, on a free port.
+            var free = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+            free.Start();
+            int basePort = ((System.Net.IPEndPoint)free.LocalEndpoint).Port;
+            free.Stop();
+            File.WriteAllText(Path.Combine(Root, "Ini", "GKDLibCS.ini"), "[Reader]\nHost=127.0.0.1\nBasePort=" + basePort + "\n");
+            var start = new System.Diagnostics.ProcessStartInfo("mono", "\"" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "KDReader.exe") + "\" 0") { UseShellExecute = false, RedirectStandardOutput = true };
+            start.EnvironmentVariables["G7PATH"] = Root;
+            Coder = System.Diagnostics.Process.Start(start);
+            Coder.StandardOutput.ReadLine();
 
             CleanUp();
-            Exec("GData", "INSERT INTO TCurrency (CompanyCode, Code, CodeAlpha, Label, CodeIso, CurrencyPrecision, CashPrecision, BusinessRound) VALUES ('01', 'CDE', 'EUR', 'Euro', 'EUR', 0.01, 0.01, 0.01)");
+            MailServer = SmtpServer.Program.Listen(0, Path.Combine(Root, "Mail"));
+            _companyMail = Row("GData", "SELECT Mail, MailServerName, MailServerPort FROM Company WHERE Code='01'");
+            Exec("GData", "UPDATE Company SET Mail='desk@example.org', MailServerName='127.0.0.1', MailServerPort=? WHERE Code='01'", ((System.Net.IPEndPoint)MailServer.LocalEndpoint).Port);
+            Exec("GData", "INSERT INTO TCurrency (CompanyCode, Code, CodeAlpha, Label, CodeIso, CurrencyPrecision, CashPrecision, BusinessRound, Format, WithBlank) VALUES ('01', 'CDE', 'EUR', 'Euro', 'EUR', 0.01, 0.01, 0.01, '0.00', 1)");
             Exec("GData", "INSERT INTO Config (MainCurrency_CompanyCode, MainCurrency_Code, CashPayment_CompanyCode, CashPayment_Code, StartDate, EndDate) VALUES ('01', 'CDE', '01', 'CDCA', '2000-01-01', '2099-12-31')");
             Exec("GData", "INSERT INTO PaymentType (CompanyCode, Code, Label, Sale, DisplayOrder, UseCashDrawer, DefaultCurrency_CompanyCode, DefaultCurrency) VALUES ('01', 'CDCA', 'Cash', 1, 1, 1, '01', 'CDE')");
             Exec("GData", "INSERT INTO PaymentType (CompanyCode, Code, Label, Sale, DisplayOrder, UseCashDrawer, DefaultCurrency_CompanyCode, DefaultCurrency) VALUES ('01', 'CDCB', 'Card', 1, 2, 0, '01', 'CDE')");
             // A day pass at 30 in the price group "Standard", whose calendar has one period type.
-            Exec("GData", "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('01', 'CDT', 1, 1, 'Day pass')");
+            Exec("GData", "INSERT INTO ProductType (CompanyCode, Code, Label) VALUES ('01', 'CDK', 'Day tickets')");
+            Exec("GData", "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label, ProductType_CompanyCode, ProductType_Code) VALUES ('01', 'CDT', 1, 1, 'Day pass', '01', 'CDK')");
             Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid) VALUES ('01', '01', 'GESKI', '01', 'CDT', 1, 1, 1)");
             Exec("GData", "INSERT INTO Calendar (CompanyCode, Code, Label, Type, PeriodType_Code) VALUES ('01', 'CDC', 'Season', 0, 'CDP')");
             Exec("GData", "INSERT INTO PeriodType (CompanyCode, Calendar_Code, Calendar_Type, Code, Label) VALUES ('01', 'CDC', 0, 'CDP', 'High')");
@@ -67,7 +90,7 @@ namespace CashDesk.Tests
             Exec("GData", "DELETE FROM TCurrency WHERE Code='CDE'");
             Exec("GData", "DELETE FROM Config WHERE MainCurrency_Code='CDE'");
             Exec("GData", "DELETE FROM PaymentType WHERE Code IN ('CDCA', 'CDCB')");
-            foreach (string t in new[] { "Ticket WHERE Code='CDT'", "ParamTicket WHERE Ticket_Code='CDT'", "Calendar WHERE Code='CDC'", "PeriodType WHERE Calendar_Code='CDC'", "PriceGroup WHERE Code='CDS'", "Price WHERE Ticket_Code='CDT'" })
+            foreach (string t in new[] { "Ticket WHERE Code='CDT'", "ProductType WHERE Code='CDK'", "ParamTicket WHERE Ticket_Code='CDT'", "Calendar WHERE Code='CDC'", "PeriodType WHERE Calendar_Code='CDC'", "PriceGroup WHERE Code='CDS'", "Price WHERE Ticket_Code='CDT'" })
                 Exec("GData", "DELETE FROM " + t);
         }
 
@@ -79,6 +102,10 @@ namespace CashDesk.Tests
             Exec("GSale", "DELETE FROM SCashState WHERE UserCode LIKE 'CD%'");
             Exec("GAccount01", "DELETE FROM SaleOperation WHERE CashState_InternalRef IN (SELECT InternalRef FROM CashState WHERE UserCode LIKE 'CD%')");
             Exec("GAccount01", "DELETE FROM CashState WHERE UserCode LIKE 'CD%'");
+            Terminal.Stop();
+            Coder.Kill();
+            MailServer.Stop();
+            Exec("GData", "UPDATE Company SET Mail=?, MailServerName=?, MailServerPort=? WHERE Code='01'", _companyMail);
             Directory.Delete(Root, true);
         }
 
@@ -90,6 +117,22 @@ namespace CashDesk.Tests
                 foreach (object v in values) cmd.Parameters.AddWithValue("p", v);
                 cn.Open();
                 return cmd.ExecuteNonQuery();
+            }
+        }
+
+        static object[] Row(string dsn, string sql)
+        {
+            using (var cn = new OdbcConnection("DSN=" + dsn))
+            using (var cmd = new OdbcCommand(sql, cn))
+            {
+                cn.Open();
+                using (OdbcDataReader reader = cmd.ExecuteReader())
+                {
+                    reader.Read();
+                    var values = new object[reader.FieldCount];
+                    reader.GetValues(values);
+                    return values;
+                }
             }
         }
 
@@ -243,6 +286,76 @@ namespace CashDesk.Tests
         }
 
         [Fact]
+        public void TheSalesScreenListsTheProductsOfAProductCategory()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            TransactionView transaction = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
+            var operation = new ProductOperationView();
+
+            ProductCategoryView category = Assert.Single(ProductOperationServiceManager.MyInstance.GetProductCategories(login, shift, transaction, operation), c => c.Id == "01|CDK");
+            operation.ProductCategoryId = category.Id;
+            ProductView product = Assert.Single(ProductOperationServiceManager.MyInstance.GetProductsFromCategories(login, shift, transaction, operation, ProductTypeFilterEnum.All));
+
+            Assert.Equal("01|CDT|1", product.Id);
+            Assert.Equal("Day tickets", ProductOperationServiceManager.MyInstance.GetProductCategory(login, product.ProductCategoryId).StringRepresentation);
+        }
+
+        [Fact]
+        public void ACardPaymentIsDebitedAtTheTerminalUpToTheCardLimit()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            TransactionView transaction = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
+            ValidationView installed = ElectronicPaymentServiceManager.MyInstance.InitPaymentTerminal(login);
+            Assert.True(installed.Value, installed.Message);
+
+            PaymentTypeView card = PaymentOperationServiceManager.MyInstance.GetPaymentTypeForCreditCard(login, shift, transaction, null);
+            Assert.Equal("01|CDCB", card.Id);
+            Assert.Equal(ElectronicPaymentStatusEnum.Success, ElectronicPaymentServiceManager.MyInstance.StartPayment(login, shift, transaction, Payment("CDCB", 60m)).Status);
+            Assert.Equal(ElectronicPaymentStatusEnum.Failed, ElectronicPaymentServiceManager.MyInstance.StartPayment(login, shift, transaction, Payment("CDCB", 150m)).Status);
+            // Cash does not go through the terminal.
+            Assert.Null(ElectronicPaymentServiceManager.MyInstance.StartPayment(login, shift, transaction, Payment("CDCA", 50m)));
+        }
+
+        [Fact]
+        public void ThePaymentTerminalSettingsAreWrittenIntoTheDeviceSettings()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            TransactionView transaction = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
+            // Only an administrator may change them.
+            Assert.False(PaymentTerminalConfigurationServiceManager.MyInstance.IsPaymentTerminalConfigurationModificationAllowed(login).Value);
+            PaymentTerminalConfigurationView configuration = PaymentTerminalConfigurationServiceManager.MyInstance.GetPaymentTerminalConfiguration();
+            Assert.True(configuration.PaymentTerminalEnabled);
+            Assert.True(configuration.WaitResult);
+
+            configuration.WaitResult = false;
+            try
+            {
+                Assert.True(PaymentTerminalConfigurationServiceManager.MyInstance.SetPaymentTerminalConfiguration(configuration).Value);
+                Assert.Contains(Directory.GetFiles(Path.Combine(F.Root, "LocalIni"), "GDevice.ini", SearchOption.AllDirectories), f => File.ReadAllText(f).Contains("Wait=0"));
+
+                // A debit not awaited is pending until the terminal has answered.
+                PaymentOperationView payment = Payment("CDCB", 60m);
+                ElectronicPaymentView started = ElectronicPaymentServiceManager.MyInstance.StartPayment(login, shift, transaction, payment);
+                Assert.Equal(ElectronicPaymentStatusEnum.Pending, started.Status);
+                ElectronicPaymentView checkedPayment = started;
+                for (int i = 0; i < 40 && checkedPayment.Status == ElectronicPaymentStatusEnum.Pending; i++)
+                {
+                    System.Threading.Thread.Sleep(250);
+                    checkedPayment = ElectronicPaymentServiceManager.MyInstance.CheckPayment(login, shift, transaction, payment, started);
+                }
+                Assert.Equal(ElectronicPaymentStatusEnum.Success, checkedPayment.Status);
+            }
+            finally
+            {
+                configuration.WaitResult = true;
+                PaymentTerminalConfigurationServiceManager.MyInstance.SetPaymentTerminalConfiguration(configuration);
+            }
+        }
+
+        [Fact]
         public void MoneyPutInAndTakenOutIsACashPaymentOfTheShift()
         {
             LoginView login;
@@ -253,6 +366,63 @@ namespace CashDesk.Tests
 
             Assert.Equal(70.0, Convert.ToDouble(CashDeskFixture.Scalar("GSale", "SELECT SUM(Amount) FROM SOperation WHERE SCashState_InternalRef=? AND OperationType=3 AND PaymentTypeCode='CDCA'", shift.Id)));
             Assert.Equal(2, Convert.ToInt32(CashDeskFixture.Scalar("GSale", "SELECT COUNT(DISTINCT TransactionCode) FROM SOperation WHERE SCashState_InternalRef=?", shift.Id)));
+        }
+
+        [Fact]
+        public void TheShiftShowsItsTurnoverAndHistory()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            TransactionView transaction = Sell(login, shift);
+            Assert.True(TransactionServiceManager.MyInstance.CloseTransaction(login, shift, transaction).Value);
+
+            Assert.Equal(60m, ShiftServiceManager.MyInstance.GetShiftTurnoverInMainCurrency(login, shift));
+            Assert.Equal(1, ShiftServiceManager.MyInstance.GetFinishedTransactionCount(login, shift));
+            var history = new System.Data.DataTable();
+            Assert.Equal(1, ShiftServiceManager.MyInstance.GetShiftHistory(login, shift, null, null, history));
+            // The line and its three payments, under the transaction's label.
+            Assert.Equal(4, history.Rows.Count);
+            Assert.Equal(60.0, history.Select("Type=0")[0]["Amount"]);
+            Assert.StartsWith(transaction.TransactionNumber + " #@# ", (string)history.Rows[0]["TransactionLabel"]);
+        }
+
+        [Fact]
+        public void TheShiftReportListsTheTakingsByPaymentType()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            TransactionView transaction = Sell(login, shift);
+            Assert.True(TransactionServiceManager.MyInstance.CloseTransaction(login, shift, transaction).Value);
+
+            ReportView report = Assert.Single(ReportServiceManager.MyInstance.GetReports(login, shift, ReportTypeEnum.ShiftReport));
+            CrystalDecisions.CrystalReports.Engine.ReportDocument document = ReportServiceManager.MyInstance.GetReportDocument(login, shift, report, null, null);
+            string listing = Path.Combine(F.Root, "ShiftReport.txt");
+            document.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.Text, listing);
+
+            string[] lines = File.ReadAllLines(listing);
+            Assert.Contains(lines, l => l.StartsWith("CDCA") && l.Contains(" 2 ") && l.Contains("40"));
+            Assert.Contains(lines, l => l.StartsWith("CDCB") && l.Contains(" 1 ") && l.Contains("20"));
+            Assert.Contains(lines, l => l.StartsWith("Turnover: ") && l.Contains("60"));
+        }
+
+        [Fact]
+        public void AnInvoiceIsMailedThroughTheCompanysMailServer()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            TransactionView transaction = Sell(login, shift);
+            Assert.True(TransactionServiceManager.MyInstance.CloseTransaction(login, shift, transaction).Value);
+            var invoice = new InvoiceReportView("Invoice", "Invoice");
+
+            ValidationView sent = TransactionServiceManager.MyInstance.SendInvoiceReport(login, shift, transaction, null, invoice, "customer@example.org");
+
+            Assert.True(sent.Value, sent.Message);
+            string mail = File.ReadAllText(Assert.Single(Directory.GetFiles(Path.Combine(F.Root, "Mail"))));
+            Assert.Contains("customer@example.org", mail);
+            Assert.Contains("desk@example.org", mail);
+            Assert.Contains(".pdf", mail);
+            // An address that is none is refused.
+            Assert.False(TransactionServiceManager.MyInstance.SendInvoiceReport(login, shift, transaction, null, invoice, "customer").Value);
         }
 
         [Fact]
@@ -272,6 +442,165 @@ namespace CashDesk.Tests
             Assert.Equal(DateTime.Today.AddDays(-1), Convert.ToDateTime(CashDeskFixture.Scalar("GAccount01", "SELECT AccountingDate FROM CashState WHERE InternalRef=?", shift.Id)));
             Assert.Equal(60.0, Convert.ToDouble(CashDeskFixture.Scalar("GAccount01", "SELECT SUM(Amount) FROM SaleOperation WHERE CashState_InternalRef=?", shift.Id)));
             Assert.Equal(2, Convert.ToInt32(CashDeskFixture.Scalar("GAccount01", "SELECT SUM(TicketQuantity) FROM SaleOperation WHERE CashState_InternalRef=?", shift.Id)));
+        }
+
+        // The access control of the card desk: it holds one day pass for card 12-34567.
+        class CardAccessControl : GSDControl.GAccessControl
+        {
+            public override GSDControl.PermissionResponseView GetKeycardPermissions(string CompanyCode, GKDLibCS.RFDataCarrier DataCarrier)
+            {
+                var response = new GSDControl.PermissionResponseView { RequestStatus = new GSDControl.ValidationView(true), Permissions = new GSDControl.GPermissionCollection() };
+                if (DataCarrier.Descriptor.ToString() == "12-34567")
+                    response.Permissions.Add(new GSDControl.PermissionView(new GSDControl.DataCarrierIdView(DataCarrier.Descriptor)) { Id = "7-1-0", Label = "Day pass" });
+                return response;
+            }
+        }
+
+        [Fact]
+        public void AKeyCardIsReadAtTheCoderAndShowsItsPermissions()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            TransactionView transaction = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
+            GSDControl.GAccessControl accessControl = GSDControl.GAccessControl.CurrentAccessControl;
+            GSDControl.GAccessControl.CurrentAccessControl = new CardAccessControl();
+            try
+            {
+                ListAttributeTypeView media = DataCarrierServiceManager.MyInstance.GetReadingMedia(login, shift, transaction, null);
+                Assert.Equal("Card desk", Assert.Single(media.List).StringRepresentation);
+                ReadDataCarrierExView read = DataCarrierServiceManager.MyInstance.ReadDataCarrier(login, shift, transaction, null, new AttributeView(string.Empty, string.Empty, media.Id, media.List[0], 0));
+
+                Assert.True(read.Success, read.ErrorMessage);
+                Assert.StartsWith("12-34567-", read.DataCarrier.StringRepresentation);
+                DataCarrierApplicationView application = Assert.Single(DataCarrierServiceManager.MyInstance.GetApplications(login, shift, transaction, null, read.DataCarrier));
+                DataCarrierPermissionView permission = Assert.Single(DataCarrierServiceManager.MyInstance.GetPermissions(login, shift, transaction, null, read.DataCarrier, application));
+                Assert.Equal("Day pass", permission.StringRepresentation);
+                // A medium that is no reader of the cash desk reads nothing.
+                Assert.False(DataCarrierServiceManager.MyInstance.ReadDataCarrier(login, shift, transaction, null, new AttributeView(string.Empty, string.Empty, media.Id, new ListItemView("9", "None"), 0)).Success);
+            }
+            finally
+            {
+                GSDControl.GAccessControl.CurrentAccessControl = accessControl;
+            }
+        }
+
+        [Fact]
+        public void TheFiscalDeviceSettingsAreWrittenIntoTheDeviceSettings()
+        {
+            LoginView login;
+            NewShift(out login);
+            Assert.False(FiscalDeviceConfigurationServiceManager.MyInstance.IsFiscalDeviceConfigurationModificationAllowed(login).Value);
+            FiscalDeviceConfigurationView configuration = FiscalDeviceConfigurationServiceManager.MyInstance.GetFiscalDeviceConfiguration();
+            // A device without its id is refused.
+            configuration.CommunicationChannel = "COM3";
+            configuration.DeviceId = "";
+            Assert.Equal(FiscalDeviceConfigurationValidationValueEnum.MissingDeviceId, FiscalDeviceConfigurationServiceManager.MyInstance.ValidateFiscalDeviceConfiguration(configuration).Value);
+
+            configuration.DeviceId = "FD1";
+            try
+            {
+                Assert.True(FiscalDeviceConfigurationServiceManager.MyInstance.InitializeFiscalDevice(login, configuration).Value);
+                Assert.True(FiscalDeviceConfigurationServiceManager.MyInstance.SetFiscalDeviceConfiguration(configuration).Value);
+                Assert.Contains(Directory.GetFiles(Path.Combine(F.Root, "LocalIni"), "GDevice.ini", SearchOption.AllDirectories), f => File.ReadAllText(f).Contains("[FiscalDevice]" + Environment.NewLine + "Enabled=1" + Environment.NewLine + "CommunicationChannel=COM3" + Environment.NewLine + "DeviceId=FD1"));
+                Assert.Equal("FD1", FiscalDeviceConfigurationServiceManager.MyInstance.GetFiscalDeviceConfiguration().DeviceId);
+            }
+            finally
+            {
+                FiscalDeviceConfigurationServiceManager.MyInstance.SetFiscalDeviceConfiguration(new FiscalDeviceConfigurationView(SettingsLevelEnum.CashDesk));
+            }
+        }
+
+        [Fact]
+        public void TheCustomerDisplayIsStartedAndWrittenIntoTheDeviceSettings()
+        {
+            LoginView login;
+            NewShift(out login);
+            string output = Path.Combine(F.Root, "display.bin");
+            System.Net.Sockets.TcpListener pole = PoleDisplay.Program.Listen(0, output);
+            CustomerDisplayConfigurationView configuration = CustomerDisplayConfigurationServiceManager.MyInstance.GetCustomerDisplayConfiguration();
+            Assert.False(configuration.CustomerDisplayEnabled);
+            // An enabled display without its port is refused.
+            configuration.CustomerDisplayEnabled = true;
+            configuration.CommunicationChannel = "";
+            Assert.Equal(CustomerDisplayConfigurationValidationValueEnum.BadCommunicationChannel, CustomerDisplayConfigurationServiceManager.MyInstance.ValidateCustomerDisplayConfiguration(configuration).Value);
+
+            configuration.CommunicationChannel = "127.0.0.1:" + ((System.Net.IPEndPoint)pole.LocalEndpoint).Port;
+            configuration.EndTransactionMessageLine1 = "Thank you";
+            try
+            {
+                ValidationView started = CustomerDisplayConfigurationServiceManager.MyInstance.InitializeCustomerDisplay(login, configuration);
+                Assert.True(started.Value, started.Message);
+                Assert.True(new FileInfo(output).Length > 0);
+                Assert.True(CustomerDisplayConfigurationServiceManager.MyInstance.SetCustomerDisplayConfiguration(configuration).Value);
+                Assert.Contains(Directory.GetFiles(Path.Combine(F.Root, "LocalIni"), "GDevice.ini", SearchOption.AllDirectories), f => File.ReadAllText(f).Contains("Param=" + configuration.CommunicationChannel + "\r\nMessage=Thank you"));
+                CustomerDisplayConfigurationView saved = CustomerDisplayConfigurationServiceManager.MyInstance.GetCustomerDisplayConfiguration();
+                Assert.True(saved.CustomerDisplayEnabled);
+                Assert.Equal(configuration.CommunicationChannel, saved.CommunicationChannel);
+            }
+            finally
+            {
+                pole.Stop();
+                CustomerDisplayConfigurationServiceManager.MyInstance.SetCustomerDisplayConfiguration(new CustomerDisplayConfigurationView(SettingsLevelEnum.CashDesk));
+            }
+        }
+
+        [Fact]
+        public void TheReceiptPrinterIsWrittenIntoTheDeviceSettings()
+        {
+            LoginView login;
+            NewShift(out login);
+            Assert.False(ReceiptConfigurationServiceManager.MyInstance.IsReceiptConfigurationModificationAllowed(login).Value);
+            ReceiptConfigurationView configuration = ReceiptConfigurationServiceManager.MyInstance.GetReceiptConfiguration();
+            Assert.Empty(configuration.OnDemandReceipts);
+            // A receipt without a printer is refused.
+            configuration.OnDemandReceipts = new[] { new ReceiptView() };
+            Assert.Equal(ReceiptConfigurationValidationValueEnum.BadOnDemandReceipt, ReceiptConfigurationServiceManager.MyInstance.ValidateReceiptConfiguration(configuration).Value);
+
+            configuration.OnDemandReceipts[0].Printer = new ListItemView("Receipts", "Receipts");
+            try
+            {
+                Assert.Equal(ReceiptConfigurationValidationValueEnum.Valid, ReceiptConfigurationServiceManager.MyInstance.ValidateReceiptConfiguration(configuration).Value);
+                Assert.True(ReceiptConfigurationServiceManager.MyInstance.SetReceiptConfiguration(configuration).Value);
+                Assert.Contains(Directory.GetFiles(Path.Combine(F.Root, "LocalIni"), "GDevice.ini", SearchOption.AllDirectories), f => File.ReadAllText(f).Contains("Invoicing=Receipts,,"));
+                Assert.Equal("Receipts", Assert.Single(ReceiptConfigurationServiceManager.MyInstance.GetReceiptConfiguration().OnDemandReceipts).Printer.Id);
+            }
+            finally
+            {
+                ReceiptConfigurationServiceManager.MyInstance.SetReceiptConfiguration(new ReceiptConfigurationView(SettingsLevelEnum.CashDesk));
+            }
+        }
+
+        [Fact]
+        public void TheIssuingMediaInTheTraysAreWrittenIntoTheDeviceSettings()
+        {
+            LoginView login;
+            NewShift(out login);
+            CashDeskFixture.Exec("GData", "INSERT INTO Paper (CompanyCode, Code, Label) VALUES ('01', 'CDTK', 'Key card')");
+            IssuingConfigurationView configuration = IssuingServiceManager.MyInstance.GetIssuingConfiguration();
+            IssuingMediaConfigurationView[] media = configuration.IssuingMediaConfigurations;
+            try
+            {
+                Assert.False(IssuingServiceManager.MyInstance.IsIssuingConfigurationModificationAllowed(login).Value);
+                Assert.Equal(((int)GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter).ToString(), configuration.PrinterTypeId);
+                Assert.Equal(FeedPositionEnum.Tray1, Assert.Single(media, m => m.Id == "01-PAPER").FeedPositions);
+                Assert.Contains(IssuingServiceManager.MyInstance.GetAvailableIssuingMedias(configuration), m => m.Id == "01-CDTK" && m.StringRepresentation.Contains("Key card"));
+                Assert.Equal(new[] { "Tray1" }, Array.ConvertAll(IssuingServiceManager.MyInstance.GetIssuingConfigurationFeedPositions(configuration), p => p.Id));
+                // A medium in a tray the printer hasn't is refused.
+                configuration.IssuingMediaConfigurations = new[] { new IssuingMediaConfigurationView("01-CDTK", "Key card") { FeedPositions = FeedPositionEnum.Tray3 } };
+                Assert.Equal(IssuingConfigurationValidationValueEnum.BadPrinterType, IssuingServiceManager.MyInstance.ValidateIssuingConfiguration(configuration).Value);
+
+                configuration.IssuingMediaConfigurations[0].FeedPositions = FeedPositionEnum.Tray1;
+                CashDeskLoadingValidationView saved = IssuingServiceManager.MyInstance.SetIssuingConfiguration(configuration);
+                Assert.True(string.IsNullOrEmpty(saved.Message), saved.Message);
+                Assert.Contains(Directory.GetFiles(Path.Combine(F.Root, "LocalIni"), "GDevice.ini", SearchOption.AllDirectories), f => File.ReadAllText(f).Contains("=01-CDTK"));
+                Assert.Equal("01-CDTK", Assert.Single(IssuingServiceManager.MyInstance.GetIssuingConfiguration().IssuingMediaConfigurations).Id);
+            }
+            finally
+            {
+                configuration.IssuingMediaConfigurations = media;
+                IssuingServiceManager.MyInstance.SetIssuingConfiguration(configuration);
+                CashDeskFixture.Exec("GData", "DELETE FROM Paper WHERE Code='CDTK'");
+            }
         }
     }
 }

@@ -31,12 +31,10 @@ namespace Configurator.Tests
             public void Dispose() => Exec(SeedDelete);
         }
 
-        static readonly string[] SeedDelete = { "DELETE FROM Cashier WHERE Code = 'PREF'", "DELETE FROM PriceGroup WHERE Code = 'CFGPG'", "DELETE FROM Ticket WHERE Code = 'CFGDAY'", "DELETE FROM ParamTicket WHERE Ticket_Code = 'CFGDAY'", "DELETE FROM CompanyLink WHERE CompanyCode = '01'",
+        static readonly string[] SeedDelete = { "DELETE FROM Cashier WHERE Code = 'PREF'", "DELETE FROM PriceGroup WHERE Code = 'CFGPG'", "DELETE FROM Ticket WHERE Code = 'CFGDAY'", "DELETE FROM ParamTicket WHERE Ticket_Code = 'CFGDAY'",
             "DELETE FROM Profile WHERE Code = 'PREF'", "DELETE FROM ProfileService WHERE Profile_Code = 'PREF'", "DELETE FROM Service WHERE Code LIKE 'SCDIPreference%'" };
         static readonly string[] SeedInsert =
         {
-            // Every company supplies its own configuration data (GCompany.AddNew links it to itself).
-            "INSERT INTO CompanyLink (CompanyCode, SupplierCompany_Code, UseConfigData, UseExploitationData) VALUES ('01', '01', 1, 1)",
             // A cashier whose profile may edit preferences (and not action pads).
             "INSERT INTO Service (Code) VALUES ('SCDIPreference'), ('SCDIPreferenceUpdate')",
             "INSERT INTO Profile (CompanyCode, Code) VALUES ('01', 'PREF')",

@@ -2,20 +2,47 @@
 ''' The DTA sales channel against the stand-in of the Torvozo DTA services (stubs/TorvozoDTAServices,
 ''' started here on 127.0.0.1:8090 unless it runs already): the import of a small catalogue of
 ''' contractor T9 into a company 9 that the tests write and remove (the import writes its company
-''' back, which puts company codes in integer form), and the pricing and closing of a sale of its
-''' product (036).
+''' back, which puts company codes in integer form), the pricing and closing of a sale of its
+''' product (036), and the sale of a reservation of it through the DTA driver (the kiosk's part).
 ''' </summary>
 Public Class GACDTATests
-    Implements IDisposable
+    Implements IDisposable, IClassFixture(Of GACDTATests.DTAServer)
+
+    ''' <summary>The stand-in of the DTA services, started for the tests unless it runs already, and stopped after them.</summary>
+    Public Class DTAServer
+        Implements IDisposable
+
+        Private ReadOnly Server As Diagnostics.Process
+
+        Public Sub New()
+            Using c As New Net.Sockets.TcpClient
+                Try
+                    c.Connect("127.0.0.1", 8090)
+                    Return
+                Catch ex As Net.Sockets.SocketException
+                End Try
+            End Using
+            Dim info As New Diagnostics.ProcessStartInfo("mono", "bin/xsp4.exe --address 127.0.0.1 --port 8090 --root stubs/TorvozoDTAServices/web --nonstop")
+            info.WorkingDirectory = IO.Path.GetDirectoryName(IO.Path.GetFullPath(Environment.GetEnvironmentVariable("G7PATH")))
+            info.UseShellExecute = False
+            info.RedirectStandardOutput = True
+            info.RedirectStandardError = True
+            Server = Diagnostics.Process.Start(info)
+            Server.StandardOutput.ReadLine()
+            Server.BeginErrorReadLine()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            If Server IsNot Nothing AndAlso Not Server.HasExited Then Server.Kill()
+        End Sub
+    End Class
 
     Private Const CatalogId As String = "T9CAT"
     Private Const Company As String = "9"
     Private ReadOnly Data As New GMDB
-    Private Shared Server As Diagnostics.Process
 
-    Public Sub New()
+    Public Sub New(ByVal Server As DTAServer)
         Assert.True(Data.Init("GData"), "DSN GData: run db/setup")
-        StartServer()
         CleanUp()
         Exec("INSERT INTO Company (Code, Name, Valid) VALUES ('9', 'Test company', 1)")
         ' The presentation (sort order) of the categories that the import keeps up to date.
@@ -57,25 +84,6 @@ Public Class GACDTATests
 
     Private Sub Exec(ByVal Sql As String)
         Assert.True(Data.ExecuteQuery(Sql), Sql)
-    End Sub
-
-    Private Shared Sub StartServer()
-        If Server IsNot Nothing Then Return
-        Using c As New Net.Sockets.TcpClient
-            Try
-                c.Connect("127.0.0.1", 8090)
-                Return
-            Catch ex As Net.Sockets.SocketException
-            End Try
-        End Using
-        Dim root As String = IO.Path.GetDirectoryName(IO.Path.GetFullPath(Environment.GetEnvironmentVariable("G7PATH")))
-        Dim info As New Diagnostics.ProcessStartInfo("mono", "bin/xsp4.exe --address 127.0.0.1 --port 8090 --root stubs/TorvozoDTAServices/web --nonstop")
-        info.WorkingDirectory = root
-        info.UseShellExecute = False
-        info.RedirectStandardOutput = True
-        Server = Diagnostics.Process.Start(info)
-        Server.StandardOutput.ReadLine()
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If Not Server.HasExited Then Server.Kill()
     End Sub
 
     Private Shared Function Text(ByVal s As String) As LocalizedText()

@@ -105,6 +105,8 @@ Public Class GMDBTests
         ' A query written in the Access dialect still runs here, the literal read as that date.
         Assert.True(MDB.ExecuteQuery("INSERT INTO Note VALUES ('#1', " & d.DateTimeVBtoSQL(GDeclaration.EDBDriverType.EDBDriverTypeAccess) & ")"))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM Note WHERE Txt = '#1' AND Created > #03/05/2024 14:07:08# AND Created < #03/06/2024#"))
+        Assert.True(MDB.ExecuteQuery("DELETE * FROM Note WHERE Txt = '#1'"))
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM Note"))
     End Sub
 
     <Fact>

@@ -21,15 +21,16 @@ Public Class ControlTests
         Dim changes As Integer
         AddHandler msk.Change, Sub(s, e) changes += 1
         msk.Mask = "##:##"
-        Assert.Equal("  :  ", msk.Text)
+        ' Without PromptInclude the free places are left out of Text.
+        Assert.Equal(":", msk.Text)
         msk.Type("1x2")
-        Assert.Equal("12:  ", msk.Text)
+        Assert.Equal("12:", msk.Text)
         msk.Type("30")
         Assert.Equal("12:30", msk.Text)
         Assert.True(changes >= 4)
         ' Back frees the last digit, and the literal is skipped on the way.
         msk.Type(ChrW(Keys.Back))
-        Assert.Equal("12:3 ", msk.Text)
+        Assert.Equal("12:3", msk.Text)
     End Sub
 
     <Fact>
@@ -39,12 +40,12 @@ Public Class ControlTests
         msk.Text = "12052020"
         Assert.Equal("12/05/2020", msk.Text)
         msk.Text = "1/2"
-        Assert.Equal("12/  /    ", msk.Text)
+        Assert.Equal("12//", msk.Text)
         Dim code As New TypedMask
         code.UpperLower = False
         code.Mask = "AAAAA"
         code.Type("ab-c")
-        Assert.Equal("ABC  ", code.Text)
+        Assert.Equal("ABC", code.Text)
     End Sub
 
     <Fact>

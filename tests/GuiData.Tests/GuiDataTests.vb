@@ -1,50 +1,76 @@
 ''' <summary>
 ''' The back-office program on the suite's database (GData), as its user drives it: the login,
-''' then the main window and the forms of two master-data families. Run under xvfb-run.
+''' then the main window and the lists and editors of the master-data families. Run under xvfb-run.
 ''' </summary>
 Public Class GuiDataTests
-    ' Message boxes and error windows are closed (answering Yes or OK) and their text kept, so a
-    ' test never waits for a click.
-    Private ReadOnly boxes As New List(Of String)
-    Private ReadOnly watchdog As New Timer With {.Interval = 200}
-    Private Shared started As Boolean
+    Implements IClassFixture(Of GuiDataTests.Rights), IDisposable
 
-    ' The rights the company's administrator needs here: to log in, to change units and support
-    ' types (given to company 01 as the company editor gives them).
-    Private Shared ReadOnly Rights() As String = {"SGeneralData", "SGDUnitUpd", "SGDSupportTypeUpd"}
+    ''' <summary>
+    ''' Starts the program's UI once and gives company 01 the rights its administrator needs here
+    ''' (as the company editor gives them), removing them again when the tests are done.
+    ''' </summary>
+    Public Class Rights
+        Implements IDisposable
+        Private Shared ReadOnly Codes() As String = {"SGeneralData", "SGDUnitUpd", "SGDSupportTypeUpd", "SGDProductTypeUpd", "SGDCashDeskUpd", "SGDPrintingFormatUpd", "SGDActivityCalendarUpd", "SGDTicketUpd", "SGDPriceGroupUpd", "SGDTaxUpd", "SGDProfileUpd", "SGDCashDeskModelUpd"}
+        Private ReadOnly MDB As New GBasic.GMDB
 
-    Public Sub New()
-        If Not started Then
-            started = True
+        Public Sub New()
             GGlobal.UI = New GGUIData()
             Assert.True(GGlobal.UI.Init())
             ' An editor that closes leaves the main window as it is (no list comes back).
             GGlobal.UI.ReturnList = False
-            Dim MDB As New GBasic.GMDB
             Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
-            ' Company 01 reads its own configuration, as the company's creation links it.
-            Assert.True(MDB.ExecuteQuery("DELETE FROM CompanyLink WHERE CompanyCode='01' AND SupplierCompany_Code='01'"))
-            Assert.True(MDB.ExecuteQuery("INSERT INTO CompanyLink (CompanyCode, SupplierCompany_Code, UseConfigData, UseExploitationData) VALUES ('01', '01', 1, 1)"))
-            For Each Right As String In Rights
-                Assert.True(MDB.ExecuteQuery("DELETE FROM CompanyService WHERE Company_Code='01' AND Service_Code=?", Right))
-                Assert.True(MDB.ExecuteQuery("DELETE FROM Service WHERE Code=?", Right))
+            Dispose()
+            For Each Right As String In Codes
                 Assert.True(MDB.ExecuteQuery("INSERT INTO Service (Code, Flag, Label) VALUES (?, '00000000000000000000000000000000', '')", Right))
                 Assert.True(MDB.ExecuteQuery("INSERT INTO CompanyService (Company_Code, Service_Code) VALUES ('01', ?)", Right))
             Next
-        End If
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            For Each Right As String In Codes
+                MDB.ExecuteQuery("DELETE FROM CompanyService WHERE Company_Code='01' AND Service_Code=?", Right)
+                MDB.ExecuteQuery("DELETE FROM Service WHERE Code=?", Right)
+            Next
+        End Sub
+    End Class
+
+    ' Message boxes and error windows are closed (answering Yes or OK) and their text kept, so a
+    ' test never waits for a click.
+    Private ReadOnly boxes As New List(Of String)
+    Private ReadOnly watchdog As New Timer With {.Interval = 200}
+
+    Public Sub New(ByVal Started As Rights)
+        AddHandler Application.ThreadException, AddressOf KeepException
         AddHandler watchdog.Tick, AddressOf CloseBoxes
         watchdog.Start()
+    End Sub
+
+    ' The next test's boxes are its own, and so is its main window: one that a failed test left
+    ' disabled under a box, or holding its editors, would swallow the next test's clicks.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        watchdog.Dispose()
+        If GGlobal.mdiMainForm IsNot Nothing Then GGlobal.mdiMainForm.Dispose()
+        RemoveHandler Application.ThreadException, AddressOf KeepException
+    End Sub
+
+    Private Sub KeepException(ByVal sender As Object, ByVal e As System.Threading.ThreadExceptionEventArgs)
+        boxes.Add(e.Exception.ToString())
     End Sub
 
     Private Sub CloseBoxes(ByVal sender As Object, ByVal e As EventArgs)
         For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If frm.Modal AndAlso Not TypeOf frm Is frmConnect Then
-                boxes.Add(frm.Text & ": " & String.Join(" ", frm.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                boxes.Add(frm.Text & ": " & Texts(frm))
                 Dim yes As Button = frm.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes OrElse b.DialogResult = DialogResult.OK OrElse {"Yes", "OK"}.Contains(b.Text.Replace("&", "")))
                 If yes IsNot Nothing Then yes.PerformClick() Else frm.Close()
             End If
         Next
     End Sub
+
+    Private Shared Function Texts(ByVal Parent As Control) As String
+        Return String.Join(" ", Parent.Controls.Cast(Of Control)().Select(Function(c) c.Text & " " & Texts(c)))
+    End Function
 
     Private Shared Sub Login(ByVal Password As String, ByRef f As frmConnect)
         f.GComboExp.BoundText = "01"
@@ -73,6 +99,15 @@ Public Class GuiDataTests
         Dim Row As Integer = Rows.First(Function(i) Trim(Grid.Columns(0).CellText(i)) = Code)
         Grid.SelectedRows.Clear()
         Grid.Bookmark = Row
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Types Text into the cell as a user does: the grid checks and takes it when the edit ends.</summary>
+    Private Shared Sub TypeInCell(ByVal Grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid, ByVal Col As Integer, ByVal Row As Integer, ByVal Text As String)
+        Grid.CurrentCell = Grid(Col, Row)
+        Grid.BeginEdit(True)
+        Grid.EditingControl.Text = Text
+        Grid.EndEdit()
         Application.DoEvents()
     End Sub
 
@@ -183,5 +218,510 @@ Public Class GuiDataTests
         Application.DoEvents()
         Assert.Null(GData.GSupportType.Find("01", "TS1"))
         List.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AProductTypeIsCreatedEditedAndDeletedThroughItsEditorAndList()
+        StartMainWindow()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Dim Code As New GBasic.GBString("Z")
+        Dim Company As New GBasic.GBString("01")
+        Dim ProductType As New GData.GProductType
+        If GD.FindProductType(Company, Code, ProductType) Then Assert.True(ProductType.Delete(True))
+
+        Dim Editor As New mdiProductType
+        Editor.Create = True
+        Editor.Show()
+        Application.DoEvents()
+        Editor.mskCode.Text = "Z"
+        Editor.mskLabel.Text = "Test type"
+        Editor.cmdOK.PerformClick()
+        Application.DoEvents()
+        Assert.Empty(boxes)
+        Assert.True(GD.FindProductType(Company, Code, ProductType))
+        Assert.Equal("Test type", ProductType.Label.Value)
+
+        ' The list opens the row in its editor, which saves the new label.
+        Dim List As New frmProductTypeList
+        List.Show()
+        Application.DoEvents()
+        SelectRow(List.TDBGrid1, "Z")
+        List.cmdOpen.PerformClick()
+        Application.DoEvents()
+        Editor = GGlobal.mdiMainForm.MDIs.OfType(Of mdiProductType)().Single(Function(m) m.ProductTypeCode.Value = "Z")
+        Editor.mskLabel.Text = "Test type 2"
+        Editor.cmdOK.PerformClick()
+        Application.DoEvents()
+        ProductType = New GData.GProductType
+        Assert.True(GD.FindProductType(Company, Code, ProductType))
+        Assert.Equal("Test type 2", ProductType.Label.Value)
+
+        List = New frmProductTypeList
+        List.Show()
+        Application.DoEvents()
+        SelectRow(List.TDBGrid1, "Z")
+        List.cmdDelete.PerformClick()
+        Application.DoEvents()
+        Assert.False(GD.FindProductType(Company, Code, New GData.GProductType))
+        List.Close()
+    End Sub
+
+    ''' <summary>
+    ''' A cash desk is made from its list's New, opened from the list, and a change on a mask (the
+    ''' label) and on a check box (keep permission data) reaches the saved row; the list deletes it.
+    ''' </summary>
+    <Fact>
+    Public Sub ACashDeskIsCreatedEditedAndDeletedThroughItsListAndEditor()
+        StartMainWindow()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Dim Company As New GBasic.GBString("01")
+        Dim Code As New GBasic.GBString("91")
+        Dim MDB As New GBasic.GMDB
+        Assert.True(MDB.Init(GD.DSN))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO CashDeskType (Code, Label, IsSystem) VALUES ('1-AUX', 'Auxiliary', 1)"))
+        Try
+            Dim List As New frmCashDeskList
+            List.Show()
+            Application.DoEvents()
+            List.cmdNew.PerformClick()
+            Application.DoEvents()
+            Dim Editor As mdiCashDesk = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCashDesk)().Single()
+            Editor.mskCode.Text = "91"
+            Editor.mskLabel.Text = "Test desk"
+            Editor.mskLockKey.Text = "LK91"
+            Editor.GComboCDType.BoundText = "1-AUX"
+            Editor.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim CashDesk As New GData.GCashDesk
+            Assert.True(GD.FindCashDesk(Company, Code, CashDesk))
+            Assert.Equal("Test desk", CashDesk.Label.Value)
+            Assert.False(CashDesk.KeepPermissionData.Value)
+
+            List = New frmCashDeskList
+            List.Show()
+            Application.DoEvents()
+            SelectRow(List.TDBGrid1, "91")
+            List.cmdOpen.PerformClick()
+            Application.DoEvents()
+            Editor = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCashDesk)().Single()
+            Editor.mskLabel.Text = "Test desk 2"
+            Editor.chkKeepPermissionData.Checked = True
+            Editor.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.Empty(boxes)
+            CashDesk = New GData.GCashDesk
+            Assert.True(GD.FindCashDesk(Company, Code, CashDesk))
+            Assert.Equal("Test desk 2", CashDesk.Label.Value)
+            Assert.True(CashDesk.KeepPermissionData.Value)
+
+            List = New frmCashDeskList
+            List.Show()
+            Application.DoEvents()
+            SelectRow(List.TDBGrid1, "91")
+            List.cmdDelete.PerformClick()
+            Application.DoEvents()
+            Assert.False(GD.FindCashDesk(Company, Code, New GData.GCashDesk), String.Join(" | ", boxes))
+            List.Dispose()
+        Finally
+            MDB.ExecuteQuery("DELETE FROM CashDesk WHERE CompanyCode='01' AND Code='91'")
+            MDB.ExecuteQuery("DELETE FROM CashDeskType WHERE Code='1-AUX'")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Two print layouts opened together: the width typed in its mask and the OPOS usage (none
+    ''' chosen), each applied through its check box, reach both saved rows; the list deletes them.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintLayoutsEditedTogetherSaveTheCheckedFieldsAndAreDeletedFromTheirList()
+        StartMainWindow()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Dim Company As New GBasic.GBString("01")
+        Dim MDB As New GBasic.GMDB
+        Assert.True(MDB.Init(GD.DSN))
+        For Each Code As String In {"T1", "T2"}
+            Assert.True(MDB.ExecuteQuery("INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code, OPOSUsage) VALUES ('01', ?, 'Test layout', 50, 30, 0, 1)", Code))
+        Next
+        Try
+            Dim Editor As New mdiPrintingFormat
+            Editor.PrintingFormatCodes.Add(New GBasic.GCodeAndCompany("T1", "01"), "0")
+            Editor.PrintingFormatCodes.Add(New GBasic.GCodeAndCompany("T2", "01"), "1")
+            Editor.Show()
+            Application.DoEvents()
+            Assert.False(Editor.mskWidth.GEnabled)
+            Editor.chkWidth.CheckState = CheckState.Checked
+            Assert.True(Editor.mskWidth.GEnabled)
+            Editor.mskWidth.Text = "80"
+            Editor.chkOPOSUsage.CheckState = CheckState.Checked
+            Assert.True(Editor.GEcboOPOSUsage.Enabled)
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            For Each Code As String In {"T1", "T2"}
+                Dim Format As New GData.GPrintingFormat
+                Assert.True(GD.FindPrintingFormat(Company, New GBasic.GBString(Code), Format))
+                Assert.Equal(80, CInt(Format.XDim))
+                Assert.Equal(30, CInt(Format.YDim))
+                Assert.Equal(GData.GDeclaration.EOPOSUsage.ENone, CType(Format.OPOSUsage, GData.GDeclaration.EOPOSUsage))
+            Next
+
+            Dim List As New frmPrintingFormatList
+            List.Show()
+            Application.DoEvents()
+            For Each Code As String In {"T1", "T2"}
+                SelectRow(List.TDBGrid1, Code)
+                List.cmdDelete.PerformClick()
+                Application.DoEvents()
+                Assert.False(GD.FindPrintingFormat(Company, New GBasic.GBString(Code), New GData.GPrintingFormat), String.Join(" | ", boxes))
+            Next
+            List.Close()
+        Finally
+            MDB.ExecuteQuery("DELETE FROM PrintingFormat WHERE CompanyCode='01' AND Code IN ('T1', 'T2')")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' An activity calendar is made in the new-calendar dialog, which opens it in its editor; the
+    ''' editor saves the new label, the list opens it again by its code and deletes it.
+    ''' </summary>
+    <Fact>
+    Public Sub ACalendarIsCreatedEditedAndDeletedThroughItsForms()
+        StartMainWindow()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Dim Company As New GBasic.GBString("01")
+        Dim Code As New GBasic.GBString("TC")
+        Dim Activity As GData.GDeclaration.ECalendarType = GData.GDeclaration.ECalendarType.ECATActivity
+        Dim MDB As New GBasic.GMDB
+        Assert.True(MDB.Init(GD.DSN))
+        Try
+            Dim NewCalendar As New frmNewCalendar
+            NewCalendar.CalendarType = Activity
+            NewCalendar.Show()
+            Application.DoEvents()
+            NewCalendar.mskCode.Text = "TC"
+            NewCalendar.mskLabel.Text = "Test calendar"
+            NewCalendar.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim Calendar As New GData.GCalendar
+            Assert.True(GD.FindCalendar(Company, Code, Activity, Calendar))
+            Assert.Equal("Test calendar", Calendar.Label.Value)
+
+            Dim Editor As mdiCalendar = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCalendarAuto)().Single()
+            Editor.mskLabel.Text = "Test calendar 2"
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Calendar = New GData.GCalendar
+            Assert.True(GD.FindCalendar(Company, Code, Activity, Calendar))
+            Assert.Equal("Test calendar 2", Calendar.Label.Value)
+
+            frmCalendarList.CalendarType = Activity
+            Dim List As New frmCalendarList
+            List.Show()
+            Application.DoEvents()
+            SelectRow(List.TDBGrid1, "TC")
+            List.cmdOpen.PerformClick()
+            Application.DoEvents()
+            Editor = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCalendarAuto)().Single()
+            Assert.Equal("Test calendar 2", Editor.mskLabel.Text)
+            Editor.Close()
+            Application.DoEvents()
+
+            List = New frmCalendarList
+            List.Show()
+            Application.DoEvents()
+            SelectRow(List.TDBGrid1, "TC")
+            List.cmdDelete.PerformClick()
+            Application.DoEvents()
+            Assert.False(GD.FindCalendar(Company, Code, Activity, New GData.GCalendar), String.Join(" | ", boxes))
+            List.Close()
+        Finally
+            MDB.ExecuteQuery("DELETE FROM PeriodType WHERE CompanyCode='01' AND Calendar_Code='TC'")
+            MDB.ExecuteQuery("DELETE FROM Calendar WHERE CompanyCode='01' AND Code='TC'")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A ticket is made from a product type, a customer type and a unit in the new-ticket dialog,
+    ''' which opens it in the ticket editor; the editor saves the new label and the list deletes it.
+    ''' </summary>
+    <Fact>
+    Public Sub ATicketIsCreatedEditedAndDeletedThroughItsForms()
+        StartMainWindow()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Dim Company As New GBasic.GBString("01")
+        Dim MDB As New GBasic.GMDB
+        Assert.True(MDB.Init(GD.DSN))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO ProductType (CompanyCode, Code, Label) VALUES ('01', 'P', 'Day')"))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO CustomerType (CompanyCode, Code, Label) VALUES ('01', 'C', 'Adult')"))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO Unit (CompanyCode, Code, Label) VALUES ('01', 'U', 'Pass')"))
+        ' A new ticket takes the tax EXO (exempt), which its editor requires.
+        Assert.True(MDB.ExecuteQuery("INSERT INTO Tax (CompanyCode, Code, Label) VALUES ('01', 'EXO', 'Exempt')"))
+        Try
+            Dim NewTicket As New frmNewTicket
+            NewTicket.Show()
+            Application.DoEvents()
+            Assert.True(NewTicket.GComboProduct.SelectItemByCodeAndSuffix("P", "01"))
+            Assert.True(NewTicket.GComboCustomer.SelectItemByCodeAndSuffix("C", "01"))
+            Assert.True(NewTicket.GComboUnit.SelectItemByCodeAndSuffix("U", "01"))
+            NewTicket.mskMinUnit.Text = "2"
+            NewTicket.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim Ticket As New GData.GTicket
+            Assert.True(GD.FindTicket(Company, New GBasic.GBString("PCU"), 2, Ticket))
+            Assert.Equal("Day Adult Pass", Ticket.Label.Value)
+
+            Dim Editor As mdiTicket = GGlobal.mdiMainForm.MDIs.OfType(Of mdiTicket)().Single()
+            Editor.mskLabel.Text = "Day pass"
+            ' Its validity is not counted from the sale (no duration asked).
+            Editor.cmbCalculMode.SelectedIndex = GData.GDeclaration.EValidityDateMode.EVDMNone
+            Assert.True(Editor.cmdOk.Enabled)
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Ticket = New GData.GTicket
+            Assert.True(GD.FindTicket(Company, New GBasic.GBString("PCU"), 2, Ticket))
+            Assert.Equal("Day pass", Ticket.Label.Value)
+            Assert.Equal(GData.GDeclaration.EValidityDateMode.EVDMNone, Ticket.ValidityDateType)
+
+            Dim List As New frmTicketList
+            List.Show()
+            Application.DoEvents()
+            SelectRow(List.TDBGrid1, "PCU")
+            List.cmdDelete.PerformClick()
+            Application.DoEvents()
+            Assert.False(GD.FindTicket(Company, New GBasic.GBString("PCU"), 2, New GData.GTicket), String.Join(" | ", boxes))
+            List.Close()
+        Finally
+            MDB.ExecuteQuery("DELETE FROM Ticket WHERE CompanyCode='01' AND Code='PCU'")
+            MDB.ExecuteQuery("DELETE FROM ParamTicket WHERE Ticket_CompanyCode='01' AND Ticket_Code='PCU'")
+            MDB.ExecuteQuery("DELETE FROM ProductType WHERE CompanyCode='01' AND Code='P'")
+            MDB.ExecuteQuery("DELETE FROM CustomerType WHERE CompanyCode='01' AND Code='C'")
+            MDB.ExecuteQuery("DELETE FROM Unit WHERE CompanyCode='01' AND Code='U'")
+            MDB.ExecuteQuery("DELETE FROM Tax WHERE CompanyCode='01' AND Code='EXO'")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A price group is made on a price calendar in its dialog, which opens it in its editor; a
+    ''' price typed in the grid (ticket by period type) is saved, and the list deletes the group.
+    ''' </summary>
+    <Fact>
+    Public Sub APriceGroupAndItsPriceAreCreatedEditedAndDeletedThroughTheirForms()
+        StartMainWindow()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Dim Company As New GBasic.GBString("01")
+        Dim Code As New GBasic.GBString("PG")
+        Dim MDB As New GBasic.GMDB
+        Assert.True(MDB.Init(GD.DSN))
+        Dim Price As Integer = GData.GDeclaration.ECalendarType.ECATPrice
+        Assert.True(MDB.ExecuteQuery("INSERT INTO Calendar (CompanyCode, Code, Label, Type) VALUES ('01', 'PC', 'Prices', ?)", Price))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO PeriodType (CompanyCode, Calendar_Code, Calendar_Type, Code, Label) VALUES ('01', 'PC', ?, 'HS', 'High season')", Price))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('01', 'TK', 1, 1, 'Day pass')"))
+        Try
+            Dim NewGroup As New frmNewPriceGroupDescribed
+            NewGroup.Show()
+            Application.DoEvents()
+            NewGroup.mskCode.Text = "PG"
+            NewGroup.mskLabel.Text = "Public"
+            Assert.True(NewGroup.GComboCalendar.SelectItemByCodeAndSuffix("PC", "01"))
+            NewGroup.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim Group As New GData.GPriceGroup
+            Assert.True(GD.FindPriceGroup(Company, Code, Group))
+            Assert.Equal("PC", Group.Calendar_Code.Value)
+
+            Dim Editor As mdiPriceGroupDescribed = GGlobal.mdiMainForm.MDIs.OfType(Of mdiPriceGroupDescribed)().Single()
+            Editor.List.Bookmark = 0
+            Editor.List(2, 0).Value = "12.5"
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim RS As GBasic.GMDBResultSet = Nothing
+            Dim Rows As Integer
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Price FROM Price WHERE CompanyCode='01' AND PriceGroup_Code='PG' AND Ticket_Code='TK' AND PeriodType_Code='HS'", RS, Rows))
+            Assert.Equal(1, Rows)
+            Assert.Equal(12.5, CDbl(RS.rdoColumns("Price").Value))
+            RS.Close()
+
+            Dim List As New frmPriceGroupList
+            List.Show()
+            Application.DoEvents()
+            SelectRow(List.TDBGrid1, "PG")
+            List.cmdDelete.PerformClick()
+            Application.DoEvents()
+            Assert.False(GD.FindPriceGroup(Company, Code, New GData.GPriceGroup), String.Join(" | ", boxes))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Price FROM Price WHERE CompanyCode='01' AND PriceGroup_Code='PG'", RS, Rows))
+            Assert.Equal(0, Rows)
+            List.Close()
+        Finally
+            MDB.ExecuteQuery("DELETE FROM Price WHERE CompanyCode='01' AND PriceGroup_Code='PG'")
+            MDB.ExecuteQuery("DELETE FROM PriceGroup WHERE CompanyCode='01' AND Code='PG'")
+            MDB.ExecuteQuery("DELETE FROM Ticket WHERE CompanyCode='01' AND Code='TK'")
+            MDB.ExecuteQuery("DELETE FROM PeriodType WHERE CompanyCode='01' AND Calendar_Code='PC'")
+            MDB.ExecuteQuery("DELETE FROM Calendar WHERE CompanyCode='01' AND Code='PC'")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A tax is made from its list's New with one rate period, its rate is changed in the period
+    ''' grid when it is opened again from the list, and the list deletes it with its periods.
+    ''' </summary>
+    <Fact>
+    Public Sub ATaxAndItsRateAreCreatedEditedAndDeletedThroughItsListAndEditor()
+        StartMainWindow()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Dim Company As New GBasic.GBString("01")
+        Dim Code As New GBasic.GBString("VAT20")
+        Dim MDB As New GBasic.GMDB
+        Assert.True(MDB.Init(GD.DSN))
+        Try
+            Dim List As New frmTaxList
+            List.Show()
+            Application.DoEvents()
+            List.cmdNew.PerformClick()
+            Application.DoEvents()
+            Dim Editor As mdiTax = GGlobal.mdiMainForm.MDIs.OfType(Of mdiTax)().Single()
+            Editor.mskCode.Text = "VAT20"
+            Editor.mskLabel.Text = "Standard rate"
+            Editor.cmdNew.PerformClick()
+            TypeInCell(Editor.List, 1, 0, "20")
+            Editor.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim Tax As New GData.GTax
+            Assert.True(GD.FindTax(Company, Code, Tax))
+            Assert.Equal("Standard rate", Tax.Label.Value)
+            Dim RS As GBasic.GMDBResultSet = Nothing
+            Dim Rows As Integer
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Rate FROM TaxPeriod WHERE CompanyCode='01' AND Tax_Code='VAT20'", RS, Rows))
+            Assert.Equal(1, Rows)
+            Assert.Equal(20.0, CDbl(RS.rdoColumns("Rate").Value))
+            RS.Close()
+
+            List = New frmTaxList
+            List.Show()
+            Application.DoEvents()
+            SelectRow(List.TDBGrid1, "VAT20")
+            List.cmdOpen.PerformClick()
+            Application.DoEvents()
+            Editor = GGlobal.mdiMainForm.MDIs.OfType(Of mdiTax)().Single()
+            Assert.Equal("Standard rate", Editor.mskLabel.Text)
+            TypeInCell(Editor.List, 1, 0, "19.6")
+            Editor.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Rate FROM TaxPeriod WHERE CompanyCode='01' AND Tax_Code='VAT20'", RS, Rows))
+            Assert.Equal(1, Rows)
+            Assert.Equal(19.6, CDbl(RS.rdoColumns("Rate").Value))
+            RS.Close()
+
+            List = New frmTaxList
+            List.Show()
+            Application.DoEvents()
+            SelectRow(List.TDBGrid1, "VAT20")
+            List.cmdDelete.PerformClick()
+            Application.DoEvents()
+            Assert.False(GD.FindTax(Company, Code, New GData.GTax), String.Join(" | ", boxes))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Rate FROM TaxPeriod WHERE CompanyCode='01' AND Tax_Code='VAT20'", RS, Rows))
+            Assert.Equal(0, Rows)
+            List.Close()
+        Finally
+            MDB.ExecuteQuery("DELETE FROM TaxPeriod WHERE CompanyCode='01' AND Tax_Code='VAT20'")
+            MDB.ExecuteQuery("DELETE FROM Tax WHERE CompanyCode='01' AND Code='VAT20'")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A profile of rights is made in its dialog with every right the company has, opened in its
+    ''' editor, which saves the new label and keeps the rights (profiles are not deleted here).
+    ''' </summary>
+    <Fact>
+    Public Sub AProfileIsCreatedWithTheCompanyRightsAndEditedThroughItsForms()
+        StartMainWindow()
+        Dim MDB As New GBasic.GMDB
+        Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
+        Dim RS As GBasic.GMDBResultSet = Nothing
+        Dim Rows, CompanyRights As Integer
+        Assert.True(MDB.ExecuteQueryWithResult("SELECT Service_Code FROM CompanyService WHERE Company_Code='01'", RS, CompanyRights))
+        Try
+            Dim NewProfile As New frmNewProfile
+            NewProfile.Show()
+            Application.DoEvents()
+            NewProfile.mskCode.Text = "CASH1"
+            NewProfile.mskLabel.Text = "Cashiers"
+            NewProfile.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Service_Code FROM ProfileService WHERE Profile_CompanyCode='01' AND Profile_Code='CASH1'", RS, Rows))
+            Assert.Equal(CompanyRights, Rows)
+
+            Dim Editor As mdiProfile = GGlobal.mdiMainForm.MDIs.OfType(Of mdiProfile)().Single()
+            Assert.Equal("Cashiers", Editor.mskLabel.Text)
+            Editor.mskLabel.Text = "Cash desk staff"
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Label FROM Profile WHERE CompanyCode='01' AND Code='CASH1'", RS, Rows))
+            Assert.Equal(1, Rows)
+            Assert.Equal("Cash desk staff", CStr(RS.rdoColumns("Label").Value))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Service_Code FROM ProfileService WHERE Profile_CompanyCode='01' AND Profile_Code='CASH1'", RS, Rows))
+            Assert.Equal(CompanyRights, Rows)
+        Finally
+            MDB.ExecuteQuery("DELETE FROM ProfileService WHERE Profile_CompanyCode='01' AND Profile_Code='CASH1'")
+            MDB.ExecuteQuery("DELETE FROM Profile WHERE CompanyCode='01' AND Code='CASH1'")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A cash desk model is made in its dialog (linked to the company), opened in its editor,
+    ''' which saves the new label, and deleted from its list.
+    ''' </summary>
+    <Fact>
+    Public Sub ACashDeskModelIsCreatedEditedAndDeletedThroughItsForms()
+        StartMainWindow()
+        Dim MDB As New GBasic.GMDB
+        Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
+        Dim RS As GBasic.GMDBResultSet = Nothing
+        Dim Rows As Integer
+        Try
+            Dim NewModel As New frmNewCashDeskModel
+            NewModel.Show()
+            Application.DoEvents()
+            NewModel.mskCode.Text = "SHOP1"
+            NewModel.mskLabel.Text = "Shop"
+            NewModel.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Label FROM CashDeskModel WHERE CompanyCode='01' AND Code='SHOP1'", RS, Rows))
+            Assert.Equal(1, Rows)
+
+            Dim Editor As mdiCashDeskModel = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCashDeskModel)().Single()
+            Editor.mskLabel.Text = "Shop 2"
+            Editor.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Label FROM CashDeskModel WHERE CompanyCode='01' AND Code='SHOP1'", RS, Rows))
+            Assert.Equal("Shop 2", CStr(RS.rdoColumns("Label").Value))
+
+            Dim List As New frmCashDeskModelList
+            List.Show()
+            Application.DoEvents()
+            SelectRow(List.TDBGrid1, "SHOP1")
+            List.cmdDelete.PerformClick()
+            Application.DoEvents()
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Label FROM CashDeskModel WHERE CompanyCode='01' AND Code='SHOP1'", RS, Rows))
+            Assert.True(Rows = 0, String.Join(" | ", boxes))
+            List.Close()
+        Finally
+            For Each Table As String In {"CashDeskModelCompany", "CashDeskModelContractCustomer", "CashDeskModelGroup", "CashDeskModelPaper", "CashDeskModelPriceGroup"}
+                MDB.ExecuteQuery("DELETE FROM " & Table & " WHERE CashDeskModel_Code='SHOP1'")
+            Next
+            MDB.ExecuteQuery("DELETE FROM CashDeskModel WHERE CompanyCode='01' AND Code='SHOP1'")
+        End Try
     End Sub
 End Class
