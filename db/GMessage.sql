@@ -44,3 +44,13 @@ INSERT INTO Message VALUES ('GMBririRix', 52, 1, 'English', 'LastEndDatePlusOne'
 'None'), ('GMBririRix', 55, 1, 'English', 'RefInfoLabel'), ('GMBririRix', 55, 2, 'English', 'ColExpComment'), 
 ('GMBririRix', 57, 0, 'English', 'None'), ('GMBririRix', 57, 1, 'English', 'Batch'), ('GMBririRix', 57, 2, 
 'English', 'Export'), ('GMBririRix', 57, 3, 'English', 'TableExp'), ('GMBririRix', 57, 4, 'English', 'Line');
+-- The round rules that the currency editor's two combos offer (domain 57 of GMGUIData: GBasic's
+-- ERoundDoubleMode), labelled by their names.
+INSERT INTO Message VALUES ('GMGUIData', 57, 0, 'English', 'Ignore'), ('GMGUIData', 57, 1, 'English', 'Nearest'),
+  ('GMGUIData', 57, 2, 'English', 'Lowest'), ('GMGUIData', 57, 3, 'English', 'Highest');
+-- The contract types that the contract customer editor's combo offers (domain 60 of GMGData: GData's
+-- EContractCUType), labelled by their names.
+INSERT INTO Message VALUES ('GMGData', 60, 0, 'English', 'None'), ('GMGData', 60, 1, 'English', 'Contract'), ('GMGData', 60, 2, 'English', 'BlockContract'), ('GMGData', 60, 4, 'English', 'BedContract'), ('GMGData', 60, 5, 'English', 'BedDayContract'), ('GMGData', 60, 6, 'English', 'ReservationContract'), ('GMGData', 60, 7, 'English', 'CommContract'), ('GMGData', 60, 8, 'English', 'RideContract'), ('GMGData', 60, 9, 'English', 'GreenCardContract'), ('GMGData', 60, 10, 'English', 'Campaign'), ('GMGData', 60, 11, 'English', 'GroupInvoice'), ('GMGData', 60, 12, 'English', 'LeaseContract');
+-- The delivery note formats (domain 246 of GMGUIData: 0 the big note, 1 the small one) and modes (domain 253:
+-- the contract customer editor's EDeliveryNoteMode) that the contract customer editor offers, labelled by their names.
+INSERT INTO Message VALUES ('GMGUIData', 246, 0, 'English', 'Big'), ('GMGUIData', 246, 1, 'English', 'Small'), ('GMGUIData', 253, 0, 'English', 'None'), ('GMGUIData', 253, 1, 'English', 'Paper'), ('GMGUIData', 253, 2, 'English', 'EMail');

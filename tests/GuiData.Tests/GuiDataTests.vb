@@ -11,7 +11,7 @@ Public Class GuiDataTests
     ''' </summary>
     Public Class Rights
         Implements IDisposable
-        Private Shared ReadOnly Codes() As String = {"SGeneralData", "SGDUnitUpd", "SGDSupportTypeUpd", "SGDProductTypeUpd", "SGDCashDeskUpd", "SGDPrintingFormatUpd", "SGDActivityCalendarUpd", "SGDTicketUpd", "SGDPriceGroupUpd", "SGDTaxUpd", "SGDProfileUpd", "SGDCashDeskModelUpd"}
+        Private Shared ReadOnly Codes() As String = {"SGeneralData", "SGDUnitUpd", "SGDSupportTypeUpd", "SGDProductTypeUpd", "SGDCashDeskUpd", "SGDPrintingFormatUpd", "SGDActivityCalendarUpd", "SGDTicketUpd", "SGDPriceGroupUpd", "SGDTaxUpd", "SGDProfileUpd", "SGDCashDeskModelUpd", "SGDCurrencyUpd", "SGDContractCustomerUpd"}
         Private ReadOnly MDB As New GBasic.GMDB
 
         Public Sub New()
@@ -722,6 +722,136 @@ Public Class GuiDataTests
                 MDB.ExecuteQuery("DELETE FROM " & Table & " WHERE CashDeskModel_Code='SHOP1'")
             Next
             MDB.ExecuteQuery("DELETE FROM CashDeskModel WHERE CompanyCode='01' AND Code='SHOP1'")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ACurrencyIsCreatedEditedAndDeletedThroughItsForms()
+        StartMainWindow()
+        ' The round rule combos list the catalogue's texts in the session's language.
+        Dim GB As GBasic.GGBasic = UpgradeSupport.GBasicGBGlobal_definst.GB
+        Dim Language As String = GB.Language
+        GB.Language = "English"
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Dim Company As New GBasic.GBString("01")
+        Dim Code As New GBasic.GBString("99901")
+        Dim Found As New GData.GCurrency
+        Try
+            Dim Editor As New mdiCurrency
+            Editor.Create = True
+            Editor.Show()
+            Application.DoEvents()
+            Assert.Equal(4, Editor.GEComboRound.Items.Count)
+            Editor.mskCode.Text = "99901"
+            Editor.mskLabel.Text = "Test currency"
+            Editor.mskCodeAlpha.Text = "TQZ"
+            Editor.mskFormat.Text = "#,##0.00"
+            Editor.mskCashPrecision.Text = "0.05"
+            Editor.GEComboRound.BoundText = CStr(GBasic.GDeclaration.ERoundDoubleMode.ERDMNearest)
+            Editor.GECmbCashRoundRule.BoundText = CStr(GBasic.GDeclaration.ERoundDoubleMode.ERDMLowest)
+            Assert.True(Editor.cmdOK.Enabled)
+            Editor.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.True(GD.FindCurrency(Company, Code, Found), GD.Error.ToString())
+            Assert.Equal("Test currency", Found.Label.Value)
+            Assert.Equal(0.05, Found.CashPrecision.Value)
+            Assert.Equal(GBasic.GDeclaration.ERoundDoubleMode.ERDMNearest, Found.BusinessRoundRule)
+            Assert.Equal(GBasic.GDeclaration.ERoundDoubleMode.ERDMLowest, Found.CashRoundRule)
+
+            Editor = New mdiCurrency
+            Editor.CurrencyCodes.Code = "99901"
+            Editor.CurrencyCodes.CompanyCode = "01"
+            Editor.Show()
+            Application.DoEvents()
+            Assert.Equal("Test currency", Editor.mskLabel.Text)
+            Assert.Equal(CStr(GBasic.GDeclaration.ERoundDoubleMode.ERDMNearest), Editor.GEComboRound.BoundText)
+            Editor.mskLabel.Text = "Test currency 2"
+            Editor.GEComboRound.BoundText = CStr(GBasic.GDeclaration.ERoundDoubleMode.ERDMHighest)
+            Editor.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Found = New GData.GCurrency
+            Assert.True(GD.FindCurrency(Company, Code, Found))
+            Assert.Equal("Test currency 2", Found.Label.Value)
+            Assert.Equal(GBasic.GDeclaration.ERoundDoubleMode.ERDMHighest, Found.BusinessRoundRule)
+
+            Dim List As New frmCurrencyList
+            List.Show()
+            Application.DoEvents()
+            SelectRow(List.TDBGrid1, "99901")
+            Assert.True(List.cmdDelete.Enabled)
+            List.cmdDelete.PerformClick()
+            Application.DoEvents()
+            Assert.False(GD.FindCurrency(Company, Code, New GData.GCurrency), String.Join(" | ", boxes))
+            List.Close()
+        Finally
+            GB.Language = Language
+            Dim MDB As New GBasic.GMDB
+            Assert.True(MDB.Init(GD.DSN))
+            MDB.ExecuteQuery("DELETE FROM TCurrency WHERE CompanyCode='01' AND Code='99901'")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AContractCustomerIsCreatedEditedAndDeletedThroughItsForms()
+        StartMainWindow()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Dim Company As New GBasic.GBString("01")
+        Dim Code As New GBasic.GBString("TCC1")
+        Dim Found As New GData.GContractCustomer
+        ' The contract type combo lists the catalogue's texts in the session's language.
+        Dim GB As GBasic.GGBasic = UpgradeSupport.GBasicGBGlobal_definst.GB
+        Dim Language As String = GB.Language
+        GB.Language = "English"
+        Dim MDB As New GBasic.GMDB
+        Assert.True(MDB.Init(GD.DSN))
+        ' The editor's combos list the company's system info lists (nationality, customer type,
+        ' date of payment and its type, billing period).
+        Dim Lists() As GData.GDeclaration.EInfoListType = {GData.GDeclaration.EInfoListType.ESysNationality, GData.GDeclaration.EInfoListType.ESysContractCustomerType, GData.GDeclaration.EInfoListType.ESysDateOfPayment, GData.GDeclaration.EInfoListType.ESysDateOfPaymentType, GData.GDeclaration.EInfoListType.ESysBillingPeriod}
+        For Each List As GData.GDeclaration.EInfoListType In Lists
+            Assert.True(MDB.ExecuteQuery("INSERT INTO InfoList (CompanyCode, Code, Label, Type) VALUES ('01', ?, '', ?)", "TIL" & CInt(List), CInt(List)))
+        Next
+        Try
+            ' Create: the new-customer dialog saves it and opens the customer's editor.
+            Dim NewCustomer As New frmNewContractCustomer
+            NewCustomer.Show()
+            Application.DoEvents()
+            NewCustomer.mskCode.Text = "TCC1"
+            NewCustomer.mskLabel.Text = "Test customer"
+            NewCustomer.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.True(GD.FindContractCustomer(Company, Code, Found), GD.Error.ToString())
+            Assert.Equal("Test customer", Found.Name.Value)
+
+            ' Edit: the editor saves the new name.
+            Dim Editor As mdiContractCustomer = GGlobal.mdiMainForm.MDIs.OfType(Of mdiContractCustomer)().Single()
+            Editor.mskLabel.Text = "Test customer 2"
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Found = New GData.GContractCustomer
+            Assert.True(GD.FindContractCustomer(Company, Code, Found))
+            Assert.Equal("Test customer 2", Found.Name.Value)
+
+            ' Delete: from the customer list, once listed.
+            Dim List As New frmContractCustomerList
+            List.Show()
+            Application.DoEvents()
+            List.cmdList.PerformClick()
+            Application.DoEvents()
+            SelectRow(List.TDBGrid1, "TCC1")
+            Assert.True(List.cmdDelete.Enabled)
+            List.cmdDelete.PerformClick()
+            Application.DoEvents()
+            Assert.False(GD.FindContractCustomer(Company, Code, New GData.GContractCustomer), String.Join(" | ", boxes))
+            List.Close()
+        Finally
+            GB.Language = Language
+            MDB.ExecuteQuery("DELETE FROM InfoList WHERE CompanyCode='01' AND Code LIKE 'TIL%'")
+            MDB.ExecuteQuery("DELETE FROM ContractCustomerGroup WHERE CompanyCode='01' AND ContractCustomer_Code='TCC1'")
+            MDB.ExecuteQuery("DELETE FROM ContractCustomer WHERE CompanyCode='01' AND Code='TCC1'")
         End Try
     End Sub
 End Class
