@@ -87,16 +87,55 @@ Public Class GCardService
         Return Nothing
     End Function
 
+    ''' <summary>
+    ''' The stored card becomes valid again, without cause. DallaBex holds no access control, so
+    ''' there is nothing to unlock there.
+    ''' </summary>
     Public Function UnblockCard(ByVal login As LoginView, ByVal b2cCustomer As ShortView, ByVal card As CardView, ByVal unlockAccessControl As Boolean) As ValidationView Implements ICardService.UnblockCard
-        Return Nothing
+        Dim badge As DallaBex.GBadgeHisto = FindBadge(b2cCustomer, card.Id)
+        If badge Is Nothing Then Return New ValidationView(False, card.Id)
+        badge.Valid.Value = True
+        badge.Cause_ListCode.Value = ""
+        badge.CauseDate.Value = GGlobal.UnknownDate
+        Dim ok As Boolean = badge.Update(True)
+        Return New ValidationView(ok, If(ok, String.Empty, GGlobal.GetExceptionString()))
     End Function
 
+    ''' <summary>
+    ''' Removes the stored card (DallaBex refuses a miles card whose owner defines the contract of
+    ''' the linked miles cards).
+    ''' </summary>
     Public Function DeleteCard(ByVal login As LoginView, ByVal b2cCustomer As ShortView, ByVal card As CardView) As ValidationView Implements ICardService.DeleteCard
-        Return Nothing
+        Dim badge As DallaBex.GBadgeHisto = FindBadge(b2cCustomer, card.Id)
+        If badge Is Nothing Then Return New ValidationView(False, card.Id)
+        Dim ok As Boolean = badge.Delete(True)
+        Return New ValidationView(ok, If(ok, String.Empty, GGlobal.GetExceptionString()))
     End Function
 
+    ''' <summary>
+    ''' Each action on the cards is a service of GData's customer management that the cashier's
+    ''' profile must allow: deleting, blocking (and unblocking), changing the loyalty contract or
+    ''' type, seeing the contract, else adding or opening a card (updating the customer).
+    ''' </summary>
     Public Function GetCardRight(ByVal login As LoginView, ByVal b2cCustomer As ShortView, ByVal card As CardView, ByVal [function] As CardFunctionEnum) As ValidationView Implements ICardService.GetCardRight
-        Return Nothing
+        Dim service As String
+        Select Case [function]
+            Case CardFunctionEnum.ActionDelete
+                service = "SCRMCMDeleteCard"
+            Case CardFunctionEnum.IsAllowedToBlock, CardFunctionEnum.IsAllowedToUnblock
+                service = "SCRMCMBlockCard"
+            Case CardFunctionEnum.IsAllowedToChangeContract, CardFunctionEnum.IsAllowedToChangeType
+                service = "SCRMCMUpdateLoyalty"
+            Case CardFunctionEnum.IsAllowedToViewTrsContract
+                service = "SCRMClientManagement"
+            Case Else
+                service = "SCRMCMUpdate"
+        End Select
+        Dim cashier As GData.GCashier = GData.GDataProxy.GetCashier(If(login Is Nothing, Nothing, login.UserId))
+        If cashier Is Nothing OrElse Not cashier.Allow(service) Then
+            Return New ValidationView(False, GGlobal.MyGBasic.Error.message.Message)
+        End If
+        Return New ValidationView(True)
     End Function
 
     ''' <summary>
@@ -105,6 +144,9 @@ Public Class GCardService
     Public Function GetListItem(ByVal login As LoginView, ByVal card As CardView, ByVal dataList As CardDataListEnum) As ShortView() Implements ICardService.GetListItem
         If dataList = CardDataListEnum.BlockingReasons Then
             Return GGlobal.GetInfoListItems(GGlobal.MyGGC.CConfig.ILCause_CompanyCode, GGlobal.MyGGC.CConfig.InfoListCause)
+        End If
+        If dataList = CardDataListEnum.Contracts OrElse dataList = CardDataListEnum.ContractForB2C Then
+            Return GetContracts(login)
         End If
         Return Nothing
     End Function
@@ -141,6 +183,20 @@ Public Class GCardService
             Return Nothing
         End If
         Return badge
+    End Function
+
+    ''' <summary>
+    ''' The contracts a card may carry: GData's contracts of the company (a card keeps the code).
+    ''' </summary>
+    Private Shared Function GetContracts(ByVal login As LoginView) As ShortView()
+        Dim contracts As GData.GCollectionGAbstractGContract = Nothing
+        Dim result As New List(Of ShortView)
+        If GGlobal.MyGData.FindAllContracts(New GBasic.GBString(login.CompanyId), contracts) Then
+            For Each contract As GData.GAbstractGContract In contracts
+                result.Add(New ShortView(contract.Code.Value.Trim(), contract.Code.Value.Trim(), contract.Label.Value.Trim()))
+            Next
+        End If
+        Return result.ToArray()
     End Function
 
     Private Shared Function ToView(ByVal badge As DallaBex.GBadgeHisto) As CardView

@@ -76,6 +76,56 @@ Public Class GFamilyService
         Return New ValidationView(ok, If(ok, String.Empty, GGlobal.GetExceptionString()))
     End Function
 
+    ' The text filters of each cashier's pad, by column (DallaBex's family pad takes * as joker).
+    Private ReadOnly _textFilters As New Dictionary(Of String, Dictionary(Of String, GBasic.GBString))
+
+    ''' <summary>
+    ''' Keeps the text filters given (an empty text lifts the filter of its column).
+    ''' </summary>
+    Public Overrides Function SetFilters(ByVal login As LoginView, ByVal filters As Torvozo.Services.FilterView()) As ValidationView
+        Dim textFilters As New Dictionary(Of String, GBasic.GBString)
+        If filters IsNot Nothing Then
+            For Each filter As Torvozo.Services.FilterView In filters
+                Dim text As String = TryCast(filter.Value, String)
+                If Not String.IsNullOrEmpty(text) Then textFilters(filter.Id) = New GBasic.GBString(text)
+            Next
+        End If
+        _textFilters(login.UserId) = textFilters
+        Return New ValidationView(True)
+    End Function
+
+    ''' <summary>
+    ''' The columns of DallaBex's family pad; the id is the key.
+    ''' </summary>
+    Public Overrides Function GetColumnsToDisplay() As Torvozo.Services.ColumnToDisplayView()
+        Return New Torvozo.Services.ColumnToDisplayView() { _
+            New Torvozo.Services.ColumnToDisplayView("Id", "Id", GetType(String), Nothing, True), _
+            New Torvozo.Services.ColumnToDisplayView("Name", "Name", GetType(String), Nothing, False), _
+            New Torvozo.Services.ColumnToDisplayView("FamilyHeadName", "FamilyHeadName", GetType(String), Nothing, False), _
+            New Torvozo.Services.ColumnToDisplayView("Code", "Code", GetType(String), Nothing, False), _
+            New Torvozo.Services.ColumnToDisplayView("ExternalRef", "ExternalRef", GetType(String), Nothing, False)}
+    End Function
+
+    ''' <summary>
+    ''' Pages of 50 families, as DallaBex's pad reads them; at least one.
+    ''' </summary>
+    Public Overrides Function GetPagesQuantity(ByVal login As LoginView) As Integer
+        Dim total As Integer = GGlobal.MyGGC.GetTotalFamiliesNumber(New GBasic.GBString(login.CompanyId))
+        Return Math.Max(1, (total + 49) \ 50)
+    End Function
+
+    Public Overrides Function GetDataTable(ByVal login As LoginView, ByVal currentPageNumber As Integer) As System.Data.DataTable
+        Dim table As System.Data.DataTable = Nothing
+        Dim filteredObjectsNumber As Integer
+        Dim textFilters As Dictionary(Of String, GBasic.GBString) = Nothing
+        If Not _textFilters.TryGetValue(login.UserId, textFilters) Then textFilters = New Dictionary(Of String, GBasic.GBString)
+        If Not GGlobal.MyGGC.UpdateFamiliesPadTable(New GBasic.GBString(login.CompanyId), textFilters, New Dictionary(Of String, GBasic.GBString), _
+                New Dictionary(Of String, GBasic.GDeclaration.ESortDirection), currentPageNumber, table, filteredObjectsNumber) Then
+            Return Nothing
+        End If
+        Return table
+    End Function
+
     Private Shared Function ToView(ByVal family As DallaBex.GFamily) As FamilyView
         Dim view As New FamilyView()
         view.Id = GBasic.GGBasic.FormatId(family.CompanyCode.Value.Trim(), family.Code.Value.Trim())

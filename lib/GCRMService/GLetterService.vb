@@ -49,16 +49,58 @@ Public Class GLetterService
         Return New ValidationView(ok, If(ok, String.Empty, GGlobal.GetExceptionString()))
     End Function
 
+    ''' <summary>
+    ''' The reports of the install root's DesignReport folder that the letter window offers as the
+    ''' templates of the letters and labels, by the window's ids.
+    ''' </summary>
     Public Function GetLetterConfigurationDefaultTemplates() As AttributeTypeView() Implements ILetterService.GetLetterConfigurationDefaultTemplates
-        Return Nothing
+        Return New AttributeTypeView() { _
+            New StringAttributeTypeView("RLetter", "RLetter", "DesignReport\ReservationLetter.rpt", AttributeValueRestrictionsEnum.None, 0, 255, CharacterCasingEnum.None), _
+            New StringAttributeTypeView("NCLetter", "NCLetter", "DesignReport\NonconformityLetter.rpt", AttributeValueRestrictionsEnum.None, 0, 255, CharacterCasingEnum.None), _
+            New StringAttributeTypeView("Label", "Label", "DesignReport\Label.rpt", AttributeValueRestrictionsEnum.None, 0, 255, CharacterCasingEnum.None)}
     End Function
 
+    ''' <summary>
+    ''' The letter configuration belongs to the order management: a cashier without that right may
+    ''' not change it.
+    ''' </summary>
     Public Function IsLetterConfigurationModificationAllowed(ByVal login As LoginView) As ValidationView Implements ILetterService.IsLetterConfigurationModificationAllowed
-        Return Nothing
+        Dim cashier As GData.GCashier = GData.GDataProxy.GetCashier(If(login Is Nothing, Nothing, login.UserId))
+        If cashier Is Nothing OrElse Not cashier.Allow("SCRMOrderManagement") Then
+            Return New ValidationView(False, GGlobal.MyGBasic.Error.message.Message)
+        End If
+        Return New ValidationView(True)
     End Function
 
+    ''' <summary>
+    ''' Each letter or label to produce needs its report (under the install root or a full path), and
+    ''' the data export its folder; the first one missing is named.
+    ''' </summary>
     Public Function ValidateLetterConfiguration(ByVal letterConfiguration As LetterConfigurationView) As LetterConfigurationValidationView Implements ILetterService.ValidateLetterConfiguration
-        Return Nothing
+        Dim view As New LetterConfigurationValidationView()
+        Dim path As String = Nothing
+        If letterConfiguration.ProduceReservationLetter AndAlso Not TemplateExists(letterConfiguration.ReservationLetterTemplate, path) Then
+            view.Value = LetterConfigurationValidationValueEnum.ReservationLetterTemplateIsNotValid
+        ElseIf letterConfiguration.ProduceNonconformityLetter AndAlso Not TemplateExists(letterConfiguration.NonconformityLetterTemplate, path) Then
+            view.Value = LetterConfigurationValidationValueEnum.NonconformityLetterTemplateIsNotValid
+        ElseIf letterConfiguration.ProduceLabel AndAlso Not TemplateExists(letterConfiguration.LabelTemplate, path) Then
+            view.Value = LetterConfigurationValidationValueEnum.LabelTemplateIsNotValid
+        ElseIf letterConfiguration.ProduceDataExport AndAlso Not System.IO.Directory.Exists(If(letterConfiguration.FilePathDataExport, "")) Then
+            view.Value = LetterConfigurationValidationValueEnum.FilePathDataExportIsNotValid
+            view.Message = letterConfiguration.FilePathDataExport
+        End If
+        If path IsNot Nothing Then view.Message = New System.IO.FileNotFoundException(Nothing, path).Message
+        Return view
+    End Function
+
+    ' The report of a template as the order letters load it; path is the file looked for.
+    Private Shared Function TemplateExists(ByVal template As String, ByRef path As String) As Boolean
+        path = System.IO.Path.Combine(GGlobal.MyGBasic.GPath, If(template, ""))
+        If System.IO.File.Exists(path) Then
+            path = Nothing
+            Return True
+        End If
+        Return False
     End Function
 
 End Class

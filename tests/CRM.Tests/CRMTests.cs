@@ -233,6 +233,55 @@ namespace CRM.Tests
             Assert.Equal(customer.Id, B2CCustomerServiceManager.MyInstance.GetB2CCustomerFromCard(Login, "ZZ-CARD-1").Id);
         }
 
+        // The card panel's "unblock" (the card saved without reason, then UnblockCard), then the card
+        // list's "delete"; a cashier the company does not know may not delete.
+        [Fact]
+        public void ABlockedCardIsUnblockedThenDeleted()
+        {
+            B2CCustomerView customer = SaveNewCustomer("Martin");
+            ShortView shortCustomer = B2CCustomerServiceManager.MyInstance.GetShortView(Login, customer.Id);
+            CardServiceManager.MyInstance.SetCapturedCardId(Login, "ZZ-CARD-2");
+            CardView card = CardServiceManager.MyInstance.CreateCard(Login, shortCustomer);
+            card.BlockingReasonId = "LOST";
+            card.BlockingDate = new DateTime(2026, 12, 1);
+            Assert.True(CardServiceManager.MyInstance.UpdateCard(Login, shortCustomer, card, true).Value);
+
+            ValidationView unblocked = CardServiceManager.MyInstance.UnblockCard(Login, shortCustomer, card, true);
+
+            Assert.True(unblocked.Value, unblocked.Message);
+            Assert.Null(CardServiceManager.MyInstance.GetCard(Login, shortCustomer, "ZZ-CARD-2").BlockingReasonId);
+            var stranger = new LoginView { CompanyId = "01", UserId = "01|NOBODY" };
+            Assert.False(CardServiceManager.MyInstance.GetCardRight(stranger, shortCustomer, card, CardFunctionEnum.ActionDelete).Value);
+            Assert.True(CardServiceManager.MyInstance.DeleteCard(Login, shortCustomer, card).Value);
+            Assert.Empty(CardServiceManager.MyInstance.GetCards(Login, shortCustomer));
+            Assert.False(CardServiceManager.MyInstance.DeleteCard(Login, shortCustomer, card).Value);
+        }
+
+        // The card list names the contract of each card from the contracts of the company.
+        [Fact]
+        public void TheContractsOfACardAreThoseOfTheCompany()
+        {
+            GData.GGData GD = GData.GDGlobal.GD;
+            Assert.True(GD.BeginTransaction());
+            try
+            {
+                var contract = new GData.GContract();
+                contract.CompanyCode.Value = "01";
+                contract.Code.Value = "ZZC";
+                contract.Label.Value = "Season pass";
+                bool commit = false;
+                Assert.True(contract.AddNew(ref commit), GD.Error.ToString());
+
+                ShortView[] contracts = CardServiceManager.MyInstance.GetListItem(Login, new CardView { ContractId = "ZZC" }, CardDataListEnum.Contracts);
+
+                Assert.Equal("Season pass", Assert.Single(contracts, c => c.Id == "ZZC").StringRepresentation);
+            }
+            finally
+            {
+                GD.EndTransaction(false);
+            }
+        }
+
         [Fact]
         public void NoCardIsCreatedWhenNoneWasRead()
         {
@@ -287,6 +336,57 @@ namespace CRM.Tests
             {
                 B2CCustomerServiceManager.MyInstance.SetLimitation(Login, null);
                 GGC.LastFamilyCode = lastFamilyCode;
+            }
+        }
+
+        // The family pad's search by name, then its listing of the page found.
+        [Fact]
+        public void TheFamilyPadFindsAFamilyByItsName()
+        {
+            int lastFamilyCode = GGC.LastFamilyCode;
+            try
+            {
+                FamilyView family = FamilyServiceManager.MyInstance.CreateNewFamily(Login);
+                family.Name = "Zabulon";
+                Assert.True(FamilyServiceManager.MyInstance.UpdateObject(Login, family).Value);
+
+                FamilyServiceManager.MyInstance.SetFilters(Login, new FilterView[] { new StringFilterView { Id = "Name", Value = "Zabu*" } });
+                Assert.True(FamilyServiceManager.MyInstance.GetPagesQuantity(Login) >= 1);
+                var rows = FamilyServiceManager.MyInstance.GetDataTable(Login, 1).Rows.Cast<System.Data.DataRow>();
+
+                System.Data.DataRow row = Assert.Single(rows);
+                Assert.Equal(family.Id, ((string)row["Id"]).Trim());
+                Assert.Equal("Zabulon", ((string)row["Name"]).Trim());
+            }
+            finally
+            {
+                FamilyServiceManager.MyInstance.SetFilters(Login, null);
+                GGC.LastFamilyCode = lastFamilyCode;
+            }
+        }
+
+        // The letter window's check before its save: a letter to produce needs its report; the
+        // window's default templates are the DesignReport ones.
+        [Fact]
+        public void ALetterWithoutItsReportIsRefused()
+        {
+            Assert.False(LetterServiceManager.MyInstance.IsLetterConfigurationModificationAllowed(new LoginView { CompanyId = "01", UserId = "01|NOBODY" }).Value);
+            Assert.Contains(LetterServiceManager.MyInstance.GetLetterConfigurationDefaultTemplates(), t => t.Id == "RLetter" && (string)t.DefaultValue == "DesignReport\\ReservationLetter.rpt");
+            string template = System.IO.Path.GetTempFileName();
+            try
+            {
+                var configuration = new LetterConfigurationView { ProduceReservationLetter = true, ReservationLetterTemplate = template, ProduceLabel = true, LabelTemplate = "DesignReport\\NoSuchLabel.rpt" };
+
+                LetterConfigurationValidationView checkedView = LetterServiceManager.MyInstance.ValidateLetterConfiguration(configuration);
+
+                Assert.Equal(LetterConfigurationValidationValueEnum.LabelTemplateIsNotValid, checkedView.Value);
+                Assert.Contains("NoSuchLabel.rpt", checkedView.Message);
+                configuration.ProduceLabel = false;
+                Assert.Equal(LetterConfigurationValidationValueEnum.Valid, LetterServiceManager.MyInstance.ValidateLetterConfiguration(configuration).Value);
+            }
+            finally
+            {
+                System.IO.File.Delete(template);
             }
         }
 
