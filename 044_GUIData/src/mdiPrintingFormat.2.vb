@@ -545,7 +545,7 @@ err_cmdDeleteText_Click:
 
         GPrintSupport.ResetCache()
 
-        supports = GPrintSupport.GetSupports(SupportTypeEnum.gNULL)
+        supports = GPrintSupport.GetSupports(SupportTypeEnum.Print)
 
         ' Removes electronic printer such as cards encoders
         ' If the supports array is empty, then there is no paper or TKT printer, thus no printing format can be tested.
@@ -582,7 +582,7 @@ err_cmdDeleteText_Click:
                 ' The support cache was just reset, so the remembered support is looked up again.
                 ' If it is no longer valid this gives Nothing and the first item is selected
                 ' instead.
-                lastUsedSupport = (GData.GPrintSupport.FindValidPrintSupport(New GBasic.GCodeAndCompany(lastUsedSupport.Support.Code.Value, lastUsedSupport.Support.CompanyCode.Value), GDevice.GDeclaration.SupportTypeEnum.gNULL))
+                lastUsedSupport = (GData.GPrintSupport.FindValidPrintSupport(New GBasic.GCodeAndCompany(lastUsedSupport.Support.Code.Value, lastUsedSupport.Support.CompanyCode.Value), GDevice.GDeclaration.SupportTypeEnum.Print))
             End If
             Dim askParams As New GUI.AskItemsParams
             With askParams

@@ -26,12 +26,26 @@ Public Class GFSystem
     ''' </summary>
     Public Function FindWindowByName(ByVal ClassName As String, ByVal Title As String) As Integer
         For Each p As Process In Process.GetProcesses()
-            If (Not String.IsNullOrEmpty(ClassName) AndAlso String.Equals(p.ProcessName, ClassName, StringComparison.OrdinalIgnoreCase)) _
+            If (Not String.IsNullOrEmpty(ClassName) AndAlso (String.Equals(p.ProcessName, ClassName, StringComparison.OrdinalIgnoreCase) OrElse RunsAssembly(p.Id, ClassName))) _
                 OrElse (Not String.IsNullOrEmpty(Title) AndAlso p.MainWindowTitle = Title) Then
                 Return p.Id
             End If
         Next
         Return 0
+    End Function
+
+    ' Under Mono a program is the process "mono" running Name.exe: its command line names it.
+    Private Shared Function RunsAssembly(ByVal Id As Integer, ByVal Name As String) As Boolean
+        Dim cmdline As String = "/proc/" & Id & "/cmdline"
+        Try
+            If Not File.Exists(cmdline) Then Return False
+            For Each arg As String In File.ReadAllText(cmdline).Split(ChrW(0))
+                If String.Equals(Path.GetFileName(arg), Name & ".exe", StringComparison.OrdinalIgnoreCase) Then Return True
+            Next
+        Catch ex As IOException
+        Catch ex As UnauthorizedAccessException
+        End Try
+        Return False
     End Function
 
     ''' <summary>

@@ -24,6 +24,8 @@ Public Module GGTskPrinting
         GDevice.GTskPrinting.SignalStatus(ok, If(ok, "", If(gdev.Error Is Nothing, "GDevice Init", gdev.Error.ToString())))
         If Not ok Then Return
 
+        ' The queue's folders are there before the first request comes.
+        Directory.CreateDirectory(Path.Combine(New GBasic.GBGlobal().GB.GLocalPath, GGDevice.PathInProcess))
         Dim stopFile = Path.Combine(New GBasic.GBGlobal().GB.GLocalPath, "PRINT\Stop")
         Do Until File.Exists(stopFile)
             If gdev.GetPausePrint() OrElse Not ServeNext(gdev, AddressOf CreatePrinterDriver) Then

@@ -14,24 +14,65 @@ Public Class GuiDataTests
         Private Shared ReadOnly Codes() As String = {"SGeneralData", "SGDUnitUpd", "SGDSupportTypeUpd", "SGDProductTypeUpd", "SGDCashDeskUpd", "SGDPrintingFormatUpd", "SGDActivityCalendarUpd", "SGDTicketUpd", "SGDPriceGroupUpd", "SGDTaxUpd", "SGDProfileUpd", "SGDCashDeskModelUpd", "SGDCurrencyUpd", "SGDContractCustomerUpd"}
         Private ReadOnly MDB As New GBasic.GMDB
 
+        ' The install root of the tests: a copy of g7's settings whose GDevice.ini has one virtual
+        ' printer, printing into <root>/Ticket.prn, holding the paper support TP of company 01 (queue
+        ' in <root>/PRINT/WAIT).
+        Public Shared ReadOnly Root As String = IO.Path.Combine(IO.Path.GetTempPath(), "GuiDataTests" & Diagnostics.Process.GetCurrentProcess().Id)
+
         Public Sub New()
+            Dim g7 As String = Environment.GetEnvironmentVariable("G7PATH")
+            For Each Folder As String In {"Ini", "LocalIni", "Picture", "Photo", "LocalDB"}
+                Copy(IO.Path.Combine(g7, Folder), IO.Path.Combine(Root, Folder))
+            Next
+            For Each Queue As String In {"WAIT", "INPROCESS"}
+                IO.Directory.CreateDirectory(IO.Path.Combine(Root, "PRINT", Queue))
+            Next
+            Dim Device As String = "[Ixnorel]" & vbLf & "Version=7" & vbLf & "[Database]" & vbLf & "GDevice=GDevice" & vbLf & "Message=Message\GMGDevice.mdb" & vbLf &
+                "[Device]" & vbLf & "NumberOfCompany=1" & vbLf & "NumberOfPrinter=1" & vbLf & "NumberOfReader=0" & vbLf &
+                "[Printer1]" & vbLf & "Type=" & CInt(GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter) & vbLf & "Name=Ticket printer" & vbLf & "Param=" & IO.Path.Combine(Root, "Ticket.prn") & vbLf &
+                "PaperSource_" & CInt(GDevice.GDeclaration.EPaperSource.EPSPaper) & "=01-PAPER" & vbLf &
+                "[Company1]" & vbLf & "Code=01" & vbLf & "TP=1," & CInt(GDevice.GDeclaration.EPaperSource.EPSPaper) & vbLf
+            For Each Ini As String In IO.Directory.GetFiles(IO.Path.Combine(Root, "LocalIni"), "GDevice.ini", IO.SearchOption.AllDirectories)
+                IO.File.WriteAllText(Ini, Device)
+            Next
+            Environment.SetEnvironmentVariable("G7PATH", Root)
             GGlobal.UI = New GGUIData()
             Assert.True(GGlobal.UI.Init())
             ' An editor that closes leaves the main window as it is (no list comes back).
             GGlobal.UI.ReturnList = False
             Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
-            Dispose()
+            CleanUp()
             For Each Right As String In Codes
                 Assert.True(MDB.ExecuteQuery("INSERT INTO Service (Code, Flag, Label) VALUES (?, '00000000000000000000000000000000', '')", Right))
                 Assert.True(MDB.ExecuteQuery("INSERT INTO CompanyService (Company_Code, Service_Code) VALUES ('01', ?)", Right))
             Next
+            Assert.True(MDB.ExecuteQuery("INSERT INTO SupportType (CompanyCode, Code, Label, Kind) VALUES ('01', 'TP', 'Paper', ?)", CInt(GDevice.GDeclaration.MediaKindEnum.Paper)))
+            Assert.True(MDB.ExecuteQuery("INSERT INTO Support (CompanyCode, Code, Label, SupportType_CompanyCode, SupportType_Code) VALUES ('01', 'TP', 'Test paper', '01', 'TP')"))
+        End Sub
+
+        Private Shared Sub Copy(ByVal Source As String, ByVal Target As String)
+            IO.Directory.CreateDirectory(Target)
+            If Not IO.Directory.Exists(Source) Then Return
+            For Each f As String In IO.Directory.GetFiles(Source)
+                IO.File.Copy(f, IO.Path.Combine(Target, IO.Path.GetFileName(f)), True)
+            Next
+            For Each d As String In IO.Directory.GetDirectories(Source)
+                Copy(d, IO.Path.Combine(Target, IO.Path.GetFileName(d)))
+            Next
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
+            CleanUp()
+            IO.Directory.Delete(Root, True)
+        End Sub
+
+        Private Sub CleanUp()
             For Each Right As String In Codes
                 MDB.ExecuteQuery("DELETE FROM CompanyService WHERE Company_Code='01' AND Service_Code=?", Right)
                 MDB.ExecuteQuery("DELETE FROM Service WHERE Code=?", Right)
             Next
+            MDB.ExecuteQuery("DELETE FROM Support WHERE CompanyCode='01' AND Code='TP'")
+            MDB.ExecuteQuery("DELETE FROM SupportType WHERE CompanyCode='01' AND Code='TP'")
         End Sub
     End Class
 
@@ -63,6 +104,8 @@ Public Class GuiDataTests
             If frm.Modal AndAlso Not TypeOf frm Is frmConnect Then
                 boxes.Add(frm.Text & ": " & Texts(frm))
                 Dim yes As Button = frm.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes OrElse b.DialogResult = DialogResult.OK OrElse {"Yes", "OK"}.Contains(b.Text.Replace("&", "")))
+                ' A list to choose from (frmItemList) is answered with its OK, on the item it proposes.
+                If yes Is Nothing Then yes = frm.Controls.Find("cmdOK", True).OfType(Of Button)().FirstOrDefault(Function(b) b.Enabled)
                 If yes IsNot Nothing Then yes.PerformClick() Else frm.Close()
             End If
         Next
@@ -172,6 +215,52 @@ Public Class GuiDataTests
         Application.DoEvents()
         Assert.False(GD.FindUnit(Company, Code, New GData.GUnit), String.Join(" | ", boxes))
         List.Close()
+    End Sub
+
+    ''' <summary>
+    ''' The unit list's print sends its rows, through the report document, to the report viewer
+    ''' with the list's title; the viewer's document exports them to a file.
+    ''' </summary>
+    <Fact>
+    Public Sub TheUnitListPrintShowsItsRowsInTheReportViewer()
+        StartMainWindow()
+        Dim MDB As New GBasic.GMDB
+        Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO Unit (CompanyCode, Code, Label, NumberOfRefUnit) VALUES ('01', 'Q', 'Printed unit', 1)"))
+        Dim Folder As String = IO.Path.Combine(Environment.GetEnvironmentVariable("G7PATH"), "DesignReport")
+        Dim Made As Boolean = Not IO.Directory.Exists(Folder)
+        Dim Rpt As String = IO.Path.Combine(Folder, "UnitList.rpt")
+        Dim Listing As String = IO.Path.GetTempFileName()
+        Dim Title As String = Nothing
+        Dim Catcher As New Timer With {.Interval = 100}
+        AddHandler Catcher.Tick, Sub()
+                                     Dim Viewer As Object = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "frmReportViewer")
+                                     If Viewer Is Nothing Then Return
+                                     Catcher.Stop()
+                                     Title = Viewer.Text
+                                     CType(Viewer.reportDocument, CrystalDecisions.CrystalReports.Engine.ReportDocument).ExportToDisk(CrystalDecisions.Shared.ExportFormatType.Text, Listing)
+                                     Viewer.Close()
+                                 End Sub
+        Try
+            IO.Directory.CreateDirectory(Folder)
+            If Not IO.File.Exists(Rpt) Then IO.File.WriteAllText(Rpt, "")
+            Dim List As New frmUnitList
+            List.Show()
+            Application.DoEvents()
+            Assert.True(List.cmdPrint.Enabled)
+            Catcher.Start()
+            List.cmdPrint.PerformClick()
+            Catcher.Dispose()
+            Assert.Equal(GGlobal.MMessage.FindMessage(112, 0), Title)
+            Dim Text As String = IO.File.ReadAllText(Listing)
+            Assert.Contains("Printed unit", Text)
+            Assert.Contains("FGH1Company = ", Text)
+            List.Close()
+        Finally
+            MDB.ExecuteQuery("DELETE FROM Unit WHERE CompanyCode='01' AND Code='Q'")
+            IO.File.Delete(Listing)
+            If Made Then IO.Directory.Delete(Folder, True)
+        End Try
     End Sub
 
     <Fact>
@@ -378,6 +467,50 @@ Public Class GuiDataTests
             List.Close()
         Finally
             MDB.ExecuteQuery("DELETE FROM PrintingFormat WHERE CompanyCode='01' AND Code IN ('T1', 'T2')")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A layout's test print starts the print task, saves the layout, asks for one of the devices'
+    ''' print supports (the first is taken) and queues a specimen of the layout on its printer, which
+    ''' the print task serves.
+    ''' </summary>
+    <Fact>
+    Public Sub ALayoutTestPrintQueuesASpecimenForThePrintTask()
+        StartMainWindow()
+        Dim MDB As New GBasic.GMDB
+        Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code, OPOSUsage) VALUES ('01', 'T1', 'Test layout', 50, 30, 0, 1)"))
+        Dim Print As String = IO.Path.Combine(Rights.Root, "PRINT")
+        Try
+            Dim Editor As New mdiPrintingFormat
+            Editor.PrintingFormatCodes.Add(New GBasic.GCodeAndCompany("T1", "01"), "0")
+            Editor.Show()
+            Application.DoEvents()
+            Editor.mskLabel.Text = "Test layout 2"
+            Assert.True(Editor.cmdTest.Enabled)
+            Editor.cmdTest.PerformClick()
+            Application.DoEvents()
+            Dim Format As New GData.GPrintingFormat
+            Assert.True(UpgradeSupport.GDataGDGlobal_definst.GD.FindPrintingFormat(New GBasic.GBString("01"), New GBasic.GBString("T1"), Format))
+            Assert.Equal("Test layout 2", Format.Label.Value)
+            Dim Request As New GDevice.GRequest
+            Assert.True(New GDevice.GDevGlobal().GDev.FindRequestInProcess(New GBasic.GBString("01"), New GBasic.GBString("1"), 1, 1, Request), String.Join(" | ", boxes))
+            Assert.True(Request.IsSpecimen)
+            Assert.Equal("T1", Request.PrintingFormatCode.Value)
+            Assert.Equal(GDevice.GDeclaration.EPaperSource.EPSPaper, Request.PaperSource)
+            Assert.True(Request.Status = GDevice.GDeclaration.ERequestStatus.ERSSuccess, Request.Status.ToString() & " " & Request.StatusText)
+            Assert.True(IO.File.Exists(IO.Path.Combine(Rights.Root, "Ticket.prn")))
+            ' Only the choice of support was asked.
+            Assert.True(boxes.Count = 1, String.Join(" | ", boxes))
+            Assert.StartsWith(GGlobal.MMessage.FindMessage(23, 141) & ":", boxes(0))
+            Editor.Close()
+        Finally
+            ' The print task ends on its stop file, before the install root goes.
+            Dim Task As Diagnostics.Process = Diagnostics.Process.GetProcesses().FirstOrDefault(Function(p) IO.File.Exists("/proc/" & p.Id & "/cmdline") AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains("GTSKPrinting.exe") AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/environ").Contains(Rights.Root))
+            IO.File.WriteAllText(IO.Path.Combine(Print, "Stop"), "")
+            If Task IsNot Nothing Then Task.WaitForExit(10000)
+            MDB.ExecuteQuery("DELETE FROM PrintingFormat WHERE CompanyCode='01' AND Code='T1'")
         End Try
     End Sub
 
