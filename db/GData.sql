@@ -568,6 +568,8 @@ CREATE TABLE Receipt (
   PrintingFormat_CompanyCode varchar,
   PrintingFormat_Code varchar
 );
+-- Emptied with the rest of a company's data when it is deleted (GMCompany.DeleteAll).
+CREATE TABLE Customer (CompanyCode varchar);
 CREATE TABLE CompanyLink (
   CompanyCode varchar,
   SupplierCompany_Code varchar,
@@ -1137,3 +1139,11 @@ ALTER TABLE Contract ADD COLUMN IF NOT EXISTS SixDays smallint DEFAULT 0,
   ADD COLUMN IF NOT EXISTS Duration integer DEFAULT 0,
   ADD COLUMN IF NOT EXISTS DurationUnit integer DEFAULT 0,
   ADD COLUMN IF NOT EXISTS TaxCode varchar;
+-- The system info lists of company 01, as GCompany.InitFirstCompany makes them for a new company
+-- (GMMoreInfo.GetSystemInfoList finds them by Type: the mdiCompany sale-discount combo, the
+-- contract-customer combos).
+INSERT INTO InfoList (CompanyCode, Code, Label, Type) VALUES ('01', 'NAT', 'Nationality', 1), ('01', 'GRAT', 'Sale discount', 2), ('01', 'CCTYP', 'Contract customer type', 3), ('01', 'ECHRE', 'Date of payment', 4), ('01', 'ECHMO', 'Date of payment type', 5), ('01', 'FACPE', 'Billing period', 6), ('01', 'CTYPE', 'Client type', 7), ('01', 'COUNT', 'Country code', 8);
+-- The exempt tax of company 01 (rate 0), as GCompany.InitFirstCompany makes it: an update of the
+-- company checks that it exists (GCompany.ValidateTax).
+INSERT INTO Tax (CompanyCode, Code, Label) VALUES ('01', 'EXO', 'Exempt');
+INSERT INTO TaxPeriod (CompanyCode, InternalRef, Tax_Code, StartDate, Rate) VALUES ('01', 1, 'EXO', '2000-01-01', 0);

@@ -119,6 +119,9 @@ Partial Friend Class mdiCompany
 
 		' Clearing and re-adding the pages fixes the tab order and removes pages 4 and 5 unless
 		' they are added back below for a super admin.
+		' The focus leaves the pages for the tab control first: removing the page that holds it
+		' would move it onto the emptied tab control.
+		Me.ActiveControl = SSTab1
 		SSTab1.Controls.Clear()
 		SSTab1.Controls.Add(_SSTab1_TabPage0)
 		SSTab1.Controls.Add(_SSTab1_TabPage1)

@@ -39,25 +39,15 @@ namespace CRM.Tests
             Assert.True(GGC.BeginTransaction());
         }
 
-        bool SeededClientTypes;
-
-        // The client pads join the client types: a system list of GData (seeded in a GData
-        // transaction rolled back at the end), copied by DallaBex.
+        // The client pads join the client types: a system list of GData (db/GData.sql ships it),
+        // copied by DallaBex.
         void SeedClientTypes()
         {
-            Assert.True(GData.GDGlobal.GD.BeginTransaction());
-            SeededClientTypes = true;
-            var clientTypes = new GData.GInfoList();
-            clientTypes.CompanyCode.Value = "01";
-            clientTypes.Code.Value = "CTYPE";
-            clientTypes.Type = GData.GDeclaration.EInfoListType.ESysClientType;
-            Assert.True(clientTypes.AddNew(false), GData.GDGlobal.GD.Error.ToString());
             Assert.True(GGC.CopyInfoLabel(new GBasic.GBString("01")));
         }
 
         public void Dispose()
         {
-            if (SeededClientTypes) GData.GDGlobal.GD.EndTransaction(false);
             bool rollBack = false;
             GGC.EndTransaction(ref rollBack);
             GGC.LastClientCode = LastClientCode;

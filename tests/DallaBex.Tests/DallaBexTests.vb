@@ -48,14 +48,8 @@ Public Class DallaBexTests
         Assert.Equal("Chamonix", Found.Town.Value.Trim())
 
         ' The clients view of this company and cash desk joins the client types (a system list of
-        ' GData, copied into tmpInfoLabel); the pad rebuilds it and pages through it.
-        Dim GD As GData.GGData = (New GData.GDGlobal).GD
-        Assert.True(GD.BeginTransaction())
-        Dim ClientTypes As New GData.GInfoList
-        ClientTypes.CompanyCode.Value = "01"
-        ClientTypes.Code.Value = "CTYPE"
-        ClientTypes.Type = GData.GDeclaration.EInfoListType.ESysClientType
-        Assert.True(ClientTypes.AddNew(False), GD.Error.ToString())
+        ' GData that db/GData.sql ships, copied into tmpInfoLabel); the pad rebuilds it and pages
+        ' through it.
         Assert.True(GGC.CopyInfoLabel(Company01), GGC.Error.ToString())
         Dim Filters As New Dictionary(Of String, GBString)
         Filters.Add("Name", New GBString("Mart*"))
@@ -63,7 +57,6 @@ Public Class DallaBexTests
         Dim Filtered As Integer
         Assert.True(GGC.UpdateClientsPadTable(Company01, Filters, New Dictionary(Of String, GBString), New Dictionary(Of String, GBTimePeriod), _
             New Dictionary(Of String, GBasic.GDeclaration.ESortDirection), 1, Table, Filtered, Nothing, False), GGC.Error.ToString())
-        GD.EndTransaction(False)
         Assert.Equal(1, Filtered)
         Assert.Equal("ZZ0000001", CStr(Table.Rows(0)("Code")).Trim())
     End Sub

@@ -21,7 +21,7 @@ Public Class GuiDataTests
 
         Public Sub New()
             Dim g7 As String = Environment.GetEnvironmentVariable("G7PATH")
-            For Each Folder As String In {"Ini", "LocalIni", "Picture", "Photo", "LocalDB"}
+            For Each Folder As String In {"Ini", "LocalIni", "Picture", "Photo", "LocalDB", "Model"}
                 Copy(IO.Path.Combine(g7, Folder), IO.Path.Combine(Root, Folder))
             Next
             For Each Queue As String In {"WAIT", "INPROCESS"}
@@ -590,8 +590,7 @@ Public Class GuiDataTests
         Assert.True(MDB.ExecuteQuery("INSERT INTO ProductType (CompanyCode, Code, Label) VALUES ('01', 'P', 'Day')"))
         Assert.True(MDB.ExecuteQuery("INSERT INTO CustomerType (CompanyCode, Code, Label) VALUES ('01', 'C', 'Adult')"))
         Assert.True(MDB.ExecuteQuery("INSERT INTO Unit (CompanyCode, Code, Label) VALUES ('01', 'U', 'Pass')"))
-        ' A new ticket takes the tax EXO (exempt), which its editor requires.
-        Assert.True(MDB.ExecuteQuery("INSERT INTO Tax (CompanyCode, Code, Label) VALUES ('01', 'EXO', 'Exempt')"))
+        ' A new ticket takes the tax EXO (exempt, shipped with company 01), which its editor requires.
         Try
             Dim NewTicket As New frmNewTicket
             NewTicket.Show()
@@ -634,7 +633,6 @@ Public Class GuiDataTests
             MDB.ExecuteQuery("DELETE FROM ProductType WHERE CompanyCode='01' AND Code='P'")
             MDB.ExecuteQuery("DELETE FROM CustomerType WHERE CompanyCode='01' AND Code='C'")
             MDB.ExecuteQuery("DELETE FROM Unit WHERE CompanyCode='01' AND Code='U'")
-            MDB.ExecuteQuery("DELETE FROM Tax WHERE CompanyCode='01' AND Code='EXO'")
         End Try
     End Sub
 
@@ -939,12 +937,6 @@ Public Class GuiDataTests
         GB.Language = "English"
         Dim MDB As New GBasic.GMDB
         Assert.True(MDB.Init(GD.DSN))
-        ' The editor's combos list the company's system info lists (nationality, customer type,
-        ' date of payment and its type, billing period).
-        Dim Lists() As GData.GDeclaration.EInfoListType = {GData.GDeclaration.EInfoListType.ESysNationality, GData.GDeclaration.EInfoListType.ESysContractCustomerType, GData.GDeclaration.EInfoListType.ESysDateOfPayment, GData.GDeclaration.EInfoListType.ESysDateOfPaymentType, GData.GDeclaration.EInfoListType.ESysBillingPeriod}
-        For Each List As GData.GDeclaration.EInfoListType In Lists
-            Assert.True(MDB.ExecuteQuery("INSERT INTO InfoList (CompanyCode, Code, Label, Type) VALUES ('01', ?, '', ?)", "TIL" & CInt(List), CInt(List)))
-        Next
         Try
             ' Create: the new-customer dialog saves it and opens the customer's editor.
             Dim NewCustomer As New frmNewContractCustomer
@@ -982,9 +974,83 @@ Public Class GuiDataTests
             List.Close()
         Finally
             GB.Language = Language
-            MDB.ExecuteQuery("DELETE FROM InfoList WHERE CompanyCode='01' AND Code LIKE 'TIL%'")
             MDB.ExecuteQuery("DELETE FROM ContractCustomerGroup WHERE CompanyCode='01' AND ContractCustomer_Code='TCC1'")
             MDB.ExecuteQuery("DELETE FROM ContractCustomer WHERE CompanyCode='01' AND Code='TCC1'")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheCompanyEditorOpensFromTheListOnCompany01()
+        StartMainWindow()
+        ' Open: from the company list, on company 01; the editor shows its name.
+        Dim List As New frmCompanyList
+        List.Show()
+        Application.DoEvents()
+        SelectRow(List.TDBGrid1, "01")
+        List.cmdOpen.PerformClick()
+        Application.DoEvents()
+        Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+        Dim Editor As mdiCompany = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCompany)().Single()
+        Assert.Equal("Company 01", Editor.mskLabel.Text)
+        Assert.True(Editor.SSTab1.TabCount > 0)
+        Editor.Close()
+    End Sub
+
+    ''' <summary>The tables of GData that have a company column, with that column.</summary>
+    Private Shared Function CompanyColumns(ByVal MDB As GBasic.GMDB) As DataTable
+        Dim Columns As DataTable = Nothing
+        Assert.True(MDB.ExecuteQueryWithResultNoNbr("SELECT table_name, column_name FROM information_schema.columns WHERE table_schema='public' AND column_name IN ('companycode', 'company_code')", Columns))
+        Return Columns
+    End Function
+
+    <Fact>
+    Public Sub ACompanyIsCreatedWithItsDefaultDataAndDeletedWithAllOfIt()
+        StartMainWindow()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Dim MDB As New GBasic.GMDB
+        Assert.True(MDB.Init(GD.DSN))
+        Dim NumberOfCompany As Short = GD.NumberOfCompany
+        Try
+            ' Create: the new-company dialog saves it with its default data and opens its editor.
+            Dim NewCompany As New frmNewCompany
+            NewCompany.Show()
+            Application.DoEvents()
+            NewCompany.mskCode.Text = "901"
+            NewCompany.mskLabel.Text = "Test company"
+            NewCompany.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim Found As New GData.GCompany
+            Assert.True(GD.FindCompany(New GBasic.GBString("901"), Found))
+            Assert.Equal("Test company", Found.Name.Value)
+            Dim Services As DataTable = Nothing
+            Assert.True(MDB.ExecuteQueryWithResultNoNbr("SELECT COUNT(*) FROM CompanyService WHERE Company_Code='901'", Services))
+            Assert.True(CInt(Services.Rows(0)(0)) > 0)
+            Dim Editor As mdiCompany = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCompany)().Single()
+            Assert.Equal("Test company", Editor.mskLabel.Text)
+            Editor.Close()
+            Application.DoEvents()
+
+            ' Delete: from the company list; none of its rows stays.
+            Dim List As New frmCompanyList
+            List.Show()
+            Application.DoEvents()
+            SelectRow(List.TDBGrid1, "901")
+            List.cmdDelete.PerformClick()
+            Application.DoEvents()
+            Assert.False(GD.FindCompany(New GBasic.GBString("901"), New GData.GCompany), String.Join(" | ", boxes))
+            For Each Column As DataRow In CompanyColumns(MDB).Rows
+                Dim Rows As DataTable = Nothing
+                Assert.True(MDB.ExecuteQueryWithResultNoNbr("SELECT COUNT(*) FROM " & CStr(Column(0)) & " WHERE " & CStr(Column(1)) & "='901'", Rows))
+                Assert.Equal(0, CInt(Rows.Rows(0)(0)))
+            Next
+            List.Close()
+        Finally
+            GD.NumberOfCompany = NumberOfCompany
+            For Each Column As DataRow In CompanyColumns(MDB).Rows
+                MDB.ExecuteQuery("DELETE FROM " & CStr(Column(0)) & " WHERE " & CStr(Column(1)) & "='901'")
+            Next
+            MDB.ExecuteQuery("DELETE FROM Company WHERE Code='901'")
         End Try
     End Sub
 End Class
