@@ -31,7 +31,6 @@ namespace CrystalDecisions.CrystalReports.Engine
         }
 
         public string FileName { get; private set; }
-        public bool IsLoaded { get { return FileName != null; } }
         public SummaryInfo SummaryInfo { get; private set; }
         public DataDefinition DataDefinition { get; private set; }
         public ParameterFields ParameterFields { get; private set; }
