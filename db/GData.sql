@@ -1128,6 +1128,7 @@ CREATE TABLE ACSkiCompany (
   DAZServer varchar(100),
   DAZDatabase varchar(100)
 );
+INSERT INTO ACSkiCompany (CompanyCode, SDCompanyCode, DAZServer, DAZDatabase) VALUES ('01', '', '', 'SD370');
 -- The contract modules' own terms (lib/GDCBedDay, GDCRide, GDCReservation read them from Contract).
 ALTER TABLE Contract ADD COLUMN IF NOT EXISTS SixDays smallint DEFAULT 0,
   ADD COLUMN IF NOT EXISTS NumberOfDay integer DEFAULT 0,

@@ -1,32 +1,55 @@
 ''' <summary>
-''' The kiosk's card-to-screen path: a reader whose antenna holds card 12-34567, an access control
-''' that answers for it, and frmShow's timer step (DoTimer) that reads the card and picks what the
-''' screen shows. Needs G7PATH=g7, db/setup (GData) and a display (xvfb-run).
+''' The kiosk's card-to-screen path: a reader whose antenna holds a card, the SD370 access control
+''' (stubs/GACSD370, its permissions in g7/Ini/GACSD370.ini), the web-shop orders of GDta and the
+''' produced permissions of SD370 (db/*.sql), and frmShow's timer step (DoTimer) that reads the card
+''' and picks what the screen shows. Needs G7PATH=g7, db/setup and a display (xvfb-run).
 ''' </summary>
 Public Class KioskTests
+    Implements IDisposable
 
     ''' <summary>A reader with one card on its antenna.</summary>
     Private Class CardOnReader
         Inherits GKDLibCS.BLLDevice
+        Public Serial As String
         Protected Overrides Function Transceive(ByVal telegram As String) As String
-            Return "OK 12 34567 0 0"
+            Return "OK 12 " & Serial & " 0 0"
         End Function
     End Class
 
-    ''' <summary>An access control that answers the card with the permissions it is given.</summary>
-    Private Class CardAccessControl
-        Inherits GSDControl.GAccessControl
-        Public Response As GSDControl.PermissionResponseView
-        Public Overrides Function GetKeycardPermissions(ByVal CompanyCode As String, ByVal DataCarrier As GKDLibCS.RFDataCarrier) As GSDControl.PermissionResponseView
-            Return Response
-        End Function
-    End Class
+    Private ReadOnly Dta As New GBasic.GMDB
+    Private ReadOnly Data As New GBasic.GMDB
+    Private ReadOnly SD370 As New GBasic.GMDB
 
-    Private Shared Function ShowCard(ByVal response As GSDControl.PermissionResponseView) As GuiKDReader.frmShow
+    Public Sub New()
         Assert.True(New GData.GDGlobal().GD.Init(), "GData: run db/setup with G7PATH=g7")
+        Assert.True(Dta.Init("GDta") AndAlso Data.Init("GData") AndAlso SD370.Init("SD370"), "run db/setup")
+        CleanUp()
         GuiKDReader.GGlobal.MMessage.Init("Message\GMGUIKDReader.mdb")
-        GSDControl.GAccessControl.CurrentAccessControl = New CardAccessControl With {.Response = response}
-        GuiKDReader.GGlobal.bllkd = New CardOnReader
+        GSDControl.GAccessControl.CurrentAccessControl = New GACSD370.GAccessControlSD370
+        GetType(GuiKDReader.GGlobal).GetMethod("ConnectGDtaAnd370", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CleanUp()
+    End Sub
+
+    Private Sub CleanUp()
+        Dta.ExecuteQuery("DELETE FROM TicketItem WHERE Order_Id='KRO'")
+        Dta.ExecuteQuery("DELETE FROM OrderItem WHERE Order_Id='KRO'")
+        SD370.ExecuteQuery("DELETE FROM WDL WHERE kcnr=34567")
+        Data.ExecuteQuery("DELETE FROM ParamTicket WHERE CompanyCode='01' AND Ticket_Code='KR'")
+        Data.ExecuteQuery("DELETE FROM Ticket WHERE CompanyCode='01' AND Code='KR'")
+    End Sub
+
+    ''' <summary>A depot ticket of the web shop booked for card 12-34567 under permission serial Psnr.</summary>
+    Private Sub Order(ByVal Id As String, ByVal Psnr As String)
+        Assert.True(Dta.ExecuteQuery("INSERT INTO OrderItem (Id, Order_Id, ProductId, PriceCategoryId, IsDepotTicket) VALUES ('" & Id & "', 'KRO', '01-KR1', '01-WEB', true)"))
+        Assert.True(Dta.ExecuteQuery("INSERT INTO TicketItem (Id, Order_Id, OrderItem_Id, IdentificationType, ChipId, SerialNumber, LuhnNumber, ACPermissionSerialNumber) " &
+                                     "VALUES ('" & Id & "T', 'KRO', '" & Id & "', 1, '12', '34567', " & GBasic.GGBasic.LuhnCheck("12", "34567") & ", '" & Psnr & "')"))
+    End Sub
+
+    Private Shared Function ShowCard(ByVal serial As String) As GuiKDReader.frmShow
+        GuiKDReader.GGlobal.bllkd = New CardOnReader With {.Serial = serial}
         Dim f As New GuiKDReader.frmShow
         GetType(GuiKDReader.frmShow).GetMethod("DoTimer", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
         Return f
@@ -37,24 +60,26 @@ Public Class KioskTests
     End Function
 
     <Fact>
-    Public Sub KnownCardShowsItsPermission()
-        Dim card As New GSDControl.DataCarrierIdView("12-34567")
-        Dim p As New GSDControl.PermissionView(card) With {.Id = "1", .Label = "Day pass", .EndValidityDate = Date.Today.AddDays(3)}
-        Dim perms As New GSDControl.GPermissionCollection
-        perms.Add(p)
-        Dim f = ShowCard(New GSDControl.PermissionResponseView With {.RequestStatus = New GSDControl.ValidationView(True), .Permissions = perms})
+    Public Sub KnownCardShowsItsPermissionAndTheOrdersNotYetOnIt()
+        Assert.True(Data.ExecuteQuery("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('01', 'KR', 1, 1, 'Web day pass')"))
+        Assert.True(Data.ExecuteQuery("INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit) VALUES ('01', '01', 'GESKI', '01', 'KR', 1)"))
+        Order("KR1", "12-9-1-0")
+        ' Already on the card as its permission 5_2_0, and already produced in SD370.
+        Order("KR2", "12-5-2-0")
+        Order("KR3", "12-9-3-0")
+        Assert.True(SD370.ExecuteQuery("INSERT INTO WDL (kcnr, psnr, ktja, prdt) VALUES (34567, '12-9-3-0', 1, now())"))
+
+        Dim f = ShowCard("34567")
 
         Assert.Equal(GuiKDReader.frmShow.ShowState.Permission, Field(f, "_showState"))
         Dim shown = DirectCast(Field(f, "_permissions"), List(Of GuiKDReader.PermissionData))
-        Assert.Single(shown)
-        Assert.Equal("Day pass", shown(0).strSkipass)
-        Assert.True(shown(0).IsValid)
-        Assert.EndsWith(Date.Today.AddDays(3).ToString("dd/MM/yyyy"), shown(0).strValidity)
+        Assert.Equal({"Season pass", "Web day pass"}, shown.Select(Function(p) p.strSkipass))
+        Assert.Equal(GuiKDReader.GGlobal.MMessage.FindMessage(GuiKDReader.GGlobal.EUIDomain.EDomMain, GuiKDReader.GGlobal.EMsgMain.msgReservationPending), shown(1).strValidity)
     End Sub
 
     <Fact>
     Public Sub UnreadableCardShowsNoSkipassMessage()
-        Dim f = ShowCard(New GSDControl.PermissionResponseView With {.RequestStatus = New GSDControl.ValidationView(False)})
+        Dim f = ShowCard("99999")
 
         Assert.Equal(GuiKDReader.frmShow.ShowState.Message, Field(f, "_showState"))
         Assert.Equal(GuiKDReader.GGlobal.MMessage.FindMessage(0, 1), Field(f, "_messageValue"))
