@@ -83,13 +83,22 @@ Public Class GCardService
         Return New ValidationView(ok, If(ok, String.Empty, GGlobal.GetExceptionString()))
     End Function
 
+    ''' <summary>
+    ''' The stored card is blocked for the card's reason from its blocking date. DallaBex holds no
+    ''' access control, so there is nothing to lock there.
+    ''' </summary>
     Public Function BlockCard(ByVal login As LoginView, ByVal b2cCustomer As ShortView, ByVal card As CardView, ByVal lockAccessControl As Boolean) As ValidationView Implements ICardService.BlockCard
-        Return Nothing
+        Dim badge As DallaBex.GBadgeHisto = FindBadge(b2cCustomer, card.Id)
+        If badge Is Nothing Then Return New ValidationView(False, card.Id)
+        badge.Valid.Value = False
+        badge.Cause_ListCode.Value = If(card.BlockingReasonId, "")
+        badge.CauseDate.Value = card.BlockingDate
+        Dim ok As Boolean = badge.Update(True)
+        Return New ValidationView(ok, If(ok, String.Empty, GGlobal.GetExceptionString()))
     End Function
 
     ''' <summary>
-    ''' The stored card becomes valid again, without cause. DallaBex holds no access control, so
-    ''' there is nothing to unlock there.
+    ''' The stored card becomes valid again, without cause (likewise nothing to unlock).
     ''' </summary>
     Public Function UnblockCard(ByVal login As LoginView, ByVal b2cCustomer As ShortView, ByVal card As CardView, ByVal unlockAccessControl As Boolean) As ValidationView Implements ICardService.UnblockCard
         Dim badge As DallaBex.GBadgeHisto = FindBadge(b2cCustomer, card.Id)

@@ -215,10 +215,10 @@ namespace CRM.Tests
             Assert.Null(found.BlockingReasonId);
             Assert.Equal(customer.Id, B2CCustomerServiceManager.MyInstance.GetB2CCustomerFromCard(Login, "ZZ-CARD-1").Id);
 
-            // Blocked from the card panel: still found, with its reason.
+            // Blocked from the card panel (BlockCard): still found, with its reason.
             found.BlockingReasonId = "LOST";
             found.BlockingDate = new DateTime(2026, 12, 1);
-            Assert.True(CardServiceManager.MyInstance.UpdateCard(Login, shortCustomer, found, false).Value);
+            Assert.True(CardServiceManager.MyInstance.BlockCard(Login, shortCustomer, found, false).Value);
             Assert.Equal("LOST", CardServiceManager.MyInstance.GetCard(Login, shortCustomer, "ZZ-CARD-1").BlockingReasonId);
             Assert.Equal(customer.Id, B2CCustomerServiceManager.MyInstance.GetB2CCustomerFromCard(Login, "ZZ-CARD-1").Id);
         }
