@@ -1114,10 +1114,10 @@ CREATE TABLE Profile (
   InsertDate timestamp,
   UpdateDate timestamp
 );
--- The installation's company; its accounting database is GAccount01 (db/GAccount.sql).
-INSERT INTO Company (Code, Name) VALUES ('01', 'Company 01');
--- Company 01 takes its configuration and exploitation data from itself (the lists of GuiData read them through the link).
-INSERT INTO CompanyLink (CompanyCode, SupplierCompany_Code, UseConfigData, UseExploitationData) VALUES ('01', '01', 1, 1);
+-- The installation's company; its accounting database is GAccount1 (db/GAccount.sql).
+INSERT INTO Company (Code, Name) VALUES ('1', 'Company 1');
+-- Company 1 takes its configuration and exploitation data from itself (the lists of GuiData read them through the link).
+INSERT INTO CompanyLink (CompanyCode, SupplierCompany_Code, UseConfigData, UseExploitationData) VALUES ('1', '1', 1, 1);
 -- GGData.Init reads the date of the last update from the one row of Geski.
 INSERT INTO GESKI (LastUpdateDate) VALUES (NULL);
 -- The ski-control company of a G7 company and where its access-control data are (GSDControl
@@ -1128,7 +1128,7 @@ CREATE TABLE ACSkiCompany (
   DAZServer varchar(100),
   DAZDatabase varchar(100)
 );
-INSERT INTO ACSkiCompany (CompanyCode, SDCompanyCode, DAZServer, DAZDatabase) VALUES ('01', '', '', 'SD370');
+INSERT INTO ACSkiCompany (CompanyCode, SDCompanyCode, DAZServer, DAZDatabase) VALUES ('1', '', '', 'SD370');
 -- The contract modules' own terms (lib/GDCBedDay, GDCRide, GDCReservation read them from Contract).
 ALTER TABLE Contract ADD COLUMN IF NOT EXISTS SixDays smallint DEFAULT 0,
   ADD COLUMN IF NOT EXISTS NumberOfDay integer DEFAULT 0,
@@ -1140,11 +1140,11 @@ ALTER TABLE Contract ADD COLUMN IF NOT EXISTS SixDays smallint DEFAULT 0,
   ADD COLUMN IF NOT EXISTS Duration integer DEFAULT 0,
   ADD COLUMN IF NOT EXISTS DurationUnit integer DEFAULT 0,
   ADD COLUMN IF NOT EXISTS TaxCode varchar;
--- The system info lists of company 01, as GCompany.InitFirstCompany makes them for a new company
+-- The system info lists of company 1, as GCompany.InitFirstCompany makes them for a new company
 -- (GMMoreInfo.GetSystemInfoList finds them by Type: the mdiCompany sale-discount combo, the
 -- contract-customer combos).
-INSERT INTO InfoList (CompanyCode, Code, Label, Type) VALUES ('01', 'NAT', 'Nationality', 1), ('01', 'GRAT', 'Sale discount', 2), ('01', 'CCTYP', 'Contract customer type', 3), ('01', 'ECHRE', 'Date of payment', 4), ('01', 'ECHMO', 'Date of payment type', 5), ('01', 'FACPE', 'Billing period', 6), ('01', 'CTYPE', 'Client type', 7), ('01', 'COUNT', 'Country code', 8);
--- The exempt tax of company 01 (rate 0), as GCompany.InitFirstCompany makes it: an update of the
+INSERT INTO InfoList (CompanyCode, Code, Label, Type) VALUES ('1', 'NAT', 'Nationality', 1), ('1', 'GRAT', 'Sale discount', 2), ('1', 'CCTYP', 'Contract customer type', 3), ('1', 'ECHRE', 'Date of payment', 4), ('1', 'ECHMO', 'Date of payment type', 5), ('1', 'FACPE', 'Billing period', 6), ('1', 'CTYPE', 'Client type', 7), ('1', 'COUNT', 'Country code', 8);
+-- The exempt tax of company 1 (rate 0), as GCompany.InitFirstCompany makes it: an update of the
 -- company checks that it exists (GCompany.ValidateTax).
-INSERT INTO Tax (CompanyCode, Code, Label) VALUES ('01', 'EXO', 'Exempt');
-INSERT INTO TaxPeriod (CompanyCode, InternalRef, Tax_Code, StartDate, Rate) VALUES ('01', 1, 'EXO', '2000-01-01', 0);
+INSERT INTO Tax (CompanyCode, Code, Label) VALUES ('1', 'EXO', 'Exempt');
+INSERT INTO TaxPeriod (CompanyCode, InternalRef, Tax_Code, StartDate, Rate) VALUES ('1', 1, 'EXO', '2000-01-01', 0);

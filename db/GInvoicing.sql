@@ -1,5 +1,5 @@
 -- GInvoicing: the invoicing database of a company and season (GInvoicing<company>_<season>, e.g.
--- GInvoicing01_S1), with the tables and columns that GInvoicing's SQL reads and writes (CGInvoicing.JPA
+-- GInvoicing1_S1), with the tables and columns that GInvoicing's SQL reads and writes (CGInvoicing.JPA
 -- is absent). Booleans are smallint (GBasic writes them as 1/0); dates are timestamp; numbers default
 -- to 0, as the Access number fields did. The programs reach it by the DSN GInvoicing<company> that
 -- GGInvoicing.InitDB writes itself (Ini\GInvoicing.ini: DriverType SQL).

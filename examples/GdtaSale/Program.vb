@@ -2,12 +2,12 @@
 ''' The caller's part of the sale integration: starts the libraries, then posts the unposted
 ''' partner orders of a company (or of one partner contract of it) into cash-desk shifts on an
 ''' accounting date.
-''' Usage: GdtaSaleExample [company [yyyy-MM-dd [partner contract]]] (company 01, today by default).
+''' Usage: GdtaSaleExample [company [yyyy-MM-dd [partner contract]]] (company 1, today by default).
 ''' </summary>
 Module Program
 
     Function Main(ByVal args As String()) As Integer
-        Dim company As String = If(args.Length > 0, args(0), "01")
+        Dim company As String = If(args.Length > 0, args(0), "1")
         Dim day As Date = If(args.Length > 1, Date.Parse(args(1)), Date.Today)
 
         If Not GGDtaSale.Init() Then

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' GAccount: the accounting database of one company. Its DSN is the name that Ini\GAccount.ini
 ''' gives under [Database] GAccount (GAccount when the file names none) followed by the company
-''' code, e.g. GAccount01.
+''' code, e.g. GAccount1.
 ''' </summary>
 Public Class GGAccount
 

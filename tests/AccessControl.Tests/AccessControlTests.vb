@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The Handshake-2 driver (012) joined as the programs join it: GData initialised, then GSDControl,
 ''' whose GSDControl.ini ([Param] AccessControl=HSH2) makes GACHSH2's driver the current access
-''' control. The HS2 stand-in listens on the [HS2-01] port of that ini. The tickets that a test sells
+''' control. The HS2 stand-in listens on the [HS2-1] port of that ini. The tickets that a test sells
 ''' are added in a GData transaction that the test rolls back.
 ''' </summary>
 Public Class HS2ServerFixture
@@ -50,21 +50,21 @@ Public Class AccessControlTests
         GD.EndTransaction(False)
     End Sub
 
-    ''' <summary>A ticket of company 01 for 1 to 10 days, with the given HS2 permission type.</summary>
+    ''' <summary>A ticket of company 1 for 1 to 10 days, with the given HS2 permission type.</summary>
     Private Sub AddTicket(ByVal Code As String, ByVal PermissionType As GData.GDeclaration.ETicketPermissionType, ByVal Units As Integer)
         Dim Ticket As New GData.GTicket
-        Ticket.CompanyCode.Value = "01"
+        Ticket.CompanyCode.Value = "1"
         Ticket.Code.Value = Code
         Ticket.Label.Value = "Pass " & Code
         Ticket.MinUnit = 1
         Ticket.MaxUnit = 10
         Ticket.TType = GData.GDeclaration.ETicketType.ETTSimpleTicket
         Ticket.PriceMode = GData.GDeclaration.ETicketPriceMode.ETPMAutomaticPrice
-        Ticket.ProductType_CompanyCode.Value = "01"
+        Ticket.ProductType_CompanyCode.Value = "1"
         Ticket.ProductType_Code.Value = "P"
-        Ticket.CustomerType_CompanyCode.Value = "01"
+        Ticket.CustomerType_CompanyCode.Value = "1"
         Ticket.CustomerType_Code.Value = "C"
-        Ticket.Unit_CompanyCode.Value = "01"
+        Ticket.Unit_CompanyCode.Value = "1"
         Ticket.Unit_Code.Value = "U"
         Ticket.PermissionType = PermissionType
         Ticket.PermissionNumberOfUnits.Value = Units
@@ -75,7 +75,7 @@ Public Class AccessControlTests
     ''' and encodes it on the keycard SerialNumber ("chip-serial-check").</summary>
     Private Function Encode(ByVal SerialNumber As String, ByVal TicketCode As String, ByVal ControlNumber As Integer, ByRef Request As GDevice.GRequest) As GKDLibCS.RFDataCarrier
         Request = New GDevice.GRequest
-        Request.CompanyCode.Value = "01"
+        Request.CompanyCode.Value = "1"
         Request.CashDeskCode.Value = "3"
         Request.Code.Value = "01-3-" & ControlNumber
         Request.SerialNumber.Value = SerialNumber
@@ -89,7 +89,7 @@ Public Class AccessControlTests
     End Function
 
     Private Function ReadPermissions(ByVal SerialNumber As String) As GSDControl.GPermissionCollection
-        Dim response As GSDControl.PermissionResponseView = AC.GetPermissions("01", SerialNumber)
+        Dim response As GSDControl.PermissionResponseView = AC.GetPermissions("1", SerialNumber)
         Assert.True(response.RequestStatus.Value, response.RequestStatus.ErrorMessage)
         Return response.Permissions
     End Function
@@ -101,7 +101,7 @@ Public Class AccessControlTests
         Dim Request As GDevice.GRequest = Nothing
         Dim Written As GKDLibCS.RFDataCarrier = Encode("9-4455001-3", "HA102", 1005, Request)
 
-        ' The card gets the HS2 layer (application 30) of the [HS2-01] company.
+        ' The card gets the HS2 layer (application 30) of the [HS2-1] company.
         Assert.Equal(30, Written.Layers(0).ApplicationNumber)
         Dim Permissions As GSDControl.GPermissionCollection = ReadPermissions("9-4455001-3")
         Assert.Equal(1, Permissions.Count)
@@ -132,11 +132,11 @@ Public Class AccessControlTests
         Dim Request As GDevice.GRequest = Nothing
         Encode("9-4455003-3", "HA301", 1007, Request)
         Dim Card As New GSDControl.DataCarrierIdView("9-4455003-3")
-        Assert.True(AC.BlockDataCarrier("01", Card, Date.Today, Date.Today.AddDays(1), "lost").Value)
-        Assert.Equal(GSDControl.DataCarrierStatusEnum.Blocked, AC.IsDataCarrierBlocked("01", Card))
+        Assert.True(AC.BlockDataCarrier("1", Card, Date.Today, Date.Today.AddDays(1), "lost").Value)
+        Assert.Equal(GSDControl.DataCarrierStatusEnum.Blocked, AC.IsDataCarrierBlocked("1", Card))
 
         Request = New GDevice.GRequest
-        Request.CompanyCode.Value = "01"
+        Request.CompanyCode.Value = "1"
         Request.CashDeskCode.Value = "3"
         Request.Code.Value = "01-3-1008"
         Request.SerialNumber.Value = "9-4455003-3"
@@ -154,10 +154,10 @@ Public Class AccessControlTests
         Encode("9-4455004-3", "HA401", 1009, Request)
         Dim Permissions As GSDControl.GPermissionCollection = ReadPermissions("9-4455004-3")
 
-        Assert.True(AC.BlockPermissions("01", Permissions, Date.Today, Date.Today.AddDays(1), "fraud").Value)
-        Assert.True(AC.UnblockPermission("01", New GSDControl.DataCarrierIdView("9-4455004-3"), Permissions(1).Id).Value)
+        Assert.True(AC.BlockPermissions("1", Permissions, Date.Today, Date.Today.AddDays(1), "fraud").Value)
+        Assert.True(AC.UnblockPermission("1", New GSDControl.DataCarrierIdView("9-4455004-3"), Permissions(1).Id).Value)
         ' An id that the carrier does not hold is refused.
-        Assert.False(AC.UnblockPermission("01", New GSDControl.DataCarrierIdView("9-4455004-3"), "0-01-3-1-1").Value)
+        Assert.False(AC.UnblockPermission("1", New GSDControl.DataCarrierIdView("9-4455004-3"), "0-01-3-1-1").Value)
     End Sub
 
     <Fact>
@@ -170,7 +170,7 @@ Public Class AccessControlTests
         Assert.True(Permission.IsCancelable())
 
         Dim EndDate As Date = Date.Today.AddHours(-1)
-        Assert.True(AC.CancelPermissionById("01", Card, Permission.Id, EndDate).Value)
+        Assert.True(AC.CancelPermissionById("1", Card, Permission.Id, EndDate).Value)
         Dim Cancelled As GSDControl.PermissionView = ReadPermissions("9-4455005-3")(1)
         Assert.Equal(EndDate, Cancelled.EndValidityDate)
         Assert.False(Cancelled.IsValid(Now))

@@ -30,7 +30,7 @@ Public Class SaleManagerTests
         Dim oiv As New OrderItemView
         oiv.DatacarrierId = m_Card
         oiv.ValidityStartDate = #1/10/2026#
-        oiv.G7PermissionId.CompanyCode = "01"
+        oiv.G7PermissionId.CompanyCode = "1"
         oiv.G7PermissionId.CashDeskCode = "3"
         oiv.G7PermissionId.SerialNumber = 1005
         oiv.G7PermissionId.Upid = UPId

@@ -10,7 +10,7 @@ using Xunit;
 namespace CRM.Tests
 {
     // The CRM back end joined to the CRM managers as the cash desk's start joins it, on the
-    // databases made by db/setup (company 01 of GData, DallaBex). The machine has no lock key, so
+    // databases made by db/setup (company 1 of GData, DallaBex). The machine has no lock key, so
     // DallaBex finds no cash desk: the tests name one (ZZ) for the codes. Each test writes inside
     // a DallaBex transaction that it rolls back, and puts the code counters of LocalIni\DallaBex.ini
     // back as they were.
@@ -26,7 +26,7 @@ namespace CRM.Tests
         }
 
         readonly GDallaBex GGC = new GGCGlobal().GGC;
-        readonly LoginView Login = new LoginView { CompanyId = "01", UserId = "01|ADMIN" };
+        readonly LoginView Login = new LoginView { CompanyId = "1", UserId = "1|ADMIN" };
         readonly int LastClientCode;
         readonly double LastOrderCode;
 
@@ -43,7 +43,7 @@ namespace CRM.Tests
         // copied by DallaBex.
         void SeedClientTypes()
         {
-            Assert.True(GGC.CopyInfoLabel(new GBasic.GBString("01")));
+            Assert.True(GGC.CopyInfoLabel(new GBasic.GBString("1")));
         }
 
         public void Dispose()
@@ -74,7 +74,7 @@ namespace CRM.Tests
             B2CCustomerView customer = SaveNewCustomer("Martin");
 
             Assert.Equal("ZZ" + (LastClientCode + 1).ToString("0000000"), customer.InternalReference);
-            Assert.Equal("01|" + customer.InternalReference, customer.Id);
+            Assert.Equal("1|" + customer.InternalReference, customer.Id);
             // The customer pad finds it by its name.
             SeedClientTypes();
             B2CCustomerServiceManager.MyInstance.SetFilters(Login, new FilterView[] { new StringFilterView { Id = "Name", Value = "Mart*" } });
@@ -120,7 +120,7 @@ namespace CRM.Tests
             ValidationView saved = OrderServiceManager.MyInstance.UpdateObject(Login, order);
 
             Assert.True(saved.Value, saved.Message);
-            Assert.Equal("Order|Pending|01|ZZ" + ((long)LastOrderCode + 1).ToString("0000000"), order.Id);
+            Assert.Equal("Order|Pending|1|ZZ" + ((long)LastOrderCode + 1).ToString("0000000"), order.Id);
             var found = (OrderView)OrderServiceManager.MyInstance.GetFullView(Login, order.Id);
             Assert.Equal(customer.Id, found.B2CCustomerId);
             Assert.Equal("WEB-42", found.ExternalReference);
@@ -139,17 +139,17 @@ namespace CRM.Tests
                 OrderPaymentView payment = OrderServiceManager.MyInstance.CreateNewOrderPayment(Login);
                 Assert.Equal(OrderStatusEnum.Captured, payment.Status);
                 payment.B2CCustomerId = customer.Id;
-                payment.PaymentTypeId = "01|CHQ";
+                payment.PaymentTypeId = "1|CHQ";
                 payment.CurrencyAmount = 25.5m;
                 payment.ExternalReference = "WEB-42";
 
                 ValidationView saved = OrderServiceManager.MyInstance.UpdateObject(Login, payment);
 
                 Assert.True(saved.Value, saved.Message);
-                Assert.Equal("OrderPayment|Pending|01|ZZ" + ((long)lastPaymentCode + 1).ToString("0000000"), payment.Id);
+                Assert.Equal("OrderPayment|Pending|1|ZZ" + ((long)lastPaymentCode + 1).ToString("0000000"), payment.Id);
                 var found = (OrderPaymentView)OrderServiceManager.MyInstance.GetFullView(Login, payment.Id);
                 Assert.Equal(customer.Id, found.B2CCustomerId);
-                Assert.Equal("01|CHQ", found.PaymentTypeId);
+                Assert.Equal("1|CHQ", found.PaymentTypeId);
                 Assert.Equal(25.5m, found.CurrencyAmount);
                 Assert.Equal(DateTime.Today, found.OrderPaymentDate);
                 Assert.True(found.ValidityEndDateUnknown);
@@ -240,7 +240,7 @@ namespace CRM.Tests
 
             Assert.True(unblocked.Value, unblocked.Message);
             Assert.Null(CardServiceManager.MyInstance.GetCard(Login, shortCustomer, "ZZ-CARD-2").BlockingReasonId);
-            var stranger = new LoginView { CompanyId = "01", UserId = "01|NOBODY" };
+            var stranger = new LoginView { CompanyId = "1", UserId = "1|NOBODY" };
             Assert.False(CardServiceManager.MyInstance.GetCardRight(stranger, shortCustomer, card, CardFunctionEnum.ActionDelete).Value);
             Assert.True(CardServiceManager.MyInstance.DeleteCard(Login, shortCustomer, card).Value);
             Assert.Empty(CardServiceManager.MyInstance.GetCards(Login, shortCustomer));
@@ -256,7 +256,7 @@ namespace CRM.Tests
             try
             {
                 var contract = new GData.GContract();
-                contract.CompanyCode.Value = "01";
+                contract.CompanyCode.Value = "1";
                 contract.Code.Value = "ZZC";
                 contract.Label.Value = "Season pass";
                 bool commit = false;
@@ -295,7 +295,7 @@ namespace CRM.Tests
                 family.Name = "Martin";
                 ValidationView saved = FamilyServiceManager.MyInstance.UpdateObject(Login, family);
                 Assert.True(saved.Value, saved.Message);
-                Assert.Equal("01|ZZ" + (lastFamilyCode + 1).ToString("0000000"), family.Id);
+                Assert.Equal("1|ZZ" + (lastFamilyCode + 1).ToString("0000000"), family.Id);
                 Assert.Equal("Martin", ((FamilyView)FamilyServiceManager.MyInstance.GetFullView(Login, family.Id)).Name);
 
                 B2CCustomerView head = SaveNewCustomer("Martin");
@@ -360,7 +360,7 @@ namespace CRM.Tests
         [Fact]
         public void ALetterWithoutItsReportIsRefused()
         {
-            Assert.False(LetterServiceManager.MyInstance.IsLetterConfigurationModificationAllowed(new LoginView { CompanyId = "01", UserId = "01|NOBODY" }).Value);
+            Assert.False(LetterServiceManager.MyInstance.IsLetterConfigurationModificationAllowed(new LoginView { CompanyId = "1", UserId = "1|NOBODY" }).Value);
             Assert.Contains(LetterServiceManager.MyInstance.GetLetterConfigurationDefaultTemplates(), t => t.Id == "RLetter" && (string)t.DefaultValue == "DesignReport\\ReservationLetter.rpt");
             string template = System.IO.Path.GetTempFileName();
             try
@@ -388,7 +388,7 @@ namespace CRM.Tests
             try
             {
                 var euro = new GData.GCurrency();
-                euro.CompanyCode.Value = "01";
+                euro.CompanyCode.Value = "1";
                 euro.Code.Value = "978";
                 euro.CodeAlpha.Value = "EUR";
                 euro.Label.Value = "Euro";
@@ -397,11 +397,11 @@ namespace CRM.Tests
                 euro.CurrencyType = GData.GDeclaration.ECurrencyType.ECTIn;
                 Assert.True(euro.AddNew(false), GD.Error.ToString());
 
-                CurrencyView currency = CurrencyServiceManager.MyInstance.GetCurrency("01|978");
+                CurrencyView currency = CurrencyServiceManager.MyInstance.GetCurrency("1|978");
 
                 Assert.Equal("Euro", currency.StringRepresentation);
                 Assert.Equal(12.5m.ToString("0.00") + " EUR", CurrencyServiceManager.MyInstance.Format(12.5m, currency));
-                Assert.Null(CurrencyServiceManager.MyInstance.GetCurrency("01|999"));
+                Assert.Null(CurrencyServiceManager.MyInstance.GetCurrency("1|999"));
             }
             finally
             {
@@ -414,7 +414,7 @@ namespace CRM.Tests
         {
             // DallaBex keeps persons only.
             Assert.False(B2CCustomerServiceManager.MyInstance.GetB2CCustomerRight(Login, null, B2CCustomerFunctionEnum.GetB2B).Value);
-            ValidationView persons = B2CCustomerServiceManager.MyInstance.GetB2CCustomerRight(new LoginView { CompanyId = "01", UserId = "01|NOBODY" }, null, B2CCustomerFunctionEnum.GetB2C);
+            ValidationView persons = B2CCustomerServiceManager.MyInstance.GetB2CCustomerRight(new LoginView { CompanyId = "1", UserId = "1|NOBODY" }, null, B2CCustomerFunctionEnum.GetB2C);
             Assert.False(persons.Value);
             Assert.False(string.IsNullOrEmpty(persons.Message));
         }

@@ -14,14 +14,14 @@ namespace CashDesk.Tests
 {
     // The install root of the tests: a copy of g7/Ini and g7/LocalIni whose GDevice.ini has one
     // virtual printer (queue in <root>/PRINT/WAIT), and in GData a main currency, a cash and a
-    // card payment type of company 01 (codes CD*), removed again at the end.
+    // card payment type of company 1 (codes CD*), removed again at the end.
     public class CashDeskFixture : IDisposable
     {
         public readonly string Root = Path.Combine(Path.GetTempPath(), "CashDeskTests" + System.Diagnostics.Process.GetCurrentProcess().Id);
         public readonly ValidationView Started;
         // The card terminal (PaymentTerminal stand-in) reached through the Concert plug-in, with a card limit of 100.
         public readonly System.Net.Sockets.TcpListener Terminal = PaymentTerminal.Program.Listen(0, 100m);
-        // Company 01's mail server (SmtpServer stand-in, mails in <root>/Mail) and its mail settings before the tests.
+        // Company 1's mail server (SmtpServer stand-in, mails in <root>/Mail) and its mail settings before the tests.
         public readonly System.Net.Sockets.TcpListener MailServer;
         readonly object[] _companyMail;
         // GData reads its configuration only from a sole Config row.
@@ -36,7 +36,7 @@ namespace CashDesk.Tests
             string device = "[Ixnorel]\nVersion=7\n[Database]\nGDevice=GDevice\nMessage=Message\\GMGDevice.mdb\n" +
                 "[Device]\nNumberOfCompany=0\nNumberOfPrinter=2\nNumberOfReader=1\n" +
                 "[Printer1]\nType=" + (int)GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter + "\nName=Ticket printer\nParam=\n" +
-                "PaperSource_" + (int)GDevice.GDeclaration.EPaperSource.EPSPaper + "=01-PAPER\n" +
+                "PaperSource_" + (int)GDevice.GDeclaration.EPaperSource.EPSPaper + "=1-PAPER\n" +
                 "[Printer2]\nType=" + (int)GDevice.GDeclaration.EPrinterType.EPTKeyDuo + "\nName=Card desk\nParam=COM1,19200\n" +
                 "[Reader1]\nType=" + (int)GDevice.GDeclaration.EReaderType.ERDPrinter + "\nParam=Printer,2\n" +
                 "[PaymentTerminal]\nPTType_Code=1\nParam=127.0.0.1:" + ((System.Net.IPEndPoint)Terminal.LocalEndpoint).Port + "\nNbPayments=1\nPayment1=CDCB,1\n";
@@ -57,21 +57,21 @@ namespace CashDesk.Tests
 
             CleanUp();
             MailServer = SmtpServer.Program.Listen(0, Path.Combine(Root, "Mail"));
-            _companyMail = Row("GData", "SELECT Mail, MailServerName, MailServerPort FROM Company WHERE Code='01'");
-            Exec("GData", "UPDATE Company SET Mail='desk@example.org', MailServerName='127.0.0.1', MailServerPort=? WHERE Code='01'", ((System.Net.IPEndPoint)MailServer.LocalEndpoint).Port);
-            Exec("GData", "INSERT INTO TCurrency (CompanyCode, Code, CodeAlpha, Label, CodeIso, CurrencyPrecision, CashPrecision, BusinessRound, Format, WithBlank) VALUES ('01', 'CDE', 'EUR', 'Euro', 'EUR', 0.01, 0.01, 0.01, '0.00', 1)");
-            Exec("GData", "INSERT INTO Config (MainCurrency_CompanyCode, MainCurrency_Code, CashPayment_CompanyCode, CashPayment_Code, StartDate, EndDate) VALUES ('01', 'CDE', '01', 'CDCA', '2000-01-01', '2099-12-31')");
-            Exec("GData", "INSERT INTO PaymentType (CompanyCode, Code, Label, Sale, DisplayOrder, UseCashDrawer, DefaultCurrency_CompanyCode, DefaultCurrency) VALUES ('01', 'CDCA', 'Cash', 1, 1, 1, '01', 'CDE')");
-            Exec("GData", "INSERT INTO PaymentType (CompanyCode, Code, Label, Sale, DisplayOrder, UseCashDrawer, DefaultCurrency_CompanyCode, DefaultCurrency) VALUES ('01', 'CDCB', 'Card', 1, 2, 0, '01', 'CDE')");
+            _companyMail = Row("GData", "SELECT Mail, MailServerName, MailServerPort FROM Company WHERE Code='1'");
+            Exec("GData", "UPDATE Company SET Mail='desk@example.org', MailServerName='127.0.0.1', MailServerPort=? WHERE Code='1'", ((System.Net.IPEndPoint)MailServer.LocalEndpoint).Port);
+            Exec("GData", "INSERT INTO TCurrency (CompanyCode, Code, CodeAlpha, Label, CodeIso, CurrencyPrecision, CashPrecision, BusinessRound, Format, WithBlank) VALUES ('1', 'CDE', 'EUR', 'Euro', 'EUR', 0.01, 0.01, 0.01, '0.00', 1)");
+            Exec("GData", "INSERT INTO Config (MainCurrency_CompanyCode, MainCurrency_Code, CashPayment_CompanyCode, CashPayment_Code, StartDate, EndDate) VALUES ('1', 'CDE', '1', 'CDCA', '2000-01-01', '2099-12-31')");
+            Exec("GData", "INSERT INTO PaymentType (CompanyCode, Code, Label, Sale, DisplayOrder, UseCashDrawer, DefaultCurrency_CompanyCode, DefaultCurrency) VALUES ('1', 'CDCA', 'Cash', 1, 1, 1, '1', 'CDE')");
+            Exec("GData", "INSERT INTO PaymentType (CompanyCode, Code, Label, Sale, DisplayOrder, UseCashDrawer, DefaultCurrency_CompanyCode, DefaultCurrency) VALUES ('1', 'CDCB', 'Card', 1, 2, 0, '1', 'CDE')");
             // A day pass at 30 in the price group "Standard", whose calendar has one period type.
-            Exec("GData", "INSERT INTO ProductType (CompanyCode, Code, Label) VALUES ('01', 'CDK', 'Day tickets')");
-            Exec("GData", "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label, ProductType_CompanyCode, ProductType_Code) VALUES ('01', 'CDT', 1, 1, 'Day pass', '01', 'CDK')");
-            Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid) VALUES ('01', '01', 'GESKI', '01', 'CDT', 1, 1, 1)");
-            Exec("GData", "INSERT INTO Calendar (CompanyCode, Code, Label, Type, PeriodType_Code) VALUES ('01', 'CDC', 'Season', 0, 'CDP')");
-            Exec("GData", "INSERT INTO PeriodType (CompanyCode, Calendar_Code, Calendar_Type, Code, Label) VALUES ('01', 'CDC', 0, 'CDP', 'High')");
-            Exec("GData", "INSERT INTO PriceGroup (CompanyCode, Code, Label, type, Sale, Calendar_CompanyCode, Calendar_Code, Calendar_Type) VALUES ('01', 'CDS', 'Standard', 1, 1, '01', 'CDC', 0)");
+            Exec("GData", "INSERT INTO ProductType (CompanyCode, Code, Label) VALUES ('1', 'CDK', 'Day tickets')");
+            Exec("GData", "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label, ProductType_CompanyCode, ProductType_Code) VALUES ('1', 'CDT', 1, 1, 'Day pass', '1', 'CDK')");
+            Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid) VALUES ('1', '1', 'GESKI', '1', 'CDT', 1, 1, 1)");
+            Exec("GData", "INSERT INTO Calendar (CompanyCode, Code, Label, Type, PeriodType_Code) VALUES ('1', 'CDC', 'Season', 0, 'CDP')");
+            Exec("GData", "INSERT INTO PeriodType (CompanyCode, Calendar_Code, Calendar_Type, Code, Label) VALUES ('1', 'CDC', 0, 'CDP', 'High')");
+            Exec("GData", "INSERT INTO PriceGroup (CompanyCode, Code, Label, type, Sale, Calendar_CompanyCode, Calendar_Code, Calendar_Type) VALUES ('1', 'CDS', 'Standard', 1, 1, '1', 'CDC', 0)");
             Exec("GData", "INSERT INTO Price (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PeriodType_CompanyCode, PeriodType_Cal, PeriodType_CalType, PeriodType_Code, TCurrency_CompanyCode, TCurrency_Code, Price) " +
-                "VALUES ('01', '01', 'CDS', '01', 'CDT', 1, '01', 'CDC', 0, 'CDP', '01', 'CDE', 30)");
+                "VALUES ('1', '1', 'CDS', '1', 'CDT', 1, '1', 'CDC', 0, 'CDP', '1', 'CDE', 30)");
 
             SoleConfig = Convert.ToInt32(Scalar("GData", "SELECT COUNT(*) FROM Config")) == 1;
             Started = GGCashDeskService.MyInstance.InitForSplashScreen();
@@ -100,12 +100,12 @@ namespace CashDesk.Tests
             // The shifts of the tests' cashiers (CD*), in GSale and in the accounting.
             Exec("GSale", "DELETE FROM SOperation WHERE SCashState_InternalRef IN (SELECT InternalRef FROM SCashState WHERE UserCode LIKE 'CD%')");
             Exec("GSale", "DELETE FROM SCashState WHERE UserCode LIKE 'CD%'");
-            Exec("GAccount01", "DELETE FROM SaleOperation WHERE CashState_InternalRef IN (SELECT InternalRef FROM CashState WHERE UserCode LIKE 'CD%')");
-            Exec("GAccount01", "DELETE FROM CashState WHERE UserCode LIKE 'CD%'");
+            Exec("GAccount1", "DELETE FROM SaleOperation WHERE CashState_InternalRef IN (SELECT InternalRef FROM CashState WHERE UserCode LIKE 'CD%')");
+            Exec("GAccount1", "DELETE FROM CashState WHERE UserCode LIKE 'CD%'");
             Terminal.Stop();
             Coder.Kill();
             MailServer.Stop();
-            Exec("GData", "UPDATE Company SET Mail=?, MailServerName=?, MailServerPort=? WHERE Code='01'", _companyMail);
+            Exec("GData", "UPDATE Company SET Mail=?, MailServerName=?, MailServerPort=? WHERE Code='1'", _companyMail);
             Directory.Delete(Root, true);
         }
 
@@ -149,7 +149,7 @@ namespace CashDesk.Tests
     }
 
     // The cash desk's back end joined to the service managers as Program.Main joins it, on the
-    // databases made by db/setup (company 01 of GData).
+    // databases made by db/setup (company 1 of GData).
     public class CashDeskTests : IClassFixture<CashDeskFixture>
     {
         readonly CashDeskFixture F;
@@ -207,7 +207,7 @@ namespace CashDesk.Tests
         // then priced by the product service.
         static ProductOperationView Line(LoginView login, ShiftView shift, TransactionView transaction, string priceCategory, int quantity)
         {
-            ProductView product = ProductOperationServiceManager.MyInstance.GetProduct(login, "01|CDT|1");
+            ProductView product = ProductOperationServiceManager.MyInstance.GetProduct(login, "1|CDT|1");
             var line = new ProductOperationView { ProductId = product.Id, StringRepresentation = product.StringRepresentation, PriceCategoryId = priceCategory, Quantity = quantity, ValidityStartDate = DateTime.Today, NoValidityEndDate = true };
             ProductOperationServiceManager.MyInstance.SetProductUnitPrice(login, shift, transaction, line);
             return line;
@@ -215,19 +215,19 @@ namespace CashDesk.Tests
 
         static PaymentOperationView Payment(string type, decimal amount)
         {
-            return new PaymentOperationView(Guid.NewGuid().ToString(), "01|" + type, type, amount, null, false);
+            return new PaymentOperationView(Guid.NewGuid().ToString(), "1|" + type, type, amount, null, false);
         }
 
         // A sale as the cash desk makes it: sell, pay, issue at the end of the transaction, close.
         static TransactionView Sell(LoginView login, ShiftView shift)
         {
             TransactionView transaction = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
-            Assert.Contains(ProductOperationServiceManager.MyInstance.GetPriceCategories(login, shift, transaction, null), p => p.Id == "01|CDS");
-            ProductOperationView line = Line(login, shift, transaction, "01|CDS", 2);
+            Assert.Contains(ProductOperationServiceManager.MyInstance.GetPriceCategories(login, shift, transaction, null), p => p.Id == "1|CDS");
+            ProductOperationView line = Line(login, shift, transaction, "1|CDS", 2);
             Assert.Equal(30m, line.UnitPrice);
             Assert.True(TransactionServiceManager.MyInstance.AddProductOperation(login, shift, transaction, line).Value);
             // A line taken and cancelled again.
-            ProductOperationView cancelled = Line(login, shift, transaction, "01|CDS", 1);
+            ProductOperationView cancelled = Line(login, shift, transaction, "1|CDS", 1);
             TransactionServiceManager.MyInstance.AddProductOperation(login, shift, transaction, cancelled);
             Assert.True(TransactionServiceManager.MyInstance.RemoveProductOperation(login, shift, transaction, cancelled).Value);
             Assert.Equal(60m, transaction.Amount);
@@ -278,7 +278,7 @@ namespace CashDesk.Tests
 
             Assert.False(TransactionServiceManager.MyInstance.CloseTransaction(login, shift, transaction).Value);
 
-            TransactionServiceManager.MyInstance.AddProductOperation(login, shift, transaction, Line(login, shift, transaction, "01|CDS", 2));
+            TransactionServiceManager.MyInstance.AddProductOperation(login, shift, transaction, Line(login, shift, transaction, "1|CDS", 2));
             TransactionServiceManager.MyInstance.AddPaymentOperation(login, shift, transaction, Payment("CDCA", 50m));
             Assert.False(TransactionServiceManager.MyInstance.CloseTransaction(login, shift, transaction).Value);
 
@@ -293,11 +293,11 @@ namespace CashDesk.Tests
             TransactionView transaction = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
             var operation = new ProductOperationView();
 
-            ProductCategoryView category = Assert.Single(ProductOperationServiceManager.MyInstance.GetProductCategories(login, shift, transaction, operation), c => c.Id == "01|CDK");
+            ProductCategoryView category = Assert.Single(ProductOperationServiceManager.MyInstance.GetProductCategories(login, shift, transaction, operation), c => c.Id == "1|CDK");
             operation.ProductCategoryId = category.Id;
             ProductView product = Assert.Single(ProductOperationServiceManager.MyInstance.GetProductsFromCategories(login, shift, transaction, operation, ProductTypeFilterEnum.All));
 
-            Assert.Equal("01|CDT|1", product.Id);
+            Assert.Equal("1|CDT|1", product.Id);
             Assert.Equal("Day tickets", ProductOperationServiceManager.MyInstance.GetProductCategory(login, product.ProductCategoryId).StringRepresentation);
         }
 
@@ -311,7 +311,7 @@ namespace CashDesk.Tests
             Assert.True(installed.Value, installed.Message);
 
             PaymentTypeView card = PaymentOperationServiceManager.MyInstance.GetPaymentTypeForCreditCard(login, shift, transaction, null);
-            Assert.Equal("01|CDCB", card.Id);
+            Assert.Equal("1|CDCB", card.Id);
             Assert.Equal(ElectronicPaymentStatusEnum.Success, ElectronicPaymentServiceManager.MyInstance.StartPayment(login, shift, transaction, Payment("CDCB", 60m)).Status);
             Assert.Equal(ElectronicPaymentStatusEnum.Failed, ElectronicPaymentServiceManager.MyInstance.StartPayment(login, shift, transaction, Payment("CDCB", 150m)).Status);
             // Cash does not go through the terminal.
@@ -361,8 +361,8 @@ namespace CashDesk.Tests
             LoginView login;
             ShiftView shift = NewShift(out login);
 
-            Assert.True(MoneyServiceManager.MyInstance.AddMoneyMovement(login, shift, new MoneyMovementView("01|", DateTime.Now, 100m, MoneyMovementTypeEnum.InPayment)).Value);
-            Assert.True(MoneyServiceManager.MyInstance.AddMoneyMovement(login, shift, new MoneyMovementView("01|", DateTime.Now, 30m, MoneyMovementTypeEnum.OutPayment)).Value);
+            Assert.True(MoneyServiceManager.MyInstance.AddMoneyMovement(login, shift, new MoneyMovementView("1|", DateTime.Now, 100m, MoneyMovementTypeEnum.InPayment)).Value);
+            Assert.True(MoneyServiceManager.MyInstance.AddMoneyMovement(login, shift, new MoneyMovementView("1|", DateTime.Now, 30m, MoneyMovementTypeEnum.OutPayment)).Value);
 
             Assert.Equal(70.0, Convert.ToDouble(CashDeskFixture.Scalar("GSale", "SELECT SUM(Amount) FROM SOperation WHERE SCashState_InternalRef=? AND OperationType=3 AND PaymentTypeCode='CDCA'", shift.Id)));
             Assert.Equal(2, Convert.ToInt32(CashDeskFixture.Scalar("GSale", "SELECT COUNT(DISTINCT TransactionCode) FROM SOperation WHERE SCashState_InternalRef=?", shift.Id)));
@@ -439,9 +439,9 @@ namespace CashDesk.Tests
 
             Assert.True(closed.Value, closed.Message);
             Assert.Null(ShiftServiceManager.MyInstance.GetCurrentShift(login));
-            Assert.Equal(DateTime.Today.AddDays(-1), Convert.ToDateTime(CashDeskFixture.Scalar("GAccount01", "SELECT AccountingDate FROM CashState WHERE InternalRef=?", shift.Id)));
-            Assert.Equal(60.0, Convert.ToDouble(CashDeskFixture.Scalar("GAccount01", "SELECT SUM(Amount) FROM SaleOperation WHERE CashState_InternalRef=?", shift.Id)));
-            Assert.Equal(2, Convert.ToInt32(CashDeskFixture.Scalar("GAccount01", "SELECT SUM(TicketQuantity) FROM SaleOperation WHERE CashState_InternalRef=?", shift.Id)));
+            Assert.Equal(DateTime.Today.AddDays(-1), Convert.ToDateTime(CashDeskFixture.Scalar("GAccount1", "SELECT AccountingDate FROM CashState WHERE InternalRef=?", shift.Id)));
+            Assert.Equal(60.0, Convert.ToDouble(CashDeskFixture.Scalar("GAccount1", "SELECT SUM(Amount) FROM SaleOperation WHERE CashState_InternalRef=?", shift.Id)));
+            Assert.Equal(2, Convert.ToInt32(CashDeskFixture.Scalar("GAccount1", "SELECT SUM(TicketQuantity) FROM SaleOperation WHERE CashState_InternalRef=?", shift.Id)));
         }
 
         // The access control of the card desk: it holds one day pass for card 12-34567.
@@ -575,25 +575,25 @@ namespace CashDesk.Tests
         {
             LoginView login;
             NewShift(out login);
-            CashDeskFixture.Exec("GData", "INSERT INTO Paper (CompanyCode, Code, Label) VALUES ('01', 'CDTK', 'Key card')");
+            CashDeskFixture.Exec("GData", "INSERT INTO Paper (CompanyCode, Code, Label) VALUES ('1', 'CDTK', 'Key card')");
             IssuingConfigurationView configuration = IssuingServiceManager.MyInstance.GetIssuingConfiguration();
             IssuingMediaConfigurationView[] media = configuration.IssuingMediaConfigurations;
             try
             {
                 Assert.False(IssuingServiceManager.MyInstance.IsIssuingConfigurationModificationAllowed(login).Value);
                 Assert.Equal(((int)GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter).ToString(), configuration.PrinterTypeId);
-                Assert.Equal(FeedPositionEnum.Tray1, Assert.Single(media, m => m.Id == "01-PAPER").FeedPositions);
-                Assert.Contains(IssuingServiceManager.MyInstance.GetAvailableIssuingMedias(configuration), m => m.Id == "01-CDTK" && m.StringRepresentation.Contains("Key card"));
+                Assert.Equal(FeedPositionEnum.Tray1, Assert.Single(media, m => m.Id == "1-PAPER").FeedPositions);
+                Assert.Contains(IssuingServiceManager.MyInstance.GetAvailableIssuingMedias(configuration), m => m.Id == "1-CDTK" && m.StringRepresentation.Contains("Key card"));
                 Assert.Equal(new[] { "Tray1" }, Array.ConvertAll(IssuingServiceManager.MyInstance.GetIssuingConfigurationFeedPositions(configuration), p => p.Id));
                 // A medium in a tray the printer hasn't is refused.
-                configuration.IssuingMediaConfigurations = new[] { new IssuingMediaConfigurationView("01-CDTK", "Key card") { FeedPositions = FeedPositionEnum.Tray3 } };
+                configuration.IssuingMediaConfigurations = new[] { new IssuingMediaConfigurationView("1-CDTK", "Key card") { FeedPositions = FeedPositionEnum.Tray3 } };
                 Assert.Equal(IssuingConfigurationValidationValueEnum.BadPrinterType, IssuingServiceManager.MyInstance.ValidateIssuingConfiguration(configuration).Value);
 
                 configuration.IssuingMediaConfigurations[0].FeedPositions = FeedPositionEnum.Tray1;
                 CashDeskLoadingValidationView saved = IssuingServiceManager.MyInstance.SetIssuingConfiguration(configuration);
                 Assert.True(string.IsNullOrEmpty(saved.Message), saved.Message);
-                Assert.Contains(Directory.GetFiles(Path.Combine(F.Root, "LocalIni"), "GDevice.ini", SearchOption.AllDirectories), f => File.ReadAllText(f).Contains("=01-CDTK"));
-                Assert.Equal("01-CDTK", Assert.Single(IssuingServiceManager.MyInstance.GetIssuingConfiguration().IssuingMediaConfigurations).Id);
+                Assert.Contains(Directory.GetFiles(Path.Combine(F.Root, "LocalIni"), "GDevice.ini", SearchOption.AllDirectories), f => File.ReadAllText(f).Contains("=1-CDTK"));
+                Assert.Equal("1-CDTK", Assert.Single(IssuingServiceManager.MyInstance.GetIssuingConfiguration().IssuingMediaConfigurations).Id);
             }
             finally
             {

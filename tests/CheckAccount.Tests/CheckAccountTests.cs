@@ -31,7 +31,7 @@ namespace CheckAccount.Tests
         public void AccountingDaysShowTheGapInRed()
         {
             // Day 2 has one row without the valid flag (64) between validated days 1 and 3; day 4 is the open day.
-            Exec("GAccount01", "DELETE FROM CashState",
+            Exec("GAccount1", "DELETE FROM CashState",
                 "INSERT INTO CashState (AccountingDate, CashDeskCode, Status) VALUES ('2026-12-01','C1',64), ('2026-12-02','C1',0), ('2026-12-02','C2',64), ('2026-12-03','C1',64), ('2026-12-04','C1',1)");
             using (var form = new frmMain())
             {

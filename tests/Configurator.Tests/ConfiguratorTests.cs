@@ -11,7 +11,7 @@ using Xunit;
 namespace Configurator.Tests
 {
     // The configurator's back end (009) joined to the service managers as Program.Main joins it,
-    // on the databases made by db/setup (company 01 of GData).
+    // on the databases made by db/setup (company 1 of GData).
     public class ConfiguratorTests : IClassFixture<ConfiguratorTests.Services>
     {
         // The services started once for all tests, as Program.Main starts them. The preference
@@ -37,13 +37,13 @@ namespace Configurator.Tests
         {
             // A cashier whose profile may edit preferences (and not action pads).
             "INSERT INTO Service (Code) VALUES ('SCDIPreference'), ('SCDIPreferenceUpdate')",
-            "INSERT INTO Profile (CompanyCode, Code) VALUES ('01', 'PREF')",
-            "INSERT INTO ProfileService (Profile_CompanyCode, Profile_Code, Service_Code) VALUES ('01', 'PREF', 'SCDIPreference'), ('01', 'PREF', 'SCDIPreferenceUpdate')",
-            "INSERT INTO Cashier (CompanyCode, Code, Name, Surname, Valid, Profile_CompanyCode, Profile_Code) VALUES ('01', 'PREF', 'Anna', 'Berg', 1, '01', 'PREF')",
+            "INSERT INTO Profile (CompanyCode, Code) VALUES ('1', 'PREF')",
+            "INSERT INTO ProfileService (Profile_CompanyCode, Profile_Code, Service_Code) VALUES ('1', 'PREF', 'SCDIPreference'), ('1', 'PREF', 'SCDIPreferenceUpdate')",
+            "INSERT INTO Cashier (CompanyCode, Code, Name, Surname, Valid, Profile_CompanyCode, Profile_Code) VALUES ('1', 'PREF', 'Anna', 'Berg', 1, '1', 'PREF')",
             // A price category on sale and a product sold in it.
-            "INSERT INTO PriceGroup (CompanyCode, Code, Label, Sale, Loyalty) VALUES ('01', 'CFGPG', 'Adults', 1, 0)",
-            "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('01', 'CFGDAY', 1, 1, 'Day pass')",
-            "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit) VALUES ('01', '01', 'CFGPG', '01', 'CFGDAY', 1)",
+            "INSERT INTO PriceGroup (CompanyCode, Code, Label, Sale, Loyalty) VALUES ('1', 'CFGPG', 'Adults', 1, 0)",
+            "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('1', 'CFGDAY', 1, 1, 'Day pass')",
+            "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit) VALUES ('1', '1', 'CFGPG', '1', 'CFGDAY', 1)",
         };
 
         readonly ValidationView Started;
@@ -56,7 +56,7 @@ namespace Configurator.Tests
         CompanyView Company()
         {
             Assert.True(Started.Value, Started.Message);
-            return Array.Find(LoginServiceManager.MyInstance.GetCompanies(), c => c.Id == "01");
+            return Array.Find(LoginServiceManager.MyInstance.GetCompanies(), c => c.Id == "1");
         }
 
         // The login window's steps: the typed user translated with the company, then validated.
@@ -99,7 +99,7 @@ namespace Configurator.Tests
         [Fact]
         public void DataPresentationIsListedAndItsRepresentationSaved()
         {
-            Exec("DELETE FROM DataPresentation", "INSERT INTO DataPresentation (CompanyCode, DataType, Representation, SortOrder) VALUES ('01', 0, 0, 0)");
+            Exec("DELETE FROM DataPresentation", "INSERT INTO DataPresentation (CompanyCode, DataType, Representation, SortOrder) VALUES ('1', 0, 0, 0)");
             LoginView login = Login(Company(), "ADMIN", out _);
 
             // The pad lists the company's rows with its own [name] SQL through ODBC.
@@ -113,7 +113,7 @@ namespace Configurator.Tests
             holder.Save();
 
             var stored = new GData.GDataPresentation();
-            Assert.True(stored.Find("01", (GData.GDeclaration.EDataType)0));
+            Assert.True(stored.Find("1", (GData.GDeclaration.EDataType)0));
             Assert.Equal(GData.GDeclaration.ERepresentation.ERCodeName, stored.Representation);
         }
 
@@ -123,7 +123,7 @@ namespace Configurator.Tests
             Exec("DELETE FROM ActionPad");
             LoginView login = Login(Company(), "ADMIN", out _);
             var actionPad = new GData.GActionPad();
-            actionPad.CompanyCode.Value = "01";
+            actionPad.CompanyCode.Value = "1";
             actionPad.Code.Value = "PAD";
             actionPad.Label.Value = "Favourites";
             actionPad.XMLDescription = "<ActionPadPanel />";
@@ -134,7 +134,7 @@ namespace Configurator.Tests
             pad.RefreshData();
             DataRow row = pad.ObjectTable.Rows[0];
             Assert.Equal("Favourites", row["Label"]);
-            Assert.Equal(GGBasic.FormatId(new GBString("01"), new GBString("PAD")), row[pad.ObjectIdProperty]);
+            Assert.Equal(GGBasic.FormatId(new GBString("1"), new GBString("PAD")), row[pad.ObjectIdProperty]);
         }
 
         [Fact]

@@ -7,7 +7,7 @@ Public Class DallaBexTests
     Implements IDisposable
 
     Private ReadOnly GGC As GDallaBex = (New GGCGlobal).GGC
-    Private ReadOnly Company01 As New GBString("01")
+    Private ReadOnly Company01 As New GBString("1")
 
     Public Sub New()
         Assert.True(GGC.Init(False, ""), "GDallaBex.Init: run db/setup, G7PATH=g7")
@@ -20,7 +20,7 @@ Public Class DallaBexTests
 
     Private Function NewClient(ByVal Code As String, ByVal PostCode As String) As GClient
         Dim Client As New GClient
-        Client.CompanyCode.Value = "01"
+        Client.CompanyCode.Value = "1"
         Client.Code.Value = Code
         Client.Name.Value = "Martin"
         Client.PostCode.Value = PostCode
@@ -65,7 +65,7 @@ Public Class DallaBexTests
     Public Sub FamilyRoundTripAndItsCashDeskView()
         Dim Families As New GMFamily
         Dim Family As New GFamily
-        Family.CompanyCode.Value = "01"
+        Family.CompanyCode.Value = "1"
         Family.Code.Value = "ZZF1"
         Family.Label.Value = "Martin family"
         Assert.True(Families.AddNewFamily(Family, False), GGC.Error.ToString())
@@ -90,7 +90,7 @@ Public Class DallaBexTests
     Public Sub OrderRoundTripThenProduced()
         NewClient("ZZ0000002", "74400")
         Dim Order As New GOrder
-        Order.CompanyCode.Value = "01"
+        Order.CompanyCode.Value = "1"
         Order.Code.Value = "ZZ0000001"
         Order.Client_Code.Value = "ZZ0000002"
         Order.ExternalRef.Value = "WEB-42"
@@ -113,13 +113,13 @@ Public Class DallaBexTests
         NewClient("ZZ0000003", "74400")
         NewClient("ZZ0000004", "73000")
         Dim Limit As New GLimit
-        Limit.CompanyCode.Value = "01"
+        Limit.CompanyCode.Value = "1"
         Limit.Code.Value = "ZZL"
         Limit.Label.Value = "Haute-Savoie"
         Limit.CriteriaTypeCode = DallaBex.GDeclaration.ERefCriteriaType.ERCTClient
         Assert.True(Limit.AddNew(False), GGC.Error.ToString())
         Dim Criteria As New GLimitCriteria
-        Criteria.CompanyCode.Value = "01"
+        Criteria.CompanyCode.Value = "1"
         Criteria.Limit_Code.Value = "ZZL"
         Criteria.Criteria = DallaBex.GDeclaration.ERefCriteriaAdvanced.ERCAPostalCode
         Criteria.Comparison = DallaBex.GDeclaration.EComparison.ECEgal

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The kiosk engine through its facade GAut, on the databases made by db/setup (company 01 of
+''' The kiosk engine through its facade GAut, on the databases made by db/setup (company 1 of
 ''' GData), with the kiosk cash desk K1 and the ordinary cash desk K2 that the tests write and
 ''' remove. The kiosk's cash desk is named by SetSpecialFlags, as the front end does on a test
 ''' machine; the login of its cashier still needs the dongle's lock key, which no machine here has.
@@ -13,11 +13,11 @@ Public Class GAutomatTests
     Public Sub New()
         Assert.True(Data.Init("GData"), "DSN GData: run db/setup")
         CleanUp()
-        Exec("INSERT INTO CashDesk (CompanyCode, Code, Label, Sale, AutomatType, AutomatUserCode, AutomatCaskDeskModelCode) VALUES ('01', 'K1', 'Kiosk', 1, 1, 'K1', 'K1')")
-        Exec("INSERT INTO CashDesk (CompanyCode, Code, Label, Sale, AutomatType) VALUES ('01', 'K2', 'Desk', 1, 0)")
-        Exec("INSERT INTO CashDeskModel (CompanyCode, Code, Label, Valid) VALUES ('01', 'K1', 'Kiosk', 1)")
-        Exec("INSERT INTO Cashier (CompanyCode, Code, Name, Valid, Profile_CompanyCode, Profile_Code) VALUES ('01', 'K1', 'Kiosk', 1, '01', 'K1')")
-        Exec("INSERT INTO Profile (CompanyCode, Code, Label) VALUES ('01', 'K1', 'Kiosk')")
+        Exec("INSERT INTO CashDesk (CompanyCode, Code, Label, Sale, AutomatType, AutomatUserCode, AutomatCaskDeskModelCode) VALUES ('1', 'K1', 'Kiosk', 1, 1, 'K1', 'K1')")
+        Exec("INSERT INTO CashDesk (CompanyCode, Code, Label, Sale, AutomatType) VALUES ('1', 'K2', 'Desk', 1, 0)")
+        Exec("INSERT INTO CashDeskModel (CompanyCode, Code, Label, Valid) VALUES ('1', 'K1', 'Kiosk', 1)")
+        Exec("INSERT INTO Cashier (CompanyCode, Code, Name, Valid, Profile_CompanyCode, Profile_Code) VALUES ('1', 'K1', 'Kiosk', 1, '1', 'K1')")
+        Exec("INSERT INTO Profile (CompanyCode, Code, Label) VALUES ('1', 'K1', 'Kiosk')")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -6,7 +6,7 @@ Public Class GDataTests
     Implements IDisposable
 
     Private ReadOnly GD As GGData = (New GDGlobal).GD
-    Private ReadOnly Company01 As New GBString("01")
+    Private ReadOnly Company01 As New GBString("1")
 
     Public Sub New()
         Assert.True(GD.Init(), "GGData.Init: run db/setup, G7PATH=g7")
@@ -20,7 +20,7 @@ Public Class GDataTests
     <Fact>
     Public Sub InitFindsTheOnlyCompanyAndLeavesUnconfiguredContractModulesOut()
         Assert.Equal(1, GD.NumberOfCompany)
-        Assert.Equal("01", GD.CompanyCode.Value)
+        Assert.Equal("1", GD.CompanyCode.Value)
         ' The contract modules are loaded, but none has a DSN in GData.ini.
         Assert.Null(GD.GDCB)
         Assert.Null(GD.GDCBedDay)
@@ -41,7 +41,7 @@ Public Class GDataTests
         Assert.False(GD.FindCompany(New GBString("7"), New GCompany))
     End Sub
 
-    Private Function NewTicket(ByVal Code As String, Optional ByVal CompanyCode As String = "01") As GTicket
+    Private Function NewTicket(ByVal Code As String, Optional ByVal CompanyCode As String = "1") As GTicket
         Dim Ticket As New GTicket
         Ticket.CompanyCode.Value = CompanyCode
         Ticket.Code.Value = Code
@@ -72,7 +72,7 @@ Public Class GDataTests
         Assert.False(GD.FindTicket(Company01, New GBString("TK1"), 1, New GTicket))
     End Sub
 
-    Private Sub AddCalendar(Optional ByVal CompanyCode As String = "01")
+    Private Sub AddCalendar(Optional ByVal CompanyCode As String = "1")
         Dim Calendar As New GCalendar
         Calendar.CompanyCode.Value = CompanyCode
         Calendar.Code.Value = "CAL"
@@ -96,7 +96,7 @@ Public Class GDataTests
         Assert.True(Period.AddNew(False), GD.Error.ToString())
     End Sub
 
-    Private Function NewPriceGroup(ByVal Code As String, ByVal Exclusive As Boolean, Optional ByVal CompanyCode As String = "01") As GPriceGroup
+    Private Function NewPriceGroup(ByVal Code As String, ByVal Exclusive As Boolean, Optional ByVal CompanyCode As String = "1") As GPriceGroup
         Dim PriceGroup As New GPriceGroup
         PriceGroup.CompanyCode.Value = CompanyCode
         PriceGroup.Code.Value = Code
@@ -171,7 +171,7 @@ Public Class GDataTests
     <Fact>
     Public Sub CashDeskRoundTrip()
         Dim CashDesk As New GCashDesk
-        CashDesk.CompanyCode.Value = "01"
+        CashDesk.CompanyCode.Value = "1"
         CashDesk.Code.Value = "CD1"
         CashDesk.Label.Value = "Front desk"
         CashDesk.LockKey.Value = "KEY-CD1"
@@ -201,7 +201,7 @@ Public Class GDataTests
                 Assert.True(Service.AddNew())
             Next
             Dim Profile As New GSafe.GProfile
-            Profile.CompanyCode.Value = "01"
+            Profile.CompanyCode.Value = "1"
             Profile.Code.Value = "SELLER"
             Profile.Label.Value = "Seller"
             Assert.True(Profile.AddNew())

@@ -14,8 +14,8 @@ Public Class GDtaTests
         For Each Table As String In New String() {"OrderAttribute", "TicketItem", "OrderItem", "[Order]", "Partner", "PartnerContract"}
             mdb.ExecuteQuery("DELETE FROM " & Table)
         Next
-        mdb.ExecuteQuery("INSERT INTO Partner (CompanyCode, Code, Label, Type) VALUES ('01', 'P1', 'Partner 1', 2)")
-        mdb.ExecuteQuery("INSERT INTO PartnerContract (Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, ClientId, UserName, Password) VALUES ('01', 'P1', '01', 'C1', 'cl', 'us', 'pw')")
+        mdb.ExecuteQuery("INSERT INTO Partner (CompanyCode, Code, Label, Type) VALUES ('1', 'P1', 'Partner 1', 2)")
+        mdb.ExecuteQuery("INSERT INTO PartnerContract (Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, ClientId, UserName, Password) VALUES ('1', 'P1', '1', 'C1', 'cl', 'us', 'pw')")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

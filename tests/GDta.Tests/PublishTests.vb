@@ -15,12 +15,12 @@ Public Class PublishTests
         For Each Table As String In New String() {"PublishedProperty", "PublishedTicket", "TicketCatalogue", "Contractor", "PartnerContract", "Partner", "Contract", "SupportedLanguage", "SupportedChipType", "Config"}
             mdb.ExecuteQuery("DELETE FROM " & Table)
         Next
-        mdb.ExecuteQuery("INSERT INTO Config (CompanyCode, ACType, PublishWarning) VALUES ('01', 0, 0)")
-        mdb.ExecuteQuery("INSERT INTO SupportedLanguage (CompanyCode, LanguageCode) VALUES ('01', 0)")
-        mdb.ExecuteQuery("INSERT INTO SupportedChipType (CompanyCode, ChipTypeCode) VALUES ('01', 1)")
-        mdb.ExecuteQuery("INSERT INTO Partner (CompanyCode, Code, Label, Type) VALUES ('01', 'P1', 'Partner 1', 2)")
-        mdb.ExecuteQuery("INSERT INTO Contract (CompanyCode, Code, CashDeskModelCompanyCode, CashDeskModelCode) VALUES ('01', 'C1', '01', 'WEB')")
-        mdb.ExecuteQuery("INSERT INTO PartnerContract (Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, ClientId, UserName, Password, PublishType) VALUES ('01', 'P1', '01', 'C1', 'cl', 'us', 'pw', 1)")
+        mdb.ExecuteQuery("INSERT INTO Config (CompanyCode, ACType, PublishWarning) VALUES ('1', 0, 0)")
+        mdb.ExecuteQuery("INSERT INTO SupportedLanguage (CompanyCode, LanguageCode) VALUES ('1', 0)")
+        mdb.ExecuteQuery("INSERT INTO SupportedChipType (CompanyCode, ChipTypeCode) VALUES ('1', 1)")
+        mdb.ExecuteQuery("INSERT INTO Partner (CompanyCode, Code, Label, Type) VALUES ('1', 'P1', 'Partner 1', 2)")
+        mdb.ExecuteQuery("INSERT INTO Contract (CompanyCode, Code, CashDeskModelCompanyCode, CashDeskModelCode) VALUES ('1', 'C1', '1', 'WEB')")
+        mdb.ExecuteQuery("INSERT INTO PartnerContract (Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, ClientId, UserName, Password, PublishType) VALUES ('1', 'P1', '1', 'C1', 'cl', 'us', 'pw', 1)")
         Assert.True(GD.BeginTransaction())
     End Sub
 
@@ -33,7 +33,7 @@ Public Class PublishTests
     Private Sub AddDayPassOnSaleProfile()
         ' The seed has no currency: the euro becomes the main currency, as GGData.Init loads it.
         Dim Euro As New GData.GCurrency
-        Euro.CompanyCode.Value = "01"
+        Euro.CompanyCode.Value = "1"
         Euro.Code.Value = "978"
         Euro.CodeAlpha.Value = "EUR"
         Euro.CodeIso.Value = "EUR"
@@ -46,20 +46,20 @@ Public Class PublishTests
         GD.GDConfig.StartDate.Value = New Date(2030, 12, 1)
         GD.GDConfig.EndDate.Value = New Date(2031, 4, 30, 23, 59, 59)
         Dim Calendar As New GData.GCalendar
-        Calendar.CompanyCode.Value = "01"
+        Calendar.CompanyCode.Value = "1"
         Calendar.Code.Value = "CAL"
         Calendar.Label.Value = "Prices"
         Calendar.CType = GData.GDeclaration.ECalendarType.ECATPrice
         Assert.True(Calendar.AddNew(False), GD.Error.ToString())
         Dim PeriodType As New GData.GPeriodType
-        PeriodType.CompanyCode.Value = "01"
+        PeriodType.CompanyCode.Value = "1"
         PeriodType.Calendar_Code.Value = "CAL"
         PeriodType.Calendar_Type = GData.GDeclaration.ECalendarType.ECATPrice
         PeriodType.Code.Value = "HIGH"
         PeriodType.Label.Value = "High season"
         Assert.True(PeriodType.AddNew(False), GD.Error.ToString())
         Dim Period As New GData.GPeriod
-        Period.CompanyCode.Value = "01"
+        Period.CompanyCode.Value = "1"
         Period.Calendar_Code.Value = "CAL"
         Period.Calendar_Type = GData.GDeclaration.ECalendarType.ECATPrice
         Period.PeriodType_Code.Value = "HIGH"
@@ -68,67 +68,67 @@ Public Class PublishTests
         Assert.True(Period.AddNew(False), GD.Error.ToString())
 
         Dim PriceGroup As New GData.GPriceGroup
-        PriceGroup.CompanyCode.Value = "01"
+        PriceGroup.CompanyCode.Value = "1"
         PriceGroup.Code.Value = "PUB"
         PriceGroup.Label.Value = "Public"
         PriceGroup.PGType = GData.GDeclaration.EPriceGroupType.EPGDescribed
-        PriceGroup.Calendar_CompanyCode.Value = "01"
+        PriceGroup.Calendar_CompanyCode.Value = "1"
         PriceGroup.Calendar_Code.Value = "CAL"
         PriceGroup.Calendar_Type = GData.GDeclaration.ECalendarType.ECATPrice
         PriceGroup.Exclusive.Value = True
         Assert.True(PriceGroup.AddNew(False), GD.Error.ToString())
 
         Dim Tax As New GData.GTax
-        Tax.CompanyCode.Value = "01"
+        Tax.CompanyCode.Value = "1"
         Tax.Code.Value = "VAT"
         Tax.Label.Value = "VAT"
         Assert.True(Tax.AddNew(False), GD.Error.ToString())
         ' GData has no writer of tax periods (the back office writes them): one row on GData's connection.
-        Assert.True(GD.ExecuteQueryWithResultNoNbr("INSERT INTO TaxPeriod (CompanyCode, InternalRef, Tax_Code, StartDate, Rate) VALUES ('01', 1, 'VAT', '2000-01-01', 20) RETURNING Rate", Nothing))
+        Assert.True(GD.ExecuteQueryWithResultNoNbr("INSERT INTO TaxPeriod (CompanyCode, InternalRef, Tax_Code, StartDate, Rate) VALUES ('1', 1, 'VAT', '2000-01-01', 20) RETURNING Rate", Nothing))
 
         Dim Adult As New GData.GCustomerType
-        Adult.CompanyCode.Value = "01"
+        Adult.CompanyCode.Value = "1"
         Adult.Code.Value = "ADULT"
         Adult.Label.Value = "Adult"
         Assert.True(Adult.AddNew(False), GD.Error.ToString())
         Dim Pass As New GData.GProductType
-        Pass.CompanyCode.Value = "01"
+        Pass.CompanyCode.Value = "1"
         Pass.Code.Value = "P"
         Pass.Label.Value = "Passes"
         Assert.True(Pass.AddNew(False), GD.Error.ToString())
         Dim Day As New GData.GUnit
-        Day.CompanyCode.Value = "01"
+        Day.CompanyCode.Value = "1"
         Day.Code.Value = "DAY"
         Day.Label.Value = "Day"
         Day.NumberOfRefUnit.Value = 1
         Assert.True(Day.AddNew(False), GD.Error.ToString())
 
         Dim Ticket As New GData.GTicket
-        Ticket.CompanyCode.Value = "01"
+        Ticket.CompanyCode.Value = "1"
         Ticket.Code.Value = "DAY"
         Ticket.Label.Value = "Day pass"
         Ticket.MinUnit = 1
         Ticket.MaxUnit = 1
         Ticket.TType = GData.GDeclaration.ETicketType.ETTSimpleTicket
         Ticket.PriceMode = GData.GDeclaration.ETicketPriceMode.ETPMAutomaticPrice
-        Ticket.ProductType_CompanyCode.Value = "01"
+        Ticket.ProductType_CompanyCode.Value = "1"
         Ticket.ProductType_Code.Value = "P"
-        Ticket.CustomerType_CompanyCode.Value = "01"
+        Ticket.CustomerType_CompanyCode.Value = "1"
         Ticket.CustomerType_Code.Value = "ADULT"
-        Ticket.Unit_CompanyCode.Value = "01"
+        Ticket.Unit_CompanyCode.Value = "1"
         Ticket.Unit_Code.Value = "DAY"
-        Ticket.Tax_CompanyCode.Value = "01"
+        Ticket.Tax_CompanyCode.Value = "1"
         Ticket.TaxCode.Value = "VAT"
         Assert.True(Ticket.AddNew(False), GD.Error.ToString())
 
         Dim Price As New GData.GPrice
-        Price.CompanyCode.Value = "01"
-        Price.PriceGroup_CompanyCode.Value = "01"
+        Price.CompanyCode.Value = "1"
+        Price.PriceGroup_CompanyCode.Value = "1"
         Price.PriceGroup_Code.Value = "PUB"
-        Price.Ticket_CompanyCode.Value = "01"
+        Price.Ticket_CompanyCode.Value = "1"
         Price.Ticket_Code.Value = "DAY"
         Price.Ticket_MinUnit = 1
-        Price.PeriodType_CompanyCode.Value = "01"
+        Price.PeriodType_CompanyCode.Value = "1"
         Price.PeriodType_cal.Value = "CAL"
         Price.PeriodType_CalType = GData.GDeclaration.ECalendarType.ECATPrice
         Price.PeriodType_Code.Value = "HIGH"
@@ -138,12 +138,12 @@ Public Class PublishTests
         Assert.True(Price.AddNew(False), GD.Error.ToString())
 
         Dim SaleProfile As New GData.GCashDeskModel
-        SaleProfile.CompanyCode.Value = "01"
+        SaleProfile.CompanyCode.Value = "1"
         SaleProfile.Code.Value = "WEB"
         SaleProfile.Label.Value = "Web"
         Assert.True(SaleProfile.AddNew(False), GD.Error.ToString())
         Dim Company As New GData.GCompany
-        Assert.True(GD.FindCompany(New GBString("01"), Company))
+        Assert.True(GD.FindCompany(New GBString("1"), Company))
         Assert.True(SaleProfile.LinkCompany(Company, New GBBoolean, False), GD.Error.ToString())
         Assert.True(SaleProfile.LinkPriceGroup(PriceGroup, False), GD.Error.ToString())
     End Sub

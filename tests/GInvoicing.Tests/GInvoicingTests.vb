@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Contract-customer invoicing (042) driven as its caller does: a contract type's plug-in
 ''' (039/040/041) is initialised, finds the customer's follow-up, generates it and adds the invoices.
-''' The data are inserted into GData, GAccount01, GResource and GInvoicing01 here and deleted
+''' The data are inserted into GData, GAccount1, GResource and GInvoicing1 here and deleted
 ''' afterwards; the rides come from the access control (Gates below). The contract
 ''' modules are enabled in a copy of g7 whose Ini\GData.ini names their DSN (tests/GData.Tests
 ''' expects them off in g7 itself).
@@ -9,7 +9,7 @@
 Public Class GInvoicingTests
     Implements IDisposable
 
-    Private Shared ReadOnly Company01 As New GBString("01")
+    Private Shared ReadOnly Company01 As New GBString("1")
     Private Shared ReadOnly SeasonStart As New Date(2024, 1, 1)
     ' One plug-in object, as its host holds: a second one starts with an empty company.
     Private Shared ReadOnly Plugin As New GICBedDay.GGICBedDay
@@ -68,12 +68,12 @@ Public Class GInvoicingTests
         Next
         ' What the invoicing wrote for the test customers.
         For Each Table As String In {"InvoiceDetail", "SalePaymentDetail", "InformationDetail", "InvoiceRide"}
-            Delete("GInvoicing01", "DELETE FROM " & Table & " WHERE Invoice_Code IN (SELECT Code FROM Invoice WHERE ContractCustomer_Code LIKE ?)", "TGI%")
+            Delete("GInvoicing1", "DELETE FROM " & Table & " WHERE Invoice_Code IN (SELECT Code FROM Invoice WHERE ContractCustomer_Code LIKE ?)", "TGI%")
         Next
-        Delete("GInvoicing01", "DELETE FROM Invoice WHERE ContractCustomer_Code LIKE ?", "TGI%")
+        Delete("GInvoicing1", "DELETE FROM Invoice WHERE ContractCustomer_Code LIKE ?", "TGI%")
         Delete("GData", "DELETE FROM Config WHERE StartDate=?", SeasonStart)
         Delete("GData", "UPDATE Company SET PriceGroup_CompanyCode=NULL, PriceGroup_Code=NULL WHERE PriceGroup_Code=?", "TGIPG")
-        Delete("GInvoicing01", "DELETE FROM ContractCustomerFollowUp WHERE ContractCustomer_Code LIKE ?", "TGI%")
+        Delete("GInvoicing1", "DELETE FROM ContractCustomerFollowUp WHERE ContractCustomer_Code LIKE ?", "TGI%")
     End Sub
 
     ''' <summary>
@@ -81,26 +81,26 @@ Public Class GInvoicingTests
     ''' the company's price group.
     ''' </summary>
     Private Sub AddPricedTicket()
-        Insert("GData", "Unit", "Code,CompanyCode,Label,RefUnit,NumberOfRefUnit", "TGIU", "01", "Day", CInt(GData.GDeclaration.ERefUnit.ERUDay), 1)
-        Insert("GData", "Ticket", "Code,CompanyCode,MinUnit,MaxUnit,Label,Unit_CompanyCode,Unit_Code", "TGIT", "01", 1, 1, "Bed-day", "01", "TGIU")
-        Insert("GData", "ParamTicket", "Ticket_Code,CompanyCode,PriceGroup_CompanyCode,PriceGroup_Code,Ticket_CompanyCode,Ticket_MinUnit,Tax_CompanyCode,TaxCode", "TGIT", "01", "01", "GESKI", "01", 1, "01", "TGITX")
-        Insert("GData", "TaxPeriod", "Tax_Code,CompanyCode,InternalRef,StartDate,Rate", "TGITX", "01", 990001, New Date(2000, 1, 1), 20.0)
+        Insert("GData", "Unit", "Code,CompanyCode,Label,RefUnit,NumberOfRefUnit", "TGIU", "1", "Day", CInt(GData.GDeclaration.ERefUnit.ERUDay), 1)
+        Insert("GData", "Ticket", "Code,CompanyCode,MinUnit,MaxUnit,Label,Unit_CompanyCode,Unit_Code", "TGIT", "1", 1, 1, "Bed-day", "1", "TGIU")
+        Insert("GData", "ParamTicket", "Ticket_Code,CompanyCode,PriceGroup_CompanyCode,PriceGroup_Code,Ticket_CompanyCode,Ticket_MinUnit,Tax_CompanyCode,TaxCode", "TGIT", "1", "1", "GESKI", "1", 1, "1", "TGITX")
+        Insert("GData", "TaxPeriod", "Tax_Code,CompanyCode,InternalRef,StartDate,Rate", "TGITX", "1", 990001, New Date(2000, 1, 1), 20.0)
         ' The calendar, price group and price through GData, as its back office writes them.
         Dim Calendar As New GData.GCalendar
-        Calendar.CompanyCode.Value = "01"
+        Calendar.CompanyCode.Value = "1"
         Calendar.Code.Value = "TGICAL"
         Calendar.Label.Value = "Prices"
         Calendar.CType = GData.GDeclaration.ECalendarType.ECATPrice
         Assert.True(Calendar.AddNew(False), GBGlobal.GB.Error.ToString())
         Dim PeriodType As New GData.GPeriodType
-        PeriodType.CompanyCode.Value = "01"
+        PeriodType.CompanyCode.Value = "1"
         PeriodType.Calendar_Code.Value = "TGICAL"
         PeriodType.Calendar_Type = GData.GDeclaration.ECalendarType.ECATPrice
         PeriodType.Code.Value = "TGIHIGH"
         PeriodType.Label.Value = "High"
         Assert.True(PeriodType.AddNew(False), GBGlobal.GB.Error.ToString())
         Dim Period As New GData.GPeriod
-        Period.CompanyCode.Value = "01"
+        Period.CompanyCode.Value = "1"
         Period.Calendar_Code.Value = "TGICAL"
         Period.Calendar_Type = GData.GDeclaration.ECalendarType.ECATPrice
         Period.PeriodType_Code.Value = "TGIHIGH"
@@ -108,22 +108,22 @@ Public Class GInvoicingTests
         Period.EndDate.Value = New Date(2099, 12, 31)
         Assert.True(Period.AddNew(False), GBGlobal.GB.Error.ToString())
         Dim PriceGroup As New GData.GPriceGroup
-        PriceGroup.CompanyCode.Value = "01"
+        PriceGroup.CompanyCode.Value = "1"
         PriceGroup.Code.Value = "TGIPG"
         PriceGroup.Label.Value = "Contracts"
         PriceGroup.PGType = GData.GDeclaration.EPriceGroupType.EPGDescribed
-        PriceGroup.Calendar_CompanyCode.Value = "01"
+        PriceGroup.Calendar_CompanyCode.Value = "1"
         PriceGroup.Calendar_Code.Value = "TGICAL"
         PriceGroup.Calendar_Type = GData.GDeclaration.ECalendarType.ECATPrice
         Assert.True(PriceGroup.AddNew(False), GBGlobal.GB.Error.ToString())
         Dim Price As New GData.GPrice
-        Price.CompanyCode.Value = "01"
-        Price.PriceGroup_CompanyCode.Value = "01"
+        Price.CompanyCode.Value = "1"
+        Price.PriceGroup_CompanyCode.Value = "1"
         Price.PriceGroup_Code.Value = "TGIPG"
-        Price.Ticket_CompanyCode.Value = "01"
+        Price.Ticket_CompanyCode.Value = "1"
         Price.Ticket_Code.Value = "TGIT"
         Price.Ticket_MinUnit = 1
-        Price.PeriodType_CompanyCode.Value = "01"
+        Price.PeriodType_CompanyCode.Value = "1"
         Price.PeriodType_cal.Value = "TGICAL"
         Price.PeriodType_CalType = GData.GDeclaration.ECalendarType.ECATPrice
         Price.PeriodType_Code.Value = "TGIHIGH"
@@ -134,7 +134,7 @@ Public Class GInvoicingTests
         For Each Row As String() In New String()() {New String() {"Calendar", "Code"}, New String() {"PeriodType", "Calendar_Code"}, New String() {"Period", "Calendar_Code"}, New String() {"PriceGroup", "Calendar_Code"}, New String() {"Price", "PeriodType_Cal"}}
             Inserted.Add({"GData", Row(0), Row(1), "TGICAL"})
         Next
-        Using cn As New OdbcConnection("DSN=GData"), cmd As New OdbcCommand("UPDATE Company SET PriceGroup_CompanyCode='01', PriceGroup_Code='TGIPG' WHERE Code='01'", cn)
+        Using cn As New OdbcConnection("DSN=GData"), cmd As New OdbcCommand("UPDATE Company SET PriceGroup_CompanyCode='1', PriceGroup_Code='TGIPG' WHERE Code='1'", cn)
             cn.Open()
             cmd.ExecuteNonQuery()
         End Using
@@ -149,9 +149,9 @@ Public Class GInvoicingTests
     Public Sub BedDayContractBillsTheBedDaysBeyondTheIncludedOnes()
         Assert.True(Plugin.Init(Company01), GBGlobal.GB.Error.ToString())
         AddPricedTicket()
-        Insert("GData", "Contract", "Code,CompanyCode,Label,Ticket_Code,Ticket_MinUnit,SixDays,NumberOfDay", "TGIBD", "01", "Bed-days", "TGIT", 1, 0, 2)
-        Insert("GData", "ContractCustomer", "Code,CompanyCode,Name,Contract_CompanyCode,Contract_Code,InvoicingWithGroup", "TGIC1", "01", "Hotel", "01", "TGIBD", 0)
-        Insert("GAccount01", "SaleOperation", "InternalRef,CompanyCode,CashState_InternalRef,OperationType,OperationDate,StartValidityDate,TicketCompanyCode,TicketCode,TicketMinUnit,TicketUsage,TicketQuantity,Amount,ContractCustomerCode", 990001, "01", 990001, 0, New Date(2024, 7, 1), New Date(2024, 7, 1), "01", "TGIT", 1, 1, 5, 0, "TGIC1")
+        Insert("GData", "Contract", "Code,CompanyCode,Label,Ticket_Code,Ticket_MinUnit,SixDays,NumberOfDay", "TGIBD", "1", "Bed-days", "TGIT", 1, 0, 2)
+        Insert("GData", "ContractCustomer", "Code,CompanyCode,Name,Contract_CompanyCode,Contract_Code,InvoicingWithGroup", "TGIC1", "1", "Hotel", "1", "TGIBD", 0)
+        Insert("GAccount1", "SaleOperation", "InternalRef,CompanyCode,CashState_InternalRef,OperationType,OperationDate,StartValidityDate,TicketCompanyCode,TicketCode,TicketMinUnit,TicketUsage,TicketQuantity,Amount,ContractCustomerCode", 990001, "1", 990001, 0, New Date(2024, 7, 1), New Date(2024, 7, 1), "1", "TGIT", 1, 1, 5, 0, "TGIC1")
 
         Dim CF As New GICBedDay.GContractFollowup
         Assert.True(Plugin.FindContractFollowup(Company01, New GBString("TGIC1"), CF), GBGlobal.GB.Error.ToString())
@@ -179,9 +179,9 @@ Public Class GInvoicingTests
     Public Sub BedDaysWithinTheContractMakeNoInvoiceAndNoError()
         Assert.True(Plugin.Init(Company01), GBGlobal.GB.Error.ToString())
         AddPricedTicket()
-        Insert("GData", "Contract", "Code,CompanyCode,Label,Ticket_Code,Ticket_MinUnit,SixDays,NumberOfDay", "TGIBD", "01", "Bed-days", "TGIT", 1, 0, 2)
-        Insert("GData", "ContractCustomer", "Code,CompanyCode,Name,Contract_CompanyCode,Contract_Code,InvoicingWithGroup", "TGIC2", "01", "Guest house", "01", "TGIBD", 0)
-        Insert("GAccount01", "SaleOperation", "InternalRef,CompanyCode,CashState_InternalRef,OperationType,OperationDate,StartValidityDate,TicketCompanyCode,TicketCode,TicketMinUnit,TicketUsage,TicketQuantity,Amount,ContractCustomerCode", 990002, "01", 990002, 0, New Date(2024, 7, 1), New Date(2024, 7, 1), "01", "TGIT", 1, 1, 2, 0, "TGIC2")
+        Insert("GData", "Contract", "Code,CompanyCode,Label,Ticket_Code,Ticket_MinUnit,SixDays,NumberOfDay", "TGIBD", "1", "Bed-days", "TGIT", 1, 0, 2)
+        Insert("GData", "ContractCustomer", "Code,CompanyCode,Name,Contract_CompanyCode,Contract_Code,InvoicingWithGroup", "TGIC2", "1", "Guest house", "1", "TGIBD", 0)
+        Insert("GAccount1", "SaleOperation", "InternalRef,CompanyCode,CashState_InternalRef,OperationType,OperationDate,StartValidityDate,TicketCompanyCode,TicketCode,TicketMinUnit,TicketUsage,TicketQuantity,Amount,ContractCustomerCode", 990002, "1", 990002, 0, New Date(2024, 7, 1), New Date(2024, 7, 1), "1", "TGIT", 1, 1, 2, 0, "TGIC2")
 
         Dim CF As New GICBedDay.GContractFollowup
         Assert.True(Plugin.FindContractFollowup(Company01, New GBString("TGIC2"), CF), GBGlobal.GB.Error.ToString())
@@ -204,10 +204,10 @@ Public Class GInvoicingTests
     <Fact>
     Public Sub ReservationContractBillsGroupsPerHourBooked()
         Assert.True(ReservationPlugin.Init(Company01), GBGlobal.GB.Error.ToString())
-        Insert("GData", "TaxPeriod", "Tax_Code,CompanyCode,InternalRef,StartDate,Rate", "TGITX", "01", 990001, New Date(2000, 1, 1), 20.0)
-        Insert("GData", "Contract", "Code,CompanyCode,Label,CType,Price,Duration,DurationUnit,TaxCode", "TGIRS", "01", "Groups", 0, 25.0, 1, CInt(GDCReservation.GDeclaration.ERefUnit.ERefUnitHour), "TGITX")
-        Insert("GData", "ContractCustomer", "Code,CompanyCode,Name,Contract_CompanyCode,Contract_Code,InvoicingWithGroup", "TGIC3", "01", "School", "01", "TGIRS", 0)
-        Insert("GResource", "Reservation", "InternalRef,CompanyCode,Customer_Code,StartDate,EndDate,GroupNumber", "TGIR1", "01", "TGIC3", New Date(2024, 7, 1, 10, 0, 0), New Date(2024, 7, 1, 12, 0, 0), 3)
+        Insert("GData", "TaxPeriod", "Tax_Code,CompanyCode,InternalRef,StartDate,Rate", "TGITX", "1", 990001, New Date(2000, 1, 1), 20.0)
+        Insert("GData", "Contract", "Code,CompanyCode,Label,CType,Price,Duration,DurationUnit,TaxCode", "TGIRS", "1", "Groups", 0, 25.0, 1, CInt(GDCReservation.GDeclaration.ERefUnit.ERefUnitHour), "TGITX")
+        Insert("GData", "ContractCustomer", "Code,CompanyCode,Name,Contract_CompanyCode,Contract_Code,InvoicingWithGroup", "TGIC3", "1", "School", "1", "TGIRS", 0)
+        Insert("GResource", "Reservation", "InternalRef,CompanyCode,Customer_Code,StartDate,EndDate,GroupNumber", "TGIR1", "1", "TGIC3", New Date(2024, 7, 1, 10, 0, 0), New Date(2024, 7, 1, 12, 0, 0), 3)
 
         Dim CF As New GICReservation.GContractFollowup
         Assert.True(ReservationPlugin.FindContractFollowup(Company01, New GBString("TGIC3"), CF), GBGlobal.GB.Error.ToString())
@@ -264,18 +264,18 @@ Public Class GInvoicingTests
         AddPricedTicket()
         ' The valuation price group's tickets: TGIT, in its ticket group TGIG.
         Dim GroupType As String = GData.GDGlobal.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCTARIF).Value
-        Insert("GData", "GroupTicket", "Group_Code,Group_CompanyCode,Group_Type,Ticket_CompanyCode,Ticket_Code,Ticket_MinUnit", "TGIG", "01", GroupType, "01", "TGIT", 1)
-        Using cn As New OdbcConnection("DSN=GData"), cmd As New OdbcCommand("UPDATE PriceGroup SET Group_CompanyCode='01', Group_Type=?, Group_Code='TGIG' WHERE Code='TGIPG'", cn)
+        Insert("GData", "GroupTicket", "Group_Code,Group_CompanyCode,Group_Type,Ticket_CompanyCode,Ticket_Code,Ticket_MinUnit", "TGIG", "1", GroupType, "1", "TGIT", 1)
+        Using cn As New OdbcConnection("DSN=GData"), cmd As New OdbcCommand("UPDATE PriceGroup SET Group_CompanyCode='1', Group_Type=?, Group_Code='TGIG' WHERE Code='TGIPG'", cn)
             cmd.Parameters.AddWithValue("", GroupType)
             cn.Open()
             cmd.ExecuteNonQuery()
         End Using
-        Insert("GData", "Contract", "Code,CompanyCode,Label,InvoiceMode", "TGIRD", "01", "Rides", CInt(GSDControl.IRide.RideForInvoicingModeEnum.DayEntry))
-        Insert("GData", "ContractPriceGroup", "Contract_Code,CompanyCode,PriceGroup_CompanyCode,PriceGroup_Code", "TGIRD", "01", "01", "TGISALE")
-        Insert("GData", "ContractPriceGroupLink", "Contract_Code,CompanyCode,IPriceGroup_CompanyCode,IPriceGroup_Code,RPriceGroup_CompanyCode,RPriceGroup_Code", "TGIRD", "01", "01", "TGIPG", "01", "TGISALE")
-        Insert("GData", "ContractCustomer", "Code,CompanyCode,Name,Contract_CompanyCode,Contract_Code,InvoicingWithGroup", "TGIC4", "01", "Ski club", "01", "TGIRD", 0)
-        Insert("GAccount01", "SaleOperation", "InternalRef,CompanyCode,CashState_InternalRef,OperationType,OperationDate,TicketCompanyCode,TicketCode,TicketMinUnit,TicketUsage,TicketQuantity,Amount,ContractCustomerCode,PriceGroupCompanyCode,PriceGroupCode", 990004, "01", 990004, 0, New Date(2024, 7, 1), "01", "TGIT", 1, 1, 1, 0, "TGIC4", "01", "TGISALE")
-        Insert("GAccount01", "SalePermission", "SaleOperation_InternalRef,CompanyCode,CashState_InternalRef,SerialNumber,PermissionId", 990004, "01", "990004", "1-2345678-4", "TGIP1")
+        Insert("GData", "Contract", "Code,CompanyCode,Label,InvoiceMode", "TGIRD", "1", "Rides", CInt(GSDControl.IRide.RideForInvoicingModeEnum.DayEntry))
+        Insert("GData", "ContractPriceGroup", "Contract_Code,CompanyCode,PriceGroup_CompanyCode,PriceGroup_Code", "TGIRD", "1", "1", "TGISALE")
+        Insert("GData", "ContractPriceGroupLink", "Contract_Code,CompanyCode,IPriceGroup_CompanyCode,IPriceGroup_Code,RPriceGroup_CompanyCode,RPriceGroup_Code", "TGIRD", "1", "1", "TGIPG", "1", "TGISALE")
+        Insert("GData", "ContractCustomer", "Code,CompanyCode,Name,Contract_CompanyCode,Contract_Code,InvoicingWithGroup", "TGIC4", "1", "Ski club", "1", "TGIRD", 0)
+        Insert("GAccount1", "SaleOperation", "InternalRef,CompanyCode,CashState_InternalRef,OperationType,OperationDate,TicketCompanyCode,TicketCode,TicketMinUnit,TicketUsage,TicketQuantity,Amount,ContractCustomerCode,PriceGroupCompanyCode,PriceGroupCode", 990004, "1", 990004, 0, New Date(2024, 7, 1), "1", "TGIT", 1, 1, 1, 0, "TGIC4", "1", "TGISALE")
+        Insert("GAccount1", "SalePermission", "SaleOperation_InternalRef,CompanyCode,CashState_InternalRef,SerialNumber,PermissionId", 990004, "1", "990004", "1-2345678-4", "TGIP1")
         Dim Driver As GSDControl.GAccessControl = GSDControl.GAccessControl.CurrentAccessControl
         GSDControl.GAccessControl.CurrentAccessControl = New Gates(New Date(2024, 7, 1, 10, 0, 0), New Date(2024, 7, 2, 9, 30, 0))
         Dim CF As New GICRide.GContractFollowup
@@ -306,9 +306,9 @@ Public Class GInvoicingTests
     Public Sub AdjustmentIsBilledOnTheStandardInvoiceAndMarkedAtValidation()
         Assert.True(Plugin.Init(Company01), GBGlobal.GB.Error.ToString())
         AddPricedTicket()
-        Insert("GData", "Contract", "Code,CompanyCode,Label,Ticket_Code,Ticket_MinUnit,SixDays,NumberOfDay", "TGIBD", "01", "Bed-days", "TGIT", 1, 0, 2)
-        Insert("GData", "ContractCustomer", "Code,CompanyCode,Name,Contract_CompanyCode,Contract_Code,InvoicingWithGroup", "TGIC5", "01", "Campsite", "01", "TGIBD", 0)
-        Insert("GInvoicing01", "AdjustmentOperation", "InternalRef,CompanyCode,ContractCustomerCode,AccountingDate,Reference,Label,TaxRate,Amount", 990005, "01", "TGIC5", New Date(2024, 7, 1), "ADJ", "Late check-out", 20.0, 24.0)
+        Insert("GData", "Contract", "Code,CompanyCode,Label,Ticket_Code,Ticket_MinUnit,SixDays,NumberOfDay", "TGIBD", "1", "Bed-days", "TGIT", 1, 0, 2)
+        Insert("GData", "ContractCustomer", "Code,CompanyCode,Name,Contract_CompanyCode,Contract_Code,InvoicingWithGroup", "TGIC5", "1", "Campsite", "1", "TGIBD", 0)
+        Insert("GInvoicing1", "AdjustmentOperation", "InternalRef,CompanyCode,ContractCustomerCode,AccountingDate,Reference,Label,TaxRate,Amount", 990005, "1", "TGIC5", New Date(2024, 7, 1), "ADJ", "Late check-out", 20.0, 24.0)
 
         Dim CF As New GICBedDay.GContractFollowup
         Assert.True(Plugin.FindContractFollowup(Company01, New GBString("TGIC5"), CF), GBGlobal.GB.Error.ToString())

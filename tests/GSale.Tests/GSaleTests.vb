@@ -1,5 +1,5 @@
 ''' <summary>
-''' GSale on the databases GSale and GAccount01 (db/GSale.sql, db/GAccount.sql; company 01 of
+''' GSale on the databases GSale and GAccount1 (db/GSale.sql, db/GAccount.sql; company 1 of
 ''' db/GData.sql), reached by their ODBC DSNs.
 ''' </summary>
 Public Class GSaleTests
@@ -15,7 +15,7 @@ Public Class GSaleTests
 
     Public Sub New()
         Assert.True(Sale.Init("GSale"), "DSN GSale: run db/setup")
-        Assert.True(Account.Init("GAccount01"), "DSN GAccount01: run db/setup")
+        Assert.True(Account.Init("GAccount1"), "DSN GAccount1: run db/setup")
         For Each Table As String In New String() {"SError", "SSaleSupport", "SPaymentMoreInfo", "SSaleMoreInfo", "SOperation", "SCashState"}
             Sale.ExecuteQuery("DELETE FROM " & Table)
         Next
@@ -24,7 +24,7 @@ Public Class GSaleTests
         Assert.True(GSL.Init())
         GSL.DisconnectSCashState()
         With GSL.SCashState
-            .CompanyCode.Value = "01"
+            .CompanyCode.Value = "1"
             .UserCode.Value = "U1"
             .CashDeskModelCode.Value = "M1"
             .CashDeskCode.Value = "D1"

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The sale integration on the databases GDta, GData, GSale and DallaBex (db/*.sql), with the
-''' partner T8 and contract T8 of company 01 that the tests write and remove.
+''' partner T8 and contract T8 of company 1 that the tests write and remove.
 ''' </summary>
 Public Class GdtaSaleTests
     Implements IDisposable
@@ -16,21 +16,21 @@ Public Class GdtaSaleTests
         Assert.True(Sale.Init("GSale"), "DSN GSale: run db/setup")
         Assert.True(Crm.Init("DallaBex"), "DSN DallaBex: run db/setup")
         CleanUp()
-        Exec(Data, "INSERT INTO PaymentType (CompanyCode, Code, Label, Sale) VALUES ('01', 'T8CB', 'Card', 1)")
-        Exec(Data, "INSERT INTO TCurrency (CompanyCode, Code, CodeAlpha, Label, CodeIso, CurrencyPrecision, CashPrecision, BusinessRound) VALUES ('01', 'T8E', 'EUR', 'Euro', 'EUR', 0.01, 0.01, 0.01)")
-        Exec(Data, "INSERT INTO Config (MainCurrency_CompanyCode, MainCurrency_Code, StartDate, EndDate) VALUES ('01', 'T8E', '2000-01-01', '2099-12-31')")
-        Exec(Data, "INSERT INTO PriceGroup (CompanyCode, Code, Label, Sale) VALUES ('01', 'T8', 'Web', 1)")
-        Exec(Data, "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('01', 'T8', 1, 1, 'Day pass')")
+        Exec(Data, "INSERT INTO PaymentType (CompanyCode, Code, Label, Sale) VALUES ('1', 'T8CB', 'Card', 1)")
+        Exec(Data, "INSERT INTO TCurrency (CompanyCode, Code, CodeAlpha, Label, CodeIso, CurrencyPrecision, CashPrecision, BusinessRound) VALUES ('1', 'T8E', 'EUR', 'Euro', 'EUR', 0.01, 0.01, 0.01)")
+        Exec(Data, "INSERT INTO Config (MainCurrency_CompanyCode, MainCurrency_Code, StartDate, EndDate) VALUES ('1', 'T8E', '2000-01-01', '2099-12-31')")
+        Exec(Data, "INSERT INTO PriceGroup (CompanyCode, Code, Label, Sale) VALUES ('1', 'T8', 'Web', 1)")
+        Exec(Data, "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('1', 'T8', 1, 1, 'Day pass')")
         Exec(Data, "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, ValidityDateType, Duration, DurationUnit, Printable, Valid, Tax_CompanyCode, TaxCode) " & _
-                   "VALUES ('01', '01', 'T8', '01', 'T8', 1, 2, 1, 5, 1, 1, '01', 'T8')")
-        Exec(Data, "INSERT INTO TaxPeriod (CompanyCode, InternalRef, Tax_Code, StartDate, Rate) VALUES ('01', 8, 'T8', '2000-01-01', 8)")
-        Exec(Dta, "UPDATE Config SET ACType=2, B2CPaymentTypeCode='T8CB', B2CPaymentTypeCompanyCode='01' WHERE CompanyCode='01'")
-        Exec(Dta, "INSERT INTO Partner (CompanyCode, Code, Label, Type, CashDeskCode, UserCode) VALUES ('01', 'T8', 'Test partner', 2, 'T8', 'T8')")
-        Exec(Dta, "INSERT INTO Contract (CompanyCode, Code, Label, CashDeskModelCompanyCode, CashDeskModelCode) VALUES ('01', 'T8', 'Test contract', '01', 'T8')")
-        Exec(Dta, "INSERT INTO PartnerContract (Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code) VALUES ('01', 'T8', '01', 'T8')")
-        Exec(Dta, "INSERT INTO Contact (CompanyCode, ContactID, ContactType, DTAContactID, FirstName, LastName, BirthDate, ClientCode) VALUES ('01', 'T80000001', 1, 'T8X1', 'Ann', 'Test', NULL, '')")
+                   "VALUES ('1', '1', 'T8', '1', 'T8', 1, 2, 1, 5, 1, 1, '1', 'T8')")
+        Exec(Data, "INSERT INTO TaxPeriod (CompanyCode, InternalRef, Tax_Code, StartDate, Rate) VALUES ('1', 8, 'T8', '2000-01-01', 8)")
+        Exec(Dta, "UPDATE Config SET ACType=2, B2CPaymentTypeCode='T8CB', B2CPaymentTypeCompanyCode='1' WHERE CompanyCode='1'")
+        Exec(Dta, "INSERT INTO Partner (CompanyCode, Code, Label, Type, CashDeskCode, UserCode) VALUES ('1', 'T8', 'Test partner', 2, 'T8', 'T8')")
+        Exec(Dta, "INSERT INTO Contract (CompanyCode, Code, Label, CashDeskModelCompanyCode, CashDeskModelCode) VALUES ('1', 'T8', 'Test contract', '1', 'T8')")
+        Exec(Dta, "INSERT INTO PartnerContract (Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code) VALUES ('1', 'T8', '1', 'T8')")
+        Exec(Dta, "INSERT INTO Contact (CompanyCode, ContactID, ContactType, DTAContactID, FirstName, LastName, BirthDate, ClientCode) VALUES ('1', 'T80000001', 1, 'T8X1', 'Ann', 'Test', NULL, '')")
         Exec(Dta, "INSERT INTO PublishedTicket (CompanyCode, InternalRef, Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, ProductID, ConsumerCategoryID, PriceCategoryID, " & _
-                  "TicketCompanyCode, TicketCode, TicketMinUnit, TicketUsage, PriceGroupCompanyCode, PriceGroupCode) VALUES ('01', 'T8PT', '01', 'T8', '01', 'T8', 'DAY', 'ADULT', 'STD', '01', 'T8', 1, 1, '01', 'T8')")
+                  "TicketCompanyCode, TicketCode, TicketMinUnit, TicketUsage, PriceGroupCompanyCode, PriceGroupCode) VALUES ('1', 'T8PT', '1', 'T8', '1', 'T8', 'DAY', 'ADULT', 'STD', '1', 'T8', 1, 1, '1', 'T8')")
         ' T8O1 posts; the second item of T8O2 is in a currency that GData lacks.
         Order("T8O1", "EUR")
         Order("T8O2", "EUR", "XTS")
@@ -54,7 +54,7 @@ Public Class GdtaSaleTests
             Exec(Data, "DELETE FROM " & t)
         Next
         Exec(Crm, "DELETE FROM Client WHERE CExternalRef='T8X1'")
-        Exec(Dta, "UPDATE Config SET ACType=0, B2CPaymentTypeCode=NULL, B2CPaymentTypeCompanyCode=NULL WHERE CompanyCode='01'")
+        Exec(Dta, "UPDATE Config SET ACType=0, B2CPaymentTypeCode=NULL, B2CPaymentTypeCompanyCode=NULL WHERE CompanyCode='1'")
         For Each t As String In New String() {"TicketItem WHERE Order_Id LIKE 'T8%'", "OrderItem WHERE Order_Id LIKE 'T8%'", "[Order] WHERE Id LIKE 'T8%'", "PublishedTicket WHERE Partner_Code='T8'", _
                                               "Contact WHERE ContactID='T80000001'", "PartnerContract WHERE Partner_Code='T8'", "Contract WHERE Code='T8'", "Partner WHERE Code='T8'"}
             Exec(Dta, "DELETE FROM " & t)
@@ -68,7 +68,7 @@ Public Class GdtaSaleTests
     ''' <summary>An order of the contact with one ticket of 25 of the published product DAY per currency.</summary>
     Private Sub Order(ByVal Id As String, ByVal ParamArray Currencies As String())
         Exec(Dta, "INSERT INTO [Order] (Id, Partner_CompanyCode, Partner_Code, Contract_CompanyCode, Contract_Code, ConfirmationNumber, OrderDate, ContactId) " & _
-                  "VALUES ('" & Id & "', '01', 'T8', '01', 'T8', 'CONF" & Id & "', now(), 'T80000001')")
+                  "VALUES ('" & Id & "', '1', 'T8', '1', 'T8', 'CONF" & Id & "', now(), 'T80000001')")
         For i As Integer = 1 To Currencies.Length
             Exec(Dta, "INSERT INTO OrderItem (Id, Order_Id, IsTicket, ProductId, ContactId, ConsumerCategoryId, PriceCategoryId, Quantity, TicketPrice, CurrencyCode, OrderType, OperationType, ValidFrom) " & _
                       "VALUES ('" & Id & "I" & i & "', '" & Id & "', true, 'DAY', 'T80000001', 'ADULT', 'STD', 1, 25, '" & Currencies(i - 1) & "', 0, 1, now())")
@@ -93,10 +93,10 @@ Public Class GdtaSaleTests
     Public Sub GeneratePostsAnOrderAndRollsBackTheFailingOne()
         Assert.True(GGDtaSale.Init(), New GBGlobal().GB.Error.message.Message)
         Dim pc As New GDta.GPartnerContract
-        Assert.True(pc.Find(New GBString("01"), New GBString("T8"), New GBString("01"), New GBString("T8")))
+        Assert.True(pc.Find(New GBString("1"), New GBString("T8"), New GBString("1"), New GBString("T8")))
         Dim errors As New List(Of String)
         Dim progress As Integer = 0
-        Dim generator As New GSaleGenerator(New GBString("01"), True)
+        Dim generator As New GSaleGenerator(New GBString("1"), True)
         AddHandler generator.ErrorEvent, Sub(e) errors.Add(e.message.Message & " " & e.Info)
         AddHandler generator.ProgressEvent, Sub(total, current) progress = total
 

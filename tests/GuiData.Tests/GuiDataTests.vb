@@ -6,7 +6,7 @@ Public Class GuiDataTests
     Implements IClassFixture(Of GuiDataTests.Rights), IDisposable
 
     ''' <summary>
-    ''' Starts the program's UI once and gives company 01 the rights its administrator needs here
+    ''' Starts the program's UI once and gives company 1 the rights its administrator needs here
     ''' (as the company editor gives them), removing them again when the tests are done.
     ''' </summary>
     Public Class Rights
@@ -15,7 +15,7 @@ Public Class GuiDataTests
         Private ReadOnly MDB As New GBasic.GMDB
 
         ' The install root of the tests: a copy of g7's settings whose GDevice.ini has one virtual
-        ' printer, printing into <root>/Ticket.prn, holding the paper support TP of company 01 (queue
+        ' printer, printing into <root>/Ticket.prn, holding the paper support TP of company 1 (queue
         ' in <root>/PRINT/WAIT).
         Public Shared ReadOnly Root As String = IO.Path.Combine(IO.Path.GetTempPath(), "GuiDataTests" & Diagnostics.Process.GetCurrentProcess().Id)
 
@@ -30,8 +30,8 @@ Public Class GuiDataTests
             Dim Device As String = "[Ixnorel]" & vbLf & "Version=7" & vbLf & "[Database]" & vbLf & "GDevice=GDevice" & vbLf & "Message=Message\GMGDevice.mdb" & vbLf &
                 "[Device]" & vbLf & "NumberOfCompany=1" & vbLf & "NumberOfPrinter=1" & vbLf & "NumberOfReader=0" & vbLf &
                 "[Printer1]" & vbLf & "Type=" & CInt(GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter) & vbLf & "Name=Ticket printer" & vbLf & "Param=" & IO.Path.Combine(Root, "Ticket.prn") & vbLf &
-                "PaperSource_" & CInt(GDevice.GDeclaration.EPaperSource.EPSPaper) & "=01-PAPER" & vbLf &
-                "[Company1]" & vbLf & "Code=01" & vbLf & "TP=1," & CInt(GDevice.GDeclaration.EPaperSource.EPSPaper) & vbLf
+                "PaperSource_" & CInt(GDevice.GDeclaration.EPaperSource.EPSPaper) & "=1-PAPER" & vbLf &
+                "[Company1]" & vbLf & "Code=1" & vbLf & "TP=1," & CInt(GDevice.GDeclaration.EPaperSource.EPSPaper) & vbLf
             For Each Ini As String In IO.Directory.GetFiles(IO.Path.Combine(Root, "LocalIni"), "GDevice.ini", IO.SearchOption.AllDirectories)
                 IO.File.WriteAllText(Ini, Device)
             Next
@@ -44,10 +44,10 @@ Public Class GuiDataTests
             CleanUp()
             For Each Right As String In Codes
                 Assert.True(MDB.ExecuteQuery("INSERT INTO Service (Code, Flag, Label) VALUES (?, '00000000000000000000000000000000', '')", Right))
-                Assert.True(MDB.ExecuteQuery("INSERT INTO CompanyService (Company_Code, Service_Code) VALUES ('01', ?)", Right))
+                Assert.True(MDB.ExecuteQuery("INSERT INTO CompanyService (Company_Code, Service_Code) VALUES ('1', ?)", Right))
             Next
-            Assert.True(MDB.ExecuteQuery("INSERT INTO SupportType (CompanyCode, Code, Label, Kind) VALUES ('01', 'TP', 'Paper', ?)", CInt(GDevice.GDeclaration.MediaKindEnum.Paper)))
-            Assert.True(MDB.ExecuteQuery("INSERT INTO Support (CompanyCode, Code, Label, SupportType_CompanyCode, SupportType_Code) VALUES ('01', 'TP', 'Test paper', '01', 'TP')"))
+            Assert.True(MDB.ExecuteQuery("INSERT INTO SupportType (CompanyCode, Code, Label, Kind) VALUES ('1', 'TP', 'Paper', ?)", CInt(GDevice.GDeclaration.MediaKindEnum.Paper)))
+            Assert.True(MDB.ExecuteQuery("INSERT INTO Support (CompanyCode, Code, Label, SupportType_CompanyCode, SupportType_Code) VALUES ('1', 'TP', 'Test paper', '1', 'TP')"))
         End Sub
 
         Private Shared Sub Copy(ByVal Source As String, ByVal Target As String)
@@ -68,11 +68,11 @@ Public Class GuiDataTests
 
         Private Sub CleanUp()
             For Each Right As String In Codes
-                MDB.ExecuteQuery("DELETE FROM CompanyService WHERE Company_Code='01' AND Service_Code=?", Right)
+                MDB.ExecuteQuery("DELETE FROM CompanyService WHERE Company_Code='1' AND Service_Code=?", Right)
                 MDB.ExecuteQuery("DELETE FROM Service WHERE Code=?", Right)
             Next
-            MDB.ExecuteQuery("DELETE FROM Support WHERE CompanyCode='01' AND Code='TP'")
-            MDB.ExecuteQuery("DELETE FROM SupportType WHERE CompanyCode='01' AND Code='TP'")
+            MDB.ExecuteQuery("DELETE FROM Support WHERE CompanyCode='1' AND Code='TP'")
+            MDB.ExecuteQuery("DELETE FROM SupportType WHERE CompanyCode='1' AND Code='TP'")
         End Sub
     End Class
 
@@ -116,7 +116,7 @@ Public Class GuiDataTests
     End Function
 
     Private Shared Sub Login(ByVal Password As String, ByRef f As frmConnect)
-        f.GComboExp.BoundText = "01"
+        f.GComboExp.BoundText = "1"
         f.mskUserCode.Text = "ADMIN"
         f.mskPassword.Text = Password
         f.cmdOK.PerformClick()
@@ -170,7 +170,7 @@ Public Class GuiDataTests
         Login("<ADMIN_PASSWORD>", f)
         Assert.Equal(DialogResult.OK, f.DialogResult)
         Assert.True(GGlobal.UI.Cashier.IsAdmin())
-        Assert.Equal("01", GGlobal.UI.Company.Code.Value)
+        Assert.Equal("1", GGlobal.UI.Company.Code.Value)
     End Sub
 
     <Fact>
@@ -178,7 +178,7 @@ Public Class GuiDataTests
         StartMainWindow()
         Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
         Dim Code As New GBasic.GBString("Q")
-        Dim Company As New GBasic.GBString("01")
+        Dim Company As New GBasic.GBString("1")
         Dim Unit As New GData.GUnit
         If GD.FindUnit(Company, Code, Unit) Then Assert.True(Unit.Delete(True))
 
@@ -226,7 +226,7 @@ Public Class GuiDataTests
         StartMainWindow()
         Dim MDB As New GBasic.GMDB
         Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
-        Assert.True(MDB.ExecuteQuery("INSERT INTO Unit (CompanyCode, Code, Label, NumberOfRefUnit) VALUES ('01', 'Q', 'Printed unit', 1)"))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO Unit (CompanyCode, Code, Label, NumberOfRefUnit) VALUES ('1', 'Q', 'Printed unit', 1)"))
         Dim Folder As String = IO.Path.Combine(Environment.GetEnvironmentVariable("G7PATH"), "DesignReport")
         Dim Made As Boolean = Not IO.Directory.Exists(Folder)
         Dim Rpt As String = IO.Path.Combine(Folder, "UnitList.rpt")
@@ -257,7 +257,7 @@ Public Class GuiDataTests
             Assert.Contains("FGH1Company = ", Text)
             List.Close()
         Finally
-            MDB.ExecuteQuery("DELETE FROM Unit WHERE CompanyCode='01' AND Code='Q'")
+            MDB.ExecuteQuery("DELETE FROM Unit WHERE CompanyCode='1' AND Code='Q'")
             IO.File.Delete(Listing)
             If Made Then IO.Directory.Delete(Folder, True)
         End Try
@@ -266,7 +266,7 @@ Public Class GuiDataTests
     <Fact>
     Public Sub ASupportTypeIsCreatedEditedAndDeletedThroughItsForms()
         StartMainWindow()
-        Dim Found As GData.GSupportType = GData.GSupportType.Find("01", "TS1")
+        Dim Found As GData.GSupportType = GData.GSupportType.Find("1", "TS1")
         If Found IsNot Nothing Then Assert.True(Found.Delete(True))
 
         Dim Editor As New mdiSupportType
@@ -280,14 +280,14 @@ Public Class GuiDataTests
         Editor.cmdOK.PerformClick()
         Application.DoEvents()
         Assert.Empty(boxes)
-        Found = GData.GSupportType.Find("01", "TS1")
+        Found = GData.GSupportType.Find("1", "TS1")
         Assert.NotNull(Found)
         Assert.Equal("Test support", Found.Label)
         Assert.Equal(GDevice.GDeclaration.MediaKindEnum.Keycard, Found.Kind.Value)
 
         Editor = New mdiSupportType
         Editor.SupportTypeCode = "TS1"
-        Editor.SupportTypeCompanyCode = "01"
+        Editor.SupportTypeCompanyCode = "1"
         Editor.Show()
         Application.DoEvents()
         Assert.Equal("Test support", Editor.mskLabel.Text)
@@ -295,7 +295,7 @@ Public Class GuiDataTests
         Editor.mskEraseLength.Text = "7"
         Editor.cmdOK.PerformClick()
         Application.DoEvents()
-        Found = GData.GSupportType.Find("01", "TS1")
+        Found = GData.GSupportType.Find("1", "TS1")
         Assert.Equal("Test support 2", Found.Label)
         Assert.Equal(7, Found.EraseLength)
 
@@ -305,7 +305,7 @@ Public Class GuiDataTests
         SelectRow(List.TDBGrid1, "TS1")
         List.cmdDelete.PerformClick()
         Application.DoEvents()
-        Assert.Null(GData.GSupportType.Find("01", "TS1"))
+        Assert.Null(GData.GSupportType.Find("1", "TS1"))
         List.Close()
     End Sub
 
@@ -314,7 +314,7 @@ Public Class GuiDataTests
         StartMainWindow()
         Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
         Dim Code As New GBasic.GBString("Z")
-        Dim Company As New GBasic.GBString("01")
+        Dim Company As New GBasic.GBString("1")
         Dim ProductType As New GData.GProductType
         If GD.FindProductType(Company, Code, ProductType) Then Assert.True(ProductType.Delete(True))
 
@@ -363,7 +363,7 @@ Public Class GuiDataTests
     Public Sub ACashDeskIsCreatedEditedAndDeletedThroughItsListAndEditor()
         StartMainWindow()
         Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
-        Dim Company As New GBasic.GBString("01")
+        Dim Company As New GBasic.GBString("1")
         Dim Code As New GBasic.GBString("91")
         Dim MDB As New GBasic.GMDB
         Assert.True(MDB.Init(GD.DSN))
@@ -413,7 +413,7 @@ Public Class GuiDataTests
             Assert.False(GD.FindCashDesk(Company, Code, New GData.GCashDesk), String.Join(" | ", boxes))
             List.Dispose()
         Finally
-            MDB.ExecuteQuery("DELETE FROM CashDesk WHERE CompanyCode='01' AND Code='91'")
+            MDB.ExecuteQuery("DELETE FROM CashDesk WHERE CompanyCode='1' AND Code='91'")
             MDB.ExecuteQuery("DELETE FROM CashDeskType WHERE Code='1-AUX'")
         End Try
     End Sub
@@ -426,16 +426,16 @@ Public Class GuiDataTests
     Public Sub PrintLayoutsEditedTogetherSaveTheCheckedFieldsAndAreDeletedFromTheirList()
         StartMainWindow()
         Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
-        Dim Company As New GBasic.GBString("01")
+        Dim Company As New GBasic.GBString("1")
         Dim MDB As New GBasic.GMDB
         Assert.True(MDB.Init(GD.DSN))
         For Each Code As String In {"T1", "T2"}
-            Assert.True(MDB.ExecuteQuery("INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code, OPOSUsage) VALUES ('01', ?, 'Test layout', 50, 30, 0, 1)", Code))
+            Assert.True(MDB.ExecuteQuery("INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code, OPOSUsage) VALUES ('1', ?, 'Test layout', 50, 30, 0, 1)", Code))
         Next
         Try
             Dim Editor As New mdiPrintingFormat
-            Editor.PrintingFormatCodes.Add(New GBasic.GCodeAndCompany("T1", "01"), "0")
-            Editor.PrintingFormatCodes.Add(New GBasic.GCodeAndCompany("T2", "01"), "1")
+            Editor.PrintingFormatCodes.Add(New GBasic.GCodeAndCompany("T1", "1"), "0")
+            Editor.PrintingFormatCodes.Add(New GBasic.GCodeAndCompany("T2", "1"), "1")
             Editor.Show()
             Application.DoEvents()
             Assert.False(Editor.mskWidth.GEnabled)
@@ -466,7 +466,7 @@ Public Class GuiDataTests
             Next
             List.Close()
         Finally
-            MDB.ExecuteQuery("DELETE FROM PrintingFormat WHERE CompanyCode='01' AND Code IN ('T1', 'T2')")
+            MDB.ExecuteQuery("DELETE FROM PrintingFormat WHERE CompanyCode='1' AND Code IN ('T1', 'T2')")
         End Try
     End Sub
 
@@ -480,11 +480,11 @@ Public Class GuiDataTests
         StartMainWindow()
         Dim MDB As New GBasic.GMDB
         Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
-        Assert.True(MDB.ExecuteQuery("INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code, OPOSUsage) VALUES ('01', 'T1', 'Test layout', 50, 30, 0, 1)"))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code, OPOSUsage) VALUES ('1', 'T1', 'Test layout', 50, 30, 0, 1)"))
         Dim Print As String = IO.Path.Combine(Rights.Root, "PRINT")
         Try
             Dim Editor As New mdiPrintingFormat
-            Editor.PrintingFormatCodes.Add(New GBasic.GCodeAndCompany("T1", "01"), "0")
+            Editor.PrintingFormatCodes.Add(New GBasic.GCodeAndCompany("T1", "1"), "0")
             Editor.Show()
             Application.DoEvents()
             Editor.mskLabel.Text = "Test layout 2"
@@ -492,7 +492,7 @@ Public Class GuiDataTests
             Editor.cmdTest.PerformClick()
             Application.DoEvents()
             Dim Format As New GData.GPrintingFormat
-            Assert.True(UpgradeSupport.GDataGDGlobal_definst.GD.FindPrintingFormat(New GBasic.GBString("01"), New GBasic.GBString("T1"), Format))
+            Assert.True(UpgradeSupport.GDataGDGlobal_definst.GD.FindPrintingFormat(New GBasic.GBString("1"), New GBasic.GBString("T1"), Format))
             Assert.Equal("Test layout 2", Format.Label.Value)
             Dim Request As New GDevice.GRequest
             Assert.True(New GDevice.GDevGlobal().GDev.FindRequestInProcess(New GBasic.GBString("01"), New GBasic.GBString("1"), 1, 1, Request), String.Join(" | ", boxes))
@@ -510,7 +510,7 @@ Public Class GuiDataTests
             Dim Task As Diagnostics.Process = Diagnostics.Process.GetProcesses().FirstOrDefault(Function(p) IO.File.Exists("/proc/" & p.Id & "/cmdline") AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains("GTSKPrinting.exe") AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/environ").Contains(Rights.Root))
             IO.File.WriteAllText(IO.Path.Combine(Print, "Stop"), "")
             If Task IsNot Nothing Then Task.WaitForExit(10000)
-            MDB.ExecuteQuery("DELETE FROM PrintingFormat WHERE CompanyCode='01' AND Code='T1'")
+            MDB.ExecuteQuery("DELETE FROM PrintingFormat WHERE CompanyCode='1' AND Code='T1'")
         End Try
     End Sub
 
@@ -522,7 +522,7 @@ Public Class GuiDataTests
     Public Sub ACalendarIsCreatedEditedAndDeletedThroughItsForms()
         StartMainWindow()
         Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
-        Dim Company As New GBasic.GBString("01")
+        Dim Company As New GBasic.GBString("1")
         Dim Code As New GBasic.GBString("TC")
         Dim Activity As GData.GDeclaration.ECalendarType = GData.GDeclaration.ECalendarType.ECATActivity
         Dim MDB As New GBasic.GMDB
@@ -571,8 +571,8 @@ Public Class GuiDataTests
             Assert.False(GD.FindCalendar(Company, Code, Activity, New GData.GCalendar), String.Join(" | ", boxes))
             List.Close()
         Finally
-            MDB.ExecuteQuery("DELETE FROM PeriodType WHERE CompanyCode='01' AND Calendar_Code='TC'")
-            MDB.ExecuteQuery("DELETE FROM Calendar WHERE CompanyCode='01' AND Code='TC'")
+            MDB.ExecuteQuery("DELETE FROM PeriodType WHERE CompanyCode='1' AND Calendar_Code='TC'")
+            MDB.ExecuteQuery("DELETE FROM Calendar WHERE CompanyCode='1' AND Code='TC'")
         End Try
     End Sub
 
@@ -584,20 +584,20 @@ Public Class GuiDataTests
     Public Sub ATicketIsCreatedEditedAndDeletedThroughItsForms()
         StartMainWindow()
         Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
-        Dim Company As New GBasic.GBString("01")
+        Dim Company As New GBasic.GBString("1")
         Dim MDB As New GBasic.GMDB
         Assert.True(MDB.Init(GD.DSN))
-        Assert.True(MDB.ExecuteQuery("INSERT INTO ProductType (CompanyCode, Code, Label) VALUES ('01', 'P', 'Day')"))
-        Assert.True(MDB.ExecuteQuery("INSERT INTO CustomerType (CompanyCode, Code, Label) VALUES ('01', 'C', 'Adult')"))
-        Assert.True(MDB.ExecuteQuery("INSERT INTO Unit (CompanyCode, Code, Label) VALUES ('01', 'U', 'Pass')"))
-        ' A new ticket takes the tax EXO (exempt, shipped with company 01), which its editor requires.
+        Assert.True(MDB.ExecuteQuery("INSERT INTO ProductType (CompanyCode, Code, Label) VALUES ('1', 'P', 'Day')"))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO CustomerType (CompanyCode, Code, Label) VALUES ('1', 'C', 'Adult')"))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO Unit (CompanyCode, Code, Label) VALUES ('1', 'U', 'Pass')"))
+        ' A new ticket takes the tax EXO (exempt, shipped with company 1), which its editor requires.
         Try
             Dim NewTicket As New frmNewTicket
             NewTicket.Show()
             Application.DoEvents()
-            Assert.True(NewTicket.GComboProduct.SelectItemByCodeAndSuffix("P", "01"))
-            Assert.True(NewTicket.GComboCustomer.SelectItemByCodeAndSuffix("C", "01"))
-            Assert.True(NewTicket.GComboUnit.SelectItemByCodeAndSuffix("U", "01"))
+            Assert.True(NewTicket.GComboProduct.SelectItemByCodeAndSuffix("P", "1"))
+            Assert.True(NewTicket.GComboCustomer.SelectItemByCodeAndSuffix("C", "1"))
+            Assert.True(NewTicket.GComboUnit.SelectItemByCodeAndSuffix("U", "1"))
             NewTicket.mskMinUnit.Text = "2"
             NewTicket.cmdOK.PerformClick()
             Application.DoEvents()
@@ -628,11 +628,11 @@ Public Class GuiDataTests
             Assert.False(GD.FindTicket(Company, New GBasic.GBString("PCU"), 2, New GData.GTicket), String.Join(" | ", boxes))
             List.Close()
         Finally
-            MDB.ExecuteQuery("DELETE FROM Ticket WHERE CompanyCode='01' AND Code='PCU'")
-            MDB.ExecuteQuery("DELETE FROM ParamTicket WHERE Ticket_CompanyCode='01' AND Ticket_Code='PCU'")
-            MDB.ExecuteQuery("DELETE FROM ProductType WHERE CompanyCode='01' AND Code='P'")
-            MDB.ExecuteQuery("DELETE FROM CustomerType WHERE CompanyCode='01' AND Code='C'")
-            MDB.ExecuteQuery("DELETE FROM Unit WHERE CompanyCode='01' AND Code='U'")
+            MDB.ExecuteQuery("DELETE FROM Ticket WHERE CompanyCode='1' AND Code='PCU'")
+            MDB.ExecuteQuery("DELETE FROM ParamTicket WHERE Ticket_CompanyCode='1' AND Ticket_Code='PCU'")
+            MDB.ExecuteQuery("DELETE FROM ProductType WHERE CompanyCode='1' AND Code='P'")
+            MDB.ExecuteQuery("DELETE FROM CustomerType WHERE CompanyCode='1' AND Code='C'")
+            MDB.ExecuteQuery("DELETE FROM Unit WHERE CompanyCode='1' AND Code='U'")
         End Try
     End Sub
 
@@ -644,21 +644,21 @@ Public Class GuiDataTests
     Public Sub APriceGroupAndItsPriceAreCreatedEditedAndDeletedThroughTheirForms()
         StartMainWindow()
         Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
-        Dim Company As New GBasic.GBString("01")
+        Dim Company As New GBasic.GBString("1")
         Dim Code As New GBasic.GBString("PG")
         Dim MDB As New GBasic.GMDB
         Assert.True(MDB.Init(GD.DSN))
         Dim Price As Integer = GData.GDeclaration.ECalendarType.ECATPrice
-        Assert.True(MDB.ExecuteQuery("INSERT INTO Calendar (CompanyCode, Code, Label, Type) VALUES ('01', 'PC', 'Prices', ?)", Price))
-        Assert.True(MDB.ExecuteQuery("INSERT INTO PeriodType (CompanyCode, Calendar_Code, Calendar_Type, Code, Label) VALUES ('01', 'PC', ?, 'HS', 'High season')", Price))
-        Assert.True(MDB.ExecuteQuery("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('01', 'TK', 1, 1, 'Day pass')"))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO Calendar (CompanyCode, Code, Label, Type) VALUES ('1', 'PC', 'Prices', ?)", Price))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO PeriodType (CompanyCode, Calendar_Code, Calendar_Type, Code, Label) VALUES ('1', 'PC', ?, 'HS', 'High season')", Price))
+        Assert.True(MDB.ExecuteQuery("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('1', 'TK', 1, 1, 'Day pass')"))
         Try
             Dim NewGroup As New frmNewPriceGroupDescribed
             NewGroup.Show()
             Application.DoEvents()
             NewGroup.mskCode.Text = "PG"
             NewGroup.mskLabel.Text = "Public"
-            Assert.True(NewGroup.GComboCalendar.SelectItemByCodeAndSuffix("PC", "01"))
+            Assert.True(NewGroup.GComboCalendar.SelectItemByCodeAndSuffix("PC", "1"))
             NewGroup.cmdOK.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
@@ -674,7 +674,7 @@ Public Class GuiDataTests
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
             Dim RS As GBasic.GMDBResultSet = Nothing
             Dim Rows As Integer
-            Assert.True(MDB.ExecuteQueryWithResult("SELECT Price FROM Price WHERE CompanyCode='01' AND PriceGroup_Code='PG' AND Ticket_Code='TK' AND PeriodType_Code='HS'", RS, Rows))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Price FROM Price WHERE CompanyCode='1' AND PriceGroup_Code='PG' AND Ticket_Code='TK' AND PeriodType_Code='HS'", RS, Rows))
             Assert.Equal(1, Rows)
             Assert.Equal(12.5, CDbl(RS.rdoColumns("Price").Value))
             RS.Close()
@@ -686,15 +686,15 @@ Public Class GuiDataTests
             List.cmdDelete.PerformClick()
             Application.DoEvents()
             Assert.False(GD.FindPriceGroup(Company, Code, New GData.GPriceGroup), String.Join(" | ", boxes))
-            Assert.True(MDB.ExecuteQueryWithResult("SELECT Price FROM Price WHERE CompanyCode='01' AND PriceGroup_Code='PG'", RS, Rows))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Price FROM Price WHERE CompanyCode='1' AND PriceGroup_Code='PG'", RS, Rows))
             Assert.Equal(0, Rows)
             List.Close()
         Finally
-            MDB.ExecuteQuery("DELETE FROM Price WHERE CompanyCode='01' AND PriceGroup_Code='PG'")
-            MDB.ExecuteQuery("DELETE FROM PriceGroup WHERE CompanyCode='01' AND Code='PG'")
-            MDB.ExecuteQuery("DELETE FROM Ticket WHERE CompanyCode='01' AND Code='TK'")
-            MDB.ExecuteQuery("DELETE FROM PeriodType WHERE CompanyCode='01' AND Calendar_Code='PC'")
-            MDB.ExecuteQuery("DELETE FROM Calendar WHERE CompanyCode='01' AND Code='PC'")
+            MDB.ExecuteQuery("DELETE FROM Price WHERE CompanyCode='1' AND PriceGroup_Code='PG'")
+            MDB.ExecuteQuery("DELETE FROM PriceGroup WHERE CompanyCode='1' AND Code='PG'")
+            MDB.ExecuteQuery("DELETE FROM Ticket WHERE CompanyCode='1' AND Code='TK'")
+            MDB.ExecuteQuery("DELETE FROM PeriodType WHERE CompanyCode='1' AND Calendar_Code='PC'")
+            MDB.ExecuteQuery("DELETE FROM Calendar WHERE CompanyCode='1' AND Code='PC'")
         End Try
     End Sub
 
@@ -706,7 +706,7 @@ Public Class GuiDataTests
     Public Sub ATaxAndItsRateAreCreatedEditedAndDeletedThroughItsListAndEditor()
         StartMainWindow()
         Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
-        Dim Company As New GBasic.GBString("01")
+        Dim Company As New GBasic.GBString("1")
         Dim Code As New GBasic.GBString("VAT20")
         Dim MDB As New GBasic.GMDB
         Assert.True(MDB.Init(GD.DSN))
@@ -729,7 +729,7 @@ Public Class GuiDataTests
             Assert.Equal("Standard rate", Tax.Label.Value)
             Dim RS As GBasic.GMDBResultSet = Nothing
             Dim Rows As Integer
-            Assert.True(MDB.ExecuteQueryWithResult("SELECT Rate FROM TaxPeriod WHERE CompanyCode='01' AND Tax_Code='VAT20'", RS, Rows))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Rate FROM TaxPeriod WHERE CompanyCode='1' AND Tax_Code='VAT20'", RS, Rows))
             Assert.Equal(1, Rows)
             Assert.Equal(20.0, CDbl(RS.rdoColumns("Rate").Value))
             RS.Close()
@@ -746,7 +746,7 @@ Public Class GuiDataTests
             Editor.cmdOK.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-            Assert.True(MDB.ExecuteQueryWithResult("SELECT Rate FROM TaxPeriod WHERE CompanyCode='01' AND Tax_Code='VAT20'", RS, Rows))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Rate FROM TaxPeriod WHERE CompanyCode='1' AND Tax_Code='VAT20'", RS, Rows))
             Assert.Equal(1, Rows)
             Assert.Equal(19.6, CDbl(RS.rdoColumns("Rate").Value))
             RS.Close()
@@ -758,12 +758,12 @@ Public Class GuiDataTests
             List.cmdDelete.PerformClick()
             Application.DoEvents()
             Assert.False(GD.FindTax(Company, Code, New GData.GTax), String.Join(" | ", boxes))
-            Assert.True(MDB.ExecuteQueryWithResult("SELECT Rate FROM TaxPeriod WHERE CompanyCode='01' AND Tax_Code='VAT20'", RS, Rows))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Rate FROM TaxPeriod WHERE CompanyCode='1' AND Tax_Code='VAT20'", RS, Rows))
             Assert.Equal(0, Rows)
             List.Close()
         Finally
-            MDB.ExecuteQuery("DELETE FROM TaxPeriod WHERE CompanyCode='01' AND Tax_Code='VAT20'")
-            MDB.ExecuteQuery("DELETE FROM Tax WHERE CompanyCode='01' AND Code='VAT20'")
+            MDB.ExecuteQuery("DELETE FROM TaxPeriod WHERE CompanyCode='1' AND Tax_Code='VAT20'")
+            MDB.ExecuteQuery("DELETE FROM Tax WHERE CompanyCode='1' AND Code='VAT20'")
         End Try
     End Sub
 
@@ -778,7 +778,7 @@ Public Class GuiDataTests
         Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
         Dim RS As GBasic.GMDBResultSet = Nothing
         Dim Rows, CompanyRights As Integer
-        Assert.True(MDB.ExecuteQueryWithResult("SELECT Service_Code FROM CompanyService WHERE Company_Code='01'", RS, CompanyRights))
+        Assert.True(MDB.ExecuteQueryWithResult("SELECT Service_Code FROM CompanyService WHERE Company_Code='1'", RS, CompanyRights))
         Try
             Dim NewProfile As New frmNewProfile
             NewProfile.Show()
@@ -788,7 +788,7 @@ Public Class GuiDataTests
             NewProfile.cmdOK.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-            Assert.True(MDB.ExecuteQueryWithResult("SELECT Service_Code FROM ProfileService WHERE Profile_CompanyCode='01' AND Profile_Code='CASH1'", RS, Rows))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Service_Code FROM ProfileService WHERE Profile_CompanyCode='1' AND Profile_Code='CASH1'", RS, Rows))
             Assert.Equal(CompanyRights, Rows)
 
             Dim Editor As mdiProfile = GGlobal.mdiMainForm.MDIs.OfType(Of mdiProfile)().Single()
@@ -797,14 +797,14 @@ Public Class GuiDataTests
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-            Assert.True(MDB.ExecuteQueryWithResult("SELECT Label FROM Profile WHERE CompanyCode='01' AND Code='CASH1'", RS, Rows))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Label FROM Profile WHERE CompanyCode='1' AND Code='CASH1'", RS, Rows))
             Assert.Equal(1, Rows)
             Assert.Equal("Cash desk staff", CStr(RS.rdoColumns("Label").Value))
-            Assert.True(MDB.ExecuteQueryWithResult("SELECT Service_Code FROM ProfileService WHERE Profile_CompanyCode='01' AND Profile_Code='CASH1'", RS, Rows))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Service_Code FROM ProfileService WHERE Profile_CompanyCode='1' AND Profile_Code='CASH1'", RS, Rows))
             Assert.Equal(CompanyRights, Rows)
         Finally
-            MDB.ExecuteQuery("DELETE FROM ProfileService WHERE Profile_CompanyCode='01' AND Profile_Code='CASH1'")
-            MDB.ExecuteQuery("DELETE FROM Profile WHERE CompanyCode='01' AND Code='CASH1'")
+            MDB.ExecuteQuery("DELETE FROM ProfileService WHERE Profile_CompanyCode='1' AND Profile_Code='CASH1'")
+            MDB.ExecuteQuery("DELETE FROM Profile WHERE CompanyCode='1' AND Code='CASH1'")
         End Try
     End Sub
 
@@ -828,7 +828,7 @@ Public Class GuiDataTests
             NewModel.cmdOK.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-            Assert.True(MDB.ExecuteQueryWithResult("SELECT Label FROM CashDeskModel WHERE CompanyCode='01' AND Code='SHOP1'", RS, Rows))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Label FROM CashDeskModel WHERE CompanyCode='1' AND Code='SHOP1'", RS, Rows))
             Assert.Equal(1, Rows)
 
             Dim Editor As mdiCashDeskModel = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCashDeskModel)().Single()
@@ -836,7 +836,7 @@ Public Class GuiDataTests
             Editor.cmdOK.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-            Assert.True(MDB.ExecuteQueryWithResult("SELECT Label FROM CashDeskModel WHERE CompanyCode='01' AND Code='SHOP1'", RS, Rows))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Label FROM CashDeskModel WHERE CompanyCode='1' AND Code='SHOP1'", RS, Rows))
             Assert.Equal("Shop 2", CStr(RS.rdoColumns("Label").Value))
 
             Dim List As New frmCashDeskModelList
@@ -845,14 +845,14 @@ Public Class GuiDataTests
             SelectRow(List.TDBGrid1, "SHOP1")
             List.cmdDelete.PerformClick()
             Application.DoEvents()
-            Assert.True(MDB.ExecuteQueryWithResult("SELECT Label FROM CashDeskModel WHERE CompanyCode='01' AND Code='SHOP1'", RS, Rows))
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Label FROM CashDeskModel WHERE CompanyCode='1' AND Code='SHOP1'", RS, Rows))
             Assert.True(Rows = 0, String.Join(" | ", boxes))
             List.Close()
         Finally
             For Each Table As String In {"CashDeskModelCompany", "CashDeskModelContractCustomer", "CashDeskModelGroup", "CashDeskModelPaper", "CashDeskModelPriceGroup"}
                 MDB.ExecuteQuery("DELETE FROM " & Table & " WHERE CashDeskModel_Code='SHOP1'")
             Next
-            MDB.ExecuteQuery("DELETE FROM CashDeskModel WHERE CompanyCode='01' AND Code='SHOP1'")
+            MDB.ExecuteQuery("DELETE FROM CashDeskModel WHERE CompanyCode='1' AND Code='SHOP1'")
         End Try
     End Sub
 
@@ -864,7 +864,7 @@ Public Class GuiDataTests
         Dim Language As String = GB.Language
         GB.Language = "English"
         Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
-        Dim Company As New GBasic.GBString("01")
+        Dim Company As New GBasic.GBString("1")
         Dim Code As New GBasic.GBString("99901")
         Dim Found As New GData.GCurrency
         Try
@@ -892,7 +892,7 @@ Public Class GuiDataTests
 
             Editor = New mdiCurrency
             Editor.CurrencyCodes.Code = "99901"
-            Editor.CurrencyCodes.CompanyCode = "01"
+            Editor.CurrencyCodes.CompanyCode = "1"
             Editor.Show()
             Application.DoEvents()
             Assert.Equal("Test currency", Editor.mskLabel.Text)
@@ -920,7 +920,7 @@ Public Class GuiDataTests
             GB.Language = Language
             Dim MDB As New GBasic.GMDB
             Assert.True(MDB.Init(GD.DSN))
-            MDB.ExecuteQuery("DELETE FROM TCurrency WHERE CompanyCode='01' AND Code='99901'")
+            MDB.ExecuteQuery("DELETE FROM TCurrency WHERE CompanyCode='1' AND Code='99901'")
         End Try
     End Sub
 
@@ -928,7 +928,7 @@ Public Class GuiDataTests
     Public Sub AContractCustomerIsCreatedEditedAndDeletedThroughItsForms()
         StartMainWindow()
         Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
-        Dim Company As New GBasic.GBString("01")
+        Dim Company As New GBasic.GBString("1")
         Dim Code As New GBasic.GBString("TCC1")
         Dim Found As New GData.GContractCustomer
         ' The contract type combo lists the catalogue's texts in the session's language.
@@ -974,24 +974,24 @@ Public Class GuiDataTests
             List.Close()
         Finally
             GB.Language = Language
-            MDB.ExecuteQuery("DELETE FROM ContractCustomerGroup WHERE CompanyCode='01' AND ContractCustomer_Code='TCC1'")
-            MDB.ExecuteQuery("DELETE FROM ContractCustomer WHERE CompanyCode='01' AND Code='TCC1'")
+            MDB.ExecuteQuery("DELETE FROM ContractCustomerGroup WHERE CompanyCode='1' AND ContractCustomer_Code='TCC1'")
+            MDB.ExecuteQuery("DELETE FROM ContractCustomer WHERE CompanyCode='1' AND Code='TCC1'")
         End Try
     End Sub
 
     <Fact>
     Public Sub TheCompanyEditorOpensFromTheListOnCompany01()
         StartMainWindow()
-        ' Open: from the company list, on company 01; the editor shows its name.
+        ' Open: from the company list, on company 1; the editor shows its name.
         Dim List As New frmCompanyList
         List.Show()
         Application.DoEvents()
-        SelectRow(List.TDBGrid1, "01")
+        SelectRow(List.TDBGrid1, "1")
         List.cmdOpen.PerformClick()
         Application.DoEvents()
         Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
         Dim Editor As mdiCompany = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCompany)().Single()
-        Assert.Equal("Company 01", Editor.mskLabel.Text)
+        Assert.Equal("Company 1", Editor.mskLabel.Text)
         Assert.True(Editor.SSTab1.TabCount > 0)
         Editor.Close()
     End Sub

@@ -37,13 +37,13 @@ Public Class KioskTests
         Dta.ExecuteQuery("DELETE FROM TicketItem WHERE Order_Id='KRO'")
         Dta.ExecuteQuery("DELETE FROM OrderItem WHERE Order_Id='KRO'")
         SD370.ExecuteQuery("DELETE FROM WDL WHERE kcnr=34567")
-        Data.ExecuteQuery("DELETE FROM ParamTicket WHERE CompanyCode='01' AND Ticket_Code='KR'")
-        Data.ExecuteQuery("DELETE FROM Ticket WHERE CompanyCode='01' AND Code='KR'")
+        Data.ExecuteQuery("DELETE FROM ParamTicket WHERE CompanyCode='1' AND Ticket_Code='KR'")
+        Data.ExecuteQuery("DELETE FROM Ticket WHERE CompanyCode='1' AND Code='KR'")
     End Sub
 
     ''' <summary>A depot ticket of the web shop booked for card 12-34567 under permission serial Psnr.</summary>
     Private Sub Order(ByVal Id As String, ByVal Psnr As String)
-        Assert.True(Dta.ExecuteQuery("INSERT INTO OrderItem (Id, Order_Id, ProductId, PriceCategoryId, IsDepotTicket) VALUES ('" & Id & "', 'KRO', '01-KR1', '01-WEB', true)"))
+        Assert.True(Dta.ExecuteQuery("INSERT INTO OrderItem (Id, Order_Id, ProductId, PriceCategoryId, IsDepotTicket) VALUES ('" & Id & "', 'KRO', '1-KR1', '1-WEB', true)"))
         Assert.True(Dta.ExecuteQuery("INSERT INTO TicketItem (Id, Order_Id, OrderItem_Id, IdentificationType, ChipId, SerialNumber, LuhnNumber, ACPermissionSerialNumber) " &
                                      "VALUES ('" & Id & "T', 'KRO', '" & Id & "', 1, '12', '34567', " & GBasic.GGBasic.LuhnCheck("12", "34567") & ", '" & Psnr & "')"))
     End Sub
@@ -61,8 +61,8 @@ Public Class KioskTests
 
     <Fact>
     Public Sub KnownCardShowsItsPermissionAndTheOrdersNotYetOnIt()
-        Assert.True(Data.ExecuteQuery("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('01', 'KR', 1, 1, 'Web day pass')"))
-        Assert.True(Data.ExecuteQuery("INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit) VALUES ('01', '01', 'GESKI', '01', 'KR', 1)"))
+        Assert.True(Data.ExecuteQuery("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('1', 'KR', 1, 1, 'Web day pass')"))
+        Assert.True(Data.ExecuteQuery("INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit) VALUES ('1', '1', 'GESKI', '1', 'KR', 1)"))
         Order("KR1", "12-9-1-0")
         ' Already on the card as its permission 5_2_0, and already produced in SD370.
         Order("KR2", "12-5-2-0")
