@@ -45,14 +45,15 @@ Namespace GACDTA
 
         ''' <summary>
         ''' The DTA group that the import linked the ticket to (merchandize, controlled, paper ticket
-        ''' or package); a ticket of a catalogue in none of them is a DTA product, any other one a
-        ''' standard product.
+        ''' or package); a ticket of a catalogue in none of them is a DTA product. A ticket that no
+        ''' catalogue holds is merchandize of the cash desk alone: 036 sends no order item for it, as
+        ''' it has no DTA id.
         ''' </summary>
         Public Shared Function GetProductObjectType(ByVal Ticket As GData.GTicket) As GAccessControlDTA.ProductObjectTypeEnum
             If Ticket Is Nothing Then Return GAccessControlDTA.ProductObjectTypeEnum.Revenue_StandardProduct
             Dim key As String = GGBasic.FormatId(Ticket.CompanyCode, Ticket.Code, Ticket.MinUnit)
             If Not _productTypes.ContainsKey(key) Then
-                Dim t As GAccessControlDTA.ProductObjectTypeEnum = GAccessControlDTA.ProductObjectTypeEnum.Revenue_StandardProduct
+                Dim t As GAccessControlDTA.ProductObjectTypeEnum = GAccessControlDTA.ProductObjectTypeEnum.Merchandize
                 If Ticket.ExternalRef.Value <> "" Then t = GAccessControlDTA.ProductObjectTypeEnum.DTA_Product
                 For Each g As KeyValuePair(Of String, GAccessControlDTA.ProductObjectTypeEnum) In GAccessControlDTA.GroupTypes
                     Dim groups As GGenericCollection(Of GData.GGroup) = GData.GGroup.FindByExternalRef(New GBString(GGBasic.FormatId(Ticket.CompanyCode, g.Key)))

@@ -106,11 +106,12 @@ Public NotInheritable Class GGCashDeskService
         FiscalDeviceConfigurationServiceManager.MyInstance.RegisteredServices.Add(GFiscalDeviceConfigurationService.MyInstance)
         CustomerDisplayConfigurationServiceManager.MyInstance.RegisteredServices.Add(GCustomerDisplayConfigurationService.MyInstance)
         ReceiptConfigurationServiceManager.MyInstance.RegisteredServices.Add(GReceiptConfigurationService.MyInstance)
-        ' 036 prices and closes the DTA products first, when the access control is the DTA sales
-        ' channel; for the other products it gives no answer and the services above go on.
+        ' 036 prices the DTA products first, when the access control is the DTA sales channel (for
+        ' the other products it gives no answer and the services above go on), and books the order
+        ' of a transaction once the services above have written it into the shift.
         If GDTAServices.GGDTAServices.MyInstance.Init() AndAlso GSDControl.GAccessControl.CurrentAccessControlType = GSDControl.GAccessControl.AccessControlTypeEnum.DTA Then
             ProductOperationServiceManager.MyInstance.RegisteredServices.Insert(0, GDTAServices.GProductOperationService.MyInstance)
-            TransactionServiceManager.MyInstance.RegisteredServices.Insert(0, GDTAServices.GTransactionService.MyInstance)
+            TransactionServiceManager.MyInstance.RegisteredServices.Add(GDTAServices.GTransactionService.MyInstance)
         End If
         _initBeforeLoginOK = True
         Return New Torvozo.Services.ValidationView(True)

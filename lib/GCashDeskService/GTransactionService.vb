@@ -193,6 +193,9 @@ Public Class GTransactionService
             Return New Torvozo.Services.ValidationView(False, GetExceptionString())
         End If
         _transactions.Remove(open.View.Id)
+        ' Written, the transaction is known by its code in the shift, as the services that read the
+        ' shift after this one (036's order) take it.
+        open.View.Id = open.View.TransactionNumber
         Return New Torvozo.Services.ValidationView(True)
     End Function
 
@@ -232,6 +235,20 @@ Public Class GTransactionService
             ope.NumFirstTicket = numLastTicket + 1
             numLastTicket += productOperation.Quantity
             ok = ope.AddNew(False)
+            ' The key card the line is sold on goes with each of its tickets (CTNUM), as the kiosk
+            ' writes it.
+            If ok AndAlso Not String.IsNullOrEmpty(productOperation.DataCarrierId) Then
+                For numOrder As Short = 1 To CShort(productOperation.Quantity)
+                    Dim card As New GSale.GSSaleMoreInfo()
+                    card.Code.Value = "CTNUM"
+                    card.Info.Value = productOperation.DataCarrierId
+                    card.NumOrder = numOrder
+                    card.Quantity = 1
+                    card.Store.Value = True
+                    ok = ope.AddNewSSaleMoreInfo(card, False)
+                    If Not ok Then Exit For
+                Next
+            End If
             If Not ok Then Exit For
         Next
         If ok Then

@@ -213,6 +213,77 @@ Public Class GACDTATests
     End Sub
 
     ''' <summary>
+    ''' The day pass sold at a cash desk of company 9 whose access control is the DTA sales channel,
+    ''' through the managers as the cash desk joins them, with a ticket of the company that no
+    ''' catalogue holds: 036 prices the day pass, sold on the key card read at the desk, the cash desk
+    ''' the other ticket; paid and closed, both are in the shift and 036 has booked the day pass alone,
+    ''' with the card, at the stand-in, whose card now holds the product.
+    ''' </summary>
+    <Fact>
+    Public Sub ACashDeskSaleIsBookedAtTheSalesService()
+        Import()
+        Dim ticket As GData.GTicket = GData.GTicket.FindByExternalRef(New GBString(GGBasic.FormatId(CatalogId, "P1"))).Item(1)
+        Dim pg As GData.GPriceGroup = GData.GPriceGroup.FindByExternalRef(New GBString(GGBasic.FormatId(CatalogId, "STD"))).Item(1)
+        Dim currency As GData.GCurrency = New GData.GDGlobal().GD.MainCurrency
+        Exec("INSERT INTO MoreInfo (CompanyCode, Code, Label) VALUES ('9', 'CTNUM', 'Key card')")
+        Exec("INSERT INTO PaymentType (CompanyCode, Code, Label, Sale) VALUES ('9', 'CASH', 'Cash', 1)")
+        ' A ticket at 10 in price group "Standard".
+        Exec("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('9', 'PLN', 1, 1, 'Parking')")
+        Exec("INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid) VALUES ('9', '9', 'GESKI', '9', 'PLN', 1, 1, 1), ('9', '9', 'CDS', '9', 'PLN', 1, 1, 1)")
+        Exec("INSERT INTO Calendar (CompanyCode, Code, Label, Type, PeriodType_Code) VALUES ('9', 'CDC', 'Season', 0, 'CDP')")
+        Exec("INSERT INTO PeriodType (CompanyCode, Calendar_Code, Calendar_Type, Code, Label) VALUES ('9', 'CDC', 0, 'CDP', 'High')")
+        Exec("INSERT INTO PriceGroup (CompanyCode, Code, Label, type, Sale, Calendar_CompanyCode, Calendar_Code, Calendar_Type) VALUES ('9', 'CDS', 'Standard', 1, 1, '9', 'CDC', 0)")
+        Exec("INSERT INTO Price (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PeriodType_CompanyCode, PeriodType_Cal, PeriodType_CalType, PeriodType_Code, TCurrency_CompanyCode, TCurrency_Code, Price) " &
+             "VALUES ('9', '9', 'CDS', '9', 'PLN', 1, '9', 'CDC', 0, 'CDP', '9', '" & currency.Code.Value & "', 10)")
+        ' The installation's access control is the DTA sales channel (GSDControl.ini AccessControl=DTA).
+        Assert.True(GDTAServices.GGDTAServices.MyInstance.Init(), "GDTAServices.Init")
+        GSDControl.GAccessControl.CurrentAccessControl = New GACDTA.GAccessControlDTA()
+        Dim started = GCashDeskService.GGCashDeskService.MyInstance.InitBeforeLogin()
+        Assert.True(started.Value, started.Message)
+        ' Behind the lock key: the cashier's new shift.
+        Dim login As New Torvozo.CashDeskServices.LoginView With {.CompanyId = Company}
+        Torvozo.CashDeskServices.LoginServiceManager.MyInstance.SetLoginAttribute(login, New Torvozo.Services.AttributeView With {.AttributeTypeId = "UserAttributeType", .Value = "DTA"})
+        Torvozo.CashDeskServices.LoginServiceManager.MyInstance.ValidateLogin(login)
+        Dim shift = Torvozo.CashDeskServices.ShiftServiceManager.MyInstance.CreateShift(login)
+        Assert.True(Torvozo.CashDeskServices.ShiftServiceManager.MyInstance.OpenShift(login, shift).Value)
+        Dim sales = Torvozo.CashDeskServices.TransactionServiceManager.MyInstance
+        Dim transaction = sales.CreateTransaction(login, shift)
+
+        Dim pass As New Torvozo.CashDeskServices.ProductOperationView With {.ProductId = GGBasic.FormatId(ticket.CompanyCode, ticket.Code, ticket.MinUnit),
+            .PriceCategoryId = GGBasic.FormatId(pg.CompanyCode, pg.Code), .DataCarrierId = "12-34567-4"}
+        Dim parking As New Torvozo.CashDeskServices.ProductOperationView With {.ProductId = "9|PLN|1", .PriceCategoryId = "9|CDS"}
+        For Each line In {pass, parking}
+            line.Quantity = 1
+            line.ValidityStartDate = Today
+            line.NoValidityEndDate = True
+            line.CurrencyId = GGBasic.FormatId(currency.CompanyCode, currency.Code)
+            Dim priced = Torvozo.CashDeskServices.ProductOperationServiceManager.MyInstance.SetProductUnitPrice(login, shift, transaction, line)
+            Assert.True(priced.Value, priced.Message)
+            Assert.True(sales.AddProductOperation(login, shift, transaction, line).Value)
+        Next
+        Assert.Equal(30D, pass.UnitPrice)
+        Assert.Equal(10D, parking.UnitPrice)
+        sales.AddPaymentOperation(login, shift, transaction, New Torvozo.CashDeskServices.PaymentOperationView(Guid.NewGuid().ToString(), "9|CASH", "Cash", 40D, Nothing, False))
+        Dim closed = sales.CloseTransaction(login, shift, transaction)
+        Assert.True(closed.Value, closed.Message)
+
+        Dim sold As New List(Of GSale.GSOperation)
+        Assert.True((New GSale.GSLGlobal).GSL.SCashState.FindAllSOperationsFromTransactionEx(CInt(transaction.TransactionNumber), GSale.GDeclaration.FindFirstSOperationFromTransactionModeEnum.Ticket, sold))
+        Assert.Equal({ticket.Code.Value, "PLN"}, sold.Select(Function(o) o.TicketCode.Value))
+        Dim infos As List(Of GSale.GSSaleMoreInfo) = Nothing
+        Assert.True(sold(0).FindAllSSaleMoreInfos(infos, False, New GBString("ORDID"), 0))
+        Dim order As Order = TorvozoDTAServices.Store.Load(Of Order)("orders", Assert.Single(infos).Info.Value)
+        Dim item = CType(Assert.Single(order.OrderItems), TicketOrderItem)
+        Assert.Equal("P1", item.ProductId)
+        Assert.Equal(30D, order.TotalPrice.Amount)
+        Assert.Equal("34567", CType(Assert.Single(item.TicketItems).Identifications(0), DataCarrierDescriptor).SerialNumber)
+        Dim card As New GKDLibCS.RFDataCarrier With {.Descriptor = New GKDLibCS.RFDataCarrierDescriptor With {.ChipId = 12, .SerialNumber = 34567}}
+        Dim status As GACDTA.SalesService.IdentificationValidationEnum
+        Assert.True(New GACDTA.GAccessControlDTA().ValidateDataCarrier(Company, card, ticket, pg, True, status).Value)
+        Assert.Equal(GACDTA.SalesService.IdentificationValidationEnum.AlreadyIssuedProductOnMedia, status)
+    End Sub
+
+    ''' <summary>
     ''' A reservation of the imported day pass on key card 12-34567 (made in the sales service as a
     ''' web shop does): the kiosk driver finds it by its confirmation number on the imported ticket,
     ''' refuses the key card for the product it holds already, and once the order is committed the
