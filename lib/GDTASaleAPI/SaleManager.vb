@@ -178,7 +178,9 @@ Namespace ACHandShake
         End Function
 
         ''' <summary>The order item's permission on its carrier: by UPId, else by cash desk and serial
-        ''' (fields 3 and 4 of the UPId). Nothing, with Result telling why, when there is none.</summary>
+        ''' (fields 3 and 4 of the UPId), else the one of the item's product that no cash desk and serial
+        ''' name (named by the partner's own serial, or by none), whose keys the booking gave it from the
+        ''' published properties. Nothing, with Result telling why, when there is none.</summary>
         Private Shared Function FindOrderItemPermission(ByVal ComView As AccessControlCommunicationView, ByVal OrderItem As OrderItemView, ByRef Result As ValidationView) As GPermission
             Dim dc As DataCarrierIdView = OrderItem.DatacarrierId
             Dim id As G7PermissionIdView = OrderItem.G7PermissionId
@@ -192,9 +194,23 @@ Namespace ACHandShake
                 perm = FindPermission(resp, EACHS2InquiryType.eInquiryPermission, Function(p) p.UPId = id.Upid)
             Else
                 perm = FindPermission(resp, EACHS2InquiryType.eInquiryPermission, Function(p) CStr(p.GetG7CashDeskCode()) = CStr(Val(id.CashDeskCode)) AndAlso p.GetG7TicketId() = id.SerialNumber)
+                If perm Is Nothing Then perm = FindPermission(resp, EACHS2InquiryType.eInquiryPermission, Function(p) p.GetG7TicketId() = 0 AndAlso IsOfProduct(p, OrderItem.DTAProperties))
             End If
             If perm Is Nothing Then NotFound(Result, If(id.Upid <> "", id.Upid, id.CashDeskCode & "-" & id.SerialNumber))
             Return perm
+        End Function
+
+        ''' <summary>The permission has each product key of the published properties (HS2-Product, ...)
+        ''' as MakePermission wrote it; properties with none of them name no product.</summary>
+        Private Shared Function IsOfProduct(ByVal Perm As GPermission, ByVal Props As GCollectionStringPropertyView) As Boolean
+            Dim found As Boolean = False
+            For Each name As String In ProductProperties
+                If Not Props.ExistItem("HS2-" & name) Then Continue For
+                Dim key As GTSProperty = Perm.TSPropertyList.Find(Function(p) p.TType = name)
+                If key Is Nothing OrElse key.Id <> Props.Item("HS2-" & name).Value Then Return False
+                found = True
+            Next
+            Return found
         End Function
 
         Private Shared Function MakeView(ByVal Perm As GPermission, ByVal WithTransactions As GPermission) As PermissionView

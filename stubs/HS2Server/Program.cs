@@ -1,7 +1,8 @@
 // Stand-in for the Handshake-2 (HS2) access-control server, which cannot be had here. It listens on
 // the [Server] Host and Port of G7PATH/Ini/HS2Server.ini (127.0.0.1:5200 by default), keeps the
 // permissions of each data carrier in memory and answers the XML sessions that GHandShake sends:
-// one <StartSession> document per connection, answered by one <Answer> document.
+// one <StartSession> document per connection, answered by one <Answer> document. A gate's passage
+// is a <Usage Coding UTID UPID/> element: the permission is used from then on.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -45,6 +46,7 @@ namespace HS2Server
         public string UPID;
         public bool Blocked;
         public bool Cancelled;
+        public bool Used;
         public List<XmlElement> Properties = new List<XmlElement>();
     }
 
@@ -136,6 +138,7 @@ namespace HS2Server
                     case "Unblock": error = SetBlocked(e, false); break;
                     case "Cancel": error = Cancel(e); break;
                     case "Recycle": error = Recycle(e); break;
+                    case "Usage": error = Use(e); break;
                 }
                 if (error != null)
                 {
@@ -186,7 +189,7 @@ namespace HS2Server
                 var pe = Append(ticket, "Permission");
                 pe.SetAttribute("UPID", p.UPID);
                 pe.SetAttribute("Blocked", p.Blocked ? "1" : "0");
-                pe.SetAttribute("Used", "0");
+                pe.SetAttribute("Used", p.Used ? "1" : "0");
                 foreach (var prop in p.Properties)
                     pe.AppendChild(answer.OwnerDocument.ImportNode(prop, true));
             }
@@ -263,6 +266,16 @@ namespace HS2Server
             perm.Cancelled = true;
             var validity = perm.Properties.Find(p => p.GetAttribute("Type") == "VALIDITY");
             if (validity != null && e.HasAttribute("To")) validity.SetAttribute("To", e.GetAttribute("To"));
+            return null;
+        }
+
+        private string Use(XmlElement e)
+        {
+            var c = Find(e);
+            var upid = e.GetAttribute("UPID");
+            var perm = c == null ? null : c.Permissions.Find(p => p.UPID == upid);
+            if (perm == null) return "Unknown permission " + upid;
+            perm.Used = true;
             return null;
         }
 

@@ -143,6 +143,37 @@ Public Class WebServiceTests
         Assert.True(CBool(Scalar("SELECT IsCanceled FROM TicketItem WHERE Order_Id=? AND Id=?", id, id & "-T1")))
     End Sub
 
+    ''' <summary>
+    ''' The consumption status of booked tickets, asked of the hosted service: a ticket booked with the
+    ''' partner's permission serial and one booked without are issued while the HS2 stand-in holds them
+    ''' unused, the first is consumed once a gate's passage on it has reached the stand-in, and an item
+    ''' the partner never booked is issued, as the service answers unknown items.
+    ''' </summary>
+    <Fact>
+    Public Sub ConsumptionStatusFollowsTheUseOfThePermission()
+        Dim ws As New GWSDTACommon.ContractorService With {.Url = HostedUrl,
+            .AuthenticationHeaderValue = New AuthenticationHeader With {.ContractorId = "C1", .ClientId = "cl1", .UserName = "user1", .Password = "pw1"}}
+        Dim id As String = "U" & Now.Ticks
+        Dim serial As String = "904" & id.Substring(id.Length - 6)
+        Dim reservations As New List(Of String)
+        For Each order As OrderInformation In {NewOrder(id, serial), NewOrder(id & "N", "905" & id.Substring(id.Length - 6), Permission:="")}
+            Dim ticket = Assert.IsType(Of TicketOrderItemConfirmation)(Assert.Single(ws.BookOrders({order})).OrderItemConfirmations(0))
+            Assert.True(Assert.Single(ticket.TicketItemConfirmations).OrderError.SuccessfulFlag, ticket.TicketItemConfirmations(0).OrderError.ErrorMessage)
+            reservations.Add(ticket.TicketItemConfirmations(0).ReservationNumber)
+        Next
+        Dim ask = Function()
+                      Dim status = ws.CheckOrderConsumptionStatus({New ConsumptionIdentifier(id & "-T1", reservations(0), id & "-S1"),
+                          New ConsumptionIdentifier(id & "N-T1", reservations(1), ""), New ConsumptionIdentifier("NONE", "NONE", "")}).ToDictionary(Function(c) c.TicketItemId, Function(c) c.Permission)
+                      Return {status(id & "-T1"), status(id & "N-T1"), status("NONE")}
+                  End Function
+        Assert.Equal({PermissionStatusEnum.Issued, PermissionStatusEnum.Issued, PermissionStatusEnum.Issued}, ask())
+
+        Dim answer As String = Nothing
+        Assert.True(New GSocket().SendAndReceive("127.0.0.1", Hs2.Port, "<StartSession><UserData IssuerID=""1""/><Usage Coding=""2"" UTID=""1-" & serial & """ UPID=""" & id & "-S1""/></StartSession>", answer, New GError, 5000))
+        Assert.Contains("Status=""0""", answer)
+        Assert.Equal({PermissionStatusEnum.Consumed, PermissionStatusEnum.Issued, PermissionStatusEnum.Issued}, ask())
+    End Sub
+
     <Fact>
     Public Sub WrongPasswordIsRefused()
         Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Function() Service("bad").GetProductCatalog())
