@@ -251,6 +251,7 @@ Public Class GuiDataTests
             Catcher.Start()
             List.cmdPrint.PerformClick()
             Catcher.Dispose()
+            Assert.True(Title IsNot Nothing, String.Join(" | ", boxes))
             Assert.Equal(GGlobal.MMessage.FindMessage(112, 0), Title)
             Dim Text As String = IO.File.ReadAllText(Listing)
             Assert.Contains("Printed unit", Text)
@@ -509,7 +510,11 @@ Public Class GuiDataTests
             ' The print task ends on its stop file, before the install root goes.
             Dim Task As Diagnostics.Process = Diagnostics.Process.GetProcesses().FirstOrDefault(Function(p) IO.File.Exists("/proc/" & p.Id & "/cmdline") AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains("GTSKPrinting.exe") AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/environ").Contains(Rights.Root))
             IO.File.WriteAllText(IO.Path.Combine(Print, "Stop"), "")
-            If Task IsNot Nothing Then Task.WaitForExit(10000)
+            Try
+                If Task IsNot Nothing Then Task.WaitForExit(10000)
+            Catch ex As InvalidOperationException
+                ' it ended already
+            End Try
             MDB.ExecuteQuery("DELETE FROM PrintingFormat WHERE CompanyCode='1' AND Code='T1'")
         End Try
     End Sub
