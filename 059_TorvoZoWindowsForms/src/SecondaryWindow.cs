@@ -264,11 +264,15 @@ namespace TorvoZo.Windows.Forms
 			this.panelMain.Dock = DockStyle.Fill;
 			this.panelMain.Name = "panelMain";
 
-			this.pictureBoxObjectImage.Location = new Point(8, 6);
+			// The object's image and definition stand on the form, at the left of the validation
+			// buttons: the windows built on this one place and order them among the form's controls.
+			this.pictureBoxObjectImage.Location = new Point(8, 346);
 			this.pictureBoxObjectImage.Size = new Size(32, 32);
 			this.pictureBoxObjectImage.SizeMode = PictureBoxSizeMode.Zoom;
+			this.pictureBoxObjectImage.Anchor = AnchorStyles.Left | AnchorStyles.Bottom;
 			this.pictureBoxObjectImage.Name = "pictureBoxObjectImage";
-			this.labelGlossaryDefinition.Location = new Point(46, 4);
+			this.labelGlossaryDefinition.Location = new Point(46, 344);
+			this.labelGlossaryDefinition.Anchor = AnchorStyles.Left | AnchorStyles.Bottom;
 			this.labelGlossaryDefinition.Size = new Size(260, 52);
 			this.labelGlossaryDefinition.Name = "labelGlossaryDefinition";
 
@@ -293,12 +297,12 @@ namespace TorvoZo.Windows.Forms
 				button.Anchor = AnchorStyles.Right | AnchorStyles.Bottom;
 				this.panelValidation.Controls.Add(button);
 			}
-			this.panelValidation.Controls.Add(this.pictureBoxObjectImage);
-			this.panelValidation.Controls.Add(this.labelGlossaryDefinition);
 			this.panelValidation.Dock = DockStyle.Bottom;
 			this.panelValidation.Height = 60;
 			this.panelValidation.Name = "panelValidation";
 
+			this.Controls.Add(this.pictureBoxObjectImage);
+			this.Controls.Add(this.labelGlossaryDefinition);
 			this.Controls.Add(this.panelMain);
 			this.Controls.Add(this.panelValidation);
 			this.Controls.Add(this.panelHeader);
