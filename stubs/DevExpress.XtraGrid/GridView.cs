@@ -762,15 +762,18 @@ namespace DevExpress.XtraGrid.Views.Grid
             int height = show ? DataRowHeight : 0;
             if (grid.Padding.Top != height) grid.Padding = new Padding(0, height, 0, 0);
             List<GridColumn> shown = show ? ShownColumns() : new List<GridColumn>();
+            // Removing an editor moves the focus, which can lay the row out again and remove others.
             foreach (GridColumn column in new List<GridColumn>(_filterEditors.Keys))
-                if (!shown.Contains(column) || GetFilterRowRepositoryItem(column, column.ColumnEdit) != _filterEditors[column].Properties)
+            {
+                BaseEdit old;
+                if (_filterEditors.TryGetValue(column, out old) && (!shown.Contains(column) || GetFilterRowRepositoryItem(column, column.ColumnEdit) != old.Properties))
                 {
-                    BaseEdit old = _filterEditors[column];
                     _filterEditors.Remove(column);
                     if (old == ActiveEditor) ActiveEditor = null;
                     grid.Controls.Remove(old);
                     old.Dispose();
                 }
+            }
             for (int i = 0; i < shown.Count; i++)
             {
                 GridColumn column = shown[i];
@@ -912,7 +915,7 @@ namespace DevExpress.XtraGrid.Views.Grid
                     tableColumn.AutoSizeMode = column.OptionsColumn.FixedWidth ? DataGridViewAutoSizeColumnMode.None : DataGridViewAutoSizeColumnMode.Fill;
                     tableColumn.MinimumWidth = Math.Max(2, column.MinWidth);
                     tableColumn.FillWeight = Math.Max(1, column.Width);
-                    tableColumn.Width = Math.Max(2, column.Width);
+                    tableColumn.Width = Math.Max(tableColumn.MinimumWidth, column.Width);
                 }
                 table.RowTemplate.Height = DataRowHeight;
                 table.RowCount = table.Columns.Count > 0 ? _visible.Count : 0;
