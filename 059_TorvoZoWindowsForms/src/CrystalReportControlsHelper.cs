@@ -107,7 +107,9 @@ namespace TorvoZo.Windows.Forms {
                 // accessors are reached.
                 PropertyInfo[] propertyInfos = disposableObject.GetType().GetProperties(BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic);
                 foreach (PropertyInfo pi in propertyInfos) {
-                    if (pi.CanRead) {
+                    // Mono's own drawing state (the shared Control.DeviceContext) stands in non-public
+                    // properties of System.Windows.Forms: it is no resource of the control.
+                    if (pi.CanRead && !(pi.DeclaringType.Assembly == typeof(Control).Assembly && !pi.GetGetMethod(true).IsPublic)) {
                         // recursively dispose properties
                         foreach (Type disposableType in typesToDispose) {
                             // The first matching type settles the property: a null value or a

@@ -978,7 +978,7 @@ namespace TorvoZo.Windows.Forms
             // style of button: Should only have a drop down map if more than one entry exist
             if (dropDownMenuPreviewReport.MenuItems == null || dropDownMenuPreviewReport.MenuItems.Count == 1)
             {
-                this.toolBarButtonPreview.DropDownMenu = null;
+                // A push button shows no drop-down menu; Mono refuses a null one.
                 this.toolBarButtonPreview.Style = ToolBarButtonStyle.PushButton;
             }
             else
@@ -989,7 +989,7 @@ namespace TorvoZo.Windows.Forms
 
             if (dropDownMenuPrintReport.MenuItems == null || dropDownMenuPrintReport.MenuItems.Count == 1)
             {
-                this.toolBarButtonPrint.DropDownMenu = null;
+                // A push button shows no drop-down menu; Mono refuses a null one.
                 this.toolBarButtonPrint.Style = ToolBarButtonStyle.PushButton;
             }
             else

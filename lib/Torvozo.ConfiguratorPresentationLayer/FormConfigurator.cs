@@ -51,7 +51,6 @@ namespace Torvozo.ConfiguratorPresentationLayer
             splitContainer.Dock = DockStyle.Fill;
             splitContainer.Name = "splitContainer";
             splitContainer.Panel1.Controls.Add(treeViewTopics);
-            splitContainer.SplitterDistance = 220;
 
             ClientSize = new Size(1000, 700);
             Controls.Add(splitContainer);
@@ -60,6 +59,10 @@ namespace Torvozo.ConfiguratorPresentationLayer
             splitContainer.Panel1.ResumeLayout(false);
             splitContainer.ResumeLayout(false);
             ResumeLayout(false);
+            // The tree's width is set once the split container fills the window: set before, it is
+            // kept in proportion to the container's first size.
+            PerformLayout();
+            splitContainer.SplitterDistance = 220;
         }
 
         private void treeViewTopics_AfterSelect(object sender, TreeViewEventArgs e)
