@@ -273,7 +273,12 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
                     ((IDisposable)designerTable[component]).Dispose();
                 }
 
+                // Mono's ControlDesigner.Initialize gives the control its site name as text, the
+                // default of a new component: a control loaded with a text keeps it.
+                Control control = component as Control;
+                string text = control != null ? control.Text : null;
                 designer.Initialize(component);
+                if (!string.IsNullOrEmpty(text)) control.Text = text;
                 designerTable[component] = designer;
 
                 // was the newly created designer an IExtenderProvider ?

@@ -2,6 +2,7 @@
 // An element's namespace URI names the CLR namespace of its type; def:Name names an object,
 // ref:Name reopens a named object; attributes set properties through their type converters, and
 // an attribute "{Object.Method}" binds an event to a method of a named object; a child element
+// with def:Name or ref:Name that names no property of its parent is that object; a child element
 // named like a property of its parent is that property: its children are added to a collection
 // property, or its one child or its text becomes the value (Bitmap text is base64 image data).
 using System;
@@ -123,6 +124,12 @@ namespace MyXaml
         private void SetPropertyElement(object target, XmlElement element)
         {
             PropertyInfo property = target.GetType().GetProperty(element.LocalName);
+            if (property == null && (element.HasAttribute("Name", DefinitionNamespace) || element.HasAttribute("Name", ReferenceNamespace)))
+            {
+                // Not a property: an object named (def:Name) or reopened (ref:Name) in place.
+                Build(element);
+                return;
+            }
             if (property == null)
             {
                 throw new ApplicationException("Type " + target.GetType().FullName + " has no property '" + element.LocalName + "'.");
