@@ -2,10 +2,15 @@ using System;
 using System.Data;
 using System.IO;
 using System.Linq;
+using System.Windows.Forms;
+using DevExpress.XtraGrid;
+using DevExpress.XtraGrid.Views.Grid;
 using GBasic;
 using GInventoryService;
 using Torvozo.ConfiguratorServices;
 using Torvozo.Services;
+using TorvoZo.Design.ActionPadPanelDesigner;
+using TorvoZo.Windows.Forms;
 using Xunit;
 
 namespace Configurator.Tests
@@ -173,6 +178,77 @@ namespace Configurator.Tests
             TopicView leaf = GTopicService.MyInstance.GetSubTopics(login, cashDesk).Single();
 
             Assert.Equal(ObjectPadTypeEnum.Preference, ((ObjectPadTopicView)leaf).ObjectPadType);
+        }
+
+        static T Find<T>(Control parent) where T : Control
+        {
+            foreach (Control child in parent.Controls)
+            {
+                T found = child as T ?? Find<T>(child);
+                if (found != null) return found;
+            }
+            return null;
+        }
+
+        // The list panel that the configurator shows for a topic's pad, in its window; the user
+        // picks the first row and presses Open, and gets the property sheet the pad opens for it.
+        static PropertySheetForm OpenFirstRow(ObjectPadManager pad, Form window)
+        {
+            var panel = new ObjectPadControl(pad, false) { Dock = DockStyle.Fill };
+            window.Controls.Add(panel);
+            window.Show();
+            var grid = (GridView)Find<GridControl>(panel).MainView;
+            Assert.Equal(pad.ObjectTable.Rows.Count, grid.RowCount);
+            PropertySheetForm sheet = null;
+            panel.FormOpened += (sender, e) => sheet = (PropertySheetForm)e.MyForm;
+            grid.FocusedRowHandle = 0;
+            grid.SelectRow(0);
+            panel.Controls.OfType<ToolStrip>().Single().Items["buttonOpen"].PerformClick();
+            Assert.NotNull(sheet);
+            return sheet;
+        }
+
+        [Fact]
+        public void DataPresentationListOpensARowInItsPropertySheet()
+        {
+            Exec("DELETE FROM DataPresentation", "INSERT INTO DataPresentation (CompanyCode, DataType, Representation, SortOrder) VALUES ('1', 2, 0, 0)");
+            var pad = new GObjectPadDataPresentation(Login(Company(), "ADMIN", out _), false);
+
+            using (var window = new Form())
+            using (PropertySheetForm sheet = OpenFirstRow(pad, window))
+            {
+                Assert.Equal(pad.ObjectTable.Rows[0][pad.ObjectIdProperty], Assert.Single(sheet.BoundObjects).UniqueId);
+                Assert.IsType<PropertySheetDataPresentation>(sheet.PropertySheetControl);
+            }
+        }
+
+        [Fact]
+        public void ActionPadOpensInTheDesignerWithItsButtons()
+        {
+            Exec("DELETE FROM ActionPad");
+            var actionPad = new GData.GActionPad();
+            actionPad.CompanyCode.Value = "1";
+            actionPad.Code.Value = "PAD";
+            actionPad.Label.Value = "Favourites";
+            // A panel with one button, as the designer writes it: the event dispatcher declared in
+            // the panel, the button's click bound to it in the reference section.
+            actionPad.XMLDescription = "<MyXaml xmlns:def=\"Definition\" xmlns:ref=\"Reference\" xmlns:torvozo=\"TorvoZo.Windows.Forms\" xmlns=\"System.Windows.Forms\">" +
+                "<torvozo:ActionPadContents def:Name=\"theContents\"><Panels><String>actionPadPanel1</String></Panels></torvozo:ActionPadContents>" +
+                "<torvozo:ActionPadPanel def:Name=\"actionPadPanel1\" Size=\"450,160\"><torvozo:ActionPadEventDispatcher def:Name=\"ActionPadEventDispatcher\" />" +
+                "<Controls><torvozo:ActionButton def:Name=\"actionButton1\" Location=\"0,0\" Size=\"75,23\" Text=\"Day pass\" /></Controls>" +
+                "<torvozo:ActionButton ref:Name=\"actionButton1\" Click=\"{ActionPadEventDispatcher.Button_Clicked}\" /></torvozo:ActionPadPanel></MyXaml>";
+            new GActionPadHolder(actionPad, true).Save();
+            var pad = new GObjectPadActionPad(Login(Company(), "PREF", out _), false);
+            pad.RefreshData();
+
+            using (var window = new Form())
+            using (PropertySheetForm sheet = OpenFirstRow(pad, window))
+            {
+                var designer = Find<ActionPadPanelDesignerCtrl>(sheet);
+                Assert.Equal("Day pass", Assert.IsType<ActionButton>(Assert.Single(designer.CurrentPanel.Controls.Cast<Control>())).Text);
+                // What the sheet saves back keeps the button.
+                Assert.Contains("Text=\"Day pass\"", designer.XmlString);
+            }
         }
     }
 }
