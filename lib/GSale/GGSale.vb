@@ -248,10 +248,10 @@ Public Class GGSale
                 Dim Ope As New GSOperation
                 InitSOperation(rs, Ope)
                 If IsSaleOperation(Ope.OperationType) Then
-                    OK = Account.ExecuteQuery("INSERT INTO SaleOperation (CompanyCode,CashState_InternalRef,InternalRef,OperationType,OperationDate,TicketCompanyCode,TicketCode,TicketMinUnit,TicketUsage,TicketPrice,RateTax,TicketQuantity,Amount,Difference,Voucher,PriceGroupCode,PriceGroupCompanyCode,ContractCustomerCode,BInvoice) VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,0)", _
+                    OK = Account.ExecuteQuery("INSERT INTO SaleOperation (CompanyCode,CashState_InternalRef,InternalRef,OperationType,OperationDate,TicketCompanyCode,TicketCode,TicketMinUnit,TicketUsage,TicketPrice,RateTax,TicketQuantity,Amount,Difference,Voucher,PriceGroupCode,PriceGroupCompanyCode,ContractCustomerCode,StartValidityDate,BInvoice) VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,0)", _
                         Ope.CompanyCode.Value, mSCashState.InternalRef.Value, Ope.InternalRef, CInt(Ope.OperationType), Ope.OperationDate.Value, Ope.TicketCompanyCode.Value, Ope.TicketCode.Value, _
                         Ope.TicketMinUnit, Ope.Usage, Ope.TicketPrice.Value, Ope.TaxRate.Value, Ope.Quantity, Ope.Amount.Value, Ope.Difference.Value, Ope.Voucher.Value, _
-                        Ope.PriceGroupCode.Value, Ope.CompanyCode.Value, NullIfEmpty(Ope.ContractCustomerCode.Value))
+                        Ope.PriceGroupCode.Value, Ope.CompanyCode.Value, NullIfEmpty(Ope.ContractCustomerCode.Value), DateOrNull(Ope.StartValidityDate))
                 End If
                 rs.MoveNext()
             Loop

@@ -2,7 +2,8 @@
 // the [Server] Host and Port of G7PATH/Ini/HS2Server.ini (127.0.0.1:5200 by default), keeps the
 // permissions of each data carrier in memory and answers the XML sessions that GHandShake sends:
 // one <StartSession> document per connection, answered by one <Answer> document. A gate's passage
-// is a <Usage Coding UTID UPID/> element: the permission is used from then on.
+// is a <Usage Coding UTID UPID [Date]/> element: the permission is used from then on, and the
+// passage is a transaction that a transaction inquiry lists.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -47,6 +48,7 @@ namespace HS2Server
         public bool Blocked;
         public bool Cancelled;
         public bool Used;
+        public List<DateTime> Passages = new List<DateTime>();
         public List<XmlElement> Properties = new List<XmlElement>();
     }
 
@@ -192,6 +194,26 @@ namespace HS2Server
                 pe.SetAttribute("Used", p.Used ? "1" : "0");
                 foreach (var prop in p.Properties)
                     pe.AppendChild(answer.OwnerDocument.ImportNode(prop, true));
+                if (e.GetAttribute("Type") == "eInquiryTransaction") AppendPassages(pe, p, e);
+            }
+        }
+
+        /// <summary>The passages of the permission within the inquiry's From and To, as entries.</summary>
+        private static void AppendPassages(XmlElement pe, Permission p, XmlElement e)
+        {
+            DateTime from, to;
+            if (!DateTime.TryParseExact(e.GetAttribute("From"), DateFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, out from)) from = DateTime.MinValue;
+            if (!DateTime.TryParseExact(e.GetAttribute("To"), DateFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, out to)) to = DateTime.MaxValue;
+            for (int i = 0; i < p.Passages.Count; i++)
+            {
+                var when = p.Passages[i];
+                if (when < from || when > to) continue;
+                var t = Append(pe, "Transaction");
+                t.SetAttribute("Id", (i + 1).ToString(CultureInfo.InvariantCulture));
+                t.SetAttribute("Date", when.ToString(DateFormat, CultureInfo.InvariantCulture));
+                t.SetAttribute("Entry", "1");
+                t.SetAttribute("FirstEntry", i == 0 ? "1" : "0");
+                t.SetAttribute("FirstDayEntry", p.Passages.FindIndex(d => d.Date == when.Date) == i ? "1" : "0");
             }
         }
 
@@ -276,6 +298,10 @@ namespace HS2Server
             var perm = c == null ? null : c.Permissions.Find(p => p.UPID == upid);
             if (perm == null) return "Unknown permission " + upid;
             perm.Used = true;
+            DateTime when;
+            if (!DateTime.TryParseExact(e.GetAttribute("Date"), DateFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, out when)) when = DateTime.Now;
+            perm.Passages.Add(when);
+            perm.Passages.Sort();
             return null;
         }
 
