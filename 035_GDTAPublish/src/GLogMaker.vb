@@ -37,7 +37,7 @@ Public Class GLogMaker
   ''' </summary>
   Shared Function GetFilePath(webPartnerCode As String) As String
     Dim path As String
-    path = GGlobal.GBasicGBGlobal_definst.GB.GLocalPath & "\log\DTA\" & "Publishing" & "-" & webPartnerCode & ".html"
+    path = GGlobal.GBasicGBGlobal_definst.GB.GLocalPath & "\Log\DTA\" & "Publishing" & "-" & webPartnerCode & ".html"
     Return path
   End Function
 
