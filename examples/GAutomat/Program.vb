@@ -1,13 +1,17 @@
 ' The kiosk front end's part of one sale through GAut (029_GAutomat), the README example:
 '   mono bin/GAutomatExample.exe <kiosk cash desk code> <ticket code>
-' Each step prints where it ended; the first step that fails ends the program with GAut's error.
+' and the kiosk configuration's part of a catalogue import from the DTA services (GDTAConfigurator,
+' through 034): mono bin/GAutomatExample.exe import <DTA services base URL> <user> <password>
+' Each step prints where it ended; the first step that fails ends the program with its error.
 Module Program
 
     Private ReadOnly Aut As New GAut
 
     Function Main(ByVal args As String()) As Integer
+        If args.Length > 3 AndAlso args(0) = "import" Then Return Import(args(1), args(2), args(3))
         If args.Length < 2 Then
             Console.WriteLine("usage: GAutomatExample <kiosk cash desk code> <ticket code>")
+            Console.WriteLine("       GAutomatExample import <DTA services base URL> <user> <password>")
             Return 2
         End If
 
@@ -48,6 +52,39 @@ Module Program
         Console.WriteLine("Shift closed")
         Aut.EndSale()
         Return 0
+    End Function
+
+    ''' <summary>
+    ''' The catalogues the DTA services offer this sales channel, imported into the installation's
+    ''' company when they are newer than the ones it holds (no reset of the inventory, a virtual
+    ''' printer, no deposit).
+    ''' </summary>
+    Private Function Import(ByVal BaseURL As String, ByVal User As String, ByVal Password As String) As Integer
+        Dim Channel As New SaleChannelConfig("G7", User, Password, BaseURL, False, "G7", "", False)
+        AddHandler GDTAConfigurator.ImportEvent, Sub(m) Console.WriteLine("  " & m)
+        Dim Offered As Catalog() = Nothing
+        If GDTAConfigurator.GetCatalogInfos(Channel, Offered) <> GDTAConfigurator.GetCatalogInfosStatusEnum.Success Then Return ImportFailed("GetCatalogInfos")
+        For Each c As Catalog In Offered
+            Console.WriteLine("Offered: " & c.Id & " " & c.Name)
+        Next
+        Dim Needed As GDTAConfigurator.CheckImportNeededEnum = GDTAConfigurator.CheckImportNeeded()
+        Console.WriteLine("Check: " & Needed.ToString())
+        Select Case Needed
+            Case GDTAConfigurator.CheckImportNeededEnum.ImportNeeded
+                If Not GDTAConfigurator.Import(False, New DeviceConfig(GDeclaration.EAutPrinterType.EPTVirtualPrinter, 0, False), Channel, False) Then Return ImportFailed("Import")
+            Case GDTAConfigurator.CheckImportNeededEnum.UpToDate
+            Case Else
+                Return ImportFailed("CheckImportNeeded")
+        End Select
+        For Each c As Catalog In GDTAConfigurator.GetCatalogs()
+            Console.WriteLine("Imported: " & c.Id & " " & c.Name & If(c.SaleEnabled, " (on sale)", ""))
+        Next
+        Return 0
+    End Function
+
+    Private Function ImportFailed(ByVal stepName As String) As Integer
+        Console.WriteLine(stepName & " failed: " & GDTAConfigurator.GetLastError())
+        Return 1
     End Function
 
     ''' <summary>The ticket of that code among those the kiosk sells for cash or card.</summary>
