@@ -22,8 +22,8 @@ Friend Class GMPayment
     Public Function AddNewAccount(ByVal Account As GAccount, ByVal GCommit As Boolean) As Boolean
         Dim SqlString As String
         Dim Result As Boolean = True
-        ' The insert stores only the core columns. The bank detail columns are written by
-        ' UpdateAccount.
+        ' The insert stores the core columns; UpdateAccount then writes the bank details in the
+        ' same transaction.
         SqlString = " INSERT INTO Account (CompanyCode,Code,Num,Label, Country)"
         SqlString = SqlString & " VALUES (" & Account.CompanyCode.VBtoSQL
         SqlString = SqlString & "," & Account.Code.VBtoSQL
@@ -36,6 +36,7 @@ Friend Class GMPayment
         ' holds. The other write methods follow the same pattern.
         If GCommit Then Result = MDB.BeginTransaction
         If Result Then Result = MDB.ExecuteQuery(SqlString)
+        If Result Then Result = UpdateAccount(Account, False)
         If GCommit Then MDB.EndTransaction(Result)
         If Not Result Then
             GDI.Error.Class = "GMPayment"

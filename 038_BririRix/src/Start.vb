@@ -7,13 +7,15 @@ Module Start
         Application.EnableVisualStyles()
         Dim Login As New GUI.GPassword
         With BririRixGlobal_definst.GGEXP
-            If .Init(False) Then
-                Login.AskWithLogin(False)
-                If Not Login.canceled AndAlso GDataGDGlobal_definst.GD.FindCompany(GDataGDGlobal_definst.GD.CompanyCode, .Company) _
-                    AndAlso GDataGDGlobal_definst.GD.Connect(.Company.Code, New GBString(Login.Login), New GBString(Login.Password), False, .Cashier, New GData.GCashDesk) _
-                    AndAlso .ConnectDBUnderCompany() Then
-                    .ShowBatchList()
-                End If
+            If .Init(False) AndAlso GDataGDGlobal_definst.GD.FindCompany(GDataGDGlobal_definst.GD.CompanyCode, .Company) Then
+                ' A refused login shows why and asks again, until one connects or the user cancels.
+                Do
+                    Login.AskWithLogin(False)
+                    If Login.canceled Then Exit Sub
+                    If GDataGDGlobal_definst.GD.Connect(.Company.Code, New GBString(Login.Login), New GBString(Login.Password), False, .Cashier, New GData.GCashDesk) Then Exit Do
+                    GUI.GErrorMessage.Display(GDataGDGlobal_definst.GD.Error, False, "", "", Nothing)
+                Loop
+                If .ConnectDBUnderCompany() Then .ShowBatchList()
             End If
         End With
     End Sub

@@ -31,8 +31,15 @@ Friend Class frmData
         MyForm.Title(GPLApplication.ApplicationEnum.GUIData, GGlobal.UI.Company.Name.Value, "", GGlobal.UI.Cashier.Surname.Value & " " & GGlobal.UI.Cashier.Name.Value)
         MDIKey = 0
         MyStatusBar = New GStatusBar(StatusBar1)
-        ' The lists keep their current row here from one opening to the next.
+        ' The lists keep their current row here from one opening to the next, under the key of
+        ' their message domain (or contract type); an empty row opens a list on its first row.
         GGlobal.CurRows = New Collection
+        For Each Key As Integer In [Enum].GetValues(GetType(EUIDataDomain))
+            GGlobal.ChangeCurRows(CStr(Key), "")
+        Next
+        For Each Key As Integer In [Enum].GetValues(GetType(GData.GDeclaration.EContractCUType))
+            GGlobal.ChangeCurRows(frmContractList.GetFrmKey(Key), "")
+        Next
 
         mnuCompanyList.Enabled = Create
         mnuTicketingTax.Enabled = GGlobal.UI.Company.UseTax.Value

@@ -31,9 +31,7 @@ Friend Class frmPrintingFormatList
 	End Property
 
 	Protected Overrides Function NewForm(ByVal Copy As Boolean) As System.Windows.Forms.Form
-		Dim f As New mdiPrintingFormat
-		f.Create = True
-		Return f
+		Return New frmNewPrintingFormat
 	End Function
 
 	''' <summary>Every selected format opens in one editor (several are edited together).</summary>

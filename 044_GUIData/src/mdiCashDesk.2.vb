@@ -307,6 +307,13 @@ Partial Friend Class mdiCashDesk
         If Create Then
             IsOwner = True
             chkReceiptRequired.CheckState = System.Windows.Forms.CheckState.Checked
+            ' The automat hours show what a loaded desk with no time shows, so an automat can be
+            ' saved without typing them.
+            mskChangeValidity.Text = VB6.Format(CashDesk.AutomatChangeValidityHour.Value, "hh:nn")
+            mskStopCashDesk.Text = VB6.Format(CashDesk.AutomatStopCashDeskHour.Value, "hh:nn")
+            mskSendTransactions.Text = VB6.Format(CashDesk.AutomatSendTransactionsHour.Value, "hh:nn")
+            mskRestartHour.Text = VB6.Format(CashDesk.AutomatRestartHour.Value, "hh:nn")
+            mskStartHour.Text = VB6.Format(CashDesk.AutomatStartHour.Value, "hh:nn")
             Me.LoadCombo()
             lblCodeValue.Visible = False
             mskCode.Visible = True

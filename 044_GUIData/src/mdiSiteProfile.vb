@@ -69,8 +69,16 @@ Public Class mdiSiteProfile
 
   End Sub
 
-  Private Sub mdiSiteProfile_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+  ''' <summary>
+  ''' The editor is a child of the main window from its creation, as the other editors are: made a
+  ''' child only once shown (in Load), Mono keeps its first window, which outlives the closed form.
+  ''' </summary>
+  Public Sub New()
+    InitializeComponent()
     Me.MdiParent = GGlobal.mdiMainForm
+  End Sub
+
+  Private Sub mdiSiteProfile_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
     ' Each MDI child gets the next counter value as its key, so keys stay unique while the counter
     ' grows.
     MDIKey = Trim(Str(GGlobal.mdiMainForm.MDIKey))

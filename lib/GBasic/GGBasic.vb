@@ -333,7 +333,8 @@ Public Class GGBasic
     End Function
 
     ''' <summary>
-    ''' The label of any object of the suite: its Label (a GBString or a text), else its text.
+    ''' The label of any object of the suite: its Label (a GBString or a text), else its Name, else
+    ''' its text.
     ''' </summary>
     Public Shared Function GetLabel(ByVal o As Object) As String
         If o Is Nothing Then Return ""
@@ -341,7 +342,12 @@ Public Class GGBasic
         Try
             label = o.Label
         Catch ex As MissingMemberException
-            Return o.ToString()
+            ' An object without a label (a cashier) is labelled by its name.
+            Try
+                label = o.Name
+            Catch ex2 As MissingMemberException
+                Return o.ToString()
+            End Try
         End Try
         If TypeOf label Is GBString Then Return CType(label, GBString).Value
         Return CStr(label)

@@ -47,8 +47,8 @@ Public Class GMask
     End Property
 
     ''' <summary>
-    ''' Whether Text holds the free placeholders (as spaces); False leaves them out, so an untouched
-    ''' field reads "".
+    ''' Whether Text holds the free placeholders (as spaces); False leaves them out. Either way a
+    ''' mask of placeholders alone in which nothing was typed reads "".
     ''' </summary>
     Public Property PromptInclude() As Boolean
         Get
@@ -117,7 +117,8 @@ Public Class GMask
 
     Public Overrides Property Text() As String
         Get
-            If mSlots.Count = 0 OrElse mPromptInclude Then Return MyBase.Text
+            If mSlots.Count = 0 Then Return MyBase.Text
+            If mPromptInclude Then Return If(Trim(MyBase.Text) = "", "", MyBase.Text)
             Dim chars As New System.Text.StringBuilder
             For i As Integer = 0 To MyBase.Text.Length - 1
                 If i >= mSlots.Count OrElse mSlots(i) Is Nothing OrElse MyBase.Text.Chars(i) <> " "c Then chars.Append(MyBase.Text.Chars(i))

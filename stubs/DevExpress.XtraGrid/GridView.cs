@@ -994,10 +994,13 @@ namespace DevExpress.XtraGrid.Views.Grid
                 SetExpanded(handle, !GetRowExpanded(handle));
                 return;
             }
-            // A Ctrl-click on the current row gives no CurrentCellChanged: toggle it here.
-            if (OptionsSelection.MultiSelect && (Control.ModifierKeys & Keys.Control) == Keys.Control && handle == _focused)
+            // A click on the current row gives no CurrentCellChanged: select it alone here, or toggle
+            // it with Ctrl.
+            if (OptionsSelection.MultiSelect && handle == _focused && (Control.ModifierKeys & Keys.Shift) != Keys.Shift)
             {
-                if (!_selection.Remove(handle)) _selection.Add(handle);
+                if ((Control.ModifierKeys & Keys.Control) != Keys.Control) _selection.Clear();
+                else if (_selection.Remove(handle)) { RaiseSelectionChanged(CollectionChangeAction.Refresh, handle); return; }
+                _selection.Add(handle);
                 RaiseSelectionChanged(CollectionChangeAction.Refresh, handle);
             }
         }
