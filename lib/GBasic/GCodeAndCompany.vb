@@ -94,4 +94,15 @@ Public Class GTicketCodeUsage
         Return GetKey()
     End Function
 
+    ''' <summary>
+    ''' Two keys of one ticket and usage are equal, as the dictionaries keyed by them need.
+    ''' </summary>
+    Public Overrides Function Equals(ByVal obj As Object) As Boolean
+        Return TypeOf obj Is GTicketCodeUsage AndAlso DirectCast(obj, GTicketCodeUsage).GetKey() = GetKey()
+    End Function
+
+    Public Overrides Function GetHashCode() As Integer
+        Return GetKey().GetHashCode()
+    End Function
+
 End Class
