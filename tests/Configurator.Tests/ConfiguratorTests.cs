@@ -88,6 +88,14 @@ namespace Configurator.Tests
         }
 
         [Fact]
+        public void TheLoginWindowShowsACashierByName()
+        {
+            UserView user = LoginServiceManager.MyInstance.GetUser(LoginServiceManager.MyInstance.TranslateUserId(Company(), "PREF"));
+
+            Assert.Equal("Anna", user.StringRepresentation);
+        }
+
+        [Fact]
         public void LoginIsRefusedForACompanyThatIsNotInGData()
         {
             Company();
