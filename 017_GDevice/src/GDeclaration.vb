@@ -299,8 +299,8 @@ Public Module GDeclaration
         Cancel = 1
         BOX = 2
         gNULL = 3
-        PrinterTicket = 4
-        Ticket = 5
+        PrinterTicket = Print
+        Ticket = Print
     End Enum
 
     ''' <summary>Coder families (CoderFamily.Value); the Lynx is the Coder Unlimited family.</summary>

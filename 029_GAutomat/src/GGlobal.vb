@@ -26,7 +26,9 @@ Friend Module GGlobal
     ''' Sleep blocks the calling thread; called on the Windows Forms thread, the screen stops
     ''' responding for the whole delay.
     ''' </summary>
-    Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
+    Sub Sleep(ByVal dwMilliseconds As Integer)
+        Threading.Thread.Sleep(dwMilliseconds)
+    End Sub
     Private strLastLogErrorMsg As String
     Public Cfg As New GConfigAut
     Public MMessage As New GBasic.GMMessage

@@ -325,7 +325,9 @@ Public Class GSaleInfo
             Case GDevice.GDeclaration.ERequestStatus.ERequestStatusAssignedSerialNumber, _
                 GDevice.GDeclaration.ERequestStatus.ERequestStatusAssignedRTickets, GDevice.GDeclaration.ERequestStatus.ERequestStatusLockToPrint, _
                 GDevice.GDeclaration.ERequestStatus.ERequestStatusSerialNumberRead, _
-                GDevice.GDeclaration.ERequestStatus.ERequestStatusUnlockToPrint, GDevice.GDeclaration.ERequestStatus.ERequestStatusAssignedSerialNumberToRead
+                GDevice.GDeclaration.ERequestStatus.ERequestStatusUnlockToPrint, GDevice.GDeclaration.ERequestStatus.ERequestStatusAssignedSerialNumberToRead, _
+                GDevice.GDeclaration.ERequestStatus.ERSNone, GDevice.GDeclaration.ERequestStatus.ERSWait, GDevice.GDeclaration.ERequestStatus.EWriting, _
+                GDevice.GDeclaration.ERequestStatus.Processing, GDevice.GDeclaration.ERequestStatus.InPrinting
                 'OK wait end of status flow
 
             Case GDevice.GDeclaration.ERequestStatus.ERequestStatusBadCardPositionUnknown

@@ -230,7 +230,7 @@ Public Class GTicketInfo
         Dim tkti As GLinkTicketInfo
         Dim PrintingFormat As GD.GPrintingFormat
         Dim pfApart As GD.GPrintingFormat
-        Dim Type As GData.GDeclaration.EPFType
+        Dim Type As GData.GDeclaration.EPFType = GData.GDeclaration.EPFType.EPFTSale
 
         If _Ticket.Printable.Value Then
             PrintingFormat = New GD.GPrintingFormat

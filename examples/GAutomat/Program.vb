@@ -28,6 +28,7 @@ Module Program
         If Not ticket.GetPriceWithLinkTickets(Now, 1, price, ticketPrice) Then Return Failed("GetPriceWithLinkTickets")
         Dim sale As GSaleInfo = ticket.PrepareSale()
         If sale Is Nothing Then Return Failed("PrepareSale")
+        If Not sale.ValidateSale(1, "") Then Return Failed("ValidateSale")
         Console.WriteLine("Sale: " & ticket.Label & " " & Aut.FormatCurr(price))
 
         ' The tickets go to the print queue (PRINT\WAIT of the install root) until the printing

@@ -191,7 +191,7 @@ Public Class GGSDHS2
         config.ReadInteger(section, "HS2CompanyID", 0, result.HS2CompanyID, notFound)
         If notFound Then Return Nothing
         config.ReadString(section, "ServerName", "127.0.0.1", result.HS2Config.HS2ServerName.Value)
-        config.ReadInteger(section, "ServerPort", 5200, result.HS2Config.HS2ServerPort)
+        config.ReadLong(section, "ServerPort", 5200, result.HS2Config.HS2ServerPort)
         config.ReadInteger(section, "IssuerID", 0, result.HS2Config.HS2IssuerID)
         config.ReadInteger(section, "ReceiverID", 0, result.HS2Config.HS2ReceiverID)
         Dim dayChange As String = ""

@@ -87,6 +87,11 @@ Public Module GGTskPrinting
                 If driver.Init(GDevice.GTskPrinting.GetStartMode() = GDevice.GTskPrinting.StartModeEnum.Batch, errorMsg) Then
                     Dim stringToPrint As String = ""
                     request.Status = driver.Edit(request, stringToPrint)
+                    ' A key-card driver codes one card per call and answers Processing until all are done.
+                    Do While request.Status = ERequestStatus.Processing AndAlso request.NumberOfPrinted < request.Quantity
+                        request.Status = driver.Edit(request, stringToPrint)
+                    Loop
+                    If request.Status = ERequestStatus.Processing Then request.Status = ERequestStatus.ERSSuccess
                 Else
                     request.Status = driver.GetStatus()
                     request.StatusText = errorMsg
