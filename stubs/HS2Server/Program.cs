@@ -1,10 +1,13 @@
 // Stand-in for the Handshake-2 (HS2) access-control server, which cannot be had here. It listens on
 // the [Server] Host and Port of G7PATH/Ini/HS2Server.ini (127.0.0.1:5200 by default), keeps the
-// permissions of each data carrier in memory and answers the XML sessions that GHandShake sends:
-// one <StartSession> document per connection, answered by one <Answer> document.
+// permissions of each data carrier in memory with the transactions it served on them (encodes,
+// blocks, unblocks, cancels, usages) and answers the XML sessions that GHandShake sends: one
+// <StartSession> document per connection, answered by one <Answer> document. It has no gates: the
+// counters it answers are those of each data carrier (its usages).
 using System;
 using System.Collections.Generic;
 using System.Globalization;
+using System.Linq;
 using System.IO;
 using System.Net;
 using System.Net.Sockets;
@@ -46,6 +49,19 @@ namespace HS2Server
         public bool Blocked;
         public bool Cancelled;
         public List<XmlElement> Properties = new List<XmlElement>();
+        public List<Transaction> Transactions = new List<Transaction>();
+    }
+
+    /// <summary>One request served on a permission; a usage is a passage (its quantity used).</summary>
+    public class Transaction
+    {
+        public int Id;
+        public DateTime Date;
+        public string Kind;
+        public int UsedValue;
+        public int CurrentValue = -1;
+
+        public bool IsUsage { get { return Kind == "Usage"; } }
     }
 
     public class Carrier
@@ -63,6 +79,8 @@ namespace HS2Server
         private static readonly string[] QuantityTypes = { "DAYS", "POINTS", "TIMETICKETPERIOD" };
         private readonly string _issuer;
         private readonly Dictionary<string, Carrier> _carriers = new Dictionary<string, Carrier>();
+        private readonly List<Carrier> _served = new List<Carrier>();
+        private int _lastTransaction;
         private readonly XmlDocument _store = new XmlDocument();
         private TcpListener _listener;
 
@@ -130,7 +148,7 @@ namespace HS2Server
                 switch (e.Name)
                 {
                     case "Inquiry": Inquiry(answer, e); break;
-                    case "InquiryCounter": break; // the stand-in has no gates, so no counters
+                    case "InquiryCounter": Counters(answer); break;
                     case "WhiteListRecord": error = WhiteList(e); failStatus = 3; break;
                     case "Block": error = SetBlocked(e, true); break;
                     case "Unblock": error = SetBlocked(e, false); break;
@@ -177,6 +195,10 @@ namespace HS2Server
             ticket.SetAttribute("Blocked", c.Blocked ? "1" : "0");
             var wanted = e.GetAttribute("PermissionStatus");
             var upid = e.GetAttribute("UPID");
+            bool transactions = e.GetAttribute("Type") == "eInquiryTransaction";
+            int options;
+            int.TryParse(e.GetAttribute("Options"), out options);
+            DateTime from = ReadDate(e, "From", DateTime.MinValue), to = ReadDate(e, "To", DateTime.MaxValue);
             foreach (var p in c.Permissions)
             {
                 if (upid != "" && p.UPID != upid) continue;
@@ -189,7 +211,58 @@ namespace HS2Server
                 pe.SetAttribute("Used", "0");
                 foreach (var prop in p.Properties)
                     pe.AppendChild(answer.OwnerDocument.ImportNode(prop, true));
+                if (!transactions) continue;
+                // Options: 0x08 leaves out the good transactions, 0x10 the access passes (usages).
+                DateTime lastEntry = DateTime.MinValue;
+                foreach (var t in p.Transactions)
+                {
+                    bool firstEntry = t.IsUsage && lastEntry == DateTime.MinValue, firstDayEntry = t.IsUsage && lastEntry.Date != t.Date.Date;
+                    if (t.IsUsage) lastEntry = t.Date;
+                    if (t.Date < from || t.Date > to || (options & (t.IsUsage ? 0x10 : 0x08)) != 0) continue;
+                    var te = Append(pe, "Transaction");
+                    te.SetAttribute("Id", t.Id.ToString(CultureInfo.InvariantCulture));
+                    te.SetAttribute("Date", t.Date.ToString(DateFormat, CultureInfo.InvariantCulture));
+                    te.SetAttribute("Kind", t.Kind);
+                    te.SetAttribute("Entry", t.IsUsage ? "1" : "0");
+                    te.SetAttribute("FirstEntry", firstEntry ? "1" : "0");
+                    te.SetAttribute("FirstDayEntry", firstDayEntry ? "1" : "0");
+                    te.SetAttribute("UsedValue", t.UsedValue.ToString(CultureInfo.InvariantCulture));
+                    te.SetAttribute("CurrentValue", t.CurrentValue.ToString(CultureInfo.InvariantCulture));
+                    te.SetAttribute("Status", "0");
+                }
             }
+        }
+
+        /// <summary>A counter per data carrier served: its usages as entries, locked while it is blocked.</summary>
+        private void Counters(XmlElement answer)
+        {
+            for (int i = 0; i < _served.Count; i++)
+            {
+                var c = _served[i];
+                if (!_carriers.ContainsValue(c)) continue;
+                var ce = Append(answer, "Counter");
+                ce.SetAttribute("Id", (i + 1).ToString(CultureInfo.InvariantCulture));
+                ce.SetAttribute("Name", c.UTID);
+                ce.SetAttribute("Type", "Cash");
+                ce.SetAttribute("Entries", c.Permissions.Sum(p => p.Transactions.Count(t => t.IsUsage)).ToString(CultureInfo.InvariantCulture));
+                ce.SetAttribute("Exits", "0");
+                ce.SetAttribute("Locked", c.Blocked ? "1" : "0");
+            }
+        }
+
+        /// <summary>Records a transaction on the permission; CurrentValue is its quantity, if it has one.</summary>
+        private void Record(Permission p, string kind, int usedValue)
+        {
+            var t = new Transaction { Id = ++_lastTransaction, Date = DateTime.Now, Kind = kind, UsedValue = usedValue };
+            var quantity = p.Properties.Find(q => Array.IndexOf(QuantityTypes, q.GetAttribute("Type")) >= 0);
+            if (quantity != null) t.CurrentValue = int.Parse(quantity.GetAttribute("Id"), CultureInfo.InvariantCulture);
+            p.Transactions.Add(t);
+        }
+
+        private static DateTime ReadDate(XmlElement e, string name, DateTime missing)
+        {
+            DateTime d;
+            return DateTime.TryParseExact(e.GetAttribute(name), DateFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, out d) ? d : missing;
         }
 
         private string WhiteList(XmlElement e)
@@ -201,6 +274,7 @@ namespace HS2Server
                 {
                     c = new Carrier { Coding = e.GetAttribute("Coding"), UTID = e.GetAttribute("UTID") };
                     _carriers[Key(e)] = c;
+                    _served.Add(c);
                 }
                 if (c.Blocked) return "Data carrier " + c.UTID + " is blocked";
                 foreach (XmlElement pe in e.SelectNodes("Permission"))
@@ -211,6 +285,7 @@ namespace HS2Server
                     foreach (XmlElement prop in pe.SelectNodes("Property"))
                         perm.Properties.Add((XmlElement)_store.ImportNode(prop, true));
                     c.Permissions.Add(perm);
+                    Record(perm, "Encode", 0);
                 }
             }
             else
@@ -221,14 +296,17 @@ namespace HS2Server
                     var upid = pe.GetAttribute("UPID");
                     var perm = c.Permissions.Find(p => p.UPID == upid);
                     if (perm == null) return "Unknown permission " + upid;
+                    int used = 0;
                     foreach (XmlElement delta in pe.SelectNodes("Property"))
                     {
                         var prop = perm.Properties.Find(p => p.GetAttribute("Type") == delta.GetAttribute("Type"));
                         if (prop == null || Array.IndexOf(QuantityTypes, delta.GetAttribute("Type")) < 0) continue;
-                        var value = int.Parse(prop.GetAttribute("Id"), CultureInfo.InvariantCulture)
-                                  + int.Parse(delta.GetAttribute("Id"), NumberStyles.AllowLeadingSign, CultureInfo.InvariantCulture);
+                        var change = int.Parse(delta.GetAttribute("Id"), NumberStyles.AllowLeadingSign, CultureInfo.InvariantCulture);
+                        var value = int.Parse(prop.GetAttribute("Id"), CultureInfo.InvariantCulture) + change;
                         prop.SetAttribute("Id", value.ToString(CultureInfo.InvariantCulture));
+                        used -= change;
                     }
+                    Record(perm, "Usage", used);
                 }
             }
             DateTime expire;
@@ -245,11 +323,14 @@ namespace HS2Server
             if (upid == "")
             {
                 c.Blocked = blocked;
+                foreach (var p in c.Permissions)
+                    Record(p, blocked ? "Block" : "Unblock", 0);
                 return null;
             }
             var perm = c.Permissions.Find(p => p.UPID == upid);
             if (perm == null) return "Unknown permission " + upid;
             perm.Blocked = blocked;
+            Record(perm, blocked ? "Block" : "Unblock", 0);
             return null;
         }
 
@@ -261,6 +342,7 @@ namespace HS2Server
             var perm = c == null ? null : c.Permissions.Find(p => p.UPID == upid);
             if (perm == null) return "Unknown permission " + upid;
             perm.Cancelled = true;
+            Record(perm, "Cancel", 0);
             var validity = perm.Properties.Find(p => p.GetAttribute("Type") == "VALIDITY");
             if (validity != null && e.HasAttribute("To")) validity.SetAttribute("To", e.GetAttribute("To"));
             return null;

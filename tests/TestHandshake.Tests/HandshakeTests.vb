@@ -46,6 +46,33 @@ Public Class HandshakeTests
         Assert.Contains("TicketCode:DAY1 Id:4711", DisplayText)
     End Sub
 
+    ''' <summary>
+    ''' "Coder Unlimited" opens the Co460 at the device serial number of Ini\GKDLibCS.ini (the
+    ''' CoderUnlimited stand-in on a free port here) and Read KC shows the UTID of its chip.
+    ''' </summary>
+    <Fact>
+    Public Sub CoderUnlimitedReadsTheChipOfTheCoder()
+        Dim chip As New Bll4StandIn.Bll4Module
+        Dim coder As Net.Sockets.TcpListener = CoderUnlimited.Program.Listen(0, IO.Path.GetTempFileName(), chip)
+        Dim root As String = IO.Path.Combine(IO.Path.GetTempPath(), "TestHandshake" & Diagnostics.Process.GetCurrentProcess().Id)
+        IO.Directory.CreateDirectory(IO.Path.Combine(root, "Ini"))
+        IO.File.WriteAllText(IO.Path.Combine(root, "Ini", "GKDLibCS.ini"), "[Co460]" & vbLf & "DeviceSerialNumber=127.0.0.1:" & CType(coder.LocalEndpoint, Net.IPEndPoint).Port & vbLf)
+        Dim g7 As String = Environment.GetEnvironmentVariable("G7PATH")
+        Environment.SetEnvironmentVariable("G7PATH", root)
+        Try
+            CType(m_Form.Controls.Find("optCoUnlimited", True)(0), RadioButton).Checked = True
+            CType(m_Form.Controls.Find("cmdReadKC", True)(0), Button).PerformClick()
+        Finally
+            Environment.SetEnvironmentVariable("G7PATH", g7)
+            IO.Directory.Delete(root, True)
+        End Try
+
+        Assert.Contains("Co460 connected", DisplayText)
+        Assert.Equal(GDevice.GGDevice.MakeSerialNumberWithCheckDigit(CType(chip.ChipId, GDevice.GDeclaration.EChipType), chip.SerialNumber.ToString()), m_Form.Controls.Find("txtSerialNumber", True)(0).Text)
+        m_Form.Close()
+        coder.Stop()
+    End Sub
+
     <Fact>
     Public Sub RefusedConnectionIsReportedAndNothingIsListed()
         m_Server.Stop()
