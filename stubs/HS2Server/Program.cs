@@ -1,12 +1,14 @@
 // Stand-in for the Handshake-2 (HS2) access-control server, which cannot be had here. It listens on
 // the [Server] Host and Port of G7PATH/Ini/HS2Server.ini (127.0.0.1:5200 by default), keeps the
-// permissions of each data carrier in memory and answers the XML sessions that GHandShake sends:
-// one <StartSession> document per connection, answered by one <Answer> document. A gate's passage
-// is a <Usage Coding UTID UPID [Date]/> element: the permission is used from then on, and the
-// passage is a transaction that a transaction inquiry lists.
+// permissions of each data carrier in memory with the transactions it served on them (encodes,
+// blocks, unblocks, cancels, usages) and answers the XML sessions that GHandShake sends: one
+// <StartSession> document per connection, answered by one <Answer> document. It has no gates: the
+// counters it answers are those of each data carrier (its usages). A gate's passage is a
+// <Usage Coding UTID UPID [Date]/> element: the permission is used from then on.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
+using System.Linq;
 using System.IO;
 using System.Net;
 using System.Net.Sockets;
@@ -48,8 +50,20 @@ namespace HS2Server
         public bool Blocked;
         public bool Cancelled;
         public bool Used;
-        public List<DateTime> Passages = new List<DateTime>();
         public List<XmlElement> Properties = new List<XmlElement>();
+        public List<Transaction> Transactions = new List<Transaction>();
+    }
+
+    /// <summary>One request served on a permission; a usage is a passage (its quantity used).</summary>
+    public class Transaction
+    {
+        public int Id;
+        public DateTime Date;
+        public string Kind;
+        public int UsedValue;
+        public int CurrentValue = -1;
+
+        public bool IsUsage { get { return Kind == "Usage"; } }
     }
 
     public class Carrier
@@ -67,6 +81,8 @@ namespace HS2Server
         private static readonly string[] QuantityTypes = { "DAYS", "POINTS", "TIMETICKETPERIOD" };
         private readonly string _issuer;
         private readonly Dictionary<string, Carrier> _carriers = new Dictionary<string, Carrier>();
+        private readonly List<Carrier> _served = new List<Carrier>();
+        private int _lastTransaction;
         private readonly XmlDocument _store = new XmlDocument();
         private TcpListener _listener;
 
@@ -134,7 +150,7 @@ namespace HS2Server
                 switch (e.Name)
                 {
                     case "Inquiry": Inquiry(answer, e); break;
-                    case "InquiryCounter": break; // the stand-in has no gates, so no counters
+                    case "InquiryCounter": Counters(answer); break;
                     case "WhiteListRecord": error = WhiteList(e); failStatus = 3; break;
                     case "Block": error = SetBlocked(e, true); break;
                     case "Unblock": error = SetBlocked(e, false); break;
@@ -182,6 +198,10 @@ namespace HS2Server
             ticket.SetAttribute("Blocked", c.Blocked ? "1" : "0");
             var wanted = e.GetAttribute("PermissionStatus");
             var upid = e.GetAttribute("UPID");
+            bool transactions = e.GetAttribute("Type") == "eInquiryTransaction";
+            int options;
+            int.TryParse(e.GetAttribute("Options"), out options);
+            DateTime from = ReadDate(e, "From", DateTime.MinValue), to = ReadDate(e, "To", DateTime.MaxValue);
             foreach (var p in c.Permissions)
             {
                 if (upid != "" && p.UPID != upid) continue;
@@ -194,27 +214,59 @@ namespace HS2Server
                 pe.SetAttribute("Used", p.Used ? "1" : "0");
                 foreach (var prop in p.Properties)
                     pe.AppendChild(answer.OwnerDocument.ImportNode(prop, true));
-                if (e.GetAttribute("Type") == "eInquiryTransaction") AppendPassages(pe, p, e);
+                if (!transactions) continue;
+                // Options: 0x08 leaves out the good transactions, 0x10 the access passes (usages).
+                DateTime lastEntry = DateTime.MinValue;
+                foreach (var t in p.Transactions)
+                {
+                    bool firstEntry = t.IsUsage && lastEntry == DateTime.MinValue, firstDayEntry = t.IsUsage && lastEntry.Date != t.Date.Date;
+                    if (t.IsUsage) lastEntry = t.Date;
+                    if (t.Date < from || t.Date > to || (options & (t.IsUsage ? 0x10 : 0x08)) != 0) continue;
+                    var te = Append(pe, "Transaction");
+                    te.SetAttribute("Id", t.Id.ToString(CultureInfo.InvariantCulture));
+                    te.SetAttribute("Date", t.Date.ToString(DateFormat, CultureInfo.InvariantCulture));
+                    te.SetAttribute("Kind", t.Kind);
+                    te.SetAttribute("Entry", t.IsUsage ? "1" : "0");
+                    te.SetAttribute("FirstEntry", firstEntry ? "1" : "0");
+                    te.SetAttribute("FirstDayEntry", firstDayEntry ? "1" : "0");
+                    te.SetAttribute("UsedValue", t.UsedValue.ToString(CultureInfo.InvariantCulture));
+                    te.SetAttribute("CurrentValue", t.CurrentValue.ToString(CultureInfo.InvariantCulture));
+                    te.SetAttribute("Status", "0");
+                }
             }
         }
 
-        /// <summary>The passages of the permission within the inquiry's From and To, as entries.</summary>
-        private static void AppendPassages(XmlElement pe, Permission p, XmlElement e)
+        /// <summary>A counter per data carrier served: its usages as entries, locked while it is blocked.</summary>
+        private void Counters(XmlElement answer)
         {
-            DateTime from, to;
-            if (!DateTime.TryParseExact(e.GetAttribute("From"), DateFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, out from)) from = DateTime.MinValue;
-            if (!DateTime.TryParseExact(e.GetAttribute("To"), DateFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, out to)) to = DateTime.MaxValue;
-            for (int i = 0; i < p.Passages.Count; i++)
+            for (int i = 0; i < _served.Count; i++)
             {
-                var when = p.Passages[i];
-                if (when < from || when > to) continue;
-                var t = Append(pe, "Transaction");
-                t.SetAttribute("Id", (i + 1).ToString(CultureInfo.InvariantCulture));
-                t.SetAttribute("Date", when.ToString(DateFormat, CultureInfo.InvariantCulture));
-                t.SetAttribute("Entry", "1");
-                t.SetAttribute("FirstEntry", i == 0 ? "1" : "0");
-                t.SetAttribute("FirstDayEntry", p.Passages.FindIndex(d => d.Date == when.Date) == i ? "1" : "0");
+                var c = _served[i];
+                if (!_carriers.ContainsValue(c)) continue;
+                var ce = Append(answer, "Counter");
+                ce.SetAttribute("Id", (i + 1).ToString(CultureInfo.InvariantCulture));
+                ce.SetAttribute("Name", c.UTID);
+                ce.SetAttribute("Type", "Cash");
+                ce.SetAttribute("Entries", c.Permissions.Sum(p => p.Transactions.Count(t => t.IsUsage)).ToString(CultureInfo.InvariantCulture));
+                ce.SetAttribute("Exits", "0");
+                ce.SetAttribute("Locked", c.Blocked ? "1" : "0");
             }
+        }
+
+        /// <summary>Records a transaction on the permission; CurrentValue is its quantity, if it has one.</summary>
+        private void Record(Permission p, string kind, int usedValue, DateTime? when = null)
+        {
+            var t = new Transaction { Id = ++_lastTransaction, Date = when ?? DateTime.Now, Kind = kind, UsedValue = usedValue };
+            var quantity = p.Properties.Find(q => Array.IndexOf(QuantityTypes, q.GetAttribute("Type")) >= 0);
+            if (quantity != null) t.CurrentValue = int.Parse(quantity.GetAttribute("Id"), CultureInfo.InvariantCulture);
+            p.Transactions.Add(t);
+            p.Transactions.Sort((a, b) => a.Date.CompareTo(b.Date));
+        }
+
+        private static DateTime ReadDate(XmlElement e, string name, DateTime missing)
+        {
+            DateTime d;
+            return DateTime.TryParseExact(e.GetAttribute(name), DateFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, out d) ? d : missing;
         }
 
         private string WhiteList(XmlElement e)
@@ -226,6 +278,7 @@ namespace HS2Server
                 {
                     c = new Carrier { Coding = e.GetAttribute("Coding"), UTID = e.GetAttribute("UTID") };
                     _carriers[Key(e)] = c;
+                    _served.Add(c);
                 }
                 if (c.Blocked) return "Data carrier " + c.UTID + " is blocked";
                 foreach (XmlElement pe in e.SelectNodes("Permission"))
@@ -236,6 +289,7 @@ namespace HS2Server
                     foreach (XmlElement prop in pe.SelectNodes("Property"))
                         perm.Properties.Add((XmlElement)_store.ImportNode(prop, true));
                     c.Permissions.Add(perm);
+                    Record(perm, "Encode", 0);
                 }
             }
             else
@@ -246,14 +300,17 @@ namespace HS2Server
                     var upid = pe.GetAttribute("UPID");
                     var perm = c.Permissions.Find(p => p.UPID == upid);
                     if (perm == null) return "Unknown permission " + upid;
+                    int used = 0;
                     foreach (XmlElement delta in pe.SelectNodes("Property"))
                     {
                         var prop = perm.Properties.Find(p => p.GetAttribute("Type") == delta.GetAttribute("Type"));
                         if (prop == null || Array.IndexOf(QuantityTypes, delta.GetAttribute("Type")) < 0) continue;
-                        var value = int.Parse(prop.GetAttribute("Id"), CultureInfo.InvariantCulture)
-                                  + int.Parse(delta.GetAttribute("Id"), NumberStyles.AllowLeadingSign, CultureInfo.InvariantCulture);
+                        var change = int.Parse(delta.GetAttribute("Id"), NumberStyles.AllowLeadingSign, CultureInfo.InvariantCulture);
+                        var value = int.Parse(prop.GetAttribute("Id"), CultureInfo.InvariantCulture) + change;
                         prop.SetAttribute("Id", value.ToString(CultureInfo.InvariantCulture));
+                        used -= change;
                     }
+                    Record(perm, "Usage", used);
                 }
             }
             DateTime expire;
@@ -270,11 +327,14 @@ namespace HS2Server
             if (upid == "")
             {
                 c.Blocked = blocked;
+                foreach (var p in c.Permissions)
+                    Record(p, blocked ? "Block" : "Unblock", 0);
                 return null;
             }
             var perm = c.Permissions.Find(p => p.UPID == upid);
             if (perm == null) return "Unknown permission " + upid;
             perm.Blocked = blocked;
+            Record(perm, blocked ? "Block" : "Unblock", 0);
             return null;
         }
 
@@ -286,6 +346,7 @@ namespace HS2Server
             var perm = c == null ? null : c.Permissions.Find(p => p.UPID == upid);
             if (perm == null) return "Unknown permission " + upid;
             perm.Cancelled = true;
+            Record(perm, "Cancel", 0);
             var validity = perm.Properties.Find(p => p.GetAttribute("Type") == "VALIDITY");
             if (validity != null && e.HasAttribute("To")) validity.SetAttribute("To", e.GetAttribute("To"));
             return null;
@@ -300,8 +361,7 @@ namespace HS2Server
             perm.Used = true;
             DateTime when;
             if (!DateTime.TryParseExact(e.GetAttribute("Date"), DateFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, out when)) when = DateTime.Now;
-            perm.Passages.Add(when);
-            perm.Passages.Sort();
+            Record(perm, "Usage", 1, when);
             return null;
         }
 
