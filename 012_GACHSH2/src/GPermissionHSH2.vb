@@ -174,7 +174,7 @@ Imports GSDControl
             ReturnedView = New PaylaterView
             ReturnedView.TicketCodeUsage = TicketCodeUsage
             ReturnedView.PermissionNumberOfUnits = NumberOfUnits
-            ReturnedView.Amount = Amount.Value
+            ReturnedView.Amount = CDbl(Amount.Value)
         End If
         Return ReturnedView
     End Function

@@ -9,15 +9,20 @@ Public Class GBDouble
     Private mIsNull As Boolean
 
     ''' <summary>
-    ''' The value; setting it ends a null (SetNull, a NULL column).
+    ''' The value; setting it ends a null (SetNull), and a database NULL given to it (a NULL column)
+    ''' makes it null.
     ''' </summary>
-    Public Property Value() As Double
+    Public Property Value() As Object
         Get
             Return mValue
         End Get
-        Set(ByVal NewValue As Double)
-            mValue = NewValue
-            mIsNull = False
+        Set(ByVal NewValue As Object)
+            If IsDBNull(NewValue) Then
+                SetNull()
+            Else
+                mValue = CDbl(NewValue)
+                mIsNull = False
+            End If
         End Set
     End Property
 
@@ -50,7 +55,7 @@ Public Class GBDouble
 
     Public Function VBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         If DoubleIsNull() Then Return "NULL"
-        Return Value.ToString("R", CultureInfo.InvariantCulture)
+        Return mValue.ToString("R", CultureInfo.InvariantCulture)
     End Function
 
     Public Function VBtoSQLEgal(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String

@@ -246,7 +246,7 @@ Public Class GTransactionService
                 ope.Amount.Value = CDbl(paymentOperation.AmountInMainCurrency)
                 ope.Difference.Value = CDbl(paymentOperation.AmountDifferenceInMainCurrency)
                 ope.CurrencyAmount.Value = CDbl(paymentOperation.Amount)
-                ope.Amountlabel.Value = GGlobal.MyGData.MainCurrency.FormatCurr(ope.Amount.Value)
+                ope.Amountlabel.Value = GGlobal.MyGData.MainCurrency.FormatCurr(CDbl(ope.Amount.Value))
                 ope.Label.Value = paymentOperation.StringRepresentation
                 ok = ope.AddNew(False)
                 If Not ok Then Exit For
@@ -255,7 +255,7 @@ Public Class GTransactionService
         If ok Then
             Dim ope As GSale.GSOperation = NewOperation(GSale.GDeclaration.EOperation.EOpeTransaction, transactionCode, mainCurrency)
             ope.Amount.Value = CDbl(open.View.Amount)
-            ope.Amountlabel.Value = GGlobal.MyGData.MainCurrency.FormatCurr(ope.Amount.Value)
+            ope.Amountlabel.Value = GGlobal.MyGData.MainCurrency.FormatCurr(CDbl(ope.Amount.Value))
             ope.MakeTransactionLabel(True, True)
             ok = ope.AddNew(False)
         End If
