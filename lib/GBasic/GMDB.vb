@@ -5,8 +5,8 @@ Imports System.Text.RegularExpressions
 ''' <summary>
 ''' A connection to one database through its ODBC DSN. The databases run on PostgreSQL, which
 ''' takes the SQL Server dialect of the callers with the functions of db/tsql.sql; BaseType
-''' therefore reports SQL Server, and only [name] quoting, TOP n and &lt;&gt; NULL are rewritten
-''' here.
+''' therefore reports SQL Server, and only [name] quoting, TOP n, Bit columns and &lt;&gt; NULL are
+''' rewritten here.
 ''' </summary>
 Public Class GMDB
     Implements IDisposable
@@ -269,7 +269,8 @@ Public Class GMDB
     ''' <summary>
     ''' The rewrites that PostgreSQL can't be taught: [name] becomes "name" (in lower case, as
     ''' PostgreSQL folds the unquoted names of the schema), SELECT TOP n becomes LIMIT n at the
-    ''' end of that SELECT, and x &lt;&gt; NULL becomes x IS NOT NULL. Text in quotes is left alone.
+    ''' end of that SELECT, a Bit column of CREATE TABLE becomes smallint, and x &lt;&gt; NULL
+    ''' becomes x IS NOT NULL. Text in quotes is left alone.
     ''' </summary>
     Public Shared Function ConvertSQL(ByVal Query As String) As String
         Dim sb As New StringBuilder(Query.Length)
@@ -330,6 +331,14 @@ Public Class GMDB
         ' DELETE * FROM (Access) deletes the rows as DELETE FROM does.
         Dim deleteAll As Match = DeleteAllPattern.Match(MaskStrings(sql))
         If deleteAll.Success Then sql = sql.Substring(0, deleteAll.Index) & "DELETE FROM" & sql.Substring(deleteAll.Index + deleteAll.Length)
+        ' CREATE TABLE: SQL Server's Bit column takes 1/0, so it is a smallint as the booleans of the
+        ' schema are (PostgreSQL's bit is a bit string, and the pinned cast from integer is explicit).
+        If CreateTablePattern.IsMatch(sql) Then
+            Dim bits As MatchCollection = BitTypePattern.Matches(MaskStrings(sql))
+            For k As Integer = bits.Count - 1 To 0 Step -1
+                sql = sql.Substring(0, bits(k).Index) & "smallint" & sql.Substring(bits(k).Index + bits(k).Length)
+            Next
+        End If
         ' x <> NULL: true where x has a value, as SQL Server reads it without ANSI nulls.
         Dim notNull As Match = NotNullPattern.Match(MaskStrings(sql))
         While notNull.Success
@@ -342,6 +351,10 @@ Public Class GMDB
     Private Shared ReadOnly AccessDatePattern As New Regex("\G#(?<m>\d{2})/(?<d>\d{2})/(?<y>\d{4})( (?<t>\d{2}:\d{2}:\d{2}))?#")
 
     Private Shared ReadOnly DeleteAllPattern As New Regex("\bDELETE\s+\*\s+FROM\b", RegexOptions.IgnoreCase)
+
+    Private Shared ReadOnly CreateTablePattern As New Regex("^\s*CREATE\s+TABLE\b", RegexOptions.IgnoreCase)
+
+    Private Shared ReadOnly BitTypePattern As New Regex("\bBit\b", RegexOptions.IgnoreCase)
 
     Private Shared ReadOnly NotNullPattern As New Regex("\s*(<>|!=)\s*NULL\b", RegexOptions.IgnoreCase)
 
