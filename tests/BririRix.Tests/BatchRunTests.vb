@@ -3,11 +3,11 @@ Imports System.IO
 Imports BririRix.GDeclaration
 
 ''' <summary>
-''' Runs export batches of contract customers (GData) through the export component's own run code,
-''' as frmWorking does when a user runs a batch: definitions saved as the forms save them, then
-''' GBatch.Run into ArchivePath\Code-yyyymmddhhmmss\Batch.txt, Trace.txt and Summary.txt (needs a
-''' display: run under xvfb-run). The definitions and rows use the company "BX", which no other
-''' test uses.
+''' Runs export batches of contract customers (GData) and DallaBex clients through the export
+''' component's own run code, as frmWorking does when a user runs a batch: definitions saved as the
+''' forms save them, then GBatch.Run into ArchivePath\Code-yyyymmddhhmmss\Batch.txt, Trace.txt and
+''' Summary.txt (needs a display: run under xvfb-run). The definitions and rows use the company
+''' "BX", which no other test uses.
 ''' </summary>
 Public Class BatchRunTests
 
@@ -16,11 +16,13 @@ Public Class BatchRunTests
     Private Shared ReadOnly Ready As Boolean = Prepare()
 
     ''' <summary>
-    ''' Initialises the component as Start.Main does and puts the known rows in place: three contract
-    ''' customers of company BX, and no export definitions of BX.
+    ''' Initialises the component and DallaBex as Start.Main does and puts the known rows in place:
+    ''' three contract customers and three DallaBex clients (saved as DallaBex saves them) of
+    ''' company BX, and no export definitions or counters of BX.
     ''' </summary>
     Private Shared Function Prepare() As Boolean
         If Not BririRix.UpgradeSupport.BririRixGlobal_definst.GGEXP.Init(False) Then Return False
+        If Not BririRix.UpgradeSupport.DallaBexGGCGlobal_definst.GGC.Init(False, "") Then Return False
         BririRix.GGlobal.GGEXPI.Company.Code.Value = Company
         Exec("GData", "DELETE FROM ContractCustomer WHERE CompanyCode = ?", Company)
         For Each row As String() In {New String() {"BX1", "Alpine Tours", "Paris", "1"},
@@ -28,7 +30,16 @@ Public Class BatchRunTests
                                      New String() {"BX3", "Peak Travel", "Nice", "1"}}
             Exec("GData", "INSERT INTO ContractCustomer (CompanyCode, Code, Name, Town, OrderEntry) VALUES (?, ?, ?, ?, ?)", Company, row(0), row(1), row(2), CShort(row(3)))
         Next
-        For Each table As String In {"Batch", "BatchExport", "Export", "ExportTableExp", "TableExp", "Line", "ColExp", "Translation", "TranslationItem", """limit""", "LimitCriteria"}
+        Exec("DallaBex", "DELETE FROM Client WHERE CompanyCode = ?", Company)
+        For Each row As String() In {New String() {"BX0000001", "Martin", "1"}, New String() {"BX0000002", "Durand", "0"}, New String() {"BX0000003", "Petit", "1"}}
+            Dim Client As New DallaBex.GClient
+            Client.CompanyCode.Value = Company
+            Client.Code.Value = row(0)
+            Client.Name.Value = row(1)
+            Client.Mailing.Value = row(2) = "1"
+            If Not Client.AddNew(True) Then Return False
+        Next
+        For Each table As String In {"NumCounter", "Batch", "BatchExport", "Export", "ExportTableExp", "TableExp", "Line", "ColExp", "Translation", "TranslationItem", """limit""", "LimitCriteria"}
             Exec("BririRix", "DELETE FROM " & table & " WHERE CompanyCode = ?", Company)
         Next
         If Directory.Exists(Archive) Then Directory.Delete(Archive, True)
@@ -52,15 +63,15 @@ Public Class BatchRunTests
     End Function
 
     ''' <summary>
-    ''' A line of the columns given (RefInfo code, fixed value, translation code), as frmLine saves
-    ''' it.
+    ''' A line of the columns given (RefInfo code, fixed value or counter code, translation code),
+    ''' as frmLine saves it; the first column sorts the lines.
     ''' </summary>
-    Private Shared Sub DefineLine(ByVal Code As String, ByVal ParamArray Cols As Object())
+    Private Shared Sub DefineLine(ByVal Code As String, ByVal TypeExp As EExportType, ByVal ParamArray Cols As Object())
         Dim Line As New BririRix.GLine
         Line.CompanyCode = S(Company)
         Line.Code = S(Code)
         Line.Label = S(Code)
-        Line.TypeExp = EExportType.EETContractCustomer
+        Line.TypeExp = TypeExp
         Assert.True(Line.AddNew(True))
         For i As Integer = 0 To Cols.Length - 1 Step 3
             Dim ColExp As New BririRix.GColExp
@@ -68,24 +79,26 @@ Public Class BatchRunTests
             ColExp.Line_Code = S(Code)
             ColExp.RefInfo_Code = CType(Cols(i), ERefInfoCode)
             ColExp.Val = S(CStr(Cols(i + 1)))
+            If ColExp.RefInfo_Code = ERefInfoCode.ERINumCounter Then ColExp.NumCounter_Code = S(CStr(Cols(i + 1)))
             ColExp.Translation_Code = S(CStr(Cols(i + 2)))
             ColExp.Visible.Value = True
             ColExp.AllowEmpty.Value = True
             ColExp.NumOrder = CShort(i \ 3 + 1)
+            If i = 0 Then ColExp.Sort = ESort.ESAsc
             Assert.True(BririRix.GGlobal.MColExp.AddNew(ColExp, True))
         Next
     End Sub
 
     ''' <summary>
-    ''' A batch with one export of one table export of contract customers, as frmBatch, frmExport
-    ''' and frmTableExp save them.
+    ''' A batch with one export of one table export of the line's type, as frmBatch, frmExport and
+    ''' frmTableExp save them.
     ''' </summary>
-    Private Shared Function DefineBatch(ByVal Code As String, ByVal Line_Code As String, ByVal Limit_Code As String) As BririRix.GBatch
+    Private Shared Function DefineBatch(ByVal Code As String, ByVal TypeExp As EExportType, ByVal Line_Code As String, ByVal Limit_Code As String) As BririRix.GBatch
         Dim TableExp As New BririRix.GTableExp
         TableExp.CompanyCode = S(Company)
         TableExp.Code = S(Code)
         TableExp.Label = S(Code)
-        TableExp.TypeExp = EExportType.EETContractCustomer
+        TableExp.TypeExp = TypeExp
         TableExp.Line_Code = S(Line_Code)
         TableExp.Limit_Code = S(Limit_Code)
         Assert.True(TableExp.AddNew(True))
@@ -121,8 +134,8 @@ Public Class BatchRunTests
     <Fact>
     Public Sub BatchRunWritesOneLinePerContractCustomer()
         Assert.True(Ready)
-        DefineLine("LALL", ERefInfoCode.ERI_CC_Code, "", "", ERefInfoCode.ERIFixedText, ";", "", ERefInfoCode.ERI_CC_Name, "", "")
-        Dim folder As String = RunBatch(DefineBatch("ALL", "LALL", ""))
+        DefineLine("LALL", EExportType.EETContractCustomer, ERefInfoCode.ERI_CC_Code, "", "", ERefInfoCode.ERIFixedText, ";", "", ERefInfoCode.ERI_CC_Name, "", "")
+        Dim folder As String = RunBatch(DefineBatch("ALL", EExportType.EETContractCustomer, "LALL", ""))
         Assert.Equal({"BX1;Alpine Tours", "BX2;Snow Club", "BX3;Peak Travel"}, File.ReadAllLines(Path.Combine(folder, "Batch.txt")).OrderBy(Function(l) l).ToArray())
         Assert.NotEmpty(File.ReadAllLines(Path.Combine(folder, "Trace.txt")))
         Assert.NotEmpty(File.ReadAllLines(Path.Combine(folder, "Summary.txt")))
@@ -161,9 +174,49 @@ Public Class BatchRunTests
         Criteria.Comparison = EComparison.ECEgal
         Criteria.Val = S("1")
         Assert.True(BririRix.GGlobal.MLimitCriteria.AddNew(Criteria, True))
-        DefineLine("LTOWN", ERefInfoCode.ERI_CC_Code, "", "", ERefInfoCode.ERIFixedText, ";", "", ERefInfoCode.ERI_CC_Town, "", "TOWN")
-        Dim folder As String = RunBatch(DefineBatch("TOWN", "LTOWN", "ORD"))
+        DefineLine("LTOWN", EExportType.EETContractCustomer, ERefInfoCode.ERI_CC_Code, "", "", ERefInfoCode.ERIFixedText, ";", "", ERefInfoCode.ERI_CC_Town, "", "TOWN")
+        Dim folder As String = RunBatch(DefineBatch("TOWN", EExportType.EETContractCustomer, "LTOWN", "ORD"))
         Assert.Equal({"BX1;PAR", "BX3;NCE"}, File.ReadAllLines(Path.Combine(folder, "Batch.txt")).OrderBy(Function(l) l).ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' A counter as frmNumCounter saves it: current value 7, step 1 and no end value.
+    ''' </summary>
+    Private Shared Function DefineCounter(ByVal Code As String) As BririRix.GNumCounter
+        Dim Counter As New BririRix.GNumCounter
+        Counter.CompanyCode = S(Company)
+        Counter.Code = S(Code)
+        Counter.Label = S(Code)
+        Counter.CurrentValue.Value = 7
+        Counter.EndValue.SetNull()
+        Assert.True(Counter.AddNew(True), BririRix.GGlobal.ErrMessage)
+        Return Counter
+    End Function
+
+    <Fact>
+    Public Sub ClientExportNumbersTheDallaBexClientsByACounter()
+        Assert.True(Ready)
+        DefineCounter("CLN")
+        DefineLine("LCLI", EExportType.EEClient, ERefInfoCode.ERI_Client_Code, "", "", ERefInfoCode.ERIFixedText, ";", "",
+                   ERefInfoCode.ERI_Client_Mailing, "", "", ERefInfoCode.ERIFixedText, ";", "", ERefInfoCode.ERINumCounter, "CLN", "")
+        Dim folder As String = RunBatch(DefineBatch("CLI", EExportType.EEClient, "LCLI", ""))
+        Assert.Equal({"BX0000001;1;7", "BX0000002;0;8", "BX0000003;1;9"}, File.ReadAllLines(Path.Combine(folder, "Batch.txt")))
+        ' The batch saves the counter forward, still with no end value.
+        Dim Counter As New BririRix.GNumCounter
+        Assert.True(Counter.Find(S(Company), S("CLN")), BririRix.GGlobal.ErrMessage)
+        Assert.Equal(10.0, CDbl(Counter.CurrentValue.Value))
+        Assert.True(Counter.EndValue.DoubleIsNull())
+    End Sub
+
+    <Fact>
+    Public Sub CounterWithNoEndValueIsReadBack()
+        Assert.True(Ready)
+        DefineCounter("OPEN")
+        Dim Counter As New BririRix.GNumCounter
+        Assert.True(Counter.Find(S(Company), S("OPEN")), BririRix.GGlobal.ErrMessage)
+        Assert.True(Counter.EndValue.DoubleIsNull())
+        Assert.False(Counter.IsExceeded())
+        Assert.Equal(7.0, CDbl(Counter.CurrentValue.Value))
     End Sub
 
 End Class
