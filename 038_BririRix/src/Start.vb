@@ -7,7 +7,7 @@ Module Start
         Application.EnableVisualStyles()
         Dim Login As New GUI.GPassword
         With BririRixGlobal_definst.GGEXP
-            If .Init(False) AndAlso GDataGDGlobal_definst.GD.FindCompany(GDataGDGlobal_definst.GD.CompanyCode, .Company) Then
+            If .Init(False) AndAlso DallaBexGGCGlobal_definst.GGC.Init(False, "") AndAlso GDataGDGlobal_definst.GD.FindCompany(GDataGDGlobal_definst.GD.CompanyCode, .Company) Then
                 ' A refused login shows why and asks again, until one connects or the user cancels.
                 Do
                     Login.AskWithLogin(False)
@@ -15,7 +15,8 @@ Module Start
                     If GDataGDGlobal_definst.GD.Connect(.Company.Code, New GBString(Login.Login), New GBString(Login.Password), False, .Cashier, New GData.GCashDesk) Then Exit Do
                     GUI.GErrorMessage.Display(GDataGDGlobal_definst.GD.Error, False, "", "", Nothing)
                 Loop
-                If .ConnectDBUnderCompany() Then .ShowBatchList()
+                ' The host's list named on the command line (NumCounterList, LineList, ...), else the batch list.
+                If .ConnectDBUnderCompany() Then CallByName(BririRixGlobal_definst.GGEXP, "Show" & If(Command().Trim() = "", "BatchList", Command().Trim()), CallType.Method)
             End If
         End With
     End Sub
