@@ -3,7 +3,7 @@
 ''' of GData (as the host did before calling the component) and opens the batch list.
 ''' </summary>
 Module Start
-    Sub Main()
+    Sub Main(ByVal Args As String())
         Application.EnableVisualStyles()
         Dim Login As New GUI.GPassword
         With BririRixGlobal_definst.GGEXP
@@ -16,7 +16,7 @@ Module Start
                     GUI.GErrorMessage.Display(GDataGDGlobal_definst.GD.Error, False, "", "", Nothing)
                 Loop
                 ' The host's list named on the command line (NumCounterList, LineList, ...), else the batch list.
-                If .ConnectDBUnderCompany() Then CallByName(BririRixGlobal_definst.GGEXP, "Show" & If(Command().Trim() = "", "BatchList", Command().Trim()), CallType.Method)
+                If .ConnectDBUnderCompany() Then CallByName(BririRixGlobal_definst.GGEXP, "Show" & If(Args.Length = 0, "BatchList", Args(0)), CallType.Method)
             End If
         End With
     End Sub

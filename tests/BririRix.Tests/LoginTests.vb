@@ -32,7 +32,7 @@ Public Class LoginTests
                                         Next
                                     End Sub
             Ticker.Start()
-            GetType(BririRix.GDeclaration).Assembly.EntryPoint.Invoke(Nothing, Nothing)
+            GetType(BririRix.GDeclaration).Assembly.EntryPoint.Invoke(Nothing, {New String() {}})
             Ticker.Dispose()
             Return {Refusals, Left.Count, BatchListShown}
         End Function
