@@ -81,7 +81,7 @@ Partial Class frmConnect
         Me.mskPassword.GEnabled = True
         Me.mskPassword.Location = New System.Drawing.Point(119, 64)
         Me.mskPassword.Mask = Nothing
-        Me.mskPassword.MaxLength = CType(10, Short)
+        Me.mskPassword.MaxLength = CType(21, Short)
         Me.mskPassword.Name = "mskPassword"
         Me.mskPassword.PasswordChar = "*"
         Me.mskPassword.PromptInclude = False
@@ -150,6 +150,7 @@ Partial Class frmConnect
         Me.GComboExp.BoundColumn = Nothing
         Me.GComboExp.BoundText = ""
         Me.GComboExp.DSN = Nothing
+        Me.GComboExp.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDown
         Me.GComboExp.FontSize = CType(10, Short)
         Me.GComboExp.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.GComboExp.GEnabled = True

@@ -169,10 +169,12 @@ Public Class GComboBox
     End Function
 
     ''' <summary>
-    ''' The code of the selected item; setting it selects the item of that code.
+    ''' The code of the selected item; setting it selects the item of that code. A combo whose
+    ''' code can be typed (DropDown) gives the code typed when no item shows it.
     ''' </summary>
     Public Property BoundText() As String
         Get
+            If DropDownStyle <> ComboBoxStyle.DropDownList AndAlso (Selected Is Nothing OrElse Text <> Selected.Label) Then Return Trim(Text)
             Return GetSelectedCode()
         End Get
         Set(ByVal value As String)
