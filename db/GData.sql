@@ -1114,10 +1114,6 @@ CREATE TABLE Profile (
   InsertDate timestamp,
   UpdateDate timestamp
 );
--- The installation's company; its accounting database is GAccount1 (db/GAccount.sql).
-INSERT INTO Company (Code, Name) VALUES ('1', 'Company 1');
--- Company 1 takes its configuration and exploitation data from itself (the lists of GuiData read them through the link).
-INSERT INTO CompanyLink (CompanyCode, SupplierCompany_Code, UseConfigData, UseExploitationData) VALUES ('1', '1', 1, 1);
 -- GGData.Init reads the date of the last update from the one row of Geski.
 INSERT INTO GESKI (LastUpdateDate) VALUES (NULL);
 -- The ski-control company of a G7 company and where its access-control data are (GSDControl
@@ -1128,7 +1124,22 @@ CREATE TABLE ACSkiCompany (
   DAZServer varchar(100),
   DAZDatabase varchar(100)
 );
-INSERT INTO ACSkiCompany (CompanyCode, SDCompanyCode, DAZServer, DAZDatabase) VALUES ('1', '', '', 'SD370');
+-- The ski-control companies (ACSkiDomain: SDCompanyID is the number their key-card layers carry)
+-- and those a G7 company issues key cards for (ACSkiPool). Company 1 is ski-control company 1.
+CREATE TABLE ACSkiDomain (
+  SDCompanyCode varchar(10) PRIMARY KEY,
+  SDCompanyID integer,
+  SDLabel varchar(50)
+);
+CREATE TABLE ACSkiPool (
+  CompanyCode varchar(10),
+  SDCompanyID integer
+);
+INSERT INTO ACSkiCompany (CompanyCode, SDCompanyCode, DAZServer, DAZDatabase) VALUES ('1', '1', '', 'SD370');
+INSERT INTO ACSkiDomain (SDCompanyCode, SDCompanyID, SDLabel) VALUES ('1', 1, 'Company 1');
+INSERT INTO ACSkiPool (CompanyCode, SDCompanyID) VALUES ('1', 1);
+-- The paper of company 1 that the printers of LocalIni/GDevice.ini hold (PaperSource_n=1-PAPER).
+INSERT INTO Paper (CompanyCode, Code, Label) VALUES ('1', 'PAPER', 'Paper');
 -- The contract modules' own terms (lib/GDCBedDay, GDCRide, GDCReservation read them from Contract).
 ALTER TABLE Contract ADD COLUMN IF NOT EXISTS SixDays smallint DEFAULT 0,
   ADD COLUMN IF NOT EXISTS NumberOfDay integer DEFAULT 0,
@@ -1140,11 +1151,3 @@ ALTER TABLE Contract ADD COLUMN IF NOT EXISTS SixDays smallint DEFAULT 0,
   ADD COLUMN IF NOT EXISTS Duration integer DEFAULT 0,
   ADD COLUMN IF NOT EXISTS DurationUnit integer DEFAULT 0,
   ADD COLUMN IF NOT EXISTS TaxCode varchar;
--- The system info lists of company 1, as GCompany.InitFirstCompany makes them for a new company
--- (GMMoreInfo.GetSystemInfoList finds them by Type: the mdiCompany sale-discount combo, the
--- contract-customer combos).
-INSERT INTO InfoList (CompanyCode, Code, Label, Type) VALUES ('1', 'NAT', 'Nationality', 1), ('1', 'GRAT', 'Sale discount', 2), ('1', 'CCTYP', 'Contract customer type', 3), ('1', 'ECHRE', 'Date of payment', 4), ('1', 'ECHMO', 'Date of payment type', 5), ('1', 'FACPE', 'Billing period', 6), ('1', 'CTYPE', 'Client type', 7), ('1', 'COUNT', 'Country code', 8);
--- The exempt tax of company 1 (rate 0), as GCompany.InitFirstCompany makes it: an update of the
--- company checks that it exists (GCompany.ValidateTax).
-INSERT INTO Tax (CompanyCode, Code, Label) VALUES ('1', 'EXO', 'Exempt');
-INSERT INTO TaxPeriod (CompanyCode, InternalRef, Tax_Code, StartDate, Rate) VALUES ('1', 1, 'EXO', '2000-01-01', 0);

@@ -54,3 +54,24 @@ INSERT INTO Message VALUES ('GMGData', 60, 0, 'English', 'None'), ('GMGData', 60
 -- The delivery note formats (domain 246 of GMGUIData: 0 the big note, 1 the small one) and modes (domain 253:
 -- the contract customer editor's EDeliveryNoteMode) that the contract customer editor offers, labelled by their names.
 INSERT INTO Message VALUES ('GMGUIData', 246, 0, 'English', 'Big'), ('GMGUIData', 246, 1, 'English', 'Small'), ('GMGUIData', 253, 0, 'English', 'None'), ('GMGUIData', 253, 1, 'English', 'Paper'), ('GMGUIData', 253, 2, 'English', 'EMail');
+-- The texts that the first company's default data and the system data take their codes and labels
+-- from (GMGData: 48 GCompany's EDefaultDataLabel, 49 the system info lists by EInfoListType, 55
+-- and 56 the payment types' codes and labels, 57 the currencies, 63 the cash-desk types), named
+-- after their enum members; the exempt tax is EXO, the code the program looks its tax up by.
+INSERT INTO Message VALUES ('GMGData', 48, 0, 'English', 'Standard'), ('GMGData', 48, 1, 'English', 'STAND'),
+  ('GMGData', 48, 2, 'English', 'Standard'), ('GMGData', 48, 3, 'English', 'Standard'), ('GMGData', 48, 4, 'English', 'EXO'),
+  ('GMGData', 48, 5, 'English', 'Exempt'), ('GMGData', 48, 6, 'English', 'TVA5'), ('GMGData', 48, 7, 'English', 'VAT 5.5%'),
+  ('GMGData', 48, 8, 'English', 'TVA19'), ('GMGData', 48, 9, 'English', 'VAT 19.6%'),
+  ('GMGData', 49, 1, 'English', 'Nationality'), ('GMGData', 49, 2, 'English', 'Sale discount'),
+  ('GMGData', 49, 3, 'English', 'Contract customer type'), ('GMGData', 49, 4, 'English', 'Date of payment'),
+  ('GMGData', 49, 5, 'English', 'Date of payment type'), ('GMGData', 49, 6, 'English', 'Billing period'),
+  ('GMGData', 49, 7, 'English', 'Client type'), ('GMGData', 49, 8, 'English', 'Country code'),
+  ('GMGData', 55, 2, 'English', 'CB'), ('GMGData', 55, 3, 'English', 'CCP'), ('GMGData', 55, 4, 'English', 'CHQ'),
+  ('GMGData', 55, 5, 'English', 'DEV'), ('GMGData', 55, 6, 'English', 'ESP'), ('GMGData', 55, 7, 'English', 'TERM'),
+  ('GMGData', 55, 8, 'English', 'TRAV'), ('GMGData', 56, 2, 'English', 'Bank card'), ('GMGData', 56, 3, 'English', 'Postal cheque'),
+  ('GMGData', 56, 4, 'English', 'Cheque'), ('GMGData', 56, 5, 'English', 'Currency'), ('GMGData', 56, 6, 'English', 'Cash'),
+  ('GMGData', 56, 7, 'English', 'Term'), ('GMGData', 56, 8, 'English', 'Traveller cheque'),
+  ('GMGData', 57, 1, 'English', 'Euro'), ('GMGData', 57, 2, 'English', 'Swiss franc'), ('GMGData', 57, 5, 'English', 'Dollar'),
+  ('GMGData', 57, 6, 'English', 'Pound'), ('GMGData', 63, 0, 'English', 'Central'), ('GMGData', 63, 1, 'English', 'Auxiliary central'),
+  ('GMGData', 63, 2, 'English', 'Inter central'), ('GMGData', 63, 3, 'English', 'Auxiliary inter central'),
+  ('GMGData', 63, 4, 'English', 'Cash desk'), ('GMGData', 63, 5, 'English', 'Slot machine');

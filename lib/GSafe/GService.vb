@@ -9,15 +9,15 @@ Public Class GService
     Public Flag As New GBString
 
     ''' <summary>
-    ''' Digits set in the last two places make a mnemo; digits set after the first place make a
-    ''' service; a flag with its first digit alone is a department.
+    ''' Digits set in the last two places make a mnemo; a flag with one digit set is a department
+    ''' (80000000..., 08000000..., 00000400...); more digits set make a service.
     ''' </summary>
     Public ReadOnly Property Level() As GDeclaration.EGSServiceLevel
         Get
             Dim f As String = Flag.Value.Trim()
             If f.Length > 2 AndAlso f.Substring(f.Length - 2).Trim("0"c) <> "" Then
                 Return GDeclaration.EGSServiceLevel.EGSService_Mnemo
-            ElseIf f.Length > 1 AndAlso f.Substring(1).Trim("0"c) <> "" Then
+            ElseIf f.Replace("0", "").Length > 1 Then
                 Return GDeclaration.EGSServiceLevel.EGSService_Service
             End If
             Return GDeclaration.EGSServiceLevel.EGSService_Department

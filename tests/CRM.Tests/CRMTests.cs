@@ -387,20 +387,20 @@ namespace CRM.Tests
             Assert.True(GD.BeginTransaction());
             try
             {
-                var euro = new GData.GCurrency();
-                euro.CompanyCode.Value = "1";
-                euro.Code.Value = "978";
-                euro.CodeAlpha.Value = "EUR";
-                euro.Label.Value = "Euro";
-                euro.CFormat.Value = "0.00";
-                euro.WithBlank.Value = true;
-                euro.CurrencyType = GData.GDeclaration.ECurrencyType.ECTIn;
-                Assert.True(euro.AddNew(false), GD.Error.ToString());
+                var dollar = new GData.GCurrency();
+                dollar.CompanyCode.Value = "1";
+                dollar.Code.Value = "124";
+                dollar.CodeAlpha.Value = "CAD";
+                dollar.Label.Value = "Canadian dollar";
+                dollar.CFormat.Value = "0.00";
+                dollar.WithBlank.Value = true;
+                dollar.CurrencyType = GData.GDeclaration.ECurrencyType.ECTIn;
+                Assert.True(dollar.AddNew(false), GD.Error.ToString());
 
-                CurrencyView currency = CurrencyServiceManager.MyInstance.GetCurrency("1|978");
+                CurrencyView currency = CurrencyServiceManager.MyInstance.GetCurrency("1|124");
 
-                Assert.Equal("Euro", currency.StringRepresentation);
-                Assert.Equal(12.5m.ToString("0.00") + " EUR", CurrencyServiceManager.MyInstance.Format(12.5m, currency));
+                Assert.Equal("Canadian dollar", currency.StringRepresentation);
+                Assert.Equal(12.5m.ToString("0.00") + " CAD", CurrencyServiceManager.MyInstance.Format(12.5m, currency));
                 Assert.Null(CurrencyServiceManager.MyInstance.GetCurrency("1|999"));
             }
             finally

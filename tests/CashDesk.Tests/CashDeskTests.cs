@@ -24,6 +24,8 @@ namespace CashDesk.Tests
         // Company 1's mail server (SmtpServer stand-in, mails in <root>/Mail) and its mail settings before the tests.
         public readonly System.Net.Sockets.TcpListener MailServer;
         readonly object[] _companyMail;
+        // The shipped Config row's cash payment and season before the tests.
+        readonly object[] _config;
         // GData reads its configuration only from a sole Config row.
         public readonly bool SoleConfig;
         public readonly System.Diagnostics.Process Coder;
@@ -59,10 +61,11 @@ namespace CashDesk.Tests
             MailServer = SmtpServer.Program.Listen(0, Path.Combine(Root, "Mail"));
             _companyMail = Row("GData", "SELECT Mail, MailServerName, MailServerPort FROM Company WHERE Code='1'");
             Exec("GData", "UPDATE Company SET Mail='desk@example.org', MailServerName='127.0.0.1', MailServerPort=? WHERE Code='1'", ((System.Net.IPEndPoint)MailServer.LocalEndpoint).Port);
-            Exec("GData", "INSERT INTO TCurrency (CompanyCode, Code, CodeAlpha, Label, CodeIso, CurrencyPrecision, CashPrecision, BusinessRound, Format, WithBlank) VALUES ('1', 'CDE', 'EUR', 'Euro', 'EUR', 0.01, 0.01, 0.01, '0.00', 1)");
-            Exec("GData", "INSERT INTO Config (MainCurrency_CompanyCode, MainCurrency_Code, CashPayment_CompanyCode, CashPayment_Code, StartDate, EndDate) VALUES ('1', 'CDE', '1', 'CDCA', '2000-01-01', '2099-12-31')");
-            Exec("GData", "INSERT INTO PaymentType (CompanyCode, Code, Label, Sale, DisplayOrder, UseCashDrawer, DefaultCurrency_CompanyCode, DefaultCurrency) VALUES ('1', 'CDCA', 'Cash', 1, 1, 1, '1', 'CDE')");
-            Exec("GData", "INSERT INTO PaymentType (CompanyCode, Code, Label, Sale, DisplayOrder, UseCashDrawer, DefaultCurrency_CompanyCode, DefaultCurrency) VALUES ('1', 'CDCB', 'Card', 1, 2, 0, '1', 'CDE')");
+            // The main currency is company 1's euro (978); the tests' cash payment CDCA is the Config row's.
+            _config = Row("GData", "SELECT CashPayment_Code, StartDate, EndDate FROM Config");
+            Exec("GData", "UPDATE Config SET CashPayment_Code='CDCA', StartDate='2000-01-01', EndDate='2099-12-31'");
+            Exec("GData", "INSERT INTO PaymentType (CompanyCode, Code, Label, Sale, DisplayOrder, UseCashDrawer, DefaultCurrency_CompanyCode, DefaultCurrency) VALUES ('1', 'CDCA', 'Cash', 1, 1, 1, '1', '978')");
+            Exec("GData", "INSERT INTO PaymentType (CompanyCode, Code, Label, Sale, DisplayOrder, UseCashDrawer, DefaultCurrency_CompanyCode, DefaultCurrency) VALUES ('1', 'CDCB', 'Card', 1, 2, 0, '1', '978')");
             // A day pass at 30 in the price group "Standard", whose calendar has one period type.
             Exec("GData", "INSERT INTO ProductType (CompanyCode, Code, Label) VALUES ('1', 'CDK', 'Day tickets')");
             Exec("GData", "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label, ProductType_CompanyCode, ProductType_Code) VALUES ('1', 'CDT', 1, 1, 'Day pass', '1', 'CDK')");
@@ -71,7 +74,7 @@ namespace CashDesk.Tests
             Exec("GData", "INSERT INTO PeriodType (CompanyCode, Calendar_Code, Calendar_Type, Code, Label) VALUES ('1', 'CDC', 0, 'CDP', 'High')");
             Exec("GData", "INSERT INTO PriceGroup (CompanyCode, Code, Label, type, Sale, Calendar_CompanyCode, Calendar_Code, Calendar_Type) VALUES ('1', 'CDS', 'Standard', 1, 1, '1', 'CDC', 0)");
             Exec("GData", "INSERT INTO Price (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PeriodType_CompanyCode, PeriodType_Cal, PeriodType_CalType, PeriodType_Code, TCurrency_CompanyCode, TCurrency_Code, Price) " +
-                "VALUES ('1', '1', 'CDS', '1', 'CDT', 1, '1', 'CDC', 0, 'CDP', '1', 'CDE', 30)");
+                "VALUES ('1', '1', 'CDS', '1', 'CDT', 1, '1', 'CDC', 0, 'CDP', '1', '978', 30)");
 
             SoleConfig = Convert.ToInt32(Scalar("GData", "SELECT COUNT(*) FROM Config")) == 1;
             Started = GGCashDeskService.MyInstance.InitForSplashScreen();
@@ -87,8 +90,6 @@ namespace CashDesk.Tests
 
         void CleanUp()
         {
-            Exec("GData", "DELETE FROM TCurrency WHERE Code='CDE'");
-            Exec("GData", "DELETE FROM Config WHERE MainCurrency_Code='CDE'");
             Exec("GData", "DELETE FROM PaymentType WHERE Code IN ('CDCA', 'CDCB')");
             foreach (string t in new[] { "Ticket WHERE Code='CDT'", "ProductType WHERE Code='CDK'", "ParamTicket WHERE Ticket_Code='CDT'", "Calendar WHERE Code='CDC'", "PeriodType WHERE Calendar_Code='CDC'", "PriceGroup WHERE Code='CDS'", "Price WHERE Ticket_Code='CDT'" })
                 Exec("GData", "DELETE FROM " + t);
@@ -106,6 +107,7 @@ namespace CashDesk.Tests
             Coder.Kill();
             MailServer.Stop();
             Exec("GData", "UPDATE Company SET Mail=?, MailServerName=?, MailServerPort=? WHERE Code='1'", _companyMail);
+            Exec("GData", "UPDATE Config SET CashPayment_Code=?, StartDate=?, EndDate=?", _config);
             Directory.Delete(Root, true);
         }
 

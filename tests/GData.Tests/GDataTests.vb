@@ -193,13 +193,7 @@ Public Class GDataTests
         ' GSafe has its own connection: its transaction is rolled back here.
         Assert.True(GSafe.GSA.BeginTransaction())
         Try
-            For Each code As String In {"SGDTicket", "SGDTicketUpd"}
-                Dim Service As New GSafe.GService
-                Service.Code.Value = code
-                Service.Flag.Value = If(code = "SGDTicket", "80000000000000000000000080000000", "80000000000000000000000080000001")
-                Service.Label.Value = code
-                Assert.True(Service.AddNew())
-            Next
+            ' The services SGDTicket and SGDTicketUpd are shipped (GGData.InitCompanies).
             Dim Profile As New GSafe.GProfile
             Profile.CompanyCode.Value = "1"
             Profile.Code.Value = "SELLER"

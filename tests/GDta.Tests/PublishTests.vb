@@ -16,7 +16,8 @@ Public Class PublishTests
             mdb.ExecuteQuery("DELETE FROM " & Table)
         Next
         mdb.ExecuteQuery("INSERT INTO Config (CompanyCode, ACType, PublishWarning) VALUES ('1', 0, 0)")
-        mdb.ExecuteQuery("INSERT INTO SupportedLanguage (CompanyCode, LanguageCode) VALUES ('1', 0)")
+        ' English (2), the installation's language (Ini\GBasic.ini), is published.
+        mdb.ExecuteQuery("INSERT INTO SupportedLanguage (CompanyCode, LanguageCode) VALUES ('1', 2)")
         mdb.ExecuteQuery("INSERT INTO SupportedChipType (CompanyCode, ChipTypeCode) VALUES ('1', 1)")
         mdb.ExecuteQuery("INSERT INTO Partner (CompanyCode, Code, Label, Type) VALUES ('1', 'P1', 'Partner 1', 2)")
         mdb.ExecuteQuery("INSERT INTO Contract (CompanyCode, Code, CashDeskModelCompanyCode, CashDeskModelCode) VALUES ('1', 'C1', '1', 'WEB')")
@@ -31,18 +32,7 @@ Public Class PublishTests
 
     ''' <summary>A day pass at 30 in the (exclusive) price group that the web sale profile may sell.</summary>
     Private Sub AddDayPassOnSaleProfile()
-        ' The seed has no currency: the euro becomes the main currency, as GGData.Init loads it.
-        Dim Euro As New GData.GCurrency
-        Euro.CompanyCode.Value = "1"
-        Euro.Code.Value = "978"
-        Euro.CodeAlpha.Value = "EUR"
-        Euro.CodeIso.Value = "EUR"
-        Euro.Label.Value = "Euro"
-        Euro.CFormat.Value = "0.00"
-        Euro.CurrencyType = GData.GDeclaration.ECurrencyType.ECTIn
-        Assert.True(Euro.AddNew(False), GD.Error.ToString())
-        Assert.True(GD.FindCurrency(Euro.CompanyCode, Euro.Code, GD.MainCurrency))
-        ' Nor a config row: the season that the catalogue covers.
+        ' The main currency is the shipped euro (978); the season is the one the catalogue covers.
         GD.GDConfig.StartDate.Value = New Date(2030, 12, 1)
         GD.GDConfig.EndDate.Value = New Date(2031, 4, 30, 23, 59, 59)
         Dim Calendar As New GData.GCalendar

@@ -11,6 +11,7 @@ Public Class GInvoicingTests
 
     Private Shared ReadOnly Company01 As New GBString("1")
     Private Shared ReadOnly SeasonStart As New Date(2024, 1, 1)
+    Private Shared Season As Date()
     ' One plug-in object, as its host holds: a second one starts with an empty company.
     Private Shared ReadOnly Plugin As New GICBedDay.GGICBedDay
     Private Shared ReadOnly ReservationPlugin As New GICReservation.GGICReservation
@@ -29,13 +30,16 @@ Public Class GInvoicingTests
         Next
         IO.File.AppendAllText(IO.Path.Combine(Root, "Ini", "GData.ini"), "GDCBedDay=GData" & vbLf & "GDCReservation=GData" & vbLf & "GDCRide=GData" & vbLf)
         Environment.SetEnvironmentVariable("G7PATH", Root)
-        ' The season that GData's Config row starts (invoicing starts there), read by GGData.Init.
-        Using cn As New OdbcConnection("DSN=GData"), cmd As New OdbcCommand("INSERT INTO Config (StartDate, EndDate) VALUES (?, ?)", cn)
-            cmd.Parameters.AddWithValue("", SeasonStart)
-            cmd.Parameters.AddWithValue("", New Date(2099, 12, 31))
+        ' The season of GData's Config row (invoicing starts there), read by GGData.Init, is moved to
+        ' SeasonStart; Dispose gives the row its own season back.
+        Using cn As New OdbcConnection("DSN=GData"), cmd As New OdbcCommand("SELECT StartDate, EndDate FROM Config", cn)
             cn.Open()
-            cmd.ExecuteNonQuery()
+            Using r As OdbcDataReader = cmd.ExecuteReader()
+                r.Read()
+                Season = {r.GetDateTime(0), r.GetDateTime(1)}
+            End Using
         End Using
+        SetSeason(SeasonStart, New Date(2099, 12, 31))
         GBGlobal.GB.SetNoMsgBoxForError()
     End Sub
 
@@ -52,6 +56,15 @@ Public Class GInvoicingTests
             cmd.ExecuteNonQuery()
         End Using
         Inserted.Add({DSN, Table, Columns.Split(","c)(0).Trim(), CStr(Values(0))})
+    End Sub
+
+    Private Shared Sub SetSeason(ByVal StartDate As Date, ByVal EndDate As Date)
+        Using cn As New OdbcConnection("DSN=GData"), cmd As New OdbcCommand("UPDATE Config SET StartDate=?, EndDate=?", cn)
+            cmd.Parameters.AddWithValue("", StartDate)
+            cmd.Parameters.AddWithValue("", EndDate)
+            cn.Open()
+            cmd.ExecuteNonQuery()
+        End Using
     End Sub
 
     Private Shared Sub Delete(ByVal DSN As String, ByVal Query As String, ByVal Key As Object)
@@ -71,7 +84,7 @@ Public Class GInvoicingTests
             Delete("GInvoicing1", "DELETE FROM " & Table & " WHERE Invoice_Code IN (SELECT Code FROM Invoice WHERE ContractCustomer_Code LIKE ?)", "TGI%")
         Next
         Delete("GInvoicing1", "DELETE FROM Invoice WHERE ContractCustomer_Code LIKE ?", "TGI%")
-        Delete("GData", "DELETE FROM Config WHERE StartDate=?", SeasonStart)
+        SetSeason(Season(0), Season(1))
         Delete("GData", "UPDATE Company SET PriceGroup_CompanyCode=NULL, PriceGroup_Code=NULL WHERE PriceGroup_Code=?", "TGIPG")
         Delete("GInvoicing1", "DELETE FROM ContractCustomerFollowUp WHERE ContractCustomer_Code LIKE ?", "TGI%")
     End Sub

@@ -1,6 +1,7 @@
 ''' <summary>
 ''' The sale integration on the databases GDta, GData, GSale and DallaBex (db/*.sql), with the
-''' partner T8 and contract T8 of company 1 that the tests write and remove.
+''' partner T8 and contract T8 of company 1 that the tests write and remove (the euro and the
+''' season are company 1's, shipped).
 ''' </summary>
 Public Class GdtaSaleTests
     Implements IDisposable
@@ -17,8 +18,6 @@ Public Class GdtaSaleTests
         Assert.True(Crm.Init("DallaBex"), "DSN DallaBex: run db/setup")
         CleanUp()
         Exec(Data, "INSERT INTO PaymentType (CompanyCode, Code, Label, Sale) VALUES ('1', 'T8CB', 'Card', 1)")
-        Exec(Data, "INSERT INTO TCurrency (CompanyCode, Code, CodeAlpha, Label, CodeIso, CurrencyPrecision, CashPrecision, BusinessRound) VALUES ('1', 'T8E', 'EUR', 'Euro', 'EUR', 0.01, 0.01, 0.01)")
-        Exec(Data, "INSERT INTO Config (MainCurrency_CompanyCode, MainCurrency_Code, StartDate, EndDate) VALUES ('1', 'T8E', '2000-01-01', '2099-12-31')")
         Exec(Data, "INSERT INTO PriceGroup (CompanyCode, Code, Label, Sale) VALUES ('1', 'T8', 'Web', 1)")
         Exec(Data, "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('1', 'T8', 1, 1, 'Day pass')")
         Exec(Data, "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, ValidityDateType, Duration, DurationUnit, Printable, Valid, Tax_CompanyCode, TaxCode) " & _
@@ -50,7 +49,7 @@ Public Class GdtaSaleTests
             Exec(Sale, "DELETE FROM " & t)
         Next
         Exec(Data, "DELETE FROM PaymentType WHERE Code='T8CB'")
-        For Each t As String In New String() {"TCurrency WHERE Code='T8E'", "Config WHERE MainCurrency_Code='T8E'", "PriceGroup WHERE Code='T8'", "Ticket WHERE Code='T8'", "ParamTicket WHERE Ticket_Code='T8'", "TaxPeriod WHERE Tax_Code='T8'"}
+        For Each t As String In New String() {"PriceGroup WHERE Code='T8'", "Ticket WHERE Code='T8'", "ParamTicket WHERE Ticket_Code='T8'", "TaxPeriod WHERE Tax_Code='T8'"}
             Exec(Data, "DELETE FROM " & t)
         Next
         Exec(Crm, "DELETE FROM Client WHERE CExternalRef='T8X1'")

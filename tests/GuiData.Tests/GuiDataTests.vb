@@ -6,12 +6,11 @@ Public Class GuiDataTests
     Implements IClassFixture(Of GuiDataTests.Rights), IDisposable
 
     ''' <summary>
-    ''' Starts the program's UI once and gives company 1 the rights its administrator needs here
-    ''' (as the company editor gives them), removing them again when the tests are done.
+    ''' Starts the program's UI once on the shipped data, where company 1 has the basic services
+    ''' that a new company gets (its administrator's rights here), with a paper support to print on.
     ''' </summary>
     Public Class Rights
         Implements IDisposable
-        Private Shared ReadOnly Codes() As String = {"SGeneralData", "SGDUnitUpd", "SGDSupportTypeUpd", "SGDProductTypeUpd", "SGDCashDeskUpd", "SGDPrintingFormatUpd", "SGDActivityCalendarUpd", "SGDTicketUpd", "SGDPriceGroupUpd", "SGDTaxUpd", "SGDProfileUpd", "SGDCashDeskModelUpd", "SGDCurrencyUpd", "SGDContractCustomerUpd"}
         Private ReadOnly MDB As New GBasic.GMDB
 
         ' The install root of the tests: a copy of g7's settings whose GDevice.ini has one virtual
@@ -21,7 +20,7 @@ Public Class GuiDataTests
 
         Public Sub New()
             Dim g7 As String = Environment.GetEnvironmentVariable("G7PATH")
-            For Each Folder As String In {"Ini", "LocalIni", "Picture", "Photo", "LocalDB", "Model"}
+            For Each Folder As String In {"Ini", "LocalIni", "Picture", "Photo", "LocalDB", "Model", "DesignReport"}
                 Copy(IO.Path.Combine(g7, Folder), IO.Path.Combine(Root, Folder))
             Next
             For Each Queue As String In {"WAIT", "INPROCESS"}
@@ -42,10 +41,6 @@ Public Class GuiDataTests
             GGlobal.UI.ReturnList = False
             Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
             CleanUp()
-            For Each Right As String In Codes
-                Assert.True(MDB.ExecuteQuery("INSERT INTO Service (Code, Flag, Label) VALUES (?, '00000000000000000000000000000000', '')", Right))
-                Assert.True(MDB.ExecuteQuery("INSERT INTO CompanyService (Company_Code, Service_Code) VALUES ('1', ?)", Right))
-            Next
             Assert.True(MDB.ExecuteQuery("INSERT INTO SupportType (CompanyCode, Code, Label, Kind) VALUES ('1', 'TP', 'Paper', ?)", CInt(GDevice.GDeclaration.MediaKindEnum.Paper)))
             Assert.True(MDB.ExecuteQuery("INSERT INTO Support (CompanyCode, Code, Label, SupportType_CompanyCode, SupportType_Code) VALUES ('1', 'TP', 'Test paper', '1', 'TP')"))
         End Sub
@@ -67,10 +62,6 @@ Public Class GuiDataTests
         End Sub
 
         Private Sub CleanUp()
-            For Each Right As String In Codes
-                MDB.ExecuteQuery("DELETE FROM CompanyService WHERE Company_Code='1' AND Service_Code=?", Right)
-                MDB.ExecuteQuery("DELETE FROM Service WHERE Code=?", Right)
-            Next
             MDB.ExecuteQuery("DELETE FROM Support WHERE CompanyCode='1' AND Code='TP'")
             MDB.ExecuteQuery("DELETE FROM SupportType WHERE CompanyCode='1' AND Code='TP'")
         End Sub
@@ -134,6 +125,26 @@ Public Class GuiDataTests
             GGlobal.mdiMainForm.Show()
             Application.DoEvents()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Logs the super-administrator into the general company, whose code is typed in the company
+    ''' combo (it is no company row), and opens the main window as main does for him.
+    ''' </summary>
+    Private Shared Sub StartGeneralCompanyWindow()
+        Dim f As New frmConnect
+        f.Show()
+        Application.DoEvents()
+        f.GComboExp.Text = "ADMIN"
+        f.mskUserCode.Text = "SADM"
+        f.mskPassword.Text = "<SUPERADMIN_PASSWORD>"
+        f.cmdOK.PerformClick()
+        Application.DoEvents()
+        Assert.Equal(DialogResult.OK, f.DialogResult)
+        GGlobal.mdiMainForm = New frmData
+        GGlobal.mdiMainForm.Create = GGlobal.UI.Cashier.IsSuperAdmin() And GGlobal.UI.Company.Code.Value = GGlobal.UI.GCompany
+        GGlobal.mdiMainForm.Show()
+        Application.DoEvents()
     End Sub
 
     ''' <summary>Makes the row of Code (first column) the only selected one, as a click does.</summary>
@@ -227,9 +238,6 @@ Public Class GuiDataTests
         Dim MDB As New GBasic.GMDB
         Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
         Assert.True(MDB.ExecuteQuery("INSERT INTO Unit (CompanyCode, Code, Label, NumberOfRefUnit) VALUES ('1', 'Q', 'Printed unit', 1)"))
-        Dim Folder As String = IO.Path.Combine(Environment.GetEnvironmentVariable("G7PATH"), "DesignReport")
-        Dim Made As Boolean = Not IO.Directory.Exists(Folder)
-        Dim Rpt As String = IO.Path.Combine(Folder, "UnitList.rpt")
         Dim Listing As String = IO.Path.GetTempFileName()
         Dim Title As String = Nothing
         Dim Catcher As New Timer With {.Interval = 100}
@@ -242,8 +250,6 @@ Public Class GuiDataTests
                                      Viewer.Close()
                                  End Sub
         Try
-            IO.Directory.CreateDirectory(Folder)
-            If Not IO.File.Exists(Rpt) Then IO.File.WriteAllText(Rpt, "")
             Dim List As New frmUnitList
             List.Show()
             Application.DoEvents()
@@ -259,7 +265,6 @@ Public Class GuiDataTests
         Finally
             MDB.ExecuteQuery("DELETE FROM Unit WHERE CompanyCode='1' AND Code='Q'")
             IO.File.Delete(Listing)
-            If Made Then IO.Directory.Delete(Folder, True)
         End Try
     End Sub
 
@@ -356,8 +361,9 @@ Public Class GuiDataTests
     End Sub
 
     ''' <summary>
-    ''' A cash desk is made from its list's New, opened from the list, and a change on a mask (the
-    ''' label) and on a check box (keep permission data) reaches the saved row; the list deletes it.
+    ''' A cash desk is made from its list's New, listed with its type, opened from the list, and a
+    ''' change on a mask (the label) and on a check box (keep permission data) reaches the saved
+    ''' row; the list deletes it.
     ''' </summary>
     <Fact>
     Public Sub ACashDeskIsCreatedEditedAndDeletedThroughItsListAndEditor()
@@ -367,7 +373,6 @@ Public Class GuiDataTests
         Dim Code As New GBasic.GBString("91")
         Dim MDB As New GBasic.GMDB
         Assert.True(MDB.Init(GD.DSN))
-        Assert.True(MDB.ExecuteQuery("INSERT INTO CashDeskType (Code, Label, IsSystem) VALUES ('1-AUX', 'Auxiliary', 1)"))
         Try
             Dim List As New frmCashDeskList
             List.Show()
@@ -391,6 +396,7 @@ Public Class GuiDataTests
             List.Show()
             Application.DoEvents()
             SelectRow(List.TDBGrid1, "91")
+            Assert.Equal("Auxiliary central", List.TDBGrid1.Columns(2).Text)
             List.cmdOpen.PerformClick()
             Application.DoEvents()
             Editor = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCashDesk)().Single()
@@ -414,7 +420,6 @@ Public Class GuiDataTests
             List.Dispose()
         Finally
             MDB.ExecuteQuery("DELETE FROM CashDesk WHERE CompanyCode='1' AND Code='91'")
-            MDB.ExecuteQuery("DELETE FROM CashDeskType WHERE Code='1-AUX'")
         End Try
     End Sub
 
@@ -979,21 +984,58 @@ Public Class GuiDataTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The super-administrator's Companies menu opens the company list, which lists company 1.
+    ''' </summary>
     <Fact>
-    Public Sub TheCompanyEditorOpensFromTheListOnCompany01()
-        StartMainWindow()
-        ' Open: from the company list, on company 1; the editor shows its name.
-        Dim List As New frmCompanyList
-        List.Show()
-        Application.DoEvents()
-        SelectRow(List.TDBGrid1, "1")
-        List.cmdOpen.PerformClick()
-        Application.DoEvents()
-        Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-        Dim Editor As mdiCompany = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCompany)().Single()
-        Assert.Equal("Company 1", Editor.mskLabel.Text)
-        Assert.True(Editor.SSTab1.TabCount > 0)
-        Editor.Close()
+    Public Sub TheGeneralCompanyLoginReachesTheCompanyList()
+        StartGeneralCompanyWindow()
+        ' The list is modal: it is read and closed here, not by the box watchdog.
+        watchdog.Stop()
+        Dim Listed As String = Nothing
+        Dim Catcher As New Timer With {.Interval = 100}
+        AddHandler Catcher.Tick, Sub()
+                                     Dim List As frmCompanyList = Application.OpenForms.OfType(Of frmCompanyList)().FirstOrDefault()
+                                     If List Is Nothing Then Return
+                                     Catcher.Stop()
+                                     Listed = String.Join(",", Enumerable.Range(0, List.TDBGrid1.RowCount).Select(Function(i) Trim(List.TDBGrid1.Columns(0).CellText(i))))
+                                     List.Close()
+                                 End Sub
+        Catcher.Start()
+        GGlobal.mdiMainForm.mnuCompanyList.PerformClick()
+        Catcher.Dispose()
+        Assert.Equal("1", Listed)
+    End Sub
+
+    ''' <summary>
+    ''' The super-administrator opens the shipped company from the company list; its editor shows
+    ''' it and saves the name changed there.
+    ''' </summary>
+    <Fact>
+    Public Sub TheCompanyEditorSavesTheShippedCompany()
+        StartGeneralCompanyWindow()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Dim MDB As New GBasic.GMDB
+        Assert.True(MDB.Init(GD.DSN))
+        Try
+            Dim List As New frmCompanyList
+            List.Show()
+            Application.DoEvents()
+            SelectRow(List.TDBGrid1, "1")
+            List.cmdOpen.PerformClick()
+            Application.DoEvents()
+            Dim Editor As mdiCompany = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCompany)().Single()
+            Assert.Equal("Company 1", Editor.mskLabel.Text)
+            Editor.mskLabel.Text = "Company one"
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim Found As New GData.GCompany
+            Assert.True(GD.FindCompany(New GBasic.GBString("1"), Found))
+            Assert.Equal("Company one", Found.Name.Value)
+        Finally
+            MDB.ExecuteQuery("UPDATE Company SET Name='Company 1' WHERE Code='1'")
+        End Try
     End Sub
 
     ''' <summary>The tables of GData that have a company column, with that column.</summary>
