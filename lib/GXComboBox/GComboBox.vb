@@ -174,7 +174,7 @@ Public Class GComboBox
     ''' </summary>
     Public Property BoundText() As String
         Get
-            If DropDownStyle <> ComboBoxStyle.DropDownList AndAlso (Selected Is Nothing OrElse Text <> Selected.Label) Then Return Trim(Text)
+            If DropDownStyle <> ComboBoxStyle.DropDownList AndAlso Trim(Text) <> "" AndAlso (Selected Is Nothing OrElse Text <> Selected.Label) Then Return Trim(Text)
             Return GetSelectedCode()
         End Get
         Set(ByVal value As String)
