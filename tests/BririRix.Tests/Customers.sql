@@ -1,11 +1,6 @@
 -- Rows for trying ./run BririRix (README), in database GData: the two services the export tool asks
 -- of company 1 (SEUpdate: define batches; SCustomerRelationshipManagement: export contract
--- customers), as GUIInfo's repair and the company's rights give them, and three contract customers
--- to export.
-DELETE FROM Service WHERE Code IN ('SEUpdate', 'SCustomerRelationshipManagement');
-INSERT INTO Service (Code, Flag, Label) VALUES
-  ('SEUpdate', '00010000000000000000000000000100', ''),
-  ('SCustomerRelationshipManagement', '00100000000000000000000000000000', '');
+-- customers), given to the company as its editor gives them, and three contract customers to export.
 DELETE FROM CompanyService WHERE Company_Code = '1' AND Service_Code IN ('SEUpdate', 'SCustomerRelationshipManagement');
 INSERT INTO CompanyService (Company_Code, Service_Code) VALUES ('1', 'SEUpdate'), ('1', 'SCustomerRelationshipManagement');
 DELETE FROM ContractCustomer WHERE CompanyCode = '1' AND Code IN ('CC1', 'CC2', 'CC3');

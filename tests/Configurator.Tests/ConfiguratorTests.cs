@@ -32,11 +32,10 @@ namespace Configurator.Tests
         }
 
         static readonly string[] SeedDelete = { "DELETE FROM Cashier WHERE Code = 'PREF'", "DELETE FROM PriceGroup WHERE Code = 'CFGPG'", "DELETE FROM Ticket WHERE Code = 'CFGDAY'", "DELETE FROM ParamTicket WHERE Ticket_Code = 'CFGDAY'",
-            "DELETE FROM Profile WHERE Code = 'PREF'", "DELETE FROM ProfileService WHERE Profile_Code = 'PREF'", "DELETE FROM Service WHERE Code LIKE 'SCDIPreference%'" };
+            "DELETE FROM Profile WHERE Code = 'PREF'", "DELETE FROM ProfileService WHERE Profile_Code = 'PREF'" };
         static readonly string[] SeedInsert =
         {
-            // A cashier whose profile may edit preferences (and not action pads).
-            "INSERT INTO Service (Code) VALUES ('SCDIPreference'), ('SCDIPreferenceUpdate')",
+            // A cashier whose profile may edit preferences (and not action pads), shipped services.
             "INSERT INTO Profile (CompanyCode, Code) VALUES ('1', 'PREF')",
             "INSERT INTO ProfileService (Profile_CompanyCode, Profile_Code, Service_Code) VALUES ('1', 'PREF', 'SCDIPreference'), ('1', 'PREF', 'SCDIPreferenceUpdate')",
             "INSERT INTO Cashier (CompanyCode, Code, Name, Surname, Valid, Profile_CompanyCode, Profile_Code) VALUES ('1', 'PREF', 'Anna', 'Berg', 1, '1', 'PREF')",
