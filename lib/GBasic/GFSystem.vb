@@ -26,10 +26,14 @@ Public Class GFSystem
     ''' </summary>
     Public Function FindWindowByName(ByVal ClassName As String, ByVal Title As String) As Integer
         For Each p As Process In Process.GetProcesses()
-            If (Not String.IsNullOrEmpty(ClassName) AndAlso (String.Equals(p.ProcessName, ClassName, StringComparison.OrdinalIgnoreCase) OrElse RunsAssembly(p.Id, ClassName))) _
-                OrElse (Not String.IsNullOrEmpty(Title) AndAlso p.MainWindowTitle = Title) Then
-                Return p.Id
-            End If
+            Try
+                If (Not String.IsNullOrEmpty(ClassName) AndAlso (String.Equals(p.ProcessName, ClassName, StringComparison.OrdinalIgnoreCase) OrElse RunsAssembly(p.Id, ClassName))) _
+                    OrElse (Not String.IsNullOrEmpty(Title) AndAlso p.MainWindowTitle = Title) Then
+                    Return p.Id
+                End If
+            Catch ex As InvalidOperationException
+                ' The process ended while the list was read.
+            End Try
         Next
         Return 0
     End Function
