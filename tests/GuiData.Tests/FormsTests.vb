@@ -5,21 +5,20 @@
 ''' </summary>
 Partial Public Class GuiDataTests
 
-    ''' <summary>Gives company 1 the rights (before the login that reads them) and runs Test.</summary>
+    ''' <summary>
+    ''' Gives company 1 the shipped services of Codes that a new company lacks (before the login that
+    ''' reads its rights), runs Test and takes them back.
+    ''' </summary>
     Private Shared Sub WithRights(ByVal Test As Action, ByVal ParamArray Codes() As String)
-        Dim MDB As New GBasic.GMDB
-        Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
         For Each Right As String In Codes
-            MDB.ExecuteQuery("INSERT INTO Service (Code, Flag, Label) VALUES (?, '00000000000000000000000000000000', '')", Right)
-            MDB.ExecuteQuery("INSERT INTO CompanyService (Company_Code, Service_Code) VALUES ('1', ?)", Right)
+            Assert.True(Exec("INSERT INTO CompanyService (Company_Code, Service_Code) VALUES ('1', ?)", Right))
         Next
         Try
             StartMainWindow()
             Test()
         Finally
             For Each Right As String In Codes
-                MDB.ExecuteQuery("DELETE FROM CompanyService WHERE Company_Code='1' AND Service_Code=?", Right)
-                MDB.ExecuteQuery("DELETE FROM Service WHERE Code=?", Right)
+                Exec("DELETE FROM CompanyService WHERE Company_Code='1' AND Service_Code=?", Right)
             Next
         End Try
     End Sub
@@ -76,7 +75,7 @@ Partial Public Class GuiDataTests
                        Finally
                            Exec("DELETE FROM CustomerType WHERE CompanyCode='1' AND Code IN ('K', 'N')")
                        End Try
-                   End Sub, "SGDCustomerTypeUpd")
+                   End Sub)
     End Sub
 
     <Fact>
@@ -108,7 +107,6 @@ Partial Public Class GuiDataTests
 
     <Fact>
     Public Sub ANewCashDeskMarkedAsAnAutomatIsSavedWithoutHoursTyped()
-        Assert.True(Exec("INSERT INTO CashDeskType (Code, Label, IsSystem) VALUES ('1-AUX', 'Auxiliary', 1)"))
         Try
             StartMainWindow()
             Dim Editor As New mdiCashDesk
@@ -128,7 +126,6 @@ Partial Public Class GuiDataTests
             Assert.NotEqual(0, CInt(CashDesk.AutomatType.Value))
         Finally
             Exec("DELETE FROM CashDesk WHERE CompanyCode='1' AND Code='92'")
-            Exec("DELETE FROM CashDeskType WHERE Code='1-AUX'")
         End Try
     End Sub
 
@@ -156,7 +153,7 @@ Partial Public Class GuiDataTests
                        Finally
                            Exec("DELETE FROM Account WHERE CompanyCode='1' AND Code='B1'")
                        End Try
-                   End Sub, "SGDIbanUpd")
+                   End Sub)
     End Sub
 
     <Fact>
@@ -212,6 +209,6 @@ Partial Public Class GuiDataTests
                        Next
                        Assert.True(Editor.IsDisposed)
                        Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-                   End Sub, "SGDSiteProfileUpd")
+                   End Sub)
     End Sub
 End Class
