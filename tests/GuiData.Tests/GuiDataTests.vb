@@ -243,7 +243,7 @@ Public Class GuiDataTests
         Dim Catcher As New Timer With {.Interval = 100}
         AddHandler Catcher.Tick, Sub()
                                      Dim Viewer As Object = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "frmReportViewer")
-                                     If Viewer Is Nothing Then Return
+                                     If Viewer Is Nothing Then CloseBoxes(Nothing, Nothing) : Return
                                      Catcher.Stop()
                                      Title = Viewer.Text
                                      CType(Viewer.reportDocument, CrystalDecisions.CrystalReports.Engine.ReportDocument).ExportToDisk(CrystalDecisions.Shared.ExportFormatType.Text, Listing)
@@ -254,9 +254,12 @@ Public Class GuiDataTests
             List.Show()
             Application.DoEvents()
             Assert.True(List.cmdPrint.Enabled)
+            ' The catcher, not the watchdog, answers the viewer (and any box before it).
+            watchdog.Stop()
             Catcher.Start()
             List.cmdPrint.PerformClick()
             Catcher.Dispose()
+            watchdog.Start()
             Assert.True(Title IsNot Nothing, String.Join(" | ", boxes))
             Assert.Equal(GGlobal.MMessage.FindMessage(112, 0), Title)
             Dim Text As String = IO.File.ReadAllText(Listing)
