@@ -45,16 +45,13 @@ Public Class KioskFixture
 
         Assert.True(Data.Init("GData") AndAlso Sale.Init("GSale"), "DSN GData, GSale: run db/setup")
         CleanUp()
-        Exec("INSERT INTO CashDesk (CompanyCode, Code, Label, Sale, AutomatType, AutomatUserCode, AutomatCaskDeskModelCode, APaymentType_CompanyCode, AutomatPaymentType, ACashPaymentType_CompanyCode, AutomatCashPaymentType) VALUES ('1', 'K1', 'Kiosk', 1, 1, 'K1', 'K1', '1', 'K1CB', '1', 'K1CA')")
+        Exec("INSERT INTO CashDesk (CompanyCode, Code, Label, Sale, AutomatType, AutomatUserCode, AutomatCaskDeskModelCode, APaymentType_CompanyCode, AutomatPaymentType, ACashPaymentType_CompanyCode, AutomatCashPaymentType) VALUES ('1', 'K1', 'Kiosk', 1, 1, 'K1', 'K1', '1', 'CB', '1', 'ESP')")
         Exec("INSERT INTO CashDesk (CompanyCode, Code, Label, Sale, AutomatType) VALUES ('1', 'K2', 'Desk', 1, 0)")
         Exec("INSERT INTO CashDeskModel (CompanyCode, Code, Label, Valid) VALUES ('1', 'K1', 'Kiosk', 1)")
         Exec("INSERT INTO CashDeskModelCompany (CashDeskModel_CompanyCode, CashDeskModel_Code, Company_Code) VALUES ('1', 'K1', '1')")
         Exec("INSERT INTO CashDeskModelPriceGroup (CashDeskModel_CompanyCode, CashDeskModel_Code, PriceGroup_CompanyCode, PriceGroup_Code) VALUES ('1', 'K1', '1', 'K1S')")
         Exec("INSERT INTO Cashier (CompanyCode, Code, Name, Valid, Password, Profile_CompanyCode, Profile_Code) VALUES ('1', 'K1', 'Kiosk', 1, 'secret', '1', 'K1')")
         Exec("INSERT INTO Profile (CompanyCode, Code, Label) VALUES ('1', 'K1', 'Kiosk')")
-        Exec("INSERT INTO TCurrency (CompanyCode, Code, CodeAlpha, Label, CodeIso, CurrencyPrecision, CashPrecision, BusinessRound, Format, WithBlank) VALUES ('1', 'K1E', 'EUR', 'Euro', 'EUR', 0.01, 0.01, 0.01, '0.00', 1)")
-        Exec("INSERT INTO Config (MainCurrency_CompanyCode, MainCurrency_Code, CashPayment_CompanyCode, CashPayment_Code, TermPayment_CompanyCode, TermPayment_Code, StartDate, EndDate) VALUES ('1', 'K1E', '1', 'K1CA', '1', 'K1CB', '2000-01-01', '2099-12-31')")
-        Exec("INSERT INTO PaymentType (CompanyCode, Code, Label, Sale, DisplayOrder, DefaultCurrency_CompanyCode, DefaultCurrency) VALUES ('1', 'K1CA', 'Cash', 1, 1, '1', 'K1E'), ('1', 'K1CB', 'Card', 1, 2, '1', 'K1E')")
         ' The day pass, coded on a key card (support K1Q) with the printing format K1F.
         Exec("INSERT INTO ProductType (CompanyCode, Code, Label) VALUES ('1', 'K1K', 'Day tickets')")
         Exec("INSERT INTO CustomerType (CompanyCode, Code, Label) VALUES ('1', 'K1A', 'Adult')")
@@ -68,7 +65,7 @@ Public Class KioskFixture
         Exec("INSERT INTO PriceGroup (CompanyCode, Code, Label, type, Sale, Calendar_CompanyCode, Calendar_Code, Calendar_Type) VALUES ('1', 'K1S', 'Standard', 1, 1, '1', 'K1C', 0)")
         Exec("INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, PriceMode, Support_CompanyCode, Support_Code) VALUES ('1', '1', 'K1S', '1', 'K1T', 1, 1, 1, " & CInt(GData.GDeclaration.ETicketPriceMode.ETPMAutomaticPrice) & ", '1', 'K1Q')")
         Exec("INSERT INTO Price (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PeriodType_CompanyCode, PeriodType_Cal, PeriodType_CalType, PeriodType_Code, TCurrency_CompanyCode, TCurrency_Code, Price) " &
-            "VALUES ('1', '1', 'K1S', '1', 'K1T', 1, '1', 'K1C', 0, 'K1D', '1', 'K1E', 30)")
+            "VALUES ('1', '1', 'K1S', '1', 'K1T', 1, '1', 'K1C', 0, 'K1D', '1', '978', 30)")
     End Sub
 
     Private Shared Sub Copy(ByVal from As String, ByVal [to] As String)
@@ -83,8 +80,8 @@ Public Class KioskFixture
 
     Private Sub CleanUp()
         For Each t As String In New String() {"CashDesk WHERE Code IN ('K1', 'K2')", "CashDeskModel WHERE Code='K1'", "CashDeskModelCompany WHERE CashDeskModel_Code='K1'",
-                "CashDeskModelPriceGroup WHERE CashDeskModel_Code='K1'", "Cashier WHERE Code='K1'", "Profile WHERE Code='K1'", "TCurrency WHERE Code='K1E'",
-                "Config WHERE MainCurrency_Code='K1E'", "PaymentType WHERE Code IN ('K1CA', 'K1CB')", "ProductType WHERE Code='K1K'", "CustomerType WHERE Code='K1A'",
+                "CashDeskModelPriceGroup WHERE CashDeskModel_Code='K1'", "Cashier WHERE Code='K1'", "Profile WHERE Code='K1'",
+                "ProductType WHERE Code='K1K'", "CustomerType WHERE Code='K1A'",
                 "Ticket WHERE Code='K1T'", "SupportType WHERE Code='K1Q'", "Support WHERE Code='K1Q'", "PrintingFormat WHERE Code='K1F'",
                 "PriceGroupTicketPrintFormat WHERE Ticket_Code='K1T'", "Calendar WHERE Code='K1C'", "PeriodType WHERE Calendar_Code='K1C'",
                 "PriceGroup WHERE Code='K1S'", "ParamTicket WHERE Ticket_Code='K1T'", "Price WHERE Ticket_Code='K1T'"}
@@ -195,7 +192,7 @@ Public Class GAutomatTests
 
         Dim shift As String = " FROM SOperation WHERE TransactionCode=" & transactionCode & " AND SCashState_InternalRef=(SELECT MAX(InternalRef) FROM SCashState WHERE CashDeskCode='K1' AND UserCode='K1')"
         Assert.Equal("K1T 1 30", F.Scalar("SELECT TicketCode || ' ' || Quantity || ' ' || Amount" & shift & " AND OperationType=0"))
-        Assert.Equal("K1CA 30", F.Scalar("SELECT PaymentTypeCode || ' ' || Amount" & shift & " AND OperationType=3"))
+        Assert.Equal("ESP 30", F.Scalar("SELECT PaymentTypeCode || ' ' || Amount" & shift & " AND OperationType=3"))
         ' The day pass sold is the key card it was coded on.
         Assert.Equal("12-34567", F.Scalar("SELECT Info FROM SSaleMoreInfo WHERE Code='CTNUM' AND SOperation_InternalRef=(SELECT InternalRef" & shift & " AND OperationType=0)"))
     End Sub
