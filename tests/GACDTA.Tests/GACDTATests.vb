@@ -234,7 +234,7 @@ Public Class GACDTATests
         Exec("INSERT INTO PeriodType (CompanyCode, Calendar_Code, Calendar_Type, Code, Label) VALUES ('9', 'CDC', 0, 'CDP', 'High')")
         Exec("INSERT INTO PriceGroup (CompanyCode, Code, Label, type, Sale, Calendar_CompanyCode, Calendar_Code, Calendar_Type) VALUES ('9', 'CDS', 'Standard', 1, 1, '9', 'CDC', 0)")
         Exec("INSERT INTO Price (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PeriodType_CompanyCode, PeriodType_Cal, PeriodType_CalType, PeriodType_Code, TCurrency_CompanyCode, TCurrency_Code, Price) " &
-             "VALUES ('9', '9', 'CDS', '9', 'PLN', 1, '9', 'CDC', 0, 'CDP', '9', '" & currency.Code.Value & "', 10)")
+             "VALUES ('9', '9', 'CDS', '9', 'PLN', 1, '9', 'CDC', 0, 'CDP', '" & currency.CompanyCode.Value & "', '" & currency.Code.Value & "', 10)")
         ' The installation's access control is the DTA sales channel (GSDControl.ini AccessControl=DTA).
         Assert.True(GDTAServices.GGDTAServices.MyInstance.Init(), "GDTAServices.Init")
         GSDControl.GAccessControl.CurrentAccessControl = New GACDTA.GAccessControlDTA()
