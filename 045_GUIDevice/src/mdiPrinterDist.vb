@@ -133,9 +133,13 @@ Partial Friend Class mdiPrinterDist
 			' pas de params
 			CurrentDevice.Param = ""
 			
-			' Add to collection if creation
+			' Add to collection if creation, else the printer opened takes the new values (its
+			' papers stay)
 			If Create Then
 				CurrentDevice.AddNew()
+			Else
+				CurrentDevice.Papers = GPrinter.GetPrinter(CShort(Code)).Papers
+				GPrinter.GetPrinter(CShort(Code)).Update(CurrentDevice)
 			End If
 		End If
 		
@@ -193,7 +197,7 @@ Partial Friend Class mdiPrinterDist
 		charg_combo()
 		
 		'Select Item in list box
-		For item = 0 To CmbPrinter.Items.Count
+		For item = 0 To CmbPrinter.Items.Count - 1
 			If PrinterItem = Microsoft.VisualBasic.Compatibility.VB6.GetItemString(CmbPrinter, item) And PrinterItem <> "" Then
 				CmbPrinter.Text = Microsoft.VisualBasic.Compatibility.VB6.GetItemString(CmbPrinter, item)
 				item = CmbPrinter.Items.Count
@@ -311,7 +315,7 @@ Partial Friend Class mdiPrinterDist
         Printers = GGDevice.FindAllDistantPrinters(strConnect)
 
         For Each Printer In Printers
-            PrinterText = CStr(Printer.LocalPrinterCode) & "  " & GBasicGBGlobal_definst.GB.Tabul(Printer.PrinterType.Label, NBSPACE) & " (" & CStr(Printer.PrinterTypeCode) & ")"
+            PrinterText = CStr(Printer.DistantPrinterCode) & "  " & GBasicGBGlobal_definst.GB.Tabul(Printer.PrinterType.Label, NBSPACE) & " (" & CStr(Printer.PrinterTypeCode) & ")"
             CmbPrinter.Items.Add((PrinterText))
         Next Printer
 
