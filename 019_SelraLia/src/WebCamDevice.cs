@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Windows.Forms;
 using System.Runtime.InteropServices;
 using System.Drawing;
+using static Avicap32.CaptureWindow;
 
 namespace SelraLia
 {
@@ -38,33 +39,11 @@ namespace SelraLia
         private const Int32 WS_CHILD = 1073741824;
         private const Int32 WS_VISIBLE = 268435456;
 
-        // win32 API functions
         // ReSharper disable InconsistentNaming
 
-        [DllImport("avicap32.dll", EntryPoint = "capCreateCaptureWindowA")]
-        protected static extern Int32 capCreateCaptureWindowA(
-            [MarshalAs(UnmanagedType.VBByRefStr)] ref String lpszWindowName, Int32 dwStyle,
-            Int32 x, Int32 y, Int32 nWidth, Int32 nHeight, Int32 hWndParent, Int32 nID);
-
-        /// <summary>
-        /// Handles are passed as Int32 throughout; lParam is marshalled as-is, so a struct goes out
-        /// as a pointer to its bytes.
-        /// </summary>
-        [DllImport("user32", EntryPoint = "SendMessageA")]
-        protected static extern Int32 SendMessage(
-            Int32 hwnd, Int32 wMsg, Int32 wParam, [MarshalAs(UnmanagedType.AsAny)] Object lParam);
-
-        [DllImport("user32", EntryPoint = "SetWindowPos")]
-        protected static extern Int32 SetWindowPos(
-            Int32 hwnd, Int32 hWndInsertAfter, Int32 x, Int32 y, Int32 cx, Int32 cy, Int32 wFlags);
-
-        [DllImport("user32", EntryPoint = "DestroyWindow")]
-        protected static extern Boolean DestroyWindow(Int32 hwnd);
-
-        [DllImport("avicap32.dll", EntryPoint = "capGetDriverDescriptionA")]
-        protected static extern Boolean capGetDriverDescriptionA(Int16 wDriverIndex,
-            [MarshalAs(UnmanagedType.VBByRefStr)] ref String lpszName, Int32 cbName,
-            [MarshalAs(UnmanagedType.VBByRefStr)] ref String lpszVer, Int32 cbVer);
+        // win32 API functions: capCreateCaptureWindowA, capGetDriverDescriptionA, SendMessage,
+        // SetWindowPos and DestroyWindow are the avicap32 stand-in's (stubs/Avicap32), Mono having
+        // neither avicap32.dll nor user32.
 
         #endregion
 

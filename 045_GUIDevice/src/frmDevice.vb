@@ -173,9 +173,21 @@ Friend Class frmDevice
 
     Public Sub mnuPhotoDevice_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPhotoDevice.Click
         '--- Photo device list ---
-        Dim MyDialog As New frmConfigCamera()
+        ConfigCamera()
+    End Sub
 
-        MyDialog.ShowDialog()
+    ''' <summary>
+    ''' The camera chosen is GDevice's ([Camera] of GDevice.ini, which GMPhoto reads); Cancel
+    ''' keeps the one there was.
+    ''' </summary>
+    Private Sub ConfigCamera()
+        Dim Camera As New GDevice.GCamera
+        Dim Index As Integer = -1
+        If GDeviceGDevGlobal_definst.GDev.FindCamera(Camera) Then Index = Camera.NumDriver
+        If frmConfigCamera.ShowConfig(Index) Then
+            GDeviceGDevGlobal_definst.GDev.AddNewCamera(Index, Camera.DirectShow)
+            GDeviceGDevGlobal_definst.GDev.Save()
+        End If
     End Sub
 
     Public Sub mnuPTDevice_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPTDevice.Click
@@ -331,9 +343,7 @@ Friend Class frmDevice
     End Sub
 
     Private Sub ToolStripButtonCamera_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonCamera.Click
-        Dim MyDialog As System.Windows.Forms.Form = New frmConfigCamera()
-
-        MyDialog.ShowDialog()
+        ConfigCamera()
     End Sub
 
     Private Sub ToolStripButtonPaymentReader_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonPaymentReader.Click
