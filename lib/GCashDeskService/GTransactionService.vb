@@ -193,11 +193,53 @@ Public Class GTransactionService
             Return New Torvozo.Services.ValidationView(False, GetExceptionString())
         End If
         _transactions.Remove(open.View.Id)
+        WriteFiscalReceipt(open)
         ' Written, the transaction is known by its code in the shift, as the services that read the
         ' shift after this one (036's order) take it.
         open.View.Id = open.View.TransactionNumber
         Return New Torvozo.Services.ValidationView(True)
     End Function
+
+    ''' <summary>
+    ''' The receipt of a written sale goes to the machine's fiscal device when one is enabled
+    ''' (GDevice's [FiscalDevice]), as 029's kiosk hands it over: its head, its lines with their
+    ''' tax and key cards, its payments, then the close. The sale stays written whatever the device
+    ''' answers; the device reports its refusals (GFiscalDevice traces them).
+    ''' </summary>
+    Private Shared Sub WriteFiscalReceipt(open As OpenTransaction)
+        If Not GGlobal.MyGDevice.Init() OrElse Not GGlobal.MyGDevice.FiscalDevice.IsEnabled OrElse Not GGlobal.MyGDevice.FiscalDevice.IsAvailable Then
+            Return
+        End If
+        Dim device As TorvoZo.FiscalDevices.IFiscalDevice = GGlobal.MyGDevice.FiscalDevice.Adapter
+        If Not device.OpenTransaction(New TorvoZo.FiscalDevices.TransactionData(Now, "", Nothing, False, open.View.TransactionNumber)).MethodSuccessful Then
+            Return
+        End If
+        For Each productOperation As ProductOperationView In open.ProductOperations
+            Dim taxId As String = ""
+            Dim ticket As GData.GTicket = GData.GDataProxy.GetTicket(productOperation.PriceCategoryId, productOperation.ProductId)
+            Dim tax As New GData.GTax()
+            If ticket IsNot Nothing AndAlso ticket.TaxCode.Value <> "" AndAlso GGlobal.MyGData.FindTax(ticket.Tax_CompanyCode, ticket.TaxCode, tax) Then
+                taxId = tax.FiscalId.Value
+            End If
+            Dim cards(productOperation.Quantity - 1) As String
+            For i As Integer = 0 To cards.Length - 1
+                cards(i) = If(productOperation.DataCarrierId, "")
+            Next
+            device.AddItem(New TorvoZo.FiscalDevices.SkiItem(productOperation.Id, GBasic.GGBasic.GetCodeFromId(productOperation.ProductId).Value, productOperation.StringRepresentation, "",
+                productOperation.UnitPrice, productOperation.Amount, taxId, TorvoZo.FiscalDevices.ItemType.Ticket, New TorvoZo.FiscalDevices.Discount(0, ""), cards))
+        Next
+        For Each paymentOperation As PaymentOperationView In open.PaymentOperations
+            Dim code As String = GBasic.GGBasic.GetCodeFromId(paymentOperation.PaymentTypeId).Value
+            Dim type As TorvoZo.FiscalDevices.PaymentType = TorvoZo.FiscalDevices.PaymentType.Other
+            If code = GGlobal.MyGData.GDConfig.CashPayment_Code.Value Then
+                type = TorvoZo.FiscalDevices.PaymentType.Cash
+            ElseIf code = GGlobal.MyGData.GDConfig.TermPayment_Code.Value Then
+                type = TorvoZo.FiscalDevices.PaymentType.CreditCard
+            End If
+            device.AddPayment(New TorvoZo.FiscalDevices.Payment(paymentOperation.AmountInMainCurrency + paymentOperation.AmountDifferenceInMainCurrency, type, code, paymentOperation.StringRepresentation, Nothing, 0))
+        Next
+        device.CloseTransaction()
+    End Sub
 
     Private Function WriteTransaction(open As OpenTransaction) As Boolean
         Dim sale As GSale.GGSale = GGlobal.MyGSale

@@ -33,6 +33,7 @@ namespace CashDesk.Tests
             string g7 = Environment.GetEnvironmentVariable("G7PATH");
             Copy(Path.Combine(g7, "Ini"), Path.Combine(Root, "Ini"));
             Copy(Path.Combine(g7, "LocalIni"), Path.Combine(Root, "LocalIni"));
+            Copy(Path.Combine(g7, "FiscalDevice"), Path.Combine(Root, "FiscalDevice"));
             string device = "[Ixnorel]\nVersion=7\n[Database]\nGDevice=GDevice\nMessage=Message\\GMGDevice.mdb\n" +
                 "[Device]\nNumberOfCompany=0\nNumberOfPrinter=2\nNumberOfReader=1\n" +
                 "[Printer1]\nType=" + (int)GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter + "\nName=Ticket printer\nParam=\n" +
@@ -503,6 +504,36 @@ namespace CashDesk.Tests
                 Assert.True(FiscalDeviceConfigurationServiceManager.MyInstance.SetFiscalDeviceConfiguration(configuration).Value);
                 Assert.Contains(Directory.GetFiles(Path.Combine(F.Root, "LocalIni"), "GDevice.ini", SearchOption.AllDirectories), f => File.ReadAllText(f).Contains("[FiscalDevice]" + Environment.NewLine + "Enabled=1" + Environment.NewLine + "CommunicationChannel=COM3" + Environment.NewLine + "DeviceId=FD1"));
                 Assert.Equal("FD1", FiscalDeviceConfigurationServiceManager.MyInstance.GetFiscalDeviceConfiguration().DeviceId);
+            }
+            finally
+            {
+                FiscalDeviceConfigurationServiceManager.MyInstance.SetFiscalDeviceConfiguration(new FiscalDeviceConfigurationView(SettingsLevelEnum.CashDesk));
+            }
+        }
+
+        [Fact]
+        public void AClosedSaleGivesItsReceiptToTheEnabledFiscalDevice()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            FiscalDeviceConfigurationView configuration = FiscalDeviceConfigurationServiceManager.MyInstance.GetFiscalDeviceConfiguration();
+            configuration.CommunicationChannel = "COM3";
+            configuration.DeviceId = "FD1";
+            try
+            {
+                Assert.True(FiscalDeviceConfigurationServiceManager.MyInstance.SetFiscalDeviceConfiguration(configuration).Value);
+                TransactionView transaction = Sell(login, shift);
+
+                Assert.True(TransactionServiceManager.MyInstance.CloseTransaction(login, shift, transaction).Value);
+
+                // The fiscal printer stand-in's journal holds the receipt: its line, its three payments, its total.
+                string[] receipt = File.ReadAllLines(Path.Combine(F.Root, "FiscalDevice", "Journal.txt"));
+                Assert.Matches("^Receipt 1 .* reference " + transaction.TransactionNumber + "$", receipt[0]);
+                Assert.Matches("^  CDT .* 2 x 30.00 = 60.00$", receipt[1]);
+                Assert.Matches("^  Payment CDCB .* 20.00$", receipt[2]);
+                Assert.Matches("^  Payment CDCA .* 50.00$", receipt[3]);
+                Assert.Matches("^  Payment CDCA .* -10.00$", receipt[4]);
+                Assert.Equal("Total 60.00", receipt[5]);
             }
             finally
             {
