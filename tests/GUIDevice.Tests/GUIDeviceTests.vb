@@ -1,36 +1,86 @@
 ''' <summary>
-''' The device program on a GPath of its own (a copy of g7/Ini and a GDevice.ini naming one TM88
-''' printer), with the ticket printer stand-in listening where the printer's port points (needs a
-''' display: run under xvfb-run).
+''' The device program on a GPath of its own (a copy of g7/Ini, without returning to the lists, and
+''' of g7/FiscalDevice, and a GDevice.ini naming a TM88 printer and printer 2 of another
+''' installation, <root>/Other, whose season's GDevice.ini has two printers), started as Main does
+''' from just behind the login (needs a display: run under xvfb-run).
 ''' </summary>
-Public Class GUIDeviceTests
+Public Class GUIDeviceFixture
+    Implements IDisposable
 
-    Private Shared Function StartProgram() As String
-        Dim root As String = Path.Combine(Path.GetTempPath(), "GUIDeviceTests" & Diagnostics.Process.GetCurrentProcess().Id)
-        Directory.CreateDirectory(Path.Combine(root, "LocalIni"))
-        Dim ini As String = Path.Combine(root, "Ini")
-        Directory.CreateDirectory(ini)
-        For Each f As String In Directory.GetFiles(Path.Combine(Environment.GetEnvironmentVariable("G7PATH"), "Ini"))
-            File.Copy(f, Path.Combine(ini, Path.GetFileName(f)), True)
+    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "GUIDeviceTests" & Diagnostics.Process.GetCurrentProcess().Id)
+    Public ReadOnly Other As String = Path.Combine(Root, "Other")
+
+    Public Sub New()
+        Dim g7 As String = Environment.GetEnvironmentVariable("G7PATH")
+        For Each folder As String In {"Ini", "FiscalDevice"}
+            Directory.CreateDirectory(Path.Combine(Root, folder))
+            For Each f As String In Directory.GetFiles(Path.Combine(g7, folder))
+                File.Copy(f, Path.Combine(Root, folder, Path.GetFileName(f)), True)
+            Next
         Next
-        File.WriteAllText(Path.Combine(root, "LocalIni", "GDevice.ini"),
+        File.WriteAllText(Path.Combine(Root, "Ini", "GUIDevice.ini"), File.ReadAllText(Path.Combine(Root, "Ini", "GUIDevice.ini")).Replace("ReturnList=1", "ReturnList=0"))
+        Directory.CreateDirectory(Path.Combine(Root, "LocalIni"))
+        File.WriteAllText(Path.Combine(Root, "LocalIni", "GDevice.ini"),
             "[Ixnorel]" & vbLf & "Version=7" & vbLf & "[Database]" & vbLf & "GDevice=GDevice" & vbLf & "Message=Message\GMGDevice.mdb" & vbLf &
-            "[Device]" & vbLf & "NumberOfCompany=0" & vbLf & "NumberOfPrinter=1" & vbLf & "NumberOfReader=0" & vbLf &
+            "[Device]" & vbLf & "NumberOfCompany=0" & vbLf & "NumberOfPrinter=2" & vbLf & "NumberOfReader=0" & vbLf &
             "[Printer1]" & vbLf & "Type=" & CInt(GDevice.GDeclaration.EPrinterType.EPTEpsonTM88) & vbLf & "Name=Receipt" & vbLf &
-            "Param=COM1,9600,N,8,1" & vbLf & "dx=0" & vbLf & "dy=0" & vbLf & "cut=0" & vbLf)
-        Environment.SetEnvironmentVariable("G7PATH", root)
+            "Param=COM1,9600,N,8,1" & vbLf & "dx=0" & vbLf & "dy=0" & vbLf & "cut=0" & vbLf &
+            "[Printer2]" & vbLf & "Type=" & CInt(GDevice.GDeclaration.EPrinterType.EPTEpsonTM88) & vbLf & "Connection=" & Other & vbLf & "Printer=2" & vbLf & "Name=Hall" & vbLf)
+        Directory.CreateDirectory(Path.Combine(Other, "Ini"))
+        File.WriteAllText(Path.Combine(Other, "Ini", "GSeason.ini"), "[Season]" & vbLf & "Code=S0" & vbLf)
+        Directory.CreateDirectory(Path.Combine(Other, "LocalIni", "S1"))
+        File.WriteAllText(Path.Combine(Other, "LocalIni", "S1", "GDevice.ini"),
+            "[Ixnorel]" & vbLf & "Version=7" & vbLf & "[Device]" & vbLf & "NumberOfPrinter=2" & vbLf &
+            "[Printer1]" & vbLf & "Type=" & CInt(GDevice.GDeclaration.EPrinterType.EPTEpsonTM88) & vbLf & "Name=Hall receipts" & vbLf &
+            "[Printer2]" & vbLf & "Type=" & CInt(GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter) & vbLf & "Name=Hall tickets" & vbLf)
+        Environment.SetEnvironmentVariable("G7PATH", Root)
         ' As Main does, without the login dialog.
         InitUpgradeSupport()
         GGlobal.UI = New GGUIDevice()
         Assert.True(GGlobal.UI.Init())
         GGlobal.MDIMainWindow = New frmDevice()
-        Return root
+    End Sub
+
+    ''' <summary>
+    ''' GDevice.ini as the program saved it (the active season's copy).
+    ''' </summary>
+    Public Function Saved() As String
+        Return File.ReadAllText(Path.Combine(Root, "LocalIni", "S1", "GDevice.ini"))
     End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Root, True)
+    End Sub
+End Class
+
+Public Class GUIDeviceTests
+    Implements IClassFixture(Of GUIDeviceFixture)
+
+    Private ReadOnly F As GUIDeviceFixture
+
+    Public Sub New(fixture As GUIDeviceFixture)
+        F = fixture
+    End Sub
+
+    ''' <summary>
+    ''' Answers the first window that shows up with answer (the dialogs a menu opens are modal).
+    ''' </summary>
+    Private Shared Sub WhenShown(answer As Func(Of Form, Boolean))
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each shown As Form In Application.OpenForms
+                                       If answer(shown) Then
+                                           timer.Stop()
+                                           Return
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+    End Sub
 
     <Fact>
     Public Sub ConfigureAndTestSendsTheTestTicketThroughTheDriverOfTheConfiguredType()
-        Dim root As String = StartProgram()
-        Dim output As String = Path.Combine(root, "tm88.out")
+        Dim output As String = Path.Combine(F.Root, "tm88.out")
         Dim printer As Net.Sockets.TcpListener = TicketPrinter.Program.Listen(0, output)
         Dim port As String = "127.0.0.1:" & CType(printer.LocalEndpoint, Net.IPEndPoint).Port
         Try
@@ -57,8 +107,69 @@ Public Class GUIDeviceTests
             box.Dispose()
         Finally
             printer.Stop()
-            Directory.Delete(root, True)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ADistantPrinterTakesThePrinterChosenInTheOtherInstallation()
+        ' The window of printer 2, the receipt printer 2 of the other installation (where printer 2
+        ' is now a ticket printer), as the printer list opens it.
+        Dim box As New mdiPrinterDist
+        box.Code = "2"
+        box.Create = False
+        box.Show()
+        Application.DoEvents()
+        Assert.Equal(2, box.CmbPrinter.Items.Count)
+
+        ' The other installation's printer 2, under its own code.
+        box.CmbPrinter.SelectedIndex = 1
+        Assert.True(box.CmdOk.Enabled)
+        box.CmdOk.PerformClick()
+
+        Assert.Contains("[Printer2]" & vbCrLf & "Type=" & CInt(GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter) & vbCrLf & "Connection=" & F.Other & vbCrLf & "Printer=2" & vbCrLf, F.Saved())
+    End Sub
+
+    <Fact>
+    Public Sub TheCameraChosenIsWrittenIntoTheDeviceSettings()
+        ' The photo-device menu's window: this machine's camera (the avicap32 stand-in's) connects,
+        ' and OK keeps it.
+        Dim connected As Boolean
+        WhenShown(Function(shown)
+                      Dim box As frmConfigCamera = TryCast(shown, frmConfigCamera)
+                      If box Is Nothing Then Return False
+                      connected = box.cmdOk.Enabled
+                      If connected Then box.cmdOk.PerformClick() Else box.cmdCancel.PerformClick()
+                      Return True
+                  End Function)
+        GGlobal.MDIMainWindow.mnuPhotoDevice_Click(Nothing, EventArgs.Empty)
+
+        Assert.True(connected)
+        Assert.Contains("[Camera]" & vbCrLf & "ExistCamera=1" & vbCrLf & "NumDriver=0" & vbCrLf, F.Saved())
+    End Sub
+
+    <Fact>
+    Public Sub TheFiscalDeviceIsEnabledConfiguredAndItsServiceDialogShown()
+        ' The driver that FiscalDevice/TorvoZo.FiscalDevice.xml names is loaded: the device can be
+        ' enabled.
+        Dim box As New frmFiscalDevice
+        box.Show()
+        Application.DoEvents()
+        Assert.True(box.chkEnabled.Enabled)
+        box.chkEnabled.Checked = True
+        box.txtCommunicationChannel.Text = "COM3"
+        box.txtDeviceId.Text = "FD1"
+        Dim serviceDialog As String = Nothing
+        WhenShown(Function(shown)
+                      If shown Is box OrElse shown Is GGlobal.MDIMainWindow Then Return False
+                      serviceDialog = shown.Text
+                      shown.Close()
+                      Return True
+                  End Function)
+        box.cmdServiceDialog.PerformClick()
+        Assert.NotNull(serviceDialog)
+
+        box.cmdOK.PerformClick()
+        Assert.Contains("[FiscalDevice]" & vbLf & "Enabled=1" & vbLf & "CommunicationChannel=COM3" & vbLf & "DeviceId=FD1", F.Saved())
     End Sub
 
 End Class
