@@ -14,11 +14,12 @@ namespace Torvozo.CashDeskServices
 		ElectronicPaymentPending,
 		ElectronicPaymentFailed,
 		ElectronicPaymentFailedWithPaymentValidation,
-		Success,
+		// The same statuses under the names the callers give them.
+		Success = ElectronicPaymentDone,
 		Pending = ElectronicPaymentPending,
-		Cancelled,
+		Cancelled = NotHandled,
 		Failed = ElectronicPaymentFailed,
-		Complete,
+		Complete = ElectronicPaymentFailedWithPaymentValidation,
 		AlreadyPending = PreviousPaymentPending,
 	}
 }

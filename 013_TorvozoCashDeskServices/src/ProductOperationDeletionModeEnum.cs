@@ -9,7 +9,7 @@ namespace Torvozo.CashDeskServices
 		Unknown = 0,
 		Remove = 1,
 		Cancel = 2,
-		TransactionEndCaptureRestrictedRefund = 3,
-		CancellationRestrictedRefund = 4,
+		TransactionEndCaptureRestrictedRefund = Remove,
+		CancellationRestrictedRefund = Cancel,
 	} //ProductOperationDeletionModeEnum
 }

@@ -8,15 +8,16 @@ namespace Torvozo.CashDeskServices
 		/// </summary>
 		Sale = 0,
 		Cancellation = 1,
-		Cancelled,
-		Refund,
-		Credit,
-		Debit,
-		Cancel,
-		NormalSale,
-		Return,
 		DirectSalesCopy,
-		Issue,
+		// The same two kinds under the names the callers give them.
 		Sales = Sale,
+		Issue = Sale,
+		NormalSale = Sale,
+		Debit = Sale,
+		Cancelled = Cancellation,
+		Cancel = Cancellation,
+		Refund = Cancellation,
+		Return = Cancellation,
+		Credit = Cancellation,
 	} //ProductOperationTypeEnum
 }

@@ -651,8 +651,8 @@ namespace Torvozo.CashDeskApplication
             newValue = EnabledActions;
 
             // Attention : Ces 2 actions sont prise en compte dans ce mode...
-            newValue = newValue & ~EnabledActions4CashDeskWindowEnum.ClearLine;
-            newValue = newValue & ~EnabledActions4CashDeskWindowEnum.CancelLine;
+            newValue = newValue & ~EnabledActions4CashDeskWindowEnum.DeleteOperation;
+            newValue = newValue & ~EnabledActions4CashDeskWindowEnum.EditOperation;
           }
           else
           {
@@ -667,21 +667,21 @@ namespace Torvozo.CashDeskApplication
               CurrentOperationTypeIsSale = true;
             }
 
-            // TransactionEnd needs a valid current operation. In addition, either the end is being
+            // Adding the current operation needs it valid. In addition, either the end is being
             // shown or the list is empty with issuing done, or the last listed operation is not an
             // information line.
             if ((_showTransactionEnd || _operationsToDisplay == null || _operationsToDisplay.Count == 0) && IssuingManager.IsIssuingDone())
             {
               if (_isCurrentOperationValid)
               {
-                newValue |= EnabledActions4CashDeskWindowEnum.TransactionEnd;
+                newValue |= EnabledActions4CashDeskWindowEnum.AddCurrentOperation;
               }
             }
             else if (_operationsToDisplay != null && _operationsToDisplay.Count > 0 && _operationsToDisplay[_operationsToDisplay.Count - 1].Type != OperationTypeEnum.Information)
             {
               if (_isCurrentOperationValid)
               {
-                newValue |= EnabledActions4CashDeskWindowEnum.TransactionEnd;
+                newValue |= EnabledActions4CashDeskWindowEnum.AddCurrentOperation;
               }
             }
 
@@ -700,25 +700,25 @@ namespace Torvozo.CashDeskApplication
             {
               switch (deletionMode)
               {
-                // In this mode the line can always be cleared, and it can also be cancelled when
+                // In this mode the line can always be deleted, and it can also be edited when
                 // the selected row is a product operation.
                 case ProductOperationDeletionModeEnum.TransactionEndCaptureRestrictedRefund:
                   {
-                    newValue |= EnabledActions4CashDeskWindowEnum.ClearLine;
+                    newValue |= EnabledActions4CashDeskWindowEnum.DeleteOperation;
                     if (SelectedOperation.Type == OperationTypeEnum.ProductOperation)
                     {
-                      newValue |= EnabledActions4CashDeskWindowEnum.CancelLine;
+                      newValue |= EnabledActions4CashDeskWindowEnum.EditOperation;
                     }
                   }
                   break;
                 case ProductOperationDeletionModeEnum.CancellationRestrictedRefund:
                   {
-                    // In this mode clearing additionally needs the Cancel transaction right; a
+                    // In this mode deleting additionally needs the Cancel transaction right; a
                     // null result counts as granted. Other deletion modes add no line action.
                     ValidationView validationView = TransactionServiceManager.MyInstance.GetTransactionRight(_currentContext.Login, _currentContext.Shift, _currentContext.Transaction, TransactionFunctionEnum.Cancel);
                     if (validationView == null || validationView.Value)
                     {
-                      newValue |= EnabledActions4CashDeskWindowEnum.ClearLine;
+                      newValue |= EnabledActions4CashDeskWindowEnum.DeleteOperation;
                     }
 
                   }

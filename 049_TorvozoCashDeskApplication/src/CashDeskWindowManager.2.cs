@@ -21,7 +21,7 @@ namespace Torvozo.CashDeskApplication
 
 		/// <summary>
 		/// Runs one action-pad action; returns false when actionInfo is null or the action is
-		/// handled elsewhere (Enter, Delete, DeleteLevel, quantity concatenation, Clear), true once
+		/// handled elsewhere (Enter, Delete, DeleteLevel, key press, Clear), true once
 		/// a handled action has run. buttonUsesBlocked lets a second press of a toggle move it into
 		/// its "and blocked" state.
 		/// </summary>
@@ -39,16 +39,16 @@ namespace Torvozo.CashDeskApplication
 
 			try
 			{
-				// Any action other than quantity concatenation ends a running quantity
-				// concatenation, so the flag is reset before the early return below can happen.
-				if (actionInfo.Action != ActionPadActionEnum.CashDeskWithQuantityConcatenation) _withQuantityConcat = false;
+				// Any action other than a key press (which types the quantity) ends a running
+				// quantity concatenation, so the flag is reset before the early return below.
+				if (actionInfo.Action != ActionPadActionEnum.EmulateKeyPress) _withQuantityConcat = false;
 
 				// These keys return false before the switch, so they never refresh the action pad
 				// or clear the transaction here.
 				if (actionInfo.Action == ActionPadActionEnum.Enter ||
 					actionInfo.Action == ActionPadActionEnum.Delete ||
 					actionInfo.Action == ActionPadActionEnum.DeleteLevel ||
-					actionInfo.Action == ActionPadActionEnum.CashDeskWithQuantityConcatenation ||
+					actionInfo.Action == ActionPadActionEnum.EmulateKeyPress ||
 					actionInfo.Action == ActionPadActionEnum.Clear)
 					return false;
 
@@ -226,11 +226,11 @@ namespace Torvozo.CashDeskApplication
 						break;
 
 					case ActionPadActionEnum.SelectCategoryForMask:
-					case ActionPadActionEnum.SelectPriceCategoryForMask:
+					case ActionPadActionEnum.ActionPadSelectPriceCategoryAction:
 					case ActionPadActionEnum.SelectIssuingModeForMask:
 					case ActionPadActionEnum.SelectActivationModeForMask:
 					case ActionPadActionEnum.SelectDataCarrierForMask:
-					case ActionPadActionEnum.SelectProductForMask:
+					case ActionPadActionEnum.ActionPadSelectProductAction:
 					case ActionPadActionEnum.SelectFacilityForMask:
 						updateActionPad = false;
 						ClearTransaction();

@@ -57,9 +57,8 @@ namespace Torvozo.CashDeskApplication
 
         /// <summary>
         /// Decides whether one action pad button is enabled. Returns false for a null action and
-        /// for every action when the pad itself is disabled. Any action not listed in the switch
-        /// falls to the default and is disabled, so a new enum value stays greyed out until a case
-        /// is added here.
+        /// for every action when the pad itself is disabled. An action with no condition listed in
+        /// the switch is enabled.
         /// </summary>
         private Boolean GetActionInfoEnabledValue(ActionInfoView actionInfo)
         {
@@ -713,7 +712,7 @@ namespace Torvozo.CashDeskApplication
                         return true;
 
                     default:
-                        return false;
+                        return true;
                 }
             }
             finally

@@ -1047,7 +1047,7 @@ namespace Torvozo.CashDeskApplication
             }
 
             // These actions return false after the handling above and do no further work here.
-            if (actionInfo.Action == ActionPadActionEnum.SpecificButton || actionInfo.Action == ActionPadActionEnum.SensitiveButton || actionInfo.Action == ActionPadActionEnum.FinishProcess || actionInfo.Action == ActionPadActionEnum.DynamicButton)
+            if (actionInfo.Action == ActionPadActionEnum.SpecificButton || actionInfo.Action == ActionPadActionEnum.SensitiveButton || actionInfo.Action == ActionPadActionEnum.FinishProcess || actionInfo.Action == ActionPadActionEnum.EmulateKeyPress)
             { 
                 return false;
             }
@@ -1205,7 +1205,7 @@ namespace Torvozo.CashDeskApplication
                 }
                 switch (actionInfo.Action)
                 {
-                    case ActionPadActionEnum.DynamicButton:
+                    case ActionPadActionEnum.EmulateKeyPress:
                         char charToCheck = '\0';
                         if (actionInfo.ReferenceIds != null && actionInfo.ReferenceIds.Length > 0)
                         {

@@ -184,6 +184,8 @@ namespace Torvozo.CashDeskPresentationLayer
                 if (text.Font != null)
                 {
                     label.Font = text.Font;
+                    // A line of the current operation is as high as its font.
+                    if (label.Dock == DockStyle.Top) label.Height = label.Font.Height + 4;
                 }
                 label.ForeColor = text.Color;
             }

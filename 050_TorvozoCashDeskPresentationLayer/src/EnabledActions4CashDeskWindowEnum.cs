@@ -21,10 +21,7 @@ namespace Torvozo.CashDeskPresentationLayer
         DeleteOperation = 0x0010,
 
         CancelCurrentOperation = 0x0020,
-        ClearLine = 0x0040,
-        CancelLine = 0x0080,
         TransactionSale = 0x0100,
-        TransactionEnd = 0x0200,
         AdvanceOperation = 0x0400,
     }
 }

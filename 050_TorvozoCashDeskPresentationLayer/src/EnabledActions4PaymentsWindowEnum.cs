@@ -24,11 +24,11 @@ namespace Torvozo.CashDeskPresentationLayer
         ClickOK = 0x0010,
 
         ClickCancel = 0x0020,
-        CanShowBalance = 0x0040,
+        CanShowBalance = ClickCancel,
         CanAddCurrentPayment = AddCurrentPayment,
         CanShowPaymentDetails = ViewPayment,
         CanEditPayment = EditPayment,
         CanDeletePayment = DeletePayment,
-        CanCloseTheWindow = 0x0080,
+        CanCloseTheWindow = ClickOK,
     }
 }

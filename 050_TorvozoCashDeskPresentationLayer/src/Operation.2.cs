@@ -54,8 +54,8 @@ namespace Torvozo.CashDeskPresentationLayer
         /// Issuing progress is in progress.
         /// </summary>                                                                                                             
         IssuingInProgress,
-        None,
         Done,
         Partial,
+        None = Indifferent,
     }
 }
