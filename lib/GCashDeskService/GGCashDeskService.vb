@@ -106,6 +106,8 @@ Public NotInheritable Class GGCashDeskService
         FiscalDeviceConfigurationServiceManager.MyInstance.RegisteredServices.Add(GFiscalDeviceConfigurationService.MyInstance)
         CustomerDisplayConfigurationServiceManager.MyInstance.RegisteredServices.Add(GCustomerDisplayConfigurationService.MyInstance)
         ReceiptConfigurationServiceManager.MyInstance.RegisteredServices.Add(GReceiptConfigurationService.MyInstance)
+        Torvozo.Services.ActionPadServiceManager.MyInstance.RegisteredServices.Add(GActionPadService.MyInstance)
+        CurrencyServiceManager.MyInstance.RegisteredServices.Add(GCurrencyService.MyInstance)
         ' 036 prices and closes the DTA products first, when the access control is the DTA sales
         ' channel; for the other products it gives no answer and the services above go on.
         If GDTAServices.GGDTAServices.MyInstance.Init() AndAlso GSDControl.GAccessControl.CurrentAccessControlType = GSDControl.GAccessControl.AccessControlTypeEnum.DTA Then

@@ -160,6 +160,17 @@ Public Class GLoginService
     End Function
 
     ''' <summary>
+    ''' Once the sales screen shows, the print task that serves GDevice's print queue (the tickets
+    ''' issued) is started, as GUIData's printing starts it.
+    ''' </summary>
+    Public Overrides Function LoadCashDeskAfterOnShown(login As LoginView) As Torvozo.Services.ValidationView
+        If Not GGlobal.MyGDevice.Init() OrElse Not GDevice.GTskPrinting.StartTskPrinting(GDevice.GTskPrinting.StartModeEnum.Normal) Then
+            Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+        End If
+        Return New Torvozo.Services.ValidationView(True)
+    End Function
+
+    ''' <summary>
     ''' The login is taken once it validates; a refusal says why.
     ''' </summary>
     Public Overrides Function SetLogin(login As LoginView) As Torvozo.Services.ValidationView

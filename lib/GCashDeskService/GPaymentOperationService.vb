@@ -2,7 +2,8 @@ Option Explicit On
 Option Strict On
 
 ''' <summary>
-''' Payment types of the login's company (GData PaymentType), in their display order.
+''' Payment types of the login's company (GData PaymentType), in their display order; the rounding
+''' of a payment and how the change is given back.
 ''' </summary>
 Public Class GPaymentOperationService
     Inherits PaymentOperationService
@@ -83,5 +84,40 @@ Public Class GPaymentOperationService
     ''' </summary>
     Public Overrides Function GetPaymentTypeForCash(login As LoginView, shift As ShiftView, transaction As TransactionView, additionnalReferenceId As String) As PaymentTypeView
         Return GetPaymentType(login, GBasic.GGBasic.FormatId(GGlobal.MyGData.GDConfig.CashPayment_CompanyCode, GGlobal.MyGData.GDConfig.CashPayment_Code))
+    End Function
+
+    ''' <summary>
+    ''' The change is given back in cash at once when the cash-desk preference [Repayment]
+    ''' Automatic says so (the configurator's "refund by cash").
+    ''' </summary>
+    Public Overrides Function GetRefundPreference(login As LoginView, shift As ShiftView, transaction As TransactionView, paymentOperation As PaymentOperationView) As RefundPreferenceView
+        Dim automatic As String = GActionPadService.ReadPreference(login.GetServicesLogin(), "Repayment", "Automatic")
+        Return New RefundPreferenceView(automatic = "1" OrElse String.Compare(automatic, "True", True) = 0, GetPaymentTypeForCash(login, shift, transaction, Nothing))
+    End Function
+
+    ''' <summary>
+    ''' GData's rounding: a payment into the cash drawer is rounded to its currency's cash
+    ''' precision; the payment in the main currency is at GData's rates, and what it leaves owed
+    ''' below the main currency's cash precision is its rounding difference.
+    ''' </summary>
+    Public Overrides Function ApplyPaymentOperationRoundingRules(login As LoginView, shift As ShiftView, transaction As TransactionView, paymentOperation As PaymentOperationView, remainingAmountInMainCurrency As Decimal) As Torvozo.Services.ValidationView
+        Dim paymentType As New GData.GPaymentType()
+        Dim currency As New GData.GCurrency()
+        Dim amountInMainCurrency As Double
+        If Not GGlobal.MyGData.FindPaymentType(GBasic.GGBasic.GetCompanyCodeFromId(paymentOperation.PaymentTypeId), GBasic.GGBasic.GetCodeFromId(paymentOperation.PaymentTypeId), paymentType) OrElse
+                Not GGlobal.MyGData.FindCurrency(paymentType.DefaultCurrency_CompanyCode, paymentType.DefaultCurrency, currency) Then
+            Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+        End If
+        Dim amount As Double = CDbl(paymentOperation.Amount)
+        If paymentType.UseCashDrawer.Value Then
+            amount = currency.RoundCashPrecision(amount)
+        End If
+        If Not currency.Convert(amount, GGlobal.MyGData.MainCurrency, amountInMainCurrency) Then
+            Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+        End If
+        paymentOperation.Amount = CDec(amount)
+        paymentOperation.AmountInMainCurrency = CDec(amountInMainCurrency)
+        paymentOperation.AmountDifferenceInMainCurrency = CDec(GGlobal.MyGData.MainCurrency.CalculPaymentDifference(CDbl(remainingAmountInMainCurrency) - amountInMainCurrency))
+        Return New Torvozo.Services.ValidationView(True)
     End Function
 End Class

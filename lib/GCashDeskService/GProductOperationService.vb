@@ -118,7 +118,40 @@ Public Class GProductOperationService
     End Function
 
     ''' <summary>
-    ''' A ticket with no price in the price group that day gets no unit price.
+    ''' The sales screen starts with the price group the cash-desk preferences name ([Sale]
+    ''' DefaultPriceGroup), else with the first one that sells.
+    ''' </summary>
+    Public Overrides Function GetPreferredPriceCategory(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As PriceCategoryView
+        Dim views As PriceCategoryView() = GetPriceCategories(login, shift, transaction, productOperation)
+        If views Is Nothing OrElse views.Length = 0 Then
+            Return Nothing
+        End If
+        Dim preferred As String = GBasic.GGBasic.FormatId(login.CompanyId, GActionPadService.ReadPreference(login.GetServicesLogin(), "Sale", "DefaultPriceGroup"))
+        For Each view As PriceCategoryView In views
+            If view.Id = preferred Then
+                Return view
+            End If
+        Next
+        Return views(0)
+    End Function
+
+    ''' <summary>
+    ''' A line's quantity is typed on the sales screen's keys: one ticket to start with, up to the
+    ''' four digits the screen takes.
+    ''' </summary>
+    Public Overrides Function GetQuantityFilter(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As Torvozo.Services.NumericAttributeTypeView
+        Dim filter As New Torvozo.Services.NumericAttributeTypeView()
+        filter.NumericType = Torvozo.Services.NumericAttributeTypeEnum.PositiveInteger
+        filter.AttributeValueRestrictions = Torvozo.Services.AttributeValueRestrictionsEnum.Mandatory
+        filter.DefaultValue = 1
+        filter.MinValue = 1
+        filter.MaxValue = 9999
+        Return filter
+    End Function
+
+    ''' <summary>
+    ''' A ticket with no price in the price group that day gets no unit price; a price is in the
+    ''' main currency.
     ''' </summary>
     Public Overrides Function SetProductUnitPrice(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As Torvozo.Services.ValidationView
         Dim ticket As New GData.GTicket()
@@ -129,6 +162,7 @@ Public Class GProductOperationService
                 GGlobal.MyGData.FindPriceGroup(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.PriceCategoryId), GBasic.GGBasic.GetCodeFromId(productOperation.PriceCategoryId), priceGroup) AndAlso
                 priceGroup.FindPriceWithDate(ticket, usage, GGlobal.MyGData.MainCurrency.Code, New GBasic.GBDate(productOperation.ValidityStartDate), price, False) Then
             productOperation.UnitPrice = CDec(price.Value)
+            productOperation.CurrencyId = GBasic.GGBasic.FormatId(GGlobal.MyGData.MainCurrency.CompanyCode.Value.Trim(), GGlobal.MyGData.MainCurrency.Code.Value.Trim())
             productOperation.NoUnitPrice = False
             Return New Torvozo.Services.ValidationView(True)
         End If

@@ -135,14 +135,35 @@ Public Class GTransactionService
     End Function
 
     ''' <summary>
+    ''' A line can be priced and sold once it names a ticket and a price group of GData.
+    ''' </summary>
+    Public Overrides Function ValidateProductOperation(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As Torvozo.Services.ValidationView
+        Dim ticket As New GData.GTicket()
+        Dim priceGroup As New GData.GPriceGroup()
+        If productOperation Is Nothing OrElse
+                Not GGlobal.MyGData.FindTicket(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetValidityUnitFromId(productOperation.ProductId), ticket) OrElse
+                Not GGlobal.MyGData.FindPriceGroup(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.PriceCategoryId), GBasic.GGBasic.GetCodeFromId(productOperation.PriceCategoryId), priceGroup) Then
+            Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+        End If
+        Return New Torvozo.Services.ValidationView(True)
+    End Function
+
+    ''' <summary>
     ''' A payment; one given in the payment type's currency only is taken at that amount in the
-    ''' main currency.
+    ''' main currency. The transaction keeps a copy, as a service across the wire would: the
+    ''' payments window goes on working on the view it passed.
     ''' </summary>
     Public Overrides Function AddPaymentOperation(login As LoginView, shift As ShiftView, transaction As TransactionView, paymentOperation As PaymentOperationView) As Torvozo.Services.ValidationView
         Dim open As OpenTransaction = Find(transaction)
         If open Is Nothing Then
             Return Nothing
         End If
+        Using stream As New System.IO.MemoryStream()
+            Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+            formatter.Serialize(stream, paymentOperation)
+            stream.Position = 0
+            paymentOperation = DirectCast(formatter.Deserialize(stream), PaymentOperationView)
+        End Using
         If paymentOperation.AmountInMainCurrency = 0 Then
             paymentOperation.AmountInMainCurrency = paymentOperation.Amount
         End If

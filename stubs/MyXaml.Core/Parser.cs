@@ -3,7 +3,8 @@
 // ref:Name reopens a named object; attributes set properties through their type converters, and
 // an attribute "{Object.Method}" binds an event to a method of a named object; a child element
 // named like a property of its parent is that property: its children are added to a collection
-// property, or its one child or its text becomes the value (Bitmap text is base64 image data).
+// property, or its one child or its text becomes the value (Bitmap text is base64 image data);
+// any other object element inside an object is built there (a control joins its parent's controls).
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -123,6 +124,14 @@ namespace MyXaml
         private void SetPropertyElement(object target, XmlElement element)
         {
             PropertyInfo property = target.GetType().GetProperty(element.LocalName);
+            if (property == null && FindTypeOrNull(element.NamespaceURI, element.LocalName) != null)
+            {
+                // An object element inside another (the designer's event dispatcher, a ref:Name
+                // reopening a button): built in place, a control goes into its parent's controls.
+                Control control = Build(element) as Control;
+                if (control != null && target is Control && control.Parent != target) ((Control)target).Controls.Add(control);
+                return;
+            }
             if (property == null)
             {
                 throw new ApplicationException("Type " + target.GetType().FullName + " has no property '" + element.LocalName + "'.");
