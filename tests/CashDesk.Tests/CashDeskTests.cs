@@ -602,5 +602,67 @@ namespace CashDesk.Tests
                 CashDeskFixture.Exec("GData", "DELETE FROM Paper WHERE Code='CDTK'");
             }
         }
+
+        // The payments window goes on working on the view of a payment it has passed: the
+        // transaction keeps the payment as it was taken.
+        [Fact]
+        public void APaymentTakenStaysAsItWasTaken()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            TransactionView transaction = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
+            TransactionServiceManager.MyInstance.AddProductOperation(login, shift, transaction, Line(login, shift, transaction, "1|CDS", 2));
+            PaymentOperationView card = Payment("CDCB", 20m);
+            TransactionServiceManager.MyInstance.AddPaymentOperation(login, shift, transaction, card);
+
+            card.Amount = 40m;
+            card.AmountInMainCurrency = 40m;
+
+            Assert.Equal(20m, Assert.Single(TransactionServiceManager.MyInstance.GetPaymentOperations(login, shift, transaction)).Amount);
+            Assert.Equal(40m, transaction.RemainingAmount);
+        }
+
+        // The sales screen's main pad: a pad saved in GData as the configurator's designer writes
+        // it, named by the cash desk's preferences; its button puts its product on the screen,
+        // priced in the preferred price group.
+        [Fact]
+        public void TheMainPadsButtonPutsItsProductOnTheSalesScreen()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            var pad = new GData.GActionPad();
+            pad.CompanyCode.Value = "1";
+            pad.Code.Value = "CDPAD";
+            pad.Label.Value = "Sales";
+            pad.XMLDescription = "<?xml version=\"1.0\" encoding=\"utf-8\"?><MyXaml xmlns:def=\"Definition\" xmlns:ref=\"Reference\" xmlns:torvozo=\"TorvoZo.Windows.Forms\" xmlns=\"System.Windows.Forms\">" +
+                "<torvozo:ActionPadContents def:Name=\"theContents\" Version=\"02.00.00\"><Panels><String>CDPAD</String></Panels></torvozo:ActionPadContents>" +
+                "<torvozo:ActionPadPanel def:Name=\"CDPAD\" Size=\"600,400\"><torvozo:ActionPadEventDispatcher def:Name=\"ActionPadEventDispatcher\" /><Controls>" +
+                "<torvozo:ActionButton def:Name=\"actionButton1\" Location=\"6,6\" Size=\"112,72\" Text=\"Day pass\" TabIndex=\"0\"><UserTagTable>" +
+                "<StringDictionaryEntry Key=\"actionid;actionpadselectproductaction;0;5f0c2a6e\" Value=\"1|CDT|1\" /></UserTagTable></torvozo:ActionButton></Controls>" +
+                "<torvozo:ActionButton ref:Name=\"actionButton1\" Click=\"{ActionPadEventDispatcher.Button_Clicked}\" /></torvozo:ActionPadPanel></MyXaml>";
+            string preferences = Path.Combine(F.Root, "LocalIni", "S1", "GUISale", "1");
+            Directory.CreateDirectory(preferences);
+            File.WriteAllText(Path.Combine(preferences, "GUISale.ini"), "[DefaultPads]\r\nCashDesk=CDPAD\r\n[Sale]\r\nDefaultPriceGroup=CDS\r\n");
+            try
+            {
+                Assert.True(pad.Update(true));
+                using (var manager = new Torvozo.CashDeskApplication.CashDeskWindowManager(login, shift))
+                using (var form = new System.Windows.Forms.Form())
+                {
+                    form.Controls.Add(manager.CashDeskPad);
+                    form.Show();
+
+                    ((TorvoZo.Windows.Forms.ActionButton)manager.CashDeskPad.CurrentPanel.Controls["actionButton1"]).PerformClick();
+
+                    Assert.Equal("Day pass", manager.CurrentOperationData2ndLine.Text);
+                    Assert.Equal("30.00 EUR", manager.CurrentOperationUnitPrice.Text);
+                }
+            }
+            finally
+            {
+                File.Delete(Path.Combine(preferences, "GUISale.ini"));
+                CashDeskFixture.Exec("GData", "DELETE FROM ActionPad WHERE Code='CDPAD'");
+            }
+        }
     }
 }
