@@ -2,9 +2,9 @@
 // An element's namespace URI names the CLR namespace of its type; def:Name names an object,
 // ref:Name reopens a named object; attributes set properties through their type converters, and
 // an attribute "{Object.Method}" binds an event to a method of a named object; a child element
-// with def:Name or ref:Name that names no property of its parent is that object; a child element
 // named like a property of its parent is that property: its children are added to a collection
-// property, or its one child or its text becomes the value (Bitmap text is base64 image data).
+// property, or its one child or its text becomes the value (Bitmap text is base64 image data);
+// any other object element inside an object is built there (a control joins its parent's controls).
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -124,10 +124,12 @@ namespace MyXaml
         private void SetPropertyElement(object target, XmlElement element)
         {
             PropertyInfo property = target.GetType().GetProperty(element.LocalName);
-            if (property == null && (element.HasAttribute("Name", DefinitionNamespace) || element.HasAttribute("Name", ReferenceNamespace)))
+            if (property == null && (FindTypeOrNull(element.NamespaceURI, element.LocalName) != null || element.HasAttribute("Name", DefinitionNamespace) || element.HasAttribute("Name", ReferenceNamespace)))
             {
-                // Not a property: an object named (def:Name) or reopened (ref:Name) in place.
-                Build(element);
+                // An object element inside another (the designer's event dispatcher, a ref:Name
+                // reopening a button): built in place, a control goes into its parent's controls.
+                Control control = Build(element) as Control;
+                if (control != null && target is Control && control.Parent != target) ((Control)target).Controls.Add(control);
                 return;
             }
             if (property == null)
