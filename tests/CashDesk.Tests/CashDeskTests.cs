@@ -688,7 +688,7 @@ namespace CashDesk.Tests
                     ((TorvoZo.Windows.Forms.ActionButton)manager.CashDeskPad.CurrentPanel.Controls["actionButton1"]).PerformClick();
 
                     Assert.Equal("Day pass", manager.CurrentOperationData2ndLine.Text);
-                    Assert.Equal("30.00 EUR", manager.CurrentOperationUnitPrice.Text);
+                    Assert.Equal("30.00 €", manager.CurrentOperationUnitPrice.Text);
                 }
             }
             finally
