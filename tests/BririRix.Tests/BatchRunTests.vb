@@ -219,4 +219,30 @@ Public Class BatchRunTests
         Assert.Equal(7.0, CDbl(Counter.CurrentValue.Value))
     End Sub
 
+    ''' <summary>
+    ''' The batch window, opened as the batch list's New opens it, keeps the size it was laid out
+    ''' with in Tahoma (Mono scales a form whose font it lacks, and moves the controls of a tab page
+    ''' twice) and shows the exports tab's Add, Delete, Up and Down on that tab.
+    ''' </summary>
+    <Fact>
+    Public Sub TheBatchWindowShowsTheExportButtonsOnTheirTab()
+        Assert.True(Ready)
+        Dim Size As Drawing.Size, Outside As New List(Of String)
+        Dim Ticker As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler Ticker.Tick, Sub()
+                                    Dim f As frmBatch = Windows.Forms.Application.OpenForms.OfType(Of frmBatch)().FirstOrDefault()
+                                    If f Is Nothing Then Return
+                                    Ticker.Stop()
+                                    Size = f.ClientSize
+                                    For Each b As Windows.Forms.Button In {f.cmdAdd, f.cmdDelete, f.cmdUp, f.cmdDown}
+                                        If Not f.TabPage0.ClientRectangle.Contains(b.Bounds) Then Outside.Add(b.Name & " " & b.Bounds.ToString())
+                                    Next
+                                    f.Close()
+                                End Sub
+        Ticker.Start()
+        Call New BririRix.GBatch().Show()
+        Assert.Equal(New Drawing.Size(598, 411), Size)
+        Assert.Empty(Outside)
+    End Sub
+
 End Class

@@ -59,4 +59,21 @@ Public Class GUIInfoTests
         Assert.Equal("", stock.Db)
     End Sub
 
+    ''' <summary>
+    ''' Print and Save as, Export and All, and the language tab's two check boxes lie on their tab
+    ''' (the window is laid out in Arial: Mono scales a form whose font it lacks and then moves the
+    ''' controls of a tab page a second time).
+    ''' </summary>
+    <Fact>
+    Public Sub TheTabsShowTheirButtonsAndCheckBoxes()
+        Dim Outside As New List(Of String)
+        For Each c As Control In {Form.cmdPrint, Form.cmdSaveAs, Form.cmdExport, Form.chkAll, Form.chkNewCashDesk, Form.chkAutomaticUpdate}
+            Form.SSTab1.SelectedTab = CType(c.Parent, TabPage)
+            Application.DoEvents()
+            If Not c.Parent.ClientRectangle.Contains(c.Bounds) Then Outside.Add(c.Name & " " & c.Bounds.ToString() & " in " & c.Parent.Size.ToString())
+        Next
+        Form.SSTab1.SelectedIndex = 1
+        Assert.Empty(Outside)
+    End Sub
+
 End Class
