@@ -110,7 +110,6 @@ Partial Class frmItemList
         '
         Me.Panel1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Panel1.AutoSize = True
         Me.Panel1.Controls.Add(Me.cmdOK)
         Me.Panel1.Controls.Add(Me.cmdCancel)
         Me.Panel1.Location = New System.Drawing.Point(3, 296)

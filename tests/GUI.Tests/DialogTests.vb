@@ -41,4 +41,29 @@ Public Class DialogTests
         Assert.Equal(5, value)
     End Sub
 
+    ''' <summary>
+    ''' The list to choose from (the support of a layout's test print) shows OK and Cancel on their
+    ''' panel, which Mono sized to no height from buttons anchored to its bottom; OK gives the item
+    ''' chosen.
+    ''' </summary>
+    <Fact>
+    Public Sub AskItemsShowsItsButtonsAndOKGivesTheItemChosen()
+        Dim gu As GUI.GGUI = New GUI.GUIGlobal().GU
+        Dim Outside As New List(Of String)
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick,
+            Sub(s, e)
+                Dim dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = "frmItemList")
+                If dialog Is Nothing Then Return
+                timer.Stop()
+                For Each b As Control In {dialog.Controls.Find("cmdOK", True)(0), dialog.Controls.Find("cmdCancel", True)(0)}
+                    If Not b.Parent.ClientRectangle.Contains(b.Bounds) Then Outside.Add(b.Name & " " & b.Bounds.ToString() & " in " & b.Parent.Size.ToString())
+                Next
+                CType(dialog.Controls.Find("cmdOK", True)(0), Button).PerformClick()
+            End Sub
+        timer.Start()
+        Assert.Equal(New Object() {"B"}, gu.AskItems(New GUI.AskItemsParams With {.List = {"A", "B"}, .DefaultSelectedItems = {"B"}}))
+        Assert.Empty(Outside)
+    End Sub
+
 End Class
