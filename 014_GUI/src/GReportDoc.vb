@@ -66,13 +66,13 @@ Public Class GReportDoc
     End Property
 
     ''' <summary>
-    ''' "{Table.Field}" followed by + (ascending) or - (descending).
+    ''' "{Table.Field}" with + (ascending) or - (descending) before or after it.
     ''' </summary>
     Public WriteOnly Property SortFields(ByVal index As Integer) As String
         Set(ByVal value As String)
-            Dim name As String = value.Trim.TrimEnd("+"c, "-"c).Trim("{"c, "}"c)
+            Dim name As String = value.Trim.Trim("+"c, "-"c).Trim("{"c, "}"c)
             Dim dot As Integer = InStr(name, ".")
-            _sortFields(_subreport & index) = New SortField(Left(name, dot - 1), Mid(name, dot + 1), Not value.Trim.EndsWith("-"))
+            _sortFields(_subreport & index) = New SortField(Left(name, dot - 1), Mid(name, dot + 1), Not (value.Trim.StartsWith("-") Or value.Trim.EndsWith("-")))
         End Set
     End Property
 
@@ -161,14 +161,22 @@ Public Class GReportDoc
     End Property
 
     ''' <summary>
-    ''' The report file loaded with the title, the formulas, the selection and the parameters of
-    ''' the main report.
+    ''' The report file loaded with the title, the connection, the formulas, the selection, the
+    ''' sort fields and the parameters of the main report.
     ''' </summary>
     Public Function MakeDocument() As ReportDocument
         Dim doc As New ReportDocument
         doc.Load(ReportFileName)
         doc.SummaryInfo.ReportTitle = ReportTitle
         If DataSource IsNot Nothing Then doc.SetDataSource(DataSource)
+        Dim c As ReportConnector = Nothing
+        If _connectors.TryGetValue(String.Empty, c) Then doc.SetDatabaseLogon(c.UserId, c.UserPwd, c.ServerOrDsn, c.Database)
+        Dim s As SortField = Nothing
+        Dim i As Integer = 0
+        While _sortFields.TryGetValue(i.ToString, s)
+            doc.DataDefinition.SortFields.Add(New CrystalDecisions.CrystalReports.Engine.SortField With {.Field = "{" & s.table & "." & s.field & "}", .SortDirection = If(s.ascend, CrystalDecisions.Shared.SortDirection.AscendingOrder, CrystalDecisions.Shared.SortDirection.DescendingOrder)})
+            i += 1
+        End While
         For Each f As Formula In _formulas.Values
             If f.Report = String.Empty AndAlso f.name <> String.Empty Then doc.DataDefinition.FormulaFields(f.name).Text = f.value
         Next

@@ -2,16 +2,22 @@
 // report layout is rendered. The document keeps the report file, data source, parameters,
 // formulas and selection formula it is given and lays them out as a plain listing, which the
 // viewer shows and which is printed and exported (PDF or text) as it is.
+// A report file holds, in plain text, the SQL command that gives the report's rows (its tables,
+// links and fields; "{?Name}" stands for the value of parameter Name); an empty file has none.
+// Unless it is handed its rows, the report reads them through the database logon it is given,
+// keeping those that its selection formula selects, in the order of its sort fields.
 using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
+using System.Data.Odbc;
 using System.Drawing;
 using System.Drawing.Printing;
 using System.IO;
 using System.Runtime.CompilerServices;
 using System.Text;
+using System.Text.RegularExpressions;
 using CrystalDecisions.Shared;
 
 [assembly: InternalsVisibleTo("CrystalDecisions.Windows.Forms")]
@@ -21,6 +27,9 @@ namespace CrystalDecisions.CrystalReports.Engine
     public class ReportDocument : Component
     {
         private readonly List<DataTable> _tables = new List<DataTable>();
+        private string _command = string.Empty;
+        private string _connection;
+        private bool _read;
 
         public ReportDocument()
         {
@@ -36,11 +45,21 @@ namespace CrystalDecisions.CrystalReports.Engine
         public ParameterFields ParameterFields { get; private set; }
         public string RecordSelectionFormula { get; set; }
 
-        /// <summary>Takes the report file name; the layout in it is not read.</summary>
+        /// <summary>Takes the report file and the SQL command it holds.</summary>
         public virtual void Load(string filename)
         {
             if (!File.Exists(filename)) throw new LoadSaveReportException("Load report failed: " + filename);
             FileName = filename;
+            _command = File.ReadAllText(filename).Trim();
+        }
+
+        /// <summary>The logon to the report's database: server is the ODBC DSN.</summary>
+        public void SetDatabaseLogon(string user, string password, string server, string database)
+        {
+            _connection = "DSN=" + server;
+            if (!string.IsNullOrEmpty(database)) _connection += ";DATABASE=" + database;
+            if (!string.IsNullOrEmpty(user)) _connection += ";UID=" + user;
+            if (!string.IsNullOrEmpty(password)) _connection += ";PWD=" + password;
         }
 
         /// <summary>Keeps the data to list: a DataSet (all tables), a DataTable, a DataView or a
@@ -48,6 +67,7 @@ namespace CrystalDecisions.CrystalReports.Engine
         public void SetDataSource(object dataSet)
         {
             _tables.Clear();
+            _read = true;
             if (dataSet is DataSet) foreach (DataTable table in ((DataSet)dataSet).Tables) _tables.Add(table);
             else if (dataSet is DataTable) _tables.Add((DataTable)dataSet);
             else if (dataSet is DataView) _tables.Add(((DataView)dataSet).ToTable());
@@ -98,12 +118,88 @@ namespace CrystalDecisions.CrystalReports.Engine
             FileName = null;
         }
 
+        /// <summary>Reads the rows of the report's command, once, unless rows were handed.</summary>
+        private void ReadRows()
+        {
+            if (_read || _command.Length == 0 || _connection == null) return;
+            _read = true;
+            using (OdbcConnection connection = new OdbcConnection(_connection))
+            using (OdbcCommand command = connection.CreateCommand())
+            {
+                string sql = ToSql(_command, command);
+                if (!string.IsNullOrEmpty(RecordSelectionFormula))
+                    sql += (Regex.IsMatch(sql, @"\bWHERE\b", RegexOptions.IgnoreCase) ? " AND (" : " WHERE (")
+                           + ToSql(RecordSelectionFormula, command) + ")";
+                List<string> order = new List<string>();
+                foreach (SortField field in DataDefinition.SortFields)
+                    order.Add(field.Field.Trim('{', '}') + (field.SortDirection == SortDirection.DescendingOrder ? " DESC" : ""));
+                if (order.Count > 0) sql += " ORDER BY " + string.Join(", ", order.ToArray());
+                command.CommandText = sql;
+                DataTable table = new DataTable("Data");
+                try
+                {
+                    connection.Open();
+                    using (OdbcDataAdapter adapter = new OdbcDataAdapter(command)) adapter.Fill(table);
+                }
+                catch (OdbcException e)
+                {
+                    throw new DataSourceException("Failed to retrieve data from the database: " + e.Message);
+                }
+                _tables.Add(table);
+            }
+        }
+
+        /// <summary>
+        /// A formula as SQL: "{Table.Field}" is the column, "{?Name}" a parameter of command that takes
+        /// the parameter's value, a text is in single quotes and the wildcards * and ? of a LIKE
+        /// pattern are % and _.
+        /// </summary>
+        private string ToSql(string formula, OdbcCommand command)
+        {
+            StringBuilder sql = new StringBuilder();
+            int i = 0;
+            while (i < formula.Length)
+            {
+                char c = formula[i];
+                if (c == '{')
+                {
+                    int end = formula.IndexOf('}', i);
+                    string name = formula.Substring(i + 1, end - i - 1);
+                    if (name.StartsWith("?"))
+                    {
+                        ParameterField field = ParameterFields[name.Substring(1)];
+                        object value = field != null && field.CurrentValues.Count > 0 ? ((ParameterDiscreteValue)field.CurrentValues[0]).Value : null;
+                        command.Parameters.AddWithValue("p" + command.Parameters.Count, value ?? DBNull.Value);
+                        sql.Append('?');
+                    }
+                    else sql.Append(name);
+                    i = end + 1;
+                }
+                else if (c == '\'' || c == '"')
+                {
+                    bool like = Regex.IsMatch(sql.ToString(), @"\bLIKE\s*$", RegexOptions.IgnoreCase);
+                    StringBuilder text = new StringBuilder();
+                    for (i++; i < formula.Length; i++)
+                    {
+                        if (formula[i] == c) { if (i + 1 < formula.Length && formula[i + 1] == c) i++; else break; }
+                        char t = formula[i];
+                        text.Append(t == '\'' ? "''" : like && t == '*' ? "%" : like && t == '?' ? "_" : t.ToString());
+                    }
+                    sql.Append('\'').Append(text).Append('\'');
+                    i++;
+                }
+                else sql.Append(formula[i++]);
+            }
+            return sql.ToString();
+        }
+
         // ------------------------------------------------------------ listing, print, export
         internal const int LinesPerPage = 60;
 
         /// <summary>The plain listing: title, parameters, formulas, selection, then each table.</summary>
         internal List<string> GetListing()
         {
+            ReadRows();
             List<string> lines = new List<string>();
             lines.Add(!string.IsNullOrEmpty(SummaryInfo.ReportTitle) ? SummaryInfo.ReportTitle
                       : FileName != null ? Path.GetFileNameWithoutExtension(FileName) : string.Empty);
@@ -276,15 +372,34 @@ namespace CrystalDecisions.CrystalReports.Engine
         }
     }
 
+    /// <summary>A field the rows are sorted on, named as a formula names it: "{Table.Field}".</summary>
+    public class SortField
+    {
+        public string Field { get; set; }
+        public SortDirection SortDirection { get; set; }
+    }
+
+    public class SortFields : CollectionBase
+    {
+        public SortField this[int index] { get { return (SortField)List[index]; } }
+        public int Add(SortField field) { return List.Add(field); }
+    }
+
     public class DataDefinition
     {
-        public DataDefinition() { FormulaFields = new FormulaFieldDefinitions(); }
+        public DataDefinition() { FormulaFields = new FormulaFieldDefinitions(); SortFields = new SortFields(); }
         public FormulaFieldDefinitions FormulaFields { get; private set; }
+        public SortFields SortFields { get; private set; }
     }
 
     public class LoadSaveReportException : Exception
     {
         public LoadSaveReportException(string message) : base(message) { }
+    }
+
+    public class DataSourceException : Exception
+    {
+        public DataSourceException(string message) : base(message) { }
     }
 }
 

@@ -7,6 +7,7 @@ namespace CrystalDecisions.Shared
 {
     public enum ExportFormatType { NoFormat, CrystalReport, RichText, WordForWindows, Excel, PortableDocFormat, HTML32, HTML40, ExcelRecord, Text, CharacterSeparatedValues, TabSeperatedText }
     public enum ExportDestinationType { NoDestination, DiskFile, ExchangeFolder, MicrosoftMail }
+    public enum SortDirection { AscendingOrder, DescendingOrder }
 
     public interface IExportFormatOptions { }
     public interface IExportDestinationOptions { }
