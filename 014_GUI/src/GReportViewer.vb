@@ -169,7 +169,10 @@ Public Class GReportViewer
 
                     .Text = WindowTitle
                     .reportDocument = _reportDocument
-                    .Size = Size
+                    ' A size the caller never gave leaves the window its own (Windows makes the
+                    ' empty size its smallest window; under Mono the viewer's controls, laid out
+                    ' at no size, cover its toolbar).
+                    If Not Size.IsEmpty Then .Size = Size
                     .WindowState = WindowState
                     ' For the window the parameters go to the viewer form, which applies them
                     ' itself.

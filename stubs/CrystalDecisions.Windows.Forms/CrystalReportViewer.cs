@@ -259,7 +259,7 @@ namespace CrystalDecisions.Windows.Forms
 
         public void ShowNthPage(int pageNumber)
         {
-            if (pageNumber < 1 || pageNumber > _pages.Count || pageNumber == _currentPage) return;
+            if (pageNumber < 1 || pageNumber > _pages.Count) return;
             NavigateEventArgs args = new NavigateEventArgs(_currentPage, pageNumber);
             if (Navigate != null) Navigate(this, args);
             if (args.Handled) return;
