@@ -450,7 +450,7 @@ ErrorRowNotFound:
     '
     Private Function MakeQueryLimitForReport() As String
         Dim QueryLimit As String = String.Empty
-        QueryLimit = "{PaylaterLinear.CompanyCode}" & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
+        QueryLimit = "{PaylaterNoLinear.CompanyCode}" & GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
         If Trim(GComboContract.Text) <> "" Then
             Dim PayLabel As New GBasic.GBString(GComboContract.Text)
             QueryLimit = QueryLimit & " AND " & UpgradeSupport.GBasicGBGlobal_definst.GB.CreateCRLimitation(True, _
