@@ -75,3 +75,10 @@ INSERT INTO Message VALUES ('GMGData', 48, 0, 'English', 'Standard'), ('GMGData'
   ('GMGData', 57, 6, 'English', 'Pound'), ('GMGData', 63, 0, 'English', 'Central'), ('GMGData', 63, 1, 'English', 'Auxiliary central'),
   ('GMGData', 63, 2, 'English', 'Inter central'), ('GMGData', 63, 3, 'English', 'Auxiliary inter central'),
   ('GMGData', 63, 4, 'English', 'Cash desk'), ('GMGData', 63, 5, 'English', 'Slot machine');
+-- The reports that the print dialog of the product list (domain 131 of GMGUIData), the contract customer list
+-- (domain 194) and the cash desk model list (domain 209) offers, in the order of the choices the lists read.
+INSERT INTO Message VALUES ('GMGUIData', 131, 0, 'English', 'Ticket list'), ('GMGUIData', 131, 1, 'English', 'Linked tickets'),
+  ('GMGUIData', 131, 2, 'English', 'Linked extra information'), ('GMGUIData', 131, 3, 'English', 'Tickets per duplicate'),
+  ('GMGUIData', 194, 0, 'English', 'Contract customer list'), ('GMGUIData', 194, 1, 'English', 'Contract customer sheet'),
+  ('GMGUIData', 194, 2, 'English', 'Price group tickets'),
+  ('GMGUIData', 209, 0, 'English', 'Cash desk model list'), ('GMGUIData', 209, 1, 'English', 'Cash desk model papers');

@@ -33,7 +33,7 @@ Friend Class frmPrintList
 		End Select
 		If Domain <> 0 Then GGlobal.MMessage.GetList(Domain, Choices)
 		For Each Choice As GBasic.GMessage In Choices
-			lstChoices.Items.Add(Choice)
+			lstChoices.Items.Add(Choice.Message)
 		Next
 		If lstChoices.Items.Count > 0 Then lstChoices.SelectedIndex = 0
 
