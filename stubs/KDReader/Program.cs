@@ -1,7 +1,8 @@
 // Stand-in for a key-card coding unit (KeyDetector / coder) on a serial port, which cannot be had
 // here. GKDLibCS.BLLKDLib reaches port n at [Reader] BasePort + n of G7PATH/Ini/GKDLibCS.ini; this
 // stand-in listens there (argument: port number, default 0 = COM1) with one card on its antenna,
-// [Card] ChipId and Serial of G7PATH/Ini/KDReader.ini, and keeps the card's layers in memory.
+// [Card] ChipId and Serial of G7PATH/Ini/KDReader.ini, and keeps the card's layers in memory. Its
+// unit number ([Unit] Id of KDReader.ini) is its listening port unless set.
 // Telegrams are lines answered by "OK ..." or "ERR code message" (see GKDLibCS.BLLDevice).
 using System;
 using System.Collections.Generic;
@@ -16,6 +17,7 @@ namespace KDReader
     public class Program
     {
         private static string _card;
+        private static string _unitId;
         private static readonly SortedDictionary<int, string> _layers = new SortedDictionary<int, string>();
 
         public static int Main(string[] args)
@@ -24,6 +26,7 @@ namespace KDReader
             var card = Read("KDReader.ini");
             _card = Get(card, "ChipId", "12") + " " + Get(card, "Serial", "34567");
             int port = int.Parse(Get(ini, "BasePort", "5300"), CultureInfo.InvariantCulture) + (args.Length > 0 ? int.Parse(args[0], CultureInfo.InvariantCulture) : 0);
+            _unitId = Get(card, "Id", port.ToString(CultureInfo.InvariantCulture));
             var listener = new TcpListener(IPAddress.Parse(Get(ini, "Host", "127.0.0.1")), port);
             listener.Start();
             Console.WriteLine("Key-card reader stand-in on port " + port + ", card " + _card);
@@ -70,6 +73,8 @@ namespace KDReader
                     return "OK";
                 case "DELETE":
                     return _layers.Remove(int.Parse(t[1], CultureInfo.InvariantCulture)) ? "OK" : "ERR 6 No such layer";
+                case "ID":
+                    return "OK " + _unitId;
                 case "VERSION":
                     return "OK stand-in-1.0";
                 case "ENABLE":
