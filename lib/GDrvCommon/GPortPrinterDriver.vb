@@ -6,14 +6,15 @@ Imports TorvoZo.Communications
 ''' Base of the printer drivers that no part holds (compiled into each of them, see their .vbproj):
 ''' only what GPrinterFactory and GPrinterDriver call. The printer's Param (up to its first comma, as
 ''' in "COM3,9600") names where the bytes go: "COMn" or a /dev path is a serial port, "host:port" a
-''' TCP port (the device stand-in stubs/TicketPrinter listens there), anything else a file that
-''' every job is appended to.
+''' TCP port (the device stand-in stubs/TicketPrinter listens there), "DISC,<folder>" a folder that
+''' receives each job as a file of its own, anything else a file that every job is appended to.
 ''' </summary>
 Public MustInherit Class GPortPrinterDriver
     Inherits GDevice.GPrinterDriver
 
     Private _port As Communication
     Private _file As String
+    Private _folder As String
 
     Public Sub New(ByVal Printer As GDevice.GPrinter)
         MyBase.New(Printer)
@@ -34,6 +35,9 @@ Public MustInherit Class GPortPrinterDriver
                 props.Server = target.Substring(0, colon)
                 props.Port = CInt(target.Substring(colon + 1))
                 _port = New TcpCommunication(props)
+            ElseIf target = "DISC" Then
+                _folder = Trim(Mid(Printer.Param, InStr(Printer.Param, ",") + 1))
+                Return True
             ElseIf target <> "" Then
                 _file = target
                 Return True
@@ -54,11 +58,11 @@ Public MustInherit Class GPortPrinterDriver
     ''' Sends a test ticket carrying the printer's name.
     ''' </summary>
     Public Overrides Function ConfigureAndTest(ByVal allowConfig As Boolean) As Boolean
-        Return Send(Encoding.ASCII.GetBytes(Printer.PrinterName & " test" & vbCrLf & vbFormFeed))
+        Return Send(Encoding.ASCII.GetBytes(Printer.PrinterName & " test" & vbCrLf & vbFormFeed), Printer.PrinterName & " test.prn")
     End Function
 
     Public Overrides Function GetStatus() As GDevice.GDeclaration.ERequestStatus
-        If _file <> "" OrElse (_port IsNot Nothing AndAlso _port.IsConnected()) Then Return GDevice.GDeclaration.ERequestStatus.ERSSuccess
+        If _file <> "" OrElse _folder <> "" OrElse (_port IsNot Nothing AndAlso _port.IsConnected()) Then Return GDevice.GDeclaration.ERequestStatus.ERSSuccess
         Return GDevice.GDeclaration.ERequestStatus.GDevStateNoConnection
     End Function
 
@@ -68,7 +72,7 @@ Public MustInherit Class GPortPrinterDriver
     Public Overrides Function Edit(ByVal Request As GDevice.GRequest, ByRef StringToPrint As String) As GDevice.GDeclaration.ERequestStatus
         Request.Status = GDevice.GDeclaration.ERequestStatus.InPrinting
         Do While Request.NumberOfPrinted < Request.Quantity
-            If Not Send(Render(Request)) Then
+            If Not Send(Render(Request), Request.BuildFileName() & "-" & (Request.NumberOfPrinted + 1) & ".prn") Then
                 Request.Status = GDevice.GDeclaration.ERequestStatus.GDevStateCommunicationError
                 Exit Do
             End If
@@ -105,9 +109,14 @@ Public MustInherit Class GPortPrinterDriver
         Return Encoding.GetEncoding(28591).GetBytes(text.ToString())
     End Function
 
-    Protected Function Send(ByVal data As Byte()) As Boolean
+    ''' <summary>
+    ''' Sends one job; in a folder it is the file of the given name.
+    ''' </summary>
+    Protected Function Send(ByVal data As Byte(), ByVal name As String) As Boolean
         Try
-            If _file <> "" Then
+            If _folder <> "" Then
+                File.WriteAllBytes(Path.Combine(_folder, name), data)
+            ElseIf _file <> "" Then
                 Using f As New FileStream(_file, FileMode.Append, FileAccess.Write)
                     f.Write(data, 0, data.Length)
                 End Using

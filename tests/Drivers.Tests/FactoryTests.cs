@@ -1,3 +1,4 @@
+using System.IO;
 using GDevice;
 using Xunit;
 
@@ -6,8 +7,24 @@ namespace Drivers.Tests
     [Collection("Device")]
     public class FactoryTests
     {
+        private readonly DeviceFixture F;
+
         public FactoryTests(DeviceFixture fixture)
         {
+            F = fixture;
+        }
+
+        /// <summary>A printer as mdiPrinter's GetData makes it, its driver made and started as Configure &amp; Test does.</summary>
+        internal static GPrinterDriver Start(GDeclaration.EPrinterType type, string name, string param)
+        {
+            GPrinter printer = new GPrinter();
+            printer.PrinterType = GPrinterType.GetKnownPrinterType(type);
+            printer.PrinterName = name;
+            printer.Param = param;
+            GPrinterDriver driver = GPrinterFactory.GGPrinterFactory.CreatePrinterDriver(printer);
+            string error = null;
+            Assert.True(driver.Init(false, ref error), error);
+            return driver;
         }
 
         [Fact]
@@ -18,6 +35,20 @@ namespace Drivers.Tests
 
             Assert.IsType<GDrvTM88.GGDrvTM88>(driver);
             Assert.Same(GPrinter.GetPrinter(1), driver.Printer);
+        }
+
+        [Fact]
+        public void PrinterToAFolderWritesItsTestTicketAsAFileThere()
+        {
+            string folder = Path.Combine(F.Root, "Tickets");
+            Directory.CreateDirectory(folder);
+            // The XML printer is the type whose connection is a folder (ECDisk).
+            GPrinterDriver driver = Start(GDeclaration.EPrinterType.EPTBGenericXML, "Folder", "DISC," + folder);
+
+            Assert.True(driver.ConfigureAndTest(true));
+
+            driver.Dispose();
+            Assert.Equal("Folder test\r\n\f", File.ReadAllText(Path.Combine(folder, "Folder test.prn")));
         }
     }
 }
