@@ -54,3 +54,6 @@ INSERT INTO Message VALUES ('GMGData', 60, 0, 'English', 'None'), ('GMGData', 60
 -- The delivery note formats (domain 246 of GMGUIData: 0 the big note, 1 the small one) and modes (domain 253:
 -- the contract customer editor's EDeliveryNoteMode) that the contract customer editor offers, labelled by their names.
 INSERT INTO Message VALUES ('GMGUIData', 246, 0, 'English', 'Big'), ('GMGUIData', 246, 1, 'English', 'Small'), ('GMGUIData', 253, 0, 'English', 'None'), ('GMGUIData', 253, 1, 'English', 'Paper'), ('GMGUIData', 253, 2, 'English', 'EMail');
+-- The customer display types that GuiDevice's display window offers (domain 19 of GMGDevice: GDevice's
+-- EDisplayType), labelled by their names.
+INSERT INTO Message VALUES ('GMGDevice', 19, 0, 'English', 'Epson'), ('GMGDevice', 19, 1, 'English', 'Citizen'), ('GMGDevice', 19, 2, 'English', 'KC350');

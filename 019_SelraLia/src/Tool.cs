@@ -152,12 +152,21 @@ namespace SelraLia
 			return new Bitmap(temp);
 		}
 		
+		// No hardware map in the registry off Windows: the ports are those that the port settings
+		// place on this machine (TorvoZo.Communications.PortMap).
+		private static string[] MappedPortNames(string prefix)
+		{
+			string[] res = TorvoZo.Communications.PortMap.Names(prefix);
+			System.Array.Sort(res, new ComparePortName());
+			return res;
+		}
+
 		public static string[] GetSerialPortNames()
 		{
 			const string keyPath = "HARDWARE\\DEVICEMAP\\SERIALCOMM";
 			RegistryKey rKey = Registry.LocalMachine.OpenSubKey(keyPath);
 			if(rKey==null)
-				return new string[0];
+				return MappedPortNames("COM");
 			List<string> names = new List<string>();
 			foreach(string s in rKey.GetValueNames())
 			{
@@ -178,7 +187,7 @@ namespace SelraLia
 			using(RegistryKey rKey = Registry.LocalMachine.OpenSubKey("HARDWARE\\DEVICEMAP\\PARALLEL PORTS"))
 			{
 				if(rKey==null)
-					return new string[0];
+					return MappedPortNames("LPT");
 				List<string> names = new List<string>();
 				foreach(string s in rKey.GetValueNames()) 
 				{

@@ -115,6 +115,14 @@ namespace SelraLia
 			// lowercase form.
 			string sVIDPID = String.Format( "vid_{0:x4}&pid_{1:x4}", vendorId, productId );
 			List<USBDevInfo> devs = new List<USBDevInfo>();
+			// No setupapi off Windows: the devices present are those that the port settings place
+			// on this machine (TorvoZo.Communications.PortMap), their path where they answer.
+			if ( Environment.OSVersion.Platform != PlatformID.Win32NT )
+			{
+				foreach ( string id in TorvoZo.Communications.PortMap.UsbDevices( vendorId, productId ) )
+					devs.Add( new USBDevInfo( driverGuid, vendorId, productId, id, TorvoZo.Communications.PortMap.Resolve( id ) ) );
+				return devs.ToArray();
+			}
 			IntPtr hInfoSet = SetupDiGetClassDevs( ref driverGuid, null, IntPtr.Zero, (uint)( DIGCF_PRESENT | DIGCF_DEVICEINTERFACE ) );
 			try
 			{

@@ -29,7 +29,8 @@ namespace TorvoZo.Communications
 	/// <summary>
 	/// A parallel printer port (LPTx, /dev/lpX), written as a file. The port sends nothing back,
 	/// so reads return no bytes; its status lines can't be read through a file. A PortName of the
-	/// form host:port reaches a bidirectional device over TCP instead (a stand-in for the device).
+	/// form host:port (or a port that PortMap places there) reaches a bidirectional device over TCP
+	/// instead (a stand-in for the device).
 	/// </summary>
 	public class ParallelCommunication : Communication
 	{
@@ -53,7 +54,8 @@ namespace TorvoZo.Communications
 		{
 			if (IsConnected())
 				return;
-			TcpProperties tcp = SerialCommunication.TcpAddress(_props.PortName);
+			string portName = PortMap.Resolve(_props.PortName);
+			TcpProperties tcp = SerialCommunication.TcpAddress(portName);
 			if (tcp != null)
 			{
 				_tcp = new TcpCommunication(tcp);
@@ -70,7 +72,7 @@ namespace TorvoZo.Communications
 			}
 			try
 			{
-				_port = new FileStream(_props.PortName, FileMode.Open, FileAccess.Write);
+				_port = new FileStream(portName, FileMode.Open, FileAccess.Write);
 			}
 			catch (Exception e)
 			{

@@ -24,9 +24,9 @@ namespace TorvoZo.Communications
 	}
 
 	/// <summary>
-	/// A serial port (COMx, /dev/ttyX), read and written through System.IO.Ports.
-	/// A PortName of the form host:port reaches the device over TCP instead (a terminal server
-	/// or a stand-in for the device).
+	/// A serial port (COMx, /dev/ttyX), read and written through System.IO.Ports, where
+	/// PortMap says it is on this machine. A PortName (or its place) of the form host:port reaches
+	/// the device over TCP instead (a terminal server or a stand-in for the device).
 	/// </summary>
 	public class SerialCommunication : Communication
 	{
@@ -65,7 +65,8 @@ namespace TorvoZo.Communications
 			{
 				if (IsConnected())
 					throw new CommunicationException("port already connected");
-				TcpProperties tcp = TcpAddress(_props.PortName);
+				string portName = PortMap.Resolve(_props.PortName);
+				TcpProperties tcp = TcpAddress(portName);
 				if (tcp != null)
 				{
 					_tcp = new TcpCommunication(tcp);
@@ -80,7 +81,7 @@ namespace TorvoZo.Communications
 					}
 					return;
 				}
-				_port = new SerialPort(_props.PortName, (int)_props.Baudrate,
+				_port = new SerialPort(portName, (int)_props.Baudrate,
 					_props.Parity == EParity.Odd ? System.IO.Ports.Parity.Odd : _props.Parity == EParity.Even ? System.IO.Ports.Parity.Even : System.IO.Ports.Parity.None,
 					(int)_props.DataBits,
 					_props.StopBits == EStopBits.StopBits2 ? System.IO.Ports.StopBits.Two : System.IO.Ports.StopBits.One);

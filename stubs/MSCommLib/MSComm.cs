@@ -1,14 +1,17 @@
 // Stand-in for MSCommLib (the MSComm serial communications ActiveX control): the port number,
-// the "baud,parity,data,stop" settings, opening and closing, and Output, done by
-// System.IO.Ports.SerialPort.
+// the "baud,parity,data,stop" settings, opening and closing, and Output, done by the serial port
+// of TorvoZo.Communications (port COMn where the port settings place it, see PortMap).
 using System;
 using System.IO.Ports;
+using TorvoZo.Communications;
 
 namespace MSCommLib
 {
     public class MSComm : IDisposable
     {
+        // Holds the settings; the port itself is comm.
         private readonly SerialPort port = new SerialPort();
+        private SerialCommunication comm;
         private short commPort = 1;
         private string settings = "9600,n,8,1";
 
@@ -55,19 +58,27 @@ namespace MSCommLib
 
         public bool PortOpen
         {
-            get { return port.IsOpen; }
+            get { return comm != null; }
             set
             {
-                if (value == port.IsOpen) return;
+                if (value == PortOpen) return;
                 if (value)
                 {
-                    port.PortName = PortName(commPort);
-                    // The control sends strings byte for byte (the caller has converted them to the
-                    // OEM code page already).
-                    port.Encoding = System.Text.Encoding.GetEncoding(28591);
-                    port.Open();
+                    SerialProperties props = new SerialProperties();
+                    props.PortName = "COM" + commPort;
+                    props.Baudrate = (EBaudrate)port.BaudRate;
+                    props.Parity = port.Parity == Parity.Odd ? EParity.Odd : port.Parity == Parity.Even ? EParity.Even : EParity.None;
+                    props.DataBits = (EDataBits)port.DataBits;
+                    props.StopBits = port.StopBits == StopBits.Two ? EStopBits.StopBits2 : EStopBits.StopBits1;
+                    SerialCommunication opened = new SerialCommunication(props);
+                    opened.Connect();
+                    comm = opened;
                 }
-                else port.Close();
+                else
+                {
+                    comm.Dispose();
+                    comm = null;
+                }
             }
         }
 
@@ -75,22 +86,18 @@ namespace MSCommLib
         {
             set
             {
-                if (!port.IsOpen) throw new InvalidOperationException("Port is closed");
-                byte[] bytes = value as byte[];
-                if (bytes != null) port.Write(bytes, 0, bytes.Length);
-                else port.Write(Convert.ToString(value));
+                if (!PortOpen) throw new InvalidOperationException("Port is closed");
+                // The control sends strings byte for byte (the caller has converted them to the
+                // OEM code page already).
+                byte[] bytes = value as byte[] ?? System.Text.Encoding.GetEncoding(28591).GetBytes(Convert.ToString(value));
+                int written;
+                comm.Write(bytes, bytes.Length, out written, 5000);
             }
-        }
-
-        // COM1 is the first serial device of the machine: COM1 on Windows, /dev/ttyS0 elsewhere.
-        private static string PortName(short number)
-        {
-            if (Environment.OSVersion.Platform == PlatformID.Win32NT) return "COM" + number;
-            return "/dev/ttyS" + (number - 1);
         }
 
         public void Dispose()
         {
+            PortOpen = false;
             port.Dispose();
         }
     }

@@ -93,11 +93,11 @@ namespace TorvoZo.Communications
 				return new ParallelCommunication(props);
 			}
 			// No USB driver of the devices can be had here: a device whose serial number is
-			// host:port (a stand-in for it) is reached over TCP instead.
+			// host:port, or that PortMap places there (a stand-in for it), is reached over TCP.
 			UsbCommunicationConfig usbConfig = config as UsbCommunicationConfig;
 			if (usbConfig != null)
 			{
-				string address = usbConfig.DeviceSerialNumber;
+				string address = PortMap.Resolve(usbConfig.DeviceSerialNumber) ?? "";
 				int colon = address.LastIndexOf(':');
 				int port;
 				if (colon <= 0 || !int.TryParse(address.Substring(colon + 1), out port))
