@@ -18,8 +18,8 @@ namespace GDrvCoUnlimited
 {
     /// <summary>
     /// Driver of the Coder Unlimited (Co460): each request takes a ticket from its paper source,
-    /// codes the keycard through the access control (GSDKeyD) and ejects it. Printer.Param starts
-    /// with the port, e.g. "COM3" or "host:port" (over TCP), before an optional comma.
+    /// codes the keycard through the access control (GSDKeyD) and ejects it. The coder is the USB
+    /// device that Printer.Param names ("USB,<serial number>", or "USB," for the first one).
     /// </summary>
     public class GGDrvCoUnlimited : GPrinterDriver, IFirmwareUpdatable
     {
@@ -56,8 +56,18 @@ namespace GDrvCoUnlimited
             }
             _param = new GParam(_config);
 
-            string port = Printer.Param.Split(',')[0].Trim();
-            co460 = new Co460(new SerialCommunication(new SerialProperties { PortName = port, Baudrate = EBaudrate.Baud115200 }));
+            // "USB,<serial number>" names the coder; "USB," takes the first one present.
+            string[] param = Printer.Param.Split(',');
+            string device = param.Length > 1 ? param[1].Trim() : "";
+            if (device == "")
+            {
+                USBDevInfo[] present = USBDevInfo.FindUSBDevices(Printer.PrinterType.DriverGuid, Printer.PrinterType.VendorId, Printer.PrinterType.ProductId);
+                if (present.Length > 0)
+                    device = present[0].DeviceId;
+            }
+            CoderUnlimitedConfig coder = new CoderUnlimitedConfig();
+            coder.DeviceSerialNumber = device;
+            co460 = new Co460(CommunicationFactory.CreateCommunicationStack(coder.CommConfigs));
             co460.FirmwareUpdateChanged += (sender, e) => _firmwareProgress = e.UpdateProgress;
             // The cut of the printer cuts the fanfold tickets of a batch.
             _paperSourceMgr = new PaperSourceMgr(this, Printer.cut != 0);

@@ -2,7 +2,7 @@
 // coder whose device serial number is "host:port" is reached over TCP; this stand-in listens on
 // that port (argument 1, default 9210). Each message comes in one frame of the USB device
 // protocol (US, hex, checksum, EOT) and is answered in one frame: the coder's commands (version,
-// configuration, units, ticket positions, transport, bitmap, coding) and the messages of its BLL4
+// configuration, units, ticket positions, transport, bitmap, test patterns, coding) and the messages of its BLL4
 // chip unit, whose chip is the stand-in's Bll4Module: while that chip is present, a ticket lies in
 // the read position. Each coded ticket's imprint is written as a PBM picture to a file (argument 2,
 // default CoderUnlimited.pbm).
@@ -116,11 +116,14 @@ namespace CoderUnlimited
                                 _rows[y + row] = Slice(m, 11 + row * bytesPerLine, bytesPerLine);
                             return Reply(code);
                         }
+                    case 0x1C: // test pattern: 0 frame, 1 black, 2 grid (every 40 dots), on a 424 x 680 dot ticket
+                        DrawTestPattern(m[1]);
+                        return Reply(code);
                     case 0x18: // write card: code and print the ticket
                         WriteTicket();
                         return Reply(code);
                     case 0x03: case 0x04: case 0x05: case 0x08: case 0x09: case 0x0B: case 0x0D: case 0x0F: case 0x10: case 0x11: case 0x12:
-                    case 0x13: case 0x14: case 0x15: case 0x17: case 0x1A: case 0x1B: case 0x1C: case 0x1D: case 0x1E:
+                    case 0x13: case 0x14: case 0x15: case 0x17: case 0x1A: case 0x1B: case 0x1D: case 0x1E:
                     case 0x20: case 0x21: case 0x25: case 0x26: case 0x27: case 0x28: case 0x29: case 0x2A:
                         return Reply(code);
                 }
@@ -140,6 +143,22 @@ namespace CoderUnlimited
                 reply[0] = code;
                 data.CopyTo(reply, 1);
                 return reply;
+            }
+
+            private void DrawTestPattern(byte pattern)
+            {
+                _width = 424;
+                for (int y = 0; y < 680; y++)
+                {
+                    byte[] row = new byte[_width / 8];
+                    for (int x = 0; x < _width; x++)
+                    {
+                        bool edge = x == 0 || y == 0 || x == _width - 1 || y == 679;
+                        if (pattern == 1 || edge || (pattern == 2 && (x % 40 == 0 || y % 40 == 0)))
+                            row[x / 8] |= (byte)(0x80 >> (x % 8));
+                    }
+                    _rows[y] = row;
+                }
             }
 
             /// <summary>Writes the rows loaded since the last ticket as one PBM picture.</summary>

@@ -1,4 +1,6 @@
 using System.IO;
+using System.Net;
+using System.Net.Sockets;
 using GDevice;
 using Xunit;
 
@@ -49,6 +51,26 @@ namespace Drivers.Tests
 
             driver.Dispose();
             Assert.Equal("Folder test\r\n\f", File.ReadAllText(Path.Combine(folder, "Folder test.prn")));
+        }
+
+        [Fact]
+        public void CoderUnlimitedOnUsbIsReachedWhereThePortSettingsPlaceIt()
+        {
+            TcpListener coder = CoderUnlimited.Program.Listen(0, Path.Combine(F.Root, "coder.pbm"), new Bll4StandIn.Bll4Module());
+            File.WriteAllText(Path.Combine(F.Root, "Ini", "Ports.ini"),
+                "[USB]\n460123=1411,0001,127.0.0.1:" + ((IPEndPoint)coder.LocalEndpoint).Port + "\n");
+            // "USB,": the first coder present.
+            GDrvCoUnlimited.GGDrvCoUnlimited driver = (GDrvCoUnlimited.GGDrvCoUnlimited)Start(GDeclaration.EPrinterType.EPTCoUnlimited1S, "Coder", "USB,");
+            try
+            {
+                Assert.Equal(GDeclaration.ERequestStatus.ERSSuccess, driver.GetStatus());
+                Assert.StartsWith("Co460 1.4.2 - 460123", driver.GetVersionString());
+            }
+            finally
+            {
+                driver.Dispose();
+                coder.Stop();
+            }
         }
     }
 }

@@ -25,7 +25,11 @@ namespace Drivers.Tests
             Directory.CreateDirectory(Path.Combine(Root, "Ini"));
             Directory.CreateDirectory(Path.Combine(Root, "LocalIni"));
             string g7 = Environment.GetEnvironmentVariable("G7PATH");
-            File.Copy(Path.Combine(g7, "Ini", "GBasic.ini"), Path.Combine(Root, "Ini", "GBasic.ini"), true);
+            // The shipped settings, the drivers' own (LocalIni) among them.
+            foreach (string ini in Directory.GetFiles(Path.Combine(g7, "Ini")))
+                File.Copy(ini, Path.Combine(Root, "Ini", Path.GetFileName(ini)), true);
+            foreach (string ini in Directory.GetFiles(Path.Combine(g7, "LocalIni")))
+                File.Copy(ini, Path.Combine(Root, "LocalIni", Path.GetFileName(ini)), true);
             File.WriteAllText(Path.Combine(Root, "LocalIni", "GDevice.ini"),
                 "[Ixnorel]\nVersion=7\n[Database]\nGDevice=GDevice\nMessage=Message\\GMGDevice.mdb\n" +
                 "[Device]\nNumberOfCompany=0\nNumberOfPrinter=1\nNumberOfReader=0\n" +
