@@ -134,7 +134,7 @@ namespace GDrvPF4USB
 
   /// <summary>
   /// A printer on a serial port (COMn, /dev/ttyX) or on a TCP port ("host:port"), as its Param
-  /// says.
+  /// says, the port where the port settings place it (TorvoZo.Communications.PortMap).
   /// </summary>
   internal class SerialComm : CommInterface {
     readonly string _portName;
@@ -148,13 +148,14 @@ namespace GDrvPF4USB
     }
 
     protected override Stream Open() {
-      int colon = _portName.LastIndexOf(':');
+      string portName = TorvoZo.Communications.PortMap.Resolve(_portName);
+      int colon = portName.LastIndexOf(':');
       int tcpPort;
-      if(colon > 0 && int.TryParse(_portName.Substring(colon + 1),out tcpPort)) {
-        _client = new TcpClient(_portName.Substring(0,colon),tcpPort);
+      if(colon > 0 && int.TryParse(portName.Substring(colon + 1),out tcpPort)) {
+        _client = new TcpClient(portName.Substring(0,colon),tcpPort);
         return _client.GetStream();
       }
-      _port = new SerialPort(_portName,_settings.BaudRate,_settings.Parity,_settings.DataBits,_settings.StopBits);
+      _port = new SerialPort(portName,_settings.BaudRate,_settings.Parity,_settings.DataBits,_settings.StopBits);
       _port.Open();
       return _port.BaseStream;
     }

@@ -72,5 +72,23 @@ namespace Drivers.Tests
                 coder.Stop();
             }
         }
+
+        [Fact]
+        public void FingerprintPrinterReadsItsStatusFromThePrinterOnItsSerialPort()
+        {
+            TcpListener printer = TicketPrinter.Program.Listen(0, Path.Combine(F.Root, "f4.out"));
+            File.WriteAllText(Path.Combine(F.Root, "Ini", "Ports.ini"),
+                "[Ports]\nCOM9=127.0.0.1:" + ((IPEndPoint)printer.LocalEndpoint).Port + "\n");
+            GPrinterDriver driver = Start(GDeclaration.EPrinterType.EPTINTERMECF4, "F4", "COM9,38400,N,8,1");
+            try
+            {
+                Assert.Equal(GDeclaration.ERequestStatus.ERSSuccess, driver.GetStatus());
+            }
+            finally
+            {
+                driver.Dispose();
+                printer.Stop();
+            }
+        }
     }
 }
