@@ -71,9 +71,10 @@ Public Module GGTskPrinting
     End Function
 
     ''' <summary>
-    ''' Hands the request to a new driver of its printer (Init, then Edit) and saves the status the
-    ''' driver returns. An unknown printer gives ERSPrinterNotFound; a driver that fails to start
-    ''' gives its own status and message.
+    ''' Hands the request to a new driver of its printer (Init, GetStatus, then Edit while the
+    ''' printer is ready) and saves the status the driver returns. An unknown printer gives
+    ''' ERSPrinterNotFound; a driver that fails to start gives its own status and message, a printer
+    ''' that is not ready its status.
     ''' </summary>
     Private Sub Serve(ByVal request As GRequest, ByVal inProcessFile As String, ByVal createDriver As Func(Of GPrinter, GPrinterDriver))
         Dim printer = GPrinter.GetPrinter(request.LocalPrinterCode)
@@ -85,8 +86,11 @@ Public Module GGTskPrinting
             Else
                 Dim errorMsg As String = ""
                 If driver.Init(GDevice.GTskPrinting.GetStartMode() = GDevice.GTskPrinting.StartModeEnum.Batch, errorMsg) Then
-                    Dim stringToPrint As String = ""
-                    request.Status = driver.Edit(request, stringToPrint)
+                    request.Status = driver.GetStatus()
+                    If request.Status = ERequestStatus.ERSSuccess Then
+                        Dim stringToPrint As String = ""
+                        request.Status = driver.Edit(request, stringToPrint)
+                    End If
                 Else
                     request.Status = driver.GetStatus()
                     request.StatusText = errorMsg
