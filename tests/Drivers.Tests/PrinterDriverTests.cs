@@ -61,6 +61,11 @@ namespace Drivers.Tests
 
         private GRequest Queue(string code, short quantity, params string[] texts)
         {
+            return Queue(code, quantity, System.Array.ConvertAll(texts, t => new GRField { Info = t }));
+        }
+
+        private GRequest Queue(string code, short quantity, params GRField[] fields)
+        {
             GRequest request = new GRequest();
             request.CashDeskCode.Value = "C1";
             request.Code.Value = code;
@@ -68,12 +73,8 @@ namespace Drivers.Tests
             request.DistantPrinterCode = 1;
             request.Quantity = quantity;
             request.PaperSource = GDeclaration.EPaperSource.EPSPaper;
-            foreach (string text in texts)
-            {
-                GRField field = new GRField();
-                field.Info = text;
+            foreach (GRField field in fields)
                 request.RFields.Add(field);
-            }
             Assert.True(request.AddNew());
             return request;
         }
@@ -111,6 +112,30 @@ namespace Drivers.Tests
                 Thread.Sleep(100);
             printer.Stop();
             Assert.Equal(job + job, Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(output)));
+        }
+
+        [Fact]
+        public void BarcodeFieldReachesThePrinterAsItsBarcodeInTheFieldsFormat()
+        {
+            string output = Path.Combine(F.Root, "barcode.out");
+            TcpListener printer = TicketPrinter.Program.Listen(0, output);
+            GPrinter.GetPrinter(1).Param = "127.0.0.1:" + ((IPEndPoint)printer.LocalEndpoint).Port;
+            GRField field = new GRField();
+            field.FieldType = GDeclaration.EFieldType.BarCode;
+            field.Format = (int)GDeclaration.EBarCodeFormat.EAN13;
+            field.YDim = 10;
+            field.Info = "7612345678900";
+            GRequest request = Queue("R-3", 1, field);
+
+            Assert.True(Serve());
+
+            Assert.Equal(GDeclaration.ERequestStatus.ERSSuccess, Served(request).Status);
+            // GS h 71 (10 mm at 180 dpi), GS H 0, GS k 67 (EAN13) 13 digits.
+            string job = "\x1b@\x1dh\x47\x1dH\x00\x1dk\x43\r7612345678900\n\x1b" + "d\x03\x1dV\x01";
+            for (int i = 0; i < 50 && (!File.Exists(output) || new FileInfo(output).Length < job.Length); i++)
+                Thread.Sleep(100);
+            printer.Stop();
+            Assert.Equal(job, Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(output)));
         }
 
         [Fact]
