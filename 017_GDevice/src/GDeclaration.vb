@@ -248,9 +248,11 @@ Public Module GDeclaration
         ECDisk = 32
         ECURL = 64
         TCP = 128
-        ECTNullModem = 256
-        ECTStraight = 512
-        ECTPrinter = 1024
+        ' The readers' connections (GReaderType) are the options of the reader window (mdiReader):
+        ' the bar code reader its keyboard, the TC42 its serial port, a printer-type reader its printer.
+        ECTNullModem = ECKeyboard
+        ECTStraight = ECSerial
+        ECTPrinter = ECWinPrinter
     End Enum
 
     Public Enum EPictureType

@@ -1,4 +1,5 @@
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using GDevice;
@@ -89,6 +90,29 @@ namespace Drivers.Tests
                 driver.Dispose();
                 printer.Stop();
             }
+        }
+
+        [Fact]
+        public void PrinterTypeReaderReadsTheCardThroughItsPrinter()
+        {
+            // The key-card unit of COM9 answers at [Reader] BasePort + 8 of GKDLibCS.ini.
+            new System.Threading.Thread(() => KDReader.Program.Main(new[] { "8" })) { IsBackground = true }.Start();
+            for (int i = 0; i < 50 && !System.Net.NetworkInformation.IPGlobalProperties.GetIPGlobalProperties().GetActiveTcpListeners().Any(e => e.Port == 5308); i++)
+                System.Threading.Thread.Sleep(100);
+            GPrinter printer = new GPrinter();
+            printer.PrinterType = GPrinterType.GetKnownPrinterType(GDeclaration.EPrinterType.EPTKeyDuo);
+            printer.PrinterName = "Key cards";
+            printer.Param = "COM9,19200,N,8,1";
+            GReader reader = new GReader();
+            reader.SetReaderPrinter(printer);
+
+            Assert.True(GDriverFactory.GReaderFactory.InitReaderDriver(reader));
+            string data = null, serial = null;
+            bool read = reader.ReaderDriver.ReadCard(GDeclaration.EPaperSource.RFReader, ref data, ref serial, false);
+            reader.DisposeDriver();
+
+            Assert.True(read);
+            Assert.StartsWith("12-34567", serial);
         }
     }
 }
