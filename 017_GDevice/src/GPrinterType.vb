@@ -60,7 +60,8 @@ Public Class GPrinterType
                     GDeclaration.EPrinterType.EPTKeyDuo, GDeclaration.EPrinterType.EPTCoUnlimited1S, _
                     GDeclaration.EPrinterType.EPTCoUnlimited3S, GDeclaration.EPrinterType.EPTCoUnlimitedLeporello, _
                     GDeclaration.EPrinterType.EPTCOUnlimitedBasicOPOS, GDeclaration.EPrinterType.EPTKeyDetectorGate, _
-                    GDeclaration.EPrinterType.EPTMobileReaderGate, GDeclaration.EPrinterType.EPTSD805
+                    GDeclaration.EPrinterType.EPTMobileReaderGate, GDeclaration.EPrinterType.EPTSD805, _
+                    GDeclaration.EPrinterType.TICKETREADER, GDeclaration.EPrinterType.TICKETREADER_H_0_LC2, GDeclaration.EPrinterType.TICKETREADER_SI0
                     Return True
                 Case Else
                     Return False
@@ -518,6 +519,14 @@ Public Class GPrinterType
          (GDeclaration.EPrinterType.EPTSD805, 115200, 8, "N"c, 1, _
           GDeclaration.EConnectType.ECSerial, GDeclaration.EPictureType.EPITNone, 0, 0, GDeclaration.EConnectType.ECSerial, 0, _
             {PrinterSource.OnitContactLess}))
+
+        ' The ticket readers, of the key-detector gate, mobile reader gate and SD805 families.
+        For Each ticketReader As GDeclaration.EPrinterType In {GDeclaration.EPrinterType.TICKETREADER, GDeclaration.EPrinterType.TICKETREADER_H_0_LC2, GDeclaration.EPrinterType.TICKETREADER_SI0}
+            AddNewPrinterType(New GPrinterType _
+             (ticketReader, 115200, 8, "N"c, 1, _
+              GDeclaration.EConnectType.ECSerial, GDeclaration.EPictureType.EPITNone, 0, 0, GDeclaration.EConnectType.ECSerial, 0, _
+                {PrinterSource.OnitContactLess}))
+        Next
 
     End Sub
 

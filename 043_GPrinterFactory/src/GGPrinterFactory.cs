@@ -99,11 +99,14 @@ namespace GPrinterFactory
                 case GDeclaration.EPrinterType.EPTVirtualPrinter:
                     PrinterDriver = new GDrvVirtualPrinter.GGDrvVirtualPrinter(Printer);
                     break;
-                // The KDGate software variants, with and without logging, reuse the hardware gate
-                // driver.
+                // The KDGate software variants, with and without logging, and the ticket readers reuse
+                // the hardware gate driver.
                 case GDeclaration.EPrinterType.EPTKeyDetectorGate:
                 case GDeclaration.EPrinterType.EPTMobileReaderGate:
                 case GDeclaration.EPrinterType.PrinterKDGateSoftwareNolog:
+                case GDeclaration.EPrinterType.TICKETREADER:
+                case GDeclaration.EPrinterType.TICKETREADER_H_0_LC2:
+                case GDeclaration.EPrinterType.TICKETREADER_SI0:
                     PrinterDriver = new GDrvKDGate.GGDrvKDGate(Printer);
                     break;
                 default:

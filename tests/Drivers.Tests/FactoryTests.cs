@@ -114,5 +114,26 @@ namespace Drivers.Tests
             Assert.True(read);
             Assert.StartsWith("12-34567", serial);
         }
+
+        [Fact]
+        public void TicketReaderReadsTheCardOnTheReaderOfItsFamily()
+        {
+            Bll4StandIn.Bll4Module chip = new Bll4StandIn.Bll4Module();
+            TcpListener reader = TicketReader.Program.Listen(0, "TRwaldsk", chip);
+            File.WriteAllText(Path.Combine(F.Root, "Ini", "Ports.ini"),
+                "[Ports]\nCOM8=127.0.0.1:" + ((IPEndPoint)reader.LocalEndpoint).Port + "\n");
+            GPrinterDriver driver = Start(GDeclaration.EPrinterType.TICKETREADER, "Ticket reader", "COM8,115200,N,8,1");
+            GRequest request = new GRequest();
+            try
+            {
+                Assert.True(((IPrinterReadPermission)driver).GetSerialNumber(request));
+            }
+            finally
+            {
+                driver.Dispose();
+                reader.Stop();
+            }
+            Assert.Equal(chip.ChipId + "-" + chip.SerialNumber, request.SerialNumber.Value);
+        }
     }
 }
