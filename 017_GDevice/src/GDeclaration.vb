@@ -78,7 +78,8 @@ Public Module GDeclaration
         GDevUnknownFirmwareVersion = 69
         HS2_CONTROL_DEVICE__ERROR = 70
         HS2_CONTROL_DEVICE__READ_BARCODE_ERROR = 71
-        InfoOK = 72
+        ' 037's dialog checks an opened key detector against this name of success.
+        InfoOK = ERSSuccess
         InvalidAsnwer = 73
         NotConnectedToGSDKeyD = 74
         NotSaleableTicket = 75
@@ -133,8 +134,11 @@ Public Module GDeclaration
         ECPRStar300 = 36
         EPrinterATLASBT1500R = 37
         EPrinterDualFeeder = 38
-        EPrinterEvolisDesignation = 39
-        EPrinterEvolisDuo = 40
+        ' The Evolis card printer (037's "Evolis card": two stacks, a key detector), as against the
+        ' ticket printer EPTEvolisSBT.
+        EPrinterEvolisDesignation = EPTEvolisSB
+        ' The Evolis printer's key detector (037 labels its KD Duo choice with this type): the KeyDuo.
+        EPrinterEvolisDuo = EPTKeyDuo
         EPRTCognitiveFKP3Support = 41
         EPRTCognitiveFKP5Support = 42
         EPRTPrintPlus2M = 43
@@ -205,18 +209,20 @@ Public Module GDeclaration
         EDLabelPrinterPreFeeder2Both = 43
         ENone = 44
         EPS_PRINTER = 45
-        ePSContactless = 46
+        ' 037's names of the Evolis card printer's sources (GPrinterType): key cards of stack 1, 2 or
+        ' both, cards of paper stack A or B, contactless.
+        ePSContactless = EPSOnitContactLess
         EPSFeeder1 = 47
         EPSFeeder1Reverse = 48
         EPSFeeder2 = 49
         EPSFeeder2Reverse = 50
         EPSFeederBoth = 51
         EPSFeederBothReverse = 52
-        ePSKeyCardPrinterFeederA = 53
-        ePSKeyCardPrinterFeederB = 54
-        ePSSource0 = 55
-        ePSSource1 = 56
-        ePSSource2 = 57
+        ePSKeyCardPrinterFeederA = EPSPaperStack1
+        ePSKeyCardPrinterFeederB = EPSPaperStack2
+        ePSSource0 = EPSKeyCardStack1_2
+        ePSSource1 = EPSKeyCardStack1
+        ePSSource2 = EPSKeyCardStack2
         ePSSource3 = 58
         FRONT_LEGACY = 59
         FRONT_SIDE = 60
@@ -458,11 +464,15 @@ Public Module GDeclaration
         EMsgGDevi = 25
     End Enum
 
+    ''' <summary>
+    ''' The key detector of an Evolis printer, as GEvoSB.ini stores it (the kiosk configurator writes
+    ''' 1 for the collector, 2 for the gate); 037's driver and its dialog name each one twice.
+    ''' </summary>
     Public Enum EEvoKDModel
-        eEvoKDGate = 0
         eEvoKDLib = 1
-        KDModelCollector = 2
-        KDModelGate = 3
+        eEvoKDGate = 2
+        KDModelCollector = eEvoKDLib
+        KDModelGate = eEvoKDGate
     End Enum
 
 End Module

@@ -14,7 +14,8 @@ namespace GKDLibCS
     /// <summary>
     /// A BLLDevice layer is kept as the BLL4 layer of its application and company: its fixed data
     /// is the expiry as "yyyyMMddHHmmss" (ASCII) followed by the layer's data, its variable data
-    /// one byte, 1 for a single-use layer.
+    /// one byte, 1 for a single-use layer. The link is the device's: disposing the BLLSIO leaves it
+    /// open (037 and GuiKDReader make one per operation over the device they keep connected).
     /// </summary>
     public class BLLSIO : BLLDevice
     {
@@ -141,11 +142,6 @@ namespace GKDLibCS
             byte[] bytes = new byte[(bits.Length + 7) / 8];
             bits.CopyTo(bytes, 0);
             return bytes;
-        }
-
-        public override void Dispose()
-        {
-            _communication.Disconnect();
         }
 
         public override string ToString()

@@ -135,5 +135,37 @@ namespace Drivers.Tests
             }
             Assert.Equal(chip.ChipId + "-" + chip.SerialNumber, request.SerialNumber.Value);
         }
+
+        [Fact]
+        public void EvolisCodesTheCardUnderItsKeyDetectorThenPrintsItsPage()
+        {
+            Bll4StandIn.Bll4Module chip = new Bll4StandIn.Bll4Module();
+            TcpListener keyDetector = KeyDetectorDuoReader.Program.Listen(0, chip);
+            File.WriteAllText(Path.Combine(F.Root, "Ini", "Ports.ini"),
+                "[Ports]\nCOM7=127.0.0.1:" + ((IPEndPoint)keyDetector.LocalEndpoint).Port + "\n");
+            // Its key detector: the gate model on COM7, as its dialog saves it.
+            File.WriteAllText(Path.Combine(F.Root, "LocalIni", "GEvoSB.ini"), "[Database]\nMessage=Message\\GMGEvoSB.mdb\n[Param]\nPort=7\nKDModel=2\n");
+            GPrinterDriver driver = Start(GDeclaration.EPrinterType.EPTEvolisSB, "Evolis", "LPT1,");
+            GRequest request = new GRequest();
+            request.CashDeskCode.Value = "C1";
+            request.Code.Value = "E-1";
+            request.LocalPrinterCode = 1;
+            request.Quantity = 1;
+            request.PaperSource = GDeclaration.EPaperSource.EPSKeyCardStack1;
+            request.RFields.Add(new GRField { Info = "Adult" });
+            string page = Path.Combine(F.Root, "PRINT", "sbEvPrinter.txt");
+            try
+            {
+                string text = "";
+                Assert.Equal(GDeclaration.ERequestStatus.ERSSuccess, driver.Edit(request, ref text));
+            }
+            finally
+            {
+                driver.Dispose();
+                keyDetector.Stop();
+            }
+            Assert.Equal(chip.ChipId + "-" + chip.SerialNumber, request.SerialNumber.Value);
+            Assert.True(File.ReadAllText(page).Contains("\"Adult\""), File.ReadAllText(page));
+        }
     }
 }

@@ -30,6 +30,8 @@ namespace Drivers.Tests
                 File.Copy(ini, Path.Combine(Root, "Ini", Path.GetFileName(ini)), true);
             foreach (string ini in Directory.GetFiles(Path.Combine(g7, "LocalIni")))
                 File.Copy(ini, Path.Combine(Root, "LocalIni", Path.GetFileName(ini)), true);
+            // No access control: a key card counts as coded once its reader has read it.
+            File.WriteAllText(Path.Combine(Root, "Ini", "GSDControl.ini"), "[Param]\nAccessControl=\n");
             File.WriteAllText(Path.Combine(Root, "LocalIni", "GDevice.ini"),
                 "[Ixnorel]\nVersion=7\n[Database]\nGDevice=GDevice\nMessage=Message\\GMGDevice.mdb\n" +
                 "[Device]\nNumberOfCompany=0\nNumberOfPrinter=1\nNumberOfReader=0\n" +
