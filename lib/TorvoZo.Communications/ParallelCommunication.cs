@@ -140,9 +140,14 @@ namespace TorvoZo.Communications
 			bytesWritten = bytesToWrite;
 		}
 
-		/// <summary>The status lines of the port; a port opened as a file has none to read.</summary>
+		/// <summary>
+		/// The status lines of the port; a port opened as a file has none to read. A device over TCP
+		/// has taken what was written once the write has returned.
+		/// </summary>
 		public EParallelPortStatus GetPortStatus()
 		{
+			if (_tcp != null)
+				return EParallelPortStatus.None;
 			throw new CommunicationException("status lines of " + _props.PortName + " can't be read");
 		}
 

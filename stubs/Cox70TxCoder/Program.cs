@@ -2,7 +2,8 @@
 // port name is "host:port" is reached over TCP; this stand-in listens on that port (argument 1,
 // default 9170) and answers as the coder does: ESC <text> CR printer commands (status, version,
 // parameter and sensor queries answered with text ending in 0x00), bitmaps loaded with G and ESC Z
-// (run-length data, 0x5B escapes), and the BLL4 chip unit's frames (US, four control chars, the
+// (run-length data, 0x5B escapes), firmware after KL (boot mode: the bytes are counted and
+// reported at the end of the connection), and the BLL4 chip unit's frames (US, four control chars, the
 // command letter, hex data, checksum, EOT; each frame is acknowledged with a 'Q' frame). Each
 // printed ticket is written as a PBM picture to a file (argument 2, default Cox70TxCoder.pbm).
 using System;
@@ -65,6 +66,8 @@ namespace Cox70TxCoder
             private readonly Bll4Module _module;
             private NetworkStream _stream;
             private Logo _pending;
+            // Bytes of firmware taken in boot mode (after KL); -1 outside it.
+            private long _firmware = -1;
             private readonly List<Logo> _logos = new List<Logo>();
 
             public Session(TcpClient client, string output, Bll4Module module)
@@ -96,12 +99,16 @@ namespace Cox70TxCoder
                             {
                                 Frame(ReadUntil(EOT));
                             }
+                            else if (_firmware >= 0)
+                                _firmware++;
                         }
                     }
                     catch (IOException)
                     {
                     }
                 }
+                if (_firmware >= 0)
+                    Console.WriteLine("Firmware loaded: {0} bytes", _firmware);
             }
 
             private int Next()
@@ -168,6 +175,9 @@ namespace Cox70TxCoder
                     case "I":
                     case "IB":
                         WriteTicket();
+                        break;
+                    case "KL":
+                        _firmware = 0;
                         break;
                 }
             }

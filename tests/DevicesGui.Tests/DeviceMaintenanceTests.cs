@@ -28,6 +28,63 @@ namespace DevicesGui.Tests
         }
 
         [Fact]
+        public void CoderOnAPortThatThePortSettingsPlaceAtItsStandInConnectsAndTakesItsFirmware()
+        {
+            string root = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "DevicesGuiTests" + System.Diagnostics.Process.GetCurrentProcess().Id);
+            System.IO.Directory.CreateDirectory(System.IO.Path.Combine(root, "Ini"));
+            string installed = Environment.GetEnvironmentVariable("G7PATH");
+            System.Net.Sockets.TcpListener coder = Cox70TxCoder.Program.Listen(0, System.IO.Path.Combine(root, "ticket.pbm"), new Bll4StandIn.Bll4Module());
+            System.IO.File.WriteAllText(System.IO.Path.Combine(root, "Ini", "Ports.ini"),
+                "[Ports]\nLPT2=127.0.0.1:" + ((System.Net.IPEndPoint)coder.LocalEndpoint).Port + "\n");
+            string firmware = System.IO.Path.Combine(root, "TX041300.x70");
+            System.IO.File.WriteAllText(firmware, "S00600004844521B\r\nS9030000FC\r\n");
+            Environment.SetEnvironmentVariable("G7PATH", root);
+            try
+            {
+                using (DeviceMaintenanceForm form = new DeviceMaintenanceForm(new string[0]))
+                {
+                    form.Show();
+                    ComboBox types = Find<ComboBox>(form, "cmbDeviceType");
+                    types.SelectedItem = types.Items.Cast<object>().Single(i => i.ToString() == "Cox70TX");
+                    ComboBox ports = Find<ComboBox>(form, "cmbDevicePort");
+                    ports.SelectedItem = ports.Items.Cast<object>().Single(i => i.ToString() == "LPT2");
+
+                    Find<Button>(form, "buttonConnect").PerformClick();
+
+                    // The coder's state comes in as its status events arrive.
+                    TextBox state = Find<TextBox>(form, "textBoxPowerState");
+                    for (int i = 0; i < 50 && state.Text != "Normal / Online / Idle"; i++)
+                    {
+                        Application.DoEvents();
+                        System.Threading.Thread.Sleep(100);
+                    }
+                    Assert.Equal("Normal / Online / Idle", state.Text);
+                    Assert.True(Find<Button>(form, "buttonDownload").Enabled);
+                    form.Close();
+                }
+                Device device = DeviceFactory.CreateDevice(DeviceConfigFactory.CreateDeviceConfig(DeviceType.Cox70Tx, "LPT2"));
+                device.Initialize(DeviceInitializeOptions.None);
+                try
+                {
+                    Assert.True(device.Claim(3000));
+                    using (FirmwareUpdateForm dlg = new FirmwareUpdateForm(device, firmware, null))
+                    {
+                        Assert.Equal(DialogResult.OK, dlg.ShowDialog());
+                    }
+                }
+                finally
+                {
+                    device.Shutdown();
+                }
+            }
+            finally
+            {
+                Environment.SetEnvironmentVariable("G7PATH", installed);
+                coder.Stop();
+            }
+        }
+
+        [Fact]
         public void PortWithoutNumberAfterItsPrefixIsRefused()
         {
             Assert.Throws<FormatException>(() => new DeviceMaintenanceForm(new[] { "KeyDetector", "COMx" }));
