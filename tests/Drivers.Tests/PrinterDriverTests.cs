@@ -141,6 +141,31 @@ namespace Drivers.Tests
         }
 
         [Fact]
+        public void DtaPrinterWhoseServiceIsNotReadyKeepsTheRequestWithItsStatus()
+        {
+            // Printer 1 as a DTA virtual printer whose partner contract is not configured: its
+            // status (service address and login) is taken before any booking.
+            GPrinter printer = GPrinter.GetPrinter(1);
+            GPrinterType type = printer.PrinterType;
+            string param = printer.Param;
+            printer.PrinterType = GPrinterType.GetKnownPrinterType(GDeclaration.EPrinterType.EPTVirtualDTA);
+            printer.Param = "URL,1,{1},http://127.0.0.1:1/GWSDTA.asmx";
+            try
+            {
+                GRequest request = Queue("D-1", 1, "Adult");
+
+                Assert.True(GTSKPrinting.GGTskPrinting.ServeNext(F.GDev, GTSKPrinting.GGTskPrinting.CreatePrinterDriver));
+
+                Assert.Equal(GDeclaration.ERequestStatus.Offline, Served(request).Status);
+            }
+            finally
+            {
+                printer.PrinterType = type;
+                printer.Param = param;
+            }
+        }
+
+        [Fact]
         public void PrinterNotListeningLeavesTheRequestUnprintedWithTheReason()
         {
             TcpListener closed = new TcpListener(IPAddress.Loopback, 0);
