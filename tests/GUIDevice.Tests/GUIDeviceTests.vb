@@ -17,7 +17,8 @@ Public Class GUIDeviceTests
             File.Copy(f, Path.Combine(ini, Path.GetFileName(f)), True)
         Next
         ' The language the texts are shown in, as GUIInfo's language tab sets it.
-        File.AppendAllText(Path.Combine(ini, "GBasic.ini"), vbLf & "[Database]" & vbLf & "Language=English" & vbLf)
+        Dim basic As String = Path.Combine(ini, "GBasic.ini")
+        File.WriteAllText(basic, File.ReadAllText(basic).Replace("[Database]", "[Database]" & vbLf & "Language=English"))
         File.WriteAllText(Path.Combine(root, "LocalIni", "GDevice.ini"),
             "[Ixnorel]" & vbLf & "Version=7" & vbLf & "[Database]" & vbLf & "GDevice=GDevice" & vbLf & "Message=Message\GMGDevice.mdb" & vbLf &
             "[Device]" & vbLf & "NumberOfCompany=0" & vbLf & "NumberOfPrinter=1" & vbLf & "NumberOfReader=0" & vbLf &
