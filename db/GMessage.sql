@@ -82,3 +82,6 @@ INSERT INTO Message VALUES ('GMGUIData', 131, 0, 'English', 'Ticket list'), ('GM
   ('GMGUIData', 194, 0, 'English', 'Contract customer list'), ('GMGUIData', 194, 1, 'English', 'Contract customer sheet'),
   ('GMGUIData', 194, 2, 'English', 'Price group tickets'),
   ('GMGUIData', 209, 0, 'English', 'Cash desk model list'), ('GMGUIData', 209, 1, 'English', 'Cash desk model papers');
+-- The customer display types that GuiDevice's display window offers (domain 19 of GMGDevice: GDevice's
+-- EDisplayType), labelled by their names.
+INSERT INTO Message VALUES ('GMGDevice', 19, 0, 'English', 'Epson'), ('GMGDevice', 19, 1, 'English', 'Citizen'), ('GMGDevice', 19, 2, 'English', 'KC350');

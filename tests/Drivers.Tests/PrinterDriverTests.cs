@@ -25,7 +25,13 @@ namespace Drivers.Tests
             Directory.CreateDirectory(Path.Combine(Root, "Ini"));
             Directory.CreateDirectory(Path.Combine(Root, "LocalIni"));
             string g7 = Environment.GetEnvironmentVariable("G7PATH");
-            File.Copy(Path.Combine(g7, "Ini", "GBasic.ini"), Path.Combine(Root, "Ini", "GBasic.ini"), true);
+            // The shipped settings, the drivers' own (LocalIni) among them.
+            foreach (string ini in Directory.GetFiles(Path.Combine(g7, "Ini")))
+                File.Copy(ini, Path.Combine(Root, "Ini", Path.GetFileName(ini)), true);
+            foreach (string ini in Directory.GetFiles(Path.Combine(g7, "LocalIni")))
+                File.Copy(ini, Path.Combine(Root, "LocalIni", Path.GetFileName(ini)), true);
+            // No access control: a key card counts as coded once its reader has read it.
+            File.WriteAllText(Path.Combine(Root, "Ini", "GSDControl.ini"), "[Param]\nAccessControl=\n");
             File.WriteAllText(Path.Combine(Root, "LocalIni", "GDevice.ini"),
                 "[Ixnorel]\nVersion=7\n[Database]\nGDevice=GDevice\nMessage=Message\\GMGDevice.mdb\n" +
                 "[Device]\nNumberOfCompany=0\nNumberOfPrinter=1\nNumberOfReader=0\n" +
@@ -57,6 +63,11 @@ namespace Drivers.Tests
 
         private GRequest Queue(string code, short quantity, params string[] texts)
         {
+            return Queue(code, quantity, System.Array.ConvertAll(texts, t => new GRField { Info = t }));
+        }
+
+        private GRequest Queue(string code, short quantity, params GRField[] fields)
+        {
             GRequest request = new GRequest();
             request.CashDeskCode.Value = "C1";
             request.Code.Value = code;
@@ -64,12 +75,8 @@ namespace Drivers.Tests
             request.DistantPrinterCode = 1;
             request.Quantity = quantity;
             request.PaperSource = GDeclaration.EPaperSource.EPSPaper;
-            foreach (string text in texts)
-            {
-                GRField field = new GRField();
-                field.Info = text;
+            foreach (GRField field in fields)
                 request.RFields.Add(field);
-            }
             Assert.True(request.AddNew());
             return request;
         }
@@ -107,6 +114,55 @@ namespace Drivers.Tests
                 Thread.Sleep(100);
             printer.Stop();
             Assert.Equal(job + job, Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(output)));
+        }
+
+        [Fact]
+        public void BarcodeFieldReachesThePrinterAsItsBarcodeInTheFieldsFormat()
+        {
+            string output = Path.Combine(F.Root, "barcode.out");
+            TcpListener printer = TicketPrinter.Program.Listen(0, output);
+            GPrinter.GetPrinter(1).Param = "127.0.0.1:" + ((IPEndPoint)printer.LocalEndpoint).Port;
+            GRField field = new GRField();
+            field.FieldType = GDeclaration.EFieldType.BarCode;
+            field.Format = (int)GDeclaration.EBarCodeFormat.EAN13;
+            field.YDim = 10;
+            field.Info = "7612345678900";
+            GRequest request = Queue("R-3", 1, field);
+
+            Assert.True(Serve());
+
+            Assert.Equal(GDeclaration.ERequestStatus.ERSSuccess, Served(request).Status);
+            // GS h 71 (10 mm at 180 dpi), GS H 0, GS k 67 (EAN13) 13 digits.
+            string job = "\x1b@\x1dh\x47\x1dH\x00\x1dk\x43\r7612345678900\n\x1b" + "d\x03\x1dV\x01";
+            for (int i = 0; i < 50 && (!File.Exists(output) || new FileInfo(output).Length < job.Length); i++)
+                Thread.Sleep(100);
+            printer.Stop();
+            Assert.Equal(job, Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(output)));
+        }
+
+        [Fact]
+        public void DtaPrinterWhoseServiceIsNotReadyKeepsTheRequestWithItsStatus()
+        {
+            // Printer 1 as a DTA virtual printer whose partner contract is not configured: its
+            // status (service address and login) is taken before any booking.
+            GPrinter printer = GPrinter.GetPrinter(1);
+            GPrinterType type = printer.PrinterType;
+            string param = printer.Param;
+            printer.PrinterType = GPrinterType.GetKnownPrinterType(GDeclaration.EPrinterType.EPTVirtualDTA);
+            printer.Param = "URL,1,{1},http://127.0.0.1:1/GWSDTA.asmx";
+            try
+            {
+                GRequest request = Queue("D-1", 1, "Adult");
+
+                Assert.True(GTSKPrinting.GGTskPrinting.ServeNext(F.GDev, GTSKPrinting.GGTskPrinting.CreatePrinterDriver));
+
+                Assert.Equal(GDeclaration.ERequestStatus.Offline, Served(request).Status);
+            }
+            finally
+            {
+                printer.PrinterType = type;
+                printer.Param = param;
+            }
         }
 
         [Fact]

@@ -172,4 +172,37 @@ Public Class GUIDeviceTests
         Assert.Contains("[FiscalDevice]" & vbLf & "Enabled=1" & vbLf & "CommunicationChannel=COM3" & vbLf & "DeviceId=FD1", F.Saved())
     End Sub
 
+    <Fact>
+    Public Sub DisplayTestShowsTheTimeAndMessageOnTheDisplayOfTheChosenTypeAndPort()
+        Dim output As String = Path.Combine(F.Root, "display.out")
+        Dim display As Net.Sockets.TcpListener = PoleDisplay.Program.Listen(0, output)
+        ' The port settings place COM7 at the display stand-in.
+        File.WriteAllText(Path.Combine(F.Root, "Ini", "Ports.ini"), "[Ports]" & vbLf & "COM7=127.0.0.1:" & CType(display.LocalEndpoint, Net.IPEndPoint).Port & vbLf)
+        Try
+            ' The display window, as the menu opens it.
+            Dim box As New frmDisplay
+            box.Show()
+            Application.DoEvents()
+            box.chkDisplay.Checked = True
+            box.cmbType.BoundText = CStr(CInt(GDevice.GDeclaration.EDisplayType.EDTEpson))
+            box.cmbPort.SelectedItem = "COM7"
+            box.txtMessage.Text = "Welcome"
+            Assert.True(box.cmdTest.Enabled)
+            box.cmdTest.PerformClick()
+
+            Dim start As String = vbFormFeed & Chr(31) & "C" & vbNullChar & vbFormFeed
+            For i As Integer = 1 To 30
+                If File.Exists(output) AndAlso New FileInfo(output).Length >= start.Length + 40 Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Dim shown As String = File.ReadAllText(output)
+            Assert.StartsWith(start, shown)
+            Assert.EndsWith("Welcome", shown)
+            box.Dispose()
+        Finally
+            display.Stop()
+            File.Delete(Path.Combine(F.Root, "Ini", "Ports.ini"))
+        End Try
+    End Sub
+
 End Class
