@@ -3,7 +3,10 @@
    through the dllmap of GEvoSB.dll.config. The printer is always present, its feeders never run
    empty, and a card moves between feeder, print head, antenna and out as the calls ask. The page
    is kept as the list of its drawing calls (text, images, barcodes, with the settings they use);
-   sbEvPrintPage appends it to G7PATH/PRINT/sbEvPrinter.txt, ejects the card and starts a new page. */
+   sbEvPrintPage appends it to G7PATH/PRINT/sbEvPrinter.txt, ejects the card and starts a new page.
+   The page's device context (sbEvPageGetSreenDC) is drawn on with Windows' GDI text calls, which
+   Mono has not: SelraLia.dll.config maps gdi32 here, and the text drawn on that context goes into
+   the page as the SDK's own text calls do. */
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
@@ -12,6 +15,7 @@
 
 enum { EEvoOK = 0, EEvoErrorCommand = 10 };
 enum { NoCard, AtHead, AtAntenna };
+enum { ScreenDC = 1 };
 
 static int created, position, feeder, feederType, cardType, printMode;
 static int textColor, textAlign, fontHeight, fontWidth, fontWeight, fontAngle, bold, italic, underlined;
@@ -64,7 +68,7 @@ void sbEvPageSetAngleOrigine(int value) { angle = value; }
 void sbEvPageSetBackGroundColor(int *color) { background = *color; add("background color %06X", background); }
 int sbEvPageSetImageBackGround(const char *file, int rotation) { add("background image \"%s\" rotation %d", file, rotation); return 0; }
 /* No screen here: the page has no device context for drawing. */
-int sbEvPageGetSreenDC(void) { return 0; }
+int sbEvPageGetSreenDC(void) { return ScreenDC; }
 void sbEvPageApercu(int hdc, int x, int y, int width, int height) { (void)hdc; (void)x; (void)y; (void)width; (void)height; }
 void sbEvPageImageInsertMode(int mode) { insertMode = mode; }
 void sbEvSetImageBorder(int width, int color) { add("image border %d %06X", width, color); }
@@ -121,4 +125,63 @@ int sbEvPrintPage(unsigned char printToFile)
     position = NoCard;
     sbEvPageClear();
     return EEvoOK;
+}
+
+/* GDI on the page's device context: fonts made from a LOGFONT (face name in UTF-16), selected into
+   the context, text drawn with the context's colours and alignment, measured at the font's size. */
+typedef unsigned short wchar16;
+typedef struct { int height, width, escapement, orientation, weight; unsigned char italic, underline, strikeOut,
+    charSet, outPrecision, clipPrecision, quality, pitchAndFamily; wchar16 faceName[32]; } LogFont;
+typedef struct { int cx, cy; } GdiSize;
+static LogFont fonts[64];
+static int fontCount, selectedFont, gdiTextColor, gdiBkColor = 0xFFFFFF, gdiBkMode = 1, gdiAlign;
+
+static void narrow(const wchar16 *text, int length, char *out, size_t size)
+{
+    size_t n = 0;
+    for (int i = 0; (length < 0 ? text[i] != 0 : i < length) && n + 1 < size; i++) out[n++] = text[i] < 128 ? (char)text[i] : '?';
+    out[n] = 0;
+}
+
+void *CreateFontIndirect(const LogFont *font)
+{
+    if (fontCount == 64) return NULL;
+    fonts[fontCount] = *font;
+    return (void *)(long)(++fontCount);
+}
+void *SelectObject(void *dc, void *object) { (void)dc; long old = selectedFont; selectedFont = (int)(long)object; return (void *)old; }
+void *DeleteObject(void *object) { (void)object; return (void *)1; }
+int SetBkMode(void *dc, int mode) { (void)dc; int old = gdiBkMode; gdiBkMode = mode; return old; }
+int SetTextColor(void *dc, int color) { (void)dc; int old = gdiTextColor; gdiTextColor = color; return old; }
+int SetBkColor(void *dc, int color) { (void)dc; int old = gdiBkColor; gdiBkColor = color; return old; }
+int SetTextAlign(void *dc, int flags) { (void)dc; int old = gdiAlign; gdiAlign = flags; return old; }
+
+static int gdiText(void *dc, int x, int y, const wchar16 *text, int length)
+{
+    if ((long)dc != ScreenDC || selectedFont < 1) return 0;
+    const LogFont *f = &fonts[selectedFont - 1];
+    char face[33], line[512];
+    narrow(f->faceName, -1, face, sizeof face);
+    narrow(text, length, line, sizeof line);
+    add("text %d,%d \"%s\" font %s %dx%d%s%s%s angle %d color %06X %s %06X align %d", x, y, line, face, f->width, f->height,
+        f->weight >= 700 ? " bold" : "", f->italic ? " italic" : "", f->underline ? " underlined" : "", f->escapement / 10,
+        gdiTextColor, gdiBkMode == 1 ? "transparent" : "opaque", gdiBkColor, gdiAlign);
+    return 1;
+}
+int TextOut(void *dc, int x, int y, const wchar16 *text, int length) { return gdiText(dc, x, y, text, length); }
+int ExtTextOut(void *dc, int x, int y, int options, const void *clip, const wchar16 *text, int length, const int *dx)
+{
+    (void)options; (void)clip; (void)dx;
+    return gdiText(dc, x, y, text, length);
+}
+/* A character is as wide as the font says (half its height when it says 0), a line as high as the font. */
+int GetTextExtentPoint32(void *dc, const wchar16 *text, int length, GdiSize *size)
+{
+    (void)dc; (void)text;
+    if (selectedFont < 1) return 0;
+    const LogFont *f = &fonts[selectedFont - 1];
+    int height = f->height < 0 ? -f->height : f->height;
+    size->cx = length * (f->width ? f->width : height / 2);
+    size->cy = height;
+    return 1;
 }
