@@ -46,6 +46,12 @@ namespace PoleDisplay
             return listener;
         }
 
+        private static int ReadOrEnd(NetworkStream stream, byte[] buffer)
+        {
+            try { return stream.Read(buffer, 0, buffer.Length); }
+            catch (IOException) { return 0; }
+        }
+
         private static void Serve(TcpClient client, string output)
         {
             byte[] buffer = new byte[256];
@@ -54,7 +60,8 @@ namespace PoleDisplay
             using (NetworkStream stream = client.GetStream())
             {
                 int n;
-                while ((n = stream.Read(buffer, 0, buffer.Length)) > 0)
+                // A connection that breaks (or a program that ends while its display is open) ends here.
+                while ((n = ReadOrEnd(stream, buffer)) > 0)
                 {
                     using (FileStream file = new FileStream(output, FileMode.Append, FileAccess.Write))
                         file.Write(buffer, 0, n);
