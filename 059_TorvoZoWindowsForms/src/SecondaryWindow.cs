@@ -222,14 +222,18 @@ namespace TorvoZo.Windows.Forms
 		protected Button buttonHelp;
 		protected Button buttonClose;
 
+		/// <summary>
+		/// A window opened without a manager (a property sheet that a list opens) keeps its title,
+		/// buttons and actions in one of its own, where the windows built on this one read them.
+		/// </summary>
 		public SecondaryWindowForm()
+			: this(new SecondaryWindowManager())
 		{
-			InitializeComponent();
 		}
 
 		public SecondaryWindowForm(ISecondaryWindowManager manager)
-			: this()
 		{
+			InitializeComponent();
 			Manager = manager;
 		}
 
@@ -396,7 +400,9 @@ namespace TorvoZo.Windows.Forms
 		}
 
 		/// <summary>
-		/// The buttons shown at the bottom; set from the manager's ValidationLayout, or directly.
+		/// The buttons shown at the bottom; set from the manager's ValidationLayout, or directly,
+		/// which gives the manager the layout of these buttons (a property sheet reads it back when
+		/// it closes: OK saves only under a layout with Apply).
 		/// </summary>
 		[Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
 		public ValidationButtonsEnum ValidationButtons
@@ -404,6 +410,7 @@ namespace TorvoZo.Windows.Forms
 			get { return _validationButtons; }
 			set
 			{
+				if (_manager != null && ButtonsOf(_manager.ValidationLayout) != ButtonsOf(LayoutOf(value))) _manager.ValidationLayout = LayoutOf(value);
 				_validationButtons = value;
 				UpdateValidationButtons();
 			}
@@ -473,15 +480,19 @@ namespace TorvoZo.Windows.Forms
 				BeginInvoke(new PropertyChangedEventHandler(SecondaryWindowManager_PropertyChanged), sender, e);
 				return;
 			}
-			ApplyManager();
+			ApplyManager(e.PropertyName);
 		}
 
-		private void ApplyManager()
+		/// <summary>
+		/// Shows the manager's state; a change shows only what it changed in the title, so a window
+		/// that titles itself (a property sheet names its object) keeps its title.
+		/// </summary>
+		private void ApplyManager(string changedProperty = null)
 		{
 			ISecondaryWindowManager manager = _manager;
 			if (manager == null) return;
 
-			this.Text = manager.TitleText;
+			if (string.IsNullOrEmpty(changedProperty) || changedProperty == "TitleText" || changedProperty == "AllProperties") this.Text = manager.TitleText;
 			if (manager.TitleIcon != null)
 			{
 				this.Icon = manager.TitleIcon;
@@ -491,7 +502,8 @@ namespace TorvoZo.Windows.Forms
 			labelGlossaryDefinition.Text = manager.DefinitionText;
 			this.Cursor = manager.Cursor ?? Cursors.Default;
 
-			ValidationButtons = ButtonsOf(manager.ValidationLayout);
+			// Buttons set directly that stand for the manager's layout stay (Help has no layout).
+			if (ButtonsOf(manager.ValidationLayout) != ButtonsOf(LayoutOf(_validationButtons))) ValidationButtons = ButtonsOf(manager.ValidationLayout);
 
 			EnabledActionsEnum actions = manager.AvailableActions;
 			buttonOK.Enabled = (actions & EnabledActionsEnum.OK) != 0;
@@ -519,6 +531,13 @@ namespace TorvoZo.Windows.Forms
 				default:
 					return ValidationButtonsEnum.Ok | ValidationButtonsEnum.Cancel;
 			}
+		}
+
+		private static ValidationLayoutEnum LayoutOf(ValidationButtonsEnum buttons)
+		{
+			return (buttons & ValidationButtonsEnum.Apply) != 0 ? ValidationLayoutEnum.ButtonApplyButtonOKButtonCancel
+				: (buttons & ValidationButtonsEnum.Close) != 0 ? ValidationLayoutEnum.ButtonClose
+				: buttons == ValidationButtonsEnum.None ? ValidationLayoutEnum.None : ValidationLayoutEnum.ButtonOKButtonCancel;
 		}
 
 		/// <summary>
