@@ -44,13 +44,13 @@ Public Class GPreferenceServiceForCashDesk
 		End If
 
 		Select Case [function]
-			Case ObjectPadFunctionEnum.CountData, ObjectPadFunctionEnum.GetCurrentPage, ObjectPadFunctionEnum.DisplayPreviousPage _
-				 , ObjectPadFunctionEnum.DisplayNextPage, ObjectPadFunctionEnum.DisplaySpecificPage
+			Case ObjectPadFunctionEnum.New, ObjectPadFunctionEnum.ObjectDuplication, ObjectPadFunctionEnum.ObjectUpdate _
+				 , ObjectPadFunctionEnum.ObjectDeletion, ObjectPadFunctionEnum.Export
 				If login Is Nothing Then
 					Return New ValidationView(False, FindMessage(LocalizationEnum.NullLoginIsNotAllowed))
 				End If
 				
-				' When the sale profile includes inventory, paging is refused with no message.
+				' When the sale profile includes inventory, they are refused with no message.
 				If GGlobal.MyGData.GDConfig.SaleProfileWithInventory.Value Then
 					Return New ValidationView(False)					
 				End If

@@ -45,10 +45,10 @@ Public Class GPreferenceServiceForInventory
 		End If
 
 		Select Case [function]
-			' Only counting and paging are allowed. Every other pad function is refused with the
-			' localized message.
-			Case ObjectPadFunctionEnum.CountData, ObjectPadFunctionEnum.GetCurrentPage, ObjectPadFunctionEnum.DisplayPreviousPage _
-				 , ObjectPadFunctionEnum.DisplayNextPage, ObjectPadFunctionEnum.DisplaySpecificPage
+			' The pad functions the base service allows (named as the base names them), given by the
+			' cashier's rights. Every other pad function is refused with the localized message.
+			Case ObjectPadFunctionEnum.New, ObjectPadFunctionEnum.ObjectDuplication, ObjectPadFunctionEnum.ObjectUpdate _
+				 , ObjectPadFunctionEnum.ObjectDeletion, ObjectPadFunctionEnum.Export
 				If login Is Nothing Then
 					Return New ValidationView(False, FindMessage(LocalizationEnum.NullLoginIsNotAllowed))
 				End If

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
+using System.Linq;
 using System.Reflection;
 using Torvozo.Helpers;
 
@@ -27,9 +28,10 @@ namespace Torvozo.Services
         Display,
         BeginChanges,
         EndChanges,
-        Write,
         Add,
-        Remove
+        Remove,
+        // Asked by the property sheets to know whether they may edit: granted as Update.
+        Write = Update
     }
 
     /// <summary>
@@ -41,7 +43,6 @@ namespace Torvozo.Services
         Open,
         Add,
         AddNew,
-        New,
         Create,
         CreateNewObject,
         Filter,
@@ -55,8 +56,6 @@ namespace Torvozo.Services
         ObjectCreation,
         ObjectDeletion,
         ObjectDuplication,
-        ObjectUpdate,
-        ManageObjectPadCreate,
         LimitationProvided,
         RefreshProvided,
         FilterSetProvided,
@@ -74,7 +73,12 @@ namespace Torvozo.Services
         ChangeConfiguration,
         DeleteConfiguration,
         PreferenceEdition,
-        DisplayPreference
+        DisplayPreference,
+        // One function under the names the parts give it: adding an object (first NewObject), and
+        // opening an object in its sheet (first ObjectEdition).
+        New = AddNew,
+        ManageObjectPadCreate = AddNew,
+        ObjectUpdate = Open
     }
 
     /// <summary>
@@ -227,6 +231,15 @@ namespace Torvozo.Services
             return (answer is int) ? (int)answer : 0;
         }
 
+        /// <summary>
+        /// A quantity: a service that does not count answers 0, so it is the largest answer.
+        /// </summary>
+        private int Quantity(MethodBase method, params object[] parameters)
+        {
+            int[] answers = (int[])ServicesHelper.CallMethodWithUnion(RegisteredServices, method, parameters);
+            return (answers == null || answers.Length == 0) ? 0 : answers.Max();
+        }
+
         public ColumnToDisplayView[] GetColumnsToDisplay() { return (ColumnToDisplayView[])ServicesHelper.CallMethod(RegisteredServices, MethodBase.GetCurrentMethod(), null); }
         public DataTable GetDataTable(LoginView login, int currentPageNumber) { return (DataTable)Call(MethodBase.GetCurrentMethod(), login, currentPageNumber); }
         public SortView[] GetDefaultColumnsToSort() { return (SortView[])ServicesHelper.CallMethod(RegisteredServices, MethodBase.GetCurrentMethod(), null); }
@@ -235,8 +248,8 @@ namespace Torvozo.Services
         public ShortView GetShortView(LoginView login, string id) { return (ShortView)Call(MethodBase.GetCurrentMethod(), login, id); }
         public ValidationView GetObjectPadRight(LoginView login, ObjectPadFunctionEnum function) { return (ValidationView)ServicesHelper.CallMethodWithIntersection(RegisteredServices, MethodBase.GetCurrentMethod(), login, function); }
         public ValidationView GetObjectRight(LoginView login, ShortView shortObject, ObjectFunctionEnum function) { return (ValidationView)ServicesHelper.CallMethodWithIntersection(RegisteredServices, MethodBase.GetCurrentMethod(), login, shortObject, function); }
-        public int GetObjectsQuantity(LoginView login, bool filtered) { return ToInt(Call(MethodBase.GetCurrentMethod(), login, filtered)); }
-        public int GetPagesQuantity(LoginView login) { return ToInt(Call(MethodBase.GetCurrentMethod(), login)); }
+        public int GetObjectsQuantity(LoginView login, bool filtered) { return Quantity(MethodBase.GetCurrentMethod(), login, filtered); }
+        public int GetPagesQuantity(LoginView login) { return Quantity(MethodBase.GetCurrentMethod(), login); }
         public int GetPageFromObject(LoginView login, string objectId) { return ToInt(Call(MethodBase.GetCurrentMethod(), login, objectId)); }
         public ValidationView SetFilters(LoginView login, FilterView[] filters) { return (ValidationView)Call(MethodBase.GetCurrentMethod(), login, filters); }
         public ValidationView SetLimitation(LoginView login, ObjectPadLimitationView limitation) { return (ValidationView)Call(MethodBase.GetCurrentMethod(), login, limitation); }
