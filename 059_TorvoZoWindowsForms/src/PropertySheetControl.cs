@@ -30,6 +30,7 @@ namespace TorvoZo.Windows.Forms
 		private readonly Dictionary<Control, PropertyInfo> _controlProperties = new Dictionary<Control, PropertyInfo>();
 		private readonly Dictionary<MassEditionLabel, Control[]> _labelControls = new Dictionary<MassEditionLabel, Control[]>();
 		private TypeDisplay _typeDisplay;
+		private IStorableObject _workingObject;
 		private bool _mandatoryDataFilled = true;
 		private bool _allowItemNavigation = true;
 		private bool _nextEnabled;
@@ -66,10 +67,20 @@ namespace TorvoZo.Windows.Forms
 		public event EventHandler ItemNavigation;
 
 		/// <summary>
-		/// The object the controls edit: the bound object itself, or a copy for several.
+		/// The object the controls edit: the bound object itself, or a copy; a change made to a
+		/// copy asks for a save as a change to a bound object does.
 		/// </summary>
 		[Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
-		public IStorableObject WorkingObject { get; set; }
+		public IStorableObject WorkingObject
+		{
+			get { return _workingObject; }
+			set
+			{
+				if (_workingObject != null && !boundObjects.Contains(_workingObject)) _workingObject.SaveRequired -= BoundObject_SaveRequired;
+				_workingObject = value;
+				if (_workingObject != null && !boundObjects.Contains(_workingObject)) _workingObject.SaveRequired += BoundObject_SaveRequired;
+			}
+		}
 
 		[Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
 		public TypeDisplay TypeDisplay
