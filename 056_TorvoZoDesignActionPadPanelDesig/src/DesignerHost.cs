@@ -63,6 +63,7 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
             serviceContainer.AddService(typeof(IDesignerCreationService), new DesignerCreationService());
             serviceContainer.AddService(typeof(ISelectionService), new SelectionService(this));
             serviceContainer.AddService(typeof(IPropertyEditorProviderService), new PropertyEditorProviderService());
+            serviceContainer.AddService(typeof(System.Drawing.Design.IToolboxService), new ToolboxService());
             // These services are built on first request by OnCreateService, and ServiceContainer
             // then keeps the returned instance for later requests.
             ServiceCreatorCallback creator = new ServiceCreatorCallback(OnCreateService);

@@ -222,6 +222,12 @@ namespace TorvoZo.Design.ActionPadPanelDesigner {
             if (_loaderHost.RootComponent != null) {
                 loaderHostRoot = _loaderHost.RootComponent as Control;   
             }
+            // A control created without a name of its own (a new button or panel) is named by its
+            // site, as a sited control's name reads under .NET.
+            foreach (IComponent component in _loaderHost.Container.Components) {
+                Control control = component as Control;
+                if (control != null && control.Site != null && string.IsNullOrEmpty(control.Name)) control.Name = control.Site.Name;
+            }
 
             var myStream = new MemoryStream();
             var xmlWriter = new XmlTextWriter(myStream, null);
