@@ -2,11 +2,13 @@ using System;
 using System.Data;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using DevExpress.XtraGrid;
 using DevExpress.XtraGrid.Views.Grid;
 using GBasic;
 using GInventoryService;
+using Torvozo.ConfiguratorApplication;
 using Torvozo.ConfiguratorServices;
 using Torvozo.Services;
 using TorvoZo.Design.ActionPadPanelDesigner;
@@ -36,8 +38,8 @@ namespace Configurator.Tests
             public void Dispose() => Exec(SeedDelete);
         }
 
-        static readonly string[] SeedDelete = { "DELETE FROM Cashier WHERE Code = 'PREF'", "DELETE FROM PriceGroup WHERE Code = 'CFGPG'", "DELETE FROM Ticket WHERE Code = 'CFGDAY'", "DELETE FROM ParamTicket WHERE Ticket_Code = 'CFGDAY'",
-            "DELETE FROM Profile WHERE Code = 'PREF'", "DELETE FROM ProfileService WHERE Profile_Code = 'PREF'", "DELETE FROM Service WHERE Code LIKE 'SCDIPreference%'" };
+        static readonly string[] SeedDelete = { "DELETE FROM Cashier WHERE Code IN ('PREF', 'PADS')", "DELETE FROM PriceGroup WHERE Code = 'CFGPG'", "DELETE FROM Ticket WHERE Code = 'CFGDAY'", "DELETE FROM ParamTicket WHERE Ticket_Code = 'CFGDAY'",
+            "DELETE FROM Profile WHERE Code IN ('PREF', 'PADS')", "DELETE FROM ProfileService WHERE Profile_Code IN ('PREF', 'PADS')", "DELETE FROM Service WHERE Code LIKE 'SCDIPreference%' OR Code LIKE 'SCDIActionPad%'" };
         static readonly string[] SeedInsert =
         {
             // A cashier whose profile may edit preferences (and not action pads).
@@ -45,6 +47,11 @@ namespace Configurator.Tests
             "INSERT INTO Profile (CompanyCode, Code) VALUES ('1', 'PREF')",
             "INSERT INTO ProfileService (Profile_CompanyCode, Profile_Code, Service_Code) VALUES ('1', 'PREF', 'SCDIPreference'), ('1', 'PREF', 'SCDIPreferenceUpdate')",
             "INSERT INTO Cashier (CompanyCode, Code, Name, Surname, Valid, Profile_CompanyCode, Profile_Code) VALUES ('1', 'PREF', 'Anna', 'Berg', 1, '1', 'PREF')",
+            // A cashier whose profile may edit action pads.
+            "INSERT INTO Service (Code) VALUES ('SCDIActionPad'), ('SCDIActionPadUpdate')",
+            "INSERT INTO Profile (CompanyCode, Code) VALUES ('1', 'PADS')",
+            "INSERT INTO ProfileService (Profile_CompanyCode, Profile_Code, Service_Code) VALUES ('1', 'PADS', 'SCDIActionPad'), ('1', 'PADS', 'SCDIActionPadUpdate')",
+            "INSERT INTO Cashier (CompanyCode, Code, Name, Surname, Valid, Profile_CompanyCode, Profile_Code) VALUES ('1', 'PADS', 'Ben', 'Ott', 1, '1', 'PADS')",
             // A price category on sale and a product sold in it.
             "INSERT INTO PriceGroup (CompanyCode, Code, Label, Sale, Loyalty) VALUES ('1', 'CFGPG', 'Adults', 1, 0)",
             "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('1', 'CFGDAY', 1, 1, 'Day pass')",
@@ -230,8 +237,8 @@ namespace Configurator.Tests
             }
         }
 
-        [Fact]
-        public void ActionPadOpensInTheDesignerWithItsButtons()
+        // A pad with one button, saved as the designer writes it, and its list as the cashier sees it.
+        GObjectPadActionPad SeedDayPassPad(string cashier)
         {
             Exec("DELETE FROM ActionPad");
             var actionPad = new GData.GActionPad();
@@ -246,8 +253,15 @@ namespace Configurator.Tests
                 "<Controls><torvozo:ActionButton def:Name=\"actionButton1\" Location=\"0,0\" Size=\"75,23\" Text=\"Day pass\" /></Controls>" +
                 "<torvozo:ActionButton ref:Name=\"actionButton1\" Click=\"{ActionPadEventDispatcher.Button_Clicked}\" /></torvozo:ActionPadPanel></MyXaml>";
             new GActionPadHolder(actionPad, true).Save();
-            var pad = new GObjectPadActionPad(Login(Company(), "PREF", out _), false);
+            var pad = new GObjectPadActionPad(Login(Company(), cashier, out _), false);
             pad.RefreshData();
+            return pad;
+        }
+
+        [Fact]
+        public void ActionPadOpensInTheDesignerWithItsButtons()
+        {
+            GObjectPadActionPad pad = SeedDayPassPad("PREF");
 
             using (var window = new Form())
             using (PropertySheetForm sheet = OpenFirstRow(pad, window))
@@ -257,6 +271,66 @@ namespace Configurator.Tests
                 // What the sheet saves back keeps the button.
                 Assert.Contains("Text=\"Day pass\"", designer.XmlString);
             }
+        }
+
+        [Fact]
+        public void APreferenceIsAddedFromItsListAndSavedWithOK()
+        {
+            LoginView login = Login(Company(), "PREF", out _);
+            // The cash desk that the login finds by the lock key.
+            var cashDesk = (GData.GCashDesk)typeof(GGInventoryService).GetProperty("CashDesk", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(GGInventoryService.MyInstance);
+            cashDesk.CompanyCode.Value = "1";
+            cashDesk.Code.Value = "CFGCD";
+            var pad = new PreferenceObjectPadWindowManager(login);
+
+            using (var window = new Form())
+            {
+                var panel = new ObjectPadControl(pad, false) { Dock = DockStyle.Fill };
+                window.Controls.Add(panel);
+                window.Show();
+                // The sheet opens as a dialog: its owner is picked from its list, then OK.
+                PropertySheetForm sheet = null;
+                panel.FormOpening += (sender, e) =>
+                {
+                    sheet = (PropertySheetForm)e.MyForm;
+                    sheet.Shown += (s, a) => sheet.BeginInvoke((Action)(() =>
+                    {
+                        var owner = Find<ComboBox>(sheet.PropertySheetControl.Controls.Find("oneToOneOwner", true).Single());
+                        owner.SelectedIndex = owner.Items.Cast<object>().ToList().FindIndex(o => o.ToString() == "Anna Berg");
+                        ((Button)sheet.AcceptButton).PerformClick();
+                    }));
+                };
+                // Add, as a user preference.
+                var add = (ToolStripSplitButton)panel.Controls.OfType<ToolStrip>().Single().Items["buttonAddSplit"];
+                add.DropDownItems.Cast<ToolStripItem>().Single(i => ((Type)i.Tag).Name == "PreferenceUser").PerformClick();
+                Assert.NotNull(sheet);
+            }
+
+            string file = Directory.GetFiles(Environment.GetEnvironmentVariable("G7PATH"), "PREF.ini", SearchOption.AllDirectories).Single();
+            File.Delete(file);
+        }
+
+        [Fact]
+        public void AButtonAddedInTheDesignerIsSavedWithItsName()
+        {
+            GObjectPadActionPad pad = SeedDayPassPad("PADS");
+
+            using (var window = new Form())
+            using (PropertySheetForm sheet = OpenFirstRow(pad, window))
+            {
+                // The designer's Add button, then OK.
+                var designer = Find<ActionPadPanelDesignerCtrl>(sheet);
+                var toolBar = Find<ToolBar>(designer);
+                var add = (ToolBarButton)typeof(ActionPadPanelDesignerCtrl).GetField("toolBarButtonAdd", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(designer);
+                typeof(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(toolBar, new object[] { new ToolBarButtonClickEventArgs(add) });
+                Assert.Equal(2, designer.CurrentPanel.Controls.Count);
+                ((Button)sheet.Controls.Find("buttonOK", true).Single()).PerformClick();
+            }
+
+            var saved = new GData.GActionPad();
+            Assert.True(saved.Find("1", "PAD"));
+            Assert.Contains("<torvozo:ActionButton def:Name=\"actionButton2\"", saved.XMLDescription);
+            Assert.Contains("<torvozo:ActionButton ref:Name=\"actionButton2\" Click=", saved.XMLDescription);
         }
     }
 }
