@@ -54,3 +54,17 @@ INSERT INTO Message VALUES ('GMGData', 60, 0, 'English', 'None'), ('GMGData', 60
 -- The delivery note formats (domain 246 of GMGUIData: 0 the big note, 1 the small one) and modes (domain 253:
 -- the contract customer editor's EDeliveryNoteMode) that the contract customer editor offers, labelled by their names.
 INSERT INTO Message VALUES ('GMGUIData', 246, 0, 'English', 'Big'), ('GMGUIData', 246, 1, 'English', 'Small'), ('GMGUIData', 253, 0, 'English', 'None'), ('GMGUIData', 253, 1, 'English', 'Paper'), ('GMGUIData', 253, 2, 'English', 'EMail');
+-- The configurator's topics (domain 2 of GMGInventoryService) and the lists they open: data presentations
+-- (domain 15: data type column and the types, 16: the list's title), action pads (4: columns, yes/no; 6: title)
+-- and preferences (20: owner columns and owner types).
+INSERT INTO Message VALUES ('GMGInventoryService', 2, 0, 'English', 'Ticketing'), ('GMGInventoryService', 2, 1, 'English', 'Data presentation'),
+  ('GMGInventoryService', 2, 2, 'English', 'Cash desk'), ('GMGInventoryService', 2, 3, 'English', 'Action pads'), ('GMGInventoryService', 2, 4, 'English', 'Preferences'),
+  ('GMGInventoryService', 15, 0, 'English', 'Data type'), ('GMGInventoryService', 15, 1, 'English', 'Product categories'),
+  ('GMGInventoryService', 15, 2, 'English', 'Consumer categories'), ('GMGInventoryService', 15, 3, 'English', 'Validity categories'),
+  ('GMGInventoryService', 15, 4, 'English', 'Price categories'), ('GMGInventoryService', 15, 5, 'English', 'Products'),
+  ('GMGInventoryService', 15, 6, 'English', 'Contract customers'), ('GMGInventoryService', 15, 7, 'English', 'Payment types'),
+  ('GMGInventoryService', 15, 8, 'English', 'Sale profiles'), ('GMGInventoryService', 16, 1, 'English', 'Data presentations'),
+  ('GMGInventoryService', 4, 0, 'English', 'Code'), ('GMGInventoryService', 4, 1, 'English', 'Label'), ('GMGInventoryService', 4, 2, 'English', 'System'),
+  ('GMGInventoryService', 4, 5, 'English', 'Yes'), ('GMGInventoryService', 4, 6, 'English', 'No'), ('GMGInventoryService', 6, 4, 'English', 'Action pads'),
+  ('GMGInventoryService', 20, 0, 'English', 'Owner'), ('GMGInventoryService', 20, 1, 'English', 'Owner type'),
+  ('GMGInventoryService', 20, 2, 'English', 'Cash desk'), ('GMGInventoryService', 20, 3, 'English', 'Sale profile'), ('GMGInventoryService', 20, 4, 'English', 'User');

@@ -9,3 +9,38 @@ CREATE TABLE LocalizedText (
   Text varchar(2000),
   PRIMARY KEY (FileName, Domain, Number, Culture)
 );
+-- The list panel's tool bar and menus (059 ObjectPadControl, through 006's CGL_ texts): their
+-- designer texts are blank.
+INSERT INTO LocalizedText (FileName, Domain, Text) VALUES
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_ButtonOpen_Text', 'Open'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_ButtonAdd_Text', 'Add'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_ButtonAddSplit_Text', 'Add'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_ButtonDuplicate_Text', 'Duplicate'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_ButtonDelete_Text', 'Delete'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_ButtonUpdateAdditionalFilters_ToolTip', 'Extra filters'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_ButtonApplyFilter_ToolTip', 'Apply the filter'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_ButtonResetFilter_ToolTip', 'Reset the filter'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_ContextMenuItemOpen_Text', 'Open'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_ContextMenuItemDuplicate_Text', 'Duplicate'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_ContextMenuItemDelete_Text', 'Delete'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_MenuItemViewGrid_Text', 'List'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_MenuItemViewGridReportSheet_Text', 'List and report'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_MenuItemViewGridAdvancedFilter_Text', 'List and filter'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_ContextMenuItemApplyFilter_Text', 'Apply the filter'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_ContextMenuItemResetFilter_Text', 'Reset the filter'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_ContextMenuItemUpdateAdditionalFilters_Text', 'Extra filters'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_ContextMenuItemPrintGrid_Text', 'Print the list'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_MenuItemPreviewGrid_Text', 'List'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_MenuItemPreviewReportSheet_Text', 'Report'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_MenuItemPrintGrid_Text', 'List'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_ObjectPadControl_MenuItemPrintReportSheet_Text', 'Report');
+-- The property sheet's tool bar (059 PropertySheetForm).
+INSERT INTO LocalizedText (FileName, Domain, Text) VALUES
+  ('Torvozo.PresentationLayer.mdb', 'CGL_PropertySheetForm_ToolBarButtonPreview_ToolTip', 'Preview'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_PropertySheetForm_ToolBarButtonPrint_ToolTip', 'Print'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_PropertySheetForm_MenuItemPreviewReportSheet_Text', 'Report'),
+  ('Torvozo.PresentationLayer.mdb', 'CGL_PropertySheetForm_MenuItemPrintReportSheet_Text', 'Report');
+-- The configurator's preference list (052, domain 0): its title and the kinds of preference it adds.
+INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.ConfiguratorApplication.mdb', '0', 19, 'Preferences'),
+  ('Torvozo.ConfiguratorApplication.mdb', '0', 21, 'Cash desk preference'), ('Torvozo.ConfiguratorApplication.mdb', '0', 22, 'Sale profile preference'),
+  ('Torvozo.ConfiguratorApplication.mdb', '0', 23, 'User preference');
