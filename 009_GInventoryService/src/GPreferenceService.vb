@@ -1517,7 +1517,7 @@ Public Class GPreferenceService
             Case SettingsLevelEnum.SaleProfile
                 If Not String.IsNullOrEmpty(ownerId) Then
                     id = GBasic.GGBasic.FormatId(New GBasic.GBString(SettingsLevelEnum.SaleProfile.ToString()), _
-                                                 GBasic.GGBasic.GetCodeFromId(ownerId))
+                                                 OwnerCode(ownerId))
                 ElseIf Not OnlyReallyExisting Then
                     id = GBasic.GGBasic.FormatId(New GBasic.GBString(SettingsLevelEnum.SaleProfile.ToString()), _
                                                  New GBasic.GBString(System.Guid.NewGuid().ToString()))
@@ -1525,7 +1525,7 @@ Public Class GPreferenceService
             Case SettingsLevelEnum.User
                 If Not String.IsNullOrEmpty(ownerId) Then
                     id = GBasic.GGBasic.FormatId(New GBasic.GBString(SettingsLevelEnum.User.ToString()), _
-                                                 GBasic.GGBasic.GetCodeFromId(ownerId))
+                                                 OwnerCode(ownerId))
                 ElseIf Not OnlyReallyExisting Then
                     id = GBasic.GGBasic.FormatId(New GBasic.GBString(SettingsLevelEnum.User.ToString()), _
                                                  New GBasic.GBString(System.Guid.NewGuid().ToString()))
@@ -1534,6 +1534,14 @@ Public Class GPreferenceService
 
         Return id
 
+    End Function
+
+    ''' <summary>
+    ''' The owner's code, from the owner's id or given as a code (the list and the save name the
+    ''' owner by the code of its file).
+    ''' </summary>
+    Private Shared Function OwnerCode(ByVal ownerId As String) As GBasic.GBString
+        Return New GBasic.GBString(ownerId.Substring(ownerId.LastIndexOf(GBasic.GGBasic.IdSeparator) + 1))
     End Function
 
 #End Region
