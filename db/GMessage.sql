@@ -85,3 +85,17 @@ INSERT INTO Message VALUES ('GMGUIData', 131, 0, 'English', 'Ticket list'), ('GM
 -- The customer display types that GuiDevice's display window offers (domain 19 of GMGDevice: GDevice's
 -- EDisplayType), labelled by their names.
 INSERT INTO Message VALUES ('GMGDevice', 19, 0, 'English', 'Epson'), ('GMGDevice', 19, 1, 'English', 'Citizen'), ('GMGDevice', 19, 2, 'English', 'KC350');
+-- The configurator's topics (domain 2 of GMGInventoryService) and the lists they open: data presentations
+-- (domain 15: data type column and the types, 16: the list's title), action pads (4: columns, yes/no; 6: title)
+-- and preferences (20: owner columns and owner types).
+INSERT INTO Message VALUES ('GMGInventoryService', 2, 0, 'English', 'Ticketing'), ('GMGInventoryService', 2, 1, 'English', 'Data presentation'),
+  ('GMGInventoryService', 2, 2, 'English', 'Cash desk'), ('GMGInventoryService', 2, 3, 'English', 'Action pads'), ('GMGInventoryService', 2, 4, 'English', 'Preferences'),
+  ('GMGInventoryService', 15, 0, 'English', 'Data type'), ('GMGInventoryService', 15, 1, 'English', 'Product categories'),
+  ('GMGInventoryService', 15, 2, 'English', 'Consumer categories'), ('GMGInventoryService', 15, 3, 'English', 'Validity categories'),
+  ('GMGInventoryService', 15, 4, 'English', 'Price categories'), ('GMGInventoryService', 15, 5, 'English', 'Products'),
+  ('GMGInventoryService', 15, 6, 'English', 'Contract customers'), ('GMGInventoryService', 15, 7, 'English', 'Payment types'),
+  ('GMGInventoryService', 15, 8, 'English', 'Sale profiles'), ('GMGInventoryService', 16, 1, 'English', 'Data presentations'),
+  ('GMGInventoryService', 4, 0, 'English', 'Code'), ('GMGInventoryService', 4, 1, 'English', 'Label'), ('GMGInventoryService', 4, 2, 'English', 'System'),
+  ('GMGInventoryService', 4, 5, 'English', 'Yes'), ('GMGInventoryService', 4, 6, 'English', 'No'), ('GMGInventoryService', 6, 4, 'English', 'Action pads'),
+  ('GMGInventoryService', 20, 0, 'English', 'Owner'), ('GMGInventoryService', 20, 1, 'English', 'Owner type'),
+  ('GMGInventoryService', 20, 2, 'English', 'Cash desk'), ('GMGInventoryService', 20, 3, 'English', 'Sale profile'), ('GMGInventoryService', 20, 4, 'English', 'User');
