@@ -473,6 +473,13 @@ namespace TorvoZo.Windows.Forms
 				BeginInvoke(new PropertyChangedEventHandler(SecondaryWindowManager_PropertyChanged), sender, e);
 				return;
 			}
+			// A manager that sets its dialog result asks to close the window with it (FormCashDesk
+			// does the same).
+			if (e.PropertyName == "DialogResult" && _manager.DialogResult != this.DialogResult)
+			{
+				this.DialogResult = _manager.DialogResult;
+				if (!this.Modal && _manager.DialogResult != DialogResult.None) this.Close();
+			}
 			ApplyManager();
 		}
 

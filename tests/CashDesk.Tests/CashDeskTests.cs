@@ -487,6 +487,25 @@ namespace CashDesk.Tests
             }
         }
 
+        // A secondary window closes with the dialog result its manager sets (the payments pad's
+        // Finish sets it).
+        [Fact]
+        public void ASecondaryWindowClosesWithTheResultItsManagerSets()
+        {
+            using (var manager = new TorvoZo.Windows.Forms.SecondaryWindowManager())
+            using (var window = new TorvoZo.Windows.Forms.SecondaryWindowForm(manager))
+            using (var finish = new System.Windows.Forms.Timer { Interval = 200 })
+            using (var giveUp = new System.Windows.Forms.Timer { Interval = 10000 })
+            {
+                finish.Tick += (sender, e) => { finish.Stop(); manager.DialogResult = System.Windows.Forms.DialogResult.OK; };
+                giveUp.Tick += (sender, e) => window.Close();
+                finish.Start();
+                giveUp.Start();
+
+                Assert.Equal(System.Windows.Forms.DialogResult.OK, window.ShowDialog());
+            }
+        }
+
         [Fact]
         public void TheFiscalDeviceSettingsAreWrittenIntoTheDeviceSettings()
         {
