@@ -4,7 +4,7 @@ namespace Torvozo.CashDeskServices
 {
     /// <summary>
     /// What a money button does: the cash and change movements (named in an action's reference
-    /// ids) and the money window they open.
+    /// ids), each opening its money window.
     /// </summary>
     public enum MoneyActionEnum
     {
@@ -13,12 +13,6 @@ namespace Torvozo.CashDeskServices
         CashOut,
         ChangeInOut,
         ChangeIn,
-        ChangeOut,
-        ShowMovementList,
-        MakeInPayment,
-        MakeOutPayment,
-        MakeCorrection,
-        MakeOverageCorrection,
-        MakeShortageCorrection
+        ChangeOut
     }
 }

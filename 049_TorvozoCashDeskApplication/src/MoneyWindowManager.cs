@@ -116,7 +116,7 @@ namespace Torvozo.CashDeskApplication
 			// at the base defaults.
 			switch (moneyAction)
 			{
-				case MoneyActionEnum.ShowMovementList:
+				case MoneyActionEnum.CashInOut:
 					this.TitleIcon = this._defaultMoneyMovementIcon;
 					this.DefinitionImage = this._defaultMoneyMovementImage;
 					this.TitleText = FindMessage(LocalizationEnum.SingularTextAllMovements);
@@ -126,7 +126,7 @@ namespace Torvozo.CashDeskApplication
 					// operator.
 					this.EnabledActions = EnabledActions4MoneyWindowEnum.UseAvailablePaymentTypes | EnabledActions4MoneyWindowEnum.UsePaymentType;
 					break;
-				case MoneyActionEnum.MakeInPayment:
+				case MoneyActionEnum.CashIn:
 					this.TitleIcon = this._defaultInPaymentIcon;
 					this.DefinitionImage = this._defaultInPaymentImage;
 					this.TitleText = FindMessage(LocalizationEnum.SingularTextInPaymentMovement);
@@ -134,7 +134,7 @@ namespace Torvozo.CashDeskApplication
 					this.MoneyMovementType = MoneyMovementTypeEnum.InPayment;
 					this.EnabledActions = EnabledActions4MoneyWindowEnum.UsePaymentType;
 					break;
-				case MoneyActionEnum.MakeOutPayment:
+				case MoneyActionEnum.CashOut:
 					this.TitleIcon = this._defaultOutPaymentIcon;
 					this.DefinitionImage = this._defaultOutPaymentImage;
 					this.TitleText = FindMessage(LocalizationEnum.SingularTextOutPaymentMovement);
@@ -142,7 +142,7 @@ namespace Torvozo.CashDeskApplication
 					this.MoneyMovementType = MoneyMovementTypeEnum.OutPayment;
 					this.EnabledActions = EnabledActions4MoneyWindowEnum.UseAvailablePaymentTypes;
 					break;
-				case MoneyActionEnum.MakeCorrection:
+				case MoneyActionEnum.ChangeInOut:
 					this.TitleIcon = this._defaultMoneyCorrectionIcon;
 					this.DefinitionImage = this._defaultMoneyCorrectionImage;
 					this.TitleText = FindMessage(LocalizationEnum.SingularTextAllCorrections);
@@ -150,7 +150,7 @@ namespace Torvozo.CashDeskApplication
 					this.MoneyMovementType = MoneyMovementTypeEnum.Corrections;
 					this.EnabledActions = EnabledActions4MoneyWindowEnum.UseAmount | EnabledActions4MoneyWindowEnum.DocumenTypeVisible;
 					break;
-				case MoneyActionEnum.MakeOverageCorrection:
+				case MoneyActionEnum.ChangeIn:
 					this.TitleIcon = this._defaultOverageCorrectionIcon;
 					this.DefinitionImage = this._defaultOverageCorrectionImage;
 					this.TitleText = FindMessage(LocalizationEnum.SingularTextOverageCorrection);
@@ -158,7 +158,7 @@ namespace Torvozo.CashDeskApplication
 					this.MoneyMovementType = MoneyMovementTypeEnum.Corrections;
 					this.EnabledActions = EnabledActions4MoneyWindowEnum.UseAmount;
 					break;
-				case MoneyActionEnum.MakeShortageCorrection:
+				case MoneyActionEnum.ChangeOut:
 					this.TitleIcon = this._defaultShortageCorrectionIcon;
 					this.DefinitionImage = this._defaultShortageCorrectionImage;
 					this.TitleText = FindMessage(LocalizationEnum.SingularTextShortageCorrection);
@@ -179,6 +179,13 @@ namespace Torvozo.CashDeskApplication
 					tmpAvailablePaymentTypes.Add(new OneToOneRelationStruct(availablePaymentType.Id, availablePaymentType.StringRepresentation));
 				}
 				this.AvailablePaymentTypes = tmpAvailablePaymentTypes.ToArray();
+			}
+
+			// The movements of the shift so far, listed with the drawer's level after each.
+			MoneyMovementView[] moneyMovements = MoneyServiceManager.MyInstance.GetMoneyMovements(this._context.Login, this._context.Shift);
+			if (moneyMovements != null)
+			{
+				this.MoneyMovements = Array.ConvertAll(moneyMovements, movement => new OneToOneRelationStruct(movement.Id, movement.TransactionDate.ToShortTimeString() + " " + movement.StringRepresentation));
 			}
 
 			this.DialogResult = DialogResult.Cancel;

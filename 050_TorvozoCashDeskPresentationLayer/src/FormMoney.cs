@@ -26,6 +26,7 @@ namespace Torvozo.CashDeskPresentationLayer
         private NumericUpDown numericUpDownDocumentCount;
         private Label labelComment;
         private TextBox textBoxComment;
+        private ListBox listBoxMovements;
         private bool _updating;
 
         private enum LocalizationEnum
@@ -144,6 +145,18 @@ namespace Torvozo.CashDeskPresentationLayer
             {
                 textBoxComment.Text = Manager.Comment;
             }
+            if (all || e.PropertyName == "MoneyMovements")
+            {
+                listBoxMovements.Items.Clear();
+                if (Manager.MoneyMovements != null)
+                {
+                    foreach (OneToOneRelationStruct movement in Manager.MoneyMovements)
+                    {
+                        listBoxMovements.Items.Add(movement);
+                    }
+                }
+                listBoxMovements.Visible = listBoxMovements.Items.Count > 0;
+            }
             if (all || e.PropertyName == "EnabledActions" || e.PropertyName == "PaymentType")
             {
                 EnabledActions4MoneyWindowEnum actions = Manager.EnabledActions;
@@ -241,6 +254,7 @@ namespace Torvozo.CashDeskPresentationLayer
             this.numericUpDownDocumentCount = new NumericUpDown();
             this.labelComment = new Label();
             this.textBoxComment = new TextBox();
+            this.listBoxMovements = new ListBox();
             this.panelUserControl.SuspendLayout();
             this.SuspendLayout();
 
@@ -261,6 +275,17 @@ namespace Torvozo.CashDeskPresentationLayer
                 this.tableLayoutPanel.Controls.Add(labels[row], 0, row);
                 this.tableLayoutPanel.Controls.Add(inputs[row], 1, row);
             }
+            // The movements of the shift so far, under the entry.
+            this.listBoxMovements.Name = "listBoxMovements";
+            this.listBoxMovements.Dock = DockStyle.Fill;
+            this.listBoxMovements.TabStop = false;
+            for (int row = 0; row < labels.Length; row++)
+            {
+                this.tableLayoutPanel.RowStyles.Add(new RowStyle(SizeType.AutoSize));
+            }
+            this.tableLayoutPanel.RowStyles.Add(new RowStyle(SizeType.Percent, 100F));
+            this.tableLayoutPanel.Controls.Add(this.listBoxMovements, 0, labels.Length);
+            this.tableLayoutPanel.SetColumnSpan(this.listBoxMovements, 2);
             this.labelPaymentType.Text = "Payment type:";
             this.labelAmount.Text = "Amount:";
             this.labelDocumentCount.Text = "Documents:";

@@ -78,6 +78,15 @@ namespace Torvozo.CashDeskPresentationLayer
         }
 
         /// <summary>
+        /// Gets or sets the money movements of the shift, listed in the window.
+        /// </summary>
+        OneToOneRelationStruct[] MoneyMovements
+        {
+            get;
+            set;
+        }
+
+        /// <summary>
         /// Gets or sets the enabled actions to deal with money in that window.
         /// </summary>
         EnabledActions4MoneyWindowEnum EnabledActions

@@ -20,6 +20,7 @@ namespace Torvozo.CashDeskPresentationLayer
         private decimal _amount;
         private string _comment = string.Empty;
         private EnabledActions4MoneyWindowEnum _enabledActions;
+        private OneToOneRelationStruct[] _moneyMovements;
 
         #endregion
 
@@ -72,6 +73,12 @@ namespace Torvozo.CashDeskPresentationLayer
         {
             get { ThrowIfDisposed(); return _comment; }
             set { ThrowIfDisposed(); _comment = value; OnPropertyChanged(new PropertyChangedEventArgs("Comment")); }
+        }
+
+        public virtual OneToOneRelationStruct[] MoneyMovements
+        {
+            get { ThrowIfDisposed(); return _moneyMovements; }
+            set { ThrowIfDisposed(); _moneyMovements = value; OnPropertyChanged(new PropertyChangedEventArgs("MoneyMovements")); }
         }
 
         public virtual EnabledActions4MoneyWindowEnum EnabledActions

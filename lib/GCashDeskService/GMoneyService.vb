@@ -68,4 +68,34 @@ Public Class GMoneyService
         End If
         Return New Torvozo.Services.ValidationView(True)
     End Function
+
+    ''' <summary>
+    ''' The movements of the shift, in the order they were made: the payments of its transactions
+    ''' that are no sale (a sale ends with its transaction operation), money put in when positive
+    ''' and taken out when negative, each shown with its label and the drawer's level after it.
+    ''' </summary>
+    Public Overrides Function GetMoneyMovements(login As LoginView, shift As ShiftView) As MoneyMovementView()
+        Dim rs As GBasic.GMDBResultSet = Nothing
+        If shift Is Nothing OrElse Not GGlobal.MyGSale.ExecuteQueryWithResult("SELECT TransactionCode, OperationDate, PaymentTypeCode, Amount, Label FROM SOperation WHERE SCashState_InternalRef=? AND OperationType=?" &
+                " AND TransactionCode NOT IN (SELECT TransactionCode FROM SOperation WHERE SCashState_InternalRef=? AND OperationType=?) ORDER BY TransactionCode", rs, 0,
+                shift.Id, CInt(GSale.GDeclaration.EOperation.EOpePayment), shift.Id, CInt(GSale.GDeclaration.EOperation.EOpeTransaction)) Then
+            Return Nothing
+        End If
+        Dim movements As New List(Of MoneyMovementView)()
+        Dim level As Double = 0
+        Do While Not rs.EOF
+            Dim amount As Double = CDbl(rs.rdoColumns("Amount").Value)
+            level += amount
+            Dim label As String = GBasic.GBString.ConvertFromSQL(rs.rdoColumns("Label").Value)
+            Dim movement As New MoneyMovementView(CStr(rs.rdoColumns("TransactionCode").Value), label & " " & GGlobal.MyGData.MainCurrency.FormatCurr(amount) & " = " & GGlobal.MyGData.MainCurrency.FormatCurr(level),
+                GBasic.GGBasic.FormatId(GGCashDeskService.MyInstance.CashDesk.CompanyCode, GGCashDeskService.MyInstance.CashDesk.Code), login.UserId,
+                CDate(rs.rdoColumns("OperationDate").Value), CDec(Math.Abs(amount)), If(amount < 0, MoneyMovementTypeEnum.OutPayment, MoneyMovementTypeEnum.InPayment))
+            movement.Comment = label
+            movement.MoneyMovementDetails = New MoneyMovementDetailView() {New MoneyMovementDetailView(GBasic.GGBasic.FormatId(login.CompanyId, GBasic.GBString.ConvertFromSQL(rs.rdoColumns("PaymentTypeCode").Value)), CDec(Math.Abs(amount)))}
+            movements.Add(movement)
+            rs.MoveNext()
+        Loop
+        rs.Close()
+        Return movements.ToArray()
+    End Function
 End Class

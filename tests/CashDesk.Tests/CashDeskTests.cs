@@ -369,6 +369,11 @@ namespace CashDesk.Tests
 
             Assert.Equal(70.0, Convert.ToDouble(CashDeskFixture.Scalar("GSale", "SELECT SUM(Amount) FROM SOperation WHERE SCashState_InternalRef=? AND OperationType=3 AND PaymentTypeCode='CDCA'", shift.Id)));
             Assert.Equal(2, Convert.ToInt32(CashDeskFixture.Scalar("GSale", "SELECT COUNT(DISTINCT TransactionCode) FROM SOperation WHERE SCashState_InternalRef=?", shift.Id)));
+            // The money window lists them, with the drawer's level after each.
+            MoneyMovementView[] movements = MoneyServiceManager.MyInstance.GetMoneyMovements(login, shift);
+            Assert.Equal(new[] { MoneyMovementTypeEnum.InPayment, MoneyMovementTypeEnum.OutPayment }, Array.ConvertAll(movements, m => m.Type));
+            Assert.Equal(30m, movements[1].Amount);
+            Assert.Matches(" = 70[.,]0", movements[1].StringRepresentation);
         }
 
         [Fact]
