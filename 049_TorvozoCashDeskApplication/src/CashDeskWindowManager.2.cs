@@ -735,6 +735,14 @@ namespace Torvozo.CashDeskApplication
 							_invoiceOnDemand = true;
 						}
 						break;
+					case ActionPadActionEnum.ReprintReceipt:
+						// The receipt of the transaction the end screen shows, as the invoices.
+						updateActionPad = false;
+						if (_lastTransaction != null)
+						{
+							IssuingManager.StartReceiptIssuing(_currentContext.Login, _currentContext.Shift, _lastTransaction);
+						}
+						break;
 					case ActionPadActionEnum.SwitchLoginModeSupervisor:
 						// The button toggles supervisor mode: it disconnects from cashier mode and
 						// connects as supervisor otherwise.

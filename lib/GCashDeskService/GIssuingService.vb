@@ -11,6 +11,7 @@ Public Class GIssuingService
 
     Private Enum LocalizationEnum As Integer
         NoPrinter
+        NoReceiptPrintingFormat
     End Enum
 
     Private Const _cLocalizationDomain As Integer = 11
@@ -109,8 +110,110 @@ Public Class GIssuingService
     End Function
 
     ''' <summary>
-    ''' While a request waits the issuing stays in the queue; then it is finished with the number of
-    ''' tickets printed, and the status of a request that failed as warning.
+    ''' The receipt of a written transaction: one request on the first printer, laid out by the
+    ''' receipt printing format that the company links to the printer's type (GUIData's receipt
+    ''' window), on the company's receipt support, its fields filled from the transaction's lines
+    ''' and payments in the shift (GSale) as GData's printing fields read them.
+    ''' </summary>
+    Public Overrides Function StartReceiptIssuing(login As LoginView, shift As ShiftView, transaction As TransactionView) As IssuingView
+        Dim issuing As New IssuingView()
+        issuing.Status = IssuingStatusEnum.Finish
+        Dim printers As GDevice.GPrinter() = Nothing
+        If GGlobal.MyGDevice.Init() Then
+            printers = GDevice.GPrinter.GetAllPrinters()
+        End If
+        If printers Is Nothing OrElse printers.Length = 0 Then
+            issuing.WarningMessage = FindMessage(LocalizationEnum.NoPrinter)
+            Return issuing
+        End If
+        Dim printer As GDevice.GPrinter = printers(0)
+        Dim company As GData.GCompany = GGCashDeskService.MyInstance.Company
+        Dim format As New GData.GPrintingFormat()
+        If Not company.FindReceiptPrintingFormat(printer.PrinterTypeCode, format) Then
+            issuing.WarningMessage = FindMessage(LocalizationEnum.NoReceiptPrintingFormat)
+            Return issuing
+        End If
+        Dim rs As GBasic.GMDBResultSet = Nothing
+        If shift Is Nothing OrElse Not GGlobal.MyGSale.ExecuteQueryWithResult("SELECT OperationType, Label, TicketLabel, Quantity, Amount, TaxRate, CurrencyAmount FROM SOperation WHERE SCashState_InternalRef=? AND TransactionCode=? ORDER BY InternalRef", rs, 0,
+                shift.Id, CInt(transaction.TransactionNumber)) Then
+            issuing.WarningMessage = GetExceptionString()
+            Return issuing
+        End If
+        Dim data As GData.GGData = GGlobal.MyGData
+        Dim state As GSale.GSCashState = GGlobal.MyGSale.SCashState
+        data.CompanyToEdit.Value = company.Code.Value
+        data.UserToEdit.Value = state.UserCode.Value
+        data.CashDeskToEdit.Value = state.CashDeskCode.Value
+        data.CashDeskModelToEdit.Value = state.CashDeskModelCode.Value
+        data.AccountingDateToEdit.Value = state.AccountingDate.Value
+        For Each list As GBasic.GCollectionString In New GBasic.GCollectionString() {data.PaymentTypesToEdit, data.PaymentAmountsToEdit, data.PaymentCurrencyAmountsToEdit, data.TicketWithTVAsToEdit, data.AmountWithTVAsToEdit, data.TicketWithoutTVAsToEdit, data.AmountWithoutTVAsToEdit}
+            list.Clear()
+        Next
+        data.QuantityWithTVAsToEdit.Clear()
+        data.QuantityWithoutTVAsToEdit.Clear()
+        data.PriceToEdit = 0
+        Do While Not rs.EOF
+            Dim label As String = GBasic.GBString.ConvertFromSQL(rs.rdoColumns("Label").Value)
+            Dim amount As Double = CDbl(rs.rdoColumns("Amount").Value)
+            Select Case CType(CInt(rs.rdoColumns("OperationType").Value), GSale.GDeclaration.EOperation)
+                Case GSale.GDeclaration.EOperation.EOpeSale
+                    Dim taxed As Boolean = CDbl(rs.rdoColumns("TaxRate").Value) <> 0
+                    Dim tickets As GBasic.GCollectionString = If(taxed, data.TicketWithTVAsToEdit, data.TicketWithoutTVAsToEdit)
+                    Dim quantities As GBasic.GCollectionInteger = If(taxed, data.QuantityWithTVAsToEdit, data.QuantityWithoutTVAsToEdit)
+                    Dim amounts As GBasic.GCollectionString = If(taxed, data.AmountWithTVAsToEdit, data.AmountWithoutTVAsToEdit)
+                    tickets.Add(label)
+                    quantities.Add(CInt(rs.rdoColumns("Quantity").Value))
+                    amounts.Add(data.MainCurrency.FormatCurr(amount))
+                Case GSale.GDeclaration.EOperation.EOpePayment
+                    data.PaymentTypesToEdit.Add(GBasic.GBString.ConvertFromSQL(rs.rdoColumns("TicketLabel").Value))
+                    data.PaymentAmountsToEdit.Add(data.MainCurrency.FormatCurr(amount))
+                    data.PaymentCurrencyAmountsToEdit.Add(CStr(rs.rdoColumns("CurrencyAmount").Value))
+                Case GSale.GDeclaration.EOperation.EOpeTransaction
+                    data.PriceToEdit = amount
+            End Select
+            rs.MoveNext()
+        Loop
+        rs.Close()
+        data.NumPaymentTypeToEdit = 1
+        data.NumPaymentAmountToEdit = 1
+        data.NumTicketWithTVAToEdit = 1
+        data.NumQuantityWithTVAToEdit = 1
+        data.NumAmountWithTVAToEdit = 1
+        data.NumTicketWithoutTVAToEdit = 1
+        data.NumQuantityWithoutTVAToEdit = 1
+        data.NumAmountWithoutTVAToEdit = 1
+
+        Dim request As New GDevice.GRequest()
+        request.RequestType = GDevice.GDeclaration.ERequestType.ERTPrint
+        request.Code.Value = CStr(GGlobal.MyGBasic.InternalRef())
+        request.CompanyCode.Value = company.Code.Value
+        request.CashDeskCode.Value = state.CashDeskCode.Value
+        request.CashDeskModelCode.Value = state.CashDeskModelCode.Value
+        request.UserCode.Value = state.UserCode.Value
+        request.LocalPrinterCode = printer.LocalPrinterCode
+        request.DistantPrinterCode = printer.DistantPrinterCode
+        request.PrintingFormatCode.Value = format.Code.Value
+        request.Support = New GBasic.GCodeAndCompany(company.ReceiptSupport_Code.Value, company.ReceiptSupport_CompanyCode.Value)
+        For Each paper As GDevice.GDevPaper In printer.Papers
+            If request.PaperSource = GDevice.GDeclaration.EPaperSource.EPSNone OrElse paper.PaperCode.Value = company.ReceiptSupport_Code.Value Then
+                request.PaperSource = paper.PaperSourceCode
+            End If
+        Next
+        request.Description = transaction.TransactionNumber
+        request.Quantity = 1
+        If Not format.PrepareToEdit(request) Then
+            issuing.WarningMessage = GetExceptionString()
+            Return issuing
+        End If
+        _requests(issuing.Id) = New List(Of GDevice.GRequest)() From {request}
+        issuing.Status = IssuingStatusEnum.IssuingInWaitingQueue
+        Return issuing
+    End Function
+
+    ''' <summary>
+    ''' While a request waits, or the print task has taken it without an outcome yet (a coder
+    ''' writes its cards in steps), the issuing stays in the queue; then it is finished with the
+    ''' number of tickets printed, and the status of a request that failed as warning.
     ''' </summary>
     Public Overrides Sub UpdateIssuing(login As LoginView, shift As ShiftView, transaction As TransactionView, issuing As IssuingView)
         Dim requests As List(Of GDevice.GRequest) = Nothing
@@ -118,7 +221,9 @@ Public Class GIssuingService
             Return
         End If
         For Each request As GDevice.GRequest In requests
-            If request.IsStillWaiting() Then
+            Dim served As New GDevice.GRequest()
+            If request.IsStillWaiting() OrElse (GGlobal.MyGDevice.FindRequestInProcess(request.CashDeskCode, request.Code, request.LocalPrinterCode, request.DistantPrinterCode, served) AndAlso
+                    Array.IndexOf(New GDevice.GDeclaration.ERequestStatus() {GDevice.GDeclaration.ERequestStatus.ERSNone, GDevice.GDeclaration.ERequestStatus.ERSWait, GDevice.GDeclaration.ERequestStatus.EWriting, GDevice.GDeclaration.ERequestStatus.Processing}, served.Status) >= 0) Then
                 issuing.Status = IssuingStatusEnum.IssuingInWaitingQueue
                 Return
             End If

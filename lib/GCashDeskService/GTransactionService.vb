@@ -32,6 +32,8 @@ Public Class GTransactionService
     End Class
 
     Private ReadOnly _transactions As New Dictionary(Of String, OpenTransaction)()
+    ' The transaction last written into the shift, whose end the sales screen shows.
+    Private _written As OpenTransaction
 
     Private Shared _myInstance As GTransactionService
     Public Shared ReadOnly Property MyInstance() As GTransactionService
@@ -51,6 +53,17 @@ Public Class GTransactionService
         Dim open As OpenTransaction = Nothing
         If transaction IsNot Nothing Then
             _transactions.TryGetValue(transaction.Id, open)
+        End If
+        Return open
+    End Function
+
+    ''' <summary>
+    ''' An open transaction, or the one last written: its lines and payments stay readable.
+    ''' </summary>
+    Private Function FindShown(transaction As TransactionView) As OpenTransaction
+        Dim open As OpenTransaction = Find(transaction)
+        If open Is Nothing AndAlso _written IsNot Nothing AndAlso transaction IsNot Nothing AndAlso transaction.Id = _written.View.Id Then
+            open = _written
         End If
         Return open
     End Function
@@ -127,7 +140,7 @@ Public Class GTransactionService
     End Function
 
     Public Overrides Function GetProductOperations(login As LoginView, shift As ShiftView, transaction As TransactionView) As ProductOperationView()
-        Dim open As OpenTransaction = Find(transaction)
+        Dim open As OpenTransaction = FindShown(transaction)
         If open Is Nothing Then
             Return Nothing
         End If
@@ -184,7 +197,7 @@ Public Class GTransactionService
     End Function
 
     Public Overrides Function GetPaymentOperations(login As LoginView, shift As ShiftView, transaction As TransactionView) As PaymentOperationView()
-        Dim open As OpenTransaction = Find(transaction)
+        Dim open As OpenTransaction = FindShown(transaction)
         If open Is Nothing Then
             Return Nothing
         End If
@@ -218,6 +231,7 @@ Public Class GTransactionService
         ' Written, the transaction is known by its code in the shift, as the services that read the
         ' shift after this one (036's order) take it.
         open.View.Id = open.View.TransactionNumber
+        _written = open
         Return New Torvozo.Services.ValidationView(True)
     End Function
 

@@ -376,6 +376,46 @@ namespace CashDesk.Tests
             Assert.Matches(" = 70[.,]0", movements[1].StringRepresentation);
         }
 
+        // The company's receipt layout for the virtual printer, as GUIData's receipt window links it:
+        // the line, its quantity, each payment and the total.
+        [Fact]
+        public void AClosedSalesReceiptIsQueuedOnTheIssuingPrinter()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            TransactionView transaction = Sell(login, shift);
+            Assert.True(TransactionServiceManager.MyInstance.CloseTransaction(login, shift, transaction).Value);
+            CashDeskFixture.Exec("GData", "INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code) VALUES ('1', 'CDRCP', 'Receipt', 80, 100, ?)", (int)GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter);
+            GData.GDeclaration.EInfoCode[] fields = { GData.GDeclaration.EInfoCode.EICTicketWithoutTVA, GData.GDeclaration.EInfoCode.EICQuantityWithoutTVA,
+                GData.GDeclaration.EInfoCode.EICPaymentType, GData.GDeclaration.EInfoCode.EICPaymentType, GData.GDeclaration.EInfoCode.EICPaymentType, GData.GDeclaration.EInfoCode.EICAmount };
+            for (int i = 0; i < fields.Length; i++)
+                CashDeskFixture.Exec("GData", "INSERT INTO TextField (CompanyCode, InternalRef, Label, XPos, YPos, XDim, YDim, FrameWidth, FrameHeight, InfoCode, PrintingFormat_Code) VALUES ('1', ?, ?, 2, ?, 3, 3, 0, 0, ?, 'CDRCP')", 990001 + i, fields[i].ToString(), 10 * i, (int)fields[i]);
+            CashDeskFixture.Exec("GData", "INSERT INTO Receipt (Company_Code, PrintingFormat_CompanyCode, PrintingFormat_Code) VALUES ('1', '1', 'CDRCP')");
+            try
+            {
+                IssuingView receipt = IssuingServiceManager.MyInstance.StartReceiptIssuing(login, shift, transaction);
+
+                Assert.Equal(IssuingStatusEnum.IssuingInWaitingQueue, receipt.Status);
+                var printed = new System.Collections.Generic.List<string>();
+                foreach (string file in Directory.GetFiles(Path.Combine(F.Root, "PRINT", "WAIT")))
+                {
+                    string path = file;
+                    var request = new GDevice.GRequest();
+                    if (new GDevice.GDevGlobal().GDev.FindRequest(ref path, ref request) && request.PrintingFormatCode.Value == "CDRCP")
+                        foreach (GDevice.GRField field in request.RFields)
+                            printed.Add(field.Info);
+                }
+                Assert.Equal(new[] { "Day pass", "2", "Card", "Cash", "Cash" }, printed.GetRange(0, 5));
+                Assert.Matches("^60[.,]0", Assert.Single(printed.GetRange(5, printed.Count - 5)));
+            }
+            finally
+            {
+                CashDeskFixture.Exec("GData", "DELETE FROM Receipt WHERE PrintingFormat_Code='CDRCP'");
+                CashDeskFixture.Exec("GData", "DELETE FROM TextField WHERE PrintingFormat_Code='CDRCP'");
+                CashDeskFixture.Exec("GData", "DELETE FROM PrintingFormat WHERE Code='CDRCP'");
+            }
+        }
+
         [Fact]
         public void TheShiftShowsItsTurnoverAndHistory()
         {
