@@ -4,15 +4,31 @@ Option Strict On
 ''' <summary>
 ''' Key cards at the cash desk: they are read on the readers of GDevice that read permissions
 ''' (a printer's key-card reader, through its driver), and the permissions on a card are those the
-''' current access control finds for it, shown under one application, the access control's.
+''' current access control finds for it, shown under one application, the access control's. A card
+''' is recycled on its reader's coder; the access control blocks and unblocks it and cancels its
+''' permissions.
 ''' </summary>
 Public Class GDataCarrierService
     Inherits DataCarrierService
 
+    Private Enum LocalizationEnum As Integer
+        Recycle
+        Block
+        Unblock
+        Cancel
+    End Enum
+
+    Private Const _cLocalizationDomain As Integer = 15
+
+    Private Shared Function FindMessage(localizationNumber As LocalizationEnum) As String
+        Return GGlobal.MyGMessage.FindMessage(_cLocalizationDomain, CInt(localizationNumber))
+    End Function
+
     Private Const _cReadingMediumId As String = "Reader"
 
-    ' The cards read, by their id.
+    ' The cards read, by their id, and the reader each was read on.
     Private ReadOnly _dataCarriers As New Dictionary(Of String, GKDLibCS.RFDataCarrier)()
+    Private ReadOnly _readers As New Dictionary(Of String, Integer)()
 
     Private Shared _myInstance As GDataCarrierService
     Public Shared ReadOnly Property MyInstance() As GDataCarrierService
@@ -71,6 +87,7 @@ Public Class GDataCarrierService
         End If
         Dim id As String = data.RFDataCarrier.Descriptor.ToStringWithLuhnNumber()
         _dataCarriers(id) = data.RFDataCarrier
+        _readers(id) = reader.ReaderCode
         Return New ReadDataCarrierExView(New DataCarrierView(id, id))
     End Function
 
@@ -102,5 +119,117 @@ Public Class GDataCarrierService
             permissions.Add(New DataCarrierPermissionView(permission.Id, permission.Label))
         Next
         Return permissions.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' The cards are recycled on the readers they are read on.
+    ''' </summary>
+    Public Overrides Function GetRecyclingMedia(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As Torvozo.Services.ListAttributeTypeView
+        Return GetReadingMedia(login, shift, transaction, productOperation)
+    End Function
+
+    ''' <summary>
+    ''' The card on the reader chosen is recycled by the coder of the reader's printer: the access
+    ''' control recycles it, then its layers are deleted. The answer names the cards recycled.
+    ''' </summary>
+    Public Overrides Function RecycleDataCarriers(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView, medium As Torvozo.Services.AttributeView) As Torvozo.Services.ValidationView
+        Dim item As Torvozo.Services.ListItemView = Nothing
+        If medium IsNot Nothing Then
+            item = TryCast(medium.Value, Torvozo.Services.ListItemView)
+        End If
+        Return Recycle(login.CompanyId, If(item Is Nothing, 0, CInt(item.Id)))
+    End Function
+
+    Private Shared Function Recycle(companyCode As String, readerCode As Integer) As Torvozo.Services.ValidationView
+        Dim reader As GDevice.GReader = Nothing
+        If GGlobal.MyGDevice.Init() Then
+            reader = GDevice.GReader.GetReader(readerCode)
+        End If
+        If reader Is Nothing Then
+            Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+        End If
+        Dim driver As New GDrvPReader.GGDrvPReader()
+        If Not driver.Init(reader) Then
+            Return New Torvozo.Services.ValidationView(False, reader.ReaderName)
+        End If
+        Try
+            Dim request As GDevice.GRequest = driver.Recycle(companyCode, GDevice.GDeclaration.EPaperSource.RFReader)
+            If request.Status <> GDevice.GDeclaration.ERequestStatus.ERSSuccess Then
+                Return New Torvozo.Services.ValidationView(False, request.StatusText)
+            End If
+            Return New Torvozo.Services.ValidationView(True, String.Join(", ", request.RRecycledKeycards.ToArray()))
+        Finally
+            driver.Dispose()
+        End Try
+    End Function
+
+    Private Shared Function ToValidationView(validation As GSDControl.ValidationView) As Torvozo.Services.ValidationView
+        Return New Torvozo.Services.ValidationView(validation.Value, validation.ErrorMessage)
+    End Function
+
+    ''' <summary>
+    ''' A card read here can be recycled.
+    ''' </summary>
+    Public Overrides Function GetDataCarrierActions(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView, dataCarrier As DataCarrierView) As DataCarrierActionView()
+        If Not _readers.ContainsKey(dataCarrier.Id) Then
+            Return Nothing
+        End If
+        Return New DataCarrierActionView() {New DataCarrierActionView(LocalizationEnum.Recycle.ToString(), FindMessage(LocalizationEnum.Recycle), DataCarrierActionTypeEnum.NoOperation)}
+    End Function
+
+    Public Overrides Function PerformDataCarrierAction(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView, dataCarrier As DataCarrierView, action As DataCarrierActionView, attributes As Torvozo.Services.AttributeView()) As Torvozo.Services.ValidationView
+        Dim readerCode As Integer
+        If action.Id <> LocalizationEnum.Recycle.ToString() OrElse Not _readers.TryGetValue(dataCarrier.Id, readerCode) Then
+            Return Nothing
+        End If
+        Return Recycle(login.CompanyId, readerCode)
+    End Function
+
+    ''' <summary>
+    ''' The access control blocks the card until the season's end, or unblocks a blocked one.
+    ''' </summary>
+    Public Overrides Function GetApplicationActions(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView, dataCarrier As DataCarrierView, application As DataCarrierApplicationView) As DataCarrierActionView()
+        Dim card As GKDLibCS.RFDataCarrier = Nothing
+        If Not _dataCarriers.TryGetValue(dataCarrier.Id, card) OrElse GSDControl.GAccessControl.CurrentAccessControl Is Nothing Then
+            Return Nothing
+        End If
+        Dim action As LocalizationEnum = LocalizationEnum.Block
+        If GSDControl.GAccessControl.CurrentAccessControl.IsDataCarrierBlocked(login.CompanyId, New GSDControl.DataCarrierIdView(card.Descriptor)) = GSDControl.DataCarrierStatusEnum.Blocked Then
+            action = LocalizationEnum.Unblock
+        End If
+        Return New DataCarrierActionView() {New DataCarrierActionView(action.ToString(), FindMessage(action), DataCarrierActionTypeEnum.NoOperation)}
+    End Function
+
+    Public Overrides Function PerformApplicationAction(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView, dataCarrier As DataCarrierView, application As DataCarrierApplicationView, action As DataCarrierActionView, attributes As Torvozo.Services.AttributeView()) As Torvozo.Services.ValidationView
+        Dim card As GKDLibCS.RFDataCarrier = Nothing
+        If Not _dataCarriers.TryGetValue(dataCarrier.Id, card) OrElse GSDControl.GAccessControl.CurrentAccessControl Is Nothing Then
+            Return Nothing
+        End If
+        Dim id As New GSDControl.DataCarrierIdView(card.Descriptor)
+        Select Case action.Id
+            Case LocalizationEnum.Block.ToString()
+                Return ToValidationView(GSDControl.GAccessControl.CurrentAccessControl.BlockDataCarrier(login.CompanyId, id, Date.Today, GGlobal.MyGData.GDConfig.EndDate.Value, action.StringRepresentation))
+            Case LocalizationEnum.Unblock.ToString()
+                Return ToValidationView(GSDControl.GAccessControl.CurrentAccessControl.UnblockDataCarrier(login.CompanyId, id))
+        End Select
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' A permission on the card is cancelled at the access control from today.
+    ''' </summary>
+    Public Overrides Function GetPermissionActions(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView, dataCarrier As DataCarrierView, application As DataCarrierApplicationView, permission As DataCarrierPermissionView) As DataCarrierActionView()
+        If Not _dataCarriers.ContainsKey(dataCarrier.Id) Then
+            Return Nothing
+        End If
+        Return New DataCarrierActionView() {New DataCarrierActionView(LocalizationEnum.Cancel.ToString(), FindMessage(LocalizationEnum.Cancel), DataCarrierActionTypeEnum.NoOperation)}
+    End Function
+
+    Public Overrides Function PerformPermissionAction(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView, dataCarrier As DataCarrierView, application As DataCarrierApplicationView, permission As DataCarrierPermissionView, action As DataCarrierActionView, attributes As Torvozo.Services.AttributeView()) As Torvozo.Services.ValidationView
+        Dim card As GKDLibCS.RFDataCarrier = Nothing
+        If action.Id <> LocalizationEnum.Cancel.ToString() OrElse Not _dataCarriers.TryGetValue(dataCarrier.Id, card) OrElse GSDControl.GAccessControl.CurrentAccessControl Is Nothing Then
+            Return Nothing
+        End If
+        Return ToValidationView(GSDControl.GAccessControl.CurrentAccessControl.CancelPermissionById(login.CompanyId, New GSDControl.DataCarrierIdView(card.Descriptor), permission.Id, Date.Today))
     End Function
 End Class

@@ -95,6 +95,16 @@ Public Class GIssuingService
                 request.StopValidityDate.Value = productOperation.ValidityEndDate
             End If
             request.IsDeposit = productOperation.Deposit
+            ' The ticket of the request as a coder writes it onto a key card (the access control's
+            ' permission).
+            Dim ticketCode As New GDevice.GRTicketCode()
+            ticketCode.TicketCode = request.TicketCode.Value
+            ticketCode.Price = CDbl(productOperation.UnitPrice)
+            ticketCode.StartValidity = productOperation.ValidityStartDate
+            If Not productOperation.NoValidityEndDate Then
+                ticketCode.EndValidity = productOperation.ValidityEndDate
+            End If
+            request.RTicketsCodes.Add(ticketCode)
             request.Quantity = 1
             request.BatchNumOrder = numOrder
             request.BatchQuantity = productOperation.Quantity

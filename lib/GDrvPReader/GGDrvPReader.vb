@@ -59,6 +59,21 @@ Public Class GGDrvPReader
         Return Data
     End Function
 
+    ''' <summary>
+    ''' Recycles the card at PaperSource through the printer's driver, when it recycles key cards
+    ''' (IPrinterRecycle); the request tells the status and lists the cards recycled.
+    ''' </summary>
+    Public Function Recycle(ByVal CompanyCode As String, ByVal PaperSource As EPaperSource) As GRequest
+        Dim Request As GRequest = NewRequest(CompanyCode, PaperSource)
+        If TypeOf mPrinterDriver Is IPrinterRecycle Then
+            CType(mPrinterDriver, IPrinterRecycle).Recycle(Request)
+        Else
+            Request.Status = ERequestStatus.GDevStateWrongParameter
+        End If
+        Request.StatusText = ErrorText(Request)
+        Return Request
+    End Function
+
     Public Sub EndReadPermission(ByVal PaperSource As EPaperSource) Implements GSDControl.IReaderPermission.EndReadPermission
         EjectCard(PaperSource)
         Dispose()

@@ -495,6 +495,14 @@ namespace CashDesk.Tests
         // The access control of the card desk: it holds one day pass for card 12-34567.
         class CardAccessControl : GSDControl.GAccessControl
         {
+            public string Cancelled;
+
+            public override GSDControl.ValidationView CancelPermissionById(string CompanyCode, GSDControl.DataCarrierIdView DataCarrier, string PermissionId, DateTime EndDate)
+            {
+                Cancelled = DataCarrier + " " + PermissionId;
+                return new GSDControl.ValidationView(true);
+            }
+
             public override GSDControl.PermissionResponseView GetKeycardPermissions(string CompanyCode, GKDLibCS.RFDataCarrier DataCarrier)
             {
                 var response = new GSDControl.PermissionResponseView { RequestStatus = new GSDControl.ValidationView(true), Permissions = new GSDControl.GPermissionCollection() };
@@ -525,6 +533,57 @@ namespace CashDesk.Tests
                 Assert.Equal("Day pass", permission.StringRepresentation);
                 // A medium that is no reader of the cash desk reads nothing.
                 Assert.False(DataCarrierServiceManager.MyInstance.ReadDataCarrier(login, shift, transaction, null, new AttributeView(string.Empty, string.Empty, media.Id, new ListItemView("9", "None"), 0)).Success);
+            }
+            finally
+            {
+                GSDControl.GAccessControl.CurrentAccessControl = accessControl;
+            }
+        }
+
+        static GKDLibCS.RFDataCarrier ReadCard(Action<GKDLibCS.BLLKDLib, GKDLibCS.RFDataCarrier> write)
+        {
+            using (var coder = new GKDLibCS.BLLKDLib(GKDLibCS.KDLibPort.COM1, 19200))
+            {
+                coder.Connect();
+                GKDLibCS.RFDataCarrier card = coder.ReadDataCarrier(GKDLibCS.BLLDevice.MakeReadingUnit(false));
+                if (write != null) write(coder, card);
+                return card;
+            }
+        }
+
+        // A card written on the card desk's coder: its permission is cancelled at the access
+        // control, then the card is recycled on the coder, which deletes its layers.
+        [Fact]
+        public void AKeyCardWrittenOnTheCoderIsRecycledThere()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            TransactionView transaction = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
+            GSDControl.GAccessControl accessControl = GSDControl.GAccessControl.CurrentAccessControl;
+            var cards = new CardAccessControl();
+            GSDControl.GAccessControl.CurrentAccessControl = cards;
+            try
+            {
+                ReadCard((coder, card) =>
+                {
+                    card.Layers.Add(new GKDLibCS.RFLayer { ApplicationNumber = 30, CompanyNumber = 1, Data = new byte[] { 7 } });
+                    coder.UpdateDataCarrier(card);
+                });
+                ListAttributeTypeView media = DataCarrierServiceManager.MyInstance.GetRecyclingMedia(login, shift, transaction, null);
+                var medium = new AttributeView(string.Empty, string.Empty, media.Id, Assert.Single(media.List), 0);
+                DataCarrierView read = DataCarrierServiceManager.MyInstance.ReadDataCarrier(login, shift, transaction, null, medium).DataCarrier;
+                DataCarrierApplicationView application = DataCarrierServiceManager.MyInstance.GetApplications(login, shift, transaction, null, read)[0];
+                DataCarrierPermissionView permission = DataCarrierServiceManager.MyInstance.GetPermissions(login, shift, transaction, null, read, application)[0];
+                DataCarrierActionView cancel = Assert.Single(DataCarrierServiceManager.MyInstance.GetPermissionActions(login, shift, transaction, null, read, application, permission));
+                Assert.True(DataCarrierServiceManager.MyInstance.PerformPermissionAction(login, shift, transaction, null, read, application, permission, cancel, null).Value);
+                Assert.Equal("12-34567 7-1-0", cards.Cancelled);
+                Assert.NotEmpty(ReadCard(null).Layers);
+
+                ValidationView recycled = DataCarrierServiceManager.MyInstance.RecycleDataCarriers(login, shift, transaction, null, medium);
+
+                Assert.True(recycled.Value, recycled.Message);
+                Assert.Equal("12-34567", recycled.Message);
+                Assert.Empty(ReadCard(null).Layers);
             }
             finally
             {
