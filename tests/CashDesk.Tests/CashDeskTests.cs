@@ -591,6 +591,33 @@ namespace CashDesk.Tests
             }
         }
 
+        // No service pack of the shared folder is newer than the installation, then one is: it is
+        // installed, and the installation takes its version.
+        [Fact]
+        public void AServicePackSharedWithTheCashDesksIsTheSoftwareUpdate()
+        {
+            string version = SelraLia.GG7.GetAppInstallVersion();
+            string pack = Path.Combine(SelraLia.GG7.GetServicePackFolder(), "99.0.0.0");
+            Assert.False(ApplicationServiceManager.MyInstance.IsApplicationSoftwareUpdateAvailable().Value);
+            Directory.CreateDirectory(Path.Combine(pack, "Ini"));
+            File.WriteAllText(Path.Combine(pack, "Ini", "ServicePack.txt"), "99");
+            try
+            {
+                Assert.True(ApplicationServiceManager.MyInstance.IsApplicationSoftwareUpdateAvailable().Value);
+
+                Assert.True(ApplicationServiceManager.MyInstance.UpdateApplicationSoftware().Value);
+
+                Assert.Equal("99", File.ReadAllText(Path.Combine(F.Root, "Ini", "ServicePack.txt")));
+                Assert.Equal("99.0.0.0", SelraLia.GG7.GetAppInstallVersion());
+                Assert.False(ApplicationServiceManager.MyInstance.IsApplicationSoftwareUpdateAvailable().Value);
+            }
+            finally
+            {
+                Directory.Delete(pack, true);
+                new GBasic.GConfig(Path.Combine(F.Root, "Ini", "GBasic.ini")).WriteString("IXNOREL", "VERSION", version);
+            }
+        }
+
         // A secondary window closes with the dialog result its manager sets (the payments pad's
         // Finish sets it).
         [Fact]
