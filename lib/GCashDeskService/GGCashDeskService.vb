@@ -108,6 +108,8 @@ Public NotInheritable Class GGCashDeskService
         ReceiptConfigurationServiceManager.MyInstance.RegisteredServices.Add(GReceiptConfigurationService.MyInstance)
         Torvozo.Services.ActionPadServiceManager.MyInstance.RegisteredServices.Add(GActionPadService.MyInstance)
         CurrencyServiceManager.MyInstance.RegisteredServices.Add(GCurrencyService.MyInstance)
+        TraceServiceManager.MyInstance.RegisteredServices.Add(GTraceService.MyInstance)
+        GTraceService.MyInstance.Apply()
         ' 036 prices the DTA products first, when the access control is the DTA sales channel (for
         ' the other products it gives no answer and the services above go on), and books the order
         ' of a transaction once the services above have written it into the shift.

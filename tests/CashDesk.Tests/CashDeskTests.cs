@@ -60,7 +60,7 @@ namespace CashDesk.Tests
 
             CleanUp();
             MailServer = SmtpServer.Program.Listen(0, Path.Combine(Root, "Mail"));
-            _companyMail = Row("GData", "SELECT Mail, MailServerName, MailServerPort FROM Company WHERE Code='1'");
+            _companyMail = Row("GData", "SELECT Mail, MailServerName, MailServerPort, MailServerLogin, MailServerPwd, MailSSL FROM Company WHERE Code='1'");
             Exec("GData", "UPDATE Company SET Mail='desk@example.org', MailServerName='127.0.0.1', MailServerPort=? WHERE Code='1'", ((System.Net.IPEndPoint)MailServer.LocalEndpoint).Port);
             // The main currency is company 1's euro (978); the tests' cash payment CDCA is the Config row's.
             _config = Row("GData", "SELECT CashPayment_Code, StartDate, EndDate FROM Config");
@@ -107,7 +107,7 @@ namespace CashDesk.Tests
             Terminal.Stop();
             Coder.Kill();
             MailServer.Stop();
-            Exec("GData", "UPDATE Company SET Mail=?, MailServerName=?, MailServerPort=? WHERE Code='1'", _companyMail);
+            Exec("GData", "UPDATE Company SET Mail=?, MailServerName=?, MailServerPort=?, MailServerLogin=?, MailServerPwd=?, MailSSL=? WHERE Code='1'", _companyMail);
             Exec("GData", "UPDATE Config SET CashPayment_Code=?, StartDate=?, EndDate=?", _config);
             Directory.Delete(Root, true);
         }
@@ -615,6 +615,47 @@ namespace CashDesk.Tests
             {
                 Directory.Delete(pack, true);
                 new GBasic.GConfig(Path.Combine(F.Root, "Ini", "GBasic.ini")).WriteString("IXNOREL", "VERSION", version);
+            }
+        }
+
+        // The trace level chosen is GTrace.ini's; the trace window mails the trace to the feedback
+        // address (its message boxes answered as they come).
+        [Fact]
+        public void TheTraceLevelGoesIntoGTraceAndTheTraceIsMailed()
+        {
+            LoginView login;
+            NewShift(out login);
+            EMailConfigurationView mail = EMailServiceManager.MyInstance.GetEMailConfiguration();
+            mail.FeedbackEMailAddress = "support@example.org";
+            Assert.True(EMailServiceManager.MyInstance.SetEMailConfiguration(mail).Value);
+            TraceConfigurationView configuration = TraceServiceManager.MyInstance.GetTraceConfiguration();
+            System.Diagnostics.TraceLevel level = configuration.TraceLevel;
+            configuration.TraceLevel = System.Diagnostics.TraceLevel.Error;
+            var boxes = new System.Windows.Forms.Timer { Interval = 100 };
+            boxes.Tick += (sender, e) => { foreach (System.Windows.Forms.Form box in new System.Collections.ArrayList(System.Windows.Forms.Application.OpenForms)) box.Close(); };
+            try
+            {
+                Assert.True(TraceServiceManager.MyInstance.SetTraceConfiguration(configuration).Value);
+                Assert.Contains("CashDeskServices=Error", File.ReadAllLines(Path.Combine(F.Root, "Ini", "GTrace.ini")));
+                Assert.Equal(System.Diagnostics.TraceLevel.Error, TraceServiceManager.MyInstance.GetTraceConfiguration().TraceLevel);
+                Torvozo.Helpers.TraceHelper.Write("The test's trace", System.Diagnostics.TraceLevel.Error);
+                Assert.Contains("The test's trace", System.Text.Encoding.UTF8.GetString(TraceServiceManager.MyInstance.GetTraceFileInBytes(login)));
+
+                using (var window = new Torvozo.CashDeskApplication.TraceWindowManager(login))
+                {
+                    boxes.Start();
+                    window.SendTraceByMail();
+                }
+
+                string sent = Assert.Single(Directory.GetFiles(Path.Combine(F.Root, "Mail")), f => File.ReadAllText(f).Contains("support@example.org"));
+                Assert.Contains("TraceFile.log.gz", File.ReadAllText(sent));
+                File.Delete(sent);
+            }
+            finally
+            {
+                boxes.Dispose();
+                configuration.TraceLevel = level;
+                TraceServiceManager.MyInstance.SetTraceConfiguration(configuration);
             }
         }
 
