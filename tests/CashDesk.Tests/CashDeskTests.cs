@@ -659,6 +659,37 @@ namespace CashDesk.Tests
             }
         }
 
+        // A configuration without a shipper address is refused; one with it is saved: the server
+        // account as the company's, the feedback address as the cash desk's.
+        [Fact]
+        public void TheEMailConfigurationIsSavedForTheCompanyAndTheCashDesk()
+        {
+            LoginView login;
+            NewShift(out login);
+            object[] account = { CashDeskFixture.Scalar("GData", "SELECT MailServerLogin FROM Company WHERE Code='1'"), CashDeskFixture.Scalar("GData", "SELECT MailServerPwd FROM Company WHERE Code='1'") };
+            EMailConfigurationView configuration = EMailServiceManager.MyInstance.GetEMailConfiguration();
+            string shipper = configuration.ShipperAddress;
+            configuration.ShipperAddress = "desk";
+            Assert.Equal(EMailConfigurationValidationValueEnum.MissingEMailAddressShipper, EMailServiceManager.MyInstance.ValidateEMailConfiguration(configuration).Value);
+            Assert.False(EMailServiceManager.MyInstance.SetEMailConfiguration(configuration).Value);
+
+            configuration.ShipperAddress = shipper;
+            configuration.Login = "desk";
+            configuration.Password = "secret";
+            configuration.FeedbackEMailAddress = "hotline@example.org";
+            try
+            {
+                Assert.True(EMailServiceManager.MyInstance.SetEMailConfiguration(configuration).Value);
+
+                Assert.Equal("desk", CashDeskFixture.Scalar("GData", "SELECT MailServerLogin FROM Company WHERE Code='1'"));
+                Assert.Equal("hotline@example.org", EMailServiceManager.MyInstance.GetEMailConfiguration().FeedbackEMailAddress);
+            }
+            finally
+            {
+                CashDeskFixture.Exec("GData", "UPDATE Company SET MailServerLogin=?, MailServerPwd=? WHERE Code='1'", account);
+            }
+        }
+
         // A secondary window closes with the dialog result its manager sets (the payments pad's
         // Finish sets it).
         [Fact]
