@@ -60,7 +60,7 @@ namespace CashDesk.Tests
 
             CleanUp();
             MailServer = SmtpServer.Program.Listen(0, Path.Combine(Root, "Mail"));
-            _companyMail = Row("GData", "SELECT Mail, MailServerName, MailServerPort FROM Company WHERE Code='1'");
+            _companyMail = Row("GData", "SELECT Mail, MailServerName, MailServerPort, MailServerLogin, MailServerPwd, MailSSL FROM Company WHERE Code='1'");
             Exec("GData", "UPDATE Company SET Mail='desk@example.org', MailServerName='127.0.0.1', MailServerPort=? WHERE Code='1'", ((System.Net.IPEndPoint)MailServer.LocalEndpoint).Port);
             // The main currency is company 1's euro (978); the tests' cash payment CDCA is the Config row's.
             _config = Row("GData", "SELECT CashPayment_Code, StartDate, EndDate FROM Config");
@@ -107,7 +107,7 @@ namespace CashDesk.Tests
             Terminal.Stop();
             Coder.Kill();
             MailServer.Stop();
-            Exec("GData", "UPDATE Company SET Mail=?, MailServerName=?, MailServerPort=? WHERE Code='1'", _companyMail);
+            Exec("GData", "UPDATE Company SET Mail=?, MailServerName=?, MailServerPort=?, MailServerLogin=?, MailServerPwd=?, MailSSL=? WHERE Code='1'", _companyMail);
             Exec("GData", "UPDATE Config SET CashPayment_Code=?, StartDate=?, EndDate=?", _config);
             Directory.Delete(Root, true);
         }
@@ -369,6 +369,51 @@ namespace CashDesk.Tests
 
             Assert.Equal(70.0, Convert.ToDouble(CashDeskFixture.Scalar("GSale", "SELECT SUM(Amount) FROM SOperation WHERE SCashState_InternalRef=? AND OperationType=3 AND PaymentTypeCode='CDCA'", shift.Id)));
             Assert.Equal(2, Convert.ToInt32(CashDeskFixture.Scalar("GSale", "SELECT COUNT(DISTINCT TransactionCode) FROM SOperation WHERE SCashState_InternalRef=?", shift.Id)));
+            // The money window lists them, with the drawer's level after each.
+            MoneyMovementView[] movements = MoneyServiceManager.MyInstance.GetMoneyMovements(login, shift);
+            Assert.Equal(new[] { MoneyMovementTypeEnum.InPayment, MoneyMovementTypeEnum.OutPayment }, Array.ConvertAll(movements, m => m.Type));
+            Assert.Equal(30m, movements[1].Amount);
+            Assert.Matches(" = 70[.,]0", movements[1].StringRepresentation);
+        }
+
+        // The company's receipt layout for the virtual printer, as GUIData's receipt window links it:
+        // the line, its quantity, each payment and the total.
+        [Fact]
+        public void AClosedSalesReceiptIsQueuedOnTheIssuingPrinter()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            TransactionView transaction = Sell(login, shift);
+            Assert.True(TransactionServiceManager.MyInstance.CloseTransaction(login, shift, transaction).Value);
+            CashDeskFixture.Exec("GData", "INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code) VALUES ('1', 'CDRCP', 'Receipt', 80, 100, ?)", (int)GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter);
+            GData.GDeclaration.EInfoCode[] fields = { GData.GDeclaration.EInfoCode.EICTicketWithoutTVA, GData.GDeclaration.EInfoCode.EICQuantityWithoutTVA,
+                GData.GDeclaration.EInfoCode.EICPaymentType, GData.GDeclaration.EInfoCode.EICPaymentType, GData.GDeclaration.EInfoCode.EICPaymentType, GData.GDeclaration.EInfoCode.EICAmount };
+            for (int i = 0; i < fields.Length; i++)
+                CashDeskFixture.Exec("GData", "INSERT INTO TextField (CompanyCode, InternalRef, Label, XPos, YPos, XDim, YDim, FrameWidth, FrameHeight, InfoCode, PrintingFormat_Code) VALUES ('1', ?, ?, 2, ?, 3, 3, 0, 0, ?, 'CDRCP')", 990001 + i, fields[i].ToString(), 10 * i, (int)fields[i]);
+            CashDeskFixture.Exec("GData", "INSERT INTO Receipt (Company_Code, PrintingFormat_CompanyCode, PrintingFormat_Code) VALUES ('1', '1', 'CDRCP')");
+            try
+            {
+                IssuingView receipt = IssuingServiceManager.MyInstance.StartReceiptIssuing(login, shift, transaction);
+
+                Assert.Equal(IssuingStatusEnum.IssuingInWaitingQueue, receipt.Status);
+                var printed = new System.Collections.Generic.List<string>();
+                foreach (string file in Directory.GetFiles(Path.Combine(F.Root, "PRINT", "WAIT")))
+                {
+                    string path = file;
+                    var request = new GDevice.GRequest();
+                    if (new GDevice.GDevGlobal().GDev.FindRequest(ref path, ref request) && request.PrintingFormatCode.Value == "CDRCP")
+                        foreach (GDevice.GRField field in request.RFields)
+                            printed.Add(field.Info);
+                }
+                Assert.Equal(new[] { "Day pass", "2", "Card", "Cash", "Cash" }, printed.GetRange(0, 5));
+                Assert.Matches("^60[.,]0", Assert.Single(printed.GetRange(5, printed.Count - 5)));
+            }
+            finally
+            {
+                CashDeskFixture.Exec("GData", "DELETE FROM Receipt WHERE PrintingFormat_Code='CDRCP'");
+                CashDeskFixture.Exec("GData", "DELETE FROM TextField WHERE PrintingFormat_Code='CDRCP'");
+                CashDeskFixture.Exec("GData", "DELETE FROM PrintingFormat WHERE Code='CDRCP'");
+            }
         }
 
         [Fact]
@@ -450,6 +495,14 @@ namespace CashDesk.Tests
         // The access control of the card desk: it holds one day pass for card 12-34567.
         class CardAccessControl : GSDControl.GAccessControl
         {
+            public string Cancelled;
+
+            public override GSDControl.ValidationView CancelPermissionById(string CompanyCode, GSDControl.DataCarrierIdView DataCarrier, string PermissionId, DateTime EndDate)
+            {
+                Cancelled = DataCarrier + " " + PermissionId;
+                return new GSDControl.ValidationView(true);
+            }
+
             public override GSDControl.PermissionResponseView GetKeycardPermissions(string CompanyCode, GKDLibCS.RFDataCarrier DataCarrier)
             {
                 var response = new GSDControl.PermissionResponseView { RequestStatus = new GSDControl.ValidationView(true), Permissions = new GSDControl.GPermissionCollection() };
@@ -484,6 +537,175 @@ namespace CashDesk.Tests
             finally
             {
                 GSDControl.GAccessControl.CurrentAccessControl = accessControl;
+            }
+        }
+
+        static GKDLibCS.RFDataCarrier ReadCard(Action<GKDLibCS.BLLKDLib, GKDLibCS.RFDataCarrier> write)
+        {
+            using (var coder = new GKDLibCS.BLLKDLib(GKDLibCS.KDLibPort.COM1, 19200))
+            {
+                coder.Connect();
+                GKDLibCS.RFDataCarrier card = coder.ReadDataCarrier(GKDLibCS.BLLDevice.MakeReadingUnit(false));
+                if (write != null) write(coder, card);
+                return card;
+            }
+        }
+
+        // A card written on the card desk's coder: its permission is cancelled at the access
+        // control, then the card is recycled on the coder, which deletes its layers.
+        [Fact]
+        public void AKeyCardWrittenOnTheCoderIsRecycledThere()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            TransactionView transaction = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
+            GSDControl.GAccessControl accessControl = GSDControl.GAccessControl.CurrentAccessControl;
+            var cards = new CardAccessControl();
+            GSDControl.GAccessControl.CurrentAccessControl = cards;
+            try
+            {
+                ReadCard((coder, card) =>
+                {
+                    card.Layers.Add(new GKDLibCS.RFLayer { ApplicationNumber = 30, CompanyNumber = 1, Data = new byte[] { 7 } });
+                    coder.UpdateDataCarrier(card);
+                });
+                ListAttributeTypeView media = DataCarrierServiceManager.MyInstance.GetRecyclingMedia(login, shift, transaction, null);
+                var medium = new AttributeView(string.Empty, string.Empty, media.Id, Assert.Single(media.List), 0);
+                DataCarrierView read = DataCarrierServiceManager.MyInstance.ReadDataCarrier(login, shift, transaction, null, medium).DataCarrier;
+                DataCarrierApplicationView application = DataCarrierServiceManager.MyInstance.GetApplications(login, shift, transaction, null, read)[0];
+                DataCarrierPermissionView permission = DataCarrierServiceManager.MyInstance.GetPermissions(login, shift, transaction, null, read, application)[0];
+                DataCarrierActionView cancel = Assert.Single(DataCarrierServiceManager.MyInstance.GetPermissionActions(login, shift, transaction, null, read, application, permission));
+                Assert.True(DataCarrierServiceManager.MyInstance.PerformPermissionAction(login, shift, transaction, null, read, application, permission, cancel, null).Value);
+                Assert.Equal("12-34567 7-1-0", cards.Cancelled);
+                Assert.NotEmpty(ReadCard(null).Layers);
+
+                ValidationView recycled = DataCarrierServiceManager.MyInstance.RecycleDataCarriers(login, shift, transaction, null, medium);
+
+                Assert.True(recycled.Value, recycled.Message);
+                Assert.Equal("12-34567", recycled.Message);
+                Assert.Empty(ReadCard(null).Layers);
+            }
+            finally
+            {
+                GSDControl.GAccessControl.CurrentAccessControl = accessControl;
+            }
+        }
+
+        // No service pack of the shared folder is newer than the installation, then one is: it is
+        // installed, and the installation takes its version.
+        [Fact]
+        public void AServicePackSharedWithTheCashDesksIsTheSoftwareUpdate()
+        {
+            string version = SelraLia.GG7.GetAppInstallVersion();
+            string pack = Path.Combine(SelraLia.GG7.GetServicePackFolder(), "99.0.0.0");
+            Assert.False(ApplicationServiceManager.MyInstance.IsApplicationSoftwareUpdateAvailable().Value);
+            Directory.CreateDirectory(Path.Combine(pack, "Ini"));
+            File.WriteAllText(Path.Combine(pack, "Ini", "ServicePack.txt"), "99");
+            try
+            {
+                Assert.True(ApplicationServiceManager.MyInstance.IsApplicationSoftwareUpdateAvailable().Value);
+
+                Assert.True(ApplicationServiceManager.MyInstance.UpdateApplicationSoftware().Value);
+
+                Assert.Equal("99", File.ReadAllText(Path.Combine(F.Root, "Ini", "ServicePack.txt")));
+                Assert.Equal("99.0.0.0", SelraLia.GG7.GetAppInstallVersion());
+                Assert.False(ApplicationServiceManager.MyInstance.IsApplicationSoftwareUpdateAvailable().Value);
+            }
+            finally
+            {
+                Directory.Delete(pack, true);
+                new GBasic.GConfig(Path.Combine(F.Root, "Ini", "GBasic.ini")).WriteString("IXNOREL", "VERSION", version);
+            }
+        }
+
+        // The trace level chosen is GTrace.ini's; the trace window mails the trace to the feedback
+        // address (its message boxes answered as they come).
+        [Fact]
+        public void TheTraceLevelGoesIntoGTraceAndTheTraceIsMailed()
+        {
+            LoginView login;
+            NewShift(out login);
+            EMailConfigurationView mail = EMailServiceManager.MyInstance.GetEMailConfiguration();
+            mail.FeedbackEMailAddress = "support@example.org";
+            Assert.True(EMailServiceManager.MyInstance.SetEMailConfiguration(mail).Value);
+            TraceConfigurationView configuration = TraceServiceManager.MyInstance.GetTraceConfiguration();
+            System.Diagnostics.TraceLevel level = configuration.TraceLevel;
+            configuration.TraceLevel = System.Diagnostics.TraceLevel.Error;
+            var boxes = new System.Windows.Forms.Timer { Interval = 100 };
+            boxes.Tick += (sender, e) => { foreach (System.Windows.Forms.Form box in new System.Collections.ArrayList(System.Windows.Forms.Application.OpenForms)) box.Close(); };
+            try
+            {
+                Assert.True(TraceServiceManager.MyInstance.SetTraceConfiguration(configuration).Value);
+                Assert.Contains("CashDeskServices=Error", File.ReadAllLines(Path.Combine(F.Root, "Ini", "GTrace.ini")));
+                Assert.Equal(System.Diagnostics.TraceLevel.Error, TraceServiceManager.MyInstance.GetTraceConfiguration().TraceLevel);
+                Torvozo.Helpers.TraceHelper.Write("The test's trace", System.Diagnostics.TraceLevel.Error);
+                Assert.Contains("The test's trace", System.Text.Encoding.UTF8.GetString(TraceServiceManager.MyInstance.GetTraceFileInBytes(login)));
+
+                using (var window = new Torvozo.CashDeskApplication.TraceWindowManager(login))
+                {
+                    boxes.Start();
+                    window.SendTraceByMail();
+                }
+
+                string sent = Assert.Single(Directory.GetFiles(Path.Combine(F.Root, "Mail")), f => File.ReadAllText(f).Contains("support@example.org"));
+                Assert.Contains("TraceFile.log.gz", File.ReadAllText(sent));
+                File.Delete(sent);
+            }
+            finally
+            {
+                boxes.Dispose();
+                configuration.TraceLevel = level;
+                TraceServiceManager.MyInstance.SetTraceConfiguration(configuration);
+            }
+        }
+
+        // A configuration without a shipper address is refused; one with it is saved: the server
+        // account as the company's, the feedback address as the cash desk's.
+        [Fact]
+        public void TheEMailConfigurationIsSavedForTheCompanyAndTheCashDesk()
+        {
+            LoginView login;
+            NewShift(out login);
+            object[] account = { CashDeskFixture.Scalar("GData", "SELECT MailServerLogin FROM Company WHERE Code='1'"), CashDeskFixture.Scalar("GData", "SELECT MailServerPwd FROM Company WHERE Code='1'") };
+            EMailConfigurationView configuration = EMailServiceManager.MyInstance.GetEMailConfiguration();
+            string shipper = configuration.ShipperAddress;
+            configuration.ShipperAddress = "desk";
+            Assert.Equal(EMailConfigurationValidationValueEnum.MissingEMailAddressShipper, EMailServiceManager.MyInstance.ValidateEMailConfiguration(configuration).Value);
+            Assert.False(EMailServiceManager.MyInstance.SetEMailConfiguration(configuration).Value);
+
+            configuration.ShipperAddress = shipper;
+            configuration.Login = "desk";
+            configuration.Password = "secret";
+            configuration.FeedbackEMailAddress = "hotline@example.org";
+            try
+            {
+                Assert.True(EMailServiceManager.MyInstance.SetEMailConfiguration(configuration).Value);
+
+                Assert.Equal("desk", CashDeskFixture.Scalar("GData", "SELECT MailServerLogin FROM Company WHERE Code='1'"));
+                Assert.Equal("hotline@example.org", EMailServiceManager.MyInstance.GetEMailConfiguration().FeedbackEMailAddress);
+            }
+            finally
+            {
+                CashDeskFixture.Exec("GData", "UPDATE Company SET MailServerLogin=?, MailServerPwd=? WHERE Code='1'", account);
+            }
+        }
+
+        // A secondary window closes with the dialog result its manager sets (the payments pad's
+        // Finish sets it).
+        [Fact]
+        public void ASecondaryWindowClosesWithTheResultItsManagerSets()
+        {
+            using (var manager = new TorvoZo.Windows.Forms.SecondaryWindowManager())
+            using (var window = new TorvoZo.Windows.Forms.SecondaryWindowForm(manager))
+            using (var finish = new System.Windows.Forms.Timer { Interval = 200 })
+            using (var giveUp = new System.Windows.Forms.Timer { Interval = 10000 })
+            {
+                finish.Tick += (sender, e) => { finish.Stop(); manager.DialogResult = System.Windows.Forms.DialogResult.OK; };
+                giveUp.Tick += (sender, e) => window.Close();
+                finish.Start();
+                giveUp.Start();
+
+                Assert.Equal(System.Windows.Forms.DialogResult.OK, window.ShowDialog());
             }
         }
 
