@@ -108,7 +108,7 @@ Public Class GACDTATests
         p.PriceMaps = New PriceMap() {New PriceMap With {.ConsumerCategoryId = "ADULT", .PriceCategoryId = "STD", .PriceListId = New String() {"PL1"}}}
         cat.Products = New Product() {p}
         Dim contractor As New Contractor With {.ContractorId = "T9", .ContractorName = Text("Test contractor"), .DefaultLanguage = LanguageCodeEnum.EN_US}
-        contractor.DefaultCurrency = New Currency With {.CurrencyCode = CurrencyCodeEnum.EUR}
+        contractor.DefaultCurrency = New Currency With {.CurrencyCode = CurrencyCodeEnum.EUR, .RoundingPrecision = 0.01D, .DigitsAfterDecimalPoint = 2, .DigitsAfterDecimalPointSpecified = True}
         contractor.SupportedCurrencySet = New Currency() {contractor.DefaultCurrency}
         Return New TorvozoDTAServices.StoredCatalog With {.Version = 1, .Contractor = contractor, .Catalog = cat}
     End Function
