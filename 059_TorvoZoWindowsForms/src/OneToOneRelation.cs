@@ -118,6 +118,11 @@ namespace TorvoZo.Windows.Forms
 			get { return (_withNullObject && object.Equals(_comboBox.SelectedItem, NullObject)) ? null : _comboBox.SelectedItem; }
 			set
 			{
+				// A pair without object (the sheets' default for an empty value) selects none.
+				if (value is OneToOneRelationStruct && ((OneToOneRelationStruct)value).RelatedObject == null)
+				{
+					value = null;
+				}
 				if (value == null && _withNullObject)
 				{
 					value = NullObject;

@@ -170,16 +170,24 @@ Public Class GCardService
         _capturedCardIds(If(login.UserId, "")) = cardId
     End Sub
 
+    ''' <summary>
+    ''' A card read that finds no customer is worth a warning where DallaBex's configuration
+    ''' identifies the clients by their badge.
+    ''' </summary>
     Public Function WarnIfNullOnB2CCustomerSelection(ByVal login As LoginView) As Boolean Implements ICardService.WarnIfNullOnB2CCustomerSelection
-        Return False
+        Return GGlobal.MyGGC.CConfig.IdClient = DallaBex.GDeclaration.EIDClient.EIDCBadge
     End Function
 
+    ''' <summary>
+    ''' A blocked card, or one out of date, warns when its customer is chosen if DallaBex's
+    ''' configuration asks to warn of cards that are not valid.
+    ''' </summary>
     Public Function WarnIfBlockedOnB2CCustomerSelection(ByVal login As LoginView, ByVal b2cCustomer As ShortView, ByVal card As CardView) As Boolean Implements ICardService.WarnIfBlockedOnB2CCustomerSelection
-        Return False
+        Return GGlobal.MyGGC.CConfig.WarnIfNotValid.Value
     End Function
 
     Public Function WarnIfOutOfDateOnB2CCustomerSelection(ByVal login As LoginView, ByVal b2cCustomer As ShortView, ByVal card As CardView) As Boolean Implements ICardService.WarnIfOutOfDateOnB2CCustomerSelection
-        Return False
+        Return GGlobal.MyGGC.CConfig.WarnIfNotValid.Value
     End Function
 
     ''' <summary>

@@ -27,6 +27,7 @@ Public Class GFamilyService
     ''' </summary>
     Public Function CreateNewFamily(ByVal login As LoginView) As FamilyView
         Dim view As New FamilyView()
+        view.Id = GGlobal.NewId(login.CompanyId)
         view.MailingAllowed = New DallaBex.GFamily().Mailing.Value
         Return view
     End Function
@@ -46,15 +47,16 @@ Public Class GFamilyService
     End Function
 
     ''' <summary>
-    ''' Stores a family: one without id is added under a new code of this cash desk (the view then
-    ''' carries its id), else the stored family is changed.
+    ''' Stores a family: one not stored yet is added under a new code of this cash desk (the view
+    ''' then carries its id), else the stored family is changed.
     ''' </summary>
     Public Overrides Function UpdateObject(ByVal login As LoginView, ByVal baseObject As BaseView) As ValidationView
         Dim view As FamilyView = TryCast(baseObject, FamilyView)
         If view Is Nothing Then Return Nothing
         Dim family As New DallaBex.GFamily()
         Dim ok As Boolean
-        If String.IsNullOrEmpty(view.Id) Then
+        If String.IsNullOrEmpty(view.Id) OrElse Not GGlobal.MyGGC.FindFamily(GBasic.GGBasic.GetCompanyCodeFromId(view.Id), GBasic.GGBasic.GetCodeFromId(view.Id), family) Then
+            family = New DallaBex.GFamily()
             family.CompanyCode.Value = login.CompanyId
             family.Code.Value = GGlobal.NewCode(GGlobal.MyGGC.LastFamilyCode)
             family.InsertDate.Value = Now
@@ -67,31 +69,40 @@ Public Class GFamilyService
                 view.StringRepresentation = family.Label.Value
             End If
         Else
-            ok = GGlobal.MyGGC.FindFamily(GBasic.GGBasic.GetCompanyCodeFromId(view.Id), GBasic.GGBasic.GetCodeFromId(view.Id), family)
-            If ok Then
-                FromView(view, family)
-                ok = family.Update(True)
-            End If
+            FromView(view, family)
+            ok = family.Update(True)
         End If
         Return New ValidationView(ok, If(ok, String.Empty, GGlobal.GetExceptionString()))
     End Function
 
-    ' The text filters of each cashier's pad, by column (DallaBex's family pad takes * as joker).
+    ' The services of a cashier's profile (GData's GServiceDef) that the family functions need.
+    Private Const _cFamilyManagementService As String = "SCRMFamilyManagement"
+    Private Const _cFamilyUpdateService As String = "SCRMFMUpdate"
+
+    ' The text filters of each cashier's pad, by column.
     Private ReadOnly _textFilters As New Dictionary(Of String, Dictionary(Of String, GBasic.GBString))
 
-    ''' <summary>
-    ''' Keeps the text filters given (an empty text lifts the filter of its column).
-    ''' </summary>
     Public Overrides Function SetFilters(ByVal login As LoginView, ByVal filters As Torvozo.Services.FilterView()) As ValidationView
-        Dim textFilters As New Dictionary(Of String, GBasic.GBString)
-        If filters IsNot Nothing Then
-            For Each filter As Torvozo.Services.FilterView In filters
-                Dim text As String = TryCast(filter.Value, String)
-                If Not String.IsNullOrEmpty(text) Then textFilters(filter.Id) = New GBasic.GBString(text)
-            Next
-        End If
-        _textFilters(login.UserId) = textFilters
+        _textFilters(login.UserId) = GGlobal.TextFilters(filters)
         Return New ValidationView(True)
+    End Function
+
+    ''' <summary>
+    ''' Opening the pad needs the family management; adding, changing or deleting a family its
+    ''' update.
+    ''' </summary>
+    Public Overrides Function GetObjectPadRight(ByVal login As LoginView, ByVal [function] As Torvozo.Services.ObjectPadFunctionEnum) As ValidationView
+        Select Case [function]
+            Case Torvozo.Services.ObjectPadFunctionEnum.Open, Torvozo.Services.ObjectPadFunctionEnum.Select, Torvozo.Services.ObjectPadFunctionEnum.ObjectSelection, _
+                    Torvozo.Services.ObjectPadFunctionEnum.Filter, Torvozo.Services.ObjectPadFunctionEnum.Export, Torvozo.Services.ObjectPadFunctionEnum.Print
+                Return GGlobal.Allow(login, _cFamilyManagementService)
+            Case Else
+                Return GGlobal.Allow(login, _cFamilyUpdateService)
+        End Select
+    End Function
+
+    Public Overrides Function GetObjectRight(ByVal login As LoginView, ByVal shortObject As ShortView, ByVal [function] As Torvozo.Services.ObjectFunctionEnum) As ValidationView
+        Return GGlobal.ObjectRight(login, [function], _cFamilyManagementService, _cFamilyUpdateService, _cFamilyUpdateService)
     End Function
 
     ''' <summary>
@@ -107,23 +118,55 @@ Public Class GFamilyService
     End Function
 
     ''' <summary>
-    ''' Pages of 50 families, as DallaBex's pad reads them; at least one.
+    ''' All the families of the company, or those the filters let through.
     ''' </summary>
+    Public Overrides Function GetObjectsQuantity(ByVal login As LoginView, ByVal filtered As Boolean) As Integer
+        If Not filtered Then Return GGlobal.MyGGC.GetTotalFamiliesNumber(New GBasic.GBString(login.CompanyId))
+        Dim count As Integer
+        Query(login, 1, count)
+        Return count
+    End Function
+
     Public Overrides Function GetPagesQuantity(ByVal login As LoginView) As Integer
-        Dim total As Integer = GGlobal.MyGGC.GetTotalFamiliesNumber(New GBasic.GBString(login.CompanyId))
-        Return Math.Max(1, (total + 49) \ 50)
+        Return GGlobal.PagesOf(GetObjectsQuantity(login, True))
     End Function
 
     Public Overrides Function GetDataTable(ByVal login As LoginView, ByVal currentPageNumber As Integer) As System.Data.DataTable
+        Dim count As Integer
+        Return Query(login, currentPageNumber, count)
+    End Function
+
+    ''' <summary>
+    ''' A page of DallaBex's family pad for the cashier's filters (without filter it lists none),
+    ''' and the number of families they let through.
+    ''' </summary>
+    Private Function Query(ByVal login As LoginView, ByVal page As Integer, ByRef filteredObjectsNumber As Integer) As System.Data.DataTable
         Dim table As System.Data.DataTable = Nothing
-        Dim filteredObjectsNumber As Integer
         Dim textFilters As Dictionary(Of String, GBasic.GBString) = Nothing
         If Not _textFilters.TryGetValue(login.UserId, textFilters) Then textFilters = New Dictionary(Of String, GBasic.GBString)
         If Not GGlobal.MyGGC.UpdateFamiliesPadTable(New GBasic.GBString(login.CompanyId), textFilters, New Dictionary(Of String, GBasic.GBString), _
-                New Dictionary(Of String, GBasic.GDeclaration.ESortDirection), currentPageNumber, table, filteredObjectsNumber) Then
+                New Dictionary(Of String, GBasic.GDeclaration.ESortDirection), page, table, filteredObjectsNumber) Then
             Return Nothing
         End If
-        Return table
+        Return GGlobal.AsDisplayed(table, GetColumnsToDisplay())
+    End Function
+
+    ''' <summary>
+    ''' The members of a family: names, whether head of the family, and bond.
+    ''' </summary>
+    Public Function GetFamilyMembersReport(ByVal login As LoginView, ByVal family As ShortView) As CrystalDecisions.CrystalReports.Engine.ReportDocument
+        Dim table As System.Data.DataTable = GGlobal.ReportTable("FamilyMembers", "Name", "FirstName", "Head", "Bond")
+        Dim member As New DallaBex.GMember()
+        Dim found As Boolean = family IsNot Nothing AndAlso GGlobal.MyGGC.FindFirstMember(GBasic.GGBasic.GetCompanyCodeFromId(family.Id), GBasic.GGBasic.GetCodeFromId(family.Id), member)
+        While found
+            Dim client As New DallaBex.GClient()
+            If GGlobal.MyGGC.FindClient(member.CompanyCode, member.Client_Code, client) Then
+                table.Rows.Add(client.Name.Value.Trim(), client.SurName.Value.Trim(), member.FamilyChef.Value, member.FamilyLink_ListCode.Value.Trim())
+            End If
+            member = New DallaBex.GMember()
+            found = GGlobal.MyGGC.FindNextMember(member)
+        End While
+        Return GGlobal.Report(family, table)
     End Function
 
     Private Shared Function ToView(ByVal family As DallaBex.GFamily) As FamilyView

@@ -3,7 +3,7 @@ Option Strict On
 
 ''' <summary>
 ''' The CRM back end of the cash desk: opens DallaBex (the customer database) and registers the
-''' customer, family, order, currency, card and letter services with the CRM managers, as GCashDeskService
+''' customer (and customer link), family, order, currency, card and letter services with the CRM managers, as GCashDeskService
 ''' registers its own. The cash desk's start calls Init after GCashDeskService's InitBeforeLogin.
 ''' </summary>
 Public NotInheritable Class GGCRMService
@@ -35,7 +35,16 @@ Public NotInheritable Class GGCRMService
         If Not GGlobal.MyGGC.Init(False, "") Then
             Return New Torvozo.Services.ValidationView(False, GetExceptionString())
         End If
+        ' DallaBex's pads join GData's lists, cash desk models and contract customers through its
+        ' own copies of them, made here for each company.
+        Dim company As New GData.GCompany()
+        Dim found As Boolean = GGlobal.MyGData.FindFirstCompany(company)
+        While found
+            GGlobal.MyGGC.CopyInfoLabel(company.Code)
+            found = GGlobal.MyGData.FindNextCompany(company)
+        End While
         B2CCustomerServiceManager.MyInstance.RegisteredServices.Add(GB2CCustomerService.MyInstance)
+        B2CCustomerLinkServiceManager.MyInstance.RegisteredServices.Add(GB2CCustomerService.MyInstance)
         FamilyServiceManager.MyInstance.RegisteredServices.Add(GFamilyService.MyInstance)
         OrderServiceManager.MyInstance.RegisteredServices.Add(GOrderService.MyInstance)
         CurrencyServiceManager.MyInstance.RegisteredServices.Add(GCurrencyService.MyInstance)

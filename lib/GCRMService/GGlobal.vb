@@ -47,8 +47,9 @@ Friend Module GGlobal
     End Function
 
     ''' <summary>
-    ''' The date stored for a date not known: DallaBex's views read every date up to 1900-01-01 as
-    ''' none (GReplaceDateNullByNull), and its readers of clients and orders take no NULL date.
+    ''' The date stored, and shown, for a date not known: DallaBex's views read every date up to
+    ''' 1900-01-01 as none (GReplaceDateNullByNull), its readers of clients and orders take no NULL
+    ''' date, and the windows' date pickers take none before 1753.
     ''' </summary>
     Friend ReadOnly UnknownDate As New Date(1900, 1, 1)
 
@@ -86,5 +87,99 @@ Friend Module GGlobal
             Next
         End If
         Return result.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' A right of the cashier's profile (a service of GData's GServiceDef): refused with GData's
+    ''' message when the cashier is unknown or the profile lacks it.
+    ''' </summary>
+    Friend Function Allow(ByVal login As LoginView, ByVal service As String) As ValidationView
+        Dim cashier As GData.GCashier = GData.GDataProxy.GetCashier(If(login Is Nothing, Nothing, login.UserId))
+        If cashier Is Nothing OrElse Not cashier.Allow(service) Then
+            Return New ValidationView(False, MyGBasic.Error.message.Message)
+        End If
+        Return New ValidationView(True)
+    End Function
+
+    ''' <summary>
+    ''' The text filters of a pad, by column: a text is what the column begins with, as in the
+    ''' grid's filter row, unless it places DallaBex's joker * itself; an empty text lifts the filter
+    ''' of its column.
+    ''' </summary>
+    Friend Function TextFilters(ByVal filters As Torvozo.Services.FilterView()) As Dictionary(Of String, GBasic.GBString)
+        Dim result As New Dictionary(Of String, GBasic.GBString)
+        If filters IsNot Nothing Then
+            For Each filter As Torvozo.Services.FilterView In filters
+                Dim text As String = If(filter.Value Is Nothing, Nothing, filter.Value.ToString())
+                If Not String.IsNullOrEmpty(text) Then result(filter.Id) = New GBasic.GBString(If(text.Contains("*"), text, text & "*"))
+            Next
+        End If
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' DallaBex's pad table with its columns named as the pad's columns to display (the database
+    ''' gives them in lower case, the pad finds its columns by their exact name).
+    ''' </summary>
+    Friend Function AsDisplayed(ByVal table As System.Data.DataTable, ByVal columns As Torvozo.Services.ColumnToDisplayView()) As System.Data.DataTable
+        If table Is Nothing Then Return Nothing
+        For Each column As Torvozo.Services.ColumnToDisplayView In columns
+            If table.Columns.Contains(column.Id) Then table.Columns(column.Id).ColumnName = column.Id
+        Next
+        Return table
+    End Function
+
+    ''' <summary>
+    ''' The id of an object not stored yet, unique so that several can be held at once: UpdateObject
+    ''' finds no stored object of that id and adds it under a code of its own.
+    ''' </summary>
+    Friend Function NewId(ByVal ParamArray prefix As Object()) As String
+        Dim parts As New List(Of Object)(prefix)
+        parts.Add(Guid.NewGuid().ToString("N"))
+        Return GBasic.GGBasic.FormatId(parts.ToArray())
+    End Function
+
+    ''' <summary>
+    ''' Pages of 50, as DallaBex's pads read them; at least one.
+    ''' </summary>
+    Friend Function PagesOf(ByVal quantity As Integer) As Integer
+        Return Math.Max(1, (quantity + 49) \ 50)
+    End Function
+
+    ''' <summary>
+    ''' A right on one object of a pad: changing it needs the update service, deleting it the
+    ''' deletion service, anything else the management service.
+    ''' </summary>
+    Friend Function ObjectRight(ByVal login As LoginView, ByVal [function] As Torvozo.Services.ObjectFunctionEnum, ByVal managementService As String, ByVal updateService As String, ByVal deleteService As String) As ValidationView
+        Select Case [function]
+            Case Torvozo.Services.ObjectFunctionEnum.Create, Torvozo.Services.ObjectFunctionEnum.Update, Torvozo.Services.ObjectFunctionEnum.Duplicate, _
+                    Torvozo.Services.ObjectFunctionEnum.Write, Torvozo.Services.ObjectFunctionEnum.Add, Torvozo.Services.ObjectFunctionEnum.BeginChanges, Torvozo.Services.ObjectFunctionEnum.EndChanges
+                Return Allow(login, updateService)
+            Case Torvozo.Services.ObjectFunctionEnum.Delete, Torvozo.Services.ObjectFunctionEnum.Remove
+                Return Allow(login, deleteService)
+            Case Else
+                Return Allow(login, managementService)
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' The table of a report, its columns of text.
+    ''' </summary>
+    Friend Function ReportTable(ByVal name As String, ByVal ParamArray columns As String()) As System.Data.DataTable
+        Dim table As New System.Data.DataTable(name)
+        For Each column As String In columns
+            table.Columns.Add(column, GetType(Object))
+        Next
+        Return table
+    End Function
+
+    ''' <summary>
+    ''' A report of the rows of a customer (or family), titled with its name.
+    ''' </summary>
+    Friend Function Report(ByVal owner As ShortView, ByVal table As System.Data.DataTable) As CrystalDecisions.CrystalReports.Engine.ReportDocument
+        Dim document As New CrystalDecisions.CrystalReports.Engine.ReportDocument()
+        document.SummaryInfo.ReportTitle = If(owner Is Nothing, table.TableName, owner.StringRepresentation)
+        document.SetDataSource(table)
+        Return document
     End Function
 End Module

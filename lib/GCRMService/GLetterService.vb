@@ -2,9 +2,10 @@ Option Explicit On
 Option Strict On
 
 ''' <summary>
-''' The configuration of the letters and labels produced for orders, kept in Ini\GCRMService.ini
-''' (section Letters): the Crystal report of each letter and of the labels, a path under the
-''' install root or a full path.
+''' The configuration of the letters, labels, mails, data export and issuing report produced for
+''' orders, kept in Ini\GCRMService.ini (section Letters): whether and when each is produced, the
+''' Crystal report of each letter and of the labels, the text of each mail (a path under the
+''' install root or a full path), the export folder.
 ''' </summary>
 Public Class GLetterService
     Implements ILetterService
@@ -28,36 +29,50 @@ Public Class GLetterService
         Return New GBasic.GConfig(GGlobal.MyGBasic.ConcatDirectoryFile(GGlobal.MyGBasic.GPath, "Ini\GCRMService.ini"))
     End Function
 
+    ''' <summary>
+    ''' Each setting of the configuration under its name (an enumeration by its value's name); a
+    ''' setting not written keeps the default of a new configuration.
+    ''' </summary>
     Public Function GetLetterConfiguration() As LetterConfigurationView Implements ILetterService.GetLetterConfiguration
         Dim ini As GBasic.GConfig = Config()
         Dim view As New LetterConfigurationView()
-        Dim value As String = Nothing
-        ini.ReadString(_cSection, "ReservationLetterTemplate", "", value)
-        view.ReservationLetterTemplate = value
-        ini.ReadString(_cSection, "NonconformityLetterTemplate", "", value)
-        view.NonconformityLetterTemplate = value
-        ini.ReadString(_cSection, "LabelTemplate", "", value)
-        view.LabelTemplate = value
+        For Each setting As System.Reflection.PropertyInfo In Settings()
+            Dim value As String = Nothing
+            ini.ReadString(_cSection, setting.Name, "", value)
+            If String.IsNullOrEmpty(value) Then Continue For
+            If setting.PropertyType.IsEnum Then
+                setting.SetValue(view, [Enum].Parse(setting.PropertyType, value), Nothing)
+            Else
+                setting.SetValue(view, Convert.ChangeType(value, setting.PropertyType, System.Globalization.CultureInfo.InvariantCulture), Nothing)
+            End If
+        Next
         Return view
     End Function
 
     Public Function SetLetterConfiguration(ByVal letterConfiguration As LetterConfigurationView) As ValidationView Implements ILetterService.SetLetterConfiguration
         Dim ini As GBasic.GConfig = Config()
-        Dim ok As Boolean = ini.WriteString(_cSection, "ReservationLetterTemplate", If(letterConfiguration.ReservationLetterTemplate, "")) _
-            AndAlso ini.WriteString(_cSection, "NonconformityLetterTemplate", If(letterConfiguration.NonconformityLetterTemplate, "")) _
-            AndAlso ini.WriteString(_cSection, "LabelTemplate", If(letterConfiguration.LabelTemplate, ""))
+        Dim ok As Boolean = True
+        For Each setting As System.Reflection.PropertyInfo In Settings()
+            ok = ok AndAlso ini.WriteString(_cSection, setting.Name, Convert.ToString(setting.GetValue(letterConfiguration, Nothing), System.Globalization.CultureInfo.InvariantCulture))
+        Next
         Return New ValidationView(ok, If(ok, String.Empty, GGlobal.GetExceptionString()))
     End Function
 
+    Private Shared Function Settings() As System.Reflection.PropertyInfo()
+        Return GetType(LetterConfigurationView).GetProperties(System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.DeclaredOnly)
+    End Function
+
     ''' <summary>
-    ''' The reports of the install root's DesignReport folder that the letter window offers as the
-    ''' templates of the letters and labels, by the window's ids.
+    ''' The templates of the install root's DesignReport folder that the letter window offers for the
+    ''' letters, labels and mails, by the window's ids.
     ''' </summary>
     Public Function GetLetterConfigurationDefaultTemplates() As AttributeTypeView() Implements ILetterService.GetLetterConfigurationDefaultTemplates
         Return New AttributeTypeView() { _
             New StringAttributeTypeView("RLetter", "RLetter", "DesignReport\ReservationLetter.rpt", AttributeValueRestrictionsEnum.None, 0, 255, CharacterCasingEnum.None), _
             New StringAttributeTypeView("NCLetter", "NCLetter", "DesignReport\NonconformityLetter.rpt", AttributeValueRestrictionsEnum.None, 0, 255, CharacterCasingEnum.None), _
-            New StringAttributeTypeView("Label", "Label", "DesignReport\Label.rpt", AttributeValueRestrictionsEnum.None, 0, 255, CharacterCasingEnum.None)}
+            New StringAttributeTypeView("Label", "Label", "DesignReport\Label.rpt", AttributeValueRestrictionsEnum.None, 0, 255, CharacterCasingEnum.None), _
+            New StringAttributeTypeView("RMail", "RMail", "DesignReport\ReservationMail.dot", AttributeValueRestrictionsEnum.None, 0, 255, CharacterCasingEnum.None), _
+            New StringAttributeTypeView("NCMail", "NCMail", "DesignReport\NonconformityMail.dot", AttributeValueRestrictionsEnum.None, 0, 255, CharacterCasingEnum.None)}
     End Function
 
     ''' <summary>
@@ -73,8 +88,8 @@ Public Class GLetterService
     End Function
 
     ''' <summary>
-    ''' Each letter or label to produce needs its report (under the install root or a full path), and
-    ''' the data export its folder; the first one missing is named.
+    ''' Each letter, label or delivery mail to produce needs its template (under the install root or a
+    ''' full path), and the data export its folder; the first one missing is named.
     ''' </summary>
     Public Function ValidateLetterConfiguration(ByVal letterConfiguration As LetterConfigurationView) As LetterConfigurationValidationView Implements ILetterService.ValidateLetterConfiguration
         Dim view As New LetterConfigurationValidationView()
@@ -85,6 +100,8 @@ Public Class GLetterService
             view.Value = LetterConfigurationValidationValueEnum.NonconformityLetterTemplateIsNotValid
         ElseIf letterConfiguration.ProduceLabel AndAlso Not TemplateExists(letterConfiguration.LabelTemplate, path) Then
             view.Value = LetterConfigurationValidationValueEnum.LabelTemplateIsNotValid
+        ElseIf letterConfiguration.ProduceReservationMail AndAlso Not TemplateExists(letterConfiguration.ReservationMailTemplate, path) Then
+            view.Value = LetterConfigurationValidationValueEnum.ReservationMailTemplateIsNotValid
         ElseIf letterConfiguration.ProduceDataExport AndAlso Not System.IO.Directory.Exists(If(letterConfiguration.FilePathDataExport, "")) Then
             view.Value = LetterConfigurationValidationValueEnum.FilePathDataExportIsNotValid
             view.Message = letterConfiguration.FilePathDataExport

@@ -25,6 +25,7 @@ namespace Torvozo.Application
         private object _focusedId;
         private object[] _selectedIds;
         private string _lastUpdatedObjectId;
+        private string _appliedSort = string.Empty;
 
         public ObjectPadWindowManager(LoginView login, IObjectPadService service, ObjectPadLimitationView limitation)
         {
@@ -54,9 +55,20 @@ namespace Torvozo.Application
             return null;
         }
 
+        /// <summary>
+        /// The current page; the first read loads it, so a pad shows its columns and filter row
+        /// (and whatever its limitation lists) as soon as it is shown.
+        /// </summary>
         public override DataTable ObjectTable
         {
-            get { return _objectTable; }
+            get
+            {
+                if (_objectTable == null && _service != null)
+                {
+                    LoadObjectTable();
+                }
+                return _objectTable;
+            }
         }
 
         public override int TotalObjectsNumber
@@ -230,17 +242,27 @@ namespace Torvozo.Application
             RefreshData();
         }
 
+        /// <summary>
+        /// The pad applies its sort each time its table changes: the page is read again only when
+        /// the sort is another than the one it was read with.
+        /// </summary>
         public override void ApplySort(ColumnSort[] columnSortObjects)
         {
+            string sort = string.Empty;
             if (columnSortObjects != null)
             {
                 foreach (ColumnSort columnSort in columnSortObjects)
                 {
                     _service.SetSortDirection(columnSort.ColumnName,
                         columnSort.SortDirection == ListSortDirection.Descending ? SortEnum.Desc : SortEnum.Asc);
+                    sort += columnSort.ColumnName + " " + columnSort.SortDirection + ";";
                 }
             }
-            RefreshData();
+            if (sort != _appliedSort)
+            {
+                _appliedSort = sort;
+                RefreshData();
+            }
         }
 
         /// <summary>

@@ -103,7 +103,7 @@ namespace CRM.Tests
 
             Assert.False(saved.Value);
             Assert.False(string.IsNullOrEmpty(saved.Message));
-            Assert.Null(customer.Id);
+            Assert.Null(B2CCustomerServiceManager.MyInstance.GetFullView(Login, customer.Id));
             Assert.Equal(LastClientCode, GGC.LastClientCode);
         }
 
@@ -125,7 +125,7 @@ namespace CRM.Tests
             Assert.Equal(customer.Id, found.B2CCustomerId);
             Assert.Equal("WEB-42", found.ExternalReference);
             Assert.Equal(OrderDeliveryModeEnum.DELIVERY, found.DeliveryMode);
-            Assert.Equal(OrderStatusEnum.Pending, found.Status);
+            Assert.Equal(OrderStatusEnum.ConfirmedOrder, found.Status);
         }
 
         // The order pad's "new payment" for the customer of an order, then the payment sheet's save.
