@@ -21,11 +21,14 @@ Public Class GB2CCustomerService
     Private Shared ReadOnly _groupPrefix As String() = {B2CCustomerContactTypeEnum.B2CCustomerGroup.ToString(), "Family"}
     Private Shared ReadOnly _companyPrefix As String() = {B2CCustomerContactTypeEnum.B2BCustomer.ToString(), "ContractCustomer"}
 
-    ' The additional data of the quick group wizard: a group's name, a member's names and birth date.
+    ' The additional data of the customers edited generically (WithAttributes).
     Private Const _cNameAttribute As String = "Name"
     Private Const _cLastNameAttribute As String = "LastName"
     Private Const _cFirstNameAttribute As String = "FirstName"
     Private Const _cBirthDateAttribute As String = "BirthDate"
+    Private Const _cCodeAttribute As String = "Code"
+    Private Const _cTownAttribute As String = "Town"
+    Private Const _cEMailAttribute As String = "EMail"
 
     Private Shared _myInstance As GB2CCustomerService
     Public Shared ReadOnly Property MyInstance() As GB2CCustomerService
@@ -85,7 +88,7 @@ Public Class GB2CCustomerService
         view.ContactType = B2CCustomerContactTypeEnum.B2BCustomer
         view.BirthDateUnknown = True
         view.BirthDate = GGlobal.UnknownDate
-        Return view
+        Return WithAttributes(view)
     End Function
 
     ''' <summary>
@@ -98,14 +101,14 @@ Public Class GB2CCustomerService
         view.MailingAllowed = GFamilyService.MyInstance.CreateNewFamily(login).MailingAllowed
         view.BirthDateUnknown = True
         view.BirthDate = GGlobal.UnknownDate
-        Return view
+        Return WithAttributes(view)
     End Function
 
     ''' <summary>
     ''' The group of the quick group wizard: a new group to name.
     ''' </summary>
     Public Function CreateNewFastB2CCustomerGroup(ByVal login As LoginView) As B2CCustomerView
-        Return WithFastAttributes(CreateNewB2CCustomerGroup(login))
+        Return CreateNewB2CCustomerGroup(login)
     End Function
 
     ''' <summary>
@@ -119,7 +122,7 @@ Public Class GB2CCustomerService
                 ApplyAttributes(ownerGroup)
                 member.LastName = ownerGroup.LastName
             End If
-            members.Add(WithFastAttributes(member))
+            members.Add(WithAttributes(member))
         Next
         Return members.ToArray()
     End Function
@@ -145,7 +148,7 @@ Public Class GB2CCustomerService
     ''' names and birth date of a person (the fast member pads ask for it with its family).
     ''' </summary>
     Public Function GetFastB2CCustomer(ByVal login As LoginView, ByVal b2cCustomerId As String) As B2CCustomerView
-        Return WithFastAttributes(TryCast(GetFullView(login, b2cCustomerId), B2CCustomerView))
+        Return WithAttributes(TryCast(GetFullView(login, b2cCustomerId), B2CCustomerView))
     End Function
 
     ''' <summary>
@@ -153,7 +156,6 @@ Public Class GB2CCustomerService
     ''' family; each view then carries its stored id. The first refusal stops and gives its message.
     ''' </summary>
     Public Function UpdateFastB2CCustomers(ByVal login As LoginView, ByVal fastB2CCustomerGroup As B2CCustomerView, ByVal previousLinkedFastB2CCustomers As B2CCustomerView(), ByVal newLinkedFastB2CCustomers As B2CCustomerView()) As ValidationView
-        ApplyAttributes(fastB2CCustomerGroup)
         Dim saved As ValidationView = UpdateObject(login, fastB2CCustomerGroup)
         If Not saved.Value Then Return saved
         Dim familyId As String = GBasic.GGBasic.FormatId(GBasic.GGBasic.GetCompanyCodeFromId(fastB2CCustomerGroup.Id), GBasic.GGBasic.GetCodeFromId(fastB2CCustomerGroup.Id))
@@ -193,41 +195,58 @@ Public Class GB2CCustomerService
     End Function
 
     ''' <summary>
-    ''' The wizard's additional data of a customer, each with its current value.
+    ''' The additional data a customer is edited with where its window manages it generically (a
+    ''' group or a company, and any customer in the quick group wizard), each with its current
+    ''' value: a group's name; a company's code (given once), name, town and e-mail; a person's
+    ''' names and birth date.
     ''' </summary>
-    Private Shared Function WithFastAttributes(ByVal view As B2CCustomerView) As B2CCustomerView
+    Private Shared Function WithAttributes(ByVal view As B2CCustomerView) As B2CCustomerView
         If view Is Nothing Then Return Nothing
         Dim attributes As New Dictionary(Of String, AttributeTypeView)
-        If view.ContactType = B2CCustomerContactTypeEnum.B2CCustomerGroup Then
-            attributes(_cNameAttribute) = New StringAttributeTypeView(_cNameAttribute, "Name", view.LastName, AttributeValueRestrictionsEnum.Mandatory, 1, 64, CharacterCasingEnum.None)
-        Else
-            attributes(_cLastNameAttribute) = New StringAttributeTypeView(_cLastNameAttribute, "Last name", view.LastName, AttributeValueRestrictionsEnum.Mandatory, 1, 64, CharacterCasingEnum.None)
-            attributes(_cFirstNameAttribute) = New StringAttributeTypeView(_cFirstNameAttribute, "First name", view.FirstName, AttributeValueRestrictionsEnum.None, 0, 64, CharacterCasingEnum.None)
-            Dim birthDate As New DateAttributeTypeView()
-            birthDate.Id = _cBirthDateAttribute
-            birthDate.StringRepresentation = "Birth date"
-            If Not view.BirthDateUnknown Then birthDate.DefaultValue = view.BirthDate
-            birthDate.DateType = DateAttributeTypeEnum.Date
-            birthDate.MinValue = GGlobal.UnknownDate.AddDays(1)
-            birthDate.MaxValue = Today
-            attributes(_cBirthDateAttribute) = birthDate
-        End If
+        Select Case view.ContactType
+            Case B2CCustomerContactTypeEnum.B2CCustomerGroup
+                attributes(_cNameAttribute) = New StringAttributeTypeView(_cNameAttribute, "Name", view.LastName, AttributeValueRestrictionsEnum.Mandatory, 1, 64, CharacterCasingEnum.None)
+            Case B2CCustomerContactTypeEnum.B2BCustomer
+                Dim stored As Boolean = Not String.IsNullOrEmpty(view.InternalReference)
+                attributes(_cCodeAttribute) = New StringAttributeTypeView(_cCodeAttribute, "Code", view.InternalReference, If(stored, AttributeValueRestrictionsEnum.Readonly, AttributeValueRestrictionsEnum.Mandatory), 1, 5, CharacterCasingEnum.Upper)
+                attributes(_cNameAttribute) = New StringAttributeTypeView(_cNameAttribute, "Name", view.LastName, AttributeValueRestrictionsEnum.Mandatory, 1, 64, CharacterCasingEnum.None)
+                attributes(_cTownAttribute) = New StringAttributeTypeView(_cTownAttribute, "Town", view.Town, AttributeValueRestrictionsEnum.None, 0, 64, CharacterCasingEnum.None)
+                attributes(_cEMailAttribute) = New StringAttributeTypeView(_cEMailAttribute, "E-mail", view.EMail, AttributeValueRestrictionsEnum.None, 0, 64, CharacterCasingEnum.None)
+            Case Else
+                attributes(_cLastNameAttribute) = New StringAttributeTypeView(_cLastNameAttribute, "Last name", view.LastName, AttributeValueRestrictionsEnum.Mandatory, 1, 64, CharacterCasingEnum.None)
+                attributes(_cFirstNameAttribute) = New StringAttributeTypeView(_cFirstNameAttribute, "First name", view.FirstName, AttributeValueRestrictionsEnum.None, 0, 64, CharacterCasingEnum.None)
+                Dim birthDate As New DateAttributeTypeView()
+                birthDate.Id = _cBirthDateAttribute
+                birthDate.StringRepresentation = "Birth date"
+                If Not view.BirthDateUnknown Then birthDate.DefaultValue = view.BirthDate
+                birthDate.DateType = DateAttributeTypeEnum.Date
+                birthDate.MinValue = GGlobal.UnknownDate.AddDays(1)
+                birthDate.MaxValue = Today
+                attributes(_cBirthDateAttribute) = birthDate
+        End Select
         view.GenericAttributeTypes = attributes
         Return view
     End Function
 
     ''' <summary>
-    ''' The values the wizard's additional data were given, into the customer.
+    ''' The values the additional data were given, into the customer.
     ''' </summary>
     Private Shared Sub ApplyAttributes(ByVal view As B2CCustomerView)
         If view.GenericAttributes Is Nothing Then Return
         For Each attribute As KeyValuePair(Of String, AttributeView) In view.GenericAttributes
             Dim value As Object = attribute.Value.Value
+            Dim text As String = If(value Is Nothing, "", value.ToString())
             Select Case attribute.Key
                 Case _cNameAttribute, _cLastNameAttribute
-                    view.LastName = If(value Is Nothing, "", value.ToString())
+                    view.LastName = text
                 Case _cFirstNameAttribute
-                    view.FirstName = If(value Is Nothing, "", value.ToString())
+                    view.FirstName = text
+                Case _cCodeAttribute
+                    view.InternalReference = text
+                Case _cTownAttribute
+                    view.Town = text
+                Case _cEMailAttribute
+                    view.EMail = text
                 Case _cBirthDateAttribute
                     view.BirthDateUnknown = Not TypeOf value Is Date
                     If Not view.BirthDateUnknown Then view.BirthDate = CDate(value)
@@ -295,15 +314,17 @@ Public Class GB2CCustomerService
     End Function
 
     ''' <summary>
-    ''' What a customer's window does not show: no web password (DallaBex keeps none); a person's
-    ''' groups page lists the groups and the company it belongs to, a group's or a company's page
-    ''' its members; groups and companies hold no cards, family, histories or personal data.
+    ''' What a customer's window does not show: no web password (DallaBex keeps none). A group's or a
+    ''' company's window (managed generically) has a groups page that lists its members, and no
+    ''' cards, family, histories or personal data; a person (its family is on the family page)
+    ''' has no groups page.
     ''' </summary>
     Public Function GetHiddenProperties(ByVal login As LoginView, ByVal b2cCustomer As B2CCustomerView) As AvailableProperties4B2CCustomerWindow
         Dim hidden As AvailableProperties4B2CCustomerWindow = AvailableProperties4B2CCustomerWindow.Password
         If b2cCustomer Is Nothing Then Return hidden
         If b2cCustomer.ContactType = B2CCustomerContactTypeEnum.B2CCustomer Then
-            Return hidden Or AvailableProperties4B2CCustomerWindow.GroupsChildrens Or AvailableProperties4B2CCustomerWindow.ChildrenList
+            Return hidden Or AvailableProperties4B2CCustomerWindow.Groups Or AvailableProperties4B2CCustomerWindow.GroupsParents Or AvailableProperties4B2CCustomerWindow.ParentsList Or _
+                AvailableProperties4B2CCustomerWindow.GroupsChildrens Or AvailableProperties4B2CCustomerWindow.ChildrenList
         End If
         Return hidden Or AvailableProperties4B2CCustomerWindow.GroupsParents Or AvailableProperties4B2CCustomerWindow.ParentsList Or _
             AvailableProperties4B2CCustomerWindow.CardList Or AvailableProperties4B2CCustomerWindow.CardActions Or AvailableProperties4B2CCustomerWindow.OneCardAllowed Or _
@@ -326,13 +347,20 @@ Public Class GB2CCustomerService
         Return TryCast(GetFullView(login, GBasic.GGBasic.FormatId(companyCode, clientCode)), B2CCustomerView)
     End Function
 
-    ' The limitation and the text filters each cashier's pad is set to.
+    ' The limitation each cashier's pad is set to, and the text filters typed under each
+    ' limitation (a list of a sheet opened from a pad keeps the pad's filters out of its own).
     Private ReadOnly _limitations As New Dictionary(Of String, B2CCustomerLimitationView)
     Private ReadOnly _textFilters As New Dictionary(Of String, Dictionary(Of String, GBasic.GBString))
 
+    Private Function FiltersKey(ByVal login As LoginView) As String
+        Dim limitation As B2CCustomerLimitationView = Nothing
+        If Not _limitations.TryGetValue(login.UserId, limitation) OrElse limitation Is Nothing OrElse limitation.LimitationType = B2CCustomerLimitationEnum.None Then Return login.UserId
+        Return GBasic.GGBasic.FormatId(login.UserId, limitation.LimitationType.ToString(), If(limitation.LimitationIds Is Nothing, "", limitation.LimitationIds(0)))
+    End Function
+
     ''' <summary>
-    ''' Limits the pad to the members of a family or group, the persons of a company (the children
-    ''' of either), or the group and the company a person belongs to (its parents); none lifts it.
+    ''' Limits the pad to the members of a family or group, or the persons of a company (the
+    ''' children of either); none lifts it.
     ''' </summary>
     Public Overrides Function SetLimitation(ByVal login As LoginView, ByVal limitation As Torvozo.Services.ObjectPadLimitationView) As ValidationView
         _limitations(login.UserId) = TryCast(limitation, B2CCustomerLimitationView)
@@ -343,7 +371,7 @@ Public Class GB2CCustomerService
     ''' Keeps the text filters given; without filter nor limitation DallaBex's pad lists no client.
     ''' </summary>
     Public Overrides Function SetFilters(ByVal login As LoginView, ByVal filters As Torvozo.Services.FilterView()) As ValidationView
-        _textFilters(login.UserId) = GGlobal.TextFilters(filters)
+        _textFilters(FiltersKey(login)) = GGlobal.TextFilters(filters)
         Return New ValidationView(True)
     End Function
 
@@ -373,8 +401,13 @@ Public Class GB2CCustomerService
         Return GGlobal.MyGGC.GetTotalClientsNumber(New GBasic.GBString(login.CompanyId), family, False)
     End Function
 
+    ''' <summary>
+    ''' Pages of the clients; the groups and companies come on the last.
+    ''' </summary>
     Public Overrides Function GetPagesQuantity(ByVal login As LoginView) As Integer
-        Return GGlobal.PagesOf(GetObjectsQuantity(login, True))
+        Dim count, clients As Integer
+        Query(login, 1, count, clients)
+        Return GGlobal.PagesOf(clients)
     End Function
 
     Public Overrides Function GetPageFromObject(ByVal login As LoginView, ByVal objectId As String) As Integer
@@ -392,14 +425,14 @@ Public Class GB2CCustomerService
 
     Private Function TextFiltersOf(ByVal login As LoginView) As Dictionary(Of String, GBasic.GBString)
         Dim textFilters As Dictionary(Of String, GBasic.GBString) = Nothing
-        If Not _textFilters.TryGetValue(login.UserId, textFilters) Then textFilters = New Dictionary(Of String, GBasic.GBString)
+        If Not _textFilters.TryGetValue(FiltersKey(login), textFilters) Then textFilters = New Dictionary(Of String, GBasic.GBString)
         Return textFilters
     End Function
 
     ''' <summary>
     ''' What DallaBex's client pad is limited by for the cashier's limitation: the family of a group,
-    ''' the contract customer of a company. The parents of a person, or the children of a person
-    ''' (none), are no query of DallaBex: their table is given instead.
+    ''' the contract customer of a company. The children of a person and the parents of a customer
+    ''' (groups and companies belong to none) are an empty table, no query of DallaBex.
     ''' </summary>
     Private Function Criteria(ByVal login As LoginView, ByRef infoFilters As Dictionary(Of String, GBasic.GBString), ByRef family As GBasic.GCodeAndCompany) As System.Data.DataTable
         infoFilters = New Dictionary(Of String, GBasic.GBString)
@@ -420,28 +453,86 @@ Public Class GB2CCustomerService
                         Return PadTable()
                 End Select
             Case B2CCustomerLimitationEnum.SourceObjectId
-                Return ParentsTable(login, id)
+                Return PadTable()
         End Select
         Return Nothing
     End Function
 
+    Private Function Query(ByVal login As LoginView, ByVal page As Integer, ByRef filteredObjectsNumber As Integer) As System.Data.DataTable
+        Dim clients As Integer
+        Return Query(login, page, filteredObjectsNumber, clients)
+    End Function
+
     ''' <summary>
     ''' The page of DallaBex's client pad for the cashier's filters and limitation, and the number
-    ''' of clients they let through.
+    ''' of customers they let through. Without limitation the groups and companies the filters let
+    ''' through follow the clients of the last page (clientsNumber counts the clients alone).
     ''' </summary>
-    Private Function Query(ByVal login As LoginView, ByVal page As Integer, ByRef filteredObjectsNumber As Integer) As System.Data.DataTable
+    Private Function Query(ByVal login As LoginView, ByVal page As Integer, ByRef filteredObjectsNumber As Integer, ByRef clientsNumber As Integer) As System.Data.DataTable
         Dim infoFilters As Dictionary(Of String, GBasic.GBString) = Nothing
         Dim family As GBasic.GCodeAndCompany = Nothing
         Dim table As System.Data.DataTable = Criteria(login, infoFilters, family)
         If table IsNot Nothing Then
             filteredObjectsNumber = table.Rows.Count
+            clientsNumber = filteredObjectsNumber
             Return table
         End If
         If Not GGlobal.MyGGC.UpdateClientsPadTable(New GBasic.GBString(login.CompanyId), TextFiltersOf(login), infoFilters, _
                 New Dictionary(Of String, GBasic.GBTimePeriod), New Dictionary(Of String, GBasic.GDeclaration.ESortDirection), page, table, filteredObjectsNumber, family, False) Then
             Return Nothing
         End If
-        Return GGlobal.AsDisplayed(table, GetColumnsToDisplay())
+        table = GGlobal.AsDisplayed(table, GetColumnsToDisplay())
+        clientsNumber = filteredObjectsNumber
+        If family Is Nothing AndAlso infoFilters.Count = 0 Then
+            Dim others As System.Data.DataTable = GroupsAndCompanies(login)
+            If page >= GGlobal.PagesOf(clientsNumber) Then
+                For Each other As System.Data.DataRow In others.Rows
+                    Dim row As System.Data.DataRow = table.NewRow()
+                    For Each column As System.Data.DataColumn In others.Columns
+                        row(column.ColumnName) = other(column)
+                    Next
+                    table.Rows.Add(row)
+                Next
+            End If
+            filteredObjectsNumber += others.Rows.Count
+        End If
+        Return table
+    End Function
+
+    ''' <summary>
+    ''' The groups and companies whose name (and a company's town) begins as the pad's filters say;
+    ''' none without filter, as DallaBex's pad, or when a filter names another column.
+    ''' </summary>
+    Private Function GroupsAndCompanies(ByVal login As LoginView) As System.Data.DataTable
+        Dim table As System.Data.DataTable = PadTable()
+        Dim filters As Dictionary(Of String, GBasic.GBString) = TextFiltersOf(login)
+        If filters.Count = 0 Then Return table
+        For Each column As String In filters.Keys
+            If column <> "Name" AndAlso column <> "Town" Then Return table
+        Next
+        Dim name As String = If(filters.ContainsKey("Name"), filters("Name").Value, "*")
+        Dim town As String = If(filters.ContainsKey("Town"), filters("Town").Value, "*")
+        If Not filters.ContainsKey("Town") Then
+            Dim families As System.Data.DataTable = Nothing
+            Dim count As Integer
+            Dim familyFilters As New Dictionary(Of String, GBasic.GBString)
+            familyFilters("Name") = New GBasic.GBString(name)
+            If GGlobal.MyGGC.UpdateFamiliesPadTable(New GBasic.GBString(login.CompanyId), familyFilters, New Dictionary(Of String, GBasic.GBString), _
+                    New Dictionary(Of String, GBasic.GDeclaration.ESortDirection), -1, families, count) Then
+                For Each family As System.Data.DataRow In families.Rows
+                    table.Rows.Add(IdOf(_groupPrefix, login.CompanyId, family("Code").ToString()), family("Name").ToString().Trim(), "", "")
+                Next
+            End If
+        End If
+        Dim companies As New List(Of GData.GContractCustomer)
+        If GGlobal.MyGData.FindAllContractCustomer(New GBasic.GBString(login.CompanyId), companies) Then
+            For Each company As GData.GContractCustomer In companies
+                If company.Name.Value.Trim() Like name AndAlso company.Town.Value.Trim() Like town Then
+                    table.Rows.Add(IdOf(_companyPrefix, company.CompanyCode.Value, company.Code.Value), company.Name.Value.Trim(), "", company.Town.Value.Trim())
+                End If
+            Next
+        End If
+        Return table
     End Function
 
     ''' <summary>
@@ -455,37 +546,17 @@ Public Class GB2CCustomerService
         Return table
     End Function
 
-    ''' <summary>
-    ''' The group (family) and the company a person belongs to.
-    ''' </summary>
-    Private Function ParentsTable(ByVal login As LoginView, ByVal id As String) As System.Data.DataTable
-        Dim table As System.Data.DataTable = PadTable()
-        Dim client As New DallaBex.GClient()
-        If ContactTypeOf(id) <> B2CCustomerContactTypeEnum.B2CCustomer OrElse Not GGlobal.MyGGC.FindClient(GBasic.GGBasic.GetCompanyCodeFromId(id), GBasic.GGBasic.GetCodeFromId(id), client) Then
-            Return table
-        End If
-        Dim family As New DallaBex.GFamily()
-        If GGlobal.MyGGC.FindFamilyFromClient(client.CompanyCode, client.Code, family) Then
-            table.Rows.Add(IdOf(_groupPrefix, family.CompanyCode.Value, family.Code.Value), family.Label.Value.Trim(), "", "")
-        End If
-        Dim company As New GData.GContractCustomer()
-        If client.ContractCustomer_Code.Value.Trim() <> "" AndAlso GGlobal.MyGData.FindContractCustomer(client.ContractCustomer_CompanyCode, client.ContractCustomer_Code, company) Then
-            table.Rows.Add(IdOf(_companyPrefix, company.CompanyCode.Value, company.Code.Value), company.Name.Value.Trim(), "", company.Town.Value.Trim())
-        End If
-        Return table
-    End Function
-
     Public Overrides Function GetFullView(ByVal login As LoginView, ByVal id As String) As BaseView
         If String.IsNullOrEmpty(id) Then Return Nothing
         Select Case ContactTypeOf(id)
             Case B2CCustomerContactTypeEnum.B2CCustomerGroup
                 Dim family As New DallaBex.GFamily()
                 If Not GGlobal.MyGGC.FindFamily(GBasic.GGBasic.GetCompanyCodeFromId(id), GBasic.GGBasic.GetCodeFromId(id), family) Then Return Nothing
-                Return ToView(family)
+                Return WithAttributes(ToView(family))
             Case B2CCustomerContactTypeEnum.B2BCustomer
                 Dim company As New GData.GContractCustomer()
                 If Not GGlobal.MyGData.FindContractCustomer(GBasic.GGBasic.GetCompanyCodeFromId(id), GBasic.GGBasic.GetCodeFromId(id), company) Then Return Nothing
-                Return ToView(company)
+                Return WithAttributes(ToView(company))
         End Select
         Dim client As New DallaBex.GClient()
         If Not GGlobal.MyGGC.FindClient(GBasic.GGBasic.GetCompanyCodeFromId(id), GBasic.GGBasic.GetCodeFromId(id), client) Then
@@ -542,6 +613,7 @@ Public Class GB2CCustomerService
     ''' A group is stored as its family (the family's type stays as it is).
     ''' </summary>
     Private Function UpdateGroup(ByVal login As LoginView, ByVal view As B2CCustomerView) As ValidationView
+        ApplyAttributes(view)
         Dim familyId As String = GBasic.GGBasic.FormatId(GBasic.GGBasic.GetCompanyCodeFromId(view.Id), GBasic.GGBasic.GetCodeFromId(view.Id))
         Dim family As FamilyView = TryCast(GFamilyService.MyInstance.GetFullView(login, familyId), FamilyView)
         If family Is Nothing Then family = GFamilyService.MyInstance.CreateNewFamily(login)
@@ -562,6 +634,7 @@ Public Class GB2CCustomerService
     ''' copied again into DallaBex, whose client pads name each person's company from that copy.
     ''' </summary>
     Private Function UpdateCompany(ByVal login As LoginView, ByVal view As B2CCustomerView) As ValidationView
+        ApplyAttributes(view)
         Dim company As New GData.GContractCustomer()
         Dim ok As Boolean
         If GGlobal.MyGData.FindContractCustomer(GBasic.GGBasic.GetCompanyCodeFromId(view.Id), GBasic.GGBasic.GetCodeFromId(view.Id), company) Then

@@ -71,18 +71,18 @@ namespace CRM.Tests
         [Fact]
         public void ACustomerIsNumberedOnTheCashDeskAndReadBack()
         {
-            B2CCustomerView customer = SaveNewCustomer("Martin");
+            B2CCustomerView customer = SaveNewCustomer("Zanetti");
 
             Assert.Equal("ZZ" + (LastClientCode + 1).ToString("0000000"), customer.InternalReference);
             Assert.Equal("1|" + customer.InternalReference, customer.Id);
             // The customer pad finds it by its name.
             SeedClientTypes();
-            B2CCustomerServiceManager.MyInstance.SetFilters(Login, new FilterView[] { new StringFilterView { Id = "Name", Value = "Mart*" } });
+            B2CCustomerServiceManager.MyInstance.SetFilters(Login, new FilterView[] { new StringFilterView { Id = "Name", Value = "Zanet" } });
             var rows = B2CCustomerServiceManager.MyInstance.GetDataTable(Login, 1).Rows;
             B2CCustomerServiceManager.MyInstance.SetFilters(Login, null);
             Assert.Equal(customer.Id, (string)Assert.Single(rows.Cast<System.Data.DataRow>())["Id"]);
             var found = (B2CCustomerView)B2CCustomerServiceManager.MyInstance.GetFullView(Login, customer.Id);
-            Assert.Equal("Martin Anne", found.StringRepresentation);
+            Assert.Equal("Zanetti Anne", found.StringRepresentation);
             Assert.Equal(B2CCustomerKindEnum.Female, found.Kind);
             Assert.Equal("Chamonix", found.Town);
             Assert.True(found.BirthDateUnknown);
