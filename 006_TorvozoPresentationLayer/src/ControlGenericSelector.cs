@@ -163,7 +163,21 @@ namespace Torvozo.PresentationLayer
 					flowLayoutPanel.Controls.Add(displayer);
 				}
 			}
+			SizeDisplayers();
 			flowLayoutPanel.ResumeLayout(true);
+		}
+
+		/// <summary>
+		/// Each displayer as wide as the list (its own size, not one grown from its docked content);
+		/// it caps its height at its columns' once laid out.
+		/// </summary>
+		private void SizeDisplayers()
+		{
+			foreach (ControlGenericDisplayer displayer in _createdDisplayers)
+			{
+				displayer.AutoSize = false;
+				displayer.Size = new Size(Math.Max(0, flowLayoutPanel.ClientSize.Width - displayer.Margin.Horizontal - SystemInformation.VerticalScrollBarWidth), flowLayoutPanel.ClientSize.Height);
+			}
 		}
 
 		private void Displayer_Enter(object sender, EventArgs e)
@@ -243,6 +257,7 @@ namespace Torvozo.PresentationLayer
 			this.flowLayoutPanel.Name = "flowLayoutPanel";
 			this.flowLayoutPanel.TabIndex = 0;
 			this.flowLayoutPanel.WrapContents = false;
+			this.flowLayoutPanel.SizeChanged += (sender, e) => SizeDisplayers();
 			// 
 			// toolStrip
 			// 

@@ -74,20 +74,22 @@ namespace Torvozo.PresentationLayer
     #region EnabledActions4AdditionalDataWindowEnum
     /// <summary>
     /// The buttons of the additional data window: which ones are offered (Allow*, GoTo*,
-    /// FinishProcess) and which ones are enabled (Enabled*).
+    /// FinishProcess) and which ones are enabled (Enabled*). A manager that can go back or next
+    /// allows navigation; one that can finish (its step's mandatory data filled) enables next and
+    /// finish, as the quick group wizard's manager gives them.
     /// </summary>
     [Flags]
     public enum EnabledActions4AdditionalDataWindowEnum
     {
         None = 0,
-        AllowNavigation = 0x0001,
+        AllowNavigation = GoToBack | GoToNext,
         AllowSkipping = 0x0002,
         AllowApplyToAll = 0x0004,
         EnabledApplyToAll = 0x0008,
         GoToBack = 0x0010,
         GoToNext = 0x0020,
         FinishProcess = 0x0040,
-        EnabledNextFinish = 0x0080,
+        EnabledNextFinish = FinishProcess,
         EnabledNextFinishWithSkip = 0x0100,
         EnabledCancelProcess = 0x0200,
         EnabledText = 0x0400,
