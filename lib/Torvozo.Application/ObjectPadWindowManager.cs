@@ -21,11 +21,10 @@ namespace Torvozo.Application
         private int _filteredObjectsNumber;
         private int _currentPage = 1;
         private int _totalPagesNumber;
-        private string _objectIdProperty;
         private object _focusedId;
         private object[] _selectedIds;
         private string _lastUpdatedObjectId;
-        private string _appliedSort = string.Empty;
+        private string _sort;
 
         public ObjectPadWindowManager(LoginView login, IObjectPadService service, ObjectPadLimitationView limitation)
         {
@@ -56,8 +55,7 @@ namespace Torvozo.Application
         }
 
         /// <summary>
-        /// The current page; the first read loads it, so a pad shows its columns and filter row
-        /// (and whatever its limitation lists) as soon as it is shown.
+        /// The current page; the first is read when the list panel first shows the pad.
         /// </summary>
         public override DataTable ObjectTable
         {
@@ -92,29 +90,13 @@ namespace Torvozo.Application
         }
 
         /// <summary>
-        /// The name of the key column the service gives among its columns to display.
+        /// The column of the service's table that holds the objects' ids: "Id" in every service's
+        /// table (the column a service flags among its columns to display is the one naming the
+        /// object to the user, its code or name).
         /// </summary>
         public override string ObjectIdProperty
         {
-            get
-            {
-                if (_objectIdProperty == null && _service != null)
-                {
-                    ColumnToDisplayView[] columns = _service.GetColumnsToDisplay();
-                    if (columns != null)
-                    {
-                        foreach (ColumnToDisplayView column in columns)
-                        {
-                            if (column.IsKey)
-                            {
-                                _objectIdProperty = column.Id;
-                                break;
-                            }
-                        }
-                    }
-                }
-                return _objectIdProperty;
-            }
+            get { return "Id"; }
         }
 
         public override object FocusedId
@@ -243,8 +225,8 @@ namespace Torvozo.Application
         }
 
         /// <summary>
-        /// The pad applies its sort each time its table changes: the page is read again only when
-        /// the sort is another than the one it was read with.
+        /// The list panel applies its sort again each time the table changes: only another sort
+        /// reads the page again.
         /// </summary>
         public override void ApplySort(ColumnSort[] columnSortObjects)
         {
@@ -255,12 +237,12 @@ namespace Torvozo.Application
                 {
                     _service.SetSortDirection(columnSort.ColumnName,
                         columnSort.SortDirection == ListSortDirection.Descending ? SortEnum.Desc : SortEnum.Asc);
-                    sort += columnSort.ColumnName + " " + columnSort.SortDirection + ";";
+                    sort += columnSort.ColumnName + " " + columnSort.SortDirection + ",";
                 }
             }
-            if (sort != _appliedSort)
+            if (sort != _sort)
             {
-                _appliedSort = sort;
+                _sort = sort;
                 RefreshData();
             }
         }
@@ -287,11 +269,12 @@ namespace Torvozo.Application
             OnObjectTableRefreshedChanged(EventArgs.Empty);
         }
 
+        /// <summary>
+        /// The quantities are those of the page just read (a service counts its objects as it
+        /// reads them); a page past the last one reads the last.
+        /// </summary>
         private void LoadObjectTable()
         {
-            _totalObjectsNumber = _service.GetObjectsQuantity(_login, false);
-            _filteredObjectsNumber = _service.GetObjectsQuantity(_login, true);
-            _totalPagesNumber = _service.GetPagesQuantity(_login);
             if (!string.IsNullOrEmpty(LastUpdatedObjectId))
             {
                 int page = _service.GetPageFromObject(_login, LastUpdatedObjectId);
@@ -300,11 +283,15 @@ namespace Torvozo.Application
                     _currentPage = page;
                 }
             }
-            if (_currentPage > _totalPagesNumber)
+            _objectTable = _service.GetDataTable(_login, _currentPage);
+            _totalObjectsNumber = _service.GetObjectsQuantity(_login, false);
+            _filteredObjectsNumber = _service.GetObjectsQuantity(_login, true);
+            _totalPagesNumber = _service.GetPagesQuantity(_login);
+            if (_currentPage > Math.Max(1, _totalPagesNumber))
             {
                 _currentPage = Math.Max(1, _totalPagesNumber);
+                _objectTable = _service.GetDataTable(_login, _currentPage);
             }
-            _objectTable = _service.GetDataTable(_login, _currentPage);
         }
 
         public override void GoToFirstPage()
