@@ -846,19 +846,19 @@ Public Class GB2CCustomerService
             Case "F"
                 view.Kind = B2CCustomerKindEnum.Female
         End Select
-        view.HeadingId = client.Heading_ListCode.Value.Trim()
+        view.HeadingId = GGlobal.ListCode(client.Heading_ListCode)
         view.LastName = client.Name.Value.Trim()
         view.FirstName = client.SurName.Value.Trim()
         view.BirthDateUnknown = client.BirthDate.Value <= GGlobal.UnknownDate
         view.BirthDate = If(view.BirthDateUnknown, GGlobal.UnknownDate, client.BirthDate.Value)
-        view.NationalityId = client.Nationality_ListCode.Value.Trim()
+        view.NationalityId = GGlobal.ListCode(client.Nationality_ListCode)
         view.Address1 = client.Address1.Value.Trim()
         view.Address2 = client.Address2.Value.Trim()
         view.Address3 = client.Address3.Value.Trim()
         view.Address4 = client.Address4.Value.Trim()
         view.ZipCode = client.PostCode.Value.Trim()
         view.Town = client.Town.Value.Trim()
-        view.CountryId = client.Country_ListCode.Value.Trim()
+        view.CountryId = GGlobal.ListCode(client.Country_ListCode)
         view.BadAddress = client.NPAI.Value
         view.PhoneNumber = client.TelephonNumber.Value.Trim()
         view.MobilePhoneNumber = client.MobilNumber.Value.Trim()
@@ -867,7 +867,7 @@ Public Class GB2CCustomerService
         view.MailingAllowed = client.Mailing.Value
         view.CommercialMailingAllowed = client.CommercialMailing.Value
         view.ThirdPartMailingAllowed = client.ThirdPartMailing.Value
-        view.GuaranteeDocumentTypeId = client.Identity_ListCode.Value.Trim()
+        view.GuaranteeDocumentTypeId = GGlobal.ListCode(client.Identity_ListCode)
         view.GuaranteeDocumentTypeNumber = client.IdentityNum.Value.Trim()
         view.CardsQuantityAllowed = If(client.CardQuantity = DallaBex.GDeclaration.ECardQuantity.ECQMoreCard, CardQuantityEnum.Several, CardQuantityEnum.One)
         view.Comment = client.Comment.Value.Trim()
@@ -877,7 +877,7 @@ Public Class GB2CCustomerService
             Dim member As New DallaBex.GMember()
             If GGlobal.MyGGC.FindMember(client.CompanyCode, family.Code, client.Code, member) Then
                 view.FamilyHead = member.FamilyChef.Value
-                view.FiliationBondId = member.FamilyLink_ListCode.Value.Trim()
+                view.FiliationBondId = GGlobal.ListCode(member.FamilyLink_ListCode)
             End If
         End If
         ' As DallaBex's lists show a client: name, then first name.

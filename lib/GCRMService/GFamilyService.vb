@@ -161,7 +161,7 @@ Public Class GFamilyService
         While found
             Dim client As New DallaBex.GClient()
             If GGlobal.MyGGC.FindClient(member.CompanyCode, member.Client_Code, client) Then
-                table.Rows.Add(client.Name.Value.Trim(), client.SurName.Value.Trim(), member.FamilyChef.Value, member.FamilyLink_ListCode.Value.Trim())
+                table.Rows.Add(client.Name.Value.Trim(), client.SurName.Value.Trim(), member.FamilyChef.Value, GGlobal.ListCode(member.FamilyLink_ListCode))
             End If
             member = New DallaBex.GMember()
             found = GGlobal.MyGGC.FindNextMember(member)
@@ -175,7 +175,7 @@ Public Class GFamilyService
         view.InternalReference = family.Code.Value.Trim()
         view.Name = family.Label.Value.Trim()
         view.ExternalReference = family.FExternalRef.Value.Trim()
-        view.FamilyTypeId = family.FamilyType_ListCode.Value.Trim()
+        view.FamilyTypeId = GGlobal.ListCode(family.FamilyType_ListCode)
         view.MailingAllowed = family.Mailing.Value
         view.StringRepresentation = view.Name
         Return view

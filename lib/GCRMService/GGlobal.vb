@@ -182,4 +182,12 @@ Friend Module GGlobal
         document.SetDataSource(table)
         Return document
     End Function
+
+    ''' <summary>
+    ''' The item of a list a row names: DallaBex stores * for none.
+    ''' </summary>
+    Friend Function ListCode(ByVal code As GBasic.GBString) As String
+        Dim value As String = code.Value.Trim()
+        Return If(value = "*", "", value)
+    End Function
 End Module

@@ -542,11 +542,11 @@ Public Class GOrderService
         view.Status = If(status = DallaBex.GMOrder.StatusEnum.Closed, OrderStatusEnum.Produced, OrderStatusEnum.ConfirmedOrder)
         view.InternalReference = order.Code.Value.Trim()
         view.ExternalReference = order.ExternalRef.Value.Trim()
-        view.SourceId = order.OrderSource_ListCode.Value.Trim()
+        view.SourceId = GGlobal.ListCode(order.OrderSource_ListCode)
         view.OrderDate = order.OrderDate.Value
         view.RegistrationDate = order.InsertDate.Value
         If Not order.EditionDate.DateIsNull() Then view.IssuingDate = order.EditionDate.Value
-        view.RejectionReasonId = order.Status_ListCode.Value.Trim()
+        view.RejectionReasonId = GGlobal.ListCode(order.Status_ListCode)
         view.ConformityStatus = If(view.RejectionReasonId = "", OrderConformityStatusEnum.CHECKED, OrderConformityStatusEnum.INVALID)
         view.Comment = order.Comment.Value.Trim()
         view.Voucher = order.Voucher.Value.Trim()
@@ -557,13 +557,13 @@ Public Class GOrderService
         view.DeliveryMode = If(order.SendToHome.Value, OrderDeliveryModeEnum.DELIVERY, OrderDeliveryModeEnum.COLLECT)
         view.DeliveryDateUnknown = order.ExpectedSaleDate.Value <= GGlobal.UnknownDate
         view.DeliveryDate = If(view.DeliveryDateUnknown, GGlobal.UnknownDate, order.ExpectedSaleDate.Value)
-        view.LocationId = order.SaleCashDeskModel.Value.Trim()
+        view.LocationId = GGlobal.ListCode(order.SaleCashDeskModel)
         view.Address1 = order.Address1.Value.Trim()
         view.Address2 = order.Address2.Value.Trim()
         view.Address3 = order.Address3.Value.Trim()
         view.ZipCode = order.PostCode.Value.Trim()
         view.Town = order.Town.Value.Trim()
-        view.CountryId = order.Country_ListCode.Value.Trim()
+        view.CountryId = GGlobal.ListCode(order.Country_ListCode)
         view.TotalAmount = CDec(order.TotalAmount.Value)
         view.StringRepresentation = view.InternalReference
         Return view
