@@ -256,12 +256,15 @@ Public Class GB2CCustomerService
 
     ''' <summary>
     ''' Persons, groups and companies are for the cashiers whose profile holds the client
-    ''' management; DallaBex keeps no group definitions and no web passwords.
+    ''' management; a group made without definition (the quick group wizard: DallaBex keeps no
+    ''' group definitions) for those who may add clients; DallaBex keeps no web passwords.
     ''' </summary>
     Public Function GetB2CCustomerRight(ByVal login As LoginView, ByVal b2cCustomer As B2CCustomerView, ByVal [function] As B2CCustomerFunctionEnum) As ValidationView
         Select Case [function]
             Case B2CCustomerFunctionEnum.GetB2C, B2CCustomerFunctionEnum.GetB2B, B2CCustomerFunctionEnum.GetGroup
                 Return GGlobal.Allow(login, _cClientManagementService)
+            Case B2CCustomerFunctionEnum.GroupCreationWithoutDefinition
+                Return GGlobal.Allow(login, _cClientUpdateService)
             Case Else
                 Return New ValidationView(False)
         End Select
