@@ -907,9 +907,26 @@ Public Class GB2CCustomerService
             member.Family_Code.Value = familyCode
             member.Client_Code.Value = client.Code.Value
         End If
+        ' DallaBex lists a family with members by its head: the first member of a family without
+        ' head becomes its head.
+        If Not view.FamilyHead AndAlso Not HasOtherHead(client.CompanyCode, New GBasic.GBString(familyCode), client.Code) Then view.FamilyHead = True
         member.FamilyChef.Value = view.FamilyHead
         member.FamilyLink_ListCode.Value = If(view.FiliationBondId, "")
         Return If(isNew, member.AddNew(True), member.Update(True))
+    End Function
+
+    ''' <summary>
+    ''' Whether a member of the family other than the client is its head.
+    ''' </summary>
+    Private Shared Function HasOtherHead(ByVal companyCode As GBasic.GBString, ByVal familyCode As GBasic.GBString, ByVal clientCode As GBasic.GBString) As Boolean
+        Dim member As New DallaBex.GMember()
+        Dim found As Boolean = GGlobal.MyGGC.FindFirstMember(companyCode, familyCode, member)
+        While found
+            If member.FamilyChef.Value AndAlso member.Client_Code.Value.Trim() <> clientCode.Value.Trim() Then Return True
+            member = New DallaBex.GMember()
+            found = GGlobal.MyGGC.FindNextMember(member)
+        End While
+        Return False
     End Function
 
     Private Shared Sub FromView(ByVal view As B2CCustomerView, ByVal client As DallaBex.GClient)
