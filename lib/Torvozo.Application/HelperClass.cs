@@ -63,12 +63,13 @@ namespace Torvozo.Application
         }
 
         /// <summary>
-        /// Shows the message of a validation that failed; a null or successful validation shows
-        /// nothing.
+        /// Shows the message of a validation that failed, and the warning of one that passed with
+        /// a message (the callers give a blocked card or no customer found so); a null validation,
+        /// or a passed one without message, shows nothing.
         /// </summary>
         public static void ShowValidationViewMessage(IWindowManager windowManagerOwner, ValidationView validationView)
         {
-            if (validationView != null && !validationView.Value)
+            if (validationView != null && (!validationView.Value || !string.IsNullOrEmpty(validationView.Message)))
             {
                 ShowMessageBox(windowManagerOwner, validationView.Message, string.Empty, StandardMessageBoxButtons.OK, StandardMessageBoxIcon.Warning);
             }
@@ -79,7 +80,7 @@ namespace Torvozo.Application
         /// </summary>
         public static void ShowValidationViewMessage(IWindowManager windowManagerOwner, ValidationView validationView, string messagePrefix)
         {
-            if (validationView != null && !validationView.Value)
+            if (validationView != null && (!validationView.Value || !string.IsNullOrEmpty(validationView.Message)))
             {
                 string text = string.IsNullOrEmpty(messagePrefix) ? validationView.Message : messagePrefix + Environment.NewLine + validationView.Message;
                 ShowMessageBox(windowManagerOwner, text, string.Empty, StandardMessageBoxButtons.OK, StandardMessageBoxIcon.Warning);
