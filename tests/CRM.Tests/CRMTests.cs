@@ -14,7 +14,68 @@ namespace CRM.Tests
     // DallaBex finds no cash desk: the tests name one (ZZ) for the codes. Each test writes inside
     // a DallaBex transaction that it rolls back, and puts the code counters of LocalIni\DallaBex.ini
     // back as they were.
-    public class CRMTests : IDisposable
+    // A cashier of company 1 (ZZCRM) whose profile holds the CRM services, as GuiData's users and
+    // rights give them (db/GData.sql ships no such cashier); removed at the end with the services
+    // it added.
+    public class CRMFixture : IDisposable
+    {
+        public const string Cashier = "1|ZZCRM";
+        static readonly string[] Services = { "SCRMClientManagement", "SCRMCMUpdate", "SCRMCMDelete", "SCRMOrderManagement", "SCRMOMCreateUpdateTicket",
+            "SCRMOMCreateUpdatePayment", "SCRMOMDeleteOrder", "SCRMOMMassOrder", "SCRMFamilyManagement", "SCRMFMUpdate", "SCRMConfig" };
+        readonly System.Collections.Generic.List<string> _added = new System.Collections.Generic.List<string>();
+
+        public CRMFixture()
+        {
+            CleanUp();
+            foreach (string service in Services)
+            {
+                if (Convert.ToInt32(Scalar("SELECT COUNT(*) FROM Service WHERE Code=?", service)) > 0) continue;
+                Exec("INSERT INTO Service (Code) VALUES (?)", service);
+                _added.Add(service);
+            }
+            Exec("INSERT INTO Profile (CompanyCode, Code, Label) VALUES ('1', 'ZZCRM', 'CRM')");
+            foreach (string service in Services)
+                Exec("INSERT INTO ProfileService (Profile_CompanyCode, Profile_Code, Service_Code) VALUES ('1', 'ZZCRM', ?)", service);
+            Exec("INSERT INTO Cashier (CompanyCode, Code, Name, Surname, Valid, Profile_CompanyCode, Profile_Code) VALUES ('1', 'ZZCRM', 'Clara', 'Rey', 1, '1', 'ZZCRM')");
+        }
+
+        static void CleanUp()
+        {
+            Exec("DELETE FROM Cashier WHERE CompanyCode='1' AND Code='ZZCRM'");
+            Exec("DELETE FROM ProfileService WHERE Profile_CompanyCode='1' AND Profile_Code='ZZCRM'");
+            Exec("DELETE FROM Profile WHERE CompanyCode='1' AND Code='ZZCRM'");
+        }
+
+        public void Dispose()
+        {
+            CleanUp();
+            foreach (string service in _added) Exec("DELETE FROM Service WHERE Code=?", service);
+        }
+
+        public static int Exec(string sql, params object[] values)
+        {
+            using (var cn = new System.Data.Odbc.OdbcConnection("DSN=GData"))
+            using (var cmd = new System.Data.Odbc.OdbcCommand(sql, cn))
+            {
+                foreach (object v in values) cmd.Parameters.AddWithValue("p", v ?? DBNull.Value);
+                cn.Open();
+                return cmd.ExecuteNonQuery();
+            }
+        }
+
+        public static object Scalar(string sql, params object[] values)
+        {
+            using (var cn = new System.Data.Odbc.OdbcConnection("DSN=GData"))
+            using (var cmd = new System.Data.Odbc.OdbcCommand(sql, cn))
+            {
+                foreach (object v in values) cmd.Parameters.AddWithValue("p", v);
+                cn.Open();
+                return cmd.ExecuteScalar();
+            }
+        }
+    }
+
+    public class CRMTests : IDisposable, IClassFixture<CRMFixture>
     {
         static readonly ValidationView Started;
 
@@ -27,6 +88,9 @@ namespace CRM.Tests
 
         readonly GDallaBex GGC = new GGCGlobal().GGC;
         readonly LoginView Login = new LoginView { CompanyId = "1", UserId = "1|ADMIN" };
+        // The CRM cashier of the fixture, and one the company does not know.
+        readonly LoginView Clara = new LoginView { CompanyId = "1", UserId = CRMFixture.Cashier };
+        readonly LoginView Stranger = new LoginView { CompanyId = "1", UserId = "1|NOBODY" };
         readonly int LastClientCode;
         readonly double LastOrderCode;
 
@@ -409,14 +473,324 @@ namespace CRM.Tests
             }
         }
 
+        // The cash desk's customer actions, customer list and its windows ask the rights of the
+        // cashier's profile (the client management, the client update for the quick group
+        // wizard); the window of a person shows no groups page, that of a company none of a
+        // person's pages.
         [Fact]
-        public void TheCustomerPadHoldsNoCompaniesAndNoUnknownCashier()
+        public void TheCustomerWindowsFollowTheCashiersProfile()
         {
-            // DallaBex keeps persons only.
-            Assert.False(B2CCustomerServiceManager.MyInstance.GetB2CCustomerRight(Login, null, B2CCustomerFunctionEnum.GetB2B).Value);
-            ValidationView persons = B2CCustomerServiceManager.MyInstance.GetB2CCustomerRight(new LoginView { CompanyId = "1", UserId = "1|NOBODY" }, null, B2CCustomerFunctionEnum.GetB2C);
-            Assert.False(persons.Value);
-            Assert.False(string.IsNullOrEmpty(persons.Message));
+            foreach (B2CCustomerFunctionEnum function in new[] { B2CCustomerFunctionEnum.GetB2C, B2CCustomerFunctionEnum.GetB2B, B2CCustomerFunctionEnum.GetGroup })
+            {
+                Assert.True(B2CCustomerServiceManager.MyInstance.GetB2CCustomerRight(Clara, null, function).Value);
+                ValidationView refused = B2CCustomerServiceManager.MyInstance.GetB2CCustomerRight(Stranger, null, function);
+                Assert.False(refused.Value);
+                Assert.False(string.IsNullOrEmpty(refused.Message));
+            }
+            Assert.False(B2CCustomerServiceManager.MyInstance.GetB2CCustomerRight(Clara, null, B2CCustomerFunctionEnum.ReadPassword).Value);
+            Assert.True(Torvozo.CRMApplication.CRMApplicationHelper.IsB2CCustomerObjectPadAllowed(Clara));
+            Assert.False(Torvozo.CRMApplication.CRMApplicationHelper.IsB2CCustomerObjectPadAllowed(Stranger));
+            Assert.True(Torvozo.CRMApplication.CRMApplicationHelper.IsGroupWizardAllowed(Clara));
+            Assert.False(Torvozo.CRMApplication.CRMApplicationHelper.IsGroupWizardAllowed(Stranger));
+
+            AvailableProperties4B2CCustomerWindow person = B2CCustomerServiceManager.MyInstance.GetHiddenProperties(Clara, B2CCustomerServiceManager.MyInstance.CreateNewB2CCustomer(Clara));
+            Assert.True(person.HasFlag(AvailableProperties4B2CCustomerWindow.Groups));
+            Assert.False(person.HasFlag(AvailableProperties4B2CCustomerWindow.CardList));
+            AvailableProperties4B2CCustomerWindow company = B2CCustomerServiceManager.MyInstance.GetHiddenProperties(Clara, B2CCustomerServiceManager.MyInstance.CreateNewB2BCustomer(Clara));
+            Assert.False(company.HasFlag(AvailableProperties4B2CCustomerWindow.Groups));
+            Assert.True(company.HasFlag(AvailableProperties4B2CCustomerWindow.CardList));
+            Assert.True(company.HasFlag(AvailableProperties4B2CCustomerWindow.Family));
+        }
+
+        static System.Collections.Generic.Dictionary<string, AttributeView> Attributes(params string[] idsAndValues)
+        {
+            var attributes = new System.Collections.Generic.Dictionary<string, AttributeView>();
+            for (int i = 0; i < idsAndValues.Length; i += 2)
+                attributes[idsAndValues[i]] = new AttributeView { AttributeTypeId = idsAndValues[i], Value = idsAndValues[i + 1] };
+            return attributes;
+        }
+
+        // The customer list's "new company" (its additional data window), then a person joined to
+        // it: the company's groups page lists its persons, the customer list finds the company by
+        // its name after the clients, and a person leaves it from the groups page.
+        [Fact]
+        public void ACompanyCustomerListsItsPersons()
+        {
+            SeedClientTypes();
+            GData.GGData GD = GData.GDGlobal.GD;
+            Assert.True(GD.BeginTransaction());
+            try
+            {
+                B2CCustomerView company = B2CCustomerServiceManager.MyInstance.CreateNewB2BCustomer(Clara);
+                Assert.Equal(B2CCustomerContactTypeEnum.B2BCustomer, company.ContactType);
+                Assert.Equal(new[] { "Code", "EMail", "Name", "Town" }, company.GenericAttributeTypes.Keys.OrderBy(k => k).ToArray());
+                company.GenericAttributes = Attributes("Code", "ZZB", "Name", "Zebra Ski Club", "Town", "Morzine");
+                ValidationView saved = B2CCustomerServiceManager.MyInstance.UpdateObject(Clara, company);
+                Assert.True(saved.Value, saved.Message);
+                var read = (B2CCustomerView)B2CCustomerServiceManager.MyInstance.GetFullView(Clara, company.Id);
+                Assert.Equal("Zebra Ski Club", read.StringRepresentation);
+                Assert.Equal("ZZB", read.InternalReference);
+                Assert.Equal("Morzine", read.Town);
+                Assert.Equal(AttributeValueRestrictionsEnum.Readonly, read.GenericAttributeTypes["Code"].AttributeValueRestrictions);
+
+                B2CCustomerView person = SaveNewCustomer("Zebulon");
+                person.B2BCustomerId = "1|ZZB";
+                Assert.True(B2CCustomerServiceManager.MyInstance.UpdateObject(Clara, person).Value);
+                B2CCustomerServiceManager.MyInstance.SetLimitation(Clara, new B2CCustomerLimitationView(B2CCustomerLimitationEnum.Children, company.Id));
+                System.Data.DataRow member = Assert.Single(B2CCustomerServiceManager.MyInstance.GetDataTable(Clara, 1).Rows.Cast<System.Data.DataRow>());
+                Assert.Equal(person.Id, (string)member["Id"]);
+                B2CCustomerServiceManager.MyInstance.SetLimitation(Clara, null);
+
+                B2CCustomerServiceManager.MyInstance.SetFilters(Clara, new FilterView[] { new StringFilterView { Id = "Name", Value = "Zeb" } });
+                var rows = B2CCustomerServiceManager.MyInstance.GetDataTable(Clara, 1).Rows.Cast<System.Data.DataRow>().ToArray();
+                Assert.Equal(new[] { person.Id, company.Id }, rows.Select(r => (string)r["Id"]).ToArray());
+                Assert.Equal("Morzine", (string)rows[1]["Town"]);
+
+                ValidationView left = B2CCustomerLinkServiceManager.MyInstance.RemoveChildLink(Clara, B2CCustomerServiceManager.MyInstance.GetShortView(Clara, company.Id), B2CCustomerServiceManager.MyInstance.GetShortView(Clara, person.Id));
+                Assert.True(left.Value, left.Message);
+                Assert.Null(((B2CCustomerView)B2CCustomerServiceManager.MyInstance.GetFullView(Clara, person.Id)).B2BCustomerId);
+            }
+            finally
+            {
+                B2CCustomerServiceManager.MyInstance.SetLimitation(Clara, null);
+                B2CCustomerServiceManager.MyInstance.SetFilters(Clara, null);
+                GD.EndTransaction(false);
+            }
+        }
+
+        // The cash desk's quick group wizard (SelectB2CCustomer): the group named, its members
+        // given names, then stored; the group is a family headed by its first member, found by
+        // the family list and by the customer list, and edited again with its members.
+        [Fact]
+        public void TheGroupWizardMakesAFamilyOfItsMembers()
+        {
+            int lastFamilyCode = GGC.LastFamilyCode;
+            SeedClientTypes();
+            try
+            {
+                B2CCustomerView group = B2CCustomerServiceManager.MyInstance.CreateNewFastB2CCustomerGroup(Clara);
+                Assert.Equal(B2CCustomerContactTypeEnum.B2CCustomerGroup, group.ContactType);
+                Assert.Equal("Name", Assert.Single(group.GenericAttributeTypes.Keys));
+                group.GenericAttributes = Attributes("Name", "Zorglub");
+                B2CCustomerView[] members = B2CCustomerServiceManager.MyInstance.CreateNewFastB2CCustomers(Clara, group, 2);
+                Assert.All(members, m => Assert.Equal("Zorglub", m.LastName));
+                members[0].GenericAttributes = Attributes("LastName", "Zorglub", "FirstName", "Anne");
+                members[1].GenericAttributes = Attributes("LastName", "Zorglub", "FirstName", "Paul");
+
+                ValidationView saved = B2CCustomerServiceManager.MyInstance.UpdateFastB2CCustomers(Clara, group, null, members);
+
+                Assert.True(saved.Value, saved.Message);
+                string familyId = "1|ZZ" + (lastFamilyCode + 1).ToString("0000000");
+                Assert.Equal(familyId, ((B2CCustomerView)B2CCustomerServiceManager.MyInstance.GetFullView(Clara, members[1].Id)).FamilyId);
+                Assert.True(((B2CCustomerView)B2CCustomerServiceManager.MyInstance.GetFullView(Clara, members[0].Id)).FamilyHead);
+                FamilyServiceManager.MyInstance.SetFilters(Clara, new FilterView[] { new StringFilterView { Id = "Name", Value = "Zorg" } });
+                System.Data.DataRow family = Assert.Single(FamilyServiceManager.MyInstance.GetDataTable(Clara, 1).Rows.Cast<System.Data.DataRow>());
+                Assert.Equal(familyId, ((string)family["Id"]).Trim());
+                Assert.Equal("Zorglub Anne", ((string)family["FamilyHeadName"]).Trim());
+                B2CCustomerServiceManager.MyInstance.SetFilters(Clara, new FilterView[] { new StringFilterView { Id = "Name", Value = "Zorg" } });
+                Assert.Contains(group.Id, B2CCustomerServiceManager.MyInstance.GetDataTable(Clara, 1).Rows.Cast<System.Data.DataRow>().Select(r => (string)r["Id"]));
+                Assert.Equal(new[] { "Anne", "Paul" }, B2CCustomerServiceManager.MyInstance.GetExistingFastChildren(Clara, group).Select(m => m.FirstName).OrderBy(n => n).ToArray());
+
+                // Paul leaves the group from its members list.
+                Assert.True(B2CCustomerLinkServiceManager.MyInstance.RemoveChildLink(Clara, B2CCustomerServiceManager.MyInstance.GetShortView(Clara, group.Id), B2CCustomerServiceManager.MyInstance.GetShortView(Clara, members[1].Id)).Value);
+                Assert.Equal("Anne", Assert.Single(B2CCustomerServiceManager.MyInstance.GetExistingFastChildren(Clara, group)).FirstName);
+            }
+            finally
+            {
+                FamilyServiceManager.MyInstance.SetFilters(Clara, null);
+                B2CCustomerServiceManager.MyInstance.SetFilters(Clara, null);
+                GGC.LastFamilyCode = lastFamilyCode;
+            }
+        }
+
+        // A card chosen at the desk for its customer (CRMApplicationHelper.ValidateCardForB2CCustomer):
+        // a blocked card, or one out of date, warns where DallaBex's configuration asks to warn of
+        // cards that are not valid; a card that finds no customer warns where the clients are
+        // identified by their badge.
+        [Fact]
+        public void ABlockedCardWarnsWhenItsCustomerIsChosen()
+        {
+            bool warnIfNotValid = GGC.CConfig.WarnIfNotValid.Value;
+            DallaBex.GDeclaration.EIDClient idClient = GGC.CConfig.IdClient;
+            try
+            {
+                B2CCustomerView customer = SaveNewCustomer("Martin");
+                ShortView shortCustomer = B2CCustomerServiceManager.MyInstance.GetShortView(Login, customer.Id);
+                CardServiceManager.MyInstance.SetCapturedCardId(Login, "ZZ-CARD-3");
+                CardView card = CardServiceManager.MyInstance.CreateCard(Login, shortCustomer);
+                card.ValidityEndDate = DateTime.Today.AddYears(1);
+                card.BlockingReasonId = "LOST";
+                card.BlockingDate = DateTime.Today;
+                Assert.True(CardServiceManager.MyInstance.UpdateCard(Login, shortCustomer, card, true).Value);
+                Assert.Equal(customer.Id, Torvozo.CRMApplication.CRMApplicationHelper.GetB2CCustomerIdFromCardId(Login, "ZZ-CARD-3"));
+
+                GGC.CConfig.WarnIfNotValid.Value = true;
+                ValidationView warned = Torvozo.CRMApplication.CRMApplicationHelper.ValidateCardForB2CCustomer(Login, "ZZ-CARD-3", customer.Id);
+                Assert.True(warned.Value);
+                Assert.False(string.IsNullOrEmpty(warned.Message));
+
+                GGC.CConfig.WarnIfNotValid.Value = false;
+                Assert.True(string.IsNullOrEmpty(Torvozo.CRMApplication.CRMApplicationHelper.ValidateCardForB2CCustomer(Login, "ZZ-CARD-3", customer.Id).Message));
+
+                GGC.CConfig.IdClient = DallaBex.GDeclaration.EIDClient.EIDCBadge;
+                Assert.True(Torvozo.CRMApplication.CRMApplicationHelper.WarnIfNullOnB2CCustomerSelection(Login));
+                GGC.CConfig.IdClient = DallaBex.GDeclaration.EIDClient.EIDCCashDesk;
+                Assert.False(Torvozo.CRMApplication.CRMApplicationHelper.WarnIfNullOnB2CCustomerSelection(Login));
+            }
+            finally
+            {
+                GGC.CConfig.WarnIfNotValid.Value = warnIfNotValid;
+                GGC.CConfig.IdClient = idClient;
+            }
+        }
+
+        static string Listing(CrystalDecisions.CrystalReports.Engine.ReportDocument report)
+        {
+            string file = System.IO.Path.GetTempFileName();
+            try
+            {
+                report.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.Text, file);
+                return System.IO.File.ReadAllText(file);
+            }
+            finally
+            {
+                System.IO.File.Delete(file);
+            }
+        }
+
+        // The history pages of a customer's window: its orders, its miles (and balance), its sales
+        // and its family's members.
+        [Fact]
+        public void ACustomersHistoryReportsListItsOrdersAndItsFamily()
+        {
+            int lastFamilyCode = GGC.LastFamilyCode;
+            try
+            {
+                B2CCustomerView customer = SaveNewCustomer("Martin");
+                OrderView order = OrderServiceManager.MyInstance.CreateNewOrder(Login);
+                order.B2CCustomerId = customer.Id;
+                order.ExternalReference = "WEB-44";
+                Assert.True(OrderServiceManager.MyInstance.UpdateObject(Login, order).Value);
+                ShortView shortCustomer = B2CCustomerServiceManager.MyInstance.GetShortView(Login, customer.Id);
+
+                string orders = Listing(B2CCustomerServiceManager.MyInstance.GetOrderHistoryReport(Login, shortCustomer));
+
+                Assert.StartsWith("Martin Anne", orders);
+                Assert.Contains(order.InternalReference, orders);
+                Assert.Contains("Miles: 0", Listing(B2CCustomerServiceManager.MyInstance.GetMilesHistoryReport(Login, shortCustomer)));
+                Assert.DoesNotContain(DateTime.Today.ToShortDateString(), Listing(B2CCustomerServiceManager.MyInstance.GetSaleHistoryReport(Login, shortCustomer)));
+
+                FamilyView family = FamilyServiceManager.MyInstance.CreateNewFamily(Login);
+                family.Name = "Martin";
+                Assert.True(FamilyServiceManager.MyInstance.UpdateObject(Login, family).Value);
+                customer.FamilyId = family.Id;
+                Assert.True(B2CCustomerServiceManager.MyInstance.UpdateObject(Login, customer).Value);
+                string members = Listing(B2CCustomerServiceManager.MyInstance.GetFamilyMembersReport(Login, customer));
+                Assert.Contains("Martin", members);
+                Assert.Contains("Anne", members);
+            }
+            finally
+            {
+                GGC.LastFamilyCode = lastFamilyCode;
+            }
+        }
+
+        // Company 1's mail server for a test: the SmtpServer stand-in (its mails in the folder), as
+        // the cash desk reads it when its cashier logs in.
+        static void UseMailServer(object port)
+        {
+            CRMFixture.Exec("UPDATE Company SET Mail=?, MailServerName=?, MailServerPort=? WHERE Code='1'", port == null ? "" : "desk@example.org", port == null ? "" : "127.0.0.1", port ?? 0);
+            Torvozo.CashDeskServices.LoginServiceManager.MyInstance.ValidateLogin(new Torvozo.CashDeskServices.LoginView { CompanyId = "1" });
+        }
+
+        // The headers and text of a mail the stand-in kept (its text in base64 where it is not ASCII).
+        static string MailText(string mail)
+        {
+            int text = mail.IndexOf("\r\n\r\n", StringComparison.Ordinal) + 4;
+            if (!mail.Substring(0, text).Contains("Content-Transfer-Encoding: base64")) return mail;
+            return mail.Substring(0, text) + System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(mail.Substring(text).Replace("\r\n", "")));
+        }
+
+        // The order list of a customer and its rights; then, at the production of the order, the
+        // delivery mail to the customer (the letter configuration's template, «fields» filled)
+        // and the data export of the day.
+        [Fact]
+        public void AnOrdersMailAndDataExportAreProduced()
+        {
+            Assert.True(OrderServiceManager.MyInstance.GetOrderRight(Clara, null, OrderFunctionEnum.OrdersReport).Value);
+            Assert.False(OrderServiceManager.MyInstance.GetOrderRight(Stranger, null, OrderFunctionEnum.OrdersReport).Value);
+            Assert.True(OrderServiceManager.MyInstance.GetOrderPaymentRight(Clara, null, OrderPaymentFunctionEnum.EditB2CCustomerId).Value);
+            Assert.True(Torvozo.CRMApplication.CRMApplicationHelper.IsOrderObjectPadAllowed(Clara));
+            Assert.False(Torvozo.CRMApplication.CRMApplicationHelper.IsOrderObjectPadAllowed(Stranger));
+
+            LetterConfigurationView configuration = LetterServiceManager.MyInstance.GetLetterConfiguration();
+            string root = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "CRMTests" + System.Diagnostics.Process.GetCurrentProcess().Id);
+            string mails = System.IO.Path.Combine(root, "Mail"), export = System.IO.Path.Combine(root, "Export");
+            System.IO.Directory.CreateDirectory(export);
+            System.Net.Sockets.TcpListener server = SmtpServer.Program.Listen(0, mails);
+            object[] companyMail = null;
+            using (var cn = new System.Data.Odbc.OdbcConnection("DSN=GData"))
+            using (var cmd = new System.Data.Odbc.OdbcCommand("SELECT Mail, MailServerName, MailServerPort FROM Company WHERE Code='1'", cn))
+            {
+                cn.Open();
+                using (var reader = cmd.ExecuteReader())
+                {
+                    reader.Read();
+                    companyMail = new object[3];
+                    reader.GetValues(companyMail);
+                }
+            }
+            try
+            {
+                UseMailServer(((System.Net.IPEndPoint)server.LocalEndpoint).Port);
+                B2CCustomerView customer = B2CCustomerServiceManager.MyInstance.CreateNewB2CCustomer(Clara);
+                customer.LastName = "Martin";
+                customer.FirstName = "Anne";
+                customer.EMail = "anne@example.org";
+                customer.Address1 = "1 rue du Lac";
+                customer.ZipCode = "74400";
+                customer.Town = "Chamonix";
+                Assert.True(B2CCustomerServiceManager.MyInstance.UpdateObject(Clara, customer).Value);
+                OrderView order = OrderServiceManager.MyInstance.CreateNewOrder(Clara);
+                order.B2CCustomerId = customer.Id;
+                order.ExternalReference = "WEB-45";
+                Assert.True(OrderServiceManager.MyInstance.UpdateObject(Clara, order).Value);
+                OrderServiceManager.MyInstance.SetLimitation(Clara, new OrderLimitationView(OrderLimitationEnum.B2CCustomer, customer.Id));
+                Assert.Equal(order.Id, (string)Assert.Single(OrderServiceManager.MyInstance.GetDataTable(Clara, 1).Rows.Cast<System.Data.DataRow>())["Id"]);
+                Assert.True(LetterServiceManager.MyInstance.SetLetterConfiguration(new LetterConfigurationView
+                {
+                    ProduceReservationMail = true, ReservationMailTemplate = "DesignReport\\ReservationMail.dot", ReservationMailSubject = "Your order",
+                    ProduceDataExport = true, DataExportProductionMode = AutomaticDataExportProductionModeEnum.OneFilePerDay, FilePathDataExport = export
+                }).Value);
+
+                ValidationView mailed = OrderServiceManager.MyInstance.ProduceLettersAndLabels(Clara, OrderLetterAndLabelEnum.DeliveryMail, new[] { order.Id }, false);
+
+                Assert.True(mailed.Value, mailed.Message);
+                string mail = MailText(System.IO.File.ReadAllText(Assert.Single(System.IO.Directory.GetFiles(mails))));
+                Assert.Contains("To: anne@example.org", mail);
+                Assert.Contains("Subject: Your order", mail);
+                Assert.Contains("Dear Martin Anne,", mail);
+                Assert.Contains("your order " + order.InternalReference + " (WEB-45)", mail);
+                Assert.Contains("74400 Chamonix", mail);
+
+                ValidationView exported = OrderServiceManager.MyInstance.ProduceLettersAndLabels(Clara, OrderLetterAndLabelEnum.DataExport, new[] { order.Id }, false);
+
+                Assert.True(exported.Value, exported.Message);
+                string[] lines = System.IO.File.ReadAllLines(System.IO.Path.Combine(export, "Orders" + DateTime.Today.ToString("yyyyMMdd") + ".txt"));
+                Assert.Equal(2, lines.Length);
+                Assert.StartsWith("OrderReference;ExternalReference;OrderDate;Customer;", lines[0]);
+                Assert.StartsWith(order.InternalReference + ";WEB-45;", lines[1]);
+                Assert.Contains(";Martin Anne;1 rue du Lac;", lines[1]);
+            }
+            finally
+            {
+                OrderServiceManager.MyInstance.SetLimitation(Clara, null);
+                LetterServiceManager.MyInstance.SetLetterConfiguration(configuration);
+                server.Stop();
+                CRMFixture.Exec("UPDATE Company SET Mail=?, MailServerName=?, MailServerPort=? WHERE Code='1'", companyMail);
+                Torvozo.CashDeskServices.LoginServiceManager.MyInstance.ValidateLogin(new Torvozo.CashDeskServices.LoginView { CompanyId = "1" });
+                System.IO.Directory.Delete(root, true);
+            }
         }
     }
 }
