@@ -95,18 +95,27 @@ Public MustInherit Class GPortPrinterDriver
     End Sub
 
     ''' <summary>
-    ''' One ticket: the fields' texts, one line each, then a form feed.
+    ''' One ticket: the fields' lines, then a form feed.
     ''' </summary>
     Protected Overridable Function Render(ByVal Request As GDevice.GRequest) As Byte()
         Dim text As New StringBuilder
         Dim field As GDevice.GRField = Nothing
         Dim found As Boolean = Request.FindFirstField(field)
         Do While found
-            text.Append(field.Info).Append(vbCrLf)
+            text.Append(FieldLine(field))
             found = Request.FindNextField(field)
         Loop
         text.Append(vbFormFeed)
         Return Encoding.GetEncoding(28591).GetBytes(text.ToString())
+    End Function
+
+    ''' <summary>
+    ''' A field as a line of text. A driver whose printer language is known gives a barcode field as
+    ''' that printer's barcode command; the others (the printer's language is named nowhere in the
+    ''' code) print its digits.
+    ''' </summary>
+    Protected Overridable Function FieldLine(ByVal field As GDevice.GRField) As String
+        Return field.Info & vbCrLf
     End Function
 
     ''' <summary>

@@ -141,6 +141,43 @@ namespace Drivers.Tests
         }
 
         [Fact]
+        public void CoderBarcodeFieldReachesItAsTheCox70BarcodeCommand()
+        {
+            // Printer 1 as an SD370 TX (a COx70) on the recording stand-in.
+            GPrinter printer = GPrinter.GetPrinter(1);
+            GPrinterType type = printer.PrinterType;
+            string output = Path.Combine(F.Root, "sd370.out");
+            TcpListener listener = TicketPrinter.Program.Listen(0, output);
+            printer.PrinterType = GPrinterType.GetKnownPrinterType(GDeclaration.EPrinterType.EPTSD370_TX_3);
+            printer.Param = "127.0.0.1:" + ((IPEndPoint)listener.LocalEndpoint).Port;
+            try
+            {
+                GRField field = new GRField();
+                field.FieldType = GDeclaration.EFieldType.BarCode;
+                field.Format = (int)GDeclaration.EBarCodeFormat.Interleaved2Of5Check;
+                field.WritingDirection = (short)GDeclaration.EFieldWritingDirection.EFWDTopToBottom;
+                field.Location = new System.Drawing.PointF(10, 20);
+                field.YDim = 10;
+                field.Info = "12345678";
+                GRequest request = Queue("S-1", 1, field);
+
+                Assert.True(GTSKPrinting.GGTskPrinting.ServeNext(F.GDev, GTSKPrinting.GGTskPrinting.CreatePrinterDriver));
+
+                Assert.Equal(GDeclaration.ERequestStatus.ERSSuccess, Served(request).Status);
+                // Row (85.725 - 20 - 10) mm = 658 dots, column 10 mm = 118 dots, top to bottom, 120/12 mm high.
+                string job = "\x1b" + "B 658 118 1 1 0 2 120 0 12345678\r\f";
+                for (int i = 0; i < 50 && (!File.Exists(output) || new FileInfo(output).Length < job.Length); i++)
+                    Thread.Sleep(100);
+                Assert.Equal(job, Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(output)));
+            }
+            finally
+            {
+                listener.Stop();
+                printer.PrinterType = type;
+            }
+        }
+
+        [Fact]
         public void DtaPrinterWhoseServiceIsNotReadyKeepsTheRequestWithItsStatus()
         {
             // Printer 1 as a DTA virtual printer whose partner contract is not configured: its
