@@ -85,7 +85,7 @@ Partial Class frmConnect
 		Me.mskPassword.GEnabled = True
         Me.mskPassword.Location = New System.Drawing.Point(115, 69)
         Me.mskPassword.Mask = Nothing
-        Me.mskPassword.MaxLength = 10
+        Me.mskPassword.MaxLength = 21
 		Me.mskPassword.Name = "mskPassword"
 		Me.mskPassword.PasswordChar = "*"
 		Me.mskPassword.PromptInclude = False

@@ -33,7 +33,7 @@ Friend Class frmConnect
 
         CashDesk = New GCashDesk
 
-        GGlobal.UI.CompanyCode.Value = GComboExp.Text
+        GGlobal.UI.CompanyCode.Value = GComboExp.BoundText
         UserCode.Value = mskUserCode.Text
         Password.Value = mskPassword.Text
 

@@ -111,6 +111,29 @@ Public Class GUIDeviceTests
     End Sub
 
     <Fact>
+    Public Sub TheLoginFindsTheCompanyOfTheCodeItsComboShows()
+        ' The only company is chosen (its combo shows "code name"); the administrator's login finds
+        ' it and then stops at the lock key, which can't be had here.
+        Dim box As New frmConnect
+        box.Show()
+        Application.DoEvents()
+        box.mskUserCode.Text = "ADMIN"
+        box.mskPassword.Text = "<ADMIN_PASSWORD>"
+        Dim refused As Boolean
+        WhenShown(Function(shown)
+                      If shown Is box OrElse shown Is GGlobal.MDIMainWindow Then Return False
+                      refused = True
+                      shown.Close()
+                      Return True
+                  End Function)
+        box.cmdOK.PerformClick()
+
+        Assert.True(refused)
+        Assert.Equal("1", GGlobal.UI.Company.Code.Value)
+        box.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub ADistantPrinterTakesThePrinterChosenInTheOtherInstallation()
         ' The window of printer 2, the receipt printer 2 of the other installation (where printer 2
         ' is now a ticket printer), as the printer list opens it.
