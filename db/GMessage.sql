@@ -178,3 +178,18 @@ INSERT INTO Message VALUES ('GMGUI', 14, 1, 'English', 'Yes'),
   ('GMGUI', 14, 74, 'English', 'Printing failed'),
   ('GMGUI', 14, 75, 'English', 'Deletion impossible'),
   ('GMGUIData', 2, 3, 'English', 'Password'), ('GMGUIData', 2, 5, 'English', 'Company'), ('GMGUIData', 2, 6, 'English', 'User');
+-- The reference units (domain 66 of GMGData: GData's ERefUnit), which the ticket editor offers as its
+-- validity's duration unit and the unit editor as its reference unit.
+INSERT INTO Message VALUES ('GMGData', 66, 0, 'English', 'None'), ('GMGData', 66, 1, 'English', 'Second'),
+  ('GMGData', 66, 2, 'English', 'Minute'), ('GMGData', 66, 3, 'English', 'Hour'), ('GMGData', 66, 4, 'English', 'Half day'),
+  ('GMGData', 66, 5, 'English', 'Day'), ('GMGData', 66, 6, 'English', 'Week'), ('GMGData', 66, 7, 'English', 'Month'),
+  ('GMGData', 66, 8, 'English', 'Year'), ('GMGData', 66, 11, 'English', 'Night'), ('GMGData', 66, 12, 'English', 'Ride'),
+  ('GMGData', 66, 13, 'English', 'Relationship'), ('GMGData', 66, 14, 'English', 'Total duration'), ('GMGData', 66, 15, 'English', 'Meter');
+-- The more-info types and processes that GuiData's more-info editor offers (domains 25 and 26 of GMGUIData:
+-- GData's EMoreInfoType and EMoreInfoProcess).
+INSERT INTO Message VALUES ('GMGUIData', 25, 1, 'English', 'Integer'), ('GMGUIData', 25, 2, 'English', 'Text'),
+  ('GMGUIData', 25, 4, 'English', 'Code and label'), ('GMGUIData', 25, 5, 'English', 'List'), ('GMGUIData', 25, 9, 'English', 'Date and time'),
+  ('GMGUIData', 25, 10, 'English', 'Yes or no'), ('GMGUIData', 25, 11, 'English', 'Address'), ('GMGUIData', 25, 12, 'English', 'City'),
+  ('GMGUIData', 25, 13, 'English', 'State'), ('GMGUIData', 25, 14, 'English', 'Key card number'),
+  ('GMGUIData', 26, 0, 'English', 'None'), ('GMGUIData', 26, 1, 'English', 'Once'), ('GMGUIData', 26, 2, 'English', 'Every day'),
+  ('GMGUIData', 26, 3, 'English', 'Every period');

@@ -48,6 +48,7 @@ namespace C1.Win.C1TrueDBGrid
             SelectedRows = new SelectedRowCollection(this);
             SelectedCols = new SelectedColumnCollection(this);
             HeadingStyle.Changed = SelectedStyle.Changed = HighLightRowStyle.Changed = ApplyStyles;
+            HeadingStyle.Inherited = SelectedStyle.Inherited = HighLightRowStyle.Inherited = () => Font;
         }
 
         [Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]

@@ -25,11 +25,13 @@ namespace C1.Win.C1TrueDBGrid
     public class Style
     {
         internal Action Changed;
+        // The font a style without its own inherits (its grid's).
+        internal Func<Font> Inherited;
         private Font font;
         private Color foreColor = Color.Empty, backColor = Color.Empty;
         private AlignHorzEnum horizontalAlignment;
 
-        public Font Font { get { return font; } set { font = value; Changed?.Invoke(); } }
+        public Font Font { get { return font ?? Inherited?.Invoke(); } set { font = value; Changed?.Invoke(); } }
         public Color ForeColor { get { return foreColor; } set { foreColor = value; Changed?.Invoke(); } }
         public Color BackColor { get { return backColor; } set { backColor = value; Changed?.Invoke(); } }
         public AlignHorzEnum HorizontalAlignment { get { return horizontalAlignment; } set { horizontalAlignment = value; Changed?.Invoke(); } }
@@ -247,6 +249,7 @@ namespace C1.Win.C1TrueDBGrid
         {
             DataColumn = dataColumn;
             Style.Changed = HeadingStyle.Changed = () => Grid?.ApplyDisplay();
+            Style.Inherited = HeadingStyle.Inherited = () => Grid?.Font;
         }
 
         public C1DataColumn DataColumn { get; }
