@@ -6,17 +6,17 @@ Public Class GContract
 
     Public CompanyCode As New GBString
     Public Code As New GBString
-    ' Read by Find once the Contract table has its Label column (db/GDta.sql).
     Public Label As New GBString
     Public CashDeskModelCompanyCode As New GBString
     Public CashDeskModelCode As New GBString
 
     Public Function Find(ByVal CompanyCode As GBString, ByVal Code As GBString) As Boolean
         Dim rs As GMDBResultSet = Nothing
-        If Not GGDta.Query(GGDta.MDB, "SELECT CompanyCode, Code, CashDeskModelCompanyCode, CashDeskModelCode FROM Contract WHERE CompanyCode=? AND Code=?", rs, CompanyCode.Value, Code.Value) Then Return False
+        If Not GGDta.Query(GGDta.MDB, "SELECT CompanyCode, Code, Label, CashDeskModelCompanyCode, CashDeskModelCode FROM Contract WHERE CompanyCode=? AND Code=?", rs, CompanyCode.Value, Code.Value) Then Return False
         If rs.EOF Then Return False
         Me.CompanyCode.SQLToVB(GGDta.Col(rs, "CompanyCode"))
         Me.Code.SQLToVB(GGDta.Col(rs, "Code"))
+        Label.SQLToVB(GGDta.Col(rs, "Label"))
         CashDeskModelCompanyCode.SQLToVB(GGDta.Col(rs, "CashDeskModelCompanyCode"))
         CashDeskModelCode.SQLToVB(GGDta.Col(rs, "CashDeskModelCode"))
         Return True
