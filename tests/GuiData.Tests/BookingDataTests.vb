@@ -63,18 +63,24 @@ Partial Public Class GuiDataTests
 
     <Fact>
     Public Sub TheShippedStandardPriceGroupOpensWithItsPeriodsPrices()
-        StartMainWindow()
-        ' The price group window, as the price group list opens it.
-        Dim Editor As New mdiPriceGroupDescribed
-        Editor.PriceGroupCode.Value = "STAND"
-        Editor.PriceGroupCompanyCode.Value = "1"
-        Editor.Show()
-        Application.DoEvents()
-        Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-        ' The standard period's column, its heading in bold.
-        Assert.Equal("STAND", Editor.List.Columns(2).Caption)
-        Assert.True(Editor.List.Splits(1).DisplayColumns(2).HeadingStyle.Font.Bold)
-        Editor.Close()
+        ' A ticket of the company, priced in the group's periods.
+        Assert.True(Exec("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('1', 'TS', 1, 1, 'Day pass')"))
+        Try
+            StartMainWindow()
+            ' The price group window, as the price group list opens it.
+            Dim Editor As New mdiPriceGroupDescribed
+            Editor.PriceGroupCode.Value = "STAND"
+            Editor.PriceGroupCompanyCode.Value = "1"
+            Editor.Show()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            ' The standard period's column, its heading in bold.
+            Assert.Equal("STAND", Editor.List.Columns(2).Caption)
+            Assert.True(Editor.List.Splits(1).DisplayColumns(2).HeadingStyle.Font.Bold)
+            Editor.Close()
+        Finally
+            Exec("DELETE FROM Ticket WHERE Code='TS'")
+        End Try
     End Sub
 
 End Class
