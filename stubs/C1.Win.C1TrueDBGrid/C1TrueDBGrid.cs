@@ -159,13 +159,14 @@ namespace C1.Win.C1TrueDBGrid
             }
         }
 
-        /// <summary>Row height in pixels; 0 keeps the height that fits the font.</summary>
+        /// <summary>Row height in pixels; 0 keeps the height that fits the font. Mono draws no line of
+        /// text taller than its cell, so a row is at least the font's line high.</summary>
         public int RowHeight
         {
             get { return RowTemplate.Height; }
             set
             {
-                RowTemplate.Height = value > 0 ? value : Font.Height + 6;
+                RowTemplate.Height = value > 0 ? Math.Max(value, Font.Height + 3) : Font.Height + 6;
                 foreach (DataGridViewRow r in Rows) r.Height = RowTemplate.Height;
             }
         }
