@@ -117,14 +117,14 @@ namespace Configurator.Tests
         [Fact]
         public void DataPresentationIsListedAndItsRepresentationSaved()
         {
-            Exec("DELETE FROM DataPresentation", "INSERT INTO DataPresentation (CompanyCode, DataType, Representation, SortOrder) VALUES ('1', 0, 0, 0)");
             LoginView login = Login(Company(), "ADMIN", out _);
 
-            // The pad lists the company's rows with its own [name] SQL through ODBC.
+            // The pad lists the company's rows with its own [name] SQL through ODBC: the shipped
+            // company has one presentation per data type, as the program gives a new company.
             var pad = new GObjectPadDataPresentation(login, false);
             pad.RefreshData();
-            Assert.Equal(1, pad.FilteredObjectsNumber);
-            object id = pad.ObjectTable.Rows[0][pad.ObjectIdProperty];
+            Assert.Equal(8, pad.FilteredObjectsNumber);
+            object id = pad.ObjectTable.Rows.Cast<DataRow>().Single(r => Convert.ToInt32(r["DataType"]) == 0)[pad.ObjectIdProperty];
 
             var holder = (GDataPresentationHolder)pad.GetObject(id);
             holder.Representation = DataPresentationRepresentationEnum.CodeName;
@@ -133,6 +133,8 @@ namespace Configurator.Tests
             var stored = new GData.GDataPresentation();
             Assert.True(stored.Find("1", (GData.GDeclaration.EDataType)0));
             Assert.Equal(GData.GDeclaration.ERepresentation.ERCodeName, stored.Representation);
+            holder.Representation = DataPresentationRepresentationEnum.Name;
+            holder.Save();
         }
 
         [Fact]
@@ -224,7 +226,6 @@ namespace Configurator.Tests
         [Fact]
         public void DataPresentationListOpensARowInItsPropertySheet()
         {
-            Exec("DELETE FROM DataPresentation", "INSERT INTO DataPresentation (CompanyCode, DataType, Representation, SortOrder) VALUES ('1', 2, 0, 0)");
             var pad = new GObjectPadDataPresentation(Login(Company(), "ADMIN", out _), false);
 
             using (var window = new Form())

@@ -23,6 +23,8 @@ Public Class KioskTests
     Public Sub New()
         Assert.True(New GData.GDGlobal().GD.Init(), "GData: run db/setup with G7PATH=g7")
         Assert.True(Dta.Init("GDta") AndAlso Data.Init("GData") AndAlso SD370.Init("SD370"), "run db/setup")
+        ' The sales of GSale, which the kiosk reads for the tickets linked to a card's (UPID) order.
+        Assert.True(New GSale.GSLGlobal().GSL.Init(), "GSale: run db/setup")
         CleanUp()
         GuiKDReader.GGlobal.MMessage.Init("Message\GMGUIKDReader.mdb")
         GSDControl.GAccessControl.CurrentAccessControl = New GACSD370.GAccessControlSD370
