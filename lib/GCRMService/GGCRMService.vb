@@ -3,7 +3,7 @@ Option Strict On
 
 ''' <summary>
 ''' The CRM back end of the cash desk: opens DallaBex (the customer database) and registers the
-''' customer (and customer link), family, order, currency, card and letter services with the CRM managers, as GCashDeskService
+''' customer (and customer link, and the cash desk's customer), family, order, currency, card and letter services with the CRM managers, as GCashDeskService
 ''' registers its own. The cash desk's start calls Init after GCashDeskService's InitBeforeLogin.
 ''' </summary>
 Public NotInheritable Class GGCRMService
@@ -45,6 +45,7 @@ Public NotInheritable Class GGCRMService
         End While
         B2CCustomerServiceManager.MyInstance.RegisteredServices.Add(GB2CCustomerService.MyInstance)
         B2CCustomerLinkServiceManager.MyInstance.RegisteredServices.Add(GB2CCustomerService.MyInstance)
+        Torvozo.CashDeskServices.B2CCustomerServiceManager.MyInstance.RegisteredServices.Add(GB2CCustomerServiceForCashDesk.MyInstance)
         FamilyServiceManager.MyInstance.RegisteredServices.Add(GFamilyService.MyInstance)
         OrderServiceManager.MyInstance.RegisteredServices.Add(GOrderService.MyInstance)
         CurrencyServiceManager.MyInstance.RegisteredServices.Add(GCurrencyService.MyInstance)
