@@ -22,9 +22,9 @@ namespace Torvozo.CashDeskApplication
         #region Methods
 
         /// <summary>
-        /// Opens the object pad for the action and runs the matching Change_ action on the
-        /// selection. Returns true only when the dialog ended with OK. It does nothing without a
-        /// current context.
+        /// Opens the object pad for the action and runs the action that selects the chosen object
+        /// (or ends the capture of the chosen order). Returns true only when the dialog ended with
+        /// OK. It does nothing without a current context.
         /// </summary>
         private bool ShowObjectPadWindow(ActionInfoView actionInfo)
         {
@@ -277,11 +277,11 @@ namespace Torvozo.CashDeskApplication
                     switch (action)
                     {
                         case ActionPadActionEnum.New_B2BCustomer:
-                            actionInfoSelected.Action = ActionPadActionEnum.Change_B2BCustomer;
+                            actionInfoSelected.Action = ActionPadActionEnum.ActionPadSelectB2BCustomerAction;
                             break;
                         case ActionPadActionEnum.New_B2CCustomer:
                         case ActionPadActionEnum.New_Family:
-                            actionInfoSelected.Action = ActionPadActionEnum.Change_B2CCustomer;
+                            actionInfoSelected.Action = ActionPadActionEnum.ActionPadSelectB2CCustomerAction;
                             // The captured card id is cleared before every customer or family
                             // pick, so an earlier card is not reused.
                             _capturedCardId = string.Empty;
@@ -317,10 +317,10 @@ namespace Torvozo.CashDeskApplication
 
                             break;
                         case ActionPadActionEnum.New_Catalog:
-                            actionInfoSelected.Action = ActionPadActionEnum.Change_Catalog;
+                            actionInfoSelected.Action = ActionPadActionEnum.ActionPadSelectCatalogAction;
                             break;
                         case ActionPadActionEnum.New_PriceCategory:
-                            actionInfoSelected.Action = ActionPadActionEnum.Change_PriceCategory;
+                            actionInfoSelected.Action = ActionPadActionEnum.ActionPadSelectPriceCategoryAction;
                             break;
                         case ActionPadActionEnum.New_Quote:
                             actionInfoSelected.Action = ActionPadActionEnum.Change_Quote;
@@ -334,7 +334,7 @@ namespace Torvozo.CashDeskApplication
                         case ActionPadActionEnum.New_Order:
                         case ActionPadActionEnum.New_PendingOrder:
                         case ActionPadActionEnum.New_CloseOrders:
-                            actionInfoSelected.Action = ActionPadActionEnum.Change_Order;
+                            actionInfoSelected.Action = ActionPadActionEnum.EndCapturingOrder;
                             _capturingOrder = null;
                             // Res is set before the ids are read. If neither a capturing order nor
                             // selected ids exist, ReferenceIds stays null.
@@ -393,7 +393,7 @@ namespace Torvozo.CashDeskApplication
                         case ActionPadActionEnum.New_ReloadableProduct:
                         case ActionPadActionEnum.New_EntryLaneProductionProfile:
                         case ActionPadActionEnum.New_ExitLaneProductionProfile:
-                            actionInfoSelected.Action = ActionPadActionEnum.Change_Product;
+                            actionInfoSelected.Action = ActionPadActionEnum.ActionPadSelectProductAction;
                             break;
                     }
 

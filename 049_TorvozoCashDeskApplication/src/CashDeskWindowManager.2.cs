@@ -92,7 +92,7 @@ namespace Torvozo.CashDeskApplication
 						ShowActionPad(actionInfo);
 						break;
 
-					case ActionPadActionEnum.ClearB2BCustomer:
+					case ActionPadActionEnum.New_B2BCustomer:
 					case ActionPadActionEnum.ShowB2BCustomersPad:
 					case ActionPadActionEnum.ShowB2BCustomerList:
 						validationView = B2BCustomerServiceManager.MyInstance.GetB2BCustomerRight(_currentContext.Login, _currentContext.Shift, _currentContext.Transaction, B2BCustomerFunctionEnum.ApplyToTransaction);
@@ -110,7 +110,7 @@ namespace Torvozo.CashDeskApplication
 								case ActionPadActionEnum.ShowB2BCustomersPad:
 									ClearTransaction();
 									ShowActionPad(actionInfo); break;
-								case ActionPadActionEnum.ClearB2BCustomer:
+								case ActionPadActionEnum.New_B2BCustomer:
 									ShowObjectPadWindow(actionInfo); break;
 							}
 						}
@@ -124,35 +124,35 @@ namespace Torvozo.CashDeskApplication
 						}
 						break;
 
-					case ActionPadActionEnum.MaintainB2BCustomer:
-					case ActionPadActionEnum.SelectDataCarrier:
-					case ActionPadActionEnum.IssuedTransactionEventQuery:
-					case ActionPadActionEnum.GateEventQuery:
-					case ActionPadActionEnum.OnLineEventQuery:
-					case ActionPadActionEnum.OrderEventQuery:
-					case ActionPadActionEnum.AssemblyRuleOfProduct:
-					case ActionPadActionEnum.AssemblyRuleOfProductOperation:
-					case ActionPadActionEnum.CashDeskPad:
-					case ActionPadActionEnum.MaintainProduct:
-					case ActionPadActionEnum.MaintainProductOperation:
-					case ActionPadActionEnum.MaintainProductMask:
-					case ActionPadActionEnum.MaintainDataCarrier:
-					case ActionPadActionEnum.MaintainPriceCategory:
-					case ActionPadActionEnum.MaintainEvent:
-					case ActionPadActionEnum.MaintainFacility:
-					case ActionPadActionEnum.MaintainTransportationOperation:
+					case ActionPadActionEnum.New_Family:
+					case ActionPadActionEnum.New_Catalog:
+					case ActionPadActionEnum.New_Quote:
+					case ActionPadActionEnum.New_WorkOrder:
+					case ActionPadActionEnum.New_Reservation:
+					case ActionPadActionEnum.New_PriceCategory:
+					case ActionPadActionEnum.New_Product:
+					case ActionPadActionEnum.New_EntryLaneProductionProfile:
+					case ActionPadActionEnum.New_ExitLaneProductionProfile:
+					case ActionPadActionEnum.New_ProducedProduct:
+					case ActionPadActionEnum.New_ReloadableProduct:
+					case ActionPadActionEnum.New_Preference:
+					case ActionPadActionEnum.New_PendingOrder:
+					case ActionPadActionEnum.New_ProducedOrder:
+					case ActionPadActionEnum.New_Order:
+					case ActionPadActionEnum.New_CloseOrders:
+					case ActionPadActionEnum.End_Transaction:
 						updateActionPad = false;
 						ShowObjectPadWindow(actionInfo);
 						break;
 
-					case ActionPadActionEnum.AttachCustomerCorrespondence:
+					case ActionPadActionEnum.New_LabelsOrder:
 						updateActionPad = false;
 						ValidationView validationView1 = CRMApplicationHelper.ValidateManualLetterConfiguration();
 						HelperClass.ShowValidationViewMessage(this, validationView1);
 						ShowObjectPadWindow(actionInfo);
 						break;
 
-					case ActionPadActionEnum.ClearB2CCustomer:
+					case ActionPadActionEnum.New_B2CCustomer:
 						updateActionPad = false;
 						// The button works as a toggle: with no B2C customer it opens the
 						// selection window, with one it clears it.
@@ -165,7 +165,7 @@ namespace Torvozo.CashDeskApplication
 						}
 						break;
 
-					case ActionPadActionEnum.SelectObject:
+					case ActionPadActionEnum.ActionPadSelectB2CCustomerAction:
 						updateActionPad = false;
 						ClearTransaction();
 						SelectObject(actionInfo);
@@ -208,10 +208,10 @@ namespace Torvozo.CashDeskApplication
 										if (validationViewPrefFam == null || validationViewPrefFam.Value)
 										{
 											ActionInfoView actionInfoAux = new ActionInfoView();
-											actionInfoAux.Action = ActionPadActionEnum.SelectObject;
+											actionInfoAux.Action = ActionPadActionEnum.ActionPadSelectB2CCustomerAction;
 											actionInfoAux.ReferenceIds = new string[] { newB2CCustomer.Id };
-											// Selecting goes through a nested SelectObject action
-											// with buttonUsesBlocked false, reusing the normal
+											// Selecting goes through a nested customer selection
+											// action with buttonUsesBlocked false, reusing the normal
 											// selection path.
 											DoAction(actionInfoAux, false);
 											UpdateContextWithPreferredData(PreferredDataEnum.CashDeskPad);
@@ -225,13 +225,13 @@ namespace Torvozo.CashDeskApplication
 						RestoreUserInteraction(additionalDataGuid);
 						break;
 
-					case ActionPadActionEnum.SelectCategoryForMask:
+					case ActionPadActionEnum.ActionPadSelectB2BCustomerAction:
 					case ActionPadActionEnum.ActionPadSelectPriceCategoryAction:
-					case ActionPadActionEnum.SelectIssuingModeForMask:
-					case ActionPadActionEnum.SelectActivationModeForMask:
-					case ActionPadActionEnum.SelectDataCarrierForMask:
+					case ActionPadActionEnum.ActionPadSelectCatalogAction:
+					case ActionPadActionEnum.ActionPadSelectProductCategoryAction:
+					case ActionPadActionEnum.ActionPadSelectValidityCategoryAction:
 					case ActionPadActionEnum.ActionPadSelectProductAction:
-					case ActionPadActionEnum.SelectFacilityForMask:
+					case ActionPadActionEnum.ActionPadSelectConsumerCategoryAction:
 						updateActionPad = false;
 						ClearTransaction();
 						SelectObject(actionInfo);

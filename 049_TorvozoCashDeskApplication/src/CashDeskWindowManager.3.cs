@@ -264,7 +264,7 @@ namespace Torvozo.CashDeskApplication
           // 
           case Torvozo.Services.ActionPadActionEnum.SelectB2CCustomer:
           case Torvozo.Services.ActionPadActionEnum.EditB2CCustomer:
-          case Torvozo.Services.ActionPadActionEnum.ClearB2CCustomer:
+          case Torvozo.Services.ActionPadActionEnum.New_B2CCustomer:
           {
                 // Select, edit and clear all show as pressed while a B2C customer is present.
                 return (_b2cCustomer != null); 
@@ -272,7 +272,7 @@ namespace Torvozo.CashDeskApplication
 
           case Torvozo.Services.ActionPadActionEnum.SelectB2BCustomer:
           case Torvozo.Services.ActionPadActionEnum.EditB2BCustomer:
-          case Torvozo.Services.ActionPadActionEnum.ClearB2BCustomer:
+          case Torvozo.Services.ActionPadActionEnum.New_B2BCustomer:
           {
             // With no reference ids, any B2B customer presses these buttons.
             if (actionInfo.ReferenceIds == null || actionInfo.ReferenceIds.Length == 0)

@@ -129,9 +129,9 @@ namespace Torvozo.CashDeskApplication
                         ValidationView validationView = ProductOperationServiceManager.MyInstance.GetProductRight(_currentContext.Login, _currentContext.Shift, _currentContext.Transaction, _currentContext.ProductOperation, ProductFunctionEnum.OutOfValidityProductsSale);
                         return validationView == null || validationView.Value;
 
-                    case ActionPadActionEnum.B2CCustomerObjectPad:
+                    case ActionPadActionEnum.New_B2CCustomer:
                         return CRMApplicationHelper.IsB2CCustomerObjectPadAllowed(_currentContext.Login.GetServicesLogin());
-                    case ActionPadActionEnum.ToggleGroupSelection:
+                    case ActionPadActionEnum.New_Family:
                         // Group selection also needs an assigned private customer that belongs to
                         // a family, shown by a non-empty FamilyId.
                         return CRMApplicationHelper.IsB2CCustomerObjectPadAllowed(_currentContext.Login.GetServicesLogin()) && _b2cCustomer != null && !string.IsNullOrEmpty(_b2cCustomer.FamilyId);
