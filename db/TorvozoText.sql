@@ -44,3 +44,6 @@ INSERT INTO LocalizedText (FileName, Domain, Text) VALUES
 INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.ConfiguratorApplication.mdb', '0', 19, 'Preferences'),
   ('Torvozo.ConfiguratorApplication.mdb', '0', 21, 'Cash desk preference'), ('Torvozo.ConfiguratorApplication.mdb', '0', 22, 'Sale profile preference'),
   ('Torvozo.ConfiguratorApplication.mdb', '0', 23, 'User preference');
+-- The warnings the cash desk gives when a card's customer is chosen (054 CRMApplicationHelper, domain 1).
+INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CRMApplication.mdb', '1', 0, 'The card is blocked.'),
+  ('Torvozo.CRMApplication.mdb', '1', 1, 'The card is out of date.');

@@ -36,11 +36,11 @@ namespace Torvozo.CashDeskApplication
             try
             {
                 DataCarrierView dataCarrier = null;
-                if (medium == DataCarrierLoadingMediumEnum.Compact || medium == DataCarrierLoadingMediumEnum.Assisted)
+                if (medium == DataCarrierLoadingMediumEnum.Compact || medium == DataCarrierLoadingMediumEnum.Assisted || medium == DataCarrierLoadingMediumEnum.CardHolder)
                 {
-                    // Compact always asks the service for the media again. Assisted asks only
-                    // while nothing is cached.
-                    if (medium == DataCarrierLoadingMediumEnum.Compact ||
+                    // Compact and the card holder's card always ask the service for the media
+                    // again. Assisted asks only while nothing is cached.
+                    if (medium == DataCarrierLoadingMediumEnum.Compact || medium == DataCarrierLoadingMediumEnum.CardHolder ||
                         (medium == DataCarrierLoadingMediumEnum.Assisted && _readingMedium == null))
                     {
                         ListAttributeTypeView readingMedia = DataCarrierServiceManager.MyInstance.GetReadingMedia(context.Login, context.Shift, context.Transaction, context.ProductOperation);
