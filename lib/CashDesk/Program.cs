@@ -19,6 +19,8 @@ namespace Torvozo.CashDesk
         {
             System.Windows.Forms.Application.EnableVisualStyles();
             System.Windows.Forms.Application.SetCompatibleTextRenderingDefault(false);
+            // The controls library reads its texts (tool bars, menus) from the presentation layer's catalogue.
+            Torvozo.PresentationLayer.PresentationLayerHelper.InitCGL(ControlsHelper.StyleType.Standard);
 
             // The services must be registered before CashDeskLoader is touched: its instance asks
             // the application service for the splash texts when it is created.
