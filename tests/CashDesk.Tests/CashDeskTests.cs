@@ -77,9 +77,16 @@ namespace CashDesk.Tests
             Exec("GData", "INSERT INTO Price (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PeriodType_CompanyCode, PeriodType_Cal, PeriodType_CalType, PeriodType_Code, TCurrency_CompanyCode, TCurrency_Code, Price) " +
                 "VALUES ('1', '1', 'CDS', '1', 'CDT', 1, '1', 'CDC', 0, 'CDP', '1', '978', 30)");
 
+            // A cashier of company 1 whose profile holds the CRM's customer services (CDCRM).
+            Exec("GData", "INSERT INTO Profile (CompanyCode, Code, Label) VALUES ('1', 'CDCRM', 'CRM')");
+            foreach (string service in new[] { "SCRMClientManagement", "SCRMCMUpdate", "SCRMFamilyManagement", "SCRMOrderManagement" })
+                Exec("GData", "INSERT INTO ProfileService (Profile_CompanyCode, Profile_Code, Service_Code) VALUES ('1', 'CDCRM', ?)", service);
+            Exec("GData", "INSERT INTO Cashier (CompanyCode, Code, Name, Surname, Valid, Profile_CompanyCode, Profile_Code) VALUES ('1', 'CDCRM', 'Clara', 'Rey', 1, '1', 'CDCRM')");
+
             SoleConfig = Convert.ToInt32(Scalar("GData", "SELECT COUNT(*) FROM Config")) == 1;
             Started = GGCashDeskService.MyInstance.InitForSplashScreen();
             if (Started == null || Started.Value) Started = GGCashDeskService.MyInstance.InitBeforeLogin();
+            if (Started == null || Started.Value) Started = GCRMService.GGCRMService.MyInstance.Init();
         }
 
         static void Copy(string from, string to)
@@ -92,7 +99,7 @@ namespace CashDesk.Tests
         void CleanUp()
         {
             Exec("GData", "DELETE FROM PaymentType WHERE Code IN ('CDCA', 'CDCB')");
-            foreach (string t in new[] { "Ticket WHERE Code='CDT'", "ProductType WHERE Code='CDK'", "ParamTicket WHERE Ticket_Code='CDT'", "Calendar WHERE Code='CDC'", "PeriodType WHERE Calendar_Code='CDC'", "PriceGroup WHERE Code='CDS'", "Price WHERE Ticket_Code='CDT'" })
+            foreach (string t in new[] { "Cashier WHERE Code='CDCRM'", "ProfileService WHERE Profile_Code='CDCRM'", "Profile WHERE Code='CDCRM'", "Ticket WHERE Code='CDT'", "ProductType WHERE Code='CDK'", "ParamTicket WHERE Ticket_Code='CDT'", "Calendar WHERE Code='CDC'", "PeriodType WHERE Calendar_Code='CDC'", "PriceGroup WHERE Code='CDS'", "Price WHERE Ticket_Code='CDT'" })
                 Exec("GData", "DELETE FROM " + t);
         }
 
@@ -918,6 +925,177 @@ namespace CashDesk.Tests
                 File.Delete(Path.Combine(preferences, "GUISale.ini"));
                 CashDeskFixture.Exec("GData", "DELETE FROM ActionPad WHERE Code='CDPAD'");
             }
+        }
+
+        // The CRM's customers are written in DallaBex inside a transaction that is rolled back, on
+        // cash desk ZZ's numbers (as tests/CRM.Tests).
+        static void InDallaBex(Action use)
+        {
+            DallaBex.GDallaBex ggc = new DallaBex.GGCGlobal().GGC;
+            ggc.CashDeskCode.Value = "ZZ";
+            int lastClient = ggc.LastClientCode, lastFamily = ggc.LastFamilyCode;
+            bool warnIfNotValid = ggc.CConfig.WarnIfNotValid.Value;
+            Assert.True(ggc.BeginTransaction());
+            try
+            {
+                use();
+            }
+            finally
+            {
+                bool rollBack = false;
+                ggc.EndTransaction(ref rollBack);
+                ggc.LastClientCode = lastClient;
+                ggc.LastFamilyCode = lastFamily;
+                ggc.CConfig.WarnIfNotValid.Value = warnIfNotValid;
+            }
+        }
+
+        // The CRM cashier's sales screen on a main pad of one button of that action, which the
+        // test clicks once it has set its windows' answers.
+        void OnMainPad(string action, Action<LoginView, Torvozo.CashDeskApplication.CashDeskWindowManager> use)
+        {
+            LoginView login;
+            Login("CDCRM", out login);
+            ShiftView shift = ShiftServiceManager.MyInstance.GetCurrentShift(login) ?? ShiftServiceManager.MyInstance.CreateShift(login);
+            var pad = new GData.GActionPad();
+            pad.CompanyCode.Value = "1";
+            pad.Code.Value = "CDPAD";
+            pad.Label.Value = "Customers";
+            pad.XMLDescription = "<?xml version=\"1.0\" encoding=\"utf-8\"?><MyXaml xmlns:def=\"Definition\" xmlns:ref=\"Reference\" xmlns:torvozo=\"TorvoZo.Windows.Forms\" xmlns=\"System.Windows.Forms\">" +
+                "<torvozo:ActionPadContents def:Name=\"theContents\" Version=\"02.00.00\"><Panels><String>CDPAD</String></Panels></torvozo:ActionPadContents>" +
+                "<torvozo:ActionPadPanel def:Name=\"CDPAD\" Size=\"600,400\"><torvozo:ActionPadEventDispatcher def:Name=\"ActionPadEventDispatcher\" /><Controls>" +
+                "<torvozo:ActionButton def:Name=\"actionButton1\" Location=\"6,6\" Size=\"112,72\" Text=\"" + action + "\" TabIndex=\"0\"><UserTagTable>" +
+                "<StringDictionaryEntry Key=\"actionid;" + action + ";0;5f0c2a6e\" Value=\"\" /></UserTagTable></torvozo:ActionButton></Controls>" +
+                "<torvozo:ActionButton ref:Name=\"actionButton1\" Click=\"{ActionPadEventDispatcher.Button_Clicked}\" /></torvozo:ActionPadPanel></MyXaml>";
+            string preferences = Path.Combine(F.Root, "LocalIni", "S1", "GUISale", "1");
+            Directory.CreateDirectory(preferences);
+            File.WriteAllText(Path.Combine(preferences, "GUISale.ini"), "[DefaultPads]\r\nCashDesk=CDPAD\r\n");
+            try
+            {
+                Assert.True(pad.Update(true));
+                using (var manager = new Torvozo.CashDeskApplication.CashDeskWindowManager(login, shift))
+                using (var form = new System.Windows.Forms.Form())
+                {
+                    form.Controls.Add(manager.CashDeskPad);
+                    form.Show();
+                    use(login, manager);
+                }
+            }
+            finally
+            {
+                File.Delete(Path.Combine(preferences, "GUISale.ini"));
+                CashDeskFixture.Exec("GData", "DELETE FROM ActionPad WHERE Code='CDPAD'");
+            }
+        }
+
+        static void Click(Torvozo.CashDeskApplication.CashDeskWindowManager manager)
+        {
+            ((TorvoZo.Windows.Forms.ActionButton)manager.CashDeskPad.CurrentPanel.Controls["actionButton1"]).PerformClick();
+        }
+
+        static Torvozo.CRMServices.B2CCustomerView SaveNewCustomer(LoginView login, string lastName, string firstName)
+        {
+            Torvozo.CRMServices.B2CCustomerView customer = Torvozo.CRMServices.B2CCustomerServiceManager.MyInstance.CreateNewB2CCustomer(login.GetServicesLogin());
+            customer.LastName = lastName;
+            customer.FirstName = firstName;
+            Assert.True(Torvozo.CRMServices.B2CCustomerServiceManager.MyInstance.UpdateObject(login.GetServicesLogin(), customer).Value);
+            return customer;
+        }
+
+        // A new customer button (New_B2CCustomer): the customer list opens from the sales screen, a
+        // customer is added there (its sheet saves it) and chosen with OK: the sale is the new
+        // customer's.
+        [Fact]
+        public void ANewCustomerMadeWithItsButtonIsTheSalesCustomer()
+        {
+            InDallaBex(() => OnMainPad("new_b2ccustomer", (login, manager) =>
+            {
+                manager.SecondaryWindowRequired += (sender, e) =>
+                {
+                    var list = Assert.IsType<Torvozo.CRMApplication.B2CCustomerObjectPadWindowManager>(e.Manager);
+                    list.SelectedIds = new object[] { SaveNewCustomer(login, "Newman", "Nina").Id };
+                    list.DialogResult = System.Windows.Forms.DialogResult.OK;
+                    Assert.True(list.FinishProcess());
+                };
+
+                Click(manager);
+
+                Assert.Equal("Newman Nina", manager.CurrentOperationData4thLine.Text);
+            }));
+        }
+
+        static System.Collections.Generic.List<System.Windows.Forms.TextBoxBase> TextBoxes(System.Windows.Forms.Control control)
+        {
+            var boxes = new System.Collections.Generic.List<System.Windows.Forms.TextBoxBase>();
+            if (control is System.Windows.Forms.TextBoxBase) boxes.Add((System.Windows.Forms.TextBoxBase)control);
+            foreach (System.Windows.Forms.Control child in control.Controls) boxes.AddRange(TextBoxes(child));
+            return boxes;
+        }
+
+        // The quick group wizard (its button's action SelectB2CCustomer): a group named, its member
+        // given a first name, Finish: the member is the sale's customer, in the group's family.
+        [Fact]
+        public void TheGroupWizardsMemberIsTheSalesCustomer()
+        {
+            InDallaBex(() => OnMainPad("selectb2ccustomer", (login, manager) =>
+            {
+                manager.SecondaryWindowRequired += (sender, e) =>
+                {
+                    var wizard = Assert.IsType<Torvozo.CRMApplication.FastB2CCustomersAdditionalDataWindowManager>(e.Manager);
+                    using (var typing = new System.Windows.Forms.Timer { Interval = 200 })
+                    {
+                        typing.Tick += (s, t) =>
+                        {
+                            typing.Stop();
+                            var window = System.Linq.Enumerable.Single(System.Linq.Enumerable.OfType<Torvozo.PresentationLayer.FormAdditionalData>(System.Windows.Forms.Application.OpenForms));
+                            try
+                            {
+                                TextBoxes(wizard.AdditionalDataControl)[0].Text = "Zorglub";
+                                ((System.Windows.Forms.Button)window.Controls["buttonNext"]).PerformClick();
+                                TextBoxes(wizard.AdditionalDataControl)[1].Text = "Anne";
+                                ((System.Windows.Forms.Button)window.Controls["buttonFinish"]).PerformClick();
+                            }
+                            finally
+                            {
+                                if (!window.IsDisposed) window.Close();
+                            }
+                        };
+                        typing.Start();
+                        // As the sales screen's window shows it.
+                        Torvozo.PresentationLayer.PresentationLayerHelper.OnSecondaryWindowRequired(null, e);
+                    }
+                };
+
+                Click(manager);
+
+                Assert.Equal("Zorglub Anne", manager.CurrentOperationData4thLine.Text);
+            }));
+        }
+
+        // A key card read at the desk (the card desk's coder, the KDReader stand-in) whose card is
+        // blocked: the desk warns of it, and its customer is the sale's.
+        [Fact]
+        public void ABlockedCardReadAtTheDeskWarnsAndItsCustomerIsTheSales()
+        {
+            InDallaBex(() => OnMainPad("startdatacarrierassembling", (login, manager) =>
+            {
+                Torvozo.Services.ShortView customer = Torvozo.CRMServices.B2CCustomerServiceManager.MyInstance.GetShortView(login.GetServicesLogin(), SaveNewCustomer(login, "Martin", "Anne").Id);
+                Torvozo.CRMServices.CardServiceManager.MyInstance.SetCapturedCardId(login.GetServicesLogin(), ReadCard(null).Descriptor.ToStringWithLuhnNumber());
+                Torvozo.CRMServices.CardView card = Torvozo.CRMServices.CardServiceManager.MyInstance.CreateCard(login.GetServicesLogin(), customer);
+                card.ValidityEndDate = DateTime.Today.AddYears(1);
+                card.BlockingReasonId = "LOST";
+                card.BlockingDate = DateTime.Today;
+                Assert.True(Torvozo.CRMServices.CardServiceManager.MyInstance.UpdateCard(login.GetServicesLogin(), customer, card, true).Value);
+                Torvozo.CRMServices.CardServiceManager.MyInstance.SetCapturedCardId(login.GetServicesLogin(), string.Empty);
+                new DallaBex.GGCGlobal().GGC.CConfig.WarnIfNotValid.Value = true;
+                var messages = new System.Collections.Generic.List<string>();
+                manager.StandardMessageBoxRequired += (sender, e) => { messages.Add(e.Parameters.Text); e.Handled = true; };
+
+                Click(manager);
+
+                Assert.Equal("The card is blocked.", messages[0]);
+                Assert.Equal("Martin Anne", manager.CurrentOperationData4thLine.Text);
+            }));
         }
     }
 }
