@@ -47,3 +47,9 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.Conf
 -- The warnings the cash desk gives when a card's customer is chosen (054 CRMApplicationHelper, domain 1).
 INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CRMApplication.mdb', '1', 0, 'The card is blocked.'),
   ('Torvozo.CRMApplication.mdb', '1', 1, 'The card is out of date.');
+-- The wizard's buttons (006 FormAdditionalData, e.g. the cash desk's quick group wizard).
+INSERT INTO LocalizedText (FileName, Domain, Text) VALUES ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_ApplyToAll', 'Apply to all'),
+  ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Back', '< Back'), ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Next', 'Next >'),
+  ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Finish', 'Finish'), ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Cancel', 'Cancel'),
+  ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Skip', 'Skip'), ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_FinishSkip', 'Skip and finish'),
+  ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Ok', 'OK');
