@@ -178,6 +178,35 @@ INSERT INTO Message VALUES ('GMGUI', 14, 1, 'English', 'Yes'),
   ('GMGUI', 14, 74, 'English', 'Printing failed'),
   ('GMGUI', 14, 75, 'English', 'Deletion impossible'),
   ('GMGUIData', 2, 3, 'English', 'Password'), ('GMGUIData', 2, 5, 'English', 'Company'), ('GMGUIData', 2, 6, 'English', 'User');
+-- The password dialog of the GUI library (GMGUI domain 4, 014 frmPassword's ELabel), as the programs' logins show it.
+INSERT INTO Message VALUES ('GMGUI', 4, 0, 'English', 'Login'), ('GMGUI', 4, 1, 'English', 'Cancel'), ('GMGUI', 4, 2, 'English', 'OK'),
+  ('GMGUI', 4, 3, 'English', 'Password'), ('GMGUI', 4, 4, 'English', 'Change'), ('GMGUI', 4, 5, 'English', 'New password'),
+  ('GMGUI', 4, 6, 'English', 'New password again'), ('GMGUI', 4, 7, 'English', 'Invalid password'),
+  ('GMGUI', 4, 8, 'English', 'The password is invalid.'), ('GMGUI', 4, 9, 'English', 'Login');
+-- What a refused login shows: the error box of the GUI library (GMGUI domain 1, GErrorMessage's ELabel)
+-- and the cashier's errors (GMGData 4: GMCashier's Error_Renamed; 28: GCashier's).
+INSERT INTO Message VALUES ('GMGUI', 1, 0, 'English', 'Error'), ('GMGUI', 1, 1, 'English', 'Info:'),
+  ('GMGUI', 1, 2, 'English', 'Technical details'), ('GMGUI', 1, 3, 'English', 'Warning'), ('GMGUI', 1, 4, 'English', 'Continue?'),
+  ('GMGData', 4, 0, 'English', 'Unknown user'), ('GMGData', 28, 7, 'English', 'Wrong password'),
+  ('GMGData', 28, 8, 'English', 'This user is not valid');
+-- The buttons of BririRix's windows (GMBririRix, the window's domain of EGGEXPDomain and its form's Ecmd
+-- member), named after their members, so that a user can tell them apart.
+INSERT INTO Message VALUES ('GMBririRix', 5, 1, 'English', 'Print'), ('GMBririRix', 5, 9, 'English', 'OK'), ('GMBririRix', 5, 10, 'English', 'Cancel'), ('GMBririRix', 10, 12, 'English', 'OK'),
+  ('GMBririRix', 10, 13, 'English', 'Add'), ('GMBririRix', 10, 14, 'English', 'Delete'), ('GMBririRix', 10, 15, 'English', 'Cancel'), ('GMBririRix', 10, 16, 'English', 'Add separator'),
+  ('GMBririRix', 10, 17, 'English', 'Edit'), ('GMBririRix', 10, 22, 'English', 'Add a separator'), ('GMBririRix', 10, 27, 'English', 'Print'), ('GMBririRix', 12, 1, 'English', 'Open'),
+  ('GMBririRix', 12, 2, 'English', 'New'), ('GMBririRix', 12, 3, 'English', 'Run'), ('GMBririRix', 12, 4, 'English', 'Delete'), ('GMBririRix', 12, 5, 'English', 'Close'),
+  ('GMBririRix', 15, 7, 'English', 'Add'), ('GMBririRix', 15, 8, 'English', 'Delete'), ('GMBririRix', 15, 14, 'English', 'OK'), ('GMBririRix', 15, 15, 'English', 'Cancel'),
+  ('GMBririRix', 15, 16, 'English', 'Run'), ('GMBririRix', 15, 31, 'English', 'View'), ('GMBririRix', 15, 34, 'English', 'Clear'), ('GMBririRix', 16, 2, 'English', 'New'),
+  ('GMBririRix', 16, 3, 'English', 'Delete'), ('GMBririRix', 16, 4, 'English', 'Close'), ('GMBririRix', 17, 2, 'English', 'New'), ('GMBririRix', 17, 3, 'English', 'Delete'),
+  ('GMBririRix', 17, 4, 'English', 'Close'), ('GMBririRix', 18, 2, 'English', 'New'), ('GMBririRix', 18, 3, 'English', 'Delete'), ('GMBririRix', 18, 4, 'English', 'Close'),
+  ('GMBririRix', 18, 9, 'English', 'Create from'), ('GMBririRix', 19, 2, 'English', 'New'), ('GMBririRix', 19, 3, 'English', 'Delete'), ('GMBririRix', 19, 4, 'English', 'Close'),
+  ('GMBririRix', 19, 8, 'English', 'Print'), ('GMBririRix', 20, 2, 'English', 'New'), ('GMBririRix', 20, 3, 'English', 'Delete'), ('GMBririRix', 20, 4, 'English', 'Close'),
+  ('GMBririRix', 22, 4, 'English', 'OK'), ('GMBririRix', 22, 5, 'English', 'Cancel'), ('GMBririRix', 23, 1, 'English', 'OK'), ('GMBririRix', 23, 2, 'English', 'Cancel'),
+  ('GMBririRix', 24, 5, 'English', 'Add'), ('GMBririRix', 24, 6, 'English', 'Delete'), ('GMBririRix', 24, 9, 'English', 'OK'), ('GMBririRix', 24, 10, 'English', 'Cancel'),
+  ('GMBririRix', 24, 11, 'English', 'Open'), ('GMBririRix', 26, 1, 'English', 'OK'), ('GMBririRix', 26, 2, 'English', 'Display'), ('GMBririRix', 28, 1, 'English', 'OK'),
+  ('GMBririRix', 28, 2, 'English', 'Cancel'), ('GMBririRix', 29, 1, 'English', 'OK'), ('GMBririRix', 29, 2, 'English', 'Print'), ('GMBririRix', 29, 4, 'English', 'Save as'),
+  ('GMBririRix', 39, 1, 'English', 'OK'), ('GMBririRix', 39, 2, 'English', 'Cancel'), ('GMBririRix', 39, 5, 'English', 'Search'), ('GMBririRix', 46, 2, 'English', 'New'),
+  ('GMBririRix', 46, 3, 'English', 'Delete'), ('GMBririRix', 46, 4, 'English', 'Close'), ('GMBririRix', 47, 4, 'English', 'OK'), ('GMBririRix', 47, 5, 'English', 'Cancel');
 -- The reference units (domain 66 of GMGData: GData's ERefUnit), which the ticket editor offers as its
 -- validity's duration unit and the unit editor as its reference unit.
 INSERT INTO Message VALUES ('GMGData', 66, 0, 'English', 'None'), ('GMGData', 66, 1, 'English', 'Second'),
