@@ -404,8 +404,14 @@ namespace TorvoZo.Windows.Forms
 				return;
 			}
 
-			Color back = _pressed ? ForeColor : BackColor;
-			Color fore = _pressed ? BackColor : ForeColor;
+			// A transparent button shows the colour of the first parent that has one.
+			Color backColor = BackColor;
+			for (Control parent = Parent; backColor.A == 0 && parent != null; parent = parent.Parent)
+			{
+				backColor = parent.BackColor;
+			}
+			Color back = _pressed ? ForeColor : backColor;
+			Color fore = _pressed ? backColor : ForeColor;
 			if (_shade)
 			{
 				back = ControlPaint.Dark(back, 0.1f);
