@@ -105,6 +105,9 @@ Public Class GIssuingService
                 ticketCode.EndValidity = productOperation.ValidityEndDate
             End If
             request.RTicketsCodes.Add(ticketCode)
+            ' The key card the line is sold on, where the layouts' key-card fields and the DTA
+            ' virtual printer read it: the company's more info CTNUM (chip-serial-Luhn).
+            If Not String.IsNullOrEmpty(productOperation.DataCarrierId) Then request.AddMoreInfo(login.CompanyId, "CTNUM", productOperation.DataCarrierId)
             request.Quantity = 1
             request.BatchNumOrder = numOrder
             request.BatchQuantity = productOperation.Quantity

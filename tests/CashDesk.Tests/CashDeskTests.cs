@@ -540,6 +540,81 @@ namespace CashDesk.Tests
             }
         }
 
+        // A day pass sold on a key card with the DTA virtual printer (026) as the issuing printer:
+        // the print task serves the queued ticket through the driver, which books it at the partner
+        // web service (xsp4) for partner P1, published by the publishing example; the order is in GDta.
+        [Fact]
+        public void AKeyCardSaleOnTheDtaPrinterIsBookedAtTheWebService()
+        {
+            string[] rows = { "ProductType (CompanyCode, Code, Label) VALUES ('1', 'CDDK', 'Day tickets')",
+                "CustomerType (CompanyCode, Code, Label) VALUES ('1', 'CDDA', 'Adult')",
+                "Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label, ProductType_CompanyCode, ProductType_Code, CustomerType_CompanyCode, CustomerType_Code) VALUES ('1', 'CDDT', 1, 1, 'Day pass', '1', 'CDDK', '1', 'CDDA')",
+                "Calendar (CompanyCode, Code, Label, Type, PeriodType_Code) VALUES ('1', 'CDDC', 'Season', 3, 'CDDP')",
+                "PeriodType (CompanyCode, Calendar_Code, Calendar_Type, Code, Label) VALUES ('1', 'CDDC', 3, 'CDDP', 'High')",
+                "Period (CompanyCode, Calendar_Type, Calendar_Code, InternalRef, Startdate, EndDate, PeriodType_Code) VALUES ('1', 3, 'CDDC', 990101, '2020-01-01', '2099-12-31', 'CDDP')",
+                "PriceGroup (CompanyCode, Code, Label, type, Sale, Exclusive, Calendar_CompanyCode, Calendar_Code, Calendar_Type) VALUES ('1', 'CDDS', 'Web', 1, 1, 1, '1', 'CDDC', 3)",
+                "ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, Tax_CompanyCode, TaxCode) VALUES ('1', '1', 'CDDS', '1', 'CDDT', 1, 1, 1, '1', 'EXO')",
+                "Price (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PeriodType_CompanyCode, PeriodType_Cal, PeriodType_CalType, PeriodType_Code, TCurrency_CompanyCode, TCurrency_Code, Price) VALUES ('1', '1', 'CDDS', '1', 'CDDT', 1, '1', 'CDDC', 3, 'CDDP', '1', '978', 30)",
+                "CashDeskModel (CompanyCode, Code, Label, Valid) VALUES ('1', 'WEB', 'Web', 1)",
+                "CashDeskModelCompany (CashDeskModel_CompanyCode, CashDeskModel_Code, Company_Code) VALUES ('1', 'WEB', '1')",
+                "CashDeskModelPriceGroup (CashDeskModel_CompanyCode, CashDeskModel_Code, PriceGroup_CompanyCode, PriceGroup_Code) VALUES ('1', 'WEB', '1', 'CDDS')",
+                // The model sells the tickets of its sector CDDG (the fixture's other tickets have no tax).
+                "CashDeskModelGroup (CashDeskModel_CompanyCode, CashDeskModel_Code, Group_CompanyCode, Group_Type, Group_Code) VALUES ('1', 'WEB', '1', 'GEO', 'CDDG')",
+                "GroupTicket (CompanyCode, Group_CompanyCode, Group_Type, Group_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit) VALUES ('1', '1', 'GEO', 'CDDG', '1', 'CDDT', 1)" };
+            string[] owned = { "ProductType WHERE Code='CDDK'", "CustomerType WHERE Code='CDDA'", "Ticket WHERE Code='CDDT'", "Calendar WHERE Code='CDDC'", "PeriodType WHERE Calendar_Code='CDDC'",
+                "Period WHERE Calendar_Code='CDDC'", "PriceGroup WHERE Code='CDDS'", "ParamTicket WHERE Ticket_Code='CDDT'", "Price WHERE Ticket_Code='CDDT'",
+                "CashDeskModel WHERE Code='WEB'", "CashDeskModelCompany WHERE CashDeskModel_Code='WEB'", "CashDeskModelPriceGroup WHERE CashDeskModel_Code='WEB'", "CashDeskModelGroup WHERE CashDeskModel_Code='WEB'", "GroupTicket WHERE Group_Code='CDDG'" };
+            foreach (string t in owned) CashDeskFixture.Exec("GData", "DELETE FROM " + t);
+            foreach (string row in rows) CashDeskFixture.Exec("GData", "INSERT INTO " + row);
+            foreach (string sql in File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "examples", "GDTAPublish", "Partner.sql")).Split(';'))
+                if (sql.Contains("FROM") || sql.Contains("INTO")) CashDeskFixture.Exec("GDta", sql.Substring(sql.IndexOf(sql.Contains("DELETE") ? "DELETE" : "INSERT")));
+            string root = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, ".."));
+            var free = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+            free.Start();
+            int port = ((System.Net.IPEndPoint)free.LocalEndpoint).Port;
+            free.Stop();
+            GDevice.GPrinter printer = GDevice.GPrinter.GetPrinter(1);
+            GDevice.GPrinterType type = printer.PrinterType;
+            System.Diagnostics.Process host = null;
+            try
+            {
+                var publish = System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo("mono", "bin/GDTAPublishExample.exe 1 P1") { WorkingDirectory = root, UseShellExecute = false, RedirectStandardOutput = true });
+                string published = publish.StandardOutput.ReadToEnd();
+                publish.WaitForExit();
+                Assert.True(publish.ExitCode == 0, published);
+                host = System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo("mono", "bin/xsp4.exe --address 127.0.0.1 --port " + port + " --root web --nonstop") { WorkingDirectory = root, UseShellExecute = false });
+                printer.PrinterType = GDevice.GPrinterType.GetKnownPrinterType(GDevice.GDeclaration.EPrinterType.EPTVirtualDTA);
+                printer.Param = "URL,1,{1},http://127.0.0.1:" + port + "/GWSDTA.asmx";
+                // GuiDevice's Configure & Test of the printer: partner P1, contract K1, the key card in more info CTNUM.
+                File.WriteAllText(Path.Combine(F.Root, "LocalIni", "S1", "GDrvDTA.ini"), "[Database]\nMessage=Message\\GMGDrvDTA.mdb\n[Printer1]\nPartner_CompanyCode=1\nPartner_Code=P1\n" +
+                    "Contract_CompanyCode=1\nContract_Code=K1\nDataCarrierInfoCode=CTNUM\nDataCarrierInfoCompanyCode=1\n");
+                LoginView login;
+                ShiftView shift = NewShift(out login);
+                TransactionView transaction = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
+                ListAttributeTypeView media = DataCarrierServiceManager.MyInstance.GetReadingMedia(login, shift, transaction, null);
+                ReadDataCarrierExView read = DataCarrierServiceManager.MyInstance.ReadDataCarrier(login, shift, transaction, null, new AttributeView(string.Empty, string.Empty, media.Id, media.List[0], 0));
+                Assert.True(read.Success, read.ErrorMessage);
+                var line = new ProductOperationView { ProductId = "1|CDDT|1", PriceCategoryId = "1|CDDS", Quantity = 1, ValidityStartDate = DateTime.Today, NoValidityEndDate = true, DataCarrierId = read.DataCarrier.Id };
+                string booked = "SELECT COUNT(*) FROM TicketItem JOIN OrderItem ON OrderItem.Id=TicketItem.OrderItem_Id WHERE ProductId='1-CDDT1' AND ChipId='12' AND SerialNumber='34567'";
+                long before = Convert.ToInt64(CashDeskFixture.Scalar("GDta", booked));
+
+                Assert.Equal(IssuingStatusEnum.IssuingInWaitingQueue, IssuingServiceManager.MyInstance.StartTicketsIssuing(login, shift, transaction, line).Status);
+                for (int i = 0; i < 100; i++)
+                    try { new System.Net.Sockets.TcpClient("127.0.0.1", port).Close(); break; }
+                    catch (System.Net.Sockets.SocketException) { System.Threading.Thread.Sleep(200); }
+                while (GTSKPrinting.GGTskPrinting.ServeNext(new GDevice.GDevGlobal().GDev, GTSKPrinting.GGTskPrinting.CreatePrinterDriver)) { }
+
+                Assert.Equal(before + 1, Convert.ToInt64(CashDeskFixture.Scalar("GDta", booked)));
+            }
+            finally
+            {
+                printer.PrinterType = type;
+                printer.Param = "";
+                if (host != null) host.Kill();
+                foreach (string t in owned) CashDeskFixture.Exec("GData", "DELETE FROM " + t);
+            }
+        }
+
         static GKDLibCS.RFDataCarrier ReadCard(Action<GKDLibCS.BLLKDLib, GKDLibCS.RFDataCarrier> write)
         {
             using (var coder = new GKDLibCS.BLLKDLib(GKDLibCS.KDLibPort.COM1, 19200))
