@@ -92,6 +92,18 @@ Public Class GDataCarrierService
     End Function
 
     ''' <summary>
+    ''' The card read at the desk is the current line's: its tickets are sold on it (the sale's
+    ''' key card, CTNUM, once written). Without a card (the preferences applied again) the line
+    ''' keeps the card it has.
+    ''' </summary>
+    Public Overrides Function UpdateProductOperationFromDataCarrier(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView, dataCarrier As DataCarrierView) As Torvozo.Services.ValidationView
+        If dataCarrier IsNot Nothing Then
+            productOperation.DataCarrierId = dataCarrier.Id
+        End If
+        Return New Torvozo.Services.ValidationView(True)
+    End Function
+
+    ''' <summary>
     ''' The access control of the cash desk, when it is one that reads permissions from cards.
     ''' </summary>
     Public Overrides Function GetApplications(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView, dataCarrier As DataCarrierView) As DataCarrierApplicationView()
