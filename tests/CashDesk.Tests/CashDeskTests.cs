@@ -1148,7 +1148,7 @@ namespace CashDesk.Tests
         }
 
         // A key card read at the desk (the card desk's coder, the KDReader stand-in) whose card is
-        // blocked: the desk warns of it, and its customer is the sale's.
+        // blocked: the desk warns of it, its customer is the sale's and the current line is sold on it.
         [Fact]
         public void ABlockedCardReadAtTheDeskWarnsAndItsCustomerIsTheSales()
         {
@@ -1170,6 +1170,9 @@ namespace CashDesk.Tests
 
                 Assert.Equal("The card is blocked.", messages[0]);
                 Assert.Equal("Martin Anne", manager.CurrentOperationData4thLine.Text);
+                var context = (Torvozo.CashDeskApplication.Context)typeof(Torvozo.CashDeskApplication.CashDeskWindowManager)
+                    .GetField("_currentContext", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(manager);
+                Assert.Equal(ReadCard(null).Descriptor.ToStringWithLuhnNumber(), context.ProductOperation.DataCarrierId);
             }));
         }
     }
