@@ -53,3 +53,14 @@ INSERT INTO LocalizedText (FileName, Domain, Text) VALUES ('Torvozo.Presentation
   ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Finish', 'Finish'), ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Cancel', 'Cancel'),
   ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Skip', 'Skip'), ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_FinishSkip', 'Skip and finish'),
   ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Ok', 'OK');
+-- The sales screen's end of sale and its payments window (049's CashDeskWindowManager, domain 0, and
+-- PaymentsWindowManager, domain 15; 050's FormPayments, domain 5), named after their enum members.
+INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CashDeskApplication.mdb', '0', 18, 'End of the sale'),
+  ('Torvozo.CashDeskApplication.mdb', '0', 19, 'End of the adjustment'),
+  ('Torvozo.CashDeskApplication.mdb', '15', 0, 'Payments'), ('Torvozo.CashDeskApplication.mdb', '15', 1, 'Payments'),
+  ('Torvozo.CashDeskApplication.mdb', '15', 2, 'Choose a payment type and enter the amount paid.'),
+  ('Torvozo.CashDeskApplication.mdb', '15', 3, 'Payments'), ('Torvozo.CashDeskApplication.mdb', '15', 4, 'The window can''t be closed before a payment is taken.'),
+  ('Torvozo.CashDeskApplication.mdb', '15', 5, 'Payments balance'), ('Torvozo.CashDeskApplication.mdb', '15', 6, 'Pay back or take the balance of the payments.'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '5', 1, 'Remaining'), ('Torvozo.CashDeskPresentationLayer.mdb', '5', 3, 'Edit'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '5', 4, 'Delete'), ('Torvozo.CashDeskPresentationLayer.mdb', '5', 5, 'View'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '5', 6, 'Add'), ('Torvozo.CashDeskPresentationLayer.mdb', '5', 7, 'Money back');
