@@ -117,6 +117,8 @@ Public Class GPaymentOperationService
         End If
         paymentOperation.Amount = CDec(amount)
         paymentOperation.AmountInMainCurrency = CDec(amountInMainCurrency)
+        ' The payments window sets only the type and amount: the operation is named by its type.
+        paymentOperation.StringRepresentation = paymentType.Label.Value
         paymentOperation.AmountDifferenceInMainCurrency = CDec(GGlobal.MyGData.MainCurrency.CalculPaymentDifference(CDbl(remainingAmountInMainCurrency) - amountInMainCurrency))
         Return New Torvozo.Services.ValidationView(True)
     End Function

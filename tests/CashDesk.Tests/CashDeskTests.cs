@@ -959,6 +959,22 @@ namespace CashDesk.Tests
             Assert.Equal(40m, transaction.RemainingAmount);
         }
 
+        // The payments window gives a payment only its type and amount: the service names it by
+        // its type, so the payments list and the shift show it.
+        [Fact]
+        public void APaymentTypedInThePaymentsWindowIsNamedByItsType()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            TransactionView transaction = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
+            var cash = new PaymentOperationView { PaymentTypeId = "1|CDCA", Amount = 70m };
+
+            Assert.True(PaymentOperationServiceManager.MyInstance.ApplyPaymentOperationRoundingRules(login, shift, transaction, cash, 60m).Value);
+
+            Assert.Equal("Cash", cash.StringRepresentation);
+            Assert.Equal(70m, cash.AmountInMainCurrency);
+        }
+
         // The sales screen's main pad: a pad saved in GData as the configurator's designer writes
         // it, named by the cash desk's preferences; its button puts its product on the screen,
         // priced in the preferred price group.
