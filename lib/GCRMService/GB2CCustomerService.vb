@@ -275,16 +275,7 @@ Public Class GB2CCustomerService
     ''' update, deleting its deletion.
     ''' </summary>
     Public Overrides Function GetObjectPadRight(ByVal login As LoginView, ByVal [function] As Torvozo.Services.ObjectPadFunctionEnum) As ValidationView
-        Select Case [function]
-            Case Torvozo.Services.ObjectPadFunctionEnum.Add, Torvozo.Services.ObjectPadFunctionEnum.AddNew, Torvozo.Services.ObjectPadFunctionEnum.New, _
-                    Torvozo.Services.ObjectPadFunctionEnum.Create, Torvozo.Services.ObjectPadFunctionEnum.CreateNewObject, Torvozo.Services.ObjectPadFunctionEnum.ObjectCreation, _
-                    Torvozo.Services.ObjectPadFunctionEnum.ObjectDuplication, Torvozo.Services.ObjectPadFunctionEnum.ObjectUpdate
-                Return GGlobal.Allow(login, _cClientUpdateService)
-            Case Torvozo.Services.ObjectPadFunctionEnum.ObjectDeletion
-                Return GGlobal.Allow(login, _cClientDeleteService)
-            Case Else
-                Return GGlobal.Allow(login, _cClientManagementService)
-        End Select
+        Return GGlobal.ObjectPadRight(login, [function], _cClientManagementService, _cClientUpdateService, _cClientDeleteService)
     End Function
 
     Public Overrides Function GetObjectRight(ByVal login As LoginView, ByVal shortObject As ShortView, ByVal [function] As Torvozo.Services.ObjectFunctionEnum) As ValidationView

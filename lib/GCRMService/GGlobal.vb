@@ -147,6 +147,23 @@ Friend Module GGlobal
     End Function
 
     ''' <summary>
+    ''' A right on a pad: adding, duplicating or changing its objects needs the update service,
+    ''' deleting them the deletion service, anything else (opening, reading) the management service.
+    ''' </summary>
+    Friend Function ObjectPadRight(ByVal login As LoginView, ByVal [function] As Torvozo.Services.ObjectPadFunctionEnum, ByVal managementService As String, ByVal updateService As String, ByVal deleteService As String) As ValidationView
+        Select Case [function]
+            Case Torvozo.Services.ObjectPadFunctionEnum.Add, Torvozo.Services.ObjectPadFunctionEnum.AddNew, Torvozo.Services.ObjectPadFunctionEnum.New, _
+                    Torvozo.Services.ObjectPadFunctionEnum.Create, Torvozo.Services.ObjectPadFunctionEnum.CreateNewObject, Torvozo.Services.ObjectPadFunctionEnum.ObjectCreation, _
+                    Torvozo.Services.ObjectPadFunctionEnum.ObjectDuplication, Torvozo.Services.ObjectPadFunctionEnum.ObjectUpdate
+                Return Allow(login, updateService)
+            Case Torvozo.Services.ObjectPadFunctionEnum.ObjectDeletion
+                Return Allow(login, deleteService)
+            Case Else
+                Return Allow(login, managementService)
+        End Select
+    End Function
+
+    ''' <summary>
     ''' A right on one object of a pad: changing it needs the update service, deleting it the
     ''' deletion service, anything else the management service.
     ''' </summary>

@@ -68,16 +68,7 @@ Public Class GOrderService
     ''' creation, deleting its deletion.
     ''' </summary>
     Public Overrides Function GetObjectPadRight(ByVal login As LoginView, ByVal [function] As Torvozo.Services.ObjectPadFunctionEnum) As ValidationView
-        Select Case [function]
-            Case Torvozo.Services.ObjectPadFunctionEnum.Add, Torvozo.Services.ObjectPadFunctionEnum.AddNew, Torvozo.Services.ObjectPadFunctionEnum.New, _
-                    Torvozo.Services.ObjectPadFunctionEnum.Create, Torvozo.Services.ObjectPadFunctionEnum.CreateNewObject, Torvozo.Services.ObjectPadFunctionEnum.ObjectCreation, _
-                    Torvozo.Services.ObjectPadFunctionEnum.ObjectDuplication, Torvozo.Services.ObjectPadFunctionEnum.ObjectUpdate
-                Return GGlobal.Allow(login, _cOrderUpdateService)
-            Case Torvozo.Services.ObjectPadFunctionEnum.ObjectDeletion
-                Return GGlobal.Allow(login, _cOrderDeleteService)
-            Case Else
-                Return GGlobal.Allow(login, _cOrderManagementService)
-        End Select
+        Return GGlobal.ObjectPadRight(login, [function], _cOrderManagementService, _cOrderUpdateService, _cOrderDeleteService)
     End Function
 
     ''' <summary>
