@@ -75,15 +75,7 @@ Public Class GIssuingService
         Dim state As GSale.GSCashState = GGlobal.MyGSale.SCashState
         Dim requests As New List(Of GDevice.GRequest)()
         For numOrder As Integer = 1 To productOperation.Quantity
-            Dim request As New GDevice.GRequest()
-            request.RequestType = GDevice.GDeclaration.ERequestType.ERTPrint
-            request.Code.Value = CStr(GGlobal.MyGBasic.InternalRef())
-            request.CompanyCode.Value = login.CompanyId
-            request.CashDeskCode.Value = state.CashDeskCode.Value
-            request.CashDeskModelCode.Value = state.CashDeskModelCode.Value
-            request.UserCode.Value = state.UserCode.Value
-            request.LocalPrinterCode = printer.LocalPrinterCode
-            request.DistantPrinterCode = printer.DistantPrinterCode
+            Dim request As GDevice.GRequest = NewPrintRequest(login.CompanyId, state, printer)
             If printer.Papers.Count > 0 Then
                 request.PaperSource = printer.Papers(1).PaperSourceCode
             End If
@@ -196,15 +188,7 @@ Public Class GIssuingService
         data.NumQuantityWithoutTVAToEdit = 1
         data.NumAmountWithoutTVAToEdit = 1
 
-        Dim request As New GDevice.GRequest()
-        request.RequestType = GDevice.GDeclaration.ERequestType.ERTPrint
-        request.Code.Value = CStr(GGlobal.MyGBasic.InternalRef())
-        request.CompanyCode.Value = company.Code.Value
-        request.CashDeskCode.Value = state.CashDeskCode.Value
-        request.CashDeskModelCode.Value = state.CashDeskModelCode.Value
-        request.UserCode.Value = state.UserCode.Value
-        request.LocalPrinterCode = printer.LocalPrinterCode
-        request.DistantPrinterCode = printer.DistantPrinterCode
+        Dim request As GDevice.GRequest = NewPrintRequest(company.Code.Value, state, printer)
         request.PrintingFormatCode.Value = format.Code.Value
         request.Support = New GBasic.GCodeAndCompany(company.ReceiptSupport_Code.Value, company.ReceiptSupport_CompanyCode.Value)
         For Each paper As GDevice.GDevPaper In printer.Papers
@@ -221,6 +205,22 @@ Public Class GIssuingService
         _requests(issuing.Id) = New List(Of GDevice.GRequest)() From {request}
         issuing.Status = IssuingStatusEnum.IssuingInWaitingQueue
         Return issuing
+    End Function
+
+    ''' <summary>
+    ''' A print request of the cash desk's shift on a printer.
+    ''' </summary>
+    Private Shared Function NewPrintRequest(companyCode As String, state As GSale.GSCashState, printer As GDevice.GPrinter) As GDevice.GRequest
+        Dim request As New GDevice.GRequest()
+        request.RequestType = GDevice.GDeclaration.ERequestType.ERTPrint
+        request.Code.Value = CStr(GGlobal.MyGBasic.InternalRef())
+        request.CompanyCode.Value = companyCode
+        request.CashDeskCode.Value = state.CashDeskCode.Value
+        request.CashDeskModelCode.Value = state.CashDeskModelCode.Value
+        request.UserCode.Value = state.UserCode.Value
+        request.LocalPrinterCode = printer.LocalPrinterCode
+        request.DistantPrinterCode = printer.DistantPrinterCode
+        Return request
     End Function
 
     ''' <summary>
