@@ -486,6 +486,7 @@ Public Class GService
         .G7PermissionId.CompanyCode = session.partner.CashDeskCompanyCode.Value
         .G7PermissionId.CashDeskCode = session.partner.CashDeskCode.Value
         .G7PermissionId.SerialNumber = reservationId
+        .G7PermissionId.Upid = ci.PermissionSerialNumber
       End With
       Dim sw As Stopwatch = Stopwatch.StartNew
       validation = manager.ValidateCancelOrderItem(comView, oiv)

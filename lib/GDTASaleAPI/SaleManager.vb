@@ -71,7 +71,7 @@ Namespace ACHandShake
             Permission = Nothing
             Dim req As GRequest = NewRequest(ComView)
             req.AddInquiryPermissions(DataCarrier.Coding, DataCarrier.UTID, EACHS2InquiryOption.EIO_INQUIRY_PERMISSIONS, EACHS2InquiryPermissionStatus.eAll)
-            req.AddInquiryTransactions(DataCarrier.Coding, DataCarrier.UTID, EACHS2InquiryOption.EIO_INQUIRY_TRANSACTIONS, Nothing, Nothing, UPId)
+            req.AddInquiryTransactions(DataCarrier.Coding, DataCarrier.UTID, EACHS2InquiryOption.EIO_INQUIRY_TRANSACTIONS Or EACHS2InquiryOption.eSkipGoodTransactions_, Nothing, Nothing, UPId)
             Dim resp As GResponseView = Nothing
             Dim result As ValidationView = Send(req, ComView, resp)
             If Not result.Value Then Return result
@@ -88,7 +88,7 @@ Namespace ACHandShake
             Dim req As GRequest = NewRequest(ComView)
             Dim status As EACHS2InquiryPermissionStatus = If(OnlyValidOnes, EACHS2InquiryPermissionStatus.eValid, EACHS2InquiryPermissionStatus.eAll)
             req.AddInquiryPermissions(DataCarrier.Coding, DataCarrier.UTID, EACHS2InquiryOption.EIO_INQUIRY_PERMISSIONS, status)
-            req.AddInquiryTransactions(DataCarrier.Coding, DataCarrier.UTID, EACHS2InquiryOption.EIO_INQUIRY_TRANSACTIONS, StartDate, EndDate, Nothing)
+            req.AddInquiryTransactions(DataCarrier.Coding, DataCarrier.UTID, EACHS2InquiryOption.EIO_INQUIRY_TRANSACTIONS Or EACHS2InquiryOption.eSkipGoodTransactions_, StartDate, EndDate, Nothing)
             Dim resp As GResponseView = Nothing
             Dim result As ValidationView = Send(req, ComView, resp)
             If Not result.Value Then Return result
