@@ -283,7 +283,7 @@ Public Class GGSDHS2
 
     Private Shared Function ReadTransactions(ByVal CompanyCode As String, ByVal Coding As EACHS2Coding, ByVal UTID As String, ByVal UPId As String) As GPermission
         Dim req As New GHS2Request(CompanyCode)
-        req.AddInquiryTransactions(Coding, UTID, EACHS2InquiryOption.EIO_INQUIRY_TRANSACTIONS, Nothing, Nothing, UPId)
+        req.AddInquiryTransactions(Coding, UTID, EACHS2InquiryOption.EIO_INQUIRY_TRANSACTIONS Or EACHS2InquiryOption.eSkipGoodTransactions_, Nothing, Nothing, UPId)
         If Not req.Send() Then Return Nothing
         Dim inquiry As GInquiry = req.GetAnswer().GetInquiry(EACHS2InquiryType.eInquiryTransaction)
         Dim ticket As GTicket = If(inquiry Is Nothing, Nothing, inquiry.GetFirstTicket())

@@ -111,6 +111,7 @@ Public Class AccessControlTests
         Assert.Equal(1005, Permission.TicketNumber)
         Assert.Equal(2, Permission.RemainingCredit)
         Assert.True(Permission.IsValid(Date.Today.AddHours(12)))
+        Assert.False(Permission.IsAlreadyUsed)
         Assert.False(Permission.IsValid(Date.Today.AddDays(3)))
     End Sub
 
