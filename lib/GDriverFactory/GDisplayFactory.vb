@@ -6,7 +6,8 @@ Public Module GDisplayFactory
 
     Public Function CreateDisplayDriver(ByVal Display As GDevice.GDisplay) As GDevice.GDisplayDriver
         Select Case Display.DisplayType.Code
-            Case GDevice.GDeclaration.EDisplayType.EDTEpson
+            Case GDevice.GDeclaration.EDisplayType.EDTEpson, GDevice.GDeclaration.EDisplayType.EDTCitizen
+                ' 011's driver is the Citizen's as well (it names itself GGDCitizen).
                 Return New GDisplayEpson.GGDisplayEpson(Display)
             Case GDevice.GDeclaration.EDisplayType.EDTKC350
                 Return New Kc350Driver.Kc350DisplayDriver(Display)
