@@ -88,6 +88,23 @@ INSERT INTO Message VALUES ('GMGUIData', 131, 0, 'English', 'Ticket list'), ('GM
 -- The customer display types that GuiDevice's display window offers (domain 19 of GMGDevice: GDevice's
 -- EDisplayType), labelled by their names.
 INSERT INTO Message VALUES ('GMGDevice', 19, 0, 'English', 'Epson'), ('GMGDevice', 19, 1, 'English', 'Citizen'), ('GMGDevice', 19, 2, 'English', 'KC350');
+-- The texts of the key-card reader kiosk (GMGUIKDReader, 047 GGlobal's EUIDomain: 0 its screen by EMsgMain,
+-- 1 a permission's validity by EMsgValid, followed by its end date, 2 its start errors by EMsgInit), named
+-- after their enum members; 0.2 is its welcome text.
+INSERT INTO Message VALUES ('GMGUIKDReader', 0, 1, 'English', 'No ski pass on this card'),
+  ('GMGUIKDReader', 0, 2, 'English', 'Please show your key card'), ('GMGUIKDReader', 0, 4, 'English', 'Remaining days'),
+  ('GMGUIKDReader', 0, 9, 'English', 'Last usage'), ('GMGUIKDReader', 0, 11, 'English', 'days'),
+  ('GMGUIKDReader', 0, 12, 'English', 'passages'), ('GMGUIKDReader', 0, 13, 'English', 'Valid today'),
+  ('GMGUIKDReader', 0, 14, 'English', 'Valid today from'), ('GMGUIKDReader', 0, 15, 'English', 'to'),
+  ('GMGUIKDReader', 0, 16, 'English', 'Used today'), ('GMGUIKDReader', 0, 17, 'English', 'Used today, valid from'),
+  ('GMGUIKDReader', 0, 18, 'English', 'to'), ('GMGUIKDReader', 0, 19, 'English', 'Economy chip used'),
+  ('GMGUIKDReader', 0, 20, 'English', 'Receiving data...'), ('GMGUIKDReader', 0, 21, 'English', 'Please remove the USB key'),
+  ('GMGUIKDReader', 0, 22, 'English', 'Permission'), ('GMGUIKDReader', 0, 23, 'English', 'Reservation pending'),
+  ('GMGUIKDReader', 0, 24, 'English', 'Reservation valid from'),
+  ('GMGUIKDReader', 1, 0, 'English', 'Valid until'), ('GMGUIKDReader', 1, 1, 'English', 'Expired on'),
+  ('GMGUIKDReader', 1, 2, 'English', 'Not valid yet, until'),
+  ('GMGUIKDReader', 2, 0, 'English', 'No key detector or ticket reader is configured'),
+  ('GMGUIKDReader', 2, 1, 'English', 'Cannot open the port'), ('GMGUIKDReader', 2, 2, 'English', 'The reader does not answer');
 -- The configurator's topics (domain 2 of GMGInventoryService) and the lists they open: data presentations
 -- (domain 15: data type column and the types, 16: the list's title), action pads (4: columns, yes/no; 6: title)
 -- and preferences (20: owner columns and owner types).

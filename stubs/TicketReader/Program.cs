@@ -5,7 +5,8 @@
 // KeyDetector.Gate; TRmobile = MobileReader.Gate). It speaks the SIO 450 simple protocol: each
 // frame's payload starts with sender and receiver id, each message is acknowledged with 'Q'.
 // The reader's own commands (version, status, lights, buzzer, inputs) and the messages of its
-// BLL4 chip unit are answered; the chip in the field is the stand-in's Bll4Module.
+// BLL4 chip unit are answered; the chip in the field is the stand-in's Bll4Module, its chip id and
+// serial number arguments 3 and 4 when given (a card of another chip).
 using System;
 using System.Globalization;
 using System.Net;
@@ -24,8 +25,14 @@ namespace TicketReader
         {
             int port = args.Length > 0 ? int.Parse(args[0], CultureInfo.InvariantCulture) : 9180;
             string product = args.Length > 1 ? args[1] : "TRunlimd";
-            TcpListener listener = Listen(port, product, new Bll4Module());
-            Console.WriteLine("Ticket reader {0} on port {1}", product, ((IPEndPoint)listener.LocalEndpoint).Port);
+            Bll4Module chip = new Bll4Module();
+            if (args.Length > 3)
+            {
+                chip.ChipId = uint.Parse(args[2], CultureInfo.InvariantCulture);
+                chip.SerialNumber = ulong.Parse(args[3], CultureInfo.InvariantCulture);
+            }
+            TcpListener listener = Listen(port, product, chip);
+            Console.WriteLine("Ticket reader {0} on port {1}, chip {2}-{3}", product, ((IPEndPoint)listener.LocalEndpoint).Port, chip.ChipId, chip.SerialNumber);
             Thread.Sleep(Timeout.Infinite);
             return 0;
         }
