@@ -48,6 +48,19 @@ namespace Bll4StandIn
         public byte[] ChipFlags { get; set; }
         public bool ChipPresent { get; set; }
 
+        /// <summary>Another card laid in the field: its chip, with no layers yet.</summary>
+        public void LayCard(uint chipId, ulong serialNumber)
+        {
+            lock (this)
+            {
+                ChipId = chipId;
+                SerialNumber = serialNumber;
+                _layers.Clear();
+                _freeSpace.Clear();
+                ChipPresent = true;
+            }
+        }
+
         /// <summary>Answers one message.</summary>
         public byte[] Handle(byte[] message)
         {

@@ -6,7 +6,8 @@
 // frame's payload starts with sender and receiver id, each message is acknowledged with 'Q'.
 // The reader's own commands (version, status, lights, buzzer, inputs) and the messages of its
 // BLL4 chip unit are answered; the chip in the field is the stand-in's Bll4Module, its chip id and
-// serial number arguments 3 and 4 when given (a card of another chip).
+// serial number arguments 3 and 4 when given. A line "<chip id> <serial number>" typed on its console
+// lays another card on the reader.
 using System;
 using System.Globalization;
 using System.Net;
@@ -33,6 +34,15 @@ namespace TicketReader
             }
             TcpListener listener = Listen(port, product, chip);
             Console.WriteLine("Ticket reader {0} on port {1}, chip {2}-{3}", product, ((IPEndPoint)listener.LocalEndpoint).Port, chip.ChipId, chip.SerialNumber);
+            string line;
+            while ((line = Console.ReadLine()) != null)
+            {
+                string[] card = line.Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
+                if (card.Length != 2)
+                    continue;
+                chip.LayCard(uint.Parse(card[0], CultureInfo.InvariantCulture), ulong.Parse(card[1], CultureInfo.InvariantCulture));
+                Console.WriteLine("Card {0}-{1} on the reader", chip.ChipId, chip.SerialNumber);
+            }
             Thread.Sleep(Timeout.Infinite);
             return 0;
         }

@@ -23,7 +23,7 @@ Partial Public Class KioskTests
             Assert.Equal({"Season pass"}, DirectCast(Field(f, "_permissions"), List(Of GuiKDReader.PermissionData)).Select(Function(p) p.strSkipass))
 
             ' Another card on the reader.
-            chip.SerialNumber = 34568
+            chip.LayCard(12, 34568)
             doTimer.Invoke(f, Nothing)
             Assert.Equal(GuiKDReader.frmShow.ShowState.Permission, Field(f, "_showState"))
             Assert.Equal({"Child season pass"}, DirectCast(Field(f, "_permissions"), List(Of GuiKDReader.PermissionData)).Select(Function(p) p.strSkipass))
