@@ -5,7 +5,9 @@
 // KeyDetector.Gate; TRmobile = MobileReader.Gate). It speaks the SIO 450 simple protocol: each
 // frame's payload starts with sender and receiver id, each message is acknowledged with 'Q'.
 // The reader's own commands (version, status, lights, buzzer, inputs) and the messages of its
-// BLL4 chip unit are answered; the chip in the field is the stand-in's Bll4Module.
+// BLL4 chip unit are answered; the chip in the field is the stand-in's Bll4Module, its chip id and
+// serial number arguments 3 and 4 when given. A line "<chip id> <serial number>" typed on its console
+// lays another card on the reader.
 using System;
 using System.Globalization;
 using System.Net;
@@ -24,8 +26,23 @@ namespace TicketReader
         {
             int port = args.Length > 0 ? int.Parse(args[0], CultureInfo.InvariantCulture) : 9180;
             string product = args.Length > 1 ? args[1] : "TRunlimd";
-            TcpListener listener = Listen(port, product, new Bll4Module());
-            Console.WriteLine("Ticket reader {0} on port {1}", product, ((IPEndPoint)listener.LocalEndpoint).Port);
+            Bll4Module chip = new Bll4Module();
+            if (args.Length > 3)
+            {
+                chip.ChipId = uint.Parse(args[2], CultureInfo.InvariantCulture);
+                chip.SerialNumber = ulong.Parse(args[3], CultureInfo.InvariantCulture);
+            }
+            TcpListener listener = Listen(port, product, chip);
+            Console.WriteLine("Ticket reader {0} on port {1}, chip {2}-{3}", product, ((IPEndPoint)listener.LocalEndpoint).Port, chip.ChipId, chip.SerialNumber);
+            string line;
+            while ((line = Console.ReadLine()) != null)
+            {
+                string[] card = line.Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
+                if (card.Length != 2)
+                    continue;
+                chip.LayCard(uint.Parse(card[0], CultureInfo.InvariantCulture), ulong.Parse(card[1], CultureInfo.InvariantCulture));
+                Console.WriteLine("Card {0}-{1} on the reader", chip.ChipId, chip.SerialNumber);
+            }
             Thread.Sleep(Timeout.Infinite);
             return 0;
         }
