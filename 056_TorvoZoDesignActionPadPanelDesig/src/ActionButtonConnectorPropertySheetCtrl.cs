@@ -25,6 +25,7 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
 		/// <summary>Each editor with the connector property it shows.</summary>
 		private readonly List<KeyValuePair<Control, PropertyInfo>> _editors = new List<KeyValuePair<Control, PropertyInfo>>();
 		private bool _updating;
+		private bool _userTagTableChanged;
 
 		public ActionButtonConnectorPropertySheetCtrl()
 			: base()
@@ -124,9 +125,42 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
 			{
 				AddRemoveEventHandlers(true);
 				WorkingObject = (boundObjects[0] as ActionButtonConnector).Clone() as IStorableObject;
+				_userTagTableChanged = false;
 				AddRemoveEventHandlers(false);
 				WorkingObject_Changed(WorkingObject, EventArgs.Empty);
 			}
+		}
+
+		/// <summary>
+		/// Gives the bound buttons the copy's values; its user tag table (actions, translations),
+		/// which has no setter, when the page changed it.
+		/// </summary>
+		public override void SaveBoundObjects()
+		{
+			ActionButtonConnector working = WorkingObject as ActionButtonConnector;
+			if (working != null && _userTagTableChanged)
+			{
+				foreach (ActionButtonConnector bound in boundObjects)
+				{
+					if (bound == working) continue;
+					List<string> keys = new List<string>();
+					foreach (string key in bound.UserTagTable.Keys) keys.Add(key);
+					foreach (string key in keys)
+						if (!working.ContainsUserTagTableEntry(key)) bound.RemoveUserTagTableEntry(key);
+					foreach (System.Collections.DictionaryEntry entry in working.UserTagTable)
+					{
+						if (!bound.ContainsUserTagTableEntry((string)entry.Key)) bound.AddUserTagTableEntry((string)entry.Key, (string)entry.Value);
+						else if (bound.UserTagTable[(string)entry.Key] != (string)entry.Value) bound.ModifyUserTagTableEntry((string)entry.Key, (string)entry.Value);
+					}
+				}
+			}
+			_userTagTableChanged = false;
+			base.SaveBoundObjects();
+		}
+
+		private void WorkingObject_UserTagTableChanged(object sender, EventArgs e)
+		{
+			_userTagTableChanged = true;
 		}
 
 		/// <summary>
@@ -136,6 +170,10 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
 		{
 			ActionButtonConnector connector = WorkingObject as ActionButtonConnector;
 			if (connector == null) return;
+			if (remove)
+				connector.UserTagTableChanged -= WorkingObject_UserTagTableChanged;
+			else
+				connector.UserTagTableChanged += WorkingObject_UserTagTableChanged;
 			foreach (KeyValuePair<Control, PropertyInfo> editor in _editors)
 			{
 				EventInfo changed = typeof(ActionButtonConnector).GetEvent(editor.Value.Name + "Changed");

@@ -294,15 +294,28 @@ namespace TorvoZo.Windows.Forms
 		}
 
 		/// <summary>
-		/// Saves every bound object, then tells the form nothing is left to save.
+		/// Saves every bound object, then tells the form nothing is left to save. A sheet that edits
+		/// a copy first gives each bound object the copy's values that its enabled controls show.
 		/// </summary>
 		public virtual void SaveBoundObjects()
 		{
 			foreach (IStorableObject storable in boundObjects)
 			{
+				if (WorkingObject != null && !boundObjects.Contains(WorkingObject)) CopyWorkingObjectTo(storable);
 				storable.Save();
 			}
 			OnSaveNoLongerRequired(EventArgs.Empty);
+		}
+
+		private void CopyWorkingObjectTo(IStorableObject storable)
+		{
+			foreach (KeyValuePair<Control, PropertyInfo> pair in _controlProperties)
+			{
+				PropertyInfo property = pair.Value;
+				if (!pair.Key.Enabled || !property.CanWrite) continue;
+				if (!property.DeclaringType.IsInstanceOfType(storable) || !property.DeclaringType.IsInstanceOfType(WorkingObject)) continue;
+				property.SetValue(storable, property.GetValue(WorkingObject, null), null);
+			}
 		}
 
 		public virtual bool RestoreState()
