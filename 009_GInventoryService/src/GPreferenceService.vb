@@ -165,11 +165,11 @@ Public Class GPreferenceService
     Private _cashDesk As ShortView = Nothing
     Private ReadOnly Property CashDesk As ShortView
         Get
-            ' The lookup is retried on every access until a local cash desk is found. Once
-            ' found, the value is kept for the life of the singleton.
+            ' The local cash desk is the one the login found (by the lock key). Once found, the
+            ' value is kept for the life of the singleton.
             If _cashDesk Is Nothing Then
-                Dim gCashDesk As New GData.GCashDesk()
-                If MyGData.FindMyLocalCashDesk(MyGData.CompanyCode, gCashDesk) Then
+                Dim gCashDesk As GData.GCashDesk = GGInventoryService.MyInstance.CashDesk
+                If gCashDesk IsNot Nothing AndAlso Not String.IsNullOrEmpty(gCashDesk.Code.Value) Then
                     ' This short view's code is "GUISale", so a Layout preference saved for
                     ' this owner is written to GUISale.ini, the one file the Layout level
                     ' uses.

@@ -51,8 +51,8 @@ namespace TorvoZo.Windows.Forms
 		ButtonAddEnabled = 16,
 		ButtonEditEnabled = 32,
 		ButtonDeleteEnabled = 64,
-		/// <summary>The rows are kept sorted by their text.</summary>
-		UseSortedListView = 128,
+		/// <summary>The rows are kept sorted by their text; rows are added and opened as by default.</summary>
+		UseSortedListView = 128 | Adding | Opening,
 		DefaultCustomization = Adding | Opening
 	}
 
@@ -144,7 +144,7 @@ namespace TorvoZo.Windows.Forms
 			{
 				_customization = value;
 				listViewSelection.MultiSelect = (value & OneToNRelationCustomization.AllOnlyOne) == 0;
-				listViewSelection.Sorting = (value & OneToNRelationCustomization.UseSortedListView) != 0 ? SortOrder.Ascending : SortOrder.None;
+				listViewSelection.Sorting = (value & OneToNRelationCustomization.UseSortedListView) == OneToNRelationCustomization.UseSortedListView ? SortOrder.Ascending : SortOrder.None;
 				UpdateButtons();
 			}
 		}
