@@ -73,11 +73,12 @@ namespace Torvozo.Helpers
     public static class EnumHelper
     {
         /// <summary>
-        /// Parses the name of an enum value; false (and the default value) when the text is none.
+        /// Parses the name of an enum value, whatever its case (the user tag tables of the action
+        /// buttons keep their keys in lower case); false (and the default value) when the text is none.
         /// </summary>
         public static bool EnumTryParse<T>(string text, out T value) where T : struct
         {
-            return Enum.TryParse<T>(text, out value);
+            return Enum.TryParse<T>(text, true, out value);
         }
     }
 

@@ -179,6 +179,19 @@ namespace Configurator.Tests
             Assert.Contains("Text=\"Day\"", saved.XMLDescription);
             Assert.Contains(";actionpadselectproductaction;", saved.XMLDescription.ToLowerInvariant());
             Assert.Contains("Value=\"1|SHTDAY|1\"", saved.XMLDescription);
+
+            // Reopened, the button has them: its sheet reads the action back from its tag table.
+            pad.RefreshData();
+            using (var window = new Form())
+            using (PropertySheetForm sheet = OpenPad(pad, window))
+            {
+                var button = (ActionButton)Find<ActionPadPanelDesignerCtrl>(sheet).CurrentPanel.Controls.Cast<Control>().Single();
+                Assert.Equal("Day", button.Text);
+                string key = button.UserTagTable.Keys.Cast<string>().Single();
+                GAction action = GAction.GetGAction(key, button.UserTagTable[key]);
+                Assert.Equal(ActionPadActionEnum.ActionPadSelectProductAction, action.ActionPadAction);
+                Assert.Equal("1|SHTDAY|1", Assert.Single(action.ReferenceIds));
+            }
         }
 
         [Fact]
