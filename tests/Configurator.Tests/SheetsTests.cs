@@ -21,7 +21,7 @@ namespace Configurator.Tests
 {
     // The property sheets of the action-pad designer and of the preferences, as the configurator
     // opens them from just behind the lock key (company 1 of GData, made by db/setup).
-    public class SheetsTests : IDisposable
+    public class SheetsTests : IClassFixture<ConfiguratorTests.Services>, IDisposable
     {
         static readonly string[] Seed =
         {
@@ -38,11 +38,11 @@ namespace Configurator.Tests
         readonly ValidationView _started;
         readonly string _userFile;
 
-        public SheetsTests()
+        // The services started as the other configurator tests start them (their rows seeded first).
+        public SheetsTests(ConfiguratorTests.Services services)
         {
             Exec(CleanUp.Concat(Seed).ToArray());
-            _started = GGInventoryService.MyInstance.InitForSplashScreen();
-            if (_started == null || _started.Value) _started = GGInventoryService.MyInstance.InitBeforeLogin_ForInventoryUsing();
+            _started = services.Started;
             _userFile = Path.Combine(Environment.GetEnvironmentVariable("G7PATH"), "LocalIni", "S1", "GUISale", "1", "User", "AA.ini");
         }
 
