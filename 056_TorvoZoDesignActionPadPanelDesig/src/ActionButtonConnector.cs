@@ -105,6 +105,14 @@ namespace TorvoZo.Design.ActionPadPanelDesigner {
         /// This builds the palette entry for ActionButton: its localized name, the shared icon and
         /// a localized description. The texts are looked up on every call.
         /// </summary>
+        /// <summary>
+        /// The control's name, which its property sheet shows as its title.
+        /// </summary>
+        public override string ToString()
+        {
+            return Name;
+        }
+
         public override TypeDisplay CreateTypeDisplay()
         {
             String texttype = Localization.GetText(Properties.Resources.ActionButton, "ActionButtonConnector_ActionButton");

@@ -46,6 +46,14 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
 			return new ActionPadPanelConnector(panel);
 		}
 
+		/// <summary>
+		/// The control's name, which its property sheet shows as its title.
+		/// </summary>
+		public override string ToString()
+		{
+			return Name;
+		}
+
 		public override TypeDisplay CreateTypeDisplay()
 		{
 			return default(TypeDisplay);

@@ -134,6 +134,7 @@ namespace Configurator.Tests
 
                 // In the button's sheet: its text typed, an action added in its dialog, then OK.
                 int step = 0;
+                string title = null;
                 EventHandler idle = (s, e) =>
                 {
                     Form top = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible);
@@ -150,6 +151,7 @@ namespace Configurator.Tests
                         if (step == 0)
                         {
                             step = 1;
+                            title = buttonSheet.Text;
                             Editor(touch, "Text").Text = "Day";
                             typeof(GTouchButtonControl).GetMethod("oneToNRelationActions_AddClicked", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(touch, new object[] { touch, EventArgs.Empty });
                         }
@@ -170,6 +172,8 @@ namespace Configurator.Tests
                     Application.Idle -= idle;
                 }
                 Assert.Equal(2, step);
+                // The sheet is titled with the button's name.
+                Assert.Equal("actionButton1", title);
                 Assert.Equal("Day", button.Text);
                 sheet.Controls.Find("buttonOK", true).OfType<Button>().Single().PerformClick();
             }
