@@ -592,3 +592,15 @@ INSERT INTO Message VALUES ('GMGInventoryService', 16, 0, 'English', 'Data prese
   ('GMGInventoryService', 17, 4, 'English', 'Name'), ('GMGInventoryService', 17, 5, 'English', 'Name - Code'),
   ('GMGInventoryService', 17, 6, 'English', 'Code - Name'), ('GMGInventoryService', 17, 7, 'English', 'By representation'),
   ('GMGInventoryService', 17, 8, 'English', 'Custom');
+-- The action-pad sheet and its designer's button sheet: the button's actions and translations (domain 1), the pad's
+-- fields (3), the pad as a type (6), the action list's columns (13), a new pad's code and label (4).
+INSERT INTO Message VALUES ('GMGInventoryService', 1, 0, 'English', 'Actions'), ('GMGInventoryService', 1, 1, 'English', 'Translations'),
+  ('GMGInventoryService', 1, 2, 'English', 'Texts'), ('GMGInventoryService', 1, 3, 'English', 'Tool tips'),
+  ('GMGInventoryService', 3, 0, 'English', 'Code'), ('GMGInventoryService', 3, 1, 'English', 'Label'),
+  ('GMGInventoryService', 3, 2, 'English', 'Action pad'), ('GMGInventoryService', 3, 3, 'English', 'Only action pads can be shown here.'),
+  ('GMGInventoryService', 3, 4, 'English', 'One of the objects is not an action pad.'), ('GMGInventoryService', 3, 5, 'English', 'This code is already used.'),
+  ('GMGInventoryService', 6, 0, 'English', 'A system action pad can''t be deleted.'), ('GMGInventoryService', 6, 1, 'English', 'A system action pad can''t be changed.'),
+  ('GMGInventoryService', 6, 2, 'English', 'The file is read-only.'), ('GMGInventoryService', 6, 3, 'English', 'Action pad'),
+  ('GMGInventoryService', 6, 5, 'English', 'A pad of buttons of the cash desk, each running its actions.'), ('GMGInventoryService', 13, 0, 'English', 'Action'),
+  ('GMGInventoryService', 13, 1, 'English', 'Target'), ('GMGInventoryService', 4, 3, 'English', 'NEW'),
+  ('GMGInventoryService', 4, 4, 'English', 'New action pad');
