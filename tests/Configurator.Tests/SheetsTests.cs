@@ -135,6 +135,7 @@ namespace Configurator.Tests
                 // In the button's sheet: its text typed, an action added in its dialog, then OK.
                 int step = 0;
                 string title = null;
+                bool adding = false;
                 EventHandler idle = (s, e) =>
                 {
                     Form top = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible);
@@ -153,9 +154,12 @@ namespace Configurator.Tests
                             step = 1;
                             title = buttonSheet.Text;
                             Editor(touch, "Text").Text = "Day";
+                            // The action's dialog is modal: OK waits until it is closed.
+                            adding = true;
                             typeof(GTouchButtonControl).GetMethod("oneToNRelationActions_AddClicked", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(touch, new object[] { touch, EventArgs.Empty });
+                            adding = false;
                         }
-                        else if (step == 1)
+                        else if (step == 1 && !adding)
                         {
                             step = 2;
                             buttonSheet.Controls.Find("buttonOK", true).OfType<Button>().Single().PerformClick();
