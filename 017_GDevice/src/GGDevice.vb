@@ -60,8 +60,11 @@ Public Class GGDevice
         Return MMessage.FindMessage(23, mode)
     End Function
 
+    ''' <summary>
+    ''' The display types are domain 19 of the catalogue, the one that GuiDevice's display window lists.
+    ''' </summary>
     Public Function GetDisplayTypeLabel(ByVal displayType As GDeclaration.EDisplayType) As String
-        Return MMessage.FindMessage(11, displayType)
+        Return MMessage.FindMessage(19, displayType)
     End Function
 
     Public Function GetRequest(ByRef File As String, ByRef Request As GRequest) As Boolean

@@ -120,7 +120,7 @@ Partial Class frmDisplay
         Me.cmdTest.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.cmdTest.Location = New System.Drawing.Point(462, 71)
         Me.cmdTest.Name = "cmdTest"
-        Me.cmdTest.Size = New System.Drawing.Size(75, 23)
+        Me.cmdTest.Size = New System.Drawing.Size(75, 25)
         Me.cmdTest.TabIndex = 10
         Me.cmdTest.Text = "Test"
         Me.cmdTest.UseVisualStyleBackColor = True
