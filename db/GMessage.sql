@@ -592,3 +592,8 @@ INSERT INTO Message VALUES ('GMGInventoryService', 16, 0, 'English', 'Data prese
   ('GMGInventoryService', 17, 4, 'English', 'Name'), ('GMGInventoryService', 17, 5, 'English', 'Name - Code'),
   ('GMGInventoryService', 17, 6, 'English', 'Code - Name'), ('GMGInventoryService', 17, 7, 'English', 'By representation'),
   ('GMGInventoryService', 17, 8, 'English', 'Custom');
+-- A login refused by the cash desk's and the configurator's login services (GMGCashDeskService and
+-- GMGInventoryService domain 8, their GLoginService's LocalizationEnum), named after their members.
+INSERT INTO Message VALUES ('GMGCashDeskService', 8, 0, 'English', 'The company is not valid.'),
+  ('GMGCashDeskService', 8, 1, 'English', 'The user is not valid.'),
+  ('GMGInventoryService', 8, 0, 'English', 'The company is not valid.'), ('GMGInventoryService', 8, 1, 'English', 'The user is not valid.');

@@ -64,3 +64,14 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.Cash
   ('Torvozo.CashDeskPresentationLayer.mdb', '5', 1, 'Remaining'), ('Torvozo.CashDeskPresentationLayer.mdb', '5', 3, 'Edit'),
   ('Torvozo.CashDeskPresentationLayer.mdb', '5', 4, 'Delete'), ('Torvozo.CashDeskPresentationLayer.mdb', '5', 5, 'View'),
   ('Torvozo.CashDeskPresentationLayer.mdb', '5', 6, 'Add'), ('Torvozo.CashDeskPresentationLayer.mdb', '5', 7, 'Money back');
+-- The login windows' fields: the configurator's (006 FormLogin's keyed texts) and the cash desk's (050 FormLogin,
+-- domain 14; its header, 049's HelperClass domain 10 ProfileLocal, and its login modes, 049's LoginWindowManager
+-- domain 51), named after their enum members.
+INSERT INTO LocalizedText (FileName, Domain, Text) VALUES ('Torvozo.PresentationLayer.mdb', 'FormLogin_User', 'User'),
+  ('Torvozo.PresentationLayer.mdb', 'FormLogin_Password', 'Password');
+INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CashDeskPresentationLayer.mdb', '14', 0, 'Mode'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '14', 1, 'Sale profile'), ('Torvozo.CashDeskPresentationLayer.mdb', '14', 2, 'Sale profile password'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '14', 3, 'User'), ('Torvozo.CashDeskPresentationLayer.mdb', '14', 4, 'Password'),
+  ('Torvozo.CashDeskApplication.mdb', '10', 14, 'Local profile'), ('Torvozo.CashDeskApplication.mdb', '51', 0, 'Sale'),
+  ('Torvozo.CashDeskApplication.mdb', '51', 1, 'Adjustment'), ('Torvozo.CashDeskApplication.mdb', '51', 2, 'Consulting'),
+  ('Torvozo.CashDeskApplication.mdb', '51', 3, 'Supervisor');

@@ -208,6 +208,9 @@ namespace TorvoZo.Windows.Forms
 		private UserControl _userControl;
 		private ValidationButtonsEnum _validationButtons = ValidationButtonsEnum.Ok | ValidationButtonsEnum.Cancel;
 		private bool _showUserControlHeader = true;
+		private bool _closing;
+		private int _glossaryDefinitionWidth;
+		private bool _fittingGlossaryDefinition;
 
 		protected Panel panelHeader;
 		protected Label labelHeader;
@@ -270,6 +273,8 @@ namespace TorvoZo.Windows.Forms
 
 			// The object's image and definition stand on the form, at the left of the validation
 			// buttons: the windows built on this one place and order them among the form's controls.
+			// The definition keeps the width they give it, narrowed where it would reach a validation
+			// button (FitGlossaryDefinition).
 			this.pictureBoxObjectImage.Location = new Point(8, 346);
 			this.pictureBoxObjectImage.Size = new Size(32, 32);
 			this.pictureBoxObjectImage.SizeMode = PictureBoxSizeMode.Zoom;
@@ -279,6 +284,8 @@ namespace TorvoZo.Windows.Forms
 			this.labelGlossaryDefinition.Anchor = AnchorStyles.Left | AnchorStyles.Bottom;
 			this.labelGlossaryDefinition.Size = new Size(260, 52);
 			this.labelGlossaryDefinition.Name = "labelGlossaryDefinition";
+			this.labelGlossaryDefinition.SizeChanged += LabelGlossaryDefinition_SizeChanged;
+			_glossaryDefinitionWidth = this.labelGlossaryDefinition.Width;
 
 			this.buttonOK.Name = "buttonOK";
 			this.buttonOK.Text = "OK";
@@ -463,6 +470,65 @@ namespace TorvoZo.Windows.Forms
 			if (!e.Handled && _manager != null) _manager.ProcessKeyPress(e);
 		}
 
+		protected override void OnClosing(CancelEventArgs e)
+		{
+			_closing = true;
+			base.OnClosing(e);
+		}
+
+		protected override void OnFormClosing(FormClosingEventArgs e)
+		{
+			try
+			{
+				base.OnFormClosing(e);
+			}
+			finally
+			{
+				_closing = false;
+			}
+		}
+
+		protected override void OnLayout(LayoutEventArgs levent)
+		{
+			base.OnLayout(levent);
+			FitGlossaryDefinition();
+		}
+
+		private void LabelGlossaryDefinition_SizeChanged(object sender, EventArgs e)
+		{
+			if (!_fittingGlossaryDefinition) _glossaryDefinitionWidth = labelGlossaryDefinition.Width;
+		}
+
+		/// <summary>
+		/// Narrows the definition so that it ends before the validation buttons it would reach (on
+		/// a small window such as the login it would lie over them); it gets its width back where
+		/// there is room.
+		/// </summary>
+		private void FitGlossaryDefinition()
+		{
+			if (labelGlossaryDefinition.Parent != this) return;
+			Rectangle wanted = new Rectangle(labelGlossaryDefinition.Left, labelGlossaryDefinition.Top, _glossaryDefinitionWidth, labelGlossaryDefinition.Height);
+			int width = _glossaryDefinitionWidth;
+			Button[] order = { buttonHelp, buttonApply, buttonClose, buttonCancel, buttonOK };
+			ValidationButtonsEnum[] flags = { ValidationButtonsEnum.Help, ValidationButtonsEnum.Apply, ValidationButtonsEnum.Close, ValidationButtonsEnum.Cancel, ValidationButtonsEnum.Ok };
+			for (int i = 0; i < order.Length; i++)
+			{
+				if ((_validationButtons & flags[i]) == 0) continue;
+				Rectangle button = new Rectangle(panelValidation.Left + order[i].Left, panelValidation.Top + order[i].Top, order[i].Width, order[i].Height);
+				if (wanted.IntersectsWith(button)) width = Math.Min(width, Math.Max(0, button.Left - 6 - wanted.Left));
+			}
+			if (labelGlossaryDefinition.Width == width) return;
+			_fittingGlossaryDefinition = true;
+			try
+			{
+				labelGlossaryDefinition.Width = width;
+			}
+			finally
+			{
+				_fittingGlossaryDefinition = false;
+			}
+		}
+
 		protected override void Dispose(bool disposing)
 		{
 			if (disposing && _manager != null)
@@ -481,8 +547,9 @@ namespace TorvoZo.Windows.Forms
 				return;
 			}
 			// A manager that sets its dialog result asks to close the window with it (FormCashDesk
-			// does the same).
-			if (e.PropertyName == "DialogResult" && _manager.DialogResult != this.DialogResult)
+			// does the same). One that sets it while the window is closing (a login manager refusing
+			// the login) only keeps its own result: the window's closing decides whether it closes.
+			if (e.PropertyName == "DialogResult" && !_closing && _manager.DialogResult != this.DialogResult)
 			{
 				this.DialogResult = _manager.DialogResult;
 				if (!this.Modal && _manager.DialogResult != DialogResult.None) this.Close();
@@ -570,6 +637,7 @@ namespace TorvoZo.Windows.Forms
 			this.AcceptButton = (_validationButtons & ValidationButtonsEnum.Ok) != 0 ? buttonOK : null;
 			this.CancelButton = (_validationButtons & ValidationButtonsEnum.Cancel) != 0 ? buttonCancel
 				: (_validationButtons & ValidationButtonsEnum.Close) != 0 ? buttonClose : null;
+			FitGlossaryDefinition();
 		}
 
 		private void ButtonOK_Click(object sender, EventArgs e)

@@ -19,7 +19,7 @@ namespace Configurator.Tests
 {
     // The configurator's back end (009) joined to the service managers as Program.Main joins it,
     // on the databases made by db/setup (company 1 of GData).
-    public class ConfiguratorTests : IClassFixture<ConfiguratorTests.Services>
+    public partial class ConfiguratorTests : IClassFixture<ConfiguratorTests.Services>
     {
         // The services started once for all tests, as Program.Main starts them. The preference
         // service reads its owners and price categories when it is registered, so the rows it needs
