@@ -470,6 +470,10 @@ namespace TorvoZo.Windows.Forms
 			if (!e.Handled && _manager != null) _manager.ProcessKeyPress(e);
 		}
 
+		/// <summary>
+		/// From the window's closing (its own and that of the windows built on it, which a login's
+		/// check cancels) to its form closing, the window is closing (SecondaryWindowManager_PropertyChanged).
+		/// </summary>
 		protected override void OnClosing(CancelEventArgs e)
 		{
 			_closing = true;
