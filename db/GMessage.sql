@@ -667,3 +667,8 @@ INSERT INTO Message VALUES ('GMGDevice', 3, 1, 'English', 'IER512'), ('GMGDevice
   ('GMGUIDevice', 6, 41, 'English', 'URL'),
   ('GMGUIDevice', 19, 0, 'English', 'Customer display'), ('GMGUIDevice', 19, 1, 'English', 'Display'), ('GMGUIDevice', 19, 2, 'English', 'Type'),
   ('GMGUIDevice', 19, 3, 'English', 'Port'), ('GMGUIDevice', 19, 4, 'English', 'End of transaction message');
+-- A login refused by the cash desk's and the configurator's login services (GMGCashDeskService and
+-- GMGInventoryService domain 8, their GLoginService's LocalizationEnum), named after their members.
+INSERT INTO Message VALUES ('GMGCashDeskService', 8, 0, 'English', 'The company is not valid.'),
+  ('GMGCashDeskService', 8, 1, 'English', 'The user is not valid.'),
+  ('GMGInventoryService', 8, 0, 'English', 'The company is not valid.'), ('GMGInventoryService', 8, 1, 'English', 'The user is not valid.');
