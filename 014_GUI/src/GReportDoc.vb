@@ -161,8 +161,8 @@ Public Class GReportDoc
     End Property
 
     ''' <summary>
-    ''' The report file loaded with the title, the connection, the formulas, the selection, the
-    ''' sort fields and the parameters of the main report.
+    ''' The report file loaded with the title, the connection, the formulas (the subreports' too),
+    ''' the selection, the sort fields and the parameters of the main report.
     ''' </summary>
     Public Function MakeDocument() As ReportDocument
         Dim doc As New ReportDocument
@@ -178,7 +178,8 @@ Public Class GReportDoc
             i += 1
         End While
         For Each f As Formula In _formulas.Values
-            If f.Report = String.Empty AndAlso f.name <> String.Empty Then doc.DataDefinition.FormulaFields(f.name).Text = f.value
+            If f.name = String.Empty Then Continue For
+            If f.Report = String.Empty Then doc.DataDefinition.FormulaFields(f.name).Text = f.value Else doc.OpenSubreport(f.Report).DataDefinition.FormulaFields(f.name).Text = f.value
         Next
         Dim selection As String = Nothing
         If _selections.TryGetValue(String.Empty, selection) Then doc.RecordSelectionFormula = selection

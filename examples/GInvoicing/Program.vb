@@ -50,8 +50,13 @@ Module Program
                 If Before.Contains(Invoice.Code.Value) Then Continue For
                 Console.WriteLine("  invoice " & Invoice.Code.Value & " " & Invoice.IType.ToString() & ": " & Invoice.InvoiceAmount.Value & " (tax " & Invoice.TaxAmount.Value & ")")
                 If Output = Destination.ToMail Then Invoice.SetSubjectAndBody("Invoice " & Invoice.Code.Value, "Please find your invoice attached.", "", "", Sender.Mail.Value)
-                Invoice.Edition(Output, False)
-                Console.WriteLine("  " & Output.ToString() & " " & If(Output = Destination.ToMail, If(Customer.BMail.Value <> "", Customer.BMail.Value, Customer.Mail.Value), ""))
+                ' A print or mail that fails is reported, and the next invoices and customers are still made.
+                Try
+                    Invoice.Edition(Output, False)
+                    Console.WriteLine("  " & Output.ToString() & " " & If(Output = Destination.ToMail, If(Customer.BMail.Value <> "", Customer.BMail.Value, Customer.Mail.Value), ""))
+                Catch ex As Exception
+                    Console.WriteLine("  " & Output.ToString() & " failed: " & ex.Message)
+                End Try
             Next
         Next
         Return 0

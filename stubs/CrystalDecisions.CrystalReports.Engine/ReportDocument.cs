@@ -1,6 +1,6 @@
 // Stand-in for CrystalDecisions.CrystalReports.Engine.ReportDocument (Crystal Reports engine): no
 // report layout is rendered. The document keeps the report file, data source, parameters,
-// formulas and selection formula it is given and lays them out as a plain listing, which the
+// formulas (its subreports' too) and selection formula it is given and lays them out as a plain listing, which the
 // viewer shows and which is printed and exported (PDF or text) as it is.
 // A report file holds, in plain text, the SQL command that gives the report's rows (its tables,
 // links and fields; "{?Name}" stands for the value of parameter Name); an empty file has none.
@@ -27,6 +27,7 @@ namespace CrystalDecisions.CrystalReports.Engine
     public class ReportDocument : Component
     {
         private readonly List<DataTable> _tables = new List<DataTable>();
+        private readonly List<ReportDocument> _subreports = new List<ReportDocument>();
         private string _command = string.Empty;
         private string _connection;
         private bool _read;
@@ -91,6 +92,18 @@ namespace CrystalDecisions.CrystalReports.Engine
             }
             return table;
         }
+
+        /// <summary>The subreport named subreportName, whose formulas are listed after the report's own.</summary>
+        public ReportDocument OpenSubreport(string subreportName)
+        {
+            foreach (ReportDocument subreport in _subreports)
+                if (string.Equals(subreport.Name, subreportName, StringComparison.OrdinalIgnoreCase)) return subreport;
+            ReportDocument added = new ReportDocument { Name = subreportName };
+            _subreports.Add(added);
+            return added;
+        }
+
+        public string Name { get; private set; }
 
         public void SetParameterValue(string name, object val)
         {
@@ -213,6 +226,13 @@ namespace CrystalDecisions.CrystalReports.Engine
             foreach (FormulaFieldDefinition formula in DataDefinition.FormulaFields)
                 if (!string.IsNullOrEmpty(formula.Text)) lines.Add(formula.Name + " = " + formula.Text);
             if (!string.IsNullOrEmpty(RecordSelectionFormula)) lines.Add(RecordSelectionFormula);
+            foreach (ReportDocument subreport in _subreports)
+            {
+                lines.Add(string.Empty);
+                lines.Add(subreport.Name + ":");
+                foreach (FormulaFieldDefinition formula in subreport.DataDefinition.FormulaFields)
+                    if (!string.IsNullOrEmpty(formula.Text)) lines.Add("  " + formula.Name + " = " + formula.Text);
+            }
             foreach (DataTable table in _tables)
             {
                 lines.Add(string.Empty);
