@@ -227,6 +227,8 @@ Public Class GContractFollowup
                         ' Nothing is stored until every skip test has passed. FollowupOK then
                         ' reports whether the save worked.
                         FollowupOK = Invoice.AddNew(True)
+                        If FollowupOK Then FollowupOK = Invoice.AddNewAllInvoiceDetail(True)
+                        If FollowupOK Then FollowupOK = Invoice.AddNewAllPaymentDetail(True)
                     End If
                 End If
             End If

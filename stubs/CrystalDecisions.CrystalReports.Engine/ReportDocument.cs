@@ -240,7 +240,7 @@ namespace CrystalDecisions.CrystalReports.Engine
                 for (int c = 0; c < widths.Length; c++)
                 {
                     widths[c] = table.Columns[c].ColumnName.Length;
-                    foreach (DataRow row in table.Rows) widths[c] = Math.Max(widths[c], Convert.ToString(row[c]).Length);
+                    foreach (DataRow row in table.Rows) widths[c] = Math.Max(widths[c], Cell(row[c]).Length);
                 }
                 StringBuilder header = new StringBuilder();
                 for (int c = 0; c < widths.Length; c++) header.Append(table.Columns[c].ColumnName.PadRight(widths[c] + 2));
@@ -249,11 +249,17 @@ namespace CrystalDecisions.CrystalReports.Engine
                 foreach (DataRow row in table.Rows)
                 {
                     StringBuilder line = new StringBuilder();
-                    for (int c = 0; c < widths.Length; c++) line.Append(Convert.ToString(row[c]).PadRight(widths[c] + 2));
+                    for (int c = 0; c < widths.Length; c++) line.Append(Cell(row[c]).PadRight(widths[c] + 2));
                     lines.Add(line.ToString().TrimEnd());
                 }
             }
             return lines;
+        }
+
+        /// <summary>A field's text on one line: the lines of a multi-line field are joined by spaces.</summary>
+        private static string Cell(object value)
+        {
+            return Regex.Replace(Convert.ToString(value), @"\s*[\r\n]+\s*", " ");
         }
 
         internal List<List<string>> GetPages()

@@ -21,7 +21,7 @@ Public Class GInvoicingTests
     Shared Sub New()
         Dim G7 As String = Environment.GetEnvironmentVariable("G7PATH")
         Dim Root As String = IO.Path.Combine(IO.Path.GetTempPath(), "g7invoicing")
-        For Each Folder As String In {"Ini", "LocalIni", "Picture"}
+        For Each Folder As String In {"Ini", "LocalIni", "Picture", "DesignReport"}
             For Each f As String In IO.Directory.GetFiles(IO.Path.Combine(G7, Folder), "*", IO.SearchOption.AllDirectories)
                 Dim Target As String = IO.Path.Combine(Root, f.Substring(G7.Length).TrimStart("/"c))
                 IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Target))
