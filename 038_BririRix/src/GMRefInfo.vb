@@ -148,7 +148,7 @@ Class GMRefInfo
   AddNewRefInfo(114, 0, 14303, False) 'eri56_NumDocGp
   AddNewRefInfo(115, 0, 14335, False) 'eri57_PayerCG
   AddNewRefInfo(116, 2, 24899, False) 'eri58_SupplierInvoiceNumberKey
-  AddNewRefInfo(117, 0, 13279, False) 'eri59_Criteria_Year
+  AddNewRefInfo(117, 0, 14303, False) 'eri59_Criteria_Year
   'eri59 < eri0z_SYYYYMMDDZ1 < eri40 < eri0z_SYYYYMMDDZ2 < eri41
   AddNewRefInfo(118, 0, 8517, True) 'eri6_numSF
   AddNewRefInfo(119, 0, 4, True) 'eri60_PrintDoc
