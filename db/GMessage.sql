@@ -592,3 +592,19 @@ INSERT INTO Message VALUES ('GMGInventoryService', 16, 0, 'English', 'Data prese
   ('GMGInventoryService', 17, 4, 'English', 'Name'), ('GMGInventoryService', 17, 5, 'English', 'Name - Code'),
   ('GMGInventoryService', 17, 6, 'English', 'Code - Name'), ('GMGInventoryService', 17, 7, 'English', 'By representation'),
   ('GMGInventoryService', 17, 8, 'English', 'Custom');
+-- The headings of a printed invoice (domain 8 of GMGInvoicing: GInvoice.Edition's formulas, 11 also
+-- names the window and the mailed file) and the reservation invoice's line (domain 0 of GMGICReservation).
+INSERT INTO Message VALUES ('GMGInvoicing', 8, 0, 'English', 'Voucher'), ('GMGInvoicing', 8, 1, 'English', 'Date'),
+  ('GMGInvoicing', 8, 2, 'English', 'Reference'), ('GMGInvoicing', 8, 3, 'English', 'Description'),
+  ('GMGInvoicing', 8, 4, 'English', 'Quantity'), ('GMGInvoicing', 8, 5, 'English', 'Unit price incl. tax'),
+  ('GMGInvoicing', 8, 6, 'English', 'Tax %'), ('GMGInvoicing', 8, 7, 'English', 'Amount incl. tax'),
+  ('GMGInvoicing', 8, 8, 'English', 'Date'), ('GMGInvoicing', 8, 9, 'English', 'Customer'),
+  ('GMGInvoicing', 8, 10, 'English', 'Page'), ('GMGInvoicing', 8, 11, 'English', 'Invoice'),
+  ('GMGInvoicing', 8, 12, 'English', 'Total excl. tax'), ('GMGInvoicing', 8, 13, 'English', 'Tax'),
+  ('GMGInvoicing', 8, 14, 'English', 'Total incl. tax'), ('GMGInvoicing', 8, 17, 'English', 'Amount due'),
+  ('GMGInvoicing', 8, 18, 'English', 'Period'), ('GMGInvoicing', 8, 19, 'English', 'up to'),
+  ('GMGInvoicing', 8, 20, 'English', 'Tax'), ('GMGInvoicing', 8, 21, 'English', 'Tax amount'),
+  ('GMGInvoicing', 8, 22, 'English', 'Amount excl. tax'), ('GMGInvoicing', 8, 28, 'English', 'Your reference'),
+  ('GMGInvoicing', 8, 50, 'English', 'excl. tax'), ('GMGInvoicing', 8, 51, 'English', 'Unit price'),
+  ('GMGInvoicing', 8, 52, 'English', 'Amount'), ('GMGInvoicing', 8, 53, 'English', 'Total'),
+  ('GMGICReservation', 0, 0, 'English', 'Group'), ('GMGICReservation', 0, 1, 'English', 'group(s)');

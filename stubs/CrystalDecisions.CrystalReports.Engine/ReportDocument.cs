@@ -289,7 +289,9 @@ namespace CrystalDecisions.CrystalReports.Engine
         internal static void Print(PrintDocument document, List<List<string>> pages, int first, int last)
         {
             int page = first;
-            using (Font font = new Font(FontFamily.GenericMonospace, 9f))
+            // The printable width in points (the margin bounds are in hundredths of an inch).
+            float width = document.DefaultPageSettings.Bounds.Width * 0.72f - 144f;
+            using (Font font = new Font(FontFamily.GenericMonospace, FitSize(pages, width)))
             {
                 document.PrintPage += (s, e) =>
                 {
@@ -307,6 +309,15 @@ namespace CrystalDecisions.CrystalReports.Engine
             }
         }
 
+        /// <summary>The size of a monospace font (at most 9 points) whose widest line of the pages fits width points.</summary>
+        internal static float FitSize(List<List<string>> pages, float width)
+        {
+            int longest = 1;
+            foreach (List<string> page in pages)
+                foreach (string line in page) longest = Math.Max(longest, line.Length);
+            return Math.Max(4f, Math.Min(9f, width / (0.6f * longest)));
+        }
+
         public virtual void ExportToDisk(ExportFormatType formatType, string fileName)
         {
             if (formatType == ExportFormatType.PortableDocFormat) WritePdf(fileName, GetPages());
@@ -321,7 +332,7 @@ namespace CrystalDecisions.CrystalReports.Engine
             ExportToDisk(options.ExportFormatType, destination.DiskFileName);
         }
 
-        /// <summary>Writes the pages as a PDF of Courier text, one A4 page per listing page.</summary>
+        /// <summary>Writes the pages as a PDF of Courier text, one A4 page per listing page, its widest line fitting the page.</summary>
         internal static void WritePdf(string fileName, List<List<string>> pages)
         {
             if (pages.Count == 0) pages.Add(new List<string>());
@@ -334,13 +345,15 @@ namespace CrystalDecisions.CrystalReports.Engine
             objects.Add("<< /Type /Font /Subtype /Type1 /BaseFont /Courier /Encoding /WinAnsiEncoding >>");
             foreach (List<string> page in pages)
             {
-                StringBuilder content = new StringBuilder("BT /F1 9 Tf 11 TL 40 800 Td\n");
+                float size = FitSize(pages, 515f);
+                StringBuilder content = new StringBuilder(string.Format(System.Globalization.CultureInfo.InvariantCulture, "BT /F1 {0:0.##} Tf {1:0.##} TL 40 800 Td\n", size, size * 11f / 9f));
                 foreach (string line in page)
                 {
                     StringBuilder text = new StringBuilder();
                     foreach (char ch in line)
                     {
-                        char c = ch > 255 ? '?' : ch;
+                        // WinAnsiEncoding has the euro sign at 128.
+                        char c = ch == '\u20ac' ? '\u0080' : ch > 255 ? '?' : ch;
                         if (c == '(' || c == ')' || c == '\\') text.Append('\\');
                         text.Append(c);
                     }
