@@ -1,6 +1,6 @@
 // Stand-in for CrystalDecisions.CrystalReports.Engine.ReportDocument (Crystal Reports engine): no
 // report layout is rendered. The document keeps the report file, data source, parameters,
-// formulas and selection formula it is given and lays them out as a plain listing, which the
+// formulas (its subreports' too) and selection formula it is given and lays them out as a plain listing, which the
 // viewer shows and which is printed and exported (PDF or text) as it is.
 // A report file holds, in plain text, the SQL command that gives the report's rows (its tables,
 // links and fields; "{?Name}" stands for the value of parameter Name); an empty file has none.
@@ -27,6 +27,7 @@ namespace CrystalDecisions.CrystalReports.Engine
     public class ReportDocument : Component
     {
         private readonly List<DataTable> _tables = new List<DataTable>();
+        private readonly List<ReportDocument> _subreports = new List<ReportDocument>();
         private string _command = string.Empty;
         private string _connection;
         private bool _read;
@@ -91,6 +92,18 @@ namespace CrystalDecisions.CrystalReports.Engine
             }
             return table;
         }
+
+        /// <summary>The subreport named subreportName, whose formulas are listed after the report's own.</summary>
+        public ReportDocument OpenSubreport(string subreportName)
+        {
+            foreach (ReportDocument subreport in _subreports)
+                if (string.Equals(subreport.Name, subreportName, StringComparison.OrdinalIgnoreCase)) return subreport;
+            ReportDocument added = new ReportDocument { Name = subreportName };
+            _subreports.Add(added);
+            return added;
+        }
+
+        public string Name { get; private set; }
 
         public void SetParameterValue(string name, object val)
         {
@@ -213,6 +226,13 @@ namespace CrystalDecisions.CrystalReports.Engine
             foreach (FormulaFieldDefinition formula in DataDefinition.FormulaFields)
                 if (!string.IsNullOrEmpty(formula.Text)) lines.Add(formula.Name + " = " + formula.Text);
             if (!string.IsNullOrEmpty(RecordSelectionFormula)) lines.Add(RecordSelectionFormula);
+            foreach (ReportDocument subreport in _subreports)
+            {
+                lines.Add(string.Empty);
+                lines.Add(subreport.Name + ":");
+                foreach (FormulaFieldDefinition formula in subreport.DataDefinition.FormulaFields)
+                    if (!string.IsNullOrEmpty(formula.Text)) lines.Add("  " + formula.Name + " = " + formula.Text);
+            }
             foreach (DataTable table in _tables)
             {
                 lines.Add(string.Empty);
@@ -220,7 +240,7 @@ namespace CrystalDecisions.CrystalReports.Engine
                 for (int c = 0; c < widths.Length; c++)
                 {
                     widths[c] = table.Columns[c].ColumnName.Length;
-                    foreach (DataRow row in table.Rows) widths[c] = Math.Max(widths[c], Convert.ToString(row[c]).Length);
+                    foreach (DataRow row in table.Rows) widths[c] = Math.Max(widths[c], Cell(row[c]).Length);
                 }
                 StringBuilder header = new StringBuilder();
                 for (int c = 0; c < widths.Length; c++) header.Append(table.Columns[c].ColumnName.PadRight(widths[c] + 2));
@@ -229,11 +249,17 @@ namespace CrystalDecisions.CrystalReports.Engine
                 foreach (DataRow row in table.Rows)
                 {
                     StringBuilder line = new StringBuilder();
-                    for (int c = 0; c < widths.Length; c++) line.Append(Convert.ToString(row[c]).PadRight(widths[c] + 2));
+                    for (int c = 0; c < widths.Length; c++) line.Append(Cell(row[c]).PadRight(widths[c] + 2));
                     lines.Add(line.ToString().TrimEnd());
                 }
             }
             return lines;
+        }
+
+        /// <summary>A field's text on one line: the lines of a multi-line field are joined by spaces.</summary>
+        private static string Cell(object value)
+        {
+            return Regex.Replace(Convert.ToString(value), @"\s*[\r\n]+\s*", " ");
         }
 
         internal List<List<string>> GetPages()
@@ -263,7 +289,9 @@ namespace CrystalDecisions.CrystalReports.Engine
         internal static void Print(PrintDocument document, List<List<string>> pages, int first, int last)
         {
             int page = first;
-            using (Font font = new Font(FontFamily.GenericMonospace, 9f))
+            // The printable width in points (the margin bounds are in hundredths of an inch).
+            float width = document.DefaultPageSettings.Bounds.Width * 0.72f - 144f;
+            using (Font font = new Font(FontFamily.GenericMonospace, FitSize(pages, width)))
             {
                 document.PrintPage += (s, e) =>
                 {
@@ -281,6 +309,15 @@ namespace CrystalDecisions.CrystalReports.Engine
             }
         }
 
+        /// <summary>The size of a monospace font (at most 9 points) whose widest line of the pages fits width points.</summary>
+        internal static float FitSize(List<List<string>> pages, float width)
+        {
+            int longest = 1;
+            foreach (List<string> page in pages)
+                foreach (string line in page) longest = Math.Max(longest, line.Length);
+            return Math.Max(4f, Math.Min(9f, width / (0.6f * longest)));
+        }
+
         public virtual void ExportToDisk(ExportFormatType formatType, string fileName)
         {
             if (formatType == ExportFormatType.PortableDocFormat) WritePdf(fileName, GetPages());
@@ -295,7 +332,7 @@ namespace CrystalDecisions.CrystalReports.Engine
             ExportToDisk(options.ExportFormatType, destination.DiskFileName);
         }
 
-        /// <summary>Writes the pages as a PDF of Courier text, one A4 page per listing page.</summary>
+        /// <summary>Writes the pages as a PDF of Courier text, one A4 page per listing page, its widest line fitting the page.</summary>
         internal static void WritePdf(string fileName, List<List<string>> pages)
         {
             if (pages.Count == 0) pages.Add(new List<string>());
@@ -308,13 +345,15 @@ namespace CrystalDecisions.CrystalReports.Engine
             objects.Add("<< /Type /Font /Subtype /Type1 /BaseFont /Courier /Encoding /WinAnsiEncoding >>");
             foreach (List<string> page in pages)
             {
-                StringBuilder content = new StringBuilder("BT /F1 9 Tf 11 TL 40 800 Td\n");
+                float size = FitSize(pages, 515f);
+                StringBuilder content = new StringBuilder(string.Format(System.Globalization.CultureInfo.InvariantCulture, "BT /F1 {0:0.##} Tf {1:0.##} TL 40 800 Td\n", size, size * 11f / 9f));
                 foreach (string line in page)
                 {
                     StringBuilder text = new StringBuilder();
                     foreach (char ch in line)
                     {
-                        char c = ch > 255 ? '?' : ch;
+                        // WinAnsiEncoding has the euro sign at 128.
+                        char c = ch == '\u20ac' ? '\u0080' : ch > 255 ? '?' : ch;
                         if (c == '(' || c == ')' || c == '\\') text.Append('\\');
                         text.Append(c);
                     }
