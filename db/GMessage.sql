@@ -610,7 +610,7 @@ INSERT INTO Message VALUES ('GMGInventoryService', 16, 0, 'English', 'Data prese
   ('GMGInventoryService', 17, 6, 'English', 'Code - Name'), ('GMGInventoryService', 17, 7, 'English', 'By representation'),
   ('GMGInventoryService', 17, 8, 'English', 'Custom');
 -- The action-pad sheet and its designer's button sheet: the button's actions and translations (domain 1), the pad's
--- fields (3), the pad as a type (6), the action list's columns (13), a new pad's code and label (4).
+-- fields (3), the pad as a type (6), the action list's columns (13), the translation lists' columns (10), a new pad's code and label (4).
 INSERT INTO Message VALUES ('GMGInventoryService', 1, 0, 'English', 'Actions'), ('GMGInventoryService', 1, 1, 'English', 'Translations'),
   ('GMGInventoryService', 1, 2, 'English', 'Texts'), ('GMGInventoryService', 1, 3, 'English', 'Tool tips'),
   ('GMGInventoryService', 3, 0, 'English', 'Code'), ('GMGInventoryService', 3, 1, 'English', 'Label'),
@@ -620,4 +620,5 @@ INSERT INTO Message VALUES ('GMGInventoryService', 1, 0, 'English', 'Actions'), 
   ('GMGInventoryService', 6, 2, 'English', 'The file is read-only.'), ('GMGInventoryService', 6, 3, 'English', 'Action pad'),
   ('GMGInventoryService', 6, 5, 'English', 'A pad of buttons of the cash desk, each running its actions.'), ('GMGInventoryService', 13, 0, 'English', 'Action'),
   ('GMGInventoryService', 13, 1, 'English', 'Target'), ('GMGInventoryService', 4, 3, 'English', 'NEW'),
-  ('GMGInventoryService', 4, 4, 'English', 'New action pad');
+  ('GMGInventoryService', 4, 4, 'English', 'New action pad'), ('GMGInventoryService', 10, 0, 'English', 'Language'),
+  ('GMGInventoryService', 10, 1, 'English', 'Value');

@@ -64,6 +64,7 @@ namespace TorvoZo.Windows.Forms
 	public class OneToNRelation : UserControl
 	{
 		public ListView listViewSelection;
+		private readonly ColumnHeader _columnDefault = new ColumnHeader();
 		private readonly FlowLayoutPanel _panelButtons = new FlowLayoutPanel();
 		private readonly Button _buttonAdd = new Button();
 		private readonly Button _buttonOpen = new Button();
@@ -103,12 +104,13 @@ namespace TorvoZo.Windows.Forms
 			listViewSelection.View = View.Details;
 			listViewSelection.FullRowSelect = true;
 			listViewSelection.HideSelection = false;
-			listViewSelection.Columns.Add(string.Empty, -2);
+			listViewSelection.Columns.Add(_columnDefault);
+			_columnDefault.Width = -2;
 			listViewSelection.Dock = DockStyle.Fill;
 			listViewSelection.Name = "listViewSelection";
 			listViewSelection.SelectedIndexChanged += (sender, e) => UpdateButtons();
 			listViewSelection.DoubleClick += (sender, e) => { if (_buttonOpen.Visible && _buttonOpen.Enabled) OnOpenClicked(EventArgs.Empty); };
-			listViewSelection.Resize += (sender, e) => { if (listViewSelection.Columns.Count > 0) listViewSelection.Columns[0].Width = Math.Max(10, listViewSelection.ClientSize.Width - 4); };
+			listViewSelection.Resize += (sender, e) => { if (listViewSelection.Columns.Count == 1) listViewSelection.Columns[0].Width = Math.Max(10, listViewSelection.ClientSize.Width - 4); };
 
 			_panelButtons.Dock = DockStyle.Right;
 			_panelButtons.FlowDirection = FlowDirection.TopDown;
@@ -134,6 +136,16 @@ namespace TorvoZo.Windows.Forms
 			Controls.Add(listViewSelection);
 			Controls.Add(_panelButtons);
 			UpdateButtons();
+		}
+
+		/// <summary>
+		/// A derived relation whose designer adds its own columns shows those alone: the blank
+		/// column, the plain list's, goes.
+		/// </summary>
+		protected override void OnCreateControl()
+		{
+			if (listViewSelection.Columns.Count > 1 && listViewSelection.Columns.Contains(_columnDefault)) listViewSelection.Columns.Remove(_columnDefault);
+			base.OnCreateControl();
 		}
 
 		[DefaultValue(OneToNRelationCustomization.Adding | OneToNRelationCustomization.Opening)]

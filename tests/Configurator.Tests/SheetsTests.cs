@@ -135,6 +135,8 @@ namespace Configurator.Tests
                 // In the button's sheet: its text typed, an action added in its dialog, then OK.
                 int step = 0;
                 string title = null;
+                string[] headers = null;
+                bool okCovered = true;
                 bool adding = false;
                 EventHandler idle = (s, e) =>
                 {
@@ -162,6 +164,10 @@ namespace Configurator.Tests
                         else if (step == 1 && !adding)
                         {
                             step = 2;
+                            // Its action list shows its own columns; its definition leaves its OK uncovered.
+                            headers = Find<OneToNRelation>(touch, r => r.GetType().Name == "OneToNRelationAction").listViewSelection.Columns.Cast<ColumnHeader>().Select(c => c.Text).ToArray();
+                            Control ok = buttonSheet.Controls.Find("buttonOK", true).Single(), definition = buttonSheet.Controls.Find("labelGlossaryDefinition", true).Single();
+                            okCovered = definition.Bounds.IntersectsWith(buttonSheet.RectangleToClient(ok.RectangleToScreen(ok.ClientRectangle)));
                             buttonSheet.Controls.Find("buttonOK", true).OfType<Button>().Single().PerformClick();
                         }
                     }
@@ -176,6 +182,8 @@ namespace Configurator.Tests
                     Application.Idle -= idle;
                 }
                 Assert.Equal(2, step);
+                Assert.Equal(new[] { "Action", "Target" }, headers);
+                Assert.False(okCovered);
                 // The sheet is titled with the button's name.
                 Assert.Equal("actionButton1", title);
                 Assert.Equal("Day", button.Text);
