@@ -1907,6 +1907,16 @@ namespace Torvozo.CashDeskApplication
                                     }
                                 }
                                 break;
+
+                            case ActionPadActionEnum.Delete:
+                                // The sales screen's Delete key: the selected operation is deleted.
+                                ICashDeskWindowManager cashDesk = windowManager as ICashDeskWindowManager;
+                                if (cashDesk != null && cashDesk.SelectedOperation != null && !String.IsNullOrEmpty(cashDesk.SelectedOperation.Identifier) &&
+                                    (cashDesk.EnabledActions & EnabledActions4CashDeskWindowEnum.DeleteOperation) == EnabledActions4CashDeskWindowEnum.DeleteOperation)
+                                {
+                                    cashDesk.DeleteOperation(cashDesk.SelectedOperation.Identifier);
+                                }
+                                break;
                         }
                     }
                 }

@@ -89,6 +89,16 @@ Public NotInheritable Class GGCashDeskService
         If Not GGlobal.MyGData.Init() OrElse Not GGlobal.MyGSale.Init() Then
             Return New Torvozo.Services.ValidationView(False, GetExceptionString())
         End If
+        ' The season's preferences start as the installation's LocalIni\GUISale.ini, copied when
+        ' the season folder has none yet (as the configurator copies it).
+        If GGlobal.MyGBasic.ActiveSeasonCode <> "" Then
+            Dim season As String = System.IO.Path.Combine(System.IO.Path.Combine(GGlobal.MyGBasic.GLocalPath, "LocalIni"), GGlobal.MyGBasic.ActiveSeasonCode)
+            Dim installation As String = System.IO.Path.Combine(System.IO.Path.Combine(GGlobal.MyGBasic.GLocalPath, "LocalIni"), "GUISale.ini")
+            If Not System.IO.File.Exists(System.IO.Path.Combine(season, "GUISale.ini")) AndAlso System.IO.File.Exists(installation) Then
+                System.IO.Directory.CreateDirectory(season)
+                System.IO.File.Copy(installation, System.IO.Path.Combine(season, "GUISale.ini"))
+            End If
+        End If
 
         Torvozo.Services.TouchScreenServiceManager.MyInstance.RegisteredServices.Add(GTouchScreenService.MyInstance)
         LoginServiceManager.MyInstance.RegisteredServices.Add(GLoginService.MyInstance)

@@ -37,7 +37,19 @@ Public Class GPaymentOperationService
 
     Private Shared Function GetPaymentTypeView(paymentType As GData.GPaymentType) As PaymentTypeView
         Return New PaymentTypeView(GBasic.GGBasic.FormatId(paymentType.CompanyCode, paymentType.Code), paymentType.Label.Value,
-            GBasic.GGBasic.FormatId(paymentType.DefaultCurrency_CompanyCode, paymentType.DefaultCurrency), paymentType.UseCashDrawer.Value)
+            GBasic.GGBasic.FormatId(CurrencyCompanyCode(paymentType), CurrencyCode(paymentType)), paymentType.UseCashDrawer.Value)
+    End Function
+
+    ''' <summary>
+    ''' The currency of a payment type: GData's main currency for a principal-currency type (as
+    ''' GuiData's payment type window shows it), else its default currency.
+    ''' </summary>
+    Friend Shared Function CurrencyCompanyCode(paymentType As GData.GPaymentType) As GBasic.GBString
+        Return If(paymentType.PrincipalCurrency.Value, GGlobal.MyGData.GDConfig.MainCurrency_CompanyCode, paymentType.DefaultCurrency_CompanyCode)
+    End Function
+
+    Friend Shared Function CurrencyCode(paymentType As GData.GPaymentType) As GBasic.GBString
+        Return If(paymentType.PrincipalCurrency.Value, GGlobal.MyGData.GDConfig.MainCurrency_Code, paymentType.DefaultCurrency)
     End Function
 
     Public Overrides Function GetPaymentType(login As LoginView, paymentTypeId As String) As PaymentTypeView
@@ -105,7 +117,7 @@ Public Class GPaymentOperationService
         Dim currency As New GData.GCurrency()
         Dim amountInMainCurrency As Double
         If Not GGlobal.MyGData.FindPaymentType(GBasic.GGBasic.GetCompanyCodeFromId(paymentOperation.PaymentTypeId), GBasic.GGBasic.GetCodeFromId(paymentOperation.PaymentTypeId), paymentType) OrElse
-                Not GGlobal.MyGData.FindCurrency(paymentType.DefaultCurrency_CompanyCode, paymentType.DefaultCurrency, currency) Then
+                Not GGlobal.MyGData.FindCurrency(CurrencyCompanyCode(paymentType), CurrencyCode(paymentType), currency) Then
             Return New Torvozo.Services.ValidationView(False, GetExceptionString())
         End If
         Dim amount As Double = CDbl(paymentOperation.Amount)

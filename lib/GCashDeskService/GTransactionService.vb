@@ -333,7 +333,7 @@ Public Class GTransactionService
                 Dim ope As GSale.GSOperation = NewOperation(GSale.GDeclaration.EOperation.EOpePayment, transactionCode, mainCurrency)
                 Dim paymentType As New GData.GPaymentType()
                 If GGlobal.MyGData.FindPaymentType(GBasic.GGBasic.GetCompanyCodeFromId(paymentOperation.PaymentTypeId), GBasic.GGBasic.GetCodeFromId(paymentOperation.PaymentTypeId), paymentType) Then
-                    ope.CurrencyCode.Value = paymentType.DefaultCurrency.Value
+                    ope.CurrencyCode.Value = GPaymentOperationService.CurrencyCode(paymentType).Value
                     ope.TicketLabel.Value = paymentType.Label.Value
                 End If
                 ope.PaymentTypeCode.Value = GBasic.GGBasic.GetCodeFromId(paymentOperation.PaymentTypeId).Value

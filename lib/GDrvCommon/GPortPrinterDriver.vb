@@ -6,8 +6,9 @@ Imports TorvoZo.Communications
 ''' Base of the printer drivers that no part holds (compiled into each of them, see their .vbproj):
 ''' only what GPrinterFactory and GPrinterDriver call. The printer's Param (up to its first comma, as
 ''' in "COM3,9600") names where the bytes go: "COMn" or a /dev path is a serial port, "host:port" a
-''' TCP port (the device stand-in stubs/TicketPrinter listens there), "DISC,<folder>" a folder that
-''' receives each job as a file of its own, anything else a file that every job is appended to.
+''' TCP port (the device stand-in stubs/TicketPrinter listens there), "DISC,<folder>" a folder (under
+''' the installation's local path unless absolute) that receives each job as a file of its own,
+''' anything else a file that every job is appended to.
 ''' </summary>
 Public MustInherit Class GPortPrinterDriver
     Inherits GDevice.GPrinterDriver
@@ -36,7 +37,9 @@ Public MustInherit Class GPortPrinterDriver
                 props.Port = CInt(target.Substring(colon + 1))
                 _port = New TcpCommunication(props)
             ElseIf target = "DISC" Then
-                _folder = Trim(Mid(Printer.Param, InStr(Printer.Param, ",") + 1))
+                ' A relative folder is one of the installation's (its local path, where PRINT is).
+                _folder = Path.Combine(GBasic.GBGlobal.GB.GLocalPath, Trim(Mid(Printer.Param, InStr(Printer.Param, ",") + 1)))
+                Directory.CreateDirectory(_folder)
                 Return True
             ElseIf target <> "" Then
                 _file = target

@@ -13,8 +13,9 @@ using LoginValidationValueEnum = Torvozo.CashDeskServices.LoginValidationValueEn
 namespace CashDesk.Tests
 {
     // The install root of the tests: a copy of g7/Ini and g7/LocalIni whose GDevice.ini has one
-    // virtual printer (queue in <root>/PRINT/WAIT), and in GData a main currency, a cash and a
-    // card payment type of company 1 (codes CD*), removed again at the end.
+    // virtual printer (queue in <root>/PRINT/WAIT, tickets printed into <root>/PRINT/TICKETS), and
+    // in GData a main currency, a cash and a card payment type of company 1 (codes CD*), removed
+    // again at the end.
     public class CashDeskFixture : IDisposable
     {
         public readonly string Root = Path.Combine(Path.GetTempPath(), "CashDeskTests" + System.Diagnostics.Process.GetCurrentProcess().Id);
@@ -38,7 +39,7 @@ namespace CashDesk.Tests
             Copy(Path.Combine(g7, "FiscalDevice"), Path.Combine(Root, "FiscalDevice"));
             string device = "[Ixnorel]\nVersion=7\n[Database]\nGDevice=GDevice\nMessage=Message\\GMGDevice.mdb\n" +
                 "[Device]\nNumberOfCompany=0\nNumberOfPrinter=2\nNumberOfReader=1\n" +
-                "[Printer1]\nType=" + (int)GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter + "\nName=Ticket printer\nParam=\n" +
+                "[Printer1]\nType=" + (int)GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter + "\nName=Ticket printer\nParam=DISC,PRINT\\TICKETS\n" +
                 "PaperSource_" + (int)GDevice.GDeclaration.EPaperSource.EPSPaper + "=1-PAPER\n" +
                 "[Printer2]\nType=" + (int)GDevice.GDeclaration.EPrinterType.EPTKeyDuo + "\nName=Card desk\nParam=COM1,19200\n" +
                 "[Reader1]\nType=" + (int)GDevice.GDeclaration.EReaderType.ERDPrinter + "\nParam=Printer,2\n" +

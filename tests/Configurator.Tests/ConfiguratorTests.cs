@@ -140,7 +140,7 @@ namespace Configurator.Tests
         [Fact]
         public void ActionPadIsSavedAndListed()
         {
-            Exec("DELETE FROM ActionPad");
+            Exec("DELETE FROM ActionPad WHERE CompanyCode='1' AND Code='PAD'");
             LoginView login = Login(Company(), "ADMIN", out _);
             var actionPad = new GData.GActionPad();
             actionPad.CompanyCode.Value = "1";
@@ -152,8 +152,7 @@ namespace Configurator.Tests
 
             var pad = new GObjectPadActionPad(login, false);
             pad.RefreshData();
-            DataRow row = pad.ObjectTable.Rows[0];
-            Assert.Equal("Favourites", row["Label"]);
+            DataRow row = pad.ObjectTable.Rows.Cast<DataRow>().Single(r => (string)r["Label"] == "Favourites");
             Assert.Equal(GGBasic.FormatId(new GBString("1"), new GBString("PAD")), row[pad.ObjectIdProperty]);
         }
 
@@ -206,8 +205,9 @@ namespace Configurator.Tests
         }
 
         // The list panel that the configurator shows for a topic's pad, in its window; the user
-        // picks the first row and presses Open, and gets the property sheet the pad opens for it.
-        static PropertySheetForm OpenFirstRow(ObjectPadManager pad, Form window)
+        // picks the first row (or the given one) and presses Open, and gets the property sheet the
+        // pad opens for it.
+        static PropertySheetForm OpenFirstRow(ObjectPadManager pad, Form window, int row = 0)
         {
             var panel = new ObjectPadControl(pad, false) { Dock = DockStyle.Fill };
             window.Controls.Add(panel);
@@ -216,8 +216,8 @@ namespace Configurator.Tests
             Assert.Equal(pad.ObjectTable.Rows.Count, grid.RowCount);
             PropertySheetForm sheet = null;
             panel.FormOpened += (sender, e) => sheet = (PropertySheetForm)e.MyForm;
-            grid.FocusedRowHandle = 0;
-            grid.SelectRow(0);
+            grid.FocusedRowHandle = row;
+            grid.SelectRow(row);
             panel.Controls.OfType<ToolStrip>().Single().Items["buttonOpen"].PerformClick();
             Assert.NotNull(sheet);
             return sheet;
@@ -239,7 +239,7 @@ namespace Configurator.Tests
         // A pad with one button, saved as the designer writes it, and its list as the cashier sees it.
         GObjectPadActionPad SeedDayPassPad(string cashier)
         {
-            Exec("DELETE FROM ActionPad");
+            Exec("DELETE FROM ActionPad WHERE CompanyCode='1' AND Code='PAD'");
             var actionPad = new GData.GActionPad();
             actionPad.CompanyCode.Value = "1";
             actionPad.Code.Value = "PAD";
@@ -257,13 +257,17 @@ namespace Configurator.Tests
             return pad;
         }
 
+        // The row of the test's pad among the shipped ones.
+        static int PadRow(GObjectPadActionPad pad) =>
+            pad.ObjectTable.Rows.IndexOf(pad.ObjectTable.Rows.Cast<DataRow>().Single(r => (string)r[pad.ObjectIdProperty] == GGBasic.FormatId(new GBString("1"), new GBString("PAD"))));
+
         [Fact]
         public void ActionPadOpensInTheDesignerWithItsButtons()
         {
             GObjectPadActionPad pad = SeedDayPassPad("PREF");
 
             using (var window = new Form())
-            using (PropertySheetForm sheet = OpenFirstRow(pad, window))
+            using (PropertySheetForm sheet = OpenFirstRow(pad, window, PadRow(pad)))
             {
                 var designer = Find<ActionPadPanelDesignerCtrl>(sheet);
                 Assert.Equal("Day pass", Assert.IsType<ActionButton>(Assert.Single(designer.CurrentPanel.Controls.Cast<Control>())).Text);
@@ -315,7 +319,7 @@ namespace Configurator.Tests
             GObjectPadActionPad pad = SeedDayPassPad("PADS");
 
             using (var window = new Form())
-            using (PropertySheetForm sheet = OpenFirstRow(pad, window))
+            using (PropertySheetForm sheet = OpenFirstRow(pad, window, PadRow(pad)))
             {
                 // The designer's Add button, then OK.
                 var designer = Find<ActionPadPanelDesignerCtrl>(sheet);

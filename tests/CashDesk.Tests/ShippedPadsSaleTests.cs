@@ -1,0 +1,97 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using Torvozo.CashDeskServices;
+using Torvozo.Services;
+using Xunit;
+using LoginView = Torvozo.CashDeskServices.LoginView;
+using LoginServiceManager = Torvozo.CashDeskServices.LoginServiceManager;
+
+namespace CashDesk.Tests
+{
+    // A sale on a fresh installation's sales screen (FormCashDesk) with the pads, preferences and
+    // payment types that ship: the main pad and the payments pad that GUISale.ini names.
+    public class ShippedPadsSaleTests : IClassFixture<CashDeskFixture>
+    {
+        readonly CashDeskFixture F;
+
+        public ShippedPadsSaleTests(CashDeskFixture fixture)
+        {
+            F = fixture;
+        }
+
+        static void Click(TorvoZo.Windows.Forms.ActionPad pad, string text)
+        {
+            pad.CurrentPanel.Controls.OfType<TorvoZo.Windows.Forms.ActionButton>().Single(b => b.Text == text).PerformClick();
+            Application.DoEvents();
+        }
+
+        [Fact]
+        public void ASaleOnTheShippedPadsIsPaidInCashWithChangeIntoTheShiftAndPrinted()
+        {
+            Assert.True(F.Started.Value, F.Started.Message);
+            var login = new LoginView { CompanyId = "1" };
+            LoginServiceManager.MyInstance.SetLoginAttribute(login, new AttributeView { AttributeTypeId = "UserAttributeType", Value = "CD" + (DateTime.Now.Ticks % 100000000) });
+            LoginServiceManager.MyInstance.ValidateLogin(login);
+            ShiftView shift = ShiftServiceManager.MyInstance.CreateShift(login);
+            Assert.True(ShiftServiceManager.MyInstance.OpenShift(login, shift).Value);
+            // The fixture's day pass is priced in its price group "Standard" (the cash desk's own
+            // preference, not a pad's).
+            string preferences = Path.Combine(F.Root, "LocalIni", "S1", "GUISale", "1");
+            Directory.CreateDirectory(preferences);
+            File.WriteAllText(Path.Combine(preferences, "GUISale.ini"), "[Sale]\r\nDefaultPriceGroup=CDS\r\n");
+            try
+            {
+                using (var manager = new Torvozo.CashDeskApplication.CashDeskWindowManager(login, shift))
+                using (var form = new Torvozo.CashDeskPresentationLayer.FormCashDesk(manager))
+                using (var payments = new Timer { Interval = 500 })
+                {
+                    form.Show();
+                    Application.DoEvents();
+                    TorvoZo.Windows.Forms.ActionPad pad = manager.CashDeskPad;
+                    // The product as the pad's catalogue list hands it to the sales screen.
+                    typeof(Torvozo.CashDeskApplication.CashDeskWindowManager).GetMethod("DoAction", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                        .Invoke(manager, new object[] { new ActionInfoView("select", "select", ActionPadActionEnum.ActionPadSelectProductAction) { ReferenceIds = new[] { "1|CDT|1" } }, false });
+                    Assert.Equal("Day pass", manager.CurrentOperationData2ndLine.Text);
+                    // Two day passes, then one more, and the selected line (the first) deleted.
+                    Click(pad, "2");
+                    Click(pad, "Add line");
+                    Click(pad, "Add line");
+                    Click(pad, "Delete line");
+
+                    // The payments window (modal): 50 in cash, confirmed, the change confirmed, OK.
+                    payments.Tick += (sender, e) =>
+                    {
+                        var window = Application.OpenForms.OfType<Torvozo.CashDeskPresentationLayer.FormPayments>().SingleOrDefault();
+                        if (window == null) return;
+                        payments.Stop();
+                        TorvoZo.Windows.Forms.ActionPad paymentsPad = window.Manager.PaymentsPad;
+                        foreach (string text in new[] { "Cash", "5", "0", "Confirm", "Confirm", "OK" }) Click(paymentsPad, text);
+                    };
+                    payments.Start();
+                    Click(pad, "Pay");
+
+                    // The sale is written once its tickets are printed.
+                    string where = " FROM SOperation WHERE SCashState_InternalRef=? AND OperationType=?";
+                    DateTime giveUp = DateTime.Now.AddSeconds(60);
+                    while (Convert.ToInt32(CashDeskFixture.Scalar("GSale", "SELECT COUNT(*)" + where, shift.Id, 2)) == 0 && DateTime.Now < giveUp)
+                    {
+                        Application.DoEvents();
+                        System.Threading.Thread.Sleep(100);
+                    }
+                    Assert.Equal(30.0, Convert.ToDouble(CashDeskFixture.Scalar("GSale", "SELECT SUM(Amount)" + where, shift.Id, 2)));
+                    Assert.Equal(1, Convert.ToInt32(CashDeskFixture.Scalar("GSale", "SELECT SUM(Quantity)" + where + " AND TicketCode='CDT'", shift.Id, 0)));
+                    Assert.Equal(30.0, Convert.ToDouble(CashDeskFixture.Scalar("GSale", "SELECT SUM(Amount)" + where + " AND PaymentTypeCode='ESP' AND CurrencyCode='978'", shift.Id, 3)));
+                    Assert.Equal(-20.0, Convert.ToDouble(CashDeskFixture.Scalar("GSale", "SELECT MIN(Amount)" + where, shift.Id, 3)));
+                    Assert.NotEmpty(Directory.GetFiles(Path.Combine(F.Root, "PRINT", "TICKETS")));
+                }
+            }
+            finally
+            {
+                GDevice.GTskPrinting.StopTskPrinting();
+                File.Delete(Path.Combine(preferences, "GUISale.ini"));
+            }
+        }
+    }
+}
