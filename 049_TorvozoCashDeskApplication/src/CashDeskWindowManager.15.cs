@@ -383,6 +383,19 @@ namespace Torvozo.CashDeskApplication
 			return continueTransaction;
 		}
 
+		/// <summary>
+		/// The issuing follow-up stops with the window: a disposed manager follows nothing up.
+		/// </summary>
+		protected override void Dispose(bool disposing)
+		{
+			if (disposing && tmrFollowUp != null)
+			{
+				tmrFollowUp.Stop();
+				tmrFollowUp.Dispose();
+			}
+			base.Dispose(disposing);
+		}
+
 		private void InitIssuing()
 		{
 			// do not init issuing in TransactionBasedOrderProcessing2 if no orderId is set

@@ -12,15 +12,8 @@ namespace CashDesk.Tests
 {
     // A sale on a fresh installation's sales screen (FormCashDesk) with the pads, preferences and
     // payment types that ship: the main pad and the payments pad that GUISale.ini names.
-    public class ShippedPadsSaleTests : IClassFixture<CashDeskFixture>
+    public partial class CashDeskTests
     {
-        readonly CashDeskFixture F;
-
-        public ShippedPadsSaleTests(CashDeskFixture fixture)
-        {
-            F = fixture;
-        }
-
         static void Click(TorvoZo.Windows.Forms.ActionPad pad, string text)
         {
             pad.CurrentPanel.Controls.OfType<TorvoZo.Windows.Forms.ActionButton>().Single(b => b.Text == text).PerformClick();
