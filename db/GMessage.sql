@@ -620,7 +620,8 @@ INSERT INTO Message VALUES ('GMGInventoryService', 1, 0, 'English', 'Actions'), 
   ('GMGInventoryService', 6, 2, 'English', 'The file is read-only.'), ('GMGInventoryService', 6, 3, 'English', 'Action pad'),
   ('GMGInventoryService', 6, 5, 'English', 'A pad of buttons of the cash desk, each running its actions.'), ('GMGInventoryService', 13, 0, 'English', 'Action'),
   ('GMGInventoryService', 13, 1, 'English', 'Target'), ('GMGInventoryService', 4, 3, 'English', 'NEW'),
-  ('GMGInventoryService', 4, 4, 'English', 'New action pad');
+  ('GMGInventoryService', 4, 4, 'English', 'New action pad'), ('GMGInventoryService', 10, 0, 'English', 'Language'),
+  ('GMGInventoryService', 10, 1, 'English', 'Value');
 -- GuiDevice's printer and display windows. GMGDevice: 3 the printer types by their code (GPrinterType,
 -- EPrinterType: the types its catalogue registers, which the new-printer dialog offers), 12 their paper
 -- sources (EPaperSource), named after their enum members. GMGUIDevice (EUIDeviceDomain): 1 the main menu
@@ -688,5 +689,3 @@ INSERT INTO Message VALUES ('GMGInvoicing', 8, 0, 'English', 'Voucher'), ('GMGIn
   ('GMGInvoicing', 8, 50, 'English', 'excl. tax'), ('GMGInvoicing', 8, 51, 'English', 'Unit price'),
   ('GMGInvoicing', 8, 52, 'English', 'Amount'), ('GMGInvoicing', 8, 53, 'English', 'Total'),
   ('GMGICReservation', 0, 0, 'English', 'Group'), ('GMGICReservation', 0, 1, 'English', 'group(s)');
-  ('GMGInventoryService', 4, 4, 'English', 'New action pad'), ('GMGInventoryService', 10, 0, 'English', 'Language'),
-  ('GMGInventoryService', 10, 1, 'English', 'Value');
