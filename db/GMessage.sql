@@ -454,7 +454,7 @@ INSERT INTO Message VALUES ('GMGData', 59, 0, 'English', 'Update'), ('GMGData', 
   ('GMGData', 59, 277, 'English', 'Unblock'), ('GMGData', 59, 278, 'English', 'Attribute'),
   ('GMGData', 59, 279, 'English', 'Device configuration update'), ('GMGData', 59, 280, 'English', 'Delete'),
   ('GMGData', 59, 281, 'English', 'CRM web server'), ('GMGData', 59, 282, 'English', 'D3V Excel sheets');
-INSERT INTO Message VALUES ('GMGData', 79, 1, 'English', 'Andorra'),
+INSERT INTO Message VALUES ('GMGData', 79, 0, 'English', 'Other'), ('GMGData', 79, 1, 'English', 'Andorra'),
   ('GMGData', 79, 2, 'English', 'United Arab Emirates'), ('GMGData', 79, 3, 'English', 'Afghanistan'),
   ('GMGData', 79, 4, 'English', 'Antigua & Barbuda'), ('GMGData', 79, 5, 'English', 'Anguilla'),
   ('GMGData', 79, 6, 'English', 'Albania'), ('GMGData', 79, 7, 'English', 'Armenia'),

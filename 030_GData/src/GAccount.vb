@@ -101,11 +101,19 @@ Public Class GAccount
         Return ECountry.Suisse
     End Function
 
+    ' The message of each country in the catalogue's country list (numbered as CountryCodeEnum), in
+    ' the order of ECountry; Other is its entry 0.
+    Private Shared ReadOnly CountryMessages As GDeclaration.CountryCodeEnum() = {0, GDeclaration.CountryCodeEnum.DE, GDeclaration.CountryCodeEnum.AT,
+        GDeclaration.CountryCodeEnum.BE, GDeclaration.CountryCodeEnum.DK, GDeclaration.CountryCodeEnum.ES, GDeclaration.CountryCodeEnum.FI,
+        GDeclaration.CountryCodeEnum.FR, GDeclaration.CountryCodeEnum.IE, GDeclaration.CountryCodeEnum.IS, GDeclaration.CountryCodeEnum.IT,
+        GDeclaration.CountryCodeEnum.LU, GDeclaration.CountryCodeEnum.NO, GDeclaration.CountryCodeEnum.NL, GDeclaration.CountryCodeEnum.PT,
+        GDeclaration.CountryCodeEnum.GB, GDeclaration.CountryCodeEnum.SE, GDeclaration.CountryCodeEnum.CH}
+
     ''' <summary>
     ''' The name of the country of this number, from the message catalogue.
     ''' </summary>
     Public Function GetCountryLabel(ByVal Country As Short) As String
-        Return GGlobal.MMessage.FindMessage(GDeclaration.EGDDomain.EGDDCountries, Country)
+        Return GGlobal.MMessage.FindMessage(GDeclaration.EGDDomain.EGDDCountries, CountryMessages(Country))
     End Function
 
     ''' <summary>

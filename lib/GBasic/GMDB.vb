@@ -130,6 +130,7 @@ Public Class GMDB
             Nbr = Result.RowCount
             Return True
         Catch ex As OdbcException
+            If UnionAsText(ex, Query, Values) Then Return ExecuteQueryWithResult(Query, Result, Nbr, Values)
             Result = Nothing
             Nbr = 0
             SetError(ex, "ExecuteQueryWithResult", Query)
@@ -154,6 +155,7 @@ Public Class GMDB
             End Using
             Return True
         Catch ex As OdbcException
+            If UnionAsText(ex, Query, Nothing) Then Return ExecuteQueryWithResultNoNbr(Query, Table)
             Table = Nothing
             SetError(ex, "ExecuteQueryWithResultNoNbr", Query)
             Return False
@@ -168,6 +170,7 @@ Public Class GMDB
             Reader = NewCommand(Query).ExecuteReader()
             Return True
         Catch ex As OdbcException
+            If UnionAsText(ex, Query, Nothing) Then Return ExecuteQueryWithResultNoNbr(Query, Reader)
             Reader = Nothing
             SetError(ex, "ExecuteQueryWithResultNoNbr", Query)
             Return False
@@ -347,6 +350,124 @@ Public Class GMDB
         End While
         Return sql
     End Function
+
+    ''' <summary>
+    ''' PostgreSQL refuses a UNION whose SELECTs give one column in types of two kinds (a date in
+    ''' one, a text in another: SQLSTATE 42804), where SQL Server and Access convert them. Query
+    ''' then becomes the same UNION with such columns as text in each SELECT (named as the first
+    ''' SELECT names them), and True is returned; False leaves the error as it is.
+    ''' </summary>
+    Private Function UnionAsText(ByVal ex As OdbcException, ByRef Query As String, ByVal Values() As Object) As Boolean
+        If ex.Errors.Count = 0 OrElse ex.Errors(0).SQLState <> "42804" Then Return False
+        Dim sql As String = ConvertSQL(Query)
+        Dim masked As String = MaskStrings(sql)
+        ' The SELECTs that UNION joins outside any parenthesis, and the ORDER BY after the last.
+        Dim parts As New List(Of String)
+        Dim joins As New List(Of String)
+        Dim start As Integer = 0
+        For Each m As Match In UnionPattern.Matches(masked)
+            If Depth(masked, m.Index) = 0 Then
+                parts.Add(sql.Substring(start, m.Index - start))
+                joins.Add(m.Value)
+                start = m.Index + m.Length
+            End If
+        Next
+        If parts.Count = 0 Then Return False
+        Dim last As String = masked.Substring(start)
+        Dim lastEnd As Integer = last.Length
+        If last.TrimStart().StartsWith("(") Then
+            Dim k As Integer = last.IndexOf("("c)
+            While k < last.Length AndAlso (last(k) <> ")"c OrElse Depth(last, k) <> 1)
+                k += 1
+            End While
+            lastEnd = Math.Min(k + 1, last.Length)
+        Else
+            For Each m As Match In OrderByPattern.Matches(last)
+                If Depth(last, m.Index) = 0 Then lastEnd = m.Index : Exit For
+            Next
+        End If
+        parts.Add(sql.Substring(start, lastEnd))
+        Dim tail As String = sql.Substring(start + lastEnd)
+        ' The columns of each SELECT, read without rows; its parameters are its own ? in order.
+        Dim names As New List(Of String)
+        Dim kinds As New List(Of String())
+        Dim used As Integer = 0
+        Try
+            For Each part As String In parts
+                Dim count As Integer = MaskStrings(part).Split("?"c).Length - 1
+                Dim partValues() As Object = Nothing
+                If Values IsNot Nothing AndAlso Values.Length > 0 Then
+                    ReDim partValues(count - 1)
+                    Array.Copy(Values, used, partValues, 0, count)
+                End If
+                used += count
+                Using cmd As OdbcCommand = NewCommand("SELECT * FROM (" & part & ") AS q LIMIT 0", partValues)
+                    Using reader As OdbcDataReader = cmd.ExecuteReader()
+                        Dim partKinds(reader.FieldCount - 1) As String
+                        For i As Integer = 0 To reader.FieldCount - 1
+                            partKinds(i) = TypeKind(reader.GetFieldType(i))
+                            If names.Count < reader.FieldCount Then names.Add(reader.GetName(i))
+                        Next
+                        kinds.Add(partKinds)
+                    End Using
+                End Using
+            Next
+        Catch e As OdbcException
+            Return False
+        End Try
+        Dim asText(names.Count - 1) As Boolean
+        Dim anyText As Boolean = False
+        For Each partKinds As String() In kinds
+            If partKinds.Length <> names.Count Then Return False
+            For i As Integer = 0 To names.Count - 1
+                If partKinds(i) <> kinds(0)(i) Then asText(i) = True : anyText = True
+            Next
+        Next
+        If Not anyText Then Return False
+        Dim aliases As New List(Of String)
+        For i As Integer = 1 To names.Count
+            aliases.Add("c" & i)
+        Next
+        Dim result As New StringBuilder
+        For p As Integer = 0 To parts.Count - 1
+            Dim columns As New List(Of String)
+            For i As Integer = 0 To names.Count - 1
+                Dim column As String = If(asText(i), "CAST(q.c" & (i + 1) & " AS varchar)", "q.c" & (i + 1))
+                If p = 0 Then column &= " AS """ & names(i).Replace("""", """""") & """"
+                columns.Add(column)
+            Next
+            If p > 0 Then result.Append(" ").Append(joins(p - 1)).Append(" ")
+            result.Append("(SELECT ").Append(String.Join(",", columns)).Append(" FROM (").Append(parts(p)).Append(") AS q(").Append(String.Join(",", aliases)).Append("))")
+        Next
+        Query = result.Append(tail).ToString()
+        Return True
+    End Function
+
+    ' The depth of parentheses at position Index of a masked query.
+    Private Shared Function Depth(ByVal masked As String, ByVal Index As Integer) As Integer
+        Dim d As Integer = 0
+        For k As Integer = 0 To Index - 1
+            If masked(k) = "("c Then d += 1 Else If masked(k) = ")"c Then d -= 1
+        Next
+        Return d
+    End Function
+
+    ' The kind of a column's type, as PostgreSQL matches the types of a UNION.
+    Private Shared Function TypeKind(ByVal t As Type) As String
+        Select Case Type.GetTypeCode(t)
+            Case TypeCode.String, TypeCode.Char
+                Return "text"
+            Case TypeCode.DateTime
+                Return "date"
+            Case TypeCode.Byte, TypeCode.SByte, TypeCode.Int16, TypeCode.Int32, TypeCode.Int64, TypeCode.UInt16, TypeCode.UInt32, TypeCode.UInt64, TypeCode.Single, TypeCode.Double, TypeCode.Decimal
+                Return "number"
+        End Select
+        Return t.FullName
+    End Function
+
+    Private Shared ReadOnly UnionPattern As New Regex("\bUNION(\s+ALL)?\b", RegexOptions.IgnoreCase)
+
+    Private Shared ReadOnly OrderByPattern As New Regex("\bORDER\s+BY\b", RegexOptions.IgnoreCase)
 
     Private Shared ReadOnly AccessDatePattern As New Regex("\G#(?<m>\d{2})/(?<d>\d{2})/(?<y>\d{4})( (?<t>\d{2}:\d{2}:\d{2}))?#")
 

@@ -174,11 +174,25 @@ Public Class GComboBox
     ''' </summary>
     Public Property BoundText() As String
         Get
-            If DropDownStyle <> ComboBoxStyle.DropDownList AndAlso Trim(Text) <> "" AndAlso (Selected Is Nothing OrElse Text <> Selected.Label) Then Return Trim(Text)
+            If DropDownStyle <> ComboBoxStyle.DropDownList AndAlso Trim(MyBase.Text) <> "" AndAlso (Selected Is Nothing OrElse MyBase.Text <> Selected.Label) Then Return Trim(MyBase.Text)
             Return GetSelectedCode()
         End Get
         Set(ByVal value As String)
             SelectItemByCode(If(value, ""))
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The code part of the combo, as the callers read and set it (a code, or a code pattern
+    ''' typed): the code of the selected item, as BoundText. The control itself shows the label.
+    ''' </summary>
+    Public Shadows Property Text() As String
+        Get
+            Return BoundText
+        End Get
+        Set(ByVal value As String)
+            BoundText = value
+            If SelectedIndex = -1 AndAlso DropDownStyle <> ComboBoxStyle.DropDownList Then MyBase.Text = If(value, "")
         End Set
     End Property
 

@@ -77,9 +77,16 @@ Public Class GNumeric
         End Set
     End Property
 
-    Public Overrides Property Text() As String
+    ''' <summary>
+    ''' The number of the field (in the current culture, without the ViewFormat that shows it), or
+    ''' "" when the field is empty; the callers read it with CDbl, Val or IsNumeric. The control
+    ''' itself keeps the text it shows.
+    ''' </summary>
+    Public Shadows Property Text() As String
         Get
-            Return MyBase.Text
+            Dim number As Double
+            If Not ReadNumber(MyBase.Text, number) Then Return MyBase.Text.Trim()
+            Return number.ToString(Globalization.CultureInfo.CurrentCulture)
         End Get
         Set(ByVal value As String)
             MyBase.Text = Format(value)
@@ -87,12 +94,28 @@ Public Class GNumeric
     End Property
 
     ''' <summary>
+    ''' The number of a text typed, given (also in the invariant form) or shown through ViewFormat
+    ''' (its symbols and group separators left out).
+    ''' </summary>
+    Private Shared Function ReadNumber(ByVal Value As String, ByRef number As Double) As Boolean
+        Dim culture As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
+        Value = If(Value, "").Trim()
+        If Value = "" Then Return False
+        If Double.TryParse(Value, Globalization.NumberStyles.Number, culture, number) OrElse Double.TryParse(Value, Globalization.NumberStyles.Number, Globalization.CultureInfo.InvariantCulture, number) Then Return True
+        Dim separator As String = culture.NumberFormat.NumberDecimalSeparator
+        Dim digits As New System.Text.StringBuilder
+        For Each c As Char In Value
+            If Char.IsDigit(c) OrElse c = "-"c OrElse separator.Contains(c) Then digits.Append(c)
+        Next
+        Return Double.TryParse(digits.ToString().Trim(separator.ToCharArray()), Globalization.NumberStyles.Number, culture, number)
+    End Function
+
+    ''' <summary>
     ''' Value shown through ViewFormat; text that is no number gives an empty field or 0.
     ''' </summary>
     Private Function Format(ByVal Value As String) As String
         Dim number As Double
-        Value = If(Value, "").Trim()
-        If Value = "" OrElse Not (Double.TryParse(Value, Globalization.NumberStyles.Number, Globalization.CultureInfo.CurrentCulture, number) OrElse Double.TryParse(Value, Globalization.NumberStyles.Number, Globalization.CultureInfo.InvariantCulture, number)) Then
+        If Not ReadNumber(Value, number) Then
             If mGAllowEmpty Then Return ""
             number = 0
         End If

@@ -1,0 +1,150 @@
+''' <summary>
+''' GuiData's editors that read a formatted number or a country, the user list's filter and the
+''' ticket list's print, as their windows run them.
+''' </summary>
+Partial Public Class GuiDataTests
+
+    ''' <summary>
+    ''' A new user gets, in the editor that frmNewUser opens, a start cash shown in the main
+    ''' currency's format and a password: both are saved.
+    ''' </summary>
+    <Fact>
+    Public Sub AUserIsSavedThroughItsEditorWithItsStartCashAndPassword()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Try
+            StartMainWindow()
+            Dim NewUser As New frmNewUser
+            NewUser.Show()
+            Application.DoEvents()
+            NewUser.mskCode.Text = "TU1"
+            NewUser.mskLabel.Text = "Test user"
+            NewUser.gComboProfile.BoundText = "AA"
+            NewUser.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim Editor As mdiUser = GGlobal.mdiMainForm.MDIs.OfType(Of mdiUser)().Single()
+            Editor.mskPassword.Text = "pw1"
+            Editor.mskStartCash.Text = "12.5"
+            ' Leaving the field shows the amount in the currency's format.
+            Editor.mskPassword.Focus()
+            Application.DoEvents()
+            Assert.True(Editor.cmdOk.Enabled, String.Join(" | ", boxes))
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim Cashier As New GData.GCashier
+            Assert.True(GD.FindCashier(New GBasic.GBString("1"), New GBasic.GBString("TU1"), Cashier))
+            Assert.Equal("pw1", Trim(Cashier.Password.Value))
+            Assert.Equal(12.5, Cashier.StartCash.Value)
+        Finally
+            Exec("DELETE FROM Cashier WHERE CompanyCode='1' AND Code='TU1'")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A bank account of a Belgian IBAN shows and stores Belgium, the name its country has in the
+    ''' catalogue's list of countries.
+    ''' </summary>
+    <Fact>
+    Public Sub ABankAccountShowsAndStoresTheCountryOfItsIban()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Try
+            StartMainWindow()
+            Dim Editor As New mdiAccount
+            Editor.Create = True
+            Editor.Show()
+            Application.DoEvents()
+            Editor.mskCode.Text = "TB1"
+            Editor.txtLabel.Text = "Belgian account"
+            Editor.ComboLand.SelectedIndex = New GData.GAccount().GetBelgiqueCountryCode()
+            Application.DoEvents()
+            Assert.Equal("Belgium", Editor.ComboLand.Text)
+            Dim Blocks As String() = {"BE68", "5390", "0754", "7034"}
+            For i As Integer = 0 To 3
+                CType(Editor.Controls.Find("_GMaskK_" & (i + 1), True)(0), GXMask.GMask).Text = Blocks(i)
+            Next
+            Application.DoEvents()
+            Assert.True(Editor.cmdOK.Enabled, String.Join(" | ", boxes))
+            Editor.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim Account As New GData.GAccount
+            Assert.True(GD.FindAccount(New GBasic.GBString("1"), New GBasic.GBString("TB1"), Account))
+            Assert.Equal("BE68539007547034", Account.Num.Value)
+            Assert.Equal(Account.GetBelgiqueCountryCode(), Account.Country_Renamed)
+            Assert.Equal("Belgium", Account.BankCountry.Value)
+            Assert.Equal("Belgium", Account.GetCountryLabel(Account.Country_Renamed))
+        Finally
+            Exec("DELETE FROM Account WHERE CompanyCode='1' AND Code='TB1'")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The user list filtered by a user chosen in its combo lists that user, and its print holds
+    ''' that user alone.
+    ''' </summary>
+    <Fact>
+    Public Sub TheUserListFilteredByAUserListsAndPrintsThatUser()
+        Assert.True(Exec("INSERT INTO Cashier (CompanyCode, Code, Name, Profile_CompanyCode, Profile_Code, Valid) VALUES ('1', 'TU2', 'Listed user', '1', 'AA', 1), ('1', 'TU3', 'Other user', '1', 'AA', 1)"))
+        Try
+            StartMainWindow()
+            Dim List As New frmUserList
+            List.Show()
+            Application.DoEvents()
+            List.GCombo.BoundText = "TU2"
+            List.CommandList.PerformClick()
+            Application.DoEvents()
+            Dim Grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = CType(List.Controls.Find("TDBGrid1", True)(0), C1.Win.C1TrueDBGrid.C1TrueDBGrid)
+            Assert.Equal(1, Grid.RowCount)
+            Assert.Equal("TU2", Trim(Grid.Columns(0).CellText(0)))
+            Assert.True(List.cmdPrint.Enabled)
+            Dim Text As String = PrintedText(List.cmdPrint)
+            ' The list keeps its filter for its next opening: the user clears it.
+            List.GCombo.BoundText = ""
+            List.Close()
+            Assert.Contains("Listed user", Text)
+            Assert.DoesNotContain("Other user", Text)
+        Finally
+            Exec("DELETE FROM Cashier WHERE CompanyCode='1' AND Code IN ('TU2', 'TU3')")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The ticket list's print holds the tickets the list keeps: a ticket valid until a date and
+    ''' one valid until an end-validity reference, shown by its label.
+    ''' </summary>
+    <Fact>
+    Public Sub TheTicketListPrintHoldsItsTicketsWithTheLabelOfTheirEndValidityReference()
+        Dim Config As GData.GConfig = UpgradeSupport.GDataGDGlobal_definst.GD.GDConfig
+        Dim EndValidityList As String = Config.EndValidityList_Code.Value
+        Assert.True(Exec("INSERT INTO PriceGroup (CompanyCode, Code, Label) VALUES ('1', 'PLV', 'Validity test')"))
+        Assert.True(Exec("INSERT INTO InfoListItem (InfoList_Code, CompanyCode, Code, Label) VALUES ('TEV', '1', 'EOS', '30/04/2027')"))
+        Assert.True(Exec("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label, Type) VALUES ('1', 'PV1', 1, 1, 'Until a date', 1), ('1', 'PV2', 1, 1, 'Until the reference', 1), ('1', 'QV3', 1, 1, 'Filtered out', 1)"))
+        Assert.True(Exec("INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, ValidityDateType, ValidityDate, EndValidityReference_CompanyCode, EndValidityReference_Code) VALUES ('1', '1', 'PLV', '1', 'PV1', 1, ?, '2027-03-31', NULL, NULL), ('1', '1', 'PLV', '1', 'PV2', 1, ?, NULL, '1', 'EOS'), ('1', '1', 'PLV', '1', 'QV3', 1, ?, '2027-03-31', NULL, NULL)",
+                         CInt(GData.GDeclaration.EValidityDateMode.EVDMFixedDate), CInt(GData.GDeclaration.EValidityDateMode.EVDMReferenceList), CInt(GData.GDeclaration.EValidityDateMode.EVDMFixedDate)))
+        Try
+            StartMainWindow()
+            ' The end-validity list of the company's configuration.
+            Config.EndValidityList_Code.Value = "TEV"
+            Dim List As New frmParamTicketList
+            List.Show()
+            Application.DoEvents()
+            List.mskCode.Text = "PV"
+            ' The first report of the print dialog: the ticket list.
+            Dim Text As String = PrintedText(List.cmdPrint, 0)
+            List.mskCode.Text = ""
+            List.Close()
+            Assert.Contains("Until a date", Text)
+            Assert.Contains("Until the reference", Text)
+            Assert.Contains("30/04/2027", Text)
+            Assert.DoesNotContain("Filtered out", Text)
+        Finally
+            Config.EndValidityList_Code.Value = EndValidityList
+            Exec("DELETE FROM ParamTicket WHERE PriceGroup_Code='PLV'")
+            Exec("DELETE FROM Ticket WHERE CompanyCode='1' AND Code IN ('PV1', 'PV2', 'QV3')")
+            Exec("DELETE FROM InfoListItem WHERE InfoList_Code='TEV'")
+            Exec("DELETE FROM PriceGroup WHERE CompanyCode='1' AND Code='PLV'")
+        End Try
+    End Sub
+
+End Class
