@@ -6,7 +6,8 @@ Imports System.Text.RegularExpressions
 ''' A connection to one database through its ODBC DSN. The databases run on PostgreSQL, which
 ''' takes the SQL Server dialect of the callers with the functions of db/tsql.sql; BaseType
 ''' therefore reports SQL Server, and only [name] quoting, TOP n, Bit columns and &lt;&gt; NULL are
-''' rewritten here.
+''' rewritten here, and a UNION that PostgreSQL refuses for a column of two kinds of type is run
+''' again with that column as text.
 ''' </summary>
 Public Class GMDB
     Implements IDisposable

@@ -42,6 +42,39 @@ Partial Public Class GuiDataTests
     End Sub
 
     ''' <summary>
+    ''' A user's editor shows the start cash in the main currency's format; leaving that field and
+    ''' saving keeps the amount.
+    ''' </summary>
+    <Fact>
+    Public Sub AUserSavedAgainKeepsTheStartCashItsEditorShows()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Assert.True(Exec("INSERT INTO Cashier (CompanyCode, Code, Name, Password, Profile_CompanyCode, Profile_Code, StartCash, Valid) VALUES ('1', 'TU4', 'Cash user', 'pw4', '1', 'AA', 1234.5, 1)"))
+        Try
+            StartMainWindow()
+            Dim Cashier As New GData.GCashier
+            Assert.True(GD.FindCashier(New GBasic.GBString("1"), New GBasic.GBString("TU4"), Cashier))
+            ' The user's window, as the user list opens it.
+            Dim Editor As New mdiUser
+            Editor.Cashiers.Add(Cashier, "TU4", Nothing, Nothing)
+            Editor.Show()
+            Application.DoEvents()
+            Editor.mskStartCash.Focus()
+            Editor.mskLabel.Focus()
+            Editor.mskLabel.Text = "Cash user 2"
+            Application.DoEvents()
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Cashier = New GData.GCashier
+            Assert.True(GD.FindCashier(New GBasic.GBString("1"), New GBasic.GBString("TU4"), Cashier))
+            Assert.Equal("Cash user 2", Cashier.Name.Value)
+            Assert.Equal(1234.5, Cashier.StartCash.Value)
+        Finally
+            Exec("DELETE FROM Cashier WHERE CompanyCode='1' AND Code='TU4'")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' A bank account of a Belgian IBAN shows and stores Belgium, the name its country has in the
     ''' catalogue's list of countries.
     ''' </summary>
