@@ -19,6 +19,9 @@ INSERT INTO Message VALUES ('GMBririRix', 14, 1, 'English', 'Sale'), ('GMBririRi
   ('GMBririRix', 14, 1024, 'English', 'ClientBadgeHisto'), ('GMBririRix', 14, 2048, 'English', 'FreeTimeTickets'),
   ('GMBririRix', 14, 4096, 'English', 'PaymentOrder'), ('GMBririRix', 14, 8192, 'English', 'SaleCTNum'),
   ('GMBririRix', 14, 16384, 'English', 'MileHisto');
+-- The cash desk's shift report (GCashDeskService's GReportService, domain 13 of GMGCashDeskService), as
+-- the reports window names it.
+INSERT INTO Message VALUES ('GMGCashDeskService', 13, 0, 'English', 'Shift report');
 -- The criteria that BririRix's limit windows offer (domain 3 of GMBririRix: ERefCriteria) and the
 -- comparisons (domain 4: EComparison, bit flags) and the boolean values of the value picker (domain 43:
 -- EBooleanValue), labelled by their names.

@@ -47,6 +47,23 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.Conf
 -- The warnings the cash desk gives when a card's customer is chosen (054 CRMApplicationHelper, domain 1).
 INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CRMApplication.mdb', '1', 0, 'The card is blocked.'),
   ('Torvozo.CRMApplication.mdb', '1', 1, 'The card is out of date.');
+-- The shift's closing from the sales screen (049 CashDeskWindowManager, domain 0), the shift history
+-- (049 ShiftHistoryWindowManager, domain 16), the reports window (049 ReportsWindowManager, domain 38) and
+-- the money window (049 MoneyWindowManager, domain 67; 050 FormMoney, domain 42), named after their enum members.
+INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CashDeskApplication.mdb', '0', 2, 'Yes'),
+  ('Torvozo.CashDeskApplication.mdb', '0', 3, 'No'), ('Torvozo.CashDeskApplication.mdb', '0', 4, 'Close the shift?'),
+  ('Torvozo.CashDeskApplication.mdb', '0', 5, 'The shift is closed.'), ('Torvozo.CashDeskApplication.mdb', '0', 8, 'Opened on'),
+  ('Torvozo.CashDeskApplication.mdb', '0', 9, 'Accounting date'), ('Torvozo.CashDeskApplication.mdb', '0', 48, 'How do you leave the cash desk?'),
+  ('Torvozo.CashDeskApplication.mdb', '0', 49, 'Close the shift'), ('Torvozo.CashDeskApplication.mdb', '0', 50, 'Exit'),
+  ('Torvozo.CashDeskApplication.mdb', '0', 51, 'Cancel'),
+  ('Torvozo.CashDeskApplication.mdb', '16', 0, 'Shift history'), ('Torvozo.CashDeskApplication.mdb', '16', 1, 'Transactions'),
+  ('Torvozo.CashDeskApplication.mdb', '16', 2, 'The sales and money movements of the shift.'), ('Torvozo.CashDeskApplication.mdb', '16', 4, 'Filter'),
+  ('Torvozo.CashDeskApplication.mdb', '38', 6, 'Loading the report, please wait...'),
+  ('Torvozo.CashDeskApplication.mdb', '67', 0, 'Money in and out'), ('Torvozo.CashDeskApplication.mdb', '67', 1, 'Money put into or taken out of the cash drawer.'),
+  ('Torvozo.CashDeskApplication.mdb', '67', 2, 'Money in'), ('Torvozo.CashDeskApplication.mdb', '67', 3, 'Money put into the cash drawer.'),
+  ('Torvozo.CashDeskApplication.mdb', '67', 4, 'Money out'), ('Torvozo.CashDeskApplication.mdb', '67', 5, 'Money taken out of the cash drawer.'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '42', 1, 'Payment type'), ('Torvozo.CashDeskPresentationLayer.mdb', '42', 2, 'Amount'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '42', 3, 'Documents'), ('Torvozo.CashDeskPresentationLayer.mdb', '42', 4, 'Comment');
 -- The wizard's buttons (006 FormAdditionalData, e.g. the cash desk's quick group wizard).
 INSERT INTO LocalizedText (FileName, Domain, Text) VALUES ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_ApplyToAll', 'Apply to all'),
   ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Back', '< Back'), ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Next', 'Next >'),

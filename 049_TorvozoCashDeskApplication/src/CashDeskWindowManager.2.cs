@@ -584,6 +584,12 @@ namespace Torvozo.CashDeskApplication
 						updateActionPad = true;
 						break;
 
+					case ActionPadActionEnum.CloseShift:
+						// The window's closing asks how to leave; its save and exit closes the shift.
+						updateActionPad = false;
+						this.OnCloseWindowRequired(EventArgs.Empty);
+						break;
+
 					case ActionPadActionEnum.Reports:
 						updateActionPad = false;
 						// CashChange is used when no reference id is given or it matches no other

@@ -4,7 +4,7 @@ Option Strict On
 ''' <summary>
 ''' The action pads of the cash desk: GData's ActionPad rows, each holding the MyXaml description
 ''' that the configurator's designer saves. The main pad of a role is the one the cash-desk
-''' preferences name ([DefaultPads] CashDesk and ShiftHistory, [CustomPads] Favorite and Payment).
+''' preferences name ([DefaultPads] CashDesk, ShiftHistory and Report, [CustomPads] Favorite and Payment).
 ''' A button's actions are the "ActionId;action;priority;guid" entries of its user tag table
 ''' (009's GAction), by priority.
 ''' </summary>
@@ -41,6 +41,10 @@ Public Class GActionPadService
             Case Torvozo.Services.ActionPadRoleEnum.Payments
                 section = "CustomPads"
                 key = "Payment"
+            Case Torvozo.Services.ActionPadRoleEnum.ShiftTourMediumSizeActionPad, Torvozo.Services.ActionPadRoleEnum.ShiftTourMediumSizeActionPadWithHome
+                ' The reports window's pad (the only medium-size pad), its buttons of no action
+                ' given to the reports.
+                key = "Report"
             Case Else
                 ' No preference names a pad of the other roles.
                 Return Nothing

@@ -3,7 +3,8 @@ Option Strict On
 
 ''' <summary>
 ''' The reports of the cash desk: the shift report, the takings of the shift in GSale by payment
-''' type (its payments and credit notes), with the shift's turnover.
+''' type (its payments and credit notes), with the shift's turnover; it is also the report of the
+''' cash at the shift's change and of its cash figures (the sales screen's Reports action).
 ''' </summary>
 Public Class GReportService
     Inherits ReportService
@@ -34,7 +35,12 @@ Public Class GReportService
     End Sub
 
     Public Overrides Function GetReports(login As LoginView, shift As ShiftView, reportType As Torvozo.Services.ReportTypeEnum) As Torvozo.Services.ReportView()
-        If shift Is Nothing OrElse (reportType <> Torvozo.Services.ReportTypeEnum.ShiftReport AndAlso reportType <> Torvozo.Services.ReportTypeEnum.Any) Then
+        Select Case reportType
+            Case Torvozo.Services.ReportTypeEnum.ShiftReport, Torvozo.Services.ReportTypeEnum.Any, Torvozo.Services.ReportTypeEnum.CashChange, Torvozo.Services.ReportTypeEnum.CashFigures
+            Case Else
+                Return New Torvozo.Services.ReportView() {}
+        End Select
+        If shift Is Nothing Then
             Return New Torvozo.Services.ReportView() {}
         End If
         Dim report As New Torvozo.Services.ReportView()

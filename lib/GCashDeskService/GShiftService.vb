@@ -22,8 +22,37 @@ Public Class GShiftService
         MyBase.New()
     End Sub
 
+    ''' <summary>
+    ''' The services of GData (GServiceDef) that the shift's closings need in the cashier's profile:
+    ''' closing the shift is the sale's (SSale), its roll reading the cash state report's.
+    ''' </summary>
+    Private Const _cCloseShiftService As String = "SSale"
+    Private Const _cRollReadingService As String = "SSRCashState"
+
     Private Shared Function GetShiftView(state As GSale.GSCashState) As ShiftView
         Return New ShiftView(state.InternalRef.Value, state.UserCode.Value & " " & CStr(state.PositionNumber), state.CreationDate.Value, state.AccountingDate.Value, False, False)
+    End Function
+
+    ''' <summary>
+    ''' The closing of the shift and its roll reading are rights of the cashier's profile, refused
+    ''' with GData's message when the cashier is unknown or the profile lacks the service; the other
+    ''' functions are left to the other services.
+    ''' </summary>
+    Public Overrides Function GetShiftRight(login As LoginView, shift As ShiftView, [function] As ShiftFunctionEnum) As Torvozo.Services.ValidationView
+        Dim service As String
+        Select Case [function]
+            Case ShiftFunctionEnum.CloseShift
+                service = _cCloseShiftService
+            Case ShiftFunctionEnum.CloseShiftRollReading
+                service = _cRollReadingService
+            Case Else
+                Return MyBase.GetShiftRight(login, shift, [function])
+        End Select
+        Dim cashier As GData.GCashier = GData.GDataProxy.GetCashier(If(login Is Nothing, Nothing, login.UserId))
+        If cashier Is Nothing OrElse Not cashier.Allow(service) Then
+            Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+        End If
+        Return New Torvozo.Services.ValidationView(True)
     End Function
 
     ''' <summary>
@@ -130,7 +159,7 @@ Public Class GShiftService
             Next
         End If
         Dim rs As GBasic.GMDBResultSet = Nothing
-        If shift Is Nothing OrElse Not GGlobal.MyGSale.ExecuteQueryWithResult("SELECT o.InternalRef, o.TransactionCode, o.OperationType, o.Quantity, o.TicketPrice, o.Amount, o.Label, o.NumberOfPrinted, t.Label AS TransactionLabel" &
+        If shift Is Nothing OrElse Not GGlobal.MyGSale.ExecuteQueryWithResult("SELECT o.InternalRef, o.TransactionCode, o.OperationType, o.Quantity, o.TicketPrice, o.Amount, o.Label, o.NumberOfPrinted, o.OperationDate, o.Amountlabel, t.Label AS TransactionLabel" &
                 " FROM SOperation o LEFT JOIN SOperation t ON t.SCashState_InternalRef=o.SCashState_InternalRef AND t.TransactionCode=o.TransactionCode AND t.OperationType=?" &
                 " WHERE o.SCashState_InternalRef=? AND o.OperationType<>? ORDER BY o.TransactionCode, o.InternalRef", rs, 0,
                 CInt(GSale.GDeclaration.EOperation.EOpeTransaction), shift.Id, CInt(GSale.GDeclaration.EOperation.EOpeTransaction)) Then
@@ -144,7 +173,7 @@ Public Class GShiftService
             row("Filtered") = 0
             row("Qty") = quantity
             row("TransactionIdentifier") = GBasic.GGBasic.FormatId(shift.Id, code)
-            row("TransactionLabel") = CStr(code) & " #@# " & GBasic.GBString.ConvertFromSQL(rs.rdoColumns("TransactionLabel").Value)
+            row("TransactionLabel") = CStr(code) & " #@# " & TransactionLabel(rs, code)
             row("TransactionCode") = code
             row("InternalRef") = CDbl(rs.rdoColumns("InternalRef").Value)
             row("Identifier") = CStr(rs.rdoColumns("InternalRef").Value)
@@ -161,6 +190,23 @@ Public Class GShiftService
         Loop
         rs.Close()
         Return transactions.Count
+    End Function
+
+    ''' <summary>
+    ''' The label of a history row's transaction: a sale's is its transaction operation's; money put in or
+    ''' taken out (a payment of its own, with no transaction operation) is labelled as a sale is, with
+    ''' the movement's label in place of the tickets.
+    ''' </summary>
+    Private Shared Function TransactionLabel(rs As GBasic.GMDBResultSet, code As Integer) As String
+        If Not IsDBNull(rs.rdoColumns("TransactionLabel").Value) Then
+            Return GBasic.GBString.ConvertFromSQL(rs.rdoColumns("TransactionLabel").Value)
+        End If
+        Dim movement As New GSale.GSOperation()
+        movement.TransactionCode = code
+        movement.OperationDate.Value = CDate(rs.rdoColumns("OperationDate").Value)
+        movement.Amountlabel.Value = GBasic.GBString.ConvertFromSQL(rs.rdoColumns("Amountlabel").Value)
+        movement.MakeTransactionLabel(True, True, TicketsLabel:=New GBasic.GBString(GBasic.GBString.ConvertFromSQL(rs.rdoColumns("Label").Value)))
+        Return movement.Label.Value
     End Function
 
     ''' <summary>

@@ -1179,18 +1179,12 @@ namespace DevExpress.XtraGrid.Views.Grid
             e.Handled = true;
         }
 
-        /// <summary>Group rows: expand mark and the GroupFormat text over the whole row.</summary>
-        private void TableRowPostPaint(object sender, DataGridViewRowPostPaintEventArgs e)
+        /// <summary>The text of a group row: GroupFormat with the group column's caption, its value's
+        /// display text and the group summaries' texts.</summary>
+        public string GetGroupRowDisplayText(int rowHandle)
         {
-            if (e.RowIndex >= _visible.Count || !IsGroupRow(_visible[e.RowIndex])) return;
-            int handle = _visible[e.RowIndex];
-            GroupInfo group = _groups[-1 - handle];
-            Rectangle r = new Rectangle(e.RowBounds.X + (Table.RowHeadersVisible ? Table.RowHeadersWidth : 0) - Table.HorizontalScrollingOffset, e.RowBounds.Y,
-                                        Math.Max(Table.Columns.GetColumnsWidth(DataGridViewElementStates.Visible), Table.ClientSize.Width), e.RowBounds.Height);
-            Rectangle box = new Rectangle(r.X + 3, r.Y + (r.Height - 9) / 2, 9, 9);
-            e.Graphics.DrawRectangle(SystemPens.ControlDark, box);
-            e.Graphics.DrawLine(SystemPens.ControlText, box.X + 2, box.Y + 4, box.Right - 2, box.Y + 4);
-            if (!GetRowExpanded(handle)) e.Graphics.DrawLine(SystemPens.ControlText, box.X + 4, box.Y + 2, box.X + 4, box.Bottom - 2);
+            if (!IsGroupRow(rowHandle)) return string.Empty;
+            GroupInfo group = _groups[-1 - rowHandle];
             GridColumn column = GroupColumn;
             List<object> values = new List<object>();
             List<string> summaries = new List<string>();
@@ -1198,11 +1192,25 @@ namespace DevExpress.XtraGrid.Views.Grid
             {
                 values.Clear();
                 for (int i = 0; i < group.Count; i++) values.Add(GetListValue(_dataRows[group.First + i], item.FieldName));
-                string text = item.GetDisplayText(values);
+                string text = GetSummaryDisplayText(item, values, _dataRows[group.First]);
                 if (text.Length > 0) summaries.Add(text);
             }
             string valueText = column != null ? GetDisplayText(column, group.Value, _dataRows[group.First]) : Convert.ToString(group.Value);
-            string caption = string.Format((GroupFormat ?? "{1}").Replace("[#image]", string.Empty), column != null ? column.Caption : string.Empty, valueText, string.Join(", ", summaries.ToArray()));
+            return string.Format((GroupFormat ?? "{1}").Replace("[#image]", string.Empty), column != null ? column.Caption : string.Empty, valueText, string.Join(", ", summaries.ToArray()));
+        }
+
+        /// <summary>Group rows: expand mark and the GroupFormat text over the whole row.</summary>
+        private void TableRowPostPaint(object sender, DataGridViewRowPostPaintEventArgs e)
+        {
+            if (e.RowIndex >= _visible.Count || !IsGroupRow(_visible[e.RowIndex])) return;
+            int handle = _visible[e.RowIndex];
+            Rectangle r = new Rectangle(e.RowBounds.X + (Table.RowHeadersVisible ? Table.RowHeadersWidth : 0) - Table.HorizontalScrollingOffset, e.RowBounds.Y,
+                                        Math.Max(Table.Columns.GetColumnsWidth(DataGridViewElementStates.Visible), Table.ClientSize.Width), e.RowBounds.Height);
+            Rectangle box = new Rectangle(r.X + 3, r.Y + (r.Height - 9) / 2, 9, 9);
+            e.Graphics.DrawRectangle(SystemPens.ControlDark, box);
+            e.Graphics.DrawLine(SystemPens.ControlText, box.X + 2, box.Y + 4, box.Right - 2, box.Y + 4);
+            if (!GetRowExpanded(handle)) e.Graphics.DrawLine(SystemPens.ControlText, box.X + 4, box.Y + 2, box.X + 4, box.Bottom - 2);
+            string caption = GetGroupRowDisplayText(handle);
             Color fore = IsRowSelected(handle) ? SystemColors.HighlightText : (Appearance.GroupRow.ForeColor.IsEmpty ? SystemColors.ControlText : Appearance.GroupRow.ForeColor);
             using (SolidBrush brush = new SolidBrush(fore))
             using (StringFormat format = new StringFormat(StringFormatFlags.NoWrap) { LineAlignment = StringAlignment.Center, Trimming = StringTrimming.EllipsisCharacter })

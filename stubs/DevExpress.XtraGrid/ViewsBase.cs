@@ -140,6 +140,21 @@ namespace DevExpress.XtraGrid.Views.Base
             return text;
         }
 
+        /// <summary>Text shown for a summary: its format, then CustomColumnDisplayText with the
+        /// column of its field (null when the view shows no column of that field).</summary>
+        internal string GetSummaryDisplayText(DevExpress.XtraGrid.GridSummaryItem item, IList values, int listIndex)
+        {
+            object value = item.Calculate(values);
+            string text = item.GetDisplayText(values);
+            if (value != null && CustomColumnDisplayText != null)
+            {
+                CustomColumnDisplayTextEventArgs e = new CustomColumnDisplayTextEventArgs(Columns[item.FieldName], value, text, listIndex);
+                CustomColumnDisplayText(this, e);
+                text = e.DisplayText;
+            }
+            return text;
+        }
+
         /// <summary>Fills the columns from the data source fields.</summary>
         public virtual void PopulateColumns()
         {

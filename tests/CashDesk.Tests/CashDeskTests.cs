@@ -160,7 +160,7 @@ namespace CashDesk.Tests
 
     // The cash desk's back end joined to the service managers as Program.Main joins it, on the
     // databases made by db/setup (company 1 of GData).
-    public class CashDeskTests : IClassFixture<CashDeskFixture>
+    public partial class CashDeskTests : IClassFixture<CashDeskFixture>
     {
         readonly CashDeskFixture F;
 
