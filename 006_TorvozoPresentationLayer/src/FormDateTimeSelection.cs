@@ -96,6 +96,8 @@ namespace Torvozo.PresentationLayer
 
         case DateTimeTypeEnum.Date:
         case DateTimeTypeEnum.DateUsingNowInsteadOfToday:
+        case DateTimeTypeEnum.OnlyDateWithoutConstraints:
+        case DateTimeTypeEnum.OnlyDateWithMinMaxConstraints:
           data = groupBoxDate;
           break;
 
@@ -109,7 +111,7 @@ namespace Torvozo.PresentationLayer
         // The visible box is stretched to the panel's right edge. Only the calendar box is also
         // stretched in height, because the other boxes hold one picker row.
         data.Width = flowLayoutPanel.ClientSize.Width - data.Location.X - data.Margin.Right;
-        if ((Manager.DateTimeType == DateTimeTypeEnum.Date) || (Manager.DateTimeType == DateTimeTypeEnum.DateUsingNowInsteadOfToday))
+        if (data == groupBoxDate)
         {
           data.Height = flowLayoutPanel.ClientSize.Height - data.Location.Y - data.Margin.Bottom;
         }//if
@@ -124,7 +126,9 @@ namespace Torvozo.PresentationLayer
       {
         groupBoxDateTime.Visible = Manager.DateTimeType == DateTimeTypeEnum.DateTime;
         groupBoxDate.Visible = (Manager.DateTimeType == DateTimeTypeEnum.Date) ||
-                               (Manager.DateTimeType == DateTimeTypeEnum.DateUsingNowInsteadOfToday);
+                               (Manager.DateTimeType == DateTimeTypeEnum.DateUsingNowInsteadOfToday) ||
+                               (Manager.DateTimeType == DateTimeTypeEnum.OnlyDateWithoutConstraints) ||
+                               (Manager.DateTimeType == DateTimeTypeEnum.OnlyDateWithMinMaxConstraints);
         groupBoxTime.Visible = Manager.DateTimeType == DateTimeTypeEnum.Time;
       }//if
 
@@ -171,6 +175,8 @@ namespace Torvozo.PresentationLayer
 
           case DateTimeTypeEnum.Date:
           case DateTimeTypeEnum.DateUsingNowInsteadOfToday:
+          case DateTimeTypeEnum.OnlyDateWithoutConstraints:
+          case DateTimeTypeEnum.OnlyDateWithMinMaxConstraints:
             if (monthCalendar.MaxDate < minDate) 
             {
               monthCalendar.MaxDate = minDate;
@@ -221,6 +227,8 @@ namespace Torvozo.PresentationLayer
 
           case DateTimeTypeEnum.Date:
           case DateTimeTypeEnum.DateUsingNowInsteadOfToday:
+          case DateTimeTypeEnum.OnlyDateWithoutConstraints:
+          case DateTimeTypeEnum.OnlyDateWithMinMaxConstraints:
             if (monthCalendar.MinDate > maxDate) 
             {
               monthCalendar.MinDate = maxDate;
@@ -277,6 +285,8 @@ namespace Torvozo.PresentationLayer
 
           case DateTimeTypeEnum.Date:
           case DateTimeTypeEnum.DateUsingNowInsteadOfToday:
+          case DateTimeTypeEnum.OnlyDateWithoutConstraints:
+          case DateTimeTypeEnum.OnlyDateWithMinMaxConstraints:
             // Only the date part is compared and set, so a selection of 10:30 on the minimum day
             // is not pushed up to the next valid date.
             if (selectedDateTime.Date < monthCalendar.MinDate)
@@ -366,6 +376,8 @@ namespace Torvozo.PresentationLayer
 
         case DateTimeTypeEnum.Date:
         case DateTimeTypeEnum.DateUsingNowInsteadOfToday:
+        case DateTimeTypeEnum.OnlyDateWithoutConstraints:
+        case DateTimeTypeEnum.OnlyDateWithMinMaxConstraints:
           // In DateUsingNowInsteadOfToday mode, picking today returns the current moment,
           // including its time, instead of midnight.
           if ((monthCalendar.SelectionStart.Date == DateTime.Today) && (Manager.DateTimeType == DateTimeTypeEnum.DateUsingNowInsteadOfToday))
