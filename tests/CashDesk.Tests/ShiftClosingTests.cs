@@ -144,6 +144,43 @@ namespace CashDesk.Tests
             });
         }
 
+        // The sales screen's Reports action opens the reports window on CashChange: its pad (the one
+        // [DefaultPads] Report names) offers the shift report on a button of no action.
+        [Fact]
+        public void TheReportsWindowOffersTheShiftReportOnItsPad()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            var pad = new GData.GActionPad();
+            pad.CompanyCode.Value = "1";
+            pad.Code.Value = "CDREP";
+            pad.Label.Value = "Reports";
+            pad.XMLDescription = "<?xml version=\"1.0\" encoding=\"utf-8\"?><MyXaml xmlns:def=\"Definition\" xmlns:ref=\"Reference\" xmlns:torvozo=\"TorvoZo.Windows.Forms\" xmlns=\"System.Windows.Forms\">" +
+                "<torvozo:ActionPadContents def:Name=\"theContents\" Version=\"02.00.00\"><Panels><String>CDREP</String></Panels></torvozo:ActionPadContents>" +
+                "<torvozo:ActionPadPanel def:Name=\"CDREP\" Size=\"586,152\"><torvozo:ActionPadEventDispatcher def:Name=\"ActionPadEventDispatcher\" /><Controls>" +
+                "<torvozo:ActionButton def:Name=\"report1\" Location=\"6,6\" Size=\"138,66\" Text=\"\" TabIndex=\"0\"><UserTagTable>" +
+                "<StringDictionaryEntry Key=\"actionid;none;0;7a1c3b01\" Value=\"\" /></UserTagTable></torvozo:ActionButton></Controls>" +
+                "<torvozo:ActionButton ref:Name=\"report1\" Click=\"{ActionPadEventDispatcher.Button_Clicked}\" /></torvozo:ActionPadPanel></MyXaml>";
+            string preferences = Path.Combine(F.Root, "LocalIni", "S1", "GUISale", "1");
+            Directory.CreateDirectory(preferences);
+            File.WriteAllText(Path.Combine(preferences, "GUISale.ini"), "[DefaultPads]\r\nReport=CDREP\r\n");
+            try
+            {
+                Assert.True(pad.Update(true));
+                using (var manager = new Torvozo.CashDeskApplication.ReportsWindowManager(new Torvozo.CashDeskApplication.Context(login, shift, null, null), ReportTypeEnum.CashChange))
+                {
+                    var button = (TorvoZo.Windows.Forms.ActionButton)manager.ReportsPad.CurrentPanel.Controls["report1"];
+                    Assert.Equal(ReportServiceManager.MyInstance.GetReports(login, shift, ReportTypeEnum.ShiftReport)[0].StringRepresentation, button.Text);
+                    Assert.True(button.Enabled);
+                }
+            }
+            finally
+            {
+                File.Delete(Path.Combine(preferences, "GUISale.ini"));
+                CashDeskFixture.Exec("GData", "DELETE FROM ActionPad WHERE Code='CDREP'");
+            }
+        }
+
         // The history window groups the shift's rows by transaction under their labels: a sale's
         // (its number, time and amount) and money put in (labelled as a sale, with its comment).
         [Fact]
