@@ -32,6 +32,7 @@ Partial Class frmData
     Friend WithEvents mnuProductList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuProductTypeList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuPriceGroupList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPrice As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuGroupList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuInfoListList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuCalendars As System.Windows.Forms.ToolStripMenuItem
@@ -93,6 +94,7 @@ Partial Class frmData
         Me.mnuProductList = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuProductTypeList = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuPriceGroupList = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuPrice = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuGroupList = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuInfoListList = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuCalendars = New System.Windows.Forms.ToolStripMenuItem()
@@ -157,7 +159,7 @@ Partial Class frmData
         Me.mnuCashDeskModelList.Text = "Cash desk &models"
         Me.mnuSiteProfileList.Name = "mnuSiteProfileList"
         Me.mnuSiteProfileList.Text = "&Site profiles"
-        Me.mnuTicketing.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuProductList, Me.mnuTicketList, Me.mnuProductTypeList, Me.mnuPriceGroupList, Me.mnuGroupList, Me.mnuCalendars, Me.mnuInfoListList, Me.mnuCustomerTypeList, Me.mnuUnitList, Me.mnuMoreInfoList, Me.mnuSupportList, Me.mnuSupportTypeList, Me.mnuPaperList, Me.mnuTicketingTax})
+        Me.mnuTicketing.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuProductList, Me.mnuTicketList, Me.mnuProductTypeList, Me.mnuPriceGroupList, Me.mnuPrice, Me.mnuGroupList, Me.mnuCalendars, Me.mnuInfoListList, Me.mnuCustomerTypeList, Me.mnuUnitList, Me.mnuMoreInfoList, Me.mnuSupportList, Me.mnuSupportTypeList, Me.mnuPaperList, Me.mnuTicketingTax})
         Me.mnuTicketing.Name = "mnuTicketing"
         Me.mnuTicketing.Text = "&Ticketing"
         Me.mnuProfileList.Name = "mnuProfileList"
@@ -168,6 +170,8 @@ Partial Class frmData
         Me.mnuProductTypeList.Text = "Product t&ypes"
         Me.mnuPriceGroupList.Name = "mnuPriceGroupList"
         Me.mnuPriceGroupList.Text = "P&rice groups"
+        Me.mnuPrice.Name = "mnuPrice"
+        Me.mnuPrice.Text = "Pr&ices"
         Me.mnuGroupList.Name = "mnuGroupList"
         Me.mnuGroupList.Text = "&Groups"
         Me.mnuInfoListList.Name = "mnuInfoListList"

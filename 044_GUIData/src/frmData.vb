@@ -244,6 +244,10 @@ Friend Class frmData
         GGlobal.ShowFormList(GetType(frmPriceGroupList))
     End Sub
 
+    Private Sub mnuPrice_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPrice.Click
+        GGlobal.ShowFormList(GetType(frmPrice))
+    End Sub
+
     Private Sub mnuGroupList_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuGroupList.Click
         GGlobal.ShowFormList(GetType(frmGroupList))
     End Sub

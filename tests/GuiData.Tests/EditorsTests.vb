@@ -180,4 +180,54 @@ Partial Public Class GuiDataTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The Ticketing menu's Prices opens the price editor: a price typed there for a ticket in the
+    ''' shipped standard price group's period is saved.
+    ''' </summary>
+    <Fact>
+    Public Sub APriceTypedInThePriceEditorOfTheTicketingMenuIsSaved()
+        Assert.True(Exec("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('1', 'TPE', 1, 1, 'Priced pass')"))
+        Try
+            StartMainWindow()
+            ' The editor is modal: it is filled here, not answered by the box watchdog; a box it
+            ' shows is kept and closed, then the editor.
+            watchdog.Stop()
+            Dim Typed As Boolean
+            Dim Catcher As New Timer With {.Interval = 100}
+            AddHandler Catcher.Tick, Sub()
+                                         Dim Editor As frmPrice = Application.OpenForms.OfType(Of frmPrice)().FirstOrDefault()
+                                         If Editor Is Nothing Then Return
+                                         If Typed Then
+                                             For Each frm As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).Reverse().ToList()
+                                                 boxes.Add(frm.Text & ": " & Texts(frm))
+                                                 frm.Close()
+                                             Next
+                                             Return
+                                         End If
+                                         Typed = True
+                                         Editor.GComboPG.SelectItemByCodeAndSuffix("STAND", "1")
+                                         Editor.GComboTicket.SelectItemByCodeAndSuffix("TPE1", "1")
+                                         Editor.GComboPeriod.SelectItemByCodeAndSuffix("STAND", "1")
+                                         Editor.mskPrice.Text = "23.5"
+                                         Editor.cmdOK.PerformClick()
+                                     End Sub
+            Catcher.Start()
+            GGlobal.mdiMainForm.mnuPrice.PerformClick()
+            Catcher.Dispose()
+            watchdog.Start()
+            Assert.True(Typed AndAlso boxes.Count = 0, String.Join(" | ", boxes))
+            Dim MDB As New GBasic.GMDB
+            Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
+            Dim RS As GBasic.GMDBResultSet = Nothing
+            Dim Rows As Integer
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Price FROM Price WHERE CompanyCode='1' AND PriceGroup_Code='STAND' AND Ticket_Code='TPE' AND Ticket_MinUnit=1 AND PeriodType_Code='STAND'", RS, Rows))
+            Assert.Equal(1, Rows)
+            Assert.Equal(23.5, CDbl(RS.rdoColumns("Price").Value))
+            RS.Close()
+        Finally
+            Exec("DELETE FROM Price WHERE CompanyCode='1' AND Ticket_Code='TPE'")
+            Exec("DELETE FROM Ticket WHERE CompanyCode='1' AND Code='TPE'")
+        End Try
+    End Sub
+
 End Class
