@@ -692,3 +692,8 @@ INSERT INTO Message VALUES ('GMGInvoicing', 8, 0, 'English', 'Voucher'), ('GMGIn
   ('GMGInvoicing', 8, 50, 'English', 'excl. tax'), ('GMGInvoicing', 8, 51, 'English', 'Unit price'),
   ('GMGInvoicing', 8, 52, 'English', 'Amount'), ('GMGInvoicing', 8, 53, 'English', 'Total'),
   ('GMGICReservation', 0, 0, 'English', 'Group'), ('GMGICReservation', 0, 1, 'English', 'group(s)');
+-- The price editor (044 frmPrice, domain 29 of GMGUIData: its ELabel), named after its members.
+INSERT INTO Message VALUES ('GMGUIData', 29, 0, 'English', 'Price'), ('GMGUIData', 29, 1, 'English', 'Price'),
+  ('GMGUIData', 29, 5, 'English', 'Extra price'),
+  ('GMGUIData', 29, 6, 'English', 'Price'), ('GMGUIData', 29, 8, 'English', 'Ticket'),
+  ('GMGUIData', 29, 9, 'English', 'Period'), ('GMGUIData', 29, 10, 'English', 'Price group');
