@@ -21,14 +21,14 @@ Public Class GFSystem
     End Function
 
     ''' <summary>
-    ''' The handle of the program named ClassName, or of the window titled Title; 0 when none
-    ''' runs.
+    ''' The handle of the program named ClassName (of this installation), or of the window titled
+    ''' Title; 0 when none runs.
     ''' </summary>
     Public Function FindWindowByName(ByVal ClassName As String, ByVal Title As String) As Integer
         For Each p As Process In Process.GetProcesses()
             ' A process that ends while it is looked at is not the one sought.
             Try
-                If (Not String.IsNullOrEmpty(ClassName) AndAlso (String.Equals(p.ProcessName, ClassName, StringComparison.OrdinalIgnoreCase) OrElse RunsAssembly(p.Id, ClassName))) _
+                If (Not String.IsNullOrEmpty(ClassName) AndAlso (String.Equals(p.ProcessName, ClassName, StringComparison.OrdinalIgnoreCase) OrElse RunsAssembly(p.Id, ClassName)) AndAlso OfThisInstallation(p.Id)) _
                     OrElse (Not String.IsNullOrEmpty(Title) AndAlso p.MainWindowTitle = Title) Then
                     Return p.Id
                 End If
@@ -46,6 +46,17 @@ Public Class GFSystem
             For Each arg As String In File.ReadAllText(cmdline).Split(ChrW(0))
                 If String.Equals(Path.GetFileName(arg), Name & ".exe", StringComparison.OrdinalIgnoreCase) Then Return True
             Next
+        Catch ex As IOException
+        Catch ex As UnauthorizedAccessException
+        End Try
+        Return False
+    End Function
+
+    ' A machine here holds several installations (install roots): only a program started on this
+    ' one's root (G7PATH) is on this desktop, as Windows finds only the windows of its own desktop.
+    Private Shared Function OfThisInstallation(ByVal Id As Integer) As Boolean
+        Try
+            Return Array.IndexOf(File.ReadAllText("/proc/" & Id & "/environ").Split(ChrW(0)), "G7PATH=" & Environment.GetEnvironmentVariable("G7PATH")) >= 0
         Catch ex As IOException
         Catch ex As UnauthorizedAccessException
         End Try
