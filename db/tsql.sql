@@ -3,6 +3,14 @@ CREATE OR REPLACE FUNCTION g7_textcat(a text, b text) RETURNS text LANGUAGE sql 
 DO $$ BEGIN
   CREATE OPERATOR + (LEFTARG = text, RIGHTARG = text, FUNCTION = g7_textcat);
 EXCEPTION WHEN duplicate_function THEN NULL; END $$;
+-- Access's & joins texts, and a number as its text (030's ticket view builds its ids of codes and usage).
+CREATE OR REPLACE FUNCTION g7_textcat(a text, b integer) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT a || b';
+DO $$ BEGIN
+  CREATE OPERATOR & (LEFTARG = text, RIGHTARG = text, FUNCTION = g7_textcat);
+EXCEPTION WHEN duplicate_function THEN NULL; END $$;
+DO $$ BEGIN
+  CREATE OPERATOR & (LEFTARG = text, RIGHTARG = integer, FUNCTION = g7_textcat);
+EXCEPTION WHEN duplicate_function THEN NULL; END $$;
 -- GBasic: the SQL Server / Access functions that the given SQL calls.
 CREATE OR REPLACE FUNCTION iif(c boolean, a anyelement, b anyelement) RETURNS anyelement LANGUAGE sql IMMUTABLE AS 'SELECT CASE WHEN c THEN a ELSE b END';
 CREATE OR REPLACE FUNCTION iif(c boolean, a text, b text) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT CASE WHEN c THEN a ELSE b END';

@@ -151,6 +151,12 @@ Public Class GMDB
                     Table = New DataTable
                     adapter.Fill(Table)
                 End Using
+                ' A column is named as the query writes it, as SQL Server names it (PostgreSQL folds
+                ' the unquoted names to lower case).
+                For Each c As DataColumn In Table.Columns
+                    Dim written As Match = Regex.Match(MaskStrings(Query), "\b" & Regex.Escape(c.ColumnName) & "\b", RegexOptions.IgnoreCase)
+                    If written.Success Then c.ColumnName = written.Value
+                Next
             End Using
             Return True
         Catch ex As OdbcException
@@ -269,8 +275,8 @@ Public Class GMDB
     ''' <summary>
     ''' The rewrites that PostgreSQL can't be taught: [name] becomes "name" (in lower case, as
     ''' PostgreSQL folds the unquoted names of the schema), SELECT TOP n becomes LIMIT n at the
-    ''' end of that SELECT, a Bit column of CREATE TABLE becomes smallint, and x &lt;&gt; NULL
-    ''' becomes x IS NOT NULL. Text in quotes is left alone.
+    ''' end of that SELECT, a Bit column of CREATE TABLE becomes smallint, CREATE VIEW becomes
+    ''' CREATE OR REPLACE VIEW, and x &lt;&gt; NULL becomes x IS NOT NULL. Text in quotes is left alone.
     ''' </summary>
     Public Shared Function ConvertSQL(ByVal Query As String) As String
         Dim sb As New StringBuilder(Query.Length)
@@ -339,6 +345,9 @@ Public Class GMDB
                 sql = sql.Substring(0, bits(k).Index) & "smallint" & sql.Substring(bits(k).Index + bits(k).Length)
             Next
         End If
+        ' CREATE VIEW replaces a view of that name (the DROP TABLE that SQL Server code sends first drops no view).
+        Dim createView As Match = CreateViewPattern.Match(sql)
+        If createView.Success Then sql = sql.Substring(0, createView.Index) & "CREATE OR REPLACE VIEW" & sql.Substring(createView.Index + createView.Length)
         ' x <> NULL: true where x has a value, as SQL Server reads it without ANSI nulls.
         Dim notNull As Match = NotNullPattern.Match(MaskStrings(sql))
         While notNull.Success
@@ -353,6 +362,8 @@ Public Class GMDB
     Private Shared ReadOnly DeleteAllPattern As New Regex("\bDELETE\s+\*\s+FROM\b", RegexOptions.IgnoreCase)
 
     Private Shared ReadOnly CreateTablePattern As New Regex("^\s*CREATE\s+TABLE\b", RegexOptions.IgnoreCase)
+
+    Private Shared ReadOnly CreateViewPattern As New Regex("^\s*CREATE\s+VIEW\b", RegexOptions.IgnoreCase)
 
     Private Shared ReadOnly BitTypePattern As New Regex("\bBit\b", RegexOptions.IgnoreCase)
 

@@ -89,6 +89,12 @@ Public NotInheritable Class GGCashDeskService
         If Not GGlobal.MyGData.Init() OrElse Not GGlobal.MyGSale.Init() Then
             Return New Torvozo.Services.ValidationView(False, GetExceptionString())
         End If
+        ' 009 serves the configurator's lists that the sales screen opens (products, price
+        ' categories, preferences): its services for the cash desk, as the configurator starts its own.
+        Dim inventory As Torvozo.Services.ValidationView = GInventoryService.GGInventoryService.MyInstance.InitBeforeLogin_ForCashDeskUsing()
+        If inventory IsNot Nothing AndAlso Not inventory.Value Then
+            Return inventory
+        End If
         ' The season's preferences start as the installation's LocalIni\GUISale.ini, copied when
         ' the season folder has none yet (as the configurator copies it).
         If GGlobal.MyGBasic.ActiveSeasonCode <> "" Then

@@ -175,6 +175,10 @@ Public Class GLoginService
     ''' </summary>
     Public Overrides Function SetLogin(login As LoginView) As Torvozo.Services.ValidationView
         Dim validation As LoginValidationView = ValidateLogin(login)
-        Return New Torvozo.Services.ValidationView(validation.Value = LoginValidationValueEnum.Validated, validation.Message)
+        If validation.Value = LoginValidationValueEnum.Validated Then
+            ' 009's services after the login, as the configurator's login finishes them.
+            Return GInventoryService.GGInventoryService.MyInstance.InitAfterLogin_ForCashDeskUsing(login.CompanyId, login.SaleProfileId, login.UserId, login.UserPassword)
+        End If
+        Return New Torvozo.Services.ValidationView(False, validation.Message)
     End Function
 End Class

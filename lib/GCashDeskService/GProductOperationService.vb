@@ -42,6 +42,17 @@ Public Class GProductOperationService
     End Function
 
     ''' <summary>
+    ''' The products the sales screen's catalogue list offers: the tickets of the login's company.
+    ''' </summary>
+    Public Overrides Function GetProducts(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As ProductView()
+        Dim tickets As New List(Of GData.GTicket)()
+        If Not GGlobal.MyGData.FindAllTickets(New GBasic.GBString(login.CompanyId), tickets) Then
+            Return Nothing
+        End If
+        Return tickets.ConvertAll(AddressOf GetProductView).ToArray()
+    End Function
+
+    ''' <summary>
     ''' The product categories are the company's product types, in their sort order.
     ''' </summary>
     Public Overrides Function GetProductCategories(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As ProductCategoryView()

@@ -20,6 +20,11 @@ namespace CashDesk.Tests
             Application.DoEvents();
         }
 
+        static System.Collections.Generic.IEnumerable<Control> Controls(Control parent)
+        {
+            return parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(Controls(c)));
+        }
+
         [Fact]
         public void ASaleOnTheShippedPadsIsPaidInCashWithChangeIntoTheShiftAndPrinted()
         {
@@ -27,6 +32,18 @@ namespace CashDesk.Tests
             var login = new LoginView { CompanyId = "1" };
             LoginServiceManager.MyInstance.SetLoginAttribute(login, new AttributeView { AttributeTypeId = "UserAttributeType", Value = "CD" + (DateTime.Now.Ticks % 100000000) });
             LoginServiceManager.MyInstance.ValidateLogin(login);
+            // What 009 starts once the login has passed the lock key: the catalogue of the company's
+            // tickets and the product services of the cash desk.
+            // The catalogue lists a ticket with its customer type and validity unit, as GuiData makes it.
+            CashDeskFixture.Exec("GData", "INSERT INTO CustomerType (CompanyCode, Code, Label) VALUES ('1', 'CDA', 'Adult')");
+            CashDeskFixture.Exec("GData", "INSERT INTO Unit (CompanyCode, Code, Label) VALUES ('1', 'CDU', 'Day')");
+            CashDeskFixture.Exec("GData", "UPDATE Ticket SET CustomerType_CompanyCode='1', CustomerType_Code='CDA', Unit_CompanyCode='1', Unit_Code='CDU' WHERE Code='CDT'");
+            Assert.True(GData.GDGlobal.GD.ExtractAllTicket(new GBasic.GBString("1"), false));
+            if (!Torvozo.ConfiguratorServices.ProductServiceManager.MyInstance.RegisteredServices.Contains(GInventoryService.GProductServiceForCashDesk.MyInstance))
+            {
+                Torvozo.ConfiguratorServices.ProductServiceManager.MyInstance.RegisteredServices.Add(GInventoryService.GProductServiceForCashDesk.MyInstance);
+                Torvozo.ConfiguratorServices.ProductServiceManager.MyInstance.RegisteredServices.Add(GInventoryService.GProductService.MyInstance);
+            }
             ShiftView shift = ShiftServiceManager.MyInstance.CreateShift(login);
             Assert.True(ShiftServiceManager.MyInstance.OpenShift(login, shift).Value);
             // The fixture's day pass is priced in its price group "Standard" (the cash desk's own
@@ -43,9 +60,22 @@ namespace CashDesk.Tests
                     form.Show();
                     Application.DoEvents();
                     TorvoZo.Windows.Forms.ActionPad pad = manager.CashDeskPad;
-                    // The product as the pad's catalogue list hands it to the sales screen.
-                    typeof(Torvozo.CashDeskApplication.CashDeskWindowManager).GetMethod("DoAction", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
-                        .Invoke(manager, new object[] { new ActionInfoView("select", "select", ActionPadActionEnum.ActionPadSelectProductAction) { ReferenceIds = new[] { "1|CDT|1" } }, false });
+                    // The product chosen in the catalogue list (modal) that the pad's Products opens:
+                    // its row, then OK.
+                    var catalogue = new Timer { Interval = 300 };
+                    catalogue.Tick += (sender, e) =>
+                    {
+                        var window = Application.OpenForms.OfType<Torvozo.PresentationLayer.ObjectPadForm>().SingleOrDefault();
+                        if (window == null) return;
+                        catalogue.Stop();
+                        var list = window.MyObjectPadWindowManager;
+                        var grid = (DevExpress.XtraGrid.Views.Grid.GridView)Controls(window).OfType<DevExpress.XtraGrid.GridControl>().Single().MainView;
+                        grid.FocusedRowHandle = list.ObjectTable.Rows.IndexOf(list.ObjectTable.Select("Name='Day pass'").Single());
+                        ((Button)window.Controls.Find("buttonOK", true)[0]).PerformClick();
+                    };
+                    catalogue.Start();
+                    Click(pad, "Products");
+                    catalogue.Dispose();
                     Assert.Equal("Day pass", manager.CurrentOperationData2ndLine.Text);
                     // Two day passes, then one more, and the selected line (the first) deleted.
                     Click(pad, "2");
@@ -84,6 +114,8 @@ namespace CashDesk.Tests
             {
                 GDevice.GTskPrinting.StopTskPrinting();
                 File.Delete(Path.Combine(preferences, "GUISale.ini"));
+                CashDeskFixture.Exec("GData", "DELETE FROM CustomerType WHERE Code='CDA'");
+                CashDeskFixture.Exec("GData", "DELETE FROM Unit WHERE Code='CDU'");
             }
         }
     }
