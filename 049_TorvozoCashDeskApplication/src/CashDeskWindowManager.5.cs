@@ -434,10 +434,11 @@ namespace Torvozo.CashDeskApplication
                         CurrencyServiceManager.MyInstance.GetCurrency(
                             _currentContext.Login, _currentContext.ProductOperation.CurrencyId);
 
-                    // find in database the current transaction
+                    // find in database the transaction that ended (the next one is current once
+                    // its tickets are issued)
                     TransactionView transaction =
                         TransactionServiceManager.MyInstance.GetTransaction(
-                            _currentContext.Login, _currentContext.Transaction.Id);
+                            _currentContext.Login, _lastTransaction.Id);
 
                     if (transaction != null)
                     {

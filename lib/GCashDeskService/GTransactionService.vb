@@ -99,6 +99,10 @@ Public Class GTransactionService
         If transactionId IsNot Nothing AndAlso _transactions.TryGetValue(transactionId, open) Then
             Return open.View
         End If
+        ' The one last written stays readable (the end of the sale shows its amount).
+        If _written IsNot Nothing AndAlso _written.View.Id = transactionId Then
+            Return _written.View
+        End If
         Return Nothing
     End Function
 

@@ -276,8 +276,8 @@ namespace CashDesk.Tests
             Assert.Equal(3, Convert.ToInt32(CashDeskFixture.Scalar("GSale", "SELECT COUNT(*)" + where, shift.Id, code, 3)));
             Assert.Equal(40.0, Convert.ToDouble(CashDeskFixture.Scalar("GSale", "SELECT SUM(Amount)" + where + " AND PaymentTypeCode='CDCA'", shift.Id, code, 3)));
             Assert.Equal(60.0, Convert.ToDouble(CashDeskFixture.Scalar("GSale", "SELECT Amount" + where, shift.Id, code, 2)));
-            // The transaction is gone from the open ones.
-            Assert.Null(TransactionServiceManager.MyInstance.GetTransaction(login, transaction.Id));
+            // The written transaction stays readable with its amount (the end of the sale shows it).
+            Assert.Equal(60m, TransactionServiceManager.MyInstance.GetTransaction(login, transaction.Id).Amount);
         }
 
         [Fact]

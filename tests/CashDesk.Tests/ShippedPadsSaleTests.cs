@@ -68,9 +68,11 @@ namespace CashDesk.Tests
                         var window = Application.OpenForms.OfType<Torvozo.PresentationLayer.ObjectPadForm>().SingleOrDefault();
                         if (window == null) return;
                         catalogue.Stop();
-                        var list = window.MyObjectPadWindowManager;
                         var grid = (DevExpress.XtraGrid.Views.Grid.GridView)Controls(window).OfType<DevExpress.XtraGrid.GridControl>().Single().MainView;
-                        grid.FocusedRowHandle = list.ObjectTable.Rows.IndexOf(list.ObjectTable.Select("Name='Day pass'").Single());
+                        int dayPass = Enumerable.Range(0, grid.RowCount).Single(row => (string)grid.GetRowCellValue(row, "Name") == "Day pass");
+                        grid.ClearSelection();
+                        grid.FocusedRowHandle = dayPass;
+                        grid.SelectRow(dayPass);
                         ((Button)window.Controls.Find("buttonOK", true)[0]).PerformClick();
                     };
                     catalogue.Start();
@@ -108,6 +110,8 @@ namespace CashDesk.Tests
                     Assert.Equal(30.0, Convert.ToDouble(CashDeskFixture.Scalar("GSale", "SELECT SUM(Amount)" + where + " AND PaymentTypeCode='ESP' AND CurrencyCode='978'", shift.Id, 3)));
                     Assert.Equal(-20.0, Convert.ToDouble(CashDeskFixture.Scalar("GSale", "SELECT MIN(Amount)" + where, shift.Id, 3)));
                     Assert.NotEmpty(Directory.GetFiles(Path.Combine(F.Root, "PRINT", "TICKETS")));
+                    // The end of the sale shows the sale's amount, once the next sale is current too.
+                    Assert.Contains("30.00", manager.EndTransactionLabel.Text);
                 }
             }
             finally
