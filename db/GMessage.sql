@@ -689,3 +689,8 @@ INSERT INTO Message VALUES ('GMGInvoicing', 8, 0, 'English', 'Voucher'), ('GMGIn
   ('GMGInvoicing', 8, 50, 'English', 'excl. tax'), ('GMGInvoicing', 8, 51, 'English', 'Unit price'),
   ('GMGInvoicing', 8, 52, 'English', 'Amount'), ('GMGInvoicing', 8, 53, 'English', 'Total'),
   ('GMGICReservation', 0, 0, 'English', 'Group'), ('GMGICReservation', 0, 1, 'English', 'group(s)');
+-- The column headings of the cash desk's catalogue list (GMGData 5: GMTicket's ticket view).
+INSERT INTO Message VALUES ('GMGData', 5, 21, 'English', 'Name'), ('GMGData', 5, 22, 'English', 'Code'),
+  ('GMGData', 5, 23, 'English', 'Usage'), ('GMGData', 5, 24, 'English', 'Product category'),
+  ('GMGData', 5, 25, 'English', 'Customer category'), ('GMGData', 5, 26, 'English', 'Validity category'),
+  ('GMGData', 5, 27, 'English', 'Company');
