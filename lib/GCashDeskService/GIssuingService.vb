@@ -74,6 +74,30 @@ Public Class GIssuingService
         Dim printer As GDevice.GPrinter = printers(0)
         Dim state As GSale.GSCashState = GGlobal.MyGSale.SCashState
         Dim requests As New List(Of GDevice.GRequest)()
+        ' The ticket's layout that GUIData links to it (in the line's price group, on the printer's
+        ' support and type, else the nearest link), its fields filled as GData's printing fields read them.
+        Dim data As GData.GGData = GGlobal.MyGData
+        Dim ticket As New GData.GTicket()
+        Dim priceGroup As New GData.GPriceGroup()
+        Dim format As New GData.GPrintingFormat()
+        Dim formatType As GData.GDeclaration.EPFType = GData.GDeclaration.EPFType.EPFTSale
+        Dim support As New GBasic.GBString(If(printer.Papers.Count > 0, printer.Papers(1).PaperCode.Value, ""))
+        Dim laidOut As Boolean = data.FindTicket(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetValidityUnitFromId(productOperation.ProductId), ticket) AndAlso
+            data.FindPriceGroup(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.PriceCategoryId), GBasic.GGBasic.GetCodeFromId(productOperation.PriceCategoryId), priceGroup) AndAlso
+            ticket.FindPrintingFormatInPG(priceGroup, New GBasic.GBString(login.CompanyId), support, printer.PrinterTypeCode, formatType, format)
+        If laidOut Then
+            data.CompanyToEdit.Value = login.CompanyId
+            data.UserToEdit.Value = state.UserCode.Value
+            data.CashDeskToEdit.Value = state.CashDeskCode.Value
+            data.CashDeskModelToEdit.Value = state.CashDeskModelCode.Value
+            data.AccountingDateToEdit.Value = state.AccountingDate.Value
+            data.TicketToEdit = ticket
+            data.PriceGroupToEdit.Value = priceGroup.Code.Value
+            data.PriceToEdit = CDbl(productOperation.UnitPrice)
+            data.QuantitySaleToEdit = CShort(productOperation.Quantity)
+            data.StartValidityDateToEdit.Value = productOperation.ValidityStartDate
+            If Not productOperation.NoValidityEndDate Then data.StopValidityDateToEdit.Value = productOperation.ValidityEndDate
+        End If
         For numOrder As Integer = 1 To productOperation.Quantity
             Dim request As GDevice.GRequest = NewPrintRequest(login.CompanyId, state, printer)
             If printer.Papers.Count > 0 Then
@@ -103,7 +127,8 @@ Public Class GIssuingService
             request.Quantity = 1
             request.BatchNumOrder = numOrder
             request.BatchQuantity = productOperation.Quantity
-            If Not request.AddNew() Then
+            If laidOut Then request.PrintingFormatCode.Value = format.Code.Value
+            If Not If(laidOut, format.PrepareToEdit(request), request.AddNew()) Then
                 issuing.WarningMessage = GetExceptionString()
                 Exit For
             End If
