@@ -694,3 +694,6 @@ INSERT INTO Message VALUES ('GMGData', 5, 21, 'English', 'Name'), ('GMGData', 5,
   ('GMGData', 5, 23, 'English', 'Usage'), ('GMGData', 5, 24, 'English', 'Product category'),
   ('GMGData', 5, 25, 'English', 'Customer category'), ('GMGData', 5, 26, 'English', 'Validity category'),
   ('GMGData', 5, 27, 'English', 'Company');
+-- The cash desk's issuing warnings (GMGCashDeskService 11: GIssuingService's LocalizationEnum).
+INSERT INTO Message VALUES ('GMGCashDeskService', 11, 0, 'English', 'No printer is installed.'),
+  ('GMGCashDeskService', 11, 1, 'English', 'No receipt printing format is linked to the printer''s type (GuiData''s receipt window).');
