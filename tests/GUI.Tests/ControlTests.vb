@@ -53,10 +53,10 @@ Public Class ControlTests
         Dim num As New GXNumeric.GNumeric
         num.ViewFormat = "##,##0.0#"
         num.Text = Str(1234.5)
-        Assert.Equal(1234.5.ToString("##,##0.0#"), num.Text)
+        Assert.Equal(1234.5.ToString("##,##0.0#"), CType(num, Windows.Forms.Control).Text)
         Assert.Equal(1234.5, CDbl(num.Text))
         num.Text = "-3"
-        Assert.Equal("3.0", num.Text.Replace(Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator, "."))
+        Assert.Equal("3.0", CType(num, Windows.Forms.Control).Text.Replace(Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator, "."))
         num.Negative = True
         num.Text = "-3"
         Assert.Equal(-3.0, CDbl(num.Text))
