@@ -394,8 +394,8 @@ Partial Friend Class GMTicket
             clauseTwo.Append(" OR (" & clauseOne.ToString())
             clauseTwo.Append(" '" & GBasic.GGBasic.FormatId(
                                        New GBasic.GBString("' & RTRIM(" & tableName & ".CompanyCode) & '"),
-                                       New GBasic.GBString("' & RTRIM(" & tableName & ".Code)"),
-                                       New GBasic.GBString("' & tableName.Ticket_Usage")) &
+                                       New GBasic.GBString("' & RTRIM(" & tableName & ".Code) & '"),
+                                       New GBasic.GBString("' & " & tableName & ".Ticket_Usage")) &
                     " <= " & objectId1.TranslateLikeCriteria(False) & ")")
 
             If whereClause.Length > 0 Then

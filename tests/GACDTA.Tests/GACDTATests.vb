@@ -57,10 +57,10 @@ Public Class GACDTATests
         Data.Dispose()
     End Sub
 
-    ''' <summary>Every row of company 9 in GData, GSale and GACDTA, and the catalogue's ticket attributes.</summary>
+    ''' <summary>Every row of company 9 in GData's tables (not its views), GSale and GACDTA, and the catalogue's ticket attributes.</summary>
     Private Sub CleanUp()
         Dim rs As GMDBResultSet = Nothing
-        Assert.True(Data.ExecuteQueryWithResult("SELECT table_name, column_name FROM information_schema.columns WHERE table_schema='public' AND (column_name LIKE '%companycode' OR column_name='company_code')", rs, 0))
+        Assert.True(Data.ExecuteQueryWithResult("SELECT table_name, column_name FROM information_schema.columns WHERE table_schema='public' AND (column_name LIKE '%companycode' OR column_name='company_code') AND table_name IN (SELECT table_name FROM information_schema.tables WHERE table_type='BASE TABLE')", rs, 0))
         Dim deletes As New List(Of String)
         Do While Not rs.EOF
             deletes.Add("DELETE FROM " & CStr(rs.rdoColumns("table_name").Value) & " WHERE " & CStr(rs.rdoColumns("column_name").Value) & "='9'")
