@@ -266,7 +266,7 @@ Public Class GPrintingFormat
                     item.Label = s.Value.PadRight(5)
                 End If
                 item.Label += " " & CStr(rs.rdoColumns(emetField).Value).PadRight(d)
-                item.Label += " " & CStr(rs.rdoColumns(suppField).Value).PadRight(5)
+                item.Label += " " & (rs.rdoColumns(suppField).Value & "").PadRight(5)
                 item.Label &= " " & rs.rdoColumns(labelField).Value
                 MakeItemList.Add(item)
                 rs.MoveNext()

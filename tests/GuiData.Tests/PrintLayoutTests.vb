@@ -1,0 +1,71 @@
+''' <summary>
+''' A print layout for a ticket printer, through the layout editor and the receipt window.
+''' </summary>
+Partial Public Class GuiDataTests
+
+    ''' <summary>
+    ''' A layout of no printer type is given the virtual printer (26) and a new text field in its
+    ''' editor: OK saves both and closes the editor.
+    ''' </summary>
+    <Fact>
+    Public Sub TheLayoutEditorSavesItsPrinterTypeAndANewTextField()
+        StartMainWindow()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Assert.True(Exec("INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code, OPOSUsage) VALUES ('1', 'TL1', 'Ticket layout', 50, 30, 0, 0)"))
+        Try
+            Dim Editor As New mdiPrintingFormat
+            Editor.PrintingFormatCodes.Add(New GBasic.GCodeAndCompany("TL1", "1"), "0")
+            Editor.Show()
+            Application.DoEvents()
+            Editor.GComboPrinter.BoundText = "26"
+            Editor.SSTab1.SelectedTab = Editor._SSTab1_TabPage2
+            Application.DoEvents()
+            Editor.cmdNewText.PerformClick()
+            Application.DoEvents()
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.True(Editor.IsDisposed)
+            Dim Format As New GData.GPrintingFormat
+            Assert.True(GD.FindPrintingFormat(New GBasic.GBString("1"), New GBasic.GBString("TL1"), Format))
+            Assert.Equal(26, CInt(Format.PrinterType_Code))
+            Assert.True(Format.FindFirstTextField(New GData.GTextField))
+        Finally
+            Exec("DELETE FROM TextField WHERE CompanyCode='1' AND PrintingFormat_Code='TL1'")
+            Exec("DELETE FROM PrintingFormat WHERE CompanyCode='1' AND Code='TL1'")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The receipt window lists a virtual-printer layout that has no support: added to the grid and
+    ''' saved, it is a receipt printing format of the company.
+    ''' </summary>
+    <Fact>
+    Public Sub TheReceiptWindowLinksALayoutThatHasNoSupport()
+        StartMainWindow()
+        Assert.True(Exec("INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code, OPOSUsage) VALUES ('1', 'RL1', 'Receipt layout', 80, 100, 26, 0)"))
+        Try
+            Dim Window As New mdiReceipt
+            Window.Receipt = True
+            Window.Show()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Window.lstRPrint.SelectedItem = Window.lstRPrint.Items.Cast(Of GBasic.GItem)().Single(Function(i) i.Code = "RL1")
+            Window.cmdRAdd.PerformClick()
+            Window.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim MDB As New GBasic.GMDB
+            Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
+            Dim RS As GBasic.GMDBResultSet = Nothing
+            Dim Rows As Integer
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT PrintingFormat_Code FROM Receipt WHERE Company_Code='1' AND PrintingFormat_CompanyCode='1' AND PrintingFormat_Code='RL1'", RS, Rows))
+            Assert.Equal(1, Rows)
+            RS.Close()
+        Finally
+            Exec("DELETE FROM Receipt WHERE Company_Code='1' AND PrintingFormat_Code='RL1'")
+            Exec("DELETE FROM PrintingFormat WHERE CompanyCode='1' AND Code='RL1'")
+        End Try
+    End Sub
+
+End Class
