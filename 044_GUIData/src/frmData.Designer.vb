@@ -47,6 +47,7 @@ Partial Class frmData
     Friend WithEvents mnuCalendarEventAllocation As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuPrintingFormatList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuPictureLoadedList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReceipt As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuCustomerTypeList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuUnitList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuMoreInfoList As System.Windows.Forms.ToolStripMenuItem
@@ -109,6 +110,7 @@ Partial Class frmData
         Me.mnuCalendarEventAllocation = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuPrintingFormatList = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuPictureLoadedList = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuReceipt = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuCustomerTypeList = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuUnitList = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuMoreInfoList = New System.Windows.Forms.ToolStripMenuItem()
@@ -200,6 +202,8 @@ Partial Class frmData
         Me.mnuPrintingFormatList.Text = "&Print layouts"
         Me.mnuPictureLoadedList.Name = "mnuPictureLoadedList"
         Me.mnuPictureLoadedList.Text = "Printer p&ictures"
+        Me.mnuReceipt.Name = "mnuReceipt"
+        Me.mnuReceipt.Text = "&Receipt layouts"
         Me.mnuCalendars.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuCalendarDayCode, Me.mnuCalendarActivity, Me.mnuCalendarPrice, Me.mnuCalendarSale, Me.mnuCalendarWeather, Me.mnuCalendarShow, Me.mnuCalendarDefault, Me.mnuCalendarList, Me.mnuCalendarEventAllocation})
         Me.mnuTicketList.Name = "mnuTicketList"
         Me.mnuTicketList.Text = "&Tickets"
@@ -239,7 +243,7 @@ Partial Class frmData
         Me.mnuPaylaterLinearContractList.Text = "Pay later &linear contracts"
         Me.mnuPaylaterNoLinearContractList.Name = "mnuPaylaterNoLinearContractList"
         Me.mnuPaylaterNoLinearContractList.Text = "Pay later &non linear contracts"
-        Me.mnuDisplay.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuAdvertList, Me.mnuBackgroundList, Me.mnuPrintingFormatList, Me.mnuPictureLoadedList})
+        Me.mnuDisplay.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuAdvertList, Me.mnuBackgroundList, Me.mnuPrintingFormatList, Me.mnuPictureLoadedList, Me.mnuReceipt})
         Me.mnuDisplay.Name = "mnuDisplay"
         Me.mnuDisplay.Text = "&Display"
         Me.mnuAdvertList.Name = "mnuAdvertList"

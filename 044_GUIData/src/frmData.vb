@@ -260,6 +260,15 @@ Friend Class frmData
         GGlobal.ShowFormList(GetType(frmPrintingFormatList))
     End Sub
 
+    ''' <summary>
+    ''' The receipt window: the receipt printing formats of the company, one a printer type.
+    ''' </summary>
+    Private Sub mnuReceipt_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuReceipt.Click
+        Dim Window As New mdiReceipt
+        Window.Receipt = True
+        Window.Show()
+    End Sub
+
     Private Sub mnuPictureLoadedList_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPictureLoadedList.Click
         GGlobal.ShowFormList(GetType(frmPictureLoadedList))
     End Sub

@@ -37,7 +37,7 @@ Partial Public Class GuiDataTests
     End Sub
 
     ''' <summary>
-    ''' The receipt window lists a virtual-printer layout that has no support: added to the grid and
+    ''' The receipt window (Display menu) lists a virtual-printer layout that has no support: added to the grid and
     ''' saved, it is a receipt printing format of the company.
     ''' </summary>
     <Fact>
@@ -45,10 +45,9 @@ Partial Public Class GuiDataTests
         StartMainWindow()
         Assert.True(Exec("INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code, OPOSUsage) VALUES ('1', 'RL1', 'Receipt layout', 80, 100, 26, 0)"))
         Try
-            Dim Window As New mdiReceipt
-            Window.Receipt = True
-            Window.Show()
+            GGlobal.mdiMainForm.mnuReceipt.PerformClick()
             Application.DoEvents()
+            Dim Window As mdiReceipt = GGlobal.mdiMainForm.MDIs.OfType(Of mdiReceipt)().Single()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
             Window.lstRPrint.SelectedItem = Window.lstRPrint.Items.Cast(Of GBasic.GItem)().Single(Function(i) i.Code = "RL1")
             Window.cmdRAdd.PerformClick()
