@@ -1046,38 +1046,7 @@ namespace CashDesk.Tests
         // test clicks once it has set its windows' answers.
         void OnMainPad(string action, Action<LoginView, Torvozo.CashDeskApplication.CashDeskWindowManager> use)
         {
-            LoginView login;
-            Login("CDCRM", out login);
-            ShiftView shift = ShiftServiceManager.MyInstance.GetCurrentShift(login) ?? ShiftServiceManager.MyInstance.CreateShift(login);
-            var pad = new GData.GActionPad();
-            pad.CompanyCode.Value = "1";
-            pad.Code.Value = "CDPAD";
-            pad.Label.Value = "Customers";
-            pad.XMLDescription = "<?xml version=\"1.0\" encoding=\"utf-8\"?><MyXaml xmlns:def=\"Definition\" xmlns:ref=\"Reference\" xmlns:torvozo=\"TorvoZo.Windows.Forms\" xmlns=\"System.Windows.Forms\">" +
-                "<torvozo:ActionPadContents def:Name=\"theContents\" Version=\"02.00.00\"><Panels><String>CDPAD</String></Panels></torvozo:ActionPadContents>" +
-                "<torvozo:ActionPadPanel def:Name=\"CDPAD\" Size=\"600,400\"><torvozo:ActionPadEventDispatcher def:Name=\"ActionPadEventDispatcher\" /><Controls>" +
-                "<torvozo:ActionButton def:Name=\"actionButton1\" Location=\"6,6\" Size=\"112,72\" Text=\"" + action + "\" TabIndex=\"0\"><UserTagTable>" +
-                "<StringDictionaryEntry Key=\"actionid;" + action + ";0;5f0c2a6e\" Value=\"\" /></UserTagTable></torvozo:ActionButton></Controls>" +
-                "<torvozo:ActionButton ref:Name=\"actionButton1\" Click=\"{ActionPadEventDispatcher.Button_Clicked}\" /></torvozo:ActionPadPanel></MyXaml>";
-            string preferences = Path.Combine(F.Root, "LocalIni", "S1", "GUISale", "1");
-            Directory.CreateDirectory(preferences);
-            File.WriteAllText(Path.Combine(preferences, "GUISale.ini"), "[DefaultPads]\r\nCashDesk=CDPAD\r\n");
-            try
-            {
-                Assert.True(pad.Update(true));
-                using (var manager = new Torvozo.CashDeskApplication.CashDeskWindowManager(login, shift))
-                using (var form = new System.Windows.Forms.Form())
-                {
-                    form.Controls.Add(manager.CashDeskPad);
-                    form.Show();
-                    use(login, manager);
-                }
-            }
-            finally
-            {
-                File.Delete(Path.Combine(preferences, "GUISale.ini"));
-                CashDeskFixture.Exec("GData", "DELETE FROM ActionPad WHERE Code='CDPAD'");
-            }
+            OnPad("CDCRM", action, (login, shift, manager) => use(login, manager));
         }
 
         static void Click(Torvozo.CashDeskApplication.CashDeskWindowManager manager)

@@ -13,7 +13,8 @@ namespace CashDesk.Tests
     // The shift's closing from the sales screen and its history (the fixture and helpers of CashDeskTests).
     public partial class CashDeskTests
     {
-        // The sales screen of a cashier on a main pad of one button of that action, as OnMainPad.
+        // The sales screen of a cashier on a main pad of one button of that action (its text the
+        // action's), which the test clicks once it has set its windows' answers.
         void OnPad(string cashier, string action, Action<LoginView, ShiftView, Torvozo.CashDeskApplication.CashDeskWindowManager> use)
         {
             LoginView login;
