@@ -63,8 +63,10 @@ namespace PoleDisplay
                 // A connection that breaks (or a program that ends while its display is open) ends here.
                 while ((n = ReadOrEnd(stream, buffer)) > 0)
                 {
-                    using (FileStream file = new FileStream(output, FileMode.Append, FileAccess.Write))
-                        file.Write(buffer, 0, n);
+                    // Connections that overlap (a driver's query, then its display) write one at a time.
+                    lock (typeof(Program))
+                        using (FileStream file = new FileStream(output, FileMode.Append, FileAccess.Write))
+                            file.Write(buffer, 0, n);
                     for (int i = 0; i < n; i++)
                     {
                         last[0] = last[1]; last[1] = last[2]; last[2] = buffer[i];
