@@ -295,6 +295,8 @@ Public Class GTransactionService
             Return False
         End If
         Dim ok As Boolean = True
+        ' The lines sold to a customer (the line's B2CCustomerId, the client of the operation).
+        Dim sold As New List(Of GSale.GSOperation)()
         For Each productOperation As ProductOperationView In open.ProductOperations
             Dim ope As GSale.GSOperation = NewOperation(GSale.GDeclaration.EOperation.EOpeSale, transactionCode, mainCurrency)
             ope.TicketCompanyCode.Value = GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId).Value
@@ -313,6 +315,9 @@ Public Class GTransactionService
                 ope.EndValidityDate.Value = productOperation.ValidityEndDate
             End If
             ope.Deposit.Value = productOperation.Deposit
+            ope.ClientCompanyCode.Value = GBasic.GGBasic.GetCompanyCodeFromId(productOperation.B2CCustomerId).Value
+            ope.ClientCode.Value = GBasic.GGBasic.GetCodeFromId(productOperation.B2CCustomerId).Value
+            If ope.ClientCode.Value <> "" Then sold.Add(ope)
             ope.NumFirstTicket = numLastTicket + 1
             numLastTicket += productOperation.Quantity
             ok = ope.AddNew(False)
@@ -366,9 +371,47 @@ Public Class GTransactionService
         sale.EndTransaction(ok)
         If ok Then
             open.View.TransactionNumber = CStr(transactionCode)
+            For Each ope As GSale.GSOperation In sold
+                AddClientSaleOperation(ope, state.AccountingDate)
+            Next
         End If
         Return ok
     End Function
+
+    ''' <summary>
+    ''' A line written for a customer goes into the customer's sales that DallaBex keeps (its client
+    ''' sale operations, which the customer's sale history lists).
+    ''' </summary>
+    Private Shared Sub AddClientSaleOperation(ope As GSale.GSOperation, accountingDate As GBasic.GBDate)
+        Dim clientSale As New DallaBex.GClientSaleOperation()
+        With clientSale
+            .CompanyCode = ope.CompanyCode
+            .CashState_InternalRef = ope.SCashState_InternalRef
+            .InternalRef = ope.InternalRef
+            .AccountingDate = accountingDate
+            .OperationDate = ope.OperationDate
+            .OperationType = ope.OperationType
+            .TransactionCode = ope.TransactionCode
+            .NumFirstTicket = ope.NumFirstTicket
+            .StartValidityDate = ope.StartValidityDate
+            .EndValidityDate = ope.EndValidityDate
+            .Amount = ope.Amount
+            .RateTax = ope.TaxRate
+            .TicketCompanyCode = ope.TicketCompanyCode
+            .TicketCode = ope.TicketCode
+            .TicketMinUnit = ope.TicketMinUnit
+            .TicketLabel = ope.TicketLabel
+            .TicketQuantity = CShort(ope.Quantity)
+            .MainCurrencyCode = ope.MainCurrencyCode
+            .TicketPrice = ope.TicketPrice
+            .PriceGroupCompanyCode = ope.CompanyCode
+            .PriceGroupCode = ope.PriceGroupCode
+            .ClientCompanyCode = ope.ClientCompanyCode
+            .ClientCode = ope.ClientCode
+            .Deposit = ope.Deposit
+            .AddNew(True)
+        End With
+    End Sub
 
     ''' <summary>
     ''' The invoice of a closed transaction: its lines and payments in the shift (GSale), listed

@@ -1085,6 +1085,55 @@ namespace CashDesk.Tests
             }));
         }
 
+        // A sale for the customer chosen with the customer button: the line sold is the
+        // customer's, in GSale and in the customer's sale history (DallaBex's client sales).
+        [Fact]
+        public void ASaleForTheChosenCustomerIsListedInItsSaleHistory()
+        {
+            InDallaBex(() => OnMainPad("new_b2ccustomer", (login, manager) =>
+            {
+                Torvozo.CRMServices.B2CCustomerView customer = SaveNewCustomer(login, "Buyer", "Bea");
+                manager.SecondaryWindowRequired += (sender, e) =>
+                {
+                    var list = (Torvozo.CRMApplication.B2CCustomerObjectPadWindowManager)e.Manager;
+                    list.SelectedIds = new object[] { customer.Id };
+                    list.DialogResult = System.Windows.Forms.DialogResult.OK;
+                    list.FinishProcess();
+                };
+                Click(manager);
+                var context = (Torvozo.CashDeskApplication.Context)typeof(Torvozo.CashDeskApplication.CashDeskWindowManager)
+                    .GetField("_currentContext", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(manager);
+                // The current line, its day pass chosen, sold and paid in cash.
+                ProductOperationView line = context.ProductOperation;
+                line.ProductId = "1|CDT|1";
+                line.StringRepresentation = "Day pass";
+                line.PriceCategoryId = "1|CDS";
+                line.Quantity = 1;
+                line.ValidityStartDate = DateTime.Today;
+                line.NoValidityEndDate = true;
+                ProductOperationServiceManager.MyInstance.SetProductUnitPrice(login, context.Shift, context.Transaction, line);
+                Assert.True(TransactionServiceManager.MyInstance.AddProductOperation(login, context.Shift, context.Transaction, line).Value);
+                TransactionServiceManager.MyInstance.AddPaymentOperation(login, context.Shift, context.Transaction, Payment("CDCA", 30m));
+
+                Assert.True(TransactionServiceManager.MyInstance.CloseTransaction(login, context.Shift, context.Transaction).Value);
+
+                Assert.Equal(customer.Id, "1|" + CashDeskFixture.Scalar("GSale", "SELECT ClientCode FROM SOperation WHERE SCashState_InternalRef=? AND TicketCode='CDT'", context.Shift.Id));
+                string history = Listing(Torvozo.CRMServices.B2CCustomerServiceManager.MyInstance.GetSaleHistoryReport(login.GetServicesLogin(),
+                    Torvozo.CRMServices.B2CCustomerServiceManager.MyInstance.GetShortView(login.GetServicesLogin(), customer.Id)));
+                Assert.Contains("Day pass", history);
+                Assert.Contains("30.00", history);
+            }));
+        }
+
+        static string Listing(CrystalDecisions.CrystalReports.Engine.ReportDocument report)
+        {
+            string file = Path.GetTempFileName();
+            report.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.Text, file);
+            string text = File.ReadAllText(file);
+            File.Delete(file);
+            return text;
+        }
+
         static System.Collections.Generic.List<System.Windows.Forms.TextBoxBase> TextBoxes(System.Windows.Forms.Control control)
         {
             var boxes = new System.Collections.Generic.List<System.Windows.Forms.TextBoxBase>();
