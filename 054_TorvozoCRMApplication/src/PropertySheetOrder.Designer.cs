@@ -22,6 +22,9 @@ namespace Torvozo.CRMApplication
         /// <param name="disposing">true if managed resources should be disposed; otherwise, false.</param>
         protected override void Dispose(bool disposing)
         {
+            // The controls first: under Mono a tool strip lays itself out again while its items
+            // go, and reads their images, which are disposed below.
+            base.Dispose(disposing);
             if (disposing)
             {
                 TorvoZo.Windows.Forms.TouchScreenExtension.Remove(this.dateTimePickerDeliveryDate);
@@ -187,7 +190,6 @@ namespace Torvozo.CRMApplication
                     components.Dispose();
                 }
             }
-            base.Dispose(disposing);
         }
     }
 }
