@@ -3,7 +3,7 @@ Option Strict On
 
 ''' <summary>
 ''' The reports of the cash desk: the shift report, the takings of the shift in GSale by payment
-''' type (its payments and credit notes), with the shift's turnover; it is also the report of the
+''' type (its payments and credit notes), with the shift's turnover (its sales); it is also the report of the
 ''' cash at the shift's change and of its cash figures (the sales screen's Reports action).
 ''' </summary>
 Public Class GReportService
@@ -54,8 +54,10 @@ Public Class GReportService
             Return Nothing
         End If
         Dim rs As GBasic.GMDBResultSet = Nothing
-        If Not GGlobal.MyGSale.ExecuteQueryWithResult("SELECT PaymentTypeCode, COUNT(*) AS Payments, SUM(Amount+Difference) AS Amount FROM SOperation WHERE SCashState_InternalRef=? AND OperationType IN (?,?) GROUP BY PaymentTypeCode ORDER BY PaymentTypeCode", rs, 0,
-                shift.Id, CInt(GSale.GDeclaration.EOperation.EOpePayment), CInt(GSale.GDeclaration.EOperation.EOAvoir)) Then
+        ' Sales: the payments of the shift's transactions; money put in or taken out is none.
+        If Not GGlobal.MyGSale.ExecuteQueryWithResult("SELECT PaymentTypeCode, COUNT(*) AS Payments, SUM(Amount+Difference) AS Amount, SUM(CASE WHEN TransactionCode IN (SELECT TransactionCode FROM SOperation WHERE SCashState_InternalRef=? AND OperationType=?) THEN Amount+Difference ELSE 0 END) AS Sales" &
+                " FROM SOperation WHERE SCashState_InternalRef=? AND OperationType IN (?,?) GROUP BY PaymentTypeCode ORDER BY PaymentTypeCode", rs, 0,
+                shift.Id, CInt(GSale.GDeclaration.EOperation.EOpeTransaction), shift.Id, CInt(GSale.GDeclaration.EOperation.EOpePayment), CInt(GSale.GDeclaration.EOperation.EOAvoir)) Then
             Return Nothing
         End If
         Dim takings As New DataTable("Takings")
@@ -65,7 +67,7 @@ Public Class GReportService
         Dim turnover As Double = 0
         Do While Not rs.EOF
             takings.Rows.Add(rs.rdoColumns("PaymentTypeCode").Value, rs.rdoColumns("Payments").Value, GGlobal.MyGData.MainCurrency.FormatCurr(CDbl(rs.rdoColumns("Amount").Value)))
-            turnover += CDbl(rs.rdoColumns("Amount").Value)
+            turnover += CDbl(rs.rdoColumns("Sales").Value)
             rs.MoveNext()
         Loop
         rs.Close()

@@ -449,6 +449,8 @@ namespace CashDesk.Tests
             ShiftView shift = NewShift(out login);
             TransactionView transaction = Sell(login, shift);
             Assert.True(TransactionServiceManager.MyInstance.CloseTransaction(login, shift, transaction).Value);
+            // Money put in, which is in the cash but no sale.
+            Assert.True(MoneyServiceManager.MyInstance.AddMoneyMovement(login, shift, new MoneyMovementView("1|", DateTime.Now, 100m, MoneyMovementTypeEnum.InPayment)).Value);
 
             ReportView report = Assert.Single(ReportServiceManager.MyInstance.GetReports(login, shift, ReportTypeEnum.ShiftReport));
             CrystalDecisions.CrystalReports.Engine.ReportDocument document = ReportServiceManager.MyInstance.GetReportDocument(login, shift, report, null, null);
@@ -456,9 +458,9 @@ namespace CashDesk.Tests
             document.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.Text, listing);
 
             string[] lines = File.ReadAllLines(listing);
-            Assert.Contains(lines, l => l.StartsWith("CDCA") && l.Contains(" 2 ") && l.Contains("40"));
+            Assert.Contains(lines, l => l.StartsWith("CDCA") && l.Contains(" 3 ") && l.Contains("140"));
             Assert.Contains(lines, l => l.StartsWith("CDCB") && l.Contains(" 1 ") && l.Contains("20"));
-            Assert.Contains(lines, l => l.StartsWith("Turnover: ") && l.Contains("60"));
+            Assert.Contains(lines, l => l.StartsWith("Turnover: 60"));
         }
 
         [Fact]
