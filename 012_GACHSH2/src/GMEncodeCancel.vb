@@ -667,7 +667,7 @@ Public Class GMEncodeCancel
     End Function
 
     Private Shared Function GetTicketData(ByVal Request As GDevice.GRequest, ByVal Ticket As GRTicketCode) As GData.GTicket
-        Return GData.GDataProxy.GetTicket(New GCodeAndCompany(Request.CompanyCode.Value, Request.PriceGroupCode.Value), New GTicketCodeUsage(Request.CompanyCode.Value, Ticket.TicketCode))
+        Return GData.GDataProxy.GetTicket(New GCodeAndCompany(Request.PriceGroupCode.Value, Request.CompanyCode.Value), New GTicketCodeUsage(Request.CompanyCode.Value, Ticket.TicketCode))
     End Function
 
 
