@@ -14,7 +14,10 @@ Public Class GAction
 	''' LocalizationActionEnum.
 	''' </summary>
 	Private Shared Function FindActionMessage(ByVal localizationNumber As LocalizationActionEnum) As String
-		Return GGlobal.MyGMessage.FindMessage(_cLocalizationDomainAction, CInt(localizationNumber))
+		Dim message As String = GGlobal.MyGMessage.FindMessage(_cLocalizationDomainAction, CInt(localizationNumber))
+		' The catalogue answers a missing text with its key ("<catalogue> 12.<number>"): no text.
+		If message.EndsWith(" " & _cLocalizationDomainAction & "." & CInt(localizationNumber)) Then Return String.Empty
+		Return message
 	End Function
 	''' <summary>
 	''' Other labels of this class live in message domain 32, numbered by LocalizationEnum.

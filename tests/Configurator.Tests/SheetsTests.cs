@@ -210,6 +210,19 @@ namespace Configurator.Tests
             }
         }
 
+        // The action list of a button's sheet, as the sheet fills it: an action that has no text of
+        // its own in the catalogue (GMGInventoryService 12 ships none) is labelled by its name.
+        [Fact]
+        public void AnActionWithoutATextIsListedByItsName()
+        {
+            Assert.True(_started.Value, _started.Message);
+            var list = (OneToNRelation)Activator.CreateInstance(typeof(GAction).Assembly.GetType("GInventoryService.OneToNRelationAction"));
+
+            list.FillListView(new[] { new GAction(0, ActionPadActionEnum.SelectB2CCustomer, null) }, null);
+
+            Assert.Equal("0  -  SelectB2CCustomer", list.listViewSelection.Items[0].Text);
+        }
+
         [Fact]
         public void ASavedUserPreferenceIsListed()
         {
