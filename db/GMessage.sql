@@ -705,3 +705,14 @@ INSERT INTO Message VALUES ('GMGData', 5, 21, 'English', 'Name'), ('GMGData', 5,
 -- The cash desk's issuing warnings (GMGCashDeskService 11: GIssuingService's LocalizationEnum).
 INSERT INTO Message VALUES ('GMGCashDeskService', 11, 0, 'English', 'No printer is installed.'),
   ('GMGCashDeskService', 11, 1, 'English', 'No receipt printing format is linked to the printer''s type (GuiData''s receipt window).');
+-- The confirmations of GUI.GMessageBox, which every program shows (GMGUI 0, its ELabel: the question
+-- to delete, the not-implemented notice, the question to quit, the question to close without saving,
+-- and the boxes' titles); GuiDevice's menus Configuration, Supports and Window (GMGUIDevice 1,
+-- frmDevice's ELabel) and its login's labels (GMGUIDevice 2, frmConnect's ELabel).
+INSERT INTO Message VALUES ('GMGUI', 0, 0, 'English', 'Do you want to delete the selected item?'),
+  ('GMGUI', 0, 2, 'English', 'This function is not implemented.'), ('GMGUI', 0, 3, 'English', 'Do you want to quit?'),
+  ('GMGUI', 0, 4, 'English', 'Close without saving the changes?'), ('GMGUI', 0, 5, 'English', 'Confirmation'),
+  ('GMGUI', 0, 6, 'English', 'Information'),
+  ('GMGUIDevice', 1, 1, 'English', 'Configuration'), ('GMGUIDevice', 1, 7, 'English', 'Supports'),
+  ('GMGUIDevice', 1, 8, 'English', 'Window'),
+  ('GMGUIDevice', 2, 1, 'English', 'Password'), ('GMGUIDevice', 2, 2, 'English', 'User'), ('GMGUIDevice', 2, 3, 'English', 'Company');

@@ -135,3 +135,10 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.Cash
   ('Torvozo.CashDeskApplication.mdb', '10', 14, 'Local profile'), ('Torvozo.CashDeskApplication.mdb', '51', 0, 'Sale'),
   ('Torvozo.CashDeskApplication.mdb', '51', 1, 'Adjustment'), ('Torvozo.CashDeskApplication.mdb', '51', 2, 'Consulting'),
   ('Torvozo.CashDeskApplication.mdb', '51', 3, 'Supervisor');
+-- The CRM's types where the cash desk's cashier chooses (054 HelperClass, domain 4): the customer list's
+-- Add menu (a customer, a group of customers, a company) and the titles of the customer, family and order
+-- lists; the quick group wizard's number of members (FastGroupDisplayerAdditionalData, domain 5).
+INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CRMApplication.mdb', '4', 110, 'Customer'),
+  ('Torvozo.CRMApplication.mdb', '4', 90, 'Group'), ('Torvozo.CRMApplication.mdb', '4', 100, 'Company'),
+  ('Torvozo.CRMApplication.mdb', '4', 11, 'Customers'), ('Torvozo.CRMApplication.mdb', '4', 21, 'Families'),
+  ('Torvozo.CRMApplication.mdb', '4', 31, 'Orders'), ('Torvozo.CRMApplication.mdb', '5', 0, 'Number of members');
