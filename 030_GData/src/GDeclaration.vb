@@ -1935,7 +1935,6 @@ Public Module GDeclaration
         EDTPayment
         ''' <summary>Sale profile</summary>
         EDTSaleProfile
-        Conf
     End Enum
 
     ''' <summary>

@@ -14,7 +14,7 @@ Partial Public Class GImporter
         Dim GCC As New GData.GCustomerType
         If Not Cat.Products Is Nothing AndAlso Cat.Products.Length > 0 Then
             Dim DataPres As New GData.GDataPresentation
-            If Not DataPres.Find(GGlobal.GDTAI.Company.Code.Value, GData.GDeclaration.EDataType.Conf) Then
+            If Not DataPres.Find(GGlobal.GDTAI.Company.Code.Value, GData.GDeclaration.EDataType.EDTProduct) Then
                 GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
                 RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
                 Return False

@@ -45,10 +45,9 @@ Public Class GACDTATests
         Assert.True(Data.Init("GData"), "DSN GData: run db/setup")
         CleanUp()
         Exec("INSERT INTO Company (Code, Name, Valid) VALUES ('9', 'Test company', 1)")
-        ' The presentation (sort order) of the categories that the import keeps up to date.
-        For Each t As Integer In New Integer() {0, 1, 2, 3, 8}
-            Exec("INSERT INTO DataPresentation (CompanyCode, DataType, Representation, SortOrder) VALUES ('9', " & t & ", 0, 0)")
-        Next
+        ' The data presentations of the installation's company (company 1, as the program made them:
+        ' GCompany.Init makes them for the first company only), whose sort orders the import keeps.
+        Exec("INSERT INTO DataPresentation (CompanyCode, DataType, Representation, SortOrder) SELECT '9', DataType, Representation, SortOrder FROM DataPresentation WHERE CompanyCode='1'")
         TorvozoDTAServices.Store.SaveCatalog(SmallCatalog())
     End Sub
 
