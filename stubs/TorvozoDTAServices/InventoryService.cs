@@ -63,8 +63,9 @@ namespace TorvozoDTAServices
 
         /// <summary>
         /// The lowest unit price of the price lists that the product's price maps give for the
-        /// consumer and price category (a map without a category holds for all), valid at the
-        /// validity start, for the quantity and for the package or main product it is an item of.
+        /// consumer and price category (a map without a category holds for all; a request without
+        /// one, as the import's, takes every map), valid at the validity start, for the quantity
+        /// and for the package or main product it is an item of.
         /// </summary>
         [WebMethod, SoapDocumentMethod(Ns + "/CalculatePrice", Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Bare)]
         [return: XmlElement(Namespace = Ns)]
@@ -117,7 +118,7 @@ namespace TorvozoDTAServices
 
         private static bool Fits(string mapped, string asked)
         {
-            return string.IsNullOrEmpty(mapped) || mapped == asked;
+            return string.IsNullOrEmpty(mapped) || string.IsNullOrEmpty(asked) || mapped == asked;
         }
 
         private static PriceList FindPriceList(Catalog c, string id)
