@@ -335,7 +335,6 @@ Public Module GDeclaration
         mkThermo = 9
         RF = 10
         SmartCard = 11
-        Ticket = 12
     End Enum
 
     Public Enum EDisplayType

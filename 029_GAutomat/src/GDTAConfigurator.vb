@@ -621,8 +621,8 @@ L0:
                             viewSupports.Add(New GData.GViewSupport(support, ReaderRawDeposV, PrinterSource.OnitContactLess))
                         End With
                     End If
-                Case GDevice.GDeclaration.MediaKindEnum.Ticket, GDevice.GDeclaration.MediaKindEnum.FreeCard
-                    ' Ticket and free-card supports get a source that depends on the printer type.
+                Case GDevice.GDeclaration.MediaKindEnum.Keycard, GDevice.GDeclaration.MediaKindEnum.FreeCard
+                    ' Key-card and free-card supports get a source that depends on the printer type.
                     ' Types not listed here, such as EPTEvolisSBT, get no print support for these
                     ' media.
                     Select Case devConfig.PrinterType
