@@ -196,16 +196,19 @@ namespace C1.Win.C1TrueDBGrid
             set { SetDataBinding(dataSource, value, true); }
         }
 
-        /// <summary>Binds the grid; holdFields keeps the columns, otherwise they are made from the source.</summary>
+        /// <summary>Binds the grid; holdFields keeps the columns, otherwise they are made from the source,
+        /// unless each column is bound to a field that the designer or the code gave it.</summary>
         public void SetDataBinding(object dataSource, string dataMember, bool holdFields)
         {
             this.dataSource = dataSource;
             this.dataMember = dataMember ?? "";
-            if (!holdFields || Columns.Count == 0)
+            bool bound = Columns.Count > 0;
+            foreach (C1DataColumn c in Columns) bound &= c.DataField.Length > 0 && !c.Generated;
+            if (!(holdFields || bound) || Columns.Count == 0)
             {
                 var cols = new List<C1DataColumn>();
                 foreach (PropertyDescriptor p in SourceProperties())
-                    cols.Add(new C1DataColumn { DataField = p.Name, Caption = p.Name, DataType = p.PropertyType });
+                    cols.Add(new C1DataColumn { DataField = p.Name, Caption = p.Name, DataType = p.PropertyType, Generated = true });
                 foreach (C1DataColumn c in cols) c.Caption = c.DataField;
                 Columns.Reset(cols);
             }

@@ -143,8 +143,11 @@ namespace C1.Win.C1TrueDBGrid
         public string DataField
         {
             get { return dataField; }
-            set { dataField = value ?? ""; Grid?.RebuildColumns(); }
+            set { dataField = value ?? ""; Generated = false; Grid?.RebuildColumns(); }
         }
+
+        /// <summary>Made by the grid from the fields of its source (not by the designer or the code).</summary>
+        internal bool Generated;
 
         /// <summary>.NET format of the shown values; "FormatText Event" has the grid raise FormatText.</summary>
         public string NumberFormat
