@@ -120,6 +120,7 @@ Public Class GMDB
 
     ''' <summary>
     ''' Runs a query; Result holds its rows and Nbr their number. Values fill the ? in order.
+    ''' False when it fails, or when there is no query to run (an empty text).
     ''' </summary>
     Public Function ExecuteQueryWithResult(ByVal Query As String, ByRef Result As GMDBResultSet, ByRef Nbr As Integer, ByVal ParamArray Values() As Object) As Boolean
         Try
@@ -130,8 +131,8 @@ Public Class GMDB
             End Using
             Nbr = Result.RowCount
             Return True
-        Catch ex As OdbcException
-            If UnionAsText(ex, Query, Values) Then Return ExecuteQueryWithResult(Query, Result, Nbr, Values)
+        Catch ex As Exception When TypeOf ex Is OdbcException OrElse TypeOf ex Is InvalidOperationException
+            If TypeOf ex Is OdbcException AndAlso UnionAsText(ex, Query, Values) Then Return ExecuteQueryWithResult(Query, Result, Nbr, Values)
             Result = Nothing
             Nbr = 0
             SetError(ex, "ExecuteQueryWithResult", Query)

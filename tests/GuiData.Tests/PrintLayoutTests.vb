@@ -37,6 +37,35 @@ Partial Public Class GuiDataTests
     End Sub
 
     ''' <summary>
+    ''' Tickets (the ticket parameter list) opens an entry in the ticket editor, whose print tab
+    ''' opens on a ticket without variable support: the company's supports are offered to link.
+    ''' </summary>
+    <Fact>
+    Public Sub TheTicketListOpensTheTicketEditorWhosePrintTabOffersTheSupports()
+        Assert.True(Exec("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('1', 'TPS', 1, 1, 'Printed pass')"))
+        Assert.True(Exec("INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable) VALUES ('1', '1', 'STAND', '1', 'TPS', 1, 1)"))
+        Try
+            StartMainWindow()
+            Dim List As New frmParamTicketList
+            List.Show()
+            Application.DoEvents()
+            List.TDBGrid1.SelectedRows.Clear()
+            List.TDBGrid1.Bookmark = Enumerable.Range(0, List.TDBGrid1.RowCount).First(Function(i) Trim(List.TDBGrid1.Columns(2).CellText(i)) = "TPS")
+            List.cmdOpen.PerformClick()
+            Application.DoEvents()
+            Dim Editor As mdiTicket = GGlobal.mdiMainForm.MDIs.OfType(Of mdiTicket)().Single()
+            Editor.SSTab1.SelectedIndex = GDeclaration.EGGUIDmdiTicketTab.GGUIDmdiTicketTabTLPrint
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.Contains("TP", Editor.lstSupportAll.Items.Cast(Of GBasic.GItem)().Select(Function(i) i.Code))
+            Editor.Close()
+        Finally
+            Exec("DELETE FROM ParamTicket WHERE Ticket_CompanyCode='1' AND Ticket_Code='TPS'")
+            Exec("DELETE FROM Ticket WHERE CompanyCode='1' AND Code='TPS'")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The receipt window (Display menu) lists a virtual-printer layout that has no support: added to the grid and
     ''' saved, it is a receipt printing format of the company.
     ''' </summary>
