@@ -248,7 +248,7 @@ namespace C1.Win.C1TrueDBGrid
                             break;
                         case PresentationEnum.ComboBox:
                         case PresentationEnum.SortedComboBox:
-                            var combo = new DataGridViewComboBoxColumn { DisplayStyle = DataGridViewComboBoxDisplayStyle.Nothing, ValueType = typeof(object) };
+                            var combo = new DataGridViewComboBoxColumn { CellTemplate = new ValueItemsComboCell(), DisplayStyle = DataGridViewComboBoxDisplayStyle.Nothing, ValueType = typeof(object) };
                             var items = new List<object>();
                             foreach (ValueItem v in c.ValueItems.Values) items.Add(c.ValueItems.Translate ? v.DisplayValue : v.Value);
                             if (c.ValueItems.Presentation == PresentationEnum.SortedComboBox) items.Sort((a, b) => string.Compare(Convert.ToString(a), Convert.ToString(b), StringComparison.CurrentCulture));
@@ -526,7 +526,7 @@ namespace C1.Win.C1TrueDBGrid
             base.OnCellFormatting(e);
             if (e.RowIndex < 0 || e.ColumnIndex < 0 || e.ColumnIndex >= Columns.Count) return;
             C1DataColumn c = Columns[e.ColumnIndex];
-            if (!(base.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn) && !(base.Columns[e.ColumnIndex] is DataGridViewComboBoxColumn))
+            if (!(base.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn))
             {
                 e.Value = FormatValue(c, e.RowIndex, e.Value);
                 e.FormattingApplied = true;
@@ -609,11 +609,24 @@ namespace C1.Win.C1TrueDBGrid
             Change?.Invoke(this, EventArgs.Empty);
             // Check boxes and combo lists take their value at once, as in the C1 grid.
             if (CurrentCell is DataGridViewCheckBoxCell || CurrentCell is DataGridViewComboBoxCell)
-            {
                 CommitEdit(DataGridViewDataErrorContexts.Commit);
-                if (CurrentCell is DataGridViewComboBoxCell)
-                    ComboSelect?.Invoke(this, new ColEventArgs(CurrentCell.ColumnIndex, Columns[CurrentCell.ColumnIndex]));
-            }
+        }
+
+        protected override void OnEditingControlShowing(DataGridViewEditingControlShowingEventArgs e)
+        {
+            base.OnEditingControlShowing(e);
+            var list = e.Control as ComboBox;
+            if (list == null) return;
+            list.SelectionChangeCommitted -= ListItemPicked;
+            list.SelectionChangeCommitted += ListItemPicked;
+        }
+
+        // An item picked in a combo list is the cell's value at once, and ComboSelect is raised.
+        private void ListItemPicked(object sender, EventArgs e)
+        {
+            if (!(CurrentCell is DataGridViewComboBoxCell)) return;
+            CommitEdit(DataGridViewDataErrorContexts.Commit);
+            ComboSelect?.Invoke(this, new ColEventArgs(CurrentCell.ColumnIndex, Columns[CurrentCell.ColumnIndex]));
         }
 
         protected override void OnCurrentCellChanged(EventArgs e)
@@ -671,6 +684,20 @@ namespace C1.Win.C1TrueDBGrid
         {
             base.OnBindingContextChanged(e);
             if (dataSource != null && Columns.Count == 0) SetDataBinding(dataSource, dataMember, false);
+        }
+    }
+
+    /// <summary>A cell of a combo list: the item picked is stored as its value item's value when the
+    /// list shows translations (the grid shows the value translated).</summary>
+    internal class ValueItemsComboCell : DataGridViewComboBoxCell
+    {
+        public override object ParseFormattedValue(object formattedValue, DataGridViewCellStyle cellStyle, TypeConverter formattedValueTypeConverter, TypeConverter valueTypeConverter)
+        {
+            var c = OwningColumn == null ? null : OwningColumn.Tag as C1DataColumn;
+            if (c != null && c.ValueItems.Translate)
+                foreach (ValueItem v in c.ValueItems.Values)
+                    if (Convert.ToString(v.DisplayValue) == Convert.ToString(formattedValue)) return v.Value;
+            return base.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter);
         }
     }
 }

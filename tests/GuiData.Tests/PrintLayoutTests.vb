@@ -37,6 +37,45 @@ Partial Public Class GuiDataTests
     End Sub
 
     ''' <summary>
+    ''' A text field's information is picked in its list in the layout editor's text grid (the
+    ''' ticket's label): OK saves the field with that information's code.
+    ''' </summary>
+    <Fact>
+    Public Sub TheInformationPickedForATextFieldInTheLayoutEditorIsSavedWithItsCode()
+        StartMainWindow()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Assert.True(Exec("INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code, OPOSUsage) VALUES ('1', 'TL2', 'Ticket layout', 50, 30, 26, 0)"))
+        Try
+            Dim Editor As New mdiPrintingFormat
+            Editor.PrintingFormatCodes.Add(New GBasic.GCodeAndCompany("TL2", "1"), "0")
+            Editor.Show()
+            Editor.SSTab1.SelectedTab = Editor._SSTab1_TabPage2
+            Application.DoEvents()
+            Editor.cmdNewText.PerformClick()
+            Application.DoEvents()
+            ' The information column (3) lists the reference informations by their labels; the
+            ' mouse picks one.
+            Editor.lstText.CurrentCell = Editor.lstText(3, 0)
+            Editor.lstText.BeginEdit(True)
+            Dim List As ComboBox = CType(Editor.lstText.EditingControl, ComboBox)
+            List.SelectedItem = GD.MMessage.FindMessage(GData.GDeclaration.EGDDomain.ECNCRefInfoLabel, GData.GDeclaration.EInfoCode.EICTicketLabel)
+            GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(List, {EventArgs.Empty})
+            Editor.lstText.EndEdit()
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim Format As New GData.GPrintingFormat
+            Assert.True(GD.FindPrintingFormat(New GBasic.GBString("1"), New GBasic.GBString("TL2"), Format))
+            Dim Field As New GData.GTextField
+            Assert.True(Format.FindFirstTextField(Field))
+            Assert.Equal(GData.GDeclaration.EInfoCode.EICTicketLabel, Field.InfoCode)
+        Finally
+            Exec("DELETE FROM TextField WHERE CompanyCode='1' AND PrintingFormat_Code='TL2'")
+            Exec("DELETE FROM PrintingFormat WHERE CompanyCode='1' AND Code='TL2'")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Tickets (the ticket parameter list) opens an entry in the ticket editor, whose print tab
     ''' opens on a ticket without variable support: the company's supports are offered to link.
     ''' </summary>
