@@ -98,7 +98,7 @@ Public MustInherit Class GPortPrinterDriver
     End Sub
 
     ''' <summary>
-    ''' One ticket: the fields' lines, then a form feed.
+    ''' One ticket: the fields' lines, then a form feed, in the Windows code page (1252, which has the euro sign).
     ''' </summary>
     Protected Overridable Function Render(ByVal Request As GDevice.GRequest) As Byte()
         Dim text As New StringBuilder
@@ -109,7 +109,7 @@ Public MustInherit Class GPortPrinterDriver
             found = Request.FindNextField(field)
         Loop
         text.Append(vbFormFeed)
-        Return Encoding.GetEncoding(28591).GetBytes(text.ToString())
+        Return Encoding.GetEncoding(1252).GetBytes(text.ToString())
     End Function
 
     ''' <summary>
