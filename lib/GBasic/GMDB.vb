@@ -136,6 +136,12 @@ Public Class GMDB
             Nbr = 0
             SetError(ex, "ExecuteQueryWithResult", Query)
             Return False
+        Catch ex As InvalidOperationException
+            ' An empty query (a caller's list with no query to run), which the driver refuses too.
+            Result = Nothing
+            Nbr = 0
+            SetError(ex, "ExecuteQueryWithResult", Query)
+            Return False
         End Try
     End Function
 
