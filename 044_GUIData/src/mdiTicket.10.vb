@@ -291,7 +291,8 @@ Partial Friend Class mdiTicket
 
             If iSupp >= 0 Then
 
-                itmSupplier = DefSupplier.Item(iSupp)
+                ' SearchItem gives the place from 0, the list's Item counts from 1.
+                itmSupplier = DefSupplier.Item(iSupp + 1)
 
                 ilbxAll.Items.Remove(itmSupplier)
 
