@@ -419,9 +419,6 @@ Partial Friend Class mdiCashDesk
         LoadMessage()
         LoadList()
 
-        ' New SaleProfile concept
-        Me.SSTab1.TabPages.Remove(Me._SSTab1_TabPage1)
-
         ' With a dongle, sale is always unchecked, whatever was stored.
         If GGlobal.UI.Company.WithDongle.Value Then
             chkSale.CheckState = System.Windows.Forms.CheckState.Unchecked
