@@ -705,3 +705,16 @@ INSERT INTO Message VALUES ('GMGData', 5, 21, 'English', 'Name'), ('GMGData', 5,
 -- The cash desk's issuing warnings (GMGCashDeskService 11: GIssuingService's LocalizationEnum).
 INSERT INTO Message VALUES ('GMGCashDeskService', 11, 0, 'English', 'No printer is installed.'),
   ('GMGCashDeskService', 11, 1, 'English', 'No receipt printing format is linked to the printer''s type (GuiData''s receipt window).');
+-- The kinds of a support type that GuiData's support type window offers (GMGDevice 26: GDevice's
+-- MediaKindEnum) and the permission types of its ticket editor for a company under HS2 control
+-- (GMGUIData 103: GData's ETicketPermissionType, in its order), named after their members.
+INSERT INTO Message VALUES ('GMGDevice', 26, 0, 'English', 'Paper'), ('GMGDevice', 26, 1, 'English', 'Key ticket'),
+  ('GMGDevice', 26, 2, 'English', 'Key card'), ('GMGDevice', 26, 3, 'English', 'Swatch gloves'), ('GMGDevice', 26, 4, 'English', 'Badge'),
+  ('GMGDevice', 26, 5, 'English', 'Barcode'), ('GMGDevice', 26, 6, 'English', 'Contactless'), ('GMGDevice', 26, 7, 'English', 'Free card'),
+  ('GMGDevice', 26, 8, 'English', 'Magnetic'), ('GMGDevice', 26, 9, 'English', 'Thermo'), ('GMGDevice', 26, 10, 'English', 'RF'),
+  ('GMGDevice', 26, 11, 'English', 'Smart card'), ('GMGDevice', 26, 12, 'English', 'Ticket'),
+  ('GMGUIData', 103, 0, 'English', 'None'), ('GMGUIData', 103, 1, 'English', 'Days'), ('GMGUIData', 103, 2, 'English', 'Days not in a row'),
+  ('GMGUIData', 103, 3, 'English', 'Points'), ('GMGUIData', 103, 4, 'English', 'Hours'), ('GMGUIData', 103, 5, 'English', 'Stored value with handling fee');
+-- The credit an HS2 permission shows when its card is read (GMGACHSH2 1: GPermissionHSH2's ELabel).
+INSERT INTO Message VALUES ('GMGACHSH2', 1, 1, 'English', 'Remaining time credit'), ('GMGACHSH2', 1, 2, 'English', 'Remaining days'),
+  ('GMGACHSH2', 1, 3, 'English', 'Remaining points');

@@ -86,4 +86,9 @@ Public Class GMessage
         Me.Code = Code
         Me.Message = Message
     End Sub
+
+    ''' <summary>The text, as a list or combo of messages shows it.</summary>
+    Public Overrides Function ToString() As String
+        Return Message
+    End Function
 End Class
