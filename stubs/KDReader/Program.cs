@@ -2,7 +2,8 @@
 // here. GKDLibCS.BLLKDLib reaches port n at [Reader] BasePort + n of G7PATH/Ini/GKDLibCS.ini; this
 // stand-in listens there (argument: port number, default 0 = COM1) with one card on its antenna,
 // [Card] ChipId and Serial of G7PATH/Ini/KDReader.ini, and keeps the card's layers in memory. Its
-// unit number ([Unit] Id of KDReader.ini) is its listening port unless set.
+// unit number ([Unit] Id of KDReader.ini) is its listening port unless set. A line "<chip id> <serial>" on
+// its console lays another card on it; each card keeps its layers.
 // Telegrams are lines answered by "OK ..." or "ERR code message" (see GKDLibCS.BLLDevice).
 using System;
 using System.Collections.Generic;
@@ -18,7 +19,16 @@ namespace KDReader
     {
         private static string _card;
         private static string _unitId;
-        private static readonly SortedDictionary<int, string> _layers = new SortedDictionary<int, string>();
+        private static readonly Dictionary<string, SortedDictionary<int, string>> _cards = new Dictionary<string, SortedDictionary<int, string>>();
+
+        private static SortedDictionary<int, string> _layers
+        {
+            get
+            {
+                if (!_cards.ContainsKey(_card)) _cards[_card] = new SortedDictionary<int, string>();
+                return _cards[_card];
+            }
+        }
 
         public static int Main(string[] args)
         {
@@ -30,6 +40,17 @@ namespace KDReader
             var listener = new TcpListener(IPAddress.Parse(Get(ini, "Host", "127.0.0.1")), port);
             listener.Start();
             Console.WriteLine("Key-card reader stand-in on port " + port + ", card " + _card);
+            new System.Threading.Thread(() =>
+            {
+                string typed;
+                while ((typed = Console.ReadLine()) != null)
+                {
+                    var c = typed.Trim().Split(' ');
+                    if (c.Length != 2) continue;
+                    lock (_cards) _card = c[0] + " " + c[1];
+                    Console.WriteLine("Card " + _card + " on the reader");
+                }
+            }) { IsBackground = true }.Start();
             while (true)
             {
                 using (var client = listener.AcceptTcpClient())
@@ -41,7 +62,11 @@ namespace KDReader
                     try
                     {
                         while ((line = reader.ReadLine()) != null)
-                            writer.WriteLine(Answer(line.Split(' ')));
+                        {
+                            string answer;
+                            lock (_cards) answer = Answer(line.Split(' '));
+                            writer.WriteLine(answer);
+                        }
                     }
                     catch (IOException) { }
                 }
