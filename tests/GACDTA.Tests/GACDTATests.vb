@@ -1,8 +1,8 @@
 ''' <summary>
 ''' The DTA sales channel against the stand-in of the Torvozo DTA services (stubs/TorvozoDTAServices,
 ''' started here on 127.0.0.1:8090 unless it runs already): the import of a small catalogue of
-''' contractor T9 into a company 9 that the tests write and remove (the import writes its company
-''' back, which puts company codes in integer form), the pricing and closing of a sale of its
+''' contractor T9 into the installation's company 1 as it ships (the tests remove the rows they make
+''' and put back the shipped rows that the import writes), the pricing and closing of a sale of its
 ''' product (036), and the sale of a reservation of it through the DTA driver (the kiosk's part).
 ''' </summary>
 Public Class GACDTATests
@@ -38,51 +38,80 @@ Public Class GACDTATests
     End Class
 
     Private Const CatalogId As String = "T9CAT"
-    Private Const Company As String = "9"
+    ''' <summary>The installation's company, which the README's import imports into.</summary>
+    Private Const Company As String = "1"
+    ''' <summary>The external references that the import gives the catalogue's rows (CatalogId|id) and the company's DTA groups, sale profile and medium.</summary>
+    Private Const Imported As String = "^(T9CAT\||1\|DTA_|1\|Artificial )"
     Private ReadOnly Data As New GMDB
+    ''' <summary>The shipped rows that the import writes (the company takes the contractor's name, the euro its rounding and external reference, the configuration its start day), each as the UPDATE that puts it back and its values.</summary>
+    Private ReadOnly Shipped As New List(Of KeyValuePair(Of String, Object()))
 
     Public Sub New(ByVal Server As DTAServer)
         Assert.True(Data.Init("GData"), "DSN GData: run db/setup")
         CleanUp()
-        Exec("INSERT INTO Company (Code, Name, Valid) VALUES ('9', 'Test company', 1)")
-        ' The data presentations of the installation's company (company 1, as the program made them:
-        ' GCompany.Init makes them for the first company only), whose sort orders the import keeps.
-        Exec("INSERT INTO DataPresentation (CompanyCode, DataType, Representation, SortOrder) SELECT '9', DataType, Representation, SortOrder FROM DataPresentation WHERE CompanyCode='1'")
+        For Each row As String() In {New String() {"Company", "Code=?", Company}, New String() {"Config", "MainCurrency_CompanyCode=?", Company}, New String() {"TCurrency", "CompanyCode=? AND CodeISO=?", Company, "EUR"}}
+            Dim columns As DataTable = Nothing
+            Assert.True(Data.ExecuteQueryWithResultNoNbr("SELECT * FROM " & row(0) & " WHERE 1=0", columns))
+            Dim names As String() = columns.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray()
+            Dim rs As GMDBResultSet = Nothing
+            Dim key As Object() = row.Skip(2).ToArray()
+            Assert.True(Data.ExecuteQueryWithResult("SELECT * FROM " & row(0) & " WHERE " & row(1), rs, 0, key))
+            Assert.Equal(1, rs.RowCount)
+            Shipped.Add(New KeyValuePair(Of String, Object())("UPDATE " & row(0) & " SET " & String.Join(", ", names.Select(Function(n) n & "=?")) & " WHERE " & row(1),
+                                                              names.Select(Function(n, i) rs.rdoColumns(i).Value).Concat(key).ToArray()))
+        Next
         TorvozoDTAServices.Store.SaveCatalog(SmallCatalog())
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         CleanUp()
+        Shipped.ForEach(Sub(r) Exec(r.Key, r.Value))
         Data.Dispose()
     End Sub
 
-    ''' <summary>Every row of company 9 in GData's tables (not its views), GSale and GACDTA, and the catalogue's ticket attributes.</summary>
+    ''' <summary>
+    ''' The rows that the tests made: in GData, the rows on the codes of company 1's rows whose
+    ''' external reference the import gave them (the tickets with their prices, groups, print formats
+    ''' and labels, the labels of the categories and price groups, the tax's periods, the print
+    ''' mask's fields, the sale profile's companies and price groups), then those rows; the cash
+    ''' desk's ticket PLN with its price group, calendar and price, and the photo information that
+    ''' the import adds where the company has none (none ships); in GSale the shifts of users U9
+    ''' and DTA; in GACDTA the catalogue's rows.
+    ''' </summary>
     Private Sub CleanUp()
-        Dim rs As GMDBResultSet = Nothing
-        Assert.True(Data.ExecuteQueryWithResult("SELECT table_name, column_name FROM information_schema.columns WHERE table_schema='public' AND (column_name LIKE '%companycode' OR column_name='company_code') AND table_name IN (SELECT table_name FROM information_schema.tables WHERE table_type='BASE TABLE')", rs, 0))
-        Dim deletes As New List(Of String)
-        Do While Not rs.EOF
-            deletes.Add("DELETE FROM " & CStr(rs.rdoColumns("table_name").Value) & " WHERE " & CStr(rs.rdoColumns("column_name").Value) & "='9'")
-            rs.MoveNext()
-        Loop
-        deletes.ForEach(AddressOf Exec)
-        Exec("DELETE FROM Company WHERE Code='9'")
+        Const Made As String = " WHERE CompanyCode=? AND ExternalRef ~ ?"
+        For Each t As String() In {({"GroupTicket WHERE CompanyCode=? AND Ticket_Code", "Ticket_Code FROM ParamTicket"}), ({"Price WHERE CompanyCode=? AND Ticket_Code", "Ticket_Code FROM ParamTicket"}),
+                                   ({"PriceGroupTicketPrintFormat WHERE CompanyCode=? AND Ticket_Code", "Ticket_Code FROM ParamTicket"}), ({"Ticket WHERE CompanyCode=? AND Code", "Ticket_Code FROM ParamTicket"}),
+                                   ({"LocalizedLabel WHERE Type=0 AND CompanyCode=? AND Code", "Ticket_Code FROM ParamTicket"}), ({"LocalizedLabel WHERE Type=7 AND CompanyCode=? AND Code", "Code FROM Validity"}),
+                                   ({"LocalizedLabel WHERE Type=3 AND CompanyCode=? AND Code", "Code FROM CustomerType"}), ({"LocalizedLabel WHERE Type=5 AND CompanyCode=? AND Code", "Code FROM PriceGroup"}),
+                                   ({"LocalizedLabel WHERE Type=6 AND CompanyCode=? AND Code", "Code FROM ProductType"}), ({"TaxPeriod WHERE CompanyCode=? AND Tax_Code", "Code FROM Tax"}),
+                                   ({"TextField WHERE CompanyCode=? AND PrintingFormat_Code", "Code FROM PrintingFormat"}), ({"CashDeskModelCompany WHERE CashDeskModel_CompanyCode=? AND CashDeskModel_Code", "Code FROM CashDeskModel"}),
+                                   ({"CashDeskModelPriceGroup WHERE CashDeskModel_CompanyCode=? AND CashDeskModel_Code", "Code FROM CashDeskModel"}), ({"CashDeskModelPriceGroup WHERE PriceGroup_CompanyCode=? AND PriceGroup_Code", "Code FROM PriceGroup"})}
+            Exec("DELETE FROM " & t(0) & " IN (SELECT " & t(1) & Made & ")", Company, Company, Imported)
+        Next
+        For Each t As String In {"ParamTicket", "Validity", "CustomerType", "ProductType", "Unit", "Tax", "TGroup", "PriceGroup", "PrintingFormat", "CashDeskModel", "Support"}
+            Exec("DELETE FROM " & t & Made, Company, Imported)
+        Next
+        For Each t As String() In {({"Ticket WHERE CompanyCode=? AND Code=?", "PLN"}), ({"ParamTicket WHERE CompanyCode=? AND Ticket_Code=?", "PLN"}), ({"Price WHERE CompanyCode=? AND Ticket_Code=?", "PLN"}),
+                                   ({"PriceGroup WHERE CompanyCode=? AND Code=?", "CDS"}), ({"Calendar WHERE CompanyCode=? AND Code=?", "CDC"}), ({"PeriodType WHERE CompanyCode=? AND Calendar_Code=?", "CDC"}), ({"MoreInfo WHERE CompanyCode=? AND Code=?", "PHOTO"})}
+            Exec("DELETE FROM " & t(0), Company, t(1))
+        Next
         Using sale As New GMDB
             Assert.True(sale.Init("GSale"), "DSN GSale: run db/setup")
-            Const Shifts As String = " WHERE SCashState_InternalRef IN (SELECT InternalRef FROM SCashState WHERE CompanyCode='9')"
-            For Each t As String In New String() {"SSaleMoreInfo" & Shifts, "SPaymentMoreInfo" & Shifts, "SSaleSupport" & Shifts, "SError" & Shifts, "SOperation" & Shifts, "SCashState WHERE CompanyCode='9'"}
-                Assert.True(sale.ExecuteQuery("DELETE FROM " & t), t)
+            Const Shifts As String = " WHERE SCashState_InternalRef IN (SELECT InternalRef FROM SCashState WHERE CompanyCode=? AND UserCode IN (?, ?))"
+            For Each t As String In New String() {"SSaleMoreInfo" & Shifts, "SPaymentMoreInfo" & Shifts, "SSaleSupport" & Shifts, "SError" & Shifts, "SOperation" & Shifts, "SCashState WHERE CompanyCode=? AND UserCode IN (?, ?)"}
+                Assert.True(sale.ExecuteQuery("DELETE FROM " & t, Company, "U9", "DTA"), t)
             Next
         End Using
         Using acdta As New GMDB
             Assert.True(acdta.Init("GACDTA"), "DSN GACDTA: run db/setup")
-            Assert.True(acdta.ExecuteQuery("DELETE FROM ContractorCatalogue WHERE CompanyCode='9'"))
+            Assert.True(acdta.ExecuteQuery("DELETE FROM ContractorCatalogue WHERE CompanyCode=? AND CatalogId=?", Company, CatalogId))
             Assert.True(acdta.ExecuteQuery("DELETE FROM TicketAttributes WHERE CatalogId=?", CatalogId))
         End Using
     End Sub
 
-    Private Sub Exec(ByVal Sql As String)
-        Assert.True(Data.ExecuteQuery(Sql), Sql)
+    Private Sub Exec(ByVal Sql As String, ByVal ParamArray Values() As Object)
+        Assert.True(Data.ExecuteQuery(Sql, Values), Sql)
     End Sub
 
     Private Shared Function Text(ByVal s As String) As LocalizedText()
@@ -112,7 +141,7 @@ Public Class GACDTATests
         Return New TorvozoDTAServices.StoredCatalog With {.Version = 1, .Contractor = contractor, .Catalog = cat}
     End Function
 
-    ''' <summary>Imports the small catalogue into company 9 as the import job does.</summary>
+    ''' <summary>Imports the small catalogue into company 1 as the import job does.</summary>
     Private Function Import() As GDTAImport.GGDTAImport
         Dim imp As GDTAImport.GGDTAImport = New GDTAImport.GDTGlobal().GDTAImp
         imp.Company.Code.Value = Company
@@ -136,7 +165,7 @@ Public Class GACDTATests
     End Sub
 
     ''' <summary>
-    ''' A sale of the imported day pass on a key card in a shift of company 9: 036 prices it through
+    ''' A sale of the imported day pass on a key card in a shift of company 1: 036 prices it through
     ''' the inventory service and closes the transaction with the card issuer, which creates the
     ''' order with the price attribute on its item and the card issuer on the order.
     ''' </summary>
@@ -188,7 +217,6 @@ Public Class GACDTATests
         End With
         Assert.True(GSL.AddNewUpdateSOperation(op))
         ' The key card the cash desk encoded the ticket on.
-        Exec("INSERT INTO MoreInfo (CompanyCode, Code, Label) VALUES ('9', 'CTNUM', 'Key card')")
         Dim card As New GSale.GSSaleMoreInfo
         card.CompanyCode.Value = Company
         card.Code.Value = "CTNUM"
@@ -212,7 +240,7 @@ Public Class GACDTATests
     End Sub
 
     ''' <summary>
-    ''' The day pass sold at a cash desk of company 9 whose access control is the DTA sales channel,
+    ''' The day pass sold at a cash desk of company 1 whose access control is the DTA sales channel,
     ''' through the managers as the cash desk joins them, with a ticket of the company that no
     ''' catalogue holds: 036 prices the day pass, sold on the key card read at the desk, the cash desk
     ''' the other ticket; paid and closed, both are in the shift and 036 has booked the day pass alone,
@@ -224,16 +252,14 @@ Public Class GACDTATests
         Dim ticket As GData.GTicket = GData.GTicket.FindByExternalRef(New GBString(GGBasic.FormatId(CatalogId, "P1"))).Item(1)
         Dim pg As GData.GPriceGroup = GData.GPriceGroup.FindByExternalRef(New GBString(GGBasic.FormatId(CatalogId, "STD"))).Item(1)
         Dim currency As GData.GCurrency = New GData.GDGlobal().GD.MainCurrency
-        Exec("INSERT INTO MoreInfo (CompanyCode, Code, Label) VALUES ('9', 'CTNUM', 'Key card')")
-        Exec("INSERT INTO PaymentType (CompanyCode, Code, Label, Sale) VALUES ('9', 'CASH', 'Cash', 1)")
         ' A ticket at 10 in price group "Standard".
-        Exec("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('9', 'PLN', 1, 1, 'Parking')")
-        Exec("INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid) VALUES ('9', '9', 'GESKI', '9', 'PLN', 1, 1, 1), ('9', '9', 'CDS', '9', 'PLN', 1, 1, 1)")
-        Exec("INSERT INTO Calendar (CompanyCode, Code, Label, Type, PeriodType_Code) VALUES ('9', 'CDC', 'Season', 0, 'CDP')")
-        Exec("INSERT INTO PeriodType (CompanyCode, Calendar_Code, Calendar_Type, Code, Label) VALUES ('9', 'CDC', 0, 'CDP', 'High')")
-        Exec("INSERT INTO PriceGroup (CompanyCode, Code, Label, type, Sale, Calendar_CompanyCode, Calendar_Code, Calendar_Type) VALUES ('9', 'CDS', 'Standard', 1, 1, '9', 'CDC', 0)")
+        Exec("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('1', 'PLN', 1, 1, 'Parking')")
+        Exec("INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid) VALUES ('1', '1', 'GESKI', '1', 'PLN', 1, 1, 1), ('1', '1', 'CDS', '1', 'PLN', 1, 1, 1)")
+        Exec("INSERT INTO Calendar (CompanyCode, Code, Label, Type, PeriodType_Code) VALUES ('1', 'CDC', 'Season', 0, 'CDP')")
+        Exec("INSERT INTO PeriodType (CompanyCode, Calendar_Code, Calendar_Type, Code, Label) VALUES ('1', 'CDC', 0, 'CDP', 'High')")
+        Exec("INSERT INTO PriceGroup (CompanyCode, Code, Label, type, Sale, Calendar_CompanyCode, Calendar_Code, Calendar_Type) VALUES ('1', 'CDS', 'Standard', 1, 1, '1', 'CDC', 0)")
         Exec("INSERT INTO Price (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PeriodType_CompanyCode, PeriodType_Cal, PeriodType_CalType, PeriodType_Code, TCurrency_CompanyCode, TCurrency_Code, Price) " &
-             "VALUES ('9', '9', 'CDS', '9', 'PLN', 1, '9', 'CDC', 0, 'CDP', '" & currency.CompanyCode.Value & "', '" & currency.Code.Value & "', 10)")
+             "VALUES ('1', '1', 'CDS', '1', 'PLN', 1, '1', 'CDC', 0, 'CDP', '" & currency.CompanyCode.Value & "', '" & currency.Code.Value & "', 10)")
         ' The installation's access control is the DTA sales channel (GSDControl.ini AccessControl=DTA).
         Assert.True(GDTAServices.GGDTAServices.MyInstance.Init(), "GDTAServices.Init")
         GSDControl.GAccessControl.CurrentAccessControl = New GACDTA.GAccessControlDTA()
@@ -250,7 +276,7 @@ Public Class GACDTATests
 
         Dim pass As New Torvozo.CashDeskServices.ProductOperationView With {.ProductId = GGBasic.FormatId(ticket.CompanyCode, ticket.Code, ticket.MinUnit),
             .PriceCategoryId = GGBasic.FormatId(pg.CompanyCode, pg.Code), .DataCarrierId = "12-34567-4"}
-        Dim parking As New Torvozo.CashDeskServices.ProductOperationView With {.ProductId = "9|PLN|1", .PriceCategoryId = "9|CDS"}
+        Dim parking As New Torvozo.CashDeskServices.ProductOperationView With {.ProductId = "1|PLN|1", .PriceCategoryId = "1|CDS"}
         For Each line In {pass, parking}
             line.Quantity = 1
             line.ValidityStartDate = Today
@@ -262,7 +288,7 @@ Public Class GACDTATests
         Next
         Assert.Equal(30D, pass.UnitPrice)
         Assert.Equal(10D, parking.UnitPrice)
-        sales.AddPaymentOperation(login, shift, transaction, New Torvozo.CashDeskServices.PaymentOperationView(Guid.NewGuid().ToString(), "9|CASH", "Cash", 40D, Nothing, False))
+        sales.AddPaymentOperation(login, shift, transaction, New Torvozo.CashDeskServices.PaymentOperationView(Guid.NewGuid().ToString(), "1|ESP", "Cash", 40D, Nothing, False))
         Dim closed = sales.CloseTransaction(login, shift, transaction)
         Assert.True(closed.Value, closed.Message)
 
