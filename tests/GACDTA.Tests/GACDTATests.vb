@@ -66,6 +66,8 @@ Public Class GACDTATests
     Public Sub Dispose() Implements IDisposable.Dispose
         CleanUp()
         Shipped.ForEach(Sub(r) Exec(r.Key, r.Value))
+        ' The catalogue file the test gave the stand-in, which a later import would offer.
+        IO.File.Delete(IO.Path.Combine(IO.Path.Combine(TorvozoDTAServices.Store.Root, "catalogs"), CatalogId & ".xml"))
         Data.Dispose()
     End Sub
 
