@@ -3,7 +3,7 @@ Option Strict On
 
 ''' <summary>
 ''' Ticket issuing: every ticket of a line is one print request of GDevice, queued in the
-''' PRINT\WAIT folder of the cash desk's first printer for the print task; an issuing is done
+''' PRINT\WAIT folder of the printer of its support (else the first printer) for the print task; an issuing is done
 ''' when none of its requests waits any more, and tells how many were printed.
 ''' </summary>
 Public Class GIssuingService
@@ -71,7 +71,6 @@ Public Class GIssuingService
             issuing.WarningMessage = FindMessage(LocalizationEnum.NoPrinter)
             Return issuing
         End If
-        Dim printer As GDevice.GPrinter = printers(0)
         Dim state As GSale.GSCashState = GGlobal.MyGSale.SCashState
         Dim requests As New List(Of GDevice.GRequest)()
         ' The ticket's layout that GUIData links to it (in the line's price group, on the printer's
@@ -81,8 +80,14 @@ Public Class GIssuingService
         Dim priceGroup As New GData.GPriceGroup()
         Dim format As New GData.GPrintingFormat()
         Dim formatType As GData.GDeclaration.EPFType = GData.GDeclaration.EPFType.EPFTSale
-        Dim support As New GBasic.GBString(If(printer.Papers.Count > 0, printer.Papers(1).PaperCode.Value, ""))
-        Dim laidOut As Boolean = data.FindTicket(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetValidityUnitFromId(productOperation.ProductId), ticket) AndAlso
+        Dim found As Boolean = data.FindTicket(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetValidityUnitFromId(productOperation.ProductId), ticket)
+        ' As the kiosk issues a ticket: on the printer and source that GDevice gives the ticket's
+        ' support (a key card's on its coder), else on the first printer.
+        Dim printSupport As GData.GPrintSupport = Nothing
+        If found AndAlso ticket.Support_Code.Value <> "" Then printSupport = GData.GPrintSupport.FindValidPrintSupport(ticket.Support_CompanyCode.Value, ticket.Support_Code.Value, GDevice.GDeclaration.SupportTypeEnum.Print)
+        Dim printer As GDevice.GPrinter = If(printSupport Is Nothing, printers(0), printSupport.Printer)
+        Dim support As New GBasic.GBString(If(printSupport IsNot Nothing, printSupport.Support.Code.Value, If(printer.Papers.Count > 0, printer.Papers(1).PaperCode.Value, "")))
+        Dim laidOut As Boolean = found AndAlso
             data.FindPriceGroup(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.PriceCategoryId), GBasic.GGBasic.GetCodeFromId(productOperation.PriceCategoryId), priceGroup) AndAlso
             ticket.FindPrintingFormatInPG(priceGroup, New GBasic.GBString(login.CompanyId), support, printer.PrinterTypeCode, formatType, format)
         If laidOut Then
@@ -100,7 +105,9 @@ Public Class GIssuingService
         End If
         For numOrder As Integer = 1 To productOperation.Quantity
             Dim request As GDevice.GRequest = NewPrintRequest(login.CompanyId, state, printer)
-            If printer.Papers.Count > 0 Then
+            If printSupport IsNot Nothing Then
+                request.PaperSource = printSupport.PrinterSource.Value
+            ElseIf printer.Papers.Count > 0 Then
                 request.PaperSource = printer.Papers(1).PaperSourceCode
             End If
             request.TicketCode.Value = GBasic.GGBasic.GetCodeFromId(productOperation.ProductId).Value & CStr(GBasic.GGBasic.GetValidityUnitFromId(productOperation.ProductId))

@@ -13,7 +13,8 @@ using LoginValidationValueEnum = Torvozo.CashDeskServices.LoginValidationValueEn
 namespace CashDesk.Tests
 {
     // The install root of the tests: a copy of g7/Ini and g7/LocalIni whose GDevice.ini has one
-    // virtual printer (queue in <root>/PRINT/WAIT, tickets printed into <root>/PRINT/TICKETS), and
+    // virtual printer (queue in <root>/PRINT/WAIT, tickets printed into <root>/PRINT/TICKETS), the
+    // card desk's coder after it, which GuiDevice's supports window gives the key-card support CDQ, and
     // in GData a main currency, a cash and a card payment type of company 1 (codes CD*), removed
     // again at the end.
     public class CashDeskFixture : IDisposable
@@ -38,7 +39,8 @@ namespace CashDesk.Tests
             Copy(Path.Combine(g7, "LocalIni"), Path.Combine(Root, "LocalIni"));
             Copy(Path.Combine(g7, "FiscalDevice"), Path.Combine(Root, "FiscalDevice"));
             string device = "[Ixnorel]\nVersion=7\n[Database]\nGDevice=GDevice\nMessage=Message\\GMGDevice.mdb\n" +
-                "[Device]\nNumberOfCompany=0\nNumberOfPrinter=2\nNumberOfReader=1\n" +
+                "[Device]\nNumberOfCompany=1\nNumberOfPrinter=2\nNumberOfReader=1\n" +
+                "[Company1]\nCompany=1\nCDQ=2," + (int)GDevice.GDeclaration.EPaperSource.EPSOnitContactLess + "\n" +
                 "[Printer1]\nType=" + (int)GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter + "\nName=Ticket printer\nParam=DISC,PRINT\\TICKETS\n" +
                 "PaperSource_" + (int)GDevice.GDeclaration.EPaperSource.EPSPaper + "=1-PAPER\n" +
                 "[Printer2]\nType=" + (int)GDevice.GDeclaration.EPrinterType.EPTKeyDuo + "\nName=Card desk\nParam=COM1,19200\n" +
@@ -621,6 +623,63 @@ namespace CashDesk.Tests
                 printer.PrinterType = type;
                 printer.Param = "";
                 if (host != null) host.Kill();
+                foreach (string t in owned) CashDeskFixture.Exec("GData", "DELETE FROM " + t);
+            }
+        }
+
+        // A day pass on key card (its support CDQ, of key-card kind, which GuiDevice gives the card
+        // desk's coder, printer 2 behind the ticket printer) sold on the card read at the desk of
+        // cash desk 98: the print task codes it on that card, and the card's permission is at the
+        // access control (the HS2 stand-in of GSDControl.ini).
+        [Fact]
+        public void AKeyCardLineIsIssuedToTheCoderWhenATicketPrinterComesFirst()
+        {
+            string[] owned = { "SupportType WHERE Code='CDQ'", "Support WHERE Code='CDQ'", "Ticket WHERE Code='KCD'", "ParamTicket WHERE Ticket_Code='KCD'", "CashDesk WHERE Code='98'" };
+            CashDeskFixture.Exec("GData", "INSERT INTO SupportType (CompanyCode, Code, Label, Kind, EraseLength) VALUES ('1', 'CDQ', 'Key card', ?, 0)", (int)GDevice.GDeclaration.MediaKindEnum.Keycard);
+            CashDeskFixture.Exec("GData", "INSERT INTO Support (CompanyCode, Code, Label, Duplicate, Ticket_MinUnit, SupportType_CompanyCode, SupportType_Code) VALUES ('1', 'CDQ', 'Key card', 0, 0, '1', 'CDQ')");
+            CashDeskFixture.Exec("GData", "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label, ProductType_CompanyCode, ProductType_Code) VALUES ('1', 'KCD', 1, 1, 'Key card day pass', '1', 'CDK')");
+            CashDeskFixture.Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, Support_CompanyCode, Support_Code) VALUES ('1', '1', 'GESKI', '1', 'KCD', 1, 1, 1, '1', 'CDQ')");
+            CashDeskFixture.Exec("GData", "INSERT INTO CashDesk (CompanyCode, Code, Label, LockKey, CashDeskType_Code, Sale, AutomatType) VALUES ('1', '98', 'Card desk', 'CD-98', '4-CDK', 0, 0)");
+            var server = new HS2Server.Server("1");
+            server.Start("127.0.0.1", 0);
+            string sdControl = Path.Combine(F.Root, "Ini", "GSDControl.ini");
+            string shipped = File.ReadAllText(sdControl);
+            File.WriteAllText(sdControl, shipped.Replace("ServerPort=5200", "ServerPort=" + server.Port));
+            // Behind the lock key: the cash desk that the login finds by it.
+            var deskField = typeof(GGCashDeskService).GetField("_cashDesk", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
+            object machineDesk = deskField.GetValue(GGCashDeskService.MyInstance);
+            try
+            {
+                var desk = new GData.GCashDesk();
+                Assert.True(GData.GDGlobal.GD.FindCashDesk(new GBasic.GBString("1"), new GBasic.GBString("98"), ref desk));
+                deskField.SetValue(GGCashDeskService.MyInstance, desk);
+                ReadCard((coder, card) =>
+                {
+                    card.Layers.Clear();
+                    coder.UpdateDataCarrier(card);
+                });
+                LoginView login;
+                ShiftView shift = NewShift(out login);
+                TransactionView transaction = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
+                ListAttributeTypeView media = DataCarrierServiceManager.MyInstance.GetReadingMedia(login, shift, transaction, null);
+                ReadDataCarrierExView read = DataCarrierServiceManager.MyInstance.ReadDataCarrier(login, shift, transaction, null, new AttributeView(string.Empty, string.Empty, media.Id, media.List[0], 0));
+                Assert.True(read.Success, read.ErrorMessage);
+                var line = new ProductOperationView { ProductId = "1|KCD|1", StringRepresentation = "Key card day pass", PriceCategoryId = "1|CDS", Quantity = 1, ValidityStartDate = DateTime.Today, NoValidityEndDate = true, DataCarrierId = read.DataCarrier.Id };
+
+                Assert.Equal(IssuingStatusEnum.IssuingInWaitingQueue, IssuingServiceManager.MyInstance.StartTicketsIssuing(login, shift, transaction, line).Status);
+                while (GTSKPrinting.GGTskPrinting.ServeNext(new GDevice.GDevGlobal().GDev, GTSKPrinting.GGTskPrinting.CreatePrinterDriver)) { }
+
+                GKDLibCS.RFDataCarrier coded = ReadCard(null);
+                Assert.Contains(coded.Layers, layer => layer.ApplicationNumber == 30 && layer.CompanyNumber == 1);
+                GSDControl.PermissionResponseView permissions = GSDControl.GAccessControl.CurrentAccessControl.GetKeycardPermissions("1", coded);
+                Assert.True(permissions.RequestStatus.Value, permissions.RequestStatus.ErrorMessage);
+                Assert.Single(permissions.Permissions);
+            }
+            finally
+            {
+                deskField.SetValue(GGCashDeskService.MyInstance, machineDesk);
+                File.WriteAllText(sdControl, shipped);
+                server.Stop();
                 foreach (string t in owned) CashDeskFixture.Exec("GData", "DELETE FROM " + t);
             }
         }
