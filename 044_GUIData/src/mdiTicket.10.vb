@@ -248,7 +248,7 @@ Partial Friend Class mdiTicket
             End If
 
             'Remplissage de la liste de la société configurées pour un billet donné
-            If sSQL <> "" Then AllSupplierList = GData.GGData.MakeItemList(True, UI.Company.IsOtherConfigSuppliers(), sSQL, "Code", "CompanyCode", "Label")
+            AllSupplierList = GData.GGData.MakeItemList(True, UI.Company.IsOtherConfigSuppliers(), sSQL, "Code", "CompanyCode", "Label")
             ' The checked list is filled in the same order as AllSupplierList. Later, indexes
             ' found with AllSupplierList.SearchItem are used directly as checked-list indexes, so
             ' the two must stay aligned.
