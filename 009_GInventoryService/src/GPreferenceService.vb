@@ -1435,13 +1435,15 @@ Public Class GPreferenceService
     ''' The constructor reads the owner's existing file first. The ini keys this method does not
     ''' copy (Sale_DefaultUnit, DefaultPads_Report, TransAD_Automatic and both AccountNumber
     ''' keys) therefore keep their values from disk when the result is saved. For an owner
-    ''' without a file they keep the field defaults.
+    ''' without a file they are those of the level's default file, as a new preference starts.
     ''' </summary>
     Private Function GetGCashDeskPreferencesFrom(ByVal preference As PreferenceView) As GCashDeskPreferences
 
         If preference Is Nothing Then Return Nothing
 
         Dim gCDPreferences As New GCashDeskPreferences(GBasic.GGBasic.GetCodeFromId(preference.OwnerId).Value, preference.Level)
+        Dim modelFile As String = HelperModule.GetDefaultPreferenceFile(preference.Level)
+        If Not gCDPreferences.Exist() AndAlso modelFile IsNot Nothing Then gCDPreferences = New GCashDeskPreferences(preference.Level, modelFile)
         gCDPreferences.Refund_AutoRefundByCash = preference.AutoRefundByCash
         gCDPreferences.Favorites_B2BCustomer = GetContractCustomer(preference.B2bCustomerId)
         gCDPreferences.Cancellation_Period = preference.CancellationPeriod
