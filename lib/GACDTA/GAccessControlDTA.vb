@@ -52,6 +52,27 @@ Namespace GACDTA
             Return config.EncodingMode
         End Function
 
+        ''' <summary>
+        ''' A ticket coded on a data carrier: the sales service keeps the permissions (the order the
+        ''' sale books with the carrier), so the carrier is not written; the service must accept the
+        ''' product of each ticket of the request, in its price group, on the carrier. A refusal
+        ''' ends the request with its reason.
+        ''' </summary>
+        Public Overrides Function EncodeKeycard(ByVal BLLDevice As GKDLibCS.IDataCarrierUpdater, ByVal dc As GKDLibCS.RFDataCarrier, ByVal request As GDevice.GRequest, ByVal AutoRecycle As Boolean, ByVal DeleteExpiredLevels As Boolean, ByVal IsBatch As Boolean) As GSDControl.EncodeKeycardResponseView
+            Dim pg As GData.GPriceGroup = GData.GDataProxy.GetPriceGroup(request.CompanyCode, request.PriceGroupCode)
+            For Each code As GDevice.GRTicketCode In request.RTicketsCodes
+                Dim ticket As GData.GTicket = GData.GDataProxy.GetTicket(New GCodeAndCompany(request.PriceGroupCode.Value, request.CompanyCode.Value), New GTicketCodeUsage(request.CompanyCode.Value, code.TicketCode))
+                Dim status As SalesService.IdentificationValidationEnum
+                Dim validation As GSDControl.ValidationView = ValidateDataCarrier(request.CompanyCode.Value, dc, ticket, pg, False, status)
+                If Not validation.Value OrElse status <> SalesService.IdentificationValidationEnum.Success Then
+                    request.Status = GDevice.GDeclaration.ERequestStatus.ERSSDCodeError
+                    request.StatusText = If(validation.Value, status.ToString(), validation.ErrorMessage)
+                    Return New GSDControl.EncodeKeycardResponseView(False)
+                End If
+            Next
+            Return New GSDControl.EncodeKeycardResponseView(True, False)
+        End Function
+
 #Region " Service clients "
 
         Private Shared Function Prepare(ByVal Client As System.Web.Services.Protocols.SoapHttpClientProtocol, ByVal Url As String, ByVal UserName As String, ByVal Password As String) As System.Web.Services.Protocols.SoapHttpClientProtocol
