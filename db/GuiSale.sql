@@ -1,6 +1,6 @@
 -- GuiSale: the kiosk's local sale database (once LocalDB\<season>\GuiSale.mdb, opened by 029's
--- GInit.ConnectGuiSale): the ticket and invoice counters of the cash desk and the control copy
--- of its cash states.
+-- GInit.ConnectGuiSale): the ticket and invoice counters of the cash desk (the cash desk's tickets
+-- take their control numbers there too) and the control copy of its cash states.
 CREATE TABLE SCashDesk (
   CompanyCode varchar(10) NOT NULL,
   CashDeskCode varchar(10) NOT NULL,

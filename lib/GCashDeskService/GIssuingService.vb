@@ -105,6 +105,14 @@ Public Class GIssuingService
         End If
         For numOrder As Integer = 1 To productOperation.Quantity
             Dim request As GDevice.GRequest = NewPrintRequest(login.CompanyId, state, printer)
+            ' The ticket's control number ends the code ("<ref>-<order>-<control>", as the kiosk's),
+            ' where the access control reads the ticket's id on the desk.
+            Dim control As Integer
+            If Not NextControlNumber(login.CompanyId, state.CashDeskCode.Value, control) Then
+                issuing.WarningMessage = GetExceptionString()
+                Exit For
+            End If
+            request.Code.Value = request.Code.Value & "-" & numOrder & "-" & control
             If printSupport IsNot Nothing Then
                 request.PaperSource = printSupport.PrinterSource.Value
             ElseIf printer.Papers.Count > 0 Then
@@ -242,6 +250,26 @@ Public Class GIssuingService
     ''' <summary>
     ''' A print request of the cash desk's shift on a printer.
     ''' </summary>
+    ''' <summary>
+    ''' The cash desk's next ticket control number, from its counter in GuiSale (SCashDesk, one row
+    ''' per company and cash desk, made at the first ticket); False when GuiSale can't be reached.
+    ''' </summary>
+    Private Shared Function NextControlNumber(companyCode As String, cashDeskCode As String, ByRef control As Integer) As Boolean
+        Using db As New GBasic.GMDB()
+            Dim rs As GBasic.GMDBResultSet = Nothing
+            Dim rows As Integer
+            If Not db.Init("GuiSale", , False) OrElse Not db.ExecuteQueryWithResult("SELECT NumTicket FROM SCashDesk WHERE CompanyCode=? AND CashDeskCode=?", rs, rows, companyCode, cashDeskCode) Then
+                Return False
+            End If
+            control = If(rows > 0, CInt(rs.rdoColumns("NumTicket").Value), 0) + 1
+            rs.Close()
+            If rows > 0 Then
+                Return db.ExecuteQuery("UPDATE SCashDesk SET NumTicket=? WHERE CompanyCode=? AND CashDeskCode=?", control, companyCode, cashDeskCode)
+            End If
+            Return db.ExecuteQuery("INSERT INTO SCashDesk (CompanyCode, CashDeskCode, NumTicket) VALUES (?, ?, ?)", companyCode, cashDeskCode, control)
+        End Using
+    End Function
+
     Private Shared Function NewPrintRequest(companyCode As String, state As GSale.GSCashState, printer As GDevice.GPrinter) As GDevice.GRequest
         Dim request As New GDevice.GRequest()
         request.RequestType = GDevice.GDeclaration.ERequestType.ERTPrint

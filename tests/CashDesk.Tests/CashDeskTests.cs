@@ -628,9 +628,10 @@ namespace CashDesk.Tests
         }
 
         // A day pass on key card (its support CDQ, of key-card kind, which GuiDevice gives the card
-        // desk's coder, printer 2 behind the ticket printer) sold on the card read at the desk of
-        // cash desk 98: the print task codes it on that card, and the card's permission is at the
-        // access control (the HS2 stand-in of GSDControl.ini).
+        // desk's coder, printer 2 behind the ticket printer) sold twice on the card read at the desk
+        // of cash desk 98: the print task codes them on that card, and the card's two permissions
+        // (each ticket its own control number) are at the access control (the HS2 stand-in of
+        // GSDControl.ini).
         [Fact]
         public void AKeyCardLineIsIssuedToTheCoderWhenATicketPrinterComesFirst()
         {
@@ -664,7 +665,7 @@ namespace CashDesk.Tests
                 ListAttributeTypeView media = DataCarrierServiceManager.MyInstance.GetReadingMedia(login, shift, transaction, null);
                 ReadDataCarrierExView read = DataCarrierServiceManager.MyInstance.ReadDataCarrier(login, shift, transaction, null, new AttributeView(string.Empty, string.Empty, media.Id, media.List[0], 0));
                 Assert.True(read.Success, read.ErrorMessage);
-                var line = new ProductOperationView { ProductId = "1|KCD|1", StringRepresentation = "Key card day pass", PriceCategoryId = "1|CDS", Quantity = 1, ValidityStartDate = DateTime.Today, NoValidityEndDate = true, DataCarrierId = read.DataCarrier.Id };
+                var line = new ProductOperationView { ProductId = "1|KCD|1", StringRepresentation = "Key card day pass", PriceCategoryId = "1|CDS", Quantity = 2, ValidityStartDate = DateTime.Today, NoValidityEndDate = true, DataCarrierId = read.DataCarrier.Id };
 
                 Assert.Equal(IssuingStatusEnum.IssuingInWaitingQueue, IssuingServiceManager.MyInstance.StartTicketsIssuing(login, shift, transaction, line).Status);
                 while (GTSKPrinting.GGTskPrinting.ServeNext(new GDevice.GDevGlobal().GDev, GTSKPrinting.GGTskPrinting.CreatePrinterDriver)) { }
@@ -673,7 +674,7 @@ namespace CashDesk.Tests
                 Assert.Contains(coded.Layers, layer => layer.ApplicationNumber == 30 && layer.CompanyNumber == 1);
                 GSDControl.PermissionResponseView permissions = GSDControl.GAccessControl.CurrentAccessControl.GetKeycardPermissions("1", coded);
                 Assert.True(permissions.RequestStatus.Value, permissions.RequestStatus.ErrorMessage);
-                Assert.Single(permissions.Permissions);
+                Assert.Equal(2, permissions.Permissions.Count);
             }
             finally
             {
@@ -681,6 +682,7 @@ namespace CashDesk.Tests
                 File.WriteAllText(sdControl, shipped);
                 server.Stop();
                 foreach (string t in owned) CashDeskFixture.Exec("GData", "DELETE FROM " + t);
+                CashDeskFixture.Exec("GuiSale", "DELETE FROM SCashDesk WHERE CompanyCode='1' AND CashDeskCode='98'");
             }
         }
 
