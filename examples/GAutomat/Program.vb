@@ -29,7 +29,7 @@ Module Program
         If ticket Is Nothing Then Return Failed("ticket " & args(1))
         Dim price As Decimal
         Dim ticketPrice As Decimal
-        If Not ticket.GetPriceWithLinkTickets(Now, 1, price, ticketPrice) Then Return Failed("GetPriceWithLinkTickets")
+        If Not ticket.GetPriceWithLinkTickets(Today, 1, price, ticketPrice) Then Return Failed("GetPriceWithLinkTickets")
         Dim sale As GSaleInfo = ticket.PrepareSale()
         If sale Is Nothing Then Return Failed("PrepareSale")
         If Not sale.ValidateSale(1, "") Then Return Failed("ValidateSale")
