@@ -181,4 +181,31 @@ Public Class GProductOperationService
         productOperation.NoUnitPrice = True
         Return New Torvozo.Services.ValidationView(False, GetExceptionString())
     End Function
+
+    ''' <summary>
+    ''' The line's validity end: the ticket's in the line's price group, from the line's validity
+    ''' start (GData's rule, as the kiosk computes it); a ticket without one, or a line with no product
+    ''' chosen yet, is left with no end.
+    ''' </summary>
+    Public Overrides Function SetProductValidityEndDate(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As Torvozo.Services.ValidationView
+        If String.IsNullOrEmpty(productOperation.ProductId) Then Return New Torvozo.Services.ValidationView(True)
+        Dim ticket As New GData.GTicket()
+        Dim priceGroup As New GData.GPriceGroup()
+        Dim usage As Short = GBasic.GGBasic.GetValidityUnitFromId(productOperation.ProductId)
+        Dim endDate As New GBasic.GBDate()
+        If GGlobal.MyGData.FindTicket(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductId), usage, ticket) AndAlso
+                GGlobal.MyGData.FindPriceGroup(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.PriceCategoryId), GBasic.GGBasic.GetCodeFromId(productOperation.PriceCategoryId), priceGroup) AndAlso
+                ticket.CalculateStopValidityDateInPG(priceGroup, New GBasic.GBDate(productOperation.ValidityStartDate), usage, endDate) Then
+            If Not endDate.DateIsNull() Then
+                ' A validity counted in whole days ends on its last day (a date, which the access
+                ' control closes at the day change), not at the hour the line was started.
+                Dim ends As Date = endDate.Value
+                If ends.TimeOfDay = productOperation.ValidityStartDate.TimeOfDay Then ends = ends.Date
+                productOperation.ValidityEndDate = ends
+                productOperation.NoValidityEndDate = False
+            End If
+            Return New Torvozo.Services.ValidationView(True)
+        End If
+        Return New Torvozo.Services.ValidationView(False, GetExceptionString())
+    End Function
 End Class

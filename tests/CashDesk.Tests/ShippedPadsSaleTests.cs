@@ -36,8 +36,10 @@ namespace CashDesk.Tests
             // tickets and the product services of the cash desk.
             // The catalogue lists a ticket with its customer type and validity unit, as GuiData makes it.
             CashDeskFixture.Exec("GData", "INSERT INTO CustomerType (CompanyCode, Code, Label) VALUES ('1', 'CDA', 'Adult')");
-            CashDeskFixture.Exec("GData", "INSERT INTO Unit (CompanyCode, Code, Label) VALUES ('1', 'CDU', 'Day')");
+            // Its validity unit is two days, which its parameters take (the editor's unit mode).
+            CashDeskFixture.Exec("GData", "INSERT INTO Unit (CompanyCode, Code, Label, RefUnit, NumberOfRefUnit) VALUES ('1', 'CDU', 'Two days', ?, 2)", (int)GData.GDeclaration.ERefUnit.ERUDay);
             CashDeskFixture.Exec("GData", "UPDATE Ticket SET CustomerType_CompanyCode='1', CustomerType_Code='CDA', Unit_CompanyCode='1', Unit_Code='CDU' WHERE Code='CDT'");
+            CashDeskFixture.Exec("GData", "UPDATE ParamTicket SET ValidityDateType=? WHERE Ticket_Code='CDT'", (int)GData.GDeclaration.EValidityDateMode.EVDMUnit);
             Assert.True(GData.GDGlobal.GD.ExtractAllTicket(new GBasic.GBString("1"), false));
             if (!Torvozo.ConfiguratorServices.ProductServiceManager.MyInstance.RegisteredServices.Contains(GInventoryService.GProductServiceForCashDesk.MyInstance))
             {
@@ -107,6 +109,8 @@ namespace CashDesk.Tests
                     }
                     Assert.Equal(30.0, Convert.ToDouble(CashDeskFixture.Scalar("GSale", "SELECT SUM(Amount)" + where, shift.Id, 2)));
                     Assert.Equal(1, Convert.ToInt32(CashDeskFixture.Scalar("GSale", "SELECT SUM(Quantity)" + where + " AND TicketCode='CDT'", shift.Id, 0)));
+                    // The pass sold today ends tomorrow, by its validity unit.
+                    Assert.Equal(DateTime.Today.AddDays(1), Convert.ToDateTime(CashDeskFixture.Scalar("GSale", "SELECT MAX(EndValidityDate)" + where + " AND TicketCode='CDT'", shift.Id, 0)).Date);
                     Assert.Equal(30.0, Convert.ToDouble(CashDeskFixture.Scalar("GSale", "SELECT SUM(Amount)" + where + " AND PaymentTypeCode='ESP' AND CurrencyCode='978'", shift.Id, 3)));
                     Assert.Equal(-20.0, Convert.ToDouble(CashDeskFixture.Scalar("GSale", "SELECT MIN(Amount)" + where, shift.Id, 3)));
                     Assert.NotEmpty(Directory.GetFiles(Path.Combine(F.Root, "PRINT", "TICKETS")));
@@ -120,6 +124,7 @@ namespace CashDesk.Tests
                 File.Delete(Path.Combine(preferences, "GUISale.ini"));
                 CashDeskFixture.Exec("GData", "DELETE FROM CustomerType WHERE Code='CDA'");
                 CashDeskFixture.Exec("GData", "DELETE FROM Unit WHERE Code='CDU'");
+                CashDeskFixture.Exec("GData", "UPDATE ParamTicket SET ValidityDateType=0 WHERE Ticket_Code='CDT'");
             }
         }
     }
