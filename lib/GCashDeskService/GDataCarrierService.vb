@@ -92,14 +92,20 @@ Public Class GDataCarrierService
     End Function
 
     ''' <summary>
+    ''' The card read at the desk is the sale's key card.
+    ''' </summary>
+    Public Overrides Function UpdateTransactionFromDataCarrier(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView, dataCarrier As DataCarrierView) As Torvozo.Services.ValidationView
+        transaction.DataCarrierId = dataCarrier.Id
+        Return New Torvozo.Services.ValidationView(True)
+    End Function
+
+    ''' <summary>
     ''' The card read at the desk is the current line's: its tickets are sold on it (the sale's
     ''' key card, CTNUM, once written). Without a card (the preferences applied again) the line
-    ''' keeps the card it has.
+    ''' takes the sale's card: the one read in this sale, none in the next sale.
     ''' </summary>
     Public Overrides Function UpdateProductOperationFromDataCarrier(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView, dataCarrier As DataCarrierView) As Torvozo.Services.ValidationView
-        If dataCarrier IsNot Nothing Then
-            productOperation.DataCarrierId = dataCarrier.Id
-        End If
+        productOperation.DataCarrierId = If(dataCarrier Is Nothing, transaction.DataCarrierId, dataCarrier.Id)
         Return New Torvozo.Services.ValidationView(True)
     End Function
 

@@ -552,6 +552,26 @@ namespace CashDesk.Tests
             }
         }
 
+        // The key card read in a sale (the sales screen's Key card: the sale's card, then its line's)
+        // stays the line's while the preferences are applied again, and the next sale's line has
+        // none, so its Key card reads the card then on the reader (it kept the previous sale's).
+        [Fact]
+        public void TheNextSaleDoesNotKeepTheKeyCardOfTheLastSale()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            TransactionView sale = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
+            var line = new ProductOperationView();
+            var card = new DataCarrierView("12-34567-4", "12-34567-4");
+            DataCarrierServiceManager.MyInstance.UpdateTransactionFromDataCarrier(login, shift, sale, line, card);
+            DataCarrierServiceManager.MyInstance.UpdateProductOperationFromDataCarrier(login, shift, sale, line, card);
+            DataCarrierServiceManager.MyInstance.UpdateProductOperationFromDataCarrier(login, shift, sale, line, null);
+            Assert.Equal("12-34567-4", line.DataCarrierId);
+            TransactionView next = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
+            DataCarrierServiceManager.MyInstance.UpdateProductOperationFromDataCarrier(login, shift, next, line, null);
+            Assert.True(string.IsNullOrEmpty(line.DataCarrierId), line.DataCarrierId);
+        }
+
         // A day pass sold on a key card with the DTA virtual printer (026) as the issuing printer:
         // the print task serves the queued ticket through the driver, which books it at the partner
         // web service (xsp4) for partner P1, published by the publishing example; the order is in GDta.
