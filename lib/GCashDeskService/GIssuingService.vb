@@ -248,9 +248,6 @@ Public Class GIssuingService
     End Function
 
     ''' <summary>
-    ''' A print request of the cash desk's shift on a printer.
-    ''' </summary>
-    ''' <summary>
     ''' The cash desk's next ticket control number, from its counter in GuiSale (SCashDesk, one row
     ''' per company and cash desk, made at the first ticket); False when GuiSale can't be reached.
     ''' </summary>
@@ -270,6 +267,9 @@ Public Class GIssuingService
         End Using
     End Function
 
+    ''' <summary>
+    ''' A print request of the cash desk's shift on a printer.
+    ''' </summary>
     Private Shared Function NewPrintRequest(companyCode As String, state As GSale.GSCashState, printer As GDevice.GPrinter) As GDevice.GRequest
         Dim request As New GDevice.GRequest()
         request.RequestType = GDevice.GDeclaration.ERequestType.ERTPrint
