@@ -9,14 +9,9 @@ Partial Public Class GuiDataTests
     ''' </summary>
     <Fact>
     Public Sub TheLayoutEditorSavesItsPrinterTypeAndANewTextField()
-        StartMainWindow()
         Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
-        Assert.True(Exec("INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code, OPOSUsage) VALUES ('1', 'TL1', 'Ticket layout', 50, 30, 0, 0)"))
         Try
-            Dim Editor As New mdiPrintingFormat
-            Editor.PrintingFormatCodes.Add(New GBasic.GCodeAndCompany("TL1", "1"), "0")
-            Editor.Show()
-            Application.DoEvents()
+            Dim Editor As mdiPrintingFormat = NewLayoutEditor("TL1", 0)
             Editor.GComboPrinter.BoundText = "26"
             Editor.SSTab1.SelectedTab = Editor._SSTab1_TabPage2
             Application.DoEvents()
@@ -37,18 +32,27 @@ Partial Public Class GuiDataTests
     End Sub
 
     ''' <summary>
+    ''' The layout editor, opened on a new layout of company 1 for the printer type given.
+    ''' </summary>
+    Private Function NewLayoutEditor(ByVal Code As String, ByVal PrinterType As Integer) As mdiPrintingFormat
+        StartMainWindow()
+        Assert.True(Exec("INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code, OPOSUsage) VALUES ('1', ?, 'Ticket layout', 50, 30, ?, 0)", Code, PrinterType))
+        Dim Editor As New mdiPrintingFormat
+        Editor.PrintingFormatCodes.Add(New GBasic.GCodeAndCompany(Code, "1"), "0")
+        Editor.Show()
+        Application.DoEvents()
+        Return Editor
+    End Function
+
+    ''' <summary>
     ''' A text field's information is picked in its list in the layout editor's text grid (the
     ''' ticket's label): OK saves the field with that information's code.
     ''' </summary>
     <Fact>
     Public Sub TheInformationPickedForATextFieldInTheLayoutEditorIsSavedWithItsCode()
-        StartMainWindow()
         Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
-        Assert.True(Exec("INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code, OPOSUsage) VALUES ('1', 'TL2', 'Ticket layout', 50, 30, 26, 0)"))
         Try
-            Dim Editor As New mdiPrintingFormat
-            Editor.PrintingFormatCodes.Add(New GBasic.GCodeAndCompany("TL2", "1"), "0")
-            Editor.Show()
+            Dim Editor As mdiPrintingFormat = NewLayoutEditor("TL2", 26)
             Editor.SSTab1.SelectedTab = Editor._SSTab1_TabPage2
             Application.DoEvents()
             Editor.cmdNewText.PerformClick()
