@@ -23,6 +23,15 @@ Partial Public Class GuiDataTests
         End Try
     End Sub
 
+    ''' <summary>Ticketing, Tickets: the ticket parameter list, shown in the main window.</summary>
+    Private Function ShowTicketList() As frmParamTicketList
+        StartMainWindow()
+        Dim List As New frmParamTicketList
+        List.Show()
+        Application.DoEvents()
+        Return List
+    End Function
+
     Private Shared Function Exec(ByVal SQL As String, ByVal ParamArray Values() As Object) As Boolean
         Dim MDB As New GBasic.GMDB
         Return MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN) AndAlso MDB.ExecuteQuery(SQL, Values)
@@ -33,10 +42,7 @@ Partial Public Class GuiDataTests
         Assert.True(Exec("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('1', 'TK', 1, 1, 'Day pass')"))
         Assert.True(Exec("INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit) VALUES ('1', '1', 'PG', '1', 'TK', 1)"))
         Try
-            StartMainWindow()
-            Dim List As New frmParamTicketList
-            List.Show()
-            Application.DoEvents()
+            Dim List As frmParamTicketList = ShowTicketList()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
             Assert.Equal("TK", Trim(List.TDBGrid1.Columns(2).Text))
             List.Close()

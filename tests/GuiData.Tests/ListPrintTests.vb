@@ -58,10 +58,7 @@ Partial Public Class GuiDataTests
         Assert.True(Exec("INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit) VALUES ('1', '1', 'PLT', '1', 'PA1', 1), ('1', '1', 'PLT', '1', 'PB1', 1)"))
         Assert.True(Exec("INSERT INTO PriceGroupLinkTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, MTicket_CompanyCode, MTicket_Code, MTicket_MinUnit, LTicket_CompanyCode, LTicket_Code, LTicket_MinUnit) VALUES ('1', '1', 'PLT', '1', 'PA1', 1, '1', 'PA2', 1), ('1', '1', 'PLT', '1', 'PB1', 1, '1', 'PB2', 1)"))
         Try
-            StartMainWindow()
-            Dim List As New frmParamTicketList
-            List.Show()
-            Application.DoEvents()
+            Dim List As frmParamTicketList = ShowTicketList()
             List.mskCode.Text = "PA"
             ' The second report of the print dialog: the linked tickets.
             Dim Text As String = PrintedText(List.cmdPrint, 1)

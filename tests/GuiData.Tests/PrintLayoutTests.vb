@@ -88,10 +88,7 @@ Partial Public Class GuiDataTests
         Assert.True(Exec("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('1', 'TPS', 1, 1, 'Printed pass')"))
         Assert.True(Exec("INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable) VALUES ('1', '1', 'STAND', '1', 'TPS', 1, 1)"))
         Try
-            StartMainWindow()
-            Dim List As New frmParamTicketList
-            List.Show()
-            Application.DoEvents()
+            Dim List As frmParamTicketList = ShowTicketList()
             List.TDBGrid1.SelectedRows.Clear()
             List.TDBGrid1.Bookmark = Enumerable.Range(0, List.TDBGrid1.RowCount).First(Function(i) Trim(List.TDBGrid1.Columns(2).CellText(i)) = "TPS")
             List.cmdOpen.PerformClick()
