@@ -627,8 +627,8 @@ INSERT INTO Message VALUES ('GMGInventoryService', 1, 0, 'English', 'Actions'), 
   ('GMGInventoryService', 10, 1, 'English', 'Value');
 -- GuiDevice's printer and display windows. GMGDevice: 3 the printer types by their code (GPrinterType,
 -- EPrinterType: the types its catalogue registers, which the new-printer dialog offers), 12 their paper
--- sources (EPaperSource), named after their enum members. GMGUIDevice (EUIDeviceDomain): 1 the main menu
--- items that open the printer, reader and display windows (frmDevice's ELabel), 3 the printer list, 5 the
+-- sources (EPaperSource), named after their enum members. GMGUIDevice (EUIDeviceDomain): 1 the main menu's
+-- entries and the tool bar's tips (frmDevice's ELabel), 3 the printer list, 5 the
 -- new-printer dialog, 6 the printer window (mdiPrinter's ELabel), 19 the display window (frmDisplay's ELabel).
 INSERT INTO Message VALUES ('GMGDevice', 3, 1, 'English', 'IER512'), ('GMGDevice', 3, 2, 'English', 'UBI401'),
   ('GMGDevice', 3, 4, 'English', 'INTERMEC4100'), ('GMGDevice', 3, 5, 'English', 'SD360'), ('GMGDevice', 3, 6, 'English', 'IER411'),
@@ -651,7 +651,11 @@ INSERT INTO Message VALUES ('GMGDevice', 3, 1, 'English', 'IER512'), ('GMGDevice
   ('GMGDevice', 12, 22, 'English', 'Paper2'), ('GMGDevice', 12, 23, 'English', 'KeyTicketFanfold1'), ('GMGDevice', 12, 24, 'English', 'Disk'),
   ('GMGDevice', 12, 75, 'English', 'PaperStack3'), ('GMGDevice', 12, 76, 'English', 'KeyCardStack2_3'), ('GMGDevice', 12, 77, 'English', 'PaperStack1_2_3'),
   ('GMGUIDevice', 1, 5, 'English', 'Printers'), ('GMGUIDevice', 1, 6, 'English', 'Readers'), ('GMGUIDevice', 1, 13, 'English', 'Other'),
-  ('GMGUIDevice', 1, 16, 'English', 'Display'),
+  ('GMGUIDevice', 1, 16, 'English', 'Display'), ('GMGUIDevice', 1, 2, 'English', 'Options'), ('GMGUIDevice', 1, 4, 'English', 'Exit'),
+  ('GMGUIDevice', 1, 9, 'English', 'Cascade'), ('GMGUIDevice', 1, 10, 'English', 'Close all windows'), ('GMGUIDevice', 1, 12, 'English', 'About'),
+  ('GMGUIDevice', 1, 14, 'English', 'Camera'), ('GMGUIDevice', 1, 15, 'English', 'Payment terminal'), ('GMGUIDevice', 1, 17, 'English', 'Help contents'),
+  ('GMGUIDevice', 1, 18, 'English', 'Windows printers'), ('GMGUIDevice', 1, 19, 'English', 'Touch screen'), ('GMGUIDevice', 1, 20, 'English', 'Cash drawer'),
+  ('GMGUIDevice', 1, 21, 'English', 'Fiscal device'),
   ('GMGUIDevice', 3, 0, 'English', 'Printers'), ('GMGUIDevice', 3, 1, 'English', 'Number'), ('GMGUIDevice', 3, 2, 'English', 'Type'),
   ('GMGUIDevice', 3, 3, 'English', 'Label'), ('GMGUIDevice', 3, 4, 'English', 'Local'),
   ('GMGUIDevice', 5, 1, 'English', 'New printer'), ('GMGUIDevice', 5, 2, 'English', 'Type'),

@@ -106,6 +106,9 @@ Friend Class frmDevice
         ' Any answer other than Yes cancels the close and the cashier stays connected.
         If Not (GMessageBox.Display(Rep) = MsgBoxResult.Yes) Then
             Cancel = True
+        ElseIf Not Cancel Then
+            ' The windows close with the program, as Close All closes them: none returns to its list.
+            GGlobal.UI.ReturnList = False
         End If
         eventArgs.Cancel = Cancel
     End Sub
