@@ -47,6 +47,32 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.Conf
 -- The warnings the cash desk gives when a card's customer is chosen (054 CRMApplicationHelper, domain 1).
 INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CRMApplication.mdb', '1', 0, 'The card is blocked.'),
   ('Torvozo.CRMApplication.mdb', '1', 1, 'The card is out of date.');
+-- The CRM's customer, group and company sheet (054 PropertySheetB2CCustomer, domain 0): its tabs, field labels, options
+-- and check boxes, named after their enum members.
+INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CRMApplication.mdb', '0', 0, 'Features'),
+  ('Torvozo.CRMApplication.mdb', '0', 1, 'Sale history'), ('Torvozo.CRMApplication.mdb', '0', 2, 'Ride history'),
+  ('Torvozo.CRMApplication.mdb', '0', 3, 'Personal information'), ('Torvozo.CRMApplication.mdb', '0', 4, 'Contact information'),
+  ('Torvozo.CRMApplication.mdb', '0', 5, 'Mailing'), ('Torvozo.CRMApplication.mdb', '0', 6, 'Photo'),
+  ('Torvozo.CRMApplication.mdb', '0', 7, 'General information'), ('Torvozo.CRMApplication.mdb', '0', 9, 'Address'),
+  ('Torvozo.CRMApplication.mdb', '0', 10, 'Name'), ('Torvozo.CRMApplication.mdb', '0', 11, 'First name'),
+  ('Torvozo.CRMApplication.mdb', '0', 12, 'Birth date'), ('Torvozo.CRMApplication.mdb', '0', 13, 'Nationality'),
+  ('Torvozo.CRMApplication.mdb', '0', 14, 'Gender'), ('Torvozo.CRMApplication.mdb', '0', 15, 'Female'),
+  ('Torvozo.CRMApplication.mdb', '0', 16, 'Male'), ('Torvozo.CRMApplication.mdb', '0', 17, 'Phone'),
+  ('Torvozo.CRMApplication.mdb', '0', 18, 'Mobile phone'), ('Torvozo.CRMApplication.mdb', '0', 19, 'Fax'),
+  ('Torvozo.CRMApplication.mdb', '0', 20, 'E-mail'), ('Torvozo.CRMApplication.mdb', '0', 21, 'Internal reference'),
+  ('Torvozo.CRMApplication.mdb', '0', 22, 'External reference'), ('Torvozo.CRMApplication.mdb', '0', 23, 'Allowed'),
+  ('Torvozo.CRMApplication.mdb', '0', 24, 'Title'), ('Torvozo.CRMApplication.mdb', '0', 25, 'Company'),
+  ('Torvozo.CRMApplication.mdb', '0', 26, 'Customer type'), ('Torvozo.CRMApplication.mdb', '0', 29, 'Postal code'),
+  ('Torvozo.CRMApplication.mdb', '0', 30, 'Town'), ('Torvozo.CRMApplication.mdb', '0', 31, 'Country'),
+  ('Torvozo.CRMApplication.mdb', '0', 33, 'Cards'), ('Torvozo.CRMApplication.mdb', '0', 34, 'Unknown'),
+  ('Torvozo.CRMApplication.mdb', '0', 35, 'Order history'), ('Torvozo.CRMApplication.mdb', '0', 36, 'Family'),
+  ('Torvozo.CRMApplication.mdb', '0', 37, 'Status'), ('Torvozo.CRMApplication.mdb', '0', 38, 'Head of the family'),
+  ('Torvozo.CRMApplication.mdb', '0', 39, 'Relationship'), ('Torvozo.CRMApplication.mdb', '0', 41, 'One card'),
+  ('Torvozo.CRMApplication.mdb', '0', 42, 'Several cards'), ('Torvozo.CRMApplication.mdb', '0', 43, 'Comment'),
+  ('Torvozo.CRMApplication.mdb', '0', 44, 'Miles history'), ('Torvozo.CRMApplication.mdb', '0', 45, 'Groups'),
+  ('Torvozo.CRMApplication.mdb', '0', 46, 'Parent groups'), ('Torvozo.CRMApplication.mdb', '0', 47, 'Members'),
+  ('Torvozo.CRMApplication.mdb', '0', 48, 'Use this card'), ('Torvozo.CRMApplication.mdb', '0', 49, 'Newsletter'),
+  ('Torvozo.CRMApplication.mdb', '0', 50, 'Commercial offers'), ('Torvozo.CRMApplication.mdb', '0', 51, 'Third parties');
 -- The shift's closing from the sales screen (049 CashDeskWindowManager, domain 0), the shift history
 -- (049 ShiftHistoryWindowManager, domain 16), the reports window (049 ReportsWindowManager, domain 38) and
 -- the money window (049 MoneyWindowManager, domain 67; 050 FormMoney, domain 42), named after their enum members.

@@ -465,9 +465,10 @@ namespace TorvoZo.Windows.Forms
                     boundObject = this.BoundObjects[0].ToString();
                     // If nothing more than class name available, then take unique id.
                     // StorableObject.ToString() should be overridden by each derived class
+                    // (a new object discarded unsaved is retrieved empty: it has none).
                     if (String.IsNullOrEmpty(boundObject) || this.BoundObjects[0].GetType().FullName.CompareTo(boundObject) == 0)
                     {
-                        boundObject = this.BoundObjects[0].UniqueId.ToString();
+                        boundObject = Convert.ToString(this.BoundObjects[0].UniqueId);
                     }
                 }
                 text = boundObject;

@@ -1,6 +1,7 @@
 using System;
 using System.Data.Odbc;
 using System.IO;
+using System.Linq;
 using GCashDeskService;
 using Torvozo.CashDeskServices;
 using Torvozo.Services;
@@ -1263,6 +1264,65 @@ namespace CashDesk.Tests
 
                 Assert.Equal("Zorglub Anne", manager.CurrentOperationData4thLine.Text);
             }));
+        }
+
+        // A new group (the customer list's Add, Group) named and then cancelled, not saved (No to the
+        // sheet's question): the sheet closes.
+        [Fact]
+        public void ANewGroupSheetCancelledWithoutSavingCloses()
+        {
+            InDallaBex(() => OnMainPad("new_b2ccustomer", (login, manager) =>
+            {
+                System.Windows.Forms.Form sheet = null;
+                Exception thrown = null;
+                manager.SecondaryWindowRequired += (sender, e) =>
+                {
+                    using (var cancel = new System.Windows.Forms.Timer { Interval = 200 })
+                    using (var add = new System.Windows.Forms.Timer { Interval = 200 })
+                    {
+                        cancel.Tick += (s, t) =>
+                        {
+                            sheet = System.Windows.Forms.Application.OpenForms.OfType<TorvoZo.Windows.Forms.PropertySheetForm>().FirstOrDefault();
+                            if (sheet == null) return;
+                            cancel.Stop();
+                            TextBoxes(sheet)[0].Text = "Zorglub";
+                            using (Answer("No"))
+                            {
+                                try { ((System.Windows.Forms.Button)sheet.Controls.Find("buttonCancel", true)[0]).PerformClick(); }
+                                catch (Exception ex) { thrown = ex; }
+                            }
+                            // A sheet that stays open is hidden, so that the list's Add ends.
+                            if (!sheet.IsDisposed) sheet.Hide();
+                        };
+                        add.Tick += (s, t) =>
+                        {
+                            add.Stop();
+                            var list = System.Windows.Forms.Application.OpenForms.Cast<System.Windows.Forms.Form>().Last();
+                            var group = ToolStrips(list).SelectMany(b => b.Items.OfType<System.Windows.Forms.ToolStripSplitButton>()).SelectMany(b => b.DropDownItems.Cast<System.Windows.Forms.ToolStripItem>()).Single(i => i.Text == "Group");
+                            cancel.Start();
+                            try { group.PerformClick(); list.Close(); }
+                            catch (Exception ex) { thrown = thrown ?? ex; }
+                            if (!list.IsDisposed) list.Hide();
+                        };
+                        add.Start();
+                        // As the sales screen's window shows it.
+                        Torvozo.PresentationLayer.PresentationLayerHelper.OnSecondaryWindowRequired(null, e);
+                    }
+                };
+
+                Click(manager);
+
+                Assert.Null(thrown);
+                Assert.NotNull(sheet);
+                Assert.True(sheet.IsDisposed);
+            }));
+        }
+
+        static System.Collections.Generic.IEnumerable<System.Windows.Forms.ToolStrip> ToolStrips(System.Windows.Forms.Control control)
+        {
+            if (control is System.Windows.Forms.ToolStrip) yield return (System.Windows.Forms.ToolStrip)control;
+            foreach (System.Windows.Forms.Control child in control.Controls)
+                foreach (System.Windows.Forms.ToolStrip strip in ToolStrips(child)) yield return strip;
         }
 
         // A key card read at the desk (the card desk's coder, the KDReader stand-in) whose card is
