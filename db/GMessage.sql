@@ -709,6 +709,9 @@ INSERT INTO Message VALUES ('GMGData', 5, 21, 'English', 'Name'), ('GMGData', 5,
 -- The cash desk's issuing warnings (GMGCashDeskService 11: GIssuingService's LocalizationEnum).
 INSERT INTO Message VALUES ('GMGCashDeskService', 11, 0, 'English', 'No printer is installed.'),
   ('GMGCashDeskService', 11, 1, 'English', 'No receipt printing format is linked to the printer''s type (GuiData''s receipt window).');
+-- The cash desk's refusals to close a sale (GMGCashDeskService 9: GTransactionService's LocalizationEnum).
+INSERT INTO Message VALUES ('GMGCashDeskService', 9, 0, 'English', 'The sale has no line.'),
+  ('GMGCashDeskService', 9, 1, 'English', 'The payments are short of the amount due.'), ('GMGCashDeskService', 9, 2, 'English', 'The shift is not open.');
 -- The confirmations of GUI.GMessageBox, which every program shows (GMGUI 0, its ELabel: the question
 -- to delete, the not-implemented notice, the question to quit, the question to close without saving,
 -- and the boxes' titles); GuiDevice's menus Configuration, Supports and Window (GMGUIDevice 1,

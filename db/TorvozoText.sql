@@ -96,9 +96,10 @@ INSERT INTO LocalizedText (FileName, Domain, Text) VALUES ('Torvozo.Presentation
   ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Finish', 'Finish'), ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Cancel', 'Cancel'),
   ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Skip', 'Skip'), ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_FinishSkip', 'Skip and finish'),
   ('Torvozo.PresentationLayer.mdb', 'FormAdditionalData_Ok', 'OK');
--- The sales screen's end of sale, its refusal to close before issuing, and its payments window (049's CashDeskWindowManager, domain 0, and
--- PaymentsWindowManager, domain 15; 050's FormPayments, domain 5), named after their enum members.
+-- The sales screen's end of sale, its refusal to close before issuing, the key card it could not read, and its payments window
+-- (049's CashDeskWindowManager, domain 0, and PaymentsWindowManager, domain 15; 050's FormPayments, domain 5), named after their enum members.
 INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CashDeskApplication.mdb', '0', 18, 'End of the sale'),
+  ('Torvozo.CashDeskApplication.mdb', '0', 6, 'No key card could be read.'),
   ('Torvozo.CashDeskApplication.mdb', '0', 19, 'End of the adjustment'), ('Torvozo.CashDeskApplication.mdb', '0', 38, 'The tickets must be issued first.'),
   ('Torvozo.CashDeskApplication.mdb', '15', 0, 'Payments'), ('Torvozo.CashDeskApplication.mdb', '15', 1, 'Payments'),
   ('Torvozo.CashDeskApplication.mdb', '15', 2, 'Choose a payment type and enter the amount paid.'),

@@ -73,7 +73,8 @@ Public Class GDataCarrierService
             reader = GDevice.GReader.GetReader(CInt(item.Id))
         End If
         If reader Is Nothing Then
-            Return ReadDataCarrierExView.MakeUnsuccessfulReadWithErrorMessage(GetExceptionString(), True)
+            ' With no reader at the desk no device failed: the sales screen says that no card was read.
+            Return ReadDataCarrierExView.MakeUnsuccessfulReadWithErrorMessage(If(item Is Nothing, String.Empty, GetExceptionString()), True)
         End If
         reader.ReaderDriver = New GDrvPReader.GGDrvPReader()
         If Not reader.ReaderDriver.Init(reader) Then
