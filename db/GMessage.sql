@@ -712,6 +712,12 @@ INSERT INTO Message VALUES ('GMGCashDeskService', 11, 0, 'English', 'No printer 
 -- The cash desk's refusals to close a sale (GMGCashDeskService 9: GTransactionService's LocalizationEnum).
 INSERT INTO Message VALUES ('GMGCashDeskService', 9, 0, 'English', 'The sale has no line.'),
   ('GMGCashDeskService', 9, 1, 'English', 'The payments are short of the amount due.'), ('GMGCashDeskService', 9, 2, 'English', 'The shift is not open.');
+-- The labels that a catalogue import (034 GImporter) gives the rows it makes, which GuiData then lists: GMGDTAImport 1
+-- (EntitiesBase.MsgNr) the sale profile and the company's product groups, 4.14 the catalogue's print layout.
+INSERT INTO Message VALUES ('GMGDTAImport', 1, 3, 'English', 'Default sale profile'), ('GMGDTAImport', 1, 6, 'English', 'Main products'),
+  ('GMGDTAImport', 1, 8, 'English', 'Merchandise'), ('GMGDTAImport', 1, 9, 'English', 'Controlled products'),
+  ('GMGDTAImport', 1, 10, 'English', 'Paper tickets'), ('GMGDTAImport', 1, 11, 'English', 'Packages'),
+  ('GMGDTAImport', 4, 14, 'English', 'Default print layout');
 -- The confirmations of GUI.GMessageBox, which every program shows (GMGUI 0, its ELabel: the question
 -- to delete, the not-implemented notice, the question to quit, the question to close without saving,
 -- and the boxes' titles); GuiDevice's menus Configuration, Supports and Window (GMGUIDevice 1,
