@@ -1,5 +1,6 @@
 -- company: GAccount<Code> for each row of GData's Company (the accounting database of that company).
--- One CashState row per cash state handed over by GSale (StopCashDesk), its sales in SaleOperation.
+-- One CashState row per cash state handed over by GSale (StopCashDesk), its sales in SaleOperation, its
+-- payments in PaymentOperation.
 CREATE TABLE CashState (
   AccountingDate timestamp NOT NULL,
   CashDeskCode varchar(10),

@@ -50,6 +50,8 @@ INSERT INTO Message VALUES ('GMBririRix', 52, 1, 'English', 'LastEndDatePlusOne'
 -- The statuses and types of DallaBex's orders (domain 19 of GMDallaBex: 0 pending, 1 closed, 2 cancelled, 3 an
 -- order, 4 a payment) that the CRM's order lists and a customer's order history show.
 INSERT INTO Message VALUES ('GMDallaBex', 19, 0, 'English', 'Pending'), ('GMDallaBex', 19, 1, 'English', 'Closed'), ('GMDallaBex', 19, 2, 'English', 'Cancelled'), ('GMDallaBex', 19, 3, 'English', 'Order'), ('GMDallaBex', 19, 4, 'English', 'Payment');
+-- The refusal of an order saved without its customer (GCRMService's GOrderService, domain 4 of GMGCRMService).
+INSERT INTO Message VALUES ('GMGCRMService', 4, 0, 'English', 'The order has no customer: choose its customer.');
 -- The round rules that the currency editor's two combos offer (domain 57 of GMGUIData: GBasic's
 -- ERoundDoubleMode), labelled by their names.
 INSERT INTO Message VALUES ('GMGUIData', 57, 0, 'English', 'Ignore'), ('GMGUIData', 57, 1, 'English', 'Nearest'),

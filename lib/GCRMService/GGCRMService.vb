@@ -25,14 +25,16 @@ Public NotInheritable Class GGCRMService
     Private _initOK As Boolean = False
 
     ''' <summary>
-    ''' DallaBex first (it runs GBasic's and GData's Init itself); the services are registered
-    ''' once, on success.
+    ''' DallaBex first (it runs GBasic's and GData's Init itself), then the services' texts; the
+    ''' services are registered once, on success.
     ''' </summary>
     Public Function Init() As Torvozo.Services.ValidationView
         If _initOK Then
             Return New Torvozo.Services.ValidationView(True)
         End If
-        If Not GGlobal.MyGGC.Init(False, "") Then
+        ' The message database is <G7Path>\Message\GMGCRMService.mdb.
+        If Not GGlobal.MyGGC.Init(False, "") OrElse
+                Not GGlobal.MyGMessage.Init(System.IO.Path.Combine(System.IO.Path.Combine(GGlobal.MyGBasic.G7Path, "Message"), "GMGCRMService.mdb")) Then
             Return New Torvozo.Services.ValidationView(False, GetExceptionString())
         End If
         ' DallaBex's pads join GData's lists, cash desk models and contract customers through its

@@ -6,6 +6,16 @@ Option Strict On
 ''' its first read.
 ''' </summary>
 Friend Module GGlobal
+    Private _myGMessage As GBasic.GMMessage
+    Public ReadOnly Property MyGMessage() As GBasic.GMMessage
+        Get
+            If _myGMessage Is Nothing Then
+                _myGMessage = New GBasic.GMMessage()
+            End If
+            Return _myGMessage
+        End Get
+    End Property
+
     Private _myGBasic As GBasic.GBGlobal
     Public ReadOnly Property MyGBasic() As GBasic.GGBasic
         Get

@@ -25,6 +25,16 @@ Public Class GOrderService
         MyBase.New()
     End Sub
 
+    Private Enum LocalizationEnum As Integer
+        CustomerIsMandatory
+    End Enum
+
+    Private Const _cLocalizationDomain As Integer = 4
+
+    Private Shared Function FindMessage(localizationNumber As LocalizationEnum) As String
+        Return GGlobal.MyGMessage.FindMessage(_cLocalizationDomain, CInt(localizationNumber))
+    End Function
+
     ''' <summary>
     ''' An order captured now, for today, not stored yet: its code is given when it is first saved.
     ''' </summary>
@@ -265,12 +275,16 @@ Public Class GOrderService
 
     ''' <summary>
     ''' Stores an order: one not stored yet is added to the current orders under a new code of this
-    ''' cash desk (the view then carries its id), else the stored order is changed.
+    ''' cash desk (the view then carries its id), else the stored order is changed. An order is
+    ''' stored with its customer (the order sheet's mandatory field), else refused.
     ''' </summary>
     Public Overrides Function UpdateObject(ByVal login As LoginView, ByVal baseObject As BaseView) As ValidationView
         If TypeOf baseObject Is OrderPaymentView Then Return UpdatePayment(login, DirectCast(baseObject, OrderPaymentView))
         Dim view As OrderView = TryCast(baseObject, OrderView)
         If view Is Nothing Then Return Nothing
+        If String.IsNullOrEmpty(view.B2CCustomerId) OrElse GBasic.GGBasic.GetCodeFromId(view.B2CCustomerId).Value = "" Then
+            Return New ValidationView(False, FindMessage(LocalizationEnum.CustomerIsMandatory))
+        End If
         Dim order As New DallaBex.GOrder()
         Dim ok As Boolean
         If String.IsNullOrEmpty(view.Id) OrElse Not order.Find(WorkTableFromId(view.Id), GBasic.GGBasic.GetCompanyCodeFromId(view.Id), GBasic.GGBasic.GetCodeFromId(view.Id)) Then

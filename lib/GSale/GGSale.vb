@@ -2,7 +2,8 @@
 ''' GSale: the cash states (shifts) of the cash desks and their operations, in the database behind
 ''' the DSN that Ini\GSale.ini names under [Database] GSale (the DSN GSale when the file names
 ''' none). SCashState is the cash state the desk works in; a stopped cash state is handed to the
-''' accounting database GAccount&lt;company&gt; (table CashState, its sales in SaleOperation).
+''' accounting database GAccount&lt;company&gt; (table CashState, its sales in SaleOperation, its
+''' payments in PaymentOperation).
 ''' </summary>
 Public Class GGSale
 
@@ -216,8 +217,9 @@ Public Class GGSale
 
     ''' <summary>
     ''' Stops the cash state on AccountingDate and hands it to the accounting database of its
-    ''' company: one CashState row, with its sales as SaleOperation rows. CloseAccountingDay marks
-    ''' that day as finished (flag ecssvalid) for the accounting check.
+    ''' company: one CashState row, with its sales as SaleOperation rows and its payments as
+    ''' PaymentOperation rows. CloseAccountingDay marks that day as finished (flag ecssvalid) for
+    ''' the accounting check.
     ''' </summary>
     Public Function StopCashDesk(ByVal AccountingDate As GBDate, Optional ByVal CloseAccountingDay As Boolean = False) As Boolean
         If Not IsSCashStateConnected() Then
@@ -252,6 +254,11 @@ Public Class GGSale
                         Ope.CompanyCode.Value, mSCashState.InternalRef.Value, Ope.InternalRef, CInt(Ope.OperationType), Ope.OperationDate.Value, Ope.TicketCompanyCode.Value, Ope.TicketCode.Value, _
                         Ope.TicketMinUnit, Ope.Usage, Ope.TicketPrice.Value, Ope.TaxRate.Value, Ope.Quantity, Ope.Amount.Value, Ope.Difference.Value, Ope.Voucher.Value, _
                         Ope.PriceGroupCode.Value, Ope.CompanyCode.Value, NullIfEmpty(Ope.ContractCustomerCode.Value), DateOrNull(Ope.StartValidityDate))
+                ElseIf IsPaymentOperation(Ope.OperationType) Then
+                    ' A contract customer's payment is that of the sale's company, as its sales.
+                    OK = Account.ExecuteQuery("INSERT INTO PaymentOperation (CompanyCode,CashState_InternalRef,InternalRef,PaymentTypeCode,ContractCustomerCompanyCode,ContractCustomerCode,Amount,Difference,Voucher,OperationDate) VALUES (?,?,?,?,?,?,?,?,?,?)", _
+                        Ope.CompanyCode.Value, mSCashState.InternalRef.Value, Ope.InternalRef, Ope.PaymentTypeCode.Value, If(Ope.ContractCustomerCode.Value = "", Nothing, Ope.CompanyCode.Value), _
+                        NullIfEmpty(Ope.ContractCustomerCode.Value), Ope.Amount.Value, Ope.Difference.Value, Ope.Voucher.Value, DateOrNull(Ope.OperationDate))
                 End If
                 rs.MoveNext()
             Loop

@@ -171,6 +171,22 @@ namespace CRM.Tests
             Assert.Equal(LastClientCode, GGC.LastClientCode);
         }
 
+        // The order sheet's OK with its mandatory customer left empty: the service refuses the order
+        // with its text, and stores and numbers none.
+        [Fact]
+        public void AnOrderWithoutCustomerIsRefusedAndNotNumbered()
+        {
+            OrderView order = OrderServiceManager.MyInstance.CreateNewOrder(Login);
+            order.ExternalReference = "WEB-43";
+
+            ValidationView saved = OrderServiceManager.MyInstance.UpdateObject(Login, order);
+
+            Assert.False(saved.Value);
+            Assert.Equal("The order has no customer: choose its customer.", saved.Message);
+            Assert.Null(OrderServiceManager.MyInstance.GetFullView(Login, order.Id));
+            Assert.Equal(LastOrderCode, GGC.LastOrderCode);
+        }
+
         [Fact]
         public void AnOrderOfACustomerIsNumberedAndReadBack()
         {

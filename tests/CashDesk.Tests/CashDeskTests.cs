@@ -113,6 +113,7 @@ namespace CashDesk.Tests
             Exec("GSale", "DELETE FROM SOperation WHERE SCashState_InternalRef IN (SELECT InternalRef FROM SCashState WHERE UserCode LIKE 'CD%')");
             Exec("GSale", "DELETE FROM SCashState WHERE UserCode LIKE 'CD%'");
             Exec("GAccount1", "DELETE FROM SaleOperation WHERE CashState_InternalRef IN (SELECT InternalRef FROM CashState WHERE UserCode LIKE 'CD%')");
+            Exec("GAccount1", "DELETE FROM PaymentOperation WHERE CashState_InternalRef IN (SELECT InternalRef FROM CashState WHERE UserCode LIKE 'CD%')");
             Exec("GAccount1", "DELETE FROM CashState WHERE UserCode LIKE 'CD%'");
             Terminal.Stop();
             Coder.Kill();

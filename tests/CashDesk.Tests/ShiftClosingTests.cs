@@ -80,7 +80,7 @@ namespace CashDesk.Tests
 
         // The close shift button of a cashier whose profile holds the sale: the window asks how to
         // leave, its "close the shift" takes the accounting date chosen and, once confirmed, stops
-        // the shift in GSale and hands it with its sale to the accounting.
+        // the shift in GSale and hands it with its sale and payments to the accounting.
         [Fact]
         public void TheCloseShiftButtonClosesTheShiftOnTheChosenAccountingDate()
         {
@@ -119,6 +119,9 @@ namespace CashDesk.Tests
                     Assert.Equal((int)GSale.GDeclaration.ECashStateStatus.ECSSStop, Convert.ToInt32(CashDeskFixture.Scalar("GSale", "SELECT Status FROM SCashState WHERE InternalRef=?", shift.Id)));
                     Assert.Equal(DateTime.Today.AddDays(-1), Convert.ToDateTime(CashDeskFixture.Scalar("GAccount1", "SELECT AccountingDate FROM CashState WHERE InternalRef=?", shift.Id)));
                     Assert.Equal(60.0, Convert.ToDouble(CashDeskFixture.Scalar("GAccount1", "SELECT SUM(Amount) FROM SaleOperation WHERE CashState_InternalRef=?", shift.Id)));
+                    // Its payments too, by payment type (the card's 20, the cash's 50 less the change of 10), where the invoicing reads them.
+                    Assert.Equal(20.0, Convert.ToDouble(CashDeskFixture.Scalar("GAccount1", "SELECT SUM(Amount+Difference) FROM PaymentOperation WHERE CashState_InternalRef=? AND PaymentTypeCode='CDCB'", shift.Id)));
+                    Assert.Equal(40.0, Convert.ToDouble(CashDeskFixture.Scalar("GAccount1", "SELECT SUM(Amount+Difference) FROM PaymentOperation WHERE CashState_InternalRef=? AND PaymentTypeCode='CDCA'", shift.Id)));
                 });
             }
             finally

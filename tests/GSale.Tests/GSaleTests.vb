@@ -20,6 +20,7 @@ Public Class GSaleTests
             Sale.ExecuteQuery("DELETE FROM " & Table)
         Next
         Account.ExecuteQuery("DELETE FROM SaleOperation")
+        Account.ExecuteQuery("DELETE FROM PaymentOperation")
         Account.ExecuteQuery("DELETE FROM CashState")
         Assert.True(GSL.Init())
         GSL.DisconnectSCashState()
@@ -88,6 +89,9 @@ Public Class GSaleTests
         Assert.Equal(New String() {"2"}, Rows(Sale, "SELECT Status FROM SCashState").ToArray())
         Assert.Equal(New String() {"2"}, Rows(Account, "SELECT Status FROM CashState WHERE AccountingDate='2024-01-15'").ToArray())
         Assert.Equal(New String() {"1"}, Rows(Account, "SELECT TicketQuantity FROM SaleOperation").ToArray())
+        ' The payments go with it, the contract customer's of the sale's company.
+        Assert.Equal(New String() {"20", "10"}, Rows(Account, "SELECT Amount FROM PaymentOperation ORDER BY InternalRef").ToArray())
+        Assert.Equal(New String() {"CC1"}, Rows(Account, "SELECT ContractCustomerCode FROM PaymentOperation WHERE ContractCustomerCompanyCode='1'").ToArray())
         Assert.False(GSL.IsExistCurrentSCashState(S.CompanyCode, S.UserCode, S.CashDeskModelCode, S.CashDeskCode))
     End Sub
 
