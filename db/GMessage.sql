@@ -50,6 +50,16 @@ INSERT INTO Message VALUES ('GMBririRix', 52, 1, 'English', 'LastEndDatePlusOne'
 -- The statuses and types of DallaBex's orders (domain 19 of GMDallaBex: 0 pending, 1 closed, 2 cancelled, 3 an
 -- order, 4 a payment) that the CRM's order lists and a customer's order history show.
 INSERT INTO Message VALUES ('GMDallaBex', 19, 0, 'English', 'Pending'), ('GMDallaBex', 19, 1, 'English', 'Closed'), ('GMDallaBex', 19, 2, 'English', 'Cancelled'), ('GMDallaBex', 19, 3, 'English', 'Order'), ('GMDallaBex', 19, 4, 'English', 'Payment');
+-- What the sale integration (GMGdtaSale 1: GSaleGenerator's ErrGsaleGenerator) shows of a run: the orders
+-- found, posted and written (8-11, 19), and its refusals, each followed by what it names: a company without
+-- partner booking settings (14), a contract whose settings name no payment type of its sales (13) or of its
+-- CRM orders (18).
+INSERT INTO Message VALUES ('GMGdtaSale', 1, 8, 'English', 'No order to post'), ('GMGdtaSale', 1, 9, 'English', 'Orders to post:'),
+  ('GMGdtaSale', 1, 10, 'English', 'Orders posted:'), ('GMGdtaSale', 1, 11, 'English', 'Sales written:'),
+  ('GMGdtaSale', 1, 19, 'English', 'CRM orders written:'),
+  ('GMGdtaSale', 1, 13, 'English', 'No known payment type of partner sales (GDta Config.B2CPaymentTypeCode, B2CPaymentTypeCompanyCode) for contract'),
+  ('GMGdtaSale', 1, 14, 'English', 'No partner booking settings (GDta Config) for the company'),
+  ('GMGdtaSale', 1, 18, 'English', 'No payment type of CRM orders (GDta Config.OrderPaymentTypeCode, OrderPaymentTypeCompanyCode) for contract and partner');
 -- The round rules that the currency editor's two combos offer (domain 57 of GMGUIData: GBasic's
 -- ERoundDoubleMode), labelled by their names.
 INSERT INTO Message VALUES ('GMGUIData', 57, 0, 'English', 'Ignore'), ('GMGUIData', 57, 1, 'English', 'Nearest'),

@@ -82,7 +82,9 @@ namespace SelraLia
         }
 
         /// <summary>
-        /// msg followed by obj as XML.
+        /// msg followed by obj as XML; an object that XmlSerializer can't take (a type without a
+        /// parameterless constructor, as GdtaSale's IntegrationTicketOrder) by its public fields and
+        /// properties, one "name: value" a line, so that tracing it doesn't end the caller's run.
         /// </summary>
         public void PrintObject(TraceLevel level, string msg, object obj)
         {
@@ -91,7 +93,25 @@ namespace SelraLia
                 return;
             }
             var text = new StringWriter();
-            new XmlSerializer(obj.GetType()).Serialize(text, obj);
+            try
+            {
+                new XmlSerializer(obj.GetType()).Serialize(text, obj);
+            }
+            catch (InvalidOperationException)
+            {
+                text = new StringWriter();
+                foreach (var field in obj.GetType().GetFields())
+                {
+                    text.WriteLine("{0}: {1}", field.Name, field.GetValue(obj));
+                }
+                foreach (var property in obj.GetType().GetProperties())
+                {
+                    if (property.CanRead && property.GetIndexParameters().Length == 0)
+                    {
+                        text.WriteLine("{0}: {1}", property.Name, property.GetValue(obj, null));
+                    }
+                }
+            }
             Print(level, msg + Environment.NewLine + text);
         }
 

@@ -40,9 +40,13 @@ Public Class GDeclaration
         Retailer = 2
     End Enum
 
+    ''' <summary>
+    ''' What an order item does. The web service books an item with Other (its older copy 002 with
+    ''' Booked), which the sale integration posts as a sale (Sale, Positive): one value.
+    ''' </summary>
     Public Enum EOperationType
         Other = 0
-        Sale = 1
+        Sale = Other
         Positive = Sale
         Cancelation = 2
         ReturnDTA = 3

@@ -30,10 +30,16 @@ Public Class GPartner
         UserCode.SQLToVB(GGDta.Col(rs, "UserCode"))
     End Sub
 
+    ''' <summary>
+    ''' Reads the partner Code of CompanyCode; False (GB.Error set) when there is none.
+    ''' </summary>
     Public Function Find(ByVal CompanyCode As GBString, ByVal Code As GBString, Optional ByVal mdb As GMDB = Nothing) As Boolean
         Dim rs As GMDBResultSet = Nothing
         If Not GGDta.Query(GGDta.Connection(mdb), "SELECT " & Columns & " FROM Partner WHERE CompanyCode=? AND Code=?", rs, CompanyCode.Value, Code.Value) Then Return False
-        If rs.EOF Then Return False
+        If rs.EOF Then
+            Call (New GBGlobal).GB.Error.InitWithString("DTA partner not found", GBasic.GDeclaration.EErrorLevel.ELError, "GPartner", "Find", CompanyCode.Value & " " & Code.Value)
+            Return False
+        End If
         Read(rs)
         Return True
     End Function

@@ -188,9 +188,13 @@ Public Class GAccessControl
         Return Nothing
     End Function
 
-    ''' <summary>The permission properties that encoding the product on these chip types gives.</summary>
+    ''' <summary>
+    ''' The permission properties that encoding the product on these chip types gives. A driver
+    ''' that controls products and gives none of its own (HS2) publishes them without any: an
+    ''' empty list, as GetDTALocations gives no locations.
+    ''' </summary>
     Public Overridable Function GetEncodingProductProperties(ByVal ChipTypes As Integer(), ByVal Filter As GProductFilter) As GCollectionDTAProperty
-        Return Nothing
+        Return New GCollectionDTAProperty
     End Function
 
     Public Overridable Function GetDTALocations(ByVal CompanyCode As String) As GCollectionLocationView

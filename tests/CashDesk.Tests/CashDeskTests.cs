@@ -572,9 +572,10 @@ namespace CashDesk.Tests
             Assert.True(string.IsNullOrEmpty(line.DataCarrierId), line.DataCarrierId);
         }
 
-        // A day pass sold on a key card with the DTA virtual printer (026) as the issuing printer:
-        // the print task serves the queued ticket through the driver, which books it at the partner
-        // web service (xsp4) for partner P1, published by the publishing example; the order is in GDta.
+        // A day pass (valid one day) sold on a key card with the DTA virtual printer (026) as the issuing
+        // printer: the print task serves the queued ticket through the driver, which books it at the partner
+        // web service (xsp4) for partner P1, published by the publishing example, on the card at the HS2
+        // stand-in of its config; the order is in GDta.
         [Fact]
         public void AKeyCardSaleOnTheDtaPrinterIsBookedAtTheWebService()
         {
@@ -585,7 +586,7 @@ namespace CashDesk.Tests
                 "PeriodType (CompanyCode, Calendar_Code, Calendar_Type, Code, Label) VALUES ('1', 'CDDC', 3, 'CDDP', 'High')",
                 "Period (CompanyCode, Calendar_Type, Calendar_Code, InternalRef, Startdate, EndDate, PeriodType_Code) VALUES ('1', 3, 'CDDC', 990101, '2020-01-01', '2099-12-31', 'CDDP')",
                 "PriceGroup (CompanyCode, Code, Label, type, Sale, Exclusive, Calendar_CompanyCode, Calendar_Code, Calendar_Type) VALUES ('1', 'CDDS', 'Web', 1, 1, 1, '1', 'CDDC', 3)",
-                "ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, Tax_CompanyCode, TaxCode) VALUES ('1', '1', 'CDDS', '1', 'CDDT', 1, 1, 1, '1', 'EXO')",
+                "ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, Tax_CompanyCode, TaxCode, ValidityDateType, Duration, DurationUnit) VALUES ('1', '1', 'CDDS', '1', 'CDDT', 1, 1, 1, '1', 'EXO', 2, 1, 5)",
                 "Price (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PeriodType_CompanyCode, PeriodType_Cal, PeriodType_CalType, PeriodType_Code, TCurrency_CompanyCode, TCurrency_Code, Price) VALUES ('1', '1', 'CDDS', '1', 'CDDT', 1, '1', 'CDDC', 3, 'CDDP', '1', '978', 30)",
                 "CashDeskModel (CompanyCode, Code, Label, Valid) VALUES ('1', 'WEB', 'Web', 1)",
                 "CashDeskModelCompany (CashDeskModel_CompanyCode, CashDeskModel_Code, Company_Code) VALUES ('1', 'WEB', '1')",
@@ -600,6 +601,9 @@ namespace CashDesk.Tests
             foreach (string row in rows) CashDeskFixture.Exec("GData", "INSERT INTO " + row);
             foreach (string sql in File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "examples", "GDTAPublish", "Partner.sql")).Split(';'))
                 if (sql.Contains("FROM") || sql.Contains("INTO")) CashDeskFixture.Exec("GDta", sql.Substring(sql.IndexOf(sql.Contains("DELETE") ? "DELETE" : "INSERT")));
+            var hs2 = new HS2Server.Server("1");
+            hs2.Start("127.0.0.1", 0);
+            CashDeskFixture.Exec("GDta", "UPDATE ConfigHS2 SET PortNumber=? WHERE CompanyCode='1'", hs2.Port);
             string root = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, ".."));
             var free = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
             free.Start();
@@ -643,6 +647,7 @@ namespace CashDesk.Tests
                 printer.PrinterType = type;
                 printer.Param = "";
                 if (host != null) host.Kill();
+                hs2.Stop();
                 foreach (string t in owned) CashDeskFixture.Exec("GData", "DELETE FROM " + t);
             }
         }
