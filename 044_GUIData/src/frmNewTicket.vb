@@ -157,9 +157,9 @@ Friend Class frmNewTicket
             Ticket.VariableSupport.Value = CopyTicket.VariableSupport.Value
 
             Ticket.ValidityDateType = CopyTicket.ValidityDateType
-            ' The end validity reference is copied only when validity is dated from another
-            ' ticket; otherwise it keeps its default.
-            If Ticket.ValidityDateType = GData.GDeclaration.EValidityDateMode.EVDMTicket Then 'V3.1.17
+            ' The end validity reference is copied only when validity ends on a date of the
+            ' reference list; otherwise it keeps its default.
+            If Ticket.ValidityDateType = GData.GDeclaration.EValidityDateMode.EVDMReferenceList Then 'V3.1.17
                 Ticket.EndValidityReference_CompanyCode.Value = CopyTicket.EndValidityReference_CompanyCode.Value
                 Ticket.EndValidityReference_Code.Value = CopyTicket.EndValidityReference_Code.Value
             End If

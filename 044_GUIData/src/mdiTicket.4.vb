@@ -313,8 +313,8 @@ ErrHandler:
                     t.ValidityDateType = cmbCalculMode.SelectedIndex
                     Select Case t.ValidityDateType
                         ' These modes need no further fields.
-                        Case GData.GDeclaration.EValidityDateMode.EVDMNone, GData.GDeclaration.EValidityDateMode.EVDMTicket
-                        Case GData.GDeclaration.EValidityDateMode.EVDMUnit
+                        Case GData.GDeclaration.EValidityDateMode.EVDMNone, GData.GDeclaration.EValidityDateMode.EVDMUnit
+                        Case GData.GDeclaration.EValidityDateMode.EVDMTicket
 
                             ' A blank duration keeps the previous stored duration, but the
                             ' unit and the without-usage flag are always written.

@@ -156,9 +156,9 @@ Partial Friend Class mdiTicket
                 ' cmbCalculMode must match EValidityDateMode.
                 o.ValidityDateType = cmbCalculMode.SelectedIndex
                 Select Case (CInt(o.ValidityDateType))
-                    Case EValidityDateMode.EVDMNone, EValidityDateMode.EVDMTicket
+                    Case EValidityDateMode.EVDMNone, EValidityDateMode.EVDMUnit
                         'Do nothing
-                    Case EValidityDateMode.EVDMUnit
+                    Case EValidityDateMode.EVDMTicket
                         ' An empty duration leaves the stored duration unchanged, but the unit and
                         ' the without-usage flag are always written.
                         If mskDuration.Text <> "" Then

@@ -127,7 +127,7 @@ Partial Friend Class mdiTicket
             ' Only the fields of the active validity mode are filled. byForeverDay and byForever
             ' carry no extra data.
             Select Case ParamTicket.ValidityDateType
-                Case GData.GDeclaration.EValidityDateMode.EVDMUnit
+                Case GData.GDeclaration.EValidityDateMode.EVDMTicket
                     mskDuration.Text = CStr(ParamTicket.Duration.Value)
                     GEComboDuration.BoundText = ParamTicket.DurationUnit
 
@@ -148,7 +148,7 @@ Partial Friend Class mdiTicket
                     GcmbRefDate.BoundText = ParamTicket.EndValidityReference_Code.Value
                 Case GData.GDeclaration.EValidityDateMode.EVDMNone
                     'nop
-                Case GData.GDeclaration.EValidityDateMode.EVDMTicket
+                Case GData.GDeclaration.EValidityDateMode.EVDMUnit
                     'nop
             End Select
 
@@ -397,7 +397,7 @@ Partial Friend Class mdiTicket
                 ' Only the fields of the active validity mode are filled. byForeverDay and
                 ' byForever carry no extra data.
                 Select Case .ValidityDateType
-                    Case GData.GDeclaration.EValidityDateMode.EVDMUnit
+                    Case GData.GDeclaration.EValidityDateMode.EVDMTicket
                         mskDuration.Text = CStr(.Duration.Value)
                         GEComboDuration.BoundText = .DurationUnit
 
@@ -418,7 +418,7 @@ Partial Friend Class mdiTicket
                         GcmbRefDate.BoundText = .EndValidityReference_Code.Value
                     Case GData.GDeclaration.EValidityDateMode.EVDMNone
                         'nop
-                    Case GData.GDeclaration.EValidityDateMode.EVDMTicket
+                    Case GData.GDeclaration.EValidityDateMode.EVDMUnit
                         'nop
                 End Select
 

@@ -193,8 +193,8 @@ Partial Friend Class mdiTicket
 			Select Case GetValidityDateMode()
 				' NoCalcul and AutoCalculTurnOvers need no extra field.
 				Case GData.GDeclaration.EValidityDateMode.EVDMNone
-				Case GData.GDeclaration.EValidityDateMode.EVDMTicket
 				Case GData.GDeclaration.EValidityDateMode.EVDMUnit
+				Case GData.GDeclaration.EValidityDateMode.EVDMTicket
 					DB_Ok = DB_Ok And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid((Trim(mskDuration.Text) <> "") And (Trim(GEComboDuration.BoundText) <> ""), lblValidityDuration)
 				Case GData.GDeclaration.EValidityDateMode.EVDMFixedDate
 					DB_Ok = DB_Ok And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(UpgradeSupport.GUIGUIGlobal_definst.GU.IsDateFieldValid(mskDate.Text), lblValidityFixedDate)
@@ -223,7 +223,7 @@ Partial Friend Class mdiTicket
 
 		' The validity panels show only for the owner, and only when validity is edited (single
 		' item or multi-edit box checked).
-		pnlValidityTicket.Visible = GetValidityDateMode() = GData.GDeclaration.EValidityDateMode.EVDMUnit And IsOwner And (chkMultValidDate.Checked Or Simple)
+		pnlValidityTicket.Visible = GetValidityDateMode() = GData.GDeclaration.EValidityDateMode.EVDMTicket And IsOwner And (chkMultValidDate.Checked Or Simple)
 		pnlValidityFixedDate.Visible = GetValidityDateMode() = GData.GDeclaration.EValidityDateMode.EVDMFixedDate And IsOwner And (chkMultValidDate.Checked Or Simple)
 		pnlReferenceList.Visible = GetValidityDateMode() = GData.GDeclaration.EValidityDateMode.EVDMReferenceList And IsOwner And (chkMultValidDate.Checked Or Simple)
 

@@ -31,7 +31,8 @@ Partial Public Class GuiDataTests
     End Sub
 
     <Fact>
-    Public Sub ATicketValidForSomeDaysIsSavedThroughItsEditor()
+    Public Sub ATicketSavedInItsEditorWithADurationOfThreeDaysEndsOnTheThirdDay()
+        ' A ticket valid as long as its unit says, as a new ticket is.
         Assert.True(Exec("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label, Type, ProductType_CompanyCode, ProductType_Code, CustomerType_CompanyCode, CustomerType_Code, Unit_CompanyCode, Unit_Code) VALUES ('1', 'TD', 1, 1, 'Day pass', ?, '1', 'P', '1', 'A', '1', 'D')", CInt(GData.GDeclaration.ETicketType.ETTSimpleTicket)))
         Assert.True(Exec("INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, ValidityDateType, Printable, PriceMode, Tax_CompanyCode, TaxCode) VALUES ('1', '1', 'GESKI', '1', 'TD', 1, ?, 1, ?, '1', 'EXO')", CInt(GData.GDeclaration.EValidityDateMode.EVDMUnit), CInt(GData.GDeclaration.ETicketPriceMode.ETPMAutomaticPrice)))
         Try
@@ -44,17 +45,22 @@ Partial Public Class GuiDataTests
             Editor.TicketOrParamTicket = True
             Editor.Show()
             Application.DoEvents()
-            ' The units offered are GMGData's texts of domain 66.
+            ' Its validity calculated from the duration typed: 3 days (the units offered are
+            ' GMGData's texts of domain 66).
+            Editor.cmbCalculMode.SelectedIndex = GData.GDeclaration.EValidityDateMode.EVDMTicket
             Editor.GEComboDuration.BoundText = CStr(CInt(GData.GDeclaration.ERefUnit.ERUDay))
-            Editor.mskDuration.Text = "2"
+            Editor.mskDuration.Text = "3"
             Application.DoEvents()
             Assert.True(Editor.cmdOk.Enabled, String.Join(" | ", boxes))
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Ticket = New GData.GTicket
             Assert.True(UpgradeSupport.GDataGDGlobal_definst.GD.FindTicket(New GBasic.GBString("1"), New GBasic.GBString("TD"), 1S, Ticket))
-            Assert.Equal(GData.GDeclaration.ERefUnit.ERUDay, Ticket.DurationUnit)
-            Assert.Equal(2.0, Ticket.Duration.Value)
+            ' Sold today, it is valid today and the two days after.
+            Dim Ends As New GBasic.GBDate
+            Assert.True(Ticket.CalculateStopValidityDate(New GBasic.GBDate(Today), 1S, Ends))
+            Assert.Equal(Today.AddDays(2), Ends.Value)
         Finally
             Exec("DELETE FROM ParamTicket WHERE Ticket_Code='TD'")
             Exec("DELETE FROM Ticket WHERE Code='TD'")
