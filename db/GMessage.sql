@@ -204,10 +204,11 @@ INSERT INTO Message VALUES ('GMGUI', 4, 0, 'English', 'Login'), ('GMGUI', 4, 1, 
   ('GMGUI', 4, 6, 'English', 'New password again'), ('GMGUI', 4, 7, 'English', 'Invalid password'),
   ('GMGUI', 4, 8, 'English', 'The password is invalid.'), ('GMGUI', 4, 9, 'English', 'Login');
 -- What a refused login shows: the error box of the GUI library (GMGUI domain 1, GErrorMessage's ELabel)
--- and the cashier's errors (GMGData 4: GMCashier's Error_Renamed; 28: GCashier's).
+-- and the errors of the cashier (GMGData 4: GMCashier's Error_Renamed; 28: GCashier's) and of the login's
+-- company (GMGData 1: GMCompany's).
 INSERT INTO Message VALUES ('GMGUI', 1, 0, 'English', 'Error'), ('GMGUI', 1, 1, 'English', 'Info:'),
   ('GMGUI', 1, 2, 'English', 'Technical details'), ('GMGUI', 1, 3, 'English', 'Warning'), ('GMGUI', 1, 4, 'English', 'Continue?'),
-  ('GMGData', 4, 0, 'English', 'Unknown user'), ('GMGData', 28, 7, 'English', 'Wrong password'),
+  ('GMGData', 1, 0, 'English', 'Unknown company'), ('GMGData', 4, 0, 'English', 'Unknown user'), ('GMGData', 28, 7, 'English', 'Wrong password'),
   ('GMGData', 28, 8, 'English', 'This user is not valid');
 -- The buttons of BririRix's windows (GMBririRix, the window's domain of EGGEXPDomain and its form's Ecmd
 -- member), named after their members, so that a user can tell them apart.
