@@ -466,9 +466,15 @@ namespace C1.Win.C1TrueDBGrid
             return null;
         }
 
+        // The cell whose edit BeforeColUpdate is checking: its column's Value is the edited value
+        // there, and a value the handler sets is the one the edit commits.
+        private int editRow = -1, editCol = -1, setRow = -1, setCol = -1;
+        private object editValue;
+
         internal object GetCellValue(C1DataColumn c, int row)
         {
             if (row < 0) return null;
+            if (row == editRow && Columns.IndexOf(c) == editCol) return editValue;
             object item = BoundItem(row);
             if (item != null && c.DataField.Length > 0)
             {
@@ -482,6 +488,13 @@ namespace C1.Win.C1TrueDBGrid
         internal void SetCellValue(C1DataColumn c, int row, object value)
         {
             if (row < 0) return;
+            if (row == editRow && Columns.IndexOf(c) == editCol)
+            {
+                editValue = value;
+                setRow = editRow;
+                setCol = editCol;
+                return;
+            }
             object item = BoundItem(row);
             if (item != null && c.DataField.Length > 0)
             {
@@ -575,9 +588,21 @@ namespace C1.Win.C1TrueDBGrid
             }
             if (BeforeColUpdate == null) return;
             var args = new BeforeColUpdateEventArgs(e.ColumnIndex, Columns[e.ColumnIndex], this[e.ColumnIndex, e.RowIndex].Value);
-            BeforeColUpdate(this, args);
+            editRow = e.RowIndex;
+            editCol = e.ColumnIndex;
+            editValue = e.FormattedValue;
+            setRow = setCol = -1;
+            try
+            {
+                BeforeColUpdate(this, args);
+            }
+            finally
+            {
+                editRow = editCol = -1;
+            }
             if (args.Cancel)
             {
+                setRow = setCol = -1;
                 e.Cancel = true;
                 CancelEdit();
             }
@@ -589,6 +614,13 @@ namespace C1.Win.C1TrueDBGrid
         {
             base.OnCellValueChanged(e);
             if (e.RowIndex < 0 || e.ColumnIndex < 0 || e.ColumnIndex >= Columns.Count || building) return;
+            // The edit committed, the cell takes the value that BeforeColUpdate's handler set.
+            if (e.RowIndex == setRow && e.ColumnIndex == setCol)
+            {
+                setRow = setCol = -1;
+                this[e.ColumnIndex, e.RowIndex].Value = editValue;
+                return;
+            }
             rowDirty = true;
             AfterColUpdate?.Invoke(this, new ColEventArgs(e.ColumnIndex, Columns[e.ColumnIndex]));
         }

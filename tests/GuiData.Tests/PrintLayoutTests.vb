@@ -45,6 +45,34 @@ Partial Public Class GuiDataTests
     End Function
 
     ''' <summary>
+    ''' A new text field's X position typed as -3 in the layout editor's text grid is refused by the
+    ''' editor's check (BeforeColUpdate resets it): OK saves the field at its position 1.
+    ''' </summary>
+    <Fact>
+    Public Sub TheLayoutEditorRefusesANegativePosition()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Try
+            Dim Editor As mdiPrintingFormat = NewLayoutEditor("TL3", 26)
+            Editor.SSTab1.SelectedTab = Editor._SSTab1_TabPage2
+            Application.DoEvents()
+            Editor.cmdNewText.PerformClick()
+            Application.DoEvents()
+            TypeInCell(Editor.lstText, 1, 0, "-3")
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim Format As New GData.GPrintingFormat
+            Assert.True(GD.FindPrintingFormat(New GBasic.GBString("1"), New GBasic.GBString("TL3"), Format))
+            Dim Field As New GData.GTextField
+            Assert.True(Format.FindFirstTextField(Field))
+            Assert.Equal(1.0, CDbl(Field.XPos))
+        Finally
+            Exec("DELETE FROM TextField WHERE CompanyCode='1' AND PrintingFormat_Code='TL3'")
+            Exec("DELETE FROM PrintingFormat WHERE CompanyCode='1' AND Code='TL3'")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' A text field's information is picked in its list in the layout editor's text grid (the
     ''' ticket's label): OK saves the field with that information's code.
     ''' </summary>
