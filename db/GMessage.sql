@@ -704,7 +704,8 @@ INSERT INTO Message VALUES ('GMGData', 5, 21, 'English', 'Name'), ('GMGData', 5,
   ('GMGData', 5, 27, 'English', 'Company');
 -- The cash desk's issuing warnings (GMGCashDeskService 11: GIssuingService's LocalizationEnum).
 INSERT INTO Message VALUES ('GMGCashDeskService', 11, 0, 'English', 'No printer is installed.'),
-  ('GMGCashDeskService', 11, 1, 'English', 'No receipt printing format is linked to the printer''s type (GuiData''s receipt window).');
+  ('GMGCashDeskService', 11, 1, 'English', 'No receipt printing format is linked to the printer''s type (GuiData''s receipt window).'),
+  ('GMGCashDeskService', 11, 2, 'English', 'The ticket is not printed: no printing format is linked to it for this printer (GuiData''s ticket editor, print tab).');
 -- The confirmations of GUI.GMessageBox, which every program shows (GMGUI 0, its ELabel: the question
 -- to delete, the not-implemented notice, the question to quit, the question to close without saving,
 -- and the boxes' titles); GuiDevice's menus Configuration, Supports and Window (GMGUIDevice 1,

@@ -12,6 +12,7 @@ Public Class GIssuingService
     Private Enum LocalizationEnum As Integer
         NoPrinter
         NoReceiptPrintingFormat
+        NoTicketPrintingFormat
     End Enum
 
     Private Const _cLocalizationDomain As Integer = 11
@@ -102,6 +103,13 @@ Public Class GIssuingService
             data.QuantitySaleToEdit = CShort(productOperation.Quantity)
             data.StartValidityDateToEdit.Value = productOperation.ValidityStartDate
             If Not productOperation.NoValidityEndDate Then data.StopValidityDateToEdit.Value = productOperation.ValidityEndDate
+        End If
+        ' A ticket without its layout is not printed blank (the kiosk refuses it); a line on a key
+        ' card is still coded on it.
+        If Not laidOut AndAlso String.IsNullOrEmpty(productOperation.DataCarrierId) Then
+            issuing.Status = IssuingStatusEnum.Finish
+            issuing.WarningMessage = FindMessage(LocalizationEnum.NoTicketPrintingFormat)
+            Return issuing
         End If
         For numOrder As Integer = 1 To productOperation.Quantity
             Dim request As GDevice.GRequest = NewPrintRequest(login.CompanyId, state, printer)

@@ -115,9 +115,11 @@ Public MustInherit Class GPortPrinterDriver
     ''' <summary>
     ''' A field as a line of text. A driver whose printer language is known gives a barcode field as
     ''' that printer's barcode command; the others (the printer's language is named nowhere in the
-    ''' code) print its digits.
+    ''' code) print its digits. The printing date comes unfilled (EFDDTE), for the printer to fill
+    ''' with the date and time it prints, as the F4 USB driver does.
     ''' </summary>
     Protected Overridable Function FieldLine(ByVal field As GDevice.GRField) As String
+        If field.FieldType = GDevice.GDeclaration.EFieldType.EFDDTE Then field.Info = DateTime.Now.ToString("G")
         Return field.Info & vbCrLf
     End Function
 

@@ -15,8 +15,8 @@ namespace CashDesk.Tests
     // The install root of the tests: a copy of g7/Ini and g7/LocalIni whose GDevice.ini has one
     // virtual printer (queue in <root>/PRINT/WAIT, tickets printed into <root>/PRINT/TICKETS), the
     // card desk's coder after it, which GuiDevice's supports window gives the key-card support CDQ, and
-    // in GData a main currency, a cash and a card payment type of company 1 (codes CD*), removed
-    // again at the end.
+    // in GData a main currency, a cash and a card payment type of company 1 (codes CD*) and a day pass
+    // with its layout, removed again at the end.
     public class CashDeskFixture : IDisposable
     {
         public readonly string Root = Path.Combine(Path.GetTempPath(), "CashDeskTests" + System.Diagnostics.Process.GetCurrentProcess().Id);
@@ -79,6 +79,10 @@ namespace CashDesk.Tests
             Exec("GData", "INSERT INTO PriceGroup (CompanyCode, Code, Label, type, Sale, Calendar_CompanyCode, Calendar_Code, Calendar_Type) VALUES ('1', 'CDS', 'Standard', 1, 1, '1', 'CDC', 0)");
             Exec("GData", "INSERT INTO Price (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PeriodType_CompanyCode, PeriodType_Cal, PeriodType_CalType, PeriodType_Code, TCurrency_CompanyCode, TCurrency_Code, Price) " +
                 "VALUES ('1', '1', 'CDS', '1', 'CDT', 1, '1', 'CDC', 0, 'CDP', '1', '978', 30)");
+            // Its layout on the virtual printer (the layout editor's, linked on the ticket editor's print tab): the ticket's label.
+            Exec("GData", "INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code, OPOSUsage) VALUES ('1', 'CDL', 'Day pass layout', 50, 30, ?, 0)", (int)GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter);
+            Exec("GData", "INSERT INTO TextField (CompanyCode, InternalRef, Label, XPos, YPos, XDim, YDim, FrameWidth, FrameHeight, InfoCode, Font, PrintingFormat_Code) VALUES ('1', 1, 'Ticket', 1, 1, 4, 4, 0, 0, ?, 'Arial', 'CDL')", ((int)GData.GDeclaration.EInfoCode.EICTicketLabel).ToString());
+            Exec("GData", "INSERT INTO PriceGroupTicketPrintFormat (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PFType, PrintingFormat_CompanyCode, PrintingFormat_Code) VALUES ('1', '1', 'GESKI', '1', 'CDT', 1, ?, '1', 'CDL')", (int)GData.GDeclaration.EPFType.EPFTSale);
 
             // A cashier of company 1 whose profile holds the CRM's customer services (CDCRM).
             Exec("GData", "INSERT INTO Profile (CompanyCode, Code, Label) VALUES ('1', 'CDCRM', 'CRM')");
@@ -102,7 +106,8 @@ namespace CashDesk.Tests
         void CleanUp()
         {
             Exec("GData", "DELETE FROM PaymentType WHERE Code IN ('CDCA', 'CDCB')");
-            foreach (string t in new[] { "Cashier WHERE Code='CDCRM'", "ProfileService WHERE Profile_Code='CDCRM'", "Profile WHERE Code='CDCRM'", "Ticket WHERE Code='CDT'", "ProductType WHERE Code='CDK'", "ParamTicket WHERE Ticket_Code='CDT'", "Calendar WHERE Code='CDC'", "PeriodType WHERE Calendar_Code='CDC'", "PriceGroup WHERE Code='CDS'", "Price WHERE Ticket_Code='CDT'" })
+            foreach (string t in new[] { "Cashier WHERE Code='CDCRM'", "ProfileService WHERE Profile_Code='CDCRM'", "Profile WHERE Code='CDCRM'", "Ticket WHERE Code='CDT'", "ProductType WHERE Code='CDK'", "ParamTicket WHERE Ticket_Code='CDT'", "Calendar WHERE Code='CDC'", "PeriodType WHERE Calendar_Code='CDC'", "PriceGroup WHERE Code='CDS'", "Price WHERE Ticket_Code='CDT'",
+                "PrintingFormat WHERE Code='CDL'", "TextField WHERE PrintingFormat_Code='CDL'", "PriceGroupTicketPrintFormat WHERE Ticket_Code='CDT'" })
                 Exec("GData", "DELETE FROM " + t);
         }
 
