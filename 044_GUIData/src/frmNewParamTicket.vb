@@ -86,6 +86,10 @@ Friend Class frmNewParamTicket
 		If Copy Then
 			Ok = UpgradeSupport.GDataGDGlobal_definst.GD.FindParamTicket(Param_Ticket.PriceGroup_CompanyCode, Param_Ticket.PriceGroup_Code, Param_Ticket.Ticket_CompanyCode, Param_Ticket.Ticket_Code, Param_Ticket.Ticket_MinUnit, Source)
 			If Ok Then Ok = UpgradeSupport.GDataGDGlobal_definst.GD.FindParamTicket(Param_Ticket.PriceGroup_CompanyCode, Param_Ticket.PriceGroup_Code, Param_Ticket.Ticket_CompanyCode, Param_Ticket.Ticket_Code, Param_Ticket.Ticket_MinUnit, NewParamTicket)
+		ElseIf UpgradeSupport.GDataGDGlobal_definst.GD.FindTicket(Ticket.CompanyCode, Ticket.Code, Ticket.MinUnit, Ticket) Then
+			' A new entry has its ticket's tax (EXO for a new ticket), which the editor requires.
+			NewParamTicket.Tax_CompanyCode.Value = Ticket.Tax_CompanyCode.Value
+			NewParamTicket.TaxCode.Value = Ticket.TaxCode.Value
 		End If
 		If Ok Then
 			NewParamTicket.CompanyCode.Value = GGlobal.UI.Company.Code.Value
