@@ -149,10 +149,12 @@ Friend Module GDeclaration
     End Enum
 
     ''' <summary>
-    ''' Message numbers of the ticket editor (domain EGFormName._Ticket).
+    ''' Message numbers of the ticket editor (domain EGFormName._Ticket): the tabs' titles (below) are
+    ''' those of mdiTicket's ELabel, whose numbers the editor also reads as such (70 the undefined
+    ''' support); the others follow ELabel's last number.
     ''' </summary>
     Enum EGTicket
-        TicketLabel
+        TicketLabel = 106
         LinkTypeLabel
         NoPrintLabel
         FreeLabel
@@ -177,12 +179,6 @@ Friend Module GDeclaration
         TicketMinUnitLabel
         ActionFormTitle2
         ParamTicketMinUnitLabel
-        FrameTariff1Label
-        FrameTariff2Label
-        CustomerTabInfoLabel
-        FrameTariff3Label
-        FrameTariff4Label
-        FrameTariff7Label
         PrintableLabel
         TariffingGroupLabel
         DiscountLabel
@@ -246,6 +242,17 @@ Friend Module GDeclaration
         CalculModeEvent
         CalculModeInfinite
         CalculModeByDateRange
+        ''' <summary>
+        ''' The tabs, in their order (ELabel's ELTabCar, ELTabImp, ELTabCImp, ELTabLin, ELTabInf,
+        ''' ELTabAccessControl); the multiple edit's questions read the print, cancellation, linked
+        ''' tickets and more information tabs' titles as well.
+        ''' </summary>
+        FrameTariff1Label = 17
+        FrameTariff2Label = 18
+        CustomerTabInfoLabel = 71
+        FrameTariff3Label = 19
+        FrameTariff4Label = 20
+        FrameTariff7Label = 85
     End Enum
 
     Enum EGTicketCalculMode
