@@ -819,11 +819,11 @@ INSERT INTO Message VALUES ('GMGDevice', 26, 0, 'English', 'Paper'), ('GMGDevice
   ('GMGDevice', 26, 11, 'English', 'Smart card'),
   ('GMGUIData', 103, 0, 'English', 'None'), ('GMGUIData', 103, 1, 'English', 'Days'), ('GMGUIData', 103, 2, 'English', 'Days not in a row'),
   ('GMGUIData', 103, 3, 'English', 'Points'), ('GMGUIData', 103, 4, 'English', 'Hours'), ('GMGUIData', 103, 5, 'English', 'Stored value with handling fee');
--- The validity calculation modes of GuiData's ticket editor (GMGUIData 5, 86-89: EGTicketCalculMode, in
+-- The validity calculation modes of GuiData's ticket editor (GMGUIData 5, 186-189: EGTicketCalculMode, in
 -- cmbCalculMode's order, which is GData's EValidityDateMode: none, by the ticket's unit, from the duration
 -- typed, a fixed date).
-INSERT INTO Message VALUES ('GMGUIData', 5, 86, 'English', 'No calculation'), ('GMGUIData', 5, 87, 'English', 'By the unit'),
-  ('GMGUIData', 5, 88, 'English', 'From the duration'), ('GMGUIData', 5, 89, 'English', 'Fixed date');
+INSERT INTO Message VALUES ('GMGUIData', 5, 186, 'English', 'No calculation'), ('GMGUIData', 5, 187, 'English', 'By the unit'),
+  ('GMGUIData', 5, 188, 'English', 'From the duration'), ('GMGUIData', 5, 189, 'English', 'Fixed date');
 -- The credit an HS2 permission shows when its card is read (GMGACHSH2 1: GPermissionHSH2's ELabel).
 INSERT INTO Message VALUES ('GMGACHSH2', 1, 1, 'English', 'Remaining time credit'), ('GMGACHSH2', 1, 2, 'English', 'Remaining days'),
   ('GMGACHSH2', 1, 3, 'English', 'Remaining points');
