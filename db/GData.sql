@@ -452,6 +452,10 @@ CREATE TABLE CashDeskModelCompany (
   Company_Code varchar,
   SaleContractCustomer smallint DEFAULT 0
 );
+-- A ticket is found by company, code and MinUnit (GMTicket.FindTicket), its entry in a price
+-- group by the price group and the ticket (ParamTicket, FindParamTicket), its link to a group by
+-- the link's company, the group and the ticket (GroupTicket, UnLinkTicket): each is stored once,
+-- and the code takes the refusal of a repeated row as the answer.
 CREATE TABLE Ticket (
   CompanyCode varchar,
   Code varchar,
@@ -468,7 +472,8 @@ CREATE TABLE Ticket (
   Type integer DEFAULT 0,
   InsertDate timestamp,
   UpdateDate timestamp,
-  UsedForStock smallint DEFAULT 0
+  UsedForStock smallint DEFAULT 0,
+  PRIMARY KEY (CompanyCode, Code, MinUnit)
 );
 CREATE TABLE GroupTicket (
   CompanyCode varchar,
@@ -477,7 +482,8 @@ CREATE TABLE GroupTicket (
   Ticket_CompanyCode varchar,
   Ticket_Code varchar,
   Ticket_MinUnit integer DEFAULT 0,
-  Group_CompanyCode varchar
+  Group_CompanyCode varchar,
+  PRIMARY KEY (CompanyCode, Group_CompanyCode, Group_Type, Group_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit)
 );
 CREATE TABLE TmpCDMCompany (
   CashDeskModel_CompanyCode varchar,
@@ -679,7 +685,8 @@ CREATE TABLE ParamTicket (
   TomorrowSaleAllowed smallint DEFAULT 0,
   DepositRequired smallint DEFAULT 0,
   EndValidityReference_CompanyCode varchar,
-  EndValidityReference_Code varchar
+  EndValidityReference_Code varchar,
+  PRIMARY KEY (PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit)
 );
 CREATE TABLE PriceGroupTicketSupport (
   CompanyCode varchar,

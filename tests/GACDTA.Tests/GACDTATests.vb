@@ -167,6 +167,47 @@ Public Class GACDTATests
     End Sub
 
     ''' <summary>
+    ''' The day pass in two price categories, Standard and Reduced, imported, then imported again
+    ''' from the catalogue's next version: each time one ticket of its code, one link of each group
+    ''' to it, and in each category's price group its one entry and a price (the import's, 20, in the
+    ''' company's price group, which a price group of no price of its own falls back to).
+    ''' </summary>
+    <Fact>
+    Public Sub ImportsAProductInTwoPriceCategoriesOnce()
+        Dim stored As TorvozoDTAServices.StoredCatalog = SmallCatalog()
+        Dim cat As Catalog = stored.Catalog
+        cat.PriceCategories = {cat.PriceCategories(0), New Category With {.Id = "RED", .Name = Text("Reduced")}}
+        cat.PriceLists = {cat.PriceLists(0), New PriceList With {.Id = "PL2", .Name = Text("Reduced"), .PriceListItem = {New PriceListItem With {.UnitPrice = New Money With {.Amount = 20, .CurrencyCode = CurrencyCodeEnum.EUR}}}}}
+        Dim p As Product = cat.Products(0)
+        p.PriceCategoryIds = {"STD", "RED"}
+        p.PriceMaps = {p.PriceMaps(0), New PriceMap With {.ConsumerCategoryId = "ADULT", .PriceCategoryId = "RED", .PriceListId = {"PL2"}}}
+        For version As Integer = 1 To 2
+            stored.Version = version
+            TorvozoDTAServices.Store.SaveCatalog(stored)
+            Import()
+            Dim rs As GMDBResultSet = Nothing
+            Assert.True(Data.ExecuteQueryWithResult("SELECT Code FROM Ticket WHERE CompanyCode=? AND Code IN (SELECT Ticket_Code FROM ParamTicket WHERE ExternalRef=?)", rs, 0, Company, GGBasic.FormatId(CatalogId, "P1")))
+            Assert.Equal(1, rs.RowCount)
+            Dim code As String = rs.rdoColumns("Code").Value
+            Assert.True(Data.ExecuteQueryWithResult("SELECT Group_Code, count(*) AS n FROM GroupTicket WHERE Ticket_CompanyCode=? AND Ticket_Code=? GROUP BY Group_Code", rs, 0, Company, code))
+            Dim links As New Dictionary(Of String, Integer)
+            Do While Not rs.EOF
+                links(rs.rdoColumns("Group_Code").Value) = CInt(rs.rdoColumns("n").Value)
+                rs.MoveNext()
+            Loop
+            Assert.All(links.Values, Sub(n) Assert.Equal(1, n))
+            For Each category As String In {"STD", "RED"}
+                Dim pg As GData.GPriceGroup = GData.GPriceGroup.FindByExternalRef(New GBString(GGBasic.FormatId(CatalogId, category))).Item(1)
+                Assert.True(links.ContainsKey(pg.Group_Code.Value), category)
+                Dim ticket As GData.GTicket = GData.GTicket.FindByExternalRef(GGBasic.FormatId(CatalogId, "P1"), pg.Code.Value).Single()
+                Dim price As New GBDouble
+                Assert.True(pg.FindPriceWithDate(ticket, ticket.MinUnit, New GData.GDGlobal().GD.MainCurrency.Code, New GBDate(Today), price, False), category)
+                Assert.Equal(20.0, price.Value)
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
     ''' A sale of the imported day pass on a key card in a shift of company 1: 036 prices it through
     ''' the inventory service and closes the transaction with the card issuer, which creates the
     ''' order with the price attribute on its item and the card issuer on the order.

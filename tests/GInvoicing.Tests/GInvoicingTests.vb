@@ -85,7 +85,8 @@ Public Class GInvoicingTests
         Next
         Delete("GInvoicing1", "DELETE FROM Invoice WHERE ContractCustomer_Code LIKE ?", "TGI%")
         SetSeason(Season(0), Season(1))
-        Delete("GData", "UPDATE Company SET PriceGroup_CompanyCode=NULL, PriceGroup_Code=NULL WHERE PriceGroup_Code=?", "TGIPG")
+        ' The company's shipped price group back (STAND, db/GData.data).
+        Delete("GData", "UPDATE Company SET PriceGroup_CompanyCode='1', PriceGroup_Code='STAND' WHERE PriceGroup_Code=?", "TGIPG")
         Delete("GInvoicing1", "DELETE FROM ContractCustomerFollowUp WHERE ContractCustomer_Code LIKE ?", "TGI%")
     End Sub
 
@@ -277,7 +278,7 @@ Public Class GInvoicingTests
         AddPricedTicket()
         ' The valuation price group's tickets: TGIT, in its ticket group TGIG.
         Dim GroupType As String = GData.GDGlobal.GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCTARIF).Value
-        Insert("GData", "GroupTicket", "Group_Code,Group_CompanyCode,Group_Type,Ticket_CompanyCode,Ticket_Code,Ticket_MinUnit", "TGIG", "1", GroupType, "1", "TGIT", 1)
+        Insert("GData", "GroupTicket", "CompanyCode,Group_Code,Group_CompanyCode,Group_Type,Ticket_CompanyCode,Ticket_Code,Ticket_MinUnit", "1", "TGIG", "1", GroupType, "1", "TGIT", 1)
         Using cn As New OdbcConnection("DSN=GData"), cmd As New OdbcCommand("UPDATE PriceGroup SET Group_CompanyCode='1', Group_Type=?, Group_Code='TGIG' WHERE Code='TGIPG'", cn)
             cmd.Parameters.AddWithValue("", GroupType)
             cn.Open()
