@@ -80,7 +80,7 @@ Public Class GIssuingService
         Dim priceGroup As New GData.GPriceGroup()
         Dim format As New GData.GPrintingFormat()
         Dim formatType As GData.GDeclaration.EPFType = GData.GDeclaration.EPFType.EPFTSale
-        Dim found As Boolean = data.FindTicket(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetValidityUnitFromId(productOperation.ProductId), ticket)
+        Dim found As Boolean = data.FindTicketWithoutKeyInPG(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.PriceCategoryId), GBasic.GGBasic.GetCodeFromId(productOperation.PriceCategoryId), GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetValidityUnitFromId(productOperation.ProductId), ticket)
         ' As the kiosk issues a ticket: on the printer and source that GDevice gives the ticket's
         ' support (a key card's on its coder), else on the first printer.
         Dim printSupport As GData.GPrintSupport = Nothing

@@ -3,9 +3,10 @@ Option Strict On
 
 ''' <summary>
 ''' The products of the cash desk are GData's tickets (id: company, code and unit), the price
-''' categories its price groups that sell, the product categories its product types (ids: company
-''' and code); GData holds no catalogs, so the sales screen goes without one. A line's unit price is the
-''' ticket's price in its price group on the line's first validity day, in the main currency.
+''' categories its price groups that sell, the product, consumer and validity categories its product
+''' types, customer types and units (ids: company and code); GData holds no catalogs, so the sales
+''' screen goes without one. A line's unit price is the ticket's price in its price group on the
+''' line's first validity day, in the main currency.
 ''' </summary>
 Public Class GProductOperationService
     Inherits ProductOperationService
@@ -87,23 +88,103 @@ Public Class GProductOperationService
     End Function
 
     ''' <summary>
+    ''' The tickets of a product category (a product type), as products.
+    ''' </summary>
+    Private Shared Function GetCategoryProducts(productCategoryId As String) As List(Of ProductView)
+        Dim views As New List(Of ProductView)()
+        Dim productType As New GData.GProductType()
+        If productType.Find(GBasic.GGBasic.GetCompanyCodeFromId(productCategoryId), GBasic.GGBasic.GetCodeFromId(productCategoryId)) Then
+            For Each ticket As GData.GTicket In productType.GetAllTickets()
+                views.Add(GetProductView(ticket))
+            Next
+        End If
+        Return views
+    End Function
+
+    ''' <summary>
     ''' The tickets of the line's product category, of its validity and consumer categories when
     ''' the line has them. Every ticket is a single product.
     ''' </summary>
     Public Overrides Function GetProductsFromCategories(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView, typesFilter As ProductTypeFilterEnum) As ProductView()
-        Dim productType As New GData.GProductType()
-        If Not productType.Find(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductCategoryId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductCategoryId)) Then
-            Return New ProductView() {}
+        Return GetCategoryProducts(productOperation.ProductCategoryId).FindAll(Function(view) _
+            (String.IsNullOrEmpty(productOperation.ValidityCategoryId) OrElse view.ValidityCategoryId = productOperation.ValidityCategoryId) AndAlso
+            (String.IsNullOrEmpty(productOperation.ConsumerCategoryId) OrElse view.ConsumerCategoryId = productOperation.ConsumerCategoryId)).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' The consumer categories are the company's customer types (ids: company and code).
+    ''' </summary>
+    Public Overrides Function GetConsumerCategories(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As ConsumerCategoryView()
+        Dim customerTypes As New List(Of GData.GCustomerType)()
+        If Not GGlobal.MyGData.FindAllCustomerTypes(New GBasic.GBString(login.CompanyId), customerTypes) Then
+            Return Nothing
         End If
-        Dim views As New List(Of ProductView)()
-        For Each ticket As GData.GTicket In productType.GetAllTickets()
-            Dim view As ProductView = GetProductView(ticket)
-            If (String.IsNullOrEmpty(productOperation.ValidityCategoryId) OrElse view.ValidityCategoryId = productOperation.ValidityCategoryId) AndAlso
-                    (String.IsNullOrEmpty(productOperation.ConsumerCategoryId) OrElse view.ConsumerCategoryId = productOperation.ConsumerCategoryId) Then
-                views.Add(view)
-            End If
-        Next
+        Return customerTypes.ConvertAll(Function(customerType) New ConsumerCategoryView(GBasic.GGBasic.FormatId(customerType.CompanyCode, customerType.Code), customerType.Label.Value)).ToArray()
+    End Function
+
+    Public Overrides Function GetConsumerCategory(login As LoginView, consumerCategoryId As String) As ConsumerCategoryView
+        Dim customerType As New GData.GCustomerType()
+        If Not GGlobal.MyGData.FindCustomerType(GBasic.GGBasic.GetCompanyCodeFromId(consumerCategoryId), GBasic.GGBasic.GetCodeFromId(consumerCategoryId), customerType) Then
+            Return Nothing
+        End If
+        Return New ConsumerCategoryView(GBasic.GGBasic.FormatId(customerType.CompanyCode, customerType.Code), customerType.Label.Value)
+    End Function
+
+    ''' <summary>
+    ''' The line keeps its consumer category while a ticket of its product and validity categories
+    ''' has it, else it takes the first such ticket's (the one the sales screen starts with).
+    ''' </summary>
+    Public Overrides Function GetPreferredConsumerCategory(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As ConsumerCategoryView
+        Dim products As List(Of ProductView) = GetCategoryProducts(productOperation.ProductCategoryId).FindAll(Function(view) _
+            String.IsNullOrEmpty(productOperation.ValidityCategoryId) OrElse view.ValidityCategoryId = productOperation.ValidityCategoryId)
+        If products.Count = 0 Then
+            Return Nothing
+        End If
+        Return GetConsumerCategory(login, If(products.Find(Function(view) view.ConsumerCategoryId = productOperation.ConsumerCategoryId), products(0)).ConsumerCategoryId)
+    End Function
+
+    ''' <summary>
+    ''' The validity categories are the company's units (ids: company and code).
+    ''' </summary>
+    Public Overrides Function GetValidityCategories(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As ValidityCategoryView()
+        Dim views As New List(Of ValidityCategoryView)()
+        Dim unit As New GData.GUnit()
+        Dim found As Boolean = GGlobal.MyGData.FindFirstUnit(New GBasic.GBString(login.CompanyId), False, unit)
+        Do While found
+            views.Add(GetValidityCategoryView(unit))
+            unit = New GData.GUnit()
+            found = GGlobal.MyGData.FindNextUnit(unit)
+        Loop
         Return views.ToArray()
+    End Function
+
+    Public Overrides Function GetValidityCategory(login As LoginView, validityCategoryId As String) As ValidityCategoryView
+        Dim unit As New GData.GUnit()
+        If Not GGlobal.MyGData.FindUnit(GBasic.GGBasic.GetCompanyCodeFromId(validityCategoryId), GBasic.GGBasic.GetCodeFromId(validityCategoryId), unit) Then
+            Return Nothing
+        End If
+        Return GetValidityCategoryView(unit)
+    End Function
+
+    ''' <summary>
+    ''' A unit counted in hours or less is time based: its line starts at the time chosen.
+    ''' </summary>
+    Private Shared Function GetValidityCategoryView(unit As GData.GUnit) As ValidityCategoryView
+        Dim view As New ValidityCategoryView(GBasic.GGBasic.FormatId(unit.CompanyCode, unit.Code), unit.Label.Value)
+        view.IsTimeBased = unit.RefUnit = GData.GDeclaration.ERefUnit.ERUSecond OrElse unit.RefUnit = GData.GDeclaration.ERefUnit.ERUMinute OrElse unit.RefUnit = GData.GDeclaration.ERefUnit.ERUHour
+        Return view
+    End Function
+
+    ''' <summary>
+    ''' The line keeps its validity category while a ticket of its product category has it, else
+    ''' it takes the first ticket's.
+    ''' </summary>
+    Public Overrides Function GetPreferredValidityCategory(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As ValidityCategoryView
+        Dim products As List(Of ProductView) = GetCategoryProducts(productOperation.ProductCategoryId)
+        If products.Count = 0 Then
+            Return Nothing
+        End If
+        Return GetValidityCategory(login, If(products.Find(Function(view) view.ValidityCategoryId = productOperation.ValidityCategoryId), products(0)).ValidityCategoryId)
     End Function
 
     Public Overrides Function GetPriceCategories(login As LoginView, shift As ShiftView, transaction As TransactionView, productOperation As ProductOperationView) As PriceCategoryView()

@@ -659,7 +659,9 @@ namespace CashDesk.Tests
             CashDeskFixture.Exec("GData", "INSERT INTO SupportType (CompanyCode, Code, Label, Kind, EraseLength) VALUES ('1', 'CDQ', 'Key card', ?, 0)", (int)GDevice.GDeclaration.MediaKindEnum.Keycard);
             CashDeskFixture.Exec("GData", "INSERT INTO Support (CompanyCode, Code, Label, Duplicate, Ticket_MinUnit, SupportType_CompanyCode, SupportType_Code) VALUES ('1', 'CDQ', 'Key card', 0, 0, '1', 'CDQ')");
             CashDeskFixture.Exec("GData", "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label, ProductType_CompanyCode, ProductType_Code) VALUES ('1', 'KCD', 1, 1, 'Key card day pass', '1', 'CDK')");
-            CashDeskFixture.Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, Support_CompanyCode, Support_Code) VALUES ('1', '1', 'GESKI', '1', 'KCD', 1, 1, 1, '1', 'CDQ')");
+            // Its key-card support is that of its entry in the line's price group (its GESKI entry has none).
+            CashDeskFixture.Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid) VALUES ('1', '1', 'GESKI', '1', 'KCD', 1, 1, 1)");
+            CashDeskFixture.Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, Support_CompanyCode, Support_Code) VALUES ('1', '1', 'CDS', '1', 'KCD', 1, 1, 1, '1', 'CDQ')");
             CashDeskFixture.Exec("GData", "INSERT INTO CashDesk (CompanyCode, Code, Label, LockKey, CashDeskType_Code, Sale, AutomatType) VALUES ('1', '98', 'Card desk', 'CD-98', '4-CDK', 0, 0)");
             var server = new HS2Server.Server("1");
             server.Start("127.0.0.1", 0);

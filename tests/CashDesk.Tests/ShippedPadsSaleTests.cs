@@ -25,21 +25,16 @@ namespace CashDesk.Tests
             return parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(Controls(c)));
         }
 
-        [Fact]
-        public void ASaleOnTheShippedPadsIsPaidInCashWithChangeIntoTheShiftAndPrinted()
+        // The sales screen of a cashier (behind the lock key) on the shipped pads, once 009 has
+        // started what it starts after the login: the catalogue of the company's tickets and the
+        // product services of the cash desk. Tickets are priced in the fixture's price group
+        // "Standard" (the cash desk's own preference, not a pad's).
+        void OnShippedPads(Action<ShiftView, Torvozo.CashDeskApplication.CashDeskWindowManager, TorvoZo.Windows.Forms.ActionPad> use)
         {
             Assert.True(F.Started.Value, F.Started.Message);
             var login = new LoginView { CompanyId = "1" };
             LoginServiceManager.MyInstance.SetLoginAttribute(login, new AttributeView { AttributeTypeId = "UserAttributeType", Value = "CD" + (DateTime.Now.Ticks % 100000000) });
             LoginServiceManager.MyInstance.ValidateLogin(login);
-            // What 009 starts once the login has passed the lock key: the catalogue of the company's
-            // tickets and the product services of the cash desk.
-            // The catalogue lists a ticket with its customer type and validity unit, as GuiData makes it.
-            CashDeskFixture.Exec("GData", "INSERT INTO CustomerType (CompanyCode, Code, Label) VALUES ('1', 'CDA', 'Adult')");
-            // Its validity unit is two days, which its parameters take (the editor's unit mode).
-            CashDeskFixture.Exec("GData", "INSERT INTO Unit (CompanyCode, Code, Label, RefUnit, NumberOfRefUnit) VALUES ('1', 'CDU', 'Two days', ?, 2)", (int)GData.GDeclaration.ERefUnit.ERUDay);
-            CashDeskFixture.Exec("GData", "UPDATE Ticket SET CustomerType_CompanyCode='1', CustomerType_Code='CDA', Unit_CompanyCode='1', Unit_Code='CDU' WHERE Code='CDT'");
-            CashDeskFixture.Exec("GData", "UPDATE ParamTicket SET ValidityDateType=? WHERE Ticket_Code='CDT'", (int)GData.GDeclaration.EValidityDateMode.EVDMUnit);
             Assert.True(GData.GDGlobal.GD.ExtractAllTicket(new GBasic.GBString("1"), false));
             if (!Torvozo.ConfiguratorServices.ProductServiceManager.MyInstance.RegisteredServices.Contains(GInventoryService.GProductServiceForCashDesk.MyInstance))
             {
@@ -48,8 +43,6 @@ namespace CashDesk.Tests
             }
             ShiftView shift = ShiftServiceManager.MyInstance.CreateShift(login);
             Assert.True(ShiftServiceManager.MyInstance.OpenShift(login, shift).Value);
-            // The fixture's day pass is priced in its price group "Standard" (the cash desk's own
-            // preference, not a pad's).
             string preferences = Path.Combine(F.Root, "LocalIni", "S1", "GUISale", "1");
             Directory.CreateDirectory(preferences);
             File.WriteAllText(Path.Combine(preferences, "GUISale.ini"), "[Sale]\r\nDefaultPriceGroup=CDS\r\n");
@@ -57,29 +50,56 @@ namespace CashDesk.Tests
             {
                 using (var manager = new Torvozo.CashDeskApplication.CashDeskWindowManager(login, shift))
                 using (var form = new Torvozo.CashDeskPresentationLayer.FormCashDesk(manager))
-                using (var payments = new Timer { Interval = 500 })
                 {
                     form.Show();
                     Application.DoEvents();
-                    TorvoZo.Windows.Forms.ActionPad pad = manager.CashDeskPad;
-                    // The product chosen in the catalogue list (modal) that the pad's Products opens:
-                    // its row, then OK.
-                    var catalogue = new Timer { Interval = 300 };
-                    catalogue.Tick += (sender, e) =>
-                    {
-                        var window = Application.OpenForms.OfType<Torvozo.PresentationLayer.ObjectPadForm>().SingleOrDefault();
-                        if (window == null) return;
-                        catalogue.Stop();
-                        var grid = (DevExpress.XtraGrid.Views.Grid.GridView)Controls(window).OfType<DevExpress.XtraGrid.GridControl>().Single().MainView;
-                        int dayPass = Enumerable.Range(0, grid.RowCount).Single(row => (string)grid.GetRowCellValue(row, "Name") == "Day pass");
-                        grid.ClearSelection();
-                        grid.FocusedRowHandle = dayPass;
-                        grid.SelectRow(dayPass);
-                        ((Button)window.Controls.Find("buttonOK", true)[0]).PerformClick();
-                    };
-                    catalogue.Start();
-                    Click(pad, "Products");
-                    catalogue.Dispose();
+                    use(shift, manager, manager.CashDeskPad);
+                }
+            }
+            finally
+            {
+                GDevice.GTskPrinting.StopTskPrinting();
+                File.Delete(Path.Combine(preferences, "GUISale.ini"));
+            }
+        }
+
+        // The product of this name chosen in the catalogue list (modal) that the pad's Products
+        // opens: its row, then OK.
+        static void ChooseProduct(TorvoZo.Windows.Forms.ActionPad pad, string name)
+        {
+            using (var catalogue = new Timer { Interval = 300 })
+            {
+                catalogue.Tick += (sender, e) =>
+                {
+                    var window = Application.OpenForms.OfType<Torvozo.PresentationLayer.ObjectPadForm>().SingleOrDefault();
+                    if (window == null) return;
+                    catalogue.Stop();
+                    var grid = (DevExpress.XtraGrid.Views.Grid.GridView)Controls(window).OfType<DevExpress.XtraGrid.GridControl>().Single().MainView;
+                    int row = Enumerable.Range(0, grid.RowCount).Single(r => (string)grid.GetRowCellValue(r, "Name") == name);
+                    grid.ClearSelection();
+                    grid.FocusedRowHandle = row;
+                    grid.SelectRow(row);
+                    ((Button)window.Controls.Find("buttonOK", true)[0]).PerformClick();
+                };
+                catalogue.Start();
+                Click(pad, "Products");
+            }
+        }
+
+        [Fact]
+        public void ASaleOnTheShippedPadsIsPaidInCashWithChangeIntoTheShiftAndPrinted()
+        {
+            // The catalogue lists a ticket with its customer type and validity unit, as GuiData makes it.
+            CashDeskFixture.Exec("GData", "INSERT INTO CustomerType (CompanyCode, Code, Label) VALUES ('1', 'CDA', 'Adult')");
+            // Its validity unit is two days, which its parameters take (the editor's unit mode).
+            CashDeskFixture.Exec("GData", "INSERT INTO Unit (CompanyCode, Code, Label, RefUnit, NumberOfRefUnit) VALUES ('1', 'CDU', 'Two days', ?, 2)", (int)GData.GDeclaration.ERefUnit.ERUDay);
+            CashDeskFixture.Exec("GData", "UPDATE Ticket SET CustomerType_CompanyCode='1', CustomerType_Code='CDA', Unit_CompanyCode='1', Unit_Code='CDU' WHERE Code='CDT'");
+            CashDeskFixture.Exec("GData", "UPDATE ParamTicket SET ValidityDateType=? WHERE Ticket_Code='CDT'", (int)GData.GDeclaration.EValidityDateMode.EVDMUnit);
+            try
+            {
+                OnShippedPads((shift, manager, pad) =>
+                {
+                    ChooseProduct(pad, "Day pass");
                     Assert.Equal("Day pass", manager.CurrentOperationData2ndLine.Text);
                     // Two day passes, then one more, and the selected line (the first) deleted.
                     Click(pad, "2");
@@ -88,6 +108,7 @@ namespace CashDesk.Tests
                     Click(pad, "Delete line");
 
                     // The payments window (modal): 50 in cash, confirmed, the change confirmed, OK.
+                    var payments = new Timer { Interval = 500 };
                     payments.Tick += (sender, e) =>
                     {
                         var window = Application.OpenForms.OfType<Torvozo.CashDeskPresentationLayer.FormPayments>().SingleOrDefault();
@@ -98,6 +119,7 @@ namespace CashDesk.Tests
                     };
                     payments.Start();
                     Click(pad, "Pay");
+                    payments.Dispose();
 
                     // The sale is written once its tickets are printed.
                     string where = " FROM SOperation WHERE SCashState_InternalRef=? AND OperationType=?";
@@ -116,15 +138,58 @@ namespace CashDesk.Tests
                     Assert.NotEmpty(Directory.GetFiles(Path.Combine(F.Root, "PRINT", "TICKETS")));
                     // The end of the sale shows the sale's amount, once the next sale is current too.
                     Assert.Contains("30.00", manager.EndTransactionLabel.Text);
-                }
+                });
             }
             finally
             {
-                GDevice.GTskPrinting.StopTskPrinting();
-                File.Delete(Path.Combine(preferences, "GUISale.ini"));
                 CashDeskFixture.Exec("GData", "DELETE FROM CustomerType WHERE Code='CDA'");
                 CashDeskFixture.Exec("GData", "DELETE FROM Unit WHERE Code='CDU'");
                 CashDeskFixture.Exec("GData", "UPDATE ParamTicket SET ValidityDateType=0 WHERE Ticket_Code='CDT'");
+            }
+        }
+
+        // Two key-card day passes of one product type that differ by customer type, the adult's first:
+        // the child pass chosen in the catalogue list, then Key card with the card on the desk's
+        // coder (the fixture's KDReader), which rebuilds the line from its categories, and Key
+        // card again: the line keeps the child pass.
+        [Fact]
+        public void KeyCardAfterTheChildPassKeepsTheChildPass()
+        {
+            string[] rows = { "ProductType (CompanyCode, Code, Label) VALUES ('1', 'CDKP', 'Key card passes')",
+                "CustomerType (CompanyCode, Code, Label) VALUES ('1', 'CDKA', 'Adult')",
+                "CustomerType (CompanyCode, Code, Label) VALUES ('1', 'CDKC', 'Child')",
+                "Unit (CompanyCode, Code, Label, RefUnit, NumberOfRefUnit) VALUES ('1', 'CDKU', 'Day', " + (int)GData.GDeclaration.ERefUnit.ERUDay + ", 1)",
+                "Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label, ProductType_CompanyCode, ProductType_Code, CustomerType_CompanyCode, CustomerType_Code, Unit_CompanyCode, Unit_Code) VALUES ('1', 'CDKAD', 1, 1, 'Key card pass Adult Day', '1', 'CDKP', '1', 'CDKA', '1', 'CDKU')",
+                "Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label, ProductType_CompanyCode, ProductType_Code, CustomerType_CompanyCode, CustomerType_Code, Unit_CompanyCode, Unit_Code) VALUES ('1', 'CDKCD', 1, 1, 'Key card pass Child Day', '1', 'CDKP', '1', 'CDKC', '1', 'CDKU')",
+                "ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid) VALUES ('1', '1', 'GESKI', '1', 'CDKAD', 1, 1, 1)",
+                "ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid) VALUES ('1', '1', 'GESKI', '1', 'CDKCD', 1, 1, 1)",
+                "Price (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PeriodType_CompanyCode, PeriodType_Cal, PeriodType_CalType, PeriodType_Code, TCurrency_CompanyCode, TCurrency_Code, Price) VALUES ('1', '1', 'CDS', '1', 'CDKAD', 1, '1', 'CDC', 0, 'CDP', '1', '978', 39.5)",
+                "Price (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PeriodType_CompanyCode, PeriodType_Cal, PeriodType_CalType, PeriodType_Code, TCurrency_CompanyCode, TCurrency_Code, Price) VALUES ('1', '1', 'CDS', '1', 'CDKCD', 1, '1', 'CDC', 0, 'CDP', '1', '978', 19.75)" };
+            string[] owned = { "ProductType WHERE Code='CDKP'", "CustomerType WHERE Code IN ('CDKA', 'CDKC')", "Unit WHERE Code='CDKU'", "Ticket WHERE Code IN ('CDKAD', 'CDKCD')",
+                "ParamTicket WHERE Ticket_Code IN ('CDKAD', 'CDKCD')", "Price WHERE Ticket_Code IN ('CDKAD', 'CDKCD')" };
+            foreach (string row in rows) CashDeskFixture.Exec("GData", "INSERT INTO " + row);
+            try
+            {
+                OnShippedPads((shift, manager, pad) =>
+                {
+                    var context = (Torvozo.CashDeskApplication.Context)typeof(Torvozo.CashDeskApplication.CashDeskWindowManager)
+                        .GetField("_currentContext", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(manager);
+                    ChooseProduct(pad, "Key card pass Child Day");
+                    Assert.Equal("Key card pass Child Day", manager.CurrentOperationData2ndLine.Text);
+
+                    Click(pad, "Key card");
+
+                    Assert.False(string.IsNullOrEmpty(context.ProductOperation.DataCarrierId));
+                    Assert.Equal("1|CDKCD|1", context.ProductOperation.ProductId);
+                    Assert.Equal("Key card pass Child Day", manager.CurrentOperationData2ndLine.Text);
+                    Assert.Equal("19.75 €", manager.CurrentOperationUnitPrice.Text);
+                    Click(pad, "Key card");
+                    Assert.Equal("1|CDKCD|1", context.ProductOperation.ProductId);
+                });
+            }
+            finally
+            {
+                foreach (string t in owned) CashDeskFixture.Exec("GData", "DELETE FROM " + t);
             }
         }
     }
