@@ -50,6 +50,18 @@ INSERT INTO Message VALUES ('GMBririRix', 52, 1, 'English', 'LastEndDatePlusOne'
 -- The statuses and types of DallaBex's orders (domain 19 of GMDallaBex: 0 pending, 1 closed, 2 cancelled, 3 an
 -- order, 4 a payment) that the CRM's order lists and a customer's order history show.
 INSERT INTO Message VALUES ('GMDallaBex', 19, 0, 'English', 'Pending'), ('GMDallaBex', 19, 1, 'English', 'Closed'), ('GMDallaBex', 19, 2, 'English', 'Cancelled'), ('GMDallaBex', 19, 3, 'English', 'Order'), ('GMDallaBex', 19, 4, 'English', 'Payment');
+-- The refusal of an order saved without its customer (GCRMService's GOrderService, domain 4 of GMGCRMService).
+INSERT INTO Message VALUES ('GMGCRMService', 4, 0, 'English', 'The order has no customer: choose its customer.');
+-- What the sale integration (GMGdtaSale 1: GSaleGenerator's ErrGsaleGenerator) shows of a run: the orders
+-- found, posted and written (8-11, 19), and its refusals, each followed by what it names: a company without
+-- partner booking settings (14), a contract whose settings name no payment type of its sales (13) or of its
+-- CRM orders (18).
+INSERT INTO Message VALUES ('GMGdtaSale', 1, 8, 'English', 'No order to post'), ('GMGdtaSale', 1, 9, 'English', 'Orders to post:'),
+  ('GMGdtaSale', 1, 10, 'English', 'Orders posted:'), ('GMGdtaSale', 1, 11, 'English', 'Sales written:'),
+  ('GMGdtaSale', 1, 19, 'English', 'CRM orders written:'),
+  ('GMGdtaSale', 1, 13, 'English', 'No known payment type of partner sales (GDta Config.B2CPaymentTypeCode, B2CPaymentTypeCompanyCode) for contract'),
+  ('GMGdtaSale', 1, 14, 'English', 'No partner booking settings (GDta Config) for the company'),
+  ('GMGdtaSale', 1, 18, 'English', 'No payment type of CRM orders (GDta Config.OrderPaymentTypeCode, OrderPaymentTypeCompanyCode) for contract and partner');
 -- The round rules that the currency editor's two combos offer (domain 57 of GMGUIData: GBasic's
 -- ERoundDoubleMode), labelled by their names.
 INSERT INTO Message VALUES ('GMGUIData', 57, 0, 'English', 'Ignore'), ('GMGUIData', 57, 1, 'English', 'Nearest'),
@@ -204,10 +216,11 @@ INSERT INTO Message VALUES ('GMGUI', 4, 0, 'English', 'Login'), ('GMGUI', 4, 1, 
   ('GMGUI', 4, 6, 'English', 'New password again'), ('GMGUI', 4, 7, 'English', 'Invalid password'),
   ('GMGUI', 4, 8, 'English', 'The password is invalid.'), ('GMGUI', 4, 9, 'English', 'Login');
 -- What a refused login shows: the error box of the GUI library (GMGUI domain 1, GErrorMessage's ELabel)
--- and the cashier's errors (GMGData 4: GMCashier's Error_Renamed; 28: GCashier's).
+-- and the errors of the cashier (GMGData 4: GMCashier's Error_Renamed; 28: GCashier's) and of the login's
+-- company (GMGData 1: GMCompany's).
 INSERT INTO Message VALUES ('GMGUI', 1, 0, 'English', 'Error'), ('GMGUI', 1, 1, 'English', 'Info:'),
   ('GMGUI', 1, 2, 'English', 'Technical details'), ('GMGUI', 1, 3, 'English', 'Warning'), ('GMGUI', 1, 4, 'English', 'Continue?'),
-  ('GMGData', 4, 0, 'English', 'Unknown user'), ('GMGData', 28, 7, 'English', 'Wrong password'),
+  ('GMGData', 1, 0, 'English', 'Unknown company'), ('GMGData', 4, 0, 'English', 'Unknown user'), ('GMGData', 28, 7, 'English', 'Wrong password'),
   ('GMGData', 28, 8, 'English', 'This user is not valid');
 -- The buttons of BririRix's windows (GMBririRix, the window's domain of EGGEXPDomain and its form's Ecmd
 -- member), named after their members, so that a user can tell them apart.
@@ -701,6 +714,85 @@ INSERT INTO Message VALUES ('GMGUIData', 29, 0, 'English', 'Price'), ('GMGUIData
   ('GMGUIData', 29, 5, 'English', 'Extra price'),
   ('GMGUIData', 29, 6, 'English', 'Price'), ('GMGUIData', 29, 8, 'English', 'Ticket'),
   ('GMGUIData', 29, 9, 'English', 'Period'), ('GMGUIData', 29, 10, 'English', 'Price group');
+-- The layout editor (044 mdiPrintingFormat, domain 23 of GMGUIData): its window, tabs, labels, buttons, the
+-- text, bar-code and picture grids' column headings, a new field's label and the text styles the grid shows.
+INSERT INTO Message VALUES ('GMGUIData', 23, 0, 'English', 'Printing format'), ('GMGUIData', 23, 2, 'English', 'Identification'),
+  ('GMGUIData', 23, 4, 'English', 'Layout codes :'), ('GMGUIData', 23, 7, 'English', '&Test'),
+  ('GMGUIData', 23, 8, 'English', 'Preview'), ('GMGUIData', 23, 9, 'English', 'Characteristics'),
+  ('GMGUIData', 23, 10, 'English', 'Backgrounds'), ('GMGUIData', 23, 11, 'English', 'Texts'),
+  ('GMGUIData', 23, 12, 'English', 'Bar codes'), ('GMGUIData', 23, 13, 'English', 'Pictures'),
+  ('GMGUIData', 23, 14, 'English', 'Label :'), ('GMGUIData', 23, 15, 'English', 'Width :'),
+  ('GMGUIData', 23, 16, 'English', 'Height :'), ('GMGUIData', 23, 17, 'English', 'Printer type :'),
+  ('GMGUIData', 23, 20, 'English', '&Select'), ('GMGUIData', 23, 21, 'English', 'Select &all'),
+  ('GMGUIData', 23, 22, 'English', 'U&nselect all'), ('GMGUIData', 23, 23, 'English', '&Unselect'),
+  ('GMGUIData', 23, 25, 'English', '&Duplicate'), ('GMGUIData', 23, 27, 'English', 'Label'),
+  ('GMGUIData', 23, 28, 'English', 'X'), ('GMGUIData', 23, 29, 'English', 'Y'),
+  ('GMGUIData', 23, 30, 'English', 'Information'), ('GMGUIData', 23, 31, 'English', 'Text'),
+  ('GMGUIData', 23, 32, 'English', 'Format'), ('GMGUIData', 23, 33, 'English', 'Direction'),
+  ('GMGUIData', 23, 34, 'English', 'Auto increment'), ('GMGUIData', 23, 35, 'English', 'Width'),
+  ('GMGUIData', 23, 36, 'English', 'Height'), ('GMGUIData', 23, 37, 'English', 'Case'),
+  ('GMGUIData', 23, 38, 'English', 'First character'), ('GMGUIData', 23, 39, 'English', 'Characters'),
+  ('GMGUIData', 23, 40, 'English', 'Style'), ('GMGUIData', 23, 41, 'English', 'Font'),
+  ('GMGUIData', 23, 42, 'English', 'Background'), ('GMGUIData', 23, 43, 'English', 'Text color'),
+  ('GMGUIData', 23, 44, 'English', 'Text'), ('GMGUIData', 23, 45, 'English', 'underline'),
+  ('GMGUIData', 23, 46, 'English', 'italic'), ('GMGUIData', 23, 47, 'English', 'double height'),
+  ('GMGUIData', 23, 48, 'English', 'bold'), ('GMGUIData', 23, 49, 'English', 'double width'),
+  ('GMGUIData', 23, 50, 'English', 'Editable'), ('GMGUIData', 23, 51, 'English', 'Page background :'),
+  ('GMGUIData', 23, 52, 'English', 'Layout''s page background :'), ('GMGUIData', 23, 54, 'English', '&Insert'),
+  ('GMGUIData', 23, 55, 'English', 'Ticket information'), ('GMGUIData', 23, 122, 'English', 'Zoom X'),
+  ('GMGUIData', 23, 123, 'English', 'Zoom Y'), ('GMGUIData', 23, 124, 'English', 'File'),
+  ('GMGUIData', 23, 125, 'English', 'Format'), ('GMGUIData', 23, 126, 'English', 'Rotation'),
+  ('GMGUIData', 23, 127, 'English', 'Picture'), ('GMGUIData', 23, 129, 'English', '&Duplicate'),
+  ('GMGUIData', 23, 132, 'English', 'Bar code'), ('GMGUIData', 23, 137, 'English', 'Undefined support'),
+  ('GMGUIData', 23, 138, 'English', 'Support :'), ('GMGUIData', 23, 139, 'English', 'OPOS usage :');
+-- The ticket editor (044 mdiTicket, domain 5 of GMGUIData: GDeclaration's EGTicket): its titles, tabs, labels,
+-- the grids' column headings and the undefined support.
+INSERT INTO Message VALUES ('GMGUIData', 5, 17, 'English', 'Characteristics'), ('GMGUIData', 5, 18, 'English', 'Sale printing'),
+  ('GMGUIData', 5, 19, 'English', 'Linked tickets'), ('GMGUIData', 5, 20, 'English', 'More information'),
+  ('GMGUIData', 5, 70, 'English', 'Undefined support'), ('GMGUIData', 5, 71, 'English', 'Cancellation printing'),
+  ('GMGUIData', 5, 85, 'English', 'Access control'), ('GMGUIData', 5, 106, 'English', 'Ticket'),
+  ('GMGUIData', 5, 107, 'English', 'Link type'), ('GMGUIData', 5, 108, 'English', 'Not printed'),
+  ('GMGUIData', 5, 109, 'English', 'Free'), ('GMGUIData', 5, 110, 'English', 'Quantity deducted'),
+  ('GMGUIData', 5, 111, 'English', 'Quantity'), ('GMGUIData', 5, 112, 'English', 'More information'),
+  ('GMGUIData', 5, 113, 'English', 'Min. usage'), ('GMGUIData', 5, 114, 'English', 'Information'),
+  ('GMGUIData', 5, 115, 'English', 'Link type'), ('GMGUIData', 5, 116, 'English', 'Once per ticket'),
+  ('GMGUIData', 5, 117, 'English', 'Optional'), ('GMGUIData', 5, 118, 'English', 'Blocking'),
+  ('GMGUIData', 5, 119, 'English', 'Extended code'), ('GMGUIData', 5, 120, 'English', 'Free deducted'),
+  ('GMGUIData', 5, 121, 'English', 'Not printed'), ('GMGUIData', 5, 122, 'English', 'Printed on the ticket'),
+  ('GMGUIData', 5, 123, 'English', 'Support'), ('GMGUIData', 5, 124, 'English', 'Printer type'),
+  ('GMGUIData', 5, 125, 'English', 'Printing format'), ('GMGUIData', 5, 126, 'English', 'Label'),
+  ('GMGUIData', 5, 127, 'English', 'Ticket'), ('GMGUIData', 5, 128, 'English', 'Min. usage :'),
+  ('GMGUIData', 5, 129, 'English', 'Ticket in a price group'), ('GMGUIData', 5, 130, 'English', 'Price group :'),
+  ('GMGUIData', 5, 131, 'English', '&Printable'), ('GMGUIData', 5, 132, 'English', 'Pricing'),
+  ('GMGUIData', 5, 133, 'English', 'Subject to &discount'), ('GMGUIData', 5, 134, 'English', 'De&fault pricing'),
+  ('GMGUIData', 5, 135, 'English', 'Used for stock'), ('GMGUIData', 5, 136, 'English', 'Price mode'),
+  ('GMGUIData', 5, 137, 'English', 'Automatic price'), ('GMGUIData', 5, 138, 'English', 'Manual usage'),
+  ('GMGUIData', 5, 139, 'English', 'Manual price'), ('GMGUIData', 5, 140, 'English', 'P&rorata pricing'),
+  ('GMGUIData', 5, 141, 'English', 'Sale authorization'), ('GMGUIData', 5, 142, 'English', '&Valid'),
+  ('GMGUIData', 5, 143, 'English', 'Sale for tomorrow allowed'), ('GMGUIData', 5, 144, 'English', 'D&uplicate'),
+  ('GMGUIData', 5, 145, 'English', 'Re&cyclable'), ('GMGUIData', 5, 146, 'English', 'C&alendar :'),
+  ('GMGUIData', 5, 147, 'English', 'End of validity'), ('GMGUIData', 5, 148, 'English', 'Usage &not counted'),
+  ('GMGUIData', 5, 149, 'English', 'End of &season'), ('GMGUIData', 5, 150, 'English', 'Ticket''s more information :'),
+  ('GMGUIData', 5, 151, 'English', 'More information :'), ('GMGUIData', 5, 152, 'English', 'Linked tickets :'),
+  ('GMGUIData', 5, 153, 'English', 'Tickets :'), ('GMGUIData', 5, 154, 'English', 'Ticket''s printing f&ormats :'),
+  ('GMGUIData', 5, 155, 'English', 'Printing for&mats :'),
+  ('GMGUIData', 5, 156, 'English', 'Ticket''s printing f&ormats :'),
+  ('GMGUIData', 5, 157, 'English', 'Printing for&mats :'), ('GMGUIData', 5, 158, 'English', 'Max. usage :'),
+  ('GMGUIData', 5, 159, 'English', 'Identification'), ('GMGUIData', 5, 160, 'English', 'Ticket codes :'),
+  ('GMGUIData', 5, 161, 'English', 'Code :'), ('GMGUIData', 5, 162, 'English', 'Applicable &tax :'),
+  ('GMGUIData', 5, 163, 'English', 'Sale validity rule :'), ('GMGUIData', 5, 166, 'English', 'Supports :'),
+  ('GMGUIData', 5, 167, 'English', 'Ticket''s supports :'), ('GMGUIData', 5, 168, 'English', 'Ticket :'),
+  ('GMGUIData', 5, 169, 'English', 'Buy-back'), ('GMGUIData', 5, 170, 'English', 'Reloading'),
+  ('GMGUIData', 5, 171, 'English', 'Ticket group :'),
+  ('GMGUIData', 5, 172, 'English', 'Access control permission type'),
+  ('GMGUIData', 5, 173, 'English', 'Deposit required'), ('GMGUIData', 5, 174, 'English', 'Deposit required'),
+  ('GMGUIData', 5, 175, 'English', 'Permission type :'), ('GMGUIData', 5, 176, 'English', 'Number of units :'),
+  ('GMGUIData', 5, 177, 'English', 'Pay-later contract over :'),
+  ('GMGUIData', 5, 178, 'English', 'Pay-later contract refund :'),
+  ('GMGUIData', 5, 179, 'English', 'Duplicate printing format :'), ('GMGUIData', 5, 180, 'English', 'Duration :'),
+  ('GMGUIData', 5, 181, 'English', 'Calculation :'), ('GMGUIData', 5, 182, 'English', 'Deposit allowed'),
+  ('GMGUIData', 5, 183, 'English', 'Customer required'),
+  ('GMGUIData', 5, 184, 'English', 'Linked tickets cancelable alone');
 -- The column headings of the cash desk's catalogue list (GMGData 5: GMTicket's ticket view).
 INSERT INTO Message VALUES ('GMGData', 5, 21, 'English', 'Name'), ('GMGData', 5, 22, 'English', 'Code'),
   ('GMGData', 5, 23, 'English', 'Usage'), ('GMGData', 5, 24, 'English', 'Product category'),
@@ -708,7 +800,8 @@ INSERT INTO Message VALUES ('GMGData', 5, 21, 'English', 'Name'), ('GMGData', 5,
   ('GMGData', 5, 27, 'English', 'Company');
 -- The cash desk's issuing warnings (GMGCashDeskService 11: GIssuingService's LocalizationEnum).
 INSERT INTO Message VALUES ('GMGCashDeskService', 11, 0, 'English', 'No printer is installed.'),
-  ('GMGCashDeskService', 11, 1, 'English', 'No receipt printing format is linked to the printer''s type (GuiData''s receipt window).');
+  ('GMGCashDeskService', 11, 1, 'English', 'No receipt printing format is linked to the printer''s type (GuiData''s receipt window).'),
+  ('GMGCashDeskService', 11, 2, 'English', 'The ticket is not printed: no printing format is linked to it for this printer (GuiData''s ticket editor, print tab).');
 -- The cash desk's refusals to close a sale (GMGCashDeskService 9: GTransactionService's LocalizationEnum).
 INSERT INTO Message VALUES ('GMGCashDeskService', 9, 0, 'English', 'The sale has no line.'),
   ('GMGCashDeskService', 9, 1, 'English', 'The payments are short of the amount due.'), ('GMGCashDeskService', 9, 2, 'English', 'The shift is not open.');
@@ -739,6 +832,11 @@ INSERT INTO Message VALUES ('GMGDevice', 26, 0, 'English', 'Paper'), ('GMGDevice
   ('GMGDevice', 26, 11, 'English', 'Smart card'),
   ('GMGUIData', 103, 0, 'English', 'None'), ('GMGUIData', 103, 1, 'English', 'Days'), ('GMGUIData', 103, 2, 'English', 'Days not in a row'),
   ('GMGUIData', 103, 3, 'English', 'Points'), ('GMGUIData', 103, 4, 'English', 'Hours'), ('GMGUIData', 103, 5, 'English', 'Stored value with handling fee');
+-- The validity calculation modes of GuiData's ticket editor (GMGUIData 5, 186-189: EGTicketCalculMode, in
+-- cmbCalculMode's order, which is GData's EValidityDateMode: none, by the ticket's unit, from the duration
+-- typed, a fixed date).
+INSERT INTO Message VALUES ('GMGUIData', 5, 186, 'English', 'No calculation'), ('GMGUIData', 5, 187, 'English', 'By the unit'),
+  ('GMGUIData', 5, 188, 'English', 'From the duration'), ('GMGUIData', 5, 189, 'English', 'Fixed date');
 -- The credit an HS2 permission shows when its card is read (GMGACHSH2 1: GPermissionHSH2's ELabel).
 INSERT INTO Message VALUES ('GMGACHSH2', 1, 1, 'English', 'Remaining time credit'), ('GMGACHSH2', 1, 2, 'English', 'Remaining days'),
   ('GMGACHSH2', 1, 3, 'English', 'Remaining points');

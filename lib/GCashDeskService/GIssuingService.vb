@@ -12,6 +12,7 @@ Public Class GIssuingService
     Private Enum LocalizationEnum As Integer
         NoPrinter
         NoReceiptPrintingFormat
+        NoTicketPrintingFormat
     End Enum
 
     Private Const _cLocalizationDomain As Integer = 11
@@ -80,7 +81,7 @@ Public Class GIssuingService
         Dim priceGroup As New GData.GPriceGroup()
         Dim format As New GData.GPrintingFormat()
         Dim formatType As GData.GDeclaration.EPFType = GData.GDeclaration.EPFType.EPFTSale
-        Dim found As Boolean = data.FindTicket(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetValidityUnitFromId(productOperation.ProductId), ticket)
+        Dim found As Boolean = data.FindTicketWithoutKeyInPG(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.PriceCategoryId), GBasic.GGBasic.GetCodeFromId(productOperation.PriceCategoryId), GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetValidityUnitFromId(productOperation.ProductId), ticket)
         ' As the kiosk issues a ticket: on the printer and source that GDevice gives the ticket's
         ' support (a key card's on its coder), else on the first printer.
         Dim printSupport As GData.GPrintSupport = Nothing
@@ -102,6 +103,13 @@ Public Class GIssuingService
             data.QuantitySaleToEdit = CShort(productOperation.Quantity)
             data.StartValidityDateToEdit.Value = productOperation.ValidityStartDate
             If Not productOperation.NoValidityEndDate Then data.StopValidityDateToEdit.Value = productOperation.ValidityEndDate
+        End If
+        ' A ticket without its layout is not printed blank (the kiosk refuses it); a line on a key
+        ' card is still coded on it.
+        If Not laidOut AndAlso String.IsNullOrEmpty(productOperation.DataCarrierId) Then
+            issuing.Status = IssuingStatusEnum.Finish
+            issuing.WarningMessage = FindMessage(LocalizationEnum.NoTicketPrintingFormat)
+            Return issuing
         End If
         For numOrder As Integer = 1 To productOperation.Quantity
             Dim request As GDevice.GRequest = NewPrintRequest(login.CompanyId, state, printer)

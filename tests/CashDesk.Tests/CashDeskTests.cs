@@ -16,8 +16,8 @@ namespace CashDesk.Tests
     // The install root of the tests: a copy of g7/Ini and g7/LocalIni whose GDevice.ini has one
     // virtual printer (queue in <root>/PRINT/WAIT, tickets printed into <root>/PRINT/TICKETS), the
     // card desk's coder after it, which GuiDevice's supports window gives the key-card support CDQ, and
-    // in GData a main currency, a cash and a card payment type of company 1 (codes CD*), removed
-    // again at the end.
+    // in GData a main currency, a cash and a card payment type of company 1 (codes CD*) and a day pass
+    // with its layout, removed again at the end.
     public class CashDeskFixture : IDisposable
     {
         public readonly string Root = Path.Combine(Path.GetTempPath(), "CashDeskTests" + System.Diagnostics.Process.GetCurrentProcess().Id);
@@ -80,6 +80,10 @@ namespace CashDesk.Tests
             Exec("GData", "INSERT INTO PriceGroup (CompanyCode, Code, Label, type, Sale, Calendar_CompanyCode, Calendar_Code, Calendar_Type) VALUES ('1', 'CDS', 'Standard', 1, 1, '1', 'CDC', 0)");
             Exec("GData", "INSERT INTO Price (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PeriodType_CompanyCode, PeriodType_Cal, PeriodType_CalType, PeriodType_Code, TCurrency_CompanyCode, TCurrency_Code, Price) " +
                 "VALUES ('1', '1', 'CDS', '1', 'CDT', 1, '1', 'CDC', 0, 'CDP', '1', '978', 30)");
+            // Its layout on the virtual printer (the layout editor's, linked on the ticket editor's print tab): the ticket's label.
+            Exec("GData", "INSERT INTO PrintingFormat (CompanyCode, Code, Label, XDim, YDim, PrinterType_Code, OPOSUsage) VALUES ('1', 'CDL', 'Day pass layout', 50, 30, ?, 0)", (int)GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter);
+            Exec("GData", "INSERT INTO TextField (CompanyCode, InternalRef, Label, XPos, YPos, XDim, YDim, FrameWidth, FrameHeight, InfoCode, Font, PrintingFormat_Code) VALUES ('1', 1, 'Ticket', 1, 1, 4, 4, 0, 0, ?, 'Arial', 'CDL')", ((int)GData.GDeclaration.EInfoCode.EICTicketLabel).ToString());
+            Exec("GData", "INSERT INTO PriceGroupTicketPrintFormat (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PFType, PrintingFormat_CompanyCode, PrintingFormat_Code) VALUES ('1', '1', 'GESKI', '1', 'CDT', 1, ?, '1', 'CDL')", (int)GData.GDeclaration.EPFType.EPFTSale);
 
             // A cashier of company 1 whose profile holds the CRM's customer services (CDCRM).
             Exec("GData", "INSERT INTO Profile (CompanyCode, Code, Label) VALUES ('1', 'CDCRM', 'CRM')");
@@ -103,7 +107,8 @@ namespace CashDesk.Tests
         void CleanUp()
         {
             Exec("GData", "DELETE FROM PaymentType WHERE Code IN ('CDCA', 'CDCB')");
-            foreach (string t in new[] { "Cashier WHERE Code='CDCRM'", "ProfileService WHERE Profile_Code='CDCRM'", "Profile WHERE Code='CDCRM'", "Ticket WHERE Code='CDT'", "ProductType WHERE Code='CDK'", "ParamTicket WHERE Ticket_Code='CDT'", "Calendar WHERE Code='CDC'", "PeriodType WHERE Calendar_Code='CDC'", "PriceGroup WHERE Code='CDS'", "Price WHERE Ticket_Code='CDT'" })
+            foreach (string t in new[] { "Cashier WHERE Code='CDCRM'", "ProfileService WHERE Profile_Code='CDCRM'", "Profile WHERE Code='CDCRM'", "Ticket WHERE Code='CDT'", "ProductType WHERE Code='CDK'", "ParamTicket WHERE Ticket_Code='CDT'", "Calendar WHERE Code='CDC'", "PeriodType WHERE Calendar_Code='CDC'", "PriceGroup WHERE Code='CDS'", "Price WHERE Ticket_Code='CDT'",
+                "PrintingFormat WHERE Code='CDL'", "TextField WHERE PrintingFormat_Code='CDL'", "PriceGroupTicketPrintFormat WHERE Ticket_Code='CDT'" })
                 Exec("GData", "DELETE FROM " + t);
         }
 
@@ -114,6 +119,7 @@ namespace CashDesk.Tests
             Exec("GSale", "DELETE FROM SOperation WHERE SCashState_InternalRef IN (SELECT InternalRef FROM SCashState WHERE UserCode LIKE 'CD%')");
             Exec("GSale", "DELETE FROM SCashState WHERE UserCode LIKE 'CD%'");
             Exec("GAccount1", "DELETE FROM SaleOperation WHERE CashState_InternalRef IN (SELECT InternalRef FROM CashState WHERE UserCode LIKE 'CD%')");
+            Exec("GAccount1", "DELETE FROM PaymentOperation WHERE CashState_InternalRef IN (SELECT InternalRef FROM CashState WHERE UserCode LIKE 'CD%')");
             Exec("GAccount1", "DELETE FROM CashState WHERE UserCode LIKE 'CD%'");
             Terminal.Stop();
             Coder.Kill();
@@ -573,9 +579,10 @@ namespace CashDesk.Tests
             Assert.True(string.IsNullOrEmpty(line.DataCarrierId), line.DataCarrierId);
         }
 
-        // A day pass sold on a key card with the DTA virtual printer (026) as the issuing printer:
-        // the print task serves the queued ticket through the driver, which books it at the partner
-        // web service (xsp4) for partner P1, published by the publishing example; the order is in GDta.
+        // A day pass (valid one day) sold on a key card with the DTA virtual printer (026) as the issuing
+        // printer: the print task serves the queued ticket through the driver, which books it at the partner
+        // web service (xsp4) for partner P1, published by the publishing example, on the card at the HS2
+        // stand-in of its config; the order is in GDta.
         [Fact]
         public void AKeyCardSaleOnTheDtaPrinterIsBookedAtTheWebService()
         {
@@ -586,7 +593,7 @@ namespace CashDesk.Tests
                 "PeriodType (CompanyCode, Calendar_Code, Calendar_Type, Code, Label) VALUES ('1', 'CDDC', 3, 'CDDP', 'High')",
                 "Period (CompanyCode, Calendar_Type, Calendar_Code, InternalRef, Startdate, EndDate, PeriodType_Code) VALUES ('1', 3, 'CDDC', 990101, '2020-01-01', '2099-12-31', 'CDDP')",
                 "PriceGroup (CompanyCode, Code, Label, type, Sale, Exclusive, Calendar_CompanyCode, Calendar_Code, Calendar_Type) VALUES ('1', 'CDDS', 'Web', 1, 1, 1, '1', 'CDDC', 3)",
-                "ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, Tax_CompanyCode, TaxCode) VALUES ('1', '1', 'CDDS', '1', 'CDDT', 1, 1, 1, '1', 'EXO')",
+                "ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, Tax_CompanyCode, TaxCode, ValidityDateType, Duration, DurationUnit) VALUES ('1', '1', 'CDDS', '1', 'CDDT', 1, 1, 1, '1', 'EXO', 2, 1, 5)",
                 "Price (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, PeriodType_CompanyCode, PeriodType_Cal, PeriodType_CalType, PeriodType_Code, TCurrency_CompanyCode, TCurrency_Code, Price) VALUES ('1', '1', 'CDDS', '1', 'CDDT', 1, '1', 'CDDC', 3, 'CDDP', '1', '978', 30)",
                 "CashDeskModel (CompanyCode, Code, Label, Valid) VALUES ('1', 'WEB', 'Web', 1)",
                 "CashDeskModelCompany (CashDeskModel_CompanyCode, CashDeskModel_Code, Company_Code) VALUES ('1', 'WEB', '1')",
@@ -601,6 +608,9 @@ namespace CashDesk.Tests
             foreach (string row in rows) CashDeskFixture.Exec("GData", "INSERT INTO " + row);
             foreach (string sql in File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "examples", "GDTAPublish", "Partner.sql")).Split(';'))
                 if (sql.Contains("FROM") || sql.Contains("INTO")) CashDeskFixture.Exec("GDta", sql.Substring(sql.IndexOf(sql.Contains("DELETE") ? "DELETE" : "INSERT")));
+            var hs2 = new HS2Server.Server("1");
+            hs2.Start("127.0.0.1", 0);
+            CashDeskFixture.Exec("GDta", "UPDATE ConfigHS2 SET PortNumber=? WHERE CompanyCode='1'", hs2.Port);
             string root = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, ".."));
             var free = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
             free.Start();
@@ -644,6 +654,7 @@ namespace CashDesk.Tests
                 printer.PrinterType = type;
                 printer.Param = "";
                 if (host != null) host.Kill();
+                hs2.Stop();
                 foreach (string t in owned) CashDeskFixture.Exec("GData", "DELETE FROM " + t);
             }
         }
@@ -660,7 +671,9 @@ namespace CashDesk.Tests
             CashDeskFixture.Exec("GData", "INSERT INTO SupportType (CompanyCode, Code, Label, Kind, EraseLength) VALUES ('1', 'CDQ', 'Key card', ?, 0)", (int)GDevice.GDeclaration.MediaKindEnum.Keycard);
             CashDeskFixture.Exec("GData", "INSERT INTO Support (CompanyCode, Code, Label, Duplicate, Ticket_MinUnit, SupportType_CompanyCode, SupportType_Code) VALUES ('1', 'CDQ', 'Key card', 0, 0, '1', 'CDQ')");
             CashDeskFixture.Exec("GData", "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label, ProductType_CompanyCode, ProductType_Code) VALUES ('1', 'KCD', 1, 1, 'Key card day pass', '1', 'CDK')");
-            CashDeskFixture.Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, Support_CompanyCode, Support_Code) VALUES ('1', '1', 'GESKI', '1', 'KCD', 1, 1, 1, '1', 'CDQ')");
+            // Its key-card support is that of its entry in the line's price group (its GESKI entry has none).
+            CashDeskFixture.Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid) VALUES ('1', '1', 'GESKI', '1', 'KCD', 1, 1, 1)");
+            CashDeskFixture.Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, Support_CompanyCode, Support_Code) VALUES ('1', '1', 'CDS', '1', 'KCD', 1, 1, 1, '1', 'CDQ')");
             CashDeskFixture.Exec("GData", "INSERT INTO CashDesk (CompanyCode, Code, Label, LockKey, CashDeskType_Code, Sale, AutomatType) VALUES ('1', '98', 'Card desk', 'CD-98', '4-CDK', 0, 0)");
             var server = new HS2Server.Server("1");
             server.Start("127.0.0.1", 0);
