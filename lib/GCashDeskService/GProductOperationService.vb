@@ -274,7 +274,7 @@ Public Class GProductOperationService
         Dim priceGroup As New GData.GPriceGroup()
         Dim usage As Short = GBasic.GGBasic.GetValidityUnitFromId(productOperation.ProductId)
         Dim endDate As New GBasic.GBDate()
-        If GGlobal.MyGData.FindTicket(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductId), usage, ticket) AndAlso
+        If GGlobal.MyGData.FindTicketWithoutKeyInPG(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.PriceCategoryId), GBasic.GGBasic.GetCodeFromId(productOperation.PriceCategoryId), GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductId), usage, ticket) AndAlso
                 GGlobal.MyGData.FindPriceGroup(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.PriceCategoryId), GBasic.GGBasic.GetCodeFromId(productOperation.PriceCategoryId), priceGroup) AndAlso
                 ticket.CalculateStopValidityDateInPG(priceGroup, New GBasic.GBDate(productOperation.ValidityStartDate), usage, endDate) Then
             If Not endDate.DateIsNull() Then

@@ -288,6 +288,31 @@ namespace CashDesk.Tests
             Assert.Equal(60m, TransactionServiceManager.MyInstance.GetTransaction(login, transaction.Id).Amount);
         }
 
+        // The day pass's entry in "Standard" (GuiData's Tickets > New, its editor's "From the duration":
+        // 3 days) is the line's, not its GESKI entry's calculation: the line ends on the third day.
+        [Fact]
+        public void ALineEndsAsItsEntryInTheLinesPriceGroupCalculates()
+        {
+            CashDeskFixture.Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, ValidityDateType, Duration, DurationUnit) VALUES ('1', '1', 'CDS', '1', 'CDT', 1, 1, 1, ?, 3, ?)",
+                (int)GData.GDeclaration.EValidityDateMode.EVDMTicket, (int)GData.GDeclaration.ERefUnit.ERUDay);
+            try
+            {
+                LoginView login;
+                ShiftView shift = NewShift(out login);
+                TransactionView transaction = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
+                ProductOperationView line = Line(login, shift, transaction, "1|CDS", 1);
+
+                Assert.True(ProductOperationServiceManager.MyInstance.SetProductValidityEndDate(login, shift, transaction, line).Value);
+
+                Assert.False(line.NoValidityEndDate);
+                Assert.Equal(DateTime.Today.AddDays(2), line.ValidityEndDate);
+            }
+            finally
+            {
+                CashDeskFixture.Exec("GData", "DELETE FROM ParamTicket WHERE PriceGroup_Code='CDS' AND Ticket_Code='CDT'");
+            }
+        }
+
         [Fact]
         public void AnEmptyBasketAndAShortPaymentAreNotClosed()
         {
