@@ -13,10 +13,7 @@ Partial Public Class GuiDataTests
         Try
             Dim Editor As mdiPrintingFormat = NewLayoutEditor("TL1", 0)
             Editor.GComboPrinter.BoundText = "26"
-            Editor.SSTab1.SelectedTab = Editor._SSTab1_TabPage2
-            Application.DoEvents()
-            Editor.cmdNewText.PerformClick()
-            Application.DoEvents()
+            NewTextField(Editor)
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
@@ -45,6 +42,16 @@ Partial Public Class GuiDataTests
     End Function
 
     ''' <summary>
+    ''' A new text field, added on the editor's texts tab.
+    ''' </summary>
+    Private Sub NewTextField(ByVal Editor As mdiPrintingFormat)
+        Editor.SSTab1.SelectedTab = Editor._SSTab1_TabPage2
+        Application.DoEvents()
+        Editor.cmdNewText.PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
     ''' A new text field's X position typed as -3 in the layout editor's text grid is refused by the
     ''' editor's check (BeforeColUpdate resets it): OK saves the field at its position 1.
     ''' </summary>
@@ -53,10 +60,7 @@ Partial Public Class GuiDataTests
         Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
         Try
             Dim Editor As mdiPrintingFormat = NewLayoutEditor("TL3", 26)
-            Editor.SSTab1.SelectedTab = Editor._SSTab1_TabPage2
-            Application.DoEvents()
-            Editor.cmdNewText.PerformClick()
-            Application.DoEvents()
+            NewTextField(Editor)
             TypeInCell(Editor.lstText, 1, 0, "-3")
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
@@ -81,10 +85,7 @@ Partial Public Class GuiDataTests
         Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
         Try
             Dim Editor As mdiPrintingFormat = NewLayoutEditor("TL2", 26)
-            Editor.SSTab1.SelectedTab = Editor._SSTab1_TabPage2
-            Application.DoEvents()
-            Editor.cmdNewText.PerformClick()
-            Application.DoEvents()
+            NewTextField(Editor)
             ' The information column (3) lists the reference informations by their labels; the
             ' mouse picks one.
             Editor.lstText.CurrentCell = Editor.lstText(3, 0)
