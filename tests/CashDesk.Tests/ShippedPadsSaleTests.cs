@@ -2,6 +2,7 @@ using System;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
+using GCashDeskService;
 using Torvozo.CashDeskServices;
 using Torvozo.Services;
 using Xunit;
@@ -145,6 +146,48 @@ namespace CashDesk.Tests
                 CashDeskFixture.Exec("GData", "DELETE FROM CustomerType WHERE Code='CDA'");
                 CashDeskFixture.Exec("GData", "DELETE FROM Unit WHERE Code='CDU'");
                 CashDeskFixture.Exec("GData", "UPDATE ParamTicket SET ValidityDateType=0 WHERE Ticket_Code='CDT'");
+            }
+        }
+
+        // The shipped pad's Cash in/out (ControlCashIn) opens the money window at the machine's cash
+        // desk, which a login finds by its lock key (a real login is refused without it): 80.25
+        // typed, OK, is put into the shift in cash.
+        [Fact]
+        public void CashInOnTheShippedPadIsPutIntoTheShift()
+        {
+            CashDeskFixture.Exec("GData", "INSERT INTO CashDesk (CompanyCode, Code, Label, LockKey, CashDeskType_Code, Sale, AutomatType) VALUES ('1', '97', 'Front desk', 'CD-97', '0-CEN', 0, 0)");
+            // Behind the lock key: the cash desk that the login finds by it.
+            var deskField = typeof(GGCashDeskService).GetField("_cashDesk", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
+            object machineDesk = deskField.GetValue(GGCashDeskService.MyInstance);
+            try
+            {
+                var desk = new GData.GCashDesk();
+                Assert.True(GData.GDGlobal.GD.FindCashDesk(new GBasic.GBString("1"), new GBasic.GBString("97"), ref desk));
+                deskField.SetValue(GGCashDeskService.MyInstance, desk);
+                OnShippedPads((shift, manager, pad) =>
+                {
+                    // The money window (modal): the amount typed, then OK.
+                    using (var money = new Timer { Interval = 300 })
+                    {
+                        money.Tick += (sender, e) =>
+                        {
+                            Form window = Application.OpenForms.OfType<Form>().SingleOrDefault(f => f.Name == "FormMoney");
+                            if (window == null) return;
+                            money.Stop();
+                            window.Controls.Find("textBoxAmount", true)[0].Text = 80.25m.ToString(System.Globalization.CultureInfo.CurrentCulture);
+                            ((Button)window.Controls.Find("buttonOK", true)[0]).PerformClick();
+                        };
+                        money.Start();
+                        Click(pad, "Cash in/out");
+                    }
+
+                    Assert.Equal(80.25, Convert.ToDouble(CashDeskFixture.Scalar("GSale", "SELECT SUM(Amount) FROM SOperation WHERE SCashState_InternalRef=? AND OperationType=? AND PaymentTypeCode='CDCA'", shift.Id, 3)));
+                });
+            }
+            finally
+            {
+                deskField.SetValue(GGCashDeskService.MyInstance, machineDesk);
+                CashDeskFixture.Exec("GData", "DELETE FROM CashDesk WHERE Code='97'");
             }
         }
 
