@@ -49,7 +49,7 @@ namespace Drivers.Tests
                 Thread.Sleep(100);
             driver.Dispose();
             pole.Stop();
-            Assert.Equal(expected, File.ReadAllBytes(output).Take(expected.Length).ToArray());
+            Assert.Equal(expected, DeviceFixture.Output(typeof(PoleDisplay.Program), output).Take(expected.Length).ToArray());
         }
     }
 }

@@ -46,7 +46,7 @@ namespace Drivers.Tests
                 Thread.Sleep(100);
             driver.Dispose();
             display.Stop();
-            Assert.Equal(expected, File.ReadAllBytes(output).Skip((int)before).Take(expected.Length).ToArray());
+            Assert.Equal(expected, DeviceFixture.Output(typeof(PoleDisplay.Program), output).Skip((int)before).Take(expected.Length).ToArray());
         }
 
         [Fact]

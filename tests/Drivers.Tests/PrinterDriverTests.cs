@@ -46,6 +46,14 @@ namespace Drivers.Tests
         {
             Directory.Delete(Root, true);
         }
+
+        // A stand-in's output file, read between the writes of its connection threads, which each
+        // write under the stand-in's lock (its type).
+        public static byte[] Output(Type standIn, string path)
+        {
+            lock (standIn)
+                return File.ReadAllBytes(path);
+        }
     }
 
     [CollectionDefinition("Device")]
@@ -113,7 +121,7 @@ namespace Drivers.Tests
             for (int i = 0; i < 50 && (!File.Exists(output) || new FileInfo(output).Length < 2 * job.Length); i++)
                 Thread.Sleep(100);
             printer.Stop();
-            Assert.Equal(job + job, Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(output)));
+            Assert.Equal(job + job, Encoding.GetEncoding(28591).GetString(DeviceFixture.Output(typeof(TicketPrinter.Program), output)));
         }
 
         [Fact]
@@ -137,7 +145,7 @@ namespace Drivers.Tests
             for (int i = 0; i < 50 && (!File.Exists(output) || new FileInfo(output).Length < job.Length); i++)
                 Thread.Sleep(100);
             printer.Stop();
-            Assert.Equal(job, Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(output)));
+            Assert.Equal(job, Encoding.GetEncoding(28591).GetString(DeviceFixture.Output(typeof(TicketPrinter.Program), output)));
         }
 
         [Fact]
@@ -168,7 +176,7 @@ namespace Drivers.Tests
                 string job = "\x1b" + "B 658 118 1 1 0 2 120 0 12345678\r\f";
                 for (int i = 0; i < 50 && (!File.Exists(output) || new FileInfo(output).Length < job.Length); i++)
                     Thread.Sleep(100);
-                Assert.Equal(job, Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(output)));
+                Assert.Equal(job, Encoding.GetEncoding(28591).GetString(DeviceFixture.Output(typeof(TicketPrinter.Program), output)));
             }
             finally
             {

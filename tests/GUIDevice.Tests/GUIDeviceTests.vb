@@ -51,6 +51,16 @@ Public Class GUIDeviceFixture
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(Root, True)
     End Sub
+
+    ''' <summary>
+    ''' A stand-in's output file, read between the writes of its connection threads, which each
+    ''' write under the stand-in's lock (its type).
+    ''' </summary>
+    Public Shared Function Output(standIn As Type, path As String) As String
+        SyncLock standIn
+            Return File.ReadAllText(path)
+        End SyncLock
+    End Function
 End Class
 
 Public Class GUIDeviceTests
@@ -103,7 +113,7 @@ Public Class GUIDeviceTests
                 If File.Exists(output) AndAlso New FileInfo(output).Length >= expected.Length Then Exit For
                 Threading.Thread.Sleep(100)
             Next
-            Assert.Equal(expected, File.ReadAllText(output))
+            Assert.Equal(expected, GUIDeviceFixture.Output(GetType(TicketPrinter.Program), output))
             box.Dispose()
         Finally
             printer.Stop()
@@ -218,7 +228,7 @@ Public Class GUIDeviceTests
                 If File.Exists(output) AndAlso New FileInfo(output).Length >= start.Length + 40 Then Exit For
                 Threading.Thread.Sleep(100)
             Next
-            Dim shown As String = File.ReadAllText(output)
+            Dim shown As String = GUIDeviceFixture.Output(GetType(PoleDisplay.Program), output)
             Assert.StartsWith(start, shown)
             Assert.EndsWith("Welcome", shown)
             box.Dispose()
