@@ -148,7 +148,7 @@ L0:
                 Return CheckImportNeededEnum.ErrorOccured
             End If
             Dim GDTAImp As New GDTAImport.GDTGlobal
-            If Not GDTAImp.GDTAImp.Init Then
+            If Not GDTAImp.GDTAImp.Init(CompanyCode.Value) Then
                 LogGError("Error Init GDTAImport")
                 Return CheckImportNeededEnum.ErrorOccured
             End If
@@ -306,7 +306,7 @@ L0:
                 Return GetCatalogInfosStatusEnum.ErrorOccured
             End If
             Dim GDTAImp As New GDTAImport.GDTGlobal
-            If Not GDTAImp.GDTAImp.Init Then
+            If Not GDTAImp.GDTAImp.Init(CompanyCode.Value) Then
                 LogGError("Error Init GDTAImport")
                 Return GetCatalogInfosStatusEnum.ErrorOccured
             End If
@@ -355,7 +355,7 @@ L0:
         End If
 
         Dim catalogs As New List(Of Catalog)
-        Dim contractors = GContractorCatalogue.GetAllContractors(GD.CompanyCode)
+        Dim contractors = GContractorCatalogue.GetAllContractors(CompanyCode)
         If contractors Is Nothing Then
             LogGError("GetAllContractors failed")
             Return Nothing
@@ -393,7 +393,7 @@ L0:
             GoTo L0
         End If
 
-        Dim contractors = GContractorCatalogue.GetAllContractors(GD.CompanyCode)
+        Dim contractors = GContractorCatalogue.GetAllContractors(CompanyCode)
         If contractors Is Nothing Then
             LogGError("GetAllContractors failed")
             Return False
@@ -504,7 +504,7 @@ L0:
         Dim Central As New GCashDesk
         ' This fails when the company has no central cash desk. The deposit flag is written on
         ' that central desk record only.
-        If Not GD.FindCentral(GD.CompanyCode, Central) Then
+        If Not GD.FindCentral(CompanyCode, Central) Then
             Return False
         End If
         With Central
@@ -696,7 +696,7 @@ L0:
     Private Shared Function GetAllSupports() As List(Of GData.GSupport)
         ' A missing company yields an empty list, so no supports are configured. Items whose
         ' support cannot be loaded are skipped one by one.
-        Dim company = GData.GDataProxy.GetCompany(GD.CompanyCode)
+        Dim company = GData.GDataProxy.GetCompany(CompanyCode)
         If company Is Nothing Then
             Return New List(Of GData.GSupport)
         End If
@@ -774,6 +774,22 @@ L0:
     ''' This follows the same lazy pattern as InitGData. It also requires the current access control
     ''' to be the DTA variant, because every caller here configures DTA.
     ''' </summary>
+    ''' <summary>
+    ''' The kiosk's company: GData's only one, else [Param] CompanyCode of LocalIni\GAutomat.ini,
+    ''' as the kiosk's InitAutomat reads it.
+    ''' </summary>
+    Private Shared ReadOnly Property CompanyCode() As GBString
+        Get
+            Dim Code As String = GD.CompanyCode.Value
+            If GD.NumberOfCompany > 1 Then
+                Dim Config As New GBasic.GConfig
+                Config.Init(GB.GLocalPath & "\LocalIni\GAutomat.ini")
+                Config.ReadString("Param", "CompanyCode", "", Code, False)
+            End If
+            Return New GBString(Code)
+        End Get
+    End Property
+
     Private Shared Function InitControl() As Boolean
         If GGSDC Is Nothing Then
             GGSDC = New GSDGlobal().GGSDC
@@ -873,7 +889,7 @@ L0:
     ''' </summary>
     Private Shared Function ImportCatalogs(razModel As Boolean) As Boolean
         Dim GDTAImp As New GDTAImport.GDTGlobal
-        If Not GDTAImp.GDTAImp.Init Then
+        If Not GDTAImp.GDTAImp.Init(CompanyCode.Value) Then
             LogGError("Error Init GDTAImport")
             Return False
         End If

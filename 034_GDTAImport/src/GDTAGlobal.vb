@@ -24,7 +24,7 @@ Public Class GGDTAImport
     ''' Each step runs only if the previous one succeeded, so the config file is read only after
     ''' the base and GSD layers have initialised. A False result leaves Connector as Nothing.
     ''' </summary>
-    Public Function Init() As Boolean
+    Public Function Init(Optional ByVal CompanyCode As String = "") As Boolean
         Dim Res As Boolean
         Dim InitString As String = ""
 
@@ -65,15 +65,11 @@ Public Class GGDTAImport
 
         [Error] = GGlobal.MyGbasic.GB.Error
 
-        ' A company is picked automatically only when exactly one exists. With zero or several
-        ' companies and no code set, Init returns False.
+        ' The company is the one whose code is handed in, else GData's only one. A code that GData
+        ' doesn't hold, or none among several companies, ends with GData's 'Unknown company'.
         If Res And Company?.Code.Value = "" Then
-            If GGlobal.MyGdata.GD.NumberOfCompany = 1 Then
-                Company.Code.Value = GGlobal.MyGdata.GD.CompanyCode.Value
-                Res = GGlobal.MyGdata.GD.FindCompany(Company.Code, Company)
-            Else
-                Res = False
-            End If
+            If CompanyCode = "" AndAlso GGlobal.MyGdata.GD.NumberOfCompany = 1 Then CompanyCode = GGlobal.MyGdata.GD.CompanyCode.Value
+            Res = GGlobal.MyGdata.GD.FindCompany(New GBasic.GBString(CompanyCode), Company)
         End If
 
         ' The connection methods below dereference Connector, so call them only after Init has

@@ -309,6 +309,7 @@ Partial Public Class GImporter
                             ' An existing price only gets its amount changed. The key fields are
                             ' set only for a new record.
                             If GGlobal.MyGdata.GD.FindPrice(pgrp.CompanyCode, pgrp.Code, dt.CompanyCode, dt.Code, dt.MinUnit, cal.CompanyCode, cal.Code, cal.CType, periodTypeCode, GGlobal.MyGdata.GD.MainCurrency.CompanyCode, GGlobal.MyGdata.GD.MainCurrency.Code, pri) Then
+                                pri.Price.Value = Convert.ToDouble(price)
                                 pri.Update(True)
                             Else
                                 pri.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
