@@ -771,10 +771,6 @@ L0:
     End Function
 
     ''' <summary>
-    ''' This follows the same lazy pattern as InitGData. It also requires the current access control
-    ''' to be the DTA variant, because every caller here configures DTA.
-    ''' </summary>
-    ''' <summary>
     ''' The kiosk's company: GData's only one, else [Param] CompanyCode of LocalIni\GAutomat.ini,
     ''' as the kiosk's InitAutomat reads it.
     ''' </summary>
@@ -790,6 +786,10 @@ L0:
         End Get
     End Property
 
+    ''' <summary>
+    ''' This follows the same lazy pattern as InitGData. It also requires the current access control
+    ''' to be the DTA variant, because every caller here configures DTA.
+    ''' </summary>
     Private Shared Function InitControl() As Boolean
         If GGSDC Is Nothing Then
             GGSDC = New GSDGlobal().GGSDC
