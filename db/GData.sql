@@ -4,6 +4,10 @@
 -- default to 0, as the Access number fields did. The rights of GSafe (Profile, Service,
 -- ProfileService) live here too, reached by the DSN GSafe, and so do the contracts of the
 -- contract modules GDC* (table Contract) when Ini\GData.ini names their DSN.
+-- A row that GData's AddNew* writes with a plain INSERT, taking the refusal of a repeated row as
+-- the answer, has its key on the columns that GData's Find* finds it by: company and code for a
+-- product, customer type, unit, price group, support, support type, tax, currency, cash desk,
+-- cash-desk model and print layout, and also the group type for a group (TGroup, FindGroup).
 -- dsn: GData
 -- dsn: GSafe
 CREATE TABLE Contract (
@@ -45,7 +49,8 @@ CREATE TABLE CashDeskModel (
   Geographic smallint DEFAULT 0,
   LockContractCustomer smallint DEFAULT 0,
   ExternalRef varchar,
-  SortOrder integer DEFAULT 0
+  SortOrder integer DEFAULT 0,
+  PRIMARY KEY (CompanyCode, Code)
 );
 CREATE TABLE Cashier (
   CompanyCode varchar,
@@ -93,7 +98,8 @@ CREATE TABLE TCurrency (
   CodeIso varchar,
   WithBlank smallint DEFAULT 0,
   ExternalRef varchar,
-  SymbolFirst smallint DEFAULT 0
+  SymbolFirst smallint DEFAULT 0,
+  PRIMARY KEY (CompanyCode, Code)
 );
 CREATE TABLE Price (
   TCurrency_Code varchar,
@@ -206,7 +212,8 @@ CREATE TABLE TGroup (
   Label varchar,
   InsertDate timestamp,
   UpdateDate timestamp,
-  ExternalRef varchar
+  ExternalRef varchar,
+  PRIMARY KEY (CompanyCode, GroupType_Code, Code)
 );
 CREATE TABLE GESKI (
   LastUpdateDate timestamp,
@@ -328,7 +335,8 @@ CREATE TABLE PriceGroup (
   Calendar_CompanyCode varchar,
   Calendar_Code varchar,
   Calendar_Type integer DEFAULT 0,
-  ExternalRef varchar
+  ExternalRef varchar,
+  PRIMARY KEY (CompanyCode, Code)
 );
 CREATE TABLE ContractPriceGroup (
   CompanyCode varchar,
@@ -400,7 +408,8 @@ CREATE TABLE CashDesk (
   KeepPermissionData smallint DEFAULT 0,
   ExternalRef varchar,
   NetworkPath varchar,
-  SiteProfileCode varchar
+  SiteProfileCode varchar,
+  PRIMARY KEY (CompanyCode, Code)
 );
 CREATE TABLE CashDeskSaleProfile (
   CompanyCode varchar,
@@ -719,7 +728,8 @@ CREATE TABLE Support (
   SupportType_CompanyCode varchar,
   SupportType_Code varchar,
   InsertDate timestamp,
-  UpdateDate timestamp
+  UpdateDate timestamp,
+  PRIMARY KEY (CompanyCode, Code)
 );
 CREATE TABLE TextField (
   CompanyCode varchar,
@@ -795,7 +805,8 @@ CREATE TABLE Unit (
   NumberOfRefUnit integer DEFAULT 0,
   InsertDate timestamp,
   UpdateDate timestamp,
-  ExternalRef varchar
+  ExternalRef varchar,
+  PRIMARY KEY (CompanyCode, Code)
 );
 CREATE TABLE CustomerType (
   CompanyCode varchar,
@@ -806,7 +817,8 @@ CREATE TABLE CustomerType (
   AgeMax integer DEFAULT 0,
   ExternalRef varchar,
   SortOrder integer DEFAULT 0,
-  InsertDate timestamp
+  InsertDate timestamp,
+  PRIMARY KEY (CompanyCode, Code)
 );
 CREATE TABLE ProductType (
   CompanyCode varchar,
@@ -815,7 +827,8 @@ CREATE TABLE ProductType (
   UpdateDate timestamp,
   ExternalRef varchar,
   SortOrder integer DEFAULT 0,
-  InsertDate timestamp
+  InsertDate timestamp,
+  PRIMARY KEY (CompanyCode, Code)
 );
 CREATE TABLE LocalizedLabel (
   CompanyCode varchar,
@@ -837,7 +850,8 @@ CREATE TABLE Tax (
   Code varchar,
   Label varchar,
   FiscalId varchar,
-  ExternalRef varchar
+  ExternalRef varchar,
+  PRIMARY KEY (CompanyCode, Code)
 );
 CREATE TABLE Period (
   CompanyCode varchar,
@@ -941,7 +955,8 @@ CREATE TABLE PrintingFormat (
   Support_CompanyCode varchar,
   Support_Code varchar,
   OPOSUsage integer DEFAULT 0,
-  ExternalRef varchar
+  ExternalRef varchar,
+  PRIMARY KEY (CompanyCode, Code)
 );
 CREATE TABLE Paper (
   CompanyCode varchar,
@@ -1089,7 +1104,8 @@ CREATE TABLE SupportType (
   Code varchar,
   Label varchar,
   Kind integer DEFAULT 0,
-  EraseLength integer DEFAULT 0
+  EraseLength integer DEFAULT 0,
+  PRIMARY KEY (CompanyCode, Code)
 );
 CREATE TABLE SiteProfile (
   Code varchar,

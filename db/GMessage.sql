@@ -840,3 +840,9 @@ INSERT INTO Message VALUES ('GMGUIData', 5, 186, 'English', 'No calculation'), (
 -- The credit an HS2 permission shows when its card is read (GMGACHSH2 1: GPermissionHSH2's ELabel).
 INSERT INTO Message VALUES ('GMGACHSH2', 1, 1, 'English', 'Remaining time credit'), ('GMGACHSH2', 1, 2, 'English', 'Remaining days'),
   ('GMGACHSH2', 1, 3, 'English', 'Remaining points');
+-- The error window of the GUI library (014 frmError, GMGUI domain 5: its ELabels), which every program
+-- shows for a refusal: its title, buttons, labels and details frame, named after its members.
+INSERT INTO Message VALUES ('GMGUI', 5, 0, 'English', 'Error'), ('GMGUI', 5, 1, 'English', 'OK'),
+  ('GMGUI', 5, 2, 'English', 'Details >>'), ('GMGUI', 5, 3, 'English', '<< Details'),
+  ('GMGUI', 5, 4, 'English', 'Class:'), ('GMGUI', 5, 5, 'English', 'Method:'), ('GMGUI', 5, 6, 'English', 'Details'),
+  ('GMGUI', 5, 7, 'English', 'Information:'), ('GMGUI', 5, 8, 'English', 'Error number:'), ('GMGUI', 5, 9, 'English', 'View log');

@@ -49,6 +49,8 @@ Friend Class frmNewTicket
         'V2.3.0
         Dim vTransactionBegun As Boolean = True
         Cursor = Cursors.WaitCursor
+        ' Each OK builds its ticket anew: the code made for a refused choice is not kept for the next.
+        Ticket = New GData.GTicket
 
         Ticket.CompanyCode.Value = GGlobal.UI.Company.Code.Value 'V3.1.0
 

@@ -52,9 +52,13 @@ Public Class GGenericCollection(Of T)
         End While
     End Sub
 
+    ''' <summary>
+    ''' Removes the item at Index: a position (from 1), a key, or the item itself (an object of the
+    ''' collection, as the group editor hands its list's item).
+    ''' </summary>
     Public Sub Remove(ByVal Index As Object)
         SyncKeys()
-        Dim i As Integer = PositionOf(Index)
+        Dim i As Integer = If(TypeOf Index Is T AndAlso Not TypeOf Index Is IConvertible, mItems.IndexOf(DirectCast(Index, T)), PositionOf(Index))
         mItems.RemoveAt(i)
         mKeys.RemoveAt(i)
     End Sub
