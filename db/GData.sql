@@ -7,7 +7,9 @@
 -- A row that GData's AddNew* writes with a plain INSERT, taking the refusal of a repeated row as
 -- the answer, has its key on the columns that GData's Find* finds it by: company and code for a
 -- product, customer type, unit, price group, support, support type, tax, currency, cash desk,
--- cash-desk model and print layout, and also the group type for a group (TGroup, FindGroup).
+-- cash-desk model and print layout, and also the group type for a group (TGroup, FindGroup); a
+-- price group's link to a cash-desk model (CashDeskModelPriceGroup, LinkPriceGroup, which a
+-- catalogue import calls again for each price group it finds) is stored once.
 -- dsn: GData
 -- dsn: GSafe
 CREATE TABLE Contract (
@@ -447,7 +449,8 @@ CREATE TABLE CashDeskModelPriceGroup (
   CashDeskModel_CompanyCode varchar,
   CashDeskModel_Code varchar,
   PriceGroup_CompanyCode varchar,
-  PriceGroup_Code varchar
+  PriceGroup_Code varchar,
+  PRIMARY KEY (CashDeskModel_CompanyCode, CashDeskModel_Code, PriceGroup_CompanyCode, PriceGroup_Code)
 );
 CREATE TABLE CashDeskModelContractCustomer (
   CashDeskModel_CompanyCode varchar,
