@@ -78,7 +78,7 @@ Public Class GDataCarrierService
         End If
         reader.ReaderDriver = New GDrvPReader.GGDrvPReader()
         If Not reader.ReaderDriver.Init(reader) Then
-            Return ReadDataCarrierExView.MakeUnsuccessfulReadWithErrorMessage(reader.ReaderName, True)
+            Return ReadDataCarrierExView.MakeUnsuccessfulReadWithErrorMessage(String.Empty, True)
         End If
         Dim readerPermission As GSDControl.IReaderPermission = CType(reader.ReaderDriver, GSDControl.IReaderPermission)
         Dim data As GSDControl.IReaderPermission.ReadPermissionData = readerPermission.ReadPermission(login.CompanyId, GDevice.GDeclaration.EPaperSource.RFReader)

@@ -82,6 +82,12 @@ Public Class GIssuingService
         Dim format As New GData.GPrintingFormat()
         Dim formatType As GData.GDeclaration.EPFType = GData.GDeclaration.EPFType.EPFTSale
         Dim found As Boolean = data.FindTicketWithoutKeyInPG(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.PriceCategoryId), GBasic.GGBasic.GetCodeFromId(productOperation.PriceCategoryId), GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetValidityUnitFromId(productOperation.ProductId), ticket)
+        ' Its entry in the line's price group without support takes the support of its GESKI entry.
+        Dim reserved As New GData.GTicket()
+        If found AndAlso ticket.Support_Code.Value = "" AndAlso data.FindTicketWithoutKey(GBasic.GGBasic.GetCompanyCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetCodeFromId(productOperation.ProductId), GBasic.GGBasic.GetValidityUnitFromId(productOperation.ProductId), reserved) Then
+            ticket.Support_CompanyCode.Value = reserved.Support_CompanyCode.Value
+            ticket.Support_Code.Value = reserved.Support_Code.Value
+        End If
         ' As the kiosk issues a ticket: on the printer and source that GDevice gives the ticket's
         ' support (a key card's on its coder), else on the first printer.
         Dim printSupport As GData.GPrintSupport = Nothing
