@@ -7,7 +7,8 @@
 -- A row that GData's AddNew* writes with a plain INSERT, taking the refusal of a repeated row as
 -- the answer, has its key on the columns that GData's Find* finds it by: company and code for a
 -- product, customer type, unit, price group, support, support type, tax, currency, cash desk,
--- cash-desk model and print layout, and also the group type for a group (TGroup, FindGroup); a
+-- cash-desk model, print layout, paper, payment type and cashier, company, type and code for a
+-- calendar (its period types also by their code), and also the group type for a group (TGroup, FindGroup); a
 -- price group's link to a cash-desk model (CashDeskModelPriceGroup, LinkPriceGroup, which a
 -- catalogue import calls again for each price group it finds) is stored once.
 -- dsn: GData
@@ -33,7 +34,8 @@ CREATE TABLE Calendar (
   PeriodType_Code varchar,
   InsertDate timestamp,
   UpdateDate timestamp,
-  ExternalRef varchar
+  ExternalRef varchar,
+  PRIMARY KEY (CompanyCode, Type, Code)
 );
 CREATE TABLE CashDeskModel (
   CompanyCode varchar,
@@ -83,7 +85,8 @@ CREATE TABLE Cashier (
   Surname varchar,
   TelephonNumber varchar,
   UpdateDate timestamp,
-  Valid smallint DEFAULT 0
+  Valid smallint DEFAULT 0,
+  PRIMARY KEY (CompanyCode, Code)
 );
 CREATE TABLE TCurrency (
   CompanyCode varchar,
@@ -871,7 +874,8 @@ CREATE TABLE PeriodType (
   Calendar_Type integer DEFAULT 0,
   Code varchar,
   Label varchar,
-  ExternalRef varchar
+  ExternalRef varchar,
+  PRIMARY KEY (CompanyCode, Calendar_Type, Calendar_Code, Code)
 );
 CREATE TABLE AdvertPeriod (
   CompanyCode varchar,
@@ -969,7 +973,8 @@ CREATE TABLE Paper (
   Currency_CompanyCode varchar,
   CurrencyCode varchar,
   CashDeskStock smallint DEFAULT 0,
-  SequentialPaper smallint DEFAULT 0
+  SequentialPaper smallint DEFAULT 0,
+  PRIMARY KEY (CompanyCode, Code)
 );
 CREATE TABLE Background (
   CompanyCode varchar,
@@ -993,7 +998,8 @@ CREATE TABLE PaymentType (
   ExternalRef varchar,
   SortOrder integer DEFAULT 0,
   UseCashDrawer smallint DEFAULT 0,
-  Code varchar
+  Code varchar,
+  PRIMARY KEY (CompanyCode, Code)
 );
 CREATE TABLE ExchangeRate (
   CompanyCode varchar,
