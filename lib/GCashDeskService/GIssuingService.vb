@@ -111,8 +111,8 @@ Public Class GIssuingService
             If Not productOperation.NoValidityEndDate Then data.StopValidityDateToEdit.Value = productOperation.ValidityEndDate
         End If
         ' A ticket without its layout is not printed blank (the kiosk refuses it); a line on a key
-        ' card is still coded on it.
-        If Not laidOut AndAlso String.IsNullOrEmpty(productOperation.DataCarrierId) Then
+        ' card is still coded on it by a coder, or booked on it by the DTA virtual printer.
+        If Not laidOut AndAlso (String.IsNullOrEmpty(productOperation.DataCarrierId) OrElse Not (printer.PrinterType.CanCodeKeycard OrElse printer.PrinterTypeCode = GDevice.GDeclaration.EPrinterType.EPTVirtualDTA)) Then
             issuing.Status = IssuingStatusEnum.Finish
             issuing.WarningMessage = FindMessage(LocalizationEnum.NoTicketPrintingFormat)
             Return issuing
