@@ -73,13 +73,13 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CRMA
   ('Torvozo.CRMApplication.mdb', '0', 46, 'Parent groups'), ('Torvozo.CRMApplication.mdb', '0', 47, 'Members'),
   ('Torvozo.CRMApplication.mdb', '0', 48, 'Use this card'), ('Torvozo.CRMApplication.mdb', '0', 49, 'Newsletter'),
   ('Torvozo.CRMApplication.mdb', '0', 50, 'Commercial offers'), ('Torvozo.CRMApplication.mdb', '0', 51, 'Third parties');
--- The shift's closing from the sales screen (049 CashDeskWindowManager, domain 0), the shift history
+-- The shift's closing from the sales screen and a deposit line's mark (049 CashDeskWindowManager, domain 0), the shift history
 -- (049 ShiftHistoryWindowManager, domain 16), the reports window (049 ReportsWindowManager, domain 38) and
 -- the money window (049 MoneyWindowManager, domain 67; 050 FormMoney, domain 42), named after their enum members.
 INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CashDeskApplication.mdb', '0', 2, 'Yes'),
   ('Torvozo.CashDeskApplication.mdb', '0', 3, 'No'), ('Torvozo.CashDeskApplication.mdb', '0', 4, 'Close the shift?'),
-  ('Torvozo.CashDeskApplication.mdb', '0', 5, 'The shift is closed.'), ('Torvozo.CashDeskApplication.mdb', '0', 8, 'Opened on'),
-  ('Torvozo.CashDeskApplication.mdb', '0', 9, 'Accounting date'), ('Torvozo.CashDeskApplication.mdb', '0', 48, 'How do you leave the cash desk?'),
+  ('Torvozo.CashDeskApplication.mdb', '0', 5, 'The shift is closed.'), ('Torvozo.CashDeskApplication.mdb', '0', 8, 'Deposit'),
+  ('Torvozo.CashDeskApplication.mdb', '0', 9, 'Opened on'), ('Torvozo.CashDeskApplication.mdb', '0', 10, 'Accounting date'), ('Torvozo.CashDeskApplication.mdb', '0', 48, 'How do you leave the cash desk?'),
   ('Torvozo.CashDeskApplication.mdb', '0', 49, 'Close the shift'), ('Torvozo.CashDeskApplication.mdb', '0', 50, 'Exit'),
   ('Torvozo.CashDeskApplication.mdb', '0', 51, 'Cancel'),
   ('Torvozo.CashDeskApplication.mdb', '16', 0, 'Shift history'), ('Torvozo.CashDeskApplication.mdb', '16', 1, 'Transactions'),
@@ -169,3 +169,44 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CRMA
   ('Torvozo.CRMApplication.mdb', '4', 90, 'Group'), ('Torvozo.CRMApplication.mdb', '4', 100, 'Company'),
   ('Torvozo.CRMApplication.mdb', '4', 11, 'Customers'), ('Torvozo.CRMApplication.mdb', '4', 21, 'Families'),
   ('Torvozo.CRMApplication.mdb', '4', 31, 'Orders'), ('Torvozo.CRMApplication.mdb', '5', 0, 'Number of members');
+-- The CRM's order sheet (054 PropertySheetOrder, domain 3: its LocalizationEnum): tabs, boxes, field labels, the
+-- tool bar's tips, the statuses and delivery modes; the order list's definition and Add menu (054 HelperClass, domain 4:
+-- 32, an order, 40-42, and a payment of orders, 70-72) and the order payment's sheet (054 PropertySheetOrderPayment,
+-- domain 6), named after their enum members.
+INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CRMApplication.mdb', '3', 0, 'Features'),
+  ('Torvozo.CRMApplication.mdb', '3', 1, 'Operations'), ('Torvozo.CRMApplication.mdb', '3', 2, 'Identification'),
+  ('Torvozo.CRMApplication.mdb', '3', 3, 'Order status'), ('Torvozo.CRMApplication.mdb', '3', 4, 'Delivery'),
+  ('Torvozo.CRMApplication.mdb', '3', 5, 'Customer'), ('Torvozo.CRMApplication.mdb', '3', 6, 'Company'),
+  ('Torvozo.CRMApplication.mdb', '3', 7, 'Voucher'), ('Torvozo.CRMApplication.mdb', '3', 8, 'Order number'),
+  ('Torvozo.CRMApplication.mdb', '3', 9, 'External reference'), ('Torvozo.CRMApplication.mdb', '3', 10, 'Source'),
+  ('Torvozo.CRMApplication.mdb', '3', 11, 'Order date'), ('Torvozo.CRMApplication.mdb', '3', 12, 'Registration date'),
+  ('Torvozo.CRMApplication.mdb', '3', 13, 'Status'), ('Torvozo.CRMApplication.mdb', '3', 14, 'Comment'),
+  ('Torvozo.CRMApplication.mdb', '3', 15, 'Reason for rejection'), ('Torvozo.CRMApplication.mdb', '3', 16, 'Issuing date'),
+  ('Torvozo.CRMApplication.mdb', '3', 17, 'Delivery date'), ('Torvozo.CRMApplication.mdb', '3', 18, 'Delivery date unknown'),
+  ('Torvozo.CRMApplication.mdb', '3', 19, 'Location'), ('Torvozo.CRMApplication.mdb', '3', 20, 'Contact'),
+  ('Torvozo.CRMApplication.mdb', '3', 21, 'Address'), ('Torvozo.CRMApplication.mdb', '3', 22, 'Postal code'),
+  ('Torvozo.CRMApplication.mdb', '3', 23, 'Town'), ('Torvozo.CRMApplication.mdb', '3', 24, 'Country'),
+  ('Torvozo.CRMApplication.mdb', '3', 25, 'Edit the operations'), ('Torvozo.CRMApplication.mdb', '3', 26, 'Edit the customer'),
+  ('Torvozo.CRMApplication.mdb', '3', 27, 'Conformity'), ('Torvozo.CRMApplication.mdb', '3', 29, 'Amount excl. tax'),
+  ('Torvozo.CRMApplication.mdb', '3', 30, 'Tax amount'), ('Torvozo.CRMApplication.mdb', '3', 31, 'Amount incl. tax'),
+  ('Torvozo.CRMApplication.mdb', '3', 32, 'Pending'), ('Torvozo.CRMApplication.mdb', '3', 33, 'Closed'),
+  ('Torvozo.CRMApplication.mdb', '3', 34, 'Archived'), ('Torvozo.CRMApplication.mdb', '3', 35, 'Conformity status'),
+  ('Torvozo.CRMApplication.mdb', '3', 36, 'Delivery mode'), ('Torvozo.CRMApplication.mdb', '3', 37, 'Home delivery'),
+  ('Torvozo.CRMApplication.mdb', '3', 38, 'Undefined'), ('Torvozo.CRMApplication.mdb', '3', 39, 'Collected'),
+  ('Torvozo.CRMApplication.mdb', '3', 40, 'Whether the order was checked'), ('Torvozo.CRMApplication.mdb', '3', 41, 'Checked'),
+  ('Torvozo.CRMApplication.mdb', '3', 42, 'Not checked'), ('Torvozo.CRMApplication.mdb', '3', 43, 'Blocked'),
+  ('Torvozo.CRMApplication.mdb', '4', 32, 'The orders of the customers, to capture, deliver and close.'),
+  ('Torvozo.CRMApplication.mdb', '4', 40, 'Order'), ('Torvozo.CRMApplication.mdb', '4', 41, 'Orders'),
+  ('Torvozo.CRMApplication.mdb', '4', 42, 'A customer''s order of products, delivered or collected.'),
+  ('Torvozo.CRMApplication.mdb', '4', 70, 'Order payment'), ('Torvozo.CRMApplication.mdb', '4', 71, 'Order payments'),
+  ('Torvozo.CRMApplication.mdb', '4', 72, 'A payment of a customer''s orders.'),
+  ('Torvozo.CRMApplication.mdb', '6', 0, 'Identification'), ('Torvozo.CRMApplication.mdb', '6', 1, 'Payment status'),
+  ('Torvozo.CRMApplication.mdb', '6', 2, 'Payment'), ('Torvozo.CRMApplication.mdb', '6', 3, 'Customer'),
+  ('Torvozo.CRMApplication.mdb', '6', 4, 'Company'), ('Torvozo.CRMApplication.mdb', '6', 5, 'Payment number'),
+  ('Torvozo.CRMApplication.mdb', '6', 6, 'External reference'), ('Torvozo.CRMApplication.mdb', '6', 7, 'Payment date'),
+  ('Torvozo.CRMApplication.mdb', '6', 8, 'Registration date'), ('Torvozo.CRMApplication.mdb', '6', 9, 'Status'),
+  ('Torvozo.CRMApplication.mdb', '6', 10, 'Comment'), ('Torvozo.CRMApplication.mdb', '6', 11, 'Encashment date'),
+  ('Torvozo.CRMApplication.mdb', '6', 12, 'Payment type'), ('Torvozo.CRMApplication.mdb', '6', 13, 'Currency'),
+  ('Torvozo.CRMApplication.mdb', '6', 14, 'Amount in the currency'), ('Torvozo.CRMApplication.mdb', '6', 15, 'End of validity'),
+  ('Torvozo.CRMApplication.mdb', '6', 16, 'End of validity unknown'), ('Torvozo.CRMApplication.mdb', '6', 17, 'Pending'),
+  ('Torvozo.CRMApplication.mdb', '6', 18, 'Closed'), ('Torvozo.CRMApplication.mdb', '6', 19, 'Archived');
