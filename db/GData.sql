@@ -140,7 +140,7 @@ CREATE TABLE ContractCustomer (
   LegalStatus varchar,
   Comment varchar,
   CustomerType_CompanyCode varchar,
-  CustomerType integer DEFAULT 0,
+  CustomerType varchar,
   DateOfPayment_CompanyCode varchar,
   DateOfPayment varchar,
   DateOfPaymentType_CompanyCode varchar,

@@ -111,6 +111,7 @@ Public NotInheritable Class GGCashDeskService
         ShiftServiceManager.MyInstance.RegisteredServices.Add(GShiftService.MyInstance)
         PaymentOperationServiceManager.MyInstance.RegisteredServices.Add(GPaymentOperationService.MyInstance)
         TransactionServiceManager.MyInstance.RegisteredServices.Add(GTransactionService.MyInstance)
+        B2BCustomerServiceManager.MyInstance.RegisteredServices.Add(GB2BCustomerService.MyInstance)
         ProductOperationServiceManager.MyInstance.RegisteredServices.Add(GProductOperationService.MyInstance)
         IssuingServiceManager.MyInstance.RegisteredServices.Add(GIssuingService.MyInstance)
         MoneyServiceManager.MyInstance.RegisteredServices.Add(GMoneyService.MyInstance)

@@ -317,6 +317,7 @@ Public Class GTransactionService
             ope.Deposit.Value = productOperation.Deposit
             ope.ClientCompanyCode.Value = GBasic.GGBasic.GetCompanyCodeFromId(productOperation.B2CCustomerId).Value
             ope.ClientCode.Value = GBasic.GGBasic.GetCodeFromId(productOperation.B2CCustomerId).Value
+            ope.ContractCustomerCode.Value = GBasic.GGBasic.GetCodeFromId(open.View.B2BCustomerId).Value
             If ope.ClientCode.Value <> "" Then sold.Add(ope)
             ope.NumFirstTicket = numLastTicket + 1
             numLastTicket += productOperation.Quantity
@@ -351,6 +352,7 @@ Public Class GTransactionService
                 ope.CurrencyAmount.Value = CDbl(paymentOperation.Amount)
                 ope.Amountlabel.Value = GGlobal.MyGData.MainCurrency.FormatCurr(CDbl(ope.Amount.Value))
                 ope.Label.Value = paymentOperation.StringRepresentation
+                ope.ContractCustomerCode.Value = GBasic.GGBasic.GetCodeFromId(open.View.B2BCustomerId).Value
                 ok = ope.AddNew(False)
                 If Not ok Then Exit For
             Next
