@@ -39,6 +39,7 @@ namespace CashDesk.Tests
             Copy(Path.Combine(g7, "Ini"), Path.Combine(Root, "Ini"));
             Copy(Path.Combine(g7, "LocalIni"), Path.Combine(Root, "LocalIni"));
             Copy(Path.Combine(g7, "FiscalDevice"), Path.Combine(Root, "FiscalDevice"));
+            Copy(Path.Combine(g7, "Picture"), Path.Combine(Root, "Picture"));
             string device = "[Ixnorel]\nVersion=7\n[Database]\nGDevice=GDevice\nMessage=Message\\GMGDevice.mdb\n" +
                 "[Device]\nNumberOfCompany=1\nNumberOfPrinter=2\nNumberOfReader=1\n" +
                 "[Company1]\nCompany=1\nCDQ=2," + (int)GDevice.GDeclaration.EPaperSource.EPSOnitContactLess + "\n" +
