@@ -693,13 +693,22 @@ namespace CashDesk.Tests
         [Fact]
         public void AKeyCardLineIsIssuedToTheCoderWhenATicketPrinterComesFirst()
         {
-            string[] owned = { "SupportType WHERE Code='CDQ'", "Support WHERE Code='CDQ'", "Ticket WHERE Code='KCD'", "ParamTicket WHERE Ticket_Code='KCD'", "CashDesk WHERE Code='98'" };
+            // Its key-card support is that of its entry in the line's price group (its GESKI entry has none).
+            Assert.Equal(2, SellOnTheCardDesk("KCD", "", "'1', 'CDQ'", 2));
+        }
+
+        // The key-card day pass <code> with the support of its GESKI entry and of its entry in the
+        // line's price group "Standard" (each '1', 'CDQ' or none), sold <quantity> times on the card
+        // read at the desk of cash desk 98 and served by the print task: the permissions of the card
+        // at the access control.
+        private int SellOnTheCardDesk(string code, string geskiSupport, string lineSupport, int quantity)
+        {
+            string[] owned = { "SupportType WHERE Code='CDQ'", "Support WHERE Code='CDQ'", "Ticket WHERE Code='" + code + "'", "ParamTicket WHERE Ticket_Code='" + code + "'", "CashDesk WHERE Code='98'" };
             CashDeskFixture.Exec("GData", "INSERT INTO SupportType (CompanyCode, Code, Label, Kind, EraseLength) VALUES ('1', 'CDQ', 'Key card', ?, 0)", (int)GDevice.GDeclaration.MediaKindEnum.Keycard);
             CashDeskFixture.Exec("GData", "INSERT INTO Support (CompanyCode, Code, Label, Duplicate, Ticket_MinUnit, SupportType_CompanyCode, SupportType_Code) VALUES ('1', 'CDQ', 'Key card', 0, 0, '1', 'CDQ')");
-            CashDeskFixture.Exec("GData", "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label, ProductType_CompanyCode, ProductType_Code) VALUES ('1', 'KCD', 1, 1, 'Key card day pass', '1', 'CDK')");
-            // Its key-card support is that of its entry in the line's price group (its GESKI entry has none).
-            CashDeskFixture.Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid) VALUES ('1', '1', 'GESKI', '1', 'KCD', 1, 1, 1)");
-            CashDeskFixture.Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, Support_CompanyCode, Support_Code) VALUES ('1', '1', 'CDS', '1', 'KCD', 1, 1, 1, '1', 'CDQ')");
+            CashDeskFixture.Exec("GData", "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label, ProductType_CompanyCode, ProductType_Code) VALUES ('1', ?, 1, 1, 'Key card day pass', '1', 'CDK')", code);
+            foreach (string[] entry in new[] { new[] { "GESKI", geskiSupport }, new[] { "CDS", lineSupport } })
+                CashDeskFixture.Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, Tax_CompanyCode, TaxCode" + (entry[1] == "" ? "" : ", Support_CompanyCode, Support_Code") + ") VALUES ('1', '1', ?, '1', ?, 1, 1, 1, '1', 'EXO'" + (entry[1] == "" ? "" : ", " + entry[1]) + ")", entry[0], code);
             CashDeskFixture.Exec("GData", "INSERT INTO CashDesk (CompanyCode, Code, Label, LockKey, CashDeskType_Code, Sale, AutomatType) VALUES ('1', '98', 'Card desk', 'CD-98', '4-CDK', 0, 0)");
             var server = new HS2Server.Server("1");
             server.Start("127.0.0.1", 0);
@@ -725,7 +734,7 @@ namespace CashDesk.Tests
                 ListAttributeTypeView media = DataCarrierServiceManager.MyInstance.GetReadingMedia(login, shift, transaction, null);
                 ReadDataCarrierExView read = DataCarrierServiceManager.MyInstance.ReadDataCarrier(login, shift, transaction, null, new AttributeView(string.Empty, string.Empty, media.Id, media.List[0], 0));
                 Assert.True(read.Success, read.ErrorMessage);
-                var line = new ProductOperationView { ProductId = "1|KCD|1", StringRepresentation = "Key card day pass", PriceCategoryId = "1|CDS", Quantity = 2, ValidityStartDate = DateTime.Today, NoValidityEndDate = true, DataCarrierId = read.DataCarrier.Id };
+                var line = new ProductOperationView { ProductId = "1|" + code + "|1", StringRepresentation = "Key card day pass", PriceCategoryId = "1|CDS", Quantity = quantity, ValidityStartDate = DateTime.Today, NoValidityEndDate = true, DataCarrierId = read.DataCarrier.Id };
 
                 Assert.Equal(IssuingStatusEnum.IssuingInWaitingQueue, IssuingServiceManager.MyInstance.StartTicketsIssuing(login, shift, transaction, line).Status);
                 while (GTSKPrinting.GGTskPrinting.ServeNext(new GDevice.GDevGlobal().GDev, GTSKPrinting.GGTskPrinting.CreatePrinterDriver)) { }
@@ -734,7 +743,7 @@ namespace CashDesk.Tests
                 Assert.Contains(coded.Layers, layer => layer.ApplicationNumber == 30 && layer.CompanyNumber == 1);
                 GSDControl.PermissionResponseView permissions = GSDControl.GAccessControl.CurrentAccessControl.GetKeycardPermissions("1", coded);
                 Assert.True(permissions.RequestStatus.Value, permissions.RequestStatus.ErrorMessage);
-                Assert.Equal(2, permissions.Permissions.Count);
+                return permissions.Permissions.Count;
             }
             finally
             {

@@ -17,56 +17,7 @@ namespace CashDesk.Tests
         [Fact]
         public void AKeyCardTicketWithItsSupportOnItsGeskiEntryIsCodedOnTheCard()
         {
-            string[] owned = { "SupportType WHERE Code='CDQ'", "Support WHERE Code='CDQ'", "Ticket WHERE Code='KGD'", "ParamTicket WHERE Ticket_Code='KGD'", "CashDesk WHERE Code='98'" };
-            CashDeskFixture.Exec("GData", "INSERT INTO SupportType (CompanyCode, Code, Label, Kind, EraseLength) VALUES ('1', 'CDQ', 'Key card', ?, 0)", (int)GDevice.GDeclaration.MediaKindEnum.Keycard);
-            CashDeskFixture.Exec("GData", "INSERT INTO Support (CompanyCode, Code, Label, Duplicate, Ticket_MinUnit, SupportType_CompanyCode, SupportType_Code) VALUES ('1', 'CDQ', 'Key card', 0, 0, '1', 'CDQ')");
-            CashDeskFixture.Exec("GData", "INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label, ProductType_CompanyCode, ProductType_Code) VALUES ('1', 'KGD', 1, 1, 'Key card day pass', '1', 'CDK')");
-            CashDeskFixture.Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, Support_CompanyCode, Support_Code) VALUES ('1', '1', 'GESKI', '1', 'KGD', 1, 1, 1, '1', 'CDQ')");
-            CashDeskFixture.Exec("GData", "INSERT INTO ParamTicket (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, Printable, Valid, Tax_CompanyCode, TaxCode) VALUES ('1', '1', 'CDS', '1', 'KGD', 1, 1, 1, '1', 'EXO')");
-            CashDeskFixture.Exec("GData", "INSERT INTO CashDesk (CompanyCode, Code, Label, LockKey, CashDeskType_Code, Sale, AutomatType) VALUES ('1', '98', 'Card desk', 'CD-98', '4-CDK', 0, 0)");
-            var server = new HS2Server.Server("1");
-            server.Start("127.0.0.1", 0);
-            string sdControl = Path.Combine(F.Root, "Ini", "GSDControl.ini");
-            string shipped = File.ReadAllText(sdControl);
-            File.WriteAllText(sdControl, shipped.Replace("ServerPort=5200", "ServerPort=" + server.Port));
-            // Behind the lock key: the cash desk that the login finds by it.
-            var deskField = typeof(GGCashDeskService).GetField("_cashDesk", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
-            object machineDesk = deskField.GetValue(GGCashDeskService.MyInstance);
-            try
-            {
-                var desk = new GData.GCashDesk();
-                Assert.True(GData.GDGlobal.GD.FindCashDesk(new GBasic.GBString("1"), new GBasic.GBString("98"), ref desk));
-                deskField.SetValue(GGCashDeskService.MyInstance, desk);
-                ReadCard((coder, card) =>
-                {
-                    card.Layers.Clear();
-                    coder.UpdateDataCarrier(card);
-                });
-                LoginView login;
-                ShiftView shift = NewShift(out login);
-                TransactionView transaction = TransactionServiceManager.MyInstance.CreateTransaction(login, shift);
-                ListAttributeTypeView media = DataCarrierServiceManager.MyInstance.GetReadingMedia(login, shift, transaction, null);
-                ReadDataCarrierExView read = DataCarrierServiceManager.MyInstance.ReadDataCarrier(login, shift, transaction, null, new AttributeView(string.Empty, string.Empty, media.Id, media.List[0], 0));
-                Assert.True(read.Success, read.ErrorMessage);
-                var line = new ProductOperationView { ProductId = "1|KGD|1", StringRepresentation = "Key card day pass", PriceCategoryId = "1|CDS", Quantity = 1, ValidityStartDate = DateTime.Today, NoValidityEndDate = true, DataCarrierId = read.DataCarrier.Id };
-
-                Assert.Equal(IssuingStatusEnum.IssuingInWaitingQueue, IssuingServiceManager.MyInstance.StartTicketsIssuing(login, shift, transaction, line).Status);
-                while (GTSKPrinting.GGTskPrinting.ServeNext(new GDevice.GDevGlobal().GDev, GTSKPrinting.GGTskPrinting.CreatePrinterDriver)) { }
-
-                GKDLibCS.RFDataCarrier coded = ReadCard(null);
-                Assert.Contains(coded.Layers, layer => layer.ApplicationNumber == 30 && layer.CompanyNumber == 1);
-                GSDControl.PermissionResponseView permissions = GSDControl.GAccessControl.CurrentAccessControl.GetKeycardPermissions("1", coded);
-                Assert.True(permissions.RequestStatus.Value, permissions.RequestStatus.ErrorMessage);
-                Assert.Single(permissions.Permissions);
-            }
-            finally
-            {
-                deskField.SetValue(GGCashDeskService.MyInstance, machineDesk);
-                File.WriteAllText(sdControl, shipped);
-                server.Stop();
-                foreach (string t in owned) CashDeskFixture.Exec("GData", "DELETE FROM " + t);
-                CashDeskFixture.Exec("GuiSale", "DELETE FROM SCashDesk WHERE CompanyCode='1' AND CashDeskCode='98'");
-            }
+            Assert.Equal(1, SellOnTheCardDesk("KGD", "'1', 'CDQ'", "", 1));
         }
 
         // A ticket with neither support nor layout, sold on a key card, goes to the first printer,
