@@ -1225,29 +1225,7 @@ namespace CashDesk.Tests
             InDallaBex(() => OnMainPad("new_b2ccustomer", (login, manager) =>
             {
                 Torvozo.CRMServices.B2CCustomerView customer = SaveNewCustomer(login, "Buyer", "Bea");
-                manager.SecondaryWindowRequired += (sender, e) =>
-                {
-                    var list = (Torvozo.CRMApplication.B2CCustomerObjectPadWindowManager)e.Manager;
-                    list.SelectedIds = new object[] { customer.Id };
-                    list.DialogResult = System.Windows.Forms.DialogResult.OK;
-                    list.FinishProcess();
-                };
-                Click(manager);
-                var context = (Torvozo.CashDeskApplication.Context)typeof(Torvozo.CashDeskApplication.CashDeskWindowManager)
-                    .GetField("_currentContext", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(manager);
-                // The current line, its day pass chosen, sold and paid in cash.
-                ProductOperationView line = context.ProductOperation;
-                line.ProductId = "1|CDT|1";
-                line.StringRepresentation = "Day pass";
-                line.PriceCategoryId = "1|CDS";
-                line.Quantity = 1;
-                line.ValidityStartDate = DateTime.Today;
-                line.NoValidityEndDate = true;
-                ProductOperationServiceManager.MyInstance.SetProductUnitPrice(login, context.Shift, context.Transaction, line);
-                Assert.True(TransactionServiceManager.MyInstance.AddProductOperation(login, context.Shift, context.Transaction, line).Value);
-                TransactionServiceManager.MyInstance.AddPaymentOperation(login, context.Shift, context.Transaction, Payment("CDCA", 30m));
-
-                Assert.True(TransactionServiceManager.MyInstance.CloseTransaction(login, context.Shift, context.Transaction).Value);
+                var context = SellTheDayPassToTheChosenCustomer(login, manager, customer.Id, "CDCA");
 
                 Assert.Equal(customer.Id, "1|" + CashDeskFixture.Scalar("GSale", "SELECT ClientCode FROM SOperation WHERE SCashState_InternalRef=? AND TicketCode='CDT'", context.Shift.Id));
                 string history = Listing(Torvozo.CRMServices.B2CCustomerServiceManager.MyInstance.GetSaleHistoryReport(login.GetServicesLogin(),
@@ -1255,6 +1233,34 @@ namespace CashDesk.Tests
                 Assert.Contains("Day pass", history);
                 Assert.Contains("30.00", history);
             }));
+        }
+
+        // The customer chosen with the customer button (its list answers with customerId), then the
+        // current line's day pass sold and paid (30) in paymentType: the sales screen's context.
+        static Torvozo.CashDeskApplication.Context SellTheDayPassToTheChosenCustomer(LoginView login, Torvozo.CashDeskApplication.CashDeskWindowManager manager, string customerId, string paymentType)
+        {
+            manager.SecondaryWindowRequired += (sender, e) =>
+            {
+                var list = (Torvozo.CRMApplication.B2CCustomerObjectPadWindowManager)e.Manager;
+                list.SelectedIds = new object[] { customerId };
+                list.DialogResult = System.Windows.Forms.DialogResult.OK;
+                list.FinishProcess();
+            };
+            Click(manager);
+            var context = (Torvozo.CashDeskApplication.Context)typeof(Torvozo.CashDeskApplication.CashDeskWindowManager)
+                .GetField("_currentContext", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(manager);
+            ProductOperationView line = context.ProductOperation;
+            line.ProductId = "1|CDT|1";
+            line.StringRepresentation = "Day pass";
+            line.PriceCategoryId = "1|CDS";
+            line.Quantity = 1;
+            line.ValidityStartDate = DateTime.Today;
+            line.NoValidityEndDate = true;
+            ProductOperationServiceManager.MyInstance.SetProductUnitPrice(login, context.Shift, context.Transaction, line);
+            Assert.True(TransactionServiceManager.MyInstance.AddProductOperation(login, context.Shift, context.Transaction, line).Value);
+            TransactionServiceManager.MyInstance.AddPaymentOperation(login, context.Shift, context.Transaction, Payment(paymentType, 30m));
+            Assert.True(TransactionServiceManager.MyInstance.CloseTransaction(login, context.Shift, context.Transaction).Value);
+            return context;
         }
 
         static string Listing(CrystalDecisions.CrystalReports.Engine.ReportDocument report)

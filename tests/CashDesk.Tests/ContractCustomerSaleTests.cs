@@ -1,4 +1,3 @@
-using System;
 using System.Collections.Generic;
 using Torvozo.CashDeskServices;
 using Torvozo.Services;
@@ -28,31 +27,9 @@ namespace CashDesk.Tests
                     Torvozo.CRMServices.B2CCustomerView member = SaveNewCustomer(login, "Guest", "Gil");
                     member.B2BCustomerId = "1|CDB2B";
                     Assert.True(Torvozo.CRMServices.B2CCustomerServiceManager.MyInstance.UpdateObject(login.GetServicesLogin(), member).Value);
-                    manager.SecondaryWindowRequired += (sender, e) =>
-                    {
-                        var list = (Torvozo.CRMApplication.B2CCustomerObjectPadWindowManager)e.Manager;
-                        list.SelectedIds = new object[] { member.Id };
-                        list.DialogResult = System.Windows.Forms.DialogResult.OK;
-                        list.FinishProcess();
-                    };
                     // The day pass is priced in the price group "Standard", the cash desk's preference.
                     System.IO.File.AppendAllText(System.IO.Path.Combine(F.Root, "LocalIni", "S1", "GUISale", "1", "GUISale.ini"), "[Sale]\r\nDefaultPriceGroup=CDS\r\n");
-                    Click(manager);
-                    var context = (Torvozo.CashDeskApplication.Context)typeof(Torvozo.CashDeskApplication.CashDeskWindowManager)
-                        .GetField("_currentContext", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(manager);
-                    Assert.Equal("1|CDB2B", context.Transaction.B2BCustomerId);
-
-                    ProductOperationView line = context.ProductOperation;
-                    line.ProductId = "1|CDT|1";
-                    line.StringRepresentation = "Day pass";
-                    line.PriceCategoryId = "1|CDS";
-                    line.Quantity = 1;
-                    line.ValidityStartDate = DateTime.Today;
-                    line.NoValidityEndDate = true;
-                    ProductOperationServiceManager.MyInstance.SetProductUnitPrice(login, context.Shift, context.Transaction, line);
-                    Assert.True(TransactionServiceManager.MyInstance.AddProductOperation(login, context.Shift, context.Transaction, line).Value);
-                    TransactionServiceManager.MyInstance.AddPaymentOperation(login, context.Shift, context.Transaction, Payment("TERM", 30m));
-                    Assert.True(TransactionServiceManager.MyInstance.CloseTransaction(login, context.Shift, context.Transaction).Value);
+                    var context = SellTheDayPassToTheChosenCustomer(login, manager, member.Id, "TERM");
                     Assert.True(ShiftServiceManager.MyInstance.CloseShift(login, context.Shift, true).Value);
 
                     Assert.Equal("CDB2B", CashDeskFixture.Scalar("GAccount1", "SELECT ContractCustomerCode FROM SaleOperation WHERE CashState_InternalRef=? AND TicketCode='CDT'", context.Shift.Id));
