@@ -1,7 +1,8 @@
 ''' <summary>
 ''' The back office's lists and editors on good input, each through the window a user opens: a list
 ''' at its first opening, a customer type without ages, a new print layout, an automat cash desk,
-''' a bank account with its bank details, a pay-later non-linear contract, the site-profile editor.
+''' a bank account with its bank details, a pay-later non-linear contract, the site-profile editor,
+''' the support editor's one-line label.
 ''' </summary>
 Partial Public Class GuiDataTests
 
@@ -197,6 +198,28 @@ Partial Public Class GuiDataTests
                            Exec("DELETE FROM Ticket WHERE Code='PT'")
                        End Try
                    End Sub, "SGDPaylaterNoLinearUpd")
+    End Sub
+
+    <Fact>
+    Public Sub TheSupportEditorOpenedFromItsListDrawsItsOneLineCodeLabel()
+        StartMainWindow()
+        Dim List As New frmSupportList
+        List.Show()
+        Application.DoEvents()
+        List.cmdNew.PerformClick()
+        Application.DoEvents()
+        Dim Label As Label = GGlobal.mdiMainForm.MDIs.OfType(Of mdiSupport)().Single().lblCode
+        Assert.Equal(16, Label.Height)
+        Using Picture As New Drawing.Bitmap(Label.Width, Label.Height)
+            Label.DrawToBitmap(Picture, New Drawing.Rectangle(0, 0, Label.Width, Label.Height))
+            Dim Ink As Integer = 0
+            For x As Integer = 0 To Picture.Width - 1
+                For y As Integer = 0 To Picture.Height - 1
+                    If Picture.GetPixel(x, y).ToArgb() <> Label.BackColor.ToArgb() Then Ink += 1
+                Next
+            Next
+            Assert.True(Ink > 20, Label.Text & ": " & Ink & " pixels of text")
+        End Using
     End Sub
 
     <Fact>
