@@ -1771,7 +1771,7 @@ Class GMCompany
             ' Without First, both zero rows and two or more rows count as no match. With First,
             ' only zero rows does.
             If (Not First And nbr <> 1) Or (First And nbr = 0) Then
-                GDI.Error.Init(MMessage, 5, 2, EErrorLevel.ELError, "GMTicket", "FindPrintingFormat", PrinterTypeCode, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindDuplicatePrintingFormat, EErrorLevel.ELError, "GMTicket", "FindPrintingFormat", PrinterTypeCode, "", 0, "")
                 bOK = False
             Else
                 PrintingFormat.CompanyCode.SQLToVB(rs.rdoColumns("CompanyCode").Value)
@@ -1835,7 +1835,7 @@ Class GMCompany
 
         If bOK Then
             If (Not First And nbr <> 1) Or (First And nbr = 0) Then
-                GDI.Error.Init(MMessage, 5, 3, EErrorLevel.ELError, "GMTicket", "FindPrintingFormat", PrinterTypeCode, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindReceiptPrintingFormat, EErrorLevel.ELError, "GMTicket", "FindPrintingFormat", PrinterTypeCode, "", 0, "")
                 bOK = False
             Else
                 PrintingFormat.CompanyCode.SQLToVB(rs.rdoColumns("CompanyCode").Value)

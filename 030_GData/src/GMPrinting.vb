@@ -2388,7 +2388,7 @@ Friend Class GMPrinting
         FindAdvert = GGlobal.MDB.ExecuteQueryWithResult(Sql, AnSQLResult, NbrEnr)
         If FindAdvert Then
             If NbrEnr <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, Error_Renamed.EFindAdvert,
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EFindAdvert,
                 GBasic.GDeclaration.EErrorLevel.EInfo, "GMTicket", "FindAdvert", CompanyCode.Value & Code.Value, "",
            0, "")
                 FindAdvert = False

@@ -170,7 +170,7 @@ Public Class GPaylaterLinearContract
 
         ' Either part empty rejects the contract; a ticket code without its company code is not
         ' enough.
-        If (Ok) Then If (mvarTicket_CompanyCode.Value = "" OrElse mvarTicket_Code.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryLabel, EErrorLevel.ELError, "GPaylaterLinearContract", "Mandatory", "", "", 0, "") : Ok = False
+        If (Ok) Then If (mvarTicket_CompanyCode.Value = "" OrElse mvarTicket_Code.Value = "") Then GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryTicket, EErrorLevel.ELError, "GPaylaterLinearContract", "Mandatory", "", "", 0, "") : Ok = False
 
         Mandatory = Ok
 

@@ -107,9 +107,9 @@ Module GGlobal
     Public Function ErrMessage() As String
         Dim s As String
         If GGEXPI.Error.Level = EErrorLevel.EHSmallWarning Then
-            s = GGlobal.MMessage.FindMessage(33, 10)
-        Else
             s = GGlobal.MMessage.FindMessage(33, 11)
+        Else
+            s = GGlobal.MMessage.FindMessage(33, 10)
         End If
         s = s & ": " & GGEXPI.Error.message.Message
         If GGEXPI.Error.Info <> "" Then

@@ -641,7 +641,7 @@ Partial Class frmBatch
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 31.66333!))
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 68.33667!))
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 48.0!))
-        Me.TableLayoutPanel2.Controls.Add(Me.cmbEncodingMode, 0, 8)
+        Me.TableLayoutPanel2.Controls.Add(Me.cmbEncodingMode, 1, 8)
         Me.TableLayoutPanel2.Controls.Add(Me.cmdExploreBatchPath, 2, 1)
         Me.TableLayoutPanel2.Controls.Add(Me.txtBatchPath, 1, 1)
         Me.TableLayoutPanel2.Controls.Add(Me.lblBatchPath, 0, 0)

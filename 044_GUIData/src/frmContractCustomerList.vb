@@ -477,7 +477,7 @@ Friend Class frmContractCustomerList
                     ContractCode = Trim(CType(TL.Columns(CCODE).Value, String)) & "  " & Trim(CType(TL.Columns(CLABEL).Value, String))
 
                 End If
-                CR1.WindowTitle = GGlobal.MMessage.FindMessage(195, EContractCustomer.ERLTitle2) & "  " & ContractCode
+                CR1.WindowTitle = GGlobal.MMessage.FindMessage(143, EContractCustomer.ERLTitle2) & "  " & ContractCode
                 CR1.ReportTitle = CR1.WindowTitle
                 CR1.ParameterFields(0) = "PIsOtherConfigSuppliers;" + GGlobal.UI.Company.IsOtherConfigSuppliers.ToString() + ";TRUE"
                 CR1.Formulas(0) = "FRHNow='" & GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(195, 1)) & " " & Now & " - " & GBasicGBGlobal_definst.GB.VBtoCR(GBasicGBGlobal_definst.GB.ActiveSeasonLabel) & "'"
@@ -1021,9 +1021,9 @@ knownRowNotFound:
             TL.Splits(0).DisplayColumns(CCOMPANY).Visible = False
         End If
 
-        found = GDataGDGlobal_definst.GD.MMessage.FindFirstMessage(GData.GDeclaration.EGDDomain.EGDDGCustomerType, message)
+        found = GDataGDGlobal_definst.GD.MMessage.FindFirstMessage(GData.GDeclaration.EGDDomain.EGDDContractType, message)
 
-        ' Each customer type message becomes a value item. Translate then shows the message text
+        ' Each contract type message becomes a value item. Translate then shows the message text
         ' instead of the stored code.
         While found
             vi = New C1.Win.C1TrueDBGrid.ValueItem()

@@ -575,11 +575,11 @@ Friend Class mdiCalendar
             End If
             If Calendar.CType = GData.GDeclaration.ECalendarType.ECATSale Then
                 AllowUpd = GGlobal.UI.Cashier.Allow("SGDSaleCalendarUpd")
-                mskType.Text = GGlobal.MMessage.FindMessage(34, 2)
+                mskType.Text = GGlobal.MMessage.FindMessage(34, 4)
             End If
             If Calendar.CType = GData.GDeclaration.ECalendarType.ECATWeather Then
                 AllowUpd = GGlobal.UI.Cashier.Allow("SGDWeatherCalendarUpd")
-                mskType.Text = GGlobal.MMessage.FindMessage(34, 2)
+                mskType.Text = GGlobal.MMessage.FindMessage(34, 1)
             End If
             If Calendar.CType = GData.GDeclaration.ECalendarType.ECATDayCode Then
                 AllowUpd = GGlobal.UI.Cashier.Allow("SGDDayCodeCalendarUpd")

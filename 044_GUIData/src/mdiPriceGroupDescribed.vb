@@ -255,7 +255,7 @@ Friend Class mdiPriceGroupDescribed
         ' and Modify is not set.
         If MsgBox(GGlobal.MMessage.FindMessage(14, 18), MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.Question Or MsgBoxStyle.YesNo, GGlobal.MMessage.FindMessage(14, 19)) = MsgBoxResult.Yes Then
             If Not PriceGroup.DeleteAllPrices(True) Then
-                MsgBox(GGlobal.MMessage.FindMessage(56, 20))
+                MsgBox(GGlobal.MMessage.FindMessage(14, ELabel.ELblDeleteError))
             End If
             For indCol = 3 To NbrCol - 1 Step 2
                 Call RefreshGrid() 'On force ICI LE REFRESH DU GRID
