@@ -460,6 +460,7 @@ Partial Public Class GImporter
 			' the string.
 			If supp.ExternalRef.Value.Contains(contcat.CatalogId) Then
 				suppCol.Add(supp)
+				supp = New GSupport
 			End If
 			ret = GGlobal.MyGdata.GD.FindNextSupport(supp)
 		End While
