@@ -85,7 +85,7 @@ Partial Friend Class frmNewCashDeskModel
 
             Cancel = Me.CashDeskModel.AddNew(False)
 
-            Cancel = GData.GDGlobal.GD.FindCompany(GGlobal.UI.Company.Code, Company)
+            If Cancel Then Cancel = GData.GDGlobal.GD.FindCompany(GGlobal.UI.Company.Code, Company)
             If Cancel Then
                 Flag.Value = True
 
