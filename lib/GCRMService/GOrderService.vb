@@ -27,6 +27,8 @@ Public Class GOrderService
 
     Private Enum LocalizationEnum As Integer
         CustomerIsMandatory
+        PaymentCustomerIsMandatory
+        PaymentTypeIsMandatory
     End Enum
 
     Private Const _cLocalizationDomain As Integer = 4
@@ -308,9 +310,16 @@ Public Class GOrderService
 
     ''' <summary>
     ''' Stores a payment as UpdateObject stores an order; its amount in the main currency is the
-    ''' currency amount at GData's rate.
+    ''' currency amount at GData's rate. A payment is stored with its customer and its payment type
+    ''' (the payment sheet's mandatory fields), else refused.
     ''' </summary>
     Private Function UpdatePayment(ByVal login As LoginView, ByVal view As OrderPaymentView) As ValidationView
+        If String.IsNullOrEmpty(view.B2CCustomerId) OrElse GBasic.GGBasic.GetCodeFromId(view.B2CCustomerId).Value = "" Then
+            Return New ValidationView(False, FindMessage(LocalizationEnum.PaymentCustomerIsMandatory))
+        End If
+        If String.IsNullOrEmpty(view.PaymentTypeId) OrElse GBasic.GGBasic.GetCodeFromId(view.PaymentTypeId).Value = "" Then
+            Return New ValidationView(False, FindMessage(LocalizationEnum.PaymentTypeIsMandatory))
+        End If
         Dim payment As New DallaBex.GPaymentOrder()
         Dim ok As Boolean
         If String.IsNullOrEmpty(view.Id) OrElse Not payment.Find(PaymentWorkTableFromId(view.Id), GBasic.GGBasic.GetCompanyCodeFromId(view.Id), GBasic.GGBasic.GetCodeFromId(view.Id)) Then

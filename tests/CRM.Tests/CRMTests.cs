@@ -187,6 +187,28 @@ namespace CRM.Tests
             Assert.Equal(LastOrderCode, GGC.LastOrderCode);
         }
 
+        // The payment sheet's OK with its mandatory customer and payment type left empty: refused
+        // as such an order is, no row in DallaBex's current payments and no number used.
+        [Fact]
+        public void APaymentWithoutCustomerIsRefusedAndNotNumbered()
+        {
+            double lastPaymentCode = GGC.LastPayOrderCode;
+            string query = "SELECT Code FROM CurrentPaymentOrder";
+            GBasic.GMDBResultSet rows = null;
+            int before = -1, after = -1;
+            Assert.True(GGC.ExecuteQueryWithResult(ref query, ref rows, ref before));
+            OrderPaymentView payment = OrderServiceManager.MyInstance.CreateNewOrderPayment(Login);
+            payment.CurrencyAmount = 55.40m;
+
+            ValidationView saved = OrderServiceManager.MyInstance.UpdateObject(Login, payment);
+
+            Assert.False(saved.Value);
+            Assert.Equal("The payment has no customer: choose its customer.", saved.Message);
+            Assert.True(GGC.ExecuteQueryWithResult(ref query, ref rows, ref after));
+            Assert.Equal(before, after);
+            Assert.Equal(lastPaymentCode, GGC.LastPayOrderCode);
+        }
+
         [Fact]
         public void AnOrderOfACustomerIsNumberedAndReadBack()
         {
