@@ -682,7 +682,7 @@ Partial Public MustInherit Class GService
             If consumptionIdentifier Is Nothing Then
                 'ConsumptionIdentifier not found
                 Me.session.AddNewAuditLog(LogLevel.Warning, GLogMaker.GetStateWithId(Me.GetErrorInfo(ErrorCodeEnum.NoItemFoundWithId).ErrorMessage, identifier.TicketItemId))
-                ' An unknown ticket item is reported Free, not as an error.
+                ' An unknown ticket item is reported Issued, not as an error.
                 consumptionItems.Add(New GWSDTACommon.ConsumptionItem(identifier.TicketItemId, identifier.ReservationId, GWSDTACommon.PermissionStatusEnum.Issued))
             ElseIf consumptionIdentifier.ReservationId <> identifier.ReservationId Then
                 'ConsumptionIdentifier has been changed
@@ -741,7 +741,7 @@ Partial Public MustInherit Class GService
                     consumptionItems.Add(New GWSDTACommon.ConsumptionItem(consumptionIdentifier.TicketItemId, consumptionIdentifier.ReservationId, dictConsumptions(consumptionIdentifiersIds(consumptionIdentifier.TicketItemId)).Permission))
                 Else
                     Me.session.AddNewAuditLog(LogLevel.Warning, GLogMaker.GetStateWithId(Me.GetErrorInfo(ErrorCodeEnum.TicketConsumptionNotFound).ErrorMessage, consumptionIdentifiersIds(consumptionIdentifier.TicketItemId)))
-                    ' A controlled ticket the implementation did not answer for is reported Free
+                    ' A controlled ticket the implementation did not answer for is reported Issued
                     ' with a warning.
                     consumptionItems.Add(New GWSDTACommon.ConsumptionItem(consumptionIdentifier.TicketItemId, consumptionIdentifier.ReservationId, GWSDTACommon.PermissionStatusEnum.Issued))
                 End If
@@ -763,7 +763,7 @@ Partial Public MustInherit Class GService
         Return consumptionItems.ToArray()
     End Function
     ''' <summary>
-    ''' Status for items without production control: Reserved and SubItem map to Free; Produced and
+    ''' Status for items without production control: Reserved and SubItem map to Issued; Produced and
     ''' every other status map to Consumed.
     ''' </summary>
     Private Function GetNotControlledConsumptionStatus(ByVal identifier As GDta.GDTAPersist.ConsumptionIdentifier) As GWSDTACommon.ConsumptionItem
