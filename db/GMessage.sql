@@ -998,3 +998,1490 @@ INSERT INTO Message VALUES ('GMGData', 11, 0, 'English', 'Cash desk not found'),
   ('GMGData', 29, 4, 'English', 'The company has as many sale cash desks as its cash desk limit allows (company editor).'),
   ('GMGData', 29, 5, 'English', 'The company has as many order cash desks as its limit allows (company editor).'),
   ('GMGdtaSale', 1, 20, 'English', 'The order''s customer is the anonymous partner contact or unknown: the CRM order is posted without its customer');
+-- GuiData's options dialog (044 frmConfig, File > Options, GMGUIData 108: its ELabel): its title, tabs, frames,
+-- labels, options and check boxes, named after their members and comments.
+INSERT INTO Message VALUES ('GMGUIData', 108, 0, 'English', 'Options'), ('GMGUIData', 108, 3, 'English', 'General'),
+  ('GMGUIData', 108, 4, 'English', 'User interface'), ('GMGUIData', 108, 8, 'English', 'Currency'),
+  ('GMGUIData', 108, 9, 'English', 'Main currency'),
+  ('GMGUIData', 108, 11, 'English', 'Return to the list when an editor closes'),
+  ('GMGUIData', 108, 12, 'English', 'Picture file'), ('GMGUIData', 108, 18, 'English', 'Payment types'),
+  ('GMGUIData', 108, 19, 'English', 'Deferred'), ('GMGUIData', 108, 20, 'English', 'Cash'),
+  ('GMGUIData', 108, 30, 'English', 'Cancellation number'), ('GMGUIData', 108, 31, 'English', 'Control number'),
+  ('GMGUIData', 108, 32, 'English', 'Ticket number'), ('GMGUIData', 108, 36, 'English', 'New fonts of the coding unit'),
+  ('GMGUIData', 108, 37, 'English', 'On'), ('GMGUIData', 108, 38, 'English', 'Off'),
+  ('GMGUIData', 108, 39, 'English', 'Cancellation'), ('GMGUIData', 108, 41, 'English', 'Font size'),
+  ('GMGUIData', 108, 42, 'English', 'Available languages'), ('GMGUIData', 108, 43, 'English', 'Selected languages'),
+  ('GMGUIData', 108, 44, 'English', 'Internationalization'), ('GMGUIData', 108, 45, 'English', 'Blocking reasons'),
+  ('GMGUIData', 108, 46, 'English', 'Blocking reason'), ('GMGUIData', 108, 47, 'English', 'Sale profiles with inventory'),
+  ('GMGUIData', 108, 48, 'English', 'Miscellaneous'), ('GMGUIData', 108, 49, 'English', 'French fiscal rule');
+-- The user list (044 frmUserList, GMGUIData 89: its ELabel; 3 follows the row count in the status bar, 5 refuses
+-- to delete the user logged in, followed by its code and name) and its printed list (GMGUIData 147: EUserList,
+-- title, "printed on" before the date, column headings), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 89, 1, 'English', 'Name'), ('GMGUIData', 89, 2, 'English', 'Users'),
+  ('GMGUIData', 89, 3, 'English', 'user(s)'), ('GMGUIData', 89, 4, 'English', 'Profile'),
+  ('GMGUIData', 89, 5, 'English', 'The user logged in can''t be deleted.'),
+  ('GMGUIData', 89, 10, 'English', 'First name'), ('GMGUIData', 89, 11, 'English', 'Filter'),
+  ('GMGUIData', 89, 12, 'English', 'User'),
+  ('GMGUIData', 147, 0, 'English', 'User list'), ('GMGUIData', 147, 1, 'English', 'Printed on'),
+  ('GMGUIData', 147, 3, 'English', 'Code'), ('GMGUIData', 147, 4, 'English', 'Name'),
+  ('GMGUIData', 147, 5, 'English', 'Job'), ('GMGUIData', 147, 6, 'English', 'Valid'),
+  ('GMGUIData', 147, 7, 'English', 'Calendar'), ('GMGUIData', 147, 9, 'English', 'Phone'),
+  ('GMGUIData', 147, 10, 'English', 'Mobile'), ('GMGUIData', 147, 11, 'English', 'E-mail'),
+  ('GMGUIData', 147, 12, 'English', 'Fax'), ('GMGUIData', 147, 13, 'English', 'Comment'),
+  ('GMGUIData', 147, 14, 'English', 'Profile');
+-- The new-user dialog (044 frmNewUser, GMGUIData 90: its ELabel; 1 is followed by the copied user's code) and the
+-- user editor (044 mdiUser, GMGUIData 91: its ELabel; 0 is followed by the user's code), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 90, 0, 'English', 'New user'), ('GMGUIData', 90, 1, 'English', 'New user from'),
+  ('GMGUIData', 90, 2, 'English', 'Profile'), ('GMGUIData', 90, 6, 'English', 'Name'),
+  ('GMGUIData', 91, 0, 'English', 'User'), ('GMGUIData', 91, 1, 'English', 'Profile'),
+  ('GMGUIData', 91, 6, 'English', 'Name'), ('GMGUIData', 91, 7, 'English', 'Fax'),
+  ('GMGUIData', 91, 8, 'English', 'E-mail'), ('GMGUIData', 91, 9, 'English', 'First name'),
+  ('GMGUIData', 91, 10, 'English', 'Job'), ('GMGUIData', 91, 11, 'English', 'Comment'),
+  ('GMGUIData', 91, 14, 'English', 'Activity calendar'), ('GMGUIData', 91, 15, 'English', 'Valid'),
+  ('GMGUIData', 91, 16, 'English', 'Sale authorization'), ('GMGUIData', 91, 17, 'English', 'Phone'),
+  ('GMGUIData', 91, 18, 'English', 'Password'), ('GMGUIData', 91, 19, 'English', 'Mobile'),
+  ('GMGUIData', 91, 20, 'English', 'Start cash'), ('GMGUIData', 91, 21, 'English', 'Amount'),
+  ('GMGUIData', 91, 22, 'English', 'Amount monitoring');
+-- The site profile list (044 frmSiteProfileList, GMGUIData 249: its ELabel; 1 follows the row count), the site
+-- profile editor (044 mdiSiteProfile, GMGUIData 250: its ELabel) and the databases whose frames it shows (GMGData 80:
+-- GData's EDatabaseDescriptor, 1 to 7), named after their members and comments.
+INSERT INTO Message VALUES ('GMGUIData', 249, 0, 'English', 'Site profiles'), ('GMGUIData', 249, 1, 'English', 'site profile(s)'),
+  ('GMGUIData', 249, 2, 'English', 'Site profile'),
+  ('GMGUIData', 250, 0, 'English', 'Site profile'), ('GMGUIData', 250, 1, 'English', 'Shared photos'),
+  ('GMGUIData', 250, 2, 'English', 'Server name'), ('GMGUIData', 250, 3, 'English', 'Photo path'),
+  ('GMGUIData', 250, 4, 'English', 'Enabled'), ('GMGUIData', 250, 5, 'English', 'Shared path'),
+  ('GMGData', 80, 1, 'English', 'Partner sales (GDTA)'), ('GMGData', 80, 2, 'English', 'Clients (DallaBex)'),
+  ('GMGData', 80, 3, 'English', 'Rental'), ('GMGData', 80, 4, 'English', 'Stock'),
+  ('GMGData', 80, 5, 'English', 'Accounting'), ('GMGData', 80, 6, 'English', 'Invoicing'),
+  ('GMGData', 80, 7, 'English', 'Sale');
+-- The new-profile dialog (044 frmNewProfile, GMGUIData 241: its ELabel; 1 is followed by the copied profile's code)
+-- and the profile editor's title (044 mdiProfile, GMGUIData 242, followed by the profile's code).
+INSERT INTO Message VALUES ('GMGUIData', 241, 0, 'English', 'New profile'), ('GMGUIData', 241, 1, 'English', 'New profile from'),
+  ('GMGUIData', 242, 0, 'English', 'Profile');
+-- The new-ticket dialog and its Create from box (044 frmNewTicket, GMGUIData 33: its ELabel; 1 is followed by the
+-- copied ticket's code and usages), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 33, 0, 'English', 'New ticket'), ('GMGUIData', 33, 1, 'English', 'New ticket from'),
+  ('GMGUIData', 33, 4, 'English', 'Product type'), ('GMGUIData', 33, 5, 'English', 'Customer type'),
+  ('GMGUIData', 33, 6, 'English', 'Usage unit'), ('GMGUIData', 33, 7, 'English', 'Min. usage');
+-- The product type editor (044 mdiProductType, GMGUIData 18: its ELabel; 0 is followed by the code; 8 and 9 the
+-- question, and its title, whether to rebuild the labels of the type's tickets after its label changed).
+INSERT INTO Message VALUES ('GMGUIData', 18, 0, 'English', 'Product type'), ('GMGUIData', 18, 1, 'English', 'New product type'),
+  ('GMGUIData', 18, 3, 'English', 'Identification'), ('GMGUIData', 18, 7, 'English', 'Label'),
+  ('GMGUIData', 18, 8, 'English', 'The label of the product type has changed. Rebuild the labels of its tickets?'),
+  ('GMGUIData', 18, 9, 'English', 'Ticket labels');
+-- The new-price-group dialog (044 frmNewPriceGroup, GMGUIData 13: its ELabel, the type of the new price group),
+-- named after its members.
+INSERT INTO Message VALUES ('GMGUIData', 13, 0, 'English', 'New price group'), ('GMGUIData', 13, 3, 'English', 'Type'),
+  ('GMGUIData', 13, 4, 'English', 'Discount'), ('GMGUIData', 13, 5, 'English', 'Described');
+-- The described price group editor (044 mdiPriceGroupDescribed, GMGUIData 14: its ELabel; 0 and 1 the grid's ticket
+-- columns, 2 the title followed by the code, 3 and 4 tool tips, 18 to 20 the question, its title and the refusal of
+-- Delete the prices), named after its members and comments.
+INSERT INTO Message VALUES ('GMGUIData', 14, 0, 'English', 'Ticket'), ('GMGUIData', 14, 1, 'English', 'Usage'),
+  ('GMGUIData', 14, 2, 'English', 'Price group'), ('GMGUIData', 14, 3, 'English', 'Calculate the prices'),
+  ('GMGUIData', 14, 4, 'English', 'Search a ticket'), ('GMGUIData', 14, 5, 'English', 'Base group pricing'),
+  ('GMGUIData', 14, 6, 'English', 'Extra price'), ('GMGUIData', 14, 9, 'English', 'Currency'),
+  ('GMGUIData', 14, 13, 'English', 'Identification'), ('GMGUIData', 14, 14, 'English', 'Ticket group'),
+  ('GMGUIData', 14, 15, 'English', 'Calendar'), ('GMGUIData', 14, 16, 'English', 'Code'),
+  ('GMGUIData', 14, 17, 'English', 'Sale'),
+  ('GMGUIData', 14, 18, 'English', 'Delete all the prices of this price group?'),
+  ('GMGUIData', 14, 19, 'English', 'Delete the prices'),
+  ('GMGUIData', 14, 20, 'English', 'The prices could not be deleted.'),
+  ('GMGUIData', 14, 21, 'English', 'Delete the prices'), ('GMGUIData', 14, 22, 'English', 'Loyalty'),
+  ('GMGUIData', 14, 23, 'English', 'Tab 1'), ('GMGUIData', 14, 24, 'English', 'Tab 2'),
+  ('GMGUIData', 14, 25, 'English', 'Reserved for'), ('GMGUIData', 14, 26, 'English', 'Copy'),
+  ('GMGUIData', 14, 27, 'English', 'Paste');
+-- The new described price group dialog and its Create from box (044 frmNewPriceGroupDescribed, GMGUIData 15: its
+-- ELabel; 1 is followed by the copied price group's code), named after its members.
+INSERT INTO Message VALUES ('GMGUIData', 15, 0, 'English', 'New described price group'),
+  ('GMGUIData', 15, 1, 'English', 'New price group from'), ('GMGUIData', 15, 4, 'English', 'Identification'),
+  ('GMGUIData', 15, 6, 'English', 'Ticket group'), ('GMGUIData', 15, 7, 'English', 'Calendar');
+-- The new-group dialog and its Create from box (044 frmNewGroup, GMGUIData 32: its ELabel; 1 is followed by the
+-- copied group's code) and the group editor (044 mdiGroup, GMGUIData 31: its ELabel; 0 is followed by the group
+-- type's label and the code), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 32, 0, 'English', 'New group'), ('GMGUIData', 32, 1, 'English', 'New group from'),
+  ('GMGUIData', 32, 4, 'English', 'Identification'), ('GMGUIData', 32, 6, 'English', 'Type'),
+  ('GMGUIData', 31, 0, 'English', 'Group'), ('GMGUIData', 31, 4, 'English', 'Tickets'),
+  ('GMGUIData', 31, 5, 'English', 'Tickets of the group'), ('GMGUIData', 31, 8, 'English', 'Identification'),
+  ('GMGUIData', 31, 9, 'English', 'Code');
+-- The new list of values dialog (044 frmNewInfoList, GMGUIData 105: its ELabel; 1 is followed by the copied list's
+-- code) and the list of values editor (044 mdiInfoList, GMGUIData 104: its ELabel; 13 the refusal when the list of
+-- end-of-validity dates holds a value that is not a date, followed by those values), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 105, 0, 'English', 'New list of values'),
+  ('GMGUIData', 105, 1, 'English', 'New list of values from'), ('GMGUIData', 105, 4, 'English', 'Identification'),
+  ('GMGUIData', 104, 0, 'English', 'List of values'), ('GMGUIData', 104, 4, 'English', 'Identification'),
+  ('GMGUIData', 104, 7, 'English', 'Values'), ('GMGUIData', 104, 11, 'English', 'Code'),
+  ('GMGUIData', 104, 12, 'English', 'Label'),
+  ('GMGUIData', 104, 13, 'English', 'Every value of this list must be a date.');
+-- The titles of the lists that frmDataList shows (message 0 of its domain, followed by " - Object list"): tickets 4,
+-- product types 8, price groups 12, groups 24, lists of values 30, calendars 35, printing formats 22, pictures 173,
+-- profiles 243.
+INSERT INTO Message VALUES ('GMGUIData', 4, 0, 'English', 'Tickets'), ('GMGUIData', 8, 0, 'English', 'Product types'),
+  ('GMGUIData', 12, 0, 'English', 'Price groups'), ('GMGUIData', 24, 0, 'English', 'Groups'),
+  ('GMGUIData', 30, 0, 'English', 'Lists of values'), ('GMGUIData', 35, 0, 'English', 'Calendars'),
+  ('GMGUIData', 22, 0, 'English', 'Printing formats'), ('GMGUIData', 173, 0, 'English', 'Pictures'),
+  ('GMGUIData', 243, 0, 'English', 'Profiles');
+-- The rest of the cash desk and support domains: the cash desk list's title (78.2: frmCashDeskList's ELabel), the
+-- cash desk editor's title (79.0: mdiCashDesk's ELabel, followed by the code), the cash desk model list's title (80.2),
+-- the cash desk model editor (81: MDICashDeskModel's ELabel, 0 the title followed by the code), the new-model dialog
+-- (82: frmNewCashDeskModel's ELabel, 1 followed by the copied model's code), the support editor (9: mdiSupport's
+-- ELabel, 0 new, 1 followed by the code, 2 the status, 8 to 12 tool tips) and the support list (7: frmSupportList's
+-- ELabel, 0 its title, 2 the code column, 9 to 14 tool tips), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 78, 2, 'English', 'Cash desks'), ('GMGUIData', 79, 0, 'English', 'Cash desk'),
+  ('GMGUIData', 80, 2, 'English', 'Cash desk models'),
+  ('GMGUIData', 81, 0, 'English', 'Cash desk model'), ('GMGUIData', 81, 8, 'English', 'Companies'),
+  ('GMGUIData', 81, 14, 'English', 'Of the model'), ('GMGUIData', 81, 15, 'English', 'Available'),
+  ('GMGUIData', 81, 16, 'English', 'Add'), ('GMGUIData', 81, 17, 'English', 'Delete'),
+  ('GMGUIData', 81, 35, 'English', 'Geographic model'), ('GMGUIData', 81, 37, 'English', 'Stock'),
+  ('GMGUIData', 82, 0, 'English', 'New cash desk model'), ('GMGUIData', 82, 1, 'English', 'New cash desk model from'),
+  ('GMGUIData', 9, 0, 'English', 'New support'), ('GMGUIData', 9, 1, 'English', 'Support'),
+  ('GMGUIData', 9, 2, 'English', 'support(s)'), ('GMGUIData', 9, 8, 'English', 'Identification'),
+  ('GMGUIData', 9, 9, 'English', 'Code'), ('GMGUIData', 9, 10, 'English', 'Label'),
+  ('GMGUIData', 9, 11, 'English', 'OK'), ('GMGUIData', 9, 12, 'English', 'Cancel'),
+  ('GMGUIData', 7, 0, 'English', 'Supports'), ('GMGUIData', 7, 2, 'English', 'Code'),
+  ('GMGUIData', 7, 9, 'English', 'List'), ('GMGUIData', 7, 10, 'English', 'Open'),
+  ('GMGUIData', 7, 11, 'English', 'New'), ('GMGUIData', 7, 12, 'English', 'Delete'),
+  ('GMGUIData', 7, 13, 'English', 'Print'), ('GMGUIData', 7, 14, 'English', 'Close');
+-- The reservations that the described price group editor's combo offers (GMGUIData 228: EUIDDReservedCriteria, the
+-- codes of GuiData's EPriceGroupReservedCriteria), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 228, 0, 'English', 'Contract customers'), ('GMGUIData', 228, 1, 'English', 'Loyalty');
+-- The new calendar window (044 frmNewCalendar, domain 36 of GMGUIData: its ELabel): the title by the
+-- calendar's type (8 day code, 9 activity, 10 event allocation, 11 company, 12 list of dates, as LoadMessage
+-- maps them), followed by " - New" (0) or " - Copy of" and the copied calendar's code (1); its frame and label.
+INSERT INTO Message VALUES ('GMGUIData', 36, 0, 'English', ' - New'), ('GMGUIData', 36, 1, 'English', ' - Copy of'),
+  ('GMGUIData', 36, 2, 'English', 'Identification'), ('GMGUIData', 36, 6, 'English', 'Type'),
+  ('GMGUIData', 36, 8, 'English', 'Day code calendar'), ('GMGUIData', 36, 9, 'English', 'Activity calendar'),
+  ('GMGUIData', 36, 10, 'English', 'Event allocation calendar'), ('GMGUIData', 36, 11, 'English', 'Company calendar'),
+  ('GMGUIData', 36, 12, 'English', 'Calendar of listed dates');
+-- The calendar window (044 mdiCalendar, domain 37 of GMGUIData: its ELabel): the titles of a price and of a
+-- show calendar (each followed by the code), the scheduler's columns and legend, the overlap check's box
+-- (8 its title, 9 when nothing overlaps, 10 before each of the two overlapping periods), tabs, buttons,
+-- labels, the views of the combo, the period type list's headings and the context menu (37 followed by the
+-- period type's name), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 37, 0, 'English', 'Price calendar'), ('GMGUIData', 37, 1, 'English', 'Period type'),
+  ('GMGUIData', 37, 2, 'English', 'Period'), ('GMGUIData', 37, 3, 'English', 'No.'),
+  ('GMGUIData', 37, 4, 'English', 'Start'), ('GMGUIData', 37, 5, 'English', 'End'),
+  ('GMGUIData', 37, 6, 'English', 'Duration'), ('GMGUIData', 37, 7, 'English', 'Legend'),
+  ('GMGUIData', 37, 8, 'English', 'Overlap check'), ('GMGUIData', 37, 9, 'English', 'No period overlaps another.'),
+  ('GMGUIData', 37, 10, 'English', 'Period'), ('GMGUIData', 37, 12, 'English', '&Characteristics'),
+  ('GMGUIData', 37, 13, 'English', 'Price period types'), ('GMGUIData', 37, 14, 'English', '&Periods'),
+  ('GMGUIData', 37, 15, 'English', 'Days'), ('GMGUIData', 37, 16, 'English', 'Check &overlaps'),
+  ('GMGUIData', 37, 17, 'English', 'Code'), ('GMGUIData', 37, 18, 'English', 'Label'),
+  ('GMGUIData', 37, 21, 'English', 'Default period'), ('GMGUIData', 37, 22, 'English', 'View'),
+  ('GMGUIData', 37, 26, 'English', 'Type'), ('GMGUIData', 37, 29, 'English', 'Identification'),
+  ('GMGUIData', 37, 30, 'English', 'Code'), ('GMGUIData', 37, 31, 'English', 'Day'),
+  ('GMGUIData', 37, 32, 'English', 'Week'), ('GMGUIData', 37, 33, 'English', 'Month'),
+  ('GMGUIData', 37, 34, 'English', 'Season'), ('GMGUIData', 37, 35, 'English', '&Weekdays'),
+  ('GMGUIData', 37, 36, 'English', 'Delete'), ('GMGUIData', 37, 37, 'English', 'Delete all the periods of'),
+  ('GMGUIData', 37, 38, 'English', 'Checks'), ('GMGUIData', 37, 39, 'English', 'Check &gaps'),
+  ('GMGUIData', 37, 40, 'English', 'Show calendar'), ('GMGUIData', 37, 41, 'English', 'Show period types'),
+  ('GMGUIData', 37, 42, 'English', 'Hour');
+-- The calendar types that the calendar window shows as its type (domain 34 of GMGUIData:
+-- EUIDDECalendarType, numbered as GData's ECalendarType), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 34, 0, 'English', 'None'), ('GMGUIData', 34, 1, 'English', 'Weather'),
+  ('GMGUIData', 34, 2, 'English', 'Activity'), ('GMGUIData', 34, 3, 'English', 'Price'),
+  ('GMGUIData', 34, 4, 'English', 'Sale'), ('GMGUIData', 34, 5, 'English', 'Day code'),
+  ('GMGUIData', 34, 6, 'English', 'Show'), ('GMGUIData', 34, 7, 'English', 'Free'),
+  ('GMGUIData', 34, 8, 'English', 'Instance'), ('GMGUIData', 34, 9, 'English', 'Validity'),
+  ('GMGUIData', 34, 10, 'English', 'Company'), ('GMGUIData', 34, 11, 'English', 'List of dates'),
+  ('GMGUIData', 34, 12, 'English', 'Event allocation');
+-- The names of months, time units and week days of the calendar and day code calendar windows (domain 39
+-- of GMGUIData: GDeclaration's EDurationLabel; 27-45 the short names), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 39, 0, 'English', 'January'), ('GMGUIData', 39, 1, 'English', 'February'),
+  ('GMGUIData', 39, 2, 'English', 'March'), ('GMGUIData', 39, 3, 'English', 'April'),
+  ('GMGUIData', 39, 4, 'English', 'May'), ('GMGUIData', 39, 5, 'English', 'June'),
+  ('GMGUIData', 39, 6, 'English', 'July'), ('GMGUIData', 39, 7, 'English', 'August'),
+  ('GMGUIData', 39, 8, 'English', 'September'), ('GMGUIData', 39, 9, 'English', 'October'),
+  ('GMGUIData', 39, 10, 'English', 'November'), ('GMGUIData', 39, 11, 'English', 'December'),
+  ('GMGUIData', 39, 12, 'English', 'Year'), ('GMGUIData', 39, 13, 'English', 'Quarter'),
+  ('GMGUIData', 39, 14, 'English', 'Month'), ('GMGUIData', 39, 15, 'English', 'Week'),
+  ('GMGUIData', 39, 16, 'English', 'Day'), ('GMGUIData', 39, 17, 'English', 'Hour'),
+  ('GMGUIData', 39, 18, 'English', 'Minute'), ('GMGUIData', 39, 19, 'English', 'Second'),
+  ('GMGUIData', 39, 20, 'English', 'Monday'), ('GMGUIData', 39, 21, 'English', 'Tuesday'),
+  ('GMGUIData', 39, 22, 'English', 'Wednesday'), ('GMGUIData', 39, 23, 'English', 'Thursday'),
+  ('GMGUIData', 39, 24, 'English', 'Friday'), ('GMGUIData', 39, 25, 'English', 'Saturday'),
+  ('GMGUIData', 39, 26, 'English', 'Sunday'),
+  ('GMGUIData', 39, 27, 'English', 'Mon'), ('GMGUIData', 39, 28, 'English', 'Tue'),
+  ('GMGUIData', 39, 29, 'English', 'Wed'), ('GMGUIData', 39, 30, 'English', 'Thu'),
+  ('GMGUIData', 39, 31, 'English', 'Fri'), ('GMGUIData', 39, 32, 'English', 'Sat'),
+  ('GMGUIData', 39, 33, 'English', 'Sun'),
+  ('GMGUIData', 39, 34, 'English', 'Jan'), ('GMGUIData', 39, 35, 'English', 'Feb'),
+  ('GMGUIData', 39, 36, 'English', 'Mar'), ('GMGUIData', 39, 37, 'English', 'Apr'),
+  ('GMGUIData', 39, 38, 'English', 'May'), ('GMGUIData', 39, 39, 'English', 'Jun'),
+  ('GMGUIData', 39, 40, 'English', 'Jul'), ('GMGUIData', 39, 41, 'English', 'Aug'),
+  ('GMGUIData', 39, 42, 'English', 'Sep'), ('GMGUIData', 39, 43, 'English', 'Oct'),
+  ('GMGUIData', 39, 44, 'English', 'Nov'), ('GMGUIData', 39, 45, 'English', 'Dec');
+-- The day code calendar window (044 mdiCalendarDayCode, domain 50 of GMGUIData: its ELabel): its title
+-- (followed by the code), frame and code label.
+INSERT INTO Message VALUES ('GMGUIData', 50, 0, 'English', 'Day code calendar'), ('GMGUIData', 50, 5, 'English', 'Identification'),
+  ('GMGUIData', 50, 6, 'English', 'Code');
+-- The printer picture window (044 mdiPictureLoaded, domain 174 of GMGUIData: its ELabel): titles (1 followed
+-- by the code), status text, frame, label and the tool tips (9-14), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 174, 0, 'English', 'New printer picture'), ('GMGUIData', 174, 1, 'English', 'Printer picture'),
+  ('GMGUIData', 174, 2, 'English', 'printer picture(s)'), ('GMGUIData', 174, 3, 'English', 'Identification'),
+  ('GMGUIData', 174, 5, 'English', 'Printer'), ('GMGUIData', 174, 9, 'English', 'Identification of the picture'),
+  ('GMGUIData', 174, 10, 'English', 'Code of the picture'), ('GMGUIData', 174, 11, 'English', 'Printer that holds the picture'),
+  ('GMGUIData', 174, 12, 'English', 'Label of the picture'), ('GMGUIData', 174, 13, 'English', 'Save and close'),
+  ('GMGUIData', 174, 14, 'English', 'Close without saving');
+-- The receipt layouts window (044 mdiReceipt, domain 67 of GMGUIData: its ELabel): its titles as receipt (0)
+-- or duplicate (12), the printing format grids' headings, labels and tabs, and the undefined support (14).
+INSERT INTO Message VALUES ('GMGUIData', 67, 0, 'English', 'Receipt'), ('GMGUIData', 67, 1, 'English', 'Code'),
+  ('GMGUIData', 67, 2, 'English', 'Label'), ('GMGUIData', 67, 6, 'English', 'Support'),
+  ('GMGUIData', 67, 7, 'English', 'Printing formats of the receipt'), ('GMGUIData', 67, 8, 'English', 'Printing formats'),
+  ('GMGUIData', 67, 11, 'English', 'Printer'), ('GMGUIData', 67, 12, 'English', 'Duplicate'),
+  ('GMGUIData', 67, 13, 'English', 'Printing formats of the duplicate'), ('GMGUIData', 67, 14, 'English', 'Undefined'),
+  ('GMGUIData', 67, 15, 'English', 'Support'), ('GMGUIData', 67, 16, 'English', 'Printing formats of the cancellation'),
+  ('GMGUIData', 67, 17, 'English', '&1 - Sale'), ('GMGUIData', 67, 18, 'English', '&2 - Cancellation'),
+  ('GMGUIData', 67, 19, 'English', 'Cancellation printing formats');
+-- The list of tickets in price groups (044 frmParamTicketList, domain 47 of GMGUIData: its ELabel): the
+-- headings, title, status (after the count) and criteria frame.
+INSERT INTO Message VALUES ('GMGUIData', 47, 0, 'English', 'Ticket'), ('GMGUIData', 47, 1, 'English', 'Price group'),
+  ('GMGUIData', 47, 2, 'English', 'Min. unit'), ('GMGUIData', 47, 3, 'English', 'Tickets'),
+  ('GMGUIData', 47, 4, 'English', 'ticket(s)'), ('GMGUIData', 47, 11, 'English', 'Criteria');
+-- Its printed lists (domains 93, 94 and 95 of GMGUIData: its ETicketReport, ELinkTicketReport and
+-- ELinkMoreInfoReport; 0 of 93 is followed by the date), headings named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 93, 0, 'English', 'Printed on'), ('GMGUIData', 93, 1, 'English', 'Copyright'),
+  ('GMGUIData', 93, 2, 'English', 'Ticket'), ('GMGUIData', 93, 3, 'English', 'Label'),
+  ('GMGUIData', 93, 4, 'English', 'Price group'), ('GMGUIData', 93, 5, 'English', 'Validity'),
+  ('GMGUIData', 93, 6, 'English', 'Authorization'), ('GMGUIData', 93, 7, 'English', 'Printing'),
+  ('GMGUIData', 93, 8, 'English', 'Format'), ('GMGUIData', 93, 9, 'English', 'Linked tickets'),
+  ('GMGUIData', 93, 10, 'English', 'More information'), ('GMGUIData', 93, 11, 'English', 'Default'),
+  ('GMGUIData', 93, 12, 'English', 'Prorata'), ('GMGUIData', 93, 13, 'English', 'Discount'),
+  ('GMGUIData', 93, 14, 'English', 'Manual'), ('GMGUIData', 93, 15, 'English', 'Automatic'),
+  ('GMGUIData', 93, 16, 'English', 'Unit'), ('GMGUIData', 93, 17, 'English', 'Duration'),
+  ('GMGUIData', 93, 18, 'English', 'None'), ('GMGUIData', 93, 19, 'English', 'Printable'),
+  ('GMGUIData', 93, 20, 'English', 'Duplicate'), ('GMGUIData', 93, 22, 'English', 'Not printable'),
+  ('GMGUIData', 93, 23, 'English', 'End of season'), ('GMGUIData', 93, 24, 'English', 'Deposit allowed'),
+  ('GMGUIData', 94, 0, 'English', 'Ticket'), ('GMGUIData', 94, 1, 'English', 'Label'),
+  ('GMGUIData', 94, 2, 'English', 'Quantity deducted'), ('GMGUIData', 94, 3, 'English', 'Link type'),
+  ('GMGUIData', 94, 4, 'English', 'Printed once'), ('GMGUIData', 94, 5, 'English', 'Support used'),
+  ('GMGUIData', 94, 6, 'English', 'Free'), ('GMGUIData', 94, 7, 'English', 'More information'),
+  ('GMGUIData', 94, 8, 'English', 'No'), ('GMGUIData', 94, 9, 'English', 'Yes'),
+  ('GMGUIData', 95, 0, 'English', 'Ticket'), ('GMGUIData', 95, 1, 'English', 'Label'),
+  ('GMGUIData', 95, 2, 'English', 'Use'), ('GMGUIData', 95, 3, 'English', 'Stored'),
+  ('GMGUIData', 95, 4, 'English', 'Mandatory'), ('GMGUIData', 95, 5, 'English', 'Order'),
+  ('GMGUIData', 95, 6, 'English', 'Start date'), ('GMGUIData', 95, 7, 'English', 'End date'),
+  ('GMGUIData', 95, 8, 'English', 'No'), ('GMGUIData', 95, 9, 'English', 'Yes');
+-- The new ticket of a price group (044 frmNewParamTicket, domain 46 of GMGUIData: its ELabel): titles (1
+-- followed by the copied ticket's code) and labels.
+INSERT INTO Message VALUES ('GMGUIData', 46, 0, 'English', 'New ticket'), ('GMGUIData', 46, 1, 'English', 'Copy of the ticket'),
+  ('GMGUIData', 46, 2, 'English', 'Ticket'), ('GMGUIData', 46, 3, 'English', 'Price group');
+-- The customer type list (044 frmCustomerTypeList, domain 3 of GMGUIData: its ELabel): headings, title and
+-- status (after the count); its printed list (domain 111: its ECustomerType; 1 followed by the date).
+INSERT INTO Message VALUES ('GMGUIData', 3, 0, 'English', 'Code'), ('GMGUIData', 3, 1, 'English', 'Label'),
+  ('GMGUIData', 3, 2, 'English', 'Customer types'), ('GMGUIData', 3, 3, 'English', 'customer type(s)'),
+  ('GMGUIData', 111, 0, 'English', 'Customer type list'), ('GMGUIData', 111, 1, 'English', 'Printed on'),
+  ('GMGUIData', 111, 3, 'English', 'Code'), ('GMGUIData', 111, 4, 'English', 'Label');
+-- The customer type window (044 mdiCustomerType, domain 19 of GMGUIData: its ELabel): titles (0 followed by
+-- the code), frame, age labels, and the question (8, titled 9) asked when a renamed type has tickets.
+INSERT INTO Message VALUES ('GMGUIData', 19, 0, 'English', 'Customer type'), ('GMGUIData', 19, 1, 'English', 'New customer type'),
+  ('GMGUIData', 19, 5, 'English', 'Identification'),
+  ('GMGUIData', 19, 8, 'English', 'The label has changed. Rebuild the labels of the tickets of this customer type?'),
+  ('GMGUIData', 19, 9, 'English', 'Ticket labels'), ('GMGUIData', 19, 10, 'English', 'Min. age'),
+  ('GMGUIData', 19, 11, 'English', 'Max. age');
+-- The unit list (044 frmUnitList, domain 10 of GMGUIData: its ELabel): headings, title and status (after the
+-- count); its printed list (domain 112: its EProductType; 1 followed by the date).
+INSERT INTO Message VALUES ('GMGUIData', 10, 0, 'English', 'Code'), ('GMGUIData', 10, 1, 'English', 'Label'),
+  ('GMGUIData', 10, 2, 'English', 'Units'), ('GMGUIData', 10, 3, 'English', 'unit(s)'),
+  ('GMGUIData', 112, 0, 'English', 'Unit list'), ('GMGUIData', 112, 1, 'English', 'Printed on'),
+  ('GMGUIData', 112, 3, 'English', 'Code'), ('GMGUIData', 112, 4, 'English', 'Label'),
+  ('GMGUIData', 112, 6, 'English', 'Day'), ('GMGUIData', 112, 7, 'English', 'Hour'),
+  ('GMGUIData', 112, 8, 'English', 'Minute'), ('GMGUIData', 112, 9, 'English', 'Week'),
+  ('GMGUIData', 112, 10, 'English', 'Month'), ('GMGUIData', 112, 11, 'English', 'Year'),
+  ('GMGUIData', 112, 12, 'English', 'Number of reference units');
+-- The unit window (044 mdiUnit, domain 11 of GMGUIData: its ELabel; 0 followed by the code) and the new
+-- unit window (frmNewUnit, domain 158: its EfrmNewUnit).
+INSERT INTO Message VALUES ('GMGUIData', 11, 0, 'English', 'Unit'), ('GMGUIData', 11, 1, 'English', 'Code'),
+  ('GMGUIData', 11, 2, 'English', 'Reference unit'), ('GMGUIData', 11, 3, 'English', 'Number of reference units'),
+  ('GMGUIData', 158, 0, 'English', 'New unit');
+-- The more information list (044 frmMoreInfoList, domain 27 of GMGUIData: its ELabel): headings, title and
+-- status (after the count); its printed list (domain 135: its EMoreInfo; 1 followed by the date).
+INSERT INTO Message VALUES ('GMGUIData', 27, 0, 'English', 'Code'), ('GMGUIData', 27, 1, 'English', 'Label'),
+  ('GMGUIData', 27, 2, 'English', 'More information'), ('GMGUIData', 27, 3, 'English', 'more information item(s)'),
+  ('GMGUIData', 135, 0, 'English', 'More information list'), ('GMGUIData', 135, 1, 'English', 'Printed on'),
+  ('GMGUIData', 135, 3, 'English', 'Code'), ('GMGUIData', 135, 4, 'English', 'Label'),
+  ('GMGUIData', 135, 5, 'English', 'Information list'), ('GMGUIData', 135, 6, 'English', 'Format'),
+  ('GMGUIData', 135, 8, 'English', 'Min.'), ('GMGUIData', 135, 9, 'English', 'Max.'),
+  ('GMGUIData', 135, 10, 'English', 'Multi-line'), ('GMGUIData', 135, 11, 'English', 'Outside the list'),
+  ('GMGUIData', 135, 12, 'English', 'Type'), ('GMGUIData', 135, 13, 'English', 'Process type'),
+  ('GMGUIData', 135, 14, 'English', 'Yes'), ('GMGUIData', 135, 15, 'English', 'No'),
+  ('GMGUIData', 135, 16, 'English', 'Numeric'), ('GMGUIData', 135, 17, 'English', 'Text'),
+  ('GMGUIData', 135, 18, 'English', 'Checked'), ('GMGUIData', 135, 19, 'English', 'Not checked'),
+  ('GMGUIData', 135, 20, 'English', 'Other'), ('GMGUIData', 135, 21, 'English', 'Visible'),
+  ('GMGUIData', 135, 22, 'English', 'System information'), ('GMGUIData', 135, 23, 'English', 'Default value'),
+  ('GMGUIData', 135, 24, 'English', 'Every day'), ('GMGUIData', 135, 25, 'English', 'Every period'),
+  ('GMGUIData', 135, 26, 'English', 'List'), ('GMGUIData', 135, 27, 'English', 'Show'),
+  ('GMGUIData', 135, 28, 'English', 'Date'), ('GMGUIData', 135, 29, 'English', 'Date and time'),
+  ('GMGUIData', 135, 30, 'English', 'Yes or no'), ('GMGUIData', 135, 31, 'English', 'Photo'),
+  ('GMGUIData', 135, 32, 'English', 'Regular expression'), ('GMGUIData', 135, 33, 'English', 'Additional information'),
+  ('GMGUIData', 135, 34, 'English', 'Personal data');
+-- The more information window (044 mdiMoreInfo, domain 28 of GMGUIData: its ELabel): titles (0 followed by
+-- the code), tabs, labels, check boxes, the constraint types (27, 28; 28 also asks for a pattern), and what
+-- it refuses (23 and 26, in a box titled 24); the pattern names of its pattern picker (domain 71:
+-- EUIDDMoreInfoRegExprLabels, its ERegExprLabel).
+INSERT INTO Message VALUES ('GMGUIData', 28, 0, 'English', 'More information'), ('GMGUIData', 28, 1, 'English', 'New more information'),
+  ('GMGUIData', 28, 3, 'English', '&Characteristics'), ('GMGUIData', 28, 4, 'English', 'Cont&rol'),
+  ('GMGUIData', 28, 6, 'English', 'Max. length'), ('GMGUIData', 28, 7, 'English', 'Min. length'),
+  ('GMGUIData', 28, 8, 'English', 'List'), ('GMGUIData', 28, 9, 'English', 'Process type'),
+  ('GMGUIData', 28, 11, 'English', 'Type'), ('GMGUIData', 28, 12, 'English', 'Format'),
+  ('GMGUIData', 28, 13, 'English', 'Max. value'), ('GMGUIData', 28, 14, 'English', 'Min. value'),
+  ('GMGUIData', 28, 15, 'English', 'Constraint type'), ('GMGUIData', 28, 16, 'English', 'Constraint'),
+  ('GMGUIData', 28, 17, 'English', 'Checked'), ('GMGUIData', 28, 18, 'English', 'Values outside the list allowed'),
+  ('GMGUIData', 28, 19, 'English', 'Multi-line'), ('GMGUIData', 28, 20, 'English', 'System information'),
+  ('GMGUIData', 28, 21, 'English', 'Visible'), ('GMGUIData', 28, 22, 'English', 'Default value'),
+  ('GMGUIData', 28, 23, 'English', 'The default value is not in the list.'), ('GMGUIData', 28, 24, 'English', 'Default value'),
+  ('GMGUIData', 28, 25, 'English', 'Calendar'),
+  ('GMGUIData', 28, 26, 'English', 'The default value does not meet the type, limits or constraint.'),
+  ('GMGUIData', 28, 27, 'English', 'Format'), ('GMGUIData', 28, 28, 'English', 'Regular expression'),
+  ('GMGUIData', 28, 29, 'English', 'Personal data'),
+  ('GMGUIData', 71, 0, 'English', 'Address'), ('GMGUIData', 71, 1, 'English', 'Key card number');
+-- The support type list (044 frmSupportTypeList, domain 232 of GMGUIData: its ELabel): title, status (after
+-- the count) and filter label; its printed list (domain 248: EUIDDSupportTypeReport, its EReport).
+INSERT INTO Message VALUES ('GMGUIData', 232, 0, 'English', 'Support types'), ('GMGUIData', 232, 1, 'English', 'support type(s)'),
+  ('GMGUIData', 232, 2, 'English', 'Support type'),
+  ('GMGUIData', 248, 0, 'English', 'Support type list'), ('GMGUIData', 248, 1, 'English', 'Cash desk'),
+  ('GMGUIData', 248, 2, 'English', 'Coder family'), ('GMGUIData', 248, 3, 'English', 'Print strobe'),
+  ('GMGUIData', 248, 4, 'English', 'Erase strobe'), ('GMGUIData', 248, 5, 'English', 'Fast erase strobe'),
+  ('GMGUIData', 248, 6, 'English', 'Pressure'), ('GMGUIData', 248, 7, 'English', 'Erase length');
+-- The support type window (044 mdiSupportType, domain 233 of GMGUIData: its ELabel; 0 followed by the code).
+INSERT INTO Message VALUES ('GMGUIData', 233, 0, 'English', 'Support type'), ('GMGUIData', 233, 1, 'English', 'New support type'),
+  ('GMGUIData', 233, 2, 'English', 'Code'), ('GMGUIData', 233, 3, 'English', 'Kind'),
+  ('GMGUIData', 233, 4, 'English', 'Erase length');
+-- The paper list (044 frmPaperList, domain 152 of GMGUIData: its ELabel): headings, title and status (after
+-- the count); its printed list (domain 154: its EPaper; 1 followed by the date).
+INSERT INTO Message VALUES ('GMGUIData', 152, 0, 'English', 'Code'), ('GMGUIData', 152, 1, 'English', 'Label'),
+  ('GMGUIData', 152, 2, 'English', 'Papers'), ('GMGUIData', 152, 3, 'English', 'paper(s)'),
+  ('GMGUIData', 154, 0, 'English', 'Paper list'), ('GMGUIData', 154, 1, 'English', 'Printed on'),
+  ('GMGUIData', 154, 3, 'English', 'Code'), ('GMGUIData', 154, 4, 'English', 'Label'),
+  ('GMGUIData', 154, 5, 'English', 'Stock'), ('GMGUIData', 154, 6, 'English', 'Quantity'),
+  ('GMGUIData', 154, 7, 'English', 'Yes'), ('GMGUIData', 154, 8, 'English', 'No'),
+  ('GMGUIData', 154, 9, 'English', 'Sequential numbers'), ('GMGUIData', 154, 10, 'English', 'Price'),
+  ('GMGUIData', 154, 11, 'English', 'Stock at the cash desk'), ('GMGUIData', 154, 12, 'English', 'Filling date'),
+  ('GMGUIData', 154, 13, 'English', 'First number'), ('GMGUIData', 154, 14, 'English', 'Last number');
+-- The paper window (044 mdiPaper, domain 153 of GMGUIData: its ELabel): titles (0 followed by the code),
+-- frame, labels, check boxes, the stock grid's headings, and what it refuses (18 numbers that don't agree,
+-- 19 overlapping numbers, 20 a stock the cash desk models' papers exceed) and asks (21, before deleting a
+-- stock that cash desk models use).
+INSERT INTO Message VALUES ('GMGUIData', 153, 0, 'English', 'Paper'), ('GMGUIData', 153, 1, 'English', 'New paper'),
+  ('GMGUIData', 153, 5, 'English', 'Identification'), ('GMGUIData', 153, 8, 'English', 'Price'),
+  ('GMGUIData', 153, 9, 'English', 'Stock at the cash desk'), ('GMGUIData', 153, 10, 'English', 'Sequential numbers'),
+  ('GMGUIData', 153, 13, 'English', 'Stock'), ('GMGUIData', 153, 14, 'English', 'Date'),
+  ('GMGUIData', 153, 15, 'English', 'Start number'), ('GMGUIData', 153, 16, 'English', 'End number'),
+  ('GMGUIData', 153, 17, 'English', 'Quantity'),
+  ('GMGUIData', 153, 18, 'English', 'The numbers do not agree: the end number is below the start number, or the quantity is not the count from start to end.'),
+  ('GMGUIData', 153, 19, 'English', 'The numbers overlap another stock of this paper.'),
+  ('GMGUIData', 153, 20, 'English', 'The stock of this paper does not cover what the cash desk models are given of it.'),
+  ('GMGUIData', 153, 21, 'English', 'Cash desk models use this paper. Delete the stock all the same?');
+-- The tax list (044 frmTaxList, domain 60 of GMGUIData: its ELabel): headings, title and status (after the
+-- count); its printed list (domain 118: its ETax; 1 followed by the date).
+INSERT INTO Message VALUES ('GMGUIData', 60, 0, 'English', 'Code'), ('GMGUIData', 60, 1, 'English', 'Label'),
+  ('GMGUIData', 60, 2, 'English', 'Taxes'), ('GMGUIData', 60, 3, 'English', 'tax(es)'),
+  ('GMGUIData', 118, 0, 'English', 'Tax list'), ('GMGUIData', 118, 1, 'English', 'Printed on'),
+  ('GMGUIData', 118, 3, 'English', 'Code'), ('GMGUIData', 118, 4, 'English', 'Label'),
+  ('GMGUIData', 118, 5, 'English', 'Start date'), ('GMGUIData', 118, 6, 'English', 'Rate');
+-- The tax window (044 mdiTax, domain 61 of GMGUIData: its ELabel): titles (0 followed by the code), frames,
+-- the periods' headings and the fiscal identifier.
+INSERT INTO Message VALUES ('GMGUIData', 61, 0, 'English', 'Tax'), ('GMGUIData', 61, 1, 'English', 'New tax'),
+  ('GMGUIData', 61, 5, 'English', 'Identification'), ('GMGUIData', 61, 8, 'English', 'Start date'),
+  ('GMGUIData', 61, 9, 'English', 'End date'), ('GMGUIData', 61, 10, 'English', 'Rate'),
+  ('GMGUIData', 61, 11, 'English', 'Periods'), ('GMGUIData', 61, 12, 'English', 'Fiscal ID');
+-- The printed list of cash desks (044 frmCashDeskList's print, domain 114 of GMGUIData: its ECashDeskList;
+-- 1 followed by the date), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 114, 0, 'English', 'Cash desk list'), ('GMGUIData', 114, 1, 'English', 'Printed on'),
+  ('GMGUIData', 114, 3, 'English', 'Code'), ('GMGUIData', 114, 4, 'English', 'Label'),
+  ('GMGUIData', 114, 5, 'English', 'Sale cash desk'), ('GMGUIData', 114, 6, 'English', 'Transmission'),
+  ('GMGUIData', 114, 7, 'English', 'General data'), ('GMGUIData', 114, 8, 'English', 'Accounting data'),
+  ('GMGUIData', 114, 9, 'English', 'Yes'), ('GMGUIData', 114, 10, 'English', 'No'),
+  ('GMGUIData', 114, 11, 'English', 'Lock key'), ('GMGUIData', 114, 12, 'English', 'Cash desk type'),
+  ('GMGUIData', 114, 13, 'English', 'Site profile'), ('GMGUIData', 114, 14, 'English', 'Network path'),
+  ('GMGUIData', 114, 15, 'English', 'FTP'), ('GMGUIData', 114, 16, 'English', 'Inventory received automatically'),
+  ('GMGUIData', 114, 17, 'English', 'Shift sent automatically');
+-- The printed lists of cash desk models (044 frmCashDeskModelList's print, domain 115 of GMGUIData: its
+-- ECashDeskModelList; 0 the model list, 13 the models' papers; 1 followed by the date).
+INSERT INTO Message VALUES ('GMGUIData', 115, 0, 'English', 'Cash desk model list'), ('GMGUIData', 115, 1, 'English', 'Printed on'),
+  ('GMGUIData', 115, 3, 'English', 'Code'), ('GMGUIData', 115, 4, 'English', 'Label'),
+  ('GMGUIData', 115, 5, 'English', 'Activity'), ('GMGUIData', 115, 6, 'English', 'Account'),
+  ('GMGUIData', 115, 7, 'English', 'Company name'), ('GMGUIData', 115, 8, 'English', 'Price groups'),
+  ('GMGUIData', 115, 9, 'English', 'Groups'), ('GMGUIData', 115, 10, 'English', 'Valid'),
+  ('GMGUIData', 115, 11, 'English', 'Not valid'), ('GMGUIData', 115, 12, 'English', 'Contract customers'),
+  ('GMGUIData', 115, 13, 'English', 'Cash desk model papers'), ('GMGUIData', 115, 14, 'English', 'Stock date'),
+  ('GMGUIData', 115, 15, 'English', 'Last number'), ('GMGUIData', 115, 16, 'English', 'Quantity'),
+  ('GMGUIData', 115, 17, 'English', 'Start number');
+-- The printed list of supports (044 frmSupportList's print, domain 116 of GMGUIData: its ESupport; 1 followed
+-- by the date).
+INSERT INTO Message VALUES ('GMGUIData', 116, 0, 'English', 'Support list'), ('GMGUIData', 116, 1, 'English', 'Printed on'),
+  ('GMGUIData', 116, 3, 'English', 'Code'), ('GMGUIData', 116, 4, 'English', 'Label'),
+  ('GMGUIData', 116, 5, 'English', 'Duplicate'), ('GMGUIData', 116, 6, 'English', 'Deposit'),
+  ('GMGUIData', 116, 7, 'English', 'Yes'), ('GMGUIData', 116, 8, 'English', 'No'),
+  ('GMGUIData', 116, 9, 'English', 'Support type');
+-- The company list (GuiData frmCompanyList, domain 87 of GMGUIData: EUIDDCompanyList, its ELabel): the
+-- columns, the title and the status bar's count (after the number of companies), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 87, 0, 'English', 'Code'), ('GMGUIData', 87, 1, 'English', 'Label'),
+  ('GMGUIData', 87, 2, 'English', 'Companies'), ('GMGUIData', 87, 3, 'English', 'company(ies)');
+-- The new company window (GuiData frmNewCompany, domain 88 of GMGUIData: its ELabel), named after its members.
+INSERT INTO Message VALUES ('GMGUIData', 88, 0, 'English', 'New company'),
+  ('GMGUIData', 88, 4, 'English', 'Identification'), ('GMGUIData', 88, 6, 'English', 'Label'),
+  ('GMGUIData', 88, 7, 'English', 'Template'), ('GMGUIData', 88, 8, 'English', 'Description');
+-- The company editor (GuiData mdiCompany, domain 63 of GMGUIData: EUIDDCompany, its ELabel): the title (followed by
+-- the code), its ten tabs, their fields, frames, options and buttons, the logo's file dialog (44), the question
+-- when taxes are turned off (116, titled 117), its refusals (112 and 114 followed by the counts "n / limit", 158
+-- the logo's size, 160 the end of validity list), and the members that no control shows, named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 63, 0, 'English', 'Company'),
+  ('GMGUIData', 63, 2, 'English', 'Characteristics'), ('GMGUIData', 63, 3, 'English', 'Parameters'),
+  ('GMGUIData', 63, 6, 'English', 'Identification'), ('GMGUIData', 63, 7, 'English', 'Code'),
+  ('GMGUIData', 63, 8, 'English', 'Label'), ('GMGUIData', 63, 9, 'English', 'Address'),
+  ('GMGUIData', 63, 10, 'English', 'Post code'), ('GMGUIData', 63, 11, 'English', 'Town'),
+  ('GMGUIData', 63, 12, 'English', 'Country'), ('GMGUIData', 63, 13, 'English', 'Telephone'),
+  ('GMGUIData', 63, 14, 'English', 'Fax'), ('GMGUIData', 63, 15, 'English', 'E-mail'),
+  ('GMGUIData', 63, 16, 'English', 'Contact name'), ('GMGUIData', 63, 17, 'English', 'External reference'),
+  ('GMGUIData', 63, 18, 'English', 'Activity code'), ('GMGUIData', 63, 19, 'English', 'Legal status'),
+  ('GMGUIData', 63, 20, 'English', 'Capital'), ('GMGUIData', 63, 21, 'English', 'Comment'),
+  ('GMGUIData', 63, 23, 'English', 'Contact details'), ('GMGUIData', 63, 24, 'English', 'Accounts'),
+  ('GMGUIData', 63, 25, 'English', 'Price group'), ('GMGUIData', 63, 26, 'English', 'Calendars'),
+  ('GMGUIData', 63, 27, 'English', 'Activity calendar'), ('GMGUIData', 63, 28, 'English', 'Weather calendar'),
+  ('GMGUIData', 63, 29, 'English', 'Day calendar'), ('GMGUIData', 63, 30, 'English', 'Code'),
+  ('GMGUIData', 63, 31, 'English', 'Label'), ('GMGUIData', 63, 32, 'English', 'Number'),
+  ('GMGUIData', 63, 36, 'English', 'Authorised services'), ('GMGUIData', 63, 39, 'English', 'Sale authorisations'),
+  ('GMGUIData', 63, 40, 'English', 'Available companies'), ('GMGUIData', 63, 41, 'English', 'Selected companies'),
+  ('GMGUIData', 63, 42, 'English', 'Logo'), ('GMGUIData', 63, 44, 'English', 'Choose the logo'),
+  ('GMGUIData', 63, 45, 'English', 'Cash desk limit'), ('GMGUIData', 63, 47, 'English', 'Configure'),
+  ('GMGUIData', 63, 101, 'English', 'Add'), ('GMGUIData', 63, 102, 'English', 'Remove'),
+  ('GMGUIData', 63, 103, 'English', 'Code'), ('GMGUIData', 63, 104, 'English', 'IBAN'),
+  ('GMGUIData', 63, 105, 'English', 'Code'), ('GMGUIData', 63, 106, 'English', 'Label'),
+  ('GMGUIData', 63, 107, 'English', 'Number'), ('GMGUIData', 63, 108, 'English', 'IBANs'),
+  ('GMGUIData', 63, 109, 'English', 'IBANs of the company'), ('GMGUIData', 63, 110, 'English', 'VAT number'),
+  ('GMGUIData', 63, 111, 'English', 'With lock key'),
+  ('GMGUIData', 63, 112, 'English', 'The company has more selling cash desks than its cash desk limit (selling cash desks / limit).'),
+  ('GMGUIData', 63, 113, 'English', 'Cash desks with orders'),
+  ('GMGUIData', 63, 114, 'English', 'More cash desks with orders than the cash desk limit (cash desks with orders / limit).'),
+  ('GMGUIData', 63, 115, 'English', 'Use taxes'),
+  ('GMGUIData', 63, 116, 'English', 'The company no longer uses taxes: reset its tax data?'),
+  ('GMGUIData', 63, 117, 'English', 'Taxes'), ('GMGUIData', 63, 118, 'English', 'Use the configuration data of'),
+  ('GMGUIData', 63, 119, 'English', 'Use the operating data of'),
+  ('GMGUIData', 63, 120, 'English', 'Selected companies'), ('GMGUIData', 63, 121, 'English', 'Available companies'),
+  ('GMGUIData', 63, 122, 'English', 'Company links'), ('GMGUIData', 63, 123, 'English', 'Sort B2B items by'),
+  ('GMGUIData', 63, 124, 'English', 'Second currency'),
+  ('GMGUIData', 63, 125, 'English', 'Information on cancellation reasons'),
+  ('GMGUIData', 63, 126, 'English', 'Cancellation'), ('GMGUIData', 63, 127, 'English', 'Sent automatically'),
+  ('GMGUIData', 63, 128, 'English', 'Sent manually'), ('GMGUIData', 63, 129, 'English', 'Statements'),
+  ('GMGUIData', 63, 130, 'English', 'Free tickets statement'),
+  ('GMGUIData', 63, 131, 'English', 'Term and deposit statement'),
+  ('GMGUIData', 63, 132, 'English', 'Information 1'), ('GMGUIData', 63, 133, 'English', 'Information 2'),
+  ('GMGUIData', 63, 134, 'English', 'Sale discount'), ('GMGUIData', 63, 135, 'English', 'Information'),
+  ('GMGUIData', 63, 136, 'English', 'Browse'), ('GMGUIData', 63, 137, 'English', '(size: 175x32, format: .bmp)'),
+  ('GMGUIData', 63, 138, 'English', 'Clear'), ('GMGUIData', 63, 139, 'English', 'Mail server'),
+  ('GMGUIData', 63, 140, 'English', 'SMTP server'), ('GMGUIData', 63, 141, 'English', 'Server name'),
+  ('GMGUIData', 63, 142, 'English', 'Server port'), ('GMGUIData', 63, 143, 'English', 'Login'),
+  ('GMGUIData', 63, 144, 'English', 'Password'), ('GMGUIData', 63, 145, 'English', 'SSL protocol'),
+  ('GMGUIData', 63, 146, 'English', 'Receipt footer'), ('GMGUIData', 63, 147, 'English', 'Receipt footer'),
+  ('GMGUIData', 63, 148, 'English', 'Change font'), ('GMGUIData', 63, 149, 'English', 'Additional report'),
+  ('GMGUIData', 63, 150, 'English', 'Based on the information'),
+  ('GMGUIData', 63, 151, 'English', 'Bilingual receipt'),
+  ('GMGUIData', 63, 152, 'English', 'Footer in the second language'),
+  ('GMGUIData', 63, 153, 'English', 'FTP enabled'), ('GMGUIData', 63, 154, 'English', 'FTP host'),
+  ('GMGUIData', 63, 155, 'English', 'FTP user'), ('GMGUIData', 63, 156, 'English', 'FTP password'),
+  ('GMGUIData', 63, 157, 'English', 'FTP'),
+  ('GMGUIData', 63, 158, 'English', 'The logo file is too large (20 MB at most).'),
+  ('GMGUIData', 63, 159, 'English', 'End of validity list'),
+  ('GMGUIData', 63, 160, 'English', 'Tickets take their end of validity from the list: it cannot be cleared.'),
+  ('GMGUIData', 63, 161, 'English', 'Text of the e-mail sent with a receipt'),
+  ('GMGUIData', 63, 162, 'English', 'Second language');
+-- The company sheet that the company editor prints (domain 138 of GMGUIData: EUIDDReportCompany, mdiCompany's
+-- ECompany): its title, the print line (followed by the date and the season) and its headings, named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 138, 0, 'English', 'Company'),
+  ('GMGUIData', 138, 1, 'English', 'Printed on'), ('GMGUIData', 138, 3, 'English', 'Account'),
+  ('GMGUIData', 138, 4, 'English', 'Activity calendar'), ('GMGUIData', 138, 5, 'English', 'Activity'),
+  ('GMGUIData', 138, 6, 'English', 'Address'), ('GMGUIData', 138, 7, 'English', 'Capital'),
+  ('GMGUIData', 138, 8, 'English', 'Comment'), ('GMGUIData', 138, 9, 'English', 'Contact'),
+  ('GMGUIData', 138, 10, 'English', 'Day calendar'), ('GMGUIData', 138, 11, 'English', 'E-mail'),
+  ('GMGUIData', 138, 12, 'English', 'Fax'), ('GMGUIData', 138, 13, 'English', 'Logo'),
+  ('GMGUIData', 138, 14, 'English', 'Telephone'), ('GMGUIData', 138, 15, 'English', 'Price group'),
+  ('GMGUIData', 138, 16, 'English', 'SIRET number'), ('GMGUIData', 138, 17, 'English', 'Legal status'),
+  ('GMGUIData', 138, 18, 'English', 'Weather calendar'), ('GMGUIData', 138, 19, 'English', 'Address'),
+  ('GMGUIData', 138, 20, 'English', 'Status'), ('GMGUIData', 138, 21, 'English', 'Parameters'),
+  ('GMGUIData', 138, 22, 'English', 'Accounts'), ('GMGUIData', 138, 23, 'English', 'VAT number');
+-- The contract customer list (GuiData frmContractCustomerList, domain 68 of GMGUIData: its ELabel): columns, title,
+-- the status bar's count, the filter's labels and the refusal to delete a customer that has invoices (titled with
+-- the customer's name), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 68, 0, 'English', 'Code'), ('GMGUIData', 68, 1, 'English', 'Name'),
+  ('GMGUIData', 68, 2, 'English', 'Contract customers'), ('GMGUIData', 68, 3, 'English', 'contract customer(s)'),
+  ('GMGUIData', 68, 4, 'English', 'Type'), ('GMGUIData', 68, 5, 'English', 'Contract'),
+  ('GMGUIData', 68, 10, 'English', 'Filter'), ('GMGUIData', 68, 11, 'English', 'Customer'),
+  ('GMGUIData', 68, 12, 'English', 'Contract type'), ('GMGUIData', 68, 14, 'English', 'Contract type'),
+  ('GMGUIData', 68, 15, 'English', 'Valid'),
+  ('GMGUIData', 68, 16, 'English', 'This contract customer has invoices: it cannot be deleted.');
+-- The choices of the contract customer list's Valid filter (domain 251 of GMGUIData: EUIDDValidOrNot; 1 lists the
+-- valid customers, any other code those that are not).
+INSERT INTO Message VALUES ('GMGUIData', 251, 0, 'English', 'Not valid'), ('GMGUIData', 251, 1, 'English', 'Valid');
+-- The list and the price group tickets that the contract customer list prints (domain 195 of GMGUIData:
+-- EUIDDReportContractCustomerList, its EContractCustomerList): title, print line and headings.
+INSERT INTO Message VALUES ('GMGUIData', 195, 0, 'English', 'Contract customer list'),
+  ('GMGUIData', 195, 1, 'English', 'Printed on'), ('GMGUIData', 195, 3, 'English', 'Code'),
+  ('GMGUIData', 195, 4, 'English', 'Name'), ('GMGUIData', 195, 5, 'English', 'Contract type'),
+  ('GMGUIData', 195, 6, 'English', 'Contract');
+-- The contract customer sheet that the contract customer list prints (domain 143 of GMGUIData:
+-- EUIDDReportContractCustomer, frmContractCustomerList's EContractCustomer): title, print line, headings, yes/no,
+-- the contract types and the price group tickets' title (39), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 143, 0, 'English', 'Contract customer'),
+  ('GMGUIData', 143, 1, 'English', 'Printed on'), ('GMGUIData', 143, 3, 'English', 'Nationality'),
+  ('GMGUIData', 143, 4, 'English', 'Activity calendar'), ('GMGUIData', 143, 5, 'English', 'Business sector'),
+  ('GMGUIData', 143, 6, 'English', 'Address'), ('GMGUIData', 143, 7, 'English', 'Contract type'),
+  ('GMGUIData', 143, 8, 'English', 'Comment'), ('GMGUIData', 143, 9, 'English', 'Contact'),
+  ('GMGUIData', 143, 10, 'English', 'Voucher'), ('GMGUIData', 143, 11, 'English', 'E-mail'),
+  ('GMGUIData', 143, 12, 'English', 'Fax'), ('GMGUIData', 143, 13, 'English', 'Payment at the cash desk'),
+  ('GMGUIData', 143, 14, 'English', 'Telephone'), ('GMGUIData', 143, 15, 'English', 'Payment due date'),
+  ('GMGUIData', 143, 16, 'English', 'SIRET number'), ('GMGUIData', 143, 17, 'English', 'Legal status'),
+  ('GMGUIData', 143, 18, 'English', 'Due date calculation'), ('GMGUIData', 143, 19, 'English', 'Billing period'),
+  ('GMGUIData', 143, 20, 'English', 'Default payment type'), ('GMGUIData', 143, 21, 'English', 'Customer type'),
+  ('GMGUIData', 143, 22, 'English', 'Yes'), ('GMGUIData', 143, 23, 'English', 'No'),
+  ('GMGUIData', 143, 24, 'English', 'Order entry'), ('GMGUIData', 143, 25, 'English', 'Address'),
+  ('GMGUIData', 143, 26, 'English', 'Status'), ('GMGUIData', 143, 27, 'English', 'Sale'),
+  ('GMGUIData', 143, 28, 'English', 'Invoicing'), ('GMGUIData', 143, 29, 'English', 'Invoicing address'),
+  ('GMGUIData', 143, 30, 'English', 'Customer activity'), ('GMGUIData', 143, 31, 'English', 'Compulsory'),
+  ('GMGUIData', 143, 32, 'English', 'Price groups'), ('GMGUIData', 143, 33, 'English', 'Invoicing'),
+  ('GMGUIData', 143, 34, 'English', 'Price group'), ('GMGUIData', 143, 35, 'English', 'Price group list'),
+  ('GMGUIData', 143, 36, 'English', 'Contract'), ('GMGUIData', 143, 37, 'English', 'Post code'),
+  ('GMGUIData', 143, 38, 'English', 'VAT number'), ('GMGUIData', 143, 39, 'English', 'Price group tickets'),
+  ('GMGUIData', 143, 40, 'English', 'No contract'), ('GMGUIData', 143, 41, 'English', 'Standard contract'),
+  ('GMGUIData', 143, 42, 'English', 'Block contract'), ('GMGUIData', 143, 44, 'English', 'Bed contract'),
+  ('GMGUIData', 143, 45, 'English', 'Reservation contract'),
+  ('GMGUIData', 143, 46, 'English', 'Commission contract'), ('GMGUIData', 143, 47, 'English', 'Ride contract'),
+  ('GMGUIData', 143, 48, 'English', 'Town'), ('GMGUIData', 143, 49, 'English', 'Country'),
+  ('GMGUIData', 143, 50, 'English', 'Valid'), ('GMGUIData', 143, 51, 'English', 'Telephone / fax / e-mail');
+-- The new contract customer window (GuiData frmNewContractCustomer, domain 70 of GMGUIData: its ELabel; 1 is the
+-- title of a copy, followed by the copied customer's code), named after its members.
+INSERT INTO Message VALUES ('GMGUIData', 70, 0, 'English', 'New contract customer'),
+  ('GMGUIData', 70, 1, 'English', 'New contract customer from'), ('GMGUIData', 70, 4, 'English', 'Identification'),
+  ('GMGUIData', 70, 6, 'English', 'Name');
+-- The contract customer editor (GuiData mdiContractCustomer, domain 69 of GMGUIData: EUIDDContractCustomer, its
+-- ELabel): the title (followed by the code), its tabs, fields, frames and check boxes, the refusal of a change to a
+-- customer that has invoices (90, titled with the customer's name), and the members that no control shows, named
+-- after their members and their comments.
+INSERT INTO Message VALUES ('GMGUIData', 69, 0, 'English', 'Contract customer'),
+  ('GMGUIData', 69, 4, 'English', 'Customer identity'), ('GMGUIData', 69, 5, 'English', 'Code'),
+  ('GMGUIData', 69, 6, 'English', 'Corporate name'), ('GMGUIData', 69, 7, 'English', 'Address'),
+  ('GMGUIData', 69, 8, 'English', 'Post code'), ('GMGUIData', 69, 9, 'English', 'Town'),
+  ('GMGUIData', 69, 10, 'English', 'Country'), ('GMGUIData', 69, 11, 'English', 'Telephone'),
+  ('GMGUIData', 69, 12, 'English', 'Fax'), ('GMGUIData', 69, 13, 'English', 'E-mail'),
+  ('GMGUIData', 69, 14, 'English', 'Name'), ('GMGUIData', 69, 15, 'English', 'Operator code'),
+  ('GMGUIData', 69, 16, 'English', 'Business sector'), ('GMGUIData', 69, 17, 'English', 'Legal status'),
+  ('GMGUIData', 69, 18, 'English', 'First name'), ('GMGUIData', 69, 19, 'English', 'Position'),
+  ('GMGUIData', 69, 20, 'English', 'Comment'), ('GMGUIData', 69, 21, 'English', 'Contact details'),
+  ('GMGUIData', 69, 22, 'English', 'Characteristics'), ('GMGUIData', 69, 23, 'English', 'Invoicing'),
+  ('GMGUIData', 69, 24, 'English', 'Invoicing details'), ('GMGUIData', 69, 25, 'English', 'Sale'),
+  ('GMGUIData', 69, 26, 'English', 'Activity calendar'), ('GMGUIData', 69, 27, 'English', 'Invoicing address'),
+  ('GMGUIData', 69, 28, 'English', 'Post code'), ('GMGUIData', 69, 29, 'English', 'Town'),
+  ('GMGUIData', 69, 30, 'English', 'Country'), ('GMGUIData', 69, 31, 'English', 'Telephone'),
+  ('GMGUIData', 69, 32, 'English', 'Fax'), ('GMGUIData', 69, 33, 'English', 'E-mail'),
+  ('GMGUIData', 69, 34, 'English', 'Contact name'), ('GMGUIData', 69, 35, 'English', 'Contact'),
+  ('GMGUIData', 69, 36, 'English', 'Customer type'), ('GMGUIData', 69, 37, 'English', 'Valid'),
+  ('GMGUIData', 69, 38, 'English', 'Validity'), ('GMGUIData', 69, 39, 'English', 'Sale parameters'),
+  ('GMGUIData', 69, 40, 'English', 'Payment at the cash desk'), ('GMGUIData', 69, 41, 'English', 'Voucher'),
+  ('GMGUIData', 69, 42, 'English', 'Payment due date'), ('GMGUIData', 69, 43, 'English', 'Due date calculation'),
+  ('GMGUIData', 69, 44, 'English', 'Billing period'), ('GMGUIData', 69, 45, 'English', 'Default payment type'),
+  ('GMGUIData', 69, 46, 'English', 'Invoicing with the group'), ('GMGUIData', 69, 47, 'English', 'Contract type'),
+  ('GMGUIData', 69, 49, 'English', 'Invoicing'), ('GMGUIData', 69, 50, 'English', 'Nationality'),
+  ('GMGUIData', 69, 51, 'English', 'Order entry'), ('GMGUIData', 69, 52, 'English', 'Payment group'),
+  ('GMGUIData', 69, 53, 'English', 'Available groups'), ('GMGUIData', 69, 54, 'English', 'Selected groups'),
+  ('GMGUIData', 69, 55, 'English', 'Add'), ('GMGUIData', 69, 56, 'English', 'Remove'),
+  ('GMGUIData', 69, 57, 'English', 'Invoicing groups'), ('GMGUIData', 69, 58, 'English', 'Contract'),
+  ('GMGUIData', 69, 59, 'English', 'IBAN'), ('GMGUIData', 69, 60, 'English', 'VAT number'),
+  ('GMGUIData', 69, 61, 'English', 'Delivery note'), ('GMGUIData', 69, 62, 'English', 'Delivery note valid'),
+  ('GMGUIData', 69, 63, 'English', 'Format'), ('GMGUIData', 69, 64, 'English', 'Header'),
+  ('GMGUIData', 69, 65, 'English', 'Company'), ('GMGUIData', 69, 66, 'English', 'Corporate name'),
+  ('GMGUIData', 69, 67, 'English', 'Logo'), ('GMGUIData', 69, 68, 'English', 'Address'),
+  ('GMGUIData', 69, 69, 'English', 'SIRET number'), ('GMGUIData', 69, 70, 'English', 'Account number'),
+  ('GMGUIData', 69, 71, 'English', 'VAT number'), ('GMGUIData', 69, 72, 'English', 'Addressee'),
+  ('GMGUIData', 69, 73, 'English', 'Detail'), ('GMGUIData', 69, 74, 'English', 'Data carrier number'),
+  ('GMGUIData', 69, 75, 'English', 'Printed'), ('GMGUIData', 69, 76, 'English', 'Term information'),
+  ('GMGUIData', 69, 77, 'English', 'Printed'), ('GMGUIData', 69, 78, 'English', 'Production'),
+  ('GMGUIData', 69, 79, 'English', 'Print'), ('GMGUIData', 69, 80, 'English', 'Automatic'),
+  ('GMGUIData', 69, 81, 'English', 'Display'), ('GMGUIData', 69, 82, 'English', 'Without the previous ones'),
+  ('GMGUIData', 69, 83, 'English', 'Number of copies'),
+  ('GMGUIData', 69, 84, 'English', 'Days between dunning levels'), ('GMGUIData', 69, 85, 'English', 'Overwrite'),
+  ('GMGUIData', 69, 86, 'English', 'Cash desk items from the rides'),
+  ('GMGUIData', 69, 87, 'English', 'Ride contract'), ('GMGUIData', 69, 88, 'English', 'Internet'),
+  ('GMGUIData', 69, 89, 'English', 'Term payment of internet sales'),
+  ('GMGUIData', 69, 90, 'English', 'This contract customer has invoices: the change cannot be saved.'),
+  ('GMGUIData', 69, 91, 'English', 'Delivery note confirmation');
+-- GuiData's currency list (044 frmCurrencyList, GMGUIData 55: its ELabel; 3 follows the row count in the
+-- status bar) and its printed list (GMGUIData 132: ETCurrency, the report's title, the "printed on" line
+-- followed by the date and season, headings, currency types In/Out and the round rules Next/Greather/Less),
+-- named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 55, 0, 'English', 'Code'), ('GMGUIData', 55, 1, 'English', 'Label'),
+  ('GMGUIData', 55, 2, 'English', 'Currencies'), ('GMGUIData', 55, 3, 'English', 'currency(ies)'),
+  ('GMGUIData', 132, 0, 'English', 'Currency list'), ('GMGUIData', 132, 1, 'English', 'Printed on'),
+  ('GMGUIData', 132, 3, 'English', 'Code'), ('GMGUIData', 132, 4, 'English', 'Label'),
+  ('GMGUIData', 132, 5, 'English', 'Format'), ('GMGUIData', 132, 6, 'English', 'Type'),
+  ('GMGUIData', 132, 7, 'English', 'Precision'), ('GMGUIData', 132, 8, 'English', 'Currency'),
+  ('GMGUIData', 132, 9, 'English', 'Cash'), ('GMGUIData', 132, 10, 'English', 'Business'),
+  ('GMGUIData', 132, 11, 'English', 'Round'), ('GMGUIData', 132, 12, 'English', 'Round rule'),
+  ('GMGUIData', 132, 13, 'English', 'Local'), ('GMGUIData', 132, 14, 'English', 'External'),
+  ('GMGUIData', 132, 15, 'English', 'Nearest'), ('GMGUIData', 132, 16, 'English', 'Highest'),
+  ('GMGUIData', 132, 17, 'English', 'Lowest');
+-- The currency editor (044 mdiCurrency, GMGUIData 56: its ELabel): its title (0, followed by the alphabetic
+-- code and the code; 1 when new), frames, labels and check boxes (9, the type, labels the check box chkIn:
+-- checked is a local currency, unchecked an external one), the delete-prices button (24) and its question
+-- (25; title 26 followed by the currency's label) and refusal (27), the refusal of a cash precision finer
+-- than the currency's (22, title 23), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 56, 0, 'English', 'Currency'), ('GMGUIData', 56, 1, 'English', 'New currency'),
+  ('GMGUIData', 56, 2, 'English', 'With a blank'),
+  ('GMGUIData', 56, 5, 'English', 'Identification'), ('GMGUIData', 56, 6, 'English', 'Code'),
+  ('GMGUIData', 56, 8, 'English', 'Alphabetic code'), ('GMGUIData', 56, 9, 'English', 'Local currency'),
+  ('GMGUIData', 56, 10, 'English', 'Local'), ('GMGUIData', 56, 11, 'English', 'External'),
+  ('GMGUIData', 56, 12, 'English', 'Round'), ('GMGUIData', 56, 13, 'English', 'Round rule'),
+  ('GMGUIData', 56, 14, 'English', 'Cash precision'), ('GMGUIData', 56, 15, 'English', 'Precision'),
+  ('GMGUIData', 56, 16, 'English', 'Format'), ('GMGUIData', 56, 17, 'English', 'Rate'),
+  ('GMGUIData', 56, 18, 'English', 'Rate from'), ('GMGUIData', 56, 19, 'English', 'Rate to'),
+  ('GMGUIData', 56, 20, 'English', 'Business'), ('GMGUIData', 56, 21, 'English', 'Precision'),
+  ('GMGUIData', 56, 22, 'English', 'The cash precision may not be finer than the currency''s precision.'),
+  ('GMGUIData', 56, 23, 'English', 'Invalid parameters'),
+  ('GMGUIData', 56, 24, 'English', 'Delete the prices in this currency'),
+  ('GMGUIData', 56, 25, 'English', 'Delete every price in this currency?'),
+  ('GMGUIData', 56, 26, 'English', 'Delete the prices:'),
+  ('GMGUIData', 56, 27, 'English', 'The prices could not be deleted.'),
+  ('GMGUIData', 56, 28, 'English', 'ISO code'), ('GMGUIData', 56, 29, 'English', 'Symbol first'),
+  ('GMGUIData', 56, 30, 'English', 'Display preview');
+-- The exchange rates (044 frmRate, GMGUIData 66: its ELabel, the title and the grid's columns: one unit of the
+-- first currency is worth the rate in the second) and their printed list (GMGUIData 133: EExchangeRate), named
+-- after their members.
+INSERT INTO Message VALUES ('GMGUIData', 66, 0, 'English', 'Exchange rates'), ('GMGUIData', 66, 3, 'English', 'From currency'),
+  ('GMGUIData', 66, 4, 'English', 'Rate'), ('GMGUIData', 66, 5, 'English', 'To currency'),
+  ('GMGUIData', 133, 0, 'English', 'Exchange rate list'), ('GMGUIData', 133, 1, 'English', 'Printed on'),
+  ('GMGUIData', 133, 3, 'English', 'From currency'), ('GMGUIData', 133, 4, 'English', 'Rate'),
+  ('GMGUIData', 133, 5, 'English', 'To currency');
+-- The payment type list (044 frmPaymentTypeList, GMGUIData 58: its ELabel) and its printed list (GMGUIData 113:
+-- EProductType, headings and the Yes/No of its check columns), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 58, 0, 'English', 'Code'), ('GMGUIData', 58, 1, 'English', 'Label'),
+  ('GMGUIData', 58, 2, 'English', 'Payment types'), ('GMGUIData', 58, 3, 'English', 'payment type(s)'),
+  ('GMGUIData', 58, 9, 'English', 'Global'), ('GMGUIData', 58, 10, 'English', 'Order'),
+  ('GMGUIData', 58, 11, 'English', 'Key'),
+  ('GMGUIData', 113, 0, 'English', 'Payment type list'), ('GMGUIData', 113, 1, 'English', 'Printed on'),
+  ('GMGUIData', 113, 3, 'English', 'Order'), ('GMGUIData', 113, 4, 'English', 'Code'),
+  ('GMGUIData', 113, 5, 'English', 'Label'), ('GMGUIData', 113, 6, 'English', 'Key'),
+  ('GMGUIData', 113, 7, 'English', 'Currency'), ('GMGUIData', 113, 8, 'English', 'Main currency'),
+  ('GMGUIData', 113, 9, 'English', 'Default'), ('GMGUIData', 113, 10, 'English', 'Currency entered'),
+  ('GMGUIData', 113, 11, 'English', 'Yes'), ('GMGUIData', 113, 12, 'English', 'No'),
+  ('GMGUIData', 113, 13, 'English', 'Cash drawer');
+-- The payment type editor (044 mdiPaymentType, GMGUIData 59: its ELabel): title (0 followed by the code; 1 when
+-- new), frames, labels, check boxes, tabs, the more-information tab's labels and columns, and the refusal of an
+-- order number that another payment type holds (27), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 59, 0, 'English', 'Payment type'), ('GMGUIData', 59, 1, 'English', 'New payment type'),
+  ('GMGUIData', 59, 5, 'English', 'Identification'), ('GMGUIData', 59, 8, 'English', 'Currency'),
+  ('GMGUIData', 59, 9, 'English', 'Linked to the main currency'), ('GMGUIData', 59, 10, 'English', 'Default currency'),
+  ('GMGUIData', 59, 11, 'English', 'Currency entered at payment'), ('GMGUIData', 59, 12, 'English', 'Associated key'),
+  ('GMGUIData', 59, 13, 'English', 'Order number'), ('GMGUIData', 59, 14, 'English', 'Cash'),
+  ('GMGUIData', 59, 15, 'English', 'Accepted in sale'), ('GMGUIData', 59, 16, 'English', 'Features'),
+  ('GMGUIData', 59, 17, 'English', 'More information'), ('GMGUIData', 59, 20, 'English', 'Available more information'),
+  ('GMGUIData', 59, 21, 'English', 'Linked more information'), ('GMGUIData', 59, 22, 'English', 'Code'),
+  ('GMGUIData', 59, 23, 'English', 'Mandatory'), ('GMGUIData', 59, 24, 'English', 'Order'),
+  ('GMGUIData', 59, 25, 'English', 'Label'), ('GMGUIData', 59, 26, 'English', 'Use the cash drawer'),
+  ('GMGUIData', 59, 27, 'English', 'This order number is already used by another payment type.');
+-- The bank accounts (GMGUIData 64, shared by the list 044 frmAccountList and the editor mdiAccount: their ELabel).
+-- The list: title (1), filter frame and label (2, 3), columns (12, 13), status (14, after the row count), its
+-- printed list's title and headings (15, 18, 19). The editor: title (0 followed by the code; 7 when new),
+-- frames and labels, the question on an IBAN that fails its check or is not unique (16, title 17; Yes saves
+-- it), the refusal of an empty or used code (21, title 22), and its members no code reads (5, 20). Named after
+-- their members.
+INSERT INTO Message VALUES ('GMGUIData', 64, 0, 'English', 'Bank account'), ('GMGUIData', 64, 1, 'English', 'Bank accounts'),
+  ('GMGUIData', 64, 2, 'English', 'Filter'), ('GMGUIData', 64, 3, 'English', 'Account'),
+  ('GMGUIData', 64, 5, 'English', 'Label'), ('GMGUIData', 64, 6, 'English', 'Identification'),
+  ('GMGUIData', 64, 7, 'English', 'New bank account'), ('GMGUIData', 64, 9, 'English', 'Bank account number'),
+  ('GMGUIData', 64, 10, 'English', 'Country'), ('GMGUIData', 64, 11, 'English', 'IBAN'),
+  ('GMGUIData', 64, 12, 'English', 'IBAN'), ('GMGUIData', 64, 13, 'English', 'Label'),
+  ('GMGUIData', 64, 14, 'English', 'bank account(s)'), ('GMGUIData', 64, 15, 'English', 'Bank account list'),
+  ('GMGUIData', 64, 16, 'English', 'This IBAN fails its check or is already used. Save it anyway?'),
+  ('GMGUIData', 64, 17, 'English', 'IBAN'),
+  ('GMGUIData', 64, 18, 'English', 'Label'), ('GMGUIData', 64, 19, 'English', 'IBAN'),
+  ('GMGUIData', 64, 20, 'English', 'An IBAN must be unique.'),
+  ('GMGUIData', 64, 21, 'English', 'The code is empty or already used: give another code.'),
+  ('GMGUIData', 64, 22, 'English', 'Code'),
+  ('GMGUIData', 64, 23, 'English', 'Bank'), ('GMGUIData', 64, 24, 'English', 'Bank name'),
+  ('GMGUIData', 64, 25, 'English', 'BIC'), ('GMGUIData', 64, 26, 'English', 'Address'),
+  ('GMGUIData', 64, 27, 'English', 'Post code'), ('GMGUIData', 64, 28, 'English', 'Town'),
+  ('GMGUIData', 64, 29, 'English', 'Country');
+-- The bank account list's printed "printed on" line, code and country headings (frmAccountList's EFRHNow,
+-- EFRHCode and EFRHLanguage: 30, 31, 32).
+INSERT INTO Message VALUES ('GMGUIData', 64, 30, 'English', 'Printed on'), ('GMGUIData', 64, 31, 'English', 'Code'),
+  ('GMGUIData', 64, 32, 'English', 'Country');
+-- The standard contract list (044 frmStandardContractList, GMGUIData 100: its ELabel, the contract customer
+-- filter 11/12), its printed list (GMGUIData 144) and the standard contract editor (mdiStandardContract,
+-- GMGUIData 99: its ELabel; 0 is followed by "New" when new and the code), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 100, 0, 'English', 'Code'), ('GMGUIData', 100, 1, 'English', 'Label'),
+  ('GMGUIData', 100, 2, 'English', 'Standard contracts'), ('GMGUIData', 100, 3, 'English', 'standard contract(s)'),
+  ('GMGUIData', 100, 10, 'English', 'Contract customer'), ('GMGUIData', 100, 11, 'English', 'Filter'),
+  ('GMGUIData', 100, 12, 'English', 'Customer'),
+  ('GMGUIData', 144, 0, 'English', 'Standard contract list'), ('GMGUIData', 144, 1, 'English', 'Printed on'),
+  ('GMGUIData', 144, 3, 'English', 'Code'), ('GMGUIData', 144, 4, 'English', 'Label'),
+  ('GMGUIData', 144, 5, 'English', 'Contract customer'), ('GMGUIData', 144, 6, 'English', 'Price group'),
+  ('GMGUIData', 99, 0, 'English', 'Standard contract'), ('GMGUIData', 99, 4, 'English', 'Identification'),
+  ('GMGUIData', 99, 5, 'English', 'Code'), ('GMGUIData', 99, 6, 'English', 'Price groups'),
+  ('GMGUIData', 99, 7, 'English', 'Price groups of the contract'), ('GMGUIData', 99, 12, 'English', 'Label'),
+  ('GMGUIData', 99, 13, 'English', 'Contract customer code'), ('GMGUIData', 99, 14, 'English', 'Sale');
+-- The pay later linear contracts: list (044 frmPaylaterLinearContractList, GMGUIData 236: its ELabel), printed
+-- list (GMGUIData 237: EReportPaylaterLinearContractList) and editor (mdiPaylaterLinearContract, GMGUIData 235:
+-- its ELabel; 0 is followed by "New" when new and the code), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 236, 0, 'English', 'Pay later linear contracts'), ('GMGUIData', 236, 1, 'English', 'contract(s)'),
+  ('GMGUIData', 236, 2, 'English', 'Filter'), ('GMGUIData', 236, 3, 'English', 'Contract'),
+  ('GMGUIData', 237, 0, 'English', 'Pay later linear contract list'), ('GMGUIData', 237, 1, 'English', 'Default ticket'),
+  ('GMGUIData', 237, 2, 'English', 'Maximum ticket'), ('GMGUIData', 237, 3, 'English', 'Printed on'),
+  ('GMGUIData', 235, 0, 'English', 'Pay later linear contract'), ('GMGUIData', 235, 1, 'English', 'Default ticket'),
+  ('GMGUIData', 235, 2, 'English', 'Maximum ticket');
+-- The pay later non-linear contracts: list (044 frmPaylaterNoLinearContractList, GMGUIData 239: its ELabel),
+-- printed list (GMGUIData 240: EReportPaylaterNoLinearContractList) and editor (mdiPaylaterNoLinearContract,
+-- GMGUIData 238: its ELabel; 3 and 4 head the selected tickets' duration bands, 6 replaces the longest band's
+-- end, 5 refuses two selected tickets of one duration), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 239, 0, 'English', 'Pay later non-linear contracts'), ('GMGUIData', 239, 1, 'English', 'contract(s)'),
+  ('GMGUIData', 239, 2, 'English', 'Filter'), ('GMGUIData', 239, 3, 'English', 'Contract'),
+  ('GMGUIData', 240, 0, 'English', 'Pay later non-linear contract list'), ('GMGUIData', 240, 1, 'English', 'Ticket'),
+  ('GMGUIData', 240, 2, 'English', 'Printed on'),
+  ('GMGUIData', 238, 0, 'English', 'Pay later non-linear contract'), ('GMGUIData', 238, 1, 'English', 'Tickets'),
+  ('GMGUIData', 238, 2, 'English', 'Selected tickets'), ('GMGUIData', 238, 3, 'English', 'From'),
+  ('GMGUIData', 238, 4, 'English', 'Until'),
+  ('GMGUIData', 238, 5, 'English', 'Two selected tickets have the same duration: keep one ticket per duration.'),
+  ('GMGUIData', 238, 6, 'English', 'Maximum time');
+-- The advert list (044 frmAdvertList, GMGUIData 148: its ELabel), its printed list (GMGUIData 150: EAdvert) and
+-- the advert editor (mdiAdvert, GMGUIData 149: its ELabel; 0 is followed by the code), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 148, 0, 'English', 'Code'), ('GMGUIData', 148, 1, 'English', 'Label'),
+  ('GMGUIData', 148, 2, 'English', 'Adverts'), ('GMGUIData', 148, 3, 'English', 'advert(s)'),
+  ('GMGUIData', 148, 9, 'English', 'Filter'), ('GMGUIData', 148, 10, 'English', 'Advert'),
+  ('GMGUIData', 150, 0, 'English', 'Advert list'), ('GMGUIData', 150, 1, 'English', 'Printed on'),
+  ('GMGUIData', 150, 3, 'English', 'Code'), ('GMGUIData', 150, 4, 'English', 'Label'),
+  ('GMGUIData', 150, 5, 'English', 'Start date'), ('GMGUIData', 150, 6, 'English', 'Message'),
+  ('GMGUIData', 149, 0, 'English', 'Advert'), ('GMGUIData', 149, 1, 'English', 'New advert'),
+  ('GMGUIData', 149, 5, 'English', 'Identification'), ('GMGUIData', 149, 8, 'English', 'Start date'),
+  ('GMGUIData', 149, 9, 'English', 'End date'), ('GMGUIData', 149, 10, 'English', 'Message'),
+  ('GMGUIData', 149, 11, 'English', 'Periods');
+-- The background list (044 frmBackgroundList, GMGUIData 20: its ELabel, its tool tips 10-15), its printed list
+-- (GMGUIData 117: EBackground) and the background editor (mdiBackground, GMGUIData 21: its ELabel; 1 is followed
+-- by the code, 0 when new; tool tips 9-14), named after their members.
+INSERT INTO Message VALUES ('GMGUIData', 20, 0, 'English', 'Backgrounds'), ('GMGUIData', 20, 1, 'English', 'background(s)'),
+  ('GMGUIData', 20, 2, 'English', 'Printer'), ('GMGUIData', 20, 3, 'English', 'Code'),
+  ('GMGUIData', 20, 4, 'English', 'Label'), ('GMGUIData', 20, 10, 'English', 'List'),
+  ('GMGUIData', 20, 11, 'English', 'Open'), ('GMGUIData', 20, 12, 'English', 'New'),
+  ('GMGUIData', 20, 13, 'English', 'Delete'), ('GMGUIData', 20, 14, 'English', 'Print'),
+  ('GMGUIData', 20, 15, 'English', 'Close'),
+  ('GMGUIData', 117, 0, 'English', 'Background list'), ('GMGUIData', 117, 1, 'English', 'Printed on'),
+  ('GMGUIData', 117, 3, 'English', 'Code'), ('GMGUIData', 117, 4, 'English', 'Label'),
+  ('GMGUIData', 117, 5, 'English', 'Printer'),
+  ('GMGUIData', 21, 0, 'English', 'New background'), ('GMGUIData', 21, 1, 'English', 'Background'),
+  ('GMGUIData', 21, 2, 'English', 'background(s)'), ('GMGUIData', 21, 3, 'English', 'Identification'),
+  ('GMGUIData', 21, 5, 'English', 'Printer'), ('GMGUIData', 21, 9, 'English', 'Identification'),
+  ('GMGUIData', 21, 10, 'English', 'Code'), ('GMGUIData', 21, 11, 'English', 'Printer'),
+  ('GMGUIData', 21, 12, 'English', 'Label'), ('GMGUIData', 21, 13, 'English', 'OK'),
+  ('GMGUIData', 21, 14, 'English', 'Cancel');
+-- GuiData's refusals of a resetting password (GMGData 0: GGData's ELabel), named after their members.
+INSERT INTO Message VALUES ('GMGData', 0, 0, 'English', 'Wrong resetting password.'),
+  ('GMGData', 0, 1, 'English', 'The resetting password could not be changed.');
+-- Companies (GMGData 1: GMCompany's Error_Renamed; 0 ships): a duplicate or receipt printing format not
+-- found, the company list's delete refused while the company still holds data (FindSaleAutorisation).
+INSERT INTO Message VALUES ('GMGData', 1, 1, 'English', 'Sale authorisation not found'),
+  ('GMGData', 1, 2, 'English', 'Duplicate printing format not found'),
+  ('GMGData', 1, 3, 'English', 'Receipt printing format not found'),
+  ('GMGData', 1, 4, 'English', 'The company still holds data (users, supports, calendars, tickets, price groups, cash desks...) and cannot be deleted.'),
+  ('GMGData', 1, 5, 'English', 'Label not found');
+-- Contract customers (GMGData 2: GMContractCustomer's Error_renamed): not found, and the column headings of the
+-- contract-customer list (the cash desk's New_B2BCustomer, GetObjectsPadPage), from their view columns.
+INSERT INTO Message VALUES ('GMGData', 2, 0, 'English', 'Contract customer not found'),
+  ('GMGData', 2, 1, 'English', 'Contract not found'), ('GMGData', 2, 2, 'English', 'Code'),
+  ('GMGData', 2, 3, 'English', 'Name'), ('GMGData', 2, 4, 'English', 'Postcode'),
+  ('GMGData', 2, 5, 'English', 'Town'), ('GMGData', 2, 6, 'English', 'Country'),
+  ('GMGData', 2, 7, 'English', 'Client type'), ('GMGData', 2, 8, 'English', 'External reference'),
+  ('GMGData', 2, 9, 'English', 'Company');
+-- Users (GMGData 4: GMCashier's Error_Renamed; 0 ships): a profile given to users can't be deleted.
+INSERT INTO Message VALUES ('GMGData', 4, 1, 'English', 'This profile is given to users and cannot be deleted.');
+-- Tickets (GMGData 5: GMTicket's Error_Renamed; 21-27 ship): not found, the package's shares, the end of validity,
+-- the labels of the links that block a ticket's delete ("<label> <company> - <code>"), a bed-day contract's ticket.
+INSERT INTO Message VALUES ('GMGData', 5, 0, 'English', 'Product type not found'),
+  ('GMGData', 5, 1, 'English', 'Customer type not found'), ('GMGData', 5, 2, 'English', 'Unit not found'),
+  ('GMGData', 5, 3, 'English', 'Ticket not found'), ('GMGData', 5, 4, 'English', 'Linked ticket not found'),
+  ('GMGData', 5, 5, 'English', 'Printing format not found'),
+  ('GMGData', 5, 7, 'English', 'Ticket parameters not found'),
+  ('GMGData', 5, 8, 'English', 'The shares of the package''s tickets do not add up to 100%.'),
+  ('GMGData', 5, 9, 'English', 'Ticket'), ('GMGData', 5, 10, 'English', 'Ticket group'),
+  ('GMGData', 5, 11, 'English', 'Package'),
+  ('GMGData', 5, 12, 'English', 'The end of validity of this ticket cannot be calculated.'),
+  ('GMGData', 5, 13, 'English', 'Printing format'), ('GMGData', 5, 14, 'English', 'Support'),
+  ('GMGData', 5, 15, 'English', 'Bed day contract'),
+  ('GMGData', 5, 16, 'English', 'This ticket is used in a bed day contract and cannot be deleted.'),
+  ('GMGData', 5, 17, 'English', 'Ticket label not found'),
+  ('GMGData', 5, 18, 'English', 'Product type label not found'),
+  ('GMGData', 5, 19, 'English', 'Customer type label not found'),
+  ('GMGData', 5, 20, 'English', 'Unit label not found'),
+  ('GMGData', 5, 28, 'English', 'The end of validity date of the list item cannot be read.');
+-- Ticket groups (GMGData 6: GMTicketGroup's Error_Renamed), named after their members.
+INSERT INTO Message VALUES ('GMGData', 6, 0, 'English', 'Group type not found'),
+  ('GMGData', 6, 1, 'English', 'Group not found'), ('GMGData', 6, 2, 'English', 'Linked ticket not found');
+-- More info (GMGData 7: GMMoreInfo's Error_Renamed): not found, and the label of a more info that uses an info list
+-- ("More info : <code>").
+INSERT INTO Message VALUES ('GMGData', 7, 0, 'English', 'More info not found'),
+  ('GMGData', 7, 1, 'English', 'Info list not found'), ('GMGData', 7, 2, 'English', 'Info list item not found'),
+  ('GMGData', 7, 3, 'English', 'The info list has no item'), ('GMGData', 7, 4, 'English', 'More info'),
+  ('GMGData', 7, 5, 'English', 'Linked more info not found');
+-- Price groups (GMGData 8: GMPriceGroup's Error_Renamed): not found, a delete refused by a contract that uses the
+-- price group, the labels of the links ("<label> <company> - <code>") and the list's column headings.
+INSERT INTO Message VALUES ('GMGData', 8, 0, 'English', 'Price group not found'),
+  ('GMGData', 8, 1, 'English', 'Price not found'), ('GMGData', 8, 2, 'English', 'Default price group not found'),
+  ('GMGData', 8, 3, 'English', 'No price for this date'), ('GMGData', 8, 4, 'English', 'Contract customer'),
+  ('GMGData', 8, 5, 'English', 'Cash desk model'), ('GMGData', 8, 6, 'English', 'Block contract'),
+  ('GMGData', 8, 7, 'English', 'This price group is used by a block contract and cannot be deleted.'),
+  ('GMGData', 8, 8, 'English', 'Price group'),
+  ('GMGData', 8, 9, 'English', 'This price group is used by a bed contract and cannot be deleted.'),
+  ('GMGData', 8, 11, 'English', 'Bed contract'), ('GMGData', 8, 13, 'English', 'Bed day contract'),
+  ('GMGData', 8, 14, 'English', 'This price group is used by a reservation contract and cannot be deleted.'),
+  ('GMGData', 8, 15, 'English', 'Reservation contract'),
+  ('GMGData', 8, 16, 'English', 'This price group is used by a ride contract and cannot be deleted.'),
+  ('GMGData', 8, 17, 'English', 'Ride contract'),
+  ('GMGData', 8, 18, 'English', 'This price group is used by a commission contract and cannot be deleted.'),
+  ('GMGData', 8, 19, 'English', 'Code'), ('GMGData', 8, 20, 'English', 'Name'),
+  ('GMGData', 8, 21, 'English', 'Company');
+-- Calendars and periods (GMGData 9: GMPlanning's Error_Renamed), named after their members.
+INSERT INTO Message VALUES ('GMGData', 9, 0, 'English', 'Calendar not found'),
+  ('GMGData', 9, 1, 'English', 'No period type of the calendar covers this date'),
+  ('GMGData', 9, 2, 'English', 'Period not found'), ('GMGData', 9, 3, 'English', 'The calendar has no period type'),
+  ('GMGData', 9, 4, 'English', 'The calendar has no period');
+-- Printing (GMGData 10: GMPrinting's Error_Renamed), named after their members.
+INSERT INTO Message VALUES ('GMGData', 10, 0, 'English', 'The printing format has no text field'),
+  ('GMGData', 10, 1, 'English', 'Advert not found'), ('GMGData', 10, 2, 'English', 'Printing format not found'),
+  ('GMGData', 10, 3, 'English', 'Support not found'), ('GMGData', 10, 4, 'English', 'Background not found'),
+  ('GMGData', 10, 5, 'English', 'Printer type not found'), ('GMGData', 10, 6, 'English', 'Advert message not found'),
+  ('GMGData', 10, 7, 'English', 'Paper not found'), ('GMGData', 10, 8, 'English', 'Picture not found'),
+  ('GMGData', 10, 9, 'English', 'No paper found');
+-- Cash desks (GMGData 11: GMCashDesk's Error_Renamed; 0 ships), named after their members.
+INSERT INTO Message VALUES ('GMGData', 11, 1, 'English', 'Cash desk model not found'),
+  ('GMGData', 11, 2, 'English', 'The cash desk model is not linked to this company'),
+  ('GMGData', 11, 3, 'English', 'Master cash desk not found'),
+  ('GMGData', 11, 4, 'English', 'No cash desk has this lock key'),
+  ('GMGData', 11, 5, 'English', 'Central cash desk not found'),
+  ('GMGData', 11, 6, 'English', 'Cash desk type not found'),
+  ('GMGData', 11, 7, 'English', 'No cash desk code for this lock key'),
+  ('GMGData', 11, 8, 'English', 'No cash desk found'), ('GMGData', 11, 9, 'English', 'No cash desk model found');
+-- Payment data (GMGData 12: GMPayment's Error_Renamed; 1 ships), named after their members.
+INSERT INTO Message VALUES ('GMGData', 12, 0, 'English', 'Account not found'),
+  ('GMGData', 12, 2, 'English', 'Tax not found'), ('GMGData', 12, 3, 'English', 'Payment type not found'),
+  ('GMGData', 12, 4, 'English', 'Tax rate not found'), ('GMGData', 12, 5, 'English', 'No tax has this rate'),
+  ('GMGData', 12, 6, 'English', 'No payment type can be used for sales'),
+  ('GMGData', 12, 7, 'English', 'Linked more info not found');
+-- GuiData's company editor (GMGData 13: GCompany's Error_Renamed, in GCompanyEnum): mandatory fields, a calendar,
+-- account or price group of another company, a service the company is not granted (Allow).
+INSERT INTO Message VALUES ('GMGData', 13, 0, 'English', 'The company needs its code.'),
+  ('GMGData', 13, 1, 'English', 'The company needs its name.'),
+  ('GMGData', 13, 2, 'English', 'This account belongs to another company.'),
+  ('GMGData', 13, 3, 'English', 'This account belongs to another company.'),
+  ('GMGData', 13, 4, 'English', 'The weather calendar belongs to another company.'),
+  ('GMGData', 13, 5, 'English', 'The activity calendar belongs to another company.'),
+  ('GMGData', 13, 6, 'English', 'The day code calendar belongs to another company.'),
+  ('GMGData', 13, 7, 'English', 'The duplicate support is not valid.'),
+  ('GMGData', 13, 8, 'English', 'The receipt support is not valid.'),
+  ('GMGData', 13, 9, 'English', 'The price group belongs to another company.'),
+  ('GMGData', 13, 10, 'English', 'The price group must be a described price group.'),
+  ('GMGData', 13, 11, 'English', 'The price group must not belong to a group.'),
+  ('GMGData', 13, 12, 'English', 'The printing format is not valid.'),
+  ('GMGData', 13, 13, 'English', 'Access refused: the company is not granted this service.');
+-- GuiData's currency editor and list (GMGData 15: GCurrency's MessageEnum): mandatory fields, the rounding, and the
+-- main currency and the euro, which can't be deleted (Payment > Currencies, Delete).
+INSERT INTO Message VALUES ('GMGData', 15, 0, 'English', 'The currency needs its code.'),
+  ('GMGData', 15, 1, 'English', 'The currency needs its alphabetic code.'),
+  ('GMGData', 15, 2, 'English', 'The currency needs its label.'),
+  ('GMGData', 15, 3, 'English', 'The currency needs its format.'),
+  ('GMGData', 15, 4, 'English', 'The currency needs its currency type.'),
+  ('GMGData', 15, 5, 'English', 'The currency needs its rounding rule.'),
+  ('GMGData', 15, 6, 'English', 'The precision must not be greater than the business rounding.'),
+  ('GMGData', 15, 7, 'English', 'The main currency and the euro cannot be deleted.'),
+  ('GMGData', 15, 8, 'English', 'The currency needs its ISO code.');
+-- GuiData's tax editor (GMGData 16: GTax's EError), mandatory fields.
+INSERT INTO Message VALUES ('GMGData', 16, 0, 'English', 'The tax needs its company.'),
+  ('GMGData', 16, 1, 'English', 'The tax needs its code.'), ('GMGData', 16, 2, 'English', 'The tax needs its label.');
+-- GuiData's payment type editor and list (GMGData 17: GPaymentType's Error_Renamed): mandatory fields, the cash and
+-- term payment types of the configuration, a tape key already taken (the message is followed by the payment's code).
+INSERT INTO Message VALUES ('GMGData', 17, 0, 'English', 'The payment type needs its code.'),
+  ('GMGData', 17, 1, 'English', 'The payment type needs its label.'),
+  ('GMGData', 17, 2, 'English', 'The cash and term payment types of the configuration cannot be deleted.'),
+  ('GMGData', 17, 3, 'English', 'This associated key is already used by another payment type.');
+-- GuiData's product type editor (GMGData 18: GProductType's EError), mandatory fields.
+INSERT INTO Message VALUES ('GMGData', 18, 0, 'English', 'The product type needs its company.'),
+  ('GMGData', 18, 1, 'English', 'The product type needs its code.'),
+  ('GMGData', 18, 2, 'English', 'The product type needs its label.');
+-- GuiData's customer type editor (GMGData 19: GCustomerType's Error_Renamed), mandatory fields.
+INSERT INTO Message VALUES ('GMGData', 19, 0, 'English', 'The customer type needs its company.'),
+  ('GMGData', 19, 1, 'English', 'The customer type needs its code.'),
+  ('GMGData', 19, 2, 'English', 'The customer type needs its label.');
+-- GuiData's ticket editor (GMGData 21: GTicket's EError): mandatory fields, the unit range, a package's tickets,
+-- a sale outside the ticket's calendar.
+INSERT INTO Message VALUES ('GMGData', 21, 0, 'English', 'The ticket needs its company.'),
+  ('GMGData', 21, 1, 'English', 'The ticket needs its label.'),
+  ('GMGData', 21, 2, 'English', 'The ticket needs its type.'),
+  ('GMGData', 21, 3, 'English', 'The ticket needs its price mode.'),
+  ('GMGData', 21, 4, 'English', 'The ticket needs its product type.'),
+  ('GMGData', 21, 5, 'English', 'The ticket needs its customer type.'),
+  ('GMGData', 21, 6, 'English', 'The ticket needs its unit.'),
+  ('GMGData', 21, 9, 'English', 'The minimum unit must not be greater than the maximum unit.'),
+  ('GMGData', 21, 10, 'English', 'The unit range overlaps another ticket with the same code.'),
+  ('GMGData', 21, 19, 'English', 'A package must have 1 as its minimum and maximum unit.'),
+  ('GMGData', 21, 20, 'English', 'Only a package can hold tickets.'),
+  ('GMGData', 21, 21, 'English', 'Only a simple ticket can be put in a package.'),
+  ('GMGData', 21, 22, 'English', 'A package can only hold tickets of its own company.'),
+  ('GMGData', 21, 23, 'English', 'No period of the ticket''s calendar covers this date: the ticket cannot be sold.');
+-- GuiData's print layout editor: text fields (GMGData 23: GTextField's EError), bar code fields (24: GBarCodeField's
+-- Error_Renamed) and picture fields (25: GPictureField's EError), mandatory fields.
+INSERT INTO Message VALUES ('GMGData', 23, 0, 'English', 'The text field needs its company.'),
+  ('GMGData', 23, 1, 'English', 'The text field needs its internal reference.'),
+  ('GMGData', 23, 2, 'English', 'The text field needs its label.'),
+  ('GMGData', 23, 3, 'English', 'The text field needs its printing format.'),
+  ('GMGData', 23, 4, 'English', 'The text field cannot be prepared for editing.'),
+  ('GMGData', 24, 0, 'English', 'The bar code field needs its company.'),
+  ('GMGData', 24, 1, 'English', 'The bar code field needs its label.'),
+  ('GMGData', 24, 2, 'English', 'The bar code field needs its printing format.'),
+  ('GMGData', 25, 0, 'English', 'The picture field needs its company.'),
+  ('GMGData', 25, 1, 'English', 'The picture field needs its label.'),
+  ('GMGData', 25, 2, 'English', 'The picture field needs its printing format.');
+-- GuiData's support editor (GMGData 26: GSupport's EError), mandatory fields.
+INSERT INTO Message VALUES ('GMGData', 26, 0, 'English', 'The support needs its company.'),
+  ('GMGData', 26, 1, 'English', 'The support needs its code.'),
+  ('GMGData', 26, 2, 'English', 'The support needs its label.');
+-- GuiData's user editor and the login (GMGData 28: GCashier's Error_Renamed; 7 and 8 ship): mandatory fields, a
+-- calendar or profile of another company, no activity period now, and the administrator's name (EAdminName).
+INSERT INTO Message VALUES ('GMGData', 28, 0, 'English', 'The user needs its code.'),
+  ('GMGData', 28, 1, 'English', 'The user needs its company.'),
+  ('GMGData', 28, 2, 'English', 'No period of the user''s activity calendar covers this moment.'),
+  ('GMGData', 28, 3, 'English', 'The calendar belongs to another company.'),
+  ('GMGData', 28, 4, 'English', 'The user needs its name.'),
+  ('GMGData', 28, 5, 'English', 'The user needs its profile.'),
+  ('GMGData', 28, 6, 'English', 'The profile belongs to another company.'),
+  ('GMGData', 28, 9, 'English', 'This user''s validity date is over.'),
+  ('GMGData', 28, 10, 'English', 'Administrator');
+-- GuiData's cash desk model editor and the cash desk's login (GMGData 30: GCashDeskModel's Error_Renamed): mandatory
+-- fields, a calendar, account, price group, group or contract customer of a company the model may not use.
+INSERT INTO Message VALUES ('GMGData', 30, 0, 'English', 'The cash desk model needs its company.'),
+  ('GMGData', 30, 1, 'English', 'The cash desk model needs its code.'),
+  ('GMGData', 30, 2, 'English', 'The cash desk model needs its label.'),
+  ('GMGData', 30, 3, 'English', 'The calendar belongs to another company.'),
+  ('GMGData', 30, 4, 'English', 'The account belongs to another company.'),
+  ('GMGData', 30, 5, 'English', 'The account''s company cannot be linked to this cash desk model.'),
+  ('GMGData', 30, 6, 'English', 'This company cannot be linked to this cash desk model.'),
+  ('GMGData', 30, 7, 'English', 'The price group''s company cannot be linked to this cash desk model.'),
+  ('GMGData', 30, 8, 'English', 'The group''s company cannot be linked to this cash desk model.'),
+  ('GMGData', 30, 9, 'English', 'Wrong password for this cash desk model.'),
+  ('GMGData', 30, 10, 'English', 'No period of the cash desk model''s calendar covers this moment.'),
+  ('GMGData', 30, 11, 'English', 'This cash desk model is not valid.'),
+  ('GMGData', 30, 12, 'English', 'The contract customer''s company cannot be linked to this cash desk model.');
+-- GuiData's calendar editor (GMGData 31: GCalendar's Error_Renamed), period types (32: GPeriodType's Error_Renamed:
+-- none in an activity or sale calendar, followed by the calendar) and periods (33: GPeriod's EError).
+INSERT INTO Message VALUES ('GMGData', 31, 0, 'English', 'The calendar needs its company.'),
+  ('GMGData', 31, 1, 'English', 'The calendar needs its code.'),
+  ('GMGData', 31, 2, 'English', 'The calendar needs its label.'),
+  ('GMGData', 31, 3, 'English', 'The calendar needs its type.'),
+  ('GMGData', 31, 7, 'English', 'This calendar is used by a bed contract and cannot be deleted.'),
+  ('GMGData', 32, 0, 'English', 'The period type needs its company.'),
+  ('GMGData', 32, 1, 'English', 'The period type needs its code.'),
+  ('GMGData', 32, 2, 'English', 'The period type needs its label.'),
+  ('GMGData', 32, 3, 'English', 'The period type needs its calendar.'),
+  ('GMGData', 32, 4, 'English', 'An activity or sale calendar cannot have period types.'),
+  ('GMGData', 32, 6, 'English', 'This period type is used by a bed contract and cannot be deleted.'),
+  ('GMGData', 33, 0, 'English', 'The period needs its company.'),
+  ('GMGData', 33, 1, 'English', 'The period needs its calendar.'),
+  ('GMGData', 33, 2, 'English', 'The period needs its period type.'),
+  ('GMGData', 33, 3, 'English', 'The period needs its start date.'),
+  ('GMGData', 33, 4, 'English', 'The period needs its end date.');
+-- GuiData's price group editor (GMGData 34: GPriceGroup's EError): mandatory fields, the company's standard price
+-- group, copies of prices and discounts, links to period types.
+INSERT INTO Message VALUES ('GMGData', 34, 0, 'English', 'The price group needs its company.'),
+  ('GMGData', 34, 1, 'English', 'The price group needs its code.'),
+  ('GMGData', 34, 2, 'English', 'The price group needs its label.'),
+  ('GMGData', 34, 3, 'English', 'The price group needs its type.'),
+  ('GMGData', 34, 4, 'English', 'The price group needs its calendar.'),
+  ('GMGData', 34, 5, 'English', 'A discount price group needs its base price group.'),
+  ('GMGData', 34, 6, 'English', 'The company''s standard price group cannot be deleted.'),
+  ('GMGData', 34, 9, 'English', 'The ticket group is not valid.'),
+  ('GMGData', 34, 10, 'English', 'The base price group is not valid.'),
+  ('GMGData', 34, 11, 'English', 'The calendar is not valid.'),
+  ('GMGData', 34, 12, 'English', 'Prices can only be copied from a price group with the same calendar.'),
+  ('GMGData', 34, 13, 'English', 'Prices can only be copied from a price group of the same company.'),
+  ('GMGData', 34, 14, 'English', 'Only a discount price group can be linked to a period type.'),
+  ('GMGData', 34, 15, 'English', 'The period type belongs to another company.'),
+  ('GMGData', 34, 16, 'English', 'The period type is not in the calendar of the base price group.'),
+  ('GMGData', 34, 17, 'English', 'Prices can only be copied from a price group of the same type.'),
+  ('GMGData', 34, 18, 'English', 'Discounts can only be copied from a price group of the same company.'),
+  ('GMGData', 34, 19, 'English', 'Discounts can only be copied from a price group with the same calendar.'),
+  ('GMGData', 34, 20, 'English', 'Discounts can only be copied from a price group of the same type.');
+-- GuiData's prices (GMGData 35: GPrice's EError): mandatory fields, a period type of another calendar.
+INSERT INTO Message VALUES ('GMGData', 35, 0, 'English', 'The price needs its company.'),
+  ('GMGData', 35, 1, 'English', 'The price needs its price group.'),
+  ('GMGData', 35, 2, 'English', 'The price needs its ticket.'),
+  ('GMGData', 35, 3, 'English', 'The price needs its period type.'),
+  ('GMGData', 35, 4, 'English', 'The price needs its currency.'),
+  ('GMGData', 35, 5, 'English', 'The period type is not in the price group''s calendar.'),
+  ('GMGData', 35, 6, 'English', 'The ticket is not valid.');
+-- GuiData's more info editor (GMGData 38: GMoreInfo's EError): mandatory fields, one used by a printing format
+-- (followed by its company and code), a system more info.
+INSERT INTO Message VALUES ('GMGData', 38, 0, 'English', 'The more info needs its company.'),
+  ('GMGData', 38, 1, 'English', 'The more info needs its code.'),
+  ('GMGData', 38, 2, 'English', 'The more info needs its label.'),
+  ('GMGData', 38, 3, 'English', 'The more info needs its type.'),
+  ('GMGData', 38, 4, 'English', 'This more info is used by a printing format and cannot be hidden.'),
+  ('GMGData', 38, 5, 'English', 'A system more info cannot be deleted.');
+-- GuiData's ticket parameters (GMGData 41: GParamTicket's Error_Renamed), mandatory fields.
+INSERT INTO Message VALUES ('GMGData', 41, 0, 'English', 'The ticket parameters need their company.'),
+  ('GMGData', 41, 1, 'English', 'The ticket parameters need their price group.'),
+  ('GMGData', 41, 2, 'English', 'The ticket parameters need their ticket.'),
+  ('GMGData', 41, 3, 'English', 'The ticket parameters need their price mode.');
+-- GuiData's contract customer editor and the cash desk's sale (GMGData 42: GDataContractCustomer's Error_Renamed).
+INSERT INTO Message VALUES ('GMGData', 42, 0, 'English', 'The contract customer needs its company.'),
+  ('GMGData', 42, 1, 'English', 'The contract customer needs its code.'),
+  ('GMGData', 42, 2, 'English', 'The contract customer needs its name.'),
+  ('GMGData', 42, 3, 'English', 'The activity calendar belongs to another company.'),
+  ('GMGData', 42, 4, 'English', 'No period of the contract customer''s calendar covers this moment: no sale to it now.');
+-- GuiData's contract editor (GMGData 43: GContract's Error_Renamed).
+INSERT INTO Message VALUES ('GMGData', 43, 0, 'English', 'The contract needs its company.'),
+  ('GMGData', 43, 1, 'English', 'The contract needs its code.'),
+  ('GMGData', 43, 2, 'English', 'This price group cannot be linked to the contract.'),
+  ('GMGData', 43, 3, 'English', 'The contract needs its contract customer.'),
+  ('GMGData', 43, 4, 'English', 'The contract needs its label.');
+-- GuiData's info list items (GMGData 44: GInfoListItem's Error_Renamed), papers (45: GPaper's Error_Renamed) and
+-- loaded pictures (46: GPictureLoaded's EError), mandatory fields.
+INSERT INTO Message VALUES ('GMGData', 44, 0, 'English', 'The item needs its company.'),
+  ('GMGData', 44, 1, 'English', 'The item needs its code.'),
+  ('GMGData', 44, 2, 'English', 'The item needs its label.'),
+  ('GMGData', 44, 3, 'English', 'The item needs its info list.'),
+  ('GMGData', 45, 0, 'English', 'The paper needs its company.'),
+  ('GMGData', 45, 1, 'English', 'The paper needs its code.'),
+  ('GMGData', 45, 2, 'English', 'The paper needs its label.'),
+  ('GMGData', 46, 0, 'English', 'The picture needs its company.'),
+  ('GMGData', 46, 1, 'English', 'The picture needs its printer type.'),
+  ('GMGData', 46, 2, 'English', 'The picture needs its code.'),
+  ('GMGData', 46, 3, 'English', 'The picture needs its label.');
+-- The default data and system info lists a new company gets (GMGData 48: GCompany's EDefaultDataLabel, 49: the
+-- info list types, 54: the group types), the members the shipped rows leave out.
+INSERT INTO Message VALUES ('GMGData', 48, 10, 'English', 'GESKI'), ('GMGData', 49, 0, 'English', 'Standard'),
+  ('GMGData', 54, 16, 'English', 'Product information');
+-- The print layout's information fields (GMGData 58: GData's EInfoCode), the members the shipped rows leave out.
+INSERT INTO Message VALUES ('GMGData', 58, 0, 'English', 'None'),
+  ('GMGData', 58, 19, 'English', 'Linked ticket code'), ('GMGData', 58, 20, 'English', 'Linked ticket label'),
+  ('GMGData', 58, 107, 'English', 'Main ticket amount'), ('GMGData', 58, 108, 'English', 'Order currency code'),
+  ('GMGData', 58, 109, 'English', 'Entry client code'), ('GMGData', 58, 110, 'English', 'Code 128'),
+  ('GMGData', 58, 111, 'English', 'Customer name (bold)'), ('GMGData', 58, 112, 'English', 'Number (bold)'),
+  ('GMGData', 58, 113, 'English', 'Value date');
+-- The services of the company editor (GMGData 59: GServiceDef's EServiceLabel), the members the shipped rows leave out.
+INSERT INTO Message VALUES ('GMGData', 59, 8, 'English', 'Weather calendar'),
+  ('GMGData', 59, 22, 'English', 'Package'), ('GMGData', 59, 37, 'English', 'Bed contract'),
+  ('GMGData', 59, 48, 'English', 'Sale to other company'), ('GMGData', 59, 85, 'English', 'Loyalty'),
+  ('GMGData', 59, 86, 'English', 'Resource'), ('GMGData', 59, 113, 'English', 'Reservation contract'),
+  ('GMGData', 59, 130, 'English', 'Reservation'), ('GMGData', 59, 148, 'English', 'Access supervisor'),
+  ('GMGData', 59, 149, 'English', 'Configuration'), ('GMGData', 59, 150, 'English', 'Network'),
+  ('GMGData', 59, 151, 'English', 'Network update'), ('GMGData', 59, 152, 'English', 'Equipment'),
+  ('GMGData', 59, 153, 'English', 'Equipment update'), ('GMGData', 59, 154, 'English', 'Lane'),
+  ('GMGData', 59, 155, 'English', 'Lane update'), ('GMGData', 59, 156, 'English', 'Gate'),
+  ('GMGData', 59, 157, 'English', 'Gate update'), ('GMGData', 59, 158, 'English', 'Sector'),
+  ('GMGData', 59, 159, 'English', 'Sector update'), ('GMGData', 59, 160, 'English', 'Event type'),
+  ('GMGData', 59, 161, 'English', 'Event type update'), ('GMGData', 59, 162, 'English', 'Event'),
+  ('GMGData', 59, 163, 'English', 'Event update'), ('GMGData', 59, 164, 'English', 'Supervision'),
+  ('GMGData', 59, 165, 'English', 'Supervision activation'),
+  ('GMGData', 59, 166, 'English', 'Supervision deactivation'), ('GMGData', 59, 167, 'English', 'Supervision reset'),
+  ('GMGData', 59, 168, 'English', 'Supervision control'), ('GMGData', 59, 169, 'English', 'Import'),
+  ('GMGData', 59, 170, 'English', 'Export'), ('GMGData', 59, 252, 'English', 'External inventory');
+-- GuiData's cash desk types (GMGData 62: GCashDeskType's Error_Renamed).
+INSERT INTO Message VALUES ('GMGData', 62, 1, 'English', 'The cash desk type needs its code.'),
+  ('GMGData', 62, 2, 'English', 'The cash desk type needs its label.'),
+  ('GMGData', 62, 3, 'English', 'A system cash desk type cannot be deleted.');
+-- The ticket editor's sale validity rule combo (GMGData 64: GData's ESaleValidityRule), named after their members.
+INSERT INTO Message VALUES ('GMGData', 64, 0, 'English', 'None'), ('GMGData', 64, 1, 'English', 'Sale date'),
+  ('GMGData', 64, 2, 'English', 'Start of validity date'), ('GMGData', 64, 3, 'English', 'End of validity date');
+-- The card types that BririRix's translations and values offer (GMGData 65: GData's ECardType), named after their
+-- members and comments.
+INSERT INTO Message VALUES ('GMGData', 65, 0, 'English', 'CMQ'), ('GMGData', 65, 1, 'English', 'Privative'),
+  ('GMGData', 65, 3, 'English', 'Club'), ('GMGData', 65, 4, 'English', 'Action'),
+  ('GMGData', 65, 5, 'English', 'Tempo'), ('GMGData', 65, 6, 'English', 'Liberty'),
+  ('GMGData', 65, 7, 'English', 'Privilege'), ('GMGData', 65, 8, 'English', 'Hobbies'),
+  ('GMGData', 65, 9, 'English', 'Hotel'), ('GMGData', 65, 10, 'English', 'Activity'),
+  ('GMGData', 65, 11, 'English', 'Subscription'), ('GMGData', 65, 20, 'English', 'STGM loyalty'),
+  ('GMGData', 65, 21, 'English', 'Free time'), ('GMGData', 65, 22, 'English', 'Loyalty miles');
+-- Action pads (GMGData 68: GActionPad's EError).
+INSERT INTO Message VALUES ('GMGData', 68, 0, 'English', 'The action pad needs its company.'),
+  ('GMGData', 68, 1, 'English', 'The action pad needs its code.'),
+  ('GMGData', 68, 2, 'English', 'The action pad needs its label.'),
+  ('GMGData', 68, 3, 'English', 'The action pad needs its description.'),
+  ('GMGData', 68, 4, 'English', 'A system action pad cannot be changed.'),
+  ('GMGData', 68, 5, 'English', 'Action pad not found');
+-- The codes GuiData proposes for new items (GMGData 70: GCodeGenerator's EError_Code): every code is taken.
+INSERT INTO Message VALUES ('GMGData', 70, 1, 'English', 'No free cash desk model code is left.'),
+  ('GMGData', 70, 2, 'English', 'No free group code is left.'),
+  ('GMGData', 70, 3, 'English', 'No free currency code is left.'),
+  ('GMGData', 70, 4, 'English', 'No free more info code is left.'),
+  ('GMGData', 70, 5, 'English', 'No free calendar code is left.'),
+  ('GMGData', 70, 6, 'English', 'No free tax code is left.'),
+  ('GMGData', 70, 7, 'English', 'No free price group code is left.'),
+  ('GMGData', 70, 8, 'English', 'No free info list code is left.'),
+  ('GMGData', 70, 9, 'English', 'No free info list item code is left.'),
+  ('GMGData', 70, 10, 'English', 'No free period type code is left.'),
+  ('GMGData', 70, 11, 'English', 'No free printing format code is left.'),
+  ('GMGData', 70, 12, 'English', 'No free support code is left.'),
+  ('GMGData', 70, 13, 'English', 'No free customer type code is left.'),
+  ('GMGData', 70, 14, 'English', 'No free product type code is left.'),
+  ('GMGData', 70, 15, 'English', 'No free unit code is left.'),
+  ('GMGData', 70, 16, 'English', 'No free ticket code is left.'),
+  ('GMGData', 70, 17, 'English', 'No free support type code is left.');
+-- A support no printer can take (GMGData 71: GPrintSupport's ELabel; "<1 or 2> <0>", followed by the support).
+INSERT INTO Message VALUES ('GMGData', 71, 0, 'English', 'Check the device configuration.'),
+  ('GMGData', 71, 1, 'English', 'No printer can print this support.'),
+  ('GMGData', 71, 2, 'English', 'No printer can cancel this support.');
+-- Pay-later contracts (GMGData 72/74: GPaylaterLinearContract's and GPaylaterNoLinearContract's Error_Renamed; 73/75:
+-- their GM modules' EFindContract) and the ticket editor's pay-later type combos (76: EPaylaterContractType).
+INSERT INTO Message VALUES ('GMGData', 72, 0, 'English', 'The pay-later contract needs its company.'),
+  ('GMGData', 72, 1, 'English', 'The pay-later contract needs its code.'),
+  ('GMGData', 72, 2, 'English', 'The pay-later contract needs its label.'),
+  ('GMGData', 72, 3, 'English', 'The pay-later contract needs its ticket.'),
+  ('GMGData', 73, 0, 'English', 'Pay-later contract not found'),
+  ('GMGData', 74, 0, 'English', 'The pay-later contract needs its company.'),
+  ('GMGData', 74, 1, 'English', 'The pay-later contract needs its code.'),
+  ('GMGData', 74, 2, 'English', 'The pay-later contract needs its label.'),
+  ('GMGData', 75, 0, 'English', 'Pay-later contract not found'), ('GMGData', 76, 0, 'English', 'None'),
+  ('GMGData', 76, 1, 'English', 'Linear'), ('GMGData', 76, 2, 'English', 'Not linear');
+-- Data presentations (GMGData 77: GDataPresentation's EError; ENotFound followed by the company and data type, e.g.
+-- an import into a company without its data presentations).
+INSERT INTO Message VALUES ('GMGData', 77, 0, 'English', 'The data presentation needs its company.'),
+  ('GMGData', 77, 1, 'English', 'The data presentation needs its data type.'),
+  ('GMGData', 77, 2, 'English', 'Data presentation not found');
+-- The link types of the ticket editor's linked tickets and the ticket list (GMGData 78: GData's ELinkTicketType).
+INSERT INTO Message VALUES ('GMGData', 78, 0, 'English', 'Mandatory'), ('GMGData', 78, 1, 'English', 'Recommended'),
+  ('GMGData', 78, 2, 'English', 'Optional'), ('GMGData', 78, 3, 'English', 'Merchandise'),
+  ('GMGData', 78, 4, 'English', 'Product');
+-- GData's proxy (GMGData 81: GDataProxy's Error_Renamed), named after their members.
+INSERT INTO Message VALUES ('GMGData', 81, 0, 'English', 'Product not found'),
+  ('GMGData', 81, 1, 'English', 'Payment type not found'), ('GMGData', 81, 2, 'English', 'Currency not found'),
+  ('GMGData', 81, 3, 'English', 'Contract customer not found'),
+  ('GMGData', 81, 4, 'English', 'Price group not found'), ('GMGData', 81, 5, 'English', 'Company not found'),
+  ('GMGData', 81, 6, 'English', 'Product type not found'), ('GMGData', 81, 7, 'English', 'Customer type not found'),
+  ('GMGData', 81, 8, 'English', 'Unit not found'), ('GMGData', 81, 9, 'English', 'User not found'),
+  ('GMGData', 81, 10, 'English', 'More info not found'), ('GMGData', 81, 11, 'English', 'Support not found'),
+  ('GMGData', 81, 12, 'English', 'Cash desk model not found'), ('GMGData', 81, 13, 'English', 'Cash desk not found'),
+  ('GMGData', 81, 14, 'English', 'Calendar not found'), ('GMGData', 81, 15, 'English', 'Printing format not found'),
+  ('GMGData', 81, 16, 'English', 'Validity not found'), ('GMGData', 81, 17, 'English', 'Group not found'),
+  ('GMGData', 81, 18, 'English', 'Action pad not found'),
+  ('GMGData', 81, 19, 'English', 'Data presentation not found'),
+  ('GMGData', 81, 20, 'English', 'Info list not found'), ('GMGData', 81, 21, 'English', 'Info list items not found'),
+  ('GMGData', 81, 22, 'English', 'Info list item not found'), ('GMGData', 81, 23, 'English', 'Tax not found');
+-- The information window (046 frmInfo, GMGUIInfo 1: its EMessage, every member): the title, the tabs
+-- (activation key, Windows, ODBC, files, language), the dongle frame, the software tab's headings and rows
+-- (version, paths, language, season, cash desk, issuing company, databases' photos, access control data), the
+-- files tab's headings, folders and not-found text, the export's question and notice, the language tab's
+-- check boxes and buttons (156 is followed by the DTA version, 157 the taskbar notice), named after their
+-- members.
+INSERT INTO Message VALUES ('GMGUIInfo', 1, 0, 'English', 'Nothing'), ('GMGUIInfo', 1, 1, 'English', 'Information'),
+  ('GMGUIInfo', 1, 3, 'English', 'Activation key'),
+  ('GMGUIInfo', 1, 4, 'English', 'The activation key of this installation (copied to the clipboard):'),
+  ('GMGUIInfo', 1, 6, 'English', 'Windows'), ('GMGUIInfo', 1, 7, 'English', 'Can''t read the serial number'),
+  ('GMGUIInfo', 1, 8, 'English', 'ODBC'), ('GMGUIInfo', 1, 9, 'English', 'Files'),
+  ('GMGUIInfo', 1, 10, 'English', 'Language'), ('GMGUIInfo', 1, 11, 'English', 'Property'),
+  ('GMGUIInfo', 1, 12, 'English', 'Value'), ('GMGUIInfo', 1, 13, 'English', 'Property'),
+  ('GMGUIInfo', 1, 14, 'English', 'Value'), ('GMGUIInfo', 1, 15, 'English', 'Version'),
+  ('GMGUIInfo', 1, 16, 'English', 'Path'), ('GMGUIInfo', 1, 17, 'English', 'Installation path'),
+  ('GMGUIInfo', 1, 18, 'English', 'Program path'), ('GMGUIInfo', 1, 19, 'English', 'Current path'),
+  ('GMGUIInfo', 1, 20, 'English', 'Shared path'), ('GMGUIInfo', 1, 21, 'English', 'Temporary path'),
+  ('GMGUIInfo', 1, 22, 'English', 'Active language'), ('GMGUIInfo', 1, 23, 'English', 'Active season'),
+  ('GMGUIInfo', 1, 24, 'English', 'Floppy disk'), ('GMGUIInfo', 1, 98, 'English', 'System panel'),
+  ('GMGUIInfo', 1, 99, 'English', 'ODBC panel'), ('GMGUIInfo', 1, 104, 'English', 'The file exists'),
+  ('GMGUIInfo', 1, 105, 'English', 'The file already exists. Do you want to add the rows to it?'),
+  ('GMGUIInfo', 1, 106, 'English', 'Export'), ('GMGUIInfo', 1, 107, 'English', 'The export is done.'),
+  ('GMGUIInfo', 1, 108, 'English', 'File'), ('GMGUIInfo', 1, 109, 'English', 'Version'),
+  ('GMGUIInfo', 1, 110, 'English', 'Attributes'), ('GMGUIInfo', 1, 111, 'English', 'Size'),
+  ('GMGUIInfo', 1, 112, 'English', 'Date'), ('GMGUIInfo', 1, 116, 'English', 'Tools'),
+  ('GMGUIInfo', 1, 117, 'English', 'Administration'), ('GMGUIInfo', 1, 118, 'English', 'Local databases'),
+  ('GMGUIInfo', 1, 119, 'English', 'Local settings'), ('GMGUIInfo', 1, 120, 'English', 'Databases'),
+  ('GMGUIInfo', 1, 121, 'English', 'Settings'), ('GMGUIInfo', 1, 122, 'English', 'Work databases'),
+  ('GMGUIInfo', 1, 123, 'English', 'Models'), ('GMGUIInfo', 1, 124, 'English', 'Messages'),
+  ('GMGUIInfo', 1, 125, 'English', 'Data'), ('GMGUIInfo', 1, 132, 'English', 'Cash desk'),
+  ('GMGUIInfo', 1, 133, 'English', 'Installation date'), ('GMGUIInfo', 1, 137, 'English', '&Export'),
+  ('GMGUIInfo', 1, 138, 'English', '&All'), ('GMGUIInfo', 1, 139, 'English', 'Not found'),
+  ('GMGUIInfo', 1, 140, 'English', 'Required'), ('GMGUIInfo', 1, 141, 'English', 'Language'),
+  ('GMGUIInfo', 1, 142, 'English', 'Dongle'), ('GMGUIInfo', 1, 143, 'English', 'Dongle ID'),
+  ('GMGUIInfo', 1, 144, 'English', 'Company ID'), ('GMGUIInfo', 1, 145, 'English', 'With sale'),
+  ('GMGUIInfo', 1, 146, 'English', 'Without sale'), ('GMGUIInfo', 1, 147, 'English', 'Issuing company'),
+  ('GMGUIInfo', 1, 148, 'English', 'New cash desk'), ('GMGUIInfo', 1, 149, 'English', 'Network path'),
+  ('GMGUIInfo', 1, 150, 'English', 'Photo'), ('GMGUIInfo', 1, 151, 'English', 'Site profile'),
+  ('GMGUIInfo', 1, 152, 'English', 'Automatic update'),
+  ('GMGUIInfo', 1, 153, 'English', 'Create the trace compilation shortcut in the quick launch bar'),
+  ('GMGUIInfo', 1, 154, 'English', 'Trace compilation'), ('GMGUIInfo', 1, 155, 'English', 'Access control data'),
+  ('GMGUIInfo', 1, 156, 'English', 'Change DTA to version '),
+  ('GMGUIInfo', 1, 157, 'English', 'The folder of the trace compilation program opens: pin the selected program to the taskbar.');
+-- The product and its applications (GMGPLApplication, lib/GPLApplication's GGPLApplication: domain 0 the
+-- product by EProduct: name, copyright, disclaimer, protection law; domains 1 to 4 each application of
+-- ApplicationEnum by its number: 1 its name, "product 'application'" as the about box and splash screen part
+-- it, 2 its title (main windows, logins, message boxes), 3 its about text, 4 its shortcut's name), named after
+-- their members; 28 (CAL) titles GuiData's login, 33 the configurator.
+INSERT INTO Message VALUES ('GMGPLApplication', 0, 1, 'English', 'G7'),
+  ('GMGPLApplication', 0, 2, 'English', 'Copyright (c) G7. All rights reserved.'),
+  ('GMGPLApplication', 0, 3, 'English', 'Unauthorized reproduction or distribution of this program, or of any part of it, may result in civil and criminal penalties.'),
+  ('GMGPLApplication', 0, 4, 'English', 'This program is protected by copyright law and international treaties.'),
+  ('GMGPLApplication', 1, 0, 'English', 'G7 ''Undefined'''), ('GMGPLApplication', 1, 1, 'English', 'G7 ''Data'''),
+  ('GMGPLApplication', 1, 2, 'English', 'G7 ''Accounting'''),
+  ('GMGPLApplication', 1, 3, 'English', 'G7 ''Control interface'''),
+  ('GMGPLApplication', 1, 4, 'English', 'G7 ''Articles'''), ('GMGPLApplication', 1, 5, 'English', 'G7 ''Invoicing'''),
+  ('GMGPLApplication', 1, 6, 'English', 'G7 ''Export'''), ('GMGPLApplication', 1, 7, 'English', 'G7 ''Import'''),
+  ('GMGPLApplication', 1, 8, 'English', 'G7 ''DTA'''), ('GMGPLApplication', 1, 9, 'English', 'G7 ''Inventory'''),
+  ('GMGPLApplication', 1, 10, 'English', 'G7 ''Key ticket reader'''),
+  ('GMGPLApplication', 1, 11, 'English', 'G7 ''Clients'''),
+  ('GMGPLApplication', 1, 12, 'English', 'G7 ''Administration'''),
+  ('GMGPLApplication', 1, 13, 'English', 'G7 ''Cards'''), ('GMGPLApplication', 1, 14, 'English', 'G7 ''Devices'''),
+  ('GMGPLApplication', 1, 15, 'English', 'G7 ''Rental'''), ('GMGPLApplication', 1, 16, 'English', 'G7 ''Sale'''),
+  ('GMGPLApplication', 1, 17, 'English', 'G7 ''Invoice'''),
+  ('GMGPLApplication', 1, 18, 'English', 'G7 ''Transmission'''),
+  ('GMGPLApplication', 1, 19, 'English', 'G7 ''Stock'''), ('GMGPLApplication', 1, 20, 'English', 'G7 ''Print task'''),
+  ('GMGPLApplication', 1, 21, 'English', 'G7 ''Rental task'''),
+  ('GMGPLApplication', 1, 22, 'English', 'G7 ''Information'''),
+  ('GMGPLApplication', 1, 23, 'English', 'G7 ''Photo archive'''),
+  ('GMGPLApplication', 1, 24, 'English', 'G7 ''Key card reader'''),
+  ('GMGPLApplication', 1, 25, 'English', 'G7 ''Trace viewer'''),
+  ('GMGPLApplication', 1, 26, 'English', 'G7 ''Cash desk'''),
+  ('GMGPLApplication', 1, 27, 'English', 'G7 ''Update check'''),
+  ('GMGPLApplication', 1, 28, 'English', 'G7 ''Login'''),
+  ('GMGPLApplication', 1, 29, 'English', 'G7 ''Application process management'''),
+  ('GMGPLApplication', 1, 30, 'English', 'G7 ''Back-office administration'''),
+  ('GMGPLApplication', 1, 31, 'English', 'G7 ''BririRix'''),
+  ('GMGPLApplication', 1, 32, 'English', 'G7 ''Inventory service'''),
+  ('GMGPLApplication', 1, 33, 'English', 'G7 ''Configurator'''), ('GMGPLApplication', 2, 0, 'English', 'G7 Undefined'),
+  ('GMGPLApplication', 2, 1, 'English', 'G7 Data'), ('GMGPLApplication', 2, 2, 'English', 'G7 Accounting'),
+  ('GMGPLApplication', 2, 3, 'English', 'G7 Control interface'), ('GMGPLApplication', 2, 4, 'English', 'G7 Articles'),
+  ('GMGPLApplication', 2, 5, 'English', 'G7 Invoicing'), ('GMGPLApplication', 2, 6, 'English', 'G7 Export'),
+  ('GMGPLApplication', 2, 7, 'English', 'G7 Import'), ('GMGPLApplication', 2, 8, 'English', 'G7 DTA'),
+  ('GMGPLApplication', 2, 9, 'English', 'G7 Inventory'),
+  ('GMGPLApplication', 2, 10, 'English', 'G7 Key ticket reader'), ('GMGPLApplication', 2, 11, 'English', 'G7 Clients'),
+  ('GMGPLApplication', 2, 12, 'English', 'G7 Administration'), ('GMGPLApplication', 2, 13, 'English', 'G7 Cards'),
+  ('GMGPLApplication', 2, 14, 'English', 'G7 Devices'), ('GMGPLApplication', 2, 15, 'English', 'G7 Rental'),
+  ('GMGPLApplication', 2, 16, 'English', 'G7 Sale'), ('GMGPLApplication', 2, 17, 'English', 'G7 Invoice'),
+  ('GMGPLApplication', 2, 18, 'English', 'G7 Transmission'), ('GMGPLApplication', 2, 19, 'English', 'G7 Stock'),
+  ('GMGPLApplication', 2, 20, 'English', 'G7 Print task'), ('GMGPLApplication', 2, 21, 'English', 'G7 Rental task'),
+  ('GMGPLApplication', 2, 22, 'English', 'G7 Information'), ('GMGPLApplication', 2, 23, 'English', 'G7 Photo archive'),
+  ('GMGPLApplication', 2, 24, 'English', 'G7 Key card reader'),
+  ('GMGPLApplication', 2, 25, 'English', 'G7 Trace viewer'), ('GMGPLApplication', 2, 26, 'English', 'G7 Cash desk'),
+  ('GMGPLApplication', 2, 27, 'English', 'G7 Update check'), ('GMGPLApplication', 2, 28, 'English', 'G7 Login'),
+  ('GMGPLApplication', 2, 29, 'English', 'G7 Application process management'),
+  ('GMGPLApplication', 2, 30, 'English', 'G7 Back-office administration'),
+  ('GMGPLApplication', 2, 31, 'English', 'G7 BririRix'),
+  ('GMGPLApplication', 2, 32, 'English', 'G7 Inventory service'),
+  ('GMGPLApplication', 2, 33, 'English', 'G7 Configurator'), ('GMGPLApplication', 3, 0, 'English', 'No application.'),
+  ('GMGPLApplication', 3, 1, 'English', 'Back office: master data of tickets, prices, companies, users, cash desks, calendars and contracts.'),
+  ('GMGPLApplication', 3, 2, 'English', 'Accounting of the sales.'),
+  ('GMGPLApplication', 3, 3, 'English', 'Interface with the access control.'),
+  ('GMGPLApplication', 3, 4, 'English', 'Management of the articles.'),
+  ('GMGPLApplication', 3, 5, 'English', 'Invoicing of the contract customers.'),
+  ('GMGPLApplication', 3, 6, 'English', 'Export of data.'), ('GMGPLApplication', 3, 7, 'English', 'Import of data.'),
+  ('GMGPLApplication', 3, 8, 'English', 'Partner bookings (DTA).'),
+  ('GMGPLApplication', 3, 9, 'English', 'Inventory of the cash desks.'),
+  ('GMGPLApplication', 3, 10, 'English', 'Reads key tickets.'),
+  ('GMGPLApplication', 3, 11, 'English', 'Management of the clients.'),
+  ('GMGPLApplication', 3, 12, 'English', 'Administration.'),
+  ('GMGPLApplication', 3, 13, 'English', 'Management of the cards.'),
+  ('GMGPLApplication', 3, 14, 'English', 'Configure and test printers, displays, readers and payment terminals.'),
+  ('GMGPLApplication', 3, 15, 'English', 'Rental.'),
+  ('GMGPLApplication', 3, 16, 'English', 'The cash desk: sell, pay, issue.'),
+  ('GMGPLApplication', 3, 17, 'English', 'Invoices of the cash desk.'),
+  ('GMGPLApplication', 3, 18, 'English', 'Transmission of data.'),
+  ('GMGPLApplication', 3, 19, 'English', 'Management of the stock.'),
+  ('GMGPLApplication', 3, 20, 'English', 'Serves the print queue.'),
+  ('GMGPLApplication', 3, 21, 'English', 'Rental task.'),
+  ('GMGPLApplication', 3, 22, 'English', 'Installation, database and version information, activation key, language.'),
+  ('GMGPLApplication', 3, 23, 'English', 'Archives the photos.'),
+  ('GMGPLApplication', 3, 24, 'English', 'Shows the permissions of a key card.'),
+  ('GMGPLApplication', 3, 25, 'English', 'Shows the traces.'),
+  ('GMGPLApplication', 3, 26, 'English', 'The cash desk.'),
+  ('GMGPLApplication', 3, 27, 'English', 'Checks for updates.'), ('GMGPLApplication', 3, 28, 'English', 'Login.'),
+  ('GMGPLApplication', 3, 29, 'English', 'Application process management.'),
+  ('GMGPLApplication', 3, 30, 'English', 'Back-office administration.'),
+  ('GMGPLApplication', 3, 31, 'English', 'Defines and runs data export batches.'),
+  ('GMGPLApplication', 3, 32, 'English', 'Inventory service.'),
+  ('GMGPLApplication', 3, 33, 'English', 'The configurator: inventory, preferences, action pads.'),
+  ('GMGPLApplication', 4, 0, 'English', 'Undefined'), ('GMGPLApplication', 4, 1, 'English', 'Data'),
+  ('GMGPLApplication', 4, 2, 'English', 'Accounting'), ('GMGPLApplication', 4, 3, 'English', 'Control interface'),
+  ('GMGPLApplication', 4, 4, 'English', 'Articles'), ('GMGPLApplication', 4, 5, 'English', 'Invoicing'),
+  ('GMGPLApplication', 4, 6, 'English', 'Export'), ('GMGPLApplication', 4, 7, 'English', 'Import'),
+  ('GMGPLApplication', 4, 8, 'English', 'DTA'), ('GMGPLApplication', 4, 9, 'English', 'Inventory'),
+  ('GMGPLApplication', 4, 10, 'English', 'Key ticket reader'), ('GMGPLApplication', 4, 11, 'English', 'Clients'),
+  ('GMGPLApplication', 4, 12, 'English', 'Administration'), ('GMGPLApplication', 4, 13, 'English', 'Cards'),
+  ('GMGPLApplication', 4, 14, 'English', 'Devices'), ('GMGPLApplication', 4, 15, 'English', 'Rental'),
+  ('GMGPLApplication', 4, 16, 'English', 'Sale'), ('GMGPLApplication', 4, 17, 'English', 'Invoice'),
+  ('GMGPLApplication', 4, 18, 'English', 'Transmission'), ('GMGPLApplication', 4, 19, 'English', 'Stock'),
+  ('GMGPLApplication', 4, 20, 'English', 'Print task'), ('GMGPLApplication', 4, 21, 'English', 'Rental task'),
+  ('GMGPLApplication', 4, 22, 'English', 'Information'), ('GMGPLApplication', 4, 23, 'English', 'Photo archive'),
+  ('GMGPLApplication', 4, 24, 'English', 'Key card reader'), ('GMGPLApplication', 4, 25, 'English', 'Trace viewer'),
+  ('GMGPLApplication', 4, 26, 'English', 'Cash desk'), ('GMGPLApplication', 4, 27, 'English', 'Update check'),
+  ('GMGPLApplication', 4, 28, 'English', 'Login'),
+  ('GMGPLApplication', 4, 29, 'English', 'Application process management'),
+  ('GMGPLApplication', 4, 30, 'English', 'Back-office administration'),
+  ('GMGPLApplication', 4, 31, 'English', 'BririRix'), ('GMGPLApplication', 4, 32, 'English', 'Inventory service'),
+  ('GMGPLApplication', 4, 33, 'English', 'Configurator');
+-- The about box of the GUI library (014 frmAbout, GMGUI 8: its ELabel): its title (followed by "...") and
+-- the version label (followed by the version).
+INSERT INTO Message VALUES ('GMGUI', 8, 0, 'English', 'About'), ('GMGUI', 8, 1, 'English', 'Version');
+-- GuiDevice's options (045 frmConfig, GMGUIDevice 8: its ELabel): title, return list, logo, date, picture;
+-- the new-reader dialog (frmNewReader, 13: title, type); the reader window (mdiReader, 14: its ELabel, every
+-- member: connections, frames, tabs, parities, card supports, 28 an unknown type, 29 its refusal when the
+-- reader's driver can't start, followed by the reader's name), named after their members.
+INSERT INTO Message VALUES ('GMGUIDevice', 8, 0, 'English', 'Options'),
+  ('GMGUIDevice', 8, 3, 'English', 'Return to the list after closing a window'),
+  ('GMGUIDevice', 8, 4, 'English', '&Logo:'), ('GMGUIDevice', 8, 6, 'English', 'Date'),
+  ('GMGUIDevice', 8, 8, 'English', 'Picture'), ('GMGUIDevice', 13, 1, 'English', 'New reader'),
+  ('GMGUIDevice', 13, 2, 'English', 'Type'), ('GMGUIDevice', 14, 0, 'English', 'Reader'),
+  ('GMGUIDevice', 14, 1, 'English', 'Keyboard'), ('GMGUIDevice', 14, 2, 'English', 'Disk'),
+  ('GMGUIDevice', 14, 3, 'English', 'Printer'), ('GMGUIDevice', 14, 4, 'English', 'Identification'),
+  ('GMGUIDevice', 14, 6, 'English', 'Local'), ('GMGUIDevice', 14, 7, 'English', 'Type'),
+  ('GMGUIDevice', 14, 8, 'English', 'Serial'), ('GMGUIDevice', 14, 9, 'English', 'Parallel'),
+  ('GMGUIDevice', 14, 10, 'English', 'Connection'), ('GMGUIDevice', 14, 11, 'English', 'Speed'),
+  ('GMGUIDevice', 14, 12, 'English', 'Parity'), ('GMGUIDevice', 14, 13, 'English', 'None'),
+  ('GMGUIDevice', 14, 14, 'English', 'Even'), ('GMGUIDevice', 14, 15, 'English', 'Odd'),
+  ('GMGUIDevice', 14, 16, 'English', 'Communication'), ('GMGUIDevice', 14, 17, 'English', 'General'),
+  ('GMGUIDevice', 14, 19, 'English', 'Undefined'), ('GMGUIDevice', 14, 20, 'English', '&Configure and test'),
+  ('GMGUIDevice', 14, 21, 'English', 'Word length'), ('GMGUIDevice', 14, 22, 'English', 'Stop bits'),
+  ('GMGUIDevice', 14, 23, 'English', '&Swallow an expired card'),
+  ('GMGUIDevice', 14, 24, 'English', '(Magnetic card)'), ('GMGUIDevice', 14, 25, 'English', '(Smart card)'),
+  ('GMGUIDevice', 14, 26, 'English', 'Maximum waiting time'), ('GMGUIDevice', 14, 27, 'English', 'second(s)'),
+  ('GMGUIDevice', 14, 28, 'English', 'Reader type unknown:'),
+  ('GMGUIDevice', 14, 29, 'English', 'Error initializing the reader:'),
+  ('GMGUIDevice', 14, 30, 'English', 'Parallel port'), ('GMGUIDevice', 14, 31, 'English', 'Serial port');
+-- The reader types that GuiDevice's new-reader dialog and reader window show (GMGDevice 6: GDevice's
+-- EReaderType, read by GReaderType), named after their members.
+INSERT INTO Message VALUES ('GMGDevice', 6, 0, 'English', 'Printer'), ('GMGDevice', 6, 1, 'English', 'Bar code'),
+  ('GMGDevice', 6, 2, 'English', 'TC42'), ('GMGDevice', 6, 3, 'English', 'Smart card');
+-- The KeyDuo printer's Configure and test (032 frmConfigureAndTest, GMGDrvKeyDuo 0: its ELabel): title, read,
+-- the card's application ID checks, version, firmware update; the chip's lines of the card read (005 GKDEncode,
+-- GMGSDKeyD 3: its ELabel; 2 labels the length of the chip's UID), named after their members.
+INSERT INTO Message VALUES ('GMGDrvKeyDuo', 0, 0, 'English', 'KeyDuo printer'),
+  ('GMGDrvKeyDuo', 0, 1, 'English', '&Read key card'),
+  ('GMGDrvKeyDuo', 0, 3, 'English', 'The application ID of the card is correct.'),
+  ('GMGDrvKeyDuo', 0, 4, 'English', 'The application ID of the card is wrong.'),
+  ('GMGDrvKeyDuo', 0, 5, 'English', '&Version'), ('GMGDrvKeyDuo', 0, 6, 'English', '&Update firmware'),
+  ('GMGSDKeyD', 3, 0, 'English', 'Chip name'), ('GMGSDKeyD', 3, 1, 'English', 'Chip manufacturer'),
+  ('GMGSDKeyD', 3, 2, 'English', 'Chip UID size (bytes)'), ('GMGSDKeyD', 3, 7, 'English', 'Manufacturer');
+-- BririRix's batch list (GMBririRix 12, EGGEXPDfrmBatchList: its EfrmBatchList, the buttons ship): the
+-- title and the list's headings, named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 12, 0, 'English', 'Batches'), ('GMBririRix', 12, 6, 'English', 'Code'),
+  ('GMBririRix', 12, 7, 'English', 'Label');
+-- BririRix's batch window (GMBririRix 15, EGGEXPDfrmBatch: its EfrmBatch, the buttons ship): the title and
+-- its "New", the frame, labels, tabs, headings, the options of the batch file's combos, the check box, the
+-- trace levels (23-27, not shown) and the question of Clear (title, two lines joined by a vbCrLf), named
+-- after their members.
+INSERT INTO Message VALUES ('GMBririRix', 15, 0, 'English', 'Batch'), ('GMBririRix', 15, 3, 'English', 'Identification'),
+  ('GMBririRix', 15, 4, 'English', 'Code'), ('GMBririRix', 15, 5, 'English', 'Label'), ('GMBririRix', 15, 6, 'English', 'Move'),
+  ('GMBririRix', 15, 9, 'English', 'Exports'), ('GMBririRix', 15, 10, 'English', 'Parameters'),
+  ('GMBririRix', 15, 11, 'English', 'Archive'), ('GMBririRix', 15, 12, 'English', 'Code'), ('GMBririRix', 15, 13, 'English', 'Label'),
+  ('GMBririRix', 15, 17, 'English', 'Batch file'), ('GMBririRix', 15, 18, 'English', 'Trace level :'),
+  ('GMBririRix', 15, 19, 'English', 'Fixed path'), ('GMBririRix', 15, 20, 'English', 'Append to the file'),
+  ('GMBririRix', 15, 21, 'English', 'Replace the file'), ('GMBririRix', 15, 22, 'English', 'Allow automatic runs'),
+  ('GMBririRix', 15, 23, 'English', 'No trace'), ('GMBririRix', 15, 24, 'English', 'Batch'),
+  ('GMBririRix', 15, 25, 'English', 'Exports'), ('GMBririRix', 15, 26, 'English', 'Table exports'),
+  ('GMBririRix', 15, 27, 'English', 'Lines'), ('GMBririRix', 15, 28, 'English', 'Archive path :'),
+  ('GMBririRix', 15, 29, 'English', 'History'), ('GMBririRix', 15, 30, 'English', 'Files'),
+  ('GMBririRix', 15, 32, 'English', 'New'), ('GMBririRix', 15, 33, 'English', 'Encoding :'),
+  ('GMBririRix', 15, 35, 'English', 'Clear the history'),
+  ('GMBririRix', 15, 36, 'English', 'Every archived run of this batch will be deleted.'),
+  ('GMBririRix', 15, 37, 'English', 'Do you want to continue?'),
+  ('GMBririRix', 15, 38, 'English', 'Path built by a line'), ('GMBririRix', 15, 39, 'English', 'Existing file :'),
+  ('GMBririRix', 15, 40, 'English', 'Start date :'), ('GMBririRix', 15, 41, 'English', 'End date :'),
+  ('GMBririRix', 15, 42, 'English', 'Default running dates'), ('GMBririRix', 15, 43, 'English', 'Shell command :'),
+  ('GMBririRix', 15, 44, 'English', 'Culture :'), ('GMBririRix', 15, 45, 'English', 'Batch file :'),
+  ('GMBririRix', 15, 46, 'English', 'File path :');
+-- BririRix's object names (GMBririRix 32, EGGEXPDObjectNames: EObjectName), which begin the Trace file's
+-- lines and head the batch's printed tree; named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 32, 0, 'English', 'Batch'), ('GMBririRix', 32, 1, 'English', 'Export'),
+  ('GMBririRix', 32, 2, 'English', 'Table export'), ('GMBririRix', 32, 3, 'English', 'Line'),
+  ('GMBririRix', 32, 4, 'English', 'Column'), ('GMBririRix', 32, 5, 'English', 'Limit'),
+  ('GMBririRix', 32, 6, 'English', 'Translation'), ('GMBririRix', 32, 7, 'English', 'Counter');
+-- BririRix's Trace file and progress window (GMBririRix 33, EGGEXPDTrace: ETraceMessage): the steps of a
+-- run (0 and 6 shown followed by "...", 9 after a count) and the parts of an error line (10-15, followed
+-- by ":"), named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 33, 0, 'English', 'Creating the archive'), ('GMBririRix', 33, 1, 'English', 'Start of the work'),
+  ('GMBririRix', 33, 2, 'English', 'Finding the previous file'), ('GMBririRix', 33, 3, 'English', 'Copying the previous file'),
+  ('GMBririRix', 33, 4, 'English', 'Copying the file'), ('GMBririRix', 33, 5, 'English', 'End of the work'),
+  ('GMBririRix', 33, 6, 'English', 'Reading the database'), ('GMBririRix', 33, 7, 'English', 'Creating the work table'),
+  ('GMBririRix', 33, 8, 'English', 'Inserting the data'), ('GMBririRix', 33, 9, 'English', 'insertions'),
+  ('GMBririRix', 33, 10, 'English', 'Error'), ('GMBririRix', 33, 11, 'English', 'Warning'),
+  ('GMBririRix', 33, 12, 'English', 'Class'), ('GMBririRix', 33, 13, 'English', 'Method'),
+  ('GMBririRix', 33, 14, 'English', 'Description'), ('GMBririRix', 33, 15, 'English', 'Code'),
+  ('GMBririRix', 33, 16, 'English', 'Sorting the table exports'), ('GMBririRix', 33, 17, 'English', 'Balancing the table exports');
+-- BririRix's Summary file (GMBririRix 34, EGGEXPDSummary: ESummaryMessage, written by GMBatch.WriteSummary):
+-- its title, the run mode, the user, the dates, the start, end and duration (padded, then " : "), the
+-- result; named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 34, 0, 'English', 'Result of the batch run'), ('GMBririRix', 34, 1, 'English', 'Run mode:'),
+  ('GMBririRix', 34, 2, 'English', 'Automatic'), ('GMBririRix', 34, 3, 'English', 'Manual'),
+  ('GMBririRix', 34, 4, 'English', 'User:'), ('GMBririRix', 34, 5, 'English', 'Start date:'),
+  ('GMBririRix', 34, 6, 'English', 'End date:'), ('GMBririRix', 34, 7, 'English', 'Start of the run'),
+  ('GMBririRix', 34, 8, 'English', 'End of the run'), ('GMBririRix', 34, 9, 'English', 'Result:'),
+  ('GMBririRix', 34, 10, 'English', 'Success'), ('GMBririRix', 34, 11, 'English', 'Failure'),
+  ('GMBririRix', 34, 12, 'English', 'Run duration');
+-- BririRix's run window (GMBririRix 26, EGGEXPDfrmWorking: its EfrmWorking, the buttons ship): the title
+-- (followed by the batch's code) and the state of the run (3 followed by "..."), named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 26, 0, 'English', 'Run of the batch'), ('GMBririRix', 26, 3, 'English', 'Running'),
+  ('GMBririRix', 26, 4, 'English', 'The batch ran successfully.'), ('GMBririRix', 26, 5, 'English', 'The batch failed.');
+-- A catalogue import's texts (034 GImporter, GMGDTAImport 4: its GImporter_Text, numbered from 1; 14
+-- ships): the progress lines that the import raises (20, 47 and 49 followed by a name), the summary of
+-- EndProcess ("<58> <n> <59>, <m> <60>"), the refusals of the catalogue's rows (followed by their
+-- name; 57 by " (type) : name"), the trace lines of each step (followed by a label and " ==> " its
+-- result) and the labels of the rows it makes; named after the members and their comments.
+INSERT INTO Message VALUES ('GMGDTAImport', 4, 1, 'English', 'Cash desk model'),
+  ('GMGDTAImport', 4, 2, 'English', 'Group of sellable products'),
+  ('GMGDTAImport', 4, 3, 'English', 'Too many boolean attributes of the same type for the same product'),
+  ('GMGDTAImport', 4, 4, 'English', 'The product type can''t be found'),
+  ('GMGDTAImport', 4, 5, 'English', 'The consumer can''t be found'),
+  ('GMGDTAImport', 4, 6, 'English', 'The validity can''t be found'),
+  ('GMGDTAImport', 4, 7, 'English', 'The price group can''t be found'),
+  ('GMGDTAImport', 4, 8, 'English', 'No time period defined'),
+  ('GMGDTAImport', 4, 9, 'English', 'Empty catalogue'),
+  ('GMGDTAImport', 4, 10, 'English', 'Too many product types'),
+  ('GMGDTAImport', 4, 11, 'English', 'Too many consumers'),
+  ('GMGDTAImport', 4, 12, 'English', 'No currency defined'),
+  ('GMGDTAImport', 4, 13, 'English', 'Too many currencies defined'),
+  ('GMGDTAImport', 4, 15, 'English', 'Unit'), ('GMGDTAImport', 4, 16, 'English', 'Customer'),
+  ('GMGDTAImport', 4, 17, 'English', 'Product type'), ('GMGDTAImport', 4, 18, 'English', 'Price category'),
+  ('GMGDTAImport', 4, 19, 'English', 'Currency'),
+  ('GMGDTAImport', 4, 20, 'English', 'Importing the contractor'),
+  ('GMGDTAImport', 4, 21, 'English', 'Invalidated product'),
+  ('GMGDTAImport', 4, 22, 'English', 'Create sale profile'), ('GMGDTAImport', 4, 23, 'English', 'Update sale profile'),
+  ('GMGDTAImport', 4, 24, 'English', 'Create product group'), ('GMGDTAImport', 4, 25, 'English', 'Update product group'),
+  ('GMGDTAImport', 4, 26, 'English', 'Create product'), ('GMGDTAImport', 4, 27, 'English', 'Update product'),
+  ('GMGDTAImport', 4, 28, 'English', 'Create attributes'), ('GMGDTAImport', 4, 29, 'English', 'Create reference list'),
+  ('GMGDTAImport', 4, 30, 'English', 'Update reference list'), ('GMGDTAImport', 4, 31, 'English', 'Create media'),
+  ('GMGDTAImport', 4, 32, 'English', 'Create print masks'), ('GMGDTAImport', 4, 33, 'English', 'Create validity categories'),
+  ('GMGDTAImport', 4, 34, 'English', 'Create validity'), ('GMGDTAImport', 4, 35, 'English', 'Create consumer categories'),
+  ('GMGDTAImport', 4, 36, 'English', 'Create tax'), ('GMGDTAImport', 4, 37, 'English', 'Update tax'),
+  ('GMGDTAImport', 4, 38, 'English', 'Create product categories'), ('GMGDTAImport', 4, 39, 'English', 'Create calendar'),
+  ('GMGDTAImport', 4, 40, 'English', 'Update calendar'), ('GMGDTAImport', 4, 41, 'English', 'Create price periods'),
+  ('GMGDTAImport', 4, 42, 'English', 'Create price categories'),
+  ('GMGDTAImport', 4, 43, 'English', 'Update price category assignment'),
+  ('GMGDTAImport', 4, 44, 'English', 'Update validity'), ('GMGDTAImport', 4, 45, 'English', 'Update consumer categories'),
+  ('GMGDTAImport', 4, 46, 'English', 'Update product categories'),
+  ('GMGDTAImport', 4, 47, 'English', 'Checking the contractor'), ('GMGDTAImport', 4, 48, 'English', 'None'),
+  ('GMGDTAImport', 4, 49, 'English', 'Version up to date:'), ('GMGDTAImport', 4, 50, 'English', 'Ticket to be removed'),
+  ('GMGDTAImport', 4, 51, 'English', 'No print mask defined'), ('GMGDTAImport', 4, 52, 'English', 'Controlled ticket'),
+  ('GMGDTAImport', 4, 53, 'English', 'Paper ticket'), ('GMGDTAImport', 4, 54, 'English', 'Merchandise'),
+  ('GMGDTAImport', 4, 55, 'English', 'Ticket defined without any validity'),
+  ('GMGDTAImport', 4, 56, 'English', 'Attribute type not supported'),
+  ('GMGDTAImport', 4, 57, 'English', 'Unmanaged data type'),
+  ('GMGDTAImport', 4, 58, 'English', 'Import summary:'), ('GMGDTAImport', 4, 59, 'English', 'errors'),
+  ('GMGDTAImport', 4, 60, 'English', 'warnings'), ('GMGDTAImport', 4, 61, 'English', 'Package');
+-- The report viewer of the printed lists (014 frmReportViewer, GMGUI 26: its EfrmReportViewer): its tool bar's
+-- tips, print and zoom menus, page label and the custom zoom's question, named after their members.
+INSERT INTO Message VALUES ('GMGUI', 26, 1, 'English', 'Print'), ('GMGUI', 26, 2, 'English', 'Export'),
+  ('GMGUI', 26, 3, 'English', 'Search'), ('GMGUI', 26, 4, 'English', 'Zoom'), ('GMGUI', 26, 5, 'English', 'First page'),
+  ('GMGUI', 26, 6, 'English', 'Previous page'), ('GMGUI', 26, 7, 'English', 'Next page'), ('GMGUI', 26, 8, 'English', 'Last page'),
+  ('GMGUI', 26, 9, 'English', 'Zoom'), ('GMGUI', 26, 10, 'English', 'Zoom (percent)'), ('GMGUI', 26, 11, 'English', 'Page'),
+  ('GMGUI', 26, 12, 'English', 'Page width'), ('GMGUI', 26, 13, 'English', 'Whole page'), ('GMGUI', 26, 14, 'English', 'Custom'),
+  ('GMGUI', 26, 15, 'English', 'Print with settings'), ('GMGUI', 26, 16, 'English', 'Send by mail');
+-- The configurator's preferences (009 GPreferenceService, GMGInventoryService 20: its LocalizationEnum, 0-4 ship):
+-- its refusals, the members no code reads (the login's) and the name of a new cash desk, sale profile or user
+-- preference, named after their members.
+INSERT INTO Message VALUES ('GMGInventoryService', 20, 5, 'English', 'No user is logged in.'),
+  ('GMGInventoryService', 20, 6, 'English', 'No preference is given.'),
+  ('GMGInventoryService', 20, 7, 'English', 'The preference could not be saved.'),
+  ('GMGInventoryService', 20, 8, 'English', 'The preference could not be deleted.'),
+  ('GMGInventoryService', 20, 9, 'English', 'Choose a sale profile.'),
+  ('GMGInventoryService', 20, 10, 'English', 'Wrong sale profile password.'),
+  ('GMGInventoryService', 20, 11, 'English', 'Choose a user.'), ('GMGInventoryService', 20, 12, 'English', 'Unknown user.'),
+  ('GMGInventoryService', 20, 13, 'English', 'Wrong user password.'),
+  ('GMGInventoryService', 20, 14, 'English', 'Not allowed during a transaction.'),
+  ('GMGInventoryService', 20, 15, 'English', 'This is not a preference.'),
+  ('GMGInventoryService', 20, 16, 'English', 'This function is not allowed on preferences.'),
+  ('GMGInventoryService', 20, 17, 'English', 'The cash desk already has its preference.'),
+  ('GMGInventoryService', 20, 18, 'English', 'The cash desk preference cannot be removed.'),
+  ('GMGInventoryService', 20, 19, 'English', 'New cash desk preference'),
+  ('GMGInventoryService', 20, 20, 'English', 'New sale profile preference'),
+  ('GMGInventoryService', 20, 21, 'English', 'New user preference');
+-- GuiDevice's supports window title (045 frmSupportList, GMGUIDevice 4.0: ETitle).
+INSERT INTO Message VALUES ('GMGUIDevice', 4, 0, 'English', 'Supports');

@@ -210,3 +210,38 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CRMA
   ('Torvozo.CRMApplication.mdb', '6', 14, 'Amount in the currency'), ('Torvozo.CRMApplication.mdb', '6', 15, 'End of validity'),
   ('Torvozo.CRMApplication.mdb', '6', 16, 'End of validity unknown'), ('Torvozo.CRMApplication.mdb', '6', 17, 'Pending'),
   ('Torvozo.CRMApplication.mdb', '6', 18, 'Closed'), ('Torvozo.CRMApplication.mdb', '6', 19, 'Archived');
+-- The CRM's types (054 HelperClass, domain 4: its LocalizationEnum, each type a singular, a plural and the
+-- description line that its sheet and list show), for the members that don't ship yet: the customer list
+-- (10-12), the family (20, 22), the order list (30), the pending and produced orders (50-52, 60-62), the
+-- order conformity statuses (80-82), the group (91, 92), the company (101, 102) and the customer (111, 112),
+-- named after their members and the sheets they describe.
+INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CRMApplication.mdb', '4', 10, 'Customer'),
+  ('Torvozo.CRMApplication.mdb', '4', 12, 'The customers of the site: persons, groups and companies.'),
+  ('Torvozo.CRMApplication.mdb', '4', 20, 'Family'),
+  ('Torvozo.CRMApplication.mdb', '4', 22, 'A family of customers, headed by its head of the family.'),
+  ('Torvozo.CRMApplication.mdb', '4', 30, 'Order'),
+  ('Torvozo.CRMApplication.mdb', '4', 50, 'Pending order'), ('Torvozo.CRMApplication.mdb', '4', 51, 'Pending orders'),
+  ('Torvozo.CRMApplication.mdb', '4', 52, 'A customer''s order that is still pending.'),
+  ('Torvozo.CRMApplication.mdb', '4', 60, 'Produced order'), ('Torvozo.CRMApplication.mdb', '4', 61, 'Produced orders'),
+  ('Torvozo.CRMApplication.mdb', '4', 62, 'A customer''s order whose products are produced.'),
+  ('Torvozo.CRMApplication.mdb', '4', 80, 'Checked'), ('Torvozo.CRMApplication.mdb', '4', 81, 'Invalid'),
+  ('Torvozo.CRMApplication.mdb', '4', 82, 'Undefined'),
+  ('Torvozo.CRMApplication.mdb', '4', 91, 'Groups'),
+  ('Torvozo.CRMApplication.mdb', '4', 92, 'A group of customers, with its members.'),
+  ('Torvozo.CRMApplication.mdb', '4', 101, 'Companies'),
+  ('Torvozo.CRMApplication.mdb', '4', 102, 'A company, customer of the site under a contract.'),
+  ('Torvozo.CRMApplication.mdb', '4', 111, 'Customers'),
+  ('Torvozo.CRMApplication.mdb', '4', 112, 'A person, customer of the site, with his cards and history.');
+-- The cash desk's shift history (050 FormShiftHistory, domain 7: its LocalizationEnum, read by the ordinal of
+-- each member): the tool bar's tips (detail and delete of the focused line or of its transaction, filter,
+-- expand or collapse) and the filter and expand menus' items, named after their members.
+INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CashDeskPresentationLayer.mdb', '7', 0, 'Transaction'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '7', 1, 'Details of the line'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '7', 2, 'Details of the transaction'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '7', 3, 'Filter the transactions'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '7', 4, 'Reset the filter'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '7', 5, 'Cancel the line'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '7', 6, 'Cancel the transaction'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '7', 7, 'Expand or collapse'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '7', 8, 'Expand all'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '7', 9, 'Collapse all');

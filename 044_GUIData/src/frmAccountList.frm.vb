@@ -38,11 +38,11 @@ Friend Class frmAccountList
 		
 		'report section
 		EReportTitle = 15
-		EFRHNow = 16
-		EFRHCode = 17
+		EFRHNow = 30
+		EFRHCode = 31
 		EFRHLabel = 18
 		EFRHNum = 19
-        EFRHLanguage = 21
+        EFRHLanguage = 32
 
     End Enum
 
