@@ -2485,3 +2485,105 @@ INSERT INTO Message VALUES ('GMGInventoryService', 20, 5, 'English', 'No user is
   ('GMGInventoryService', 20, 21, 'English', 'New user preference');
 -- GuiDevice's supports window title (045 frmSupportList, GMGUIDevice 4.0: ETitle).
 INSERT INTO Message VALUES ('GMGUIDevice', 4, 0, 'English', 'Supports');
+-- The sale integration's refusals and errors that its caller is handed (GMGdtaSale 1: GSaleGenerator's
+-- ErrGsaleGenerator, through ErrorEvent, each followed by what it names in the error's Info), the warning of
+-- a ticket without control number (21, CashStateEvent) and the note of a contract customer on order entry
+-- (30, MessageEvent, followed by the order code). Its history-log lines (17, 25-29, 31) stay as they are.
+INSERT INTO Message VALUES ('GMGdtaSale', 1, 1, 'English', 'Partner order not found'),
+  ('GMGdtaSale', 1, 2, 'English', 'The partner order''s sales could not be rolled back'),
+  ('GMGdtaSale', 1, 3, 'English', 'The partner orders to post could not be read'),
+  ('GMGdtaSale', 1, 4, 'English', 'Partner not found'),
+  ('GMGdtaSale', 1, 5, 'English', 'Partner contract not found'),
+  ('GMGdtaSale', 1, 15, 'English', 'The order''s contact not found'),
+  ('GMGdtaSale', 1, 16, 'English', 'The order''s contact could not be made a client'),
+  ('GMGdtaSale', 1, 21, 'English', 'The ticket has no access control number'),
+  ('GMGdtaSale', 1, 22, 'English', 'The order''s items name another company contact than the order'),
+  ('GMGdtaSale', 1, 30, 'English', 'CRM order of a contract customer on order entry');
+-- The passage's operation in a card's ride history (GMGACHSH2 2: GMRide's ELabel), as the CRM's person
+-- sheet lists it under the HS2 access control.
+INSERT INTO Message VALUES ('GMGACHSH2', 2, 1, 'English', 'Entry'), ('GMGACHSH2', 2, 2, 'English', 'Exit');
+-- DallaBex (GMDallaBex, domains of its EGGCDomain): clients not found and the client grid's captions (0:
+-- GMClient's Error_Renamed), the cash desk's last codes (1.0: GDallaBex's EFindLastCode), refusals of a
+-- client (11), of a client's sale and payment operation (14, 15), its settings not found (16.2:
+-- GCConfig's EFindConfig), the order grid's captions (19: GMOrder's LocalizationEnum), refusals of an
+-- authorised more info (20), no unused card number (21.1), refusals of a family (22), families and members
+-- not found, the member line of a family's delete refusal and the family grid's captions (23: GMFamily's
+-- Error_Renamed), refusals of a member (24), limits (28: GMLimit's EGMLimit) and a miles card's delete
+-- refusal (34).
+INSERT INTO Message VALUES ('GMDallaBex', 0, 0, 'English', 'Client not found'),
+  ('GMDallaBex', 0, 1, 'English', 'Client card not found'),
+  ('GMDallaBex', 0, 2, 'English', 'The client has no card'),
+  ('GMDallaBex', 0, 3, 'English', 'No blocked card of the client found'),
+  ('GMDallaBex', 0, 4, 'English', 'Code'), ('GMDallaBex', 0, 5, 'English', 'Name'),
+  ('GMDallaBex', 0, 6, 'English', 'First name'), ('GMDallaBex', 0, 7, 'English', 'Postcode'),
+  ('GMDallaBex', 0, 8, 'English', 'Town'), ('GMDallaBex', 0, 9, 'English', 'Country'),
+  ('GMDallaBex', 0, 10, 'English', 'Client type'), ('GMDallaBex', 0, 11, 'English', 'Contract customer'),
+  ('GMDallaBex', 0, 12, 'English', 'External reference'), ('GMDallaBex', 0, 13, 'English', 'Birth date'),
+  ('GMDallaBex', 0, 14, 'English', 'The client has no favourite card'),
+  ('GMDallaBex', 0, 15, 'English', 'No miles card linked to the client''s card found'),
+  ('GMDallaBex', 1, 0, 'English', 'The cash desk''s last client, order and payment order codes could not be read from the settings'),
+  ('GMDallaBex', 11, 0, 'English', 'The client needs its company.'),
+  ('GMDallaBex', 11, 1, 'English', 'The client needs its code.'),
+  ('GMDallaBex', 11, 2, 'English', 'The client needs its name.'),
+  ('GMDallaBex', 11, 3, 'English', 'The client owns the miles card that defines the contract of linked miles cards: it can''t be deleted.'),
+  ('GMDallaBex', 14, 0, 'English', 'The client''s sale operation needs its company.'),
+  ('GMDallaBex', 14, 1, 'English', 'The client''s sale operation needs its shift.'),
+  ('GMDallaBex', 14, 2, 'English', 'The client''s sale operation needs its date.'),
+  ('GMDallaBex', 15, 0, 'English', 'The client''s payment operation needs its company.'),
+  ('GMDallaBex', 15, 1, 'English', 'The client''s payment operation needs its shift.'),
+  ('GMDallaBex', 15, 2, 'English', 'The client''s payment operation needs its date.'),
+  ('GMDallaBex', 16, 2, 'English', 'No client settings (DallaBex Config) for the company'),
+  ('GMDallaBex', 19, 5, 'English', 'Status'), ('GMDallaBex', 19, 6, 'English', 'Type'),
+  ('GMDallaBex', 19, 7, 'English', 'Order date'), ('GMDallaBex', 19, 8, 'English', 'Order'),
+  ('GMDallaBex', 19, 9, 'English', 'Client name'), ('GMDallaBex', 19, 10, 'English', 'Client code'),
+  ('GMDallaBex', 19, 11, 'English', 'External reference'), ('GMDallaBex', 19, 12, 'English', 'Amount'),
+  ('GMDallaBex', 19, 13, 'English', 'Delivery date'), ('GMDallaBex', 19, 14, 'English', 'Location'),
+  ('GMDallaBex', 19, 15, 'English', 'Rejection'), ('GMDallaBex', 19, 16, 'English', 'Contract customer'),
+  ('GMDallaBex', 20, 0, 'English', 'The authorised more info needs its company.'),
+  ('GMDallaBex', 20, 1, 'English', 'The authorised more info needs its code.'),
+  ('GMDallaBex', 20, 2, 'English', 'The authorised more info needs its label.'),
+  ('GMDallaBex', 20, 3, 'English', 'The authorised more info needs the client field it fills.'),
+  ('GMDallaBex', 21, 1, 'English', 'No unused card number found'),
+  ('GMDallaBex', 22, 0, 'English', 'The family needs its company.'),
+  ('GMDallaBex', 22, 1, 'English', 'The family needs its code.'),
+  ('GMDallaBex', 23, 0, 'English', 'Family not found'), ('GMDallaBex', 23, 1, 'English', 'Family member not found'),
+  ('GMDallaBex', 23, 2, 'English', 'Member'), ('GMDallaBex', 23, 3, 'English', 'The family has no member'),
+  ('GMDallaBex', 23, 4, 'English', 'The family has no head'), ('GMDallaBex', 23, 5, 'English', 'Head of the family not found'),
+  ('GMDallaBex', 23, 6, 'English', 'The client belongs to no family'),
+  ('GMDallaBex', 23, 7, 'English', 'Code'), ('GMDallaBex', 23, 8, 'English', 'Name'),
+  ('GMDallaBex', 23, 9, 'English', 'Family type'), ('GMDallaBex', 23, 10, 'English', 'External reference'),
+  ('GMDallaBex', 23, 11, 'English', 'Head of family'), ('GMDallaBex', 23, 12, 'English', 'Head''s code'),
+  ('GMDallaBex', 24, 0, 'English', 'The member needs its company.'),
+  ('GMDallaBex', 24, 1, 'English', 'The member needs its family.'),
+  ('GMDallaBex', 24, 2, 'English', 'The member needs its client.'),
+  ('GMDallaBex', 28, 0, 'English', 'Limit not found'), ('GMDallaBex', 28, 1, 'English', 'The limit could not be added'),
+  ('GMDallaBex', 34, 0, 'English', 'The card''s owner defines the contract of linked miles cards: it can''t be deleted.');
+-- A catalogue import's note of a monthly or yearly time period series, which it skips (GMGDTAImport 1.1:
+-- EntitiesBase.MsgNr.NotImplemented, MessageEvent, followed by the series' type and name).
+INSERT INTO Message VALUES ('GMGDTAImport', 1, 1, 'English', 'Not implemented');
+-- The publishing page of a partner (GMGDTAPublish 3: GLogMaker's ELogMaker, Log/DTA/Publishing-<partner>.html):
+-- its title, its column headings, the note of an error or a warning and a contract's result.
+INSERT INTO Message VALUES ('GMGDTAPublish', 3, 0, 'English', 'Catalogue publishing'),
+  ('GMGDTAPublish', 3, 1, 'English', 'Date'), ('GMGDTAPublish', 3, 2, 'English', 'Note'),
+  ('GMGDTAPublish', 3, 3, 'English', 'Message'), ('GMGDTAPublish', 3, 4, 'English', 'Error'),
+  ('GMGDTAPublish', 3, 5, 'English', 'Warning'), ('GMGDTAPublish', 3, 6, 'English', 'Success'),
+  ('GMGDTAPublish', 3, 7, 'English', 'Failure');
+-- The cash desk's refusal of a function on a DTA product (GMGDTAServices 0.0: 036 GProductOperationService's
+-- FunctionNotAllowed, followed by the function).
+INSERT INTO Message VALUES ('GMGDTAServices', 0, 0, 'English', 'Function not allowed:');
+-- The invoicing's refusal of a sold ticket without label (GMGInvoicing 1.1: GGInvoicing's ETicketNotFound,
+-- followed by its reference and date) and the other headings of a printed invoice (domain 8: GInvoice.Edition's
+-- formulas: amounts, balance, discounts, the company's and customer's identifiers, payment terms).
+INSERT INTO Message VALUES ('GMGInvoicing', 1, 1, 'English', 'Ticket not found'),
+  ('GMGInvoicing', 8, 15, 'English', 'Paid at sale'), ('GMGInvoicing', 8, 16, 'English', 'Extra discount'),
+  ('GMGInvoicing', 8, 23, 'English', 'Capital'), ('GMGInvoicing', 8, 24, 'English', 'Registration no.'),
+  ('GMGInvoicing', 8, 25, 'English', 'Activity code'), ('GMGInvoicing', 8, 26, 'English', 'Payment'),
+  ('GMGInvoicing', 8, 27, 'English', 'Payment due by'), ('GMGInvoicing', 8, 29, 'English', 'Payment type'),
+  ('GMGInvoicing', 8, 30, 'English', 'Bank account'), ('GMGInvoicing', 8, 31, 'English', 'Total invoiced'),
+  ('GMGInvoicing', 8, 32, 'English', 'Total paid'), ('GMGInvoicing', 8, 33, 'English', 'Balance carried over'),
+  ('GMGInvoicing', 8, 34, 'English', 'Partial payment'), ('GMGInvoicing', 8, 35, 'English', 'Tel.'),
+  ('GMGInvoicing', 8, 36, 'English', 'Fax'), ('GMGInvoicing', 8, 37, 'English', 'Tax amount (on payments)'),
+  ('GMGInvoicing', 8, 38, 'English', 'Sales amount'), ('GMGInvoicing', 8, 39, 'English', 'Deduction'),
+  ('GMGInvoicing', 8, 40, 'English', 'Surcharge'), ('GMGInvoicing', 8, 41, 'English', 'Contract discount'),
+  ('GMGInvoicing', 8, 45, 'English', 'Credit note'), ('GMGInvoicing', 8, 47, 'English', 'Commission'),
+  ('GMGInvoicing', 8, 48, 'English', 'Tax ID'), ('GMGInvoicing', 8, 49, 'English', 'Your tax ID');
