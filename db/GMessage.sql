@@ -2561,13 +2561,6 @@ INSERT INTO Message VALUES ('GMDallaBex', 0, 0, 'English', 'Customer not found')
 -- A catalogue import's note of a monthly or yearly time period series, which it skips (GMGDTAImport 1.1:
 -- EntitiesBase.MsgNr.NotImplemented, MessageEvent, followed by the series' type and name).
 INSERT INTO Message VALUES ('GMGDTAImport', 1, 1, 'English', 'Not implemented');
--- The publishing page of a partner (GMGDTAPublish 3: GLogMaker's ELogMaker, Log/DTA/Publishing-<partner>.html):
--- its title, its column headings, the note of an error or a warning and a contract's result.
-INSERT INTO Message VALUES ('GMGDTAPublish', 3, 0, 'English', 'Catalogue publishing'),
-  ('GMGDTAPublish', 3, 1, 'English', 'Date'), ('GMGDTAPublish', 3, 2, 'English', 'Note'),
-  ('GMGDTAPublish', 3, 3, 'English', 'Message'), ('GMGDTAPublish', 3, 4, 'English', 'Error'),
-  ('GMGDTAPublish', 3, 5, 'English', 'Warning'), ('GMGDTAPublish', 3, 6, 'English', 'Success'),
-  ('GMGDTAPublish', 3, 7, 'English', 'Failure');
 -- The cash desk's refusal of a function on a DTA product (GMGDTAServices 0.0: 036 GProductOperationService's
 -- FunctionNotAllowed, followed by the function).
 INSERT INTO Message VALUES ('GMGDTAServices', 0, 0, 'English', 'Function not allowed:');
