@@ -2185,6 +2185,8 @@ Partial Public Class GGData
                 Result = "Portuguese"
             Case GDeclaration.EListLanguage.da
                 Result = "Danish"
+            Case GDeclaration.EListLanguage.tr
+                Result = "Turkish"
         End Select
         Return Result
     End Function
@@ -2209,6 +2211,8 @@ Partial Public Class GGData
                 Return GDeclaration.EListLanguage.pt
             Case "Danish"
                 Return GDeclaration.EListLanguage.da
+            Case "Turkish"
+                Return GDeclaration.EListLanguage.tr
         End Select
 
     End Function

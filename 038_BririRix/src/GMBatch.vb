@@ -385,12 +385,12 @@ Friend Class GMBatch
         Batch.EncodingMode = CType(result.rdoColumns("EncodingMode").Value, GDeclaration.EEncodingMode)
     End Sub
     ''' <summary>
-    ''' Expects the 14-character stamp from DateToDir and rearranges it by position: yyyyMMddHHmmss
-    ''' becomes dd/MM/yyyy, Separator, HH:mm:ss. A shorter string gives misplaced parts.
+    ''' Expects the 14-character stamp from DateToDir: yyyyMMddHHmmss becomes the date in the current
+    ''' culture's short form (the form DateToDir reads back), Separator, HH:mm:ss.
     ''' </summary>
     Public Function DirToDate(ByRef s As String, ByRef Separator As String) As String
         Dim Ret As String
-        Ret = Mid(s, 7, 2) & "/" & Mid(s, 5, 2) & "/" & Left(s, 4) & Separator & Mid(s, 9, 2) & ":" & Mid(s, 11, 2) & ":" & Right(s, 2)
+        Ret = DateSerial(Left(s, 4), Mid(s, 5, 2), Mid(s, 7, 2)).ToShortDateString() & Separator & Mid(s, 9, 2) & ":" & Mid(s, 11, 2) & ":" & Right(s, 2)
         DirToDate = Ret
     End Function
     Public Function DateToDir(ByRef s As String) As String

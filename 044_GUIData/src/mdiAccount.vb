@@ -121,6 +121,8 @@ Friend Class mdiAccount
 						titre = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 17)
 						If GMessageBox.Question(msg, titre, MsgBoxStyle.Question) = MsgBoxResult.Yes Then
 							Findok = CurrentIban.AddNew(True)
+						Else
+							Exit Sub
 						End If
 					End If
 				End If

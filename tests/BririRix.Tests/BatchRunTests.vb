@@ -245,4 +245,30 @@ Public Class BatchRunTests
         Assert.Empty(Outside)
     End Sub
 
+    ''' <summary>
+    ''' After a run, the batch window (as the batch list's Open opens it) shows the run on its
+    ''' Archive tab with the run's three files.
+    ''' </summary>
+    <Fact>
+    Public Sub TheArchiveTabListsTheFilesOfARun()
+        DefineLine("LARC", EExportType.EETContractCustomer, ERefInfoCode.ERI_CC_Code, "", "")
+        Dim Batch As BririRix.GBatch = DefineBatch("ARC", EExportType.EETContractCustomer, "LARC", "")
+        RunBatch(Batch)
+        Dim Runs As Integer = -1, Files As Integer = -1
+        Dim Ticker As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler Ticker.Tick, Sub()
+                                    Dim f As frmBatch = Windows.Forms.Application.OpenForms.OfType(Of frmBatch)().FirstOrDefault()
+                                    If f Is Nothing Then Return
+                                    Ticker.Stop()
+                                    f.SSTab.SelectedTab = f.TabPage3
+                                    Runs = f.lstHistory.Items.Count
+                                    Files = f.lstFiles.Items.Count
+                                    f.Close()
+                                End Sub
+        Ticker.Start()
+        Batch.Show()
+        Assert.Equal(1, Runs)
+        Assert.Equal(3, Files)
+    End Sub
+
 End Class
