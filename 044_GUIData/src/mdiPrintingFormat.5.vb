@@ -59,8 +59,8 @@ Partial Friend Class mdiPrintingFormat
                 ' The combo index in column 3 covers three lists in one numbering, matching the
                 ' values built in InitListPicture. 1 to NbrPicLoad are loaded pictures, the next
                 ' NbrPicMI are MoreInfo pictures, and the next NbrPicRef are RefInfo entries. With
-                ' 3 loaded and 2 MoreInfo pictures, index 4 reads ListPictMI item 0 and index 6
-                ' reads the first RefInfo entry.
+                ' 3 loaded and 2 MoreInfo pictures, index 4 reads ListPictMI item 0 (the lists count
+                ' from 0) and index 6 reads the first RefInfo entry.
                 If ItemIndex <= NbrPicLoad Then
                     'in loaded picture
                     llItem = ListPict.Item(ItemIndex - 1)

@@ -291,8 +291,7 @@ Partial Friend Class mdiTicket
 
             If iSupp >= 0 Then
 
-                ' SearchItem gives the place from 0, the list's Item counts from 1.
-                itmSupplier = DefSupplier.Item(iSupp + 1)
+                itmSupplier = DefSupplier.Item(iSupp)
 
                 ilbxAll.Items.Remove(itmSupplier)
 

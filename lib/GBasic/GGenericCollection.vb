@@ -1,6 +1,6 @@
 ''' <summary>
-''' A keyed collection as the VB6 Collection was: items from 1, found by position or by key
-''' (keys compared without case).
+''' A keyed collection as the VB6 Collection was: items from 1 (FirstIndex), found by position or
+''' by key (keys compared without case).
 ''' </summary>
 Public Class GGenericCollection(Of T)
     Implements IEnumerable(Of T), ICollection
@@ -10,7 +10,7 @@ Public Class GGenericCollection(Of T)
 
     ''' <summary>
     ''' Adds Item under Key (none when Nothing or ""), at the end or before/after the item that
-    ''' Before/After names (a position from 1 or a key).
+    ''' Before/After names (a position from FirstIndex or a key).
     ''' </summary>
     Public Overridable Sub Add(ByVal Item As T, Optional ByVal Key As String = Nothing, Optional ByVal Before As Object = Nothing, Optional ByVal After As Object = Nothing)
         SyncKeys()
@@ -53,8 +53,8 @@ Public Class GGenericCollection(Of T)
     End Sub
 
     ''' <summary>
-    ''' Removes the item at Index: a position (from 1), a key, or the item itself (an object of the
-    ''' collection, as the group editor hands its list's item).
+    ''' Removes the item at Index: a position (from FirstIndex), a key, or the item itself (an object
+    ''' of the collection, as the group editor hands its list's item).
     ''' </summary>
     Public Sub Remove(ByVal Index As Object)
         SyncKeys()
@@ -121,15 +121,24 @@ Public Class GGenericCollection(Of T)
     End Sub
 
     ''' <summary>
-    ''' The position (from 1) of Item; 0 when it is not in the collection.
+    ''' The position (from FirstIndex) of Item; FirstIndex - 1 when it is not in the collection.
     ''' </summary>
     Public Function IndexOf(ByVal Item As T) As Integer
-        Return mItems.IndexOf(Item) + 1
+        Return mItems.IndexOf(Item) + FirstIndex
     End Function
 
     Public Function ToArray() As T()
         Return mItems.ToArray()
     End Function
+
+    ''' <summary>
+    ''' The number of the first item: 1, as a VB6 Collection counts (a pick list counts from 0).
+    ''' </summary>
+    Protected Overridable ReadOnly Property FirstIndex() As Integer
+        Get
+            Return 1
+        End Get
+    End Property
 
     Private Function PositionOf(ByVal Index As Object) As Integer
         If TypeOf Index Is String Then
@@ -137,7 +146,7 @@ Public Class GGenericCollection(Of T)
             If i < 0 Then Throw New ArgumentException("Key not found: " & CStr(Index))
             Return i
         End If
-        Return CInt(Index) - 1
+        Return CInt(Index) - FirstIndex
     End Function
 
     Private Function IndexOfKey(ByVal Key As String) As Integer

@@ -39,7 +39,8 @@ Public Class GItem
 End Class
 
 ''' <summary>
-''' A pick list of GItem, keyed by company code and code.
+''' A pick list of GItem, keyed by company code and code; its items are numbered from 0, as its
+''' callers count them (SearchItem's place is an index of the list).
 ''' </summary>
 Public Class GItemList
     Inherits GGenericCollection(Of GItem)
@@ -55,6 +56,12 @@ Public Class GItemList
         Me.DisplayCompanyCode = DisplayCompanyCode
     End Sub
 
+    Protected Overrides ReadOnly Property FirstIndex() As Integer
+        Get
+            Return 0
+        End Get
+    End Property
+
     ''' <summary>
     ''' Orders the items by their shown text.
     ''' </summary>
@@ -67,8 +74,8 @@ Public Class GItemList
     ''' there is none.
     ''' </summary>
     Public Function SearchItem(ByVal Code As String, ByVal Suffix As String) As Integer
-        For i As Integer = 1 To Count
-            If Trim(Item(i).Code) = Trim(Code) AndAlso Trim(Item(i).Suffix) = Trim(Suffix) Then Return i - 1
+        For i As Integer = 0 To Count - 1
+            If Trim(Item(i).Code) = Trim(Code) AndAlso Trim(Item(i).Suffix) = Trim(Suffix) Then Return i
         Next
         Return -1
     End Function

@@ -29,6 +29,86 @@ Partial Public Class GuiDataTests
     End Sub
 
     ''' <summary>
+    ''' A picture loaded for the virtual printer (Pictures > New) and a more info of the picture
+    ''' type (as the catalogue import makes its PHOTO) are both listed in the picture column of a virtual-printer layout's
+    ''' editor; picked for two new picture fields, OK saves each field with its picture's code.
+    ''' </summary>
+    <Fact>
+    Public Sub TheLayoutEditorListsALoadedAndAMoreInfoPictureAndSavesThem()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        StartMainWindow()
+        Try
+            Dim Picture As New mdiPictureLoaded
+            Picture.Create = True
+            Picture.Show()
+            Application.DoEvents()
+            Picture.mskCode.Text = "TLP"
+            Picture.GComboPrinter.BoundText = "26"
+            Picture.mskLabel.Text = "Layout logo"
+            Application.DoEvents()
+            Picture.cmdOK.PerformClick()
+            Application.DoEvents()
+            ' The more info editor offers no picture type: the catalogue import makes its PHOTO so.
+            Dim Info As New GData.GMoreInfo
+            Info.CompanyCode.Value = "1"
+            Info.Code.Value = "TLMI"
+            Info.Label.Value = "Layout photo"
+            Info.MultiLine.Value = False
+            Info.FreeEdit.Value = False
+            Info.ProcessType = GData.GDeclaration.EMoreInfoProcess.EMIPSingle
+            Info.Visible.Value = True
+            Info.MIType = GData.GDeclaration.EMoreInfoType.EMITPhoto
+            Assert.True(Info.AddNew(False))
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+
+            Dim Editor As mdiPrintingFormat = NewLayoutEditor("TL4", 26)
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Editor.SSTab1.SelectedTab = Editor._SSTab1_TabPage4
+            Application.DoEvents()
+            Dim Shown As List(Of String) = Editor.lstPicture.Columns(3).ValueItems.Values.Cast(Of C1.Win.C1TrueDBGrid.ValueItem)().Select(Function(v) CStr(v.DisplayValue)).ToList()
+            Dim Logo As String = Shown.Single(Function(t) t.Contains("Layout logo"))
+            Dim Photo As String = Shown.Single(Function(t) t.Contains("Layout photo"))
+            PickPicture(Editor, 0, Logo)
+            PickPicture(Editor, 1, Photo)
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim Format As New GData.GPrintingFormat
+            Assert.True(GD.FindPrintingFormat(New GBasic.GBString("1"), New GBasic.GBString("TL4"), Format))
+            Dim Fields As New List(Of GData.GPictureField)
+            Dim Field As New GData.GPictureField
+            If Format.FindFirstPictureField(Field) Then
+                Do
+                    Fields.Add(Field)
+                    Field = New GData.GPictureField
+                Loop While Format.FindNextPictureField(Field)
+            End If
+            Assert.Equal({"", "TLP"}, Fields.Select(Function(f) Trim(f.PictureLoaded_Code.Value)).OrderBy(Function(c) c))
+            Assert.Equal({"", "TLMI"}, Fields.Select(Function(f) Trim(f.MoreInfo_Code.Value)).OrderBy(Function(c) c))
+        Finally
+            Exec("DELETE FROM PictureField WHERE CompanyCode='1' AND PrintingFormat_Code='TL4'")
+            Exec("DELETE FROM PrintingFormat WHERE CompanyCode='1' AND Code='TL4'")
+            Exec("DELETE FROM MoreInfo WHERE CompanyCode='1' AND Code='TLMI'")
+            Exec("DELETE FROM PictureLoaded WHERE CompanyCode='1' AND Code='TLP'")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A new picture field, whose picture is picked by the mouse in its list (column 3).
+    ''' </summary>
+    Private Sub PickPicture(ByVal Editor As mdiPrintingFormat, ByVal Row As Integer, ByVal Shown As String)
+        Editor.cmdNewPicture.PerformClick()
+        Application.DoEvents()
+        Editor.lstPicture.CurrentCell = Editor.lstPicture(3, Row)
+        Editor.lstPicture.BeginEdit(True)
+        Dim List As ComboBox = CType(Editor.lstPicture.EditingControl, ComboBox)
+        List.SelectedItem = Shown
+        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(List, {EventArgs.Empty})
+        Editor.lstPicture.EndEdit()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
     ''' The layout editor, opened on a new layout of company 1 for the printer type given.
     ''' </summary>
     Private Function NewLayoutEditor(ByVal Code As String, ByVal PrinterType As Integer) As mdiPrintingFormat
