@@ -2485,3 +2485,140 @@ INSERT INTO Message VALUES ('GMGInventoryService', 20, 5, 'English', 'No user is
   ('GMGInventoryService', 20, 21, 'English', 'New user preference');
 -- GuiDevice's supports window title (045 frmSupportList, GMGUIDevice 4.0: ETitle).
 INSERT INTO Message VALUES ('GMGUIDevice', 4, 0, 'English', 'Supports');
+-- GUI's dialogs (014, GMGUI: EGUIDomain): the delete list's title and "used by" label (2: frmDeleteList's ELabel), the
+-- calculator's window title that GCalculate looks for (3), the invalid password box's title (6.7: frmPassword's
+-- ELabel), the splash's version label (7: EfrmSplash), the shortcuts' Tools folder (9.2: EGUISubFolder.Tools), the
+-- print list's title, tips and cancel button (11: EfrmPrintList), the confirmation's title and buttons (13:
+-- frmConfirm's ELabel), the picture browser's title and file type (14.50, 51: EGUTitleConfig, EGUPicMask), the colon
+-- after a label (14.57: EGUColon), the day names (16: EGUIDaylabel), the day, date, period, integer and amount
+-- dialogs' titles and labels (21-25), the mail dialog's title, labels and buttons (28: EGUIDfrmMailMessage, its
+-- ELabel), named after their members.
+INSERT INTO Message VALUES ('GMGUI', 2, 0, 'English', 'Deletion'), ('GMGUI', 2, 1, 'English', 'is used by:'),
+  ('GMGUI', 3, 0, 'English', 'Calculator'), ('GMGUI', 6, 7, 'English', 'Invalid password'),
+  ('GMGUI', 7, 0, 'English', 'Version'), ('GMGUI', 9, 2, 'English', 'Tools'),
+  ('GMGUI', 11, 0, 'English', 'Print'), ('GMGUI', 11, 1, 'English', 'Print'),
+  ('GMGUI', 11, 2, 'English', 'Preview'), ('GMGUI', 11, 3, 'English', 'Cancel'),
+  ('GMGUI', 13, 0, 'English', 'Confirmation'), ('GMGUI', 13, 1, 'English', 'OK'),
+  ('GMGUI', 13, 2, 'English', 'OK for all'), ('GMGUI', 13, 3, 'English', 'Cancel'),
+  ('GMGUI', 14, 50, 'English', 'Choose a picture'), ('GMGUI', 14, 51, 'English', 'Pictures'),
+  ('GMGUI', 14, 57, 'English', ':'),
+  ('GMGUI', 16, 1, 'English', 'Monday'), ('GMGUI', 16, 2, 'English', 'Tuesday'), ('GMGUI', 16, 3, 'English', 'Wednesday'),
+  ('GMGUI', 16, 4, 'English', 'Thursday'), ('GMGUI', 16, 5, 'English', 'Friday'), ('GMGUI', 16, 6, 'English', 'Saturday'),
+  ('GMGUI', 16, 7, 'English', 'Sunday'),
+  ('GMGUI', 21, 0, 'English', 'Day'), ('GMGUI', 22, 0, 'English', 'Date'),
+  ('GMGUI', 23, 0, 'English', 'Period'), ('GMGUI', 23, 1, 'English', 'Start date'),
+  ('GMGUI', 23, 2, 'English', 'End date'), ('GMGUI', 23, 3, 'English', 'Out of range'),
+  ('GMGUI', 24, 0, 'English', 'Number'), ('GMGUI', 24, 1, 'English', 'Value'),
+  ('GMGUI', 25, 0, 'English', 'Amount'), ('GMGUI', 25, 1, 'English', 'Amount'),
+  ('GMGUI', 28, 0, 'English', 'Send by mail'), ('GMGUI', 28, 1, 'English', 'Type the message and send it.'),
+  ('GMGUI', 28, 2, 'English', 'From'), ('GMGUI', 28, 3, 'English', 'To'), ('GMGUI', 28, 4, 'English', 'Cc'),
+  ('GMGUI', 28, 5, 'English', 'Bcc'), ('GMGUI', 28, 6, 'English', 'Subject'), ('GMGUI', 28, 7, 'English', 'Message'),
+  ('GMGUI', 28, 8, 'English', 'Send'), ('GMGUI', 28, 9, 'English', 'Attachment'),
+  ('GMGUI', 28, 10, 'English', 'Delivery notification');
+-- GuiData's windows (044, GMGUIData): the discount price group's new and copy windows (16: frmNewPriceGroupDiscount's
+-- ELabel), the weekdays of a calendar (44: frmCalendarDays; 49: frmCalendarAutoDays, a show calendar's, with its
+-- period type), the day codes' Next button and refusal (51), a list value's editor (106: frmInfoListItem), the
+-- language list's heading (157.3), the printed list choice (196: frmPrintList), the text style (40:
+-- frmPrintingFormatStyle), a price or show calendar's period type (65: frmPeriodType), the layout editor's test
+-- refusals and support choice (23.5, 133, 140, 141) and a picture's italic style (23.128: EFieldStyle.EFSItalic is 2)
+-- and the picture formats (172: EPictureFormat), named after their members and the comments around.
+INSERT INTO Message VALUES ('GMGUIData', 16, 0, 'English', 'New discount price group'),
+  ('GMGUIData', 16, 1, 'English', 'New discount price group from'), ('GMGUIData', 16, 4, 'English', 'Identification'),
+  ('GMGUIData', 16, 6, 'English', 'Reference price group'), ('GMGUIData', 16, 8, 'English', 'Calendar'),
+  ('GMGUIData', 16, 9, 'English', 'Ticket group'),
+  ('GMGUIData', 44, 0, 'English', 'Weekdays'), ('GMGUIData', 44, 1, 'English', 'Start date'),
+  ('GMGUIData', 44, 2, 'English', 'End date'), ('GMGUIData', 44, 4, 'English', 'Apply'),
+  ('GMGUIData', 44, 5, 'English', 'Period'),
+  ('GMGUIData', 44, 6, 'English', 'Remove the time slots already in this period first? (No adds the new ones to them.)'),
+  ('GMGUIData', 44, 7, 'English', 'Weekdays'),
+  ('GMGUIData', 44, 8, 'English', 'The period must lie within the calendar''s dates.'),
+  ('GMGUIData', 44, 9, 'English', 'The end date must not be before the start date.'),
+  ('GMGUIData', 49, 0, 'English', 'Weekdays'), ('GMGUIData', 49, 1, 'English', 'Start'),
+  ('GMGUIData', 49, 2, 'English', 'End'), ('GMGUIData', 49, 4, 'English', 'Apply'),
+  ('GMGUIData', 49, 5, 'English', 'Period'),
+  ('GMGUIData', 49, 6, 'English', 'Remove the time slots already in this period first? (No adds the new ones to them.)'),
+  ('GMGUIData', 49, 7, 'English', 'Weekdays'),
+  ('GMGUIData', 49, 8, 'English', 'The period must lie within the calendar''s dates.'),
+  ('GMGUIData', 49, 9, 'English', 'The end date must not be before the start date.'),
+  ('GMGUIData', 49, 10, 'English', 'Period type'),
+  ('GMGUIData', 51, 0, 'English', 'Next'), ('GMGUIData', 51, 1, 'English', 'This code is already used.'),
+  ('GMGUIData', 106, 0, 'English', 'List value'), ('GMGUIData', 106, 5, 'English', 'Identification'),
+  ('GMGUIData', 106, 6, 'English', 'New list value'),
+  ('GMGUIData', 157, 3, 'English', 'Language'),
+  ('GMGUIData', 196, 0, 'English', 'Print'), ('GMGUIData', 196, 1, 'English', 'Preview'),
+  ('GMGUIData', 196, 2, 'English', 'Print'), ('GMGUIData', 196, 3, 'English', 'Cancel'),
+  ('GMGUIData', 40, 0, 'English', 'Style'), ('GMGUIData', 40, 1, 'English', 'Small font'),
+  ('GMGUIData', 40, 2, 'English', 'Italic'), ('GMGUIData', 40, 3, 'English', 'Underline'),
+  ('GMGUIData', 40, 4, 'English', 'Bold'), ('GMGUIData', 40, 5, 'English', 'Reverse'),
+  ('GMGUIData', 40, 8, 'English', 'Side bar'),
+  ('GMGUIData', 65, 0, 'English', 'Price period type'), ('GMGUIData', 65, 6, 'English', 'Identification'),
+  ('GMGUIData', 65, 7, 'English', 'New price period type'), ('GMGUIData', 65, 8, 'English', 'New show period type'),
+  ('GMGUIData', 65, 9, 'English', 'Show period type'),
+  ('GMGUIData', 23, 5, 'English', 'The printing task could not be started.'),
+  ('GMGUIData', 23, 128, 'English', 'italic'), ('GMGUIData', 23, 133, 'English', 'Printing test'),
+  ('GMGUIData', 23, 140, 'English', 'No paper or key-card support is set up: no printing format can be tested.'),
+  ('GMGUIData', 23, 141, 'English', 'Select a support to test the printing format'),
+  ('GMGUIData', 172, 0, 'English', 'Unknown'), ('GMGUIData', 172, 1, 'English', 'bmp'),
+  ('GMGUIData', 172, 2, 'English', 'jpg'), ('GMGUIData', 172, 3, 'English', 'wmf'),
+  ('GMGUIData', 172, 4, 'English', 'ico'), ('GMGUIData', 172, 5, 'English', 'emf');
+-- GuiDevice's printer of another installation (045 mdiPrinterDist, GMGUIDevice 7: its ELabel): title, labels, and the
+-- refusal of a folder that holds no other season's installation.
+INSERT INTO Message VALUES ('GMGUIDevice', 7, 0, 'English', 'Remote printer'), ('GMGUIDevice', 7, 1, 'English', 'Identification'),
+  ('GMGUIDevice', 7, 2, 'English', 'Number'), ('GMGUIDevice', 7, 3, 'English', 'Remote'),
+  ('GMGUIDevice', 7, 4, 'English', 'Installation folder'), ('GMGUIDevice', 7, 5, 'English', 'Remote printer'),
+  ('GMGUIDevice', 7, 7, 'English', 'This folder holds no installation of another season.'),
+  ('GMGUIDevice', 7, 8, 'English', 'Remote printer');
+-- GDevice (017, GMGDevice): the "all printers" choice of the printer types (3.255: SEL_TEXT), a payment terminal
+-- without payment selectors (20.0: PaymentModeUndefined), the question when a print request has not started (25:
+-- GMRequest's ELabel, a Retry/Cancel box) and the print task that did not start (27.0: EStartTskFailed).
+INSERT INTO Message VALUES ('GMGDevice', 3, 255, 'English', 'All printers'),
+  ('GMGDevice', 20, 0, 'English', 'Payment mode verification not defined'),
+  ('GMGDevice', 25, 0, 'English', 'Printing'),
+  ('GMGDevice', 25, 1, 'English', 'The print request has not started yet. Retry to wait for it again?'),
+  ('GMGDevice', 27, 0, 'English', 'The printing task did not start within 30 seconds.');
+-- The Coder Unlimited driver's configuration and test window (031 frmConfigAndTest, GMGDrvCoUnlimited 1: its MsgEnum;
+-- 2: the transport positions of its recycling boxes and source list, by their Co460.TransportPosition values; 3: the
+-- test patterns, TestEnum), named after their members.
+INSERT INTO Message VALUES ('GMGDrvCoUnlimited', 1, 0, 'English', 'Configuration and test'),
+  ('GMGDrvCoUnlimited', 1, 1, 'English', 'Firmware versions'), ('GMGDrvCoUnlimited', 1, 2, 'English', 'Default values'),
+  ('GMGDrvCoUnlimited', 1, 5, 'English', 'Metamorphosis'), ('GMGDrvCoUnlimited', 1, 7, 'English', 'Print strobe'),
+  ('GMGDrvCoUnlimited', 1, 8, 'English', 'Erase strobe'), ('GMGDrvCoUnlimited', 1, 10, 'English', 'Fast erase strobe'),
+  ('GMGDrvCoUnlimited', 1, 12, 'English', 'Load firmware'), ('GMGDrvCoUnlimited', 1, 13, 'English', 'Print test'),
+  ('GMGDrvCoUnlimited', 1, 14, 'English', 'Source'), ('GMGDrvCoUnlimited', 1, 16, 'English', 'Print'),
+  ('GMGDrvCoUnlimited', 1, 17, 'English', 'Erase'), ('GMGDrvCoUnlimited', 1, 18, 'English', 'Eject'),
+  ('GMGDrvCoUnlimited', 1, 19, 'English', 'Read'), ('GMGDrvCoUnlimited', 1, 20, 'English', 'Load from...'),
+  ('GMGDrvCoUnlimited', 1, 21, 'English', 'Save as...'), ('GMGDrvCoUnlimited', 1, 22, 'English', 'Automatic recycling'),
+  ('GMGDrvCoUnlimited', 1, 24, 'English', 'Parameters'), ('GMGDrvCoUnlimited', 1, 25, 'English', 'Tests'),
+  ('GMGDrvCoUnlimited', 1, 26, 'English', 'Clean the head'), ('GMGDrvCoUnlimited', 1, 30, 'English', 'Erase length'),
+  ('GMGDrvCoUnlimited', 1, 33, 'English', 'Delete expired levels'), ('GMGDrvCoUnlimited', 1, 34, 'English', 'Read all'),
+  ('GMGDrvCoUnlimited', 1, 35, 'English', 'done'), ('GMGDrvCoUnlimited', 1, 36, 'English', 'Pressure'),
+  ('GMGDrvCoUnlimited', 1, 38, 'English', 'Read infrared bar code'), ('GMGDrvCoUnlimited', 1, 39, 'English', 'Scan hardware'),
+  ('GMGDrvCoUnlimited', 1, 40, 'English', 'Read bar code'), ('GMGDrvCoUnlimited', 1, 41, 'English', 'High-speed eject'),
+  ('GMGDrvCoUnlimited', 2, 1, 'English', 'Stack 1'), ('GMGDrvCoUnlimited', 2, 2, 'English', 'Stack 2'),
+  ('GMGDrvCoUnlimited', 2, 4, 'English', 'Stack 3'), ('GMGDrvCoUnlimited', 2, 8, 'English', 'Front'),
+  ('GMGDrvCoUnlimited', 2, 4096, 'English', 'Recycle up'),
+  ('GMGDrvCoUnlimited', 3, 0, 'English', 'Version'), ('GMGDrvCoUnlimited', 3, 1, 'English', 'Black'),
+  ('GMGDrvCoUnlimited', 3, 2, 'English', 'Geometry');
+-- The PF4 USB printer driver's test window (033 frmTest, GMGDrvPF4USB 0: its MsgEnum) and its picture print (frmPrintImage,
+-- 1: its MsgEnum).
+INSERT INTO Message VALUES ('GMGDrvPF4USB', 0, 0, 'English', 'Test'), ('GMGDrvPF4USB', 0, 1, 'English', 'Printer information'),
+  ('GMGDrvPF4USB', 0, 2, 'English', 'Send command'), ('GMGDrvPF4USB', 0, 3, 'English', 'Print sample'),
+  ('GMGDrvPF4USB', 0, 5, 'English', 'Load file'),
+  ('GMGDrvPF4USB', 0, 6, 'English', 'The command could not be sent to the printer.'),
+  ('GMGDrvPF4USB', 1, 0, 'English', 'Print a picture'), ('GMGDrvPF4USB', 1, 1, 'English', 'Picture');
+-- The Evolis printers' driver (037, GMGEvoSB): its configuration and test window (0: frmConfigureAndTest's ELabel) and
+-- its initialisation refusals (2: GGEvoSB's ELabel, shown after GuiDevice's "Error initializing the printer").
+INSERT INTO Message VALUES ('GMGEvoSB', 0, 0, 'English', 'Card printer'), ('GMGEvoSB', 0, 1, 'English', 'Configuration'),
+  ('GMGEvoSB', 0, 2, 'English', 'Test'), ('GMGEvoSB', 0, 3, 'English', 'Adjustment'),
+  ('GMGEvoSB', 0, 4, 'English', 'Key detector'), ('GMGEvoSB', 0, 5, 'English', 'Eject back'),
+  ('GMGEvoSB', 0, 6, 'English', 'Eject front'), ('GMGEvoSB', 0, 7, 'English', 'Move to the antenna'),
+  ('GMGEvoSB', 0, 8, 'English', 'Move to the print head'), ('GMGEvoSB', 0, 11, 'English', 'Test print'),
+  ('GMGEvoSB', 0, 12, 'English', 'Contrast'), ('GMGEvoSB', 0, 13, 'English', 'Luminosity'),
+  ('GMGEvoSB', 0, 14, 'English', 'Serial port'), ('GMGEvoSB', 0, 15, 'English', 'Ticket printer'),
+  ('GMGEvoSB', 0, 16, 'English', 'Sublimation print mode'), ('GMGEvoSB', 0, 17, 'English', 'Turn the format'),
+  ('GMGEvoSB', 0, 20, 'English', 'Test the stacker'), ('GMGEvoSB', 0, 21, 'English', 'Compatible with CO370'),
+  ('GMGEvoSB', 0, 22, 'English', 'Feeder'), ('GMGEvoSB', 0, 23, 'English', 'Version'),
+  ('GMGEvoSB', 0, 24, 'English', 'Read key card (inside)'), ('GMGEvoSB', 0, 25, 'English', 'Read key card (outside)'),
+  ('GMGEvoSB', 0, 26, 'English', 'Key detector model'),
+  ('GMGEvoSB', 2, 1, 'English', 'The Evolis driver could not be initialized.'),
+  ('GMGEvoSB', 2, 2, 'English', 'The feeder setting does not match the printer type.');
