@@ -2526,8 +2526,8 @@ INSERT INTO Message VALUES ('GMGUIData', 16, 0, 'English', 'New discount price g
   ('GMGUIData', 16, 1, 'English', 'New discount price group from'), ('GMGUIData', 16, 4, 'English', 'Identification'),
   ('GMGUIData', 16, 6, 'English', 'Reference price group'), ('GMGUIData', 16, 8, 'English', 'Calendar'),
   ('GMGUIData', 16, 9, 'English', 'Ticket group'),
-  ('GMGUIData', 44, 0, 'English', 'Weekdays'), ('GMGUIData', 44, 1, 'English', 'Start date'),
-  ('GMGUIData', 44, 2, 'English', 'End date'), ('GMGUIData', 44, 4, 'English', 'Apply'),
+  ('GMGUIData', 44, 0, 'English', 'Weekdays'), ('GMGUIData', 44, 1, 'English', 'Start'),
+  ('GMGUIData', 44, 2, 'English', 'End'), ('GMGUIData', 44, 4, 'English', 'Apply'),
   ('GMGUIData', 44, 5, 'English', 'Period'),
   ('GMGUIData', 44, 6, 'English', 'Remove the time slots already in this period first? (No adds the new ones to them.)'),
   ('GMGUIData', 44, 7, 'English', 'Weekdays'),
@@ -2622,3 +2622,6 @@ INSERT INTO Message VALUES ('GMGEvoSB', 0, 0, 'English', 'Card printer'), ('GMGE
   ('GMGEvoSB', 0, 26, 'English', 'Key detector model'),
   ('GMGEvoSB', 2, 1, 'English', 'The Evolis driver could not be initialized.'),
   ('GMGEvoSB', 2, 2, 'English', 'The feeder setting does not match the printer type.');
+-- The translations of a label (044 frmNamesManager, GMGUIData 222.0, the title before the object's code), which the
+-- editors' translation button opens (list values, tickets, product and customer types, price groups, more info).
+INSERT INTO Message VALUES ('GMGUIData', 222, 0, 'English', 'Translations');
