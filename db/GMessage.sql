@@ -2625,3 +2625,7 @@ INSERT INTO Message VALUES ('GMGEvoSB', 0, 0, 'English', 'Card printer'), ('GMGE
 -- The translations of a label (044 frmNamesManager, GMGUIData 222.0, the title before the object's code), which the
 -- editors' translation button opens (list values, tickets, product and customer types, price groups, more info).
 INSERT INTO Message VALUES ('GMGUIData', 222, 0, 'English', 'Translations');
+-- The Evolis driver's feeder choice on its test tab (037 frmConfigureAndTest, GMGEvoSB 1: EDomainStack, the values
+-- that sbEvSetBacSelection takes, ESetBacSelection).
+INSERT INTO Message VALUES ('GMGEvoSB', 1, 0, 'English', 'Both trays'), ('GMGEvoSB', 1, 1, 'English', 'Tray 1'),
+  ('GMGEvoSB', 1, 2, 'English', 'Tray 2');
