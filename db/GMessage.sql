@@ -2485,3 +2485,44 @@ INSERT INTO Message VALUES ('GMGInventoryService', 20, 5, 'English', 'No user is
   ('GMGInventoryService', 20, 21, 'English', 'New user preference');
 -- GuiDevice's supports window title (045 frmSupportList, GMGUIDevice 4.0: ETitle).
 INSERT INTO Message VALUES ('GMGUIDevice', 4, 0, 'English', 'Supports');
+-- The configurator's cash desk topic (009 CashDeskTaskPad, GMGInventoryService 7: its links to update the system
+-- action pads or load them from a folder, and their answers), the translation window (FormTranslation 9: its header,
+-- followed by the language's name, and label), the custom sort's grid (FormCustom 18), the version of the splash
+-- screen (GApplicationService 19: XX.XX.XX.XX takes the installed version), the touch screen refusal
+-- (GTouchScreenService 5) and the services' refusals and the None item of their filters: the preferences
+-- (GPreferenceServiceForInventory 21, GPreferenceServiceForCashDesk 22), the contract customers (B2BCustomerService.vb:
+-- GB2BCustomerService 23, GB2BCustomerServiceForCashDesk 24, GB2BCustomerServiceForInventory 25), the price categories
+-- (GPriceCategoryService 26, ...ForCashDesk 27, ...ForInventory 28) and the products (GProductService 29,
+-- ...ForCashDesk 30, ...ForInventory 31), named after their LocalizationEnum members.
+INSERT INTO Message VALUES ('GMGInventoryService', 7, 0, 'English', 'Update the system action pads'),
+  ('GMGInventoryService', 7, 1, 'English', 'Load action pads from a folder'),
+  ('GMGInventoryService', 7, 2, 'English', 'The action pads are updated.'),
+  ('GMGInventoryService', 7, 3, 'English', 'The action pads could not be updated.'),
+  ('GMGInventoryService', 9, 0, 'English', 'Language:'), ('GMGInventoryService', 9, 1, 'English', 'Translation'),
+  ('GMGInventoryService', 18, 0, 'English', 'Code'), ('GMGInventoryService', 18, 1, 'English', 'Label'),
+  ('GMGInventoryService', 19, 0, 'English', 'Version XX.XX.XX.XX'),
+  ('GMGInventoryService', 5, 0, 'English', 'The touch screen is not allowed.'),
+  ('GMGInventoryService', 21, 0, 'English', 'No user is logged in.'), ('GMGInventoryService', 21, 1, 'English', 'This is not a preference.'),
+  ('GMGInventoryService', 21, 2, 'English', 'This function is not allowed on preferences.'),
+  ('GMGInventoryService', 22, 0, 'English', 'No user is logged in.'), ('GMGInventoryService', 22, 1, 'English', 'This is not a preference.'),
+  ('GMGInventoryService', 22, 2, 'English', 'This function is not allowed on preferences.'),
+  ('GMGInventoryService', 23, 0, 'English', 'None'), ('GMGInventoryService', 23, 1, 'English', 'No user is logged in.'),
+  ('GMGInventoryService', 23, 2, 'English', 'No contract customer is given.'),
+  ('GMGInventoryService', 23, 4, 'English', 'This function is not allowed on contract customers.'),
+  ('GMGInventoryService', 24, 0, 'English', 'No user is logged in.'), ('GMGInventoryService', 24, 1, 'English', 'No contract customer is given.'),
+  ('GMGInventoryService', 24, 3, 'English', 'This function is not allowed on contract customers.'),
+  ('GMGInventoryService', 25, 0, 'English', 'No user is logged in.'), ('GMGInventoryService', 25, 1, 'English', 'No contract customer is given.'),
+  ('GMGInventoryService', 25, 3, 'English', 'This function is not allowed on contract customers.'),
+  ('GMGInventoryService', 26, 0, 'English', 'None'), ('GMGInventoryService', 26, 1, 'English', 'No user is logged in.'),
+  ('GMGInventoryService', 26, 2, 'English', 'No price category is given.'),
+  ('GMGInventoryService', 26, 4, 'English', 'This function is not allowed on price categories.'),
+  ('GMGInventoryService', 27, 0, 'English', 'No user is logged in.'), ('GMGInventoryService', 27, 1, 'English', 'No price category is given.'),
+  ('GMGInventoryService', 27, 3, 'English', 'This function is not allowed on price categories.'),
+  ('GMGInventoryService', 28, 0, 'English', 'No user is logged in.'), ('GMGInventoryService', 28, 1, 'English', 'No price category is given.'),
+  ('GMGInventoryService', 28, 3, 'English', 'This function is not allowed on price categories.'),
+  ('GMGInventoryService', 29, 0, 'English', 'No user is logged in.'), ('GMGInventoryService', 29, 1, 'English', 'No product is given.'),
+  ('GMGInventoryService', 29, 3, 'English', 'This function is not allowed on products.'),
+  ('GMGInventoryService', 30, 0, 'English', 'No user is logged in.'), ('GMGInventoryService', 30, 1, 'English', 'No product is given.'),
+  ('GMGInventoryService', 30, 3, 'English', 'This function is not allowed on products.'), ('GMGInventoryService', 30, 4, 'English', 'None'),
+  ('GMGInventoryService', 31, 0, 'English', 'No user is logged in.'), ('GMGInventoryService', 31, 1, 'English', 'No product is given.'),
+  ('GMGInventoryService', 31, 3, 'English', 'This function is not allowed on products.');
