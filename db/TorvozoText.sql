@@ -384,3 +384,38 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES
   ('Torvozo.CRMApplication.mdb', '26', 0, 'Letter configuration'),
   ('Torvozo.CRMApplication.mdb', '26', 1, 'The letters, mails, labels and data export made for the orders.'),
   ('Torvozo.CRMApplication.mdb', '26', 2, 'Local profile');
+-- Two windows whose reads the catalogue scripts don't resolve (the number comes through a variable or a qualified
+-- call): the cash desk's ticket issuing settings (050 FormIssuingConfiguration, domain 43: its rows' labels and check
+-- boxes) and the CRM's letter configuration (054 FormLetterConfiguration, domain 24: tabs, groups, labels, check
+-- boxes, the default template buttons and the file dialogs' titles), named after their LocalizationEnum members.
+INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CashDeskPresentationLayer.mdb', '43', 1, 'Use a local printer'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '43', 2, 'Printer type'), ('Torvozo.CashDeskPresentationLayer.mdb', '43', 3, 'Printer port'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '43', 4, 'Printer server'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '43', 5, 'Key card print intensity'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '43', 6, 'Key card erase intensity'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '43', 7, 'Barcode print intensity'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '43', 8, 'Soft ticket eject'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '43', 9, 'Read the serial number only'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '43', 10, 'Erase the imprint before issuing'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '43', 11, 'Infrared barcode reading'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '43', 12, 'Barcode verification'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '43', 13, 'Cut in batch printing'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '43', 14, 'Feed positions for key cards'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '43', 15, 'Feed positions for barcodes'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '43', 16, 'Trays'), ('Torvozo.CashDeskPresentationLayer.mdb', '43', 17, 'Print media'),
+  ('Torvozo.CRMApplication.mdb', '24', 0, 'Letter and label templates'), ('Torvozo.CRMApplication.mdb', '24', 1, 'Letters'),
+  ('Torvozo.CRMApplication.mdb', '24', 2, 'Printer'), ('Torvozo.CRMApplication.mdb', '24', 3, 'Delivery letter template'),
+  ('Torvozo.CRMApplication.mdb', '24', 4, 'Non-conformity letter template'), ('Torvozo.CRMApplication.mdb', '24', 5, 'Labels'),
+  ('Torvozo.CRMApplication.mdb', '24', 6, 'Label template'), ('Torvozo.CRMApplication.mdb', '24', 7, 'Default template'),
+  ('Torvozo.CRMApplication.mdb', '24', 8, 'Automatic production'), ('Torvozo.CRMApplication.mdb', '24', 9, 'After the production'),
+  ('Torvozo.CRMApplication.mdb', '24', 10, 'At the end of the batch'), ('Torvozo.CRMApplication.mdb', '24', 11, 'At the conformity check'),
+  ('Torvozo.CRMApplication.mdb', '24', 12, 'Delivery letter'), ('Torvozo.CRMApplication.mdb', '24', 13, 'Non-conformity letter'),
+  ('Torvozo.CRMApplication.mdb', '24', 14, 'Label'), ('Torvozo.CRMApplication.mdb', '24', 15, 'Data export'),
+  ('Torvozo.CRMApplication.mdb', '24', 16, 'One file per day'), ('Torvozo.CRMApplication.mdb', '24', 17, 'One file per day and batch'),
+  ('Torvozo.CRMApplication.mdb', '24', 18, 'Export folder'), ('Torvozo.CRMApplication.mdb', '24', 19, 'Export'),
+  ('Torvozo.CRMApplication.mdb', '24', 20, 'Export the production data'), ('Torvozo.CRMApplication.mdb', '24', 21, 'Automatic printing'),
+  ('Torvozo.CRMApplication.mdb', '24', 22, 'Production journal'), ('Torvozo.CRMApplication.mdb', '24', 23, 'Delivery mail template'),
+  ('Torvozo.CRMApplication.mdb', '24', 24, 'Mails'), ('Torvozo.CRMApplication.mdb', '24', 25, 'Mail templates'),
+  ('Torvozo.CRMApplication.mdb', '24', 26, 'Non-conformity mail template'), ('Torvozo.CRMApplication.mdb', '24', 27, 'Delivery mail'),
+  ('Torvozo.CRMApplication.mdb', '24', 28, 'Non-conformity mail'), ('Torvozo.CRMApplication.mdb', '24', 29, 'Delivery mail subject'),
+  ('Torvozo.CRMApplication.mdb', '24', 30, 'Non-conformity mail subject');
