@@ -2485,3 +2485,152 @@ INSERT INTO Message VALUES ('GMGInventoryService', 20, 5, 'English', 'No user is
   ('GMGInventoryService', 20, 21, 'English', 'New user preference');
 -- GuiDevice's supports window title (045 frmSupportList, GMGUIDevice 4.0: ETitle).
 INSERT INTO Message VALUES ('GMGUIDevice', 4, 0, 'English', 'Supports');
+-- BririRix's definition lists (GMBririRix 16 exports, 17 table exports, 18 lines, 19 translations, 20 limits,
+-- 46 counters: each list's EfrmBatchList/EfrmNumCounterList; New, Delete, Close and Print ship): the title,
+-- Open or, when the list is opened to pick one, Select, and the list's headings, named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 16, 0, 'English', 'Exports'), ('GMBririRix', 16, 1, 'English', 'Open'),
+  ('GMBririRix', 16, 5, 'English', 'Select'), ('GMBririRix', 16, 6, 'English', 'Code'), ('GMBririRix', 16, 7, 'English', 'Label'),
+  ('GMBririRix', 17, 0, 'English', 'Table exports'), ('GMBririRix', 17, 1, 'English', 'Open'),
+  ('GMBririRix', 17, 5, 'English', 'Select'), ('GMBririRix', 17, 6, 'English', 'Code'), ('GMBririRix', 17, 7, 'English', 'Label'),
+  ('GMBririRix', 17, 8, 'English', 'Export type'),
+  ('GMBririRix', 18, 0, 'English', 'Lines'), ('GMBririRix', 18, 1, 'English', 'Open'),
+  ('GMBririRix', 18, 5, 'English', 'Select'), ('GMBririRix', 18, 6, 'English', 'Code'), ('GMBririRix', 18, 7, 'English', 'Label'),
+  ('GMBririRix', 18, 8, 'English', 'Export type'),
+  ('GMBririRix', 19, 0, 'English', 'Translations'), ('GMBririRix', 19, 1, 'English', 'Open'),
+  ('GMBririRix', 19, 9, 'English', 'Select'), ('GMBririRix', 19, 5, 'English', 'Code'), ('GMBririRix', 19, 6, 'English', 'Label'),
+  ('GMBririRix', 19, 7, 'English', 'Field'),
+  ('GMBririRix', 20, 0, 'English', 'Limits'), ('GMBririRix', 20, 1, 'English', 'Open'),
+  ('GMBririRix', 20, 5, 'English', 'Select'), ('GMBririRix', 20, 6, 'English', 'Code'), ('GMBririRix', 20, 7, 'English', 'Label'),
+  ('GMBririRix', 46, 0, 'English', 'Counters'), ('GMBririRix', 46, 1, 'English', 'Open'),
+  ('GMBririRix', 46, 7, 'English', 'Select'), ('GMBririRix', 46, 5, 'English', 'Code'), ('GMBririRix', 46, 6, 'English', 'Label');
+-- BririRix's export window (GMBririRix 21, frmExport's EfrmExport; 11, "New", also ends a new line's title in
+-- frmLine): the title (followed by " - " and the code or New), the frame, labels, buttons, the check box, the
+-- table exports' frame and list headings, named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 21, 0, 'English', 'Export'), ('GMBririRix', 21, 1, 'English', 'Identification'),
+  ('GMBririRix', 21, 2, 'English', 'Code'), ('GMBririRix', 21, 3, 'English', 'Label'), ('GMBririRix', 21, 4, 'English', 'Move'),
+  ('GMBririRix', 21, 5, 'English', 'Add'), ('GMBririRix', 21, 6, 'English', 'Delete'), ('GMBririRix', 21, 7, 'English', 'Code'),
+  ('GMBririRix', 21, 8, 'English', 'Label'), ('GMBririRix', 21, 9, 'English', 'OK'), ('GMBririRix', 21, 10, 'English', 'Cancel'),
+  ('GMBririRix', 21, 11, 'English', 'New'), ('GMBririRix', 21, 12, 'English', 'Group the table exports'),
+  ('GMBririRix', 21, 13, 'English', 'Table exports');
+-- BririRix's table export window (GMBririRix 22, frmTableExp's EfrmExport; OK and Cancel ship): the title (followed
+-- by " - " and the code or New), the frame and labels (12 follows the offset), named after their members; and the
+-- working dates (GMBririRix 45, EWorkingDate) that its combo offers and the printed batch tree names.
+INSERT INTO Message VALUES ('GMBririRix', 22, 0, 'English', 'Table export'), ('GMBririRix', 22, 1, 'English', 'Identification'),
+  ('GMBririRix', 22, 2, 'English', 'Code'), ('GMBririRix', 22, 3, 'English', 'Label'), ('GMBririRix', 22, 6, 'English', 'New'),
+  ('GMBririRix', 22, 7, 'English', 'Export type :'), ('GMBririRix', 22, 8, 'English', 'Limit :'),
+  ('GMBririRix', 22, 9, 'English', 'Line :'), ('GMBririRix', 22, 10, 'English', 'Working date :'),
+  ('GMBririRix', 22, 11, 'English', 'Offset :'), ('GMBririRix', 22, 12, 'English', 'days'),
+  ('GMBririRix', 22, 13, 'English', 'Section start tag :'), ('GMBririRix', 22, 14, 'English', 'Section end tag :'),
+  ('GMBririRix', 22, 15, 'English', 'Heading line :'),
+  ('GMBririRix', 45, 0, 'English', 'None'), ('GMBririRix', 45, 1, 'English', 'Accounting date'),
+  ('GMBririRix', 45, 2, 'English', 'Invoice validation date'), ('GMBririRix', 45, 3, 'English', 'Invoice payment date'),
+  ('GMBririRix', 45, 4, 'English', 'Operation date'), ('GMBririRix', 45, 5, 'English', 'Insert date'),
+  ('GMBririRix', 45, 6, 'English', 'Update date'), ('GMBririRix', 45, 7, 'English', 'Invoice date'),
+  ('GMBririRix', 45, 8, 'English', 'Encashment date'), ('GMBririRix', 45, 9, 'English', 'Start of validity'),
+  ('GMBririRix', 45, 10, 'English', 'End of validity');
+-- BririRix's line window (GMBririRix 10, frmLine's EfrmLine; the buttons ship): the title (followed by " - " and
+-- the code or 21.11), the frame, labels, the grid's headings and the refusal of a line whose columns mix
+-- operations and none (26, under the title 25), named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 10, 0, 'English', 'Line'), ('GMBririRix', 10, 1, 'English', 'Field'),
+  ('GMBririRix', 10, 2, 'English', 'Translation'), ('GMBririRix', 10, 3, 'English', 'Operation'),
+  ('GMBririRix', 10, 4, 'English', 'Value'), ('GMBririRix', 10, 8, 'English', 'Min. size'),
+  ('GMBririRix', 10, 9, 'English', 'Max. size'), ('GMBririRix', 10, 10, 'English', 'Format'),
+  ('GMBririRix', 10, 18, 'English', 'Identification'), ('GMBririRix', 10, 19, 'English', 'Code'),
+  ('GMBririRix', 10, 20, 'English', 'Label'), ('GMBririRix', 10, 21, 'English', 'Move'),
+  ('GMBririRix', 10, 23, 'English', 'Export type'), ('GMBririRix', 10, 24, 'English', 'Sort'),
+  ('GMBririRix', 10, 25, 'English', 'Line not valid'),
+  ('GMBririRix', 10, 26, 'English', 'Either every column of the line has an operation or none has.'),
+  ('GMBririRix', 10, 28, 'English', 'Comment');
+-- BririRix's column window (GMBririRix 23, frmColExp's EfrmBatchList; OK and Cancel ship): the title (followed by
+-- " n°" and the column's number), labels and check boxes, named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 23, 0, 'English', 'Column'), ('GMBririRix', 23, 3, 'English', 'Field'),
+  ('GMBririRix', 23, 4, 'English', 'Operation'), ('GMBririRix', 23, 5, 'English', 'Translation'),
+  ('GMBririRix', 23, 6, 'English', 'Value'), ('GMBririRix', 23, 7, 'English', 'Allow empty'),
+  ('GMBririRix', 23, 8, 'English', 'Allow zero'), ('GMBririRix', 23, 9, 'English', 'Counter'),
+  ('GMBririRix', 23, 10, 'English', 'Min. size'), ('GMBririRix', 23, 11, 'English', 'Max. size'),
+  ('GMBririRix', 23, 12, 'English', 'Format'), ('GMBririRix', 23, 13, 'English', 'Visible'),
+  ('GMBririRix', 23, 14, 'English', 'Sort'), ('GMBririRix', 23, 15, 'English', 'Comment'),
+  ('GMBririRix', 23, 16, 'English', 'Balancing group');
+-- BririRix's translation window (GMBririRix 5, frmTranslation's EfrmTranslation; Print, OK and Cancel ship): the
+-- title (followed by " - " and the code or New), frame, labels and the grid's headings; its special rows
+-- (GMBririRix 37, EAccSystem: the two system accounting groups of invoices without a ticket, the signs, the
+-- separator, the default value), also printed; named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 5, 0, 'English', 'Translation'), ('GMBririRix', 5, 2, 'English', 'Identification'),
+  ('GMBririRix', 5, 3, 'English', 'Code'), ('GMBririRix', 5, 4, 'English', 'Label'), ('GMBririRix', 5, 5, 'English', 'New'),
+  ('GMBririRix', 5, 6, 'English', 'Field'), ('GMBririRix', 5, 7, 'English', 'Value'),
+  ('GMBririRix', 5, 8, 'English', 'Export value'),
+  ('GMBririRix', 37, 0, 'English', 'Commission invoices'), ('GMBririRix', 37, 1, 'English', 'Invoices on behalf of customers'),
+  ('GMBririRix', 37, 2, 'English', 'Positive sign'), ('GMBririRix', 37, 3, 'English', 'Negative sign'),
+  ('GMBririRix', 37, 4, 'English', 'Separator'), ('GMBririRix', 37, 5, 'English', 'Default value');
+-- BririRix's limit window (GMBririRix 24, frmLimit's EfrmExport; its buttons ship) and the comment label that it
+-- and the counter window read (GMBririRix 56, EGlobalMessage); the criterion window (42, frmLimitCriteria) and its
+-- value picker (25, frmValue's EfrmValue, which sets no title); named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 24, 0, 'English', 'Limit'), ('GMBririRix', 24, 1, 'English', 'Identification'),
+  ('GMBririRix', 24, 2, 'English', 'Code'), ('GMBririRix', 24, 3, 'English', 'Label'), ('GMBririRix', 24, 4, 'English', 'New'),
+  ('GMBririRix', 24, 7, 'English', 'Criterion'), ('GMBririRix', 24, 8, 'English', 'Value'),
+  ('GMBririRix', 24, 12, 'English', 'Comment'), ('GMBririRix', 24, 13, 'English', 'Parameters'),
+  ('GMBririRix', 56, 0, 'English', 'Comment'),
+  ('GMBririRix', 42, 0, 'English', 'Criterion'), ('GMBririRix', 42, 1, 'English', 'OK'), ('GMBririRix', 42, 2, 'English', 'Cancel'),
+  ('GMBririRix', 42, 3, 'English', 'Criterion :'), ('GMBririRix', 42, 4, 'English', 'Comparison :'),
+  ('GMBririRix', 42, 5, 'English', 'Value :'),
+  ('GMBririRix', 25, 1, 'English', 'OK'), ('GMBririRix', 25, 2, 'English', 'Cancel'), ('GMBririRix', 25, 3, 'English', 'Search'),
+  ('GMBririRix', 25, 4, 'English', 'Search :');
+-- BririRix's counter window (GMBririRix 47, frmNumCounter's EfrmNumCounter; OK and Cancel ship): the title
+-- (followed by " - " and the code or New), frame, labels and the caption shown when the current value is past
+-- the end value; named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 47, 0, 'English', 'Counter'), ('GMBririRix', 47, 1, 'English', 'Identification'),
+  ('GMBririRix', 47, 2, 'English', 'Code'), ('GMBririRix', 47, 3, 'English', 'Label'),
+  ('GMBririRix', 47, 6, 'English', 'Current value :'), ('GMBririRix', 47, 7, 'English', 'End value :'),
+  ('GMBririRix', 47, 8, 'English', 'Step :'), ('GMBririRix', 47, 9, 'English', 'New'),
+  ('GMBririRix', 47, 10, 'English', 'The current value is past the end value.');
+-- BririRix's field picker (GMBririRix 39, frmRefInfoList's EfrmExport; OK, Cancel and Search ship): the title,
+-- tabs, search label and the first item of the domains list; the data types of its Types tab (GMBririRix 38,
+-- EDataType); named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 39, 0, 'English', 'Fields'), ('GMBririRix', 39, 3, 'English', 'Alphabetical'),
+  ('GMBririRix', 39, 4, 'English', 'Types'), ('GMBririRix', 39, 6, 'English', 'Search :'),
+  ('GMBririRix', 39, 7, 'English', 'Domains'), ('GMBririRix', 39, 8, 'English', '(No domain)'),
+  ('GMBririRix', 38, 0, 'English', 'Text'), ('GMBririRix', 38, 1, 'English', 'Number'), ('GMBririRix', 38, 2, 'English', 'Date'),
+  ('GMBririRix', 38, 3, 'English', 'Sign'), ('GMBririRix', 38, 4, 'English', 'Amount'), ('GMBririRix', 38, 5, 'English', 'Boolean');
+-- BririRix's running dates window (GMBririRix 28, frmDates; OK and Cancel ship), the file types (27, EFileType)
+-- that the batch window's Archive tab lists and that title the file viewer (29, frmFileExp; its buttons ship:
+-- 3 shown in place of a file too long for it, 5 the Save as filter, followed by " (*.txt)"); named after their
+-- members.
+INSERT INTO Message VALUES ('GMBririRix', 28, 0, 'English', 'Running dates'), ('GMBririRix', 28, 3, 'English', 'Start date'),
+  ('GMBririRix', 28, 4, 'English', 'End date'),
+  ('GMBririRix', 27, 0, 'English', 'Batch file'), ('GMBririRix', 27, 1, 'English', 'Trace file'),
+  ('GMBririRix', 27, 2, 'English', 'Summary file'),
+  ('GMBririRix', 29, 3, 'English', 'The file is too long to be shown here.'), ('GMBririRix', 29, 5, 'English', 'Text files');
+-- BririRix's printed lists: the batch tree (GMBririRix 51, EBatchTreeList: title, "printed on" followed by the
+-- date and season, headings followed by ":"), a line (41, EReportLine: "printed on", the columns' headings) and a
+-- translation (40, EReportTranslation: "printed on", the export value's heading); named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 51, 0, 'English', 'Batch tree'), ('GMBririRix', 51, 1, 'English', 'Printed on'),
+  ('GMBririRix', 51, 2, 'English', 'Working date'), ('GMBririRix', 51, 3, 'English', 'Export type'),
+  ('GMBririRix', 51, 4, 'English', 'Offset'), ('GMBririRix', 51, 5, 'English', 'Group the table exports'),
+  ('GMBririRix', 41, 0, 'English', 'Printed on'), ('GMBririRix', 41, 1, 'English', 'Field'),
+  ('GMBririRix', 41, 2, 'English', 'Translation'), ('GMBririRix', 41, 3, 'English', 'Operation'),
+  ('GMBririRix', 41, 4, 'English', 'Sort'), ('GMBririRix', 41, 5, 'English', 'Value'), ('GMBririRix', 41, 6, 'English', 'Format'),
+  ('GMBririRix', 41, 7, 'English', 'Min. size'), ('GMBririRix', 41, 8, 'English', 'Max. size'),
+  ('GMBririRix', 41, 9, 'English', 'Comment'),
+  ('GMBririRix', 40, 0, 'English', 'Printed on'), ('GMBririRix', 40, 1, 'English', 'Export value');
+-- BririRix's refusals (each followed by the code or value as its detail): a batch (8, EGMBatch), export (13,
+-- EGMexport), table export (9, EGMTableExp), line (1, EGMLine: 1 a field that a file path built by a line
+-- cannot hold) or counter (44, EGMNumCounter: not found, at its end, overflowing) not found, a value without
+-- translation (36, EGMTranslation), a file not written (11, EGFileExp), and the columns' values that a run
+-- refuses (2, EGMColExp); the run's window shows them with its trace lines; named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 8, 0, 'English', 'Batch not found.'), ('GMBririRix', 13, 0, 'English', 'Export not found.'),
+  ('GMBririRix', 9, 1, 'English', 'Table export not found.'), ('GMBririRix', 1, 0, 'English', 'Line not found.'),
+  ('GMBririRix', 1, 1, 'English', 'This field cannot be used in a path built by a line.'),
+  ('GMBririRix', 44, 0, 'English', 'Counter not found.'),
+  ('GMBririRix', 44, 1, 'English', 'The counter has reached its end value.'),
+  ('GMBririRix', 44, 2, 'English', 'The counter''s value is out of range.'),
+  ('GMBririRix', 36, 0, 'English', 'No translation for this value.'),
+  ('GMBririRix', 11, 0, 'English', 'The file could not be written.'),
+  ('GMBririRix', 2, 0, 'English', 'The format is not valid.'),
+  ('GMBririRix', 2, 1, 'English', 'The text was cut to the column''s maximum size.'),
+  ('GMBririRix', 2, 2, 'English', 'The number is longer than the column''s maximum size.'),
+  ('GMBririRix', 2, 3, 'English', 'The date is longer than the column''s maximum size.'),
+  ('GMBririRix', 2, 4, 'English', 'Unknown ticket.'), ('GMBririRix', 2, 5, 'English', 'Unknown account.'),
+  ('GMBririRix', 2, 6, 'English', 'The value is longer than the column''s maximum size.'),
+  ('GMBririRix', 2, 7, 'English', 'Unknown ticket type.'), ('GMBririRix', 2, 8, 'English', 'Empty value not allowed.'),
+  ('GMBririRix', 2, 9, 'English', 'The number of reference units could not be calculated.'),
+  ('GMBririRix', 2, 10, 'English', 'The data carrier number is not valid.');
