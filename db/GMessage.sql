@@ -2530,14 +2530,15 @@ INSERT INTO Message VALUES ('GMBririRix', 22, 0, 'English', 'Table export'), ('G
   ('GMBririRix', 45, 10, 'English', 'End of validity');
 -- BririRix's line window (GMBririRix 10, frmLine's EfrmLine; the buttons ship): the title (followed by " - " and
 -- the code or 21.11), the frame, labels, the grid's headings and the refusal of a line whose columns mix
--- operations and none (26, under the title 25), named after their members.
+-- operations and none (26, under the title 25), named after their members (23, the export type, in the few
+-- pixels left before its combo).
 INSERT INTO Message VALUES ('GMBririRix', 10, 0, 'English', 'Line'), ('GMBririRix', 10, 1, 'English', 'Field'),
   ('GMBririRix', 10, 2, 'English', 'Translation'), ('GMBririRix', 10, 3, 'English', 'Operation'),
   ('GMBririRix', 10, 4, 'English', 'Value'), ('GMBririRix', 10, 8, 'English', 'Min. size'),
   ('GMBririRix', 10, 9, 'English', 'Max. size'), ('GMBririRix', 10, 10, 'English', 'Format'),
   ('GMBririRix', 10, 18, 'English', 'Identification'), ('GMBririRix', 10, 19, 'English', 'Code'),
   ('GMBririRix', 10, 20, 'English', 'Label'), ('GMBririRix', 10, 21, 'English', 'Move'),
-  ('GMBririRix', 10, 23, 'English', 'Export type'), ('GMBririRix', 10, 24, 'English', 'Sort'),
+  ('GMBririRix', 10, 23, 'English', 'Type'), ('GMBririRix', 10, 24, 'English', 'Sort'),
   ('GMBririRix', 10, 25, 'English', 'Line not valid'),
   ('GMBririRix', 10, 26, 'English', 'Either every column of the line has an operation or none has.'),
   ('GMBririRix', 10, 28, 'English', 'Comment');
@@ -2591,12 +2592,13 @@ INSERT INTO Message VALUES ('GMBririRix', 39, 0, 'English', 'Fields'), ('GMBriri
   ('GMBririRix', 39, 7, 'English', 'Domains'), ('GMBririRix', 39, 8, 'English', '(No domain)'),
   ('GMBririRix', 38, 0, 'English', 'Text'), ('GMBririRix', 38, 1, 'English', 'Number'), ('GMBririRix', 38, 2, 'English', 'Date'),
   ('GMBririRix', 38, 3, 'English', 'Sign'), ('GMBririRix', 38, 4, 'English', 'Amount'), ('GMBririRix', 38, 5, 'English', 'Boolean');
--- BririRix's running dates window (GMBririRix 28, frmDates; OK and Cancel ship), the file types (27, EFileType)
+-- BririRix's running dates window (GMBririRix 28, frmDates; OK and Cancel ship: its dates' labels short, in the
+-- room left before their boxes), the file types (27, EFileType)
 -- that the batch window's Archive tab lists and that title the file viewer (29, frmFileExp; its buttons ship:
 -- 3 shown in place of a file too long for it, 5 the Save as filter, followed by " (*.txt)"); named after their
 -- members.
-INSERT INTO Message VALUES ('GMBririRix', 28, 0, 'English', 'Running dates'), ('GMBririRix', 28, 3, 'English', 'Start date'),
-  ('GMBririRix', 28, 4, 'English', 'End date'),
+INSERT INTO Message VALUES ('GMBririRix', 28, 0, 'English', 'Running dates'), ('GMBririRix', 28, 3, 'English', 'From'),
+  ('GMBririRix', 28, 4, 'English', 'To'),
   ('GMBririRix', 27, 0, 'English', 'Batch file'), ('GMBririRix', 27, 1, 'English', 'Trace file'),
   ('GMBririRix', 27, 2, 'English', 'Summary file'),
   ('GMBririRix', 29, 3, 'English', 'The file is too long to be shown here.'), ('GMBririRix', 29, 5, 'English', 'Text files');
@@ -2616,21 +2618,31 @@ INSERT INTO Message VALUES ('GMBririRix', 51, 0, 'English', 'Batch tree'), ('GMB
 -- EGMexport), table export (9, EGMTableExp), line (1, EGMLine: 1 a field that a file path built by a line
 -- cannot hold) or counter (44, EGMNumCounter: not found, at its end, overflowing) not found, a value without
 -- translation (36, EGMTranslation), a file not written (11, EGFileExp), and the columns' values that a run
--- refuses (2, EGMColExp); the run's window shows them with its trace lines; named after their members.
+-- refuses (2, EGMColExp); the run's window and Trace file show these last ones in a line that goes on with
+-- ", Code:" (GGlobal.ErrMessage), so they end without a full stop; named after their members.
 INSERT INTO Message VALUES ('GMBririRix', 8, 0, 'English', 'Batch not found.'), ('GMBririRix', 13, 0, 'English', 'Export not found.'),
   ('GMBririRix', 9, 1, 'English', 'Table export not found.'), ('GMBririRix', 1, 0, 'English', 'Line not found.'),
-  ('GMBririRix', 1, 1, 'English', 'This field cannot be used in a path built by a line.'),
+  ('GMBririRix', 1, 1, 'English', 'This field cannot be used in a path built by a line'),
   ('GMBririRix', 44, 0, 'English', 'Counter not found.'),
-  ('GMBririRix', 44, 1, 'English', 'The counter has reached its end value.'),
-  ('GMBririRix', 44, 2, 'English', 'The counter''s value is out of range.'),
-  ('GMBririRix', 36, 0, 'English', 'No translation for this value.'),
-  ('GMBririRix', 11, 0, 'English', 'The file could not be written.'),
-  ('GMBririRix', 2, 0, 'English', 'The format is not valid.'),
-  ('GMBririRix', 2, 1, 'English', 'The text was cut to the column''s maximum size.'),
-  ('GMBririRix', 2, 2, 'English', 'The number is longer than the column''s maximum size.'),
-  ('GMBririRix', 2, 3, 'English', 'The date is longer than the column''s maximum size.'),
-  ('GMBririRix', 2, 4, 'English', 'Unknown ticket.'), ('GMBririRix', 2, 5, 'English', 'Unknown account.'),
-  ('GMBririRix', 2, 6, 'English', 'The value is longer than the column''s maximum size.'),
-  ('GMBririRix', 2, 7, 'English', 'Unknown ticket type.'), ('GMBririRix', 2, 8, 'English', 'Empty value not allowed.'),
-  ('GMBririRix', 2, 9, 'English', 'The number of reference units could not be calculated.'),
-  ('GMBririRix', 2, 10, 'English', 'The data carrier number is not valid.');
+  ('GMBririRix', 44, 1, 'English', 'The counter has reached its end value'),
+  ('GMBririRix', 44, 2, 'English', 'The counter''s value is out of range'),
+  ('GMBririRix', 36, 0, 'English', 'No translation for this value'),
+  ('GMBririRix', 11, 0, 'English', 'The file could not be written'),
+  ('GMBririRix', 2, 0, 'English', 'The format is not valid'),
+  ('GMBririRix', 2, 1, 'English', 'The text was cut to the column''s maximum size'),
+  ('GMBririRix', 2, 2, 'English', 'The number is longer than the column''s maximum size'),
+  ('GMBririRix', 2, 3, 'English', 'The date is longer than the column''s maximum size'),
+  ('GMBririRix', 2, 4, 'English', 'Unknown ticket'), ('GMBririRix', 2, 5, 'English', 'Unknown account'),
+  ('GMBririRix', 2, 6, 'English', 'The value is longer than the column''s maximum size'),
+  ('GMBririRix', 2, 7, 'English', 'Unknown ticket type'), ('GMBririRix', 2, 8, 'English', 'Empty value not allowed'),
+  ('GMBririRix', 2, 9, 'English', 'The number of reference units could not be calculated'),
+  ('GMBririRix', 2, 10, 'English', 'The data carrier number is not valid');
+-- BririRix's column choices (GMBririRix 6 EOperation, 30 ESort, 49 ELateFunction, 50 EEarlyFunction), which the
+-- line window's grid and the column window's combos offer and the printed line names, named after their members.
+INSERT INTO Message VALUES ('GMBririRix', 6, 0, 'English', 'None'), ('GMBririRix', 6, 1, 'English', 'Group'),
+  ('GMBririRix', 6, 2, 'English', 'Sum'), ('GMBririRix', 6, 3, 'English', 'Count'), ('GMBririRix', 6, 4, 'English', 'Min'),
+  ('GMBririRix', 6, 5, 'English', 'Max'),
+  ('GMBririRix', 30, 0, 'English', 'None'), ('GMBririRix', 30, 1, 'English', 'Ascending'), ('GMBririRix', 30, 2, 'English', 'Descending'),
+  ('GMBririRix', 49, 0, 'English', 'None'), ('GMBririRix', 49, 1, 'English', 'Sign'), ('GMBririRix', 49, 2, 'English', 'Absolute value'),
+  ('GMBririRix', 49, 3, 'English', 'Minus'),
+  ('GMBririRix', 50, 0, 'English', 'None'), ('GMBririRix', 50, 1, 'English', 'Minus');
