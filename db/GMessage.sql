@@ -2616,14 +2616,15 @@ INSERT INTO Message VALUES ('GMBririRix', 51, 0, 'English', 'Batch tree'), ('GMB
   ('GMBririRix', 40, 0, 'English', 'Printed on'), ('GMBririRix', 40, 1, 'English', 'Export value');
 -- BririRix's refusals (each followed by the code or value as its detail): a batch (8, EGMBatch), export (13,
 -- EGMexport), table export (9, EGMTableExp), line (1, EGMLine: 1 a field that a file path built by a line
--- cannot hold) or counter (44, EGMNumCounter: not found, at its end, overflowing) not found, a value without
+-- cannot hold), limit (7, EGMLimit, read with the code left out) or counter (44, EGMNumCounter: not found, at its
+-- end, overflowing) not found, a value without
 -- translation (36, EGMTranslation), a file not written (11, EGFileExp), and the columns' values that a run
 -- refuses (2, EGMColExp); the run's window and Trace file show these last ones in a line that goes on with
 -- ", Code:" (GGlobal.ErrMessage), so they end without a full stop; named after their members.
 INSERT INTO Message VALUES ('GMBririRix', 8, 0, 'English', 'Batch not found.'), ('GMBririRix', 13, 0, 'English', 'Export not found.'),
   ('GMBririRix', 9, 1, 'English', 'Table export not found.'), ('GMBririRix', 1, 0, 'English', 'Line not found.'),
   ('GMBririRix', 1, 1, 'English', 'This field cannot be used in a path built by a line'),
-  ('GMBririRix', 44, 0, 'English', 'Counter not found.'),
+  ('GMBririRix', 44, 0, 'English', 'Counter not found.'), ('GMBririRix', 7, 0, 'English', 'Limit not found.'),
   ('GMBririRix', 44, 1, 'English', 'The counter has reached its end value'),
   ('GMBririRix', 44, 2, 'English', 'The counter''s value is out of range'),
   ('GMBririRix', 36, 0, 'English', 'No translation for this value'),
