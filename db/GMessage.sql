@@ -2617,9 +2617,8 @@ INSERT INTO Message VALUES ('GMBririRix', 51, 0, 'English', 'Batch tree'), ('GMB
 -- BririRix's refusals (each followed by the code or value as its detail): a batch (8, EGMBatch), export (13,
 -- EGMexport), table export (9, EGMTableExp), line (1, EGMLine: 1 a field that a file path built by a line
 -- cannot hold), limit (7, EGMLimit, read with the code left out) or counter (44, EGMNumCounter: not found, at its
--- end, overflowing) not found, a value without
--- translation (36, EGMTranslation), a file not written (11, EGFileExp), and the columns' values that a run
--- refuses (2, EGMColExp); the run's window and Trace file show these last ones in a line that goes on with
+-- end, overflowing) not found, a value without translation (36, EGMTranslation), a file not written (11,
+-- EGFileExp), and the columns' values that a run refuses (2, EGMColExp); the run's window and Trace file show these last ones in a line that goes on with
 -- ", Code:" (GGlobal.ErrMessage), so they end without a full stop; named after their members.
 INSERT INTO Message VALUES ('GMBririRix', 8, 0, 'English', 'Batch not found.'), ('GMBririRix', 13, 0, 'English', 'Export not found.'),
   ('GMBririRix', 9, 1, 'English', 'Table export not found.'), ('GMBririRix', 1, 0, 'English', 'Line not found.'),
