@@ -309,8 +309,8 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.Cash
 -- The sales screen's pads and dialogs (049): the amounts of the additional products pad (AdditionalProductsControlManager,
 -- domain 2; PackageProductsControlManager, domain 4), the additional and package product windows (AdditionalProductWindowManager,
 -- domain 3; PackageProductWindowManager, domain 5), the additional data window's titles, descriptions, header and refusal
--- (AdditionalDataWindowManager, domain 12), the validity start date (ValidityStartDateWindowManager, domain 56), the ticket
--- issuing's stop, cancel and duplicate (IssuingManager, domain 33), the transaction list's waiting message
+-- (AdditionalDataWindowManager, domain 12), the validity start date or time (ValidityStartDateWindowManager, domain 56;
+-- it is never opened for both), the ticket issuing's stop, cancel and duplicate (IssuingManager, domain 33), the transaction list's waiting message
 -- (TransactionObjectPadWindowManager, domain 62), the key card's mediums (MediumTypeDisplay, domain 32), serial number
 -- (DataCarrierIdWindowManager, domain 36) and view (DataCarrierViewWindowManager, domain 19), named after their enum members.
 INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CashDeskApplication.mdb', '2', 0, 'Additional products'),
@@ -347,15 +347,12 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.Cash
   ('Torvozo.CashDeskApplication.mdb', '12', 23, 'Choose the products of the package.'),
   ('Torvozo.CashDeskApplication.mdb', '12', 24, 'Amount'),
   ('Torvozo.CashDeskApplication.mdb', '12', 25, 'Enter the amount of the payment.'),
-  ('Torvozo.CashDeskApplication.mdb', '56', 0, 'Validity start'),
   ('Torvozo.CashDeskApplication.mdb', '56', 1, 'Validity start date'),
   ('Torvozo.CashDeskApplication.mdb', '56', 2, 'Validity start time'),
-  ('Torvozo.CashDeskApplication.mdb', '56', 3, 'Choose the date and time from which the tickets are valid.'),
   ('Torvozo.CashDeskApplication.mdb', '56', 4, 'Choose the date from which the tickets are valid.'),
   ('Torvozo.CashDeskApplication.mdb', '56', 5, 'Choose the time from which the tickets are valid.'),
-  ('Torvozo.CashDeskApplication.mdb', '56', 6, 'Start of validity'),
   ('Torvozo.CashDeskApplication.mdb', '56', 7, 'Start date'), ('Torvozo.CashDeskApplication.mdb', '56', 8, 'Start time'),
-  ('Torvozo.CashDeskApplication.mdb', '33', 1, 'Duplicate'),
+  ('Torvozo.CashDeskApplication.mdb', '33', 1, 'Duplicate ticket'),
   ('Torvozo.CashDeskApplication.mdb', '33', 2, 'Enter the information of the duplicate ticket.'),
   ('Torvozo.CashDeskApplication.mdb', '33', 3, 'Stop the issuing'), ('Torvozo.CashDeskApplication.mdb', '33', 4, 'Reason'),
   ('Torvozo.CashDeskApplication.mdb', '33', 5, 'The tickets waiting to be issued are removed. Give the reason.'),
@@ -410,21 +407,16 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.Cash
   ('Torvozo.CashDeskApplication.mdb', '63', 3, 'Cancel the tickets of the transaction.'),
   ('Torvozo.CashDeskApplication.mdb', '63', 4, 'Cancellation of the tickets'),
   ('Torvozo.CashDeskApplication.mdb', '63', 5, 'The tickets could not be cancelled.');
--- The shift windows (049): the accounting date (AccountingDateSelectionWindowManager, domain 30; the shift closing's texts,
--- 9-17, are read only when the window is not for the shift closing), the shift selection (SelectShiftWindowManager, domain 42)
+-- The shift windows (049): the accounting date (AccountingDateSelectionWindowManager, domain 30: its date texts, the
+-- one kind it is opened in with texts), the shift selection (SelectShiftWindowManager, domain 42)
 -- and its attribute filter (AttributeFilterWindowManager, domain 23), the shift list (ShiftObjectPadWindowManager, domain 65),
 -- the shift history's messages (ShiftHistoryWindowManager, domain 16) and filters (B2BCustomerFilterWindowManager, 21;
 -- B2CCustomerFilterWindowManager, 24; OrderFilterWindowManager, 20; PermissionFilterWindowManager, 25), the contract customer
 -- of a transaction (B2BCustomerModificationWindowManager, domain 43), the money corrections (MoneyWindowManager, domain 67) and
 -- the reports (ReportsWindowManager, domain 38; ReportFiltersWindowManager, domain 55), named after their enum members.
-INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CashDeskApplication.mdb', '30', 0, 'Accounting date and time'),
-  ('Torvozo.CashDeskApplication.mdb', '30', 1, 'Accounting date'),
-  ('Torvozo.CashDeskApplication.mdb', '30', 2, 'Accounting time'),
-  ('Torvozo.CashDeskApplication.mdb', '30', 3, 'Choose the accounting date and time of the shift.'),
+INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CashDeskApplication.mdb', '30', 1, 'Accounting date'),
   ('Torvozo.CashDeskApplication.mdb', '30', 4, 'Choose the accounting date of the shift.'),
-  ('Torvozo.CashDeskApplication.mdb', '30', 5, 'Choose the accounting time of the shift.'),
-  ('Torvozo.CashDeskApplication.mdb', '30', 6, 'Date and time'), ('Torvozo.CashDeskApplication.mdb', '30', 7, 'Date'),
-  ('Torvozo.CashDeskApplication.mdb', '30', 8, 'Time'), ('Torvozo.CashDeskApplication.mdb', '42', 0, 'Shift to adjust'),
+  ('Torvozo.CashDeskApplication.mdb', '30', 7, 'Date'), ('Torvozo.CashDeskApplication.mdb', '42', 0, 'Shift to adjust'),
   ('Torvozo.CashDeskApplication.mdb', '42', 1, 'Shift to consult'),
   ('Torvozo.CashDeskApplication.mdb', '42', 2, 'Choose the shift to adjust or consult.'),
   ('Torvozo.CashDeskApplication.mdb', '42', 3, 'Shift selection'),
