@@ -676,3 +676,48 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.Cash
   ('Torvozo.CashDeskApplication.mdb', '64', 3, 'Update the firmware of the coding unit?'),
   ('Torvozo.CashDeskApplication.mdb', '64', 4, 'Firmware'),
   ('Torvozo.CashDeskApplication.mdb', '64', 5, 'Updating the coding unit firmware');
+-- Cash desk windows whose reads the catalogue scripts don't resolve (the domain written as Class._cLocalizationDomain or
+-- the enum with a base type), named after their LocalizationEnum members and the controls they land on: the additional
+-- product dialog (050 FormAdditionalProduct, domain 13), the key card's permission (FormDataCarrierPermission, domain 21),
+-- the customer display settings (FormCustomerDisplayConfiguration, domain 36), the login's details button (FormLogin,
+-- domain 14: to expand, to collapse), and the CRM's family sheet (054 PropertySheetFamily, domain 15).
+INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CashDeskPresentationLayer.mdb', '13', 0, 'Quantity'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '13', 1, 'Additional quantity'), ('Torvozo.CashDeskPresentationLayer.mdb', '13', 2, 'Unit price'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '21', 0, 'Customer'), ('Torvozo.CashDeskPresentationLayer.mdb', '21', 1, 'Contract customer'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '21', 2, 'Price category'), ('Torvozo.CashDeskPresentationLayer.mdb', '21', 3, 'Reloading product'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '21', 4, 'Reload unit'), ('Torvozo.CashDeskPresentationLayer.mdb', '21', 5, 'Validity start date'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '21', 6, 'End date'), ('Torvozo.CashDeskPresentationLayer.mdb', '21', 7, 'Cancellation price'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '21', 8, 'Refund product'), ('Torvozo.CashDeskPresentationLayer.mdb', '21', 9, 'Refund credit'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '21', 10, 'Total'), ('Torvozo.CashDeskPresentationLayer.mdb', '21', 11, 'Pay later product'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '21', 12, 'Pay later time over'), ('Torvozo.CashDeskPresentationLayer.mdb', '21', 13, 'Pay later time reload'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '36', 0, 'Communication channel'), ('Torvozo.CashDeskPresentationLayer.mdb', '36', 1, 'Display type'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '36', 2, 'End of transaction message'), ('Torvozo.CashDeskPresentationLayer.mdb', '36', 3, 'Line 1'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '36', 4, 'Line 2'), ('Torvozo.CashDeskPresentationLayer.mdb', '36', 5, 'Display time'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '36', 6, 'Customer display enabled'),
+  ('Torvozo.CashDeskPresentationLayer.mdb', '14', 5, 'Details >>'), ('Torvozo.CashDeskPresentationLayer.mdb', '14', 6, '<< Details'),
+  ('Torvozo.CRMApplication.mdb', '15', 0, 'Name'), ('Torvozo.CRMApplication.mdb', '15', 1, 'Family type'),
+  ('Torvozo.CRMApplication.mdb', '15', 2, 'Mailing'), ('Torvozo.CRMApplication.mdb', '15', 3, 'Allowed'),
+  ('Torvozo.CRMApplication.mdb', '15', 4, 'Internal reference'), ('Torvozo.CRMApplication.mdb', '15', 5, 'External reference');
+-- Keyed texts of 006 read with an empty default (blank when missing), key = class name + '_' + LocalizedTextEnum member:
+-- the e-mail settings (FormEMailConfiguration), the e-mail window (EMailWindowManager) and the e-mail field's button
+-- (ControlEMail), the date window's own texts, shown by the shift closing's date (DateTimeSelectionWindowManager), the
+-- period of a report filter (FormGeneric) and the configurator's login (LoginWindowManager, its title is the program's).
+INSERT INTO LocalizedText (FileName, Domain, Text) VALUES ('Torvozo.PresentationLayer.mdb', 'FormEMailConfiguration_ShipperAddress', 'Sender address'),
+  ('Torvozo.PresentationLayer.mdb', 'FormEMailConfiguration_SMTPServerAddress', 'SMTP server'),
+  ('Torvozo.PresentationLayer.mdb', 'FormEMailConfiguration_SMTPPortNumber', 'SMTP port'),
+  ('Torvozo.PresentationLayer.mdb', 'FormEMailConfiguration_Login', 'Login'),
+  ('Torvozo.PresentationLayer.mdb', 'FormEMailConfiguration_Password', 'Password'),
+  ('Torvozo.PresentationLayer.mdb', 'FormEMailConfiguration_UseSSLEncryption', 'Use SSL encryption'),
+  ('Torvozo.PresentationLayer.mdb', 'FormEMailConfiguration_FeedbackEMailAddress', 'Feedback e-mail address'),
+  ('Torvozo.PresentationLayer.mdb', 'FormEMailConfiguration_GroupBoxEMailServer', 'E-mail server'),
+  ('Torvozo.PresentationLayer.mdb', 'FormEMailConfiguration_GroupBoxAddressee', 'Addressee'),
+  ('Torvozo.PresentationLayer.mdb', 'FormEMailConfiguration_LabelEncryption', 'Encryption'),
+  ('Torvozo.PresentationLayer.mdb', 'EMailWindowManager_TitleText', 'E-mail'),
+  ('Torvozo.PresentationLayer.mdb', 'EMailWindowManager_DefinitionText', 'Write the e-mail and send it.'),
+  ('Torvozo.PresentationLayer.mdb', 'ControlEMail_Send', 'Send'),
+  ('Torvozo.PresentationLayer.mdb', 'DateTimeSelectionWindowManager_DateSelection', 'Date'),
+  ('Torvozo.PresentationLayer.mdb', 'DateTimeSelectionWindowManager_DateSelectionDefinitionText', 'Choose a date.'),
+  ('Torvozo.PresentationLayer.mdb', 'FormGeneric_PeriodIsSpecified', 'Use this period'),
+  ('Torvozo.PresentationLayer.mdb', 'FormGeneric_From', 'From:'),
+  ('Torvozo.PresentationLayer.mdb', 'FormGeneric_To', 'To:'),
+  ('Torvozo.PresentationLayer.mdb', 'LoginWindowManager_DefinitionText', 'Enter your user name and password.');
