@@ -701,7 +701,8 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.Cash
 -- Keyed texts of 006 read with an empty default (blank when missing), key = class name + '_' + LocalizedTextEnum member:
 -- the e-mail settings (FormEMailConfiguration), the e-mail window (EMailWindowManager) and the e-mail field's button
 -- (ControlEMail), the date window's own texts, shown by the shift closing's date (DateTimeSelectionWindowManager), the
--- period of a report filter (FormGeneric) and the configurator's login (LoginWindowManager, its title is the program's).
+-- period of a report filter (FormGeneric) and the login's definition (LoginWindowManager: the configurator's and the cash
+-- desk's logins, whose titles are their own).
 INSERT INTO LocalizedText (FileName, Domain, Text) VALUES ('Torvozo.PresentationLayer.mdb', 'FormEMailConfiguration_ShipperAddress', 'Sender address'),
   ('Torvozo.PresentationLayer.mdb', 'FormEMailConfiguration_SMTPServerAddress', 'SMTP server'),
   ('Torvozo.PresentationLayer.mdb', 'FormEMailConfiguration_SMTPPortNumber', 'SMTP port'),
