@@ -1,5 +1,4 @@
 Imports System.Collections.Generic
-Imports System.Data.Odbc
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -19,7 +18,7 @@ Public Class TextsTests
             Dim Texts As New List(Of String)
             If Not BririRix.UpgradeSupport.BririRixGlobal_definst.GGEXP.Init(False) Then Return {"Init failed"}
             BririRix.GGlobal.GGEXPI.Company.Code.Value = Company
-            Exec("DELETE FROM Export WHERE CompanyCode = ? AND Code = ?", Company, ExportCode)
+            DeleteExport()
             ' Saved as the export window saves a new export.
             Dim Export As New BririRix.GExport
             Export.CompanyCode = New GBString(Company)
@@ -51,10 +50,16 @@ Public Class TextsTests
                 BririRix.UpgradeSupport.BririRixGlobal_definst.GGEXP.ShowExportList()
                 Ticker.Dispose()
             Finally
-                Exec("DELETE FROM Export WHERE CompanyCode = ? AND Code = ?", Company, ExportCode)
+                DeleteExport()
             End Try
             Return Texts.ToArray()
         End Function
+
+        ''' <summary>Deletes this test's export, as the export list's Delete does.</summary>
+        Private Shared Sub DeleteExport()
+            Dim Export As New BririRix.GExport
+            If Export.Find(New GBString(Company), New GBString(ExportCode)) Then Export.Delete(True)
+        End Sub
 
         ''' <summary>The texts of the control's children: captions, labels, buttons, tabs, list headings.</summary>
         Private Shared Sub Collect(ByVal Parent As Control, ByVal Texts As List(Of String))
@@ -67,18 +72,6 @@ Public Class TextsTests
                 End If
                 Collect(c, Texts)
             Next
-        End Sub
-
-        Private Shared Sub Exec(ByVal Sql As String, ByVal ParamArray Values As Object())
-            Using cn As New OdbcConnection("DSN=BririRix")
-                cn.Open()
-                Using cmd As New OdbcCommand(Sql, cn)
-                    For Each v As Object In Values
-                        cmd.Parameters.AddWithValue("?", v)
-                    Next
-                    cmd.ExecuteNonQuery()
-                End Using
-            End Using
         End Sub
     End Class
 
