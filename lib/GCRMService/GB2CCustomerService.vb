@@ -345,6 +345,8 @@ Public Class GB2CCustomerService
     ' limitation (a list of a sheet opened from a pad keeps the pad's filters out of its own).
     Private ReadOnly _limitations As New Dictionary(Of String, B2CCustomerLimitationView)
     Private ReadOnly _textFilters As New Dictionary(Of String, Dictionary(Of String, GBasic.GBString))
+    ' DallaBex's client pad table last read, whose columns it has captioned.
+    Private _table As System.Data.DataTable
 
     Private Function FiltersKey(ByVal login As LoginView) As String
         Dim limitation As B2CCustomerLimitationView = Nothing
@@ -370,14 +372,14 @@ Public Class GB2CCustomerService
     End Function
 
     ''' <summary>
-    ''' The columns of DallaBex's client pad; the id is the key.
+    ''' The columns of DallaBex's client pad, captioned as its table; the id is the key.
     ''' </summary>
     Public Overrides Function GetColumnsToDisplay() As Torvozo.Services.ColumnToDisplayView()
-        Return New Torvozo.Services.ColumnToDisplayView() { _
+        Return GGlobal.Captioned(New Torvozo.Services.ColumnToDisplayView() { _
             New Torvozo.Services.ColumnToDisplayView("Id", "Id", GetType(String), Nothing, True), _
             New Torvozo.Services.ColumnToDisplayView("Name", "Name", GetType(String), Nothing, False), _
             New Torvozo.Services.ColumnToDisplayView("SurName", "SurName", GetType(String), Nothing, False), _
-            New Torvozo.Services.ColumnToDisplayView("Town", "Town", GetType(String), Nothing, False)}
+            New Torvozo.Services.ColumnToDisplayView("Town", "Town", GetType(String), Nothing, False)}, _table)
     End Function
 
     ''' <summary>
@@ -476,6 +478,7 @@ Public Class GB2CCustomerService
             Return Nothing
         End If
         table = GGlobal.AsDisplayed(table, GetColumnsToDisplay())
+        _table = table
         clientsNumber = filteredObjectsNumber
         If family Is Nothing AndAlso infoFilters.Count = 0 Then
             Dim others As System.Data.DataTable = GroupsAndCompanies(login)

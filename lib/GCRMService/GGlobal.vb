@@ -140,6 +140,18 @@ Friend Module GGlobal
     End Function
 
     ''' <summary>
+    ''' The pad's columns with the worded captions of DallaBex's pad table (as 009's services pass a
+    ''' column's caption on); by their names until a table has been read.
+    ''' </summary>
+    Friend Function Captioned(ByVal columns As Torvozo.Services.ColumnToDisplayView(), ByVal table As System.Data.DataTable) As Torvozo.Services.ColumnToDisplayView()
+        If table Is Nothing Then Return columns
+        For Each column As Torvozo.Services.ColumnToDisplayView In columns
+            If table.Columns.Contains(column.Id) Then column.StringRepresentation = table.Columns(column.Id).Caption
+        Next
+        Return columns
+    End Function
+
+    ''' <summary>
     ''' The id of an object not stored yet, unique so that several can be held at once: UpdateObject
     ''' finds no stored object of that id and adds it under a code of its own.
     ''' </summary>

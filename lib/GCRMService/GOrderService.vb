@@ -116,6 +116,8 @@ Public Class GOrderService
     ' The limitation and the text filters each cashier's pad is set to.
     Private ReadOnly _limitations As New Dictionary(Of String, OrderLimitationView)
     Private ReadOnly _textFilters As New Dictionary(Of String, Dictionary(Of String, GBasic.GBString))
+    ' The pad table last read, whose columns DallaBex has captioned.
+    Private _table As System.Data.DataTable
 
     ''' <summary>
     ''' Limits the pad to the orders of a customer, the pending orders (those to deliver before the
@@ -132,10 +134,10 @@ Public Class GOrderService
     End Function
 
     ''' <summary>
-    ''' The columns of DallaBex's order pad; the id is the key.
+    ''' The columns of DallaBex's order pad, captioned as its table; the id is the key.
     ''' </summary>
     Public Overrides Function GetColumnsToDisplay() As Torvozo.Services.ColumnToDisplayView()
-        Return New Torvozo.Services.ColumnToDisplayView() { _
+        Return GGlobal.Captioned(New Torvozo.Services.ColumnToDisplayView() { _
             New Torvozo.Services.ColumnToDisplayView("Id", "Id", GetType(String), Nothing, True), _
             New Torvozo.Services.ColumnToDisplayView("OrderCode", "OrderCode", GetType(String), Nothing, False), _
             New Torvozo.Services.ColumnToDisplayView("StatusLabel", "StatusLabel", GetType(String), Nothing, False), _
@@ -143,7 +145,7 @@ Public Class GOrderService
             New Torvozo.Services.ColumnToDisplayView("ClientName", "ClientName", GetType(String), Nothing, False), _
             New Torvozo.Services.ColumnToDisplayView("OrderDate", "OrderDate", GetType(Date), Nothing, False), _
             New Torvozo.Services.ColumnToDisplayView("ExternalReference", "ExternalReference", GetType(String), Nothing, False), _
-            New Torvozo.Services.ColumnToDisplayView("Amount", "Amount", GetType(String), Nothing, False)}
+            New Torvozo.Services.ColumnToDisplayView("Amount", "Amount", GetType(String), Nothing, False)}, _table)
     End Function
 
     ''' <summary>
@@ -217,7 +219,8 @@ Public Class GOrderService
                 New Dictionary(Of String, GBasic.GDeclaration.ESortDirection), page, table, filteredObjectsNumber) Then
             Return Nothing
         End If
-        Return GGlobal.AsDisplayed(table, GetColumnsToDisplay())
+        _table = GGlobal.AsDisplayed(table, GetColumnsToDisplay())
+        Return _table
     End Function
 
     Public Overrides Function GetShortView(ByVal login As LoginView, ByVal id As String) As ShortView
