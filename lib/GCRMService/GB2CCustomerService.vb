@@ -30,6 +30,16 @@ Public Class GB2CCustomerService
     Private Const _cTownAttribute As String = "Town"
     Private Const _cEMailAttribute As String = "EMail"
 
+    Private Enum LocalizationEnum As Integer
+        NewB2BCustomerStringRepresentation
+    End Enum
+
+    Private Const _cLocalizationDomain As Integer = 1
+
+    Private Shared Function FindMessage(localizationNumber As LocalizationEnum) As String
+        Return GGlobal.MyGMessage.FindMessage(_cLocalizationDomain, CInt(localizationNumber))
+    End Function
+
     Private Shared _myInstance As GB2CCustomerService
     Public Shared ReadOnly Property MyInstance() As GB2CCustomerService
         Get
@@ -88,6 +98,7 @@ Public Class GB2CCustomerService
         view.ContactType = B2CCustomerContactTypeEnum.B2BCustomer
         view.BirthDateUnknown = True
         view.BirthDate = GGlobal.UnknownDate
+        view.StringRepresentation = FindMessage(LocalizationEnum.NewB2BCustomerStringRepresentation)
         Return WithAttributes(view)
     End Function
 

@@ -29,6 +29,8 @@ Public Class GOrderService
         CustomerIsMandatory
         PaymentCustomerIsMandatory
         PaymentTypeIsMandatory
+        NewOrderStringRepresentation
+        NewOrderPaymentStringRepresentation
     End Enum
 
     Private Const _cLocalizationDomain As Integer = 4
@@ -48,6 +50,7 @@ Public Class GOrderService
         view.RegistrationDate = Now
         view.DeliveryDateUnknown = True
         view.DeliveryDate = GGlobal.UnknownDate
+        view.StringRepresentation = FindMessage(LocalizationEnum.NewOrderStringRepresentation)
         Return view
     End Function
 
@@ -65,6 +68,7 @@ Public Class GOrderService
         view.ValidityEndDate = GGlobal.UnknownDate
         Dim mainCurrency As CurrencyView = GCurrencyService.MyInstance.GetMainCurrency()
         If mainCurrency IsNot Nothing Then view.CurrencyId = mainCurrency.Id
+        view.StringRepresentation = FindMessage(LocalizationEnum.NewOrderPaymentStringRepresentation)
         Return view
     End Function
 
@@ -303,6 +307,7 @@ Public Class GOrderService
                 GGlobal.MyGGC.LastOrderCode = GGlobal.MyGGC.LastOrderCode + 1
                 view.Id = ToView(order, DallaBex.GDeclaration.EOrderWorkTable.EOWTCurrent).Id
                 view.InternalReference = order.Code.Value
+                view.StringRepresentation = ToView(order, DallaBex.GDeclaration.EOrderWorkTable.EOWTCurrent).StringRepresentation
             End If
         Else
             FromView(view, order)
@@ -336,6 +341,7 @@ Public Class GOrderService
                 GGlobal.MyGGC.LastPayOrderCode = GGlobal.MyGGC.LastPayOrderCode + 1
                 view.Id = ToView(payment, DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCurrent).Id
                 view.InternalReference = payment.Code.Value
+                view.StringRepresentation = ToView(payment, DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCurrent).StringRepresentation
             End If
         Else
             FromView(view, payment)
