@@ -123,7 +123,6 @@ namespace Torvozo.CashDeskPresentationLayer
             PerformLayout();
             if (_manager != null)
             {
-                UpdateAll();
                 UpdateServersStatus(_manager.GetServersStatus());
             }
         }
