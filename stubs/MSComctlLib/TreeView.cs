@@ -5,6 +5,8 @@ using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
+using System.Drawing;
+using System.Globalization;
 using System.Windows.Forms;
 
 namespace MSComctlLib
@@ -36,8 +38,8 @@ namespace MSComctlLib
             set
             {
                 image = value;
-                if (value is string) ImageKey = (string)value;
-                else if (value != null) ImageIndex = Convert.ToInt32(value) - 1;
+                if (value is string) ImageKey = SelectedImageKey = (string)value;
+                else if (value != null) ImageIndex = SelectedImageIndex = Convert.ToInt32(value) - 1;
             }
         }
 
@@ -184,6 +186,23 @@ namespace AxMSComctlLib
             set { SelectedNode = value; }
         }
 
+        /// <summary>The ActiveX tree names its image list in its OcxState; here it takes the form's one.</summary>
+        protected override void OnHandleCreated(EventArgs e)
+        {
+            base.OnHandleCreated(e);
+            if (ImageList == null && FindForm() != null) ImageList = FindImageList(FindForm())?.Images;
+        }
+
+        private static AxImageList FindImageList(Control parent)
+        {
+            foreach (Control c in parent.Controls)
+            {
+                AxImageList list = c as AxImageList ?? FindImageList(c);
+                if (list != null) return list;
+            }
+            return null;
+        }
+
         protected override void OnNodeMouseClick(TreeNodeMouseClickEventArgs e)
         {
             base.OnNodeMouseClick(e);
@@ -214,9 +233,12 @@ namespace AxMSComctlLib
         public void EndInit() { }
     }
 
-    /// <summary>The ImageList ActiveX control: invisible at run time.</summary>
+    /// <summary>The ImageList ActiveX control: invisible at run time. Its pictures, kept by the ActiveX in
+    /// its OcxState, are here the form's resources named "&lt;name&gt;.&lt;key&gt;".</summary>
     public class AxImageList : Control, ISupportInitialize
     {
+        internal readonly ImageList Images = new ImageList();
+
         public AxImageList()
         {
             Visible = false;
@@ -227,6 +249,13 @@ namespace AxMSComctlLib
 
         public void BeginInit() { }
 
-        public void EndInit() { }
+        public void EndInit()
+        {
+            if (FindForm() == null) return;
+            var resources = new ComponentResourceManager(FindForm().GetType());
+            foreach (DictionaryEntry entry in resources.GetResourceSet(CultureInfo.InvariantCulture, true, true))
+                if (entry.Value is Image && ((string)entry.Key).StartsWith(Name + "."))
+                    Images.Images.Add(((string)entry.Key).Substring(Name.Length + 1), (Image)entry.Value);
+        }
     }
 }
