@@ -12,6 +12,7 @@ Public Class GMMessage
 
     Private mSource As String = ""
     Private mCatalogue As String = ""
+    Private mLanguage As String = ""
     Private ReadOnly mTexts As New SortedDictionary(Of Long, String)
     Private mCursor As IEnumerator(Of KeyValuePair(Of Long, String))
     Private mCursorDomain As Integer
@@ -26,11 +27,12 @@ Public Class GMMessage
     End Property
 
     ''' <summary>
-    ''' Loads the texts of the catalogue FileName in the language of GB. False when the message
-    ''' database can't be read.
+    ''' Loads the texts of the catalogue FileName in the language of GB (again once GB's language
+    ''' has changed). False when the message database can't be read.
     ''' </summary>
     Public Function Init(ByVal FileName As String) As Boolean
         mSource = FileName
+        mLanguage = GBGlobal.Instance.Language
         mCatalogue = Path.GetFileNameWithoutExtension(FileName.Replace("\"c, "/"c))
         mTexts.Clear()
         Try
@@ -38,7 +40,7 @@ Public Class GMMessage
                 cn.Open()
                 Using cmd As New OdbcCommand("SELECT Domain, Code, Text FROM Message WHERE Catalogue = ? AND Language = ?", cn)
                     cmd.Parameters.AddWithValue("@Catalogue", mCatalogue)
-                    cmd.Parameters.AddWithValue("@Language", GBGlobal.Instance.Language)
+                    cmd.Parameters.AddWithValue("@Language", mLanguage)
                     Using reader As OdbcDataReader = cmd.ExecuteReader()
                         While reader.Read()
                             mTexts(MakeKey(CInt(reader.GetValue(0)), CInt(reader.GetValue(1)))) = CStr(reader.GetValue(2))
@@ -55,6 +57,7 @@ Public Class GMMessage
 
     Public Function FindMessage(ByVal Domain As Integer, Optional ByVal Code As Integer = 0) As String
         Dim text As String = Nothing
+        If mLanguage <> GBGlobal.Instance.Language AndAlso mSource <> "" Then Init(mSource)
         If mTexts.TryGetValue(MakeKey(Domain, Code), text) Then Return text
         Return mCatalogue & " " & Domain & "." & Code
     End Function
@@ -63,6 +66,7 @@ Public Class GMMessage
     ''' The first text of Domain (lowest code); False when the domain has none.
     ''' </summary>
     Public Function FindFirstMessage(ByVal Domain As Integer, ByRef Message As GMessage) As Boolean
+        If mLanguage <> GBGlobal.Instance.Language AndAlso mSource <> "" Then Init(mSource)
         mCursor = mTexts.GetEnumerator()
         mCursorDomain = Domain
         Return FindNextMessage(Message)
