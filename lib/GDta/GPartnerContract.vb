@@ -76,7 +76,11 @@ Public Class GPartnerContract
         Dim rs As GMDBResultSet = Nothing
         If Not GGDta.Query(GGDta.MDB, "SELECT " & GPublishedTicket.Columns & " FROM PublishedTicket WHERE Partner_CompanyCode=? AND Partner_Code=? AND Contract_CompanyCode=? AND Contract_Code=? " & _
                            "AND ProductID=? AND ConsumerCategoryID=? AND PriceCategoryID=?", rs, Partner_CompanyCode.Value, Partner_Code.Value, Contract_CompanyCode.Value, Contract_Code.Value, _
-                           ProductID.Value, ConsumerCategoryID.Value, PriceCategoryID.Value) OrElse rs.EOF Then Return False
+                           ProductID.Value, ConsumerCategoryID.Value, PriceCategoryID.Value) Then Return False
+        If rs.EOF Then
+            Call (New GBGlobal).GB.Error.InitWithString("DTA ticket not published", GBasic.GDeclaration.EErrorLevel.ELError, "GPartnerContract", "GetPublishedTicket", ProductID.Value & " " & ConsumerCategoryID.Value & " " & PriceCategoryID.Value)
+            Return False
+        End If
         If PublishedTicket Is Nothing Then PublishedTicket = New GPublishedTicket
         PublishedTicket.Read(rs)
         rs.Close()
