@@ -2964,3 +2964,6 @@ INSERT INTO Message VALUES ('GMGDTAPublish', 1, 3, 'English', 'The ticket cannot
   ('GMGDTAPublish', 1, 35, 'English', 'The ticket''s coding setting differs from that of its product'),
   ('GMGDTAPublish', 1, 36, 'English', 'The price period is too short'),
   ('GMGDTAPublish', 1, 37, 'English', 'The ticket''s object type differs from that of its product');
+-- The kiosk's payment (GMGAutomat 2: GDeclaration's EReferential): the label stored with a sale's payment
+-- (GSaleAutomat.AddPayment), followed by the payment type's label.
+INSERT INTO Message VALUES ('GMGAutomat', 2, 1, 'English', 'Payment');
