@@ -2967,3 +2967,6 @@ INSERT INTO Message VALUES ('GMGDTAPublish', 1, 3, 'English', 'The ticket cannot
 -- The kiosk's payment (GMGAutomat 2: GDeclaration's EReferential): the label stored with a sale's payment
 -- (GSaleAutomat.AddPayment), followed by the payment type's label.
 INSERT INTO Message VALUES ('GMGAutomat', 2, 1, 'English', 'Payment');
+-- GuiData's language window (044 frmLanguage, GMGUIData 157: its ELabel; 3 ships), opened by the company list's
+-- New while GData holds no company: its title (ETitle, read as FindMessage(157), code 0).
+INSERT INTO Message VALUES ('GMGUIData', 157, 0, 'English', 'Language');
