@@ -118,6 +118,11 @@ Friend Class frmDataList
 		TL.Columns(CCODE).DataField = "Code"
 		TL.Columns(CCOMPANY).DataField = "CompanyCode"
 		TL.Columns(CLABEL).DataField = "Label"
+		' The key column is hidden but is still read by Open and Delete.
+		If KeyField <> "" Then
+			TL.Columns(CKEY).DataField = KeyField
+			TL.Splits(0).DisplayColumns(CKEY).Visible = False
+		End If
 		' The company column matters only when the rows of supplier configurations are shown.
 		If Not GGlobal.UI.Company.IsOtherConfigSuppliers Then
 			TL.Splits(0).DisplayColumns(CCOMPANY).Visible = False
