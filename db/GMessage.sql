@@ -2929,3 +2929,47 @@ INSERT INTO Message VALUES ('GMBririRix', 6, 0, 'English', 'None'), ('GMBririRix
   ('GMBririRix', 49, 0, 'English', 'None'), ('GMBririRix', 49, 1, 'English', 'Sign'), ('GMBririRix', 49, 2, 'English', 'Absolute value'),
   ('GMBririRix', 49, 3, 'English', 'Minus'),
   ('GMBririRix', 50, 0, 'English', 'None'), ('GMBririRix', 50, 1, 'English', 'Minus');
+-- The partner catalogue publisher's refusals and warnings (GMGDTAPublish 1: GGlobal's EPublishMessages, which
+-- its warnings read too), each followed by what it names (the ticket, price group, contract, ...); its log's
+-- own texts (domain 3) are left as they are.
+INSERT INTO Message VALUES ('GMGDTAPublish', 1, 3, 'English', 'The ticket cannot be coded: the access control has no product for it'),
+  ('GMGDTAPublish', 1, 4, 'English', 'No tax for the ticket'),
+  ('GMGDTAPublish', 1, 5, 'English', 'No product to publish for the cash desk model'),
+  ('GMGDTAPublish', 1, 6, 'English', 'No price group to publish for the cash desk model'),
+  ('GMGDTAPublish', 1, 7, 'English', 'Contract not found'),
+  ('GMGDTAPublish', 1, 8, 'English', 'The main currency has no ISO code'),
+  ('GMGDTAPublish', 1, 9, 'English', 'Label not found in the language'),
+  ('GMGDTAPublish', 1, 10, 'English', 'No tax period for the tax'),
+  ('GMGDTAPublish', 1, 11, 'English', 'No language to publish for the contract'),
+  ('GMGDTAPublish', 1, 12, 'English', 'No chip type to publish'),
+  ('GMGDTAPublish', 1, 13, 'English', 'No price to publish for the ticket in the price group'),
+  ('GMGDTAPublish', 1, 14, 'English', 'The more info of an optional linked ticket is not managed'),
+  ('GMGDTAPublish', 1, 15, 'English', 'The ticket''s duration differs from that of its product'),
+  ('GMGDTAPublish', 1, 16, 'English', 'A ticket with a manual price cannot be published'),
+  ('GMGDTAPublish', 1, 17, 'English', 'The catalogue could not be serialized'),
+  ('GMGDTAPublish', 1, 18, 'English', 'The ticket''s tax differs from that of its product'),
+  ('GMGDTAPublish', 1, 19, 'English', 'A free linked ticket is not managed'),
+  ('GMGDTAPublish', 1, 20, 'English', 'No printing format'),
+  ('GMGDTAPublish', 1, 21, 'English', 'Text field not managed: it is not published'),
+  ('GMGDTAPublish', 1, 22, 'English', 'Connection to the access control failed'),
+  ('GMGDTAPublish', 1, 23, 'English', 'The printing format has no layout size'),
+  ('GMGDTAPublish', 1, 24, 'English', 'The default language is not published for the contract'),
+  ('GMGDTAPublish', 1, 25, 'English', 'The ticket''s depot setting differs from that of its product'),
+  ('GMGDTAPublish', 1, 26, 'English', 'The object type (paper ticket or not) is not the same for all tickets of the product'),
+  ('GMGDTAPublish', 1, 27, 'English', 'The ticket''s customer details requirement differs from that of its product'),
+  ('GMGDTAPublish', 1, 28, 'English', 'More info type not managed'),
+  ('GMGDTAPublish', 1, 29, 'English', 'Too many deposit tickets: the catalogue takes one'),
+  ('GMGDTAPublish', 1, 30, 'English', 'The deposit is not in every price group of the catalogue'),
+  ('GMGDTAPublish', 1, 31, 'English', 'Unknown or empty value'),
+  ('GMGDTAPublish', 1, 32, 'English', 'The ticket''s validity calendar differs from that of its product'),
+  ('GMGDTAPublish', 1, 33, 'English', 'The validity calendar is too complex to publish'),
+  ('GMGDTAPublish', 1, 34, 'English', 'The ticket''s printable setting differs from that of its product'),
+  ('GMGDTAPublish', 1, 35, 'English', 'The ticket''s coding setting differs from that of its product'),
+  ('GMGDTAPublish', 1, 36, 'English', 'The price period is too short'),
+  ('GMGDTAPublish', 1, 37, 'English', 'The ticket''s object type differs from that of its product');
+-- The kiosk's payment (GMGAutomat 2: GDeclaration's EReferential): the label stored with a sale's payment
+-- (GSaleAutomat.AddPayment), followed by the payment type's label.
+INSERT INTO Message VALUES ('GMGAutomat', 2, 1, 'English', 'Payment');
+-- GuiData's language window (044 frmLanguage, GMGUIData 157: its ELabel; 3 ships), opened by the company list's
+-- New while GData holds no company: its title (ETitle, read as FindMessage(157), code 0).
+INSERT INTO Message VALUES ('GMGUIData', 157, 0, 'English', 'Language');
