@@ -55,16 +55,59 @@ Public Class TextsTests
             Return Texts.ToArray()
         End Function
 
+        ''' <summary>
+        ''' Starts the tool on its line list as ADMIN, as "BririRix LineList" starts, and in it a new sale line, its
+        ''' Add and the column window's field button; gives every text of the field picker.
+        ''' </summary>
+        Public Function FieldPickerTexts() As String()
+            Dim Texts As New List(Of String)
+            Dim Clicked As New List(Of String)
+            Dim Ticker As New Timer With {.Interval = 300}
+            AddHandler Ticker.Tick, Sub()
+                                        Dim Top As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible)
+                                        If Top Is Nothing Then Return
+                                        ' Each window's button once (login, the list's New, the line's Add, the column's field picker), then each is closed.
+                                        Dim Button As String = If(Top.Name = "frmPassword", "cmdOK", If(Top.Name = "frmLineList", "cmdNew", If(Top.Name = "frmLine", "cmdAdd", If(Top.Name = "frmColExp", "cmdSelectRefInfo", ""))))
+                                        Dim Yes As Button = Top.Controls.OfType(Of Button)().FirstOrDefault(Function(c) c.Text.Replace("&", "") = "Yes")
+                                        If Top.Name = "frmRefInfoList" Then
+                                            Texts.Add(Top.Text)
+                                            Collect(Top, Texts)
+                                            Top.Close()
+                                        ElseIf Button <> "" AndAlso Not Clicked.Contains(Button) Then
+                                            Clicked.Add(Button)
+                                            If Top.Name = "frmPassword" Then
+                                                Top.Controls.Find("txtLogin", True)(0).Text = "ADMIN"
+                                                Top.Controls.Find("mskPassword", True)(0).Text = "<ADMIN_PASSWORD>"
+                                            End If
+                                            ' A new line takes its export type first: Sale.
+                                            If Top.Name = "frmLine" Then CObj(Top.Controls.Find("GcmbTypeExp", True)(0)).BoundText = CStr(BririRix.GDeclaration.EExportType.EETSale)
+                                            Top.BeginInvoke(New Action(Sub() CType(Top.Controls.Find(Button, True)(0), Button).PerformClick()))
+                                        ElseIf Yes IsNot Nothing Then
+                                            ' Closing the new column and line unsaved: yes, leave them.
+                                            Yes.PerformClick()
+                                        Else
+                                            If Top.Name = "frmLineList" Then Ticker.Stop()
+                                            ' Closed after this tick, so that the ticks go on to answer the window's question.
+                                            Top.BeginInvoke(New Action(AddressOf Top.Close))
+                                        End If
+                                    End Sub
+            Ticker.Start()
+            GetType(BririRix.GDeclaration).Assembly.EntryPoint.Invoke(Nothing, {New String() {"LineList"}})
+            Ticker.Dispose()
+            Return Texts.ToArray()
+        End Function
+
         ''' <summary>Deletes this test's export, as the export list's Delete does.</summary>
         Private Shared Sub DeleteExport()
             Dim Export As New BririRix.GExport
             If Export.Find(New GBString(Company), New GBString(ExportCode)) Then Export.Delete(True)
         End Sub
 
-        ''' <summary>The texts of the control's children: captions, labels, buttons, tabs, list headings.</summary>
+        ''' <summary>The texts of the control's children: captions, labels, buttons, tabs, list items and headings.</summary>
         Private Shared Sub Collect(ByVal Parent As Control, ByVal Texts As List(Of String))
             For Each c As Control In Parent.Controls
                 Texts.Add(c.Text)
+                If TypeOf c Is ListBox Then Texts.AddRange(CType(c, ListBox).Items.Cast(Of Object)().Select(Function(i) i.ToString()))
                 If TypeOf c Is DataGridView Then
                     For Each col As DataGridViewColumn In CType(c, DataGridView).Columns
                         Texts.Add(col.HeaderText)
@@ -89,6 +132,33 @@ Public Class TextsTests
             Assert.Empty(Texts.Where(Function(t) t.Contains("GMBririRix ")))
         Finally
             AppDomain.Unload(Domain)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The field picker that a line's Add opens (the column window's field button) lists the fields
+    ''' by name, grouped by domain ("Client - Name"), with the chosen field's comment, no catalogue key.
+    ''' </summary>
+    <Fact>
+    Public Sub TheFieldPickerOfALineListsFieldNamesAndNoCatalogueKey()
+        ' ADMIN's rights are company 1's services: Export and its Update, as the company editor grants them.
+        Dim MDB As New GBasic.GMDB
+        Assert.True(MDB.Init("GData"))
+        For Each Right As String In {"SExport", "SEUpdate"}
+            Assert.True(MDB.ExecuteQuery("INSERT INTO CompanyService (Company_Code, Service_Code) VALUES ('1', ?)", Right))
+        Next
+        Dim Domain As AppDomain = AppDomain.CreateDomain("BririRixFields", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        Try
+            Dim Start As Driver = CType(Domain.CreateInstanceAndUnwrap(GetType(Driver).Assembly.FullName, GetType(Driver).FullName), Driver)
+            Dim Texts As String() = Start.FieldPickerTexts()
+            Assert.Contains("Operation - Amount", Texts)
+            Assert.Contains("Ticket", Texts)
+            Assert.Empty(Texts.Where(Function(t) t.Contains("GMBririRix ")))
+        Finally
+            AppDomain.Unload(Domain)
+            For Each Right As String In {"SExport", "SEUpdate"}
+                MDB.ExecuteQuery("DELETE FROM CompanyService WHERE Company_Code='1' AND Service_Code=?", Right)
+            Next
         End Try
     End Sub
 End Class
