@@ -144,8 +144,15 @@ Public Class TextsTests
         ' ADMIN's rights are company 1's services: Export and its Update, as the company editor grants them.
         Dim MDB As New GBasic.GMDB
         Assert.True(MDB.Init("GData"))
+        ' Only those it lacks, which are the ones taken back.
+        Dim Granted As New List(Of String)
         For Each Right As String In {"SExport", "SEUpdate"}
-            Assert.True(MDB.ExecuteQuery("INSERT INTO CompanyService (Company_Code, Service_Code) VALUES ('1', ?)", Right))
+            Dim RS As GBasic.GMDBResultSet = Nothing, Nbr As Integer
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT Service_Code FROM CompanyService WHERE Company_Code='1' AND Service_Code=?", RS, Nbr, Right))
+            If Nbr = 0 Then
+                Assert.True(MDB.ExecuteQuery("INSERT INTO CompanyService (Company_Code, Service_Code) VALUES ('1', ?)", Right))
+                Granted.Add(Right)
+            End If
         Next
         Dim Domain As AppDomain = AppDomain.CreateDomain("BririRixFields", Nothing, AppDomain.CurrentDomain.SetupInformation)
         Try
@@ -156,7 +163,7 @@ Public Class TextsTests
             Assert.Empty(Texts.Where(Function(t) t.Contains("GMBririRix ")))
         Finally
             AppDomain.Unload(Domain)
-            For Each Right As String In {"SExport", "SEUpdate"}
+            For Each Right As String In Granted
                 MDB.ExecuteQuery("DELETE FROM CompanyService WHERE Company_Code='1' AND Service_Code=?", Right)
             Next
         End Try
