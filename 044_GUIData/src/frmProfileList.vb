@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 ''' <summary>
-''' The profiles of rights (GSafe's Profile table). Profiles are not deleted here.
+''' The profiles of rights (GSafe's Profile table). A profile that a user holds is not deleted.
 ''' </summary>
 Friend Class frmProfileList
 	Inherits frmDataList
@@ -44,6 +44,7 @@ Friend Class frmProfileList
 	End Function
 
 	Protected Overrides Function DeleteRow(ByVal CompanyCode As GBasic.GBString, ByVal Code As GBasic.GBString, ByVal Key As String) As Boolean
-		Return False
+		Dim Profile As New GSafe.GProfile
+		Return UpgradeSupport.GDataGDGlobal_definst.GD.ValidateDeleteProfile(CompanyCode, Code) AndAlso UpgradeSupport.GSafeGSGlobal_definst.GSA.FindProfile(CompanyCode, Code, Profile) AndAlso Profile.Delete(True)
 	End Function
 End Class

@@ -45,6 +45,18 @@ Public Class GProfile
         Return Execute(Query, GCommit)
     End Function
 
+    ''' <summary>
+    ''' Removes the profile and the services it allows.
+    ''' </summary>
+    Public Function Delete(Optional ByVal GCommit As Boolean = False) As Boolean
+        Dim OK As Boolean = True
+        If GCommit Then OK = GSGlobal.GSA.BeginTransaction()
+        If OK Then OK = DeleteAllAutorisations()
+        If OK Then OK = GSGlobal.GSA.ExecuteQuery("DELETE FROM Profile WHERE CompanyCode" & CompanyCode.VBtoSQLEgal() & " AND Code" & Code.VBtoSQLEgal())
+        If GCommit Then GSGlobal.GSA.EndTransaction(OK)
+        Return OK
+    End Function
+
     Private Function Execute(ByVal Query As String, ByVal GCommit As Boolean) As Boolean
         Dim OK As Boolean = True
         If GCommit Then OK = GSGlobal.GSA.BeginTransaction()

@@ -113,6 +113,43 @@ Partial Public Class GuiDataTests
     End Sub
 
     ''' <summary>
+    ''' A profile made in its window, with the company's services as its rights, is deleted from
+    ''' the profile list: the profile and its rights are gone.
+    ''' </summary>
+    <Fact>
+    Public Sub AProfileDeletedFromTheProfileListIsGoneWithItsRights()
+        ' GSafe's tables are in GData's database (the DSN GSafe reaches it).
+        Const Profile As String = "SELECT Code FROM Profile WHERE CompanyCode='1' AND Code='TPD'"
+        Const Rights As String = "SELECT Service_Code FROM ProfileService WHERE Profile_CompanyCode='1' AND Profile_Code='TPD'"
+        Try
+            StartMainWindow()
+            Dim NewProfile As New frmNewProfile
+            NewProfile.Show()
+            Application.DoEvents()
+            NewProfile.mskCode.Text = "TPD"
+            NewProfile.mskLabel.Text = "Deleted profile"
+            NewProfile.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.Equal(1, CountRows(Profile))
+            Assert.NotEqual(0, CountRows(Rights))
+
+            Dim List As New frmProfileList
+            List.Show()
+            Application.DoEvents()
+            SelectRow(List.TDBGrid1, "TPD")
+            List.cmdDelete.PerformClick()
+            Application.DoEvents()
+            List.Close()
+            Assert.Equal(0, CountRows(Profile))
+            Assert.Equal(0, CountRows(Rights))
+        Finally
+            Exec("DELETE FROM ProfileService WHERE Profile_CompanyCode='1' AND Profile_Code='TPD'")
+            Exec("DELETE FROM Profile WHERE CompanyCode='1' AND Code='TPD'")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The user list filtered by a user chosen in its combo lists that user, and its print holds
     ''' that user alone.
     ''' </summary>
