@@ -3,7 +3,7 @@
 ''' by key (keys compared without case).
 ''' </summary>
 Public Class GGenericCollection(Of T)
-    Implements IEnumerable(Of T), ICollection
+    Implements IEnumerable(Of T), IList
 
     Private ReadOnly mItems As New List(Of T)
     Private ReadOnly mKeys As New List(Of String)
@@ -63,7 +63,7 @@ Public Class GGenericCollection(Of T)
         mKeys.RemoveAt(i)
     End Sub
 
-    Public Sub Clear()
+    Public Sub Clear() Implements IList.Clear
         mItems.Clear()
         mKeys.Clear()
     End Sub
@@ -182,6 +182,55 @@ Public Class GGenericCollection(Of T)
             Return False
         End Get
     End Property
+
+    ' IList, counted from 0, as a list box or a pick list (GUI's AskItems) reads the items.
+    Private Property IListItem(ByVal Index As Integer) As Object Implements IList.Item
+        Get
+            Return mItems(Index)
+        End Get
+        Set(ByVal Value As Object)
+            mItems(Index) = DirectCast(Value, T)
+        End Set
+    End Property
+
+    Private ReadOnly Property IsReadOnly() As Boolean Implements IList.IsReadOnly
+        Get
+            Return False
+        End Get
+    End Property
+
+    Private ReadOnly Property IsFixedSize() As Boolean Implements IList.IsFixedSize
+        Get
+            Return False
+        End Get
+    End Property
+
+    Private Function IListAdd(ByVal Value As Object) As Integer Implements IList.Add
+        Add(DirectCast(Value, T))
+        Return mItems.Count - 1
+    End Function
+
+    Private Function IListContains(ByVal Value As Object) As Boolean Implements IList.Contains
+        Return CType(mItems, IList).Contains(Value)
+    End Function
+
+    Private Function IListIndexOf(ByVal Value As Object) As Integer Implements IList.IndexOf
+        Return CType(mItems, IList).IndexOf(Value)
+    End Function
+
+    Private Sub IListInsert(ByVal Index As Integer, ByVal Value As Object) Implements IList.Insert
+        Insert(Index, DirectCast(Value, T))
+    End Sub
+
+    Private Sub IListRemove(ByVal Value As Object) Implements IList.Remove
+        If IListIndexOf(Value) >= 0 Then IListRemoveAt(IListIndexOf(Value))
+    End Sub
+
+    Private Sub IListRemoveAt(ByVal Index As Integer) Implements IList.RemoveAt
+        SyncKeys()
+        mItems.RemoveAt(Index)
+        mKeys.RemoveAt(Index)
+    End Sub
 
 End Class
 
