@@ -47,8 +47,8 @@ Public Class GGSafe
         Return MDB.EndTransaction(Result)
     End Function
 
-    Public Function ExecuteQuery(ByVal Query As String) As Boolean
-        Return MDB.ExecuteQuery(Query)
+    Public Function ExecuteQuery(ByVal Query As String, ByVal ParamArray Values() As Object) As Boolean
+        Return MDB.ExecuteQuery(Query, Values)
     End Function
 
     Public Function ExecuteQueryWithResult(ByVal Query As String, ByRef Result As GMDBResultSet, ByRef Nbr As Integer) As Boolean

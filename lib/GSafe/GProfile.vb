@@ -52,7 +52,7 @@ Public Class GProfile
         Dim OK As Boolean = True
         If GCommit Then OK = GSGlobal.GSA.BeginTransaction()
         If OK Then OK = DeleteAllAutorisations()
-        If OK Then OK = GSGlobal.GSA.ExecuteQuery("DELETE FROM Profile WHERE CompanyCode" & CompanyCode.VBtoSQLEgal() & " AND Code" & Code.VBtoSQLEgal())
+        If OK Then OK = GSGlobal.GSA.ExecuteQuery("DELETE FROM Profile WHERE CompanyCode=? AND Code=?", CompanyCode.Value, Code.Value)
         If GCommit Then GSGlobal.GSA.EndTransaction(OK)
         Return OK
     End Function

@@ -8,17 +8,21 @@ Partial Public Class GuiDataTests
 
     ''' <summary>
     ''' Gives company 1 the shipped services of Codes that a new company lacks (before the login that
-    ''' reads its rights), runs Test and takes them back.
+    ''' reads its rights), runs Test and takes back those it gave.
     ''' </summary>
     Private Shared Sub WithRights(ByVal Test As Action, ByVal ParamArray Codes() As String)
+        Dim Granted As New List(Of String)
         For Each Right As String In Codes
-            Assert.True(Exec("INSERT INTO CompanyService (Company_Code, Service_Code) VALUES ('1', ?)", Right))
+            If CountRows("SELECT Service_Code FROM CompanyService WHERE Company_Code='1' AND Service_Code='" & Right & "'") = 0 Then
+                Assert.True(Exec("INSERT INTO CompanyService (Company_Code, Service_Code) VALUES ('1', ?)", Right))
+                Granted.Add(Right)
+            End If
         Next
         Try
             StartMainWindow()
             Test()
         Finally
-            For Each Right As String In Codes
+            For Each Right As String In Granted
                 Exec("DELETE FROM CompanyService WHERE Company_Code='1' AND Service_Code=?", Right)
             Next
         End Try
