@@ -53,6 +53,7 @@ Friend Class GMTableExp
 		
 		Tmp = ""
 		S = ""
+		ok = True
 		
 		' A separator that fails to translate stops the loop, and the line is not written.
 		For Each ColExp In Line.ColExpList

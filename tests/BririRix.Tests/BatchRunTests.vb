@@ -93,7 +93,7 @@ Public Class BatchRunTests
     ''' A batch with one export of one table export of the line's type, as frmBatch, frmExport and
     ''' frmTableExp save them.
     ''' </summary>
-    Private Shared Function DefineBatch(ByVal Code As String, ByVal TypeExp As EExportType, ByVal Line_Code As String, ByVal Limit_Code As String) As BririRix.GBatch
+    Private Shared Function DefineBatch(ByVal Code As String, ByVal TypeExp As EExportType, ByVal Line_Code As String, ByVal Limit_Code As String, Optional ByVal HeadLineType As EHeadLineType = EHeadLineType.EHLTNone) As BririRix.GBatch
         Dim TableExp As New BririRix.GTableExp
         TableExp.CompanyCode = S(Company)
         TableExp.Code = S(Code)
@@ -101,6 +101,7 @@ Public Class BatchRunTests
         TableExp.TypeExp = TypeExp
         TableExp.Line_Code = S(Line_Code)
         TableExp.Limit_Code = S(Limit_Code)
+        TableExp.HeadLineType = HeadLineType
         Assert.True(TableExp.AddNew(True))
         Dim Export As New BririRix.GExport
         Export.CompanyCode = S(Company)
@@ -139,6 +140,18 @@ Public Class BatchRunTests
         Assert.Equal({"BX1;Alpine Tours", "BX2;Snow Club", "BX3;Peak Travel"}, File.ReadAllLines(Path.Combine(folder, "Batch.txt")).OrderBy(Function(l) l).ToArray())
         Assert.NotEmpty(File.ReadAllLines(Path.Combine(folder, "Trace.txt")))
         Assert.NotEmpty(File.ReadAllLines(Path.Combine(folder, "Summary.txt")))
+    End Sub
+
+    ''' <summary>
+    ''' A heading line of field names over a line without separator columns is written before the
+    ''' rows.
+    ''' </summary>
+    <Fact>
+    Public Sub TheHeadingLineIsWrittenOverALineWithoutSeparators()
+        Assert.True(Ready)
+        DefineLine("LHEAD", EExportType.EETContractCustomer, ERefInfoCode.ERI_CC_Code, "", "", ERefInfoCode.ERI_CC_Name, "", "")
+        Dim folder As String = RunBatch(DefineBatch("HEAD", EExportType.EETContractCustomer, "LHEAD", "", EHeadLineType.EHLTRefInfoLabel))
+        Assert.Equal({"Contract customer - CodeContract customer - Name", "BX1Alpine Tours", "BX2Snow Club", "BX3Peak Travel"}, File.ReadAllLines(Path.Combine(folder, "Batch.txt")))
     End Sub
 
     <Fact>
