@@ -469,12 +469,14 @@ INSERT INTO Message VALUES ('GMBririRix', 48, 1, 'English', 'A date typed in the
 INSERT INTO Message VALUES ('GMDallaBex', 19, 0, 'English', 'Pending'), ('GMDallaBex', 19, 1, 'English', 'Closed'), ('GMDallaBex', 19, 2, 'English', 'Cancelled'), ('GMDallaBex', 19, 3, 'English', 'Order'), ('GMDallaBex', 19, 4, 'English', 'Payment');
 -- The refusals of an order saved without its customer (0) and of an order payment saved without its customer (1) or
 -- its payment type (2), and the titles of a new order's (3) and order payment's (4) sheets (GCRMService's
--- GOrderService, domain 4 of GMGCRMService); the title of a new company's sheet (GB2CCustomerService, domain 1).
+-- GOrderService, domain 4 of GMGCRMService); the titles of a new company's (0), customer's (1) and group's (2) sheets
+-- (GB2CCustomerService, domain 1).
 INSERT INTO Message VALUES ('GMGCRMService', 4, 0, 'English', 'The order has no customer: choose its customer.'),
   ('GMGCRMService', 4, 1, 'English', 'The payment has no customer: choose its customer.'),
   ('GMGCRMService', 4, 2, 'English', 'The payment has no payment type: choose its payment type.'),
   ('GMGCRMService', 4, 3, 'English', 'New order'), ('GMGCRMService', 4, 4, 'English', 'New order payment'),
-  ('GMGCRMService', 1, 0, 'English', 'New company');
+  ('GMGCRMService', 1, 0, 'English', 'New company'), ('GMGCRMService', 1, 1, 'English', 'New customer'),
+  ('GMGCRMService', 1, 2, 'English', 'New group');
 -- What the sale integration (GMGdtaSale 1: GSaleGenerator's ErrGsaleGenerator) shows of a run: the orders
 -- found, posted and written (8-11, 19), and its refusals, each followed by what it names: a company without
 -- partner booking settings (14), a contract whose settings name no payment type of its sales (13) or of its

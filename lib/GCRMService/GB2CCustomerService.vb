@@ -32,6 +32,8 @@ Public Class GB2CCustomerService
 
     Private Enum LocalizationEnum As Integer
         NewB2BCustomerStringRepresentation
+        NewB2CCustomerStringRepresentation
+        NewB2CCustomerGroupStringRepresentation
     End Enum
 
     Private Const _cLocalizationDomain As Integer = 1
@@ -85,6 +87,7 @@ Public Class GB2CCustomerService
         view.CardsQuantityAllowed = If(GGlobal.MyGGC.CConfig.CardQuantity = DallaBex.GDeclaration.ECardQuantity.ECQMoreCard, CardQuantityEnum.Several, CardQuantityEnum.One)
         view.BirthDateUnknown = True
         view.BirthDate = GGlobal.UnknownDate
+        view.StringRepresentation = FindMessage(LocalizationEnum.NewB2CCustomerStringRepresentation)
         Return view
     End Function
 
@@ -112,6 +115,7 @@ Public Class GB2CCustomerService
         view.MailingAllowed = GFamilyService.MyInstance.CreateNewFamily(login).MailingAllowed
         view.BirthDateUnknown = True
         view.BirthDate = GGlobal.UnknownDate
+        view.StringRepresentation = FindMessage(LocalizationEnum.NewB2CCustomerGroupStringRepresentation)
         Return WithAttributes(view)
     End Function
 

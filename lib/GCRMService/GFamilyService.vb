@@ -81,6 +81,8 @@ Public Class GFamilyService
 
     ' The text filters of each cashier's pad, by column.
     Private ReadOnly _textFilters As New Dictionary(Of String, Dictionary(Of String, GBasic.GBString))
+    ' The pad table last read, whose columns DallaBex has captioned.
+    Private _table As System.Data.DataTable
 
     Public Overrides Function SetFilters(ByVal login As LoginView, ByVal filters As Torvozo.Services.FilterView()) As ValidationView
         _textFilters(login.UserId) = GGlobal.TextFilters(filters)
@@ -106,15 +108,15 @@ Public Class GFamilyService
     End Function
 
     ''' <summary>
-    ''' The columns of DallaBex's family pad; the id is the key.
+    ''' The columns of DallaBex's family pad, captioned as its table; the id is the key.
     ''' </summary>
     Public Overrides Function GetColumnsToDisplay() As Torvozo.Services.ColumnToDisplayView()
-        Return New Torvozo.Services.ColumnToDisplayView() { _
+        Return GGlobal.Captioned(New Torvozo.Services.ColumnToDisplayView() { _
             New Torvozo.Services.ColumnToDisplayView("Id", "Id", GetType(String), Nothing, True), _
             New Torvozo.Services.ColumnToDisplayView("Name", "Name", GetType(String), Nothing, False), _
             New Torvozo.Services.ColumnToDisplayView("FamilyHeadName", "FamilyHeadName", GetType(String), Nothing, False), _
             New Torvozo.Services.ColumnToDisplayView("Code", "Code", GetType(String), Nothing, False), _
-            New Torvozo.Services.ColumnToDisplayView("ExternalRef", "ExternalRef", GetType(String), Nothing, False)}
+            New Torvozo.Services.ColumnToDisplayView("ExternalRef", "ExternalRef", GetType(String), Nothing, False)}, _table)
     End Function
 
     ''' <summary>
@@ -148,7 +150,8 @@ Public Class GFamilyService
                 New Dictionary(Of String, GBasic.GDeclaration.ESortDirection), page, table, filteredObjectsNumber) Then
             Return Nothing
         End If
-        Return GGlobal.AsDisplayed(table, GetColumnsToDisplay())
+        _table = GGlobal.AsDisplayed(table, GetColumnsToDisplay())
+        Return _table
     End Function
 
     ''' <summary>
