@@ -49,9 +49,9 @@ Friend Class GWTFreeTimeTickets
         End If
 
         'Write head line in exported file
-        If (Not GGlobal.MExport.RunningExport.GroupTableExp.Value) And (TableExp.HeadLineType <> GDeclaration.EHeadLineType.EHLTNone) Then
-            ' The head line is written only for a non-grouped export with a header type; its
-            ' result gates every later step.
+        If Res And (Not GGlobal.MExport.RunningExport.GroupTableExp.Value) And (TableExp.HeadLineType <> GDeclaration.EHeadLineType.EHLTNone) Then
+            ' The head line is written only for a line found, in a non-grouped export with a header
+            ' type; its result gates every later step.
             Res = GGlobal.MTableExp.WriteHeadLine(TableExp.HeadLineType, NewLine)
         End If
 

@@ -63,9 +63,9 @@ Partial Friend Class GWTStandard
 				GoTo Error_Renamed
 			End If
 		End If
-		' The header is written here only when table exports are not grouped and a header type is
-		' set.
-		If Not GGlobal.MExport.RunningExport.GroupTableExp.Value And Not TableExp.HeadLineType = GDeclaration.EHeadLineType.EHLTNone Then
+		' The header is written here only for a line found, when table exports are not grouped and a
+		' header type is set.
+		If [Return] And Not GGlobal.MExport.RunningExport.GroupTableExp.Value And Not TableExp.HeadLineType = GDeclaration.EHeadLineType.EHLTNone Then
 			[Return] = GGlobal.MTableExp.WriteHeadLine(TableExp.HeadLineType, Line)
 		End If
 		If [Return] Then

@@ -620,6 +620,12 @@ namespace Torvozo.CRMApplication
                 // The first customer returned is selected by default.
                 this.oneToOneRelationB2BCustomer.SelectedObject = this._b2bCustomers[((ShortView) items[0].RelatedObject).Id];
             }
+            else if (!_firstPresentation && this.Order != null)
+            {
+                // FillValuesList empties the list without SelectedObjectChanged: a customer without
+                // company leaves the order none.
+                this.Order.B2BCustomerId = null;
+            }
         }
 
         private void panelIdentification1_Resize(object sender, EventArgs e)

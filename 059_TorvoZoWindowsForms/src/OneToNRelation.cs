@@ -105,6 +105,7 @@ namespace TorvoZo.Windows.Forms
 			listViewSelection.FullRowSelect = true;
 			listViewSelection.HideSelection = false;
 			listViewSelection.Columns.Add(_columnDefault);
+			_columnDefault.Text = string.Empty;
 			_columnDefault.Width = -2;
 			listViewSelection.Dock = DockStyle.Fill;
 			listViewSelection.Name = "listViewSelection";

@@ -251,7 +251,7 @@ Public Class GOrderService
     ''' <summary>
     ''' The choice lists of the order window: the lists DallaBex's configuration names (countries,
     ''' sources, order statuses as rejection reasons), the cash desk models where orders are
-    ''' collected and the contract customers.
+    ''' collected and the contract customer of the order's customer.
     ''' </summary>
     Public Function GetListItem(ByVal login As LoginView, ByVal order As OrderView, ByVal dataList As OrderDataListEnum) As ShortView()
         Dim config As DallaBex.GCConfig = GGlobal.MyGGC.CConfig
@@ -263,7 +263,10 @@ Public Class GOrderService
             Case OrderDataListEnum.RejectionReason
                 Return GGlobal.GetInfoListItems(config.OStatus_CompanyCode, config.OrderStatusList)
             Case OrderDataListEnum.B2BCUSTOMER_LIST
-                Return GGlobal.GetB2BCustomers(New GBasic.GBString(login.CompanyId))
+                ' The company of the order's customer only (its contract customer), none for a person without one.
+                Dim customer As B2CCustomerView = If(order Is Nothing, Nothing, TryCast(GB2CCustomerService.MyInstance.GetFullView(login, order.B2CCustomerId), B2CCustomerView))
+                Dim companyId As String = If(customer Is Nothing, Nothing, customer.B2BCustomerId)
+                Return Array.FindAll(GGlobal.GetB2BCustomers(New GBasic.GBString(login.CompanyId)), Function(company) company.Id = companyId)
             Case Else
                 Return Nothing
         End Select

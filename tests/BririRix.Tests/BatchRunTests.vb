@@ -154,6 +154,20 @@ Public Class BatchRunTests
         Assert.Equal({"Contract customer - CodeContract customer - Name", "BX1Alpine Tours", "BX2Snow Club", "BX3Peak Travel"}, File.ReadAllLines(Path.Combine(folder, "Batch.txt")))
     End Sub
 
+    ''' <summary>
+    ''' A table export saved with no line (frmTableExp accepts it) and a heading line: the run fails
+    ''' with the line's error and writes nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub ATableExportWithoutItsLineFailsAlsoWithAHeadingLine()
+        Assert.True(Ready)
+        Dim Batch As BririRix.GBatch = DefineBatch("NOLINE", EExportType.EETContractCustomer, "", "", EHeadLineType.EHLTRefInfoLabel)
+        Assert.False(Batch.Run())
+        Assert.Contains("Line not found", BririRix.GGlobal.ErrMessage)
+        Dim batchFile As String = Path.Combine(Assert.Single(Directory.GetDirectories(Archive, "NOLINE-*")), "Batch.txt")
+        Assert.True(Not File.Exists(batchFile) OrElse File.ReadAllText(batchFile) = "")
+    End Sub
+
     <Fact>
     Public Sub TranslationAndLimitAreApplied()
         Assert.True(Ready)

@@ -10,15 +10,11 @@ namespace CashDesk.Tests
     // The CRM's order sheet as the sales screen opens it (the fixture and helpers of CashDeskTests).
     public partial class CashDeskTests
     {
-        // The order list of the Orders button (New_Order), its Add menu's Order: the menu's entries and the
-        // sheet's tabs, boxes, labels and check boxes read as words, none as a catalogue key ("3 5").
-        [Fact]
-        public void TheOrderSheetOpenedFromTheCashDeskShowsNoCatalogueKey()
+        // The order list of the Orders button (New_Order) of a cashier whose profile may make orders, as
+        // GuiData's profile and user editors make them; its Add menu's entries go into menu, and its first
+        // (Order) opens the sheet handed to the test, then closed with Cancel if still open.
+        void OnNewOrderSheet(List<string> menu, Action<Torvozo.CashDeskServices.LoginView, TorvoZo.Windows.Forms.PropertySheetForm> use)
         {
-            var key = new Regex(@"^\d+ \d+:?$");
-            var menu = new List<string>();
-            var sheetTexts = new List<string>();
-            // A cashier whose profile may make orders, as GuiData's profile and user editors make them.
             CashDeskFixture.Exec("GData", "INSERT INTO Profile (CompanyCode, Code, Label) VALUES ('1', 'CDORD', 'Orders')");
             foreach (string service in new[] { "SCRMClientManagement", "SCRMOrderManagement", "SCRMOMCreateUpdateTicket" })
                 CashDeskFixture.Exec("GData", "INSERT INTO ProfileService (Profile_CompanyCode, Profile_Code, Service_Code) VALUES ('1', 'CDORD', ?)", service);
@@ -38,12 +34,13 @@ namespace CashDesk.Tests
                                 var sheet = Application.OpenForms.OfType<TorvoZo.Windows.Forms.PropertySheetForm>().FirstOrDefault();
                                 if (sheet == null) return;
                                 sheetTimer.Stop();
-                                sheetTexts.AddRange(Controls(sheet).Where(c => c is Label || c is TabPage || c is GroupBox || c is CheckBox).Select(c => c.Text.Trim()));
-                                using (Answer("No"))
+                                try
                                 {
-                                    try { ((Button)sheet.Controls.Find("buttonCancel", true)[0]).PerformClick(); }
-                                    catch (Exception ex) { thrown = ex; }
+                                    use(login, sheet);
+                                    if (!sheet.IsDisposed && sheet.Visible)
+                                        using (Answer("No")) ((Button)sheet.Controls.Find("buttonCancel", true)[0]).PerformClick();
                                 }
+                                catch (Exception ex) { thrown = ex; }
                                 if (!sheet.IsDisposed) sheet.Hide();
                             };
                             add.Tick += (s, t) =>
@@ -73,11 +70,59 @@ namespace CashDesk.Tests
                 foreach (string t in new[] { "Cashier", "Profile" }) CashDeskFixture.Exec("GData", "DELETE FROM " + t + " WHERE Code='CDORD'");
                 CashDeskFixture.Exec("GData", "DELETE FROM ProfileService WHERE Profile_Code='CDORD'");
             }
+        }
+
+        // The order sheet's tabs, boxes, labels and check boxes read as words, none as a catalogue key ("3 5").
+        [Fact]
+        public void TheOrderSheetOpenedFromTheCashDeskShowsNoCatalogueKey()
+        {
+            var key = new Regex(@"^\d+ \d+:?$");
+            var menu = new List<string>();
+            var sheetTexts = new List<string>();
+
+            OnNewOrderSheet(menu, (login, sheet) => sheetTexts.AddRange(Controls(sheet).Where(c => c is Label || c is TabPage || c is GroupBox || c is CheckBox).Select(c => c.Text.Trim())));
 
             Assert.Equal(new[] { "Order", "Order payment" }, menu);
             Assert.Contains("Customer:", sheetTexts);
             Assert.Contains("Delivery date unknown", sheetTexts);
             Assert.Empty(sheetTexts.Where(t => key.IsMatch(t)));
+        }
+
+        // The sheet's customer chosen, a member of a company, then changed to one of none: its company
+        // follows, and the order is stored with no company.
+        [Fact]
+        public void AnOrderWhoseCustomerChangesToOneWithoutCompanyIsStoredWithNone()
+        {
+            CashDeskFixture.Exec("GData", "INSERT INTO ContractCustomer (CompanyCode, Code, Name) VALUES ('1', 'CDB', 'Birch Club')");
+            try
+            {
+                OnNewOrderSheet(new List<string>(), (login, sheet) =>
+                {
+                    var crm = login.GetServicesLogin();
+                    var member = SaveNewCustomer(login, "Birch", "Mia");
+                    member.B2BCustomerId = "1|CDB";
+                    Assert.True(Torvozo.CRMServices.B2CCustomerServiceManager.MyInstance.UpdateObject(crm, member).Value);
+                    var loner = SaveNewCustomer(login, "Lone", "Lou");
+                    var customer = (TorvoZo.Windows.Forms.OneToOneRelation)sheet.Controls.Find("oneToOneB2CCustomer", true)[0];
+                    var company = (TorvoZo.Windows.Forms.OneToOneRelation)sheet.Controls.Find("oneToOneRelationB2BCustomer", true)[0];
+
+                    customer.SelectedObject = new TorvoZo.Windows.Forms.OneToOneRelationStruct(Torvozo.CRMServices.B2CCustomerServiceManager.MyInstance.GetShortView(crm, member.Id));
+                    Assert.Equal("Birch Club", company.SelectedObject.ToString());
+                    customer.SelectedObject = new TorvoZo.Windows.Forms.OneToOneRelationStruct(Torvozo.CRMServices.B2CCustomerServiceManager.MyInstance.GetShortView(crm, loner.Id));
+                    Assert.Null(company.SelectedObject);
+                    ((Button)sheet.Controls.Find("buttonOK", true)[0]).PerformClick();
+
+                    // The customer's orders, as the order list limited to the customer shows them.
+                    Torvozo.CRMServices.OrderServiceManager.MyInstance.SetLimitation(crm, new Torvozo.CRMServices.OrderLimitationView(Torvozo.CRMServices.OrderLimitationEnum.B2CCustomer, loner.Id));
+                    var order = (string)Assert.Single(Torvozo.CRMServices.OrderServiceManager.MyInstance.GetDataTable(crm, 1).Rows.Cast<System.Data.DataRow>())["Id"];
+                    Torvozo.CRMServices.OrderServiceManager.MyInstance.SetLimitation(crm, null);
+                    Assert.Null(((Torvozo.CRMServices.OrderView)Torvozo.CRMServices.OrderServiceManager.MyInstance.GetFullView(crm, order)).B2BCustomerId);
+                });
+            }
+            finally
+            {
+                CashDeskFixture.Exec("GData", "DELETE FROM ContractCustomer WHERE CompanyCode='1' AND Code='CDB'");
+            }
         }
     }
 }
