@@ -596,37 +596,6 @@ namespace CRM.Tests
             }
         }
 
-        // The order sheet's company list, asked anew on each change of its customer: the company of
-        // a member, none for a person without one.
-        [Fact]
-        public void TheCompanyListOfAnOrderFollowsItsCustomer()
-        {
-            GData.GGData GD = GData.GDGlobal.GD;
-            Assert.True(GD.BeginTransaction());
-            try
-            {
-                B2CCustomerView company = B2CCustomerServiceManager.MyInstance.CreateNewB2BCustomer(Clara);
-                company.GenericAttributes = Attributes("Code", "ZZB", "Name", "Zebra Ski Club", "Town", "Morzine");
-                Assert.True(B2CCustomerServiceManager.MyInstance.UpdateObject(Clara, company).Value);
-                B2CCustomerView member = SaveNewCustomer("Zebulon");
-                member.B2BCustomerId = "1|ZZB";
-                Assert.True(B2CCustomerServiceManager.MyInstance.UpdateObject(Clara, member).Value);
-                B2CCustomerView loner = SaveNewCustomer("Martin");
-                OrderView order = OrderServiceManager.MyInstance.CreateNewOrder(Login);
-
-                order.B2CCustomerId = loner.Id;
-                Assert.Empty(OrderServiceManager.MyInstance.GetListItem(Login, order, OrderDataListEnum.B2BCUSTOMER_LIST));
-                order.B2CCustomerId = member.Id;
-                ShortView listed = Assert.Single(OrderServiceManager.MyInstance.GetListItem(Login, order, OrderDataListEnum.B2BCUSTOMER_LIST));
-                Assert.Equal("1|ZZB", listed.Id);
-                Assert.Equal("Zebra Ski Club", listed.StringRepresentation);
-            }
-            finally
-            {
-                GD.EndTransaction(false);
-            }
-        }
-
         // The cash desk's quick group wizard (SelectB2CCustomer): the group named, its members
         // given names, then stored; the group is a family headed by its first member, found by
         // the family list and by the customer list, and edited again with its members.

@@ -88,10 +88,10 @@ namespace CashDesk.Tests
             Assert.Empty(sheetTexts.Where(t => key.IsMatch(t)));
         }
 
-        // The sheet's customer chosen, a member of a company, then changed to one of none: its company
-        // follows, and the order is stored with no company.
+        // The sheet's company follows its customer (the order service's company list): a member's
+        // company, then none once the customer is changed to one of none, and the order is stored so.
         [Fact]
-        public void AnOrderWhoseCustomerChangesToOneWithoutCompanyIsStoredWithNone()
+        public void TheOrderSheetsCompanyFollowsItsCustomer()
         {
             CashDeskFixture.Exec("GData", "INSERT INTO ContractCustomer (CompanyCode, Code, Name) VALUES ('1', 'CDB', 'Birch Club')");
             try
