@@ -44,3 +44,8 @@ CREATE OR REPLACE FUNCTION g7_booleq(a boolean, b integer) RETURNS boolean LANGU
 DO $$ BEGIN
   CREATE OPERATOR = (LEFTARG = boolean, RIGHTARG = integer, FUNCTION = g7_booleq);
 EXCEPTION WHEN duplicate_function THEN NULL; END $$;
+-- Access's True/False compared with a 1/0 column (038: BalancingGroup = True).
+CREATE OR REPLACE FUNCTION g7_booleq(a smallint, b boolean) RETURNS boolean LANGUAGE sql IMMUTABLE AS 'SELECT (a <> 0) = b';
+DO $$ BEGIN
+  CREATE OPERATOR = (LEFTARG = smallint, RIGHTARG = boolean, FUNCTION = g7_booleq);
+EXCEPTION WHEN duplicate_function THEN NULL; END $$;

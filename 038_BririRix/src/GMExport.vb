@@ -530,6 +530,7 @@ Friend Class GMExport
         Dim I As Short
 
         BalancingLine = Nothing
+        Valid = True
 
         BoolFind = Export.FindFirstTableExp(TableExp)
 
@@ -561,7 +562,7 @@ Friend Class GMExport
             End If
             BoolFind = Export.FindNextTableExp(TableExp)
         Loop
-        ' The result reflects the last line that was checked, not the whole list.
+        ' The result reflects the last line that was checked, not the whole list (True when no table exp has a line).
         GetBalancingLineFromExport = Valid
     End Function
 End Class

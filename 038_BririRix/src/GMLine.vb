@@ -486,7 +486,8 @@ NextRecord:
 
         If CR Then
             Do While Not Result.EOF
-                LineCode.SQLToVB(Result.rdoColumns("LineCode"))
+                ' Sort's LineCode is Char(5): read back padded, which PostgreSQL's Line.Code (varchar) doesn't equal.
+                LineCode.SQLToVB(RTrim(Result.rdoColumns("LineCode").Value))
                 ' Lines are cached by code in LineColl, so each is read and its columns loaded
                 ' only once per call.
                 Line = GB.FindColItem(LineColl, LineCode.Value)

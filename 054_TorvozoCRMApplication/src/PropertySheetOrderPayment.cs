@@ -935,10 +935,13 @@ namespace Torvozo.CRMApplication
 				}
 			}
 			oneToOneRelationB2BCustomer.FillValuesList(b2bCustomersToFill.ToArray());
-			// The first returned business customer is selected automatically; an empty result
-			// leaves the previous selection in place.
+			// The first returned business customer is selected automatically.
 			if (b2bCustomersToFill.Count > 0)
 				oneToOneRelationB2BCustomer.SelectedObject = _b2bCustomers[((ShortView)b2bCustomersToFill[0].RelatedObject).Id];
+			// FillValuesList empties the list without SelectedObjectChanged: a customer without
+			// company leaves the payment none.
+			else if (!_firstPresentation && OrderPayment != null)
+				OrderPayment.B2BCustomerId = null;
 		}
 
 

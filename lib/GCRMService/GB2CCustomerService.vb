@@ -611,13 +611,13 @@ Public Class GB2CCustomerService
                 GGlobal.MyGGC.LastClientCode = GGlobal.MyGGC.LastClientCode + 1
                 view.Id = GBasic.GGBasic.FormatId(client.CompanyCode, client.Code)
                 view.InternalReference = client.Code.Value
-                view.StringRepresentation = ToView(client).StringRepresentation
                 ok = SaveMember(view, client)
             End If
         Else
             FromView(view, client)
             ok = client.Update(True) AndAlso SaveMember(view, client)
         End If
+        If ok Then view.StringRepresentation = ToView(client).StringRepresentation
         Return New ValidationView(ok, If(ok, String.Empty, GGlobal.GetExceptionString()))
     End Function
 

@@ -234,10 +234,29 @@ Public Class GOrderService
     End Function
 
     ''' <summary>
-    ''' The payment types of GData for the payment window, id FormatId(company, code).
+    ''' The choice lists of the payment window: the payment types of GData, id FormatId(company,
+    ''' code); the company of the payment's customer; the currencies of its payment type, as GData
+    ''' describes it (its one currency, or every currency of the company for a type whose currency
+    ''' is selected).
     ''' </summary>
     Public Function GetListItem(ByVal login As LoginView, ByVal orderPayment As OrderPaymentView, ByVal dataList As OrderPaymentDataListEnum) As ShortView()
-        If dataList <> OrderPaymentDataListEnum.PaymentType Then Return Nothing
+        Select Case dataList
+            Case OrderPaymentDataListEnum.B2BCustomerFromB2CCustomerId
+                Return CompanyOf(login, If(orderPayment Is Nothing, Nothing, orderPayment.B2CCustomerId))
+            Case OrderPaymentDataListEnum.CurrencyId
+                Dim paymentType As New GData.GPaymentType()
+                Dim currencies As New List(Of GData.GCurrency)
+                If orderPayment Is Nothing OrElse String.IsNullOrEmpty(orderPayment.PaymentTypeId) OrElse Not GGlobal.MyGData.FindPaymentType(GBasic.GGBasic.GetCompanyCodeFromId(orderPayment.PaymentTypeId), GBasic.GGBasic.GetCodeFromId(orderPayment.PaymentTypeId), paymentType) Then
+                    Return Nothing
+                End If
+                If paymentType.SelectCurrency.Value Then
+                    GGlobal.MyGData.FindAllCurrencies(paymentType.CompanyCode, currencies)
+                Else
+                    Dim currency As New GData.GCurrency()
+                    If GGlobal.MyGData.FindCurrency(GCashDeskService.GPaymentOperationService.CurrencyCompanyCode(paymentType), GCashDeskService.GPaymentOperationService.CurrencyCode(paymentType), currency) Then currencies.Add(currency)
+                End If
+                Return currencies.ConvertAll(Function(currency) New ShortView(GBasic.GGBasic.FormatId(currency.CompanyCode.Value.Trim(), currency.Code.Value.Trim()), currency.Code.Value.Trim(), currency.Label.Value.Trim())).ToArray()
+        End Select
         Dim paymentTypes As New List(Of GData.GPaymentType)
         Dim result As New List(Of ShortView)
         If GGlobal.MyGData.FindAllPaymentTypes(New GBasic.GBString(login.CompanyId), paymentTypes) Then
@@ -246,6 +265,15 @@ Public Class GOrderService
             Next
         End If
         Return result.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' The company of the customer only (its contract customer), none for a person without one.
+    ''' </summary>
+    Private Shared Function CompanyOf(ByVal login As LoginView, ByVal b2cCustomerId As String) As ShortView()
+        Dim customer As B2CCustomerView = TryCast(GB2CCustomerService.MyInstance.GetFullView(login, b2cCustomerId), B2CCustomerView)
+        Dim companyId As String = If(customer Is Nothing, Nothing, customer.B2BCustomerId)
+        Return Array.FindAll(GGlobal.GetB2BCustomers(New GBasic.GBString(login.CompanyId)), Function(company) company.Id = companyId)
     End Function
 
     ''' <summary>
@@ -263,10 +291,7 @@ Public Class GOrderService
             Case OrderDataListEnum.RejectionReason
                 Return GGlobal.GetInfoListItems(config.OStatus_CompanyCode, config.OrderStatusList)
             Case OrderDataListEnum.B2BCUSTOMER_LIST
-                ' The company of the order's customer only (its contract customer), none for a person without one.
-                Dim customer As B2CCustomerView = If(order Is Nothing, Nothing, TryCast(GB2CCustomerService.MyInstance.GetFullView(login, order.B2CCustomerId), B2CCustomerView))
-                Dim companyId As String = If(customer Is Nothing, Nothing, customer.B2BCustomerId)
-                Return Array.FindAll(GGlobal.GetB2BCustomers(New GBasic.GBString(login.CompanyId)), Function(company) company.Id = companyId)
+                Return CompanyOf(login, If(order Is Nothing, Nothing, order.B2CCustomerId))
             Case Else
                 Return Nothing
         End Select

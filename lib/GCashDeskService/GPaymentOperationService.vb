@@ -44,11 +44,11 @@ Public Class GPaymentOperationService
     ''' The currency of a payment type: GData's main currency for a principal-currency type (as
     ''' GuiData's payment type window shows it), else its default currency.
     ''' </summary>
-    Friend Shared Function CurrencyCompanyCode(paymentType As GData.GPaymentType) As GBasic.GBString
+    Public Shared Function CurrencyCompanyCode(paymentType As GData.GPaymentType) As GBasic.GBString
         Return If(paymentType.PrincipalCurrency.Value, GGlobal.MyGData.GDConfig.MainCurrency_CompanyCode, paymentType.DefaultCurrency_CompanyCode)
     End Function
 
-    Friend Shared Function CurrencyCode(paymentType As GData.GPaymentType) As GBasic.GBString
+    Public Shared Function CurrencyCode(paymentType As GData.GPaymentType) As GBasic.GBString
         Return If(paymentType.PrincipalCurrency.Value, GGlobal.MyGData.GDConfig.MainCurrency_Code, paymentType.DefaultCurrency)
     End Function
 

@@ -168,6 +168,34 @@ Public Class BatchRunTests
         Assert.True(Not File.Exists(batchFile) OrElse File.ReadAllText(batchFile) = "")
     End Sub
 
+    ''' <summary>
+    ''' An export with "Group the table exports" ticked over a contract-customer and a client table
+    ''' export, "Balancing group" ticked on the first column of the first line: both's rows go
+    ''' through Sort into the one file, sorted on that column.
+    ''' </summary>
+    <Fact>
+    Public Sub AGroupedExportWritesTheRowsOfBothTableExports()
+        Assert.True(Ready)
+        DefineLine("LGC", EExportType.EETContractCustomer, ERefInfoCode.ERI_CC_Code, "", "", ERefInfoCode.ERIFixedText, ";", "", ERefInfoCode.ERI_CC_Name, "", "")
+        DefineLine("LGK", EExportType.EEClient, ERefInfoCode.ERI_Client_Code, "", "", ERefInfoCode.ERIFixedText, ";", "", ERefInfoCode.ERI_Client_Name, "", "")
+        Exec("BririRix", "UPDATE ColExp SET BalancingGroup = 1 WHERE CompanyCode = ? AND Line_Code = ? AND NumOrder = 1", Company, "LGC")
+        Dim Batch As BririRix.GBatch = DefineBatch("GRP", EExportType.EETContractCustomer, "LGC", "")
+        Dim TableExp As New BririRix.GTableExp
+        TableExp.CompanyCode = S(Company)
+        TableExp.Code = S("GRPK")
+        TableExp.Label = S("GRPK")
+        TableExp.TypeExp = EExportType.EEClient
+        TableExp.Line_Code = S("LGK")
+        Assert.True(TableExp.AddNew(True))
+        Dim Export As New BririRix.GExport
+        Assert.True(Export.Find(S(Company), S("GRP")))
+        Export.GroupTableExp.Value = True
+        Assert.True(Export.Update(True))
+        Assert.True(BririRix.GGlobal.MExport.LinkTableExpToExport(Export, TableExp.Code, 2, True))
+        Dim folder As String = RunBatch(Batch)
+        Assert.Equal({"BX0000001;Martin", "BX0000002;Durand", "BX0000003;Petit", "BX1;Alpine Tours", "BX2;Snow Club", "BX3;Peak Travel"}, File.ReadAllLines(Path.Combine(folder, "Batch.txt")))
+    End Sub
+
     <Fact>
     Public Sub TranslationAndLimitAreApplied()
         Assert.True(Ready)

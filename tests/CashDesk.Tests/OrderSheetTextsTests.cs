@@ -10,13 +10,14 @@ namespace CashDesk.Tests
     // The CRM's order sheet as the sales screen opens it (the fixture and helpers of CashDeskTests).
     public partial class CashDeskTests
     {
-        // The order list of the Orders button (New_Order) of a cashier whose profile may make orders, as
-        // GuiData's profile and user editors make them; its Add menu's entries go into menu, and its first
-        // (Order) opens the sheet handed to the test, then closed with Cancel if still open.
-        void OnNewOrderSheet(List<string> menu, Action<Torvozo.CashDeskServices.LoginView, TorvoZo.Windows.Forms.PropertySheetForm> use)
+        // The order list of the Orders button (New_Order) of a cashier whose profile may make orders and
+        // payments, as GuiData's profile and user editors make them; its Add menu's entries go into menu,
+        // and its entry of that text (Order, Order payment) opens the sheet handed to the test, then
+        // closed with Cancel if still open.
+        void OnNewOrderSheet(List<string> menu, Action<Torvozo.CashDeskServices.LoginView, TorvoZo.Windows.Forms.PropertySheetForm> use, string entry = "Order")
         {
             CashDeskFixture.Exec("GData", "INSERT INTO Profile (CompanyCode, Code, Label) VALUES ('1', 'CDORD', 'Orders')");
-            foreach (string service in new[] { "SCRMClientManagement", "SCRMOrderManagement", "SCRMOMCreateUpdateTicket" })
+            foreach (string service in new[] { "SCRMClientManagement", "SCRMOrderManagement", "SCRMOMCreateUpdateTicket", "SCRMOMCreateUpdatePayment" })
                 CashDeskFixture.Exec("GData", "INSERT INTO ProfileService (Profile_CompanyCode, Profile_Code, Service_Code) VALUES ('1', 'CDORD', ?)", service);
             CashDeskFixture.Exec("GData", "INSERT INTO Cashier (CompanyCode, Code, Name, Surname, Valid, Profile_CompanyCode, Profile_Code) VALUES ('1', 'CDORD', 'Olga', 'Ordo', 1, '1', 'CDORD')");
             try
@@ -34,13 +35,15 @@ namespace CashDesk.Tests
                                 var sheet = Application.OpenForms.OfType<TorvoZo.Windows.Forms.PropertySheetForm>().FirstOrDefault();
                                 if (sheet == null) return;
                                 sheetTimer.Stop();
+                                try { use(login, sheet); }
+                                catch (Exception ex) { thrown = ex; }
+                                // Also after a failed check, so that no question of the sheet waits.
                                 try
                                 {
-                                    use(login, sheet);
                                     if (!sheet.IsDisposed && sheet.Visible)
                                         using (Answer("No")) ((Button)sheet.Controls.Find("buttonCancel", true)[0]).PerformClick();
                                 }
-                                catch (Exception ex) { thrown = ex; }
+                                catch (Exception ex) { thrown = thrown ?? ex; }
                                 if (!sheet.IsDisposed) sheet.Hide();
                             };
                             add.Tick += (s, t) =>
@@ -50,7 +53,7 @@ namespace CashDesk.Tests
                                 var items = ToolStrips(list).SelectMany(b => b.Items.OfType<ToolStripSplitButton>()).Where(b => b.Name == "buttonAddSplit").SelectMany(b => b.DropDownItems.Cast<ToolStripItem>()).ToList();
                                 menu.AddRange(items.Select(i => i.Text));
                                 sheetTimer.Start();
-                                try { items.First().PerformClick(); list.Close(); }
+                                try { items.First(i => i.Text == entry).PerformClick(); list.Close(); }
                                 catch (Exception ex) { thrown = thrown ?? ex; }
                                 if (!list.IsDisposed) list.Hide();
                             };
@@ -121,6 +124,61 @@ namespace CashDesk.Tests
             }
             finally
             {
+                CashDeskFixture.Exec("GData", "DELETE FROM ContractCustomer WHERE CompanyCode='1' AND Code='CDB'");
+            }
+        }
+
+        // The payment sheet (the order list's Add, Order payment) of a member offers its company and
+        // stores it; the type DEV (currency to select) offers every currency of the company, and 100
+        // Swiss francs are stored in francs and as 90 in the main currency, at the rate that GuiData's
+        // exchange rate window writes (1 franc = 0.9 euro).
+        [Fact]
+        public void TheOrderPaymentSheetOffersTheMembersCompanyAndTheTypesCurrencies()
+        {
+            CashDeskFixture.Exec("GData", "INSERT INTO ExchangeRate (CompanyCode, TCurrency_CompanyCode1, TCurrency_Code1, TCurrency_CompanyCode2, TCurrency_Code2, Rate1In2) VALUES ('1', '1', '756', '1', '978', 0.9)");
+            try
+            {
+                OnNewOrderSheet(new List<string>(), (login, sheet) =>
+                {
+                    var crm = login.GetServicesLogin();
+                    // The company as the customer list's company sheet saves it (which also copies it into DallaBex's lists).
+                    var club = Torvozo.CRMServices.B2CCustomerServiceManager.MyInstance.CreateNewB2BCustomer(crm);
+                    club.InternalReference = "CDB";
+                    club.LastName = "Birch Club";
+                    Assert.True(Torvozo.CRMServices.B2CCustomerServiceManager.MyInstance.UpdateObject(crm, club).Value);
+                    var member = SaveNewCustomer(login, "Birch", "Mia");
+                    member.B2BCustomerId = "1|CDB";
+                    Assert.True(Torvozo.CRMServices.B2CCustomerServiceManager.MyInstance.UpdateObject(crm, member).Value);
+                    Func<string, TorvoZo.Windows.Forms.OneToOneRelation> relation = name => (TorvoZo.Windows.Forms.OneToOneRelation)sheet.Controls.Find(name, true)[0];
+                    Func<string, List<TorvoZo.Windows.Forms.OneToOneRelationStruct>> offered = name => Controls(relation(name)).OfType<ComboBox>().Single().Items.Cast<TorvoZo.Windows.Forms.OneToOneRelationStruct>().ToList();
+                    Func<TorvoZo.Windows.Forms.OneToOneRelationStruct, string> id = item => ((Torvozo.Services.ShortView)item.RelatedObject).Id;
+
+                    relation("oneToOneB2CCustomer").SelectedObject = new TorvoZo.Windows.Forms.OneToOneRelationStruct(Torvozo.CRMServices.B2CCustomerServiceManager.MyInstance.GetShortView(crm, member.Id));
+                    Assert.Equal(new[] { "1|CDB" }, offered("oneToOneRelationB2BCustomer").Select(id));
+                    relation("oneToOneRelationPaymentType").SelectedObject = offered("oneToOneRelationPaymentType").Single(p => id(p) == "1|DEV");
+                    Assert.Equal(new[] { "1|756", "1|826", "1|840", "1|978" }, offered("oneToOneRelationCurrency").Select(id).OrderBy(c => c));
+                    relation("oneToOneRelationCurrency").SelectedObject = offered("oneToOneRelationCurrency").Single(c => id(c) == "1|756");
+                    ((TorvoZo.Windows.Forms.NumericBox)sheet.Controls.Find("numericBoxCurrencyAmount", true)[0]).Value = 100;
+                    ((Button)sheet.Controls.Find("buttonOK", true)[0]).PerformClick();
+
+                    // The customer's payment as the order list limited to the customer shows it, read in DallaBex.
+                    Torvozo.CRMServices.OrderServiceManager.MyInstance.SetLimitation(crm, new Torvozo.CRMServices.OrderLimitationView(Torvozo.CRMServices.OrderLimitationEnum.B2CCustomer, member.Id));
+                    var listed = (string)Assert.Single(Torvozo.CRMServices.OrderServiceManager.MyInstance.GetDataTable(crm, 1).Rows.Cast<System.Data.DataRow>())["Id"];
+                    Torvozo.CRMServices.OrderServiceManager.MyInstance.SetLimitation(crm, null);
+                    var workTable = DallaBex.GDeclaration.EPaymentOrderWorkTable.EPOWTCurrent;
+                    var company = new GBasic.GBString("1");
+                    var code = new GBasic.GBString(((Torvozo.CRMServices.OrderPaymentView)Torvozo.CRMServices.OrderServiceManager.MyInstance.GetFullView(crm, listed)).InternalReference);
+                    var payment = new DallaBex.GPaymentOrder();
+                    Assert.True(payment.Find(ref workTable, ref company, ref code));
+                    Assert.Equal("CDB", payment.ContractCustomer_Code.Value.Trim());
+                    Assert.Equal("756", payment.CurrencyCode.Value.Trim());
+                    Assert.Equal(100.0, Convert.ToDouble(payment.CurrencyAmount.Value));
+                    Assert.Equal(90.0, Convert.ToDouble(payment.Amount.Value), 6);
+                }, "Order payment");
+            }
+            finally
+            {
+                CashDeskFixture.Exec("GData", "DELETE FROM ExchangeRate WHERE CompanyCode='1' AND TCurrency_Code1='756' AND TCurrency_Code2='978'");
                 CashDeskFixture.Exec("GData", "DELETE FROM ContractCustomer WHERE CompanyCode='1' AND Code='CDB'");
             }
         }
