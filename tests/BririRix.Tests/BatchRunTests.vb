@@ -178,7 +178,14 @@ Public Class BatchRunTests
         Assert.True(Ready)
         DefineLine("LGC", EExportType.EETContractCustomer, ERefInfoCode.ERI_CC_Code, "", "", ERefInfoCode.ERIFixedText, ";", "", ERefInfoCode.ERI_CC_Name, "", "")
         DefineLine("LGK", EExportType.EEClient, ERefInfoCode.ERI_Client_Code, "", "", ERefInfoCode.ERIFixedText, ";", "", ERefInfoCode.ERI_Client_Name, "", "")
-        Exec("BririRix", "UPDATE ColExp SET BalancingGroup = 1 WHERE CompanyCode = ? AND Line_Code = ? AND NumOrder = 1", Company, "LGC")
+        ' "Balancing group" ticked on LGC's first column, saved as frmLine saves a line's columns.
+        Dim Balanced As New BririRix.GLine
+        Assert.True(Balanced.Find(S(Company), S("LGC")) AndAlso BririRix.GGlobal.MColExp.GetAllColExpFromLine(Balanced))
+        Balanced.ColExpList.Item(1).BalancingGroup.Value = True
+        Assert.True(BririRix.GGlobal.MColExp.DeleteAllColExpFromLine(Balanced, True))
+        For I As Integer = 1 To Balanced.ColExpList.Count
+            Assert.True(BririRix.GGlobal.MColExp.AddNew(Balanced.ColExpList.Item(I), True))
+        Next
         Dim Batch As BririRix.GBatch = DefineBatch("GRP", EExportType.EETContractCustomer, "LGC", "")
         Dim TableExp As New BririRix.GTableExp
         TableExp.CompanyCode = S(Company)

@@ -135,7 +135,10 @@ namespace CashDesk.Tests
         [Fact]
         public void TheOrderPaymentSheetOffersTheMembersCompanyAndTheTypesCurrencies()
         {
-            CashDeskFixture.Exec("GData", "INSERT INTO ExchangeRate (CompanyCode, TCurrency_CompanyCode1, TCurrency_Code1, TCurrency_CompanyCode2, TCurrency_Code2, Rate1In2) VALUES ('1', '1', '756', '1', '978', 0.9)");
+            // The rate as GuiData's exchange rate window saves it.
+            GData.GCurrency franc = new GData.GCurrency(), euro = new GData.GCurrency();
+            Assert.True(GData.GDGlobal.GD.FindCurrency(new GBasic.GBString("1"), new GBasic.GBString("756"), ref franc) && GData.GDGlobal.GD.FindCurrency(new GBasic.GBString("1"), new GBasic.GBString("978"), ref euro));
+            Assert.True(franc.AddLinkExchangeRateIn(euro, new GBasic.GBDouble(0.9), true));
             try
             {
                 OnNewOrderSheet(new List<string>(), (login, sheet) =>
