@@ -622,7 +622,33 @@ namespace C1.Win.C1TrueDBGrid
                 return;
             }
             rowDirty = true;
-            AfterColUpdate?.Invoke(this, new ColEventArgs(e.ColumnIndex, Columns[e.ColumnIndex]));
+            // An edit being committed is reported once it has ended (CellEndEdit), as the C1 grid
+            // does: a handler that refreshes the grid meanwhile would have it commit again.
+            updatedCol = e.ColumnIndex;
+            if (!IsCurrentCellInEditMode || CurrentCellAddress != new Point(e.ColumnIndex, e.RowIndex)) RaiseAfterColUpdate();
+        }
+
+        private int updatedCol = -1;
+
+        private void RaiseAfterColUpdate()
+        {
+            int col = updatedCol;
+            updatedCol = -1;
+            if (col >= 0 && col < Columns.Count) AfterColUpdate?.Invoke(this, new ColEventArgs(col, Columns[col]));
+        }
+
+        protected override void OnCellEndEdit(DataGridViewCellEventArgs e)
+        {
+            base.OnCellEndEdit(e);
+            RaiseAfterColUpdate();
+        }
+
+        // The edit ends before the current cell moves, so that AfterColUpdate's handler, which may
+        // reload the rows (Refresh), sees the edited row current and no move half done.
+        protected override bool SetCurrentCellAddressCore(int columnIndex, int rowIndex, bool setAnchorCellAddress, bool validateCurrentCellAddress, bool throughMouseClick)
+        {
+            if (IsCurrentCellInEditMode && CurrentCellAddress != new Point(columnIndex, rowIndex) && !EndEdit()) return false;
+            return base.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCellAddress, throughMouseClick);
         }
 
         protected override void OnRowValidated(DataGridViewCellEventArgs e)
@@ -641,7 +667,10 @@ namespace C1.Win.C1TrueDBGrid
             Change?.Invoke(this, EventArgs.Empty);
             // Check boxes and combo lists take their value at once, as in the C1 grid.
             if (CurrentCell is DataGridViewCheckBoxCell || CurrentCell is DataGridViewComboBoxCell)
+            {
                 CommitEdit(DataGridViewDataErrorContexts.Commit);
+                RaiseAfterColUpdate();
+            }
         }
 
         protected override void OnEditingControlShowing(DataGridViewEditingControlShowingEventArgs e)
@@ -658,6 +687,7 @@ namespace C1.Win.C1TrueDBGrid
         {
             if (!(CurrentCell is DataGridViewComboBoxCell)) return;
             CommitEdit(DataGridViewDataErrorContexts.Commit);
+            RaiseAfterColUpdate();
             ComboSelect?.Invoke(this, new ColEventArgs(CurrentCell.ColumnIndex, Columns[CurrentCell.ColumnIndex]));
         }
 

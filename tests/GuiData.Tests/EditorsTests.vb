@@ -267,4 +267,64 @@ Partial Public Class GuiDataTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Payment, Exchange rates: a rate typed into each row as a user types it (Return takes it and
+    ''' goes to the next row) is stored by OK; "abc" is not taken, and OK stays disabled while a row
+    ''' has no rate.
+    ''' </summary>
+    <Fact>
+    Public Sub RatesTypedInTheExchangeRateWindowAreStoredByItsOk()
+        Dim Rates As New Dictionary(Of String, String) From {{"Dollar", "0.92"}, {"Swiss franc", "1.05"}, {"Pound", "1.17"}}
+        Dim Seen As New List(Of String)
+        Try
+            StartMainWindow()
+            watchdog.Stop()
+            Dim Catcher As New Timer With {.Interval = 100}
+            AddHandler Catcher.Tick, Sub()
+                                         Dim Window As frmRate = Application.OpenForms.OfType(Of frmRate)().FirstOrDefault()
+                                         If Window Is Nothing Then Return
+                                         Catcher.Stop()
+                                         Dim Grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Window.List
+                                         Dim Type = Sub(Currency As String, Text As String)
+                                                        Dim Row As Integer = Enumerable.Range(0, Grid.RowCount).First(Function(i) Grid.Columns(0).CellText(i) = "1 " & Currency & " =")
+                                                        Grid.CurrentCell = Grid(2, Row)
+                                                        Grid.BeginEdit(True)
+                                                        Grid.EditingControl.Text = Text
+                                                        Grid.CurrentCell = Grid(2, (Row + 1) Mod Grid.RowCount)
+                                                        Application.DoEvents()
+                                                        Seen.Add(Currency & " " & Grid.Columns(2).CellText(Row) & " " & Window.cmdOK.Enabled)
+                                                    End Sub
+                                         Try
+                                             Type("Dollar", "abc")
+                                             For Each Rate As KeyValuePair(Of String, String) In Rates
+                                                 Type(Rate.Key, Rate.Value)
+                                             Next
+                                             Window.cmdOK.PerformClick()
+                                         Finally
+                                             watchdog.Start()
+                                             If Not Window.IsDisposed Then Window.Close()
+                                         End Try
+                                     End Sub
+            Catcher.Start()
+            GGlobal.mdiMainForm.mnuRate.PerformClick()
+            Catcher.Dispose()
+            Assert.Equal({"Dollar  False", "Dollar 0.92 False", "Swiss franc 1.05 False", "Pound 1.17 True"}, Seen)
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim MDB As New GBasic.GMDB
+            Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
+            Dim RS As GBasic.GMDBResultSet = Nothing
+            Dim Rows As Integer
+            Assert.True(MDB.ExecuteQueryWithResult("SELECT TCurrency_Code1, TCurrency_Code2, Rate1In2 FROM ExchangeRate WHERE CompanyCode='1' ORDER BY TCurrency_Code1", RS, Rows))
+            Dim Stored As New List(Of String)
+            For i As Integer = 1 To Rows
+                Stored.Add(Trim(RS.rdoColumns("TCurrency_Code1").Value) & ">" & Trim(RS.rdoColumns("TCurrency_Code2").Value) & " " & CDbl(RS.rdoColumns("Rate1In2").Value))
+                RS.MoveNext()
+            Next
+            RS.Close()
+            Assert.Equal({"756>978 1.05", "826>978 1.17", "840>978 0.92"}, Stored)
+        Finally
+            Exec("DELETE FROM ExchangeRate WHERE CompanyCode='1' AND TCurrency_Code1 IN ('756', '826', '840') AND TCurrency_Code2='978'")
+        End Try
+    End Sub
+
 End Class
