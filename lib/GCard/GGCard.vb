@@ -36,8 +36,8 @@ Public Class GGCard
     End Sub
 
     ''' <summary>
-    ''' Connects the card component of every card type; no card component is installed with the
-    ''' suite, so there is none to connect.
+    ''' Connects the card component of every card type; the one installed with the suite, the
+    ''' free-time component, reads GData through GData's own classes, so there is none to connect.
     ''' </summary>
     Public Function ConnectAllCardComponents() As Boolean
         Return True
@@ -58,10 +58,11 @@ Public Class GGCard
     End Sub
 
     ''' <summary>
-    ''' The component of the card type; no card component is installed with the suite, so
-    ''' Nothing (and Error).
+    ''' The component of the card type: the free-time component for EFREETIME, the only one
+    ''' installed with the suite; for another type Nothing (and Error).
     ''' </summary>
     Public Function GetCardComponent(ByVal CardType As GData.GDeclaration.ECardType) As GBCard.GCardComponent
+        If CardType = GData.GDeclaration.ECardType.EFREETIME Then Return New GFreeTime.GFreeTimeCardComponent
         GB.Error.InitWithString("No card component for the card type " & CInt(CardType), GBasic.GDeclaration.EErrorLevel.ELError, "GGCard", "GetCardComponent", CompanyCode.Value)
         Return Nothing
     End Function

@@ -62,20 +62,25 @@ Public Class BatchRunTests
         Return New GBString(Value)
     End Function
 
+    Private Shared Function Logged() As GBString
+        Return S(BririRix.GGlobal.GGEXPI.Company.Code.Value)
+    End Function
+
     ''' <summary>
     ''' A line of the columns given (RefInfo code, fixed value or counter code, translation code),
-    ''' as frmLine saves it; the first column sorts the lines.
+    ''' as frmLine saves it under the company the tool is logged in; the first column sorts the
+    ''' lines.
     ''' </summary>
     Private Shared Sub DefineLine(ByVal Code As String, ByVal TypeExp As EExportType, ByVal ParamArray Cols As Object())
         Dim Line As New BririRix.GLine
-        Line.CompanyCode = S(Company)
+        Line.CompanyCode = Logged()
         Line.Code = S(Code)
         Line.Label = S(Code)
         Line.TypeExp = TypeExp
         Assert.True(Line.AddNew(True))
         For i As Integer = 0 To Cols.Length - 1 Step 3
             Dim ColExp As New BririRix.GColExp
-            ColExp.CompanyCode = S(Company)
+            ColExp.CompanyCode = Logged()
             ColExp.Line_Code = S(Code)
             ColExp.RefInfo_Code = CType(Cols(i), ERefInfoCode)
             ColExp.Val = S(CStr(Cols(i + 1)))
@@ -91,11 +96,11 @@ Public Class BatchRunTests
 
     ''' <summary>
     ''' A batch with one export of one table export of the line's type, as frmBatch, frmExport and
-    ''' frmTableExp save them.
+    ''' frmTableExp save them under the company the tool is logged in.
     ''' </summary>
     Private Shared Function DefineBatch(ByVal Code As String, ByVal TypeExp As EExportType, ByVal Line_Code As String, ByVal Limit_Code As String, Optional ByVal HeadLineType As EHeadLineType = EHeadLineType.EHLTNone) As BririRix.GBatch
         Dim TableExp As New BririRix.GTableExp
-        TableExp.CompanyCode = S(Company)
+        TableExp.CompanyCode = Logged()
         TableExp.Code = S(Code)
         TableExp.Label = S(Code)
         TableExp.TypeExp = TypeExp
@@ -104,20 +109,20 @@ Public Class BatchRunTests
         TableExp.HeadLineType = HeadLineType
         Assert.True(TableExp.AddNew(True))
         Dim Export As New BririRix.GExport
-        Export.CompanyCode = S(Company)
+        Export.CompanyCode = Logged()
         Export.Code = S(Code)
         Export.Label = S(Code)
         Assert.True(Export.AddNew(True))
         Assert.True(BririRix.GGlobal.MExport.LinkTableExpToExport(Export, TableExp.Code, 1, True))
         Dim Batch As New BririRix.GBatch
-        Batch.CompanyCode = S(Company)
+        Batch.CompanyCode = Logged()
         Batch.Code = S(Code)
         Batch.Label = S(Code)
         Batch.ArchivePath = S(Archive)
         Batch.TraceLevel = ETraceLevel.ETLLine
         Assert.True(Batch.AddNew(True))
         Assert.True(BririRix.GGlobal.MBatch.LinkExportToBatch(Batch, Export.Code, 1, True))
-        Assert.True(Batch.Find(S(Company), Batch.Code))
+        Assert.True(Batch.Find(Logged(), Batch.Code))
         Return Batch
     End Function
 
@@ -201,6 +206,78 @@ Public Class BatchRunTests
         Assert.True(BririRix.GGlobal.MExport.LinkTableExpToExport(Export, TableExp.Code, 2, True))
         Dim folder As String = RunBatch(Batch)
         Assert.Equal({"BX0000001;Martin", "BX0000002;Durand", "BX0000003;Petit", "BX1;Alpine Tours", "BX2;Snow Club", "BX3;Peak Travel"}, File.ReadAllLines(Path.Combine(folder, "Batch.txt")))
+    End Sub
+
+    ''' <summary>
+    ''' A Free time tickets export, logged in under GData's company (whose contracts the free-time
+    ''' card component reads): a standard contract with two price groups, saved as GuiData's
+    ''' windows save them, whose ticket group holds a ticket of usage units 1 to 2, writes one row
+    ''' per usage unit of each price group's ticket, with the contract's code.
+    ''' </summary>
+    <Fact>
+    Public Sub AFreeTimeTicketsExportWritesTheTicketsOfTheContractsPriceGroups()
+        Assert.True(Ready)
+        Dim GD As GData.GGData = BririRix.UpgradeSupport.GDataGDGlobal_definst.GD
+        Dim Ticket As New GData.GTicket With {.MinUnit = 1, .MaxUnit = 2, .TType = GData.GDeclaration.ETicketType.ETTSimpleTicket}
+        Dim Group As New GData.GGroup
+        Dim PriceGroups As GData.GPriceGroup() = {New GData.GPriceGroup, New GData.GPriceGroup}
+        Dim Contract As New GData.GContract
+        BririRix.GGlobal.GGEXPI.Company.Code.Value = "1"
+        Try
+            For Each Field As GBString In {Ticket.CompanyCode, Ticket.ProductType_CompanyCode, Ticket.CustomerType_CompanyCode, Ticket.Unit_CompanyCode, Group.CompanyCode, Contract.CompanyCode}
+                Field.Value = "1"
+            Next
+            Ticket.Label.Value = "Free time"
+            Ticket.ProductType_Code.Value = "F"
+            Ticket.CustomerType_Code.Value = "T"
+            Ticket.Unit_Code.Value = "X"
+            Assert.True(Ticket.AddNew(True), GD.Error.ToString())
+            Group.Code.Value = "FTG"
+            Group.Label.Value = "Free time"
+            Group.GroupType_Code.Value = GD.GetGroupTypeCode(GData.GDeclaration.EGroupTypeCode.EGTCTARIF).Value
+            Assert.True(Group.AddNew(True) AndAlso Group.LinkTicket(Ticket, True), GD.Error.ToString())
+            For i As Integer = 0 To 1
+                With PriceGroups(i)
+                    .CompanyCode.Value = "1"
+                    .Code.Value = {"FTA", "FTB"}(i)
+                    .Label.Value = "Free time"
+                    .PGType = GData.GDeclaration.EPriceGroupType.EPGDescribed
+                    .Calendar_CompanyCode.Value = "1"
+                    .Calendar_Code.Value = "STAND"
+                    .Calendar_Type = GData.GDeclaration.ECalendarType.ECATPrice
+                    .Group_CompanyCode.Value = "1"
+                    .Group_Code.Value = "FTG"
+                    .Group_Type.Value = Group.GroupType_Code.Value
+                    Assert.True(.AddNew(True), GD.Error.ToString())
+                End With
+            Next
+            ' Saved as mdiStandardContract saves it: the contract, then its price groups anew.
+            Contract.Code.Value = "FTC"
+            Contract.Label.Value = "Free time"
+            GD.BeginTransaction()
+            Dim Saved As Boolean = Contract.AddNew(True) AndAlso Contract.DeleteAllPG(False) AndAlso PriceGroups.All(Function(PG) Contract.AddLinkPG(PG, False))
+            GD.EndTransaction(Saved)
+            Assert.True(Saved, GD.Error.ToString())
+            DefineLine("FREE", EExportType.EEFreeTimeTickets, ERefInfoCode.ERI_Contract_Code, "", "", ERefInfoCode.ERIFixedText, ";", "",
+                       ERefInfoCode.ERIPriceGroupCode, "", "", ERefInfoCode.ERIFixedText, ";", "", ERefInfoCode.ERI_Ticket_UsageCode, "", "")
+            Dim folder As String = RunBatch(DefineBatch("FREE", EExportType.EEFreeTimeTickets, "FREE", ""))
+            ' The company's other contracts, if any, write rows of their own.
+            Assert.Equal({"FTC;FTA;FTX01", "FTC;FTA;FTX02", "FTC;FTB;FTX01", "FTC;FTB;FTX02"}, File.ReadAllLines(Path.Combine(folder, "Batch.txt")).Where(Function(l) l.StartsWith("FTC;")).OrderBy(Function(l) l).ToArray())
+        Finally
+            ' Only what this test made goes, as the lists' Delete removes it.
+            For Each Definition As Object In {New BririRix.GLine, New BririRix.GTableExp, New BririRix.GExport, New BririRix.GBatch}
+                Definition.CompanyCode = S("1")
+                Definition.Code = S("FREE")
+                Definition.Delete(True)
+            Next
+            Contract.Delete(True)
+            For Each PG As GData.GPriceGroup In PriceGroups
+                PG.Delete(True, True)
+            Next
+            Group.Delete(True)
+            Ticket.Delete(True, True)
+            BririRix.GGlobal.GGEXPI.Company.Code.Value = Company
+        End Try
     End Sub
 
     <Fact>
