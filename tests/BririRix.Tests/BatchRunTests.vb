@@ -222,10 +222,21 @@ Public Class BatchRunTests
         Dim Group As New GData.GGroup
         Dim PriceGroups As GData.GPriceGroup() = {New GData.GPriceGroup, New GData.GPriceGroup}
         Dim Contract As New GData.GContract
+        Dim ProductType As New GData.GProductType
+        Dim CustomerType As New GData.GCustomerType With {.AgeMin = -1, .AgeMax = -1}
+        Dim Unit As New GData.GUnit With {.RefUnit = GData.GDeclaration.ERefUnit.ERUNone}
         BririRix.GGlobal.GGEXPI.Company.Code.Value = "1"
         Try
-            For Each Field As GBString In {Ticket.CompanyCode, Ticket.ProductType_CompanyCode, Ticket.CustomerType_CompanyCode, Ticket.Unit_CompanyCode, Group.CompanyCode, Contract.CompanyCode}
+            For Each Field As GBString In {Ticket.CompanyCode, Ticket.ProductType_CompanyCode, Ticket.CustomerType_CompanyCode, Ticket.Unit_CompanyCode, Group.CompanyCode, Contract.CompanyCode, ProductType.CompanyCode, CustomerType.CompanyCode, Unit.CompanyCode}
                 Field.Value = "1"
+            Next
+            ' The ticket's product type, customer type and unit, as their windows make them.
+            ProductType.Code.Value = "F"
+            CustomerType.Code.Value = "T"
+            Unit.Code.Value = "X"
+            For Each Category As Object In {ProductType, CustomerType, Unit}
+                Category.Label.Value = "Free time"
+                Assert.True(Category.AddNew(True), GD.Error.ToString())
             Next
             Ticket.Label.Value = "Free time"
             Ticket.ProductType_Code.Value = "F"
@@ -276,6 +287,9 @@ Public Class BatchRunTests
             Next
             Group.Delete(True)
             Ticket.Delete(True, True)
+            Unit.Delete(True)
+            CustomerType.Delete(True)
+            ProductType.Delete(True)
             BririRix.GGlobal.GGEXPI.Company.Code.Value = Company
         End Try
     End Sub
