@@ -309,6 +309,14 @@ namespace C1.Win.C1TrueDBGrid
             if (extendRightColumn)
                 for (int i = base.Columns.Count - 1; i >= 0; i--)
                     if (base.Columns[i].Visible) { base.Columns[i].AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill; break; }
+            // Hidden columns are placed after the shown ones: Mono's grid counts their width when
+            // it works out the columns in view, and would scroll sideways to reach a cell in view.
+            // Each column moved to the end takes int.MaxValue, which Mono's grid renumbers.
+            var order = new List<DataGridViewColumn>();
+            foreach (DataGridViewColumn col in base.Columns) if (col.Visible) order.Add(col);
+            foreach (DataGridViewColumn col in base.Columns) if (!col.Visible) order.Add(col);
+            int first = order.FindIndex(col => col.DisplayIndex != order.IndexOf(col));
+            for (int i = first; i >= 0 && i < order.Count; i++) order[i].DisplayIndex = int.MaxValue;
         }
 
         private void ApplyStyles()
@@ -467,8 +475,9 @@ namespace C1.Win.C1TrueDBGrid
         }
 
         // The cell whose edit BeforeColUpdate is checking: its column's Value is the edited value
-        // there, and a value the handler sets is the one the edit commits.
-        private int editRow = -1, editCol = -1, setRow = -1, setCol = -1;
+        // there, and a value the handler sets is the one the edit commits (set), as is the cell's
+        // own value when the edit changed nothing (same).
+        private int editRow = -1, editCol = -1, setRow = -1, setCol = -1, sameRow = -1, sameCol = -1;
         private object editValue;
 
         internal object GetCellValue(C1DataColumn c, int row)
@@ -564,10 +573,8 @@ namespace C1.Win.C1TrueDBGrid
             base.OnCellParsing(e);
             if (e.ColumnIndex < 0 || e.ColumnIndex >= Columns.Count || e.ParsingApplied) return;
             // A translated value is stored as its value item, an empty text as no value.
-            C1DataColumn c = Columns[e.ColumnIndex];
-            if (c.ValueItems.Translate)
-                foreach (ValueItem v in c.ValueItems.Values)
-                    if (Convert.ToString(v.DisplayValue) == Convert.ToString(e.Value)) { e.Value = v.Value; e.ParsingApplied = true; return; }
+            object value = Columns[e.ColumnIndex].ValueItems.Parse(e.Value);
+            if (!Equals(value, e.Value)) { e.Value = value; e.ParsingApplied = true; return; }
             if (e.Value is string && (string)e.Value == "" && e.DesiredType != typeof(string) && e.DesiredType != typeof(object))
             {
                 e.Value = DBNull.Value;
@@ -578,20 +585,35 @@ namespace C1.Win.C1TrueDBGrid
         protected override void OnCellValidating(DataGridViewCellValidatingEventArgs e)
         {
             base.OnCellValidating(e);
-            // An edit that changed nothing raises nothing (Mono's grid never marks the cell dirty).
-            if (!IsCurrentCellInEditMode || e.ColumnIndex >= Columns.Count || Equals(e.FormattedValue, this[e.ColumnIndex, e.RowIndex].FormattedValue)) return;
+            if (!IsCurrentCellInEditMode || e.ColumnIndex >= Columns.Count) return;
+            // An edit that changed nothing raises nothing (Mono's grid never marks the cell dirty),
+            // and the cell keeps its value, not the text that showed it.
+            sameRow = sameCol = -1;
+            if (Equals(e.FormattedValue, this[e.ColumnIndex, e.RowIndex].FormattedValue))
+            {
+                editValue = this[e.ColumnIndex, e.RowIndex].Value;
+                setRow = sameRow = e.RowIndex;
+                setCol = sameCol = e.ColumnIndex;
+                return;
+            }
             ValueItems items = Columns[e.ColumnIndex].ValueItems;
             if (items.Validate && items.Values.Count > 0 && !items.Contains(e.FormattedValue))
             {
                 e.Cancel = true;
                 return;
             }
+            // A value item typed as it is shown stands for its value, which the cell stores.
+            editValue = items.Parse(e.FormattedValue);
+            setRow = setCol = -1;
+            if (!Equals(editValue, e.FormattedValue))
+            {
+                setRow = e.RowIndex;
+                setCol = e.ColumnIndex;
+            }
             if (BeforeColUpdate == null) return;
             var args = new BeforeColUpdateEventArgs(e.ColumnIndex, Columns[e.ColumnIndex], this[e.ColumnIndex, e.RowIndex].Value);
             editRow = e.RowIndex;
             editCol = e.ColumnIndex;
-            editValue = e.FormattedValue;
-            setRow = setCol = -1;
             try
             {
                 BeforeColUpdate(this, args);
@@ -600,11 +622,12 @@ namespace C1.Win.C1TrueDBGrid
             {
                 editRow = editCol = -1;
             }
+            // A refused value leaves the cell editing, its old value back in the editor.
             if (args.Cancel)
             {
                 setRow = setCol = -1;
                 e.Cancel = true;
-                CancelEdit();
+                if (EditingControl != null) EditingControl.Text = Convert.ToString(this[e.ColumnIndex, e.RowIndex].FormattedValue);
             }
         }
 
@@ -621,6 +644,7 @@ namespace C1.Win.C1TrueDBGrid
                 this[e.ColumnIndex, e.RowIndex].Value = editValue;
                 return;
             }
+            if (e.RowIndex == sameRow && e.ColumnIndex == sameCol) return;
             rowDirty = true;
             // An edit being committed is reported once it has ended (CellEndEdit), as the C1 grid
             // does: a handler that refreshes the grid meanwhile would have it commit again.
@@ -640,6 +664,7 @@ namespace C1.Win.C1TrueDBGrid
         protected override void OnCellEndEdit(DataGridViewCellEventArgs e)
         {
             base.OnCellEndEdit(e);
+            setRow = setCol = sameRow = sameCol = -1;
             RaiseAfterColUpdate();
         }
 
@@ -756,9 +781,8 @@ namespace C1.Win.C1TrueDBGrid
         public override object ParseFormattedValue(object formattedValue, DataGridViewCellStyle cellStyle, TypeConverter formattedValueTypeConverter, TypeConverter valueTypeConverter)
         {
             var c = OwningColumn == null ? null : OwningColumn.Tag as C1DataColumn;
-            if (c != null && c.ValueItems.Translate)
-                foreach (ValueItem v in c.ValueItems.Values)
-                    if (Convert.ToString(v.DisplayValue) == Convert.ToString(formattedValue)) return v.Value;
+            object value = c == null ? formattedValue : c.ValueItems.Parse(formattedValue);
+            if (!Equals(value, formattedValue)) return value;
             return base.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter);
         }
     }

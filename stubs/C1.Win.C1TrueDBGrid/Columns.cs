@@ -113,6 +113,15 @@ namespace C1.Win.C1TrueDBGrid
                 if (Equals(Convert.ToString(item.Value), Convert.ToString(value))) return item.DisplayValue;
             return value;
         }
+
+        /// <summary>The value that a shown (translated) value stands for.</summary>
+        internal object Parse(object display)
+        {
+            if (!translate) return display;
+            foreach (ValueItem item in Values)
+                if (Convert.ToString(item.DisplayValue) == Convert.ToString(display)) return item.Value;
+            return display;
+        }
     }
 
     public class C1DataColumn

@@ -268,9 +268,139 @@ Partial Public Class GuiDataTests
     End Sub
 
     ''' <summary>
+    ''' The price group STAND: opened and closed untouched, once its grid has reloaded its rows as the
+    ''' main window's return to it reloads them, it asks nothing. A price typed for one ticket and
+    ''' taken by Return leaves the ticket column in view; a click on that price, left as it shows, then
+    ''' on the next ticket's price, a price, and OK store both prices once.
+    ''' </summary>
+    <Fact>
+    Public Sub APriceGroupClosesUntouchedWithoutQuestionAndStoresPricesTypedRowAfterRow()
+        Assert.True(Exec("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('1', 'TPA', 1, 1, 'Adult day'), ('1', 'TPB', 1, 1, 'Child day')"))
+        Try
+            StartMainWindow()
+            Dim Editor As New mdiPriceGroupDescribed
+            Editor.PriceGroupCode.Value = "STAND"
+            Editor.PriceGroupCompanyCode.Value = "1"
+            Editor.Show()
+            Application.DoEvents()
+            Editor.List.Refresh()
+            Application.DoEvents()
+            Editor.Close()
+            Application.DoEvents()
+            Assert.True(Editor.IsDisposed AndAlso boxes.Count = 0, String.Join(" | ", boxes))
+
+            Editor = New mdiPriceGroupDescribed
+            Editor.PriceGroupCode.Value = "STAND"
+            Editor.PriceGroupCompanyCode.Value = "1"
+            Editor.Show()
+            Application.DoEvents()
+            Dim Grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Editor.List
+            Dim Adult As Integer = Enumerable.Range(0, Grid.RowCount).First(Function(i) Grid.Columns(0).CellText(i).StartsWith("TPA"))
+            Assert.StartsWith("TPB", Grid.Columns(0).CellText(Adult + 1))
+            Grid.CurrentCell = Grid(2, Adult)
+            Grid.BeginEdit(True)
+            Grid.EditingControl.Text = "21.5"
+            Grid.CurrentCell = Grid(2, Adult + 1)
+            Application.DoEvents()
+            Assert.True(Grid.GetCellDisplayRectangle(0, Adult + 1, False).Width > 0)
+            ' The first price is clicked and left as it shows, then the second is typed.
+            ClickCell(Grid, 2, Adult)
+            ClickCell(Grid, 2, Adult + 1)
+            Grid.BeginEdit(True)
+            Grid.EditingControl.Text = "23.05"
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.Equal({"TPA 21.5", "TPB 23.05"}, ReadRows("SELECT Ticket_Code, Price FROM Price WHERE CompanyCode='1' AND PriceGroup_Code='STAND' AND Ticket_Code IN ('TPA', 'TPB') ORDER BY Ticket_Code",
+                                                             Function(RS) Trim(RS.rdoColumns("Ticket_Code").Value) & " " & CDbl(RS.rdoColumns("Price").Value)))
+        Finally
+            Exec("DELETE FROM Price WHERE CompanyCode='1' AND Ticket_Code IN ('TPA', 'TPB')")
+            Exec("DELETE FROM Ticket WHERE CompanyCode='1' AND Code IN ('TPA', 'TPB')")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Cash desk models, with the stock right and an installation whose cash desk is not the new
+    ''' one (GBasic.ini's NEWCASHDESK=0): in a geographic model's paper stock, an unknown paper is
+    ''' refused, a paper typed by its label is taken and shown so, and OK stores the row with the
+    ''' paper's code.
+    ''' </summary>
+    <Fact>
+    Public Sub APaperTypedByItsLabelInACashDeskModelsStockIsStoredWithItsCode()
+        Dim Ini As String = IO.Path.Combine(Rights.Root, "Ini", "GBasic.ini")
+        Dim Shipped As String = IO.File.ReadAllText(Ini)
+        IO.File.WriteAllText(Ini, Shipped.Replace("[IXNOREL]", "[IXNOREL]" & vbLf & "NEWCASHDESK=0"))
+        Assert.True(UpgradeSupport.GBasicGBGlobal_definst.GB.Init(False))
+        Assert.True(Exec("INSERT INTO Paper (CompanyCode, Code, Label, CashDeskStock, SequentialPaper) VALUES ('1', 'GR', 'GR roll', 1, 0)"))
+        Assert.True(Exec("INSERT INTO Stock (CompanyCode, InternalRef, StockDate, StartNum, EndNum, Quantity, Paper_Code) VALUES ('1', 1, ?, 0, 0, 500, 'GR')", Today))
+        Try
+            WithRights(Sub()
+                           Dim NewModel As New frmNewCashDeskModel
+                           NewModel.Show()
+                           Application.DoEvents()
+                           NewModel.mskCode.Text = "SHOP2"
+                           NewModel.mskLabel.Text = "Shop"
+                           NewModel.cmdOK.PerformClick()
+                           Application.DoEvents()
+                           Dim Editor As mdiCashDeskModel = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCashDeskModel)().Single()
+                           Editor.ChkGeographic.CheckState = CheckState.Checked
+                           Editor.SSTab1.SelectedTab = Editor._SSTab1_TabPage2
+                           Application.DoEvents()
+                           Editor.CmndAddPap.PerformClick()
+                           Application.DoEvents()
+                           TypeInCell(Editor.TDBStock, 1, 0, "XX")
+                           Assert.Equal("", Editor.TDBStock.Columns(1).CellText(0))
+                           TypeInCell(Editor.TDBStock, 1, 0, "GR roll")
+                           Assert.Equal("GR roll", Editor.TDBStock.Columns(1).CellText(0))
+                           TypeInCell(Editor.TDBStock, 5, 0, "100")
+                           Editor.cmdOK.PerformClick()
+                           Application.DoEvents()
+                           Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+                           Assert.Equal(1, CountRows("SELECT Quantity FROM CashDeskModelPaper WHERE CompanyCode='1' AND CashDeskModel_Code='SHOP2' AND Paper_Code='GR' AND Quantity=100"))
+                       End Sub, "SGDStock")
+        Finally
+            IO.File.WriteAllText(Ini, Shipped)
+            UpgradeSupport.GBasicGBGlobal_definst.GB.Init(False)
+            For Each Table As String In {"CashDeskModelCompany", "CashDeskModelContractCustomer", "CashDeskModelGroup", "CashDeskModelPaper", "CashDeskModelPriceGroup"}
+                Exec("DELETE FROM " & Table & " WHERE CashDeskModel_Code='SHOP2'")
+            Next
+            Exec("DELETE FROM CashDeskModel WHERE CompanyCode='1' AND Code='SHOP2'")
+            Exec("DELETE FROM Stock WHERE CompanyCode='1' AND Paper_Code='GR'")
+            Exec("DELETE FROM Paper WHERE CompanyCode='1' AND Code='GR'")
+        End Try
+    End Sub
+
+    ''' <summary>The rows that SQL reads from GData, each as Row writes it.</summary>
+    Private Shared Function ReadRows(ByVal SQL As String, ByVal Row As Func(Of GBasic.GMDBResultSet, String)) As List(Of String)
+        Dim MDB As New GBasic.GMDB
+        Dim RS As GBasic.GMDBResultSet = Nothing
+        Dim Rows As Integer
+        Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN) AndAlso MDB.ExecuteQueryWithResult(SQL, RS, Rows))
+        Dim Read As New List(Of String)
+        For i As Integer = 1 To Rows
+            Read.Add(Row(RS))
+            RS.MoveNext()
+        Next
+        RS.Close()
+        Return Read
+    End Function
+
+    ''' <summary>A click on a cell, taken by the grid as it takes the mouse's (a key typed then starts
+    ''' the edit where the click did not).</summary>
+    Private Shared Sub ClickCell(ByVal Grid As DataGridView, ByVal Col As Integer, ByVal Row As Integer)
+        Dim Cell As Drawing.Rectangle = Grid.GetCellDisplayRectangle(Col, Row, False)
+        Dim Click As New MouseEventArgs(MouseButtons.Left, 1, Cell.X + Cell.Width \ 2, Cell.Y + Cell.Height \ 2, 0)
+        For Each Name As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(DataGridView).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid, {Click})
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
     ''' Payment, Exchange rates: a rate typed into each row as a user types it (Return takes it and
-    ''' goes to the next row) is stored by OK; "abc" is not taken, and OK stays disabled while a row
-    ''' has no rate.
+    ''' goes to the next row) is stored by OK, which stays disabled while a row has no rate; "x1" is
+    ''' not taken, its cell goes on editing its old rate, and a click on another row's rate, a rate
+    ''' and Return take that rate there.
     ''' </summary>
     <Fact>
     Public Sub RatesTypedInTheExchangeRateWindowAreStoredByItsOk()
@@ -285,8 +415,9 @@ Partial Public Class GuiDataTests
                                          If Window Is Nothing Then Return
                                          Catcher.Stop()
                                          Dim Grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Window.List
+                                         Dim RowOf = Function(Currency As String) Enumerable.Range(0, Grid.RowCount).First(Function(i) Grid.Columns(0).CellText(i) = "1 " & Currency & " =")
                                          Dim Type = Sub(Currency As String, Text As String)
-                                                        Dim Row As Integer = Enumerable.Range(0, Grid.RowCount).First(Function(i) Grid.Columns(0).CellText(i) = "1 " & Currency & " =")
+                                                        Dim Row As Integer = RowOf(Currency)
                                                         Grid.CurrentCell = Grid(2, Row)
                                                         Grid.BeginEdit(True)
                                                         Grid.EditingControl.Text = Text
@@ -295,10 +426,20 @@ Partial Public Class GuiDataTests
                                                         Seen.Add(Currency & " " & Grid.Columns(2).CellText(Row) & " " & Window.cmdOK.Enabled)
                                                     End Sub
                                          Try
-                                             Type("Dollar", "abc")
                                              For Each Rate As KeyValuePair(Of String, String) In Rates
                                                  Type(Rate.Key, Rate.Value)
                                              Next
+                                             Dim Swiss As Integer = RowOf("Swiss franc")
+                                             Grid.CurrentCell = Grid(2, Swiss)
+                                             Grid.BeginEdit(True)
+                                             Grid.EditingControl.Text = "x1"
+                                             Grid.CurrentCell = Grid(2, (Swiss + 1) Mod Grid.RowCount)
+                                             Application.DoEvents()
+                                             Seen.Add((Grid.CurrentCellAddress.Y = Swiss) & " " & Grid.IsCurrentCellInEditMode & " " & Grid.EditingControl?.Text & " " & Grid.EditingControl?.Focused)
+                                             ClickCell(Grid, 2, RowOf("Dollar"))
+                                             Grid.BeginEdit(True)
+                                             Grid.EditingControl.Text = "0.93"
+                                             Grid.CurrentCell = Grid(2, (RowOf("Dollar") + 1) Mod Grid.RowCount)
                                              Window.cmdOK.PerformClick()
                                          Finally
                                              watchdog.Start()
@@ -308,20 +449,10 @@ Partial Public Class GuiDataTests
             Catcher.Start()
             GGlobal.mdiMainForm.mnuRate.PerformClick()
             Catcher.Dispose()
-            Assert.Equal({"Dollar  False", "Dollar 0.92 False", "Swiss franc 1.05 False", "Pound 1.17 True"}, Seen)
+            Assert.Equal({"Dollar 0.92 False", "Swiss franc 1.05 False", "Pound 1.17 True", "True True 1.05 True"}, Seen)
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-            Dim MDB As New GBasic.GMDB
-            Assert.True(MDB.Init(UpgradeSupport.GDataGDGlobal_definst.GD.DSN))
-            Dim RS As GBasic.GMDBResultSet = Nothing
-            Dim Rows As Integer
-            Assert.True(MDB.ExecuteQueryWithResult("SELECT TCurrency_Code1, TCurrency_Code2, Rate1In2 FROM ExchangeRate WHERE CompanyCode='1' ORDER BY TCurrency_Code1", RS, Rows))
-            Dim Stored As New List(Of String)
-            For i As Integer = 1 To Rows
-                Stored.Add(Trim(RS.rdoColumns("TCurrency_Code1").Value) & ">" & Trim(RS.rdoColumns("TCurrency_Code2").Value) & " " & CDbl(RS.rdoColumns("Rate1In2").Value))
-                RS.MoveNext()
-            Next
-            RS.Close()
-            Assert.Equal({"756>978 1.05", "826>978 1.17", "840>978 0.92"}, Stored)
+            Assert.Equal({"756>978 1.05", "826>978 1.17", "840>978 0.93"}, ReadRows("SELECT TCurrency_Code1, TCurrency_Code2, Rate1In2 FROM ExchangeRate WHERE CompanyCode='1' ORDER BY TCurrency_Code1",
+                                                                                 Function(RS) Trim(RS.rdoColumns("TCurrency_Code1").Value) & ">" & Trim(RS.rdoColumns("TCurrency_Code2").Value) & " " & CDbl(RS.rdoColumns("Rate1In2").Value)))
         Finally
             Exec("DELETE FROM ExchangeRate WHERE CompanyCode='1' AND TCurrency_Code1 IN ('756', '826', '840') AND TCurrency_Code2='978'")
         End Try
