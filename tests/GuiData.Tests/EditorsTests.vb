@@ -275,9 +275,17 @@ Partial Public Class GuiDataTests
     ''' </summary>
     <Fact>
     Public Sub APriceGroupClosesUntouchedWithoutQuestionAndStoresPricesTypedRowAfterRow()
-        Assert.True(Exec("INSERT INTO Ticket (CompanyCode, Code, MinUnit, MaxUnit, Label) VALUES ('1', 'TPA', 1, 1, 'Adult day'), ('1', 'TPB', 1, 1, 'Child day')"))
+        Assert.True(Exec("INSERT INTO ProductType (CompanyCode, Code, Label) VALUES ('1', 'A', 'All day')"))
+        Assert.True(Exec("INSERT INTO CustomerType (CompanyCode, Code, Label) VALUES ('1', 'D', 'Adult')"))
+        Assert.True(Exec("INSERT INTO Unit (CompanyCode, Code, Label) VALUES ('1', 'J', 'Day')"))
         Try
             StartMainWindow()
+            ' The tickets ADJ 1..1 and 2..2, their editors closed as they opened.
+            For MinUnit As Integer = 1 To 2
+                NewTicket("A", "D", "J", MinUnit)
+                GGlobal.mdiMainForm.MDIs.OfType(Of mdiTicket)().Single().Close()
+                Application.DoEvents()
+            Next
             Dim Editor As New mdiPriceGroupDescribed
             Editor.PriceGroupCode.Value = "STAND"
             Editor.PriceGroupCompanyCode.Value = "1"
@@ -295,8 +303,8 @@ Partial Public Class GuiDataTests
             Editor.Show()
             Application.DoEvents()
             Dim Grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Editor.List
-            Dim Adult As Integer = Enumerable.Range(0, Grid.RowCount).First(Function(i) Grid.Columns(0).CellText(i).StartsWith("TPA"))
-            Assert.StartsWith("TPB", Grid.Columns(0).CellText(Adult + 1))
+            Dim Adult As Integer = Enumerable.Range(0, Grid.RowCount).First(Function(i) Grid.Columns(0).CellText(i).StartsWith("ADJ1..1"))
+            Assert.StartsWith("ADJ2..2", Grid.Columns(0).CellText(Adult + 1))
             Grid.CurrentCell = Grid(2, Adult)
             Grid.BeginEdit(True)
             Grid.EditingControl.Text = "21.5"
@@ -311,11 +319,15 @@ Partial Public Class GuiDataTests
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-            Assert.Equal({"TPA 21.5", "TPB 23.05"}, ReadRows("SELECT Ticket_Code, Price FROM Price WHERE CompanyCode='1' AND PriceGroup_Code='STAND' AND Ticket_Code IN ('TPA', 'TPB') ORDER BY Ticket_Code",
-                                                             Function(RS) Trim(RS.rdoColumns("Ticket_Code").Value) & " " & CDbl(RS.rdoColumns("Price").Value)))
+            Assert.Equal({"ADJ1 21.5", "ADJ2 23.05"}, ReadRows("SELECT Ticket_Code, Ticket_MinUnit, Price FROM Price WHERE CompanyCode='1' AND PriceGroup_Code='STAND' AND Ticket_Code='ADJ' ORDER BY Ticket_MinUnit",
+                                                               Function(RS) Trim(RS.rdoColumns("Ticket_Code").Value) & RS.rdoColumns("Ticket_MinUnit").Value & " " & CDbl(RS.rdoColumns("Price").Value)))
         Finally
-            Exec("DELETE FROM Price WHERE CompanyCode='1' AND Ticket_Code IN ('TPA', 'TPB')")
-            Exec("DELETE FROM Ticket WHERE CompanyCode='1' AND Code IN ('TPA', 'TPB')")
+            Exec("DELETE FROM Price WHERE CompanyCode='1' AND Ticket_Code='ADJ'")
+            Exec("DELETE FROM ParamTicket WHERE Ticket_CompanyCode='1' AND Ticket_Code='ADJ'")
+            Exec("DELETE FROM Ticket WHERE CompanyCode='1' AND Code='ADJ'")
+            Exec("DELETE FROM ProductType WHERE CompanyCode='1' AND Code='A'")
+            Exec("DELETE FROM CustomerType WHERE CompanyCode='1' AND Code='D'")
+            Exec("DELETE FROM Unit WHERE CompanyCode='1' AND Code='J'")
         End Try
     End Sub
 
@@ -331,10 +343,19 @@ Partial Public Class GuiDataTests
         Dim Shipped As String = IO.File.ReadAllText(Ini)
         IO.File.WriteAllText(Ini, Shipped.Replace("[IXNOREL]", "[IXNOREL]" & vbLf & "NEWCASHDESK=0"))
         Assert.True(UpgradeSupport.GBasicGBGlobal_definst.GB.Init(False))
-        Assert.True(Exec("INSERT INTO Paper (CompanyCode, Code, Label, CashDeskStock, SequentialPaper) VALUES ('1', 'GR', 'GR roll', 1, 0)"))
-        Assert.True(Exec("INSERT INTO Stock (CompanyCode, InternalRef, StockDate, StartNum, EndNum, Quantity, Paper_Code) VALUES ('1', 1, ?, 0, 0, 500, 'GR')", Today))
         Try
             WithRights(Sub()
+                           ' The paper GR, kept at the cash desk, with a stock of 500, as the paper window saves it.
+                           Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+                           Dim Paper As New GData.GPaper
+                           Paper.CompanyCode.Value = "1"
+                           Paper.Code.Value = "GR"
+                           Paper.Label.Value = "GR roll"
+                           Paper.CashDeskStock.Value = True
+                           Paper.Price.Value = 0
+                           Paper.CurrencyCode.Value = GD.MainCurrency.Code.Value
+                           Paper.Currency_CompanyCode.Value = GD.MainCurrency.CompanyCode.Value
+                           Assert.True(Paper.AddNew(True) AndAlso Paper.LinkStock(New GBasic.GBDate(Today), 0, 0, 500, True), GD.Error.ToString())
                            Dim NewModel As New frmNewCashDeskModel
                            NewModel.Show()
                            Application.DoEvents()

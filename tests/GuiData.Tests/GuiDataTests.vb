@@ -593,6 +593,23 @@ Public Class GuiDataTests
     ''' A ticket is made from a product type, a customer type and a unit in the new-ticket dialog,
     ''' which opens it in the ticket editor; the editor saves the new label and the list deletes it.
     ''' </summary>
+    ''' <summary>
+    ''' Makes in the new-ticket dialog the ticket of company 1's product type, customer type and
+    ''' unit from MinUnit usages, which the dialog opens in the ticket editor.
+    ''' </summary>
+    Private Sub NewTicket(ByVal Product As String, ByVal Customer As String, ByVal Unit As String, ByVal MinUnit As Integer)
+        Dim Dialog As New frmNewTicket
+        Dialog.Show()
+        Application.DoEvents()
+        Assert.True(Dialog.GComboProduct.SelectItemByCodeAndSuffix(Product, "1"))
+        Assert.True(Dialog.GComboCustomer.SelectItemByCodeAndSuffix(Customer, "1"))
+        Assert.True(Dialog.GComboUnit.SelectItemByCodeAndSuffix(Unit, "1"))
+        Dialog.mskMinUnit.Text = CStr(MinUnit)
+        Dialog.cmdOK.PerformClick()
+        Application.DoEvents()
+        Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+    End Sub
+
     <Fact>
     Public Sub ATicketIsCreatedEditedAndDeletedThroughItsForms()
         StartMainWindow()
@@ -605,16 +622,7 @@ Public Class GuiDataTests
         Assert.True(MDB.ExecuteQuery("INSERT INTO Unit (CompanyCode, Code, Label) VALUES ('1', 'U', 'Pass')"))
         ' A new ticket takes the tax EXO (exempt, shipped with company 1), which its editor requires.
         Try
-            Dim NewTicket As New frmNewTicket
-            NewTicket.Show()
-            Application.DoEvents()
-            Assert.True(NewTicket.GComboProduct.SelectItemByCodeAndSuffix("P", "1"))
-            Assert.True(NewTicket.GComboCustomer.SelectItemByCodeAndSuffix("C", "1"))
-            Assert.True(NewTicket.GComboUnit.SelectItemByCodeAndSuffix("U", "1"))
-            NewTicket.mskMinUnit.Text = "2"
-            NewTicket.cmdOK.PerformClick()
-            Application.DoEvents()
-            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            NewTicket("P", "C", "U", 2)
             Dim Ticket As New GData.GTicket
             Assert.True(GD.FindTicket(Company, New GBasic.GBString("PCU"), 2, Ticket))
             Assert.Equal("Day Adult Pass", Ticket.Label.Value)
