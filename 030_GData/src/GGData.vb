@@ -2050,7 +2050,7 @@ Partial Public Class GGData
             Dim rdo As GBasic.GMDBResultSet = Nothing
             OK = MDB.ExecuteQueryWithResult(Query, rdo, Nbr)
             If OK Then
-                Qty = CInt(rdo.rdoColumns("Qty").Value)
+                If Not IsDBNull(rdo.rdoColumns("Qty").Value) Then Qty = CInt(rdo.rdoColumns("Qty").Value)
                 rdo.Close()
 
                 Query = "SELECT SUM(Quantity) AS Qty"

@@ -335,7 +335,8 @@ Partial Public Class GuiDataTests
     ''' Cash desk models, with the stock right and an installation whose cash desk is not the new
     ''' one (GBasic.ini's NEWCASHDESK=0): in a geographic model's paper stock, an unknown paper is
     ''' refused, a paper typed by its label is taken and shown so, and OK stores the row with the
-    ''' paper's code.
+    ''' paper's code; while the paper has no stock at all, OK refuses the quantity in words, and
+    ''' the stock saved next and then the row are stored.
     ''' </summary>
     <Fact>
     Public Sub APaperTypedByItsLabelInACashDeskModelsStockIsStoredWithItsCode()
@@ -345,7 +346,7 @@ Partial Public Class GuiDataTests
         Assert.True(UpgradeSupport.GBasicGBGlobal_definst.GB.Init(False))
         Try
             WithRights(Sub()
-                           ' The paper GR, kept at the cash desk, with a stock of 500, as the paper window saves it.
+                           ' The paper GR, kept at the cash desk, as the paper window saves it.
                            Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
                            Dim Paper As New GData.GPaper
                            Paper.CompanyCode.Value = "1"
@@ -355,7 +356,7 @@ Partial Public Class GuiDataTests
                            Paper.Price.Value = 0
                            Paper.CurrencyCode.Value = GD.MainCurrency.Code.Value
                            Paper.Currency_CompanyCode.Value = GD.MainCurrency.CompanyCode.Value
-                           Assert.True(Paper.AddNew(True) AndAlso Paper.LinkStock(New GBasic.GBDate(Today), 0, 0, 500, True), GD.Error.ToString())
+                           Assert.True(Paper.AddNew(True), GD.Error.ToString())
                            Dim NewModel As New frmNewCashDeskModel
                            NewModel.Show()
                            Application.DoEvents()
@@ -373,6 +374,14 @@ Partial Public Class GuiDataTests
                            Assert.Equal("", Editor.TDBStock.Columns(1).CellText(0))
                            TypeInCell(Editor.TDBStock, 1, 0, "GR roll")
                            Assert.Equal("GR roll", Editor.TDBStock.Columns(1).CellText(0))
+                           TypeInCell(Editor.TDBStock, 5, 0, "100")
+                           Editor.cmdOK.PerformClick()
+                           Application.DoEvents()
+                           Assert.Equal({"Error: The stock is more than the paper allows (GR roll)"}, boxes)
+                           boxes.Clear()
+                           ' Its stock of 500, as the paper window saves it.
+                           Assert.True(Paper.LinkStock(New GBasic.GBDate(Today), 0, 0, 500, True), GD.Error.ToString())
+                           Assert.Equal(1, CountRows("SELECT Quantity FROM Stock WHERE CompanyCode='1' AND Paper_Code='GR' AND Quantity=500"))
                            TypeInCell(Editor.TDBStock, 5, 0, "100")
                            Editor.cmdOK.PerformClick()
                            Application.DoEvents()

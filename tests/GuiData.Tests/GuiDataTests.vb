@@ -103,6 +103,9 @@ Public Class GuiDataTests
     End Sub
 
     Private Shared Function Texts(ByVal Parent As Control) As String
+        ' Mono's message box draws its text, which it keeps in a field.
+        Dim Drawn As Reflection.FieldInfo = Parent.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If Drawn IsNot Nothing Then Return CStr(Drawn.GetValue(Parent))
         Return String.Join(" ", Parent.Controls.Cast(Of Control)().Select(Function(c) c.Text & " " & Texts(c)))
     End Function
 
