@@ -206,7 +206,7 @@ namespace AxMSComctlLib
         protected override void OnNodeMouseClick(TreeNodeMouseClickEventArgs e)
         {
             base.OnNodeMouseClick(e);
-            if ((e.Node.Bounds.Contains(e.Location) || FullRowSelect) && SelectedNode != e.Node) SelectedNode = e.Node;
+            if (((HitTest(e.Location).Location & (TreeViewHitTestLocations.Image | TreeViewHitTestLocations.Label)) != 0 || FullRowSelect) && SelectedNode != e.Node) SelectedNode = e.Node;
             ClickEvent?.Invoke(this, EventArgs.Empty);
         }
 

@@ -1054,6 +1054,81 @@ Public Class GuiDataTests
         End Try
     End Sub
 
+    ''' <summary>A click on the ON/OFF picture of the node Key, taken by the tree as it takes the mouse's.</summary>
+    Private Shared Sub ClickPicture(ByVal Tree As AxMSComctlLib.AxTreeView, ByVal Key As String)
+        Dim Text As Drawing.Rectangle = Tree.Nodes(Key).Bounds
+        Dim Click As New MouseEventArgs(MouseButtons.Left, 1, Text.X - 3 - Tree.ImageList.ImageSize.Width \ 2, Text.Y + Text.Height \ 2, 0)
+        For Each Name As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tree, {Click})
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' The company editor's services tab: after a click on Article's picture (the editor's first
+    ''' click switches none), a click on Rental's picture switches Rental on, not Article; OK stores it.
+    ''' </summary>
+    <Fact>
+    Public Sub APictureClickInTheCompanyServicesSwitchesItsNode()
+        Const Services As String = "SELECT Service_Code FROM CompanyService WHERE Company_Code='1'"
+        Dim Read = Function() ReadRows(Services, Function(RS) CStr(RS.rdoColumns("Service_Code").Value))
+        Dim Before As List(Of String) = Read()
+        Try
+            StartGeneralCompanyWindow()
+            Dim List As New frmCompanyList
+            List.Show()
+            Application.DoEvents()
+            SelectRow(List.TDBGrid1, "1")
+            List.cmdOpen.PerformClick()
+            Application.DoEvents()
+            Dim Editor As mdiCompany = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCompany)().Single()
+            Editor.SSTab1.SelectedTab = Editor._SSTab1_TabPage4
+            Application.DoEvents()
+            ClickPicture(Editor.TV1, "SArticle")
+            ClickPicture(Editor.TV1, "SRental")
+            Assert.Equal({"OFF", "ON"}, {Editor.TV1.Nodes("SArticle").Image, Editor.TV1.Nodes("SRental").Image})
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.Contains("SRental", Read())
+            Assert.DoesNotContain("SArticle", Read())
+        Finally
+            For Each Service As String In Read().Except(Before)
+                Exec("DELETE FROM CompanyService WHERE Company_Code='1' AND Service_Code=?", Service)
+            Next
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A new profile's rights (every right of the company): after a click on Account's picture, a
+    ''' click on Adjustment's picture switches Adjustment off, not Account; OK stores it.
+    ''' </summary>
+    <Fact>
+    Public Sub APictureClickInAProfilesRightsSwitchesItsNode()
+        Const Rights As String = "SELECT Service_Code FROM ProfileService WHERE Profile_CompanyCode='1' AND Profile_Code='TPR' AND Service_Code='"
+        Try
+            StartMainWindow()
+            Dim NewProfile As New frmNewProfile
+            NewProfile.Show()
+            Application.DoEvents()
+            NewProfile.mskCode.Text = "TPR"
+            NewProfile.mskLabel.Text = "Picture clicks"
+            NewProfile.cmdOK.PerformClick()
+            Application.DoEvents()
+            Dim Editor As mdiProfile = GGlobal.mdiMainForm.MDIs.OfType(Of mdiProfile)().Single()
+            ClickPicture(Editor.TreeView, "SAccount")
+            ClickPicture(Editor.TreeView, "SAdjustment")
+            Assert.Equal({"ON", "OFF"}, {Editor.TreeView.Nodes("SAccount").Image, Editor.TreeView.Nodes("SAdjustment").Image})
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.Equal({1, 0}, {CountRows(Rights & "SAccount'"), CountRows(Rights & "SAdjustment'")})
+        Finally
+            Exec("DELETE FROM ProfileService WHERE Profile_CompanyCode='1' AND Profile_Code='TPR'")
+            Exec("DELETE FROM Profile WHERE CompanyCode='1' AND Code='TPR'")
+        End Try
+    End Sub
+
     ''' <summary>The tables of GData that have a company column, with that column.</summary>
     Private Shared Function CompanyColumns(ByVal MDB As GBasic.GMDB) As DataTable
         Dim Columns As DataTable = Nothing
