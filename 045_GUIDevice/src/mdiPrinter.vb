@@ -426,9 +426,10 @@ Friend Class mdiPrinter
 				fraConnectDisc.Visible = True
 				If Not txtDiscPath.Visible Then txtDiscPath.Visible = True
 				If Not cmdDiscPath.Visible Then cmdDiscPath.Visible = True
-				' The disc connection needs a non-empty, accessible folder.
+				' The disc connection needs a non-empty, accessible folder; a relative one is under
+				' the local path, where the printer driver writes it.
 				If txtDiscPath.Text <> "" Then
-					dir.Root = txtDiscPath.Text
+					dir.Root = IO.Path.Combine(GBasicGBGlobal_definst.GB.GLocalPath, txtDiscPath.Text)
 					bValid = bValid And dir.IsAccessible(False)
 				Else
 					bValid = False

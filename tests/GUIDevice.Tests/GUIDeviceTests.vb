@@ -121,6 +121,37 @@ Public Class GUIDeviceTests
     End Sub
 
     <Fact>
+    Public Sub TheShippedTicketPrinterTakesAChangedLabelByOK()
+        ' Printer 1 as g7/LocalIni/GDevice.ini ships it: a virtual printer writing into PRINT\TICKETS
+        ' of the installation, a folder that a fresh installation has.
+        Dim shipped As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "g7", "LocalIni", "GDevice.ini")
+        Directory.CreateDirectory(Path.Combine(F.Root, "PRINT", "TICKETS"))
+        Dim ini As String = Path.Combine(F.Root, "LocalIni", "S1", "GDevice.ini")
+        Dim keptIni As Byte() = File.ReadAllBytes(ini)
+        Dim kept As New GDevice.GPrinter
+        kept.Update(GDevice.GPrinter.GetPrinter(1))
+        GDevice.GPrinter.GetPrinter(1).Update(GDevice.GGDevice.FindAllDistantPrinters(shipped)(0))
+        Try
+            Dim box As New mdiPrinter
+            box.Printer = GDevice.GPrinter.GetPrinter(1)
+            box.Create = False
+            box.Show()
+            Application.DoEvents()
+            Assert.True(box.CmdOk.Enabled)
+            box.txtDiscPath.Text = "PRINT\NONE"
+            Assert.False(box.CmdOk.Enabled)
+            box.txtDiscPath.Text = "PRINT\TICKETS"
+            box.mskName.Text = "Tickets"
+            box.CmdOk.PerformClick()
+
+            Assert.Contains("[Printer1]" & vbCrLf & "Type=" & CInt(GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter) & vbCrLf & "Name=Tickets" & vbCrLf & "Param=DISC,PRINT\TICKETS" & vbCrLf, F.Saved())
+        Finally
+            GDevice.GPrinter.GetPrinter(1).Update(kept)
+            File.WriteAllBytes(ini, keptIni)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheLoginFindsTheCompanyOfTheCodeItsComboShows()
         ' The only company is chosen (its combo shows "code name"); the administrator's login finds
         ' it and then stops at the lock key, which can't be had here.
