@@ -646,6 +646,9 @@ namespace C1.Win.C1TrueDBGrid
             }
             if (e.RowIndex == sameRow && e.ColumnIndex == sameCol) return;
             rowDirty = true;
+            // Mono's grid never marks a combo cell dirty: the value picked or typed in its list is the
+            // user's change.
+            if (IsCurrentCellInEditMode && CurrentCell is DataGridViewComboBoxCell && CurrentCellAddress == new Point(e.ColumnIndex, e.RowIndex)) Change?.Invoke(this, EventArgs.Empty);
             // An edit being committed is reported once it has ended (CellEndEdit), as the C1 grid
             // does: a handler that refreshes the grid meanwhile would have it commit again.
             updatedCol = e.ColumnIndex;
@@ -711,9 +714,11 @@ namespace C1.Win.C1TrueDBGrid
         private void ListItemPicked(object sender, EventArgs e)
         {
             if (!(CurrentCell is DataGridViewComboBoxCell)) return;
+            // ComboSelect names the column picked in, which AfterColUpdate's handler may have left (Refresh).
+            int col = CurrentCell.ColumnIndex;
             CommitEdit(DataGridViewDataErrorContexts.Commit);
             RaiseAfterColUpdate();
-            ComboSelect?.Invoke(this, new ColEventArgs(CurrentCell.ColumnIndex, Columns[CurrentCell.ColumnIndex]));
+            ComboSelect?.Invoke(this, new ColEventArgs(col, Columns[col]));
         }
 
         protected override void OnCurrentCellChanged(EventArgs e)

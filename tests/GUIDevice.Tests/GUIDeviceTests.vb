@@ -238,4 +238,46 @@ Public Class GUIDeviceTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub APaperPickedForATrayOfThePrinterIsStoredByItsOK()
+        ' An installation whose cash desk is not the new one (GBasic.ini's NEWCASHDESK=0): the
+        ' printer window has its paper tab, which lists the papers of the login's company (1, as
+        ' its combo sets it), here GLP, as GData's paper window saves it.
+        Dim ini As String = Path.Combine(F.Root, "Ini", "GBasic.ini")
+        Dim shipped As String = File.ReadAllText(ini)
+        File.WriteAllText(ini, shipped.Replace("[IXNOREL]", "[IXNOREL]" & vbLf & "NEWCASHDESK=0"))
+        Assert.True(UpgradeSupport.GBasicGBGlobal_definst.GB.Init(False))
+        Dim paper As New GData.GPaper
+        paper.CompanyCode.Value = "1"
+        paper.Code.Value = "GLP"
+        paper.Label.Value = "GLP roll"
+        paper.Price.Value = 0
+        paper.CurrencyCode.Value = UpgradeSupport.GDataGDGlobal_definst.GD.MainCurrency.Code.Value
+        paper.Currency_CompanyCode.Value = UpgradeSupport.GDataGDGlobal_definst.GD.MainCurrency.CompanyCode.Value
+        Assert.True(paper.AddNew(True))
+        GGlobal.UI.CompanyCode.Value = "1"
+        Try
+            ' Printer 1's window, as the printer list opens it: the mouse picks the paper in the
+            ' list of the first tray's paper cell, and OK saves.
+            Dim box As New mdiPrinter
+            box.Printer = GDevice.GPrinter.GetPrinter(1)
+            box.Create = False
+            box.Show()
+            box.SSTab1.SelectedTab = CType(box.TDBGrid1.Parent, TabPage)
+            Application.DoEvents()
+            box.TDBGrid1.CurrentCell = box.TDBGrid1(2, 0)
+            box.TDBGrid1.BeginEdit(True)
+            Dim list As ComboBox = CType(box.TDBGrid1.EditingControl, ComboBox)
+            list.SelectedItem = "GLP roll"
+            GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, {EventArgs.Empty})
+            box.CmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.Contains("cut=0" & vbLf & "PaperSource_1=1-GLP" & vbLf, F.Saved())
+        Finally
+            File.WriteAllText(ini, shipped)
+            UpgradeSupport.GBasicGBGlobal_definst.GB.Init(False)
+            paper.Delete(True)
+        End Try
+    End Sub
+
 End Class
