@@ -441,8 +441,25 @@ namespace C1.Win.C1TrueDBGrid
         /// <summary>Redisplays the grid with the current data of its source.</summary>
         public override void Refresh()
         {
-            Manager?.Refresh();
+            if (!repainting) Manager?.Refresh();
             base.Refresh();
+        }
+
+        // Mono's Control repaints a control that is enabled or disabled through Refresh, and a message
+        // box disables its form: that only repaints, no rows are reloaded under an edit being checked.
+        private bool repainting;
+
+        protected override void OnEnabledChanged(EventArgs e)
+        {
+            repainting = true;
+            try
+            {
+                base.OnEnabledChanged(e);
+            }
+            finally
+            {
+                repainting = false;
+            }
         }
 
         /// <summary>Writes the edited row to the data source.</summary>

@@ -391,6 +391,43 @@ Partial Public Class GuiDataTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Papers, a new numbered paper's stock: an end number below the start, taken by Return, is
+    ''' refused by one box and leaves every cell of the row as it was; the right end typed next is
+    ''' stored once by OK.
+    ''' </summary>
+    <Fact>
+    Public Sub AStockEndBelowItsStartIsRefusedByOneBoxAndTheRightEndIsStored()
+        Try
+            WithRights(Sub()
+                           Dim Paper As New mdiPaper With {.Create = True}
+                           Paper.Show()
+                           Application.DoEvents()
+                           Paper.mskCode.Text = "GE"
+                           Paper.mskLabel.Text = "GE tickets"
+                           Paper.chkStock.CheckState = CheckState.Checked
+                           Paper.cmdNewStk.PerformClick()
+                           Application.DoEvents()
+                           Dim Grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Paper.TDBStock
+                           Dim Cells = Function() String.Join("|", Enumerable.Range(0, 5).Select(Function(c) Grid.Columns(c).CellText(0)))
+                           TypeInCell(Grid, 2, 0, "1001")
+                           Dim Typed As String = Cells()
+                           TypeInCell(Grid, 3, 0, "900")
+                           Assert.Equal(1, boxes.Count)
+                           Assert.Equal(Typed, Cells())
+                           TypeInCell(Grid, 3, 0, "1100")
+                           Paper.cmdOK.PerformClick()
+                           Application.DoEvents()
+                           Assert.Equal(1, boxes.Count)
+                           Assert.Equal({"1001 1100 100"}, ReadRows("SELECT StartNum, EndNum, Quantity FROM Stock WHERE CompanyCode='1' AND Paper_Code='GE'",
+                                                                     Function(RS) RS.rdoColumns("StartNum").Value & " " & RS.rdoColumns("EndNum").Value & " " & RS.rdoColumns("Quantity").Value))
+                       End Sub, "SGDPaper", "SGDPaperUpd", "SGDStock")
+        Finally
+            Exec("DELETE FROM Stock WHERE CompanyCode='1' AND Paper_Code='GE'")
+            Exec("DELETE FROM Paper WHERE CompanyCode='1' AND Code='GE'")
+        End Try
+    End Sub
+
     ''' <summary>The rows that SQL reads from GData, each as Row writes it.</summary>
     Private Shared Function ReadRows(ByVal SQL As String, ByVal Row As Func(Of GBasic.GMDBResultSet, String)) As List(Of String)
         Dim MDB As New GBasic.GMDB
