@@ -567,7 +567,9 @@ namespace C1.Win.C1TrueDBGrid
             C1DataColumn c = Columns[e.ColumnIndex];
             if (!(base.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn))
             {
-                e.Value = FormatValue(c, e.RowIndex, e.Value);
+                // NumberFormat and FormatText format what is shown: the cell being edited holds its value.
+                bool editing = IsCurrentCellInEditMode && CurrentCellAddress == new Point(e.ColumnIndex, e.RowIndex);
+                e.Value = editing ? Convert.ToString(c.ValueItems.Display(e.Value)) : FormatValue(c, e.RowIndex, e.Value);
                 e.FormattingApplied = true;
             }
             if (FetchRowStyles && FetchRowStyle != null)

@@ -392,6 +392,58 @@ Partial Public Class GuiDataTests
     End Sub
 
     ''' <summary>
+    ''' The price group STAND, its prices shown as the main currency formats them: a price is edited
+    ''' from its number, so a digit changed in place, then Return, and the next row's price, clicked
+    ''' and changed so, are stored by OK, and the cells still show the currency.
+    ''' </summary>
+    <Fact>
+    Public Sub APriceChangedInPlaceInThePriceGroupIsStoredByOk()
+        Assert.True(Exec("INSERT INTO ProductType (CompanyCode, Code, Label) VALUES ('1', 'A', 'All day')"))
+        Assert.True(Exec("INSERT INTO CustomerType (CompanyCode, Code, Label) VALUES ('1', 'D', 'Adult')"))
+        Assert.True(Exec("INSERT INTO Unit (CompanyCode, Code, Label) VALUES ('1', 'J', 'Day')"))
+        Try
+            StartMainWindow()
+            NewTicket("A", "D", "J", 1)
+            NewTicket("A", "D", "J", 2)
+            Dim Editor As New mdiPriceGroupDescribed
+            Editor.PriceGroupCode.Value = "STAND"
+            Editor.PriceGroupCompanyCode.Value = "1"
+            Editor.Show()
+            Application.DoEvents()
+            Dim Grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Editor.List
+            Dim Adult As Integer = Enumerable.Range(0, Grid.RowCount).First(Function(i) Grid.Columns(0).CellText(i).StartsWith("ADJ1..1"))
+            Dim PressReturn = Sub() GetType(DataGridView).GetMethod("ProcessDialogKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid, {Keys.Return})
+            For Row As Integer = Adult To Adult + 1
+                Grid.CurrentCell = Grid(2, Row)
+                Grid.BeginEdit(True)
+                Grid.EditingControl.Text = "21.45"
+                PressReturn()
+            Next
+            ' The first price clicked, a digit changed and Return; then the next row's price.
+            Grid.CurrentCell = Grid(2, Adult)
+            For Each Digit As String In {"7", "9"}
+                ClickCell(Grid, 2, Grid.CurrentCellAddress.Y)
+                Assert.Equal("21.45", Grid.EditingControl.Text)
+                Grid.EditingControl.Text = Grid.EditingControl.Text.Replace("5", Digit)
+                PressReturn()
+            Next
+            Assert.Equal({"21.47 €", "21.49 €"}, {Grid(2, Adult).FormattedValue, Grid(2, Adult + 1).FormattedValue})
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.Equal({"ADJ1 21.47", "ADJ2 21.49"}, ReadRows("SELECT Ticket_Code, Ticket_MinUnit, Price FROM Price WHERE CompanyCode='1' AND PriceGroup_Code='STAND' AND Ticket_Code='ADJ' ORDER BY Ticket_MinUnit",
+                                                               Function(RS) Trim(RS.rdoColumns("Ticket_Code").Value) & RS.rdoColumns("Ticket_MinUnit").Value & " " & CDbl(RS.rdoColumns("Price").Value)))
+        Finally
+            Exec("DELETE FROM Price WHERE CompanyCode='1' AND Ticket_Code='ADJ'")
+            Exec("DELETE FROM ParamTicket WHERE Ticket_CompanyCode='1' AND Ticket_Code='ADJ'")
+            Exec("DELETE FROM Ticket WHERE CompanyCode='1' AND Code='ADJ'")
+            Exec("DELETE FROM ProductType WHERE CompanyCode='1' AND Code='A'")
+            Exec("DELETE FROM CustomerType WHERE CompanyCode='1' AND Code='D'")
+            Exec("DELETE FROM Unit WHERE CompanyCode='1' AND Code='J'")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Papers, a new numbered paper's stock: an end number below the start, taken by Return, is
     ''' refused by one box and leaves every cell of the row as it was; the right end typed next is
     ''' stored once by OK.
