@@ -294,7 +294,7 @@ namespace C1.Win.C1TrueDBGrid
                 col.Resizable = d.AllowSizing && Splits[0].AllowHorizontalSizing ? DataGridViewTriState.True : DataGridViewTriState.False;
                 col.SortMode = allowSort && !(col is DataGridViewButtonColumn) ? DataGridViewColumnSortMode.Automatic : DataGridViewColumnSortMode.NotSortable;
                 col.AutoSizeMode = DataGridViewAutoSizeColumnMode.NotSet;
-                if (d.Width > 0) col.Width = d.Width;
+                if (d.Width > 0) { col.MinimumWidth = Math.Min(col.MinimumWidth, d.Width); col.Width = d.Width; }
                 var style = new DataGridViewCellStyle();
                 d.Style.ApplyTo(style);
                 col.DefaultCellStyle = style;
@@ -306,9 +306,10 @@ namespace C1.Win.C1TrueDBGrid
             if (Splits.Count > 1)
                 for (int i = base.Columns.Count - 1; i >= 0 && i < Columns.Count; i--)
                     if (Splits[0].DisplayColumns[i].Visible) { base.Columns[i].Frozen = true; break; }
+            // The right column takes the room left, and keeps its width where there is none.
             if (extendRightColumn)
                 for (int i = base.Columns.Count - 1; i >= 0; i--)
-                    if (base.Columns[i].Visible) { base.Columns[i].AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill; break; }
+                    if (base.Columns[i].Visible) { base.Columns[i].MinimumWidth = base.Columns[i].Width; base.Columns[i].AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill; break; }
             // Hidden columns are placed after the shown ones: Mono's grid counts their width when
             // it works out the columns in view, and would scroll sideways to reach a cell in view.
             // Each column moved to the end takes int.MaxValue, which Mono's grid renumbers.

@@ -5,7 +5,8 @@ Partial Public Class GuiDataTests
 
     ''' <summary>
     ''' A layout of no printer type is given the virtual printer (26) and a new text field in its
-    ''' editor: OK saves both and closes the editor.
+    ''' editor, whose font is typed in the grid's last column (shown at its width, the grid too
+    ''' narrow for its columns): OK saves them and closes the editor.
     ''' </summary>
     <Fact>
     Public Sub TheLayoutEditorSavesItsPrinterTypeAndANewTextField()
@@ -14,6 +15,8 @@ Partial Public Class GuiDataTests
             Dim Editor As mdiPrintingFormat = NewLayoutEditor("TL1", 0)
             Editor.GComboPrinter.BoundText = "26"
             NewTextField(Editor)
+            Assert.Equal(Editor.lstText.Splits(0).DisplayColumns(18).Width, CType(Editor.lstText, DataGridView).Columns(18).Width)
+            TypeInCell(Editor.lstText, 18, 0, "Courier New")
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
@@ -21,7 +24,9 @@ Partial Public Class GuiDataTests
             Dim Format As New GData.GPrintingFormat
             Assert.True(GD.FindPrintingFormat(New GBasic.GBString("1"), New GBasic.GBString("TL1"), Format))
             Assert.Equal(26, CInt(Format.PrinterType_Code))
-            Assert.True(Format.FindFirstTextField(New GData.GTextField))
+            Dim Field As New GData.GTextField
+            Assert.True(Format.FindFirstTextField(Field))
+            Assert.Equal("Courier New", Field.Font.Value)
         Finally
             Exec("DELETE FROM TextField WHERE CompanyCode='1' AND PrintingFormat_Code='TL1'")
             Exec("DELETE FROM PrintingFormat WHERE CompanyCode='1' AND Code='TL1'")
