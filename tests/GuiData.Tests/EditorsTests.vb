@@ -271,7 +271,8 @@ Partial Public Class GuiDataTests
     ''' The price group STAND: opened and closed untouched, once its grid has reloaded its rows as the
     ''' main window's return to it reloads them, it asks nothing. A price typed for one ticket and
     ''' taken by Return leaves the ticket column in view; a click on that price, left as it shows, then
-    ''' on the next ticket's price, a price, and OK store both prices once.
+    ''' on the next ticket's price, a price, and OK store both prices once. Reopened, each price is
+    ''' edited from its number (shown with the currency): a digit changed, Return, and OK store it.
     ''' </summary>
     <Fact>
     Public Sub APriceGroupClosesUntouchedWithoutQuestionAndStoresPricesTypedRowAfterRow()
@@ -286,22 +287,22 @@ Partial Public Class GuiDataTests
                 GGlobal.mdiMainForm.MDIs.OfType(Of mdiTicket)().Single().Close()
                 Application.DoEvents()
             Next
-            Dim Editor As New mdiPriceGroupDescribed
-            Editor.PriceGroupCode.Value = "STAND"
-            Editor.PriceGroupCompanyCode.Value = "1"
-            Editor.Show()
-            Application.DoEvents()
+            Dim Open = Function()
+                           Dim PriceGroup As New mdiPriceGroupDescribed
+                           PriceGroup.PriceGroupCode.Value = "STAND"
+                           PriceGroup.PriceGroupCompanyCode.Value = "1"
+                           PriceGroup.Show()
+                           Application.DoEvents()
+                           Return PriceGroup
+                       End Function
+            Dim Editor As mdiPriceGroupDescribed = Open()
             Editor.List.Refresh()
             Application.DoEvents()
             Editor.Close()
             Application.DoEvents()
             Assert.True(Editor.IsDisposed AndAlso boxes.Count = 0, String.Join(" | ", boxes))
 
-            Editor = New mdiPriceGroupDescribed
-            Editor.PriceGroupCode.Value = "STAND"
-            Editor.PriceGroupCompanyCode.Value = "1"
-            Editor.Show()
-            Application.DoEvents()
+            Editor = Open()
             Dim Grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Editor.List
             Dim Adult As Integer = Enumerable.Range(0, Grid.RowCount).First(Function(i) Grid.Columns(0).CellText(i).StartsWith("ADJ1..1"))
             Assert.StartsWith("ADJ2..2", Grid.Columns(0).CellText(Adult + 1))
@@ -319,8 +320,24 @@ Partial Public Class GuiDataTests
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-            Assert.Equal({"ADJ1 21.5", "ADJ2 23.05"}, ReadRows("SELECT Ticket_Code, Ticket_MinUnit, Price FROM Price WHERE CompanyCode='1' AND PriceGroup_Code='STAND' AND Ticket_Code='ADJ' ORDER BY Ticket_MinUnit",
-                                                               Function(RS) Trim(RS.rdoColumns("Ticket_Code").Value) & RS.rdoColumns("Ticket_MinUnit").Value & " " & CDbl(RS.rdoColumns("Price").Value)))
+            Dim Prices = Function() ReadRows("SELECT Ticket_Code, Ticket_MinUnit, Price FROM Price WHERE CompanyCode='1' AND PriceGroup_Code='STAND' AND Ticket_Code='ADJ' ORDER BY Ticket_MinUnit",
+                                             Function(RS) Trim(RS.rdoColumns("Ticket_Code").Value) & RS.rdoColumns("Ticket_MinUnit").Value & " " & CDbl(RS.rdoColumns("Price").Value))
+            Assert.Equal({"ADJ1 21.5", "ADJ2 23.05"}, Prices())
+
+            Editor = Open()
+            Grid = Editor.List
+            Grid.CurrentCell = Grid(2, Adult)
+            For Each Price As String In {"21.5", "23.05"}
+                ClickCell(Grid, 2, Grid.CurrentCellAddress.Y)
+                Assert.Equal(Price, Grid.EditingControl.Text)
+                Grid.EditingControl.Text = Price.Replace("5", "7")
+                GetType(DataGridView).GetMethod("ProcessDialogKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid, {Keys.Return})
+            Next
+            Assert.Equal({"21.70 €", "23.07 €"}, {Grid(2, Adult).FormattedValue, Grid(2, Adult + 1).FormattedValue})
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.Equal({"ADJ1 21.7", "ADJ2 23.07"}, Prices())
         Finally
             Exec("DELETE FROM Price WHERE CompanyCode='1' AND Ticket_Code='ADJ'")
             Exec("DELETE FROM ParamTicket WHERE Ticket_CompanyCode='1' AND Ticket_Code='ADJ'")
@@ -397,58 +414,6 @@ Partial Public Class GuiDataTests
             Exec("DELETE FROM CashDeskModel WHERE CompanyCode='1' AND Code='SHOP2'")
             Exec("DELETE FROM Stock WHERE CompanyCode='1' AND Paper_Code='GR'")
             Exec("DELETE FROM Paper WHERE CompanyCode='1' AND Code='GR'")
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' The price group STAND, its prices shown as the main currency formats them: a price is edited
-    ''' from its number, so a digit changed in place, then Return, and the next row's price, clicked
-    ''' and changed so, are stored by OK, and the cells still show the currency.
-    ''' </summary>
-    <Fact>
-    Public Sub APriceChangedInPlaceInThePriceGroupIsStoredByOk()
-        Assert.True(Exec("INSERT INTO ProductType (CompanyCode, Code, Label) VALUES ('1', 'A', 'All day')"))
-        Assert.True(Exec("INSERT INTO CustomerType (CompanyCode, Code, Label) VALUES ('1', 'D', 'Adult')"))
-        Assert.True(Exec("INSERT INTO Unit (CompanyCode, Code, Label) VALUES ('1', 'J', 'Day')"))
-        Try
-            StartMainWindow()
-            NewTicket("A", "D", "J", 1)
-            NewTicket("A", "D", "J", 2)
-            Dim Editor As New mdiPriceGroupDescribed
-            Editor.PriceGroupCode.Value = "STAND"
-            Editor.PriceGroupCompanyCode.Value = "1"
-            Editor.Show()
-            Application.DoEvents()
-            Dim Grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Editor.List
-            Dim Adult As Integer = Enumerable.Range(0, Grid.RowCount).First(Function(i) Grid.Columns(0).CellText(i).StartsWith("ADJ1..1"))
-            Dim PressReturn = Sub() GetType(DataGridView).GetMethod("ProcessDialogKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid, {Keys.Return})
-            For Row As Integer = Adult To Adult + 1
-                Grid.CurrentCell = Grid(2, Row)
-                Grid.BeginEdit(True)
-                Grid.EditingControl.Text = "21.45"
-                PressReturn()
-            Next
-            ' The first price clicked, a digit changed and Return; then the next row's price.
-            Grid.CurrentCell = Grid(2, Adult)
-            For Each Digit As String In {"7", "9"}
-                ClickCell(Grid, 2, Grid.CurrentCellAddress.Y)
-                Assert.Equal("21.45", Grid.EditingControl.Text)
-                Grid.EditingControl.Text = Grid.EditingControl.Text.Replace("5", Digit)
-                PressReturn()
-            Next
-            Assert.Equal({"21.47 €", "21.49 €"}, {Grid(2, Adult).FormattedValue, Grid(2, Adult + 1).FormattedValue})
-            Editor.cmdOk.PerformClick()
-            Application.DoEvents()
-            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-            Assert.Equal({"ADJ1 21.47", "ADJ2 21.49"}, ReadRows("SELECT Ticket_Code, Ticket_MinUnit, Price FROM Price WHERE CompanyCode='1' AND PriceGroup_Code='STAND' AND Ticket_Code='ADJ' ORDER BY Ticket_MinUnit",
-                                                               Function(RS) Trim(RS.rdoColumns("Ticket_Code").Value) & RS.rdoColumns("Ticket_MinUnit").Value & " " & CDbl(RS.rdoColumns("Price").Value)))
-        Finally
-            Exec("DELETE FROM Price WHERE CompanyCode='1' AND Ticket_Code='ADJ'")
-            Exec("DELETE FROM ParamTicket WHERE Ticket_CompanyCode='1' AND Ticket_Code='ADJ'")
-            Exec("DELETE FROM Ticket WHERE CompanyCode='1' AND Code='ADJ'")
-            Exec("DELETE FROM ProductType WHERE CompanyCode='1' AND Code='A'")
-            Exec("DELETE FROM CustomerType WHERE CompanyCode='1' AND Code='D'")
-            Exec("DELETE FROM Unit WHERE CompanyCode='1' AND Code='J'")
         End Try
     End Sub
 
