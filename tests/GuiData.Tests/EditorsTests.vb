@@ -473,9 +473,14 @@ Partial Public Class GuiDataTests
     ''' the edit where the click did not).</summary>
     Private Shared Sub ClickCell(ByVal Grid As DataGridView, ByVal Col As Integer, ByVal Row As Integer)
         Dim Cell As Drawing.Rectangle = Grid.GetCellDisplayRectangle(Col, Row, False)
-        Dim Click As New MouseEventArgs(MouseButtons.Left, 1, Cell.X + Cell.Width \ 2, Cell.Y + Cell.Height \ 2, 0)
+        ClickAt(Grid, Cell.X + Cell.Width \ 2, Cell.Y + Cell.Height \ 2)
+    End Sub
+
+    ''' <summary>A click at X, Y of the control, taken as it takes the mouse's.</summary>
+    Private Shared Sub ClickAt(ByVal Target As Control, ByVal X As Integer, ByVal Y As Integer)
+        Dim Click As New MouseEventArgs(MouseButtons.Left, 1, X, Y, 0)
         For Each Name As String In {"OnMouseDown", "OnMouseUp"}
-            GetType(DataGridView).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid, {Click})
+            GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {Click})
         Next
         Application.DoEvents()
     End Sub

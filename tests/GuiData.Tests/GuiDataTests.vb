@@ -1028,7 +1028,9 @@ Public Class GuiDataTests
 
     ''' <summary>
     ''' The super-administrator opens the shipped company from the company list; its editor shows
-    ''' it and saves the name changed there.
+    ''' it and saves the name changed there, and the services switched on its services tab by a
+    ''' click on their ON/OFF pictures: after Article's (the editor's first click switches none),
+    ''' Rental's switches Rental on, not Article.
     ''' </summary>
     <Fact>
     Public Sub TheCompanyEditorSavesTheShippedCompany()
@@ -1036,6 +1038,8 @@ Public Class GuiDataTests
         Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
         Dim MDB As New GBasic.GMDB
         Assert.True(MDB.Init(GD.DSN))
+        Dim Services = Function() ReadRows("SELECT Service_Code FROM CompanyService WHERE Company_Code='1'", Function(RS) CStr(RS.rdoColumns("Service_Code").Value))
+        Dim Before As List(Of String) = Services()
         Try
             Dim List As New frmCompanyList
             List.Show()
@@ -1046,45 +1050,6 @@ Public Class GuiDataTests
             Dim Editor As mdiCompany = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCompany)().Single()
             Assert.Equal("Company 1", Editor.mskLabel.Text)
             Editor.mskLabel.Text = "Company one"
-            Editor.cmdOk.PerformClick()
-            Application.DoEvents()
-            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-            Dim Found As New GData.GCompany
-            Assert.True(GD.FindCompany(New GBasic.GBString("1"), Found))
-            Assert.Equal("Company one", Found.Name.Value)
-        Finally
-            MDB.ExecuteQuery("UPDATE Company SET Name='Company 1' WHERE Code='1'")
-        End Try
-    End Sub
-
-    ''' <summary>A click on the ON/OFF picture of the node Key, taken by the tree as it takes the mouse's.</summary>
-    Private Shared Sub ClickPicture(ByVal Tree As AxMSComctlLib.AxTreeView, ByVal Key As String)
-        Dim Text As Drawing.Rectangle = Tree.Nodes(Key).Bounds
-        Dim Click As New MouseEventArgs(MouseButtons.Left, 1, Text.X - 3 - Tree.ImageList.ImageSize.Width \ 2, Text.Y + Text.Height \ 2, 0)
-        For Each Name As String In {"OnMouseDown", "OnMouseUp"}
-            GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tree, {Click})
-        Next
-        Application.DoEvents()
-    End Sub
-
-    ''' <summary>
-    ''' The company editor's services tab: after a click on Article's picture (the editor's first
-    ''' click switches none), a click on Rental's picture switches Rental on, not Article; OK stores it.
-    ''' </summary>
-    <Fact>
-    Public Sub APictureClickInTheCompanyServicesSwitchesItsNode()
-        Const Services As String = "SELECT Service_Code FROM CompanyService WHERE Company_Code='1'"
-        Dim Read = Function() ReadRows(Services, Function(RS) CStr(RS.rdoColumns("Service_Code").Value))
-        Dim Before As List(Of String) = Read()
-        Try
-            StartGeneralCompanyWindow()
-            Dim List As New frmCompanyList
-            List.Show()
-            Application.DoEvents()
-            SelectRow(List.TDBGrid1, "1")
-            List.cmdOpen.PerformClick()
-            Application.DoEvents()
-            Dim Editor As mdiCompany = GGlobal.mdiMainForm.MDIs.OfType(Of mdiCompany)().Single()
             Editor.SSTab1.SelectedTab = Editor._SSTab1_TabPage4
             Application.DoEvents()
             ClickPicture(Editor.TV1, "SArticle")
@@ -1093,13 +1058,23 @@ Public Class GuiDataTests
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-            Assert.Contains("SRental", Read())
-            Assert.DoesNotContain("SArticle", Read())
+            Dim Found As New GData.GCompany
+            Assert.True(GD.FindCompany(New GBasic.GBString("1"), Found))
+            Assert.Equal("Company one", Found.Name.Value)
+            Assert.Contains("SRental", Services())
+            Assert.DoesNotContain("SArticle", Services())
         Finally
-            For Each Service As String In Read().Except(Before)
+            MDB.ExecuteQuery("UPDATE Company SET Name='Company 1' WHERE Code='1'")
+            For Each Service As String In Services().Except(Before)
                 Exec("DELETE FROM CompanyService WHERE Company_Code='1' AND Service_Code=?", Service)
             Next
         End Try
+    End Sub
+
+    ''' <summary>A click on the ON/OFF picture of the node Key, taken by the tree as it takes the mouse's.</summary>
+    Private Shared Sub ClickPicture(ByVal Tree As AxMSComctlLib.AxTreeView, ByVal Key As String)
+        Dim Text As Drawing.Rectangle = Tree.Nodes(Key).Bounds
+        ClickAt(Tree, Text.X - 3 - Tree.ImageList.ImageSize.Width \ 2, Text.Y + Text.Height \ 2)
     End Sub
 
     ''' <summary>
