@@ -593,10 +593,6 @@ Public Class GuiDataTests
     End Sub
 
     ''' <summary>
-    ''' A ticket is made from a product type, a customer type and a unit in the new-ticket dialog,
-    ''' which opens it in the ticket editor; the editor saves the new label and the list deletes it.
-    ''' </summary>
-    ''' <summary>
     ''' Makes in the new-ticket dialog the ticket of company 1's product type, customer type and
     ''' unit from MinUnit usages, which the dialog opens in the ticket editor.
     ''' </summary>
@@ -613,6 +609,10 @@ Public Class GuiDataTests
         Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
     End Sub
 
+    ''' <summary>
+    ''' A ticket is made from a product type, a customer type and a unit in the new-ticket dialog,
+    ''' which opens it in the ticket editor; the editor saves the new label and the list deletes it.
+    ''' </summary>
     <Fact>
     Public Sub ATicketIsCreatedEditedAndDeletedThroughItsForms()
         StartMainWindow()
