@@ -487,9 +487,9 @@ Partial Public Class GuiDataTests
 
     ''' <summary>
     ''' Payment, Exchange rates: a rate typed into each row as a user types it (Return takes it and
-    ''' goes to the next row) is stored by OK, which stays disabled while a row has no rate; "x1" is
-    ''' not taken, its cell goes on editing its old rate, and a click on another row's rate, a rate
-    ''' and Return take that rate there.
+    ''' goes to the next row) shows with five decimals and is stored by OK, which stays disabled
+    ''' while a row has no rate; "x1" is not taken, its cell goes on editing its old rate, and a
+    ''' click on another row's rate edits it from its number, a rate and Return take it there.
     ''' </summary>
     <Fact>
     Public Sub RatesTypedInTheExchangeRateWindowAreStoredByItsOk()
@@ -527,6 +527,7 @@ Partial Public Class GuiDataTests
                                              Seen.Add((Grid.CurrentCellAddress.Y = Swiss) & " " & Grid.IsCurrentCellInEditMode & " " & Grid.EditingControl?.Text & " " & Grid.EditingControl?.Focused)
                                              ClickCell(Grid, 2, RowOf("Dollar"))
                                              Grid.BeginEdit(True)
+                                             Seen.Add("Dollar edits " & Grid.EditingControl.Text)
                                              Grid.EditingControl.Text = "0.93"
                                              Grid.CurrentCell = Grid(2, (RowOf("Dollar") + 1) Mod Grid.RowCount)
                                              Window.cmdOK.PerformClick()
@@ -538,7 +539,7 @@ Partial Public Class GuiDataTests
             Catcher.Start()
             GGlobal.mdiMainForm.mnuRate.PerformClick()
             Catcher.Dispose()
-            Assert.Equal({"Dollar 0.92 False", "Swiss franc 1.05 False", "Pound 1.17 True", "True True 1.05 True"}, Seen)
+            Assert.Equal({"Dollar 0.92000 False", "Swiss franc 1.05000 False", "Pound 1.17000 True", "True True 1.05 True", "Dollar edits 0.92"}, Seen)
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
             Assert.Equal({"756>978 1.05", "826>978 1.17", "840>978 0.93"}, ReadRows("SELECT TCurrency_Code1, TCurrency_Code2, Rate1In2 FROM ExchangeRate WHERE CompanyCode='1' ORDER BY TCurrency_Code1",
                                                                                  Function(RS) Trim(RS.rdoColumns("TCurrency_Code1").Value) & ">" & Trim(RS.rdoColumns("TCurrency_Code2").Value) & " " & CDbl(RS.rdoColumns("Rate1In2").Value)))

@@ -724,7 +724,9 @@ Public Class GuiDataTests
 
     ''' <summary>
     ''' A tax is made from its list's New with one rate period, its rate is changed in the period
-    ''' grid when it is opened again from the list, and the list deletes it with its periods.
+    ''' grid when it is opened again from the list (the period shows its start as a date and its
+    ''' rate as a percentage, and the rate edits from its number), and the list deletes it with
+    ''' its periods.
     ''' </summary>
     <Fact>
     Public Sub ATaxAndItsRateAreCreatedEditedAndDeletedThroughItsListAndEditor()
@@ -766,6 +768,10 @@ Public Class GuiDataTests
             Application.DoEvents()
             Editor = GGlobal.mdiMainForm.MDIs.OfType(Of mdiTax)().Single()
             Assert.Equal("Standard rate", Editor.mskLabel.Text)
+            Assert.Equal(Today.ToShortDateString() & " 20.00 %", Editor.List.Columns(0).CellText(0) & " " & Editor.List.Columns(1).CellText(0))
+            Editor.List.CurrentCell = Editor.List(1, 0)
+            Editor.List.BeginEdit(True)
+            Assert.Equal("20", Editor.List.EditingControl.Text)
             TypeInCell(Editor.List, 1, 0, "19.6")
             Editor.cmdOK.PerformClick()
             Application.DoEvents()
