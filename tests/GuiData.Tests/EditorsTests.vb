@@ -350,10 +350,10 @@ Partial Public Class GuiDataTests
 
     ''' <summary>
     ''' Cash desk models, with the stock right and an installation whose cash desk is not the new
-    ''' one (GBasic.ini's NEWCASHDESK=0): in a geographic model's paper stock, an unknown paper is
-    ''' refused, a paper typed by its label is taken and shown so, and OK stores the row with the
-    ''' paper's code; while the paper has no stock at all, OK refuses the quantity in words, and
-    ''' the stock saved next and then the row are stored.
+    ''' one (GBasic.ini's NEWCASHDESK=0): in a geographic model's paper stock, whose rows show no
+    ''' id column, an unknown paper is refused, a paper typed by its label is taken and shown so,
+    ''' and OK stores the row with the paper's code; while the paper has no stock at all, OK
+    ''' refuses the quantity in words, and the stock saved next and then the row are stored.
     ''' </summary>
     <Fact>
     Public Sub APaperTypedByItsLabelInACashDeskModelsStockIsStoredWithItsCode()
@@ -387,6 +387,7 @@ Partial Public Class GuiDataTests
                            Application.DoEvents()
                            Editor.CmndAddPap.PerformClick()
                            Application.DoEvents()
+                           Assert.Equal(Enumerable.Range(1, 5).Select(Function(c) Editor.TDBStock.Columns(c).Caption), ShownColumns(Editor.TDBStock))
                            TypeInCell(Editor.TDBStock, 1, 0, "XX")
                            Assert.Equal("", Editor.TDBStock.Columns(1).CellText(0))
                            TypeInCell(Editor.TDBStock, 1, 0, "GR roll")
@@ -453,6 +454,40 @@ Partial Public Class GuiDataTests
             Exec("DELETE FROM Paper WHERE CompanyCode='1' AND Code='GE'")
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Display, Adverts, New: a new period shows its dates and message, not its id, and the message
+    ''' typed there is stored by OK.
+    ''' </summary>
+    <Fact>
+    Public Sub AnAdvertPeriodShowsNoIdColumnAndIsStoredByOk()
+        Try
+            StartMainWindow()
+            Dim List As New frmAdvertList
+            List.Show()
+            Application.DoEvents()
+            List.cmdNew.PerformClick()
+            Application.DoEvents()
+            Dim Editor As mdiAdvert = GGlobal.mdiMainForm.MDIs.OfType(Of mdiAdvert)().Single()
+            Editor.mskCode.Text = "AD1"
+            Editor.mskLabel.Text = "Winter"
+            Editor.CmdNew.PerformClick()
+            Assert.Equal(Enumerable.Range(1, 3).Select(Function(c) Editor.List.Columns(c).Caption), ShownColumns(Editor.List))
+            TypeInCell(Editor.List, 3, 0, "Ski pass sale")
+            Editor.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.Equal(1, CountRows("SELECT Message FROM AdvertPeriod WHERE CompanyCode='1' AND Advert_Code='AD1' AND Message='Ski pass sale'"))
+        Finally
+            Exec("DELETE FROM AdvertPeriod WHERE CompanyCode='1' AND Advert_Code='AD1'")
+            Exec("DELETE FROM Advert WHERE CompanyCode='1' AND Code='AD1'")
+        End Try
+    End Sub
+
+    ''' <summary>The captions of the columns that the grid shows, in their order.</summary>
+    Private Shared Function ShownColumns(ByVal Grid As DataGridView) As IEnumerable(Of String)
+        Return Grid.Columns.Cast(Of DataGridViewColumn)().Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Select(Function(c) c.HeaderText).ToList()
+    End Function
 
     ''' <summary>The rows that SQL reads from GData, each as Row writes it.</summary>
     Private Shared Function ReadRows(ByVal SQL As String, ByVal Row As Func(Of GBasic.GMDBResultSet, String)) As List(Of String)
