@@ -434,7 +434,6 @@ Friend Class mdiPrinter
 				Else
 					bValid = False
 				End If
-				txtDiscPath.Focus()
 			Case OPT_Keyboard
 			Case OPT_URL
 				fraConnectURL.Visible = True

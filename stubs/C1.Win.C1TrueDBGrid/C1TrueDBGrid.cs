@@ -728,6 +728,23 @@ namespace C1.Win.C1TrueDBGrid
             if (list == null) return;
             list.SelectionChangeCommitted -= ListItemPicked;
             list.SelectionChangeCommitted += ListItemPicked;
+            listTyped = "";
+            list.KeyPress -= ListKeyTyped;
+            list.KeyPress += ListKeyTyped;
+        }
+
+        // The keys typed in a row in a combo list: they pick the item that begins with them all, as
+        // in the C1 grid (Mono's list has picked by the last key alone before its KeyPress event); a
+        // key that no item continues with starts a new row of keys.
+        private string listTyped = "";
+
+        private void ListKeyTyped(object sender, KeyPressEventArgs e)
+        {
+            if (char.IsControl(e.KeyChar)) return;
+            var list = (ComboBox)sender;
+            int i = list.FindString(listTyped += e.KeyChar);
+            if (i < 0) i = list.FindString(listTyped = e.KeyChar.ToString());
+            if (i >= 0) list.SelectedIndex = i;
         }
 
         // An item picked in a combo list is the cell's value at once, and ComboSelect is raised.

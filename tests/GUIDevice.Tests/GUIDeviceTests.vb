@@ -88,6 +88,31 @@ Public Class GUIDeviceTests
         timer.Start()
     End Sub
 
+    ''' <summary>
+    ''' Types Keys as the keyboard does: each key's messages (key down, its character, key up) go to
+    ''' the control that has the focus through the message loop's preprocessing (where Return ends a
+    ''' grid's edit), as SendKeys's do where a window manager has made the window active.
+    ''' </summary>
+    Private Shared Sub TypeKeys(box As Form, keys As String)
+        Dim dispatch As Reflection.MethodInfo = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Assert.True(box.ContainsFocus)
+        For Each key As Char In keys
+            Dim focused As Control = box
+            Do Until focused.Focused
+                Dim outer As Control = focused
+                For Each child As Control In outer.Controls
+                    If child.ContainsFocus Then focused = child
+                Next
+                Assert.NotSame(outer, focused)
+            Loop
+            For Each msg As Integer In {&H100, &H102, &H101}
+                Dim m As Message = Message.Create(focused.Handle, msg, New IntPtr(AscW(If(msg = &H102, key, Char.ToUpperInvariant(key)))), IntPtr.Zero)
+                If focused.PreProcessControlMessage(m) <> PreProcessControlState.MessageProcessed Then dispatch.Invoke(focused, New Object() {m})
+            Next
+            Application.DoEvents()
+        Next
+    End Sub
+
     <Fact>
     Public Sub ConfigureAndTestSendsTheTestTicketThroughTheDriverOfTheConfiguredType()
         Dim output As String = Path.Combine(F.Root, "tm88.out")
@@ -131,8 +156,8 @@ Public Class GUIDeviceTests
         Dim kept As New GDevice.GPrinter
         kept.Update(GDevice.GPrinter.GetPrinter(1))
         GDevice.GPrinter.GetPrinter(1).Update(GDevice.GGDevice.FindAllDistantPrinters(shipped)(0))
+        Dim box As New mdiPrinter
         Try
-            Dim box As New mdiPrinter
             box.Printer = GDevice.GPrinter.GetPrinter(1)
             box.Create = False
             box.Show()
@@ -141,11 +166,16 @@ Public Class GUIDeviceTests
             box.txtDiscPath.Text = "PRINT\NONE"
             Assert.False(box.CmdOk.Enabled)
             box.txtDiscPath.Text = "PRINT\TICKETS"
-            box.mskName.Text = "Tickets"
+            ' The label typed key by key: each key stays in Label.
+            box.mskName.Text = ""
+            box.mskName.Focus()
+            TypeKeys(box, "Tickets")
+            Assert.Same(box.mskName, box.ActiveControl)
             box.CmdOk.PerformClick()
 
             Assert.Contains("[Printer1]" & vbCrLf & "Type=" & CInt(GDevice.GDeclaration.EPrinterType.EPTVirtualPrinter) & vbCrLf & "Name=Tickets" & vbCrLf & "Param=DISC,PRINT\TICKETS" & vbCrLf, F.Saved())
         Finally
+            box.Dispose()
             GDevice.GPrinter.GetPrinter(1).Update(kept)
             File.WriteAllBytes(ini, keptIni)
         End Try
@@ -273,23 +303,35 @@ Public Class GUIDeviceTests
     Public Sub APaperPickedForATrayOfThePrinterIsStoredByItsOK()
         ' An installation whose cash desk is not the new one (GBasic.ini's NEWCASHDESK=0): the
         ' printer window has its paper tab, which lists the papers of the login's company (1, as
-        ' its combo sets it), here GLP, as GData's paper window saves it.
+        ' its combo sets it): Paper, as it ships, and here GLP roll and Roll 80mm, as GData's paper
+        ' window saves them.
         Dim ini As String = Path.Combine(F.Root, "Ini", "GBasic.ini")
         Dim shipped As String = File.ReadAllText(ini)
         File.WriteAllText(ini, shipped.Replace("[IXNOREL]", "[IXNOREL]" & vbLf & "NEWCASHDESK=0"))
         Assert.True(UpgradeSupport.GBasicGBGlobal_definst.GB.Init(False))
-        Dim paper As New GData.GPaper
-        paper.CompanyCode.Value = "1"
-        paper.Code.Value = "GLP"
-        paper.Label.Value = "GLP roll"
-        paper.Price.Value = 0
-        paper.CurrencyCode.Value = UpgradeSupport.GDataGDGlobal_definst.GD.MainCurrency.Code.Value
-        paper.Currency_CompanyCode.Value = UpgradeSupport.GDataGDGlobal_definst.GD.MainCurrency.CompanyCode.Value
-        Assert.True(paper.AddNew(True))
+        Dim papers As New List(Of GData.GPaper)
+        For Each made As String() In {New String() {"GLP", "GLP roll"}, New String() {"R80", "Roll 80mm"}}
+            Dim paper As New GData.GPaper
+            paper.CompanyCode.Value = "1"
+            paper.Code.Value = made(0)
+            paper.Label.Value = made(1)
+            paper.Price.Value = 0
+            paper.CurrencyCode.Value = UpgradeSupport.GDataGDGlobal_definst.GD.MainCurrency.Code.Value
+            paper.Currency_CompanyCode.Value = UpgradeSupport.GDataGDGlobal_definst.GD.MainCurrency.CompanyCode.Value
+            Assert.True(paper.AddNew(True))
+            papers.Add(paper)
+        Next
         GGlobal.UI.CompanyCode.Value = "1"
+        ' Printer 1 as g7/LocalIni/GDevice.ini ships it, whose three trays are PaperBack, KeyCardStack
+        ' and Paper (see TheShippedTicketPrinterTakesAChangedLabelByOK).
+        Directory.CreateDirectory(Path.Combine(F.Root, "PRINT", "TICKETS"))
+        Dim kept As New GDevice.GPrinter
+        kept.Update(GDevice.GPrinter.GetPrinter(1))
+        GDevice.GPrinter.GetPrinter(1).Update(GDevice.GGDevice.FindAllDistantPrinters(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "g7", "LocalIni", "GDevice.ini"))(0))
         Try
             ' Printer 1's window, as the printer list opens it: the mouse picks the paper in the
-            ' list of the first tray's paper cell, and OK saves.
+            ' list of the first tray's paper cell; the papers of the other two are typed in theirs,
+            ' each ended by Return; OK saves.
             Dim box As New mdiPrinter
             box.Printer = GDevice.GPrinter.GetPrinter(1)
             box.Create = False
@@ -301,13 +343,17 @@ Public Class GUIDeviceTests
             Dim list As ComboBox = CType(box.TDBGrid1.EditingControl, ComboBox)
             list.SelectedItem = "GLP roll"
             GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, {EventArgs.Empty})
+            box.TDBGrid1.CurrentCell = box.TDBGrid1(2, 1)
+            box.TDBGrid1.Focus()
+            TypeKeys(box, "Paper" & vbCr & "Roll 80mm" & vbCr)
             box.CmdOk.PerformClick()
             Application.DoEvents()
-            Assert.Contains("cut=0" & vbLf & "PaperSource_1=1-GLP" & vbLf, F.Saved())
+            Assert.Contains("PaperSource_6=1-GLP" & vbLf & "PaperSource_2=1-PAPER" & vbLf & "PaperSource_1=1-R80" & vbLf, F.Saved())
         Finally
+            GDevice.GPrinter.GetPrinter(1).Update(kept)
             File.WriteAllText(ini, shipped)
             UpgradeSupport.GBasicGBGlobal_definst.GB.Init(False)
-            paper.Delete(True)
+            papers.ForEach(Sub(paper) paper.Delete(True))
         End Try
     End Sub
 
