@@ -6,38 +6,52 @@ Imports System.Globalization
 ''' </summary>
 Public Class GBDate
 
-    Public Value As Date
+    Private mValue As Date
+
+    ''' <summary>
+    ''' The date. It takes an Object, so that a column's value reaches it as read (a Date typed
+    ''' Value had the caller convert a NULL first, which failed): a NULL (DBNull or Nothing) is the
+    ''' null date, any other value is read as a date.
+    ''' </summary>
+    Public Property Value As Object
+        Get
+            Return mValue
+        End Get
+        Set(ByVal v As Object)
+            mValue = ConvertDateFromSQL(v)
+        End Set
+    End Property
 
     Private Const DBDateFormat As String = "yyyy-MM-dd"
     Private Const DBDateTimeFormat As String = "yyyy-MM-dd HH:mm:ss"
 
     Public Sub New()
-        Value = Now
+        mValue = Now
     End Sub
 
     Public Sub New(ByVal Value As Date)
-        Me.Value = Value
+        mValue = Value
     End Sub
 
     ''' <summary>
     ''' The date alone as text that sorts and compares like the date.
     ''' </summary>
     Public Function DateFormatStringDB() As String
-        Return Value.ToString(DBDateFormat, CultureInfo.InvariantCulture)
+        Return mValue.ToString(DBDateFormat, CultureInfo.InvariantCulture)
     End Function
 
     ''' <summary>
     ''' The date and time as text that the database reads back as the same moment.
     ''' </summary>
     Public Function DateTimeFormatStringDB() As String
-        Return Value.ToString(DBDateTimeFormat, CultureInfo.InvariantCulture)
+        Return mValue.ToString(DBDateTimeFormat, CultureInfo.InvariantCulture)
     End Function
 
     ''' <summary>
     ''' The date as yyyyMMdd (the form the calendar controls take).
     ''' </summary>
     Public Function DateFormatStringRevDB() As String
-        Return Value.ToString("yyyyMMdd", CultureInfo.InvariantCulture)
+        Return mValue.ToString("yyyyMMdd", CultureInfo.InvariantCulture)
     End Function
 
     ''' <summary>
@@ -51,11 +65,11 @@ Public Class GBDate
     ''' The date as the user writes it; the time as hours, minutes and seconds.
     ''' </summary>
     Public Function DateFormatString() As String
-        Return Value.ToString(StringFormatOfDate())
+        Return mValue.ToString(StringFormatOfDate())
     End Function
 
     Public Function TimeFormatString() As String
-        Return Value.ToString("HH:mm:ss")
+        Return mValue.ToString("HH:mm:ss")
     End Function
 
     Public Function DateTimeFormatString() As String
@@ -63,11 +77,11 @@ Public Class GBDate
     End Function
 
     Public Function ConvertToISO8601Date() As String
-        Return Value.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
+        Return mValue.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
     End Function
 
     Public Function ConvertToISO8601DateTime() As String
-        Return Value.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture)
+        Return mValue.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture)
     End Function
 
     ''' <summary>
@@ -76,85 +90,85 @@ Public Class GBDate
     Public Sub ConvertFromISO8601DateTime(ByVal Text As String)
         Dim d As Date
         If Date.TryParse(Text, CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then
-            Value = d
+            mValue = d
         Else
             SetDateTimeNull()
         End If
     End Sub
 
     Public Sub SetDateNull()
-        Value = Date.MinValue
+        mValue = Date.MinValue
     End Sub
 
     Public Sub SetDateTimeNull()
-        Value = Date.MinValue
+        mValue = Date.MinValue
     End Sub
 
     Public Function DateIsNull() As Boolean
-        Return Value.Date = Date.MinValue
+        Return mValue.Date = Date.MinValue
     End Function
 
     Public Function DateTimeIsNull() As Boolean
-        Return Value = Date.MinValue
+        Return mValue = Date.MinValue
     End Function
 
     Public Function IsSupTo(ByVal Other As GBDate) As Boolean
-        Return Value > Other.Value
+        Return mValue > Other.mValue
     End Function
 
     Public Function IsSupOrEgalTo(ByVal Other As GBDate) As Boolean
-        Return Value >= Other.Value
+        Return mValue >= Other.mValue
     End Function
 
     Public Function IsInfTo(ByVal Other As GBDate) As Boolean
-        Return Value < Other.Value
+        Return mValue < Other.mValue
     End Function
 
     Public Function IsInfOrEgalTo(ByVal Other As GBDate) As Boolean
-        Return Value <= Other.Value
+        Return mValue <= Other.mValue
     End Function
 
     Public Function IsEgalTo(ByVal Other As GBDate) As Boolean
-        Return Value = Other.Value
+        Return mValue = Other.mValue
     End Function
 
     ''' <summary>
     ''' True when both are of the same calendar day.
     ''' </summary>
     Public Function IsDayEgalTo(ByVal Other As GBDate) As Boolean
-        Return Value.Date = Other.Value.Date
+        Return mValue.Date = Other.mValue.Date
     End Function
 
     ''' <summary>
     ''' True when this date's day comes after Other's (times of day ignored).
     ''' </summary>
     Public Function IsDaySupTo(ByVal Other As GBDate) As Boolean
-        Return Value.Date > Other.Value.Date
+        Return mValue.Date > Other.mValue.Date
     End Function
 
     ''' <summary>
     ''' The same time on the last day of the month.
     ''' </summary>
     Public Function EndOfMonth() As GBDate
-        Return New GBDate(Value.AddDays(Date.DaysInMonth(Value.Year, Value.Month) - Value.Day))
+        Return New GBDate(mValue.AddDays(Date.DaysInMonth(mValue.Year, mValue.Month) - mValue.Day))
     End Function
 
     ''' <summary>
     ''' The value in a .NET date and time format.
     ''' </summary>
     Public Function FormatString(ByVal Format As String) As String
-        Return Value.ToString(Format)
+        Return mValue.ToString(Format)
     End Function
 
     Public Function IsToday() As Boolean
-        Return Value.Date = Today
+        Return mValue.Date = Today
     End Function
 
     ''' <summary>
     ''' Midnight of the day; the last second of the day.
     ''' </summary>
     Public Function StartOfDay() As Date
-        Return Value.Date
+        Return mValue.Date
     End Function
 
     Public Shared Function StartOfDay(ByVal d As Date) As Date
@@ -162,7 +176,7 @@ Public Class GBDate
     End Function
 
     Public Function EndOfDay() As Date
-        Return Value.Date.AddDays(1).AddSeconds(-1)
+        Return mValue.Date.AddDays(1).AddSeconds(-1)
     End Function
 
     ''' <summary>
@@ -177,7 +191,7 @@ Public Class GBDate
     ''' </summary>
     Public Function DateVBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         If DateTimeIsNull() Then Return "NULL"
-        Return ToSQL(Value.Date, BaseType)
+        Return ToSQL(mValue.Date, BaseType)
     End Function
 
     Public Shared Function DateVBtoSQL(ByVal d As Date, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
@@ -186,7 +200,7 @@ Public Class GBDate
 
     Public Function DateTimeVBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         If DateTimeIsNull() Then Return "NULL"
-        Return ToSQL(Value, BaseType)
+        Return ToSQL(mValue, BaseType)
     End Function
 
     Private Shared Function ToSQL(ByVal d As Date, ByVal BaseType As GDeclaration.EDBDriverType) As String
@@ -200,7 +214,7 @@ Public Class GBDate
     ''' Takes a column's value; NULL gives the null date.
     ''' </summary>
     Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
-        Value = ConvertDateFromSQL(SQLValue)
+        mValue = ConvertDateFromSQL(SQLValue)
     End Sub
 
     ''' <summary>
@@ -209,7 +223,7 @@ Public Class GBDate
     ''' </summary>
     Public Sub VBSetValue(ByVal VBValue As Object)
         If IsDate(VBValue) Then
-            Value = CDate(VBValue)
+            mValue = CDate(VBValue)
         Else
             SetDateTimeNull()
         End If
@@ -222,7 +236,7 @@ Public Class GBDate
     End Function
 
     Public Overrides Function ToString() As String
-        Return Value.ToString()
+        Return mValue.ToString()
     End Function
 
 End Class
