@@ -244,7 +244,7 @@ namespace C1.Win.C1TrueDBGrid
                     switch (c.ValueItems.Presentation)
                     {
                         case PresentationEnum.CheckBox:
-                            col = new DataGridViewCheckBoxColumn();
+                            col = new DataGridViewCheckBoxColumn { CellTemplate = new ValueItemsCheckCell() };
                             break;
                         case PresentationEnum.ComboBox:
                         case PresentationEnum.SortedComboBox:
@@ -783,6 +783,13 @@ namespace C1.Win.C1TrueDBGrid
             base.OnCellContentClick(e);
             if (e.RowIndex >= 0 && e.ColumnIndex >= 0 && base.Columns[e.ColumnIndex] is DataGridViewButtonColumn)
                 ButtonClick?.Invoke(this, new ColEventArgs(e.ColumnIndex, Columns[e.ColumnIndex]));
+            // Mono's check box ticks without marking the cell dirty, which left the tick to the cell's
+            // end: it is the cell's value at once, as in the C1 grid.
+            if (CurrentCell is ValueItemsCheckCell && IsCurrentCellInEditMode)
+            {
+                CommitEdit(DataGridViewDataErrorContexts.Commit);
+                RaiseAfterColUpdate();
+            }
         }
 
         protected override void OnDataError(bool displayErrorDialogIfNoHandler, DataGridViewDataErrorEventArgs e)
@@ -796,6 +803,20 @@ namespace C1.Win.C1TrueDBGrid
         {
             base.OnBindingContextChanged(e);
             if (dataSource != null && Columns.Count == 0) SetDataBinding(dataSource, dataMember, false);
+        }
+    }
+
+    /// <summary>A check box cell: the value that the code keeps (True or False, -1 or 0, or their
+    /// text) is ticked as the Boolean that it stands for, which a tick stores.</summary>
+    internal class ValueItemsCheckCell : DataGridViewCheckBoxCell
+    {
+        protected override object GetValue(int rowIndex)
+        {
+            object value = base.GetValue(rowIndex);
+            if (value == null || value is DBNull || value is bool) return value;
+            bool b;
+            if (value is string && bool.TryParse((string)value, out b)) return b;
+            return Convert.ToDouble(value) != 0;
         }
     }
 

@@ -5,17 +5,17 @@ Partial Public Class GuiDataTests
 
     ''' <summary>
     ''' A ticket's more infos added in its editor (Name with an end date typed, First name without
-    ''' one) are stored by OK; the ticket reopened from the ticket list shows both, and its OK
-    ''' stores them unchanged.
+    ''' one, its Store check box clicked off and its Obligatory one on) are stored by OK; the ticket
+    ''' reopened from the ticket list shows both as ticked, and its OK stores them unchanged.
     ''' </summary>
     <Fact>
-    Public Sub ATicketsMoreInfoWithoutAnEndDateReopensAndIsStoredUnchanged()
+    Public Sub ATicketsMoreInfosTickedAndWithoutAnEndDateReopenAndAreStoredUnchanged()
         StartMainWindow()
         Assert.True(Exec("INSERT INTO ProductType (CompanyCode, Code, Label) VALUES ('1', 'R', 'Ride')"))
         Assert.True(Exec("INSERT INTO CustomerType (CompanyCode, Code, Label) VALUES ('1', 'T', 'Teen')"))
         Assert.True(Exec("INSERT INTO Unit (CompanyCode, Code, Label) VALUES ('1', 'M', 'Morning')"))
-        Dim Stored As Func(Of List(Of String)) = Function() ReadRows("SELECT MoreInfo_Code, EndDate FROM PriceGroupTicketMoreInfo WHERE Ticket_CompanyCode='1' AND Ticket_Code='RTM' ORDER BY MIOrder",
-                                                                     Function(RS) String.Format("{0} {1:yyyy-MM-dd}", RS.rdoColumns("MoreInfo_Code").Value, RS.rdoColumns("EndDate").Value))
+        Dim Stored As Func(Of List(Of String)) = Function() ReadRows("SELECT MoreInfo_Code, Store, Obligatory, EndDate FROM PriceGroupTicketMoreInfo WHERE Ticket_CompanyCode='1' AND Ticket_Code='RTM' ORDER BY MIOrder",
+                                                                     Function(RS) String.Format("{0} {1} {2} {3:yyyy-MM-dd}", RS.rdoColumns("MoreInfo_Code").Value, RS.rdoColumns("Store").Value, RS.rdoColumns("Obligatory").Value, RS.rdoColumns("EndDate").Value))
         ' The More information tab, which loads its lists when it is first shown.
         Dim ShowMoreInfo As Action(Of mdiTicket) = Sub(Editor) Editor.SSTab1.SelectedTab = Editor.SSTab1.TabPages.Cast(Of TabPage)().First(Function(p) p.Contains(Editor.ListMoreInfo))
         Try
@@ -27,10 +27,12 @@ Partial Public Class GuiDataTests
                 Editor.cmdAddMoreInfo.PerformClick()
             Next
             TypeInCell(Editor.ListMoreInfo, 8, 0, New Date(2030, 12, 31).ToShortDateString())
+            ClickCheckBox(Editor.ListMoreInfo, 4, 1)
+            ClickCheckBox(Editor.ListMoreInfo, 5, 1)
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-            Dim Expected As String() = {"NOM 2030-12-31", "PRENO "}
+            Dim Expected As String() = {"NOM 1 0 2030-12-31", "PRENO 0 1 "}
             Assert.Equal(Expected, Stored())
 
             Dim List As New frmTicketList
@@ -44,6 +46,7 @@ Partial Public Class GuiDataTests
             ShowMoreInfo(Editor)
             Assert.Equal({"NOM", "PRENO"}, Enumerable.Range(0, Editor.ListMoreInfo.RowCount).Select(Function(r) Trim(Editor.ListMoreInfo.Columns(0).CellText(r))))
             Assert.Equal("", Editor.ListMoreInfo.Columns(8).CellText(1))
+            Assert.Equal({True, False, False, True}, {4, 5}.SelectMany(Function(c) {0, 1}.Select(Function(r) CBool(Editor.ListMoreInfo(c, r).FormattedValue))))
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
@@ -57,6 +60,59 @@ Partial Public Class GuiDataTests
             Exec("DELETE FROM CustomerType WHERE CompanyCode='1' AND Code='T'")
             Exec("DELETE FROM Unit WHERE CompanyCode='1' AND Code='M'")
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Payment, Payment types: Name added to the shipped Cheque's more infos in its editor, its
+    ''' Mandatory check box clicked, is stored obligatory by OK, and the payment type reopened from
+    ''' its list shows it ticked.
+    ''' </summary>
+    <Fact>
+    Public Sub APaymentTypesMoreInfoTickedMandatoryIsStoredAndReopensTicked()
+        StartMainWindow()
+        ' Cheque, opened from the payment type list (the code is its third column).
+        Dim OpenCheque As Func(Of mdiPaymentType) = Function()
+                                                        Dim List As New frmPaymentTypeList
+                                                        List.Show()
+                                                        Application.DoEvents()
+                                                        List.TDBGrid1.Bookmark = Enumerable.Range(0, List.TDBGrid1.RowCount).First(Function(r) Trim(List.TDBGrid1.Columns(2).CellText(r)) = "CHQ")
+                                                        List.cmdOpen.PerformClick()
+                                                        Application.DoEvents()
+                                                        Dim Editor As mdiPaymentType = GGlobal.mdiMainForm.MDIs.OfType(Of mdiPaymentType)().Single()
+                                                        Editor.SSTab1.SelectedTab = Editor.SSTab1.TabPages.Cast(Of TabPage)().First(Function(p) p.Contains(Editor.ListMoreInfo))
+                                                        Application.DoEvents()
+                                                        Return Editor
+                                                    End Function
+        Try
+            Dim Editor As mdiPaymentType = OpenCheque()
+            Editor.lstMoreInfo.SelectedItem = Editor.lstMoreInfo.Items.Cast(Of GBasic.GItem)().First(Function(i) i.Code = "NOM")
+            Editor.cmdAddMoreInfo.PerformClick()
+            Application.DoEvents()
+            ClickCheckBox(Editor.ListMoreInfo, 2, 0)
+            Editor.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.Equal({"NOM 1"}, ReadRows("SELECT MoreInfo_Code, Obligatory FROM PaymentTypeMoreInfo WHERE PaymentType_CompanyCode='1' AND PaymentType_Code='CHQ'",
+                                             Function(RS) RS.rdoColumns("MoreInfo_Code").Value & " " & RS.rdoColumns("Obligatory").Value))
+
+            Editor = OpenCheque()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.True(CBool(Editor.ListMoreInfo(2, 0).FormattedValue))
+            Editor.Close()
+        Finally
+            Exec("DELETE FROM PaymentTypeMoreInfo WHERE PaymentType_CompanyCode='1' AND PaymentType_Code='CHQ' AND MoreInfo_Code='NOM'")
+        End Try
+    End Sub
+
+    ''' <summary>A click on a cell's check box, taken as the mouse's (the click that its down and up
+    ''' make ticks it).</summary>
+    Private Shared Sub ClickCheckBox(ByVal Grid As DataGridView, ByVal Col As Integer, ByVal Row As Integer)
+        Dim Cell As Drawing.Rectangle = Grid.GetCellDisplayRectangle(Col, Row, False)
+        Dim Click As New MouseEventArgs(MouseButtons.Left, 1, Cell.X + Cell.Width \ 2, Cell.Y + Cell.Height \ 2, 0)
+        For Each Name As String In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
+            GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid, {Click})
+        Next
+        Application.DoEvents()
     End Sub
 
 End Class
