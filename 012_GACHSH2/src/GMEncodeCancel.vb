@@ -202,8 +202,8 @@ Public Class GMEncodeCancel
                 ' Only VALIDITY properties with an end date can raise the expiry.
                 If TSP.TType = "VALIDITY" Then
                     If (Not TSP.TTo Is Nothing) Then
-                        If (CDate(TSP.TTo.Value) > NewExpire) Then
-                            NewExpire = CDate(TSP.TTo.Value)
+                        If (TSP.TTo.Value > NewExpire) Then
+                            NewExpire = TSP.TTo.Value
                         End If
                     End If
                 End If
@@ -556,10 +556,10 @@ Public Class GMEncodeCancel
             ' change before noon stays on the same day (05:00 gives 05:00 of the start day). At or
             ' after noon it moves to the day before (22:00 gives 22:00 of the previous day). Any
             ' other start time is used as given.
-            If (CDate(HSConf.DayChange.Value) < #12:00:00 PM#) Then
-                TSP.From.Value = GBDate.AddTime(Ticket.StartValidity, CDate(HSConf.DayChange.Value))
+            If (HSConf.DayChange.Value < #12:00:00 PM#) Then
+                TSP.From.Value = GBDate.AddTime(Ticket.StartValidity, HSConf.DayChange.Value)
             Else
-                TSP.From.Value = GBDate.AddTime(Ticket.StartValidity, CDate(HSConf.DayChange.Value)).AddDays(-1)
+                TSP.From.Value = GBDate.AddTime(Ticket.StartValidity, HSConf.DayChange.Value).AddDays(-1)
             End If
         Else
             TSP.From.Value = Ticket.StartValidity
@@ -577,10 +577,10 @@ Public Class GMEncodeCancel
                 ' Same rule for the end, set one second before the next day change. With 05:00 the
                 ' end day closes at 04:59:59 of the following day; with 22:00 it closes at
                 ' 21:59:59 of the end day itself.
-                If (CDate(HSConf.DayChange.Value) < #12:00:00 PM#) Then
-                    TSP.TTo.Value = GBDate.AddTime(Ticket.EndValidity, CDate(HSConf.DayChange.Value)).AddDays(1).AddSeconds(-1)
+                If (HSConf.DayChange.Value < #12:00:00 PM#) Then
+                    TSP.TTo.Value = GBDate.AddTime(Ticket.EndValidity, HSConf.DayChange.Value).AddDays(1).AddSeconds(-1)
                 Else
-                    TSP.TTo.Value = GBDate.AddTime(Ticket.EndValidity, CDate(HSConf.DayChange.Value)).AddSeconds(-1)
+                    TSP.TTo.Value = GBDate.AddTime(Ticket.EndValidity, HSConf.DayChange.Value).AddSeconds(-1)
                 End If
             Else
                 TSP.TTo.Value = Ticket.EndValidity

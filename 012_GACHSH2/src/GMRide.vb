@@ -167,7 +167,7 @@ Friend Class GMRide
         View.CardSerialNumber = Filter.CardSerialNumber
         View.CompanyCode = CompanyCode
         View.PriceGroupCompanyCode = Filter.PriceGroupCompanyCode
-        View.RideDate = CDate(Transac.DDate.Value)
+        View.RideDate = Transac.DDate.Value
         View.TicketCompanyCode = Filter.TicketCompanyCode
         ' The location is stored as "Area:Gate:Checkpoint".
         View.Location = Transac.Area.Name & ":" & Transac.Gate.Name & ":" & Transac.Checkpoint.Name

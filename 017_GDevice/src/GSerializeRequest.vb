@@ -99,8 +99,8 @@ Public Class GSerializeRequest
         PaperSource = re.PaperSource
         Support = re.Support
         IsSpecimen = re.IsSpecimen
-        StartValidityDate = CDate(re.StartValidityDate.Value)
-        StopValidityDate = CDate(re.StopValidityDate.Value)
+        StartValidityDate = re.StartValidityDate.Value
+        StopValidityDate = re.StopValidityDate.Value
         BatchNumOrder = re.BatchNumOrder
         BatchQuantity = re.BatchQuantity
         SerialNumber = re.SerialNumber.Value

@@ -1490,7 +1490,7 @@ L0:
             Y.Value(k, CREF) = fl
             Pap.SQLToVB(RS.rdoColumns("Paper_Code").Value)
             Y.Value(k, CPAP) = Pap.Value
-            dt.Value = RS.rdoColumns("StockDate").Value
+            dt.SQLToVB(RS.rdoColumns("StockDate").Value)
             ' A null stock date leaves the cell empty, and ControlPaperStock then uses the current
             ' time.
             If Not dt.DateIsNull Then

@@ -96,7 +96,7 @@ Friend Class mdiPaper
                 Y.Value(indice, 0) = Paper.Code.Value
 
                 ' A null stock date leaves the date cell unset.
-                DateTmp.Value = CS.rdoColumns("StockDate").Value
+                DateTmp.SQLToVB(CS.rdoColumns("StockDate").Value)
 
                 If Not DateTmp.DateIsNull Then
                     Y.Value(indice, 1) = DateTmp.Value

@@ -419,7 +419,7 @@ ListMoreInfo_BeforeColUpdate_err:
 				Y.Value(i, 6) = I16
 				D.Value = RS.rdoColumns("StartDate").Value
 				Y.Value(i, 7) = D.Value
-				D.Value = RS.rdoColumns("EndDate").Value
+				D.SQLToVB(RS.rdoColumns("EndDate").Value)
 				' A missing end date is stored as DBNull. The IsDBNull test in BeforeColUpdate
 				' relies on that to skip the range check.
 				If Not D.DateIsNull Then

@@ -6,52 +6,38 @@ Imports System.Globalization
 ''' </summary>
 Public Class GBDate
 
-    Private mValue As Date
-
-    ''' <summary>
-    ''' The date. It takes an Object, so that a column's value reaches it as read (a Date typed
-    ''' Value had the caller convert a NULL first, which failed): a NULL (DBNull or Nothing) is the
-    ''' null date, any other value is read as a date.
-    ''' </summary>
-    Public Property Value As Object
-        Get
-            Return mValue
-        End Get
-        Set(ByVal v As Object)
-            mValue = ConvertDateFromSQL(v)
-        End Set
-    End Property
+    Public Value As Date
 
     Private Const DBDateFormat As String = "yyyy-MM-dd"
     Private Const DBDateTimeFormat As String = "yyyy-MM-dd HH:mm:ss"
 
     Public Sub New()
-        mValue = Now
+        Value = Now
     End Sub
 
     Public Sub New(ByVal Value As Date)
-        mValue = Value
+        Me.Value = Value
     End Sub
 
     ''' <summary>
     ''' The date alone as text that sorts and compares like the date.
     ''' </summary>
     Public Function DateFormatStringDB() As String
-        Return mValue.ToString(DBDateFormat, CultureInfo.InvariantCulture)
+        Return Value.ToString(DBDateFormat, CultureInfo.InvariantCulture)
     End Function
 
     ''' <summary>
     ''' The date and time as text that the database reads back as the same moment.
     ''' </summary>
     Public Function DateTimeFormatStringDB() As String
-        Return mValue.ToString(DBDateTimeFormat, CultureInfo.InvariantCulture)
+        Return Value.ToString(DBDateTimeFormat, CultureInfo.InvariantCulture)
     End Function
 
     ''' <summary>
     ''' The date as yyyyMMdd (the form the calendar controls take).
     ''' </summary>
     Public Function DateFormatStringRevDB() As String
-        Return mValue.ToString("yyyyMMdd", CultureInfo.InvariantCulture)
+        Return Value.ToString("yyyyMMdd", CultureInfo.InvariantCulture)
     End Function
 
     ''' <summary>
@@ -65,11 +51,11 @@ Public Class GBDate
     ''' The date as the user writes it; the time as hours, minutes and seconds.
     ''' </summary>
     Public Function DateFormatString() As String
-        Return mValue.ToString(StringFormatOfDate())
+        Return Value.ToString(StringFormatOfDate())
     End Function
 
     Public Function TimeFormatString() As String
-        Return mValue.ToString("HH:mm:ss")
+        Return Value.ToString("HH:mm:ss")
     End Function
 
     Public Function DateTimeFormatString() As String
@@ -77,11 +63,11 @@ Public Class GBDate
     End Function
 
     Public Function ConvertToISO8601Date() As String
-        Return mValue.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
+        Return Value.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
     End Function
 
     Public Function ConvertToISO8601DateTime() As String
-        Return mValue.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture)
+        Return Value.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture)
     End Function
 
     ''' <summary>
@@ -90,85 +76,85 @@ Public Class GBDate
     Public Sub ConvertFromISO8601DateTime(ByVal Text As String)
         Dim d As Date
         If Date.TryParse(Text, CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then
-            mValue = d
+            Value = d
         Else
             SetDateTimeNull()
         End If
     End Sub
 
     Public Sub SetDateNull()
-        mValue = Date.MinValue
+        Value = Date.MinValue
     End Sub
 
     Public Sub SetDateTimeNull()
-        mValue = Date.MinValue
+        Value = Date.MinValue
     End Sub
 
     Public Function DateIsNull() As Boolean
-        Return mValue.Date = Date.MinValue
+        Return Value.Date = Date.MinValue
     End Function
 
     Public Function DateTimeIsNull() As Boolean
-        Return mValue = Date.MinValue
+        Return Value = Date.MinValue
     End Function
 
     Public Function IsSupTo(ByVal Other As GBDate) As Boolean
-        Return mValue > Other.mValue
+        Return Value > Other.Value
     End Function
 
     Public Function IsSupOrEgalTo(ByVal Other As GBDate) As Boolean
-        Return mValue >= Other.mValue
+        Return Value >= Other.Value
     End Function
 
     Public Function IsInfTo(ByVal Other As GBDate) As Boolean
-        Return mValue < Other.mValue
+        Return Value < Other.Value
     End Function
 
     Public Function IsInfOrEgalTo(ByVal Other As GBDate) As Boolean
-        Return mValue <= Other.mValue
+        Return Value <= Other.Value
     End Function
 
     Public Function IsEgalTo(ByVal Other As GBDate) As Boolean
-        Return mValue = Other.mValue
+        Return Value = Other.Value
     End Function
 
     ''' <summary>
     ''' True when both are of the same calendar day.
     ''' </summary>
     Public Function IsDayEgalTo(ByVal Other As GBDate) As Boolean
-        Return mValue.Date = Other.mValue.Date
+        Return Value.Date = Other.Value.Date
     End Function
 
     ''' <summary>
     ''' True when this date's day comes after Other's (times of day ignored).
     ''' </summary>
     Public Function IsDaySupTo(ByVal Other As GBDate) As Boolean
-        Return mValue.Date > Other.mValue.Date
+        Return Value.Date > Other.Value.Date
     End Function
 
     ''' <summary>
     ''' The same time on the last day of the month.
     ''' </summary>
     Public Function EndOfMonth() As GBDate
-        Return New GBDate(mValue.AddDays(Date.DaysInMonth(mValue.Year, mValue.Month) - mValue.Day))
+        Return New GBDate(Value.AddDays(Date.DaysInMonth(Value.Year, Value.Month) - Value.Day))
     End Function
 
     ''' <summary>
     ''' The value in a .NET date and time format.
     ''' </summary>
     Public Function FormatString(ByVal Format As String) As String
-        Return mValue.ToString(Format)
+        Return Value.ToString(Format)
     End Function
 
     Public Function IsToday() As Boolean
-        Return mValue.Date = Today
+        Return Value.Date = Today
     End Function
 
     ''' <summary>
     ''' Midnight of the day; the last second of the day.
     ''' </summary>
     Public Function StartOfDay() As Date
-        Return mValue.Date
+        Return Value.Date
     End Function
 
     Public Shared Function StartOfDay(ByVal d As Date) As Date
@@ -176,7 +162,7 @@ Public Class GBDate
     End Function
 
     Public Function EndOfDay() As Date
-        Return mValue.Date.AddDays(1).AddSeconds(-1)
+        Return Value.Date.AddDays(1).AddSeconds(-1)
     End Function
 
     ''' <summary>
@@ -191,7 +177,7 @@ Public Class GBDate
     ''' </summary>
     Public Function DateVBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         If DateTimeIsNull() Then Return "NULL"
-        Return ToSQL(mValue.Date, BaseType)
+        Return ToSQL(Value.Date, BaseType)
     End Function
 
     Public Shared Function DateVBtoSQL(ByVal d As Date, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
@@ -200,7 +186,7 @@ Public Class GBDate
 
     Public Function DateTimeVBtoSQL(Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer) As String
         If DateTimeIsNull() Then Return "NULL"
-        Return ToSQL(mValue, BaseType)
+        Return ToSQL(Value, BaseType)
     End Function
 
     Private Shared Function ToSQL(ByVal d As Date, ByVal BaseType As GDeclaration.EDBDriverType) As String
@@ -214,7 +200,7 @@ Public Class GBDate
     ''' Takes a column's value; NULL gives the null date.
     ''' </summary>
     Public Sub SQLToVB(ByVal SQLValue As Object, Optional ByVal BaseType As GDeclaration.EDBDriverType = GDeclaration.EDBDriverType.GDBOSQLServer)
-        mValue = ConvertDateFromSQL(SQLValue)
+        Value = ConvertDateFromSQL(SQLValue)
     End Sub
 
     ''' <summary>
@@ -223,7 +209,7 @@ Public Class GBDate
     ''' </summary>
     Public Sub VBSetValue(ByVal VBValue As Object)
         If IsDate(VBValue) Then
-            mValue = CDate(VBValue)
+            Value = CDate(VBValue)
         Else
             SetDateTimeNull()
         End If
@@ -236,7 +222,7 @@ Public Class GBDate
     End Function
 
     Public Overrides Function ToString() As String
-        Return mValue.ToString()
+        Return Value.ToString()
     End Function
 
 End Class

@@ -723,7 +723,7 @@ Public Class GB2CCustomerService
         Dim table As System.Data.DataTable = GGlobal.ReportTable("SaleHistory", "Date", "Ticket", "Quantity", "Amount")
         If b2cCustomer IsNot Nothing AndAlso GGlobal.MyGGC.GetReportSListSaleOperations(GBasic.GGBasic.GetCompanyCodeFromId(b2cCustomer.Id), GBasic.GGBasic.GetCodeFromId(b2cCustomer.Id), sales) Then
             For Each sale As DallaBex.GClientSaleOperation In sales
-                table.Rows.Add(CDate(sale.OperationDate.Value).ToShortDateString(), sale.TicketLabel.Value.Trim(), sale.TicketQuantity, GGlobal.MyGData.MainCurrency.FormatCurr(CDbl(sale.Amount.Value)))
+                table.Rows.Add(sale.OperationDate.Value.ToShortDateString(), sale.TicketLabel.Value.Trim(), sale.TicketQuantity, GGlobal.MyGData.MainCurrency.FormatCurr(CDbl(sale.Amount.Value)))
             Next
         End If
         Return GGlobal.Report(b2cCustomer, table)
@@ -773,7 +773,7 @@ Public Class GB2CCustomerService
         Dim balance As Integer = 0
         If b2cCustomer IsNot Nothing AndAlso GGlobal.MyGGC.FindClient(GBasic.GGBasic.GetCompanyCodeFromId(b2cCustomer.Id), GBasic.GGBasic.GetCodeFromId(b2cCustomer.Id), client) Then
             For Each mile As DallaBex.GMileHisto In client.GetAllMiles()
-                table.Rows.Add(CDate(mile.OperationDate.Value).ToShortDateString(), mile.Label.Value.Trim(), mile.Quantity)
+                table.Rows.Add(mile.OperationDate.Value.ToShortDateString(), mile.Label.Value.Trim(), mile.Quantity)
             Next
             balance = client.GetMilesAmount()
         End If
@@ -861,8 +861,8 @@ Public Class GB2CCustomerService
         view.HeadingId = GGlobal.ListCode(client.Heading_ListCode)
         view.LastName = client.Name.Value.Trim()
         view.FirstName = client.SurName.Value.Trim()
-        view.BirthDateUnknown = CDate(client.BirthDate.Value) <= GGlobal.UnknownDate
-        view.BirthDate = If(view.BirthDateUnknown, GGlobal.UnknownDate, CDate(client.BirthDate.Value))
+        view.BirthDateUnknown = client.BirthDate.Value <= GGlobal.UnknownDate
+        view.BirthDate = If(view.BirthDateUnknown, GGlobal.UnknownDate, client.BirthDate.Value)
         view.NationalityId = GGlobal.ListCode(client.Nationality_ListCode)
         view.Address1 = client.Address1.Value.Trim()
         view.Address2 = client.Address2.Value.Trim()

@@ -221,12 +221,12 @@ Public Class GCardService
         card.Id = badge.NumBadge.Value.Trim()
         card.StringRepresentation = card.Id
         card.ContractId = badge.ContractCode.Value.Trim()
-        card.CreationDate = CDate(badge.CreationDate.Value)
-        card.DeliveryDate = CDate(badge.DeliveryDate.Value)
-        card.ValidityEndDate = CDate(badge.EndValidityDate.Value)
+        card.CreationDate = badge.CreationDate.Value
+        card.DeliveryDate = badge.DeliveryDate.Value
+        card.ValidityEndDate = badge.EndValidityDate.Value
         If Not badge.Valid.Value Then
             card.BlockingReasonId = badge.Cause_ListCode.Value.Trim()
-            card.BlockingDate = CDate(badge.CauseDate.Value)
+            card.BlockingDate = badge.CauseDate.Value
         End If
         card.Favourite = badge.Favourite.Value
         Return card

@@ -403,11 +403,11 @@ Public Class GOrderService
             view.CurrencyId = GBasic.GGBasic.FormatId(payment.Currency_CompanyCode.Value.Trim(), payment.CurrencyCode.Value.Trim())
         End If
         view.CurrencyAmount = CDec(payment.CurrencyAmount.Value)
-        view.OrderPaymentDate = CDate(payment.PaymentDate.Value)
-        view.RegistrationDate = CDate(payment.InsertDate.Value)
-        If Not payment.EncashDate.DateIsNull() Then view.EncashmentDate = CDate(payment.EncashDate.Value)
-        view.ValidityEndDateUnknown = CDate(payment.EndValidityDate.Value) <= GGlobal.UnknownDate
-        view.ValidityEndDate = If(view.ValidityEndDateUnknown, GGlobal.UnknownDate, CDate(payment.EndValidityDate.Value))
+        view.OrderPaymentDate = payment.PaymentDate.Value
+        view.RegistrationDate = payment.InsertDate.Value
+        If Not payment.EncashDate.DateIsNull() Then view.EncashmentDate = payment.EncashDate.Value
+        view.ValidityEndDateUnknown = payment.EndValidityDate.Value <= GGlobal.UnknownDate
+        view.ValidityEndDate = If(view.ValidityEndDateUnknown, GGlobal.UnknownDate, payment.EndValidityDate.Value)
         view.Comment = payment.Comment.Value.Trim()
         view.StringRepresentation = view.InternalReference
         Return view
@@ -594,9 +594,9 @@ Public Class GOrderService
         view.InternalReference = order.Code.Value.Trim()
         view.ExternalReference = order.ExternalRef.Value.Trim()
         view.SourceId = GGlobal.ListCode(order.OrderSource_ListCode)
-        view.OrderDate = CDate(order.OrderDate.Value)
-        view.RegistrationDate = CDate(order.InsertDate.Value)
-        If Not order.EditionDate.DateIsNull() Then view.IssuingDate = CDate(order.EditionDate.Value)
+        view.OrderDate = order.OrderDate.Value
+        view.RegistrationDate = order.InsertDate.Value
+        If Not order.EditionDate.DateIsNull() Then view.IssuingDate = order.EditionDate.Value
         view.RejectionReasonId = GGlobal.ListCode(order.Status_ListCode)
         view.ConformityStatus = If(view.RejectionReasonId = "", OrderConformityStatusEnum.CHECKED, OrderConformityStatusEnum.INVALID)
         view.Comment = order.Comment.Value.Trim()
@@ -606,8 +606,8 @@ Public Class GOrderService
             view.B2BCustomerId = GBasic.GGBasic.FormatId(order.ContractCustomer_CompanyCode.Value.Trim(), order.ContractCustomer_Code.Value.Trim())
         End If
         view.DeliveryMode = If(order.SendToHome.Value, OrderDeliveryModeEnum.DELIVERY, OrderDeliveryModeEnum.COLLECT)
-        view.DeliveryDateUnknown = CDate(order.ExpectedSaleDate.Value) <= GGlobal.UnknownDate
-        view.DeliveryDate = If(view.DeliveryDateUnknown, GGlobal.UnknownDate, CDate(order.ExpectedSaleDate.Value))
+        view.DeliveryDateUnknown = order.ExpectedSaleDate.Value <= GGlobal.UnknownDate
+        view.DeliveryDate = If(view.DeliveryDateUnknown, GGlobal.UnknownDate, order.ExpectedSaleDate.Value)
         view.LocationId = GGlobal.ListCode(order.SaleCashDeskModel)
         view.Address1 = order.Address1.Value.Trim()
         view.Address2 = order.Address2.Value.Trim()

@@ -227,7 +227,7 @@ Public Class GDataCarrierService
         Dim id As New GSDControl.DataCarrierIdView(card.Descriptor)
         Select Case action.Id
             Case LocalizationEnum.Block.ToString()
-                Return ToValidationView(GSDControl.GAccessControl.CurrentAccessControl.BlockDataCarrier(login.CompanyId, id, Date.Today, CDate(GGlobal.MyGData.GDConfig.EndDate.Value), action.StringRepresentation))
+                Return ToValidationView(GSDControl.GAccessControl.CurrentAccessControl.BlockDataCarrier(login.CompanyId, id, Date.Today, GGlobal.MyGData.GDConfig.EndDate.Value, action.StringRepresentation))
             Case LocalizationEnum.Unblock.ToString()
                 Return ToValidationView(GSDControl.GAccessControl.CurrentAccessControl.UnblockDataCarrier(login.CompanyId, id))
         End Select

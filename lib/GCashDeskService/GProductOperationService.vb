@@ -280,7 +280,7 @@ Public Class GProductOperationService
             If Not endDate.DateIsNull() Then
                 ' A validity counted in whole days ends on its last day (a date, which the access
                 ' control closes at the day change), not at the hour the line was started.
-                Dim ends As Date = CDate(endDate.Value)
+                Dim ends As Date = endDate.Value
                 If ends.TimeOfDay = productOperation.ValidityStartDate.TimeOfDay Then ends = ends.Date
                 productOperation.ValidityEndDate = ends
                 productOperation.NoValidityEndDate = False

@@ -30,7 +30,7 @@ Public Class GShiftService
     Private Const _cRollReadingService As String = "SSRCashState"
 
     Private Shared Function GetShiftView(state As GSale.GSCashState) As ShiftView
-        Return New ShiftView(state.InternalRef.Value, state.UserCode.Value & " " & CStr(state.PositionNumber), CDate(state.CreationDate.Value), CDate(state.AccountingDate.Value), False, False)
+        Return New ShiftView(state.InternalRef.Value, state.UserCode.Value & " " & CStr(state.PositionNumber), state.CreationDate.Value, state.AccountingDate.Value, False, False)
     End Function
 
     ''' <summary>

@@ -392,7 +392,7 @@ Friend Module XmlHelper
 
     ''' <summary>Only a date that was set (not the empty date) is written.</summary>
     Friend Sub WriteDate(ByVal Node As XmlElement, ByVal Name As String, ByVal Value As GBasic.GBDate)
-        If Value IsNot Nothing AndAlso Value.Value <> Date.MinValue Then Node.SetAttribute(Name, CDate(Value.Value).ToString(DateFormat, CultureInfo.InvariantCulture))
+        If Value IsNot Nothing AndAlso Value.Value <> Date.MinValue Then Node.SetAttribute(Name, Value.Value.ToString(DateFormat, CultureInfo.InvariantCulture))
     End Sub
 
     Friend Function ReadInteger(ByVal Node As XmlElement, ByVal Name As String) As Integer

@@ -36,7 +36,7 @@ Public Class GSCashState
     ''' </summary>
     Public Function GetFileName() As String
         Dim Folder As String = (New GBGlobal).GB.GPath & "\DB\" & CompanyCode.Value & "\"
-        If Status <> GDeclaration.ECashStateStatus.ECSSCurrent Then Folder &= CDate(AccountingDate.Value).ToString("yyyyMMdd") & "\"
+        If Status <> GDeclaration.ECashStateStatus.ECSSCurrent Then Folder &= AccountingDate.Value.ToString("yyyyMMdd") & "\"
         Return Folder & GetFileNameWithOutPath()
     End Function
 

@@ -78,7 +78,7 @@ Public Class GSOperation
                                     Optional ByVal TicketsLabel As GBString = Nothing, Optional ByVal OrderLabel As GBString = Nothing)
         Dim Parts As New List(Of String)
         Parts.Add(CStr(TransactionCode))
-        If WithTime Then Parts.Add(CDate(OperationDate.Value).ToString("HH:mm"))
+        If WithTime Then Parts.Add(OperationDate.Value.ToString("HH:mm"))
         If ContractCustomer IsNot Nothing AndAlso ContractCustomer.Code.Value <> "" Then Parts.Add(ContractCustomer.Name.Value)
         If Voucher IsNot Nothing AndAlso Voucher.Value <> "" Then Parts.Add(Voucher.Value)
         If ClientCode IsNot Nothing AndAlso ClientCode.Value <> "" Then Parts.Add(Trim(ClientCode.Value & " " & If(ClientName Is Nothing, "", ClientName.Value)))
