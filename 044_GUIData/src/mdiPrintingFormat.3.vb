@@ -683,7 +683,7 @@ NewError:
 			Form.Z = Pic
 			Form.row = line
 			Form.col = 8
-			Form.FieldType = GDevice.GDeclaration.EFieldType.EFDIMG
+			Form.FieldType = GDevice.GDeclaration.EFieldType.lblField
 
 			' lance l'ecran
 			Form.ShowDialog()

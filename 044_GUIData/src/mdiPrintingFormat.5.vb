@@ -337,7 +337,7 @@ HError:
                 styleForm.Z = TXT
                 styleForm.row = CShort(row)
                 styleForm.col = 13
-                styleForm.FieldType = CType(1, GDevice.GDeclaration.EFieldType)
+                styleForm.FieldType = GDevice.GDeclaration.EFieldType.lblEtiquette
                 styleForm.ShowDialog()
 
 

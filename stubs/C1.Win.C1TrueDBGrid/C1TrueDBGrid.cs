@@ -442,7 +442,10 @@ namespace C1.Win.C1TrueDBGrid
         /// <summary>Redisplays the grid with the current data of its source.</summary>
         public override void Refresh()
         {
+            // The current cell stays where it was (and in view), as in the C1 grid.
+            Point cell = CurrentCellAddress;
             if (!repainting) Manager?.Refresh();
+            if (cell != CurrentCellAddress && cell.X >= 0 && cell.X < base.Columns.Count && cell.Y >= 0 && cell.Y < RowCountInternal && base.Columns[cell.X].Visible) CurrentCell = this[cell.X, cell.Y];
             base.Refresh();
         }
 
@@ -586,6 +589,21 @@ namespace C1.Win.C1TrueDBGrid
                 FetchCellStyle(this, new FetchCellStyleEventArgs(e.RowIndex, e.ColumnIndex, d, s));
                 s.ApplyTo(e.CellStyle);
             }
+        }
+
+        // A button cell shows its text on its style's background with the button at its right, as
+        // in the C1 grid (Mono's button cell paints no background colour).
+        protected override void OnCellPainting(DataGridViewCellPaintingEventArgs e)
+        {
+            base.OnCellPainting(e);
+            if (e.Handled || e.RowIndex < 0 || e.ColumnIndex < 0 || !(base.Columns[e.ColumnIndex] is DataGridViewButtonColumn)) return;
+            Rectangle r = e.CellBounds;
+            int w = Math.Min(r.Width, 16);
+            using (var back = new SolidBrush(e.CellStyle.BackColor)) e.Graphics.FillRectangle(back, r);
+            e.Paint(e.ClipBounds, DataGridViewPaintParts.Border);
+            TextRenderer.DrawText(e.Graphics, Convert.ToString(e.FormattedValue), e.CellStyle.Font, new Rectangle(r.Left + 2, r.Top, r.Width - w - 2, r.Height), e.CellStyle.ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis);
+            ControlPaint.DrawButton(e.Graphics, new Rectangle(r.Right - w - 1, r.Top, w, r.Height - 1), ButtonState.Normal);
+            e.Handled = true;
         }
 
         protected override void OnCellParsing(DataGridViewCellParsingEventArgs e)

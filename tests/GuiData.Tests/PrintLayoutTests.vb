@@ -6,7 +6,10 @@ Partial Public Class GuiDataTests
     ''' <summary>
     ''' A layout of no printer type is given the virtual printer (26) and a new text field in its
     ''' editor, whose font is typed in the grid's last column (shown at its width, the grid too
-    ''' narrow for its columns): OK saves them and closes the editor.
+    ''' narrow for its columns), whose style is ticked in the style dialog of its Style button
+    ''' (shown in words), whose background and text colours are picked in the colour dialog of
+    ''' their buttons (shown as the cell's colour, no number) and whose Editable box is ticked: OK
+    ''' saves them and closes the editor.
     ''' </summary>
     <Fact>
     Public Sub TheLayoutEditorSavesItsPrinterTypeAndANewTextField()
@@ -17,6 +20,17 @@ Partial Public Class GuiDataTests
             NewTextField(Editor)
             Assert.Equal(Editor.lstText.Splits(0).DisplayColumns(18).Width, CType(Editor.lstText, DataGridView).Columns(18).Width)
             TypeInCell(Editor.lstText, 18, 0, "Courier New")
+            ClickButton(Editor.lstText, 13, 0, Sub(Dialog As frmPrintingFormatStyle)
+                                                   Dialog.chkBold.Checked = True
+                                                   Dialog.chkReverse.Checked = True
+                                                   Dialog.cmdOK.PerformClick()
+                                               End Sub)
+            Assert.Equal(GGlobal.MMessage.FindMessage(23, 45) & "+" & GGlobal.MMessage.FindMessage(23, 48), Editor.lstText.Columns(13).CellText(0))
+            ClickButton(Editor.lstText, 14, 0, Sub(Dialog As Form) PickColor(Dialog, Drawing.Color.Yellow))
+            ClickButton(Editor.lstText, 15, 0, Sub(Dialog As Form) PickColor(Dialog, Drawing.Color.Red))
+            Assert.Equal("", Editor.lstText.Columns(14).CellText(0))
+            Assert.Equal(Drawing.Color.Yellow.ToArgb(), CellColor(Editor.lstText, 14, 0).ToArgb())
+            ClickContent(Editor.lstText, 16, 0)
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
@@ -27,6 +41,8 @@ Partial Public Class GuiDataTests
             Dim Field As New GData.GTextField
             Assert.True(Format.FindFirstTextField(Field))
             Assert.Equal("Courier New", Field.Font.Value)
+            Assert.Equal({3, Drawing.ColorTranslator.ToOle(Drawing.Color.Yellow), Drawing.ColorTranslator.ToOle(Drawing.Color.Red)}, {Field.Style, Field.BackColor, Field.TextColor})
+            Assert.True(Field.Editable.Value)
         Finally
             Exec("DELETE FROM TextField WHERE CompanyCode='1' AND PrintingFormat_Code='TL1'")
             Exec("DELETE FROM PrintingFormat WHERE CompanyCode='1' AND Code='TL1'")
@@ -36,7 +52,9 @@ Partial Public Class GuiDataTests
     ''' <summary>
     ''' A picture loaded for the virtual printer (Pictures > New) and a more info of the picture
     ''' type (as the catalogue import makes its PHOTO) are both listed in the picture column of a virtual-printer layout's
-    ''' editor; picked for two new picture fields, OK saves each field with its picture's code.
+    ''' editor; picked for two new picture fields, the first given a format picked in its list and
+    ''' a style ticked in the style dialog of its Style button (shown in words), OK saves each field
+    ''' with its picture's code, the first with its format and style.
     ''' </summary>
     <Fact>
     Public Sub TheLayoutEditorListsALoadedAndAMoreInfoPictureAndSavesThem()
@@ -75,6 +93,13 @@ Partial Public Class GuiDataTests
             Dim Photo As String = Shown.Single(Function(t) t.Contains("Layout photo"))
             PickPicture(Editor, 0, Logo)
             PickPicture(Editor, 1, Photo)
+            PickInList(Editor.lstPicture, 7, 0, "*." & GGlobal.MMessage.FindMessage(172, 2))
+            ClickButton(Editor.lstPicture, 8, 0, Sub(Dialog As frmPrintingFormatStyle)
+                                                     Dialog.chkReverse.Checked = True
+                                                     Dialog.chkSideBar.Checked = True
+                                                     Dialog.cmdOK.PerformClick()
+                                                 End Sub)
+            Assert.Equal(GGlobal.MMessage.FindMessage(23, 48) & "+" & GGlobal.MMessage.FindMessage(23, 128), Editor.lstPicture.Columns(8).CellText(0))
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
@@ -90,6 +115,9 @@ Partial Public Class GuiDataTests
             End If
             Assert.Equal({"", "TLP"}, Fields.Select(Function(f) Trim(f.PictureLoaded_Code.Value)).OrderBy(Function(c) c))
             Assert.Equal({"", "TLMI"}, Fields.Select(Function(f) Trim(f.MoreInfo_Code.Value)).OrderBy(Function(c) c))
+            Dim Loaded As GData.GPictureField = Fields.Single(Function(f) Trim(f.PictureLoaded_Code.Value) = "TLP")
+            Assert.Equal(GData.GDeclaration.EPictureFormat.EPFJpeg, Loaded.Format_Renamed)
+            Assert.Equal(3, CInt(Loaded.Style))
         Finally
             Exec("DELETE FROM PictureField WHERE CompanyCode='1' AND PrintingFormat_Code='TL4'")
             Exec("DELETE FROM PrintingFormat WHERE CompanyCode='1' AND Code='TL4'")
@@ -104,14 +132,69 @@ Partial Public Class GuiDataTests
     Private Sub PickPicture(ByVal Editor As mdiPrintingFormat, ByVal Row As Integer, ByVal Shown As String)
         Editor.cmdNewPicture.PerformClick()
         Application.DoEvents()
-        Editor.lstPicture.CurrentCell = Editor.lstPicture(3, Row)
-        Editor.lstPicture.BeginEdit(True)
-        Dim List As ComboBox = CType(Editor.lstPicture.EditingControl, ComboBox)
+        PickInList(Editor.lstPicture, 3, Row, Shown)
+    End Sub
+
+    ''' <summary>An item picked by the mouse in a cell's list.</summary>
+    Private Shared Sub PickInList(ByVal Grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid, ByVal Col As Integer, ByVal Row As Integer, ByVal Shown As String)
+        Grid.CurrentCell = Grid(Col, Row)
+        Grid.BeginEdit(True)
+        Dim List As ComboBox = CType(Grid.EditingControl, ComboBox)
         List.SelectedItem = Shown
         GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(List, {EventArgs.Empty})
-        Editor.lstPicture.EndEdit()
+        Grid.EndEdit()
         Application.DoEvents()
     End Sub
+
+    ''' <summary>
+    ''' A click on a grid's button cell, whose modal dialog Answer fills and closes (Mono's modal
+    ''' loop runs the timer that finds it).
+    ''' </summary>
+    Private Sub ClickButton(Of T As Form)(ByVal Grid As DataGridView, ByVal Col As Integer, ByVal Row As Integer, ByVal Answer As Action(Of T))
+        watchdog.Stop()
+        Dim Catcher As New Timer With {.Interval = 100}
+        AddHandler Catcher.Tick, Sub()
+                                     Dim Dialog As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Modal)
+                                     If Dialog Is Nothing Then Return
+                                     Catcher.Stop()
+                                     Answer(Dialog)
+                                 End Sub
+        Try
+            Catcher.Start()
+            ClickContent(Grid, Col, Row)
+        Finally
+            Catcher.Dispose()
+            watchdog.Start()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A click on a cell's content (a button, a check box), which the grid takes as the mouse's
+    ''' click that follows the press and the release.
+    ''' </summary>
+    Private Shared Sub ClickContent(ByVal Grid As DataGridView, ByVal Col As Integer, ByVal Row As Integer)
+        ClickCell(Grid, Col, Row)
+        Dim Cell As Drawing.Rectangle = Grid.GetCellDisplayRectangle(Col, Row, False)
+        GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid, {New MouseEventArgs(MouseButtons.Left, 1, Cell.X + Cell.Width \ 2, Cell.Y + Cell.Height \ 2, 0)})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>The colour dialog's base colour clicked, then its OK.</summary>
+    Private Shared Sub PickColor(ByVal Dialog As Form, ByVal Color As Drawing.Color)
+        Dim All As Func(Of Control, IEnumerable(Of Control)) = Function(c) c.Controls.Cast(Of Control)().SelectMany(Function(k) {k}.Concat(All(k)))
+        Dim Swatch As Control = All(Dialog).First(Function(c) c.GetType().Name = "SmallColorControl" AndAlso CType(c.GetType().GetProperty("InternalColor").GetValue(c), Drawing.Color).ToArgb() = Color.ToArgb())
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Swatch, {EventArgs.Empty})
+        All(Dialog).OfType(Of Button)().First(Function(b) b.DialogResult = DialogResult.OK OrElse b.Text = "OK").PerformClick()
+    End Sub
+
+    ''' <summary>The colour that the grid paints in a cell, left of its button.</summary>
+    Private Shared Function CellColor(ByVal Grid As DataGridView, ByVal Col As Integer, ByVal Row As Integer) As Drawing.Color
+        Dim Cell As Drawing.Rectangle = Grid.GetCellDisplayRectangle(Col, Row, False)
+        Using Shot As New Drawing.Bitmap(Grid.Width, Grid.Height), g As Drawing.Graphics = Drawing.Graphics.FromImage(Shot)
+            GetType(Control).GetMethod("OnPaint", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid, {New PaintEventArgs(g, Grid.ClientRectangle)})
+            Return Shot.GetPixel(Cell.X + Cell.Width \ 4, Cell.Y + Cell.Height \ 2)
+        End Using
+    End Function
 
     ''' <summary>
     ''' The layout editor, opened on a new layout of company 1 for the printer type given.
