@@ -27,8 +27,8 @@ Partial Public Class GuiDataTests
                 Editor.cmdAddMoreInfo.PerformClick()
             Next
             TypeInCell(Editor.ListMoreInfo, 8, 0, New Date(2030, 12, 31).ToShortDateString())
-            ClickCheckBox(Editor.ListMoreInfo, 4, 1)
-            ClickCheckBox(Editor.ListMoreInfo, 5, 1)
+            ClickContent(Editor.ListMoreInfo, 4, 1)
+            ClickContent(Editor.ListMoreInfo, 5, 1)
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
@@ -88,7 +88,7 @@ Partial Public Class GuiDataTests
             Editor.lstMoreInfo.SelectedItem = Editor.lstMoreInfo.Items.Cast(Of GBasic.GItem)().First(Function(i) i.Code = "NOM")
             Editor.cmdAddMoreInfo.PerformClick()
             Application.DoEvents()
-            ClickCheckBox(Editor.ListMoreInfo, 2, 0)
+            ClickContent(Editor.ListMoreInfo, 2, 0)
             Editor.cmdOK.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
@@ -102,17 +102,6 @@ Partial Public Class GuiDataTests
         Finally
             Exec("DELETE FROM PaymentTypeMoreInfo WHERE PaymentType_CompanyCode='1' AND PaymentType_Code='CHQ' AND MoreInfo_Code='NOM'")
         End Try
-    End Sub
-
-    ''' <summary>A click on a cell's check box, taken as the mouse's (the click that its down and up
-    ''' make ticks it).</summary>
-    Private Shared Sub ClickCheckBox(ByVal Grid As DataGridView, ByVal Col As Integer, ByVal Row As Integer)
-        Dim Cell As Drawing.Rectangle = Grid.GetCellDisplayRectangle(Col, Row, False)
-        Dim Click As New MouseEventArgs(MouseButtons.Left, 1, Cell.X + Cell.Width \ 2, Cell.Y + Cell.Height \ 2, 0)
-        For Each Name As String In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
-            GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid, {Click})
-        Next
-        Application.DoEvents()
     End Sub
 
 End Class
