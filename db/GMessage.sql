@@ -3072,7 +3072,7 @@ INSERT INTO Message VALUES ('GMGUIData', 16, 0, 'English', 'New discount price g
   ('GMGUIData', 65, 7, 'English', 'New price period type'), ('GMGUIData', 65, 8, 'English', 'New show period type'),
   ('GMGUIData', 65, 9, 'English', 'Show period type'),
   ('GMGUIData', 23, 5, 'English', 'The printing task could not be started.'),
-  ('GMGUIData', 23, 128, 'English', 'italic'), ('GMGUIData', 23, 133, 'English', 'Printing test'),
+  ('GMGUIData', 23, 128, 'English', 'side bar'), ('GMGUIData', 23, 133, 'English', 'Printing test'),
   ('GMGUIData', 23, 140, 'English', 'No paper or key-card support is set up: no printing format can be tested.'),
   ('GMGUIData', 23, 141, 'English', 'Select a support to test the printing format'),
   ('GMGUIData', 172, 0, 'English', 'Unknown'), ('GMGUIData', 172, 1, 'English', 'bmp'),

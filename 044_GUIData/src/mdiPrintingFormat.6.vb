@@ -265,6 +265,7 @@ Partial Friend Class mdiPrintingFormat
 	End Sub
 
 	Private Sub chkPreview_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkPreview.CheckedChanged
+		SplitContainer1.Panel2Collapsed = Not chkPreview.Checked
 		If chkPreview.Checked Then
 			RefreshPreview()
 		Else

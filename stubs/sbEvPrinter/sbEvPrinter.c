@@ -6,7 +6,9 @@
    sbEvPrintPage appends it to G7PATH/PRINT/sbEvPrinter.txt, ejects the card and starts a new page.
    The page's device context (sbEvPageGetSreenDC) is drawn on with Windows' GDI text calls, which
    Mono has not: SelraLia.dll.config maps gdi32 here, and the text drawn on that context goes into
-   the page as the SDK's own text calls do. */
+   the page as the SDK's own text calls do. Any other context is one that Mono's Graphics.GetHdc
+   hands out, which is its GDI+ graphics (libgdiplus): the text is drawn there through GDI+. */
+#include <dlfcn.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
@@ -156,10 +158,103 @@ int SetTextColor(void *dc, int color) { (void)dc; int old = gdiTextColor; gdiTex
 int SetBkColor(void *dc, int color) { (void)dc; int old = gdiBkColor; gdiBkColor = color; return old; }
 int SetTextAlign(void *dc, int flags) { (void)dc; int old = gdiAlign; gdiAlign = flags; return old; }
 
-static int gdiText(void *dc, int x, int y, const wchar16 *text, int length)
+/* GDI+ of libgdiplus, where Mono's graphics are. */
+typedef struct { float x, y, width, height; } RectF;
+static struct {
+    int (*CreateFontFamilyFromName)(const wchar16 *, void *, void **);
+    int (*GetGenericFontFamilySansSerif)(void **);
+    int (*DeleteFontFamily)(void *);
+    int (*GetEmHeight)(void *, int, unsigned short *);
+    int (*GetCellAscent)(void *, int, unsigned short *);
+    int (*GetCellDescent)(void *, int, unsigned short *);
+    int (*CreateFont)(void *, float, int, int, void **);
+    int (*DeleteFont)(void *);
+    int (*StringFormatGetGenericTypographic)(void **);
+    int (*MeasureString)(void *, const wchar16 *, int, void *, const RectF *, void *, RectF *, int *, int *);
+    int (*DrawString)(void *, const wchar16 *, int, void *, const RectF *, void *, void *);
+    int (*CreateSolidFill)(unsigned, void **);
+    int (*DeleteBrush)(void *);
+    int (*FillRectangle)(void *, void *, float, float, float, float);
+    int (*SaveGraphics)(void *, unsigned *);
+    int (*RestoreGraphics)(void *, unsigned);
+    int (*SetClipRectI)(void *, int, int, int, int, int);
+    int (*TranslateWorldTransform)(void *, float, float, int);
+    int (*RotateWorldTransform)(void *, float, int);
+    int (*ScaleWorldTransform)(void *, float, float, int);
+} gp;
+static const char *gpNames[] = { "GdipCreateFontFamilyFromName", "GdipGetGenericFontFamilySansSerif", "GdipDeleteFontFamily",
+    "GdipGetEmHeight", "GdipGetCellAscent", "GdipGetCellDescent", "GdipCreateFont", "GdipDeleteFont",
+    "GdipStringFormatGetGenericTypographic", "GdipMeasureString", "GdipDrawString", "GdipCreateSolidFill", "GdipDeleteBrush",
+    "GdipFillRectangle", "GdipSaveGraphics", "GdipRestoreGraphics", "GdipSetClipRectI", "GdipTranslateWorldTransform",
+    "GdipRotateWorldTransform", "GdipScaleWorldTransform" };
+
+/* A GDI+ font of the LOGFONT's face and style: a positive height is the cell's (ascent and descent),
+   a negative one the em's, in pixels. The text is measured as it is drawn; ascent and cell in pixels. */
+typedef struct { void *family, *font, *format; int namedFamily; float ascent, cell; RectF box; } GdipText;
+static int gdipText(void *g, const LogFont *f, const wchar16 *text, int length, GdipText *t)
 {
-    if ((long)dc != ScreenDC || selectedFont < 1) return 0;
+    static int loaded = -1;
+    if (loaded < 0) {
+        void *lib = dlopen("libgdiplus.so.0", RTLD_NOW);
+        loaded = lib != NULL;
+        for (size_t i = 0; loaded && i < sizeof gpNames / sizeof *gpNames; i++) loaded = (((void **)&gp)[i] = dlsym(lib, gpNames[i])) != NULL;
+    }
+    if (!loaded) return 0;
+    int style = (f->weight >= 700 ? 1 : 0) | (f->italic ? 2 : 0) | (f->underline ? 4 : 0) | (f->strikeOut ? 8 : 0);
+    unsigned short em, ascent, descent;
+    t->namedFamily = gp.CreateFontFamilyFromName(f->faceName, NULL, &t->family) == 0;
+    if (!t->namedFamily && gp.GetGenericFontFamilySansSerif(&t->family) != 0) return 0;
+    gp.GetEmHeight(t->family, style, &em);
+    gp.GetCellAscent(t->family, style, &ascent);
+    gp.GetCellDescent(t->family, style, &descent);
+    float size = f->height < 0 ? -f->height : (float)f->height * em / (ascent + descent);
+    t->ascent = size * ascent / em;
+    t->cell = size * (ascent + descent) / em;
+    gp.CreateFont(t->family, size, style, 2 /* pixels */, &t->font);
+    gp.StringFormatGetGenericTypographic(&t->format);
+    RectF layout = { 0, 0, 0, 0 };
+    gp.MeasureString(g, text, length, t->font, &layout, t->format, &t->box, NULL, NULL);
+    return 1;
+}
+static void gdipTextEnd(GdipText *t)
+{
+    gp.DeleteFont(t->font);
+    if (t->namedFamily) gp.DeleteFontFamily(t->family);
+}
+static unsigned argb(int color) { return 0xFF000000u | (color & 0xFF) << 16 | (color & 0xFF00) | (color >> 16 & 0xFF); }
+
+/* The text stands at its reference point by the context's alignment (top, baseline or bottom), turned
+   by the escapement about it, each character as wide as the font says; clipped to clip when given. */
+static int gdipDraw(void *g, const LogFont *f, int x, int y, const wchar16 *text, int length, const int *clip)
+{
+    GdipText t;
+    void *brush;
+    unsigned state;
+    if (!gdipText(g, f, text, length, &t)) return 0;
+    RectF layout = { 0, (gdiAlign & 24) == 24 ? -t.ascent : (gdiAlign & 8) ? -t.cell : 0, 0, 0 };
+    gp.SaveGraphics(g, &state);
+    if (clip) gp.SetClipRectI(g, clip[0], clip[1], clip[2] - clip[0], clip[3] - clip[1], 0);
+    gp.TranslateWorldTransform(g, (float)x, (float)y, 0);
+    gp.RotateWorldTransform(g, -f->escapement / 10.0f, 0);
+    if (f->width && t.box.width > 0) gp.ScaleWorldTransform(g, length * f->width / t.box.width, 1, 0);
+    if (gdiBkMode == 2) {
+        gp.CreateSolidFill(argb(gdiBkColor), &brush);
+        gp.FillRectangle(g, brush, 0, layout.y, t.box.width, t.cell);
+        gp.DeleteBrush(brush);
+    }
+    gp.CreateSolidFill(argb(gdiTextColor), &brush);
+    gp.DrawString(g, text, length, t.font, &layout, t.format, brush);
+    gp.DeleteBrush(brush);
+    gp.RestoreGraphics(g, state);
+    gdipTextEnd(&t);
+    return 1;
+}
+
+static int gdiText(void *dc, int x, int y, const wchar16 *text, int length, const int *clip)
+{
+    if (selectedFont < 1) return 0;
     const LogFont *f = &fonts[selectedFont - 1];
+    if ((long)dc != ScreenDC) return gdipDraw(dc, f, x, y, text, length, clip);
     char face[33], line[512];
     narrow(f->faceName, -1, face, sizeof face);
     narrow(text, length, line, sizeof line);
@@ -168,19 +263,26 @@ static int gdiText(void *dc, int x, int y, const wchar16 *text, int length)
         gdiTextColor, gdiBkMode == 1 ? "transparent" : "opaque", gdiBkColor, gdiAlign);
     return 1;
 }
-int TextOut(void *dc, int x, int y, const wchar16 *text, int length) { return gdiText(dc, x, y, text, length); }
-int ExtTextOut(void *dc, int x, int y, int options, const void *clip, const wchar16 *text, int length, const int *dx)
+int TextOut(void *dc, int x, int y, const wchar16 *text, int length) { return gdiText(dc, x, y, text, length, NULL); }
+int ExtTextOut(void *dc, int x, int y, int options, const int *clip, const wchar16 *text, int length, const int *dx)
 {
-    (void)options; (void)clip; (void)dx;
-    return gdiText(dc, x, y, text, length);
+    (void)dx;
+    return gdiText(dc, x, y, text, length, options & 4 /* ETO_CLIPPED */ ? clip : NULL);
 }
-/* A character is as wide as the font says (half its height when it says 0), a line as high as the font. */
+/* A character is as wide as the font says, a line as high as the font; on the page's context a character
+   the font gives no width is half its height wide, on a GDI+ graphics it is measured. */
 int GetTextExtentPoint32(void *dc, const wchar16 *text, int length, GdiSize *size)
 {
-    (void)dc; (void)text;
+    GdipText t;
     if (selectedFont < 1) return 0;
     const LogFont *f = &fonts[selectedFont - 1];
     int height = f->height < 0 ? -f->height : f->height;
+    if ((long)dc != ScreenDC && gdipText(dc, f, text, length, &t)) {
+        size->cx = f->width ? length * f->width : (int)(t.box.width + 0.5f);
+        size->cy = (int)(t.cell + 0.5f);
+        gdipTextEnd(&t);
+        return 1;
+    }
     size->cx = length * (f->width ? f->width : height / 2);
     size->cy = height;
     return 1;

@@ -99,7 +99,7 @@ Partial Public Class GuiDataTests
                                                      Dialog.chkSideBar.Checked = True
                                                      Dialog.cmdOK.PerformClick()
                                                  End Sub)
-            Assert.Equal(GGlobal.MMessage.FindMessage(23, 48) & "+" & GGlobal.MMessage.FindMessage(23, 128), Editor.lstPicture.Columns(8).CellText(0))
+            Assert.Equal("bold+side bar", Editor.lstPicture.Columns(8).CellText(0))
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
@@ -241,6 +241,37 @@ Partial Public Class GuiDataTests
         Finally
             Exec("DELETE FROM TextField WHERE CompanyCode='1' AND PrintingFormat_Code='TL3'")
             Exec("DELETE FROM PrintingFormat WHERE CompanyCode='1' AND Code='TL3'")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Preview ticked on a Windows printer's layout (50 x 30 mm) opens the panel beside the tabs
+    ''' with the layout drawn at the screen's size, its text field's text in black; unticked, the
+    ''' panel is closed and cleared.
+    ''' </summary>
+    <Fact>
+    Public Sub TheLayoutEditorsPreviewShowsTheLayoutBesideItsTabs()
+        Try
+            Dim Editor As mdiPrintingFormat = NewLayoutEditor("TL5", 16)
+            NewTextField(Editor)
+            TypeInCell(Editor.lstText, 5, 0, "HELLO")
+            TypeInCell(Editor.lstText, 6, 0, "4")
+            TypeInCell(Editor.lstText, 7, 0, "5")
+            Editor.chkPreview.Checked = True
+            Application.DoEvents()
+            Assert.True(Editor.pictPreview.Visible AndAlso Editor.pictPreview.Width > 0)
+            Dim Drawn As Drawing.Bitmap = CType(Editor.pictPreview.Image, Drawing.Bitmap)
+            Assert.Equal(New Drawing.Size(189, 113), Drawn.Size)
+            Assert.True(Enumerable.Range(0, Drawn.Width * Drawn.Height).Any(Function(i) Drawn.GetPixel(i Mod Drawn.Width, i \ Drawn.Width).GetBrightness() < 0.3))
+            Editor.chkPreview.Checked = False
+            Application.DoEvents()
+            Assert.False(Editor.pictPreview.Visible)
+            Assert.Null(Editor.pictPreview.Image)
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+        Finally
+            Exec("DELETE FROM TextField WHERE CompanyCode='1' AND PrintingFormat_Code='TL5'")
+            Exec("DELETE FROM PrintingFormat WHERE CompanyCode='1' AND Code='TL5'")
         End Try
     End Sub
 
