@@ -281,9 +281,9 @@ namespace TorvoZo.Devices.Gui
 		 }
 
 		 this.InitializeComponent();
-		 // Device_StateChanged and Device_ErrorDetected write to controls without Invoke. This
-		 // turns off the check that would otherwise throw when they run on a thread other than the
-		 // UI thread.
+		 // Device_ErrorDetected writes to the form without Invoke (the device hands StateChanged
+		 // to the form's thread). This turns off the check that would otherwise throw when it runs
+		 // on a thread other than the UI thread.
 		 DeviceMaintenanceForm.CheckForIllegalCrossThreadCalls = false;
 
 		 this.cmbDeviceType.Items.Add(new ListBoxItem((int)DeviceType.Cox70Tx, "Cox70TX"));

@@ -39,6 +39,7 @@ namespace DevicesGui.Tests
             string firmware = System.IO.Path.Combine(root, "TX041300.x70");
             System.IO.File.WriteAllText(firmware, "S00600004844521B\r\nS9030000FC\r\n");
             Environment.SetEnvironmentVariable("G7PATH", root);
+            var written = new System.Collections.Concurrent.ConcurrentBag<int>();
             try
             {
                 using (DeviceMaintenanceForm form = new DeviceMaintenanceForm(new string[0]))
@@ -49,16 +50,13 @@ namespace DevicesGui.Tests
                     ComboBox ports = Find<ComboBox>(form, "cmbDevicePort");
                     ports.SelectedItem = ports.Items.Cast<object>().Single(i => i.ToString() == "LPT2");
 
+                    // The coder's events come on pool threads; the windows take them on their own.
+                    TextBox state = Find<TextBox>(form, "textBoxPowerState");
+                    state.TextChanged += delegate { written.Add(System.Threading.Thread.CurrentThread.ManagedThreadId); };
                     Find<Button>(form, "buttonConnect").PerformClick();
 
                     // The coder's state comes in as its status events arrive.
-                    TextBox state = Find<TextBox>(form, "textBoxPowerState");
-                    for (int i = 0; i < 50 && state.Text != "Normal / Online / Idle"; i++)
-                    {
-                        Application.DoEvents();
-                        System.Threading.Thread.Sleep(100);
-                    }
-                    Assert.Equal("Normal / Online / Idle", state.Text);
+                    AwaitState(state);
                     Assert.True(Find<Button>(form, "buttonDownload").Enabled);
                     form.Close();
                 }
@@ -69,8 +67,10 @@ namespace DevicesGui.Tests
                     Assert.True(device.Claim(3000));
                     using (FirmwareUpdateForm dlg = new FirmwareUpdateForm(device, firmware, null))
                     {
+                        Find<Label>(dlg, "lblProgress").TextChanged += delegate { written.Add(System.Threading.Thread.CurrentThread.ManagedThreadId); };
                         Assert.Equal(DialogResult.OK, dlg.ShowDialog());
                     }
+                    Assert.Equal(new[] { System.Threading.Thread.CurrentThread.ManagedThreadId }, written.Distinct());
                 }
                 finally
                 {
@@ -102,7 +102,7 @@ namespace DevicesGui.Tests
 
                 Find<Button>(form, "buttonConnect").PerformClick();
 
-                Assert.Equal("Normal / Online / Idle", Find<TextBox>(form, "textBoxPowerState").Text);
+                AwaitState(Find<TextBox>(form, "textBoxPowerState"));
                 Assert.Equal("Coder Simulator with GUI", Find<TextBox>(form, "textBoxName").Text);
                 Assert.True(Find<Button>(form, "buttonDownload").Enabled);
                 Assert.True(Find<Button>(form, "buttonStartCleaningCycle").Enabled);
@@ -134,6 +134,17 @@ namespace DevicesGui.Tests
             Assert.Equal("Office", printer.PrinterName);
             Assert.Equal("COM4", ((KeyDetectorDuoConfig)DeviceConfigFactory.CreateDeviceConfig(DeviceType.KeyDetectorDuo, "COM4")).PortName);
             Assert.Null(DeviceConfigFactory.CreateDeviceConfig(DeviceType.SerialNumberInputGui, "COM1"));
+        }
+
+        /// <summary>Runs the window's queue, where the device's events come in, until it shows the device online.</summary>
+        private static void AwaitState(TextBox state)
+        {
+            for (int i = 0; i < 50 && state.Text != "Normal / Online / Idle"; i++)
+            {
+                Application.DoEvents();
+                System.Threading.Thread.Sleep(100);
+            }
+            Assert.Equal("Normal / Online / Idle", state.Text);
         }
 
         private static T Find<T>(Form form, string name) where T : Control

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Windows.Forms;
 
 namespace TorvoZo.Devices
 {
@@ -99,9 +100,7 @@ namespace TorvoZo.Devices
 
         protected virtual void OnStateChanged(StateChangedEventArgs args)
         {
-            EventHandler<StateChangedEventArgs> handler = StateChanged;
-            if (handler != null)
-                handler(this, args);
+            RaiseOnControlThread(StateChanged, args);
         }
 
         protected virtual void OnErrorDetected(ErrorDetectedEventArgs args)
@@ -113,9 +112,27 @@ namespace TorvoZo.Devices
 
         protected virtual void OnNotifySent(NotifySentEventArgs args)
         {
-            EventHandler<NotifySentEventArgs> handler = NotifySent;
-            if (handler != null)
-                handler(this, args);
+            RaiseOnControlThread(NotifySent, args);
+        }
+
+        /// <summary>
+        /// Calls each handler; one whose target is a control of a window on another thread runs on
+        /// that window's thread (BeginInvoke), and a control that is disposed, also after the call
+        /// was queued, takes no more events.
+        /// </summary>
+        private void RaiseOnControlThread<T>(EventHandler<T> handler, T args) where T : EventArgs
+        {
+            if (handler == null)
+                return;
+            foreach (EventHandler<T> single in handler.GetInvocationList())
+            {
+                Control control = single.Target as Control;
+                MethodInvoker call = delegate { if (control == null || !control.IsDisposed) single(this, args); };
+                if (control == null || !control.InvokeRequired)
+                    call();
+                else
+                    try { control.BeginInvoke(call); } catch (InvalidOperationException) { } // disposed meanwhile
+            }
         }
 
         protected virtual void OnDeviceClaimed(DeviceClaimOptions options)
