@@ -853,6 +853,13 @@ namespace C1.Win.C1TrueDBGrid
             if (value is string && bool.TryParse((string)value, out b)) return b;
             return Convert.ToDouble(value) != 0;
         }
+
+        // Mono may keep the text editor of a cell edited before (its rows rebuilt under the edit),
+        // whose text it hands to a box being edited as the box's edited value: the box's tick is.
+        public override object ParseFormattedValue(object formattedValue, DataGridViewCellStyle cellStyle, TypeConverter formattedValueTypeConverter, TypeConverter valueTypeConverter)
+        {
+            return base.ParseFormattedValue(IsInEditMode ? EditingCellFormattedValue : formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter);
+        }
     }
 
     /// <summary>A cell of a combo list: the item picked is stored as its value item's value when the

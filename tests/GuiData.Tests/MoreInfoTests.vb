@@ -6,10 +6,12 @@ Partial Public Class GuiDataTests
     ''' <summary>
     ''' A ticket's more infos added in its editor (Name with an end date typed, First name without
     ''' one, its Store check box clicked off and its Obligatory one on) are stored by OK; the ticket
-    ''' reopened from the ticket list shows both as ticked, and its OK stores them unchanged.
+    ''' reopened from the ticket list shows both as ticked, and its OK stores them unchanged. Reopened
+    ''' again, where the grid has edited the Information cell, Name's Obligatory box is ticked at once
+    ''' by a click on it, or by Space with the box focused, and OK stores it.
     ''' </summary>
-    <Fact>
-    Public Sub ATicketsMoreInfosTickedAndWithoutAnEndDateReopenAndAreStoredUnchanged()
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub ATicketsMoreInfosTickedAndWithoutAnEndDateReopenAndAreStoredUnchangedOrTicked(ByVal BySpace As Boolean)
         StartMainWindow()
         Assert.True(Exec("INSERT INTO ProductType (CompanyCode, Code, Label) VALUES ('1', 'R', 'Ride')"))
         Assert.True(Exec("INSERT INTO CustomerType (CompanyCode, Code, Label) VALUES ('1', 'T', 'Teen')"))
@@ -35,15 +37,20 @@ Partial Public Class GuiDataTests
             Dim Expected As String() = {"NOM 1 0 2030-12-31", "PRENO 0 1 "}
             Assert.Equal(Expected, Stored())
 
-            Dim List As New frmTicketList
-            List.Show()
-            Application.DoEvents()
-            SelectRow(List.TDBGrid1, "RTM")
-            List.cmdOpen.PerformClick()
-            Application.DoEvents()
-            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
-            Editor = GGlobal.mdiMainForm.MDIs.OfType(Of mdiTicket)().Single()
-            ShowMoreInfo(Editor)
+            ' The ticket opened from the ticket list, which closes.
+            Dim Reopen As Func(Of mdiTicket) = Function()
+                                                   Dim List As New frmTicketList
+                                                   List.Show()
+                                                   Application.DoEvents()
+                                                   SelectRow(List.TDBGrid1, "RTM")
+                                                   List.cmdOpen.PerformClick()
+                                                   Application.DoEvents()
+                                                   Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+                                                   Dim Opened As mdiTicket = GGlobal.mdiMainForm.MDIs.OfType(Of mdiTicket)().Single()
+                                                   ShowMoreInfo(Opened)
+                                                   Return Opened
+                                               End Function
+            Editor = Reopen()
             Assert.Equal({"NOM", "PRENO"}, Enumerable.Range(0, Editor.ListMoreInfo.RowCount).Select(Function(r) Trim(Editor.ListMoreInfo.Columns(0).CellText(r))))
             Assert.Equal("", Editor.ListMoreInfo.Columns(8).CellText(1))
             Assert.Equal({True, False, False, True}, {4, 5}.SelectMany(Function(c) {0, 1}.Select(Function(r) CBool(Editor.ListMoreInfo(c, r).FormattedValue))))
@@ -51,7 +58,25 @@ Partial Public Class GuiDataTests
             Application.DoEvents()
             Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
             Assert.Equal(Expected, Stored())
-            List.Close()
+
+            Editor = Reopen()
+            Dim Grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Editor.ListMoreInfo
+            Dim Updates As Integer
+            AddHandler Grid.AfterColUpdate, Sub() Updates += 1
+            If BySpace Then
+                Grid.CurrentCell = Grid(5, 0)
+                Grid.Focus()
+                PressSpace(Grid)
+            Else
+                ClickContent(Grid, 5, 0)
+            End If
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.True(CBool(Grid(5, 0).Value))
+            Assert.Equal(1, Updates)
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.Equal({"NOM 1 1 2030-12-31", "PRENO 0 1 "}, Stored())
         Finally
             Exec("DELETE FROM PriceGroupTicketMoreInfo WHERE Ticket_CompanyCode='1' AND Ticket_Code='RTM'")
             Exec("DELETE FROM ParamTicket WHERE Ticket_CompanyCode='1' AND Ticket_Code='RTM'")
@@ -102,6 +127,18 @@ Partial Public Class GuiDataTests
         Finally
             Exec("DELETE FROM PaymentTypeMoreInfo WHERE PaymentType_CompanyCode='1' AND PaymentType_Code='CHQ' AND MoreInfo_Code='NOM'")
         End Try
+    End Sub
+
+    ''' <summary>Space pressed on the control that has the focus, as the keyboard sends it: key down, its
+    ''' character and key up, each through the message loop's preprocessing.</summary>
+    Private Shared Sub PressSpace(ByVal Focused As Control)
+        Assert.True(Focused.Focused)
+        Dim Dispatch As Reflection.MethodInfo = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each Msg As Integer In {&H100, &H102, &H101}
+            Dim m As Message = Message.Create(Focused.Handle, Msg, New IntPtr(Keys.Space), IntPtr.Zero)
+            If Focused.PreProcessControlMessage(m) <> PreProcessControlState.MessageProcessed Then Dispatch.Invoke(Focused, New Object() {m})
+        Next
+        Application.DoEvents()
     End Sub
 
 End Class
