@@ -273,6 +273,10 @@ namespace C1.Win.C1TrueDBGrid
             ApplyDisplay();
         }
 
+        // No edit begins while the columns are rebuilt: Mono's grid makes a cell current at each column
+        // added to a bound grid and, editing on enter, begins its edit, whose editor the next column leaves shown.
+        public override bool BeginEdit(bool selectAll) => !building && base.BeginEdit(selectAll);
+
         internal void ColumnChanged(C1DataColumn c)
         {
             int i = Columns.IndexOf(c);
@@ -852,13 +856,6 @@ namespace C1.Win.C1TrueDBGrid
             bool b;
             if (value is string && bool.TryParse((string)value, out b)) return b;
             return Convert.ToDouble(value) != 0;
-        }
-
-        // Mono may keep the text editor of a cell edited before (its rows rebuilt under the edit),
-        // whose text it hands to a box being edited as the box's edited value: the box's tick is.
-        public override object ParseFormattedValue(object formattedValue, DataGridViewCellStyle cellStyle, TypeConverter formattedValueTypeConverter, TypeConverter valueTypeConverter)
-        {
-            return base.ParseFormattedValue(IsInEditMode ? EditingCellFormattedValue : formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter);
         }
     }
 

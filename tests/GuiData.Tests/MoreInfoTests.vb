@@ -6,9 +6,9 @@ Partial Public Class GuiDataTests
     ''' <summary>
     ''' A ticket's more infos added in its editor (Name with an end date typed, First name without
     ''' one, its Store check box clicked off and its Obligatory one on) are stored by OK; the ticket
-    ''' reopened from the ticket list shows both as ticked, and its OK stores them unchanged. Reopened
-    ''' again, where the grid has edited the Information cell, Name's Obligatory box is ticked at once
-    ''' by a click on it, or by Space with the box focused, and OK stores it.
+    ''' reopened from the ticket list shows both as ticked and no cell editor, and its OK stores them
+    ''' unchanged. Reopened again, Name's Obligatory box is ticked at once by a click on it, or by Space
+    ''' with the box focused, and OK stores it.
     ''' </summary>
     <Theory, InlineData(False), InlineData(True)>
     Public Sub ATicketsMoreInfosTickedAndWithoutAnEndDateReopenAndAreStoredUnchangedOrTicked(ByVal BySpace As Boolean)
@@ -48,6 +48,7 @@ Partial Public Class GuiDataTests
                                                    Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
                                                    Dim Opened As mdiTicket = GGlobal.mdiMainForm.MDIs.OfType(Of mdiTicket)().Single()
                                                    ShowMoreInfo(Opened)
+                                                   Assert.Null(Opened.ListMoreInfo.EditingControl)
                                                    Return Opened
                                                End Function
             Editor = Reopen()
