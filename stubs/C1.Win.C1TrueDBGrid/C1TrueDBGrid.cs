@@ -273,6 +273,10 @@ namespace C1.Win.C1TrueDBGrid
             ApplyDisplay();
         }
 
+        // No edit begins while the columns are rebuilt: Mono's grid makes a cell current at each column
+        // added to a bound grid and, editing on enter, begins its edit, whose editor the next column leaves shown.
+        public override bool BeginEdit(bool selectAll) => !building && base.BeginEdit(selectAll);
+
         internal void ColumnChanged(C1DataColumn c)
         {
             int i = Columns.IndexOf(c);
