@@ -3037,7 +3037,7 @@ INSERT INTO Message VALUES ('GMGUI', 2, 0, 'English', 'Deletion'), ('GMGUI', 2, 
 -- period type), the day codes' Next button and refusal (51), a list value's editor (106: frmInfoListItem), the
 -- language list's heading (157.3), the printed list choice (196: frmPrintList), the text style (40:
 -- frmPrintingFormatStyle), a price or show calendar's period type (65: frmPeriodType), the layout editor's test
--- refusals and support choice (23.5, 133, 140, 141) and a picture's italic style (23.128: EFieldStyle.EFSItalic is 2)
+-- refusals and support choice (23.5, 133, 140, 141) and a picture's side bar (23.128: its style's bit 2)
 -- and the picture formats (172: EPictureFormat), named after their members and the comments around.
 INSERT INTO Message VALUES ('GMGUIData', 16, 0, 'English', 'New discount price group'),
   ('GMGUIData', 16, 1, 'English', 'New discount price group from'), ('GMGUIData', 16, 4, 'English', 'Identification'),

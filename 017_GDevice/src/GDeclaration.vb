@@ -383,10 +383,10 @@ Public Module GDeclaration
     <Flags()>
     Public Enum EFieldStyle
         EFSRegular = 0
-        EFSBold = 1
-        EFSItalic = 2
+        eReverse = 1
+        EFSBold = 2
         EFSUnderLine = 4
-        eReverse = 8
+        EFSItalic = 8
     End Enum
 
     Public Enum EFieldType

@@ -1,5 +1,6 @@
 using System.Collections.Generic;
 using System.Drawing;
+using System.Linq;
 
 namespace SelraLia
 {
@@ -13,13 +14,14 @@ namespace SelraLia
             { "nnwwn", "wnnnw", "nwnnw", "wwnnn", "nnwnw", "wnwnn", "nwwnn", "nnnww", "wnnwn", "nwnwn" };
 
         /// <summary>
-        /// Draws data (digits) as Interleaved 2 of 5, height dots high. Digits go in pairs, the first
+        /// Draws the digits of data (the code has no other characters) as Interleaved 2 of 5, height dots high. Digits go in pairs, the first
         /// one in the bars and the second in the spaces between them, so an odd count gets a
         /// leading 0. The start is narrow bar/space/bar/space, the stop is wide bar, narrow space,
         /// narrow bar; the image holds no quiet zone.
         /// </summary>
         public static Bitmap DrawBarcode2Of5Interleaved(string data, int height, int narrowWidth, int wideWidth)
         {
+            data = new string(data.Where(c => c >= '0' && c <= '9').ToArray());
             if (data.Length % 2 == 1)
             {
                 data = "0" + data;

@@ -262,7 +262,7 @@ Public Class PrintLayoutToBitmap
 
 		' A name with no dot anywhere gets ".JPG".
 		If st.IndexOf(".") < 0 Then st = st & ".JPG"
-		st = IO.Path.Combine(GBasicGBGlobal_definst.GB.GLocalPath, "PRINT\PHOTO\" & st)
+		st = IO.Path.Combine(GBasicGBGlobal_definst.GB.GLocalPath, "PRINT", "PHOTO", st)
 
 		' A missing picture file is skipped silently.
 		If IO.File.Exists(st) = False Then Exit Sub

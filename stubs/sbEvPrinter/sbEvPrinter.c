@@ -171,7 +171,10 @@ static struct {
     int (*DeleteFont)(void *);
     int (*StringFormatGetGenericTypographic)(void **);
     int (*MeasureString)(void *, const wchar16 *, int, void *, const RectF *, void *, RectF *, int *, int *);
-    int (*DrawString)(void *, const wchar16 *, int, void *, const RectF *, void *, void *);
+    int (*CreatePath)(int, void **);
+    int (*AddPathString)(void *, const wchar16 *, int, void *, int, float, const RectF *, void *);
+    int (*FillPath)(void *, void *, void *);
+    int (*DeletePath)(void *);
     int (*CreateSolidFill)(unsigned, void **);
     int (*DeleteBrush)(void *);
     int (*FillRectangle)(void *, void *, float, float, float, float);
@@ -181,16 +184,19 @@ static struct {
     int (*TranslateWorldTransform)(void *, float, float, int);
     int (*RotateWorldTransform)(void *, float, int);
     int (*ScaleWorldTransform)(void *, float, float, int);
+    int (*GetDC)(void *, void **);
+    int (*ReleaseDC)(void *, void *);
 } gp;
 static const char *gpNames[] = { "GdipCreateFontFamilyFromName", "GdipGetGenericFontFamilySansSerif", "GdipDeleteFontFamily",
     "GdipGetEmHeight", "GdipGetCellAscent", "GdipGetCellDescent", "GdipCreateFont", "GdipDeleteFont",
-    "GdipStringFormatGetGenericTypographic", "GdipMeasureString", "GdipDrawString", "GdipCreateSolidFill", "GdipDeleteBrush",
+    "GdipStringFormatGetGenericTypographic", "GdipMeasureString", "GdipCreatePath", "GdipAddPathString", "GdipFillPath", "GdipDeletePath",
+    "GdipCreateSolidFill", "GdipDeleteBrush",
     "GdipFillRectangle", "GdipSaveGraphics", "GdipRestoreGraphics", "GdipSetClipRectI", "GdipTranslateWorldTransform",
-    "GdipRotateWorldTransform", "GdipScaleWorldTransform" };
+    "GdipRotateWorldTransform", "GdipScaleWorldTransform", "GdipGetDC", "GdipReleaseDC" };
 
 /* A GDI+ font of the LOGFONT's face and style: a positive height is the cell's (ascent and descent),
    a negative one the em's, in pixels. The text is measured as it is drawn; ascent and cell in pixels. */
-typedef struct { void *family, *font, *format; int namedFamily; float ascent, cell; RectF box; } GdipText;
+typedef struct { void *family, *font, *format; int namedFamily, style; float size, ascent, cell; RectF box; } GdipText;
 static int gdipText(void *g, const LogFont *f, const wchar16 *text, int length, GdipText *t)
 {
     static int loaded = -1;
@@ -210,6 +216,8 @@ static int gdipText(void *g, const LogFont *f, const wchar16 *text, int length, 
     float size = f->height < 0 ? -f->height : (float)f->height * em / (ascent + descent);
     t->ascent = size * ascent / em;
     t->cell = size * (ascent + descent) / em;
+    t->style = style;
+    t->size = size;
     gp.CreateFont(t->family, size, style, 2 /* pixels */, &t->font);
     gp.StringFormatGetGenericTypographic(&t->format);
     RectF layout = { 0, 0, 0, 0 };
@@ -228,10 +236,12 @@ static unsigned argb(int color) { return 0xFF000000u | (color & 0xFF) << 16 | (c
 static int gdipDraw(void *g, const LogFont *f, int x, int y, const wchar16 *text, int length, const int *clip)
 {
     GdipText t;
-    void *brush;
+    void *brush, *path;
     unsigned state;
     if (!gdipText(g, f, text, length, &t)) return 0;
     RectF layout = { 0, (gdiAlign & 24) == 24 ? -t.ascent : (gdiAlign & 8) ? -t.cell : 0, 0, 0 };
+    /* GDI+ neither turns, clips nor fills a graphics whose context is out: the context is given back while it draws. */
+    int out = gp.ReleaseDC(g, g) == 0;
     gp.SaveGraphics(g, &state);
     if (clip) gp.SetClipRectI(g, clip[0], clip[1], clip[2] - clip[0], clip[3] - clip[1], 0);
     gp.TranslateWorldTransform(g, (float)x, (float)y, 0);
@@ -243,9 +253,14 @@ static int gdipDraw(void *g, const LogFont *f, int x, int y, const wchar16 *text
         gp.DeleteBrush(brush);
     }
     gp.CreateSolidFill(argb(gdiTextColor), &brush);
-    gp.DrawString(g, text, length, t.font, &layout, t.format, brush);
+    /* The text is filled as its outline, which is stretched to the width as a shape is (drawn text keeps its spacing). */
+    gp.CreatePath(0, &path);
+    gp.AddPathString(path, text, length, t.family, t.style, t.size, &layout, t.format);
+    gp.FillPath(g, brush, path);
+    gp.DeletePath(path);
     gp.DeleteBrush(brush);
     gp.RestoreGraphics(g, state);
+    if (out) gp.GetDC(g, &g);
     gdipTextEnd(&t);
     return 1;
 }

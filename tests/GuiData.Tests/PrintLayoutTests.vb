@@ -246,8 +246,10 @@ Partial Public Class GuiDataTests
 
     ''' <summary>
     ''' Preview ticked on a Windows printer's layout (50 x 30 mm) opens the panel beside the tabs
-    ''' with the layout drawn at the screen's size, its text field's text in black; unticked, the
-    ''' panel is closed and cleared.
+    ''' with the layout drawn at the screen's size, its text field's text in black, drawn bold
+    ''' once Bold is ticked in its style dialog and on the background colour picked for it; a
+    ''' picture whose file lies in PRINT/PHOTO and a bar code whose text holds letters are drawn
+    ''' too and the editor stays; unticked, the panel is closed and cleared.
     ''' </summary>
     <Fact>
     Public Sub TheLayoutEditorsPreviewShowsTheLayoutBesideItsTabs()
@@ -260,9 +262,42 @@ Partial Public Class GuiDataTests
             Editor.chkPreview.Checked = True
             Application.DoEvents()
             Assert.True(Editor.pictPreview.Visible AndAlso Editor.pictPreview.Width > 0)
-            Dim Drawn As Drawing.Bitmap = CType(Editor.pictPreview.Image, Drawing.Bitmap)
-            Assert.Equal(New Drawing.Size(189, 113), Drawn.Size)
-            Assert.True(Enumerable.Range(0, Drawn.Width * Drawn.Height).Any(Function(i) Drawn.GetPixel(i Mod Drawn.Width, i \ Drawn.Width).GetBrightness() < 0.3))
+            Assert.Equal(New Drawing.Size(189, 113), Editor.pictPreview.Image.Size)
+            Dim Regular As Integer = Pixels(Editor, Function(c) c.GetBrightness() < 0.3)
+            Assert.True(Regular > 0)
+            ClickButton(Editor.lstText, 13, 0, Sub(Dialog As frmPrintingFormatStyle)
+                                                   Dialog.chkBold.Checked = True
+                                                   Dialog.cmdOK.PerformClick()
+                                               End Sub)
+            Assert.True(Pixels(Editor, Function(c) c.GetBrightness() < 0.3) > Regular * 1.3)
+            ClickButton(Editor.lstText, 14, 0, Sub(Dialog As Form) PickColor(Dialog, Drawing.Color.Yellow))
+            Assert.True(Pixels(Editor, Function(c) c.R > 200 AndAlso c.G > 200 AndAlso c.B < 100) > 20)
+            Dim Photo As String = IO.Path.Combine(Environment.GetEnvironmentVariable("G7PATH"), "PRINT", "PHOTO")
+            IO.Directory.CreateDirectory(Photo)
+            Using Logo As New Drawing.Bitmap(40, 40), g As Drawing.Graphics = Drawing.Graphics.FromImage(Logo)
+                g.Clear(Drawing.Color.Red)
+                Logo.Save(IO.Path.Combine(Photo, "TL5LOGO.JPG"), Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
+            Editor.SSTab1.SelectedTab = Editor._SSTab1_TabPage4
+            Application.DoEvents()
+            Editor.cmdNewPicture.PerformClick()
+            Application.DoEvents()
+            TypeInCell(Editor.lstPicture, 1, 0, "2")
+            TypeInCell(Editor.lstPicture, 2, 0, "20")
+            TypeInCell(Editor.lstPicture, 4, 0, "TL5LOGO.JPG")
+            Assert.True(Pixels(Editor, Function(c) c.R > 200 AndAlso c.G < 80 AndAlso c.B < 80) > 100)
+            Dim Grey As Func(Of Drawing.Color, Boolean) = Function(c) c.R < 160 AndAlso c.G < 160 AndAlso c.B < 160
+            Dim Ink As Integer = Pixels(Editor, Grey)
+            Editor.SSTab1.SelectedTab = Editor._SSTab1_TabPage3
+            Application.DoEvents()
+            Editor.cmdNewBarCode.PerformClick()
+            Application.DoEvents()
+            TypeInCell(Editor.lstBarCode, 1, 0, "18")
+            TypeInCell(Editor.lstBarCode, 6, 0, "6")
+            TypeInCell(Editor.lstBarCode, 4, 0, "LY123456")
+            Assert.True(Pixels(Editor, Grey) > Ink + 100)
+            Assert.False(Editor.IsDisposed)
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
             Editor.chkPreview.Checked = False
             Application.DoEvents()
             Assert.False(Editor.pictPreview.Visible)
@@ -270,10 +305,19 @@ Partial Public Class GuiDataTests
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
         Finally
+            IO.File.Delete(IO.Path.Combine(Environment.GetEnvironmentVariable("G7PATH"), "PRINT", "PHOTO", "TL5LOGO.JPG"))
             Exec("DELETE FROM TextField WHERE CompanyCode='1' AND PrintingFormat_Code='TL5'")
+            Exec("DELETE FROM PictureField WHERE CompanyCode='1' AND PrintingFormat_Code='TL5'")
+            Exec("DELETE FROM BarCodeField WHERE CompanyCode='1' AND PrintingFormat_Code='TL5'")
             Exec("DELETE FROM PrintingFormat WHERE CompanyCode='1' AND Code='TL5'")
         End Try
     End Sub
+
+    ''' <summary>The preview's pixels whose colour Fits.</summary>
+    Private Shared Function Pixels(ByVal Editor As mdiPrintingFormat, ByVal Fits As Func(Of Drawing.Color, Boolean)) As Integer
+        Dim Drawn As Drawing.Bitmap = CType(Editor.pictPreview.Image, Drawing.Bitmap)
+        Return Enumerable.Range(0, Drawn.Width * Drawn.Height).Count(Function(i) Fits(Drawn.GetPixel(i Mod Drawn.Width, i \ Drawn.Width)))
+    End Function
 
     ''' <summary>
     ''' A text field's information is picked in its list in the layout editor's text grid (the
