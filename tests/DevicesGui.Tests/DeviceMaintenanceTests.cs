@@ -90,24 +90,118 @@ namespace DevicesGui.Tests
             Assert.Throws<FormatException>(() => new DeviceMaintenanceForm(new[] { "KeyDetector", "COMx" }));
         }
 
-        [Fact]
-        public void SimulatorConnectsFromTheFormAndShowsItsState()
+        /// <summary>
+        /// Runs the maintenance window as the program does, in the message loop of a thread of its
+        /// own, in an application domain of its own whose threads alone meet the windows: windows
+        /// that stop answering hold up that domain's X connection, not the other tests'.
+        /// </summary>
+        public class SimulatorDriver : MarshalByRefObject
         {
-            using (DeviceMaintenanceForm form = new DeviceMaintenanceForm(new string[0]))
+            [System.Runtime.InteropServices.DllImport("libc")]
+            private static extern void _exit(int status);
+
+            /// <summary>
+            /// Connects the Coder Simulator, clicks its window's Offline and Online buttons in turn on
+            /// the thread that owns that window, and closes the maintenance window; gives what the
+            /// windows showed, or null when they stopped answering within the time limit.
+            /// </summary>
+            public string[] Run(int clicks, TimeSpan limit)
             {
-                form.Show();
-                ComboBox types = Find<ComboBox>(form, "cmbDeviceType");
-                types.SelectedItem = types.Items.Cast<object>().Single(i => i.ToString() == "Coder Simulator");
-                Assert.Equal("None", Find<ComboBox>(form, "cmbDevicePort").SelectedItem.ToString());
-
-                Find<Button>(form, "buttonConnect").PerformClick();
-
-                AwaitState(Find<TextBox>(form, "textBoxPowerState"));
-                Assert.Equal("Coder Simulator with GUI", Find<TextBox>(form, "textBoxName").Text);
-                Assert.True(Find<Button>(form, "buttonDownload").Enabled);
-                Assert.True(Find<Button>(form, "buttonStartCleaningCycle").Enabled);
-                form.Close();
+                var shown = new System.Collections.Generic.List<string>();
+                var driving = new System.Threading.Thread(() =>
+                {
+                    try
+                    {
+                        Drive(clicks, shown);
+                    }
+                    catch (Exception e)
+                    {
+                        shown.Add(e.ToString());
+                    }
+                });
+                driving.IsBackground = true;
+                driving.Start();
+                if (driving.Join(limit))
+                {
+                    return shown.ToArray();
+                }
+                // The hung threads can't be ended, and the runtime waits for them at the process's
+                // end: the runner ends there, once it has written its results, with the failure.
+                AppDomain.CurrentDomain.ProcessExit += delegate { _exit(1); };
+                return null;
             }
+
+            private static void Drive(int clicks, System.Collections.Generic.List<string> shown)
+            {
+                DeviceMaintenanceForm form = null;
+                var opened = new System.Threading.ManualResetEvent(false);
+                var loop = new System.Threading.Thread(() =>
+                {
+                    form = new DeviceMaintenanceForm(new string[0]);
+                    form.Shown += delegate { opened.Set(); };
+                    Application.Run(form);
+                });
+                loop.SetApartmentState(System.Threading.ApartmentState.STA);
+                loop.IsBackground = true;
+                loop.Start();
+                opened.WaitOne();
+                form.Invoke((MethodInvoker)delegate
+                {
+                    ComboBox types = Find<ComboBox>(form, "cmbDeviceType");
+                    types.SelectedItem = types.Items.Cast<object>().Single(i => i.ToString() == "Coder Simulator");
+                    shown.Add(Find<ComboBox>(form, "cmbDevicePort").SelectedItem.ToString());
+                    Find<Button>(form, "buttonConnect").PerformClick();
+                });
+                Func<string> state = () => (string)form.Invoke((Func<string>)(() => Find<TextBox>(form, "textBoxPowerState").Text));
+                for (int i = 0; i < 50 && state() != "Normal / Online / Idle"; i++)
+                {
+                    System.Threading.Thread.Sleep(100);
+                }
+                shown.Add(state());
+                form.Invoke((MethodInvoker)delegate
+                {
+                    shown.Add(Find<TextBox>(form, "textBoxName").Text);
+                    shown.Add(Find<Button>(form, "buttonDownload").Enabled.ToString());
+                    shown.Add(Find<Button>(form, "buttonStartCleaningCycle").Enabled.ToString());
+                });
+
+                CoderSimulatorForm simulator = (CoderSimulatorForm)form.Invoke((Func<CoderSimulatorForm>)(() => Application.OpenForms.OfType<CoderSimulatorForm>().Single()));
+                for (int i = 0; i < clicks; i++)
+                {
+                    string button = i % 2 == 0 ? "btnPowerStateOffline" : "btnPowerStateOnline";
+                    simulator.Invoke((MethodInvoker)(() => ((RadioButton)simulator.Controls.Find(button, true).Single()).PerformClick()));
+                    shown.Add(state());
+                }
+                simulator.Invoke((MethodInvoker)delegate
+                {
+                    ListBox actions = (ListBox)simulator.Controls.Find("lsbActions", true).Single();
+                    shown.Add(actions.Items[actions.Items.Count - 1].ToString());
+                    int rows = actions.ClientSize.Height / actions.ItemHeight;
+                    shown.Add(actions.TopIndex + rows >= actions.Items.Count ? "newest in sight" : "newest out of sight");
+                });
+
+                form.BeginInvoke((MethodInvoker)form.Close);
+                shown.Add(loop.Join(10000) && simulator.IsDisposed ? "closed" : "open");
+            }
+        }
+
+        [Fact]
+        public void SimulatorConnectsFromTheFormShowsItsStateAndFollowsOfflineOnlineClicksOnItsWindow()
+        {
+            AppDomain domain = AppDomain.CreateDomain("Simulator", null, AppDomain.CurrentDomain.SetupInformation);
+            SimulatorDriver driver = (SimulatorDriver)domain.CreateInstanceAndUnwrap(typeof(SimulatorDriver).Assembly.FullName, typeof(SimulatorDriver).FullName);
+            string[] shown = driver.Run(40, TimeSpan.FromSeconds(60));
+            // Windows that hang fail the test here; their domain, whose threads can't be ended, is left.
+            Assert.True(shown != null, "the maintenance and simulator windows stopped answering");
+            AppDomain.Unload(domain);
+
+            var expected = new System.Collections.Generic.List<string> { "None", "Normal / Online / Idle", "Coder Simulator with GUI", "True", "True" };
+            for (int i = 0; i < 40; i++)
+            {
+                expected.Add(i % 2 == 0 ? "OffOrOffline" : "Normal / Online / Idle");
+            }
+            expected.AddRange(new[] { "Event \"Power State Changed\" with value  'Online'  raised.", "newest in sight", "closed" });
+            Assert.Equal(expected, shown);
         }
 
         [Fact]
