@@ -425,9 +425,9 @@ Public Module GDeclaration
 
     ''' <summary>Writing direction of a field, stored as its number in the print layouts.</summary>
     Public Enum EFieldWritingDirection
-        EFWDLeftToRight = 0
+        EFWDRightToLeft = 0
         EFWDTopToBottom = 1
-        EFWDRightToLeft = 2
+        EFWDLeftToRight = 2
         EFWDBottomToTop = 3
         Ascending = 4
         Descending = 5

@@ -211,7 +211,7 @@ Public Class PrintLayoutToBitmap
 		Select Case WritingDirection
 			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDBottomToTop
 				Return 90
-			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDTopToBottom
+			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDRightToLeft
 				Return 180
 			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDTopToBottom
 				Return 270
@@ -235,7 +235,7 @@ Public Class PrintLayoutToBitmap
 		Select Case field.WritingDirection
 			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDBottomToTop
 				rot = 90
-			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDTopToBottom
+			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDRightToLeft
 				rot = 180
 			Case GDevice.GDeclaration.EFieldWritingDirection.EFWDTopToBottom
 				rot = 270

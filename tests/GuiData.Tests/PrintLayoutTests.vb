@@ -313,6 +313,42 @@ Partial Public Class GuiDataTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A text "L" as New makes it is previewed unturned, its ink leaning left and down; typed
+    ''' RightToLeft (0), the same text is drawn upside down, its ink leaning right and up.
+    ''' </summary>
+    <Fact>
+    Public Sub TheLayoutEditorsPreviewTurnsATextByItsWritingDirection()
+        Try
+            Dim Editor As mdiPrintingFormat = NewLayoutEditor("TL6", 16)
+            NewTextField(Editor)
+            TypeInCell(Editor.lstText, 1, 0, "15")
+            TypeInCell(Editor.lstText, 2, 0, "25")
+            TypeInCell(Editor.lstText, 5, 0, "L")
+            TypeInCell(Editor.lstText, 6, 0, "4")
+            TypeInCell(Editor.lstText, 7, 0, "5")
+            Editor.chkPreview.Checked = True
+            Application.DoEvents()
+            Dim Unturned As Drawing.PointF = InkLean(Editor)
+            Assert.True(Unturned.X < -1 AndAlso Unturned.Y > 1, Unturned.ToString())
+            TypeInCell(Editor.lstText, 8, 0, "0")
+            Dim Turned As Drawing.PointF = InkLean(Editor)
+            Assert.True(Turned.X > 1 AndAlso Turned.Y < -1, Turned.ToString())
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+        Finally
+            Exec("DELETE FROM TextField WHERE CompanyCode='1' AND PrintingFormat_Code='TL6'")
+            Exec("DELETE FROM PrintingFormat WHERE CompanyCode='1' AND Code='TL6'")
+        End Try
+    End Sub
+
+    ''' <summary>How far the preview's ink lies from the middle of the box that holds it, in pixels.</summary>
+    Private Shared Function InkLean(ByVal Editor As mdiPrintingFormat) As Drawing.PointF
+        Dim Drawn As Drawing.Bitmap = CType(Editor.pictPreview.Image, Drawing.Bitmap)
+        Dim Dark As List(Of Drawing.Point) = (From x In Enumerable.Range(0, Drawn.Width) From y In Enumerable.Range(0, Drawn.Height) Where Drawn.GetPixel(x, y).GetBrightness() < 0.5 Select New Drawing.Point(x, y)).ToList()
+        Return New Drawing.PointF(CSng(Dark.Average(Function(p) p.X) - (Dark.Min(Function(p) p.X) + Dark.Max(Function(p) p.X)) / 2), CSng(Dark.Average(Function(p) p.Y) - (Dark.Min(Function(p) p.Y) + Dark.Max(Function(p) p.Y)) / 2))
+    End Function
+
     ''' <summary>The preview's pixels whose colour Fits.</summary>
     Private Shared Function Pixels(ByVal Editor As mdiPrintingFormat, ByVal Fits As Func(Of Drawing.Color, Boolean)) As Integer
         Dim Drawn As Drawing.Bitmap = CType(Editor.pictPreview.Image, Drawing.Bitmap)
