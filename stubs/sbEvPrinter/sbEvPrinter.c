@@ -136,7 +136,8 @@ typedef struct { int height, width, escapement, orientation, weight; unsigned ch
     charSet, outPrecision, clipPrecision, quality, pitchAndFamily; wchar16 faceName[32]; } LogFont;
 typedef struct { int cx, cy; } GdiSize;
 static LogFont fonts[64];
-static int fontCount, selectedFont, gdiTextColor, gdiBkColor = 0xFFFFFF, gdiBkMode = 1, gdiAlign;
+static unsigned char fontUsed[64];
+static int selectedFont, gdiTextColor, gdiBkColor = 0xFFFFFF, gdiBkMode = 1, gdiAlign;
 
 static void narrow(const wchar16 *text, int length, char *out, size_t size)
 {
@@ -147,12 +148,12 @@ static void narrow(const wchar16 *text, int length, char *out, size_t size)
 
 void *CreateFontIndirect(const LogFont *font)
 {
-    if (fontCount == 64) return NULL;
-    fonts[fontCount] = *font;
-    return (void *)(long)(++fontCount);
+    for (int i = 0; i < 64; i++)
+        if (!fontUsed[i]) { fonts[i] = *font; fontUsed[i] = 1; return (void *)(long)(i + 1); }
+    return NULL;
 }
 void *SelectObject(void *dc, void *object) { (void)dc; long old = selectedFont; selectedFont = (int)(long)object; return (void *)old; }
-void *DeleteObject(void *object) { (void)object; return (void *)1; }
+void *DeleteObject(void *object) { long i = (long)object; if (i >= 1 && i <= 64) fontUsed[i - 1] = 0; return (void *)1; }
 int SetBkMode(void *dc, int mode) { (void)dc; int old = gdiBkMode; gdiBkMode = mode; return old; }
 int SetTextColor(void *dc, int color) { (void)dc; int old = gdiTextColor; gdiTextColor = color; return old; }
 int SetBkColor(void *dc, int color) { (void)dc; int old = gdiBkColor; gdiBkColor = color; return old; }

@@ -315,7 +315,8 @@ Partial Public Class GuiDataTests
 
     ''' <summary>
     ''' A text "L" as New makes it is previewed unturned, its ink leaning left and down; typed
-    ''' RightToLeft (0), the same text is drawn upside down, its ink leaning right and up.
+    ''' RightToLeft (0), the same text is drawn upside down, its ink leaning right and up, and still
+    ''' so after many more drawings.
     ''' </summary>
     <Fact>
     Public Sub TheLayoutEditorsPreviewTurnsATextByItsWritingDirection()
@@ -334,6 +335,12 @@ Partial Public Class GuiDataTests
             TypeInCell(Editor.lstText, 8, 0, "0")
             Dim Turned As Drawing.PointF = InkLean(Editor)
             Assert.True(Turned.X > 1 AndAlso Turned.Y < -1, Turned.ToString())
+            ' Turned back and forth 32 times more (each drawing makes and deletes a font), it is still drawn.
+            For i = 1 To 32
+                TypeInCell(Editor.lstText, 8, 0, "2")
+                TypeInCell(Editor.lstText, 8, 0, "0")
+            Next
+            Assert.Equal(Turned, InkLean(Editor))
             Editor.cmdOk.PerformClick()
             Application.DoEvents()
         Finally
