@@ -7,17 +7,22 @@
    The page's device context (sbEvPageGetSreenDC) is drawn on with Windows' GDI text calls, which
    Mono has not: SelraLia.dll.config maps gdi32 here, and the text drawn on that context goes into
    the page as the SDK's own text calls do. Any other context is one that Mono's Graphics.GetHdc
-   hands out, which is its GDI+ graphics (libgdiplus): the text is drawn there through GDI+. */
+   hands out, which is its GDI+ graphics (libgdiplus): the text is drawn there through GDI+.
+   The page's context is also taken by GDI+ (Graphics.FromHdc): what is drawn through it lands on a
+   bitmap of the card, and the page holds the box of its drawn pixels. */
 #include <dlfcn.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
 #include <stdarg.h>
 #include <sys/stat.h>
+#include <sys/mman.h>
+#include <malloc.h>
 
 enum { EEvoOK = 0, EEvoErrorCommand = 10 };
 enum { NoCard, AtHead, AtAntenna };
-enum { ScreenDC = 1 };
+/* The card at 300 dpi, 85.6 mm either way, as X runs along its short side. */
+enum { PageDots = 1011 };
 
 static int created, position, feeder, feederType, cardType, printMode;
 static int textColor, textAlign, fontHeight, fontWidth, fontWeight, fontAngle, bold, italic, underlined;
@@ -65,12 +70,13 @@ int sbSetPosSousAntenne(int pos) { add("antenna position %d", pos); return EEvoO
 int sbEvRejecteCarte(void) { if (position == NoCard) return EEvoErrorCommand; position = NoCard; return EEvoOK; }
 int sbEvEjecteCarte(void) { if (position == NoCard) return EEvoErrorCommand; position = NoCard; return EEvoOK; }
 
-void sbEvPageClear(void) { pageLength = 0; if (page) page[0] = 0; }
+static unsigned *pageBits;
+void sbEvPageClear(void) { pageLength = 0; if (page) page[0] = 0; if (pageBits) memset(pageBits, 0, PageDots * PageDots * 4); }
 void sbEvPageSetAngleOrigine(int value) { angle = value; }
 void sbEvPageSetBackGroundColor(int *color) { background = *color; add("background color %06X", background); }
 int sbEvPageSetImageBackGround(const char *file, int rotation) { add("background image \"%s\" rotation %d", file, rotation); return 0; }
-/* No screen here: the page has no device context for drawing. */
-int sbEvPageGetSreenDC(void) { return ScreenDC; }
+static void *pageContext(void);
+int sbEvPageGetSreenDC(void) { return (int)(long)pageContext(); }
 void sbEvPageApercu(int hdc, int x, int y, int width, int height) { (void)hdc; (void)x; (void)y; (void)width; (void)height; }
 void sbEvPageImageInsertMode(int mode) { insertMode = mode; }
 void sbEvSetImageBorder(int width, int color) { add("image border %d %06X", width, color); }
@@ -119,6 +125,17 @@ int sbEvPrintPage(unsigned char printToFile)
     strncat(path, "/sbEvPrinter.txt", sizeof path - strlen(path) - 1);
     FILE *f = fopen(path, "a");
     if (!f) return EEvoErrorCommand;
+    /* What was drawn on the page's bitmap: the box of its drawn (not transparent) pixels. */
+    int left = PageDots, top = PageDots, right = -1, bottom = -1;
+    for (int y = 0; pageBits && y < PageDots; y++)
+        for (int x = 0; x < PageDots; x++)
+            if (pageBits[y * PageDots + x] >> 24) {
+                if (x < left) left = x;
+                if (x > right) right = x;
+                if (y < top) top = y;
+                if (y > bottom) bottom = y;
+            }
+    if (right >= 0) add("drawing %d,%d %dx%d", left, top, right - left + 1, bottom - top + 1);
     fprintf(f, "page feeder %d feeder type %d card type %d mode %s luminosity %d contrast %d/%d/%d black conversion %d angle %d\n%s",
         feeder, feederType, cardType, printMode ? "sublimation" : "thermo", luminosity, contrastColor, contrastBlack, contrastThermo,
         blackConversion, angle, page ? page : "");
@@ -187,18 +204,17 @@ static struct {
     int (*ScaleWorldTransform)(void *, float, float, int);
     int (*GetDC)(void *, void **);
     int (*ReleaseDC)(void *, void *);
+    int (*CreateBitmapFromScan0)(int, int, int, int, void *, void **);
+    int (*GetImageGraphicsContext)(void *, void **);
 } gp;
 static const char *gpNames[] = { "GdipCreateFontFamilyFromName", "GdipGetGenericFontFamilySansSerif", "GdipDeleteFontFamily",
     "GdipGetEmHeight", "GdipGetCellAscent", "GdipGetCellDescent", "GdipCreateFont", "GdipDeleteFont",
     "GdipStringFormatGetGenericTypographic", "GdipMeasureString", "GdipCreatePath", "GdipAddPathString", "GdipFillPath", "GdipDeletePath",
     "GdipCreateSolidFill", "GdipDeleteBrush",
     "GdipFillRectangle", "GdipSaveGraphics", "GdipRestoreGraphics", "GdipSetClipRectI", "GdipTranslateWorldTransform",
-    "GdipRotateWorldTransform", "GdipScaleWorldTransform", "GdipGetDC", "GdipReleaseDC" };
-
-/* A GDI+ font of the LOGFONT's face and style: a positive height is the cell's (ascent and descent),
-   a negative one the em's, in pixels. The text is measured as it is drawn; ascent and cell in pixels. */
-typedef struct { void *family, *font, *format; int namedFamily, style; float size, ascent, cell; RectF box; } GdipText;
-static int gdipText(void *g, const LogFont *f, const wchar16 *text, int length, GdipText *t)
+    "GdipRotateWorldTransform", "GdipScaleWorldTransform", "GdipGetDC", "GdipReleaseDC", "GdipCreateBitmapFromScan0",
+    "GdipGetImageGraphicsContext" };
+static int gdipLoaded(void)
 {
     static int loaded = -1;
     if (loaded < 0) {
@@ -206,7 +222,33 @@ static int gdipText(void *g, const LogFont *f, const wchar16 *text, int length, 
         loaded = lib != NULL;
         for (size_t i = 0; loaded && i < sizeof gpNames / sizeof *gpNames; i++) loaded = (((void **)&gp)[i] = dlsym(lib, gpNames[i])) != NULL;
     }
-    if (!loaded) return 0;
+    return loaded;
+}
+
+/* The page's context: GDI+ takes a context that is one of its graphics on a memory bitmap, and gives a new
+   graphics on that bitmap. It is a copy of the page bitmap's graphics, placed below 2 GB, as 037 declares the
+   context an Integer. */
+static void *pageDC;
+static void *pageContext(void)
+{
+    void *bitmap, *g;
+    if (pageDC || !gdipLoaded()) return pageDC;
+    pageBits = calloc(PageDots * PageDots, 4);
+    if (gp.CreateBitmapFromScan0(PageDots, PageDots, PageDots * 4, 0xE200B /* 32 bpp premultiplied ARGB */, pageBits, &bitmap) != 0
+        || gp.GetImageGraphicsContext(bitmap, &g) != 0) return NULL;
+    size_t size = malloc_usable_size(g);
+    void *low = mmap(NULL, size, PROT_READ | PROT_WRITE, MAP_PRIVATE | MAP_ANONYMOUS | MAP_32BIT, -1, 0);
+    if (low == MAP_FAILED) return NULL;
+    memcpy(low, g, size);
+    return pageDC = low;
+}
+
+/* A GDI+ font of the LOGFONT's face and style: a positive height is the cell's (ascent and descent),
+   a negative one the em's, in pixels. The text is measured as it is drawn; ascent and cell in pixels. */
+typedef struct { void *family, *font, *format; int namedFamily, style; float size, ascent, cell; RectF box; } GdipText;
+static int gdipText(void *g, const LogFont *f, const wchar16 *text, int length, GdipText *t)
+{
+    if (!gdipLoaded()) return 0;
     int style = (f->weight >= 700 ? 1 : 0) | (f->italic ? 2 : 0) | (f->underline ? 4 : 0) | (f->strikeOut ? 8 : 0);
     unsigned short em, ascent, descent;
     t->namedFamily = gp.CreateFontFamilyFromName(f->faceName, NULL, &t->family) == 0;
@@ -270,7 +312,7 @@ static int gdiText(void *dc, int x, int y, const wchar16 *text, int length, cons
 {
     if (selectedFont < 1) return 0;
     const LogFont *f = &fonts[selectedFont - 1];
-    if ((long)dc != ScreenDC) return gdipDraw(dc, f, x, y, text, length, clip);
+    if (dc != pageDC) return gdipDraw(dc, f, x, y, text, length, clip);
     char face[33], line[512];
     narrow(f->faceName, -1, face, sizeof face);
     narrow(text, length, line, sizeof line);
@@ -293,7 +335,7 @@ int GetTextExtentPoint32(void *dc, const wchar16 *text, int length, GdiSize *siz
     if (selectedFont < 1) return 0;
     const LogFont *f = &fonts[selectedFont - 1];
     int height = f->height < 0 ? -f->height : f->height;
-    if ((long)dc != ScreenDC && gdipText(dc, f, text, length, &t)) {
+    if (dc != pageDC && gdipText(dc, f, text, length, &t)) {
         size->cx = f->width ? length * f->width : (int)(t.box.width + 0.5f);
         size->cy = (int)(t.cell + 0.5f);
         gdipTextEnd(&t);

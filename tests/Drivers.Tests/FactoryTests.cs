@@ -153,6 +153,9 @@ namespace Drivers.Tests
             request.Quantity = 1;
             request.PaperSource = GDeclaration.EPaperSource.EPSKeyCardStack1;
             request.RFields.Add(new GRField { Info = "Adult" });
+            // A bar code as the layout editor's New makes it: left to right, its digits printed (Style 1).
+            request.RFields.Add(new GRField { FieldType = GDeclaration.EFieldType.BarCode, Info = "12345678", Style = 1,
+                WritingDirection = (short)GDeclaration.EFieldWritingDirection.EFWDLeftToRight, Location = new System.Drawing.PointF(10, 10), YDim = 2 });
             string page = Path.Combine(F.Root, "PRINT", "sbEvPrinter.txt");
             try
             {
@@ -165,7 +168,13 @@ namespace Drivers.Tests
                 keyDetector.Stop();
             }
             Assert.Equal(chip.ChipId + "-" + chip.SerialNumber, request.SerialNumber.Value);
-            Assert.True(File.ReadAllText(page).Contains("\"Adult\""), File.ReadAllText(page));
+            string printed = File.ReadAllText(page);
+            Assert.Contains("\"Adult\"", printed);
+            Assert.Contains("\"12345678\"", printed);
+            // The bar code is drawn on the page, a quarter turned (reading upward): taller than wide.
+            System.Text.RegularExpressions.Match drawing = System.Text.RegularExpressions.Regex.Match(printed, @"drawing \d+,\d+ (\d+)x(\d+)");
+            Assert.True(drawing.Success, printed);
+            Assert.True(int.Parse(drawing.Groups[2].Value) > 2 * int.Parse(drawing.Groups[1].Value), drawing.Value);
         }
     }
 }
