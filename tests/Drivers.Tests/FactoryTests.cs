@@ -153,7 +153,7 @@ namespace Drivers.Tests
             request.Quantity = 1;
             request.PaperSource = GDeclaration.EPaperSource.EPSKeyCardStack1;
             request.RFields.Add(new GRField { Info = "Adult" });
-            // A bar code as the layout editor's New makes it: left to right, its digits printed (Style 1).
+            // A bar code as the layout editor makes it: New (left to right), with Style 1 typed so that its digits print.
             request.RFields.Add(new GRField { FieldType = GDeclaration.EFieldType.BarCode, Info = "12345678", Style = 1,
                 WritingDirection = (short)GDeclaration.EFieldWritingDirection.EFWDLeftToRight, Location = new System.Drawing.PointF(10, 10), YDim = 2 });
             string page = Path.Combine(F.Root, "PRINT", "sbEvPrinter.txt");
