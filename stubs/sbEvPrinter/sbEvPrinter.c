@@ -226,8 +226,8 @@ static int gdipLoaded(void)
 }
 
 /* The page's context: GDI+ takes a context that is one of its graphics on a memory bitmap, and gives a new
-   graphics on that bitmap. It is a copy of the page bitmap's graphics, placed below 2 GB, as 037 declares the
-   context an Integer. */
+   graphics on that bitmap. It is a copy of the page bitmap's graphics, mapped at a low address given as a hint
+   (256 MB), which the kernel takes where it is free, so that it fits the Integer that 037 declares the context. */
 static void *pageDC;
 static void *pageContext(void)
 {
@@ -237,7 +237,7 @@ static void *pageContext(void)
     if (gp.CreateBitmapFromScan0(PageDots, PageDots, PageDots * 4, 0xE200B /* 32 bpp premultiplied ARGB */, pageBits, &bitmap) != 0
         || gp.GetImageGraphicsContext(bitmap, &g) != 0) return NULL;
     size_t size = malloc_usable_size(g);
-    void *low = mmap(NULL, size, PROT_READ | PROT_WRITE, MAP_PRIVATE | MAP_ANONYMOUS | MAP_32BIT, -1, 0);
+    void *low = mmap((void *)0x10000000, size, PROT_READ | PROT_WRITE, MAP_PRIVATE | MAP_ANONYMOUS, -1, 0);
     if (low == MAP_FAILED) return NULL;
     memcpy(low, g, size);
     return pageDC = low;
