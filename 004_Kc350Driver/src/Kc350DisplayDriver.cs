@@ -315,6 +315,7 @@ namespace Kc350Driver
                         reconnectOnFailure = true;
                         // Connect replaces _comm, then the loop retries the same write on the new
                         // port.
+                        try { _comm.Disconnect(); } catch { }
                         Connect();
                     }
                     else
