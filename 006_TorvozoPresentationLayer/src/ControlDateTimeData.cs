@@ -131,6 +131,7 @@ namespace Torvozo.PresentationLayer
                 if (!string.IsNullOrEmpty(name))
                 {
                     labelName.Text = name + LocalizedText.Colon;
+                    panelLabelName.Visible = true;
                 }
                 else
                 {
