@@ -220,6 +220,7 @@ namespace Torvozo.PresentationLayer
             DateTime test = DateTime.Now;
             if (DateTime.TryParse(dtValue.ToString(), out test))
             {
+              dtValue = test;
               if (test > maxDateTime)
               {
                 dtValue = now < maxDateTime && now > minDateTime ? now : maxDateTime;
@@ -345,7 +346,7 @@ namespace Torvozo.PresentationLayer
             this.SpecificCaptureControl.MinimumSize = this.SpecificCaptureControl.MaximumSize;
             break;
           case DateTypeEnum.Time:
-            this.SpecificCaptureControl.MaximumSize = new Size(checkBoxMargin + this.dateTimePickerTime.Width + this.dateTimePickerTime.Margin.Horizontal + checkBoxMargin, Math.Max(this.baseLabelText.Height + baseLabelText.Margin.Vertical, this.dateTimePickerTime.Height + this.dateTimePickerTime.Margin.Vertical));
+            this.SpecificCaptureControl.MaximumSize = new Size(checkBoxMargin + this.dateTimePickerTime.Width + this.dateTimePickerTime.Margin.Horizontal, Math.Max(this.baseLabelText.Height + baseLabelText.Margin.Vertical, this.dateTimePickerTime.Height + this.dateTimePickerTime.Margin.Vertical));
             this.SpecificCaptureControl.MinimumSize = this.SpecificCaptureControl.MaximumSize;
             break;
           case DateTypeEnum.Date | DateTypeEnum.Time:
