@@ -184,7 +184,10 @@ namespace Torvozo.PresentationLayer
 
             if (e.PropertyName == "DisplayAsMandatory" || e.PropertyName == "AllProperties")
             {
-                this.controlString.Manager.DisplayAsMandatory = displayAsMandatory;
+                if (!object.ReferenceEquals(this.controlString.Manager, Manager))
+                {
+                    this.controlString.Manager.DisplayAsMandatory = displayAsMandatory;
+                }
             }
 
             if (e.PropertyName == "MaxLength" || e.PropertyName == "AllProperties")
