@@ -89,11 +89,12 @@ namespace Torvozo.PresentationLayer
                 if (!string.IsNullOrEmpty(name))
                 {
                     labelName.Text = name + LocalizedText.Colon;
+                    panelLabelName.Visible = true;
                 }
                 else
                 {
                     // An empty name hides the whole caption row; a later non-empty name sets the
-                    // text but does not show the row again.
+                    // text and shows the row again.
                     panelLabelName.Visible = false;
                 }
             }
