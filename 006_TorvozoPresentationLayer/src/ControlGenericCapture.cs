@@ -121,6 +121,11 @@ namespace Torvozo.PresentationLayer
                     Manager.PropertyChanged -= Manager_PropertyChanged;
                 }
 
+                if (controlBoolean.Manager != null)
+                {
+                    controlBoolean.Manager.ValueChanged -= UnknownManager_ValueChanged;
+                }
+
                 _manager = value;
 
                 if (Manager != null)
@@ -383,9 +388,11 @@ namespace Torvozo.PresentationLayer
                 if (components != null) components.Dispose();
             }
 
-            base.Dispose(disposing);
-
+            // Cleared before the base disposal, which clears the check box's manager; the
+            // setter still finds it there and unhooks the unknown-value handler.
             Manager = null;
+
+            base.Dispose(disposing);
         }
 
         #endregion
