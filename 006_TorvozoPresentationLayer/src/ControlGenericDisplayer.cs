@@ -169,7 +169,8 @@ namespace Torvozo.PresentationLayer
 				_parentForm.AcceptButton = _parentFormAcceptButton;
 			}
 
-			if (ParentForm != null)
+			if (ParentForm != null &&
+				_parentForm != ParentForm)
 			{
 				_parentForm = ParentForm;
 				// The form's own settings are remembered so they can be restored when selection is
@@ -217,6 +218,7 @@ namespace Torvozo.PresentationLayer
 				// reads Parent.Height.
 				if (!_isFirstLoading)
 				{
+					ClearColumns();
 					Initialization(Manager.ControlManagers);
 				}
 			}
@@ -240,6 +242,33 @@ namespace Torvozo.PresentationLayer
 		}
 
 		#region Initialization ....
+
+		/// <summary>
+		/// Removes and disposes the columns and display controls built earlier, and unhooks their handlers.
+		/// </summary>
+		private void ClearColumns()
+		{
+			tableLayoutPanel.Controls.Clear();
+
+			foreach (ControlBaseCapture controlBaseCapture in _createdControlBaseCapture)
+			{
+				AddRemoveKeyDownEventHandlers(controlBaseCapture, remove: true);
+				controlBaseCapture.Dispose();
+			}
+			_createdControlBaseCapture.Clear();
+
+			foreach (IBaseControlManager baseControlManager in _createdBaseControlManagerEvents)
+			{
+				baseControlManager.SecondaryWindowRequired -= BaseControlManager_SecondaryWindowRequired;
+			}
+			_createdBaseControlManagerEvents.Clear();
+
+			foreach (TableLayoutPanel createdTableLayoutPanel in _createdTableLayoutPanel)
+			{
+				createdTableLayoutPanel.Dispose();
+			}
+			_createdTableLayoutPanel.Clear();
+		}
 
 		/// <summary>
 		/// Places each column panel in the single row of the outer table and gives all columns the
@@ -493,9 +522,8 @@ namespace Torvozo.PresentationLayer
 					else
 					{
 						tableLayoutPanel.SetColumnSpan(controlBase, 1);
+						controlSpanRow = i;
 					}
-
-					controlSpanRow = i;
 					controlHeight += controlBase.Height + controlBase.Margin.Vertical;
 					addControls.Add(controlBase);
 				}
