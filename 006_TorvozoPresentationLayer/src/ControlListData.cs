@@ -104,8 +104,10 @@ namespace Torvozo.PresentationLayer {
 				var name = Manager.Name;
 
 				// An empty name hides the whole label row rather than showing a lone colon.
-				if (!String.IsNullOrEmpty(name))
+				if (!String.IsNullOrEmpty(name)) {
 					labelName.Text = name + Internationalization.LocalizedText.Colon;
+					panelLabelName.Visible = true;
+				}
 
 				else
 					panelLabelName.Visible = false;
@@ -171,7 +173,7 @@ namespace Torvozo.PresentationLayer {
 							listBox.SelectedItems.Add(valueItem);
 							//If not found, the same values of differents ids would not be selected.
 							if (!listBox.SelectedItems.Contains(valueItem)) {
-								foreach (ListItem allItem in allObjects) {
+								foreach (ListItem allItem in allObjects ?? new ListItem[0]) {
 									if (allItem.Id == valueItem.Id) {
 										//Select item
 										listBox.SelectedItems.Add(allItem);
