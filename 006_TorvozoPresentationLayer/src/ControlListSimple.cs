@@ -334,6 +334,7 @@ namespace Torvozo.PresentationLayer
         {
             base.OnEnter(e);
             this.SelectText();
+            this._firstEnter = true;
         }
 
         /// <summary>
@@ -368,7 +369,7 @@ namespace Torvozo.PresentationLayer
             if ((Manager.StringValueManager != null) && (comboBox.SelectedItem == null))
             {
                 comboBox.SelectionStart = 0;
-                comboBox.SelectionLength = comboBox.SelectedText.Length;
+                comboBox.SelectionLength = comboBox.Text.Length;
                 comboBox.Focus();
             }
             else
@@ -388,7 +389,7 @@ namespace Torvozo.PresentationLayer
 
             // A chosen list item takes priority; otherwise non-empty free text is stored when
             // allowed; otherwise the value is cleared.
-            if (comboBox.SelectedItem != null)
+            if (comboBox.SelectedItem is ListItem)
             {
                 Manager.Value = comboBox.SelectedItem;
                 return;
