@@ -389,7 +389,15 @@ namespace Torvozo.PresentationLayer
             {
                 // new decimal(double) throws OverflowException for values beyond the decimal
                 // range, NaN or infinity.
-                decimal managerValue = new decimal(numericBox.Value);
+                decimal managerValue;
+                try
+                {
+                    managerValue = new decimal(numericBox.Value);
+                }
+                catch (OverflowException)
+                {
+                    return;
+                }
                 // Prevent invalid text inputs.
                 if (managerValue >= Manager.MinValue && managerValue <= Manager.MaxValue)
                 {
