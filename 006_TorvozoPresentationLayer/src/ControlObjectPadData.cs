@@ -95,6 +95,7 @@ namespace Torvozo.PresentationLayer
                 if (!string.IsNullOrEmpty(name))
                 {
                     this.labelName.Text = name + LocalizedText.Colon;
+                    this.panelLabelName.Visible = true;
                 }
                 else
                 {
@@ -125,7 +126,7 @@ namespace Torvozo.PresentationLayer
             {
                 object mValue = Manager.Value;
                 // Values that are not a ListItem leave the selector unchanged.
-                if (mValue != null && mValue is ListItem)
+                if (mValue == null || mValue is ListItem)
                 {
                     ListItem listItem = (ListItem)Manager.Value;
 
