@@ -275,9 +275,12 @@ namespace Torvozo.PresentationLayer
                     // no picture.
                     try
                     {
-                        using (FileStream pictureStream = new FileStream(path, FileMode.Open))
+                        using (FileStream pictureStream = new FileStream(path, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
                         {
-                            image = Image.FromStream(pictureStream);
+                            using (Image loadedImage = Image.FromStream(pictureStream))
+                            {
+                                image = new Bitmap(loadedImage);
+                            }
                             pictureStream.Close();
                         }
                     }
@@ -344,6 +347,7 @@ namespace Torvozo.PresentationLayer
                 // The panel now holds the bitmap. It is disposed on the next refresh or in
                 // Dispose.
                 panelPicture.BackgroundImage = thumbBitmap;
+                image.Dispose();
             }
             else
             {
