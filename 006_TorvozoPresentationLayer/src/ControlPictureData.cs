@@ -107,6 +107,7 @@ namespace Torvozo.PresentationLayer
                 if (!string.IsNullOrEmpty(name))
                 {
                     this.labelName.Text = name + Torvozo.Internationalization.LocalizedText.Colon;
+                    this.panelLabelName.Visible = true;
                 }
                 else
                 {
@@ -150,9 +151,12 @@ namespace Torvozo.PresentationLayer
 
         private void controlPhoto_PhotoChanged(object sender, System.EventArgs e)
         {
-            // Set before saving so the manager is marked dirty even if the save throws.
-            this.Manager.Modified = true;
-            this.UpdatePhotoFile();
+            if (this.Manager != null)
+            {
+                // Set before saving so the manager is marked dirty even if the save throws.
+                this.Manager.Modified = true;
+                this.UpdatePhotoFile();
+            }
 
             this.OnClick(EventArgs.Empty);
         }
