@@ -368,6 +368,7 @@ namespace Torvozo.PresentationLayer
 		{
 			base.OnEnter(e);
 			SelectText();
+			_firstEnter = true;
 		}
 
 
