@@ -90,10 +90,9 @@ namespace Torvozo.PresentationLayer
                 {
                     throw new ObjectDisposedException(GetType().Name);
                 }
-                // This is a reference comparison on object. Two separately boxed DateTime values
-                // with the same date count as different, so assigning an equal date still raises
-                // Value.
-                if (this.Value != value)
+                // This is a value comparison. Two separately boxed DateTime values with the same
+                // date count as equal, so assigning an equal date does not raise Value.
+                if (!object.Equals(this.Value, value))
                 {
                     _value = value;
                     OnPropertyChanged(new PropertyChangedEventArgs("Value"));
