@@ -101,9 +101,9 @@ namespace Torvozo.PresentationLayer
         #region IDisposable Membres
 
         /// <summary>
-        /// This is separate from the private base flag. base.Dispose is not called, so after
-        /// Dispose the inherited Name, Value and Modified still work, and only the properties
-        /// declared here throw.
+        /// This is separate from the private base flag. base.Dispose is also called, so after
+        /// Dispose the inherited Name, Value and Modified follow the base disposal rules, and
+        /// the properties declared here throw.
         /// </summary>
         private bool Disposed { get; set; }
 
@@ -112,6 +112,7 @@ namespace Torvozo.PresentationLayer
             if (!Disposed)
             {
                 Disposed = true;
+                base.Dispose(disposing);
             }
         }
 
