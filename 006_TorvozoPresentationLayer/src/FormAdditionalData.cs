@@ -399,7 +399,7 @@ namespace Torvozo.PresentationLayer {
       if (cancelProcessAvailable) {
         // Cancel always takes the rightmost slot.
         this.buttonCancelProcess.Left = this.Width - this._initialLocations[counter];
-        w = this.Width - this.buttonCancel.Left;
+        w = this.Width - this.buttonCancelProcess.Left;
         counter++;
       }
       //Skip
