@@ -124,6 +124,7 @@ namespace Torvozo.PresentationLayer
             }
             if (e.PropertyName == "UseTouchScreenExtension" || e.PropertyName == "AllProperties")
             {
+                _isFirstLoad = true;
                 if (Manager.UseTouchScreenExtension)
                 {
                     TouchScreenExtension.Add(this);
@@ -141,8 +142,8 @@ namespace Torvozo.PresentationLayer
             // is no setting to follow.
             if (Manager == null || !(sender is Form)) return;
 
-            // The address dialog is registered on its first load only; on later loads it keeps
-            // that first registration even if the setting has changed since.
+            // The address dialog is registered on its first load and again on the next load after
+            // the setting has changed.
             if (_isFirstLoad)
             {
                 if (Manager.UseTouchScreenExtension)
