@@ -339,7 +339,7 @@ namespace Torvozo.PresentationLayer
     // On SMTP TCP port changed to update manager.
     private void maskedTextBoxSMTPPortNumber_TextChanged(object sender, EventArgs e)
     {
-      if (!string.IsNullOrEmpty(maskedTextBoxSMTPPortNumber.Text))
+      if (!string.IsNullOrEmpty(maskedTextBoxSMTPPortNumber.Text.Replace(" ", string.Empty)))
       {
         // The mask pads unused positions with spaces as prompt characters, so "25   " becomes "25"
         // before parsing; five digits at most, so 99999 still fits an int.
