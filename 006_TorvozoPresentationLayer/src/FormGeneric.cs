@@ -391,7 +391,7 @@ namespace Torvozo.PresentationLayer
             {
                 firstPeriodCheckBox.Checked = Manager.FirstPeriodIsSpecified;
             }
-            if (e.PropertyName == "FirstPerioEndDatePickerMinDate" || e.PropertyName == "AllProperties")
+            if (e.PropertyName == "FirstPeriodEndDatePickerMinDate" || e.PropertyName == "AllProperties")
             {
                 // DateTimePicker throws when MinDate, MaxDate or Value lies outside its supported
                 // range. Each manager date is therefore clamped to DateTimePicker.MinimumDateTime
@@ -519,7 +519,7 @@ namespace Torvozo.PresentationLayer
             {
                 secondPeriodCheckBox.Checked = Manager.SecondPeriodIsSpecified;
             }
-            if (e.PropertyName == "SecondPerioEndDatePickerMinDate" || e.PropertyName == "AllProperties")
+            if (e.PropertyName == "SecondPeriodEndDatePickerMinDate" || e.PropertyName == "AllProperties")
             {
                 if (Manager.SecondPeriodEndDatePickerMinDate < DateTimePicker.MinimumDateTime)
                 {
