@@ -132,7 +132,7 @@ namespace Torvozo.PresentationLayer {
 						listBox.SelectedItem = selectedObject;
 
 					else if (listBox.Items.Count > 0)
-						Manager.SelectedObject = listBox.Items[0];
+						Manager.SelectedObject = listBox.Items[0] == _cNullObject ? null : listBox.Items[0];
 				}
 				else {
 					if (listBox.Items.Contains(_cNullObject)) {
