@@ -220,9 +220,9 @@ namespace Torvozo.PresentationLayer
             //Used to limit text length (0 means no limit)
             if (e.PropertyName == "UserMaxLength" || e.PropertyName == "AllProperties")
             {
-                // A length of 0 or less leaves the current MaxLength of the box untouched.
+                // A negative length leaves the current MaxLength of the box untouched; 0 lifts the limit.
                 int tempMaxLength = Manager.UserMaxLength;
-                if (tempMaxLength > 0)
+                if (tempMaxLength >= 0)
                 {
                     this.textBoxUser.MaxLength = tempMaxLength;
                 }
