@@ -72,14 +72,14 @@ namespace Torvozo.PresentationLayer
         #region methods
 
         /// <summary>
-        /// Marks the instance disposed so Format throws afterwards; base disposal is not called
-        /// here.
+        /// Marks the instance disposed so Format throws afterwards, then calls base disposal.
         /// </summary>
         protected override void Dispose(bool disposing)
         {
             if (!Disposed)
             {
                 Disposed = true;
+                base.Dispose(disposing);
             }
         }
         #endregion
