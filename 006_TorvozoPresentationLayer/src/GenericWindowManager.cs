@@ -341,7 +341,7 @@ namespace Torvozo.PresentationLayer {
 			set {
 				if( Disposed ) throw new ObjectDisposedException(GetType().Name);
 					_firstPerioEndDatePickerMinDate = value;
-					OnPropertyChanged(new PropertyChangedEventArgs("FirstPerioEndDatePickerMinDate"));
+					OnPropertyChanged(new PropertyChangedEventArgs("FirstPeriodEndDatePickerMinDate"));
 			}
 		}
 
@@ -437,7 +437,7 @@ namespace Torvozo.PresentationLayer {
 			set {
 				if( Disposed ) throw new ObjectDisposedException(GetType().Name);
 					_secondPerioEndDatePickerMinDate = value;
-					OnPropertyChanged(new PropertyChangedEventArgs("SecondPerioEndDatePickerMinDate"));
+					OnPropertyChanged(new PropertyChangedEventArgs("SecondPeriodEndDatePickerMinDate"));
 			}
 		}
 
