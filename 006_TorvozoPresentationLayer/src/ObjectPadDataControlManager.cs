@@ -55,7 +55,7 @@ namespace Torvozo.PresentationLayer
         private bool Disposed { get; set; }
 
         /// <summary>
-        /// Only sets the flag. After that, AllowNullItem and SelectNewValue throw
+        /// Sets the flag and disposes the base manager. After that, AllowNullItem and SelectNewValue throw
         /// ObjectDisposedException.
         /// </summary>
         protected override void Dispose(bool disposing)
@@ -63,6 +63,7 @@ namespace Torvozo.PresentationLayer
             if (!Disposed)
             {
                 Disposed = true;
+                base.Dispose(disposing);
             }
         }
 
