@@ -354,8 +354,7 @@ namespace Torvozo.PresentationLayer
         }
 
         /// <summary>
-        /// Holds the last seen width per parent. Entries are never removed, so each registered
-        /// parent is kept alive here.
+        /// Holds the last seen width per parent. Entries are removed when the parent is disposed.
         /// </summary>
         private static System.Collections.Generic.Dictionary<System.Windows.Forms.Control, int> widthDictionary = 
             new Dictionary<System.Windows.Forms.Control,int>();
@@ -369,6 +368,7 @@ namespace Torvozo.PresentationLayer
             if (!widthDictionary.ContainsKey(parentControl))
             {
                 widthDictionary[parentControl] = parentControl.Width;
+                parentControl.Disposed += (sender, e) => widthDictionary.Remove(parentControl);
                 return;
             }
             foreach (Control control in parentControl.Controls)
@@ -380,11 +380,10 @@ namespace Torvozo.PresentationLayer
                     {
                         control.Controls[0].Width += parentControl.Width - widthDictionary[parentControl];
                     }
-                    // Stored inside the loop, so only the first MandatoryPanel gets the delta;
-                    // with none, the stored width is not updated.
-                    widthDictionary[parentControl] = parentControl.Width;
                 }
             }
+            // Stored after the loop, so every MandatoryPanel gets the same delta.
+            widthDictionary[parentControl] = parentControl.Width;
         }
 
         public static void WriteException(Exception exc)
