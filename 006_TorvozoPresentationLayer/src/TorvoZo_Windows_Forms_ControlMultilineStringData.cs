@@ -15,10 +15,11 @@ namespace Torvozo.PresentationLayer
     public class ControlMultilineStringData : ControlStringData
     {
         /// <summary>
-        /// The form whose KeyPreview was switched off, kept so it can be switched back on once the
+        /// The form whose KeyPreview was switched off, kept so its earlier value can be restored once the
         /// control has left it.
         /// </summary>
         private System.Windows.Forms.Form _parentForm;
+        private bool _parentFormKeyPreview;
         private System.ComponentModel.IContainer components;
 
         #region public ControlMultilineStringData()
@@ -54,14 +55,19 @@ namespace Torvozo.PresentationLayer
             // events ahead of the multiline text box.
             if (this.FindForm() != null)
             {
-                _parentForm = this.FindForm();
+                if (_parentForm != this.FindForm())
+                {
+                    _parentForm = this.FindForm();
+                    _parentFormKeyPreview = _parentForm.KeyPreview;
+                }
                 _parentForm.KeyPreview = false;
             }
             else if(_parentForm!=null)
             {
-                // On removal KeyPreview is always set to true, whatever it was before the control
+                // On removal KeyPreview is restored to the value it had before the control
                 // was added.
-                _parentForm.KeyPreview = true;                 
+                _parentForm.KeyPreview = _parentFormKeyPreview;
+                _parentForm = null;
             }            
             // The base handling runs after KeyPreview is adjusted.
             base.OnParentChanged(e);
