@@ -169,6 +169,7 @@ namespace Torvozo.PresentationLayer
                 if (!string.IsNullOrEmpty(tempName))
                 {
                     labelName.Text = tempName + LocalizedText.Colon;
+                    panelLabelName.Visible = true;
                 }
                 else
                 {
