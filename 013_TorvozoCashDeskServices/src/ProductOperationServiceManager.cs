@@ -342,14 +342,14 @@ namespace Torvozo.CashDeskServices
         }
 
         /// <summary>
-        /// The nullable return type is never null here, because a missing or non-enum answer gives
-        /// the enum's default, its zero value.
+        /// The nullable return type is null here when the answer is missing or is not an enum
+        /// value.
         /// </summary>
         public IssuingMediaTypeEnum? GetPreferredIssuingMediaType(LoginView login, ShiftView shift, TransactionView transaction, ProductOperationView productOperation)
         {
             object[] parameterVariation = { login, shift, transaction, productOperation };
             object issuingMediaTypeObject = ServicesHelper.CallMethod(RegisteredServices, MethodBase.GetCurrentMethod(), parameterVariation);
-            return issuingMediaTypeObject is IssuingMediaTypeEnum ? (IssuingMediaTypeEnum)issuingMediaTypeObject : default(IssuingMediaTypeEnum);
+            return issuingMediaTypeObject is IssuingMediaTypeEnum ? (IssuingMediaTypeEnum?)issuingMediaTypeObject : null;
         }
 
         public ValidationView ValidatePreferredIssuingMediaType(LoginView login, ShiftView shift, TransactionView transaction, ProductOperationView productOperation, IssuingMediaTypeEnum issuingMediaType)
