@@ -86,6 +86,10 @@ namespace CheckAccount
             if (!MDB.ExecuteQueryWithResult(qry, ref Rs, ref Dummy))
             {
                 MessageBox.Show("Erreur execution requete " + qry);
+                if (Rs is not null)
+                {
+                    Rs.Close();
+                }
                 // A failed query returns an empty array after the message box.
                 return new AccountDay[0];
             }
@@ -117,6 +121,7 @@ namespace CheckAccount
                 }
                 Rs.MoveNext();
             }
+            Rs.Close();
             // The last group is never closed inside the loop, so it is added here.
             if (date != DateTime.MinValue)
             {
