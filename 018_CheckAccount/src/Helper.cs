@@ -46,6 +46,8 @@ namespace CheckAccount
                 {
                     // With no selection, or only whitespace selected, the whole text is copied.
                     var text = string.IsNullOrWhiteSpace(rtb.SelectedText) ? rtb.Text : rtb.SelectedText;
+                    if (string.IsNullOrEmpty(text))
+                        return;
                     // Line breaks inside the box are "\n"; they become Environment.NewLine so
                     // pasted text keeps its lines.
                     Clipboard.SetText(text.Replace("\n", Environment.NewLine), TextDataFormat.Text);
