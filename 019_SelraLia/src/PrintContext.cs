@@ -512,7 +512,7 @@ namespace SelraLia
             var oldFont = SelectObject(hdc, hFont);
 
             // Is a frame specified for alignement and clipping ?
-            if (param.Frame.Width > 0 || param.Frame.Height > 0)
+            if (param.Frame.Width > 0 && param.Frame.Height > 0)
             {
                 // yes it is. Compute the appropriate text position and clipping rectangle with this frame
                 var framesize = new Size(MMToDeviceUnit(param.Frame.Width), MMToDeviceUnit(param.Frame.Height));
@@ -672,6 +672,8 @@ namespace SelraLia
             var bmpData = bmp.LockBits(rect, System.Drawing.Imaging.ImageLockMode.ReadOnly, bmp.PixelFormat);
 
             byte[] imageData;
+            try
+            {
             if (bmp.PixelFormat == System.Drawing.Imaging.PixelFormat.Format1bppIndexed)
             {
                 imageData = GetPictureBytes1bpp(bmpData, leftMargin);
@@ -684,8 +686,11 @@ namespace SelraLia
             {
                 throw new FormatException("Invalid pixel format: it must be either 'Format1bppIndexed' or 'Format16bppRgb555'");
             }
-
-            bmp.UnlockBits(bmpData);
+            }
+            finally
+            {
+                bmp.UnlockBits(bmpData);
+            }
 
             return imageData;
         }
@@ -701,7 +706,7 @@ namespace SelraLia
             short[] pixelData = new short[bmpData.Width];
             for (int y = 0; y < bmpData.Height; y++)
             {
-                Marshal.Copy(new IntPtr((int)Scan0 + (y * bmpData.Stride)), pixelData, 0, bmpData.Width);
+                Marshal.Copy(new IntPtr(Scan0.ToInt64() + ((long)y * bmpData.Stride)), pixelData, 0, bmpData.Width);
 
                 bitarray.SetAll(true);
                 for (int x = 0; x < bmpData.Width; x++)
@@ -730,7 +735,7 @@ namespace SelraLia
             var image = new byte[pitch * bmpData.Height];
             for (int y = 0; y < bmpData.Height; y++)
             {
-                Marshal.Copy(new IntPtr((int)Scan0 + y * bmpData.Stride), data, 0, bmpData.Stride);
+                Marshal.Copy(new IntPtr(Scan0.ToInt64() + (long)y * bmpData.Stride), data, 0, bmpData.Stride);
 
                 CopyPixelData(data, image, y * pitch, leftMargin, bmpData.Width, pitch);
             }
