@@ -122,7 +122,9 @@ namespace SelraLia
 					_progressValue = value;
 					// The percent is truncated toward zero. For example, value 45 with maximum 60
 					// gives 75, and 59 of 60 gives 98.
-					_progressPercent = (int)(((double)_progressValue / (double)_progressMaximum) * 100.0);
+					_progressPercent = _progressMaximum > _progressMinimum
+						? (int)(((double)(_progressValue - _progressMinimum) / (double)(_progressMaximum - _progressMinimum)) * 100.0)
+						: 0;
 
 					// OnResize is called here only to recompute the filled rectangle for the new
 					// value.
@@ -185,6 +187,10 @@ namespace SelraLia
 					if (ProgressMinimum > ProgressMaximum)
 						ProgressMinimum = ProgressMaximum;
 
+					_progressPercent = _progressMaximum > _progressMinimum
+						? (int)(((double)(_progressValue - _progressMinimum) / (double)(_progressMaximum - _progressMinimum)) * 100.0)
+						: 0;
+
 					OnResize(EventArgs.Empty);
 
 					if (ProgressMinimum != ProgressMaximum)
@@ -226,7 +232,7 @@ namespace SelraLia
 			// rectangle stays the full client area.
 			if (ProgressMaximum > ProgressMinimum)
 				_progressRectangle = new Rectangle(ClientRectangle.X, ClientRectangle.Y,
-					(ClientRectangle.Width * ProgressValue) / (ProgressMaximum - ProgressMinimum),
+					(ClientRectangle.Width * (ProgressValue - ProgressMinimum)) / (ProgressMaximum - ProgressMinimum),
 					ClientRectangle.Height);
 		}
 
@@ -330,6 +336,7 @@ namespace SelraLia
 						e.Graphics.FillPolygon(_brushCandy, points);
 					}
 					e.Graphics.Clip = clipRegion;
+					clipRegion.Dispose();
 				}
 			}
 		}
