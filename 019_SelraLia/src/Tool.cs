@@ -52,7 +52,7 @@ namespace SelraLia
 				uint cch = 1024;
 				uint lpType;
 				string retValue=null;
-				StringBuilder lpData = new StringBuilder();
+				StringBuilder lpData = new StringBuilder((int)cch / 2);
 				if (RegQueryValueEx (hKey, valueName, 0, out lpType, lpData, ref cch) == 0)
 				{
 					retValue = lpData.ToString();
@@ -139,7 +139,8 @@ namespace SelraLia
 		public static Bitmap BitmapFromFile(string path)
 		{
 			using(FileStream fs = new FileStream(path, FileMode.Open, FileAccess.Read))
-			return new Bitmap(fs);
+			using(Bitmap temp = new Bitmap(fs))
+			return new Bitmap(temp);
 		}
 		public static Bitmap BitmapFromByteArray(byte[] bmpdata)
 		{
@@ -177,6 +178,7 @@ namespace SelraLia
 				if(!string.IsNullOrEmpty(com) && com.StartsWith("COM", StringComparison.OrdinalIgnoreCase) && int.TryParse(com.Substring(3), out i))
 					names.Add(com);
 			}
+			rKey.Close();
 			string[] res = names.ToArray();
 			System.Array.Sort(res, new ComparePortName());
 			return res;
