@@ -31,7 +31,7 @@ namespace SelraLia
 			public int Size;
 			public Guid InterfaceClassGuid;
 			public int Flags;
-			public int Reserved;
+			public IntPtr Reserved;
 		}
 		[StructLayout( LayoutKind.Sequential, Pack=1 )]
 		public struct DeviceInterfaceDetailData
