@@ -1059,6 +1059,7 @@ namespace TorvoZo.Windows.Forms
         }
         if (value is MonthCalendar)
         {
+          _dateTimePicker = null;
           _monthCalendar = (MonthCalendar)value;
           Format = Application.CurrentCulture.DateTimeFormat.ShortDatePattern;
           _padYear.MaxValue = _monthCalendar.MaxDate.Year;
@@ -1141,6 +1142,11 @@ namespace TorvoZo.Windows.Forms
       if (disposing)
       {
         AddRemoveEventHandlers(false);
+
+        // Both modes are switched off so that timerClick is stopped and the button handlers are
+        // removed.
+        UpDownMonth = false;
+        UpDownYear = false;
 
         this.buttonSecond.DropDownPanel = null;
         this.buttonMinute.DropDownPanel = null;
@@ -1241,11 +1247,6 @@ namespace TorvoZo.Windows.Forms
           }
           _noActivationForm.Clear();
         }
-
-        // Both modes are switched off so that timerClick is stopped and the button handlers are
-        // removed.
-        UpDownMonth = false;
-        UpDownYear = false;
 
         //disconnect from the fed control
         if (this.ControlToBeFed != null)
