@@ -242,7 +242,7 @@ namespace TorvoZo.Windows.Forms
 		private void NavigateClick(object sender, EventArgs e)
 		{
 			if (_gridView != null)
-				_gridView.TopRowIndex += (int)_buttonRepeat.Tag;
+				_gridView.TopRowIndex += (int)((Control)sender).Tag;
 		}
 
 		/// <summary>
