@@ -217,9 +217,8 @@ namespace TorvoZo.Windows.Forms
          int minHeight = (int)Math.Ceiling(MIN_SIZE * UniversalResourceAccessor.ScalingFactor.Height);
 
          // Rows come from the scaled minimum height. For example, a height of 400 at scale 1.25
-         // gives minHeight 60 and 6 rows. A height below minHeight would give 0 rows and then a
-         // division by zero on the next lines.
-         int rows = height / minHeight;
+         // gives minHeight 60 and 6 rows. A height below minHeight still gives 1 row.
+         int rows = Math.Max(1, height / minHeight);
 
          int columns = 1;
          int widthButton = width;
@@ -256,6 +255,7 @@ namespace TorvoZo.Windows.Forms
                width -= 8;
                if (width < MIN_SIZE)
                {
+                  ResumeLayout(false);
                   return;
                }
                // While paging, only as many buttons as fit get wired. That count becomes the page
