@@ -216,7 +216,10 @@ namespace TorvoZo.Windows.Forms
 
 				if ( _currentKey != Keys.None )
 				{
-					UseCurrentKey( KeyStatus.Down );
+					if ( ControlToBeFed.RectangleToScreen( ControlToBeFed.ClientRectangle ).Contains( Control.MousePosition ) )
+					{
+						UseCurrentKey( KeyStatus.Down );
+					}
 
                     // ParentForm and ControlToBeFed must be non-null here, because handlers are
                     // attached to them without a check.
@@ -276,6 +279,8 @@ namespace TorvoZo.Windows.Forms
         {
             if ( disposing )
             {
+                CurrentKey = Keys.None;
+
                 AddRemoveEventHandlers( false );
 
                 if ( ControlToBeFed != null )
