@@ -160,7 +160,7 @@ namespace TorvoZo.Windows.Forms
         private void CreateButtons( Control parent, ToolStripDropDownItem dropDownItem )
         {
 			// A copy is iterated because unhooking removes entries from _dictionaryItemButton.
-			if ( _dictionaryItemButton.Count > 0 )
+			if ( parent == this && _dictionaryItemButton.Count > 0 )
 			{
 				Dictionary<ToolStripDropDownItem, ActionButton> keys = new Dictionary<ToolStripDropDownItem, ActionButton>( _dictionaryItemButton );
 
@@ -182,10 +182,12 @@ namespace TorvoZo.Windows.Forms
 
 			if ( dropDownItem != null )
 			{
-				foreach ( ToolStripDropDownItem ddi in dropDownItem.DropDownItems )
+				foreach ( ToolStripItem item in dropDownItem.DropDownItems )
 				{
+					ToolStripDropDownItem ddi = item as ToolStripDropDownItem;
+
 					// Hidden or unavailable items get no button.
-					if ( ddi.Available )
+					if ( ddi != null && ddi.Available )
 					{
 						ActionButton button = CreateButton( ddi, ref location );
 
