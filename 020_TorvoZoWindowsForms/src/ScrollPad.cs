@@ -241,7 +241,7 @@ namespace TorvoZo.Windows.Forms
       // tell the timer which button is pressed & start it
       timerClick.Interval = 300;
       timerClick.Start();
-      // Must be set before the first Click, which reads it to choose the axis and request code.
+      // Read by the repeat timer, which clicks this button while it stays pressed.
       _buttonRepeat = sender as ActionButton;
     }
 
@@ -254,14 +254,15 @@ namespace TorvoZo.Windows.Forms
     {
       uint uMsg = 0;
 
+      ActionButton button = sender as ActionButton;
       // Any button other than left/right sends a vertical scroll message.
-      if(_buttonRepeat==buttonScrollLeft || _buttonRepeat==buttonScrollRight)
+      if(button==buttonScrollLeft || button==buttonScrollRight)
         uMsg = (uint)Messages.WM_HSCROLL;
       else
         uMsg = (uint)Messages.WM_VSCROLL;
 
       // wParam
-      UIntPtr wParam = new UIntPtr((uint)(_buttonRepeat.Tag));
+      UIntPtr wParam = new UIntPtr((uint)(button.Tag));
 
       User32.SendMessage(_controlToBeFed.Handle, uMsg, wParam, IntPtr.Zero);
 
