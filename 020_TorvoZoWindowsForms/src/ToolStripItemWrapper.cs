@@ -68,7 +68,7 @@ namespace TorvoZo.Windows.Forms
 
         public Form FindForm
         {
-            get { return Parent.FindForm(); }
+            get { Control parent = Parent; return parent == null ? null : parent.FindForm(); }
         }
 
         public bool Visible
