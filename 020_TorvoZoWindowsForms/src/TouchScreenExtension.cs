@@ -291,6 +291,7 @@ namespace TorvoZo.Windows.Forms
                 if (objectPadControl != null)
                 {
                     objectPadControl.FormOpening -= ObjectPadControl_FormOpening;
+                    objectPadControl.FormClosed -= ObjectPadControl_FormClosed;
                 }
                 if (_formedAddedInTouchScreenFromObjectPad.ContainsKey(objectPadControl))
                 {
@@ -933,7 +934,12 @@ namespace TorvoZo.Windows.Forms
                         var list = (ListView) controlAssociated;
                         if (_itemHeightBackup.ContainsKey(list))
                         {
+                            ImageList image = list.SmallImageList;
                             list.SmallImageList = null;
+                            if (image != null)
+                            {
+                                image.Dispose();
+                            }
                             list.Scrollable = !list.Scrollable;
                             list.Scrollable = !list.Scrollable;
                             _itemHeightBackup.Remove(list);
@@ -1693,7 +1699,7 @@ namespace TorvoZo.Windows.Forms
             {
                 touchscreenExtension.Location = new Point(
                     itemWrapper.PointToScreen(
-                        new Point((itemWrapper.Width - touchscreenExtension.Width) / 2, 0)).X, 0);
+                        new Point((itemWrapper.Width - touchscreenExtension.Width) / 2, 0)).X, workingArea.Top);
             }
             // The pad is then clamped into the working area horizontally. The left edge takes
             // priority over the right edge.
