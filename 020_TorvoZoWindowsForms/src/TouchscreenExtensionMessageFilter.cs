@@ -30,7 +30,7 @@ namespace TorvoZo.Windows.Forms
                 // Preferably also the parent should be tested. We just decided to
                 // respect those constrains. Otherwise it would again trigger for
                 // for instant the header of the DateTimePicker.
-                if (control.Parent is NumericUpDown)
+                if (control != null && control.Parent is NumericUpDown)
                 {
                     // The whole NumericUpDown is passed on, not its inner edit part.
                     return NewTouchscreenExtension.ShowTouchscreenExtension(control.Parent);
