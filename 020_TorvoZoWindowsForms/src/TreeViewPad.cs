@@ -236,14 +236,14 @@ namespace TorvoZo.Windows.Forms
 
     private void NavigateClick(object sender, EventArgs e)
     {
-      // The direction comes from the last pressed button, not from sender, so NavigateMouseDown
-      // must have run before any click reaches here.
-      uint Message = this._buttonRepeat == this.buttonScrollLeft || this._buttonRepeat == this.buttonScrollRight
+      // The direction comes from the button passed as sender.
+      ActionButton button = sender as ActionButton;
+      uint Message = button == this.buttonScrollLeft || button == this.buttonScrollRight
                        ? (uint)Win32Command.WM_HSCROLL
                        : (uint)Win32Command.WM_VSCROLL;
       // The button's Tag holds the scroll code (2 = page up or left, 3 = page down or right),
       // which is sent as wParam of WM_HSCROLL or WM_VSCROLL.
-      UIntPtr uMessage = new UIntPtr((uint)this._buttonRepeat.Tag);
+      UIntPtr uMessage = new UIntPtr((uint)button.Tag);
 
       User32.SendMessage(this._treeView.Handle, Message, uMessage, IntPtr.Zero);
 
