@@ -204,7 +204,8 @@ namespace TorvoZo.Windows.Forms
 			Control parent = AttachedControl.Parent;
 			if (parent != null)
 			{
-                Location = parent.PointToClient(oldLocation);
+                Control host = Parent ?? parent;
+                Location = host.PointToClient(oldLocation);
 
 				// calculate bounding rectangle.
 				System.Drawing.Rectangle rectScreenClient = AttachedControl.RectangleToScreen(AttachedControl.ClientRectangle);
@@ -221,7 +222,7 @@ namespace TorvoZo.Windows.Forms
 				{
 					rectParentClient.Width -= delta;
 				}
-				else if (rectParentClient.X < 0)
+				if (rectParentClient.X < 0)
 				{
 					rectParentClient.Width += rectParentClient.X;
 					rectParentClient.X = 0;
@@ -231,12 +232,12 @@ namespace TorvoZo.Windows.Forms
 				{
 					rectParentClient.Height -= delta;
 				}
-				else if (rectParentClient.Y < 0)
+				if (rectParentClient.Y < 0)
 				{
 					rectParentClient.Height += rectParentClient.Y;
 					rectParentClient.Y = 0;
 				}
-				_rectangleBounding = rectParentClient;
+				_rectangleBounding = host.RectangleToClient(parent.RectangleToScreen(rectParentClient));
 			}
 			if (TopLevelControl != null)
 			{
