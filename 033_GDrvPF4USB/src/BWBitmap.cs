@@ -27,9 +27,14 @@ namespace GDrvPF4USB
         static public BWBitmap CreateFromImageFile(string filename, int rotation)
         {
             Bitmap bmp = new Bitmap(filename);
-            BWBitmap res = new BWBitmap(bmp, rotation);
-            bmp.Dispose();
-            return res;
+            try
+            {
+                return new BWBitmap(bmp, rotation);
+            }
+            finally
+            {
+                bmp.Dispose();
+            }
         }
 
         public BWBitmap(Bitmap bmp, int rotation)
@@ -43,6 +48,7 @@ namespace GDrvPF4USB
             if (bmp.PixelFormat != PixelFormat.Format1bppIndexed &&
                 info.PixelFormat != PixelFormat.Format16bppRgb555)
             {
+                bmp.UnlockBits(info);
                 throw new FormatException("Invalid pixel format: it must be '" + 
                     PixelFormat.Format1bppIndexed.ToString() + "' (black&white) or '" + 
                     PixelFormat.Format16bppRgb555.ToString() + "'");
@@ -53,7 +59,10 @@ namespace GDrvPF4USB
             // Indexing below assumes rows stored top-down from Scan0, so only a positive stride is
             // accepted.
             if (info.Stride <= 0)
+            {
+                bmp.UnlockBits(info);
                 throw new FormatException("cannot proceed with image because stride is negative");
+            }
 
             if (bmp.PixelFormat == PixelFormat.Format1bppIndexed)
             {
