@@ -62,6 +62,7 @@ namespace GDrvPF4USB
                 frm.cmdPrint.Enabled = false;
 
             frm.ShowDialog();
+            frm.Dispose();
         }
 
         #endregion
