@@ -3120,7 +3120,7 @@ INSERT INTO Message VALUES ('GMGDrvCoUnlimited', 1, 0, 'English', 'Configuration
 -- 1: its MsgEnum).
 INSERT INTO Message VALUES ('GMGDrvPF4USB', 0, 0, 'English', 'Test'), ('GMGDrvPF4USB', 0, 1, 'English', 'Printer information'),
   ('GMGDrvPF4USB', 0, 2, 'English', 'Send command'), ('GMGDrvPF4USB', 0, 3, 'English', 'Print sample'),
-  ('GMGDrvPF4USB', 0, 5, 'English', 'Load file'),
+  ('GMGDrvPF4USB', 0, 4, 'English', 'Print image'), ('GMGDrvPF4USB', 0, 5, 'English', 'Load file'),
   ('GMGDrvPF4USB', 0, 6, 'English', 'The command could not be sent to the printer.'),
   ('GMGDrvPF4USB', 1, 0, 'English', 'Print a picture'), ('GMGDrvPF4USB', 1, 1, 'English', 'Picture');
 -- The Evolis printers' driver (037, GMGEvoSB): its configuration and test window (0: frmConfigureAndTest's ELabel) and

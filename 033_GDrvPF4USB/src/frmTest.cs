@@ -77,6 +77,7 @@ namespace GDrvPF4USB
             cmdLoadFile.Text = FindMsg(MsgEnum.cmdLoadFile);
             cmdPrinterInfo.Text = FindMsg(MsgEnum.cmdPrinterInfo);
             cmdPrintSample.Text = FindMsg(MsgEnum.cmdPrintSample);
+            cmdPrintImage.Text = FindMsg(MsgEnum.cmdPrintImage);
             cmdSendCommand.Text = FindMsg(MsgEnum.cmdSendCommand);
             cmdClose.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClose);
             cmdClear.Text = GGlobal.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUClear);
