@@ -257,13 +257,13 @@ namespace Torvozo.CashDeskApplication
                 controlHeader = controlHeader + " : " + (_currentAttribute.IndexQuantity + 1) + "/" + System.Math.Abs(_currentAttribute.Quantity).ToString();
               }
             }
-            else if (_currentAttribute.PaymentOperationView != null && _paymentTypeView != null)
+            else if (_currentAttribute != null && _currentAttribute.PaymentOperationView != null && _paymentTypeView != null)
             {
               // Payment and business customer attributes are always a single item, so their
               // counter is fixed at "1/1".
               controlHeader = _paymentTypeView.StringRepresentation + " : 1/1";
             }
-            else if (_currentAttribute.B2BCustomerView != null)
+            else if (_currentAttribute != null && _currentAttribute.B2BCustomerView != null)
             {
               controlHeader = _currentAttribute.B2BCustomerView.StringRepresentation + " : 1/1";
             }
