@@ -454,9 +454,10 @@ namespace Torvozo.CashDeskApplication
 					{
 						foreach (var productOperation in _mandatoryProductsList)
 						{
-							// Unlike the package and optional products, the amount is not
-							// recomputed here, only the quantity.
+							// As with the package and optional products, the quantity is scaled
+							// and the amount recomputed from it.
 							productOperation.Quantity *= productOperation.QuantityPerMainProduct;
+							productOperation.Amount = productOperation.Quantity * productOperation.UnitPrice;
 
 							if (_useExtendedProductOperationAdding)
 							{
