@@ -93,7 +93,7 @@ namespace Torvozo.CashDeskApplication
 
                             if (productAttributes != null && productAttributes.Length > 0)
                             {
-                                productAttributesValueSkipped = new bool[productAttributes.Length];
+                                productAttributesValueSkipped = new bool[tmpAttributeTypeViews.Count];
                                 count = 0;
 
                                 foreach (AttributeView productAttribute in productAttributes)
@@ -114,14 +114,14 @@ namespace Torvozo.CashDeskApplication
                                                     ((AttributeTypeView) ((ListAttributeTypeView) tmpAttributeTypeView).ValueOutsideList).DefaultValue = productAttribute.Value;
                                                 }
                                                 // A flag is set only for stored values that matched
-                                                // an attribute type, at the next free slot. The
-                                                // flags therefore follow the order of the stored
-                                                // values, not the order of the clones they are read
-                                                // back against below, and any unmatched slots stay
-                                                // false. A value counts as skipped only when old
+                                                // an attribute type, at the position of that type's
+                                                // clone. The flags therefore follow the order of the
+                                                // clones they are read back against below, and
+                                                // clones with no stored value stay false.
+                                                // A value counts as skipped only when old
                                                 // values may be invalidated and the stored value is
                                                 // null or prints as empty.
-                                                productAttributesValueSkipped[count++] = _allowToInvalidateOldAttributes && (productAttribute.Value == null || string.IsNullOrEmpty(productAttribute.Value.ToString()));
+                                                productAttributesValueSkipped[tmpAttributeTypeViews.IndexOf(tmpAttributeTypeView)] = _allowToInvalidateOldAttributes && (productAttribute.Value == null || string.IsNullOrEmpty(productAttribute.Value.ToString()));
                                                 break;
                                             }
                                         }
@@ -198,7 +198,7 @@ namespace Torvozo.CashDeskApplication
 
                                         if (productAttributes != null && productAttributes.Length > 0)
                                         {
-                                            productAttributesValueSkipped = new bool[productAttributes.Length];
+                                            productAttributesValueSkipped = new bool[tmpAttributeTypeViews.Count];
                                             count = 0;
 
                                             foreach (AttributeView productAttribute in productAttributes)
@@ -214,7 +214,7 @@ namespace Torvozo.CashDeskApplication
                                                             {
                                                                 ((AttributeTypeView) ((ListAttributeTypeView) tmpAttributeTypeView).ValueOutsideList).DefaultValue = productAttribute.Value;
                                                             }
-                                                            productAttributesValueSkipped[count++] = _allowToInvalidateOldAttributes && (productAttribute.Value == null || string.IsNullOrEmpty(productAttribute.Value.ToString()));
+                                                            productAttributesValueSkipped[tmpAttributeTypeViews.IndexOf(tmpAttributeTypeView)] = _allowToInvalidateOldAttributes && (productAttribute.Value == null || string.IsNullOrEmpty(productAttribute.Value.ToString()));
                                                             break;
                                                         }
                                                     }
@@ -301,7 +301,7 @@ namespace Torvozo.CashDeskApplication
 
                                         if (productAttributes != null && productAttributes.Length > 0)
                                         {
-                                            productAttributesValueSkipped = new bool[productAttributes.Length];
+                                            productAttributesValueSkipped = new bool[tmpAttributeTypeViews.Count];
                                             count = 0;
 
                                             foreach (AttributeView productAttribute in productAttributes)
@@ -317,7 +317,7 @@ namespace Torvozo.CashDeskApplication
                                                             {
                                                                 ((AttributeTypeView) ((ListAttributeTypeView) tmpAttributeTypeView).ValueOutsideList).DefaultValue = productAttribute.Value;
                                                             }
-                                                            productAttributesValueSkipped[count++] = _allowToInvalidateOldAttributes && (productAttribute.Value == null || string.IsNullOrEmpty(productAttribute.Value.ToString()));
+                                                            productAttributesValueSkipped[tmpAttributeTypeViews.IndexOf(tmpAttributeTypeView)] = _allowToInvalidateOldAttributes && (productAttribute.Value == null || string.IsNullOrEmpty(productAttribute.Value.ToString()));
                                                             break;
                                                         }
                                                     }
@@ -390,7 +390,7 @@ namespace Torvozo.CashDeskApplication
 
                                         if (productAttributes != null && productAttributes.Length > 0)
                                         {
-                                            productAttributesValueSkipped = new bool[productAttributes.Length];
+                                            productAttributesValueSkipped = new bool[tmpAttributeTypeViews.Count];
                                             count = 0;
 
                                             foreach (AttributeView productAttribute in productAttributes)
@@ -406,7 +406,7 @@ namespace Torvozo.CashDeskApplication
                                                             {
                                                                 ((AttributeTypeView) ((ListAttributeTypeView) tmpAttributeTypeView).ValueOutsideList).DefaultValue = productAttribute.Value;
                                                             }
-                                                            productAttributesValueSkipped[count++] = _allowToInvalidateOldAttributes && (productAttribute.Value == null || string.IsNullOrEmpty(productAttribute.Value.ToString()));
+                                                            productAttributesValueSkipped[tmpAttributeTypeViews.IndexOf(tmpAttributeTypeView)] = _allowToInvalidateOldAttributes && (productAttribute.Value == null || string.IsNullOrEmpty(productAttribute.Value.ToString()));
                                                             break;
                                                         }
                                                     }
@@ -474,7 +474,7 @@ namespace Torvozo.CashDeskApplication
 
                         if (paymentAttributes != null && paymentAttributes.Length > 0)
                         {
-                            paymentAttributesValueSkipped = new bool[paymentAttributes.Length];
+                            paymentAttributesValueSkipped = new bool[tmpAttributeTypeViews.Count];
                             count = 0;
 
                             foreach (AttributeView paymentAttribute in paymentAttributes)
@@ -490,7 +490,7 @@ namespace Torvozo.CashDeskApplication
                                             {
                                                 ((AttributeTypeView) ((ListAttributeTypeView) tmpAttributeTypeView).ValueOutsideList).DefaultValue = paymentAttribute.Value;
                                             }
-                                            paymentAttributesValueSkipped[count++] = _allowToInvalidateOldAttributes && (paymentAttribute.Value == null || string.IsNullOrEmpty(paymentAttribute.Value.ToString()));
+                                            paymentAttributesValueSkipped[tmpAttributeTypeViews.IndexOf(tmpAttributeTypeView)] = _allowToInvalidateOldAttributes && (paymentAttribute.Value == null || string.IsNullOrEmpty(paymentAttribute.Value.ToString()));
                                             break;
                                         }
                                     }
@@ -554,7 +554,7 @@ namespace Torvozo.CashDeskApplication
 
                         if (b2bCustomerAttributes != null && b2bCustomerAttributes.Length > 0)
                         {
-                            b2bCustomerAttributesValueSkipped = new bool[b2bCustomerAttributes.Length];
+                            b2bCustomerAttributesValueSkipped = new bool[tmpAttributeTypeViews.Count];
                             count = 0;
 
                             foreach (AttributeView paymentAttribute in b2bCustomerAttributes)
@@ -570,7 +570,7 @@ namespace Torvozo.CashDeskApplication
                                             {
                                                 ((AttributeTypeView) ((ListAttributeTypeView) tmpAttributeTypeView).ValueOutsideList).DefaultValue = paymentAttribute.Value;
                                             }
-                                            b2bCustomerAttributesValueSkipped[count++] = _allowToInvalidateOldAttributes && (paymentAttribute.Value == null || string.IsNullOrEmpty(paymentAttribute.Value.ToString()));
+                                            b2bCustomerAttributesValueSkipped[tmpAttributeTypeViews.IndexOf(tmpAttributeTypeView)] = _allowToInvalidateOldAttributes && (paymentAttribute.Value == null || string.IsNullOrEmpty(paymentAttribute.Value.ToString()));
                                             break;
                                         }
                                     }
@@ -644,7 +644,7 @@ namespace Torvozo.CashDeskApplication
 
                             if (transactionAttributes != null && transactionAttributes.Length > 0)
                             {
-                                transactionAttributesValueSkipped = new bool[transactionAttributes.Length];
+                                transactionAttributesValueSkipped = new bool[tmpTransactionAttributes.Count];
                                 count = 0;
 
                                 foreach (AttributeView transactionAttribute in transactionAttributes)
@@ -660,7 +660,7 @@ namespace Torvozo.CashDeskApplication
                                                 {
                                                     ((AttributeTypeView) ((ListAttributeTypeView) tmpAttributeTypeView).ValueOutsideList).DefaultValue = transactionAttribute.Value;
                                                 }
-                                                transactionAttributesValueSkipped[count++] = _allowToInvalidateOldAttributes && (transactionAttribute.Value == null || string.IsNullOrEmpty(transactionAttribute.Value.ToString()));
+                                                transactionAttributesValueSkipped[tmpTransactionAttributes.IndexOf(tmpAttributeTypeView)] = _allowToInvalidateOldAttributes && (transactionAttribute.Value == null || string.IsNullOrEmpty(transactionAttribute.Value.ToString()));
                                                 break;
                                             }
                                         }
