@@ -251,8 +251,8 @@ namespace Torvozo.CashDeskApplication
                             }
                             else if (_attributesArray[i, j].Value is string)
                             {
-                                // Values that are neither null, string nor ListItemView are not
-                                // copied, and their saved slot stays null.
+                                // Values that are neither null, string, ListItemView nor a value
+                                // type are not copied, and their saved slot stays null.
                                 _oldAttributesValues[i, j] = ((string)_attributesArray[i, j].Value).Clone();
                             }
                             else if (_attributesArray[i, j].Value is ListItemView)
@@ -260,6 +260,12 @@ namespace Torvozo.CashDeskApplication
                                 // A new ListItemView is built so that later edits to the live item
                                 // do not change the saved value.
                                 _oldAttributesValues[i, j] = new ListItemView((string)((ListItemView)_attributesArray[i, j].Value).Id.Clone(), (string)((ListItemView)_attributesArray[i, j].Value).StringRepresentation.Clone());
+                            }
+                            else if (_attributesArray[i, j].Value is ValueType)
+                            {
+                                // Boxed numeric, date and boolean values cannot be changed in
+                                // place, so the reference itself is a safe saved copy.
+                                _oldAttributesValues[i, j] = _attributesArray[i, j].Value;
                             }
 
                             // Called even for cells whose value was not copied; the result is
