@@ -662,7 +662,7 @@ namespace Torvozo.CashDeskApplication
             bool isValid = true;
 
             // Pr³fungen nur durchf³hren, wenn das Attribut nicht explizit ³bersprungen wurde
-            if (!this.ValueSkipped || (this.AttributeTypeView.AttributeValueRestrictions & ValueRestrictionTypeEnum.Read) != ValueRestrictionTypeEnum.Read)
+            if (!this.ValueSkipped || (this.AttributeTypeView.AttributeValueRestrictions & ValueRestrictionTypeEnum.Read) == ValueRestrictionTypeEnum.Read)
             {
                 // Pflichtangabe
                 if (this.Value == null || this.Value.ToString() == string.Empty)
@@ -899,7 +899,7 @@ namespace Torvozo.CashDeskApplication
                             {
                                 Services.ShortView shortView = ((Application1.ObjectPadWindowManager)mgr.ObjectPadControl.ObjectPadManager).FirstSelectedObjectShortView;
                                 if (shortView == null)
-                                    this.Value = null;
+                                    this._controlManager.Value = null;
                                 else
                                 {
                                     // The value is only replaced when the selected id differs, so
@@ -935,9 +935,9 @@ namespace Torvozo.CashDeskApplication
 
                         if (myControl.ObjectPadManager != null)
                         {
-                            myControl.ObjectPadManager.SelectedIdsChanged -= new EventHandler(ObjectPad_SelectedIdsChanged);
                             if (myControl.ObjectPadManager.SelectedIds != null && myControl.ObjectPadManager.SelectedIds.Length > 0)
                                 this.UnselectGridViewSelection(myControl, myControl.ObjectPadManager);
+                            myControl.ObjectPadManager.SelectedIdsChanged -= new EventHandler(ObjectPad_SelectedIdsChanged);
                         }
 
 
@@ -955,6 +955,7 @@ namespace Torvozo.CashDeskApplication
                             if (myNewControl.ObjectPadManager.SelectedIds != null && myNewControl.ObjectPadManager.SelectedIds.Length > 0)
                                 this.UnselectGridViewSelection(myNewControl, myNewControl.ObjectPadManager);
 
+                            myNewControl.ObjectPadManager.SelectedIdsChanged -= new EventHandler(ObjectPad_SelectedIdsChanged);
                             myNewControl.ObjectPadManager.SelectedIdsChanged += new EventHandler(ObjectPad_SelectedIdsChanged);
                             mgr.ObjectPadControl = myNewControl;
                         }
