@@ -66,8 +66,8 @@ namespace Torvozo.CashDeskApplication
         private Dictionary<String, AttributeTypeView> _attributeTypesDictionary = new Dictionary<String, AttributeTypeView>();
 
         /// <summary>
-        /// Stays false until UpdateControls has filled the controls once, so the selections it
-        /// makes while building them are not sent back as user changes.
+        /// Is false while UpdateControls fills the controls, so the selections it makes while
+        /// building them are not sent back as user changes.
         /// </summary>
         private bool _setModificationValues = false;
 
@@ -145,8 +145,8 @@ namespace Torvozo.CashDeskApplication
         {
             base.OnPropertyChanged(e);
 
-            // Setting the selection inside UpdateControls raises this event again once the flag is
-            // true, so a rebuild can trigger a further back-office call.
+            // Setting the selection inside UpdateControls raises this event while the flag is
+            // false, so a rebuild does not trigger a further back-office call.
             if ((e.PropertyName == "FirstOneToOneSelectedObject") && this._setModificationValues)
             {
                 AttributeView modificationAttribute = new AttributeView();
@@ -253,6 +253,9 @@ namespace Torvozo.CashDeskApplication
             // attribute types missing from the answer leave their control hidden.
             if (array != null)
             {
+                // Inhibimos los cambios en los controles visuales durante la reconstrucción.
+                this._setModificationValues = false;
+
                 foreach (AttributeTypeView attributeTypeView in array)
                 {
                     // The business customer and the price category follow the same steps: fill the
