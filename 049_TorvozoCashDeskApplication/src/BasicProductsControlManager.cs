@@ -1345,9 +1345,10 @@ namespace Torvozo.CashDeskApplication
                 minimumDirectQuantity = 0;
             }
 
-            // Minimum and maximum are kept within 0..9999. An out-of-range minimum falls back to
-            // 0, and an out-of-range maximum falls back to 9999.
-            if (minimumDirectQuantity < 0 || minimumDirectQuantity > 9999)
+            // Minimum and maximum are kept within 0..9999, except that one-level mode allows a
+            // negative minimum. An out-of-range minimum falls back to 0, and an out-of-range
+            // maximum falls back to 9999.
+            if ((!_isOneLevelOnly && minimumDirectQuantity < 0) || minimumDirectQuantity > 9999)
             {
                 minimumDirectQuantity = 0;
             }
