@@ -744,6 +744,8 @@ namespace Torvozo.CashDeskApplication
                         OnSecondaryWindowRequired(new SecondaryWindowEventArgs(windowManager, controlList));
                         if ((windowManager.DialogResult != DialogResult.OK) || (listManager.Value == null) || !(listManager.Value is ListItem))
                         {
+                            windowManager.TitleIcon.Dispose();
+                            windowManager.DefinitionImage.Dispose();
                             Cursor = Cursors.Default;
                             return false;
                         }
@@ -755,7 +757,7 @@ namespace Torvozo.CashDeskApplication
                 }
 
                 // The icon and image are disposed by hand because the manager does not dispose
-                // them here. This is skipped on the cancel return.
+                // them here. The cancel return disposes them before it leaves.
                 windowManager.TitleIcon.Dispose();
                 windowManager.DefinitionImage.Dispose();
                 windowManager.Dispose();
