@@ -177,6 +177,7 @@ namespace Torvozo.CashDeskApplication
       {
         foreach (ProductView tempProduct in products)
         {
+          _currentContext.ProductOperation.ProductId = tempProduct != null && !string.IsNullOrEmpty(tempProduct.Id) ? tempProduct.Id : string.Empty;
           ValidationView validationView = ProductOperationServiceManager.MyInstance.ValidateProduct(_currentContext.Login, _currentContext.Shift,
                                                                                                                                             _currentContext.Transaction, _currentContext.ProductOperation, tempProduct);
           if (validationView == null || validationView.Value)
@@ -186,6 +187,7 @@ namespace Torvozo.CashDeskApplication
           }
         }
       }
+      _currentContext.ProductOperation.ProductId = product != null && !string.IsNullOrEmpty(product.Id) ? product.Id : string.Empty;
 
       // Same equality rule as at the top of SetCurrent. When the product is unchanged, only the
       // operation texts and prices are refreshed, which avoids re-running the whole category sync.
