@@ -237,7 +237,7 @@ namespace Torvozo.CashDeskApplication
                                     // A TomorrowHour of 00:00 turns the after-hour rule off.
                                     // Example: with TomorrowHour 18:00, a sale at 19:30 gives
                                     // TomorrowAfterHour and a sale at 17:00 gives Tomorrow.
-                                    _dateMode = (validityStartDatePreference.TomorrowHour.TimeOfDay > TimeSpan.Zero && DateTime.Now.TimeOfDay >= validityStartDatePreference.TomorrowHour.TimeOfDay) ? DateMode.TomorrowAfterHour : DateMode.Tomorrow;
+                                    _dateMode = (validityStartDatePreference != null && validityStartDatePreference.TomorrowHour.TimeOfDay > TimeSpan.Zero && DateTime.Now.TimeOfDay >= validityStartDatePreference.TomorrowHour.TimeOfDay) ? DateMode.TomorrowAfterHour : DateMode.Tomorrow;
                                 }
                                 else
                                 {
@@ -721,10 +721,10 @@ namespace Torvozo.CashDeskApplication
 
                 // The balance notification is raised last, after everything has been recalculated.
                 OnPropertyChanged(new System.ComponentModel.PropertyChangedEventArgs("TransactionAmountValue"));
-                Cursor = Cursors.Default;
             }
             finally
             {
+                Cursor = Cursors.Default;
                 if (TraceHelper.UseMethodCallTracking)
                     TraceHelper.TraceMethodLeft(MethodBase.GetCurrentMethod());
             }
