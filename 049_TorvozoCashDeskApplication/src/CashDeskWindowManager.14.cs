@@ -476,7 +476,7 @@ namespace Torvozo.CashDeskApplication
 				// The worker paused on validation before recycling. The answer or refusal is
 				// handled here, and continue restarts the worker, which resumes on the same card.
 				// For DenyRecycling the card is cleared first, so the while test ends the run.
-				if (_validateRecycleDataCarrierResult != null && _recycleDataCarrierResult == null)
+				if (_validateRecycleDataCarrierResult != null && _recycleDataCarrierResult == null && _ejectRecycledDataCarrierResult == null)
 				{
 					switch (_validateRecycleDataCarrierResult.Value)
 					{
@@ -558,7 +558,7 @@ namespace Torvozo.CashDeskApplication
 					}
 					// An AskConfirmation answered with 1024 adds to the total but not to the
 					// recycled count, so the summary shows it as not recycled.
-					if (_validateRecycleDataCarrierResult != null && _validateRecycleDataCarrierResult.Value == RecycleDataCarrierValidationValueEnum.AskConfirmation && (int)_validateRecycleDataCarrierAnswer == 1024)
+					if (_validateRecycleDataCarrierResult != null && _validateRecycleDataCarrierResult.Value == RecycleDataCarrierValidationValueEnum.AskConfirmation && (int)_validateRecycleDataCarrierAnswer == 1024 && _ejectRecycledDataCarrierResult == null)
 					{
 						_totalDataCarriersNumber++;
 					}
