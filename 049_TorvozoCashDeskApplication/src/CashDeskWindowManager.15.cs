@@ -555,13 +555,17 @@ namespace Torvozo.CashDeskApplication
 			if (supervisorLogin != null)
 			{
 				// The supervisor must be a different user from the cashier who is logged in.
-				if (supervisorLogin.Id == _currentContext.Login.UserId)
+				if (supervisorLogin.UserId == _currentContext.Login.UserId)
 				{
 					OnStandardMessageBoxRequired(new StandardMessageBoxEventArgs(FindMessage(LocalizationEnum.InvalidSupervisor), ApplicationServiceManager.MyInstance.GetApplicationTitle(), StandardMessageBoxButtons.Ok, StandardMessageBoxIcon.Warning));
 					Cursor = oldCursor;
 					return;
 				}
 				Cursor = Cursors.WaitCursor;
+				if (_cashierLogin == null)
+				{
+					_cashierLogin = _currentContext.Login;
+				}
 				ValidationView validation = ShiftServiceManager.MyInstance.OpenShift(supervisorLogin, _currentContext.Shift);
 				if (validation != null && !validation.Value)
 				{
