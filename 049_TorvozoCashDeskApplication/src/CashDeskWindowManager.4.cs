@@ -62,12 +62,11 @@ namespace Torvozo.CashDeskApplication
         /// </summary>
         private Boolean GetActionInfoEnabledValue(ActionInfoView actionInfo)
         {
-            // The trace calls read actionInfo.Action before the null check below. With tracking
-            // switched on, a null actionInfo throws here, and again in the finally block, instead
-            // of returning false.
+            // The trace calls read actionInfo.Action only when actionInfo is not null, so a null
+            // actionInfo reaches the null check below and returns false.
             if (TraceHelper.UseMethodCallTracking)
             {
-                TraceHelper.TraceMethodEntered(MethodBase.GetCurrentMethod(), actionInfo.Action.ToString());
+                TraceHelper.TraceMethodEntered(MethodBase.GetCurrentMethod(), actionInfo != null ? actionInfo.Action.ToString() : String.Empty);
             }
             // The finally block writes the "left" trace on every return path, including the many
             // early returns inside the switch.
@@ -719,7 +718,7 @@ namespace Torvozo.CashDeskApplication
             {
                 if (TraceHelper.UseMethodCallTracking)
                 {
-                    TraceHelper.TraceMethodLeft(MethodBase.GetCurrentMethod(), actionInfo.Action.ToString());
+                    TraceHelper.TraceMethodLeft(MethodBase.GetCurrentMethod(), actionInfo != null ? actionInfo.Action.ToString() : String.Empty);
                 }
             }
         }
