@@ -338,6 +338,8 @@ namespace Torvozo.CashDeskApplication
                         base.Connection2ndLine.Color);
                 }
 
+                _connection2ndLine.Text = base.Connection2ndLine.Text;
+
                 if (!String.IsNullOrEmpty(_userName))
                 {
                     if (!String.IsNullOrEmpty(_connection2ndLine.Text))
