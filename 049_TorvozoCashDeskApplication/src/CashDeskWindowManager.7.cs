@@ -211,8 +211,8 @@ namespace Torvozo.CashDeskApplication
             {
                 // A quantity of int.MinValue marks a product operation whose quantity filter list
                 // is on screen. Digits are ignored until the operator picks a value there.
-                if (_currentContext.ProductOperation != null
-                    && _currentContext.ProductOperation.Quantity == int.MinValue)
+                if (_currentContext.ProductOperation == null
+                    || _currentContext.ProductOperation.Quantity == int.MinValue)
                 {
                     // Quantitay filter has been displayed. User has to press valid button.
                     return;
@@ -453,6 +453,7 @@ namespace Torvozo.CashDeskApplication
                 && !validationView.Value)
             {
                 HelperClass.ShowValidationViewMessage(this, validationView);
+                this.Cursor = currentCursor;
                 return;
             }
 
@@ -521,6 +522,8 @@ namespace Torvozo.CashDeskApplication
                 emailWindowManager.UseTouchScreenExtension = this.UseTouchScreenExtension;
                 this.OnSecondaryWindowRequired(new SecondaryWindowEventArgs(emailWindowManager, null));
             }
+
+            this.Cursor = currentCursor;
         }
 
         private void PrintVariableTextOnTicket()
@@ -554,6 +557,7 @@ namespace Torvozo.CashDeskApplication
                         // Unless the user confirms with OK, the variable text is not saved.
                         if (secondaryWindowManager.DialogResult != DialogResult.OK)
                         {
+                            this.Cursor = currentCursor;
                             return;
                         }
                     }
@@ -582,6 +586,8 @@ namespace Torvozo.CashDeskApplication
             {
                 this.OnSecondaryWindowRequired(new SecondaryWindowEventArgs(traceWindowManager, null));
             }
+
+            this.Cursor = currentCursor;
         }
 
         private void ShowAboutBox()
