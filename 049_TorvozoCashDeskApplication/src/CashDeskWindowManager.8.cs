@@ -627,6 +627,8 @@ namespace Torvozo.CashDeskApplication
                     case ActionPadActionEnum.QuickProductSelection:
                     // The assistant actions resolve their fixed ids as plain products. Without ids
                     // they go through the category and type filter further down instead.
+                    case ActionPadActionEnum.QuickAssistantAddContentSelection:
+                    case ActionPadActionEnum.QuickAssistantAddContentParkingSelection:
                     case ActionPadActionEnum.QuickAssistantSetPaymentSelection:
                     case ActionPadActionEnum.QuickAssistantSetPaymentParkingSelection:
                     case ActionPadActionEnum.QuickAssistantSetReturnMediumSelection:
