@@ -1,3 +1,4 @@
+using System;
 using System.Drawing;
 using System.IO;
 using System.Threading;
@@ -110,7 +111,14 @@ namespace Torvozo.CashDeskApplication
             {
                 // The result is read only after the waiting form closes; it stays null if this
                 // call throws.
-                ValidationView = IssuingServiceManager.MyInstance.UpdateFirmware(_login, _firmware);
+                try
+                {
+                    ValidationView = IssuingServiceManager.MyInstance.UpdateFirmware(_login, _firmware);
+                }
+                catch (Exception)
+                {
+                    ValidationView = null;
+                }
             }
 
             #endregion
@@ -292,10 +300,8 @@ namespace Torvozo.CashDeskApplication
                             firmwareUpdateFileExtension.Add(extension, firmwareUpdate.SubDeviceId);
                         }
 
-                        // Contains checks the whole filter text, so an extension that is a
-                        // substring of one already listed, such as ".bin" after ".binx", is
-                        // skipped.
-                        if (string.IsNullOrEmpty(openFileDialogEventArgs.Filter) || !openFileDialogEventArgs.Filter.Contains(extension))
+                        // Each extension gets one filter entry; entries are compared whole.
+                        if (string.IsNullOrEmpty(openFileDialogEventArgs.Filter) || !new List<string>(openFileDialogEventArgs.Filter.Split('|')).Contains("*" + extension))
                         {
                             if (!string.IsNullOrEmpty(openFileDialogEventArgs.Filter))
                             {
