@@ -37,7 +37,7 @@ namespace Torvozo.CashDeskApplication
             this._useExtendedProductOperationAdding = (transactionRight != null && transactionRight.Value);
 
             // Without a current product operation the three dictionaries stay null, and
-            // ValidateProducts would then throw on their Count.
+            // ValidateProducts then treats them as empty.
             if (_context.ProductOperation != null)
             {
                 _packageProducts = new Dictionary<string, ProductOperationView>();
@@ -106,7 +106,7 @@ namespace Torvozo.CashDeskApplication
         {
             if (_packageProductsValidation == null)
             {
-                if (_packageProducts.Count > 0)
+                if (_packageProducts != null && _packageProducts.Count > 0)
                 {
                     // The list starts with the package products and then appends each package's
                     // mandatory add-ons, so the service sees them all in one call.
@@ -138,7 +138,7 @@ namespace Torvozo.CashDeskApplication
 
             if (_mandatoryProductsValidation == null)
             {
-                if (_mandatoryProducts.Count > 0)
+                if (_mandatoryProducts != null && _mandatoryProducts.Count > 0)
                 {
                     _mandatoryProductsValidation =
                         ProductAdditionalDataServiceManager.MyInstance.ValidateAdditionalProducts(this._context.Login, this._context.Shift, this._context.Transaction,
