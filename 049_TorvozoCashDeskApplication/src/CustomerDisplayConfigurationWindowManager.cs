@@ -128,7 +128,16 @@ namespace Torvozo.CashDeskApplication
                 {
                     // Setting DisplayType through its override also loads the ports, so the
                     // communication channel lookup below must come after it.
-                    DisplayType = AvailableDisplayTypes[0];
+                    OneToOneRelationStruct selectedDisplayType = AvailableDisplayTypes[0];
+                    foreach (OneToOneRelationStruct availableDisplayType in AvailableDisplayTypes)
+                    {
+                        if ((CustomerDisplayTypeEnum)(object)availableDisplayType.RelatedObject == _customerDisplayConfiguration.DisplayType)
+                        {
+                            selectedDisplayType = availableDisplayType;
+                            break;
+                        }
+                    }
+                    DisplayType = selectedDisplayType;
                 }
                 foreach (OneToOneRelationStruct communicationChannel in AvailableCommunicationChannels)
                 {
@@ -240,6 +249,7 @@ namespace Torvozo.CashDeskApplication
                 }
                 if (validation.Value == CustomerDisplayConfigurationValidationValueEnum.Invalid)
                 {
+                    Cursor = currentCursor;
                     return CustomerDisplayConfigurationValidityEnum.InvalidCustomerDisplayConfiguration;
                 }                
             }
