@@ -586,11 +586,11 @@ namespace Torvozo.CashDeskApplication
 						
 						NumericAttributeTypeView numericAttributeType = (NumericAttributeTypeView)attributeType;
 						
-						// The credit bounds and default are cast straight to int, with 0 used when
-						// there is no default.
+						// The credit bounds are cast straight to int. A decimal default is
+						// converted with decimal.ToInt32, and 0 is used when there is no default.
 						MinRefundCredit = (int)numericAttributeType.MinValue;
 						MaxRefundCredit = (int)numericAttributeType.MaxValue;
-						RefundCredit = numericAttributeType.DefaultValue != null ? (int)numericAttributeType.DefaultValue : 0;
+						RefundCredit = numericAttributeType.DefaultValue is decimal ? decimal.ToInt32((decimal)numericAttributeType.DefaultValue) : numericAttributeType.DefaultValue != null ? (int)numericAttributeType.DefaultValue : 0;
 					
 						EnabledControls = numericAttributeType.AttributeValueRestrictions != AttributeValueRestrictionsEnum.ReadOnly ? EnabledControls |= Controls4DataCarrierPermissionWindowEnum.RefundCredit : EnabledControls &= ~Controls4DataCarrierPermissionWindowEnum.RefundCredit;
 					}
@@ -598,7 +598,7 @@ namespace Torvozo.CashDeskApplication
 					{
 						// UnitPrice and Price are not separate controls. They only rewrite parts
 						// of the refund credit label and are never sent back.
-						string value = ((StringAttributeTypeView)attributeType).DefaultValue.ToString();
+						string value = attributeType.DefaultValue != null ? attributeType.DefaultValue.ToString() : null;
 						string text = RefundCreditLabel;
 						
 						if (text.StartsWith(@"x "))
@@ -635,7 +635,7 @@ namespace Torvozo.CashDeskApplication
 					}
 					else if (attributeType is StringAttributeTypeView && attributeType.Id == _cPriceId)
 					{
-						string value = ((StringAttributeTypeView)attributeType).DefaultValue.ToString();
+						string value = attributeType.DefaultValue != null ? attributeType.DefaultValue.ToString() : null;
 						string text = RefundCreditLabel;
 						
 						if (text.IndexOf(@"  =  ") >= 0)
