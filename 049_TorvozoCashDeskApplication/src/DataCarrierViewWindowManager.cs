@@ -455,10 +455,17 @@ namespace Torvozo.CashDeskApplication
                                 };
                                 var args = new SecondaryWindowEventArgs(listWindowManager, controlBack);
                                 this.OnSecondaryWindowRequired(args);
+                                var listDialogResult = listWindowManager.DialogResult;
+                                listWindowManager.Dispose();
                                 // Cancelling any input window ends the action without performing
                                 // it, and still returns true.
-                                if (listWindowManager.DialogResult != System.Windows.Forms.DialogResult.OK)
+                                if (listDialogResult != System.Windows.Forms.DialogResult.OK)
+                                {
+                                    if (listDataControlManager != null)
+                                        listDataControlManager.Dispose();
+                                    controlBack.Dispose();
                                     return (result);
+                                }
                                 this.Cursor = System.Windows.Forms.Cursors.WaitCursor;
                                 if ((controlBack is ControlListData) &&
                                     (listDataControlManager != null))
@@ -600,6 +607,8 @@ namespace Torvozo.CashDeskApplication
                                     HelperClass.ShowValidationViewMessage(this, addOperationToCartValidation);
                                     if ((addOperationToCartValidation != null) && (addOperationToCartValidation.Value == false))
                                     {
+                                        if ((controlBack == null) && (windowManager == null) && (permissionManager == null))
+                                            return (result);
                                         showDialog = true;
                                     }
                                 }
@@ -616,7 +625,7 @@ namespace Torvozo.CashDeskApplication
                             }
                         }
                         // The list picker control and its manager are created for each action.
-                        // They are disposed once the action is done, but not on the early returns.
+                        // They are disposed once the action is done or the picker is cancelled.
                         if (listDataControlManager != null)
                             listDataControlManager.Dispose();
                         if (controlBack != null)
@@ -839,7 +848,7 @@ namespace Torvozo.CashDeskApplication
                 {
                     this.SelectedNode = this.RootNode;
                 }
-                if ((this.SelectedNode == null) || ((this.SelectedNode.Parent == null) || (this.SelectedNode.Parent.Text != applicationNodeToSelect.Text)))
+                if ((this.SelectedNode == null) || ((this.SelectedNode != applicationNodeToSelect) && ((this.SelectedNode.Parent == null) || (this.SelectedNode.Parent.Text != applicationNodeToSelect.Text))))
                     this.SelectedNode = this.RootNode;
             }
             this.Cursor = System.Windows.Forms.Cursors.Default;
