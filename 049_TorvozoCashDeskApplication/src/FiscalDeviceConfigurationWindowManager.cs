@@ -203,6 +203,7 @@ namespace Torvozo.CashDeskApplication
 					PresentationLayerHelper.ShowStandardMessageBox(this, standardMessageBoxEventArgs);
 					this.Cursor = currentCursor;
 				}
+				this.Cursor = currentCursor;
 
 				// Failure values other than these two fall through and are reported as Valid.
 				if (missingFillValidationView.Value == FiscalDeviceConfigurationValidationValueEnum.MissingDeviceId)
@@ -246,8 +247,9 @@ namespace Torvozo.CashDeskApplication
 				// If the values tried differ from the stored ones, the device is initialized again
 				// with the stored configuration. This way it does not stay set to values that were
 				// never accepted.
-				if ((tmpFiscalDeviceConfiguration.CommunicationChannel != _fiscalDeviceConfiguration.CommunicationChannel) ||
-					(tmpFiscalDeviceConfiguration.DeviceId != _fiscalDeviceConfiguration.DeviceId))
+				if ((_fiscalDeviceConfiguration != null) &&
+					((tmpFiscalDeviceConfiguration.CommunicationChannel != _fiscalDeviceConfiguration.CommunicationChannel) ||
+					(tmpFiscalDeviceConfiguration.DeviceId != _fiscalDeviceConfiguration.DeviceId)))
 				{
 					FiscalDeviceConfigurationServiceManager.MyInstance.InitializeFiscalDevice(_login, _fiscalDeviceConfiguration);
 				}
