@@ -534,6 +534,8 @@ namespace Torvozo.CashDeskApplication
                     Cursor = oldCursor;
                 }
 
+                Cursor = oldCursor;
+
                 // A failure value not listed below falls through to IsValid after the rollback,
                 // with DialogResult still set to Cancel.
                 switch (validationView.Value)
@@ -555,8 +557,8 @@ namespace Torvozo.CashDeskApplication
                 }
             }
 
-            // Failure paths that return from the switch skip this restore, so the cursor is only
-            // reset there if a message was shown.
+            // Failure paths restore the cursor before the switch, so this restore covers the
+            // valid path.
             Cursor = oldCursor;
             return IssuingConfigurationValidityEnum.IsValid;
         }
