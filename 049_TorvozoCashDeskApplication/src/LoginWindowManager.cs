@@ -519,9 +519,7 @@ namespace Torvozo.CashDeskApplication
             }
             else
             {
-                CompanyView[] availableCompanies = LoginServiceManager.MyInstance.GetCompanies(_contextLogin);
-                if (availableCompanies != null && availableCompanies.Length > 0 && availableCompanies[0] != null)
-                    login.CompanyId = availableCompanies[0].Id;
+                login.CompanyId = _contextLogin.CompanyId;
             }
             if (_autoLogon != null)
             {
@@ -529,9 +527,7 @@ namespace Torvozo.CashDeskApplication
             }
             else
             {
-                CultureView[] cultures = LoginServiceManager.MyInstance.GetCultures(_contextLogin);
-                if (cultures != null && cultures.Length > 0 && cultures[0] != null)
-                    login.CultureId = cultures[0].Id;
+                login.CultureId = _contextLogin.CultureId;
             }
             // Falls back to Sale when the mode entry carries no LoginModeEnum.
             login.LoginMode = LoginMode.RelatedObject is LoginModeEnum ? (LoginModeEnum)LoginMode.RelatedObject : LoginModeEnum.Sale;
@@ -621,6 +617,7 @@ namespace Torvozo.CashDeskApplication
                 // InvalidUserPassword.
                 if (DialogResult == DialogResult.Cancel)
                 {
+                    Cursor = cursorTemp;
                     switch (loginValidation.Value)
                     {
                         case LoginValidationValueEnum.InvalidLoginMode:
