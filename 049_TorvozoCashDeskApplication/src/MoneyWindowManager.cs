@@ -164,7 +164,7 @@ namespace Torvozo.CashDeskApplication
 					this.TitleText = FindMessage(LocalizationEnum.SingularTextShortageCorrection);
 					this.DefinitionText = FindMessage(LocalizationEnum.GlossaryDefinitionShortageCorrection);
 					this.MoneyMovementType = MoneyMovementTypeEnum.ShortageCorrection;
-					this.EnabledActions = EnabledActions4MoneyWindowEnum.DocumenTypeVisible;
+					this.EnabledActions = EnabledActions4MoneyWindowEnum.UseAmount | EnabledActions4MoneyWindowEnum.DocumenTypeVisible;
 					break;
 			}
 
