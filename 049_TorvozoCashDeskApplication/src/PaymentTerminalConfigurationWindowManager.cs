@@ -196,6 +196,8 @@ namespace Torvozo.CashDeskApplication
                     Cursor = cursor;
                 }
 
+                Cursor = cursor;
+
                 // A failure value that has no case here drops through and the method returns
                 // Valid, even though the view was already restored.
                 switch (validation.Value)
