@@ -185,7 +185,7 @@ namespace Torvozo.CashDeskApplication
                 // Conversion happens only when the payment type has a currency different from the
                 // main one. Otherwise the amount is formatted unchanged. This comparison needs
                 // _mainCurrency to be non-null.
-                if (_selectedPaymentType != null && _selectedPaymentType.CurrencyId != null && _selectedPaymentType.CurrencyId.CompareTo(this._mainCurrency.Id) != 0)
+                if (_selectedPaymentType != null && _selectedPaymentType.CurrencyId != null && this._mainCurrency != null && _selectedPaymentType.CurrencyId.CompareTo(this._mainCurrency.Id) != 0)
                 {
                     currency = CurrencyServiceManager.MyInstance.GetCurrency(_context!=null ? _context.Login : null, _selectedPaymentType.CurrencyId);
                     if (currency != null)
@@ -336,9 +336,9 @@ namespace Torvozo.CashDeskApplication
                             this.EnabledControls & ~Controls4PaymentTypeFilterWindowEnum.IndifferentPaymentAmount;
 
                         // This follows the shown flag logic: Amount is enabled while
-                        // IndifferentAmount is true. The Amount section, if present in the same
+                        // IndifferentAmount is false. The Amount section, if present in the same
                         // reply, sets the Amount flag again from its own restriction.
-                        this.EnabledControls = this.IndifferentAmount ?
+                        this.EnabledControls = !this.IndifferentAmount ?
                             this.EnabledControls | Controls4PaymentTypeFilterWindowEnum.Amount :
                             this.EnabledControls & ~Controls4PaymentTypeFilterWindowEnum.Amount;
 
