@@ -797,7 +797,7 @@ namespace Torvozo.CashDeskApplication
                 }
 
                 //Check validate
-                if (paymentType != null && ((validatePassedPaymentType == null || validatePassedPaymentType.Value) || (validatePreferredPaymentType == null || validatePreferredPaymentType.Value)))
+                if (paymentType != null && ((validatePassedPaymentType != null && validatePassedPaymentType.Value) || (validatePreferredPaymentType == null || validatePreferredPaymentType.Value)))
                 {
                     _currentPaymentTypeView = paymentType;
                 }
@@ -1079,6 +1079,7 @@ namespace Torvozo.CashDeskApplication
                                                                                                                                 paymentTypeIds))
                     {
                         this.OnSecondaryWindowRequired(new SecondaryWindowEventArgs(limitedObjectPadWindowManager, null));
+                        Cursor originalCursor = this.Cursor;
                         this.Cursor = Cursors.WaitCursor;
                         // Only a single selected payment type is applied, and it is routed through
                         // the normal type-change action.
@@ -1089,6 +1090,7 @@ namespace Torvozo.CashDeskApplication
                             newActionInfo.ReferenceIds = new string[] { (string)(limitedObjectPadWindowManager).SelectedIds[0] };
                             DoAction(newActionInfo, buttonUsesBlocked);
                         }
+                        this.Cursor = originalCursor;
                     }
                     break;
 
