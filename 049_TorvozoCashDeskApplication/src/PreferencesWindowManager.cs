@@ -112,7 +112,12 @@ namespace Torvozo.CashDeskApplication
                 OnStandardMessageBoxRequired(new StandardMessageBoxEventArgs(validationView.Message, TitleText, StandardMessageBoxButtons.OK, StandardMessageBoxIcon.ExclamationMark));
             }
 
-            // Reads validationView.Value even when the service returned null.
+            // A null result from the service is treated as valid.
+            if (validationView == null)
+            {
+                return PreferencesValidityEnum.Valid;
+            }
+
             var validationValue = validationView.Value;
 
             if (validationValue == PreferencesValidationValueEnum.InvalidValues)
