@@ -459,6 +459,8 @@ namespace Torvozo.CashDeskApplication
                     // handled on its own, and cancelling one moves on to the next report.
                     if ((invReport != null) && (invReport.ProductionMode != InvoiceProductionModeEnum.Nothing))
                     {
+                        invoiceReportAttributes = null;
+                        topazId = String.Empty;
                         //Select invoice delivery mode
                         HelperClass.InvoiceDeliveryModeEnum invoiceDeliveryMode = HelperClass.SelectInvoiceDeliveryMode(_windowManagerOwner, invReport);
                         if (invoiceDeliveryMode == HelperClass.InvoiceDeliveryModeEnum.Cancelled)
@@ -708,7 +710,7 @@ namespace Torvozo.CashDeskApplication
                             // the cancellation.
                             ValidationView ok = ProductOperationServiceManager.MyInstance.ValidateCancelTicket(_currentContext.Login, _currentContext.Shift, _selectedTransaction, ticket);
                             Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, ok);
-                            if (ticket != null)
+                            if ((ticket != null) && (ok != null) && (ok.Value))
                             {
                                 _cancelProductOperations = ProductOperationServiceManager.MyInstance.CancelTicket(_currentContext.Login, _currentContext.Shift, _currentContext.Transaction, ticket);
                             }
@@ -797,6 +799,7 @@ namespace Torvozo.CashDeskApplication
 
             // The ticket list is emptied because it is rebuilt from drawn rows after the reload.
             if (_tickets != null) _tickets.Clear();
+            if (_ticketIds != null) _ticketIds.Clear();
 
             if (this.Transaction != null)
             {
@@ -1099,12 +1102,13 @@ namespace Torvozo.CashDeskApplication
                 this._selectedId = _transaction.Id;
             }
             // The index found by the caller's filters is a row position in the data table and is
-            // used directly as a grid row handle to preselect a matching ticket row.
+            // converted to a grid row handle to preselect a matching ticket row.
             int index = GetTicketIndex();
             if (index > -1)
             {
-                gridView.SelectRow(index);
-                gridView.FocusedRowHandle = index;
+                int rowHandle = gridView.GetRowHandle(index);
+                gridView.SelectRow(rowHandle);
+                gridView.FocusedRowHandle = rowHandle;
             }
             // The report timer starts only after loading, so the first report is built once the
             // grid and selection exist.
@@ -1474,9 +1478,8 @@ namespace Torvozo.CashDeskApplication
                             {
                                 for (int i = 0; i < this._dataTable.Rows.Count; i++)
                                 {
-                                    // The cast assumes the column holds no DBNull in any row. A
-                                    // DBNull value would throw here.
-                                    var g = (string)this._dataTable.Rows[i][_cDataCarrierNumberColumn];
+                                    // A DBNull value is read as null and the row is skipped.
+                                    var g = this._dataTable.Rows[i][_cDataCarrierNumberColumn] as string;
                                     if (!string.IsNullOrEmpty(g))
                                     {
                                         // Rows store barcode carriers with a "Barcode-" prefix,
@@ -1506,7 +1509,7 @@ namespace Torvozo.CashDeskApplication
                             {
                                 for (int i = 0; i < this._dataTable.Rows.Count; i++)
                                 {
-                                    var r = (string)this._dataTable.Rows[i][_cPermissionNumberColumn];
+                                    var r = this._dataTable.Rows[i][_cPermissionNumberColumn] as string;
                                     if (!string.IsNullOrEmpty(r))
                                     {
                                         // The permission number must match exactly and
