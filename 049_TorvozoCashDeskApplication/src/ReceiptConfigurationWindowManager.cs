@@ -200,8 +200,9 @@ namespace Torvozo.CashDeskApplication
                 // is empty.
                 OnStandardMessageBoxRequired(new StandardMessageBoxEventArgs(validation.Message, TitleText, StandardMessageBoxButtons.OK,StandardMessageBoxIcon.ExclamationMark));
 
-                // Failure values without a case here fall through and the wait cursor is left on
-                // while Valid is returned.
+                Cursor = cursor;
+
+                // Failure values without a case here fall through and Valid is returned.
                 switch (validation.Value)
                 {
                     case ReceiptConfigurationValidationValueEnum.InvalidValues:
