@@ -331,6 +331,8 @@ namespace Torvozo.CashDeskApplication
                     {
                         cancelledByUser = true;
                     }
+
+                    window.Dispose();
                 }
 
                 if (cancelledByUser)
