@@ -76,7 +76,7 @@ namespace Torvozo.CashDeskApplication
             // Clerks get the "shift to adjust" header and every other login mode gets the "shift
             // to consult" header. This matches clerks being the only mode given the adjustment
             // controls below.
-            string controlHeader = FindMessage(login.LoginMode == LoginModeEnum.CashDeskClerk ? LocalizationEnum.ShiftToAdjust : LocalizationEnum.ShiftToConsult);
+            string controlHeader = FindMessage(login != null && login.LoginMode == LoginModeEnum.CashDeskClerk ? LocalizationEnum.ShiftToAdjust : LocalizationEnum.ShiftToConsult);
             if (!string.IsNullOrEmpty(controlHeader))
             {
                 this.ControlHeader = controlHeader;
