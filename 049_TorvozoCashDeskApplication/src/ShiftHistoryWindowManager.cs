@@ -371,7 +371,8 @@ namespace Torvozo.CashDeskApplication
 
     /// <summary>
     /// Opens the filter dialog matching filterId and, on OK, stores the filter with its attributes
-    /// and reloads. Unknown ids open nothing but still update the header with the filter's name.
+    /// and reloads. Unknown ids open nothing and a cancelled dialog applies nothing; both keep the
+    /// previous filter name in the header.
     /// </summary>
     public override bool ShowFilter(string filterId)
     {
@@ -546,7 +547,7 @@ namespace Torvozo.CashDeskApplication
       {
         _filterName = string.Empty;
       }
-      else
+      else if (_filter == filter)
       {
         // filter is assumed non-null here; OK is never set to false above.
         _filterName = filter.StringRepresentation;
@@ -837,6 +838,8 @@ namespace Torvozo.CashDeskApplication
         {
           _initialObjectTable.Dispose();
         }
+
+        this.CashDeskWindowManager = null;
 
         if (_shiftHistoryPad != null)
         {
@@ -1202,6 +1205,9 @@ namespace Torvozo.CashDeskApplication
 
         foreach (InvoiceReportView invoiceReport in _invoiceReports)
         {
+          addresseeData = null;
+          addresseeId = string.Empty;
+
           // Reports whose production mode is Never, and null entries, are skipped; Undefined
           // delivery mode also skips the report.
           if (invoiceReport != null && invoiceReport.ProductionMode != InvoiceProductionModeEnum.Never)
@@ -1220,7 +1226,7 @@ namespace Torvozo.CashDeskApplication
                 {
                   if (b2cCustomersFilteredByTransactionPriceCategory.List.Length == 1)
                   {
-                    addresseeData = new AttributeView[1] { new AttributeView(string.Empty, string.Empty, b2cCustomersFilteredByTransactionPriceCategory.List[0].Id, b2cCustomersFilteredByTransactionPriceCategory.List[0], 0) };
+                    addresseeData = new AttributeView[1] { new AttributeView(string.Empty, string.Empty, b2cCustomersFilteredByTransactionPriceCategory.Id, b2cCustomersFilteredByTransactionPriceCategory.List[0], 0) };
                     addresseeId = b2cCustomersFilteredByTransactionPriceCategory.List[0].Id;
                   }
                   else
@@ -1249,8 +1255,8 @@ namespace Torvozo.CashDeskApplication
                               listItemView = new ListItemView(listItem.Id, listItem.Name);
                             }
 
-                            // The attribute type id comes from the candidate list, unlike the
-                            // single-candidate case above, which uses the customer id.
+                            // The attribute type id comes from the candidate list, as in the
+                            // single-candidate case above.
                             addresseeData = new AttributeView[1] { new AttributeView(string.Empty, string.Empty, b2cCustomersFilteredByTransactionPriceCategory.Id, listItemView, 0) };
                             addresseeId = listItemView != null ? listItemView.Id : null;
                           }
@@ -1393,6 +1399,7 @@ namespace Torvozo.CashDeskApplication
             }
           case ActionPadActionEnum.EndSetup:
           case ActionPadActionEnum.NextPanelSetup:
+          case ActionPadActionEnum.PreviousPanelSetup:
             {
               return true;
             }
