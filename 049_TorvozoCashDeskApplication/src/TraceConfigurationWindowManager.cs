@@ -128,6 +128,7 @@ namespace Torvozo.CashDeskApplication
                     PresentationLayerHelper.ShowStandardMessageBox(this, eventArgs);
                     Cursor = cursor;
                 }
+                Cursor = cursor;
                 return false;
             }
             Cursor = cursor;
