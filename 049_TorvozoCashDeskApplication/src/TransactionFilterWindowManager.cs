@@ -224,7 +224,8 @@ namespace Torvozo.CashDeskApplication
 				for (int i = 0; i < array.Length; i++)
 				{
 					// Each case first sets a fallback (open for the indifferent flags, 0 for the
-					// values) and then applies the service default if one is given. Each
+					// amount) and then applies the service default if one is given; the number
+					// takes 1 only when no default is given. Each
 					// assignment can raise OnPropertyChanged and call the service again from
 					// inside this loop.
 					if (array[i] is BooleanAttributeTypeView && array[i].Id == _cIndifferentTransactionNumberId)
@@ -239,17 +240,15 @@ namespace Torvozo.CashDeskApplication
 						}
 						// The checkbox is editable only when the attribute is not mandatory.
 						EnabledControls = (attribute.AttributeValueRestrictions != AttributeValueRestrictionsEnum.Mandatory) ? EnabledControls | Controls4TransactionFilterWindowEnum.IndifferentNumber : EnabledControls & (~Controls4TransactionFilterWindowEnum.IndifferentNumber);
-						// The number field is enabled when IndifferentNumber is true and disabled
+						// The number field is enabled when IndifferentNumber is false and disabled
 						// otherwise. Line 231 may set the number bit again in the same pass.
-						EnabledControls = IndifferentNumber ? EnabledControls | Controls4TransactionFilterWindowEnum.Number : EnabledControls & (~Controls4TransactionFilterWindowEnum.Number);
+						EnabledControls = IndifferentNumber ? EnabledControls & (~Controls4TransactionFilterWindowEnum.Number) : EnabledControls | Controls4TransactionFilterWindowEnum.Number;
 
 						_attributeTypesDictionary[array[i].Id] = array[i];
 					}
 
 					if (array[i] is NumericAttributeTypeView && array[i].Id == _cTransactionId)
 					{
-						Number = 0;
-
 						NumericAttributeTypeView attribute = (NumericAttributeTypeView)array[i];
 
 						if (attribute.DefaultValue != null)
@@ -258,6 +257,10 @@ namespace Torvozo.CashDeskApplication
 							// decimal before the int cast. Fractions are cut off, for example 12.7
 							// becomes 12.
 							Number = (int)(decimal)attribute.DefaultValue;
+						}
+						else
+						{
+							Number = 1;
 						}
 						EnabledControls = (attribute.AttributeValueRestrictions != AttributeValueRestrictionsEnum.Mandatory) ? EnabledControls | Controls4TransactionFilterWindowEnum.Number : EnabledControls & (~Controls4TransactionFilterWindowEnum.Number);
 
@@ -277,7 +280,7 @@ namespace Torvozo.CashDeskApplication
 						EnabledControls = (attribute.AttributeValueRestrictions != AttributeValueRestrictionsEnum.Mandatory) ? EnabledControls | Controls4TransactionFilterWindowEnum.IndifferentAmount : EnabledControls & (~Controls4TransactionFilterWindowEnum.IndifferentAmount);
 						// The amount field follows IndifferentAmount in the same way as the number
 						// field does at line 216.
-						EnabledControls = IndifferentAmount ? EnabledControls | Controls4TransactionFilterWindowEnum.Amount : EnabledControls & (~Controls4TransactionFilterWindowEnum.Amount);
+						EnabledControls = IndifferentAmount ? EnabledControls & (~Controls4TransactionFilterWindowEnum.Amount) : EnabledControls | Controls4TransactionFilterWindowEnum.Amount;
 
 						_attributeTypesDictionary[array[i].Id] = array[i];
 					}
