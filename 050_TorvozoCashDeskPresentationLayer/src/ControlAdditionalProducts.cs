@@ -29,6 +29,7 @@ namespace Torvozo.CashDeskPresentationLayer
         private DataTable _dataTable;
         private bool _refreshingList;
         private BindingList<AdditionalProduct> _additionalProducts;
+        private BindingList<AdditionalProduct> _managerAdditionalProducts;
         private ActionPad _defaultEmptyActionPad;
         private ActionPad _additionalProductsPad;
         public ControlAdditionalProducts() : this(null) { }
@@ -79,6 +80,9 @@ namespace Torvozo.CashDeskPresentationLayer
                 if (!ReferenceEquals(tempNewAdditionalProducts, _additionalProducts))
                 {
                     if (_additionalProducts != null) _additionalProducts.ListChanged -= AdditionalProducts_ListChanged;
+                    if (_managerAdditionalProducts != null) _managerAdditionalProducts.ListChanged -= ManagerAdditionalProducts_ListChanged;
+                    _managerAdditionalProducts = tempNewAdditionalProducts;
+                    if (_managerAdditionalProducts != null) _managerAdditionalProducts.ListChanged += ManagerAdditionalProducts_ListChanged;
                     // Builds a grouped copy: each top-level item (empty MainIdentifier) is
                     // followed directly by the sub-items whose MainIdentifier equals its
                     // Identifier. Example: input [B(main A), A, C, D(main C)] gives [A, B, C, D].
@@ -109,19 +113,17 @@ namespace Torvozo.CashDeskPresentationLayer
                                     tempNewAdditionalProductsOrdered.Add(ap2);
                         }
                     }
-                    // The control listens to the grouped copy, not to the manager's list, so it is
-                    // unsubscribed from the old copy above before being replaced.
+                    // The control listens to both the manager's list and the grouped copy, so it is
+                    // unsubscribed from the old ones above before they are replaced.
                     _additionalProducts = tempNewAdditionalProductsOrdered;
                     if (_additionalProducts != null)
-                    {
                         _additionalProducts.ListChanged += AdditionalProducts_ListChanged;
-                        // The flag makes gridView_FocusedRowChanged ignore the focus moves caused
-                        // by refilling the table, so the rebuild does not overwrite the manager's
-                        // selection.
-                        _refreshingList = true;
-                        AdditionalProducts_ListChanged(_additionalProducts, new ListChangedEventArgs(ListChangedType.Reset, 0));
-                        _refreshingList = false;
-                    }
+                    // The flag makes gridView_FocusedRowChanged ignore the focus moves caused
+                    // by refilling the table, so the rebuild does not overwrite the manager's
+                    // selection.
+                    _refreshingList = true;
+                    AdditionalProducts_ListChanged(_additionalProducts, new ListChangedEventArgs(ListChangedType.Reset, 0));
+                    _refreshingList = false;
                 }
             }
             if (e.PropertyName == "LabelAdditionalProductsAmount" || e.PropertyName == "ValueAdditionalProductsAmount" || e.PropertyName == "AllProperties")
@@ -218,7 +220,7 @@ namespace Torvozo.CashDeskPresentationLayer
             if (e.PropertyName == "SelectedAdditionalProduct" || e.PropertyName == "AllProperties")
             {
                 AdditionalProduct tempSelectedAdditionalProduct = Manager.SelectedAdditionalProduct;
-                BindingList<AdditionalProduct> tempAdditionalProducts = Manager.AdditionalProducts;
+                BindingList<AdditionalProduct> tempAdditionalProducts = _additionalProducts;
                 if (tempSelectedAdditionalProduct != null && tempAdditionalProducts != null && tempAdditionalProducts.Count > 0)
                 {
                     int tempFocusedRow = 0;
@@ -265,7 +267,7 @@ namespace Torvozo.CashDeskPresentationLayer
             }
         }
         /// <summary>
-        /// Refills the grid table from the manager's list. The focused row is the row of the
+        /// Refills the grid table from the grouped copy of the manager's list. The focused row is the row of the
         /// previously selected item if it is still present, otherwise the first row.
         /// </summary>
         private void AdditionalProducts_ListChanged(object sender, EventArgs e)
@@ -277,9 +279,9 @@ namespace Torvozo.CashDeskPresentationLayer
             int tempRowToSelect2 = _cWrongSelectedRowIndex;
             string oldId = (Manager.SelectedAdditionalProduct != null ? Manager.SelectedAdditionalProduct.Identifier : null);
             _dataTable.Rows.Clear();
-            if (Manager.AdditionalProducts != null && Manager.AdditionalProducts.Count > 0)
+            if (_additionalProducts != null && _additionalProducts.Count > 0)
             {
-                foreach (AdditionalProduct ap in Manager.AdditionalProducts)
+                foreach (AdditionalProduct ap in _additionalProducts)
                 {
                     // The row font only ever grows to the tallest font used by any cell. It is not
                     // reset, so it keeps its size after large items are removed.
@@ -340,6 +342,10 @@ namespace Torvozo.CashDeskPresentationLayer
             // Runs even when the list is empty, so both buttons are disabled when nothing is
             // selected.
             UpdateSelectionActions();
+        }
+        private void ManagerAdditionalProducts_ListChanged(object sender, ListChangedEventArgs e)
+        {
+            Manager_PropertyChanged(Manager, new PropertyChangedEventArgs("AdditionalProducts"));
         }
         /// <summary>
         /// Key presses the grid does not consume are passed to the manager.
@@ -578,6 +584,8 @@ namespace Torvozo.CashDeskPresentationLayer
                     _additionalProducts.ListChanged -= AdditionalProducts_ListChanged;
                     _additionalProducts.Clear();
                 }
+                if (_managerAdditionalProducts != null)
+                    _managerAdditionalProducts.ListChanged -= ManagerAdditionalProducts_ListChanged;
                 if (_imgChecked16 != null)
                 {
                     _imgChecked16.Dispose();
