@@ -132,6 +132,7 @@ namespace Torvozo.CashDeskPresentationLayer
                 if (!String.IsNullOrEmpty(name))
                 {
                     this.labelName.Text = name + LocalizedText.Colon;
+                    labelName.Visible = true;
                 }
                 else labelName.Visible = false;
             }
@@ -376,6 +377,11 @@ namespace Torvozo.CashDeskPresentationLayer
                     _parentForm.ActiveControl == this && numericBoxEntry1.Focused)
             {
                 TorvoZo.Windows.Forms.TouchScreenExtension.ShowTouchScreenExtension(this.numericBoxEntry1);
+            }
+            else if (_parentForm != null && this.Manager != null && this.Manager.UseTouchScreenExtension == true &&
+                    _parentForm.ActiveControl == this && numericBoxEntry2.Focused)
+            {
+                TorvoZo.Windows.Forms.TouchScreenExtension.ShowTouchScreenExtension(this.numericBoxEntry2);
             }
         }
 
