@@ -150,7 +150,7 @@ namespace Torvozo.CashDeskPresentationLayer
                     _b2cCustomers = value;
                     // The event name passed here is the string that subscribers match on, so any
                     // handler must use exactly this text.
-                    OnPropertyChanged(new PropertyChangedEventArgs("B2CCutomers"));
+                    OnPropertyChanged(new PropertyChangedEventArgs("B2CCustomers"));
                 }
             }
         }
@@ -205,7 +205,7 @@ namespace Torvozo.CashDeskPresentationLayer
                     _b2bCustomers = value;
                     // The event name passed here is the string that subscribers match on, so any
                     // handler must use exactly this text.
-                    OnPropertyChanged(new PropertyChangedEventArgs("B2BCutomers"));
+                    OnPropertyChanged(new PropertyChangedEventArgs("B2BCustomers"));
                 }
             }
         }
