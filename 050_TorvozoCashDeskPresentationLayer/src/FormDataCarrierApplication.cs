@@ -26,7 +26,7 @@ namespace Torvozo.CashDeskPresentationLayer
         private const int _cLocalizationDomain = 20;
         private IDataCarrierApplicationWindowManager _manager;
 
-        public FormDataCarrierApplication(): base(new DataCarrierApplicationWindowManager())
+        public FormDataCarrierApplication(): this(new DataCarrierApplicationWindowManager())
         {
         }
 
@@ -271,6 +271,8 @@ namespace Torvozo.CashDeskPresentationLayer
                 TouchScreenExtension.Remove(dateTimePickerEndDate);
 
                 TouchScreenExtension.Remove(textBoxMessage);
+
+                TouchScreenExtension.Remove(oneToOneMessage);
 
                 if (components != null)
                 {
