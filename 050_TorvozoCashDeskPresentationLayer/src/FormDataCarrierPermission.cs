@@ -54,10 +54,10 @@ namespace Torvozo.CashDeskPresentationLayer
 
 
         /// <summary>
-        /// This constructor hands a new DataCarrierPermissionWindowManager to the base class and
-        /// has no body of its own.
+        /// This constructor hands a new DataCarrierPermissionWindowManager to the constructor below
+        /// and has no body of its own.
         /// </summary>
-        public FormDataCarrierPermission () : base (new DataCarrierPermissionWindowManager())
+        public FormDataCarrierPermission () : this (new DataCarrierPermissionWindowManager())
         {
 
         }
