@@ -223,7 +223,13 @@ namespace Torvozo.CashDeskPresentationLayer
                                 ReportViewerControl rvc = ((ReportViewerControl)page.Controls[0]);
                                 // The document is detached before the viewer is disposed so the
                                 // report does not outlive the form.
+                                ReportDocument doc = rvc.ReportDocument;
                                 rvc.ReportDocument = null;
+                                if (doc != null)
+                                {
+                                    doc.Close();
+                                    doc.Dispose();
+                                }
                                 TouchScreenExtension.Remove(rvc);
                                 rvc.HyperLinkClick -= new EventHandler<HyperLinkClickEventArgs>(reportViewer_HyperLinkClick);
                                 rvc.Dispose();
@@ -475,7 +481,13 @@ namespace Torvozo.CashDeskPresentationLayer
                                 if (tp.Controls.Count > 0 && tp.Controls[0] is ReportViewerControl)
                                 {
                                     ReportViewerControl oldRvc = ((ReportViewerControl)tp.Controls[0]);
+                                    ReportDocument oldRd = oldRvc.ReportDocument;
                                     oldRvc.ReportDocument = null;
+                                    if (oldRd != null)
+                                    {
+                                        oldRd.Close();
+                                        oldRd.Dispose();
+                                    }
                                     oldRvc.HyperLinkClick -= new EventHandler<HyperLinkClickEventArgs>(reportViewer_HyperLinkClick);
                                     TouchScreenExtension.Remove(oldRvc);
                                     oldRvc.Dispose();
@@ -678,8 +690,9 @@ namespace Torvozo.CashDeskPresentationLayer
             {
                 // Neuer ReportViewer
                 rvc.ReportDocument = Manager.GetReportDocument((OneToOneRelationStruct)tControl.SelectedTab.Tag);
-                // The handler is added on each selection of the tab, so revisiting a tab
-                // subscribes again, while the cleanup paths remove it only once.
+                // The handler is removed before it is added, so revisiting a tab keeps a
+                // single subscription, which the cleanup paths remove.
+                rvc.HyperLinkClick -= new EventHandler<HyperLinkClickEventArgs>(reportViewer_HyperLinkClick);
                 rvc.HyperLinkClick += new EventHandler<HyperLinkClickEventArgs>(reportViewer_HyperLinkClick);
             }
             else
@@ -702,7 +715,14 @@ namespace Torvozo.CashDeskPresentationLayer
             if (_formerSelectedTabPage != null && _formerSelectedTabPage != tControl.SelectedTab && _formerSelectedTabPage.Controls.Count > 0 && _formerSelectedTabPage.Controls[0] is ReportViewerControl)
             {
                 // Den letzten Report löschen und den Speicher freigeben
-                ((ReportViewerControl)_formerSelectedTabPage.Controls[0]).ReportDocument = null;
+                ReportViewerControl formerRvc = (ReportViewerControl)_formerSelectedTabPage.Controls[0];
+                ReportDocument formerRd = formerRvc.ReportDocument;
+                formerRvc.ReportDocument = null;
+                if (formerRd != null)
+                {
+                    formerRd.Close();
+                    formerRd.Dispose();
+                }
             }
             _formerSelectedTabPage = tControl.SelectedTab;
         }
