@@ -148,9 +148,10 @@ namespace Torvozo.CashDeskPresentationLayer
             if (!(linkLabel.Tag is TorvoZo.Windows.Forms.OneToOneRelationStruct)) { return; }
 
             string filterString = Manager.GetFilterStringFor((TorvoZo.Windows.Forms.OneToOneRelationStruct) linkLabel.Tag);
-            // Only the default view's RowFilter changes here; UpdateResultArea reads this filter
-            // when it next builds the list.
+            // The default view's RowFilter is set here; UpdateResultArea then rebuilds the list
+            // from this filter.
             CurrentDataTable.DefaultView.RowFilter = filterString;
+            UpdateResultArea();
         }
 
         private void UpdateResultArea()
