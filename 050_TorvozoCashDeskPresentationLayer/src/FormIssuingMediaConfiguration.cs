@@ -53,7 +53,7 @@ namespace Torvozo.CashDeskPresentationLayer
         /// Initializes a new instance of the <see cref="FormIssuingMediaConfiguration"/> class.
         /// </summary>
         public FormIssuingMediaConfiguration()
-            : this(null, null, null, null)
+            : this(null, new IssuingMediaConfiguration(), null, null)
         {
         }
 
