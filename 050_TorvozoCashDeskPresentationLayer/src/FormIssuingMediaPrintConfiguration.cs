@@ -49,7 +49,7 @@ namespace Torvozo.CashDeskPresentationLayer
         /// Initializes a new instance of the <see cref="FormIssuingMediaPrintConfiguration"/> class.
         /// </summary>
         public FormIssuingMediaPrintConfiguration()
-            : this(null, null, null)
+            : this(null, new IssuingMediaPrintConfiguration(), null)
         {
         }
 
