@@ -268,7 +268,8 @@ namespace Torvozo.CashDeskPresentationLayer
                     !_isDetailExpended)
                 {
                     if (Manager.FocusedControl == Controls4LoginWindowEnum.LoginMode
-                        || Manager.FocusedControl == Controls4LoginWindowEnum.SaleProfile)
+                        || Manager.FocusedControl == Controls4LoginWindowEnum.SaleProfile
+                        || Manager.FocusedControl == Controls4LoginWindowEnum.SaleProfilePassword)
                     {
                         buttonDetails_Click(this, System.EventArgs.Empty);
                     }
