@@ -201,7 +201,7 @@ namespace Torvozo.CashDeskPresentationLayer
 			{
 				// The server box can be disabled when customization is chosen, so focus moves to
 				// the next selectable control instead.
-				textBoxServer.SelectNextControl(textBoxServer, true, true, true, true);
+				SelectNextControl(textBoxServer, true, true, true, true);
 			}
 		}
 
