@@ -132,7 +132,7 @@ namespace Torvozo.CashDeskPresentationLayer {
 
         protected override void OnClosed(EventArgs e) {
             base.OnClosed(e);
-            if (this.DialogResult == System.Windows.Forms.DialogResult.OK) {
+            if ((this.DialogResult == System.Windows.Forms.DialogResult.OK) && (_onLineServicesToUpdate != null)) {
                 // Edits go only to the local copy until the dialog closes with OK; then the same
                 // five settings are written to every selected entry, while each entry keeps its
                 // own Id and Name.
