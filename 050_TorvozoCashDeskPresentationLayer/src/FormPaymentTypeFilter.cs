@@ -17,7 +17,7 @@ namespace Torvozo.CashDeskPresentationLayer {
       return LocalizedText.MyInstance.GetLocalizedText(MyLocalization.MdbFileName,
         _cLocalizationDomain, (Int32)localizationNumber);
     }
-    public FormPaymentTypeFilter() : base(new PaymentTypeFilterWindowManager()) { }
+    public FormPaymentTypeFilter() : this(new PaymentTypeFilterWindowManager()) { }
     public FormPaymentTypeFilter(IPaymentTypeFilterWindowManager manager) {
       InitializeComponent();
       // The localised texts are looked up only at run time, not in the designer.
