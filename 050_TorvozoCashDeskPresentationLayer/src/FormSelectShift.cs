@@ -345,7 +345,7 @@ namespace Torvozo.CashDeskPresentationLayer
             // RowCount covers the visible rows, group rows included, so the check only looks at
             // what is currently shown.
             for (var i = 0; i < gridView.RowCount; i++)
-                if (!gridView.GetRowExpanded(gridView.GetVisibleRowHandle(i)))
+                if (gridView.IsGroupRow(gridView.GetVisibleRowHandle(i)) && !gridView.GetRowExpanded(gridView.GetVisibleRowHandle(i)))
                     return false;
             return true;
         }
