@@ -161,6 +161,7 @@ namespace Torvozo.CashDeskPresentationLayer {
                 // name, rather than waiting for its first change notification.
                 Manager_PropertyChanged(Manager, new System.ComponentModel.PropertyChangedEventArgs("AllProperties"));
                 Manager.SecondaryWindowRequired += new TorvoZo.Windows.Forms.SecondaryWindowEventHandler(Manager_SecondaryWindowRequired);
+                Manager.ObjectTableChanged -= new System.EventHandler(Manager_ObjectTableChanged);
                 Manager.ObjectTableChanged += new System.EventHandler(Manager_ObjectTableChanged);
                 Manager.ObjectTableRefreshing += new System.EventHandler(Manager_ObjectTableRefreshing);
                 Manager.ObjectTableRefreshed += new System.EventHandler(Manager_ObjectTableRefreshed);
@@ -293,10 +294,13 @@ namespace Torvozo.CashDeskPresentationLayer {
                     gridView.BeginDataUpdate();
                     grid.BeginUpdate();
 
-                    _objectTable.BeginLoadData();
+                    if (_objectTable != null) {
+                        _objectTable.BeginLoadData();
 
-                    // erase existing data
-                    _objectTable.Rows.Clear();
+                        // erase existing data
+                        _objectTable.Rows.Clear();
+                        _objectTable.EndLoadData();
+                    }
 
                     // The unsubscribe runs before the subscribe, so a repeated swap leaves exactly
                     // one ObjectTableChanged handler attached.
@@ -308,7 +312,6 @@ namespace Torvozo.CashDeskPresentationLayer {
                         // waiting for the manager to raise the event.
                         this.Manager_ObjectTableChanged(_objectTable, System.EventArgs.Empty);
                     }
-                    _objectTable.EndLoadData();
 
                     grid.EndUpdate();
                     gridView.EndDataUpdate();
