@@ -232,10 +232,12 @@ namespace Torvozo.CashDeskPresentationLayer
 			{
 				// A null or empty path throws here and is only logged. Start returns null when an
 				// already running process takes the file.
-				Process process = Process.Start(_filePath);
-				if (process != null)
+				using (Process process = Process.Start(_filePath))
 				{
-					process.WaitForInputIdle(2000);
+					if (process != null)
+					{
+						process.WaitForInputIdle(2000);
+					}
 				}
 			}
 			catch (Exception ex)
@@ -246,13 +248,19 @@ namespace Torvozo.CashDeskPresentationLayer
 
 		private void toolStripButtonMailTo_Click(object sender, EventArgs e)
 		{
-			Manager.SendTraceByMail();
+			if (Manager != null)
+			{
+				Manager.SendTraceByMail();
+			}
 		}
 
 		private void toolStripButtonClear_Click(object sender, EventArgs e)
 		{
 			// Reloads afterwards so the view matches the cleared trace.
-			Manager.ClearTraceData();
+			if (Manager != null)
+			{
+				Manager.ClearTraceData();
+			}
 			DisplayFile();
 		}
 
