@@ -82,7 +82,7 @@ namespace Torvozo.CashDeskPresentationLayer
 		/// the default constructor of the CashDeskFilterwindow creates a default instance of the TransactionFilterWindowManager.
 		/// </summary>
 		public FormTransactionFilter()
-			: base(new TransactionFilterWindowManager())
+			: this(new TransactionFilterWindowManager())
 		{
 		}
 
