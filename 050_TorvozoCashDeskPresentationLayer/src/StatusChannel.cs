@@ -356,7 +356,7 @@ namespace Torvozo.CashDeskPresentationLayer {
                 if (!labelBottom.Visible) {
                     // With no bottom text, the middle-right label extends down to the bottom of
                     // the client area.
-                    labelMiddleRight.Height = this.DisplayRectangle.Height - labelMiddleRight.Top;
+                    labelMiddleRight.Height = this.DisplayRectangle.Y + this.DisplayRectangle.Height - labelMiddleRight.Top;
                 } else {
                     labelMiddleRight.Height = labelTopLeft.Height;
                 }
