@@ -93,6 +93,8 @@ namespace TorvoZo.Common.Attributes
 				return false;
 
 			// The names are compared first, then the types by Id alone.
+			if ((object)x._type == null || (object)y._type == null)
+				return (object)x._type == (object)y._type;
 			return x._type.Id == y._type.Id;
 		}
 
