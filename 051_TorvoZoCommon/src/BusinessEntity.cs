@@ -18,6 +18,7 @@ namespace TorvoZo.Common
         /// <summary>
         /// Access to PropertyChanged event handlers.
         /// </summary>
+        [field: NonSerialized]
         public event PropertyChangedEventHandler PropertyChanged;
 
         /// <summary>
