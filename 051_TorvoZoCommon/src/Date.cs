@@ -122,14 +122,8 @@ namespace TorvoZo.Common
 		/// </returns>
 		public string ToString(IFormatProvider provider)
 		{
-			// The general format writes the date first and the time after a space. Cutting at the
-			// first space keeps only the date part; text without a space is returned whole.
-			string date = _dateTime.ToString(provider);
-			int pos = date.IndexOf(" ");
-			if (pos != -1)
-			{
-				return date.Substring(0, pos);
-			}
+			// The short date format of the provider writes only the date part.
+			string date = _dateTime.ToString("d", provider);
 			return date;
 		}
 
@@ -361,7 +355,7 @@ namespace TorvoZo.Common
 		{
 			// Writes only the text content; the caller writes the surrounding element, as
 			// IXmlSerializable requires. The yyyy-MM-dd layout carries no time.
-			writer.WriteString(_dateTime.ToString("yyyy-MM-dd"));
+			writer.WriteString(_dateTime.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture));
 		}
 
 		/// <summary>
@@ -372,7 +366,7 @@ namespace TorvoZo.Common
 		{
 			// ReadElementString reads the element's text and moves the reader past its end tag,
 			// which XmlSerializer expects ReadXml to do.
-			_dateTime = DateTime.Parse(reader.ReadElementString());
+			_dateTime = DateTime.Parse(reader.ReadElementString(), CultureInfo.InvariantCulture);
 		}
 
 		public XmlSchema GetSchema()
