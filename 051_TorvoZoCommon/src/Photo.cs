@@ -57,7 +57,7 @@ namespace TorvoZo.Common
       get { return _data; }
       // Setting Data rebuilds the cached Image using the current ImageType, so set ImageType
       // first. For any type other than Jpeg or Bitmap, Image stays null.
-      set { _data = value; this._image = this.ConvertToImage(); }
+      set { if (this._image != null) { this._image.Dispose(); } _data = value; this._image = this.ConvertToImage(); }
     }
 
 		public System.Drawing.Image Image
@@ -71,10 +71,9 @@ namespace TorvoZo.Common
 		public System.Drawing.Image CreateImageFromPhoto()
 		{
 			System.Drawing.Image image = null;
-			using (MemoryStream ms = new MemoryStream(this._data, false))
-			{
-				image = new Bitmap(ms);
-			}
+			// The stream is left open because the Bitmap needs it for as long as the image lives.
+			MemoryStream ms = new MemoryStream(this._data, false);
+			image = new Bitmap(ms);
 			return image;
 		}
 
@@ -182,7 +181,7 @@ namespace TorvoZo.Common
 				if (null != encoderInfo)
 				{
 					EncoderParameters encoderParams = new EncoderParameters(1);
-					encoderParams.Param[0] = new EncoderParameter(System.Drawing.Imaging.Encoder.Compression, compression);
+					encoderParams.Param[0] = new EncoderParameter(System.Drawing.Imaging.Encoder.Quality, (long)compression);
 					image.Save(ms, encoderInfo, encoderParams);
 				}
 				else
@@ -214,10 +213,10 @@ namespace TorvoZo.Common
 			{
 				throw new ArgumentException("Type could not be compared with TorvoZo.Common.Photo!");
 			}
-			// Photos of different types always report -1, whichever side is compared.
+			// Photos of different types are ordered by their type.
 			if (this.ImageType != photo.ImageType)
 			{
-				return -1;
+				return this.ImageType.CompareTo(photo.ImageType);
 			}
 
 			int result;
@@ -234,6 +233,15 @@ namespace TorvoZo.Common
 			}
 			byte[] data1 = this.GetData();
 			byte[] data2 = photo.GetData();
+			if (data1 == null || data2 == null)
+			{
+				return (data1 == null ? 0 : 1) - (data2 == null ? 0 : 1);
+			}
+			result = data1.Length.CompareTo(data2.Length);
+			if (result != 0)
+			{
+				return result;
+			}
 			for (int i = 0; i < data1.Length; ++i)
 			{
 				result = data1[i].CompareTo(data2[i]);
@@ -286,9 +294,8 @@ namespace TorvoZo.Common
       {
         return false;
       }
-      // The cached images are compared last with object.Equals, which also counts two null images
-      // as equal.
-      return object.Equals(photo1.Image, photo2.Image);
+      // The stored bytes are compared last, so photos built from the same data are equal.
+      return photo1.CompareTo(photo2) == 0;
     }
 
 		/// <summary>
@@ -302,14 +309,14 @@ namespace TorvoZo.Common
     }
 
 		/// <summary>
-		/// Only DataLength is compared, and only within one type. The same reference gives true for
+		/// Only DataLength is compared, and only within one type. The same reference gives false for
 		/// both &gt; and &lt;.
 		/// </summary>
 		public static bool operator > (Photo photo1, Photo photo2)
 		{
 			if (object.ReferenceEquals(photo1, photo2))
 			{
-				return true;
+				return false;
 			}
 			if (null == (object)photo1 || null == (object)photo2)
 			{
@@ -326,7 +333,7 @@ namespace TorvoZo.Common
 		{
 			if (object.ReferenceEquals(photo1, photo2))
 			{
-				return true;
+				return false;
 			}
 			if (null == (object)photo1 || null == (object)photo2)
 			{
