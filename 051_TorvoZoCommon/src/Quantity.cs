@@ -433,12 +433,12 @@ namespace TorvoZo.Common
         }
 
         /// <summary>
-        /// Hashes the Number alone, so quantities with the same amount hash alike whatever their
-        /// unit.
+        /// Returns the same value for every quantity, since equal quantities may carry different
+        /// units and numbers.
         /// </summary>
         public override int GetHashCode()
         {
-            return this.number.GetHashCode();
+            return 0;
         }
 
         /// <summary>
