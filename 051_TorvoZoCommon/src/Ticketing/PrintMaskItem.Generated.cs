@@ -46,6 +46,7 @@ namespace TorvoZo.Common.Ticketing
           _size = printItem._size;
           _applyFrame = printItem._applyFrame;
           _frameColor = printItem._frameColor;
+          _frameWidth = printItem._frameWidth;
           _angle = printItem.Angle;
           _rotationMode = printItem._rotationMode;
           _usage = printItem._usage;
@@ -284,6 +285,10 @@ namespace TorvoZo.Common.Ticketing
         {
             get
             {
+                if (_frameColor.IsEmpty)
+                {
+                    return string.Empty;
+                }
                 if (_frameColor.IsNamedColor)
                 {
                     return _frameColor.Name;
