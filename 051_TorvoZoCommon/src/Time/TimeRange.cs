@@ -114,9 +114,9 @@ namespace TorvoZo.Common.Time
         /// <returns></returns>
         public bool IsIncluding(TimeRange arg)
         {
-            // Because End is excluded, a range that ends at this range's End is never counted as
+            // Because End is excluded, arg's End may equal this range's End and still be
             // included. That covers an identical range too.
-            return this.IsIncluding(arg.Start) && this.IsIncluding(arg.End);
+            return this.IsIncluding(arg.Start) && arg.End <= this.End;
         }
 
         #region IComparable Members
