@@ -81,12 +81,15 @@ namespace Torvozo.ConfiguratorApplication
             }
 
             // Every public property is announced as changed after the attempt, whether or not it
-            // succeeded, so bound views re-read the data. Each announcement also raises
+            // succeeded, so bound views re-read the data. These announcements do not raise
             // SaveRequired.
             PropertyInfo[] propertyInfos = typeof(B2BCustomer).GetProperties();
             foreach (PropertyInfo propertyInfo in propertyInfos)
             {
-                this.OnPropertyChanged(new PropertyChangedEventArgs(propertyInfo.Name));
+                if (PropertyChanged != null)
+                {
+                    PropertyChanged(this, new PropertyChangedEventArgs(propertyInfo.Name));
+                }
             }
 
             Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, rightsValidationView);
@@ -139,8 +142,7 @@ namespace Torvozo.ConfiguratorApplication
             {
                 PropertyChanged(this, e);
             }
-            // Every change notification, including those raised by Save, also signals that the
-            // object needs saving.
+            // Every change notification raised here also signals that the object needs saving.
             this.OnSaveRequired(EventArgs.Empty);
         }
 
