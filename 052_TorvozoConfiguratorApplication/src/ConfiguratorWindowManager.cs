@@ -35,7 +35,7 @@ namespace Torvozo.ConfiguratorApplication
 
             // Create root nodes
             ICollection rootTopics = TopicServiceManager.MyInstance.GetRootTopics(_login);
-            if (rootTopics != null)
+            if (rootTopics != null && rootTopics.Count > 0)
             {
                 foreach (TopicView topic in rootTopics)
                 {
@@ -196,7 +196,7 @@ namespace Torvozo.ConfiguratorApplication
             get { return _taskPad; }
             set
             {
-                if (value != null)
+                if (value != null || _taskPad != null)
                 {
                     _taskPad = value;
                     this.OnPropertyChanged(new PropertyChangedEventArgs("TaskPad"));
@@ -209,7 +209,7 @@ namespace Torvozo.ConfiguratorApplication
             get { return _objectPad; }
             set
             {
-                if (value != null)
+                if (value != null || _objectPad != null)
                 {
                     _objectPad = value;
                     this.OnPropertyChanged(new PropertyChangedEventArgs("ObjectPad"));
