@@ -911,11 +911,14 @@ namespace Torvozo.ConfiguratorApplication
 				validationViewResult = PreferenceServiceManager.MyInstance.UpdateObject( this.login, this.preferenceView );
 			}
 			// A notice is raised for every public property of Preference, whether or not the
-			// rights check allowed the update and whether or not the update succeeded. Each of
-			// these notices also passes through OnSaveRequired.
+			// rights check allowed the update and whether or not the update succeeded. These
+			// notices go to the listeners only and do not pass through OnSaveRequired.
 			foreach( PropertyInfo propertyInfo in typeof( Preference ).GetProperties() )
 			{
-				OnPropertyChanged( new PropertyChangedEventArgs( propertyInfo.Name ) );
+				if( PropertyChanged != null )
+				{
+					PropertyChanged( this, new PropertyChangedEventArgs( propertyInfo.Name ) );
+				}
 			}
 			// Messages are shown after the notices, with the right first and the update result
 			// second.
