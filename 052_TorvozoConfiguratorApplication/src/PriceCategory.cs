@@ -186,9 +186,9 @@ namespace Torvozo.ConfiguratorApplication
          pcv.Id = pc.Id;
          pcv.InternalReference = pc.InternalReference;
 
-         // This stores the composed text, not the raw representation. Wrapping the result and
-         // calling ToString again yields "Adult (AD) (AD)".
-         pcv.StringRepresentation = pc.ToString();
+         // This stores the raw representation, not the composed text. Wrapping the result and
+         // calling ToString again yields "Adult (AD)".
+         pcv.StringRepresentation = pc._priceCategory.StringRepresentation;
 
          return pcv;
       }
