@@ -88,8 +88,10 @@ namespace Torvozo.ConfiguratorApplication
                 oneToOnePadsPayment.Remove();
                 numericBoxSNumberOfCopy.Remove();
                 numericBoxNumberOfCopy.Remove();
-                // oneToOneDeliveryMode and oneToOneSDeliveryMode are added in the other branch but
-                // are not removed here.
+                // oneToOneDeliveryMode and oneToOneSDeliveryMode are added in the other branch and
+                // are removed here.
+                oneToOneDeliveryMode.Remove();
+                oneToOneSDeliveryMode.Remove();
                 oneToOneB2BCustomer.Remove();
             }
 
