@@ -138,7 +138,7 @@ namespace Torvozo.CRMApplication
                 {
                     if (_hasB2cHandled && !_hasB2bHandled && !_hasGroupHandled)
                     {
-                        _myTypeDisplay = HelperClass.B2CCustomerPadTypeDisplay;
+                        _myTypeDisplay = HelperClass.B2CCustomerSimpleTypeDisplay;
                     }
                     else if (!_hasB2cHandled && _hasB2bHandled && !_hasGroupHandled)
                     {
