@@ -356,7 +356,7 @@ namespace Torvozo.CRMApplication
 					Application.HelperClass.ShowValidationViewMessage(windowManagerOwner, validationView);
 				}
 				// E-mails.
-				if (letterConfiguration.ReservationMailProductionMode == AutomaticLetterLabelProductionModeEnum.AfterEachReservation)
+				if (letterConfiguration.ReservationMailProductionMode == AutomaticLetterLabelProductionModeEnum.AfterEachReservation || letterConfiguration.NonConformityMailProductionMode == AutomaticLetterLabelProductionModeEnum.AfterEachReservation)
 				{
 					// The e-mail configuration is read and validated once for both mails. If it is
 					// invalid, its message is shown once and neither mail is sent.
