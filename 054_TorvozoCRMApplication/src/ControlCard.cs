@@ -354,6 +354,7 @@ namespace Torvozo.CRMApplication
 			{
 				oneToOneStatus.SelectedObject = statusBlocked;
 			}
+			oneToOneContract.ButtonEditVisible = (viewContractRight == null || viewContractRight.Value) && oneToOneContract.SelectedObject != null;
 
 			_isInitialized = true;
 		}
@@ -504,6 +505,7 @@ namespace Torvozo.CRMApplication
 			{
 				_currentCard.ContractTypeId = contractTypeId;
 				_currentCard.ContractId = null;
+				_newDefaultContractToSelect = new OneToOneRelationStruct(null, string.Empty);
 
 				// contract
 				ShortView[] listContract = CardServiceManager.MyInstance.GetListItem(_login, _currentCard, CardDataListEnum.ContractForB2C);
