@@ -257,9 +257,8 @@ namespace Torvozo.CRMApplication
                 {
                   existsPre = true;
                   SelectedFamilyId = _attributeFastGroup.SelectedGroupId;
-                  // The id taken is that of the list's first entry, whichever entry is the
-                  // personal one.
-                  SelectedB2CCustomerId = b2cCustomers[0].Id;
+                  // The id taken is that of the personal entry.
+                  SelectedB2CCustomerId = b2cc.Id;
 
                   break;
                 }
@@ -278,7 +277,7 @@ namespace Torvozo.CRMApplication
                   if (b2cc.ContactType == B2CCustomerContactTypeEnum.B2CCustomer)
                   {
                     SelectedFamilyId = _attributeFastGroup.SelectedGroupId;
-                    SelectedB2CCustomerId = b2cCustomers[0].Id;
+                    SelectedB2CCustomerId = b2cc.Id;
 
                     break;
                   }
