@@ -459,7 +459,7 @@ namespace Torvozo.CRMApplication
             }
 
             // It is a new one if no group was supplied
-            _isNewCreatedGroup = (currentFastGroup == null);
+            Boolean isNewCreatedGroup = (currentFastGroup == null);
             if (currentFastGroup == null)
             {
                 // Retrieve all information
@@ -473,6 +473,7 @@ namespace Torvozo.CRMApplication
             }
 
             // Set as current...
+            _isNewCreatedGroup = isNewCreatedGroup;
             Boolean refreshConatainer = _fastB2cCustomerGroup != null;
 
             // Disable events...
