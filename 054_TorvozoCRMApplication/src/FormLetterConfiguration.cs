@@ -707,11 +707,15 @@ namespace Torvozo.CRMApplication
                 switch (this.Manager.NonConformityLabelProductionMode)
                 {
                     case AutomaticLetterLabelProductionMode.AfterEachReservation:
+                        this.checkBoxAfterLabel.CheckedChanged -= new EventHandler(this.checkBoxAfterLabel_CheckedChanged);
                         this.checkBoxAfterLabel.Checked = this.Manager.ProduceNonconformityLabel;
+                        this.checkBoxAfterLabel.CheckedChanged += new EventHandler(this.checkBoxAfterLabel_CheckedChanged);
                         break;
 
                     case AutomaticLetterLabelProductionMode.AtTheEndOfTheBatch:
+                        this.checkBoxAtTheEndLabel.CheckedChanged -= new EventHandler(this.checkBoxAtTheEndLabel_CheckedChanged);
                         this.checkBoxAtTheEndLabel.Checked = this.Manager.ProduceNonconformityLabel;
+                        this.checkBoxAtTheEndLabel.CheckedChanged += new EventHandler(this.checkBoxAtTheEndLabel_CheckedChanged);
                         break;
 
                     case AutomaticLetterLabelProductionMode.AtConformityChecking:
