@@ -212,6 +212,10 @@ namespace Torvozo.CRMApplication
     /// </summary>
     public override LetterConfigurationValidityEnum IsLetterConfigurationValid()
     {
+      if (_letterConfiguration == null)
+      {
+        return LetterConfigurationValidityEnum.LetterConfigurationIsValid;
+      }
       Cursor oldCursor = this.Cursor;
       this.Cursor = Cursors.WaitCursor;
       // The snapshot covers all public instance properties, so new properties added to the view
@@ -273,6 +277,7 @@ namespace Torvozo.CRMApplication
           PresentationLayerHelper.ShowStandardMessageBox(this, ea);
           this.Cursor = oldCursor;
         }
+        this.Cursor = oldCursor;
         switch (letterValidationResult.Value)
         {
           case LetterConfigurationValidationValueEnum.LetterPrinterIsNotValid:
