@@ -217,6 +217,8 @@ namespace Torvozo.CRMApplication
                                                 )
                                             {
                                                 this.Cursor = Cursors.Default;
+                                                swm.TitleIcon.Dispose();
+                                                swm.DefinitionImage.Dispose();
                                                 return false;
                                             }
 
