@@ -274,7 +274,7 @@ namespace Torvozo.CRMApplication
 
             // These events fire whatever the outcome, so the grid refreshes after a refused save
             // too. Each event also raises SaveRequired through OnPropertyChanged.
-            foreach (var propertyInfo in typeof(Order).GetProperties())
+            foreach (var propertyInfo in typeof(OrderPayment).GetProperties())
 			{
 				OnPropertyChanged(new PropertyChangedEventArgs(propertyInfo.Name));
 			}
