@@ -380,7 +380,7 @@ namespace Torvozo.CRMApplication
                     // Switching between one card and several cards clears the filiation bond
                     // selection. Unlike the other relations, this is not taken from
                     // B2CCustomer.FiliationBondId.
-                    oneToOneRelationFiliationBond.SelectedObject = null;
+                    if (e.PropertyName == "CardsQuantityAllowed") { oneToOneRelationFiliationBond.SelectedObject = null; }
                 }
                 #endregion
             }
@@ -999,7 +999,10 @@ namespace Torvozo.CRMApplication
                 {
                     using (FileStream stream = new FileStream(filename, FileMode.Open, FileAccess.Read))
                     {
-                        B2CCustomer.Photo = Image.FromStream(stream);
+                        using (Image image = Image.FromStream(stream))
+                        {
+                            B2CCustomer.Photo = new Bitmap(image);
+                        }
                         stream.Close();
                     }
                 }
