@@ -262,7 +262,8 @@ namespace Torvozo.CRMApplication
             if (this.B2CCustomer == null)
                 return;
 
-            if (oneToOneRelationFiliationBond.SelectedObject is OneToOneRelationStruct)
+            if ((oneToOneRelationFiliationBond.SelectedObject is OneToOneRelationStruct) &&
+                (((OneToOneRelationStruct)oneToOneRelationFiliationBond.SelectedObject).RelatedObject != null))
             {
                 // This cast assumes every struct in the bond list wraps a ShortView.
                 string filiationBondId = ((ShortView)((OneToOneRelationStruct)oneToOneRelationFiliationBond.SelectedObject).RelatedObject).Id;
@@ -506,8 +507,10 @@ namespace Torvozo.CRMApplication
                 // the family is fetched again because its text may have changed.
                 if (!String.IsNullOrEmpty(_lastAffectedFamilyId))
                 {
-                    // The lists are not cleared first, so calling this again adds another "none"
-                    // entry.
+                    // The lists are cleared first, so calling this again does not add another
+                    // "none" entry.
+                    this._families.Clear();
+                    this._familiesInList.Clear();
                     this._familiesInList.Add(this._familyNone);
 
                     ShortView select_family = FamilyServiceManager.MyInstance.GetShortView(this._login, _lastAffectedFamilyId);
@@ -526,7 +529,7 @@ namespace Torvozo.CRMApplication
 
                 // The old button image is disposed before it is replaced, so its GDI handle is
                 // released.
-                if (this.buttonCapture.Image != null)
+                if (this.buttonCapture.Image != null && this.buttonCapture.Image != this._photoCaptureImage)
                 {
                     this.buttonCapture.Image.Dispose();
                 }
