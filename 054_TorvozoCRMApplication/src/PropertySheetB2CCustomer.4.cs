@@ -308,9 +308,11 @@ namespace Torvozo.CRMApplication
                     }
                 }
                 Bitmap newPhotoCaptureImage = new Bitmap(width, height);
-                Graphics gfx = Graphics.FromImage(newPhotoCaptureImage);
-                gfx.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBilinear;
-                gfx.DrawImage(photo, 0, 0, width, height);
+                using (Graphics gfx = Graphics.FromImage(newPhotoCaptureImage))
+                {
+                    gfx.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBilinear;
+                    gfx.DrawImage(photo, 0, 0, width, height);
+                }
                 panelPhoto.BackgroundImage = newPhotoCaptureImage;
             }
             else
