@@ -451,6 +451,11 @@ namespace Torvozo.CRMApplication
                         boundOrder.Address3 = Order.Address3;
                     }
 
+                    if (textBoxAddress4.Enabled)
+                    {
+                        boundOrder.Address4 = Order.Address4;
+                    }
+
                     if (oneToOneRelationB2BCustomer.Enabled)
                     {
                         boundOrder.B2BCustomerId = Order.B2BCustomerId;

@@ -801,6 +801,7 @@ namespace Torvozo.CRMApplication {
       this.textBoxAddress4.Name = "textBoxAddress4";
       this.textBoxAddress4.Size = new System.Drawing.Size(303, 21);
       this.textBoxAddress4.TabIndex = 0;
+      this.textBoxAddress4.TextChanged += new System.EventHandler(this.textBoxAddress4_TextChanged);
       // 
       // oneToOneRelationCountry
       // 
