@@ -428,6 +428,7 @@ namespace Torvozo.CRMApplication
             {
                 order.ConformityStatus = OrderConformityStatusEnum.INVALID;
             }
+            this.RefreshNode(node2);
         }
 
         /// <summary>
@@ -466,6 +467,7 @@ namespace Torvozo.CRMApplication
             {
                 Torvozo.CRMApplication.Order tag = (Torvozo.CRMApplication.Order) node.Tag;
                 tag.ConformityStatus = status;
+                tag.RejectionReasonId = rejectionReason;
                 this.RefreshNode(node);
             }
             foreach (TreeNode node2 in node.Nodes)
