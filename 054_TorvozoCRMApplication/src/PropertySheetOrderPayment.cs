@@ -331,7 +331,7 @@ namespace Torvozo.CRMApplication
 						oneToOneRelationCurrency.FillValuesList(currenciesToFill.ToArray());
 						// Cambio manuale del controllo tant'è una volta selezionata 
 						// la nuova currency sarà l'unico elemento della lista quindi non scatenerà eventi
-						if (_currencies.Count > 1)
+						if ((_currencies.Count > 1) && (OrderPayment.Status != OrderStatusEnum.Closed) && (OrderPayment.Status != OrderStatusEnum.Archived))
 						{
 							massEditionLabelCurrency.Enabled = true;
 							oneToOneRelationCurrency.Enabled = true;
@@ -647,7 +647,7 @@ namespace Torvozo.CRMApplication
 			// overwrite the payment.
 			_firstPresentation = false;
 			// Controllo sull'abilitazione del controllo 
-			if (_currencies.Count > 1)
+			if ((_currencies.Count > 1) && ((OrderPayment == null) || ((OrderPayment.Status != OrderStatusEnum.Closed) && (OrderPayment.Status != OrderStatusEnum.Archived))))
 			{
 				massEditionLabelCurrency.Enabled = true;
 				oneToOneRelationCurrency.Enabled = true;
