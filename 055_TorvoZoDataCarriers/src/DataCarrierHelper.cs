@@ -861,6 +861,10 @@ namespace TorvoZo.DataCarriers
       {
         // search for layer in every layer of collection 2
         RFLayer rfLayer2 = FindLayerByLayerNumber(rfLayers2, rfLayer1.LayerNumber);
+        if (rfLayer2 == null)
+        {
+          return false;
+        }
         if (rfLayer2 != null)
         {
           // check for required information's
@@ -879,6 +883,10 @@ namespace TorvoZo.DataCarriers
       {
         // search for layer in every layer of collection 1
         RFLayer rfLayer1 = FindLayerByLayerNumber(rfLayers1, rfLayer2.LayerNumber);
+        if (rfLayer1 == null)
+        {
+          return false;
+        }
         if (rfLayer1 != null)
         {
           // check for required information's
