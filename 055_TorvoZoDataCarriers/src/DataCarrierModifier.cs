@@ -269,14 +269,13 @@ namespace TorvoZo.DataCarriers
 
             DateTime? dateTime = null;
 
-			// Only the first byte is tested, in both halves of the condition. If the first byte is
-			// 0, no date is set at all.
-			if (expiryDate[0] != 0 && expiryDate[0] != 0)
+			// Both bytes are tested. If both bytes are 0, no date is set at all.
+			if (expiryDate[0] != 0 || expiryDate[1] != 0)
 			{
 				dateTime = DataCarrierHelper.CreateFreeSpaceDate(expiryDate);
 			}
 
-			// The layer is added with a null date whenever the first date byte is 0.
+			// The layer is added with a null date whenever both date bytes are 0.
 			FreeSpaceLayer freeSpaceLayer = dc.AddNewFreeSpaceLayer(LayerAction.Create, 0, 0, layerFlags, directoryFlags, dateTime, new byte[0], layerData);
 
             return freeSpaceLayer;
@@ -643,9 +642,9 @@ namespace TorvoZo.DataCarriers
                 DataCarrierHelper.FillFixDataWithExpirationDateStandard(ref tempData,
                     newExpiryDate, newInvalidated);
             }
-            // No bit count is passed here, unlike the create and invalidate paths, so any padding
-            // bits in the last byte go along with the data.
-            newRFLayer.SetData(tempData);
+            // The bit count is passed here, as in the create and invalidate paths, so padding
+            // bits in the last byte are not taken as data.
+            newRFLayer.SetData(tempData, newFixedData.Length);
             newRFLayer.SetVariableData(newVariableData);
 
             // update layer
@@ -743,9 +742,9 @@ namespace TorvoZo.DataCarriers
 
             DateTime? dateTime = null;
 
-            // As in create, only the first byte is tested. If the first byte is 0, the date
+            // As in create, both bytes are tested. If both bytes are 0, the date
             // becomes null.
-            if (newExpiryDate[0] != 0 && newExpiryDate[0] != 0)
+            if (newExpiryDate[0] != 0 || newExpiryDate[1] != 0)
             {
                 dateTime = DataCarrierHelper.CreateFreeSpaceDate(newExpiryDate);
             }
