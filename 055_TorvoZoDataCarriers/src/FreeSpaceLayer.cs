@@ -369,9 +369,9 @@ namespace TorvoZo.DataCarriers
 
 			// expiry date
 			if (this._expiryDate!=null) {
-				// Unlike the other attributes, this one uses the current culture's short date
-				// format, so the text depends on the machine's settings.
-				xmlWriter.WriteAttributeString("E", ((DateTime)this._expiryDate).ToShortDateString());
+				// Like the other attributes, this one uses the invariant culture's short date
+				// format, so the text does not depend on the machine's settings.
+				xmlWriter.WriteAttributeString("E", ((DateTime)this._expiryDate).ToString("d", CultureInfo.InvariantCulture));
 			} else {
 				// "00 00" marks a missing date, matching the two zero bytes used in storage.
 				xmlWriter.WriteAttributeString("E", "00 00");
