@@ -263,9 +263,9 @@ namespace TorvoZo.DataCarriers {
             xmlWriter.WriteAttributeString("N", LayerNumber.ToString(System.Globalization.CultureInfo.InvariantCulture));
             xmlWriter.WriteAttributeString("A", ApplicationNumber.ToString(System.Globalization.CultureInfo.InvariantCulture));
             xmlWriter.WriteAttributeString("C", CompanyNumber.ToString(System.Globalization.CultureInfo.InvariantCulture));
-            // Uses the current culture's short date format, unlike the invariant numbers above, so
-            // output differs between machines.
-            xmlWriter.WriteAttributeString("E", ExpiryDate.ToShortDateString());
+            // Uses the invariant culture's short date format, like the numbers above, so output is
+            // the same on every machine.
+            xmlWriter.WriteAttributeString("E", ExpiryDate.ToString("d", System.Globalization.CultureInfo.InvariantCulture));
             xmlWriter.WriteAttributeString("I", Invalidated ? "1" : "0");
 
             // RF-Layer Data Layer
