@@ -158,11 +158,13 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
       {
         // Changing and changed notifications must bracket the assignment so the designer records
         // the old value for undo and serialization.
-        RaiseComponentChanging(TypeDescriptor.GetProperties(button)["PredefinedSize"]);
+        PropertyDescriptor sizeProperty = TypeDescriptor.GetProperties(button)["PredefinedSize"];
+        IComponentChangeService changeService = GetService(typeof(IComponentChangeService)) as IComponentChangeService;
+        if (changeService != null) changeService.OnComponentChanging(button, sizeProperty);
 
         button.PredefinedSize = newValue;
 
-        RaiseComponentChanged(TypeDescriptor.GetProperties(button)["PredefinedSize"], oldValue, newValue);
+        if (changeService != null) changeService.OnComponentChanged(button, sizeProperty, oldValue, newValue);
       }
     }
 
