@@ -23,6 +23,7 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
         private Hashtable _actionToolTable;
         private int _pasteCounter;
         private bool _propagatePanelChangedEvent;
+        private Form _activatedForm;
 
         private IContainer components;
         private Panel panelDesignerHostView;
@@ -135,8 +136,10 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
 
         private void MenuCmd_ShowProperties(object sender, System.EventArgs args)
         {
-            PropertyGridForm dialog = new PropertyGridForm(_designerHost.GetSelectedComponents());
-            dialog.ShowDialog();
+            using (PropertyGridForm dialog = new PropertyGridForm(_designerHost.GetSelectedComponents()))
+            {
+                dialog.ShowDialog();
+            }
         }
 
         /// <summary>
@@ -186,20 +189,26 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
             // events raised while the markup is built do not reach listeners as user edits; it is
             // turned back on only after the view and buttons are updated.
             _propagatePanelChangedEvent = false;
-            _designerHost.LoadFromXmlString(xmlString, panelName);
-
-            // A root that is not a Control throws an InvalidCastException here instead of skipping
-            // the view attach.
-            Control rootCtrl = (Control)_designerHost.RootComponent;
-            if (rootCtrl != null)
+            try
             {
-                // The view is added to the host panel again on every load.
-                this.AttachDesignerView(this.panelDesignerHostView, _designerHost.GetView(), rootCtrl);
-            }
+                _designerHost.LoadFromXmlString(xmlString, panelName);
 
-            this.UpdateLockControlsButton(_designerHost.IsLocked());
-            this.UpdateEnabledButtons();
-            _propagatePanelChangedEvent = true;
+                // A root that is not a Control throws an InvalidCastException here instead of skipping
+                // the view attach.
+                Control rootCtrl = (Control)_designerHost.RootComponent;
+                if (rootCtrl != null)
+                {
+                    // The view is added to the host panel again on every load.
+                    this.AttachDesignerView(this.panelDesignerHostView, _designerHost.GetView(), rootCtrl);
+                }
+
+                this.UpdateLockControlsButton(_designerHost.IsLocked());
+                this.UpdateEnabledButtons();
+            }
+            finally
+            {
+                _propagatePanelChangedEvent = true;
+            }
         }
 
         private void AttachDesignerView(Control designerViewParent, Control designerView, Control rootCtrl)
@@ -226,6 +235,7 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
                 // move the root panel.
                 AnchorStyles rootCtrlAnchor = rootCtrl.Anchor;
                 rootCtrl.Anchor = AnchorStyles.Top | AnchorStyles.Left;
+                designerView.KeyDown -= new KeyEventHandler(this.View_KeyDown);
                 designerView.KeyDown += new KeyEventHandler(this.View_KeyDown);
                 designerView.AllowDrop = true;
                 designerView.Dock = DockStyle.Fill;
@@ -303,6 +313,12 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
             // event or message reaches a host that is being torn down.
             if (disposing)
             {
+                if (_activatedForm != null)
+                {
+                    _activatedForm.Activated -= new EventHandler(this.ParentForm_Activated);
+                    _activatedForm = null;
+                }
+
                 if (_designerHost != null)
                 {
                     if (_messageFilter != null)
@@ -769,7 +785,11 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
 
             this.toolBarButtonPaste.Enabled = Clipboard.ContainsData(Constants.ClipboardId);
             // required to update the paste button that depends on the content of the clipboard and will not be receiving activated events from the clipboard
-            this.ParentForm.Activated += new EventHandler(this.ParentForm_Activated);
+            if (_activatedForm == null)
+            {
+                _activatedForm = this.ParentForm;
+                _activatedForm.Activated += new EventHandler(this.ParentForm_Activated);
+            }
 
             this.OnPanelChanged(EventArgs.Empty);
         }
@@ -784,8 +804,12 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
             this.UpdateCmbSelectedComponentsItems(_designerHost.Components);
             this.UpdateEnabledButtons();
 
-            // Balances one attachment made in DesignerHost_ComponentAdded.
-            this.ParentForm.Activated -= new EventHandler(this.ParentForm_Activated);
+            // The attachment made in DesignerHost_ComponentAdded is dropped once no components remain.
+            if (_activatedForm != null && _designerHost.Components.Count == 0)
+            {
+                _activatedForm.Activated -= new EventHandler(this.ParentForm_Activated);
+                _activatedForm = null;
+            }
 
             // Removing a component restarts the paste offset sequence at 10.
             _pasteCounter = 0;
