@@ -285,6 +285,7 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
             catch
             {
                 transaction.Cancel();
+                throw;
             }
         }
 
