@@ -108,11 +108,11 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
         public ActionPadPanelToolboxItem(IDictionary dict)
             : base(typeof(ActionPadPanel))
         {
-            // Every entry is copied into Properties, keeping its key. A duplicate key that is
-            // already present throws.
+            // Every entry is copied into Properties, keeping its key. A key that is
+            // already present is overwritten.
             foreach (DictionaryEntry d in dict)
             {
-                this.Properties.Add(d.Key, d.Value);
+                this.Properties[d.Key] = d.Value;
             }
         }
 
