@@ -132,9 +132,9 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
 				}
 				catch
 				{
-					// The exception is not rethrown. The caller continues, and its changed event
-					// still fires.
+					// The transaction is canceled and the exception is passed on to the caller.
 					designerTransaction.Cancel();
+					throw;
 				}
 			}
 			else
