@@ -338,7 +338,7 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
             List<IStorableObject> connectors = new List<IStorableObject>();
             foreach (Control control in controls)
             {
-                IControlConnector connector = CreateControlConnector(control.GetType());
+                IControlConnector connector = CreateControlConnector(componentType);
                 connector.ConnectTo(control);
                 connectors.Add((IStorableObject)connector);
             }
