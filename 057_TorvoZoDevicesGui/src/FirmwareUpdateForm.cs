@@ -152,6 +152,12 @@ namespace TorvoZo.Devices.Gui {
         /// <param name="sender"></param>
         /// <param name="args"></param>
         private void device_NotificationSent(object sender, NotifySentEventArgs args) {
+            // controls may only be updated on the UI thread
+            if ( InvokeRequired ) {
+                Invoke((MethodInvoker)delegate { device_NotificationSent(sender, args); });
+                return;
+            }
+
             // handle device notification upload
             DownloadNotifyEventArgs downArgs = args as DownloadNotifyEventArgs;
             if ( downArgs != null ) {
