@@ -48,27 +48,28 @@ namespace TorvoZo.Devices.Gui
             bool failure = false;
             try
             {
-                var process = Process.Start(processStartInfo);
-                
-                // Returns after at most one minute even while the script still runs; HasExited
-                // below tells which case occurred.
-                process.WaitForExit(60 * 1000); // wait 60 seconds             
-
-                if (process.HasExited)
+                using (var process = Process.Start(processStartInfo))
                 {
-                    var retCode = process.ExitCode;
-                    // Only this exact exit code counts as success; zero or any other value is a
-                    // failure.
-                    if (retCode != 47110815)
+                    // Returns after at most one minute even while the script still runs; HasExited
+                    // below tells which case occurred.
+                    process.WaitForExit(60 * 1000); // wait 60 seconds             
+
+                    if (process.HasExited)
                     {
+                        var retCode = process.ExitCode;
+                        // Only this exact exit code counts as success; zero or any other value is a
+                        // failure.
+                        if (retCode != 47110815)
+                        {
+                            failure = true;
+                        }
+                    }
+                    else
+                    {
+                        process.CloseMainWindow();
+                        process.Close();
                         failure = true;
                     }
-                }
-                else
-                {
-                    process.CloseMainWindow();
-                    process.Close();
-                    failure = true;
                 }
             }
             catch
