@@ -221,12 +221,15 @@ namespace TorvoZo.Devices
                         WaitUntilThreadFinished(7000);
                     }
 
-                    if(_completedEvent != null)
+                    lock(_completedSynchronizer)
                     {
-                        // After this, FinalizeOperation skips signalling because it finds the
-                        // field null.
-                        _completedEvent.Close();
-                        _completedEvent = null;
+                        if(_completedEvent != null)
+                        {
+                            // After this, FinalizeOperation skips signalling because it finds the
+                            // field null.
+                            _completedEvent.Close();
+                            _completedEvent = null;
+                        }
                     }
 
                     if(_startedEvent != null)
@@ -452,6 +455,23 @@ namespace TorvoZo.Devices
             // Reset before starting so a cancel request from an earlier run does not stop the new
             // one at once.
             _cancellationPending = false;
+        }
+        lock(_exceptionSychronizer)
+        {
+            _exception = null;
+        }
+        lock(_completedSynchronizer)
+        {
+            _completed          = false;
+            _completedTimestamp = DateTime.MaxValue;
+            if(_completedEvent != null)
+            {
+                _completedEvent.Reset();
+            }
+        }
+        if(_startedEvent != null)
+        {
+            _startedEvent.Reset();
         }
         lock(_workerThreadSynchronizer)
         {
