@@ -305,9 +305,8 @@ namespace TorvoZo.Devices
 			if (raiseEvent)
 			{
 				// The event is raised after the lock is released, so handlers never run while
-				// Synchronizer is held. The state passed is read again here and can already differ
-				// from newState if another thread changed it in between.
-				OnConnectionChanged( new ConnectionChangedEventArgs(this.ConnectionState));
+				// Synchronizer is held. The state passed is the one stored under the lock above.
+				OnConnectionChanged( new ConnectionChangedEventArgs(newState));
 			}
 		}
 
@@ -857,7 +856,9 @@ namespace TorvoZo.Devices
 				// read back the DialogResult that the handler set. With no handler attached this
 				// returns null, and that null must not be passed to AsyncEndRetryOnError, which
 				// throws on null.
-				resultAR = ErrorDetected.BeginInvoke( this, args, null, args);
+				EventHandler<ErrorDetectedEventArgs> handlers = ErrorDetected;
+				EventHandler<ErrorDetectedEventArgs> invoker = delegate( object sender, ErrorDetectedEventArgs e) { handlers( sender, e); };
+				resultAR = invoker.BeginInvoke( this, args, null, args);
 			}
 			return resultAR;
 		}
@@ -880,7 +881,7 @@ namespace TorvoZo.Devices
 			// any exception it raised.
 			if (ErrorDetected != null)
 			{
-				ErrorDetected.EndInvoke( ar);
+				((EventHandler<ErrorDetectedEventArgs>)((System.Runtime.Remoting.Messaging.AsyncResult)ar).AsyncDelegate).EndInvoke( ar);
 
 				// This cast holds only for results from AsyncBeginRetryOnError, which stores the
 				// ErrorDetectedEventArgs as AsyncState.
