@@ -198,9 +198,10 @@ namespace TorvoZo.Devices
                 // after shutdown.
                 PowerState powerState = PowerState.Unknown; 
 
-                if (IsInitialized())
+                DeviceSO deviceSO = this.DeviceSO;
+                if (deviceSO != null)
                 {
-                    powerState = _deviceSO.PowerState;
+                    powerState = deviceSO.PowerState;
                 }
 
                 return powerState;
@@ -436,6 +437,7 @@ namespace TorvoZo.Devices
                 _initializeFinishedEvent.WaitOne(10000, false);
             }
             
+            Monitor.Enter(_deviceSOSynchronizer);
             Monitor.Enter(_claimingSynchronizer);
             try
             {
@@ -462,6 +464,7 @@ namespace TorvoZo.Devices
             finally
             {
                 Monitor.Exit(_claimingSynchronizer);
+                Monitor.Exit(_deviceSOSynchronizer);
             }
             
             Monitor.Enter(_deviceSOSynchronizer);
@@ -592,6 +595,17 @@ namespace TorvoZo.Devices
                 ar = _deviceSO.BeginInitialize(_deviceSOSynchronizer, deviceInitOptions, 
                         new AsyncCallback(DeviceSO_InitializeFinished));
             }
+            catch
+            {
+                if (_initializeFinishedEvent != null)
+                {
+                    _initializeFinishedEvent.Set();
+                    _initializeFinishedEvent.Close();
+                    _initializeFinishedEvent = null;
+                }
+
+                throw;
+            }
             finally
             {
                 Monitor.Exit(_deviceSOSynchronizer);
@@ -666,8 +680,11 @@ namespace TorvoZo.Devices
                 operation.Dispose();
                 operation = null;
                 
-                _initializeFinishedEvent.Close();
-                _initializeFinishedEvent = null;
+                if (_initializeFinishedEvent != null)
+                {
+                    _initializeFinishedEvent.Close();
+                    _initializeFinishedEvent = null;
+                }
             }
             
             Trace.Write("ClientDevice.EndInitialize() finished", TraceLevel.API, "Device", "CDL");
@@ -704,7 +721,13 @@ namespace TorvoZo.Devices
             {
                 // The caller's callback runs while _deviceSOSynchronizer is held. It can call back
                 // into this device on the same thread, but other threads using the device wait
-                // until it returns.
+                // until it returns. The event is set before the callback runs, so EndInitialize can
+                // be called from within the callback.
+                if (_initializeFinishedEvent != null)
+                {
+                    _initializeFinishedEvent.Set();
+                }
+
                 if (_initializeFinishedCallback != null)
                 {
                     _initializeFinishedCallback(result);
@@ -713,14 +736,6 @@ namespace TorvoZo.Devices
             finally
             {
                 Monitor.Exit(_deviceSOSynchronizer);
-            }
-
-            // The event is set only after the callback has returned. Anyone waiting on it in
-            // EndInitialize, Shutdown or WaitUntilInitialized therefore sees the callback's
-            // effects.
-            if (_initializeFinishedEvent != null)
-            {
-                _initializeFinishedEvent.Set();
             }
         }
 
@@ -949,6 +964,7 @@ namespace TorvoZo.Devices
             CheckInitialized();
 
             // Synchronize access to IsClaimed() and Claim()|Release()
+            Monitor.Enter(_deviceSOSynchronizer);
             Monitor.Enter(_claimingSynchronizer);
             try
             {
@@ -990,6 +1006,7 @@ namespace TorvoZo.Devices
             finally
             {
                 Monitor.Exit(_claimingSynchronizer);
+                Monitor.Exit(_deviceSOSynchronizer);
             }
 
             Trace.Write("ClientDevice.Claim(...) finished, claim state is " + claimed.ToString(), TraceLevel.API, "Device", "CDL");
@@ -1004,6 +1021,7 @@ namespace TorvoZo.Devices
             Trace.Write("ClientDevice.Release() entered", TraceLevel.API, "Device", "CDL");
 
             // Synchronize access to IsClaimed() and Claim()|Release()
+            Monitor.Enter(_deviceSOSynchronizer);
             Monitor.Enter(_claimingSynchronizer);
             try
             {
@@ -1020,6 +1038,7 @@ namespace TorvoZo.Devices
             finally
             {
                 Monitor.Exit(_claimingSynchronizer);
+                Monitor.Exit(_deviceSOSynchronizer);
             }
 
             Trace.Write("ClientDevice.Release() finished, claim state is " + IsClaimed().ToString(), TraceLevel.API, "Device", "CDL");
