@@ -162,7 +162,7 @@ namespace TorvoZo.Devices
             extVersionInfoBll.BootKernel = (bll4VersionString.Substring(21, 1) == "O") ? false : true;
             extVersionInfoBll.VersionString = bll4VersionString;
 
-            if (bll4VersionString.Length > 25)
+            if (bll4VersionString.Length > 34)
             {
                 // The year is read from characters 25–28, the month from 30–31 and the day from
                 // 33–34. An invalid date throws ArgumentOutOfRangeException.
