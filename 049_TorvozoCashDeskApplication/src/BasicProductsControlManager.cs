@@ -1476,7 +1476,7 @@ namespace Torvozo.CashDeskApplication
         {
             if (TraceHelper.UseMethodCallTracking)
             {
-                TraceHelper.TraceMethodEntered(MethodBase.GetCurrentMethod(), new Object[] { actionInfo.Action.ToString() });
+                TraceHelper.TraceMethodEntered(MethodBase.GetCurrentMethod(), new Object[] { actionInfo != null ? actionInfo.Action.ToString() : String.Empty });
             }
 
             try
@@ -1527,7 +1527,7 @@ namespace Torvozo.CashDeskApplication
             {
                 if (TraceHelper.UseMethodCallTracking)
                 {
-                    TraceHelper.TraceMethodLeft(MethodBase.GetCurrentMethod(), new Object[] { actionInfo.Action.ToString() });
+                    TraceHelper.TraceMethodLeft(MethodBase.GetCurrentMethod(), new Object[] { actionInfo != null ? actionInfo.Action.ToString() : String.Empty });
                 }
             }
         }

@@ -243,7 +243,7 @@ namespace Torvozo.CashDeskApplication
         private bool GetActionInfoEnabledValue(ActionInfoView actionInfo)
         {
             if (TraceHelper.UseMethodCallTracking)
-                TraceHelper.TraceMethodEntered(MethodInfo.GetCurrentMethod(), actionInfo.Action.ToString());
+                TraceHelper.TraceMethodEntered(MethodInfo.GetCurrentMethod(), actionInfo != null ? actionInfo.Action.ToString() : String.Empty);
             try
             {
                 // A disabled pad disables every button. Action buttons need a non-empty first
@@ -269,7 +269,7 @@ namespace Torvozo.CashDeskApplication
             finally
             {
                 if (TraceHelper.UseMethodCallTracking)
-                    TraceHelper.TraceMethodLeft(MethodInfo.GetCurrentMethod(), actionInfo.Action.ToString());
+                    TraceHelper.TraceMethodLeft(MethodInfo.GetCurrentMethod(), actionInfo != null ? actionInfo.Action.ToString() : String.Empty);
             }
         }
 

@@ -1197,7 +1197,7 @@ namespace Torvozo.CashDeskApplication
         {
             if (TraceHelper.UseMethodCallTracking)
             {
-                TraceHelper.TraceMethodEntered(MethodInfo.GetCurrentMethod(), actionInfo.Action.ToString());
+                TraceHelper.TraceMethodEntered(MethodInfo.GetCurrentMethod(), actionInfo != null ? actionInfo.Action.ToString() : String.Empty);
             }
             try
             {
@@ -1265,7 +1265,7 @@ namespace Torvozo.CashDeskApplication
             {
                 if (TraceHelper.UseMethodCallTracking)
                 {
-                    TraceHelper.TraceMethodLeft(MethodInfo.GetCurrentMethod(), actionInfo.Action.ToString());
+                    TraceHelper.TraceMethodLeft(MethodInfo.GetCurrentMethod(), actionInfo != null ? actionInfo.Action.ToString() : String.Empty);
                 }
             }
         }

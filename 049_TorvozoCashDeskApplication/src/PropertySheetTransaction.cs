@@ -293,7 +293,7 @@ namespace Torvozo.CashDeskApplication
         private bool GetActionInfoEnabledValue(ActionInfoView actionInfo)
         {
             if (TraceHelper.UseMethodCallTracking)
-                TraceHelper.TraceMethodEntered(System.Reflection.MethodInfo.GetCurrentMethod(), actionInfo.Action.ToString());
+                TraceHelper.TraceMethodEntered(System.Reflection.MethodInfo.GetCurrentMethod(), actionInfo != null ? actionInfo.Action.ToString() : String.Empty);
 
             try
             {
@@ -325,7 +325,7 @@ namespace Torvozo.CashDeskApplication
             finally
             {
                 if (TraceHelper.UseMethodCallTracking)
-                    TraceHelper.TraceMethodLeft(System.Reflection.MethodInfo.GetCurrentMethod(), actionInfo.Action.ToString());
+                    TraceHelper.TraceMethodLeft(System.Reflection.MethodInfo.GetCurrentMethod(), actionInfo != null ? actionInfo.Action.ToString() : String.Empty);
             }
         }
         private Control GetActionPadStartPanel()

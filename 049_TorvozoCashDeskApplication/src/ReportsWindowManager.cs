@@ -200,7 +200,7 @@ namespace Torvozo.CashDeskApplication
         {
             if (TraceHelper.UseMethodCallTracking)
             {
-                TraceHelper.TraceMethodEntered(MethodBase.GetCurrentMethod(), actionInfo.Action.ToString());
+                TraceHelper.TraceMethodEntered(MethodBase.GetCurrentMethod(), actionInfo != null ? actionInfo.Action.ToString() : String.Empty);
             }
             try
             {
@@ -232,7 +232,7 @@ namespace Torvozo.CashDeskApplication
             {
                 if (TraceHelper.UseMethodCallTracking)
                 {
-                    TraceHelper.TraceMethodLeft(MethodBase.GetCurrentMethod(), actionInfo.Action.ToString());
+                    TraceHelper.TraceMethodLeft(MethodBase.GetCurrentMethod(), actionInfo != null ? actionInfo.Action.ToString() : String.Empty);
                 }
             }
         }

@@ -1329,7 +1329,7 @@ namespace Torvozo.CashDeskApplication
       if (TraceHelper.UseMethodCallTracking)
       {
         // actionInfo is dereferenced here before its null check below.
-        TraceHelper.TraceMethodEntered(MethodInfo.GetCurrentMethod(), actionInfo.Action.ToString());
+        TraceHelper.TraceMethodEntered(MethodInfo.GetCurrentMethod(), actionInfo != null ? actionInfo.Action.ToString() : String.Empty);
       }
 
       try
@@ -1415,7 +1415,7 @@ namespace Torvozo.CashDeskApplication
       {
         if (TraceHelper.UseMethodCallTracking)
         {
-          TraceHelper.TraceMethodLeft(MethodInfo.GetCurrentMethod(), actionInfo.Action.ToString());
+          TraceHelper.TraceMethodLeft(MethodInfo.GetCurrentMethod(), actionInfo != null ? actionInfo.Action.ToString() : String.Empty);
         }
       }
     }
