@@ -76,7 +76,7 @@ namespace Torvozo.CashDeskApplication
                             // customer.
                             if (list.List.Length == 1)
                             {
-                                attributeView = new[] { new AttributeView(string.Empty, string.Empty, list.List[0].Id, list.List[0], 0) };
+                                attributeView = new[] { new AttributeView(string.Empty, string.Empty, list.Id, list.List[0], 0) };
                                 attributeValue = list.List[0].Id;
                             }
                             else
@@ -106,8 +106,8 @@ namespace Torvozo.CashDeskApplication
                                                     {
                                                         listItemView = new ListItemView(listItem.Id, listItem.Name);
                                                     }
-                                                    // This attribute carries the list id, whereas the
-                                                    // single-customer case above uses the customer id.
+                                                    // This attribute carries the list id, as in the
+                                                    // single-customer case above.
                                                     // attributeValue is null when nothing was selected.
                                                     attributeView = new[] { new AttributeView(string.Empty, string.Empty, list.Id, listItemView, 0) };
                                                     attributeValue = listItemView != null ? listItemView.Id : null;

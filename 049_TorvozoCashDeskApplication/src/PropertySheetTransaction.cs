@@ -477,7 +477,7 @@ namespace Torvozo.CashDeskApplication
                                 if (addressees.List.Length == 1)
                                 {
                                     //Add new attribute value for addressee selected
-                                    invoiceReportAttributes = new AttributeView[] { new AttributeView(string.Empty, string.Empty, addressees.List[0].Id,
+                                    invoiceReportAttributes = new AttributeView[] { new AttributeView(string.Empty, string.Empty, addressees.Id,
                                                                                                       addressees.List[0], 0) };
                                     topazId = addressees.List[0].Id;
                                 }
