@@ -117,11 +117,10 @@ namespace Torvozo.PresentationLayer
                 if (!string.IsNullOrEmpty(name))
                 {
                     labelName.Text = name + LocalizedText.Colon;
+                    panelLabelName.Visible = true;
                 }
                 else
                 {
-                    // Nothing here makes the panel visible again, so a caption hidden by an empty
-                    // name stays hidden after a later rename.
                     panelLabelName.Visible = false;
                 }
             }
