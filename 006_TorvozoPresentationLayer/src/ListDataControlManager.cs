@@ -74,12 +74,14 @@ namespace Torvozo.PresentationLayer {
 		#region Dispose methods
 		private Boolean Disposed {get; set;}
 		/// <summary>
-		/// This only marks the manager disposed. Every getter above then throws
-		/// ObjectDisposedException.
+		/// This marks the manager disposed and disposes the base manager. Every getter above then
+		/// throws ObjectDisposedException.
 		/// </summary>
 		protected override void Dispose(Boolean disposing) {
-			if (!Disposed)
+			if (!Disposed) {
 				Disposed = true;
+				base.Dispose(disposing);
+			}
 		}
 		#endregion
 

@@ -47,14 +47,14 @@ namespace Torvozo.PresentationLayer
         private bool Disposed { get; set; }
 
         /// <summary>
-        /// Only marks the instance disposed so later PicturePath reads throw; base.Dispose is not
-        /// called.
+        /// Marks the instance disposed so later PicturePath reads throw, then calls base disposal.
         /// </summary>
         protected override void Dispose(bool disposing)
         {
             if (!this.Disposed)
             {
                 this.Disposed = true;
+                base.Dispose(disposing);
             }
         }
         #endregion

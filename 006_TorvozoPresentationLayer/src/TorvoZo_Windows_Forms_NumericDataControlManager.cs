@@ -233,6 +233,7 @@ namespace Torvozo.PresentationLayer
             if (!Disposed)
             {
                 Disposed = true;
+                base.Dispose(disposing);
             }
         }//Dispose(bool)
         #endregion
