@@ -263,6 +263,7 @@ namespace Torvozo.PresentationLayer {
 		protected override void OnEnter(EventArgs e) {
 			base.OnEnter(e);
 			SelectText();
+			_firstEnter = true;
 		}
 		#region Evenements de recherches
 		private string strFind = String.Empty;

@@ -332,6 +332,7 @@ namespace Torvozo.PresentationLayer
             base.OnEnter(e);
             // However the control is entered, its whole value is selected.
             SelectText();
+            _firstEnter = true;
         }//OnEnter(EventArgs e)
         #endregion
 
@@ -343,8 +344,8 @@ namespace Torvozo.PresentationLayer
         /// <param name="e">The <see cref="System.EventArgs"/> instance containing the event data.</param>
         private void ControlValueClick(object sender, EventArgs e)
         {
-            // SelectText clears the flag. After OnEnter has selected the text, a click in the same
-            // visit leaves the caret where it lands.
+            // The first click after entering selects the text again, since the click's caret drops
+            // the selection OnEnter made; later clicks in the same visit place the caret.
             if (_firstEnter)
             {
                 SelectText();
