@@ -389,8 +389,17 @@ namespace Torvozo.PresentationLayer
                 return;
             }
             // The double-to-decimal constructor throws OverflowException for NaN, infinity or
-            // values beyond the decimal range.
-            decimal value = new decimal(this.numericBox.Value);
+            // values beyond the decimal range; the box is then reset as above MaxValue.
+            decimal value;
+            try
+            {
+                value = new decimal(this.numericBox.Value);
+            }
+            catch (OverflowException)
+            {
+                UpdateNumericBoxFromManager();
+                return;
+            }
             // Above MaxValue the box is reset from the manager's value instead of storing it. E.g.
             // with max 100, typing 150 puts back the previous value.
             if (value > Manager.MaxValue)

@@ -176,16 +176,16 @@ namespace Torvozo.CashDeskPresentationLayer
 
         private void numericBoxEntry1_ValueChanged(object sender, EventArgs e)
         {
-            if (Manager == null || _managerRefreshing) return;
             // Converting double to decimal throws OverflowException for NaN, infinity or values
-            // outside the decimal range.
+            // outside the decimal range, so such a value is not taken.
+            if (Manager == null || _managerRefreshing || !(Math.Abs(numericBoxEntry1.Value) < (double)decimal.MaxValue)) return;
             Manager.Value1 = (decimal)numericBoxEntry1.Value;
             Manager.Modified = true;
         }
 
         private void numericBoxEntry2_ValueChanged(object sender, EventArgs e)
         {
-            if (Manager == null || _managerRefreshing) return;
+            if (Manager == null || _managerRefreshing || !(Math.Abs(numericBoxEntry2.Value) < (double)decimal.MaxValue)) return;
             Manager.Value2 = (decimal)numericBoxEntry2.Value;
             Manager.Modified = true;
         }
