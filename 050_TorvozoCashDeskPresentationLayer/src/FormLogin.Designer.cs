@@ -588,7 +588,7 @@ namespace Torvozo.CashDeskPresentationLayer
                     }
                     else
                     {
-                        controlToFocus.SelectNextControl(controlToFocus, true, true, true, true);
+                        SelectNextControl(controlToFocus, true, true, true, true);
                     }
                 }
                

@@ -615,7 +615,7 @@ namespace Torvozo.CashDeskPresentationLayer
 					}
 					else
 					{
-						focusedControl.SelectNextControl(focusedControl, true, true, true, true);
+						SelectNextControl(focusedControl, true, true, true, true);
 					}
 				}
 			}

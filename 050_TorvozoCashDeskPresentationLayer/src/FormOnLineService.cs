@@ -116,7 +116,7 @@ namespace Torvozo.CashDeskPresentationLayer {
                                 // A control that cannot take focus (hidden or disabled) passes
                                 // focus on to the next tab stop, wrapping around, so the user
                                 // still lands near the rejected field.
-                                currentControl.SelectNextControl(currentControl, true, true, true, true);
+                                SelectNextControl(currentControl, true, true, true, true);
                             }
                         }
                         // Closing is cancelled for any result other than IsValid, including values

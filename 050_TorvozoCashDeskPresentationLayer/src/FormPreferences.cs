@@ -135,7 +135,7 @@ namespace Torvozo.CashDeskPresentationLayer
       }
       else
       {
-        numericBoxCheckStatus.SelectNextControl(numericBoxCheckStatus, true, true, true, true);
+        SelectNextControl(numericBoxCheckStatus, true, true, true, true);
       }
     }
 
@@ -252,7 +252,7 @@ namespace Torvozo.CashDeskPresentationLayer
           }
           else
           {
-            control.SelectNextControl(control, true, true, true, true);
+            SelectNextControl(control, true, true, true, true);
           }
         }
       }
