@@ -572,11 +572,11 @@ namespace Torvozo.CashDeskPresentationLayer {
         }
 
         /// <summary>
-        /// Walks only visible rows. A single row that reports not expanded makes the result false.
+        /// Walks only visible rows. A single collapsed group row makes the result false.
         /// </summary>
         bool IsAllExpanded() {
             for (int visibleRowIndex=0; visibleRowIndex<gridView.RowCount; visibleRowIndex++) {
-                if (!gridView.GetRowExpanded(gridView.GetVisibleRowHandle(visibleRowIndex))) {
+                if (gridView.IsGroupRow(gridView.GetVisibleRowHandle(visibleRowIndex)) && !gridView.GetRowExpanded(gridView.GetVisibleRowHandle(visibleRowIndex))) {
                     return false;
                 }
             }
