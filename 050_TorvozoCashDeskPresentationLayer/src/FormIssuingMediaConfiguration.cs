@@ -157,6 +157,8 @@ namespace Torvozo.CashDeskPresentationLayer
 
         protected override void Dispose(bool disposing)
         {
+            if (disposing) TouchScreenExtension.Remove(oneToOneRelationIssuingMedia);
+            if (disposing) TouchScreenExtension.Remove(oneToOneRelationTrayPositions);
             if (disposing && components != null) components.Dispose();
             base.Dispose(disposing);
             // Cleared after base disposal so the form holds no reference to the manager.

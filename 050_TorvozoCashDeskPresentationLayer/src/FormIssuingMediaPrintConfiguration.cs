@@ -160,6 +160,7 @@ namespace Torvozo.CashDeskPresentationLayer
 
         protected override void Dispose(bool disposing)
         {
+            if (disposing) TouchScreenExtension.Remove(oneToOneRelationIssuingMedia);
             if (disposing && components != null) components.Dispose();
             base.Dispose(disposing);
             Manager = null;
