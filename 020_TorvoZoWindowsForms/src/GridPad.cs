@@ -389,7 +389,7 @@ namespace TorvoZo.Windows.Forms
 			else if (below >= top)
 				_keyboardForm.Location = new Point(c.PointToScreen(new Point((c.Width - _keyboardForm.Width) / 2, 0)).X, screen.Bottom - _keyboardForm.Height);
 			else
-				_keyboardForm.Location = new Point(c.PointToScreen(new Point((c.Width - _keyboardForm.Width) / 2, 0)).X, 0);
+				_keyboardForm.Location = new Point(c.PointToScreen(new Point((c.Width - _keyboardForm.Width) / 2, 0)).X, screen.Top);
 
 			// Clamps the form horizontally into the working area of the editor's screen.
 			if (_keyboardForm.Left < screen.Left)
