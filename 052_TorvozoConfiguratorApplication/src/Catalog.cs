@@ -80,12 +80,15 @@ namespace Torvozo.ConfiguratorApplication
                 updateValidationView = CatalogServiceManager.MyInstance.UpdateObject(_loginView, _catalogView);
             }
 
-            // After the attempt, every public property of Catalog is announced as changed, and
-            // each announcement also raises SaveRequired.
+            // After the attempt, every public property of Catalog is announced as changed. These
+            // announcements do not raise SaveRequired.
             PropertyInfo[] propertyInfos = typeof(Catalog).GetProperties();
             foreach (PropertyInfo propertyInfo in propertyInfos)
             {
-                this.OnPropertyChanged(new PropertyChangedEventArgs(propertyInfo.Name));
+                if (PropertyChanged != null)
+                {
+                    PropertyChanged(this, new PropertyChangedEventArgs(propertyInfo.Name));
+                }
             }
 
             Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, rightsValidationView);
@@ -136,7 +139,7 @@ namespace Torvozo.ConfiguratorApplication
             {
                 PropertyChanged(this, e);
             }
-            // Raised after the event for every notification, including the bulk ones in Save.
+            // Raised after the event for every notification; the bulk ones in Save do not come here.
             this.OnSaveRequired(EventArgs.Empty);
         }
 

@@ -124,7 +124,10 @@ namespace Torvozo.ConfiguratorApplication
             //If some read-only property are changed by the server, these property change event must be catched
             foreach (System.Reflection.PropertyInfo lPropertyInfo in typeof(PaymentType).GetProperties())
             {
-                OnPropertyChanged(new System.ComponentModel.PropertyChangedEventArgs(lPropertyInfo.Name));
+                if (PropertyChanged != null)
+                {
+                    PropertyChanged(this, new System.ComponentModel.PropertyChangedEventArgs(lPropertyInfo.Name));
+                }
             }
             // Both results are passed on for display; vView2 stays null when the rights check
             // refused the update.
@@ -172,8 +175,8 @@ namespace Torvozo.ConfiguratorApplication
             {
                 PropertyChanged(this, e);
             }
-            // Every notification, including the refresh loop in Save, also raises the
-            // save-required event.
+            // Every notification, except the refresh loop in Save, also raises the save-required
+            // event.
             OnSaveRequired(System.EventArgs.Empty);
         }
 

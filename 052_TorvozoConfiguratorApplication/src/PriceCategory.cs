@@ -94,11 +94,12 @@ namespace Torvozo.ConfiguratorApplication
             updateValidationView = PriceCategoryServiceManager.MyInstance.
                UpdateObject(_login, _priceCategory);
          }
-         // All public properties are re-raised whether or not the update ran. Each raise also
-         // triggers OnSaveRequired.
+         // All public properties are re-raised whether or not the update ran. These raises do not
+         // trigger OnSaveRequired.
          foreach (System.Reflection.PropertyInfo p in typeof(PriceCategory).GetProperties())
          {
-            OnPropertyChanged(new PropertyChangedEventArgs(p.Name));
+            if (PropertyChanged != null)
+               PropertyChanged(this, new PropertyChangedEventArgs(p.Name));
          }
          Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, withRightValidationView);
          Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, updateValidationView);

@@ -91,11 +91,12 @@ namespace Torvozo.ConfiguratorApplication
             updateValidationView = ProductServiceManager.MyInstance.
                UpdateObject(_login, _product);
          }
-         // Raised for every public property even when the update was skipped, and each raise also
-         // signals OnSaveRequired.
+         // Raised for every public property even when the update was skipped. These raises do not
+         // signal OnSaveRequired.
          foreach (System.Reflection.PropertyInfo p in typeof(Product).GetProperties())
          {
-            OnPropertyChanged(new PropertyChangedEventArgs(p.Name));
+            if (PropertyChanged != null)
+               PropertyChanged(this, new PropertyChangedEventArgs(p.Name));
          }
          Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, withRightValidationView);
          Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, updateValidationView);
