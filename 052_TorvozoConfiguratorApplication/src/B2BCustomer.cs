@@ -196,8 +196,8 @@ namespace Torvozo.ConfiguratorApplication
             B2BCustomerView result = new B2BCustomerView();
             result.Id = b2b.Id;
             result.InternalReference = b2b.InternalReference;
-            // Takes the wrapper's combined text, so the reference already appears in parentheses.
-            result.StringRepresentation = b2b.ToString();
+            // Takes the view's raw text, so the reference does not appear in parentheses.
+            result.StringRepresentation = b2b._b2bCustomerView.StringRepresentation;
             return result;
         }
 

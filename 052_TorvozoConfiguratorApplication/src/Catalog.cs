@@ -188,9 +188,8 @@ namespace Torvozo.ConfiguratorApplication
             CatalogView result = new CatalogView();
             result.Id = c.Id;
             result.InternalReference = c.InternalReference;
-            // Uses the wrapper's formatted text, so the reference is already included in
-            // parentheses.
-            result.StringRepresentation = c.ToString();
+            // Uses the view's raw text, so the reference is not included in parentheses.
+            result.StringRepresentation = c._catalogView.StringRepresentation;
             return result;
         }
 

@@ -210,8 +210,8 @@ namespace Torvozo.ConfiguratorApplication
 
             pView.Id = pt.Id;
             pView.InternalReference = pt.InternalReference;
-            // Uses the wrapper's ToString, so the text includes the bracketed internal reference.
-            pView.StringRepresentation = pt.ToString();
+            // Uses the view's raw text, without the bracketed internal reference.
+            pView.StringRepresentation = pt._paymentType.StringRepresentation;
 
             return pView;
         }

@@ -181,9 +181,9 @@ namespace Torvozo.ConfiguratorApplication
          pd.Id = pc.Id;
          pd.InternalReference = pc.InternalReference;
 
-         // Holds the composed text, so wrapping this view again and calling ToString appends "
-         // (SP)" a second time.
-         pd.StringRepresentation = pc.ToString();
+         // Holds the raw text, so wrapping this view again and calling ToString appends " (SP)"
+         // once.
+         pd.StringRepresentation = pc._product.StringRepresentation;
 
          return pd;
       }
