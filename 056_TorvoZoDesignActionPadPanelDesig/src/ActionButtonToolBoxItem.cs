@@ -28,7 +28,7 @@ namespace TorvoZo.Design.ActionPadPanelDesigner
             : base(typeof(ActionButton))
         {
             foreach(DictionaryEntry de in dict)
-                Properties.Add(de.Key, de.Value);
+                Properties[de.Key] = de.Value;
         }
 
         public ActionButtonToolboxItem(Type type)
