@@ -177,8 +177,8 @@ namespace TorvoZo.Devices
             extVersionInfo.VersionString = bll4VersionString;
 
             // When present, the date is laid out as yyyy?MM?dd at characters 25-34, with the
-            // separators at 29 and 32 skipped. A string of 26 to 34 characters therefore throws.
-            if (bll4VersionString.Length > 25)
+            // separators at 29 and 32 skipped.
+            if (bll4VersionString.Length > 34)
             {
                 extVersionInfo.VersionDate = new DateTime(
                                     int.Parse(bll4VersionString.Substring(25, 4), CultureInfo.InvariantCulture),
