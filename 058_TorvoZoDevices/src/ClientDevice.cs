@@ -220,9 +220,10 @@ namespace TorvoZo.Devices
             {
                 DeviceBusyState deviceBusyState = DeviceBusyState.Unknown;
 
-                if (IsInitialized())
+                DeviceSO deviceSO = this.DeviceSO;
+                if (deviceSO != null)
                 {
-                    deviceBusyState = _deviceSO.DeviceBusyState;
+                    deviceBusyState = deviceSO.DeviceBusyState;
                 }
 
                 return deviceBusyState;
@@ -241,9 +242,10 @@ namespace TorvoZo.Devices
             {
                 DeviceState deviceState = DeviceState.Unknown;
 
-                if (IsInitialized())
+                DeviceSO deviceSO = this.DeviceSO;
+                if (deviceSO != null)
                 {
-                    deviceState = _deviceSO.DeviceState;
+                    deviceState = deviceSO.DeviceState;
                 }
 
                 return deviceState;
