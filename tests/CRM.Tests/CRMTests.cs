@@ -733,6 +733,52 @@ namespace CRM.Tests
             }
         }
 
+        // A family member's sheet opened from the customer list (its pad's object and sheet in a
+        // property sheet window), applied, then Next to another customer: the member keeps the
+        // filiation bond it had (a bond of DallaBex's family link list), and the capture button
+        // still draws its image.
+        [Fact]
+        public void ACustomersSheetKeepsItsFiliationBondAndShowsTheNextCustomer()
+        {
+            int lastFamilyCode = GGC.LastFamilyCode;
+            string linkList = GGC.CConfig.FamilyLinkList.Value, linkCompany = GGC.CConfig.FamilyLink_CompanyCode.Value;
+            CRMFixture.Exec("INSERT INTO InfoListItem (InfoList_Code, CompanyCode, Code, Label) VALUES ('ZZL', '1', 'SON', 'Son')");
+            try
+            {
+                GGC.CConfig.FamilyLinkList.Value = "ZZL";
+                GGC.CConfig.FamilyLink_CompanyCode.Value = "1";
+                FamilyView family = FamilyServiceManager.MyInstance.CreateNewFamily(Clara);
+                family.Name = "Martin";
+                Assert.True(FamilyServiceManager.MyInstance.UpdateObject(Clara, family).Value);
+                B2CCustomerView son = SaveNewCustomer("Martin");
+                son.FamilyId = family.Id;
+                son.FiliationBondId = "SON";
+                Assert.True(B2CCustomerServiceManager.MyInstance.UpdateObject(Clara, son).Value);
+                B2CCustomerView other = SaveNewCustomer("Zanetti");
+
+                using (var pad = new Torvozo.CRMApplication.B2CCustomerObjectPadWindowManager(Clara, false))
+                using (var form = new TorvoZo.Windows.Forms.PropertySheetForm(new[] { pad.GetObject(son.Id) }))
+                {
+                    System.Drawing.Size size;
+                    form.PropertySheetControl = pad.GetPropertySheetControl(son.Id, out size);
+                    form.PropertySheetControl.SaveBoundObjects();
+
+                    Assert.Equal("SON", ((B2CCustomerView)B2CCustomerServiceManager.MyInstance.GetFullView(Clara, son.Id)).FiliationBondId);
+
+                    form.BoundObjects = new[] { pad.GetObject(other.Id) };
+                    var capture = (System.Windows.Forms.Button)form.PropertySheetControl.Controls.Find("buttonCapture", true)[0];
+                    Assert.True(capture.Image.Width > 0);
+                }
+            }
+            finally
+            {
+                GGC.CConfig.FamilyLinkList.Value = linkList;
+                GGC.CConfig.FamilyLink_CompanyCode.Value = linkCompany;
+                CRMFixture.Exec("DELETE FROM InfoListItem WHERE InfoList_Code='ZZL' AND CompanyCode='1' AND Code='SON'");
+                GGC.LastFamilyCode = lastFamilyCode;
+            }
+        }
+
         // Company 1's mail server for a test: the SmtpServer stand-in (its mails in the folder), as
         // the cash desk reads it when its cashier logs in.
         static void UseMailServer(object port)
