@@ -58,5 +58,13 @@ namespace CheckAccount.Tests
                 Assert.Equal("Positions ouvertes : 1", Field<Label>(form, "lblCheckOpenShifts").Text);
             }
         }
+
+        [Fact]
+        public void CopyFromAnEmptyBoxDoesNothing()
+        {
+            // The boxes' "Copier" menu, before any check has filled them.
+            using (var form = new frmMain())
+                Field<RichTextBox>(form, "txtDays").ContextMenuStrip.Items[0].PerformClick();
+        }
     }
 }
