@@ -188,11 +188,11 @@ namespace TorvoZo.Devices {
 				return _manualFeedTimeout;
 			}
 			set {
-				// Zero and negative values are both rejected, but with different exception types.
-				// A caller that catches only ArgumentOutOfRangeException will miss the zero case.
+				// Zero and negative values are both rejected with the same exception type.
+				// A caller that catches ArgumentOutOfRangeException will see the zero case too.
 				// There is no upper bound.
 				if (value == 0)
-					throw new ArgumentNullException("value", "ManualFeedTimeout must be greater than 0!");
+					throw new ArgumentOutOfRangeException("value", "ManualFeedTimeout must be greater than 0!");
 				if (value < 0)
 					throw new ArgumentOutOfRangeException("value", "ManualFeedTimeout must be greater than 0!");
 				_manualFeedTimeout = value;
