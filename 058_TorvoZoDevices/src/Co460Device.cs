@@ -86,6 +86,7 @@ namespace TorvoZo.Devices
       so.TicketRemoved += new EventHandler<TicketRemovedEventArgs>(DeviceSO_TicketRemoved);
       so.TicketInserted += new EventHandler<TicketInsertedEventArgs>(DeviceSO_TicketInserted);
       so.TicketDetected += new EventHandler<TicketDetectedEventArgs>(DeviceSO_TicketDetected);
+      so.DataCarrierRead += new EventHandler<DataCarrierReadEventArgs>(DeviceSO_DataCarrierRead);
 
     }
 
@@ -109,6 +110,7 @@ namespace TorvoZo.Devices
       so.TicketRemoved -= new EventHandler<TicketRemovedEventArgs>(DeviceSO_TicketRemoved);
       so.TicketInserted -= new EventHandler<TicketInsertedEventArgs>(DeviceSO_TicketInserted);
       so.TicketDetected -= new EventHandler<TicketDetectedEventArgs>(DeviceSO_TicketDetected);
+      so.DataCarrierRead -= new EventHandler<DataCarrierReadEventArgs>(DeviceSO_DataCarrierRead);
 
       base.OnDeviceDetach(deviceSO);
     }
@@ -880,7 +882,7 @@ namespace TorvoZo.Devices
       // Traced at PedanticDebug, not at the CriticalDebug level used by the other write and print
       // traces. A missing finished line again marks a throw.
       Trace.Write("Co460Device.WriteMagneticStripeData() entered", TraceLevel.PedanticDebug, "Co460", "CDL");
-      CheckInitialized();
+      CheckClaimed();
       SO.WriteMagneticStripeData(dataCarrier, writeParams);
       Trace.Write("Co460Device.WriteMagneticStripeData() finished", TraceLevel.PedanticDebug, "Co460", "CDL");
     }
