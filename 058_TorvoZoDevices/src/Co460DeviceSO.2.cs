@@ -112,32 +112,32 @@ namespace TorvoZo.Devices
         /// <returns>the TicketPositions</returns>
         public List<TicketPosition> GetInsertedTickets()
         {
-            // Only the first occupied position, in the order Leporello1, Leporello2,
-            // ParkPosition1, ParkPosition2, ReadPos, Slot, is added. The list therefore holds at
-            // most one entry, and it is empty when no position is occupied.
+            // Every occupied position, in the order Leporello1, Leporello2,
+            // ParkPosition1, ParkPosition2, ReadPos, Slot, is added. The list
+            // is empty when no position is occupied.
             var ticketPositions = new List<TicketPosition>();
             Co460.CardPositions cardPositions = _theDevice.GetCardPositions();
             if( cardPositions.Leporello1 != 0 )
             {
                 ticketPositions.Add( TicketPosition.Leporello1 );
             }
-            else if( cardPositions.Leporello2 != 0 )
+            if( cardPositions.Leporello2 != 0 )
             {
                 ticketPositions.Add( TicketPosition.Leporello2 );
             }
-            else if( cardPositions.ParkPosition1 != 0 )
+            if( cardPositions.ParkPosition1 != 0 )
             {
                 ticketPositions.Add( TicketPosition.ParkPosition1 );
             }
-            else if( cardPositions.ParkPosition2 != 0 )
+            if( cardPositions.ParkPosition2 != 0 )
             {
                 ticketPositions.Add( TicketPosition.ParkPosition2 );
             }
-            else if( cardPositions.ReadPos != 0 )
+            if( cardPositions.ReadPos != 0 )
             {
                 ticketPositions.Add( TicketPosition.Internal );
             }
-            else if( cardPositions.Slot != 0 )
+            if( cardPositions.Slot != 0 )
             {
                 ticketPositions.Add( TicketPosition.Manual );
             }
