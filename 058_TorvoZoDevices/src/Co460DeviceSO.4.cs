@@ -856,6 +856,7 @@ namespace TorvoZo.Devices
         /// if an already existing configuration is to be replaced.</remarks>
         public void SetChipIds(params int[] chipIds)
         {
+            _theDevice.Bll4Device.ClearChipIds();
             _theDevice.Bll4Device.SpecifyChipIds(chipIds);
         }
 
