@@ -250,7 +250,7 @@ namespace TorvoZo.Devices
                 case TestCardPattern.Grid:         co460TestCardNumber = 5; break;
                 case TestCardPattern.NarrowGrid:   co460TestCardNumber = 3; break;
                 case TestCardPattern.Text:         co460TestCardNumber = 4; break;
-                case TestCardPattern.Triangles:    co460TestCardNumber = 1; break;
+                case TestCardPattern.Triangles:    co460TestCardNumber = 6; break;
                 case TestCardPattern.VerticalLines: co460TestCardNumber = 7; break;
                 }
             }
