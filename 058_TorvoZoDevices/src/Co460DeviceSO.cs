@@ -485,7 +485,7 @@ namespace TorvoZo.Devices
 
 				// Switching Offline and back to Online makes listeners see a power state change,
 				// although the device is already Online at this point.
-				if (this.ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate)
+				if (this.ActiveConfig != null && this.ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate)
 				{
 					SetPowerState(PowerState.Offline);
 					System.Threading.Thread.Sleep(100);
@@ -624,7 +624,7 @@ namespace TorvoZo.Devices
 
 				// As in the main update, this toggle only lets listeners see a power state change.
 				// Device state and busy state are not set here.
-				if (this.ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate)
+				if (this.ActiveConfig != null && this.ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate)
 				{
 					SetPowerState(PowerState.Offline);
 					System.Threading.Thread.Sleep(100);
@@ -1093,10 +1093,14 @@ namespace TorvoZo.Devices
 				}
 				else if (barcodePos.PrintDirection == BarcodeDirection.TopToBottom)
 				{
+					posX = (corX * caps.HorizontalResolution) / 25.4f;
+					posY = (corY * caps.VerticalResolution) / 25.4f;
 					dir  = Co460.BarcodeDirection.TopToBottom;
 				}
 				else if (barcodePos.PrintDirection == BarcodeDirection.BottomToTop)
 				{
+					posX = (corX * caps.HorizontalResolution) / 25.4f;
+					posY = (corY * caps.VerticalResolution) / 25.4f;
 					dir  = Co460.BarcodeDirection.BottomToTop;
 				}
 
