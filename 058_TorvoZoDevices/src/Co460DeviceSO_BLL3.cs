@@ -460,10 +460,10 @@ namespace TorvoZo.Devices {
 
         /// <summary>
         /// Check if a ticket resides in the given position or the device in general
-        /// if position is <see cref="TicketPosition.Invalid"/>.
+        /// if position is <see cref="TicketPosition.Unknown"/>.
         /// </summary>
         /// <param name="position">The position to focus while detecting. If the
-        /// position is <see cref="TicketPosition.Invalid"/> the whole device
+        /// position is <see cref="TicketPosition.Unknown"/> the whole device
         /// will be examined for tickets.</param>
         /// <returns>Returns <c>true</c> if ticket was detected; otherwise, <c>false</c>.</returns>
         /// <exception cref="DeviceException">If position is not a transportable
@@ -498,7 +498,13 @@ namespace TorvoZo.Devices {
                 case TicketPosition.ParkPosition2:
                     result = (positions.ParkPosition2 != Co460.CardType.NoCard);
                     break;
-                // Every position not listed, Invalid included, yields false without any
+                case TicketPosition.Unknown:
+                    result = (positions.Slot != Co460.CardType.NoCard) ||
+                        (positions.ReadPos != Co460.CardType.NoCard) ||
+                        (positions.ParkPosition1 != Co460.CardType.NoCard) ||
+                        (positions.ParkPosition2 != Co460.CardType.NoCard);
+                    break;
+                // Every position not listed yields false without any
                 // examination.
                 default:
                     result = false;
@@ -510,10 +516,10 @@ namespace TorvoZo.Devices {
 
         /// <summary>
         /// Check if a ticket resides in the given position or the device in general
-        /// if position is <see cref="TicketPosition.Invalid"/>.
+        /// if position is <see cref="TicketPosition.Unknown"/>.
         /// </summary>
         /// <param name="position">The position to focus while detecting. If the
-        /// position is <see cref="TicketPosition.Invalid"/> the whole device
+        /// position is <see cref="TicketPosition.Unknown"/> the whole device
         /// will be examined for tickets.</param>
         /// <param name="suppressException">If <c>true</c> no exception is thrown
         /// when detection reports an error occured.</param>
