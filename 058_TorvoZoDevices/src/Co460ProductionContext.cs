@@ -48,6 +48,7 @@ namespace TorvoZo.Devices
         {
             if (printParams == null)
                 throw new ArgumentNullException("printParams", "internal error - Co460ProductionContext no printParams");
+            _productionRunning = coveredProduction;
             _feedParams = feedParams;
             _writeParams = writeParams;
             _printParams = printParams;
