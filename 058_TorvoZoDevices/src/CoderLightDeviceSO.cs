@@ -1057,7 +1057,8 @@ namespace TorvoZo.Devices {
 				SetPowerState(PowerState.Online);
 				// The optional Offline/Online pulse lets listeners see a power change after the
 				// update.
-				if(ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate) {
+				if((ActiveConfig != null) &&
+					ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate) {
 					SetPowerState(PowerState.Offline);
 					Thread.Sleep(100);
 					SetPowerState(PowerState.Online);
@@ -1373,7 +1374,8 @@ namespace TorvoZo.Devices {
 
 				// Unlike UpdateFirmwareMain, device, busy and power state are not reset here, and
 				// only the optional Offline/Online pulse is raised.
-				if(ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate) {
+				if((ActiveConfig != null) &&
+					ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate) {
 					SetPowerState(PowerState.Offline);
 					Thread.Sleep(100);
 					SetPowerState(PowerState.Online);
