@@ -163,7 +163,7 @@ namespace TorvoZo.Devices
             sb.Append(this.RandomIdentification);
             sb.Append(", ReadRecentlyWrittenDataCarrier=");
             sb.Append(this.ReadRecentlyWrittenDataCarrier);
-            sb.Append("\", ChipIds=");
+            sb.Append(", ChipIds=");
 
             // Prints "(unchanged)" in place of the chip ids when ChipIds is null.
             if (this.ChipIds != null)
