@@ -591,6 +591,7 @@ namespace TorvoZo.Devices {
                     }
                 }
                 Bitmap2 = ticketBmp;
+                ticketBmp.Dispose();
             }
         }
         /// <summary>
@@ -700,6 +701,7 @@ namespace TorvoZo.Devices {
                                           new RectangleF(0, rangeLowerMm, gph.VisibleClipBounds.Right, rangeHeightMm));
                     }
                     this.Bitmap2 = bmp;
+                    bmp.Dispose();
                 }
                 // The delay is taken inside the lock, so other device calls wait for the simulated
                 // erase.
@@ -1438,6 +1440,7 @@ namespace TorvoZo.Devices {
                     graph.Clear(Color.White);
                 }
                 Bitmap2 = ticketBmp;
+                ticketBmp.Dispose();
             }
 
             // The barcode is drawn on a copy, and the buffer is replaced only at the end. If
@@ -1504,6 +1507,7 @@ namespace TorvoZo.Devices {
             }
             // finally, print it...
             Bitmap2 = ticketBmp2;
+            ticketBmp2.Dispose();
         }
         #endregion ITicketDataCarrierWriter
 
