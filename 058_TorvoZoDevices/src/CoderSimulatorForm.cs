@@ -342,10 +342,12 @@ namespace TorvoZo.Devices
 
         private PrinterSettings SelectPrinterSettings()
         {
-            PrintDialog printDlg = new PrintDialog();
-            if (printDlg.ShowDialog() == DialogResult.OK)
+            using (PrintDialog printDlg = new PrintDialog())
             {
-                return printDlg.PrinterSettings;
+                if (printDlg.ShowDialog() == DialogResult.OK)
+                {
+                    return printDlg.PrinterSettings;
+                }
             }
             // Null means the print dialog was cancelled, and the caller then prints nothing.
             return null;
@@ -535,6 +537,7 @@ namespace TorvoZo.Devices
                     new Rectangle(0, 0, pbxTicketImprint.Width, pbxTicketImprint.Height),
                     0.0f, 0.0f, _coderSimulator.Bitmap2.Width, _coderSimulator.Bitmap2.Height,
                     GraphicsUnit.Pixel, imageAttributes);
+                imageAttributes.Dispose();
             }
         }
 
@@ -732,6 +735,8 @@ namespace TorvoZo.Devices
                 new Rectangle(0, 0, printWidth, printHeight),
                 0.0f, 0.0f, printBitmap.Width, printBitmap.Height,
                 GraphicsUnit.Pixel, imageAttributes);
+            printBitmap.Dispose();
+            imageAttributes.Dispose();
             args.HasMorePages = false;
         }
 
