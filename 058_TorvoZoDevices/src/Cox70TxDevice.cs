@@ -390,11 +390,12 @@ namespace TorvoZo.Devices
 
       protected virtual void OnDataCarrierRead(DataCarrierReadEventArgs args)// event notifier
       {
-         if ( de != null )
+         EventHandler<DataCarrierReadEventArgs> handler = de;
+         if ( handler != null )
          {
-            // de is read again for the call, so a handler removed by another thread between the
-            // check and the call can still fire once.
-            de( this, args ); // de ---> PREVIOUS DELEGATE CHAIN OF BROADCASTERS
+            // de is read once into a local copy, so a handler removed by another thread between the
+            // read and the call can still fire once.
+            handler( this, args ); // de ---> PREVIOUS DELEGATE CHAIN OF BROADCASTERS
          }
       }
 
