@@ -608,7 +608,7 @@ namespace TorvoZo.Devices {
                 this.SetPowerState(PowerState.Online);
                 // With this flag set, listeners see an extra Offline then Online change, 100 ms
                 // apart, after the Online just above.
-                if (this.ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate) {
+                if (this.ActiveConfig != null && this.ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate) {
                     this.SetPowerState(PowerState.Offline);
                     Thread.Sleep(100);
                     this.SetPowerState(PowerState.Online);
