@@ -60,7 +60,7 @@ namespace TorvoZo.Devices
 		private static byte ToHex(byte b0, byte b1)
 		{
 			if (IsHexDigit(b0) && IsHexDigit(b1))
-				return (byte)((_ToHex[b0-0x30] & 0xF0) | (_ToHex[b1-0x30] & 0x0F));
+				return (byte)((_ToHex[(byte)Char.ToUpperInvariant((char)b0)-0x30] & 0xF0) | (_ToHex[(byte)Char.ToUpperInvariant((char)b1)-0x30] & 0x0F));
 			else
 				return 0;
 		}
@@ -126,9 +126,10 @@ namespace TorvoZo.Devices
 		private void WriteMessage(byte[] message, int length, int timeout, bool isAckMsg)
 		{
 			byte[] mes = new byte[length * 2 + 16];
-			// Leftover received bytes are dropped so that an earlier reply is not taken as the
-			// answer to this message.
-			ClearBuffer();
+			// Unless this is an acknowledgement, leftover received bytes are dropped so that an
+			// earlier reply is not taken as the answer to this message.
+			if (!isAckMsg)
+				ClearBuffer();
 			int targetIndex = 0;
 			int sourceIndex = 0;
 			int checksum = 0;
@@ -187,6 +188,15 @@ namespace TorvoZo.Devices
 				byte[] result = null;
 				do
 				{
+					if (index >= dataRead.Length)
+					{
+						ClearBuffer();
+						byte[] more = ReadCommunication(timeout);
+						byte[] joined = new byte[dataRead.Length + more.Length];
+						Array.Copy(dataRead, joined, dataRead.Length);
+						Array.Copy(more, 0, joined, dataRead.Length, more.Length);
+						dataRead = joined;
+					}
 					while (index < dataRead.Length)
 					{
 						byte actValue = dataRead[index];
