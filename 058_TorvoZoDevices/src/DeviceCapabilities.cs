@@ -223,6 +223,7 @@ namespace TorvoZo.Devices
         #endregion
 
         #region public class FunctionToMedia
+        [Serializable]
         public class FunctionToMedia
         {
             #region Fields
