@@ -319,7 +319,12 @@ namespace TorvoZo.Devices
                 string strMajor = fileName.Substring(offset, 2);
                 string strMinor = fileName.Substring(offset + 2, 2);
                 string strBuild = fileName.Substring(offset + 4, 2);
-                version = new Version(int.Parse(strMajor, CultureInfo.InvariantCulture), int.Parse(strMinor, CultureInfo.InvariantCulture), int.Parse(strBuild, CultureInfo.InvariantCulture));
+                int major, minor, build;
+                if (!int.TryParse(strMajor, NumberStyles.None, CultureInfo.InvariantCulture, out major) || !int.TryParse(strMinor, NumberStyles.None, CultureInfo.InvariantCulture, out minor) || !int.TryParse(strBuild, NumberStyles.None, CultureInfo.InvariantCulture, out build))
+                {
+                    return null;
+                }
+                version = new Version(major, minor, build);
             }
             else
             {
@@ -342,7 +347,12 @@ namespace TorvoZo.Devices
                 string strMajor = fileName.Substring(offset, 2);
                 string strMinor = fileName.Substring(offset + 2, 2);
                 string strBuild = fileName.Substring(offset + 4, 2);
-                version = new Version(int.Parse(strMajor, CultureInfo.InvariantCulture), int.Parse(strMinor, CultureInfo.InvariantCulture), int.Parse(strBuild, CultureInfo.InvariantCulture));
+                int major, minor, build;
+                if (!int.TryParse(strMajor, NumberStyles.None, CultureInfo.InvariantCulture, out major) || !int.TryParse(strMinor, NumberStyles.None, CultureInfo.InvariantCulture, out minor) || !int.TryParse(strBuild, NumberStyles.None, CultureInfo.InvariantCulture, out build))
+                {
+                    return null;
+                }
+                version = new Version(major, minor, build);
             }
             return version;
         }
@@ -868,7 +878,7 @@ namespace TorvoZo.Devices
             traceStr.Append(device.VersionString);
             traceStr.Append(" / ");
             traceStr.Append(CreateDeviceVersionString(device.VersionInfo));
-            Trace.Write(traceStr.ToString(), TraceLevel.INFORMATION, group, assembly);
+            Trace.Write(traceStr.ToString(), level, group, assembly);
         }
 
         /// <summary>
@@ -887,7 +897,7 @@ namespace TorvoZo.Devices
             traceStr.Append(device.VersionString);
             traceStr.Append(" / ");
             traceStr.Append(CreateDeviceVersionString(device.VersionInfo));
-            Trace.Write(traceStr.ToString(), TraceLevel.INFORMATION, group, assembly);
+            Trace.Write(traceStr.ToString(), level, group, assembly);
         }
 
         /// <summary>
