@@ -159,6 +159,9 @@ namespace TorvoZo.Devices {
             using (ObjectLocker locker = new ObjectLocker(this, 5000)) {
                 try {
                     locker.CheckLock(new DeviceException(DeviceErrorCode.DeviceError, "Cannot aquire exclusive lock!"));
+                    if (ConnectionState == ConnectionState.Connected) {
+                        return;
+                    }
                     this.InitializeImpl();
 
                 } catch (DeviceException ex) {
