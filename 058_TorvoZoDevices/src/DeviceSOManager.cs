@@ -20,6 +20,11 @@ namespace TorvoZo.Devices
         /// </summary>
         static List<DeviceSO> _runningSOs = new List<DeviceSO>();
         static Synchronizer _runningSOSynchronizer = new Synchronizer();
+        /// <summary>
+        /// Lists the running service objects that were opened exclusively. It may only be read or
+        /// changed while _runningSOSynchronizer is locked.
+        /// </summary>
+        static List<DeviceSO> _exclusiveSOs = new List<DeviceSO>();
 
         /// <summary>
         /// Attaches the client device passed in <paramref name="clientDevice"/> either to a new service object
@@ -168,7 +173,8 @@ namespace TorvoZo.Devices
                         // Links count as the same when their ToString texts match, ignoring case.
                         // The loop does not stop at a match, so the last matching entry in the
                         // list is used.
-                        if (String.Compare(so.Communication.ToString(), primaryComm.ToString(), StringComparison.OrdinalIgnoreCase) == 0)
+                        if (!_exclusiveSOs.Contains(so) &&
+                            String.Compare(so.Communication.ToString(), primaryComm.ToString(), StringComparison.OrdinalIgnoreCase) == 0)
                         {
                             Trace.Write("DeviceSOManager.CreateServiceObject() - existing service object found!", 
                                 TraceLevel.Verbose, 
@@ -178,6 +184,13 @@ namespace TorvoZo.Devices
                             deviceSO = so;
                         }
                     }
+                }
+
+                // The passed stacks are not used by a reused service object.
+                if (deviceSO != null)
+                {
+                    primaryComm.Dispose();
+                    if (secondaryComm != null) secondaryComm.Dispose();
                 }
 
                 // Exclusive use skips the lookup, so it always gets a new service object.
@@ -193,6 +206,7 @@ namespace TorvoZo.Devices
 
                     // Add newly created SO to management list, otherwise a new SO is created with every call.
                     _runningSOs.Add(newDeviceSO);
+                    if (exclusiveUsage) _exclusiveSOs.Add(newDeviceSO);
 
                     // Apply the devices functionality configuration (offline or remote enrollment).
                     newDeviceSO.ApplyInitialDeviceConfig(clientDevice.Configuration);
@@ -258,6 +272,7 @@ namespace TorvoZo.Devices
                     {
                         // Remove DeviceSO from management list.
                         _runningSOs.Remove(deviceSO);
+                        _exclusiveSOs.Remove(deviceSO);
 
                         // Removal from the list, the destroying notice and Dispose all happen
                         // under the same lock, so no attach can pick up this object while it is
