@@ -431,11 +431,24 @@ namespace TorvoZo.Devices
             // Description go through setters on an object that has no handlers yet.
             return new DisplayAction(string.Empty, string.Empty)
             {
-                _messages = _messages,
+                _messages = CopyDisplayLines(_messages),
                 _alignment = _alignment,
                 Name = Name,
                 Description = Description
             };
+        }
+
+        private static StringCollection CopyDisplayLines(StringCollection source)
+        {
+            if (source == null)
+                return null;
+
+            StringCollection lines = new StringCollection();
+            foreach (string line in source)
+            {
+                lines.Add(line);
+            }
+            return lines;
         }
 
         #endregion
