@@ -819,6 +819,22 @@ namespace TorvoZo.Devices
         /// Event raised when an update for any device direct part changes.
         /// </summary>
         public event EventHandler<FirmwareUpdateChangedEventArgs> FirmwareUpdateChanged;
+
+        /// <summary>
+        /// The service object reports download progress as NotifySent with
+        /// DownloadNotifyEventArgs; it is passed on as FirmwareUpdateChanged too.
+        /// </summary>
+        protected override void OnNotifySent(NotifySentEventArgs args)
+        {
+            base.OnNotifySent(args);
+            var d = args as DownloadNotifyEventArgs;
+            if (d != null)
+            {
+                var eventArgs = new FirmwareUpdateChangedEventArgs();
+                eventArgs.UpdateProgress = (Int32)Math.Ceiling(d.PercentageDone);
+                EventsHelper.Fire(FirmwareUpdateChanged, this, eventArgs);
+            }
+        }
         #endregion // IVersionInfoProvider overrides
 
         #region IUpdatable overrides
