@@ -454,7 +454,7 @@ namespace TorvoZo.Devices {
                 // With this option set, listeners get an extra Offline and then Online change, 100
                 // ms apart. This reports a power-state change even when setting Online just above
                 // changed nothing.
-                if (this.ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate) {
+                if (this.ActiveConfig != null && this.ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate) {
                     this.SetPowerState(PowerState.Offline);
                     Thread.Sleep(100);
                     this.SetPowerState(PowerState.Online);
