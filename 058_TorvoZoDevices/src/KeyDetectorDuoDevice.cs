@@ -97,11 +97,12 @@ namespace TorvoZo.Devices
                 throw new InvalidOperationException("Wrong device type, must be of type 'KeyDetectorDuoDeviceSO'");
             }
 
-            // The base attaches first and the ticket handler is added only once attach has
+            // The base attaches first and the handlers are added only once attach has
             // succeeded.
             base.OnDeviceAttach(deviceSO);
             var so = (KeyDetectorDuoDeviceSO)deviceSO;
             so.TicketDetected += DeviceSO_TicketDetected;
+            so.DataCarrierRead += DeviceSO_DataCarrierRead;
         }
 
         [SuppressMessage("Microsoft.Performance", "CA1800:DoNotCastUnnecessarily")]
@@ -117,10 +118,11 @@ namespace TorvoZo.Devices
                 throw new InvalidOperationException("Wrong device type, must be of type 'KeyDetectorDuoDeviceSO'");
             }
 
-            // The handler is removed before the base detaches, so a ticket event arriving during
+            // The handlers are removed before the base detaches, so an event arriving during
             // detach no longer reaches this device.
             var devSO = (KeyDetectorDuoDeviceSO)deviceSO;
             devSO.TicketDetected -= DeviceSO_TicketDetected;
+            devSO.DataCarrierRead -= DeviceSO_DataCarrierRead;
 
             // must be the last statement
             base.OnDeviceDetach(deviceSO);
