@@ -1237,8 +1237,9 @@ namespace TorvoZo.Devices
                     OnTicketDetected(args);
                 }
             }
-            catch
+            catch (Exception ex)
             {
+                Trace.WriteException("KeyDetectorDuoDevice.TicketDetectionOperation_Completed()", ex, TC, TSC);
             }
 
             Trace.Write("KeyDetectorDuoDevice.TicketDetectionOperation_Completed() finished!", TraceLevel.Enter, TC, TSC);
@@ -1598,7 +1599,7 @@ namespace TorvoZo.Devices
                 this.SetPowerState(PowerState.Online);
                 // Toggling to Offline and back to Online raises power-state changed events, so
                 // listeners see the device as freshly online after the update.
-                if (this.ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate)
+                if (this.ActiveConfig != null && this.ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate)
                 {
                     this.SetPowerState(PowerState.Offline);
                     Thread.Sleep(100);
