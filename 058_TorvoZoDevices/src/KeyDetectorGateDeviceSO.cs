@@ -61,7 +61,7 @@ namespace TorvoZo.Devices
                     properties.PortName = port;
                     // The detected port has to be applied before Connect, which opens the link
                     // with the current properties.
-                    _theDevice.Communication.InnerCommunication.ApplyProperties(properties);
+                    _theDevice.InnermostCommunication.ApplyProperties(properties);
                 }
             }
             _theDevice.Connect();
