@@ -244,15 +244,18 @@ namespace TorvoZo.Devices
 			ManagementObject ret = null;
 			// Queries the WMI Win32_SerialPort class. Returns the first port whose DeviceID
 			// matches portName ignoring case ("com4" matches "COM4"), or null if none does.
-			ManagementObjectSearcher searcher = new ManagementObjectSearcher("SELECT * FROM WIN32_SerialPort");
-			ManagementObjectCollection objCollection = searcher.Get();
-			foreach (ManagementObject obj in objCollection)
+			using (ManagementObjectSearcher searcher = new ManagementObjectSearcher("SELECT * FROM WIN32_SerialPort"))
+			using (ManagementObjectCollection objCollection = searcher.Get())
 			{
-				string wmiPortId = obj.Properties["DeviceID"].Value.ToString();
-				if (wmiPortId.Equals(portName, StringComparison.InvariantCultureIgnoreCase))
+				foreach (ManagementObject obj in objCollection)
 				{
-					ret = obj;
-					break;
+					string wmiPortId = obj.Properties["DeviceID"].Value.ToString();
+					if (wmiPortId.Equals(portName, StringComparison.InvariantCultureIgnoreCase))
+					{
+						ret = obj;
+						break;
+					}
+					obj.Dispose();
 				}
 			}
 
