@@ -1445,9 +1445,9 @@ namespace TorvoZo.Devices
                      System.Drawing.Imaging.PixelFormat.Format24bppRgb);
 
                 int stride = data.Stride;
-                // Stride includes row padding up to a multiple of 4 bytes. For the full width of
-                // 384 this is 1152 / 384 = 3.
-                int bytesPerPixel = data.Stride / data.Width;
+                // Stride includes row padding up to a multiple of 4 bytes, so the pixel step is
+                // taken from the locked format: 3 bytes for Format24bppRgb.
+                int bytesPerPixel = Image.GetPixelFormatSize(data.PixelFormat) / 8;
                 IntPtr scan0 = data.Scan0;
 
                 unsafe
