@@ -105,6 +105,7 @@ namespace TorvoZo.Devices {
             if(! (deviceSO is OposDeviceSO)) throw new InvalidOperationException("Wrong device type, must be of type 'OposDeviceSO'");
             base.OnDeviceAttach(deviceSO);
             OposDeviceSO so = (OposDeviceSO)deviceSO;
+            so.DataCarrierRead += DeviceSO_DataCarrierRead;
         }
 
         /// <summary>
@@ -120,6 +121,7 @@ namespace TorvoZo.Devices {
 		    if (deviceSO == null) throw new ArgumentNullException("deviceSO");
             if (!(deviceSO is OposDeviceSO)) throw new InvalidOperationException("Wrong device type, must be of type 'OposDeviceSO'");
             OposDeviceSO so = (OposDeviceSO)deviceSO;
+            so.DataCarrierRead -= DeviceSO_DataCarrierRead;
             base.OnDeviceDetach(deviceSO);
         }
         /// <summary>
