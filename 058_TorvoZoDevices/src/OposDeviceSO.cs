@@ -1149,10 +1149,11 @@ namespace TorvoZo.Devices {
                 if (exc.OposErrorCode == OposErrorCode.PrintingModuleError)
                 {
                     int curTemp = _theDevice.GetCurrentPreheatTemp();
-                    if (curTemp <= 60)
+                    if (curTemp > 60)
                     {
                         throw new OposDeviceException(OposErrorCode.ThermoHeadOverheated);
                     }
+                    throw;
                 }
                 else
                 {
@@ -1215,7 +1216,7 @@ namespace TorvoZo.Devices {
                             // or not.
                             _theDevice.EnablePrinterWarmUp(true);
                             DeviceException devEx = new DeviceException(DeviceErrorCode.DeviceWarmingUp, ex);
-                            ErrorDetectedEventArgs args = new ErrorDetectedEventArgs(this, devEx, MessageBoxButtons.OK);
+                            ErrorDetectedEventArgs args = new ErrorDetectedEventArgs(this, devEx, MessageBoxButtons.RetryCancel);
 
                             OnErrorDetected(args);
 
