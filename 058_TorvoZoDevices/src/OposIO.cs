@@ -435,7 +435,10 @@ namespace TorvoZo.Devices
                 {
                     byte[] read = ReadCommunication(timeout);
                     if (read.Length == 0)
+                    {
+                        _readAheadBufferIndex--;
                         throw new DeviceException(DeviceErrorCode.MessageNoResponse);
+                    }
 
                     // AddBuffer takes the same lock again on the same thread. This works because
                     // Monitor locks are reentrant.
