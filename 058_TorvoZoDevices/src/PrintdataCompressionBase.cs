@@ -204,11 +204,11 @@ namespace TorvoZo.Devices
       }
     }
 
-    private static int _count;
+    private int _count;
 
-    private static byte _byte;
+    private byte _byte;
 
-    private static bool _compressed = false;                  
+    private bool _compressed = false;                  
 
     protected  byte GetDecompressed(ref int index)
     {
