@@ -1,6 +1,7 @@
 using System;
 using TorvoZo.Common;
 using System.Diagnostics.CodeAnalysis;
+using System.Runtime.Serialization;
 
 namespace TorvoZo.Devices
 {
@@ -125,10 +126,10 @@ namespace TorvoZo.Devices
 			}
       
 		/// <summary>
-		/// Not serialized, so after deserialization the field is null, because field initializers
-		/// do not run then.
+		/// Serialized with the action. Data saved without it leaves the field null, because field
+		/// initializers do not run on deserialization.
 		/// </summary>
-		[NonSerialized]
+		[OptionalField]
 		SoundEntryCollection sounds = new SoundEntryCollection();
 		/// <summary> get the sound entries for further use</summary>
 		public SoundEntryCollection SoundEntries

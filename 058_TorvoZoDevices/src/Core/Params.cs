@@ -83,6 +83,7 @@ namespace TorvoZo.Devices
     }
 
     /// <summary>A sequence of sounds.</summary>
+    [Serializable]
     public class SoundEntryCollection : System.Collections.Generic.List<SoundEntry>
     {
     }
