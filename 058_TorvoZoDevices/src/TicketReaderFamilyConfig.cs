@@ -158,7 +158,7 @@ namespace TorvoZo.Devices
 		{
 			System.Text.StringBuilder sb = new System.Text.StringBuilder();
 			sb.Append("DeviceConfig {");
-			sb.Append("Type=");
+			sb.Append("Type=\"");
 			sb.Append(this.GetType().Name);
 			sb.Append("\", ComPort=\"");
 			sb.Append(PortName);
