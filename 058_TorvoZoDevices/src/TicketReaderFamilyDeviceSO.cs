@@ -1528,11 +1528,11 @@ namespace TorvoZo.Devices
                         int offset = firmwareHexFile.StartAddress;
                         while (offset < firmwareHexFile.EndAddress)
                         {
-                            // The packet length is worked out from StartAddress and EndAddress,
-                            // not from offset, so it stays the same for every packet. Example:
-                            // StartAddress 0 and EndAddress 1000 give 128 bytes on each pass. A
+                            // The packet length is worked out from offset and EndAddress, so the
+                            // last packet holds only the bytes left. Example: StartAddress 0 and
+                            // EndAddress 1000 give 128 bytes per pass and 104 bytes on the last. A
                             // range shorter than 128 bytes, such as 0 to 100, gives 100 bytes.
-                            int nDataBytes = (firmwareHexFile.StartAddress + nBytes) > firmwareHexFile.EndAddress ? firmwareHexFile.EndAddress - firmwareHexFile.StartAddress : nBytes;
+                            int nDataBytes = (offset + nBytes) > firmwareHexFile.EndAddress ? firmwareHexFile.EndAddress - offset : nBytes;
 
                             bool ok = false;
                             // There are three attempts per packet, because retries is decremented
