@@ -165,8 +165,8 @@ namespace TorvoZo.Devices
             Int32 writeLength = 0;
 
             // Write the message:
-            _comm.Write(message, message.Length, out writeLength, timeout);
-            if (writeLength != message.Length)
+            _comm.Write(message, length, out writeLength, timeout);
+            if (writeLength != length)
                 throw new DeviceException(DeviceErrorCode.MessageWriteError);
         }
 
