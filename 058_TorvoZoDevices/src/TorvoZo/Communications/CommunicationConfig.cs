@@ -889,12 +889,12 @@ namespace TorvoZo.Communications
 			_connectionId = connectionId;
 		}
 
-        public TorvoZoUsbDeviceProtocolConfig(int msgBufferSize)
+        public TorvoZoUsbDeviceProtocolConfig(int msgBufferSize) : base("usb-device-protocol")
         {
             _maxMessageLength = msgBufferSize;
         }
 
-		public TorvoZoUsbDeviceProtocolConfig(byte frameType, byte connectionId, int msgBufferSize)
+		public TorvoZoUsbDeviceProtocolConfig(byte frameType, byte connectionId, int msgBufferSize) : base("usb-device-protocol")
 		{
 			_frameType = frameType;
 			_connectionId = connectionId;
