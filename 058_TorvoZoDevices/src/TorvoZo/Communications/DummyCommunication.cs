@@ -52,7 +52,8 @@ namespace TorvoZo.Communications
 		public override string ToString()
 		{
 			// Shows the properties' text, e.g. "DummyProperties/identification=COM1".
-			return this.GetProperties().ToString();
+			Properties props = this.GetProperties();
+			return props != null ? props.ToString() : base.ToString();
 		}
 
 		/// <summary>
@@ -61,7 +62,7 @@ namespace TorvoZo.Communications
 		/// <exception cref="CommunicationException">If already connected an exception will be thrown.</exception>
 		public override void Connect()
 		{
-			lock (this)
+			lock (_connections)
 			{
 				// The list is static and shared, so two instances with the same identification
 				// can't be connected at once; the second Connect throws CommunicationException.
@@ -77,7 +78,7 @@ namespace TorvoZo.Communications
 		/// </summary>
 		public override void Disconnect()
 		{
-			lock (this)
+			lock (_connections)
 			{
 				// Disconnecting when not connected does nothing.
 				if (_connections.Contains(_identification))
@@ -93,7 +94,7 @@ namespace TorvoZo.Communications
 		public override bool IsConnected()
 		{
 			bool ret;
-			lock (this)
+			lock (_connections)
 			{
 				ret = _connections.Contains(_identification);
 			}
