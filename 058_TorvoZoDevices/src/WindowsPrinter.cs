@@ -195,6 +195,7 @@ namespace TorvoZo.Devices
                     {
                         foreach (ManagementObject mo in objCol)
                         {
+                            using (mo)
                             if (mo != null)
                             {
                                 string name = mo["Name"].ToString();
