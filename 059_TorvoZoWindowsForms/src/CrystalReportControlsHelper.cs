@@ -151,6 +151,7 @@ namespace TorvoZo.Windows.Forms {
                         (disposableObject != SystemIcons.Shield) &&
                         (disposableObject != SystemIcons.Warning) &&
                         (disposableObject != SystemIcons.WinLogo);
+                    defaultForm.Dispose();
                 }
                 if (disposableObject is Font) {
                     // Shared fonts are compared by reference; a font equal in value but created
@@ -158,14 +159,14 @@ namespace TorvoZo.Windows.Forms {
                     disposable = disposable &&
                         (!((Font)disposableObject).IsSystemFont) &&
                         (disposableObject != Control.DefaultFont) &&
-                        (disposableObject != SystemFonts.CaptionFont) &&
-                        (disposableObject != SystemFonts.DefaultFont) &&
-                        (disposableObject != SystemFonts.DialogFont) &&
-                        (disposableObject != SystemFonts.IconTitleFont) &&
-                        (disposableObject != SystemFonts.MenuFont) &&
-                        (disposableObject != SystemFonts.MessageBoxFont) &&
-                        (disposableObject != SystemFonts.SmallCaptionFont) &&
-                        (disposableObject != SystemFonts.StatusFont) &&
+                        IsOtherThan(disposableObject, SystemFonts.CaptionFont) &&
+                        IsOtherThan(disposableObject, SystemFonts.DefaultFont) &&
+                        IsOtherThan(disposableObject, SystemFonts.DialogFont) &&
+                        IsOtherThan(disposableObject, SystemFonts.IconTitleFont) &&
+                        IsOtherThan(disposableObject, SystemFonts.MenuFont) &&
+                        IsOtherThan(disposableObject, SystemFonts.MessageBoxFont) &&
+                        IsOtherThan(disposableObject, SystemFonts.SmallCaptionFont) &&
+                        IsOtherThan(disposableObject, SystemFonts.StatusFont) &&
                         (disposableObject != Fonts.DefaultFont);
                 }
                 // FontFamily is not in defaultTypes, so this branch is reached only when a caller
@@ -198,6 +199,15 @@ namespace TorvoZo.Windows.Forms {
     #endregion
 
     #region Helper
+
+        /// <summary>
+        /// Compares by reference with a font that is created for the call, then frees that font.
+        /// </summary>
+        private static bool IsOtherThan(IDisposable disposableObject, Font font) {
+            using (font) {
+                return disposableObject != font;
+            }
+        }
 
     #endregion
   }
