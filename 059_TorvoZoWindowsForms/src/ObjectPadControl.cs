@@ -815,6 +815,7 @@ namespace TorvoZo.Windows.Forms
             this.splitterAdvancedFilter.Name = "splitterAdvancedFilter";
             this.splitterAdvancedFilter.ShadowColor = System.Drawing.Color.FromArgb(((int)(((byte)(31)))), ((int)(((byte)(60)))), ((int)(((byte)(97)))));
             this.splitterAdvancedFilter.TabStop = false;
+            this.splitterAdvancedFilter.SplitterMoved += new System.Windows.Forms.SplitterEventHandler(this.splitterAdvancedFilter_SplitterMoved);
             // 
             // panelAdvancedFilter
             // 
@@ -1481,6 +1482,7 @@ namespace TorvoZo.Windows.Forms
 
 		private void ObjectPadManager_AdvancedFilterPadManagerChanged(object sender, EventArgs e)
 		{
+			oneToOneRelationFilter.BrowseButtonClicked -= new EventHandler(oneToOneRelationFilter_BrowseButtonClicked);
 			if (ObjectPadManager != null && ObjectPadManager.AdvancedFilterPadManager != null)
 				oneToOneRelationFilter.BrowseButtonClicked += new EventHandler(oneToOneRelationFilter_BrowseButtonClicked);
 			else
@@ -1493,10 +1495,13 @@ namespace TorvoZo.Windows.Forms
 				return;
 			int focusedRow = FindRow(this.ObjectPadManager.FocusedId);
             // Focus moves to the found row only when it exists, differs from the current focus,
-            // and no refresh is running. In every other case focus goes to InvalidRowHandle. That
-            // includes a row that is already focused, which also lands on InvalidRowHandle.
-            if (focusedRow >= 0 && focusedRow < ObjectPadManager.ObjectTable.Rows.Count && gridView.FocusedRowHandle != focusedRow && !_dataIsRefreshing)
-                gridView.FocusedRowHandle = focusedRow;
+            // and no refresh is running. A row that is already focused keeps its focus. In every
+            // other case focus goes to InvalidRowHandle.
+            if (focusedRow >= 0 && focusedRow < ObjectPadManager.ObjectTable.Rows.Count && !_dataIsRefreshing)
+            {
+                if (gridView.FocusedRowHandle != focusedRow)
+                    gridView.FocusedRowHandle = focusedRow;
+            }
             else
                 gridView.FocusedRowHandle = GridControl.InvalidRowHandle;
 			UpdateBrowser();
@@ -2057,7 +2062,8 @@ namespace TorvoZo.Windows.Forms
                 // a total of 12, "/12" measuring 15 pixels gives a 30-pixel label, leaving room
                 // for the "current/total" text. Failures are swallowed, for example before the
                 // manager exists.
-                labelPages.Width = (int)(2.0f * Graphics.FromHwnd(labelPages.Handle).MeasureString("/" + ObjectPadManager.TotalPagesNumber.ToString(), labelPages.Font).Width);
+                using (Graphics g = Graphics.FromHwnd(labelPages.Handle))
+                    labelPages.Width = (int)(2.0f * g.MeasureString("/" + ObjectPadManager.TotalPagesNumber.ToString(), labelPages.Font).Width);
             }
             catch
             {
@@ -3001,7 +3007,7 @@ namespace TorvoZo.Windows.Forms
 			// Rows whose id is in BoldIds are drawn bold. The filter row takes the background of
 			// its editor, so read-only cells show grey.
 			if(e.RowHandle >= 0 && _boldIds.Contains(this.gridView.GetRowCellValue(e.RowHandle, this.ObjectPadManager.ObjectIdProperty)))
-				e.Appearance.Font = new Font(e.Appearance.Font, FontStyle.Bold);
+				e.Appearance.Font = e.Cache.GetFont(e.Appearance.Font, FontStyle.Bold);
             if (e.RowHandle == GridControl.AutoFilterRowHandle)
                 e.Appearance.BackColor = e.Column.RealColumnEdit.Appearance.BackColor;
 		}

@@ -101,6 +101,20 @@ namespace DevExpress.Utils.Drawing
     {
         public GraphicsCache(Graphics graphics) { Graphics = graphics; }
         public Graphics Graphics { get; private set; }
+
+        private static readonly Hashtable fonts = new Hashtable();
+
+        /// <summary>The font in the given style, made once and kept for every later paint (the caller doesn't dispose it).</summary>
+        public Font GetFont(Font font, FontStyle style)
+        {
+            string key = font.Name + "|" + font.Size + "|" + font.Unit + "|" + style;
+            lock (fonts)
+            {
+                Font cached = (Font)fonts[key];
+                if (cached == null) fonts[key] = cached = new Font(font, style);
+                return cached;
+            }
+        }
     }
 
     public class ObjectInfoArgs
