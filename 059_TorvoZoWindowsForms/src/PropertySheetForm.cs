@@ -615,10 +615,12 @@ namespace TorvoZo.Windows.Forms
         {
             // This relies on the help file path checked when the control was set. The Help button
             // is only offered when the file exists.
-            System.Diagnostics.Process helpProcess = new System.Diagnostics.Process();
-            helpProcess.StartInfo.FileName = this.PropertySheetControl.HelpFilePath;
-            helpProcess.StartInfo.CreateNoWindow = true;
-            helpProcess.Start();
+            using (System.Diagnostics.Process helpProcess = new System.Diagnostics.Process())
+            {
+                helpProcess.StartInfo.FileName = this.PropertySheetControl.HelpFilePath;
+                helpProcess.StartInfo.CreateNoWindow = true;
+                helpProcess.Start();
+            }
 
             base.OnHelpButtonClick(e);
         }
@@ -842,9 +844,10 @@ namespace TorvoZo.Windows.Forms
             ReportDocument rpt = this.PropertySheetControl.GetAdditionalReport(report);
             if (withPreview && rpt != null)
             {
-                // This preview is not registered in _openedReportPreviewForms, so it is not closed
-                // when this form is disposed.
+                // This preview is registered in _openedReportPreviewForms, so it is closed when
+                // this form is disposed.
                 var propertySheetReportPreview = new ReportPreviewForm(rpt);
+                ManageReportPreviewForm(false /* dispose */, propertySheetReportPreview);
                 propertySheetReportPreview.WindowState = FormWindowState.Maximized;
                 propertySheetReportPreview.Icon = (this.Manager != null) ? this.Manager.TitleIcon : null;
                 var text = string.Empty;
