@@ -55,6 +55,8 @@ namespace TorvoZo.Windows.Forms
         private object _locker = new object();
         private int _zoomLevel = 1;
         private ActionButtonsLocationEnum _actionButtonsLocation = ActionButtonsLocationEnum.Right;
+        // Every viewer handles Application.ThreadException, so the dialog is shown only by the first.
+        private static Exception _shownException;
 
         public ReportViewerControl()
         {
@@ -85,8 +87,9 @@ namespace TorvoZo.Windows.Forms
         private void CrystalReport_UIThreadException(object sender, ThreadExceptionEventArgs t)
         {
             // Application-wide handler. NullReferenceExceptions whose Source is the Crystal
-            // Windows Forms assembly are ignored silently. Every other exception is only written
-            // to Trace and is not rethrown. The handler is removed again in Dispose.
+            // Windows Forms assembly are ignored silently. Every other exception is written
+            // to Trace and shown in the standard thread exception dialog, once for all viewers.
+            // The handler is removed again in Dispose.
             if (t == null ||
                 !(t.Exception is NullReferenceException && t.Exception.Source == "CrystalDecisions.Windows.Forms"))
             {
@@ -94,6 +97,17 @@ namespace TorvoZo.Windows.Forms
                 {
                     Trace.WriteLine("\n\n!!! Exception caught !!!\n");
                     Trace.WriteLine(t.Exception);
+                    if (t.Exception != _shownException)
+                    {
+                        _shownException = t.Exception;
+                        using (var dialog = new ThreadExceptionDialog(t.Exception))
+                        {
+                            if (dialog.ShowDialog() == DialogResult.Abort)
+                            {
+                                Application.Exit();
+                            }
+                        }
+                    }
                 }
             }
         }
