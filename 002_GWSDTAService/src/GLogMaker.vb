@@ -83,11 +83,12 @@ Public Class GLogMaker
                     IO.Directory.CreateDirectory(path)
                 End If
 
-                Dim writer As StreamWriter = IO.File.AppendText(path & "\" & fileName)
-                writer.WriteLine(msg)
-                writer.Flush()
-                writer.Close()
-                writer.Dispose()
+                Using writer As StreamWriter = IO.File.AppendText(path & "\" & fileName)
+                    writer.WriteLine(msg)
+                    writer.Flush()
+                    writer.Close()
+                    writer.Dispose()
+                End Using
             End If
         Catch ex As Exception
 
@@ -184,9 +185,12 @@ Public Class GLogMaker
             Dim fileExists As Boolean = IO.File.Exists(filePath)
 
             writer = IO.File.AppendText(filePath)
-            writer.WriteLine(timestamp & msg)
-            writer.Flush()
-            writer.Close()
+            Try
+                writer.WriteLine(timestamp & msg)
+                writer.Flush()
+            Finally
+                writer.Close()
+            End Try
 
             If Not fileExists Then
                 ' Rotation reads the creation time, so it is stamped explicitly for a newly
