@@ -168,9 +168,13 @@ Public MustInherit Class GService
 
         ' Sub items are only touched once the main item has been accepted. Their errors do not
         ' stop storing the main cancellation.
+        Dim bookedQuantity As Integer = CInt(orderItem.Quantity)
         If Not CancelOrderItem(orderItem, CInt(itemIdentifier.Quantity), err) Then Return err
 
+        ' The sub item ratio is based on the booked quantity, so it is restored for this call.
+        orderItem.Quantity = bookedQuantity
         CancelSubItems(orderItem, CInt(itemIdentifier.Quantity))
+        orderItem.Quantity = CInt(itemIdentifier.Quantity)
 
         StoreCancelation(order, orderItem)
 
@@ -467,13 +471,13 @@ Public MustInherit Class GService
         Dim cancelationErrors As New List(Of CancelationError)
         Dim subCanceledQuantity As Integer
         Dim err As CancelationError
+        Dim refusedItems As New List(Of GDta.GDTAPersist.AbstractOrderItem)
 
         For Each orderOrTicketOrderItem As GDta.GDTAPersist.AbstractOrderItem In mainItem.OrderItems
 
             ' The ratio sub.Quantity / main.Quantity is a Double that CInt rounds half to
             ' even, so 5 / 2 = 2.5 becomes 2. mainItem.Quantity is read as it stands now. On
-            ' the order item path, CancelOrderItem has already overwritten it with the
-            ' canceled quantity before this call.
+            ' the order item path, CancelItem restores the booked quantity for this call.
             subCanceledQuantity = canceledQuantity * CInt(orderOrTicketOrderItem.Quantity / mainItem.Quantity)
 
             If TypeOf orderOrTicketOrderItem Is GDta.GDTAPersist.OrderItem Then
@@ -486,6 +490,7 @@ Public MustInherit Class GService
 
                 If Not CancelOrderItem(orderItem, subCanceledQuantity, err) Then
                     cancelationErrors.Add(err)
+                    refusedItems.Add(orderItem)
                 End If
 
 
@@ -522,6 +527,11 @@ Public MustInherit Class GService
                 cancelationErrors.AddRange(CancelTicketOrderItem(ticketOrderItem))
 
             End If
+        Next
+
+        ' Refused sub order items are not stored as cancellations.
+        For Each refusedItem As GDta.GDTAPersist.AbstractOrderItem In refusedItems
+            mainItem.OrderItems.Remove(refusedItem)
         Next
 
         'Log cancellation error
@@ -569,10 +579,11 @@ Public MustInherit Class GService
         End If
 
         session.mdb.EndTransaction(result)
-        ' A persistence failure is only audit-logged, not thrown. The caller still returns no
-        ' error and counts the cancellation as done.
+        ' A persistence failure is audit-logged and thrown. The caller reports it as an
+        ' UndefinedError for the item.
         If Not result Then
             session.AddNewAuditLog(GDta.GDeclaration.ELogType.ELog_Error, String.Format("Persistence failed {0} {1}", GGlobal.GB.Error.message.Message, GGlobal.GB.Error.System))
+            Throw New Exception("Persistence failed")
         End If
     End Sub
 
