@@ -108,7 +108,7 @@ Public Structure DevStatusAndInfo
         Select Case nError
             Case CO_ERROR.RD_DATA_INVALID
                 _code = GDeclaration.ERequestStatus.GDevStateDevNoData
-            Case CO_ERROR.GKD_SCD_BADPARAM, CO_ERROR.DEV_FAILED, CO_ERROR.INITCOM_FAILED, CO_ERROR.INIT_FAILED, CO_ERROR.COMM_ERROR
+            Case CO_ERROR.DEV_FAILED, CO_ERROR.INITCOM_FAILED, CO_ERROR.INIT_FAILED, CO_ERROR.COMM_ERROR
                 _code = GDeclaration.ERequestStatus.GDevStatePrinterFailure
             Case CO_ERROR.INIT_TIMEOUT, CO_ERROR.INIT_TIMEOUT, CO_ERROR.RD_COMM_TIMEOUT, CO_ERROR.DEV_TIMEOUT
                 _code = GDeclaration.ERequestStatus.GDevStateCommunicationError
