@@ -96,6 +96,7 @@ Public Class GKDEncode
             kcDir = bll.ReadDataCarrier(GKDLibCS.BLLDevice.MakeReadingUnit(ExtAntenna),
                                        GSDControl.GAccessControl.GetBllReadFlags)
         Catch ex As Exception
+            DevStatusAndInfo.UpdateRequestWithException(Request, ex)
             Return False
         End Try
         ' The carrier is kept on the request even when no loyalty layer is found.
@@ -159,6 +160,7 @@ Public Class GKDEncode
         Else
             ' Processing stops at the first permission that fails, and its error message becomes
             ' the request status text.
+            If GSDControl.GAccessControl.CurrentAccessControl Is Nothing Then Return True
             For Each aPermission In permissions.Permissions
                 Dim blVal = GSDControl.GAccessControl.CurrentAccessControl.DeletePermissionOnDataCarrier(Request.CompanyCode.Value, bll, KcDir, aPermission)
                 If Not blVal.Value Then
