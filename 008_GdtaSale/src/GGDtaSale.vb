@@ -82,7 +82,7 @@ Public Class GGDtaSale
       Init = True
     End If
 
-    InitOK = True
+    If Init Then InitOK = True
 
   End Function
 
