@@ -234,8 +234,9 @@ Public Class GPersonToClient
         If Rep And Contact.Photo IsNot Nothing AndAlso Contact.Photo.Length > 0 Then
             Try
                 Dim path As String = GGlobal.GGC.PathPhoto & "\" & Cli.Code.Value & ".jpg"
-                Dim bm = SelraLia.Tool.BitmapFromByteArray(Contact.Photo)
-                bm.Save(path, System.Drawing.Imaging.ImageFormat.Jpeg)
+                Using bm = SelraLia.Tool.BitmapFromByteArray(Contact.Photo)
+                    bm.Save(path, System.Drawing.Imaging.ImageFormat.Jpeg)
+                End Using
             Catch ex As Exception
                 GGlobal.trace.Print(SelraLia.TraceLevel.Warning, ex.ToString)
             End Try
