@@ -79,9 +79,10 @@ Partial Public Class GSaleGenerator
         If Not ret Then
             Return False
         End If
-        ' This is re-read on every call. Once the loop below clears it, it stays cleared for the
-        ' remaining orders of this run.
-        MilesLoyaltyAllowed = TestCompanyRight("SEPLoyaltyMilesCard")
+        ' This is re-read on every call. The loop below restores it from this value before each
+        ' order.
+        Dim CompanyMilesRight As Boolean = TestCompanyRight("SEPLoyaltyMilesCard")
+        MilesLoyaltyAllowed = CompanyMilesRight
         CurrentPartner = New GPartner()
         ' The markers start empty, so the first order with any non-empty partner, contract, seller
         ' or contact key opens the partner block below.
@@ -142,6 +143,9 @@ Partial Public Class GSaleGenerator
                     StateCompanyCode.Value = CashState.Partner_CompanyCode.Value
                     BufferWalletSellerID.Value = CashState.TicketSellerID.Value
                     ret = Me.GetCashStateCodes(CashState, CashDeskCode, CashDeskModelCode, UserCode)
+                    If Not ret Then
+                        Return False
+                    End If
                     ContractCustomerCode = New GBasic.GBString
                     B2BCompany = New GBasic.GBString
                     OnCredit = False
@@ -230,6 +234,12 @@ Partial Public Class GSaleGenerator
                             oSOperation.ClientCode.Value = ""
                             oSOperation.MakeTransactionLabel()
                             ret = GSaleGSLGlobal_definst.GSL.AddNewUpdateSOperation(oSOperation, 1)
+                            If Not ret Then
+                                GGLobal.HistoryLog.Log([Error].message.Message, True)
+                                trace.Print(TraceLevel.Error, [Error].message.Message)
+                                RaiseEvent ErrorEvent([Error])
+                                Return False
+                            End If
                         End If
                     End If
                 End If
@@ -290,6 +300,7 @@ Partial Public Class GSaleGenerator
 
                 ' If any web login tied to this order's cash desk manages miles, the miles loyalty
                 ' is switched off.
+                MilesLoyaltyAllowed = CompanyMilesRight
                 If MilesLoyaltyAllowed Then
                     Dim WebLoginsHasLoyalty As List(Of DallaBex.GWebLogin)
                     WebLoginsHasLoyalty = New DallaBex.GWebLogin().GetWebLoginByCashDesk(CompanyCode.Value, CashDeskCode.Value)
@@ -311,6 +322,8 @@ Partial Public Class GSaleGenerator
                 If ret Then
                     CashState.AccountingDate.Value = AccountingDate.Value
                     ret = CashState.Update()
+                End If
+                If ret Then
                     number = number + 1
                 Else
                     ' The order keeps a null AccountingDate, so a later run selects it again. The
