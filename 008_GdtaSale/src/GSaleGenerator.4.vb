@@ -504,6 +504,17 @@ Partial Public Class GSaleGenerator
 
 
                 OK = InsertAndUpdateGsale(GSO)
+                If Not OK Then
+                    GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
+                    GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
+
+                    GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
+                    GGlobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 28))
+                    GGlobal.HistoryLog.Log("")
+
+                    RaiseEvent ErrorEvent(GGlobal.Error)
+                    Return False
+                End If
 
                 CancelItem = CancelItem + 1
 
@@ -1045,6 +1056,17 @@ Partial Public Class GSaleGenerator
                 End If
 
                 OK = GGlobal.GDataGDGlobal.GD.FindPaymentType(DTAConfig.OrderPaymentTypeCompanyCode, DTAConfig.OrderPaymentTypeCode, PT)
+                If Not OK Then
+                    GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
+                    GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
+
+                    GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
+                    GGlobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 28))
+                    GGlobal.HistoryLog.Log("")
+
+                    RaiseEvent ErrorEvent(GGlobal.Error)
+                    Return False
+                End If
                 GSO.PaymentTypeCode.Value = PT.Code.Value
                 GSO.TicketLabel.Value = PT.Label.Value
                 GSO.Label.Value = PT.Label.Value
@@ -1055,6 +1077,17 @@ Partial Public Class GSaleGenerator
                 GSO.Voucher.Value = RefVoucher.Value
 
                 OK = InsertAndUpdateGsale(GSO)
+                If Not OK Then
+                    GGlobal.trace.Print(SelraLia.TraceLevel.Error, GGlobal.Error.message.Message)
+                    GGlobal.Error.Level = GBasic.GDeclaration.EErrorLevel.Fatal
+
+                    GGlobal.HistoryLog.Log(GGlobal.Error.message.Message & "(" & GGlobal.Error.Info & ")")
+                    GGlobal.HistoryLog.Log(GGlobal.MMessage.FindMessage(1, 28))
+                    GGlobal.HistoryLog.Log("")
+
+                    RaiseEvent ErrorEvent(GGlobal.Error)
+                    Return False
+                End If
 
             End If
 
@@ -1137,7 +1170,7 @@ Partial Public Class GSaleGenerator
 
                 OK = InsertAndUpdateGsale(GSO)
 
-                If Not String.IsNullOrEmpty(Payment.Value.AttributeCode) Then
+                If OK AndAlso Not String.IsNullOrEmpty(Payment.Value.AttributeCode) Then
 
                     SMIPayment = New GSale.GSPaymentMoreInfo
                     SMIPayment.Code.Value = Payment.Value.AttributeCode
