@@ -78,7 +78,7 @@ Partial Public Class GSaleGenerator
             ' Decided once per instance from the current culture. If "2.5" parses, the point is
             ' taken as the decimal separator, otherwise the comma. The choice stays cached in
             ' _separator for later calls.
-            If Decimal.TryParse("2.5", d) Then
+            If Decimal.TryParse("2.5", System.Globalization.NumberStyles.AllowDecimalPoint, System.Globalization.CultureInfo.CurrentCulture, d) Then
                 _separator = "."
                 _wrongSep = ","
             Else
@@ -555,17 +555,16 @@ Partial Public Class GSaleGenerator
         Dim TicI As GBasic.GGenericCollection(Of GDta.GTicketItem)
         For Each MOrdI As GDta.GOrderItem In MOrdis2
             MOrdI.IntegrationStatus = GDta.GDeclaration.EIntegrationStatus.ToIntegrate
-            nRollback = MOrdI.UpdateIntegrationStatus()
+            If Not MOrdI.UpdateIntegrationStatus() Then nRollback = False
             TicI = New GBasic.GGenericCollection(Of GDta.GTicketItem)
             If MOrdI.GetAllTicketItems(TicI) Then
                 For Each TicketI As GDta.GTicketItem In TicI
                     TicketI.IntegrationStatus = GDta.GDeclaration.EIntegrationStatus.ToIntegrate
-                    TicketI.Update()
+                    If Not TicketI.Update() Then nRollback = False
                 Next
             End If
         Next
-        ' The result reflects only the last order item's status update. Results from earlier items
-        ' and from TicketI.Update are not checked.
+        ' The result is False when any order item's status update or any TicketI.Update fails.
         Return nRollback
     End Function
     ''' <summary>
@@ -576,11 +575,11 @@ Partial Public Class GSaleGenerator
     ''' <remarks></remarks>
     Private Function CheckHomogenOrder(ByVal OrderItems As GBasic.GGenericCollection(Of IntegrationOrderItem)) As Boolean
         Dim IsDanishCustomerCards As Boolean
-        ' FirstBookingWithoutDatacarrier is reset for each order item, so only ticket items of the
-        ' same order item are compared. Two order items may differ and still return True.
+        Dim FirstBookingWithoutDatacarrier As Boolean = False
+        ' FirstBookingWithoutDatacarrier is kept across order items, so ticket items of all order
+        ' items are compared with the first one.
         For Each OrderItem As GDta.GOrderItem In OrderItems
             Dim TickItemCol As New GBasic.GGenericCollection(Of GDta.GTicketItem)
-            Dim FirstBookingWithoutDatacarrier As Boolean = False
 
             If OrderItem.GetAllTicketItems(TickItemCol) Then
                 For Each TickItem As GDta.GTicketItem In TickItemCol
