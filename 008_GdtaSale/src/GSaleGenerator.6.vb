@@ -90,7 +90,7 @@ Partial Public Class GSaleGenerator
                     End If
                 Next
 
-                If NumB2c = 1 And NumB2cOwn = 1 Then
+                If NumB2c <= 1 And NumB2cOwn = 1 Then
 
                     RetColl.Add(oitb, oitb.OrderItemID.Value)
 
@@ -138,6 +138,7 @@ Partial Public Class GSaleGenerator
                                 oita.TicketItems.Add(tic)
 
                                 oitb.TicketItems.Remove(oitb.TicketItems.IndexOf(tic))
+                                Exit For
 
                             End If
 
@@ -245,7 +246,7 @@ Partial Public Class GSaleGenerator
         If ColMainOrder.Count = 0 Then
             For Each oit As GOrderItem In colorder
                 If oit.MainOrderItemID.Value = "0" Then
-                    If oit.OrderItemID.Value.StartsWith(mainId) Then
+                    If oit.OrderItemID.Value = mainId OrElse oit.OrderItemID.Value.StartsWith(mainId & "##") Then
                         Dim mainoit As New GOrderItem
                         mainoit = oit.Clone
                         ColMainOrder.Add(mainoit, mainoit.OrderItemID.Value, Nothing, Nothing)
