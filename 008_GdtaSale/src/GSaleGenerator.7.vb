@@ -106,6 +106,7 @@ Partial Public Class GSaleGenerator
 
         resultTi = GGC.BeginTransaction
         If Not resultTi Then
+            resultTi = GSL.EndTransaction(False)
             resultTi = GGC.EndTransaction(False)
             trace.Print(TraceLevel.Info, [Error].message.Message)
             RaiseEvent ErrorEvent([Error])
