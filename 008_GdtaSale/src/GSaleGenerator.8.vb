@@ -117,6 +117,7 @@ Partial Public Class GSaleGenerator
                             OrderColWithSomeNulMainProductId.Add(item)
                         End If
                         AccessoryProductWereTraited = True
+                        Exit For
                     End If
                 Next
 
@@ -162,7 +163,14 @@ Partial Public Class GSaleGenerator
             client.Name.Value = "Anonymous"
             client.ContractCustomer_Code.Value = ContractCustCode1.Value
             client.ContractCustomer_CompanyCode.Value = ContractCustCCode1.Value
-            client.AddNew(False)
+            result2 = client.AddNew(False)
+            If result2 = False Then
+                trace.Print(TraceLevel.Error, GGlobal.Error.message.Message)
+                RaiseEvent ErrorEvent(GGlobal.Error)
+                HistoryLog.Log(GGlobal.Error.message.Message & " " + "(" + ST.ConfirmationNumber.Value + ")", True, True)
+                result = False
+                Return result
+            End If
         End If
         If ContractCustCode1.Value <> "" Then
             GCsorder.ContractCustomer_Code.Value = ContractCustCode1.Value
@@ -327,6 +335,14 @@ Partial Public Class GSaleGenerator
                     If TypeOf Contactg Is GDta.GB2CContact Then
                         'Personne physique 
                         result2 = GPersonToClient.person2Client(DirectCast(Contactg, GDta.GB2CContact), ResultClient, ST.OrderDate)
+                        If result2 = False Then
+                            GGlobal.Error.Level = EErrorLevel.EInfo
+                            trace.Print(TraceLevel.Error, GGlobal.Error.message.Message)
+                            RaiseEvent ErrorEvent(GGlobal.Error)
+                            HistoryLog.Log(GGlobal.Error.message.Message & " " + "(" + ST.ConfirmationNumber.Value + ")", True, True)
+                            result = False
+                            Return result
+                        End If
                     Else
                         ResultClient = client
                     End If
