@@ -494,7 +494,7 @@ Public Class GB2BCustomerService
     ''' <remarks>All client side filter criteria and sort direction should be matched.</remarks>
     Public Overrides Function GetDataTable(ByVal login As Torvozo.Services.LoginView, ByVal currentPageNumber As Integer) As DataTable
         ' The cached table is reused only when nothing changed and the same page is asked for. A
-        ' new page, filter or sort triggers a full reload from the data layer.
+        ' new page, filter, sort or limitation triggers a full reload from the data layer.
         If Not _dataTableUpdateIsNeeded AndAlso currentPageNumber = _currentPageNumber Then Return _dataTable
         ' If we store the data table only update the filter to get the tuples
         _totalObjectsNumberUpdateIsNeeded = True
@@ -619,6 +619,7 @@ Public Class GB2BCustomerService
         ' below leaves the pad unlimited. This includes a wrong view type, a wrong limitation
         ' type, and Nothing or empty ids.
         _limitationIds = Nothing
+        _dataTableUpdateIsNeeded = True
 
         If limitation IsNot Nothing AndAlso TypeOf limitation Is Torvozo.ConfiguratorServices.B2BCustomerLimitationView AndAlso TypeOf limitation.LimitationType Is Torvozo.ConfiguratorServices.B2BCustomerLimitationEnum AndAlso limitation.LimitationIds IsNot Nothing AndAlso limitation.LimitationIds.Length > 0 Then
             ' Prepare Id list
