@@ -358,8 +358,8 @@ Friend Class FormCustom
         ' compute selection range
         '
         Dim selectionFrom As Integer = listBox.SelectedIndices(0)
-        ' The selection is taken as one contiguous block of SelectedIndices.Count items starting
-        ' at the first selected index. For example, A B C D E with C and D selected gives from 2,
+        ' The selection is taken item by item from SelectedIndices, in list order. For example,
+        ' A B C D E with C and D selected gives from 2,
         ' range 2, and the result C D A B E.
         Dim selectionRange = listBox.SelectedIndices.Count
         Dim itemsCount As Integer = listBox.Items.Count
@@ -378,7 +378,7 @@ Friend Class FormCustom
         '
         For selectionIndex As Integer = 0 To selectionRange - 1
             '
-            Dim positionIndex As Integer = selectionFrom + selectionIndex
+            Dim positionIndex As Integer = listBox.SelectedIndices(selectionIndex)
             Dim objectToAdd As Object = listBox.Items(positionIndex)
             selectionList.Add(objectToAdd)
             '
@@ -390,9 +390,8 @@ Friend Class FormCustom
         _objectList.Clear()
         '
         For afterIndex = 0 To selectionRange - 1
-            ' Removing at the same index range times deletes the whole block, since each removal
-            ' shifts the following items down by one.
-            itemsList.RemoveAt(selectionFrom)
+            ' Each selected item is removed from the copy, wherever it stood.
+            itemsList.Remove(selectionList(afterIndex))
         Next afterIndex
         '
         For selectionIndex As Integer = 0 To selectionRange - 1
@@ -525,8 +524,8 @@ Friend Class FormCustom
         ' list and count of selection
         '
         Dim selectionFrom As Integer = listBox.SelectedIndices(0)
-        ' As in buttonFirst, the selection is treated as one contiguous block from the first
-        ' selected index. For example, A B C D E with B and C selected becomes A D E B C, with B
+        ' As in buttonFirst, the selection is taken item by item from SelectedIndices. For
+        ' example, A B C D E with B and C selected becomes A D E B C, with B
         ' and C reselected.
         Dim selectionRange = listBox.SelectedIndices.Count
         '
@@ -537,7 +536,7 @@ Friend Class FormCustom
         Dim itemObject As Object
         For selectionIndex As Integer = 0 To selectionRange - 1
             '
-            selected = selectionFrom + selectionIndex
+            selected = listBox.SelectedIndices(selectionIndex)
             itemObject = listBox.Items(selected)
             selectionList.Add(itemObject)
             '
@@ -546,9 +545,9 @@ Friend Class FormCustom
         ' delete the selected
         '
         For selectionIndex As Integer = 0 To selectionRange - 1
-            ' Repeated removal at the same index deletes the whole block.
-            listBox.Items.RemoveAt(selectionFrom)
-            _objectList.RemoveAt(selectionFrom)
+            ' Each selected item is removed wherever it stands.
+            listBox.Items.Remove(selectionList(selectionIndex))
+            _objectList.Remove(selectionList(selectionIndex))
         Next selectionIndex
         '
         ' then add at the end
@@ -641,9 +640,13 @@ Friend Class FormCustom
             Dim selectedLastIndex As Integer = listBox.SelectedIndices(listBox.SelectedIndices.Count - 1)
             Dim selectedFirstIndex As Integer = listBox.SelectedIndices(0)
             ' Walks from the last selected index back to the first, so RemoveAt does not shift
-            ' indices still to be visited. Every index between the first and the last selected one
-            ' is handled.
-            For selectedRow As Integer = selectedLastIndex To selectedFirstIndex Step -1
+            ' indices still to be visited. Only the selected indices are handled.
+            Dim selectedIndexList As New List(Of Integer)
+            For Each index As Integer In listBox.SelectedIndices
+                selectedIndexList.Add(index)
+            Next index
+            For position As Integer = selectedIndexList.Count - 1 To 0 Step -1
+                Dim selectedRow As Integer = selectedIndexList(position)
                 Dim code As String = Me.CodeFromObject(listBox.Items(selectedRow))
                 ' Only items also found in _objectList go back to the grid. _itemsToSelect.Add
                 ' throws if the code is already there.
@@ -652,7 +655,7 @@ Friend Class FormCustom
                     _objectList.RemoveAt(selectedRow)
                     listBox.Items.RemoveAt(selectedRow)
                 End If
-            Next selectedRow
+            Next position
             Me.UpdateGridView()
         End If
         UpdateContext()
