@@ -205,7 +205,6 @@ Public Class GActionPadHolder
             If (id <> _initialActionPadId) Then
                 ' Find a free code if the code already exists
                 Dim actionPadToFind As New GData.GActionPad
-                Dim actionPadToDelete As GData.GActionPad
                 ' If the target code is taken, a counter starting at 0 is appended until a free
                 ' code is found, and the code is cut so the result stays within 32 chars. Example:
                 ' "PAD" tries "PAD0", "PAD1" and so on; a 32-char code becomes its first 31 chars
@@ -226,24 +225,27 @@ Public Class GActionPadHolder
                     _actionPad.Code.Value = label
                 End If
 
+            End If
+
+            ' An update failure is reported with the last GBasic error message.
+            If Not _actionPad.Update(True) Then
+                Throw New ApplicationException(MyGBasic.Error.message.Message)
+            End If
+
+            If (id <> _initialActionPadId) Then
+                Dim actionPadToDelete As GData.GActionPad
                 ' delete old action pad
                 actionPadToDelete = New GData.GActionPad
                 ' The old pad is deleted through a holder so its XML file is removed too. This
-                ' happens before Update, so if Update then fails the old pad is already gone.
+                ' happens after Update, so if Update fails the old pad is kept.
                 If actionPadToDelete.Find(GBasic.GGBasic.GetCompanyCodeFromId(_initialActionPadId).Value, GBasic.GGBasic.GetCodeFromId(_initialActionPadId).Value) Then
                     'produce the holder using the found object (table ActionPad is handled by Configurator and Inventory but 
                     'to not modify program we construct a GActionPadHolder based on a GActionPadse to maintain the existing code
                     Dim actionPadToDeleteToDelete = New GActionPadHolder(actionPadToDelete, _userIsAdmin)
                     ' delete the action pad file (xml)
                     actionPadToDeleteToDelete.Delete()
-                    _initialActionPadId = id
                 End If
-
-            End If
-
-            ' An update failure is reported with the last GBasic error message.
-            If Not _actionPad.Update(True) Then
-                Throw New ApplicationException(MyGBasic.Error.message.Message)
+                _initialActionPadId = GBasic.GGBasic.FormatId(_actionPad.CompanyCode, _actionPad.Code)
             End If
         Else
             Throw New System.ApplicationException(FindMessage(LocalizationEnum.ActionPadModification))
