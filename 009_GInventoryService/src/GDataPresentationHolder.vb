@@ -15,7 +15,7 @@ Imports TorvoZo.Windows.Forms.GridControls
 
 ''' <summary>
 ''' Wraps one data presentation record, keyed by company code and data type, so it can be edited
-''' in a property sheet. The key it was loaded with is kept so Save can move the record when the
+''' in a property sheet. The key it was loaded or last saved with is kept so Save can move the record when the
 ''' data type changes.
 ''' </summary>
 Public Class GDataPresentationHolder
@@ -25,8 +25,8 @@ Public Class GDataPresentationHolder
 
 	Private _dataPresentation As GData.GDataPresentation = New GData.GDataPresentation
 	''' <summary>
-	''' Stays Nothing when the constructor is given Nothing. Otherwise it holds the key as
-	''' loaded, in the same format as UniqueId.
+	''' Stays Nothing until the first save when the constructor is given Nothing. Otherwise it
+	''' holds the key as loaded or last saved, in the same format as UniqueId.
 	''' </summary>
 	Private _previousDataPresentationCode As String = Nothing
 
@@ -132,7 +132,7 @@ Public Class GDataPresentationHolder
 		' Changing the data type changes the key. The record stored under the old key is
 		' deleted before the update, so the change moves the record instead of leaving a copy
 		' under the old type.
-		If (GGBasic.FormatId(Me._dataPresentation.CompanyCode, New GBString(CInt(Me._dataPresentation.DataType).ToString)) <> Me._previousDataPresentationCode) Then
+		If (Me._previousDataPresentationCode IsNot Nothing AndAlso GGBasic.FormatId(Me._dataPresentation.CompanyCode, New GBString(CInt(Me._dataPresentation.DataType).ToString)) <> Me._previousDataPresentationCode) Then
 			Dim temDataPresentation As New GDataPresentation
 			If temDataPresentation.Find(GGBasic.GetCompanyCodeFromId(Me._previousDataPresentationCode).Value, CType(Integer.Parse(GGBasic.GetCodeFromId(Me._previousDataPresentationCode).Value), GData.GDeclaration.EDataType)) Then
 				Dim temDataPresentationHolder As New GDataPresentationHolder(temDataPresentation)
@@ -140,6 +140,7 @@ Public Class GDataPresentationHolder
 			End If
 		End If
 		Me._dataPresentation.Update(True)
+		Me._previousDataPresentationCode = GGBasic.FormatId(Me._dataPresentation.CompanyCode, New GBString(CInt(Me._dataPresentation.DataType).ToString))
 	End Sub
 
 	Public Overrides ReadOnly Property UniqueId() As Object
