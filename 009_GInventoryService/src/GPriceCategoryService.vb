@@ -117,7 +117,7 @@ Public Class GPriceCategoryService
 	End Function
 
 	Public Overrides Function GetDataTable(ByVal login As LoginView, ByVal currentPageNumber As Integer) As System.Data.DataTable
-		' The cached table is reused unless filters or sort changed or another page is asked for.
+		' The cached table is reused unless filters, sort or limitation changed or another page is asked for.
 		If Not _dataTableUpdateIsNeeded AndAlso currentPageNumber = _currentPageNumber Then
 			Return _dataTable
 		End If
@@ -188,6 +188,7 @@ Public Class GPriceCategoryService
 
 	Public Overrides Function SetLimitation(ByVal login As LoginView, ByVal limitation As ObjectPadLimitationView) As ValidationView
 		_limitationIds = Nothing
+		_dataTableUpdateIsNeeded = True
 
 		' Anything other than a price-category limitation with at least one id clears the
 		' limitation. The call always reports success.
