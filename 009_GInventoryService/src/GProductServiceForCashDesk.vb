@@ -128,8 +128,8 @@ Public Class GProductServiceForCashDesk
     Private _limitationIds As GBasic.GCollectionGBString = Nothing
 
     Public Overrides Function GetDataTable(login As LoginView, currentPageNumber As Integer) As DataTable
-        ' The same table instance is returned from cache until sort or filters change or another
-        ' page is asked for.
+        ' The same table instance is returned from cache until sort, filters or limitation change
+        ' or another page is asked for.
         If Not _dataTableUpdateIsNeeded AndAlso currentPageNumber = _currentPageNumber Then
             Return _dataTable
         End If
@@ -205,6 +205,7 @@ Public Class GProductServiceForCashDesk
         ' Each call replaces the previous limitation. A null or empty id list, or another
         ' limitation type, leaves no limitation.
         _limitationIds = Nothing
+        _dataTableUpdateIsNeeded = True
         If Not limitation Is Nothing AndAlso TypeOf limitation Is ProductLimitationView AndAlso TypeOf limitation.LimitationType Is ProductLimitationEnum AndAlso Not limitation.LimitationIds Is Nothing AndAlso limitation.LimitationIds.Length > 0 Then
             _limitationIds = New GBasic.GCollectionGBString()
             For Each limitedId As String In limitation.LimitationIds
