@@ -51,7 +51,7 @@ Public Class GTopicService
 	End Sub
 
 	''' <summary>
-	''' Object pads are cached by topic id and reused on later requests.
+	''' Object pads are cached by topic id and login user and reused on later requests.
 	''' </summary>
 	Private _objectPadList As New Hashtable()
 	''' <summary>
@@ -72,7 +72,7 @@ Public Class GTopicService
 		Dim act As GData.GCashier = HelperModule.GetGCashier(login.UserId)
 		If topic.Id = nTicketing Then
 			Dim subTopics As New List(Of TopicView)(2)
-			If act.Allow("SCDIDataPresentation") Then
+			If act IsNot Nothing AndAlso act.Allow("SCDIDataPresentation") Then
 				subTopics.Add(New ObjectPadTopicView(nTicketing & nDataPresentation, GGlobal.MyGMessage.FindMessage(_cDomain, _cDataPresentation), ObjectPadTypeEnum.DataPresentation, CType(TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Objects.DataPresentation", 16, 16), Image)))
 			End If
 			' The CashDesk topic is always shown. Only its children depend on rights.
@@ -80,10 +80,10 @@ Public Class GTopicService
                Return subTopics.ToArray()
            ElseIf topic.Id = nTicketing & nCashDesk Then
                Dim subTopics As New List(Of TopicView)(2)
-               If act.Allow("SCDIActionPad") Then
+               If act IsNot Nothing AndAlso act.Allow("SCDIActionPad") Then
                    subTopics.Add(New ObjectPadTopicView(nTicketing & nCashDesk & nActionPad, GGlobal.MyGMessage.FindMessage(_cDomain, _cActionPad), ObjectPadTypeEnum.ActionPad, CType(ResourceAccessorNew.MyInstance.GetBitmap("TorvoZo.Resources.Objects.ActionPad", 16, 16), Image)))
                End If
-               If act.Allow("SCDIPreference") Then
+               If act IsNot Nothing AndAlso act.Allow("SCDIPreference") Then
                    subTopics.Add(New ObjectPadTopicView(nTicketing & nCashDesk & nPreference, GGlobal.MyGMessage.FindMessage(_cDomain, _cPreferences), ObjectPadTypeEnum.Preference, CType(TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Actions.CashDeskPreferences", 16, 16), Image)))
                End If
                Return subTopics.ToArray()
@@ -116,10 +116,11 @@ Public Class GTopicService
        End Function
 
        Public Overrides Function GetObjectPad(login As LoginView, topic As TopicView) As ObjectPadManager
-           ' A cached pad is refreshed and returned as is, so it keeps the login it was created
-           ' with.
-           If _objectPadList.ContainsKey(topic.Id) Then
-               Dim objectPad As ObjectPadManager = CType(_objectPadList(topic.Id), ObjectPadManager)
+           ' A cached pad is kept per login user, and is refreshed and returned as is, so it keeps
+           ' the login it was created with.
+           Dim padKey As String = topic.Id & If(login Is Nothing, String.Empty, Convert.ToString(login.UserId))
+           If _objectPadList.ContainsKey(padKey) Then
+               Dim objectPad As ObjectPadManager = CType(_objectPadList(padKey), ObjectPadManager)
                objectPad.RefreshData()
                Return objectPad
            Else
@@ -131,12 +132,12 @@ Public Class GTopicService
                        End If
                        Dim isSuperAdmin As Boolean = If(act Is Nothing, False, act.IsAdmin() OrElse act.IsSuperAdmin())
                        Dim objectPad = New GObjectPadActionPad(login, False)
-                       _objectPadList.Add(topic.Id, objectPad)
+                       _objectPadList.Add(padKey, objectPad)
                        Return objectPad
 
                    Case nTicketing & nDataPresentation
                        Dim objectPad As New GObjectPadDataPresentation(login, False)
-                       _objectPadList.Add(topic.Id, objectPad)
+                       _objectPadList.Add(padKey, objectPad)
                        Return objectPad
 
                    ' Unknown topics are not cached, so each request for them returns Nothing
