@@ -90,6 +90,10 @@ Public Class GTouchButtonControl
 
             ' Get Actions from Property table
             Me._actionsList.Clear()
+            For Each l As Torvozo.Internationalization.LocalizedCultureEnum In Me._localizedTextList.Keys
+                Me._localizedTextList(l).Value = String.Empty
+                Me._localizedToolTipList(l).Value = String.Empty
+            Next l
             ' Keys are either localized text or tooltip entries ("tag" plus culture) or action
             ' keys. Anything else is skipped here.
             For Each key As String In connector.UserTagTable.Keys
