@@ -213,7 +213,7 @@ Friend Class ObjectPadHelper
                         _filtersFromInfoList.Remove(filter.Id)
                     End If
 
-                    If _filtersFromInfoList.ContainsKey(filter.Id) Then
+                    If _filtersFromDoubleStart.ContainsKey(filter.Id) OrElse _filtersFromDoubleEnd.ContainsKey(filter.Id) Then
                         _dataTableFilterUpdated = True
                         _filtersFromDoubleStart.Remove(filter.Id)
                         _filtersFromDoubleEnd.Remove(filter.Id)
@@ -246,7 +246,7 @@ Friend Class ObjectPadHelper
                         _filtersFromInfoList.Remove(filter.Id)
                     End If
 
-                    If _filtersFromInfoList.ContainsKey(filter.Id) Then
+                    If _filtersFromDate.ContainsKey(filter.Id) Then
                         _dataTableFilterUpdated = True
                         _filtersFromDate.Remove(filter.Id)
                     End If
@@ -318,13 +318,13 @@ Friend Class ObjectPadHelper
                         _filtersFromInfoList.Remove(filter.Id)
                     End If
 
-                    If _filtersFromInfoList.ContainsKey(filter.Id) Then
+                    If _filtersFromDoubleStart.ContainsKey(filter.Id) OrElse _filtersFromDoubleEnd.ContainsKey(filter.Id) Then
                         _dataTableFilterUpdated = True
                         _filtersFromDoubleStart.Remove(filter.Id)
                         _filtersFromDoubleEnd.Remove(filter.Id)
                     End If
 
-                    If _filtersFromInfoList.ContainsKey(filter.Id) Then
+                    If _filtersFromDate.ContainsKey(filter.Id) Then
                         _dataTableFilterUpdated = True
                         _filtersFromDate.Remove(filter.Id)
                     End If
