@@ -92,10 +92,10 @@ Partial Class OneToNRelationAction
                 lAction = CType(lObject, GAction)
                 ' Determine the prefix (priority, i.e. the screen position)
                 lActionPadActionText = String.Empty
-                ' The zero padding has Count \ 10 + 1 digits, so with 25 objects priority 3
+                ' The zero padding has as many digits as Count has, so with 25 objects priority 3
                 ' shows as "03". Larger priorities are not cut off. Count also includes
                 ' entries that are not actions.
-                lActionPadActionText += lAction.Priority.ToString(New String("0"c, pCollection.Count \ 10 + 1))
+                lActionPadActionText += lAction.Priority.ToString(New String("0"c, pCollection.Count.ToString.Length))
                 lActionPadActionText += "  -  "
                 lActionPadActionText += GAction.GetActionPadActionLabel(lAction.ActionPadAction)
                 lAllReferenceIdsText = New System.Text.StringBuilder
