@@ -25,6 +25,11 @@ Public Class PropertySheetActionPad
     ''' none.
     ''' </summary>
     Private _cashier As GData.GCashier = New GData.GCashier
+    ''' <summary>
+    ''' The code the pad is stored under. A typed code is checked against the other pads only when
+    ''' it differs from it.
+    ''' </summary>
+    Private _storedCode As String = Nothing
     Public Sub New(ByVal objectPad As GObjectPadActionPad, ByVal propertySheetAsModalDialog As Boolean, ByVal actionPad As GActionPadHolder, ByVal cashier As GData.GCashier)
         MyBase.New(GActionPadHolder.TypeDisplay)
         _propertySheetAsModalDialog = propertySheetAsModalDialog
@@ -82,6 +87,7 @@ Public Class PropertySheetActionPad
                     DirectCast(Me.WorkingObject, GActionPadHolder).Label = String.Empty
                 End If
             Next
+            _storedCode = DirectCast(Me.WorkingObject, GActionPadHolder).Code
             ' Bound after the label merge above, so the text boxes show the merged values.
             Me.TextBox_label.DataBindings.Add("Text", Me.WorkingObject, "Label")
             Me.TextBox_code.DataBindings.Add("Text", Me.WorkingObject, "Code")
@@ -116,6 +122,7 @@ Public Class PropertySheetActionPad
                 If TextBox_label.Enabled = True Then myKey.Label = DirectCast(Me.WorkingObject, GActionPadHolder).Label
                 If Designer.Enabled Then myKey.XMLDescription = DirectCast(Me.WorkingObject, GActionPadHolder).XMLDescription
                 myKey.Save()
+                _storedCode = myKey.Code
             Next
         End If
         Me.UpdateControlsAppearance(boundObjects.Count > 1)
@@ -163,7 +170,7 @@ Public Class PropertySheetActionPad
             Dim myKey As GActionPadHolder = Me.WorkingObject
             Dim actionPadFind As GData.GActionPad = New GData.GActionPad
             'If the code was changed, check if it was already defined for the same company
-            If TextBox_code.Text <> myKey.Code Then
+            If TextBox_code.Text <> _storedCode Then
                 If actionPadFind.Find(myKey.CompanyCode, TextBox_code.Text) Then
                     TorvoZo.Windows.Forms.StandardMessageBox.Show(FindForm(), FindMessage(LocalizationEnum.CodeAlreadyExists), GGlobal.MyGPLApplication.GetApplicationTitle(GPLApplication.ApplicationEnum.InventoryService))
                     ' Cancelling keeps focus in the code box until a code not used in this company
