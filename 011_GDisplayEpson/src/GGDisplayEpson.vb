@@ -31,6 +31,7 @@ Public Class GGDisplayEpson
 
 		On Error GoTo Error_Renamed
 
+		If MyMScomm Is Nothing Then MyMScomm = New MSComm
 		With MyMScomm
 			' Param's characters from the fourth onward give the port number, so a Param of "COM3"
 			' opens port 3.
