@@ -60,11 +60,13 @@ Public Class GMEncodeCancel
         ' FirstTicketHS2 is always set when that happens.
         If Not bIsHS2Layer Then
             CodeHandshake.MakeNewLayer(dc, CompanyNumber, False, bmHS2, FirstTicketHS2.EndValidity)
-            ' A failed carrier write is ignored: the whitelist record is already sent and the
-            ' result stays True.
+            ' A failed carrier write gives False, although the whitelist record is already sent.
             Try
                 bll.UpdateDataCarrier(dc)
             Catch ex As Exception
+                Request.Status = GDevice.GDeclaration.ERequestStatus.HS2_CONTROL_DEVICE__ERROR
+                Request.StatusText = ex.Message
+                Return New EncodeKeycardResponseView(False)
             End Try
         End If
         Return New EncodeKeycardResponseView(True)
