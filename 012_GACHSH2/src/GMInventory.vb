@@ -173,12 +173,13 @@ Friend Class GMInventory
         ProductProperties.Add(oneProperty, oneProperty.Key)
 
         'price group
-        Readed = ReadG7DA.Find(G7CompanyCode, "Price_Group", Filter.PriceGroup.Code.Value)
+        Dim PriceGroupCode As String = If(Filter.PriceGroup Is Nothing, "", Filter.PriceGroup.Code.Value)
+        Readed = ReadG7DA.Find(G7CompanyCode, "Price_Group", PriceGroupCode)
         If (Not Readed) Then
             Readed = ReadG7DA.Find(G7CompanyCode, "Price_Group", "*")
         End If
         If (Readed) Then
-            oneProperty = New GSDControl.GDTAProperty("HS2-Price_Group", Filter.PriceGroup.Code.Value)
+            oneProperty = New GSDControl.GDTAProperty("HS2-Price_Group", PriceGroupCode)
             ProductProperties.Add(oneProperty, oneProperty.Key)
         End If
 
