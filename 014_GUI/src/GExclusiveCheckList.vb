@@ -1,6 +1,8 @@
 Option Explicit
 Public Class GExclusiveCheckList
 
+Private mUnchecking As Boolean
+
 ''' <summary>
 ''' ItemCheck arguments describe a change that has not yet been applied.
 ''' </summary>
@@ -14,11 +16,14 @@ Public Sub MakeExclusive(ByRef LstBox As System.Windows.Forms.CheckedListBox, _
 
   ' Clicking the checked item keeps it checked, so once any item is checked, one always stays
   ' checked.
+  If mUnchecking Then Exit Sub
   If eventArgs.CurrentValue = System.Windows.Forms.CheckState.Checked Then
     eventArgs.NewValue = System.Windows.Forms.CheckState.Checked
     Exit Sub
   End If
   
+  mUnchecking = True
+  Try
   With LstBox
   ' Unchecks every other item, leaving at most the clicked one checked.
   For L = 0 To .Items.Count - 1
@@ -27,6 +32,9 @@ Public Sub MakeExclusive(ByRef LstBox As System.Windows.Forms.CheckedListBox, _
      End If
   Next L
   End With
+  Finally
+    mUnchecking = False
+  End Try
 
 End Sub
 
