@@ -231,6 +231,8 @@ Public Class GReportViewer
             imageBytes = imMem.ToArray
             imMem.Close()
         End Using
+        bmp.Dispose()
+        pb.Dispose()
         Return imageBytes
     End Function
 
