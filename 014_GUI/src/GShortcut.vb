@@ -267,8 +267,12 @@ Public Class GShortcut
         setupTypeKey = Microsoft.Win32.Registry.Users.OpenSubKey(".Default\Software\IXNOREL\Installation")
         If setupTypeKey Is Nothing Then Return True
 
-        setupType = CType(setupTypeKey.GetValue("SetupType", ""), String)
-        Return Not (String.Compare(setupType, "Sale") = 0)
+        Try
+            setupType = CType(setupTypeKey.GetValue("SetupType", ""), String)
+            Return Not (String.Compare(setupType, "Sale") = 0)
+        Finally
+            setupTypeKey.Close()
+        End Try
 
     End Function
 
