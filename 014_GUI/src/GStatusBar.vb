@@ -62,6 +62,7 @@ Public Class GStatusBar
             .Interval = 2000
             .Start()
         End With
+        AddHandler StatBar.Disposed, AddressOf StatBar_Disposed
         'Display initial date/time.
         DisplayDateTime()
     End Sub
@@ -106,6 +107,11 @@ Public Class GStatusBar
                 End If
             End With
         End If
+    End Sub
+
+    Private Sub StatBar_Disposed(ByVal sender As Object, ByVal e As System.EventArgs)
+        tmrDisplay.Stop()
+        tmrDisplay.Dispose()
     End Sub
 
     Private Sub DisplayDateTime()
