@@ -44,7 +44,7 @@ Public Class GTDBGrid
         Set(ByVal Value As String)
             ' The flag is raised only when the text actually differs, so assigning the same query
             ' again keeps the current selection.
-            bReqChanged = Not (Value = mvarReq)
+            bReqChanged = bReqChanged Or Not (Value = mvarReq)
             mvarReq = Value
         End Set
     End Property
@@ -155,10 +155,11 @@ Public Class GTDBGrid
         ' A timeout of 0 waits indefinitely, so a long query blocks the caller until it ends.
         da.SelectCommand.CommandTimeout = 0
 
-        ' The same table is reused. Clear drops rows but keeps columns, and Fill adds any columns
-        ' the new query brings. If Fill throws, the grid's table is already empty while RowCount
-        ' still holds the old count.
-        dt.Clear()
+        ' When Req changed, a new table holds the new query's columns only (Reset would leave the
+        ' grid's view of the table empty under Mono). Otherwise the same table is reused: Clear
+        ' drops rows but keeps columns, and Fill adds any columns the query brings. If Fill throws
+        ' then, the grid's table is already empty while RowCount still holds the old count.
+        If bReqChanged Then dt = New DataTable Else dt.Clear()
         da.Fill(dt)
         da.Dispose()
 
