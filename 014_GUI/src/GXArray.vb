@@ -104,13 +104,13 @@ Public Class GXArray
 
     Default Public Property Value(ByVal nRow As Integer, ByVal nColumn As Integer) As Object
         Get
-            Value = X.Rows(nRow + LoRow).Item(nColumn + LoCol)
+            Value = X.Rows(nRow - LoRow).Item(nColumn - LoCol)
         End Get
         Set(ByVal Value As Object)
             ' Nothing is stored as "" rather than DBNull, so IsEmpty returns False afterwards. Use
             ' SetEmpty to store DBNull.
             If Value Is Nothing Then Value = ""
-            X.Rows(nRow + LoRow).Item(nColumn + LoCol) = Value
+            X.Rows(nRow - LoRow).Item(nColumn - LoCol) = Value
         End Set
     End Property
 
@@ -118,11 +118,11 @@ Public Class GXArray
     ''' True only for DBNull, which is what every cell of a newly added row holds.
     ''' </summary>
     Public Function IsEmpty(ByVal nRow As Integer, ByVal nColumn As Integer) As Boolean
-        IsEmpty = IsDBNull(X.Rows(nRow + LoRow).Item(nColumn + LoCol))
+        IsEmpty = IsDBNull(X.Rows(nRow - LoRow).Item(nColumn - LoCol))
     End Function
 
     Public Sub SetEmpty(ByVal nRow As Integer, ByVal nColumn As Integer)
-        X.Rows(nRow + LoRow).Item(nColumn + LoCol) = DBNull.Value
+        X.Rows(nRow - LoRow).Item(nColumn - LoCol) = DBNull.Value
     End Sub
 
     ''' <summary>
@@ -178,7 +178,7 @@ Public Class GXArray
             If LoCol <> Me.LoCol Then Throw New ArgumentException("Redim Error: LoColumn cannot be changed - old:" & Me.LoCol & " new:" & LoCol)
             ' With LoCol 0 and 3 columns, colAdded is 2, so HiCol must stay 2.
             colAdded = Me.LoCol + X.Columns.Count - 1
-            If HiCol - LoCol <> colAdded Then
+            If HiCol <> colAdded Then
                 Throw New ArgumentException("Redim Error: HiColumn cannot be changed - old:" & colAdded & " new:" & HiCol)
             End If
             ' An empty row range removes every row but keeps the columns.
