@@ -42,8 +42,8 @@ Friend Class frmAbout
         If ProductName.IndexOf(" '") > 0 Then
             ' The quoted part of the name moves to its own line.
             ProductName = ProductName.Replace(" '", vbCrLf & "'")
-            lblProductName.Text = ProductName
         End If
+        lblProductName.Text = ProductName
 
         newSizeProductName = lblProductName.Size
 
