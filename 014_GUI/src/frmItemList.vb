@@ -38,7 +38,7 @@ Friend Class frmItemList
 
         ' SelectFirstItem takes precedence, so DefaultSelectedItems are ignored when it is set.
         If _params.SelectFirstItem Then
-            Me.myListBox.SelectedIndex = 0
+            If Me.myListBox.Items.Count > 0 Then Me.myListBox.SelectedIndex = 0
             Return
         End If
 
