@@ -193,6 +193,8 @@ Public Class frmLogViewer
             lstDate.Items.RemoveAt(intIndex)
             lstDate.SelectedIndex = -1
             txtLog.Text = String.Empty
+            currentFile = String.Empty
+            UpdateContext()
         End If
     End Sub
 End Class
