@@ -17,6 +17,7 @@ Friend Class frmPassword
 	Private Pass As GPassword
 	Private ShowLogin As Boolean
 	Private AllowChange As Boolean
+	Private CustomTitle As String
 	
 	''' <summary>
 	''' Stores the options before ShowDialog, because Load and ResizeFrame read them while the
@@ -26,6 +27,7 @@ Friend Class frmPassword
 		Pass = P
 		ShowLogin = pShowLogin
 		AllowChange = pAllowChange
+		CustomTitle = Title
 		If Title <> "" Then
 			Text = Title
 		End If
@@ -90,6 +92,7 @@ Friend Class frmPassword
 	
 	Private Sub LoadMessage()
 		Text = GGlobal.GlobMMessage.FindMessage(4, ELabel.ETitle)
+		If CustomTitle <> "" Then Text = CustomTitle
 		lblPassword.Text = GGlobal.GlobMMessage.FindMessage(4, ELabel.ElblPassword)
 		cmdOK.Text = GGlobal.GlobMMessage.FindMessage(4, ELabel.EcmdOk)
 		cmdCancel.Text = GGlobal.GlobMMessage.FindMessage(4, ELabel.EcmdCancel)
