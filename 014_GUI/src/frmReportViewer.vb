@@ -244,7 +244,7 @@ Friend Class frmReportViewer
                 ' default printer without a dialog.
                 reportDocument.PrintToPrinter(1, False, 0, 0)
             Catch ex As Exception
-                MsgBox(GGlobal.GUII.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.EGUPrintingFailed) + vbNewLine + vbNewLine + ex.Message, MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.SystemModal)
+                MsgBox(GGlobal.GUII.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.EGUPrintingFailed) + vbNewLine + vbNewLine + ex.Message, MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal)
             End Try
         End If
     End Sub
