@@ -75,8 +75,8 @@ Friend Class frmSplash
 		If Not (LaName.IndexOf(" '") <= 0) Then
 			' For example, "App 'Mod'" becomes "App" and "'Mod'" on two lines.
 			LaName = Replace(LaName, " '", vbCrLf & "'")
-			lblProductName.Text = LaName
 		End If
+		lblProductName.Text = LaName
 
 		NewSize = lblProductName.Size
 		lblProductName.AutoSize = False
