@@ -7,6 +7,9 @@ Public Class frmTicketOrderItem
     Public mainPriceCategoryId As String = String.Empty
     Private frmLoaded As Boolean = False
 
+    ' user32 DestroyIcon: here the handle that GetHicon gives is a GDI+ image, freed by libgdiplus.
+    Private Declare Function DestroyIcon Lib "gdiplus" Alias "GdipDisposeImage" (ByVal hIcon As IntPtr) As Integer
+
     Private Sub frmTicketOrderItem_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LoadcmbProduct()
         Me.Text = CStr(IIf(mainProduct Is Nothing, "Product", "Additionnal Product"))
@@ -14,7 +17,9 @@ Public Class frmTicketOrderItem
         ' that group and is sized smaller to match.
         GroupBox1.Visible = mainProduct Is Nothing
         If mainProduct IsNot Nothing Then
-            Me.Icon = Icon.FromHandle(DirectCast(PictureBox3.Image, Bitmap).GetHicon())
+            Dim hIcon As IntPtr = DirectCast(PictureBox3.Image, Bitmap).GetHicon()
+            Me.Icon = DirectCast(Icon.FromHandle(hIcon).Clone(), Icon)
+            DestroyIcon(hIcon)
         End If
         If orderItem IsNot Nothing Then
             LoadOrderItem()
@@ -72,7 +77,7 @@ Public Class frmTicketOrderItem
                     If (.TicketItems IsNot Nothing) Then
                         If .TicketItems.Length > 0 Then
                             ' Only the first identification of the first ticket item is read back.
-                            If (TypeOf .TicketItems(0).Identifications(0) Is DataCarrierDescriptor) Then
+                            If .TicketItems(0).Identifications IsNot Nothing AndAlso .TicketItems(0).Identifications.Length > 0 AndAlso (TypeOf .TicketItems(0).Identifications(0) Is DataCarrierDescriptor) Then
                                 If (Not .TicketItems(0).IsBookingWithoutDatacarrier) Then
                                     pnlDataCarrier.SetDataCarrierDescriptor(TryCast(.TicketItems(0).Identifications(0), GWSDTACommon.DataCarrierDescriptor))
                                     optWithDataCarrier.Checked = True
@@ -104,6 +109,7 @@ Public Class frmTicketOrderItem
 
         cmdEdit.Enabled = lstAdditionnalProducts.SelectedItems.Count > 0
         enabled = cmbProduct.SelectedItem IsNot Nothing
+        valid = enabled
         If cmbProduct.SelectedItem IsNot Nothing Then
             Dim prod As Product = DirectCast(cmbProduct.SelectedItem, ListProductItem).product
             If TypeOf prod Is MerchandizeProduct Then
@@ -256,9 +262,13 @@ Public Class frmTicketOrderItem
             .OrderType = OrderTypeCode.PRODUCT_ORDER
             If (cmbConsumerCategory.SelectedItem IsNot Nothing) Then
                 .ConsumerCategoryId = DirectCast(cmbConsumerCategory.SelectedItem, ListCategoryItem).category.Id
+            Else
+                .ConsumerCategoryId = Nothing
             End If
             If (cmbPriceCategory.SelectedItem IsNot Nothing) Then
                 .PriceCategoryId = DirectCast(cmbPriceCategory.SelectedItem, ListCategoryItem).category.Id
+            Else
+                .PriceCategoryId = Nothing
             End If
             ' The price is always recorded in CHF.
             .UnitPrice = New Money(numPrice.Value, CurrencyCodeEnum.CHF)
@@ -327,6 +337,7 @@ Public Class frmTicketOrderItem
             lstAdditionnalProducts.Items.Add(New ListOrderItem(frm.orderItem))
             UpdateContext()
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub cmdEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdEdit.Click
@@ -352,6 +363,7 @@ Public Class frmTicketOrderItem
             lstAdditionnalProducts.Items.Insert(pos, item)
             UpdateContext()
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub cmdDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDelete.Click
