@@ -518,13 +518,13 @@ Public Class GDallaBex
             Next Tab
 
             ' Photo deletion does not depend on the deletes having succeeded, and files are not
-            ' part of the transaction. Result becomes the DeleteSection outcome.
+            ' part of the transaction. A failed DeleteSection also makes Result False.
             If All Then
                 FileObject.Path = GGlobal.GGCI.PathPhoto & "\*.jpg"
                 FileObject.Delete()
                 ' Removing the Parameter section drops the saved Last*Code counters and photo
                 ' path. The next FindLastCode then falls back to the database maxima.
-                Result = Config.DeleteSection("Parameter")
+                Result = Config.DeleteSection("Parameter") And Result
             End If
         End If
 
@@ -578,7 +578,7 @@ Public Class GDallaBex
         ' here receives the query's row count, not a code.
         Phrase = "SELECT Max(Code) AS MCode FROM Client WHERE LEFT(Code,2)" + CashDeskCode.VBtoSQLEgal
         Result = ExecuteQueryWithResult(Phrase, RecCtrRenum, LastCode)
-        If Result And LastCode > 0 Then
+        If Result And LastCode > 0 AndAlso Not IsDBNull(RecCtrRenum.rdoColumns("MCode").Value) Then
             ' The last seven characters hold the counter: AB0000041 gives 41, so the first new
             ' code is AB0000042.
             LastClientCode = Right(Trim(RecCtrRenum.rdoColumns("MCode").Value), 7)
@@ -640,7 +640,7 @@ Public Class GDallaBex
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 
         If Result Then
-            _LastClientCode = LastCode
+            _LastClientCode = LastClientCode - 1
         Else
             ' Photo files are not part of the database transaction. On failure, each photo already
             ' moved to its new code is renamed back to its old code, using the pairs kept in
@@ -689,58 +689,58 @@ Public Class GDallaBex
 
         'Recopie de l'InfoList Pays
         If GGlobal.GGCI.CConfig.InfoListCountry.Value <> "" Then
-            Result = SearchItemList(GGlobal.GGCI.CConfig.InfoListCountry, GGlobal.GGCI.CConfig.ILCountry_CompanyCode)
+            Result = SearchItemList(GGlobal.GGCI.CConfig.InfoListCountry, GGlobal.GGCI.CConfig.ILCountry_CompanyCode) And Result
         End If
 
         'Recopie de l'InfoList Nationality
         If GGlobal.GGCI.CConfig.InfoListNationality.Value <> "" Then
-            Result = SearchItemList(GGlobal.GGCI.CConfig.InfoListNationality, GGlobal.GGCI.CConfig.ILNationality_CompanyCode)
+            Result = SearchItemList(GGlobal.GGCI.CConfig.InfoListNationality, GGlobal.GGCI.CConfig.ILNationality_CompanyCode) And Result
         End If
 
         'Recopie de l'InfoList Identity
         If GGlobal.GGCI.CConfig.InfoListIdentity.Value <> "" Then
-            Result = SearchItemList(GGlobal.GGCI.CConfig.InfoListIdentity, GGlobal.GGCI.CConfig.ILIdentity_CompanyCode)
+            Result = SearchItemList(GGlobal.GGCI.CConfig.InfoListIdentity, GGlobal.GGCI.CConfig.ILIdentity_CompanyCode) And Result
         End If
 
         'Recopie de l'InfoList Cause
         If GGlobal.GGCI.CConfig.InfoListCause.Value <> "" Then
-            Result = SearchItemList(GGlobal.GGCI.CConfig.InfoListCause, GGlobal.GGCI.CConfig.ILCause_CompanyCode)
+            Result = SearchItemList(GGlobal.GGCI.CConfig.InfoListCause, GGlobal.GGCI.CConfig.ILCause_CompanyCode) And Result
         End If
 
         'Recopie de l'InfoList Heading
         If GGlobal.GGCI.CConfig.InfoListHeading.Value <> "" Then
-            Result = SearchItemList(GGlobal.GGCI.CConfig.InfoListHeading, GGlobal.GGCI.CConfig.ILHeading_CompanyCode)
+            Result = SearchItemList(GGlobal.GGCI.CConfig.InfoListHeading, GGlobal.GGCI.CConfig.ILHeading_CompanyCode) And Result
         End If
 
         ' The CTYPE list is read with the caller's company code rather than one from CConfig. It
         ' is skipped when that code is Nothing or empty.
         If companyCode IsNot Nothing AndAlso Not String.IsNullOrEmpty(companyCode.Value) Then
-            Result = SearchItemList(New GBasic.GBString("CTYPE"), companyCode)
+            Result = SearchItemList(New GBasic.GBString("CTYPE"), companyCode) And Result
         End If
 
         'Recopie de l'InfoList Raison d'annulation de commande
         If GGlobal.GGCI.CConfig.OrderCancelReasonList.Value <> "" Then
-            Result = SearchItemList(GGlobal.GGCI.CConfig.OrderCancelReasonList, GGlobal.GGCI.CConfig.OCancelReason_CompanyCode)
+            Result = SearchItemList(GGlobal.GGCI.CConfig.OrderCancelReasonList, GGlobal.GGCI.CConfig.OCancelReason_CompanyCode) And Result
         End If
 
         'Recopie de l'InfoList Source pour commande
         If GGlobal.GGCI.CConfig.OrderSourceList.Value <> "" Then
-            Result = SearchItemList(GGlobal.GGCI.CConfig.OrderSourceList, GGlobal.GGCI.CConfig.OSource_CompanyCode)
+            Result = SearchItemList(GGlobal.GGCI.CConfig.OrderSourceList, GGlobal.GGCI.CConfig.OSource_CompanyCode) And Result
         End If
 
         'Recopie de l'InfoList Status pour commande
         If GGlobal.GGCI.CConfig.OrderStatusList.Value <> "" Then
-            Result = SearchItemList(GGlobal.GGCI.CConfig.OrderStatusList, GGlobal.GGCI.CConfig.OStatus_CompanyCode)
+            Result = SearchItemList(GGlobal.GGCI.CConfig.OrderStatusList, GGlobal.GGCI.CConfig.OStatus_CompanyCode) And Result
         End If
 
         'Recopie de l'InfoList FamilyType
         If GGlobal.GGCI.CConfig.FamilyTypeList.Value <> "" Then
-            Result = SearchItemList(GGlobal.GGCI.CConfig.FamilyTypeList, GGlobal.GGCI.CConfig.FamilyType_CompanyCode)
+            Result = SearchItemList(GGlobal.GGCI.CConfig.FamilyTypeList, GGlobal.GGCI.CConfig.FamilyType_CompanyCode) And Result
         End If
 
         'Recopie de l'InfoList FamilyLink
         If GGlobal.GGCI.CConfig.FamilyLinkList.Value <> "" Then
-            Result = SearchItemList(GGlobal.GGCI.CConfig.FamilyLinkList, GGlobal.GGCI.CConfig.FamilyLink_CompanyCode)
+            Result = SearchItemList(GGlobal.GGCI.CConfig.FamilyLinkList, GGlobal.GGCI.CConfig.FamilyLink_CompanyCode) And Result
         End If
 
         Return Result
@@ -750,7 +750,7 @@ Public Class GDallaBex
     Public Function CopyUnitValues() As Boolean
         Dim Result As Boolean = True, SQL As String
         Dim rs As GBasic.GMDBResultSet = Nothing, CompCode As New GBasic.GBString, UnitCode As New GBasic.GBString
-        Dim Nbr As Integer, Value As New GBasic.GBDouble
+        Dim Nbr As Integer, Value As New GBasic.GBDouble, RefUnit As New GBasic.GBString
 
         System.GC.Collect()
         System.GC.WaitForPendingFinalizers()
@@ -767,18 +767,18 @@ Public Class GDallaBex
         ' this base's tmpUnitValues.
         Result = GDataGDGlobal_definst.GD.ExecuteQueryWithResult(SQL, rs, Nbr)
 
-        While Not rs.EOF And Result
+        While Result AndAlso Not rs.EOF
 
             CompCode.SQLToVB(rs.rdoColumns("CompanyCode").Value)
             UnitCode.SQLToVB(rs.rdoColumns("Code").Value)
             Value.SQLToVB(rs.rdoColumns("NumberOfRefUnit"))
+            RefUnit.SQLToVB(rs.rdoColumns("RefUnit"))
 
             SQL = "INSERT INTO tmpUnitValues (CompanyCode,Code,RefUnit,NumberOfRefUnit)"
             SQL = SQL & " VALUES (" & CompCode.VBtoSQL
             SQL = SQL & "," & UnitCode.VBtoSQL
-            ' RefUnit is inserted as the raw column value without quoting, so it must be valid as
-            ' a bare SQL literal.
-            SQL = SQL & "," & rs.rdoColumns("RefUnit").Value
+            ' RefUnit is written through VBtoSQL like the other codes.
+            SQL = SQL & "," & RefUnit.VBtoSQL
             SQL = SQL & "," & Value.VBtoSQL
             SQL = SQL & ")"
 
@@ -1099,6 +1099,10 @@ GetOut:
                 SQL = SQL & ")"
                 Result = ExecuteQuery(SQL)
             End If
+            If rs2 IsNot Nothing Then
+                rs2.Close()
+                rs2 = Nothing
+            End If
             rs.MoveNext()
         End While
         If rs IsNot Nothing Then
@@ -1202,12 +1206,14 @@ GetOut:
         SQL = SQL & " AND InfoList_Code" & CConfig.InfoListHeading.VBtoSQLEgal
         SQL = SQL & " AND Code" & Code.VBtoSQLEgal
         If Not ExecuteQueryWithResult(SQL, rs, Nbr) OrElse Nbr <= 0 Then
+            If rs IsNot Nothing Then rs.Close()
             GetHeadingLabel = ""
             Exit Function
         End If
 
         HeadingLabel.SQLToVB(rs.rdoColumns("Label").Value)
         GetHeadingLabel = HeadingLabel.Value
+        rs.Close()
 
     End Function
 
@@ -1228,12 +1234,14 @@ GetOut:
         SQL = SQL & " AND InfoList_Code" & CConfig.InfoListNationality.VBtoSQLEgal
         SQL = SQL & " AND Code" & Code.VBtoSQLEgal
         If Not ExecuteQueryWithResult(SQL, rs, Nbr) OrElse Nbr <= 0 Then
+            If rs IsNot Nothing Then rs.Close()
             GetNationalityLabel = ""
             Exit Function
         End If
 
         Nationality.SQLToVB(rs.rdoColumns("Label").Value)
         GetNationalityLabel = Nationality.Value
+        rs.Close()
 
     End Function
 
@@ -1254,12 +1262,14 @@ GetOut:
         SQL = SQL & " AND InfoList_Code" & CConfig.InfoListCountry.VBtoSQLEgal
         SQL = SQL & " AND Code" & Code.VBtoSQLEgal
         If Not ExecuteQueryWithResult(SQL, rs, Nbr) OrElse Nbr <= 0 Then
+            If rs IsNot Nothing Then rs.Close()
             GetCountryLabel = ""
             Exit Function
         End If
 
         CountryLabel.SQLToVB(rs.rdoColumns("Label").Value)
         GetCountryLabel = CountryLabel.Value
+        rs.Close()
 
     End Function
 
@@ -2598,6 +2608,7 @@ GetOut:
         Result = False
         Result = ExecuteQueryWithResultNoNbr("SELECT * FROM tmpCodeLabel", rs)
         If Result Then
+            If rs IsNot Nothing Then rs.Close()
             Return True
         End If
 
@@ -2813,7 +2824,8 @@ GetOut:
                 ' Reconnecting after _DSN changes is what moves this instance onto the local base;
                 ' IsLocalDB is True from here on.
                 GGlobal.GGCI.DisconnectDB()
-                GGlobal.GGCI.ConnectDB()
+                Result = GGlobal.GGCI.ConnectDB()
+                GGlobal.GGCI.SetGClientPhotoPath()
             End If
 
             Return Result
@@ -2926,6 +2938,7 @@ GetOut:
                 GGlobal.GGCI.MDB = SavedMDB
             End If
 
+            NewMDB.Dispose()
             Return Result
         End Function
 
