@@ -568,7 +568,7 @@ Partial Public Class GMClient
 				.CauseDate.Value = myResult.rdoColumns("CauseDate").Value
 			End If
 			If Not IsDbNull(myResult.rdoColumns("Cause_ListCode").Value) Then
-				.Cause_ListCode.SQLToVB(myResult.rdoColumns("Cause_ListCode"))
+				.Cause_ListCode.SQLToVB(myResult.rdoColumns("Cause_ListCode").Value)
 			End If
 			If Not IsDbNull(myResult.rdoColumns("CashState_InternalRef").Value) Then
 				.CashState_InternalRef.SQLToVB(myResult.rdoColumns("CashState_InternalRef").Value)
@@ -630,6 +630,11 @@ Partial Public Class GMClient
 			End If
 			
 		Else
+			
+			If Not Myresult Is Nothing Then
+				Myresult.Close()
+				Myresult = Nothing
+			End If
 			
 			' IsValid True means only a valid card counts, so there is no fallback.
 			If IsValid Then
