@@ -375,6 +375,7 @@ Partial Public Class GMClient
                     q = q & " AND MilesOwner_CompanyCode" & clientCompanycode.VBtoSQLEgal()
                     q = q & " AND MilesOwner_Code" & clientCode.VBtoSQLEgal()
 
+                    res.Close()
                     res = Nothing
                     boolRC = GGCI.ExecuteQueryWithResultNoNbr(q, res)
 
@@ -386,6 +387,7 @@ Partial Public Class GMClient
 
                     If Not IsNothing(res) Then
                         res.Close()
+                        res = Nothing
                     End If
                 End If
             End If
