@@ -107,8 +107,8 @@ Imports GGCardSystem
         ' L'id ne peut etre modifie; on ne le met donc PAS a jour
         Family.UpdateDate.Value = Now()
 
-        ' InsertDate and Empty are not rewritten here. Empty is maintained only by AddNewMember
-        ' and DeleteMember.
+        ' InsertDate and Empty are not rewritten here. Empty is maintained only by AddNewMember,
+        ' UpdateMember and DeleteMember.
         Query = "UPDATE Family SET Label=" & Family.Label.VBtoSQL
         Query = Query & ", FamilyType_ListCode=" & Family.FamilyType_ListCode.VBtoSQL
         Query = Query & ", Mailing=" & Family.Mailing.VBtoSQL(GGCI.BaseType)
@@ -148,11 +148,11 @@ Imports GGCardSystem
         Query = "DELETE FROM Member"
         Query = Query & " WHERE CompanyCode" & Family.CompanyCode.VBtoSQLEgal
         Query = Query & " AND Family_Code" & Family.Code.VBtoSQLEgal
-        MyResult = GGCI.ExecuteQuery(Query)
+        If MyResult Then MyResult = GGCI.ExecuteQuery(Query)
 
         If All Then
             For Each aClient In Family.Clients
-                MyResult = aClient.Delete(GCommit)
+                If MyResult Then MyResult = aClient.Delete(GCommit)
             Next
         End If
 
@@ -456,6 +456,10 @@ Imports GGCardSystem
         Else
             ' Without oldMember the row is located by company and client code only, which treats a
             ' client as belonging to a single family. Family_Code can be changed this way.
+            Dim OldFamily As New GFamily
+            Dim FamilyMoved As Boolean
+            FamilyMoved = FindFamilyFromClient(Member.CompanyCode, Member.Client_Code, OldFamily)
+            If FamilyMoved Then FamilyMoved = (OldFamily.Code.Value <> Member.Family_Code.Value)
             Query = "UPDATE Member SET FamilyChef=" & Member.FamilyChef.VBtoSQL(GGCI.BaseType)
             Query = Query & ", FamilyLink_ListCode=" & Member.FamilyLink_ListCode.VBtoSQL
             Query = Query & ", Family_Code=" & Member.Family_Code.VBtoSQL
@@ -465,6 +469,20 @@ Imports GGCardSystem
 
             If GCommit Then MyResult = GGCI.BeginTransaction
             If MyResult Then MyResult = GGCI.ExecuteQuery(Query)
+            If MyResult And FamilyMoved Then
+                Query = "UPDATE Family SET Empty=" & (New GBasic.GBBoolean(False)).VBtoSQL(GGCI.BaseType)
+                Query = Query & " WHERE CompanyCode" & Member.CompanyCode.VBtoSQLEgal
+                Query = Query & " AND Code" & Member.Family_Code.VBtoSQLEgal
+                MyResult = GGCI.ExecuteQuery(Query)
+            End If
+            If MyResult And FamilyMoved Then
+                Query = "UPDATE Family SET Empty=" & (New GBasic.GBBoolean(True)).VBtoSQL(GGCI.BaseType)
+                Query = Query & " WHERE CompanyCode" & OldFamily.CompanyCode.VBtoSQLEgal
+                Query = Query & " AND Code" & OldFamily.Code.VBtoSQLEgal
+                Query = Query & " AND NOT EXISTS (SELECT Client_Code FROM Member WHERE CompanyCode" & OldFamily.CompanyCode.VBtoSQLEgal
+                Query = Query & " AND Family_Code" & OldFamily.Code.VBtoSQLEgal & ")"
+                MyResult = GGCI.ExecuteQuery(Query)
+            End If
             If GCommit Then Call GGCI.EndTransaction(MyResult)
         End If
         If MyResult = False Then
@@ -1062,6 +1080,7 @@ Imports GGCardSystem
                 FamilyHeadName.SQLToVB(ResultSet.rdoColumns("FamilyHeadName"))
                 FamilyHeadCode.SQLToVB(ResultSet.rdoColumns("FamilyHeadCode"))
             Else
+                ResultSet.Close()
                 GetObjectsPadPage = -1
                 Exit Function
             End If
@@ -1162,6 +1181,7 @@ Imports GGCardSystem
             Else
                 ClsResult = RecordNumber \ 50 + 1
             End If
+            If Not ResultSet Is Nothing Then ResultSet.Close()
         Else
             If Not ResultSet Is Nothing Then
                 ResultSet.Close()
