@@ -178,7 +178,12 @@ Public Class GMLimit
 				MakeQuerySystem = dtMax.DateVBtoSQL(BaseType)
 			End If
 		Else
-			MakeQuerySystem = Val_Renamed
+			Dim sParts() As String = Split(Val_Renamed, ",")
+			Dim i As Integer
+			For i = 0 To UBound(sParts)
+				sParts(i) = NumericSQLValue(sParts(i))
+			Next
+			MakeQuerySystem = Join(sParts, ",")
 		End If
 	End Function
 	
@@ -233,6 +238,7 @@ Public Class GMLimit
 					End If
 					
 					sSQL = sSQL & CreateSQLLimitationNumeric(Limit.CriteriaList.Item(iCurrent).Comparison, sField, CStr(IIf(unit <> "", unit, val1.Value)))
+					unit = ""
 				End If
 				
 			Next iCurrent
@@ -459,7 +465,7 @@ Public Class GMLimit
 		If Not Limit.CriteriaList Is Nothing Then
 			For iCurrent = 1 To Limit.CriteriaList.Count
 				If Limit.CriteriaList.Item(iCurrent).Criteria = Criteria Then
-					val1.Value = CBool(Limit.CriteriaList.Item(iCurrent).Val.Value) And Limit.CriteriaList.Item(iCurrent).Comparison = GDeclaration.EComparison.ECEgal
+					val1.Value = (CBool(Limit.CriteriaList.Item(iCurrent).Val.Value) = (Limit.CriteriaList.Item(iCurrent).Comparison = GDeclaration.EComparison.ECEgal))
 					sSQL = " AND " & Field & "=" & val1.VBtoSQL(GGCI.BaseType)
 				End If
 				
