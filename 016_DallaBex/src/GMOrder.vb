@@ -138,6 +138,7 @@ Public Class GMOrder
         SQLQuery = SQLQuery & " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal()
         SQLQuery = SQLQuery & " GROUP BY ExternalRef HAVING COUNT(ExternalRef) > 1"
         isExecute = GGlobal.GGCI.ExecuteQueryWithResult(SQLQuery, result, NbRow)
+        If (Not isExecute OrElse NbRow = 0) AndAlso result IsNot Nothing Then result.Close()
         If Not isExecute OrElse NbRow = 0 Then Return Nothing
 
 		Dim externalReferenceOfCancelledOrder As New List(Of GBString)
@@ -274,6 +275,7 @@ Public Class GMOrder
                 result.MoveNext()
             Loop
         End If
+        If result IsNot Nothing Then result.Close()
     End Function
 
     ''' <summary>
@@ -305,6 +307,7 @@ Public Class GMOrder
                 result.MoveNext()
             Loop
         End If
+        If result IsNot Nothing Then result.Close()
     End Function
 
     ''' <summary>
@@ -558,6 +561,7 @@ Public Class GMOrder
         Dim SQLQuery As String
 
         TransferAllFromClient = True
+        If GCommit Then TransferAllFromClient = GGlobal.GGCI.BeginTransaction()
 
         'copier tout dans Vente ArchiveOrder
         If TransferAllFromClient Then
@@ -577,13 +581,14 @@ Public Class GMOrder
             SQLQuery = SQLQuery & " SET InsertDate=" & GBasic.GBDate.DateVBtoSQL(Now, GGlobal.GGCI.BaseType)
             SQLQuery = SQLQuery & ",InternalStatus=" & SaleDestinationTable
             SQLQuery = SQLQuery & " WHERE InternalStatus=" & SaleSourceTable
-            TransferAllFromClient = GGlobal.GGCI.ExecuteQuery(SQLQuery)
+            If TransferAllFromClient Then TransferAllFromClient = GGlobal.GGCI.ExecuteQuery(SQLQuery)
         End If
 
         If TransferAllFromClient Then TransferAllFromClient = GGlobal.MSOOrder.TransferAllFromClient(Client, SaleSourceTable, SaleDestinationTable, ArchiveDate, False)
 
         ' The date filter is the same as for the copy, so exactly the copied orders are removed.
         If TransferAllFromClient Then TransferAllFromClient = DeleteAllFromClient(Client, SaleSourceTable, ArchiveDate, False)
+        If GCommit Then Call GGlobal.GGCI.EndTransaction(TransferAllFromClient)
     End Function
 
     ''' <summary>
@@ -1154,21 +1159,25 @@ Public Class GMOrder
         If GGlobal.GGCI.ExecuteQueryWithResultNoNbr(String.Concat("SELECT COUNT(*) FROM CurrentOrder WHERE CompanyCode" & companyCode.VBtoSQLEgal), aMDBResultSet) Then
             aMDBResultSet.MoveFirst()
             totalLinesNumber += aMDBResultSet.rdoColumns(0).Value
+            aMDBResultSet.Close()
             aMDBResultSet = Nothing
         End If
         If GGlobal.GGCI.ExecuteQueryWithResultNoNbr(String.Concat("SELECT COUNT(*) FROM EditOrder WHERE CompanyCode" & companyCode.VBtoSQLEgal), aMDBResultSet) Then
             aMDBResultSet.MoveFirst()
             totalLinesNumber += aMDBResultSet.rdoColumns(0).Value
+            aMDBResultSet.Close()
             aMDBResultSet = Nothing
         End If
         If GGlobal.GGCI.ExecuteQueryWithResultNoNbr(String.Concat("SELECT COUNT(*) FROM CurrentPaymentOrder WHERE CompanyCode" & companyCode.VBtoSQLEgal), aMDBResultSet) Then
             aMDBResultSet.MoveFirst()
             totalLinesNumber += aMDBResultSet.rdoColumns(0).Value
+            aMDBResultSet.Close()
             aMDBResultSet = Nothing
         End If
         If GGlobal.GGCI.ExecuteQueryWithResultNoNbr(String.Concat("SELECT COUNT(*) FROM EncashPaymentOrder WHERE CompanyCode" & companyCode.VBtoSQLEgal), aMDBResultSet) Then
             aMDBResultSet.MoveFirst()
             totalLinesNumber += aMDBResultSet.rdoColumns(0).Value
+            aMDBResultSet.Close()
             aMDBResultSet = Nothing
         End If
         Return totalLinesNumber
@@ -1211,6 +1220,7 @@ Public Class GMOrder
         Dim objectCustomerReference As New GBString
         Dim objectAmount As New GBString
         Dim objectB2BCustomerLabel As New GBString
+        Dim objectDecimalAmount As String = Nothing
 
         Dim result As GBasic.GMDBResultSet = Nothing
         ' The object's own row supplies the values compared against below, and it must match
@@ -1239,6 +1249,7 @@ Public Class GMOrder
             objectRejection.SQLToVB(result.rdoColumns("RejectionLabel"))
             SetListCode(objectRejection)
             objectAmount.SQLToVB(result.rdoColumns("Amount"))
+            objectDecimalAmount = System.Convert.ToString(result.rdoColumns("DecimalAmount").Value, System.Globalization.CultureInfo.InvariantCulture)
             objectCompanyCode.SQLToVB(result.rdoColumns("CompanyCode"))
         Else
             Return -1
@@ -1286,10 +1297,12 @@ Public Class GMOrder
                     Case "DeliveryDate" : valueDate = objectDeliveryDate
                     Case "LocationLabel" : value = objectDeliveryLocation
                     Case "RejectionLabel" : value = objectRejection
-                    Case "Amount" : value = objectAmount
+                    Case "Amount" : columnName = String.Concat(viewName & ".", "DecimalAmount", "")
                 End Select
                 Dim valueStr As String
-                If value Is Nothing Then
+                If key = "Amount" Then
+                    valueStr = objectDecimalAmount
+                ElseIf value Is Nothing Then
                     valueStr = valueDate.DateVBtoSQL(GGlobal.GGCI.BaseType)
                 Else
                     valueStr = value.TranslateLikeCriteria(False)
@@ -1304,10 +1317,11 @@ Public Class GMOrder
                 ' in strictlyLowerValues.
                 If equalWithUpperOrEqualCompanyCodeValues.Length > 0 Then request = " OR (" & strictlyLowerValues.ToString & request & ")"
                 equalWithUpperOrEqualCompanyCodeValues.Append(request)
-                strictlyLowerValues.Append(String.Concat(columnName.ToString & value.VBtoSQLEgal))
+                strictlyLowerValues.Append(String.Concat(columnName.ToString & If(value Is Nothing, "=" & valueStr, value.VBtoSQLEgal)))
             Next
         End If
         If strictlyLowerValues.Length > 0 Then strictlyLowerValues.Append(" AND")
+        If equalWithUpperOrEqualCompanyCodeValues.Length = 0 Then equalWithUpperOrEqualCompanyCodeValues.Append("1=0")
         If equalWithUpperOrEqualCompanyCodeValues.Length > 0 Then
             equalWithUpperOrEqualCompanyCodeValues.Append(String.Concat(" OR (" & strictlyLowerValues.ToString))
             equalWithUpperOrEqualCompanyCodeValues.Append(" '" & GBasic.GGBasic.FormatId(New GBasic.GBString(String.Concat("' + RTRIM(", viewName & ".CompanyCode) + '")), New GBasic.GBString(String.Concat("' + RTRIM(", viewName & ".OrderCode)"))) & " <= " & New GBasic.GBString(GBasic.GGBasic.FormatId(objectCompanyCode, objectInternalreferenceId)).TranslateLikeCriteria(False) & ")")
@@ -1327,6 +1341,7 @@ Public Class GMOrder
         ' The count is the object's position, and the page is that position divided by 50, rounded
         ' up. Position 100 is on page 2 and position 101 on page 3.
         If GGlobal.GGCI.ExecuteQueryWithResult(result2.ToString, result3, maxRow) Then
+            If result3 IsNot Nothing Then result3.Close()
             If maxRow = 0 Then
                 Return 1
             ElseIf maxRow Mod 50 = 0 Then
@@ -1407,7 +1422,8 @@ Public Class GMOrder
         If filtersFromString IsNot Nothing AndAlso filtersFromString.Count > 0 Then
             For Each key As String In filtersFromString.Keys
                 If whereStr.Length > 0 Then whereStr.Append(" AND ")
-                Dim value As GBString = filtersFromString(key)
+                Dim value As New GBString
+                value.Value = filtersFromString(key).Value
                 ' With the wildcard at the end, the typed amount matches as a prefix of the
                 ' formatted text.
                 If key = "Amount" Then
@@ -1549,7 +1565,8 @@ Public Class GMOrder
 
         If Not filterFound AndAlso filtersFromString IsNot Nothing AndAlso filtersFromString.Count > 0 Then
             For Each column As String In filtersFromString.Keys
-                Dim value As GBString = filtersFromString(column)
+                Dim value As New GBString
+                value.Value = filtersFromString(column).Value
                 If column = "Amount" Then
                     value.Value &= "*" 'caractère wildcard dans une chaine à faire correspondre
                 End If
