@@ -68,7 +68,7 @@ Imports System.Runtime.InteropServices
         If GResult = False Then
             GGlobal.GGCI.Error.Class = "GMPaymentClient"
             GGlobal.GGCI.Error.Method = "AddNewClientPaymentOperation"
-            GGlobal.GGCI.Error.Info = ClientPaymentOperation.Companycode.Value & " " & ClientPaymentOperation.CashState_InternalRef.Value & ClientPaymentOperation.InternalRef
+            GGlobal.GGCI.Error.Info = ClientPaymentOperation.Companycode.Value & " " & ClientPaymentOperation.CashState_InternalRef.Value & " " & ClientPaymentOperation.InternalRef
         End If
         AddNewClientPaymentOperation = GResult
     End Function
@@ -107,7 +107,7 @@ Imports System.Runtime.InteropServices
         If GResult = False Then
             GGlobal.GGCI.Error.Class = "GMPaymentClient"
             GGlobal.GGCI.Error.Method = "DeleteClientPaymentOperation"
-            GGlobal.GGCI.Error.Info = ClientPaymentOperation.Companycode.Value & " " & ClientPaymentOperation.CashState_InternalRef.Value & ClientPaymentOperation.InternalRef
+            GGlobal.GGCI.Error.Info = ClientPaymentOperation.Companycode.Value & " " & ClientPaymentOperation.CashState_InternalRef.Value & " " & ClientPaymentOperation.InternalRef
         End If
         DeleteClientPaymentOperation = GResult
     End Function
@@ -157,7 +157,7 @@ Imports System.Runtime.InteropServices
         If GResult = False Then
             GGlobal.GGCI.Error.Class = "GMPaymentClient"
             GGlobal.GGCI.Error.Method = "UpdateClientPaymentOperation"
-            GGlobal.GGCI.Error.Info = ClientPaymentOperation.Companycode.Value & " " & ClientPaymentOperation.CashState_InternalRef.Value & ClientPaymentOperation.InternalRef
+            GGlobal.GGCI.Error.Info = ClientPaymentOperation.Companycode.Value & " " & ClientPaymentOperation.CashState_InternalRef.Value & " " & ClientPaymentOperation.InternalRef
         End If
         UpdateClientPaymentOperation = GResult
     End Function
