@@ -448,8 +448,10 @@ Public Class GMPaymentOrder
             For Each Payment In Payments
                 'chang the status according to the destination
                 Payment.InternalStatus += PaymentDestinationTable
-                Payment.Transfer(PaymentDestinationTable, GCommit)
+                If result Then result = Transfer(Payment, PaymentDestinationTable, GCommit)
             Next Payment
+        Else
+            result = False
         End If
 
         If GCommit Then GGCI.EndTransaction(result)
@@ -480,6 +482,7 @@ Public Class GMPaymentOrder
         ' orders are never counted.
         querry = querry & " FROM " & IIf(Encashed, GGCI.GetPaymentTableName(EPaymentOrderWorkTable.EPOWTEncash), GGCI.GetPaymentTableName(EPaymentOrderWorkTable.EPOWTCurrent))
         querry = querry & " WHERE [Client_Code]" & Client.Code.VBtoSQLEgal
+        querry = querry & " AND [CompanyCode]" & Client.CompanyCode.VBtoSQLEgal
 
         table = New System.Data.DataTable
         result = GGCI.ExecuteQueryWithResultNoNbr(querry, table)
