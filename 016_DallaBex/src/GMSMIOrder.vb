@@ -212,7 +212,7 @@
 
         ' With an empty collection nothing is deleted and the result is True.
         For Each Order In Orders
-            ActionResult = DeleteAllFromOrder(Order, False)
+            If ActionResult = True Then ActionResult = DeleteAllFromOrder(Order, False)
         Next
 
         DeleteAllFromClient = ActionResult
@@ -284,7 +284,7 @@
         If GCommit = True Then ActionResult = GGlobal.GGCI.BeginTransaction
 
         For Each Order In Orders
-            ActionResult = TransferAllFromOrder(Order, NewWorkTable, False)
+            If ActionResult = True Then ActionResult = TransferAllFromOrder(Order, NewWorkTable, False)
         Next
 
         If ActionResult = True Then ActionResult = DeleteAllFromClient(Orders, OldWorkTable, False)
