@@ -571,7 +571,7 @@ Public Class GMSOOrder
 
         If GCommit Then GReturn = GGCI.BeginTransaction
         ' Rows in MSMIOrder belonging to this line are deleted before the line itself.
-        GReturn = MSMIOrder.DeleteAllFromSOOrder(SOOrder, False)
+        If (GReturn) Then GReturn = MSMIOrder.DeleteAllFromSOOrder(SOOrder, False)
         If (GReturn) Then GReturn = Delete(SOOrder, False)
         If GCommit Then GGCI.EndTransaction(GReturn)
 
