@@ -598,11 +598,17 @@ Public Class GMSaleClient
         ' The open result set is kept in a field so that FindNextLinkClientSaleMoreInfo can
         ' continue on it. One instance can therefore run only one such iteration at a time, and a
         ' new FindFirst replaces the cursor of the previous one.
+        If Not LinkClientSaleMoreInfoResult Is Nothing Then
+            LinkClientSaleMoreInfoResult.Close()
+        End If
         RetourOK = GGCI.ExecuteQueryWithResult(CmdSQL, LinkClientSaleMoreInfoResult, NbRows)
 
         ' No row means the iteration is over: the cursor is closed here and False is returned.
-        If NbRows = 0 And Not LinkClientSaleMoreInfoResult Is Nothing Then
-            LinkClientSaleMoreInfoResult.Close()
+        If NbRows = 0 Or LinkClientSaleMoreInfoResult Is Nothing Then
+            If Not LinkClientSaleMoreInfoResult Is Nothing Then
+                LinkClientSaleMoreInfoResult.Close()
+            End If
+            LinkClientSaleMoreInfoResult = Nothing
             ' Plus de enregistrements.
             RetourOK = False
         Else
@@ -628,6 +634,7 @@ Public Class GMSaleClient
             ' The cursor is closed as soon as the end is reached. The caller does not close it,
             ' and it does not close it again.
             LinkClientSaleMoreInfoResult.Close()
+            LinkClientSaleMoreInfoResult = Nothing
             RetourOK = False
         End If
         If RetourOK Then
@@ -1299,6 +1306,9 @@ Public Class GMSaleClient
         Else
             FindFlex2DTATranslation = False
         End If
+        If Not Result Is Nothing Then
+            Result.Close()
+        End If
 
     End Function
 
@@ -1333,6 +1343,9 @@ Public Class GMSaleClient
             FindAllFlex2DTATranslation = True
         Else
             FindAllFlex2DTATranslation = False
+        End If
+        If Not Result Is Nothing Then
+            Result.Close()
         End If
 
 
@@ -1510,6 +1523,9 @@ Public Class GMSaleClient
         Else
             FindDTA2FlexTranslation = False
         End If
+        If Not Result Is Nothing Then
+            Result.Close()
+        End If
 
     End Function
 
@@ -1541,6 +1557,9 @@ Public Class GMSaleClient
             FindAllDTA2FlexTranslation = True
         Else
             FindAllDTA2FlexTranslation = False
+        End If
+        If Not Result Is Nothing Then
+            Result.Close()
         End If
 
 
