@@ -116,6 +116,7 @@ Public Class GDSupportView
                     supportCode = SupportList(idx)
                     'Load Reader.Source code
                     idxDotCode = CType(InStr(1, SubList(idx), ",", CompareMethod.Binary), Short)
+                    If idxDotCode = 0 Then Continue For
                     codeReader = CType(Mid(SubList(idx), 1, idxDotCode - 1), Integer)
                     codeSource = CType(Mid(SubList(idx), idxDotCode + 1), Integer)
                     currentReader = GReader.GetReader(codeReader)
