@@ -71,10 +71,9 @@ Friend Class GMRequest
             ' Files are deleted only when the pause flag could be written. Otherwise that
             ' connection's queue is left as it is.
             If (OK) Then
-                Critere = prt.Connection & "\PRINT\WAIT\" & Critere
                 ' Dir returns bare file names, so the folder is prefixed again for Kill. Dir()
                 ' with no argument continues the same search.
-                LPath = Dir(Critere)
+                LPath = Dir(prt.Connection & "\PRINT\WAIT\" & Critere)
                 Do Until LPath = ""
                     Kill(prt.Connection & "\PRINT\WAIT\" & LPath)
                     LPath = Dir()
@@ -376,10 +375,20 @@ Friend Class GMRequest
     End Function
 
     ''' <summary>
-    ''' Deletes PRINT\Pause under GB.GLocalPath, the same file GetPausePrint checks.
+    ''' Deletes PRINT\Pause under the printer's Connection folder, the same file StartPausePrint
+    ''' creates.
     ''' </summary>
     Public Function StopPausePrint(ByRef LocalPrinterCode As Short) As Boolean
-        Return GetFile(GMRequest.PauseTSKPrinting, True)
+        Dim prt As GPrinter = GPrinter.GetPrinter(LocalPrinterCode)
+        If prt Is Nothing Then
+            Return False
+        End If
+        Dim LPath As String = prt.Connection & "\" & GMRequest.PauseTSKPrinting
+        If Dir(LPath) = "" Then
+            Return False
+        End If
+        Kill(LPath)
+        Return True
     End Function
 
     ''' <summary>
