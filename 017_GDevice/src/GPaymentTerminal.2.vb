@@ -185,9 +185,10 @@ Public Class GPT
         For i As Integer = 1 To nbopay
             Dim s1 As String = Nothing
             GDevI.Config.ReadString("PaymentTerminal", "Payment" & i, "", s1, False)
-            ' Each entry must hold a comma. Without one, InStr gives 0 and Left is called with -1,
-            ' which throws.
+            ' Each entry must hold a comma. An entry without one, including a missing entry, is
+            ' skipped.
             Dim virg As Integer = InStr(s1, ",")
+            If virg = 0 Then Continue For
             Dim s2 As String = Trim(Left(s1, virg - 1))
             Dim s3 As String = Trim(Mid(s1, virg + 1))
             ' Only old codes are remapped: 0 and 1 are kept, 2 becomes "C", and anything else
