@@ -71,9 +71,10 @@ Public Class GPaymentTerminal
     Public Sub Save(filename As String)
         Dim serializer = New Xml.Serialization.XmlSerializer(GetType(GPaymentTerminal))
         ' FileMode.Create overwrites an existing file.
-        Dim fileStream = New IO.FileStream(filename, IO.FileMode.Create)
-        serializer.Serialize(fileStream, Me)
-        fileStream.Close()
+        Using fileStream = New IO.FileStream(filename, IO.FileMode.Create)
+            serializer.Serialize(fileStream, Me)
+            fileStream.Close()
+        End Using
     End Sub
 
     Public Overrides Function ToString() As String
