@@ -146,11 +146,12 @@ Public Class GTskPrinting
 
     ''' <summary>
     ''' Polls every 250 ms, with no time limit, until the status file holds at least three
-    ''' characters. A read that throws leaves str empty, and the loop retries.
+    ''' characters or the started process has exited. A read that throws leaves str empty, and the loop retries.
     ''' </summary>
     Private Shared Function WaitStatus(ByRef strError As String) As Boolean
         Dim statusFilePath As String = GBasicGBGlobal_definst.GB.GLocalPath & "\" & FILE_STATUS
         While True
+            Dim exited As Boolean = ProcessTskPrinting IsNot Nothing AndAlso ProcessTskPrinting.HasExited
             If System.IO.File.Exists(statusFilePath) Then
                 Dim str As String = ""
                 Dim fi As New System.IO.FileInfo(statusFilePath)
@@ -170,6 +171,10 @@ Public Class GTskPrinting
                     strError = str.Substring(3)
                     Return str.StartsWith("OK")
                 End If
+            End If
+            If exited Then
+                strError = "GTskPrinting exited without status"
+                Return False
             End If
             System.Threading.Thread.Sleep(250)
         End While
