@@ -39,8 +39,8 @@ Public Class GApplication
                     error370 = True
                 End If
                 ' Both checks run for each config, so one config can log both warnings.
-                ' RelativeOrAbsolute lets relative strings such as "svc/path" pass too.
-                If String.IsNullOrEmpty(config370.Url.Value) OrElse Not Uri.IsWellFormedUriString(config370.Url.Value, UriKind.RelativeOrAbsolute) Then
+                ' Absolute rejects relative strings such as "svc/path".
+                If String.IsNullOrEmpty(config370.Url.Value) OrElse Not Uri.IsWellFormedUriString(config370.Url.Value, UriKind.Absolute) Then
                     logMaker.AddNewSystemAuditLog(ELogType.Warning, "Application_Start: [370] Invalid URL (CompanyCode=" & config.CompanyCode.Value & ", URL='" & config370.Url.Value & "')", mdb)
                     error370 = True
                 End If
