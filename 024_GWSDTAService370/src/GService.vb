@@ -648,6 +648,8 @@ Public Class GService
         ''' </summary>
         Public Function GetProperties(ByVal pt As GDta.GPublishedTicket, ByVal mdb As GBasic.GMDB) As Boolean
             Dim d As String = ""
+            Me.consumer = Nothing
+            Me.validity = Nothing
             For Each ppty As GDta.GPublishedProperty In pt.GetProperties(mdb)
                 Select Case ppty.PKey.Value
                     Case "370-Domain"
