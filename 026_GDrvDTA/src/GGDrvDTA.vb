@@ -456,7 +456,7 @@ Public Class GGDrvDTA
         If success Then
             pa.Value = Printer.Param.Trim
             pa.Separate(",", UserCompanyCode, URL, CompareMethod.Binary)
-            success = UserCompanyCode.ToUpper.Trim >= "URL"
+            success = UserCompanyCode.ToUpper.Trim = "URL"
         End If
         If success Then
             pa.Value = URL.Trim
