@@ -5,6 +5,7 @@ Public Class frmConfigureAndTest
     Public driver As GGDrvDTA
     Public allowConfig As Boolean
     Private Partner As GDta.GPartner
+    Private savedParam() As String
     ''' <summary>
     ''' The numeric values of these members are passed to MMessage.FindMessage as message ids, so
     ''' reordering or inserting members changes which text each control shows.
@@ -21,6 +22,11 @@ Public Class frmConfigureAndTest
 
 
     Private Sub frmConfigureAndTest_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        'Keep the stored selection so that Cancel can put it back
+        savedParam = New String() {driver.DriverParam.Partner_CompanyCode.Value, driver.DriverParam.Partner_Code.Value, _
+            driver.DriverParam.Contract_CompanyCode.Value, driver.DriverParam.Contract_Code.Value, _
+            driver.DriverParam.DataCarrierInfoCompanyCode.Value, driver.DriverParam.DataCarrierInfoCode.Value}
 
         'Init Setting Variables
         '----
@@ -265,6 +271,14 @@ Public Class frmConfigureAndTest
     End Sub
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
+        If savedParam IsNot Nothing Then
+            driver.DriverParam.Partner_CompanyCode.Value = savedParam(0)
+            driver.DriverParam.Partner_Code.Value = savedParam(1)
+            driver.DriverParam.Contract_CompanyCode.Value = savedParam(2)
+            driver.DriverParam.Contract_Code.Value = savedParam(3)
+            driver.DriverParam.DataCarrierInfoCompanyCode.Value = savedParam(4)
+            driver.DriverParam.DataCarrierInfoCode.Value = savedParam(5)
+        End If
         Me.cmbContract.Dispose()
         Me.cmbPartner.Dispose()
         Me.Close()
