@@ -12,12 +12,18 @@ Public Class frmTicketOrderItem
     'lock context update until all fields are updated (see frmLoaded=True)
     Private frmLoaded As Boolean = False
 
+    'icon handle created for an additionnal product dialog, released when the form closes
+    Private iconHandle As IntPtr = IntPtr.Zero
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
     Private Sub frmTicketOrderItem_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LoadcmbProduct()
         Me.Text = IIf(mainProduct Is Nothing, "Product", "Additionnal Product")
         GroupBox1.Visible = mainProduct Is Nothing
         If mainProduct IsNot Nothing Then
-            Me.Icon = System.Drawing.Icon.FromHandle(CType(Me.PictureBox3.Image, System.Drawing.Bitmap).GetHicon)
+            iconHandle = CType(Me.PictureBox3.Image, System.Drawing.Bitmap).GetHicon
+            Me.Icon = System.Drawing.Icon.FromHandle(iconHandle)
         End If
         If orderItem IsNot Nothing Then
             LoadOrderItem()
@@ -25,6 +31,13 @@ Public Class frmTicketOrderItem
         ' The flag is set only after all fields are filled, and then one full refresh is run.
         frmLoaded = True
         UpdateContext()
+    End Sub
+
+    Private Sub frmTicketOrderItem_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
+        If iconHandle <> IntPtr.Zero Then
+            DestroyIcon(iconHandle)
+            iconHandle = IntPtr.Zero
+        End If
     End Sub
 
     Private Sub SelectProductItem(ByVal list As ComboBox, ByVal id As String)
@@ -60,6 +73,7 @@ Public Class frmTicketOrderItem
             optWithoutDepotTicket.Checked = True
 
             numPrice.Value = .UnitPrice.Amount
+            numQuantity.Value = .Quantity
 
             ' This must run before the categories and the additional list are filled, because the
             ' product change handler reloads both category lists and clears
@@ -84,8 +98,8 @@ Public Class frmTicketOrderItem
                 ' AndAlso short-circuits, so the first ticket item is only read when at least one
                 ' exists.
                 If (Not .TicketItems Is Nothing) AndAlso (.TicketItems.Length > 0) AndAlso
-                    (TypeOf .TicketItems(0).Identifications(0) Is DataCarrierDescriptor) AndAlso
-                    (Not .TicketItems(0).IsBookingWithoutDatacarrier) Then
+                    (Not .TicketItems(0).IsBookingWithoutDatacarrier) AndAlso
+                    (TypeOf .TicketItems(0).Identifications(0) Is DataCarrierDescriptor) Then
                     Me.pnlDataCarrier.SetDataCarrierDescriptor(.TicketItems(0).Identifications(0))
                     optWithDataCarrier.Checked = True
                     optWithoutDataCarrier.Checked = False
@@ -115,6 +129,7 @@ Public Class frmTicketOrderItem
 
         'Additionnal prodauct cannot be added if no product selected
         addIsEnabled = Not Me.cmbProduct.SelectedItem Is Nothing
+        valid = valid And addIsEnabled
 
         If Not Me.cmbProduct.SelectedItem Is Nothing Then
             Dim prod As Product = DirectCast(Me.cmbProduct.SelectedItem, ListProductItem).product
@@ -372,6 +387,7 @@ Public Class frmTicketOrderItem
             Me.lstAdditionnalProducts.Items.Add(New ListOrderItem(dlg.orderItem))
             UpdateContext()
         End If
+        dlg.Dispose()
     End Sub
 
     Private Sub cmdEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdEdit.Click
@@ -399,6 +415,7 @@ Public Class frmTicketOrderItem
             Me.lstAdditionnalProducts.Items.Insert(index, selectedItem)
             UpdateContext()
         End If
+        dlg.Dispose()
 
     End Sub
 
