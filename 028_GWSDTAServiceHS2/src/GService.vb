@@ -370,12 +370,12 @@ Public Class GService
     Dim validation As GDTASaleAPI.ValidationView = Nothing
     Dim cErrList As New List(Of GWSDTACommon.CancelationError)
 
-    ' The product is looked up before the checks below. Uncontrolled products need no server call
-    ' and return an empty error list.
-    Dim pt As GDTAPersist.PublishedTicket = session.proxy.GetPublishedTicket(ticketOrderItem, GDTAPersist.PersistenceDepthEnum.WithoutChild)
+    ' A missing order item is rejected first, then the product is looked up. Uncontrolled products
+    ' need no server call and return an empty error list.
     If ticketOrderItem Is Nothing Then
-      Return GetRejectedCancelation(ticketOrderItem, GetErrorInfo(ErrorCodeEnum.PriceChanged))
+      Return New GWSDTACommon.CancelationError() {New GWSDTACommon.CancelationError(Nothing, Nothing, GetErrorInfo(ErrorCodeEnum.NoItemFoundWithId))}
     End If
+    Dim pt As GDTAPersist.PublishedTicket = session.proxy.GetPublishedTicket(ticketOrderItem, GDTAPersist.PersistenceDepthEnum.WithoutChild)
     If pt Is Nothing Then
       Return GetRejectedCancelation(ticketOrderItem, GetErrorInfo(ErrorCodeEnum.InvalidProduct))
     End If
