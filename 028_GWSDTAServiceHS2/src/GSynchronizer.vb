@@ -24,7 +24,8 @@ Friend Class GSynchronizer
         Return result
     End Function
     Public Shared Function GetNewCounterValue(key As String, mdb As GMDB) As Integer
-        Dim lockObj As String = _counterLocks(key)
+        Dim lockObj As String = Nothing
+        _counterLocks.TryGetValue(key, lockObj)
 
         If lockObj Is Nothing Then
             Return -1
