@@ -307,16 +307,18 @@ Friend Class GDTA
                 Return _order.ErrorCode
             Else
                 Dim items = New List(Of GACDTA.GOrderItem)()
+                Dim movedLinks = New List(Of KeyValuePair(Of GACDTA.GOrderItem, GACDTA.GOrderItem))()
                 For Each orderItem As GACDTA.GOrderItem In _order.OrderItems
                     items.Add(orderItem)
                     If orderItem.LinkedOperations IsNot Nothing Then
                         ' Iterating a copy is required, because removing from the list being
                         ' enumerated would throw InvalidOperationException. Printable linked
-                        ' operations leave their parent in _order and are handled as top-level
-                        ' items.
+                        ' operations leave their parent in _order while they are prepared as
+                        ' top-level items.
                         For Each linkOrderItem In orderItem.LinkedOperations.ToArray()
                             If linkOrderItem.Ticket.Printable.Value Then
                                 items.Add(linkOrderItem)
+                                movedLinks.Add(New KeyValuePair(Of GACDTA.GOrderItem, GACDTA.GOrderItem)(orderItem, linkOrderItem))
                                 orderItem.LinkedOperations.Remove(linkOrderItem)
                             End If
                         Next
@@ -341,6 +343,9 @@ Friend Class GDTA
                         Return GDeclaration.GetReservationsStatus.ErrInvalidProduct
                     End If
                 Next
+                For Each moved In movedLinks
+                    moved.Key.LinkedOperations.Add(moved.Value)
+                Next
                 ' Deletion errors are ignored so that a missing or locked photo file cannot fail a
                 ' successful load.
                 For Each item In items
@@ -358,7 +363,7 @@ Friend Class GDTA
 
     ''' <summary>
     ''' Commits the order kept from the latest GetReservations, including any printable linked
-    ''' operations moved out of their parents.
+    ''' operations, which are put back in their parents once prepared.
     ''' </summary>
     Public Shared Function CommitReservedOrder() As Boolean
         If GSDControl.GAccessControl.CurrentAccessControlType <> GSDControl.GAccessControl.AccessControlTypeEnum.DTAMode Then
