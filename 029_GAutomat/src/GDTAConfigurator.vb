@@ -208,7 +208,7 @@ L0:
         ' Initialise la QualaRixDTA
         If resetInventory AndAlso Not GD.InitQualarixDTA Then
             LogGError("Error InitQualarixDTA")
-            Return False
+            GoTo L0
         End If
         '' recuperation de la configuration DTA
         If Not InitControl() Then
@@ -358,7 +358,7 @@ L0:
         Dim contractors = GContractorCatalogue.GetAllContractors(CompanyCode)
         If contractors Is Nothing Then
             LogGError("GetAllContractors failed")
-            Return Nothing
+            GoTo L0
         End If
         For Each pContractor In contractors
             ' Unlike GetCatalogInfos, names and the sale flag come from the local contractors,
@@ -396,7 +396,7 @@ L0:
         Dim contractors = GContractorCatalogue.GetAllContractors(CompanyCode)
         If contractors Is Nothing Then
             LogGError("GetAllContractors failed")
-            Return False
+            GoTo L0
         End If
         ' Every contractor is first disabled and then re-enabled only if its CatalogId is in
         ' catalogIds. A Nothing or empty array therefore disables all catalogs, and duplicate ids
