@@ -220,6 +220,7 @@ Friend Class GMTicket
             Dim priceGroupCode As New GBString(RsPriceGroup.rdoColumns("PriceGroup_Code").Value)
             Dim priceGroup As New GPriceGroup
             If Not (GD.FindPriceGroup(UI.CompanyCode, priceGroupCode, priceGroup)) Then
+                RsPriceGroup.Close()
                 Return Nothing
             End If
             If GDTA.IsPriceGroupSaleEnabled(priceGroup) Then
