@@ -43,6 +43,7 @@ Friend Class GReload
         Try
             kdLib.Connect()
         Catch ex As Exception
+            Call kdLib.Dispose()
             Return New CheckKCView(CheckKCStatus.CommunicationDeviceError, ex.Message)
         End Try
 
