@@ -421,7 +421,9 @@ WriteTransaction_Error:
                 .Code.Value = "ICARD"
                 .Info.Value = cardIssuer
             End With
-            SOpe.AddNewSPaymentMoreInfo(info, False)
+            If Not SOpe.AddNewSPaymentMoreInfo(info, False) Then
+                Exit Function
+            End If
         End If
 
         AddPayment = True
@@ -466,6 +468,7 @@ WriteTransaction_Error:
                     End If
                     p = EndLine
                 Loop
+                If p = StartLine Then p = StartLine + 127 'ligne trop longue : on la coupe
 
                 strLine2Add = Mid(strReceipt, StartLine, p - StartLine) ' on ajoute la ligne trouvée
             Else
