@@ -392,7 +392,7 @@ Public Class GSaleInfo
                     End If
                     For Each linkope In LinkOpes
                         If linkope.IsPrintable Then
-                            GDTA.RevokePermissionAndBlockKeycard(MainOpe)
+                            GDTA.RevokePermissionAndBlockKeycard(linkope)
                             linkope.SOpe.RealNumberOfPrinted = 0
                             If Not linkope.UTIDs Is Nothing Then
                                 _lastprintBlockedSerialNumbers.AddRange(linkope.UTIDs)
