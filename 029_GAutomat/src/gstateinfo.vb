@@ -106,12 +106,12 @@ Public Class GStateInfo
 	
 	
 	Public Sub Write_FeederState1(ByVal vData As GDeclaration.EFeederState)
-		StateSuper.WriteInteger(SECTSTATE, "State1", CShort(vData))
+		StateSuper.WriteInteger("Feeder", "State1", CShort(vData))
 	End Sub
 	
 	
 	Public Sub Write_FeederState2(ByVal vData As GDeclaration.EFeederState)
-		StateSuper.WriteInteger(SECTSTATE, "State2", CShort(vData))
+		StateSuper.WriteInteger("Feeder", "State2", CShort(vData))
 	End Sub
 	
 	
