@@ -509,7 +509,7 @@ Public Class GCashDesk
         If SaleProfiles Is Nothing Then
             SaleProfiles = GetSaleProfiles()
         End If
-        Return SaleProfiles.Count > 0
+        Return SaleProfiles IsNot Nothing AndAlso SaleProfiles.Count > 0
     End Function
 
 
@@ -530,11 +530,11 @@ Public Class GCashDesk
                 ' Profiles whose model cannot be found are skipped silently.
                 If GGlobal.MCashDesk.FindCashDeskModel(New GBasic.GBString(cdk.CompanyCode), New GBasic.GBString(cdk.Code), cdkModel) Then
                     ' The key pads SortOrder to four digits so string order matches numeric order.
-                    ' Example: SortOrder 7 and code "B2" give "0007B2", which sorts before
-                    ' "0012A1".
-                    Dim sOrder As String = cdkModel.SortOrder.ToString("0000") & cdkModel.Code.Value
+                    ' Example: SortOrder 7 and code "B2" give a key starting "0007B2", which sorts
+                    ' before "0012A1".
+                    Dim sOrder As String = cdkModel.SortOrder.ToString("0000") & cdkModel.Code.Value & "|" & cdk.CompanyCode
                     ' Assigning by key means a model reached through two profiles with the same
-                    ' order and code appears once.
+                    ' company, order and code appears once.
                     fCDKModels(sOrder) = cdkModel
                 End If
             Next
