@@ -436,9 +436,11 @@ Public Class GCashier
       If GCommit Then
         Update = MDB.BeginTransaction()
       End If
-      Update = MCashier.UpdateCashier(Me, False)
-      If GCommit Then
-        MDB.EndTransaction(Update)
+      If Update Then
+        Update = MCashier.UpdateCashier(Me, False)
+        If GCommit Then
+          MDB.EndTransaction(Update)
+        End If
       End If
     End If
 
@@ -593,7 +595,7 @@ Public Class GCashier
     End If
 
     If lb_Mandatory Then
-      If mvarProfile_Code.Value = "" And mvarProfile_CompanyCode.Value = "" Then
+      If mvarProfile_Code.Value = "" Or mvarProfile_CompanyCode.Value = "" Then
         ' Le profile est obligatoire
         GDI.Error.Init(MMessage, 28, GCashier.Error_Renamed.EMandatoryProfile, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "Mandatory", "", "", 0, "")
         lb_Mandatory = False
