@@ -85,11 +85,14 @@ Public Class GCodeGenerator
      ByRef code As String) As Boolean
 
         If htGroup Is Nothing Then
-            htGroup = GetHashTable(GGroup.MakeItemList _
-            (Company, GroupType))
+            htGroup = New Hashtable()
+        End If
+        If Not htGroup.ContainsKey(GroupType) Then
+            htGroup.Add(GroupType, GetHashTable(GGroup.MakeItemList _
+            (Company, GroupType)))
         End If
 
-        If GetNextCodeFiveDigits(Company, htGroup, code) Then
+        If GetNextCodeFiveDigits(Company, CType(htGroup(GroupType), Hashtable), code) Then
             Return True
         Else
             GDI.Error.Init(MMessage, 70, EError_Code.EGroup, _
@@ -491,6 +494,11 @@ Public Class GCodeGenerator
 
         If htTickets Is Nothing Then
             htTickets = GetTicketHashTable(Company)
+            For Each c As String In Dim3Ticket.Values
+                If Not htTickets.ContainsKey(c) Then
+                    htTickets.Add(c, New GBasic.GItem(c, Company.Code.Value, ""))
+                End If
+            Next
         End If
 
         If GetNextAlphaCode5(Company, htTickets, code) Then
