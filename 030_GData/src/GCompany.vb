@@ -1303,9 +1303,14 @@ Partial Public Class GCompany
         Else
             ' Normalises the code to its integer form: "007" becomes "7", and "2.5" becomes "2"
             ' because CInt rounds half to even. A code that is non-numeric or outside the Integer
-            ' range makes CInt throw instead of returning False. Mandatory runs on both insert and
+            ' range is rejected with the mandatory code error. Mandatory runs on both insert and
             ' update, so this instance's Code is rewritten in place.
-            mvarCode.Value = CStr(CInt(mvarCode.Value))
+            Try
+                mvarCode.Value = CStr(CInt(mvarCode.Value))
+            Catch ex As Exception
+                GDI.Error.Init(MMessage, EGDDomain.EGDDGCompany, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCompany", "Mandatory", "", "", 0, "")
+                Mandatory = False
+            End Try
         End If
 
         ' tests if the LIBELLE is set.
@@ -1489,9 +1494,10 @@ Partial Public Class GCompany
         ' from the message table.
         ValidateTax = GDI.FindTax(mvarCode, New GBasic.GBString("EXO"), Tax)
 
-        ' ValidateTax keeps the result of the lookup, even when the tax had to be created here.
+        ' When the tax had to be created here, ValidateTax reports whether it now exists.
         If ValidateTax = False Then
             AddNewTaxAndTaxPeriod(mvarCode.Value, MMessage.FindMessage(MyDomainDefaultDataLabel, EDefaultDataLabel.EDDLTaxCodeEXO), MMessage.FindMessage(MyDomainDefaultDataLabel, EDefaultDataLabel.EDDLTaxLabelEXO), Date.Today, 0.0)
+            ValidateTax = GDI.FindTax(mvarCode, New GBasic.GBString(MMessage.FindMessage(MyDomainDefaultDataLabel, EDefaultDataLabel.EDDLTaxCodeEXO)), Tax)
         End If
     End Function
 
@@ -1713,11 +1719,11 @@ Partial Public Class GCompany
 
         If Init = True Then
             ' This Update also carries the FreeBook and TermBookInfo fields that InitFirstCompany
-            ' set only in memory. Its result is not assigned to Init.
+            ' set only in memory. Its result is assigned to Init.
             mvarPriceGroup_CompanyCode.Value = PriceGroup.CompanyCode.Value
             mvarPriceGroup_Code.Value = PriceGroup.Code.Value
             If Init = True Then
-                Update(GCommit)
+                Init = Update(GCommit)
             End If
         End If
         If Init = True Then
@@ -1749,10 +1755,12 @@ Partial Public Class GCompany
                 ' leaves it unchanged.
                 If Me.CashDeskLimit = 0 AndAlso WithDongle.Value = False Then
                     Me.CashDeskLimit = 1
-                    Me.Update(False)
+                    Init = Me.Update(False)
                 End If
-                CashDesk.Sale.Value = True
-                Init = CashDesk.AddNew(GCommit)
+                If Init = True Then
+                    CashDesk.Sale.Value = True
+                    Init = CashDesk.AddNew(GCommit)
+                End If
             End If
         End If
 
