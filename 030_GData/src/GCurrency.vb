@@ -117,14 +117,14 @@ Public Class GCurrency
                 ' Goes through the euro when both currencies are ECTIn and this one is not the
                 ' euro. This branch always ends with Exit Function, so a failed euro lookup
                 ' returns False without trying the direct rate below.
-                If mvarCode.Value <> GGlobal.GDI.EuroCurrency.Code.Value And mvarCompanyCode.Value <> GGlobal.GDI.EuroCurrency.CompanyCode.Value Then
+                If mvarCode.Value <> GGlobal.GDI.EuroCurrency.Code.Value Or mvarCompanyCode.Value <> GGlobal.GDI.EuroCurrency.CompanyCode.Value Then
                     Convert = GGlobal.GDI.EuroCurrency.FindExchangeRateIn(Me, Rate)
                     If Convert Then
                         ' The amount is divided by the euro-to-this-currency rate and then
                         ' multiplied by the euro-to-destination rate. With rates 2 and 3, 10
                         ' becomes 5 and then 15.
                         InterAmount = SourceAmount / Rate.Value
-                        If DestinCurrency.Code.Value <> GGlobal.GDI.EuroCurrency.Code.Value And DestinCurrency.CompanyCode.Value <> GGlobal.GDI.EuroCurrency.CompanyCode.Value Then
+                        If DestinCurrency.Code.Value <> GGlobal.GDI.EuroCurrency.Code.Value Or DestinCurrency.CompanyCode.Value <> GGlobal.GDI.EuroCurrency.CompanyCode.Value Then
                             Convert = GGlobal.GDI.EuroCurrency.FindExchangeRateIn(DestinCurrency, Rate)
                             If Convert Then
                                 DestinAmount = InterAmount * Rate.Value
@@ -161,10 +161,10 @@ Public Class GCurrency
         Rate_Renamed.Value = 0
         If mvarCode.Value = DestinCurrency.Code.Value And mvarCompanyCode.Value = DestinCurrency.CompanyCode.Value Then
             Rate_Renamed.Value = 1
-        ElseIf mvarCurrencyType = GDeclaration.ECurrencyType.ECTIn And DestinCurrency.CurrencyType = GDeclaration.ECurrencyType.ECTIn And mvarCode.Value <> GGlobal.GDI.EuroCurrency.Code.Value And mvarCompanyCode.Value <> GGlobal.GDI.EuroCurrency.CompanyCode.Value Then
+        ElseIf mvarCurrencyType = GDeclaration.ECurrencyType.ECTIn And DestinCurrency.CurrencyType = GDeclaration.ECurrencyType.ECTIn And (mvarCode.Value <> GGlobal.GDI.EuroCurrency.Code.Value Or mvarCompanyCode.Value <> GGlobal.GDI.EuroCurrency.CompanyCode.Value) Then
             FindConvertRateIn = GGlobal.GDI.EuroCurrency.FindExchangeRateIn(Me, Rate_Renamed)
             If FindConvertRateIn Then
-                If DestinCurrency.Code.Value <> GGlobal.GDI.EuroCurrency.Code.Value And DestinCurrency.CompanyCode.Value <> GGlobal.GDI.EuroCurrency.CompanyCode.Value Then
+                If DestinCurrency.Code.Value <> GGlobal.GDI.EuroCurrency.Code.Value Or DestinCurrency.CompanyCode.Value <> GGlobal.GDI.EuroCurrency.CompanyCode.Value Then
                     If Rate_Renamed.Value <> 0 Then
                         FindConvertRateIn = GGlobal.GDI.EuroCurrency.FindExchangeRateIn(DestinCurrency, InterRate)
                         ' The combined rate is the destination's euro rate divided by this
