@@ -120,8 +120,8 @@ Imports GBasic.GBasic
     Private Shared Function GetOrderBy(ByVal companyCode As GBasic.GBString, ByRef orderByQuery As String) As Boolean
         Dim SortOrderMethod As Boolean = False
         Dim CompanyDP As GDataPresentation = GDataProxy.GetDataPresentation(companyCode.Value, GDeclaration.EDataType.EDTB2BCustomer)
-        ' With no presentation found, orderByQuery keeps the value the caller passed in, and the
-        ' result is False.
+        ' With no presentation found, orderByQuery keeps the value the caller passed in, or Name if
+        ' that is empty, and the result is False.
         If Not CompanyDP Is Nothing Then
             SortOrderMethod = (CompanyDP.Representation = GDeclaration.ERepresentation.ERCodeName)
             Select Case CompanyDP.Representation
@@ -132,6 +132,9 @@ Imports GBasic.GBasic
                 Case GDeclaration.ERepresentation.ERNameCode
                     orderByQuery = "Name, Code"
             End Select
+        End If
+        If String.IsNullOrEmpty(orderByQuery) Then
+            orderByQuery = "Name"
         End If
         Return SortOrderMethod
     End Function
