@@ -771,6 +771,7 @@ Public NotInheritable Class GDataProxy
         _infoItems = New Dictionary(Of String, GInfoListItem)
         _dataPresentation = New Dictionary(Of String, GDataPresentation)
         _taxes = New Dictionary(Of String, GTax)
+        _actionPads = New Dictionary(Of String, GActionPad)
 
         _cashDesks = New Dictionary(Of String, GCashDesk)
         _masterAccountCashDesks = New Dictionary(Of String, GCashDesk)
