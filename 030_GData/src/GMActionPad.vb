@@ -331,7 +331,13 @@ Friend Class GMActionPad
             ' that was edited in the database.
             actionPad.Code.Value = IO.Path.GetFileNameWithoutExtension(filePath)
             actionPad.Label.Value = IO.Path.GetFileNameWithoutExtension(filePath)
-            actionPad.XMLDescriptionInternal = System.IO.File.ReadAllText(filePath)
+            Try
+                actionPad.XMLDescriptionInternal = System.IO.File.ReadAllText(filePath)
+            Catch ex As Exception
+                GDI.Error.InitWithString(ex.Message & vbNewLine & filePath, GBasic.GDeclaration.EErrorLevel.EInfo, "GMActionPad", "ImportFromFolder", companyCode.Value & " " & actionPad.Code.Value)
+                gTransaction = False
+                Continue For
+            End Try
             ' This is a plain string comparison, so a pad counts as system only when folderPath is
             ' spelled exactly like the model path, with the same trailing separator and casing.
             ' ImportFromModelForCompany builds the path the same way, so it matches.
