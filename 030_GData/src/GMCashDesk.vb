@@ -546,6 +546,10 @@ Friend Class GMCashDesk
         st = st & " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
 
         'open another result set on client
+        If Not MyCashDesks Is Nothing Then
+            MyCashDesks.Close()
+            MyCashDesks = Nothing
+        End If
         bOk = MDB.ExecuteQueryWithResult(st, MyCashDesks, nbrRows)
         ' A company with no desk sets EFindFirstCashDesk, clears the cursor and returns False.
         If bOk And Not MyCashDesks Is Nothing And nbrRows > 0 Then
@@ -554,6 +558,9 @@ Friend Class GMCashDesk
         Else
             'error, no row created
             GDI.Error.Init(MMessage, 11, Error_Renamed.EFindFirstCashDesk, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindFirstCashDesk", CompanyCode.Value, "", 0, "")
+            If Not MyCashDesks Is Nothing Then
+                MyCashDesks.Close()
+            End If
             MyCashDesks = Nothing
             bOk = False
         End If
@@ -1372,7 +1379,7 @@ Friend Class GMCashDesk
         End If
 
         If bOk Then
-            bOk = UnlinkCashDeskModelPaper(CashDeskModel, GCommit)
+            bOk = UnlinkCashDeskModelPaper(CashDeskModel, False)
         End If
 
 
@@ -1776,6 +1783,11 @@ Friend Class GMCashDesk
             Next
         End If
 
+        If Not rs Is Nothing Then
+            rs.Close()
+            rs = Nothing
+        End If
+
         'Reading Group/CashDeskMode linked on the network
         If bOk Then
             st = "SELECT Group_CompanyCode,Group_Type,Group_Code"
@@ -1807,6 +1819,11 @@ Friend Class GMCashDesk
             Next
         End If
 
+        If Not rs Is Nothing Then
+            rs.Close()
+            rs = Nothing
+        End If
+
         'Reading PriceGroup / CashDeskMode linked on the network
         If bOk Then
             st = "SELECT PriceGroup_CompanyCode,PriceGroup_Code"
@@ -1835,6 +1852,11 @@ Friend Class GMCashDesk
                     Exit For
                 End If
             Next
+        End If
+
+        If Not rs Is Nothing Then
+            rs.Close()
+            rs = Nothing
         End If
 
         'Reading contract customer / CashDeskMode linked on the network
@@ -2005,6 +2027,9 @@ Friend Class GMCashDesk
                         If bOk Then
                             bOk = LoadTicket(Tickets, nbrTickets, rs)
                         End If
+                        If Not bOk Then
+                            Exit For
+                        End If
                     Next
                 Else
                     'CashDeskModel is linked
@@ -2047,6 +2072,7 @@ Friend Class GMCashDesk
             ' When the model has no explicit price group links, every price group of each linked
             ' company is taken, except GDI.ReservedPriceGroup.
             If bOk And nbrPriceGroups = 0 Then
+                rs.Close()
                 For i = 0 To nbrCompanys - 1
                     st = "SELECT CompanyCode,Code,Label,Sale,Loyalty,Group_CompanyCode,Group_Code,Group_Type,SortOrder"
                     st = st & " FROM PriceGroup"
@@ -2110,7 +2136,7 @@ Friend Class GMCashDesk
             ' This check runs whatever bOk is. A company with no loaded price group or no loaded
             ' ticket is dropped from Companys, and so never reaches TmpCDMCompany. Tickets, price
             ' groups and contract customers already loaded for it stay in their collections.
-            For i = 1 To nbrCompanys
+            For i = 1 To Companys.Count
                 FillPriceGroup = False
                 FillTicket = False
 
@@ -2677,6 +2703,11 @@ Friend Class GMCashDesk
             End If
         End If
 
+        If Not rs Is Nothing Then
+            rs.Close()
+            rs = Nothing
+        End If
+
         'Read : Receive (only internal)
         q = "SELECT Master_Code FROM Transmission"
         q = q & " WHERE CompanyCode" & CashDesk.CompanyCode.VBtoSQLEgal
@@ -2688,6 +2719,11 @@ Friend Class GMCashDesk
                 ' This flag is set when the desk has a master for internal upload.
                 st = st Or GDeclaration.EAuthorizationMask.EAMCashDeskUpdateMachine
             End If
+        End If
+
+        If Not rs Is Nothing Then
+            rs.Close()
+            rs = Nothing
         End If
 
         'Read : Incoming sale, incoming reception
@@ -2702,6 +2738,11 @@ Friend Class GMCashDesk
             End If
         End If
 
+        If Not rs Is Nothing Then
+            rs.Close()
+            rs = Nothing
+        End If
+
         'Read : Income order, Income Inventory
         q = "SELECT Code FROM Transmission"
         ' The same flag is also set when this desk is the master of an internal download link, so
@@ -2714,6 +2755,11 @@ Friend Class GMCashDesk
             If nbr <> 0 Then
                 st = st Or GDeclaration.EAuthorizationMask.EAMCashDeskModelUpdateHistorical
             End If
+        End If
+
+        If Not rs Is Nothing Then
+            rs.Close()
+            rs = Nothing
         End If
 
         'Read : Send internal data through ftp
@@ -3699,6 +3745,10 @@ Friend Class GMCashDesk
             End If
         End If
 
+        If Not rs Is Nothing Then
+            rs.Close()
+        End If
+
         GetCashdeskCode = bOk
     End Function
 
@@ -3732,6 +3782,10 @@ Friend Class GMCashDesk
 
                 rs.MoveNext()
             End While
+        End If
+
+        If Not rs Is Nothing Then
+            rs.Close()
         End If
 
         Return res
