@@ -60,7 +60,7 @@ Class GMCompany
 
         bOK = MDB.ExecuteQueryWithResult(MySQL, CashierResult, nbr)
         If nbr = 0 Then
-            CashierResult.Close()
+            If Not CashierResult Is Nothing Then CashierResult.Close()
             bOK = False
         Else
             CashierCode.SQLToVB(CashierResult.rdoColumns("Code").Value)
@@ -615,6 +615,7 @@ Class GMCompany
 
             If bOK Then
                 MySQL = "DELETE FROM BarCodeField"
+                MySQL = MySQL & " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
                 bOK = MDB.ExecuteQuery(MySQL)
             End If
 
@@ -815,7 +816,7 @@ Class GMCompany
 
                 If CServices.ExistItem(Service.Code.Value) Then
                     ' GCommit False makes each insert join the transaction opened above.
-                    bOK = Company.LinkAutorisation(Service, False)
+                    If bOK Then bOK = Company.LinkAutorisation(Service, False)
                 End If
                 RefinfoResult.MoveNext()
             Next
@@ -941,6 +942,7 @@ Class GMCompany
         MySQL = MySQL & " FROM Company"
 
         bOK = MDB.ExecuteQueryWithResult(MySQL, result, nbr)
+        If bOK And nbr = 0 Then result.Close()
         bOK = bOK And nbr > 0
 
         If Not bOK Then
@@ -1046,7 +1048,7 @@ Class GMCompany
         Company.CDKOrderLimit = MyResult.rdoColumns("CDKOrderLimit").Value
         Company.UseTax.SQLToVB(MyResult.rdoColumns("UseTax").Value, MDB.BaseType)
         Company.B2BOrderBy = MyResult.rdoColumns("B2BOrderBy").Value
-        Company.AutomaticMoreInfoCancel.SQLToVB(MyResult.rdoColumns("AutomaticMoreInfoCancel"))
+        Company.AutomaticMoreInfoCancel.SQLToVB(MyResult.rdoColumns("AutomaticMoreInfoCancel").Value, MDB.BaseType)
         Company.SecondCurrency_CompanyCode.SQLToVB(MyResult.rdoColumns("SecondCurrency_CompanyCode"))
         Company.SecondCurrency_Code.SQLToVB(MyResult.rdoColumns("SecondCurrency_Code"))
         Company.FreeBookSaleDiscount_CompanyCode.SQLToVB(MyResult.rdoColumns("FreeBookSaleDiscount_CompanyCode").Value)
@@ -1062,7 +1064,7 @@ Class GMCompany
         Company.MailServerPort = MyResult.rdoColumns("MailServerPort").Value
         Company.MailServerLogin.SQLToVB(MyResult.rdoColumns("MailServerLogin").Value)
         Company.MailServerPwd.SQLToVB(MyResult.rdoColumns("MailServerPwd").Value)
-        Company.MailSSL.SQLToVB(MyResult.rdoColumns("MailSSL").Value)
+        Company.MailSSL.SQLToVB(MyResult.rdoColumns("MailSSL").Value, MDB.BaseType)
         Company.AddReportInfo_CompanyCode.SQLToVB(MyResult.rdoColumns("AddReportInfo_CompanyCode").Value)
         Company.AddReportInfo_Code.SQLToVB(MyResult.rdoColumns("AddReportInfo_Code").Value)
         ' The Ftp members are plain values, so they go through the shared ConvertFromSQL helpers
@@ -1385,6 +1387,7 @@ Class GMCompany
         ' cashier of the company blocks the delete.
         MySQL = MySQL & " AND Code<>'AA'"
         bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+        CloseResult(MyResult)
         If bOK And nbr > 0 Then
             GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
             bOK = False
@@ -1395,6 +1398,7 @@ Class GMCompany
             MySQL = MySQL & " FROM Support "
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1406,6 +1410,7 @@ Class GMCompany
             MySQL = MySQL & " FROM Background "
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1417,6 +1422,7 @@ Class GMCompany
             MySQL = MySQL & " FROM PrintingFormat "
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1428,6 +1434,7 @@ Class GMCompany
             MySQL = MySQL & " FROM Advert "
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1439,6 +1446,7 @@ Class GMCompany
             MySQL = MySQL & " FROM Calendar "
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1450,6 +1458,7 @@ Class GMCompany
             MySQL = MySQL & " FROM Tax "
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1461,6 +1470,7 @@ Class GMCompany
             MySQL = MySQL & " FROM ProductType "
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1472,6 +1482,7 @@ Class GMCompany
             MySQL = MySQL & " FROM CustomerType "
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1483,6 +1494,7 @@ Class GMCompany
             MySQL = MySQL & " FROM Unit "
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1496,6 +1508,7 @@ Class GMCompany
             MySQL = MySQL & " FROM MoreInfo "
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1507,6 +1520,7 @@ Class GMCompany
             MySQL = MySQL & " FROM TGroup "
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1518,6 +1532,7 @@ Class GMCompany
             MySQL = MySQL & " FROM InfoList "
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1529,6 +1544,7 @@ Class GMCompany
             MySQL = MySQL & " FROM ContractCustomer "
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1544,6 +1560,7 @@ Class GMCompany
             ' delete.
             MySQL = MySQL & " AND Code" & GDI.ReservedPriceGroup.VBtoSQLDiff
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1555,6 +1572,7 @@ Class GMCompany
             MySQL = MySQL & " FROM CashDesk "
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1566,6 +1584,7 @@ Class GMCompany
             MySQL = MySQL & " FROM CashDeskModel "
             MySQL = MySQL & " WHERE CompanyCode" & Company.Code.VBtoSQLEgal
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
+            CloseResult(MyResult)
             If bOK And nbr > 0 Then
                 GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
@@ -1577,6 +1596,11 @@ Class GMCompany
         Return (bOK)
 
     End Function
+
+    Private Sub CloseResult(ByRef rs As GMDBResultSet)
+        If Not (rs Is Nothing) Then rs.Close()
+        rs = Nothing
+    End Sub
 
     ''' <summary>
     ''' Account.AddNew(False) runs inside this method's transaction when GCommit is True, otherwise
