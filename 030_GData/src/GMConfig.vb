@@ -92,8 +92,8 @@ Module GMConfig
             mQuery &= "," & Config.CashPayment_Code.VBtoSQL
             mQuery &= "," & Config.UseControlTicketNumber.VBtoSQL(GGlobal.MDB.BaseType)
             mQuery &= "," & Config.NewFontsCodingUnit.VBtoSQL(GGlobal.MDB.BaseType)
-            mQuery &= "," & Config.StartDate.DateTimeVBtoSQL(GGlobal.MDB.BaseType)
-            mQuery &= "," & Config.EndDate.DateVBtoSQL(GGlobal.MDB.BaseType)
+            mQuery &= "," & Config.StartDate.DateVBtoSQL(GGlobal.MDB.BaseType)
+            mQuery &= "," & Config.EndDate.DateTimeVBtoSQL(GGlobal.MDB.BaseType)
             mQuery &= "," & Config.BlockingReason_CompanyCode.VBtoSQL
             mQuery &= "," & Config.BlockingReason_Code.VBtoSQL
             mQuery &= "," & Config.SaleProfileWithInventory.VBtoSQL(GGlobal.MDB.BaseType)
