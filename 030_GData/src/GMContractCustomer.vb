@@ -86,6 +86,10 @@ Friend Class GMContractCustomer
             End While
         End If
 
+        If mKeySet IsNot Nothing Then
+            mKeySet.Close()
+        End If
+
         ' Return result
         FindContractCustomerListWithLabel = MyOk
     End Function
@@ -182,7 +186,9 @@ Friend Class GMContractCustomer
         ' No rows is reported as False, like a query error, so the caller cannot tell the two
         ' apart by the return value.
         If MyCount = 0 Then
-            ContractCustomerResultSet.Close()
+            If ContractCustomerResultSet IsNot Nothing Then
+                ContractCustomerResultSet.Close()
+            End If
             MyOk = False
         End If
 
@@ -537,11 +543,11 @@ Friend Class GMContractCustomer
         myInsert = myInsert & "," & ContractCustomer.BMail.VBtoSQL
         myInsert = myInsert & "," & ContractCustomer.BContactName.VBtoSQL
         myInsert = myInsert & "," & ContractCustomer.Group_CompanyCode.VBtoSQL
-        myInsert = myInsert & "," & ContractCustomer.Group_Type.VBtoSQL
         myInsert = myInsert & "," & ContractCustomer.Group_Code.VBtoSQL
+        myInsert = myInsert & "," & ContractCustomer.Group_Type.VBtoSQL
         myInsert = myInsert & "," & ContractCustomer.PaymentGroup_CompanyCode.VBtoSQL
-        myInsert = myInsert & "," & ContractCustomer.PaymentGroup_Type.VBtoSQL
         myInsert = myInsert & "," & ContractCustomer.PaymentGroup_Code.VBtoSQL
+        myInsert = myInsert & "," & ContractCustomer.PaymentGroup_Type.VBtoSQL
         myInsert = myInsert & "," & ContractCustomer.Contract_CompanyCode.VBtoSQL
         myInsert = myInsert & "," & ContractCustomer.Contract_Code.VBtoSQL
         myInsert = myInsert & "," & ContractCustomer.AccountCode.VBtoSQL
@@ -722,7 +728,8 @@ Friend Class GMContractCustomer
         MyOk = False
 
         ' Reset
-        If ResetContractCustomerSortOrder(GCommit) Then
+        MyOk = ResetContractCustomerSortOrder(GCommit)
+        If MyOk Then
 
             ' Begin Transaction
             If GCommit Then
@@ -865,7 +872,7 @@ Friend Class GMContractCustomer
         Dim MyOk As Boolean
 
         ' Initialize return value
-        MyOk = False
+        MyOk = True
 
         ' Construct SQL update
         myUpdate = "UPDATE ContractCustomer SET"
@@ -1839,6 +1846,9 @@ Friend Class GMContractCustomer
             infoListItem.SQLToVB(rset.rdoColumns("ContractCustomerTypeLabel"))
             externalRef.SQLToVB(rset.rdoColumns("ExternalRef"))
         Else
+            If rset IsNot Nothing Then
+                rset.Close()
+            End If
             Return -1
         End If
         If rset IsNot Nothing Then
@@ -1941,6 +1951,9 @@ Friend Class GMContractCustomer
                 pageNumber = resNbr \ 50
             Else
                 pageNumber = (resNbr \ 50) + 1
+            End If
+            If idntRset IsNot Nothing Then
+                idntRset.Close()
             End If
         Else
             If idntRset IsNot Nothing Then
