@@ -53,6 +53,7 @@ namespace TorvoZo.Devices
     }
 
     /// <summary>What a ticket printer can print: printable area in dots, resolution in dpi and the allowed settings.</summary>
+    [Serializable]
     public class TicketPrinterCapabilities
     {
         public int BitsPerPixel { get; set; }
