@@ -1646,7 +1646,7 @@ namespace TorvoZo.Devices
 
                 // An optional Offline then Online pulse, 100 ms apart, lets listeners that react
                 // only to power-state changes notice that the device restarted.
-                if (ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate)
+                if (ActiveConfig != null && ActiveConfig.RaisePowerStateChangedEventAfterFirmwareUpdate)
                 {
                     SetPowerState(PowerState.Offline);
                     Thread.Sleep(100);
