@@ -961,9 +961,10 @@ namespace TorvoZo.Devices
                     OnTicketDetected(args);
                 }
             }
-            catch
+            catch (Exception ex)
             {
                 // ignore errors of the detection operation
+                Trace.WriteException("TicketReaderFamilyDeviceSO.TicketDetectionOperation_Completed()", ex, "TicketReader", "CDL");
             }
 
             Trace.Write("TicketReaderFamilyDeviceSO.TicketDetectionOperation_Completed() finished!", TraceLevel.Info, "TicketReader", "CDL");
