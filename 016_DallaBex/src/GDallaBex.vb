@@ -577,7 +577,7 @@ Public Class GDallaBex
         ' The highest existing code with this desk's prefix sets where numbering starts. LastCode
         ' here receives the query's row count, not a code.
         Phrase = "SELECT Max(Code) AS MCode FROM Client WHERE LEFT(Code,2)" + CashDeskCode.VBtoSQLEgal
-        Result = ExecuteQueryWithResult(Phrase, RecCtrRenum, LastCode)
+        If Result Then Result = ExecuteQueryWithResult(Phrase, RecCtrRenum, LastCode)
         If Result And LastCode > 0 AndAlso Not IsDBNull(RecCtrRenum.rdoColumns("MCode").Value) Then
             ' The last seven characters hold the counter: AB0000041 gives 41, so the first new
             ' code is AB0000042.

@@ -94,7 +94,7 @@ ErrorHandler:
         If GCommit Then
             ret = GGlobal.GGCI.BeginTransaction()
         End If
-        ret = GGlobal.MOrder.TransferAllFromClient(Client, ArchiveDate, SaleSourceTable, SaleDestinationTable, False)
+        If ret Then ret = GGlobal.MOrder.TransferAllFromClient(Client, ArchiveDate, SaleSourceTable, SaleDestinationTable, False)
         ' Payments move only after the sales transfer succeeded.
         If ret Then
             ret = GGlobal.MPaymentOrder.TransferAllFromClient(Client, ArchiveDate, PaymentSourceTable, PaymentDestinationTable, False)

@@ -654,7 +654,7 @@ Public Class GCurrency
     'QR pa00015
 
     Public Function DeleteAllPrices(ByVal GCommit As Boolean) As Boolean
-        Dim Ok As Boolean
+        Dim Ok As Boolean = True
         Dim Req As String
         ' With GCommit false, no transaction is begun or ended here, and the delete joins whatever
         ' the caller has open.
@@ -662,7 +662,7 @@ Public Class GCurrency
         ' Removes every price of this currency for this company only.
         Req = "DELETE FROM Price WHERE TCurrency_Code" & mvarCode.VBtoSQLEgal
         Req = Req & " AND TCurrency_CompanyCode" & mvarCompanyCode.VBtoSQLEgal
-        Ok = GGlobal.MDB.ExecuteQuery(Req)
+        If Ok Then Ok = GGlobal.MDB.ExecuteQuery(Req)
         If GCommit Then
             GGlobal.MDB.EndTransaction(Ok)
         End If

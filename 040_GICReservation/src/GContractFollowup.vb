@@ -1078,7 +1078,7 @@ Public Class GContractFollowup
             End If
             ' Validate gets False so it does not commit by itself. Both stores are committed or
             ' rolled back together below, according to the final Ret.
-            Ret = Invoice.Validate(False)
+            If Ret Then Ret = Invoice.Validate(False)
 
             If Ret Then
                 ' The customer, date window and "Invoice_Code IS NULL" test match the detail

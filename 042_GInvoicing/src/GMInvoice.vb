@@ -1746,7 +1746,7 @@ Public Class GMInvoice
     ''' </summary>
     Public Function UnInvoicingAdjustmentOperation(ByRef Invoice As GInvoice, ByRef GCommit As Boolean) As Boolean
         Dim SqlCommand As String
-        Dim ResultOK As Boolean
+        Dim ResultOK As Boolean = True
 
         If GCommit Then
             ResultOK = GGlobal.MDB.BeginTransaction()
@@ -1754,7 +1754,7 @@ Public Class GMInvoice
         SqlCommand = " UPDATE AdjustmentOperation SET Invoice_Code = NULL,Invoice_CompanyCode = NULL "
         SqlCommand = SqlCommand + " WHERE Invoice_CompanyCode " + Invoice.CompanyCode.VBtoSQLEgal
         SqlCommand = SqlCommand + " AND Invoice_Code " + Invoice.Code.VBtoSQLEgal
-        ResultOK = GGlobal.MDB.ExecuteQuery(SqlCommand)
+        If ResultOK Then ResultOK = GGlobal.MDB.ExecuteQuery(SqlCommand)
         If GCommit Then
             GGlobal.MDB.EndTransaction(ResultOK)
         End If

@@ -168,7 +168,7 @@ Friend Class GMLetter
         ' The details go before the letter and are passed False, so they open no transaction of
         ' their own and run inside the one opened here, if any. This way no LetterDetail row is
         ' left pointing at a deleted letter.
-        Result = DeleteLetterDetailsOfLetter(Letter, False)
+        If Result Then Result = DeleteLetterDetailsOfLetter(Letter, False)
         If Result Then Result = MDB.ExecuteQuery(Requete)
 
         If GCommit Then MDB.EndTransaction(Result)
@@ -455,7 +455,7 @@ Friend Class GMLetter
 
         Result = True
         If GCommit Then Result = MDB.BeginTransaction()
-        Result = MDB.ExecuteQuery(Requete)
+        If Result Then Result = MDB.ExecuteQuery(Requete)
         If GCommit Then MDB.EndTransaction(Result)
 
         If Result Then Return True
@@ -478,7 +478,7 @@ Friend Class GMLetter
 
         Result = True
         If GCommit Then Result = MDB.BeginTransaction()
-        Result = MDB.ExecuteQuery(Requete)
+        If Result Then Result = MDB.ExecuteQuery(Requete)
         If GCommit Then MDB.EndTransaction(Result)
 
         If Result Then Return True

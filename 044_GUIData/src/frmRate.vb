@@ -62,7 +62,7 @@ Friend Class frmRate
             Ok = GDataGDGlobal_definst.GD.BeginTransaction()
             ' Every stored rate is deleted and rebuilt from the grid in one transaction, so a row
             ' with a blank or null rate loses its rate on save.
-            Ok = GDataGDGlobal_definst.GD.DeleteAllExchangeRate(False)
+            If Ok Then Ok = GDataGDGlobal_definst.GD.DeleteAllExchangeRate(False)
             If Ok Then
                 For I = 0 To NbrRate - 1
                     If Trim(X.Value(I, CRATE)) <> "" Then
