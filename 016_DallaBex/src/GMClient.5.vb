@@ -596,6 +596,7 @@ ErrorHandler:
             If firstSelectAndWhereIdFamille.Length > 0 Then firstSelectAndWhereIdFamille.Append(" AND")
 
             ' On rajoute la construction précédente au reste de la condition
+            If prevNextOrderByClause.Length = 0 Then prevNextOrderByClause.Append("1=0")
             If prevNextOrderByClause.Length > 0 Then
                 prevNextOrderByClause.Append(" OR (" & firstSelectAndWhereIdFamille.ToString())
                 ' This is the final tie-breaker. Rows equal on every sort column are counted when

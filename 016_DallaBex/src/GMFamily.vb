@@ -1151,6 +1151,7 @@ Imports GGCardSystem
         ' The last alternative matches rows equal on every sort key whose Id sorts at or before
         ' the target's. This follows the Id tie-breaker, so the count includes the target row
         ' itself.
+        If sortQuery2.Length = 0 Then sortQuery2.Append("1=0")
         If sortQuery2.Length > 0 Then
             sortQuery2.Append(" OR (" & sortQuery1.ToString)
             ' The Id is rebuilt from CompanyCode and Code with the same FormatId expression the

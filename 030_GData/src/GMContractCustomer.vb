@@ -1922,6 +1922,7 @@ Friend Class GMContractCustomer
         If subClause.Length > 0 Then
             subClause.Append(" AND")
         End If
+        If greaterOrSmallerClause.Length = 0 Then greaterOrSmallerClause.Append("1=0")
         If greaterOrSmallerClause.Length > 0 Then
             greaterOrSmallerClause.Append(" OR (" & subClause.ToString)
             ' The last tie-break is Id, which is also the last ORDER BY key. Using <= counts the

@@ -2304,6 +2304,7 @@ Friend Class GMPriceGroup
         If requestOrderPart.Length > 0 Then
             requestOrderPart.Append(" AND")
         End If
+        If requestWherePart.Length = 0 Then requestWherePart.Append("1=0")
         If requestWherePart.Length > 0 Then
             requestWherePart.Append(" OR (" & requestOrderPart.ToString)
             requestWherePart.Append(

@@ -390,6 +390,7 @@ Partial Friend Class GMTicket
         ' The last OR branch covers rows equal on every sort key and breaks ties with "<=" against
         ' the target, so the target itself is counted. Nbr is then the target's 1-based position
         ' in the sorted list.
+        If clauseTwo.Length = 0 Then clauseTwo.Append("1=0")
         If clauseTwo.Length > 0 Then
             clauseTwo.Append(" OR (" & clauseOne.ToString())
             clauseTwo.Append(" '" & GBasic.GGBasic.FormatId(
