@@ -345,7 +345,7 @@ Imports System.Runtime.InteropServices
         GResult = GGlobal.GGCI.ExecuteQueryWithResult(GRequest, LinkClientPaymentMoreInfoResult, GCount)
         ' Closed here because no FindNext call follows an empty result.
         If GCount = 0 Then
-            LinkClientPaymentMoreInfoResult.Close()
+            If Not LinkClientPaymentMoreInfoResult Is Nothing Then LinkClientPaymentMoreInfoResult.Close()
             GResult = False
         Else
             Call InitPaymentMoreInfo(MoreInfoCompanyCode, MoreInfoCode, Info)

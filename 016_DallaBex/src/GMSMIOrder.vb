@@ -61,7 +61,7 @@
         ActionResult = GGlobal.GGCI.ExecuteQueryWithResult(LocalQuery, Result, I)
 
         If I = 0 Then
-            Result.Close()
+            If Not Result Is Nothing Then Result.Close()
             ActionResult = False
         End If
 
