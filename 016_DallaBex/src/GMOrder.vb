@@ -666,8 +666,8 @@ Public Class GMOrder
 
     ''' <summary>
     ''' Amount is created when Nothing and reset to 0, so it stays 0 when the client has no orders
-    ''' and SUM gives NULL. The sum is filtered on client code only, across all companies. The
-    ''' return value tells whether the query ran.
+    ''' and SUM gives NULL. The sum is filtered on the client's company and code. The return
+    ''' value tells whether the query ran.
     ''' </summary>
     Public Function GetOrderTotal(ByVal Client As GClient, ByVal Edited As Boolean, ByRef Amount As GBDouble) As Boolean
         Dim SQLQuery As String
@@ -683,6 +683,7 @@ Public Class GMOrder
         SQLQuery = "SELECT SUM(TotalAmount)"
         SQLQuery = SQLQuery & " FROM " & IIf(Edited, GGlobal.GGCI.GetOrderTableName(EOrderWorkTable.EOWTEdit), GGlobal.GGCI.GetOrderTableName(EOrderWorkTable.EOWTCurrent))
         SQLQuery = SQLQuery & " WHERE Client_Code" & Client.Code.VBtoSQLEgal
+        SQLQuery = SQLQuery & " AND CompanyCode" & Client.CompanyCode.VBtoSQLEgal
         Dt = New System.Data.DataTable()
         Result = GGlobal.GGCI.ExecuteQueryWithResultNoNbr(SQLQuery, Dt)
         If Dt.Rows.Count > 0 Then
