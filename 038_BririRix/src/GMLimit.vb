@@ -439,10 +439,10 @@ Friend Class GMLimit
 		If Not Limit.CriteriaList Is Nothing Then
 			For CriteriaCount = 1 To Limit.CriteriaList.Count
 				If Limit.CriteriaList.Item(CriteriaCount).Criteria = Criteria Then
-					' Any comparison other than equality yields False whatever the value.
+					' Any comparison other than equality negates the value.
 					' CBool throws InvalidCastException when Val is not convertible to
 					' Boolean.
-					Val1.Value = CBool(Limit.CriteriaList.Item(CriteriaCount).Val.Value) And Limit.CriteriaList.Item(CriteriaCount).Comparison = EComparison.ECEgal
+					Val1.Value = (CBool(Limit.CriteriaList.Item(CriteriaCount).Val.Value) = (Limit.CriteriaList.Item(CriteriaCount).Comparison = EComparison.ECEgal))
 					' Assigned, not appended, so when several criteria match only the last one
 					' counts.
 					ReturnSQLString = " AND " & Field & "=" & Val1.VBtoSQL(BaseType)
