@@ -137,4 +137,29 @@ Public Class DallaBexTests
         rs.Close()
     End Sub
 
+    <Fact>
+    Public Sub RenumberedClientsTakeTheDeskPrefixAndItsCounter()
+        ' A desk that has no client of its own prefix yet: the highest code is NULL, numbering
+        ' starts at 1, and the counter is the last code given, so a later pass goes on from it.
+        Dim SavedDesk As String = GGC.CashDeskCode.Value, SavedCompany As GBString = GGC.CompanyCode
+        Dim SavedCounter As Integer = GGC.LastClientCode
+        GGC.CashDeskCode.Value = "ZY"
+        GGC.CompanyCode = Company01
+        Try
+            NewClient("41", "74400")
+            NewClient("42", "74400")
+            Assert.True(GGC.RenumClient(New Collection), GGC.Error.ToString())
+            Assert.True(GGC.FindClient(Company01, New GBString("ZY0000002"), New GClient), GGC.Error.ToString())
+            Assert.Equal(2, GGC.LastClientCode)
+            NewClient("43", "74400")
+            Assert.True(GGC.RenumClient(New Collection), GGC.Error.ToString())
+            Assert.True(GGC.FindClient(Company01, New GBString("ZY0000003"), New GClient), GGC.Error.ToString())
+            Assert.Equal(3, GGC.LastClientCode)
+        Finally
+            GGC.CashDeskCode.Value = SavedDesk
+            GGC.CompanyCode = SavedCompany
+            GGC.LastClientCode = SavedCounter
+        End Try
+    End Sub
+
 End Class
