@@ -25,12 +25,14 @@ Public Class AccessControlTests
     Private Class Coder
         Implements GKDLibCS.IDataCarrierUpdater
         Public Written As GKDLibCS.RFDataCarrier
+        Public Fails As Boolean
 
         Public Function ReadDataCarrier(ByVal readingUnit As GKDLibCS.ReadingUnit, Optional ByVal flags As GKDLibCS.ReadFlags = GKDLibCS.ReadFlags.None) As GKDLibCS.RFDataCarrier Implements GKDLibCS.IDataCarrierUpdater.ReadDataCarrier
             Return Written
         End Function
 
         Public Sub UpdateDataCarrier(ByVal dataCarrier As GKDLibCS.RFDataCarrier) Implements GKDLibCS.IDataCarrierUpdater.UpdateDataCarrier
+            If Fails Then Throw New InvalidOperationException("The card was taken off the coder")
             Written = dataCarrier
         End Sub
     End Class
@@ -145,6 +147,21 @@ Public Class AccessControlTests
         Request.RTicketsCodes.Add(New GDevice.GRTicketCode With {.TicketCode = "HA301", .StartValidity = Date.Today, .EndValidity = Date.Today, .PermissionUPID = ""})
         Dim dc As New GKDLibCS.RFDataCarrier With {.Descriptor = New GKDLibCS.RFDataCarrierDescriptor With {.ChipId = 9, .SerialNumber = 4455003UL}}
         Assert.False(AC.EncodeKeycard(New Coder, dc, Request, False, False, False).Value)
+        Assert.Equal(GDevice.GDeclaration.ERequestStatus.HS2_CONTROL_DEVICE__ERROR, Request.Status)
+    End Sub
+
+    <Fact>
+    Public Sub FailedCardWriteIsNoSuccess()
+        AddTicket("HA6", GData.GDeclaration.ETicketPermissionType.ETPTDays, 1)
+        Dim Request As New GDevice.GRequest
+        Request.CompanyCode.Value = "1"
+        Request.CashDeskCode.Value = "3"
+        Request.Code.Value = "01-3-1011"
+        Request.SerialNumber.Value = "9-4455007-3"
+        Request.TicketCode.Value = "HA601"
+        Request.RTicketsCodes.Add(New GDevice.GRTicketCode With {.TicketCode = "HA601", .StartValidity = Date.Today, .EndValidity = Date.Today, .PermissionUPID = ""})
+        Dim dc As New GKDLibCS.RFDataCarrier With {.Descriptor = New GKDLibCS.RFDataCarrierDescriptor With {.ChipId = 9, .SerialNumber = 4455007UL}}
+        Assert.False(AC.EncodeKeycard(New Coder With {.Fails = True}, dc, Request, False, False, False).Value)
         Assert.Equal(GDevice.GDeclaration.ERequestStatus.HS2_CONTROL_DEVICE__ERROR, Request.Status)
     End Sub
 
