@@ -151,6 +151,7 @@ Public Class GDSupport
                     supportCode = SupportList(idx)
                     'Load Printer.Source code
                     idxDotCode = CType(InStr(1, SubList(idx), ",", CompareMethod.Binary), Short)
+                    If idxDotCode = 0 Then Continue For
                     codePrinter = CType(Mid(SubList(idx), 1, idxDotCode - 1), Integer)
                     codeSource = CType(Mid(SubList(idx), idxDotCode + 1), Integer)
                     currentPrinter = GPrinter.GetPrinter(codePrinter)
