@@ -111,7 +111,7 @@ Class GMCompany
 
         bOK = MDB.ExecuteQueryWithResult(MySQL, CashDeskModelResult, nbr)
         If nbr = 0 Then
-            CashDeskModelResult.Close()
+            If Not CashDeskModelResult Is Nothing Then CashDeskModelResult.Close()
             bOK = False
         Else
             CashDeskModelCode.SQLToVB(CashDeskModelResult.rdoColumns("Code").Value)

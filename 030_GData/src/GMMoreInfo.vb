@@ -344,7 +344,7 @@ Friend Class GMMoreInfo
 
         ReturnValue = GGlobal.MDB.ExecuteQueryWithResult(SQLQuery, Result, RecordCount)
         If RecordCount = 0 Then
-            Result.Close()
+            If Not Result Is Nothing Then Result.Close()
             ReturnValue = False
         End If
         If ReturnValue Then
@@ -1458,7 +1458,7 @@ Friend Class GMMoreInfo
         ReturnValue = GGlobal.MDB.ExecuteQueryWithResult(SQLQuery, PaymentLinkMoreInfoResult, RecCount)
 
         If RecCount = 0 Then
-            PaymentLinkMoreInfoResult.Close()
+            If Not PaymentLinkMoreInfoResult Is Nothing Then PaymentLinkMoreInfoResult.Close()
             ReturnValue = False
         Else
             InitPaymentLinkMoreInfoWithResult(PaymentLinkMoreInfoResult, MoreInfo, Obligatory, MIOrder)

@@ -1372,7 +1372,7 @@ Friend Class GMPayment
 
         FindFirstTaxPeriod = MDB.ExecuteQueryWithResult(SqlString, TaxPeriodResult, MyRowCount)
         If MyRowCount = 0 Then
-            TaxPeriodResult.Close()
+            If Not TaxPeriodResult Is Nothing Then TaxPeriodResult.Close()
             FindFirstTaxPeriod = False
         Else
             StartDate.SQLToVB(TaxPeriodResult.rdoColumns("StartDate").Value)

@@ -473,7 +473,7 @@ Friend Class GMPrinting
 
         Ok = GGlobal.MDB.ExecuteQueryWithResult(Sql, BarCodeField_Result, NbrEnr)
         If NbrEnr = 0 Then
-            BarCodeField_Result.Close()
+            If Not BarCodeField_Result Is Nothing Then BarCodeField_Result.Close()
             Ok = False
         End If
 
@@ -511,7 +511,7 @@ Friend Class GMPrinting
 
         Ok = GGlobal.MDB.ExecuteQueryWithResult(Sql, PictureField_Result, NbrEnr)
         If NbrEnr = 0 Then
-            PictureField_Result.Close()
+            If Not PictureField_Result Is Nothing Then PictureField_Result.Close()
             Ok = False
         End If
 
