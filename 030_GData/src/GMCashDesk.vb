@@ -2086,6 +2086,9 @@ Friend Class GMCashDesk
                         ' group shares no ticket with the model's groups.
                         bOk = LoadPriceGroup(CashDeskModel, PriceGroups, nbrPriceGroups, rs, nbrGroups)
                     End If
+                    If Not bOk Then
+                        Exit For
+                    End If
                 Next
             ElseIf bOk Then
                 bOk = LoadPriceGroup(CashDeskModel, PriceGroups, nbrPriceGroups, rs, nbrGroups)
@@ -2111,6 +2114,7 @@ Friend Class GMCashDesk
             ' Valid filter. This applies only to companies whose SaleContractCustomer flag is set
             ' on the company link.
             If bOk And nbrCustomers = 0 Then
+                rs.Close()
                 For i = 0 To nbrCompanys - 1
                     If SaleCC.Item(Companys.Item(i + 1).Code.Value) Then
                         st = "SELECT CompanyCode,Code FROM ContractCustomer"
@@ -2123,6 +2127,9 @@ Friend Class GMCashDesk
                             ' customer is kept only when its contract reaches a loaded price
                             ' group.
                             bOk = LoadContractCustomer(PriceGroups, ContractCustomers, nbrCustomers, rs)
+                        End If
+                        If Not bOk Then
+                            Exit For
                         End If
                     End If
                 Next
