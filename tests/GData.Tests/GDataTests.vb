@@ -186,6 +186,44 @@ Public Class GDataTests
     End Sub
 
     ''' <summary>
+    ''' Deleting a company's rows leaves the bar-code fields of the other companies.
+    ''' </summary>
+    <Fact>
+    Public Sub DeletingACompanyKeepsTheBarCodeFieldsOfTheOthers()
+        Dim Field As New GBarCodeField
+        Field.CompanyCode.Value = "1"
+        Field.Label.Value = "Pass number"
+        Field.PrintingFormat_Code.Value = "PF1"
+        Assert.True(Field.AddNew(False), GD.Error.ToString())
+        Assert.True(New GCompany().DeleteAll(New GBString("8"), False), GD.Error.ToString())
+        Dim Rows As GMDBResultSet = Nothing
+        Dim Nbr As Integer
+        Assert.True(GD.ExecuteQueryWithResult("SELECT Label FROM BarCodeField WHERE CompanyCode='1' AND PrintingFormat_Code='PF1'", Rows, Nbr))
+        Assert.Equal(1, Nbr)
+    End Sub
+
+    ''' <summary>
+    ''' A contract customer keeps the type and the code of its group and of its payment group.
+    ''' </summary>
+    <Fact>
+    Public Sub ContractCustomerKeepsTheTypeAndCodeOfItsGroups()
+        Dim Customer As New GContractCustomer
+        Customer.CompanyCode.Value = "1"
+        Customer.Code.Value = "CC1"
+        Customer.Name.Value = "North Hall"
+        Customer.Group_CompanyCode.Value = "1"
+        Customer.Group_Type.Value = "GT"
+        Customer.Group_Code.Value = "G1"
+        Customer.PaymentGroup_CompanyCode.Value = "1"
+        Customer.PaymentGroup_Type.Value = "PT"
+        Customer.PaymentGroup_Code.Value = "P1"
+        Assert.True(Customer.AddNew(False), GD.Error.ToString())
+        Dim Found As New GContractCustomer
+        Assert.True(Found.Find(Company01, New GBString("CC1")), GD.Error.ToString())
+        Assert.Equal({"GT", "G1", "PT", "P1"}, {Found.Group_Type.Value.Trim(), Found.Group_Code.Value.Trim(), Found.PaymentGroup_Type.Value.Trim(), Found.PaymentGroup_Code.Value.Trim()})
+    End Sub
+
+    ''' <summary>
     ''' A cashier's profile allows only the services linked to it.
     ''' </summary>
     <Fact>
