@@ -1183,7 +1183,7 @@ namespace TorvoZo.Devices
 
                 IntPtr ptr1 = data1.Scan0;
                 int stride1 = data1.Stride;    // Absolute row bytes
-                int shift1 = data1.Stride / (data1.Width);  // Relative column bytes
+                int shift1 = Image.GetPixelFormatSize(data1.PixelFormat) / 8;  // Relative column bytes
 
                 PixelData* rowPtr1 = (PixelData*)ptr1.ToPointer();
                 PixelData* pixelPtr1 = rowPtr1;
@@ -1194,7 +1194,7 @@ namespace TorvoZo.Devices
 
                 IntPtr ptr2 = data2.Scan0;
                 int stride2 = data2.Stride;    // Absolute row bytes
-                int shift2 = data2.Stride / (data2.Width);  // Relative column bytes
+                int shift2 = Image.GetPixelFormatSize(data2.PixelFormat) / 8;  // Relative column bytes
 
                 PixelData* rowPtr2 = (PixelData*)ptr2.ToPointer();
                 PixelData* pixelPtr2 = rowPtr2;

@@ -1021,7 +1021,7 @@ namespace TorvoZo.Devices
                     System.Drawing.Imaging.ImageLockMode.ReadOnly,
                     System.Drawing.Imaging.PixelFormat.Format24bppRgb);
                 int stride = bitmapData.Stride;
-                int pixelSize = bitmapData.Stride / bitmapData.Width;
+                int pixelSize = Image.GetPixelFormatSize(bitmapData.PixelFormat) / 8;
                 byte* pBitmapPixels = (byte*)bitmapData.Scan0.ToPointer();
 
                 for (int row = 0; row < height; ++row)
@@ -1091,7 +1091,7 @@ namespace TorvoZo.Devices
                 int stride = bitmapData.Stride;
                 // One byte is copied per pixel, row by row, and stride padding is skipped. A 3 x 2
                 // bitmap therefore yields 6 bytes.
-                int pixelSize = bitmapData.Stride / bitmapData.Width;
+                int pixelSize = Image.GetPixelFormatSize(bitmapData.PixelFormat) / 8;
                 IntPtr scan0 = bitmapData.Scan0;
                 byte* pBitmapPixels = (byte*)scan0.ToPointer();
                 int j = 0;
