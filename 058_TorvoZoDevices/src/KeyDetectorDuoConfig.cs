@@ -132,7 +132,7 @@ namespace TorvoZo.Devices
       {
          StringBuilder str = new StringBuilder();
          str.Append("DeviceConfig {");
-         str.Append("Type=");
+         str.Append("Type=\"");
          str.Append(GetType().Name);
          str.Append("\", ComPort=\"");
          str.Append(this.PortName);

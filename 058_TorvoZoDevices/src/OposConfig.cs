@@ -206,7 +206,7 @@ namespace TorvoZo.Devices
 
             info.Append("DeviceConfig {");
 
-            info.Append("Type=");
+            info.Append("Type=\"");
             info.Append(this.GetType().Name);
             info.Append("\", ComPort=\"");
             info.Append(PortName);
