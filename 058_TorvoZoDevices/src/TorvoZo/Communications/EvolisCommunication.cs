@@ -49,7 +49,8 @@ namespace TorvoZo.Communications
         /// <returns>Die Objektbeschreibung.</returns>
         public override string ToString()
         {
-            return GetProperties().ToString();
+            Properties props = GetProperties();
+            return props != null ? props.ToString() : base.ToString();
         }
 
         /// <summary>

@@ -55,7 +55,8 @@ namespace TorvoZo.Communications
         /// <returns>Object descriptor as string</returns>
         public override string ToString()
         {
-            return GetProperties().ToString();
+            Properties props = GetProperties();
+            return props != null ? props.ToString() : base.ToString();
         }
 
 
