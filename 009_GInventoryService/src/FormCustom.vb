@@ -425,16 +425,17 @@ Friend Class FormCustom
         '
         ' one by one move
         '
-        Dim firstSelected As Integer = listBox.SelectedIndices(0)
+        Dim selection(listBox.SelectedIndices.Count - 1) As Integer
+        listBox.SelectedIndices.CopyTo(selection, 0)
         ' SelectedIndex on a multi-select list is the lowest selected index, so a block already at
-        ' the top is not moved. The loop walks the block top-down and swaps each item with the one
-        ' above it, so the item above the block ends up below it. For example, A B C D with C and
+        ' the top is not moved. The loop walks the selected items top-down and swaps each with the
+        ' one above it, so the item above a block ends up below it. For example, A B C D with C and
         ' D selected becomes A C B D, then A C D B.
         For selectionIndex As Integer = 0 To listBox.SelectedIndices.Count - 1
             '
             ' a) myself
             '
-            Dim selectedIndex As Integer = firstSelected + selectionIndex
+            Dim selectedIndex As Integer = selection(selectionIndex)
             Dim selected As Object = listBox.Items(selectedIndex)
             '
             ' b) the one before
@@ -475,15 +476,15 @@ Friend Class FormCustom
         '
         ' one by one move
         '
-        Dim firstSelected As Integer = listBox.SelectedIndices(listBox.SelectedIndices.Count - 1)
-        ' Walks the block bottom-up from the last selected index, which is held in firstSelected,
-        ' and swaps each item with the one below it. The item below the block therefore ends up
-        ' above it.
+        Dim selection(listBox.SelectedIndices.Count - 1) As Integer
+        listBox.SelectedIndices.CopyTo(selection, 0)
+        ' Walks the selected items bottom-up from the last selected index and swaps each with the
+        ' one below it. The item below a block therefore ends up above it.
         For selectionIndex As Integer = 0 To listBox.SelectedIndices.Count - 1
             '
             ' a) myself
             '
-            Dim selectedIndex As Integer = firstSelected - selectionIndex
+            Dim selectedIndex As Integer = selection(selection.Length - 1 - selectionIndex)
             Dim selected As Object = listBox.Items(selectedIndex)
             '
             ' b) the one after
