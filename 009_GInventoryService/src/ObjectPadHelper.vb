@@ -282,13 +282,13 @@ Friend Class ObjectPadHelper
                         _filtersFromString.Remove(filter.Id)
                     End If
 
-                    If _filtersFromInfoList.ContainsKey(filter.Id) Then
+                    If _filtersFromDoubleStart.ContainsKey(filter.Id) OrElse _filtersFromDoubleEnd.ContainsKey(filter.Id) Then
                         _dataTableFilterUpdated = True
                         _filtersFromDoubleStart.Remove(filter.Id)
                         _filtersFromDoubleEnd.Remove(filter.Id)
                     End If
 
-                    If _filtersFromInfoList.ContainsKey(filter.Id) Then
+                    If _filtersFromDate.ContainsKey(filter.Id) Then
                         _dataTableFilterUpdated = True
                         _filtersFromDate.Remove(filter.Id)
                     End If
