@@ -157,6 +157,43 @@ namespace Configurator.Tests
         }
 
         [Fact]
+        public void APadRenamedToATakenCodeAndSavedAgainKeepsThePadThatHasTheCode()
+        {
+            const string Pads = "DELETE FROM ActionPad WHERE CompanyCode='1' AND Code IN ('PADA', 'PADA0', 'PADA00', 'PADB')";
+            Exec(Pads);
+            Company();
+            var first = new GData.GActionPad();
+            first.CompanyCode.Value = "1";
+            first.Code.Value = "PADA";
+            first.Label.Value = "First";
+            first.XMLDescription = "<ActionPadPanel />";
+            new GActionPadHolder(first, true).Save();
+            var second = new GData.GActionPad();
+            second.CompanyCode.Value = "1";
+            second.Code.Value = "PADB";
+            second.Label.Value = "Second";
+            second.XMLDescription = "<ActionPadPanel />";
+            var holder = new GActionPadHolder(second, true);
+            holder.Save();
+
+            // The taken code gets the first free suffix; the second save keeps the pad where it is.
+            holder.Code = "PADA";
+            holder.Save();
+            holder.Label = "Second, edited";
+            holder.Save();
+
+            Assert.Equal("PADA0", holder.Code);
+            var stored = new GData.GActionPad();
+            Assert.True(stored.Find("1", "PADA"));
+            Assert.Equal("First", stored.Label.Value);
+            Assert.True(stored.Find("1", "PADA0"));
+            Assert.Equal("Second, edited", stored.Label.Value);
+            Assert.False(stored.Find("1", "PADB"));
+            Assert.False(stored.Find("1", "PADA00"));
+            Exec(Pads);
+        }
+
+        [Fact]
         public void UserPreferenceIsSavedWithThePriceCategoryAndProductPickedFromItsLists()
         {
             LoginView login = Login(Company(), "PREF", out _);
