@@ -56,6 +56,7 @@ Public Class frmTicketOrderItem
             optWithoutDepotTicket.Checked = True
 
             numPrice.Value = .UnitPrice.Amount
+            numQuantity.Value = .Quantity
             SelectProductItem(cmbProduct, .ProductId)
             If (.PriceCategoryId <> "") Then
                 SelectCategoryItem(cmbPriceCategory, .PriceCategoryId)
