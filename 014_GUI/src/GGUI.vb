@@ -534,7 +534,7 @@ Public Class GGUI
         .Print()
       Catch ex As Exception
         'StandardPrintController.OnEndPrint sub can throw an exception
-        MsgBox(GUII.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUPrintingFailed) + vbCrLf + vbCrLf + ex.Message, MsgBoxStyle.Question Or MsgBoxStyle.SystemModal Or MsgBoxStyle.Critical)
+        MsgBox(GUII.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUPrintingFailed) + vbCrLf + vbCrLf + ex.Message, MsgBoxStyle.SystemModal Or MsgBoxStyle.Critical)
       End Try
     End With
   End Sub
