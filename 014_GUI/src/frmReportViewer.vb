@@ -257,7 +257,7 @@ Friend Class frmReportViewer
             ' Unlike PrintToPrinter, this lets the user pick printer and pages first.
             CrystalViewer.PrintReport()
         Catch ex As Exception
-            MsgBox(GGlobal.GUII.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.EGUPrintingFailed) + vbNewLine + vbNewLine + ex.Message, MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.SystemModal)
+            MsgBox(GGlobal.GUII.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.EGUPrintingFailed) + vbNewLine + vbNewLine + ex.Message, MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal)
 
         End Try
     End Sub
