@@ -149,12 +149,10 @@ Public Class GLogMaker
             End If
 
             ' Writing to an existing name appends to that file instead of replacing it.
-            Dim sw As StreamWriter = File.AppendText(filePath)
-
-            sw.WriteLine(msg)
-            sw.Flush()
-            sw.Close()
-            sw.Dispose()
+            Using sw As StreamWriter = File.AppendText(filePath)
+                sw.WriteLine(msg)
+                sw.Flush()
+            End Using
         Catch ex As Exception
             ' Silence
         End Try
@@ -282,11 +280,10 @@ Public Class GLogMaker
 
                 Dim isNew As Boolean = Not File.Exists(filePath)
 
-                Dim sw As StreamWriter = File.AppendText(filePath)
-
-                sw.WriteLine(msg)
-                sw.Flush()
-                sw.Close()
+                Using sw As StreamWriter = File.AppendText(filePath)
+                    sw.WriteLine(msg)
+                    sw.Flush()
+                End Using
 
                 ' Stamping the creation time on a new file makes it the day of the first write.
                 ' MakeArchi uses that date to decide rotation.
