@@ -96,12 +96,15 @@ Partial Public MustInherit Class GService
         End If
 
         'Cancel item
+        Dim bookedQuantity As Integer = originalOrderItem.Quantity
         If Not Me.CancelOrderItem(originalOrderItem, CInt(itemIdentifier.Quantity), cancelationError) Then
             Return cancelationError
         End If
 
-        'Cancel sub items
+        'Cancel sub items (their ratio is based on the booked quantity, restored for this call)
+        originalOrderItem.Quantity = bookedQuantity
         Me.CancelSubItems(originalOrderItem, CInt(itemIdentifier.Quantity))
+        originalOrderItem.Quantity = CInt(itemIdentifier.Quantity)
 
         'Store item and return cancelation result
         Me.PersistCancelation(originalOrder, originalOrderItem)
@@ -397,6 +400,7 @@ Partial Public MustInherit Class GService
     ''' </summary>
     Private Function CancelSubItems(ByVal mainItem As GDta.GDTAPersist.AbstractOrderItem, ByVal canceledQuantity As Integer) As GWSDTACommon.CancelationError()
         Dim cancelationErrors As New List(Of GWSDTACommon.CancelationError)
+        Dim refusedItems As New List(Of GDta.GDTAPersist.AbstractOrderItem)
 
         'Cancel sub items
         For Each subItem As GDta.GDTAPersist.AbstractOrderItem In mainItem.OrderItems
@@ -404,8 +408,7 @@ Partial Public MustInherit Class GService
             ' the per-unit ratio. With sub 6, main 3 and 2 canceled, the result is 2 * CInt(2.0) =
             ' 4. The division is floating point and CInt rounds half to even, so sub 5 over main 2
             ' gives a ratio of 2. A zero main quantity makes CInt throw OverflowException. For an
-            ' OrderItem main, CancelOrderItem has already set mainItem.Quantity to the canceled
-            ' amount.
+            ' OrderItem main, CancelItem restores the booked quantity for this call.
             Dim subCanceledQuantity As Integer = canceledQuantity * CInt(subItem.Quantity / mainItem.Quantity)
 
             If TypeOf subItem Is GDta.GDTAPersist.OrderItem Then
@@ -413,6 +416,7 @@ Partial Public MustInherit Class GService
                 Dim cancelationError As GWSDTACommon.CancelationError = Nothing
                 If Not Me.CancelOrderItem(subOrderItem, subCanceledQuantity, cancelationError) Then
                     cancelationErrors.Add(cancelationError)
+                    refusedItems.Add(subOrderItem)
                 End If
             ElseIf TypeOf subItem Is GDta.GDTAPersist.TicketOrderItem Then
                 ' The clone's ticket list is replaced below with only the tickets chosen for
@@ -443,6 +447,11 @@ Partial Public MustInherit Class GService
                 'Cancel ticket order item and all sub items
                 cancelationErrors.AddRange(Me.CancelTicketOrderItem(subTicketOrderItem))
             End If
+        Next
+
+        'Refused sub order items are not stored as cancellations
+        For Each refusedItem As GDta.GDTAPersist.AbstractOrderItem In refusedItems
+            mainItem.OrderItems.Remove(refusedItem)
         Next
 
         'Log errors
