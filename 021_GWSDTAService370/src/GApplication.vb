@@ -38,9 +38,9 @@ Public Class GApplication
                     blnError = True
                 End If
 
-                ' RelativeOrAbsolute lets relative URLs pass this check.
+                ' Absolute rejects relative URLs such as "svc/path".
                 If String.IsNullOrEmpty(config370.Url) _
-                    OrElse Not Uri.IsWellFormedUriString(config370.Url, UriKind.RelativeOrAbsolute) Then
+                    OrElse Not Uri.IsWellFormedUriString(config370.Url, UriKind.Absolute) Then
                     logMaker.AddNewSystemAuditLog(LogLevel.ERROR, "Application_Start: [370] Invalid URL (CompanyCode=" & config.CompanyCode & ", URL='" & config370.Url & "')", mdb)
                     blnError = True
                 End If
