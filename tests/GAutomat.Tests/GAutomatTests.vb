@@ -244,4 +244,20 @@ Public Class GAutomatTests
         Assert.Equal(PayLaterStatusEnum.NotApplicable, card.PaylaterStatus)
     End Sub
 
+    ''' <summary>
+    ''' The kiosk's supervision file: the feeder states written through GStateInfo are those it
+    ''' reads back (near-empty with empty gives near-empty).
+    ''' </summary>
+    <Fact>
+    Public Sub TheFeederStatesWrittenAreReadBack()
+        IO.Directory.CreateDirectory(IO.Path.Combine(F.Root, "SupervisionAutomat"))
+        Dim state As New GStateInfo
+        Assert.True(state.Init("93"))
+
+        state.Write_FeederState1(GDeclaration.EFeederState.EFS_NEAR_EMPTY)
+        state.Write_FeederState2(GDeclaration.EFeederState.EFS_EMPTY)
+
+        Assert.Equal(GDeclaration.EFeederState.EFS_NEAR_EMPTY, state.Read_FeederState())
+    End Sub
+
 End Class
