@@ -96,6 +96,24 @@ Public Class WebServiceTests
         Assert.True(CBool(Scalar("SELECT IsCanceled FROM TicketItem WHERE Order_Id=? AND Id=?", id, id & "-T1")))
     End Sub
 
+    ''' <summary>
+    ''' Canceling part of an item cancels its sub items in proportion: 5 products with 2 sub
+    ''' products each (10 booked), 2 of them canceled take 4 sub products.
+    ''' </summary>
+    <Fact>
+    Public Sub PartOfAnItemCancelsItsSubItemsInProportion()
+        Dim id As String = "Q" & Now.Ticks
+        Dim order As OrderInformation = NewOrder(id, "903" & id.Substring(id.Length - 6))
+        order.Order.OrderItems(1).Quantity = 5
+        order.Order.OrderItems(1).OrderItems = {New OrderItem With {.Id = id & "-S", .ProductId = "PR2", .Quantity = 2, .OrderType = OrderTypeCode.PRODUCT_ORDER,
+            .UnitPrice = New Money(1D, CurrencyCodeEnum.EUR)}}
+        Dim confirmation As OrderConfirmation = Assert.Single(Service("pw1").BookOrders({order}))
+        Dim product = Assert.IsType(Of OrderItemConfirmation)(confirmation.OrderItemConfirmations(1))
+
+        Assert.Empty(Service("pw1").CancelItems({New ItemIdentifier With {.OrderItemID = id & "-P", .ReservationNumber = product.ReservationNumber, .Quantity = 2}}))
+        Assert.Equal(4, CInt(Scalar("SELECT CanceledQuantity FROM OrderItem WHERE Order_Id=? AND Id=?", id, id & "-S")))
+    End Sub
+
     <Fact>
     Public Sub BlockPermissionsReportsOnlyThePermissionsItCouldNotBlock()
         Dim id As String = "B" & Now.Ticks
