@@ -67,4 +67,22 @@ Public Class ControlTests
         Assert.Equal("", num.Text)
     End Sub
 
+    ''' <summary>
+    ''' A list given another query shows that query's columns and rows only.
+    ''' </summary>
+    <Fact>
+    Public Sub GridGivenAnotherQueryShowsItsColumnsOnly()
+        Assert.True(GBasic.GBGlobal.GB.Init(False))
+        Dim frm As New Form
+        Dim grid As New C1.Win.C1TrueDBGrid.C1TrueDBGrid
+        frm.Controls.Add(grid)
+        Dim list As New GUI.GTDBGrid(grid) With {.Req = "SELECT 'x' AS a"}
+        list.Init("GData")
+        list.Req = "SELECT 'y' AS b"
+        list.Refresh()
+        Assert.Equal({"b"}, grid.Columns.Cast(Of C1.Win.C1TrueDBGrid.C1DataColumn)().Select(Function(c) c.DataField))
+        Assert.Equal("y", grid.Columns(0).CellText(0))
+        frm.Dispose()
+    End Sub
+
 End Class

@@ -66,4 +66,27 @@ Public Class DialogTests
         Assert.Empty(Outside)
     End Sub
 
+    ''' <summary>
+    ''' The first item is chosen for the user, yet with nothing to choose (a layout's test print with
+    ''' no support) the list opens empty and Cancel gives nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub AskItemsWithTheFirstChosenOpensOnAnEmptyList()
+        Dim gu As GUI.GGUI = New GUI.GUIGlobal().GU
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick,
+            Sub(s, e)
+                Dim dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = "frmItemList")
+                If dialog Is Nothing Then Return
+                timer.Stop()
+                CType(dialog.Controls.Find("cmdCancel", True)(0), Button).PerformClick()
+            End Sub
+        timer.Start()
+        Try
+            Assert.Empty(gu.AskItems(New GUI.AskItemsParams With {.List = New String() {}, .SelectFirstItem = True}))
+        Finally
+            timer.Stop()
+        End Try
+    End Sub
+
 End Class
