@@ -162,4 +162,38 @@ Public Class TestContractorTests
         Assert.Contains("ERROR", f.TextBox_log.Text)
         Assert.False(f.Button_AddOrder.Enabled)
     End Sub
+
+    ''' <summary>A merchandise line opened again and confirmed keeps the quantity it was given.</summary>
+    <Fact>
+    Public Sub ReopenedMerchandiseLineKeepsItsQuantity()
+        Login("pw1")
+        Press(f.Button_getproductcatalog)
+        AddToBasket("Key card", 2)
+        Dim line As TreeNode = f.TreeViewOrder.Nodes(0).Nodes(0)
+        Assert.NotEqual(IntPtr.Zero, f.TreeViewOrder.Handle)
+        f.TreeViewOrder.SelectedNode = line
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim dlg = Application.OpenForms.OfType(Of frmTicketOrderItem)().FirstOrDefault()
+                               If dlg Is Nothing Then Return
+                               t.Stop()
+                               Press(dlg.cmdOK)
+                           End Sub
+        t.Start()
+        Press(f.Button_OpenOrder)
+        Assert.Equal(2UL, CType(line.Tag, OrderItemNode).orderItem.Quantity)
+    End Sub
+
+    ''' <summary>The additional products of a day pass: none to choose, so nothing to confirm.</summary>
+    <Fact>
+    Public Sub AdditionalProductOfADayPassCannotBeConfirmedWithoutOne()
+        Dim dlg As New frmTicketOrderItem With {.mainProduct = New GWSDTACommon.TicketProduct}
+        Try
+            dlg.Show()
+            Assert.Equal(0, dlg.cmbProduct.Items.Count)
+            Assert.False(dlg.cmdOK.Enabled)
+        Finally
+            dlg.Dispose()
+        End Try
+    End Sub
 End Class
