@@ -731,6 +731,7 @@ Friend Class GMPlanning
 
         ' The result set stays open in MyPeriodTypeResult for FindNextPeriodType. There is no
         ' ORDER BY, so which period type comes first is up to the database.
+        If MyPeriodTypeResult IsNot Nothing Then MyPeriodTypeResult.Close()
         Found = MDB.ExecuteQueryWithResult(hsql, MyPeriodTypeResult, MyCount)
         Found = Found And (MyCount > 0)
 
@@ -785,6 +786,7 @@ Friend Class GMPlanning
         ' empty list. The join yields one row per matching period, so a period type with several
         ' periods starting in range appears that many times, ordered by code. The result set
         ' replaces the cursor used by FindNextPeriodType.
+        If MyPeriodTypeResult IsNot Nothing Then MyPeriodTypeResult.Close()
         Founded = MDB.ExecuteQueryWithResult(hSQL, MyPeriodTypeResult, MyCount)
 
         ' The caller's list is cleared before filling, whatever the query outcome.
@@ -830,6 +832,7 @@ Friend Class GMPlanning
 
         Dim result As Boolean
 
+        If MyPeriodTypeResult IsNot Nothing Then MyPeriodTypeResult.Close()
         Founded = MDB.ExecuteQueryWithResult(hSQL, MyPeriodTypeResult, MyCount)
         ' Zero rows counts as not found.
         Founded = Founded And (MyCount <> 0)
@@ -901,6 +904,7 @@ Friend Class GMPlanning
         hsql = hsql & " ORDER BY StartDate"
 
         ' Left open in MyPeriodResult for FindNextPeriod.
+        If MyPeriodResult IsNot Nothing Then MyPeriodResult.Close()
         MyBoolean = MDB.ExecuteQueryWithResult(hsql, MyPeriodResult, MyCount)
         MyBoolean = MyBoolean And (MyCount > 0)
         If MyBoolean Then
