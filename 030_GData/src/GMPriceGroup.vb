@@ -557,7 +557,7 @@ Friend Class GMPriceGroup
         Dim MySortOrder As Long = 1
         Dim CurrentCompanyCode As New GBasic.GBString
 
-        If Me.ResetPriceGroupSortOrder(GCommit) Then
+        If Me.ResetCompanyPriceGroupSortOrder(PriceGroups, GCommit) Then
             UpdatePriceGroupSortOrder = True
             If GCommit Then
                 UpdatePriceGroupSortOrder = GGlobal.MDB.BeginTransaction
@@ -602,6 +602,28 @@ Friend Class GMPriceGroup
             If GCommit Then
                 GGlobal.MDB.EndTransaction(UpdatePriceGroupSortOrder)
             End If
+        End If
+    End Function
+    Private Function ResetCompanyPriceGroupSortOrder(ByVal PriceGroups As List(Of GPriceGroup), ByVal GCommit As Boolean) As Boolean
+        Dim MySQL As String
+
+        ResetCompanyPriceGroupSortOrder = True
+        If GCommit Then
+            ResetCompanyPriceGroupSortOrder = GGlobal.MDB.BeginTransaction()
+        End If
+        For Each priceGroup As GPriceGroup In PriceGroups
+            If Not ResetCompanyPriceGroupSortOrder Then Exit For
+            MySQL = "UPDATE PriceGroup SET SortOrder=0"
+            MySQL = MySQL & " WHERE CompanyCode" & priceGroup.CompanyCode.VBtoSQLEgal
+            ResetCompanyPriceGroupSortOrder = GGlobal.MDB.ExecuteQuery(MySQL)
+        Next
+        If GCommit Then
+            GGlobal.MDB.EndTransaction(ResetCompanyPriceGroupSortOrder)
+        End If
+        If Not ResetCompanyPriceGroupSortOrder Then
+            GGlobal.GDI.Error.Class = "GMPriceGroup"
+            GGlobal.GDI.Error.Method = "ResetPriceGroupSortOrder"
+            GGlobal.GDI.Error.Info = String.Empty
         End If
     End Function
     Public Function DeletePriceGroup(ByVal PriceGroup As GPriceGroup, ByVal All As Boolean, ByVal GCommit As Boolean) As Boolean
@@ -1162,6 +1184,7 @@ Friend Class GMPriceGroup
                 RS.MoveNext()
             Loop
         End If
+        If Not RS Is Nothing Then RS.Close()
     End Function
 
     Public Function FindPriceGroup(ByVal CompanyCode As GBasic.GBString, ByVal Code As GBasic.GBString, ByRef PriceGroup As GPriceGroup) As Boolean
@@ -1199,12 +1222,13 @@ Friend Class GMPriceGroup
         Dim result As GBasic.GGenericCollection(Of GPriceGroup) = Nothing
 
         'Check if existing
-        ExternalRef.Value = "*" & ExternalRef.Value
+        Dim LikeRef As New GBasic.GBString
+        LikeRef.Value = "*" & ExternalRef.Value
         MySQL = " SELECT CompanyCode,Code,Type,Label,Exclusive,Sale,Loyalty,InsertDate,UpdateDate,"
         MySQL &= "Group_CompanyCode,Group_Type,Group_Code,BPriceGroup_CompanyCode,"
         MySQL &= "BPriceGroup_Code,Calendar_CompanyCode,Calendar_Code,Calendar_Type,ExternalRef,SortOrder"
         MySQL &= " FROM PriceGroup"
-        MySQL = MySQL & " WHERE ExternalRef LIKE " & ExternalRef.TranslateLikeCriteria(False)
+        MySQL = MySQL & " WHERE ExternalRef LIKE " & LikeRef.TranslateLikeCriteria(False)
         If GGlobal.MDB.ExecuteQueryWithResult(MySQL, RecordSet, Nbr) Then
             result = New GBasic.GGenericCollection(Of GPriceGroup)()
             Do While Not RecordSet.EOF
@@ -1578,10 +1602,10 @@ Friend Class GMPriceGroup
                     MySQL1 = MySQL1 & "," & QuoteSQLText(Trim(RecordSet.rdoColumns("PeriodType_Code").Value))
                     MySQL1 = MySQL1 & "," & QuoteSQLText(Trim(RecordSet.rdoColumns("TCurrency_CompanyCode").Value))
                     MySQL1 = MySQL1 & "," & QuoteSQLText(Trim(RecordSet.rdoColumns("TCurrency_Code").Value))
-                    MySQL1 = MySQL1 & "," & QuoteSQLText(RecordSet.rdoColumns("Price").Value)
-                    MySQL1 = MySQL1 & "," & QuoteSQLText(RecordSet.rdoColumns("MoreUnitPrice").Value)
-                    MySQL1 = MySQL1 & "," & QuoteSQLText(RecordSet.rdoColumns("DiscountPrice").Value)
-                    MySQL1 = MySQL1 & "," & QuoteSQLText(RecordSet.rdoColumns("DiscountMoreUnitPrice").Value)
+                    MySQL1 = MySQL1 & "," & QuoteSQLNumber(RecordSet.rdoColumns("Price").Value)
+                    MySQL1 = MySQL1 & "," & QuoteSQLNumber(RecordSet.rdoColumns("MoreUnitPrice").Value)
+                    MySQL1 = MySQL1 & "," & QuoteSQLNumber(RecordSet.rdoColumns("DiscountPrice").Value)
+                    MySQL1 = MySQL1 & "," & QuoteSQLNumber(RecordSet.rdoColumns("DiscountMoreUnitPrice").Value)
                     MySQL1 = MySQL1 & "," & Now.DateTimeVBtoSQL(GGlobal.MDB.BaseType)
                     MySQL1 = MySQL1 & "," & NowInsert.DateTimeVBtoSQL(GGlobal.MDB.BaseType)
                     MySQL1 = MySQL1 & ")"
@@ -1616,6 +1640,13 @@ Friend Class GMPriceGroup
 
     Private Shared Function QuoteSQLText(ByVal value As Object) As String
         Return "'" & Replace("" & value, "'", "''") & "'"
+    End Function
+
+    Private Shared Function QuoteSQLNumber(ByVal value As Object) As String
+        If value Is Nothing OrElse IsDBNull(value) Then
+            Return "NULL"
+        End If
+        Return QuoteSQLText(value)
     End Function
 
     Public Function FindDefaultPriceGroup(ByVal CompanyCode As GBasic.GBString, ByRef PriceGroup As GPriceGroup) As Boolean
@@ -1841,7 +1872,7 @@ Friend Class GMPriceGroup
                 Executed = FindBasicTicketPrice(PriceGroup, Ticket, Ticket.MinUnit * U.NumberOfRefUnit.Value, VBMultiple,
                         TCurrency_Code, VBDateUnit, VBPTicket, ParamPriceGroup)
                 P.Value = P.Value + VBPTicket.Value / VBMultiple
-                VBDateUnit.Value = DateAdd(VBInterval, U.NumberOfRefUnit.Value, VBDateUnit.Value)
+                VBDateUnit.Value = DateAdd(VBInterval, 1, VBDateUnit.Value)
                 Nbr -= 1
             Loop Until (Nbr = 0) Or Not Executed
             P.Value = GGlobal.GDI.MainCurrency.CalculateBusinessAmount(P.Value, GDeclaration.ERoundMode.ERMAsymetric)
@@ -1948,7 +1979,9 @@ Friend Class GMPriceGroup
 
         If PriceGroup.PGType = GDeclaration.EPriceGroupType.EPGDiscount Then
             Executed = FindPriceGroup(PriceGroup.BPriceGroup_CompanyCode, PriceGroup.BPriceGroup_Code, BPriceGroup)
-            Executed = BasicTicketPrice(BPriceGroup, Ticket, TCurrency_Code, DateValidity, Price)
+            If Executed Then
+                Executed = BasicTicketPrice(BPriceGroup, Ticket, TCurrency_Code, DateValidity, Price)
+            End If
         Else
             'Search For Default PriceGroup if not Exclusive else return False
             If Not Executed Then
@@ -2243,6 +2276,9 @@ Friend Class GMPriceGroup
             objectCodeReference.SQLToVB(record.rdoColumns("MyCode"))
             objectNameReference.SQLToVB(record.rdoColumns("Name"))
         Else
+            If record IsNot Nothing Then
+                record.Close()
+            End If
             Return (-1)
         End If
 
@@ -2327,6 +2363,9 @@ Friend Class GMPriceGroup
         Dim resultNumber As Integer = -1
 
         If GGlobal.MDB.ExecuteQueryWithResult(requestComplete.ToString, resultSet, resultNumber) Then
+            If resultSet IsNot Nothing Then
+                resultSet.Close()
+            End If
             If resultNumber = 0 Then
                 Return (1)
             Else
