@@ -268,10 +268,11 @@ Friend Class GMPrinting
         Dim AnSQLResult As GMDBResultSet = Nothing
         Dim NbrEnr As Integer
 
-        ' These two counts start at zero, so a usage with no formats reports zero rather than the
+        ' These counts start at zero, so a usage with no formats reports zero rather than the
         ' value the caller passed in.
         OPOSKeyCardNumber = 0
         OPOSBarCodeNumber = 0
+        OPOSPaperNumber = 0
         Sql = " SELECT count(OPOSUsage) AS Num,OPOSUsage  FROM PrintingFormat "
         Sql = Sql & " GROUP BY OPOSUsage"
 
@@ -428,6 +429,11 @@ Friend Class GMPrinting
 
         FindFirstTextField = True
 
+        If TextField_Result IsNot Nothing Then
+            TextField_Result.Close()
+            TextField_Result = Nothing
+        End If
+
         Sql = "SELECT * FROM TextField"
         Sql = Sql & " WHERE CompanyCode" & PrintingFormat.CompanyCode.VBtoSQLEgal()
         Sql = Sql & " AND PrintingFormat_Code" & PrintingFormat.Code.VBtoSQLEgal()
@@ -438,6 +444,7 @@ Friend Class GMPrinting
         Ok = GGlobal.MDB.ExecuteQueryWithResult(Sql, TextField_Result, NbrEnr)
         If NbrEnr = 0 And Ok Then
             TextField_Result.Close()
+            TextField_Result = Nothing
             Ok = False
         End If
 
@@ -635,6 +642,7 @@ Friend Class GMPrinting
         If TextField_Result.EOF Then
             Ok = False
             TextField_Result.Close()
+            TextField_Result = Nothing
         End If
         If Ok Then
             InitTextField(TextField_Result, TextField)
