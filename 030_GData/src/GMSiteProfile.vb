@@ -139,6 +139,7 @@ Class GMSiteProfile
         If Result.EOF Then
             GGlobal.GDI.Error.InitWithString("SiteProfile not found!", GBasic.GDeclaration.EErrorLevel.EInfo, Me.GetType.ToString, System.Reflection.MethodInfo.GetCurrentMethod.ToString,
                                                 Code)
+            Result.Close()
             FindSiteProfile = Nothing
             Exit Function
         End If
