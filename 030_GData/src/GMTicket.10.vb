@@ -402,15 +402,18 @@ Partial Friend Class GMTicket
         ' The function name carries the result. It stays False unless the reset succeeds.
         UpdateValiditySortOrder = False
 
-        ' The reset clears SortOrder on every row first, so a leftover 0 marks a row that was not
-        ' in the list. With GCommit the reset ends its own transaction before the numbering
-        ' transaction below begins.
-        If (ResetValiditySortOrder(GCommit)) Then
+        ' The reset clears SortOrder on every row of each listed company first, so a leftover 0
+        ' marks a row that was not in the list. With GCommit the reset runs in the same
+        ' transaction as the numbering below.
+        If (Not GCommit OrElse MDB.BeginTransaction) Then
             UpdateValiditySortOrder = True
 
-            If (GCommit) Then
-                UpdateValiditySortOrder = MDB.BeginTransaction
-            End If
+            For Each lValidity In Validities
+                lQuery = "UPDATE Validity SET SortOrder=0 WHERE CompanyCode" & lValidity.CompanyCode.VBtoSQLEgal
+                If (UpdateValiditySortOrder) Then
+                    UpdateValiditySortOrder = MDB.ExecuteQuery(lQuery)
+                End If
+            Next lValidity
 
             ' The items are numbered in list order, not by any key. On the first failed update the
             ' loop stops, so later items keep SortOrder 0.
