@@ -302,7 +302,7 @@ Partial Friend Class GMTicket
 
                 If GExecute Then
                     GSQL = " DELETE FROM TextField "
-                    GSQL += " WHERE CompanyCode" & Ticket.CompanyCode.VBtoSQLEgal
+                    GSQL += " WHERE Ticket_CompanyCode" & Ticket.CompanyCode.VBtoSQLEgal
                     GSQL += " AND Ticket_Code" & Ticket.Code.VBtoSQLEgal
                     GSQL += " AND Ticket_MinUnit=" & Ticket.MinUnit
                     GExecute = GGlobal.MDB.ExecuteQuery(GSQL)
