@@ -308,7 +308,7 @@ Partial Class GMTicket
         SelectQuery &= " WHERE CompanyCode" & Company.ConfigCodeToSQLEgal(WithSuppliers)
         SelectQuery &= GDI.OrderByClause(CompanyCode, EDataType.EDTProduct, "")
 
-        OK = MDB.ExecuteQueryWithResult(SelectQuery, TicketResultSet, NbrTickets)
+        If OK Then OK = MDB.ExecuteQueryWithResult(SelectQuery, TicketResultSet, NbrTickets)
 
         If OK Then
             ' The loop runs by row count, and MoveNext is called only after the inner loop. This
@@ -342,7 +342,7 @@ Partial Class GMTicket
             TicketResultSet.Close()
         End If
 
-        ExtractAllTicket = True
+        ExtractAllTicket = OK
 
     End Function
 
@@ -379,8 +379,6 @@ Partial Class GMTicket
         selectQuery &= " AND ParamTicket.Ticket_CompanyCode=Ticket.CompanyCode"
         selectQuery &= " AND ParamTicket.Ticket_Code=Ticket.Code"
         selectQuery &= " AND ParamTicket.Ticket_MinUnit=Ticket.MinUnit"
-        selectQuery &= " ORDER BY Ticket.Code, Ticket.MinUnit"
-
         selectQuery &= GDI.OrderByClause(CompanyCode, EDataType.EDTProduct, "Ticket")
         ok = MDB.ExecuteQueryWithResultNoNbr(selectQuery, sourceResult)
 
@@ -392,6 +390,10 @@ Partial Class GMTicket
                 ticketList.Add(ticket, Nothing, Nothing, Nothing)
                 sourceResult.MoveNext()
             End While
+        End If
+
+        If Not sourceResult Is Nothing Then
+            sourceResult.Close()
         End If
 
         Return ok
