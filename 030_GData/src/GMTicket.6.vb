@@ -160,6 +160,8 @@ Partial Friend Class GMTicket
             Ok = False
         End If
 
+        If ResultSet IsNot Nothing Then ResultSet.Close()
+
         Return Ok
     End Function
 
@@ -194,6 +196,8 @@ Partial Friend Class GMTicket
         Else
             Ok = False
         End If
+
+        If ResultSet IsNot Nothing Then ResultSet.Close()
 
         Return Ok
     End Function
