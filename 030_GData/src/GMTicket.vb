@@ -96,7 +96,8 @@ Partial Class GMTicket
         ' renumbering transaction opens. A later failure in the loop therefore does not bring back
         ' the old orders. RUpdate starts False, so a failed reset returns False and skips all
         ' renumbering.
-        If ResetProductTypeSortOrder(GCommit) Then
+        If ProductTypes.Count > 0 Then CompanyCode.Value = ProductTypes(ProductTypes.Count - 1).CompanyCode.Value
+        If ResetProductTypeSortOrder(CompanyCode, GCommit) Then
             RUpdate = True
             If GCommit Then RUpdate = MDB.BeginTransaction()
 
@@ -126,7 +127,7 @@ Partial Class GMTicket
             If RUpdate Then
                 ' Rows of that company still at 0 were not in the list. They all share the next
                 ' number (4 in the three-item example) and so sort after the listed ones. Rows of
-                ' other companies keep 0.
+                ' other companies keep their order.
                 ReqUpdate = "UPDATE ProductType SET"
                 ReqUpdate += " SortOrder=" & NewSortOrder
                 ReqUpdate += " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
@@ -176,13 +177,28 @@ Partial Class GMTicket
         Return RDelete
     End Function
 
+    'Remet à 0 les poids d'une société
+    Private Function ResetProductTypeSortOrder(CompanyCode As GBasic.GBString, GCommit As Boolean) As Boolean
+        Dim RUpdate As Boolean = True
+        Dim ReqUpdate As String = "UPDATE ProductType SET SortOrder=0 WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
+        If GCommit Then RUpdate = MDB.BeginTransaction()
+        If RUpdate Then RUpdate = MDB.ExecuteQuery(ReqUpdate)
+        If GCommit Then MDB.EndTransaction(RUpdate)
+        If Not RUpdate Then
+            GDI.Error.Class = "GMTicket"
+            GDI.Error.Method = "ResetProductTypeSortOrder"
+            GDI.Error.Info = CompanyCode.Value
+        End If
+        Return RUpdate
+    End Function
+
     'Remet à 0 les poids
     Public Function ResetProductTypeSortOrder(GCommit As Boolean) As Boolean
         Dim RUpdate As Boolean = True
         Dim ReqUpdate As String
 
         ' The UPDATE has no WHERE clause, so every row in ProductType is set to 0, whatever its
-        ' company. UpdateProductTypeSortOrder relies on this to mark rows it has not renumbered.
+        ' company. UpdateProductTypeSortOrder resets only one company through a company overload.
         ReqUpdate = "UPDATE ProductType SET"
         ReqUpdate += " SortOrder=0"
         If GCommit Then RUpdate = MDB.BeginTransaction()
@@ -555,8 +571,8 @@ Partial Class GMTicket
 
 
     ''' <summary>
-    ''' This follows the same steps as UpdateProductTypeSortOrder. CustomerType rows of every
-    ''' company are reset to 0, the list is numbered from 1, and rows of the last item's company
+    ''' This follows the same steps as UpdateProductTypeSortOrder. CustomerType rows of the last
+    ''' item's company are reset to 0, the list is numbered from 1, and rows of that company
     ''' left at 0 get the next number.
     ''' </summary>
     Public Function UpdateCustomerTypeSortOrder(CustomerTypes As List(Of GCustomerType),
@@ -567,7 +583,8 @@ Partial Class GMTicket
         Dim NewSortOrder As Long = 1
         Dim CompanyCode As New GBasic.GBString()
 
-        If ResetCustomerTypeSortOrder(GCommit) Then
+        If CustomerTypes.Count > 0 Then CompanyCode.Value = CustomerTypes(CustomerTypes.Count - 1).CompanyCode.Value
+        If ResetCustomerTypeSortOrder(CompanyCode, GCommit) Then
 
             RUpdate = True
             If GCommit Then RUpdate = MDB.BeginTransaction()
@@ -637,6 +654,20 @@ Partial Class GMTicket
 
         Return RDelete
 
+    End Function
+
+    Private Function ResetCustomerTypeSortOrder(CompanyCode As GBasic.GBString, GCommit As Boolean) As Boolean
+        Dim RReset As Boolean = True
+        Dim ReqUpdate As String = "UPDATE CustomerType SET SortOrder=0 WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
+        If GCommit Then RReset = MDB.BeginTransaction()
+        If RReset Then RReset = MDB.ExecuteQuery(ReqUpdate)
+        If GCommit Then MDB.EndTransaction(RReset)
+        If Not RReset Then
+            GDI.Error.Class = "GMTicket"
+            GDI.Error.Method = "ResetCustomerTypeSortOrder"
+            GDI.Error.Info = CompanyCode.Value
+        End If
+        Return RReset
     End Function
 
     Public Function ResetCustomerTypeSortOrder(GCommit As Boolean) As Boolean
