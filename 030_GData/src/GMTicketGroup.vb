@@ -96,7 +96,7 @@ Friend Class GMTicketGroup
 
 
             query = "DELETE FROM GroupTicket"
-            query += " WHERE CompanyCode" & Group.CompanyCode.VBtoSQLEgal
+            query += " WHERE Group_CompanyCode" & Group.CompanyCode.VBtoSQLEgal
             query += " AND Group_Type" & Group.GroupType_Code.VBtoSQLEgal
             query += " AND Group_Code" & Group.Code.VBtoSQLEgal
 
@@ -328,6 +328,7 @@ Friend Class GMTicketGroup
         Dim Result2 As Boolean
 
         Dim v1 As GBasic.GBString = New GBasic.GBString
+        Dim v2 As GBasic.GBString = New GBasic.GBString
         ' An empty CompanyCode means the link company is the group's own company.
         If CompanyCode = "" Then
             v1.Value = Group.CompanyCode.Value
@@ -358,8 +359,10 @@ Friend Class GMTicketGroup
                 query2 = query2 & "," & Group.CompanyCode.VBtoSQL
                 query2 = query2 & "," & Group.GroupType_Code.VBtoSQL
                 query2 = query2 & "," & Group.Code.VBtoSQL
-                query2 = query2 & ",'" & Result1.rdoColumns("Ticket_CompanyCode").Value & "'"
-                query2 = query2 & ",'" & Result1.rdoColumns("Ticket_Code").Value & "'"
+                v2.SQLToVB(Result1.rdoColumns("Ticket_CompanyCode").Value)
+                query2 = query2 & "," & v2.VBtoSQL
+                v2.SQLToVB(Result1.rdoColumns("Ticket_Code").Value)
+                query2 = query2 & "," & v2.VBtoSQL
                 ' MinUnit is written unquoted, as a number, matching the numeric comparisons on
                 ' Ticket_MinUnit elsewhere.
                 query2 = query2 & "," & Result1.rdoColumns("Ticket_MinUnit").Value
@@ -679,8 +682,8 @@ Friend Class GMTicketGroup
         query += " AND GT.Group_Type" & GGlobal.GDI.GetGroupTypeCode(GroupType).VBtoSQLEgal
         query += " AND T.CompanyCode" & (New GBasic.GBString(ticket.CompanyCode)).VBtoSQLEgal
         query += " AND T.Code" & (New GBasic.GBString(ticket.Code)).VBtoSQLEgal
-        query += " AND T.MinUnit >=" & ticket.Usage
-        query += " AND T.MaxUnit <=" & ticket.Usage
+        query += " AND T.MinUnit <=" & ticket.Usage
+        query += " AND T.MaxUnit >=" & ticket.Usage
 
         Dim rs As GBasic.GMDBResultSet = Nothing
         If GGlobal.MDB.ExecuteQueryWithResultNoNbr(query, rs) Then
@@ -697,6 +700,9 @@ Friend Class GMTicketGroup
                 result.Add(group)
                 rs.MoveNext()
             Loop
+        End If
+        If rs IsNot Nothing Then
+            rs.Close()
         End If
 
         Return result
@@ -810,9 +816,9 @@ Friend Class GMTicketGroup
         query += " AND A.Ticket_CompanyCode = B.Ticket_CompanyCode "
         query += " AND A.Ticket_Code = B.Ticket_Code "
         query += " AND A.Ticket_MinUnit=B.Ticket_MinUnit "
-        query += " AND B.Group_CompanyCode" & Group.CompanyCode.VBtoSQLDiff
-        query += " AND B.Group_Type" & Group.GroupType_Code.VBtoSQLDiff
-        query += " AND B.Group_Code" & Group.Code.VBtoSQLDiff
+        query += " AND (B.Group_CompanyCode" & Group.CompanyCode.VBtoSQLDiff
+        query += " OR B.Group_Code" & Group.Code.VBtoSQLDiff & ")"
+        query += " AND B.Group_Type" & Group.GroupType_Code.VBtoSQLEgal
         query += " AND B.Group_CompanyCode=C.CompanyCode "
         query += " AND B.Group_Type=C.GroupType_Code"
         query += " AND B.Group_Code=C.Code"
