@@ -681,11 +681,11 @@ Public Class GParamTicket
         Dim UTicket As New GTicket
         Dim bResult As Boolean
 
-        ' The existence check keys on the price group, CompanyCode as the ticket's company,
+        ' The existence check keys on the price group, Ticket_CompanyCode as the ticket's company,
         ' Ticket_Code and Ticket_MinUnit. The ticket it finds in UTicket is not used afterwards;
         ' only the success flag decides whether the link is written. When no ticket matches, the
         ' method returns False without calling MTicket.LinkTicket.
-        bResult = MTicket.FindTicket(mvarPriceGroup_CompanyCode, mvarPriceGroup_Code, mvarCompanyCode, mvarTicket_Code, mvarTicket_MinUnit, UTicket)
+        bResult = MTicket.FindTicket(mvarPriceGroup_CompanyCode, mvarPriceGroup_Code, mvarTicket_CompanyCode, mvarTicket_Code, mvarTicket_MinUnit, UTicket)
         If bResult Then
             bResult = MTicket.LinkTicket(Me, ticketKey, LinkTicketType, OnePrinting, FreeLink, QuantityDeducted, Quantity, MoreInfoLink, SupportUsed, GCommit)
         End If
@@ -696,9 +696,9 @@ Public Class GParamTicket
         Dim UTicket As New GTicket
         Dim bResult As Boolean
 
-        ' The same existence check as LinkTicket, keyed on CompanyCode rather than
-        ' Ticket_CompanyCode. It must succeed before MTicket.UpdateLinkTicket runs.
-        bResult = MTicket.FindTicket(mvarPriceGroup_CompanyCode, mvarPriceGroup_Code, mvarCompanyCode, mvarTicket_Code, mvarTicket_MinUnit, UTicket)
+        ' The same existence check as LinkTicket, keyed on Ticket_CompanyCode. It must succeed
+        ' before MTicket.UpdateLinkTicket runs.
+        bResult = MTicket.FindTicket(mvarPriceGroup_CompanyCode, mvarPriceGroup_Code, mvarTicket_CompanyCode, mvarTicket_Code, mvarTicket_MinUnit, UTicket)
         If bResult Then
             bResult = MTicket.UpdateLinkTicket(Me, LTicket, LinkTicketType, OnePrinting, FreeLink, QuantityDeducted, Quantity, MoreInfoLink, SupportUsed, GCommit)
         End If
@@ -729,9 +729,8 @@ Public Class GParamTicket
     ''' written, and the owning ticket's existence is not checked first.
     ''' </summary>
     Public Function FindLinkMoreInfo(ByVal MoreInfoKey As GBasic.GCodeAndCompany, ByRef MoreInfo As GMoreInfo, ByRef Store As GBasic.GBBoolean, ByRef Obligatory As GBasic.GBBoolean, ByRef StartDate As GBasic.GBDate, ByRef EndDate As GBasic.GBDate, ByRef Use As Short, ByRef Order As Short, ByRef ApplyForAll As GBasic.GBBoolean) As Boolean
-        ' The ticket key here is built from Ticket_CompanyCode, whereas LinkTicket's existence
-        ' check uses CompanyCode. Links written and links searched therefore match only when both
-        ' company codes agree. GTicketCodeUsage takes company, code and minimum unit, in that
+        ' The ticket key here is built from Ticket_CompanyCode, as in LinkTicket's existence
+        ' check. GTicketCodeUsage takes company, code and minimum unit, in that
         ' order.
         Dim tickeyCodeUsage As New GBasic.GTicketCodeUsage(Me.Ticket_CompanyCode.Value, Me.Ticket_Code.Value, Me.Ticket_MinUnit)
         ' GCodeAndCompany takes the code first and the company second. For example,
