@@ -67,7 +67,7 @@ Public Class GPaymentType
 
 
     Public Shared Function MakeItemListWithoutCode(ByVal Company As GCompany, ByVal WithSuppliers As Boolean) As GBasic.GItemList
-        Return GGData.MakeDefaultItemListWithoutCode("PaymentType", Company, False)
+        Return GGData.MakeDefaultItemListWithoutCode("PaymentType", Company, WithSuppliers)
     End Function
 
     ''' <summary>
