@@ -356,7 +356,7 @@ Imports GBasic.GDeclaration
         Dim Result As Boolean
 
         Result = True
-        If PG.Calendar_Code.Value <> mvarPeriodType_Cal.Value And PG.Calendar_CompanyCode.Value <> mvarPeriodType_CompanyCode.Value Then
+        If PG.Calendar_Code.Value <> mvarPeriodType_Cal.Value Or PG.Calendar_CompanyCode.Value <> mvarPeriodType_CompanyCode.Value Then
             GDI.Error.Init(MMessage, MyDomain, EError.EValidateCalendar, EErrorLevel.ELError, "GPrice", "ValidateCalendar", mvarPeriodType_Cal.Value, "", 0, "")
             Result = False
         End If
