@@ -279,6 +279,7 @@ Public Class GPrintSupport
             Return columns
         End If
 
+        Try
         While rs.Read()
 
             Dim Code As String = Trim(rs("Code"))
@@ -290,8 +291,10 @@ Public Class GPrintSupport
 
         End While
 
+        Finally
         rs.Close()
         rs.Dispose()
+        End Try
 
         Return columns
     End Function
