@@ -202,10 +202,12 @@ Friend Class GServiceDef
                 ' other profiles link it; only unknown codes are purged.
                 GDSafeQuery = "DELETE FROM ProfileService WHERE Service_Code" & GBasic.GBString.VBtoSQLEgal(code)
                 If UpgradeSupport.GSafeGSGlobal_definst.GSA.ExecuteQuery(GDSafeQuery) = False Then
+                    GDSafeRS1.Close()
                     Return False
                 End If
                 GDSafeQuery = "DELETE FROM Service WHERE Code" & GBasic.GBString.VBtoSQLEgal(code)
                 If UpgradeSupport.GSafeGSGlobal_definst.GSA.ExecuteQuery(GDSafeQuery) = False Then
+                    GDSafeRS1.Close()
                     Return False
                 End If
             End If
@@ -227,6 +229,7 @@ Friend Class GServiceDef
             If dicServices.TryGetValue(code, reference) Then
                 dicServices.Remove(code)
                 If reference.AddAllCashDeskTypeProfileServices() = False Then
+                    GDSafeRS1.Close()
                     Return False
                 End If
             Else
@@ -235,6 +238,7 @@ Friend Class GServiceDef
                 ' so only unlinked codes reach this branch.
                 GDSafeQuery = "DELETE FROM Service WHERE Code" & GBasic.GBString.VBtoSQLEgal(code)
                 If UpgradeSupport.GSafeGSGlobal_definst.GSA.ExecuteQuery(GDSafeQuery) = False Then
+                    GDSafeRS1.Close()
                     Return False
                 End If
             End If
