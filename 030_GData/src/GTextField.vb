@@ -194,12 +194,12 @@ Public Class GTextField
                     End If
                     textIndex = macroIndex + 1
 
-                    ' When fewer than four characters follow the caret, the rest is copied as is
+                    ' When fewer than three characters follow the caret, the rest is copied as is
                     ' and this caret is dropped. Example: "Total^{5}" has length 9, the caret is
-                    ' at 5 and textIndex becomes 6; 6 + 3 >= 9, so "Total{5}" is printed. The same
-                    ' macro followed by at least one more character is expanded. "a^^b" also ends
+                    ' at 5 and textIndex becomes 6; 6 + 2 < 9, so the macro is expanded, also at
+                    ' the end of the text. "a^^b" ends
                     ' here and gives "a^b".
-                    If textIndex + 3 >= txt.Length Then
+                    If textIndex + 2 >= txt.Length Then
                         texteField.Info &= txt.Substring(textIndex)
                         Exit Do
                     End If
@@ -450,7 +450,7 @@ notAMacro:
                     Case EInfoCode.EICLinkTicketLabel
 
                         On Error Resume Next
-                        If (GGlobal.GDI.NumLinkTicketCodeToEdit > GGlobal.GDI.LinkTicketCodesToEdit.Count) Then
+                        If (GGlobal.GDI.NumLinkTicketLabelToEdit > GGlobal.GDI.LinkTicketCodesToEdit.Count) Then
                             Info.Value = ""
                         Else
                             Info.Value = GGlobal.GDI.LinkTicketCodesToEdit(GGlobal.GDI.NumLinkTicketLabelToEdit).Label
@@ -1011,11 +1011,11 @@ notAMacro:
                                 Info.Value = myRequestTicket.TaxRate.ToString("0.00 \%")
                             Case ETicketInfoType.ETITUnitTaxAmount
                                 ' Extracts the tax contained in a tax-inclusive unit price, with
-                                ' the ticket TaxRate used as a fraction in this formula. Example:
-                                ' 12 and 0.2 give 12 * 0.2 / 1.2 = 2; the line below gives 10.
-                                Info.Value = GGlobal.GDI.MainCurrency.FormatCurr(myRequestTicket.UnitPrice * myRequestTicket.TaxRate / (1.0 + myRequestTicket.TaxRate))
+                                ' the ticket TaxRate, a percentage, turned into a fraction. Example:
+                                ' 12 and 20 give 12 * 0.2 / 1.2 = 2; the line below gives 10.
+                                Info.Value = GGlobal.GDI.MainCurrency.FormatCurr(myRequestTicket.UnitPrice * (myRequestTicket.TaxRate / 100) / (1.0 + myRequestTicket.TaxRate / 100))
                             Case ETicketInfoType.ETITUnitPriceWoTax
-                                Info.Value = GGlobal.GDI.MainCurrency.FormatCurr(myRequestTicket.UnitPrice - (myRequestTicket.UnitPrice * myRequestTicket.TaxRate / (1.0 + myRequestTicket.TaxRate)))
+                                Info.Value = GGlobal.GDI.MainCurrency.FormatCurr(myRequestTicket.UnitPrice - (myRequestTicket.UnitPrice * (myRequestTicket.TaxRate / 100) / (1.0 + myRequestTicket.TaxRate / 100)))
                             Case ETicketInfoType.ETITFixText
                                 Info.Value = saveFixText
                             Case Else
