@@ -570,13 +570,13 @@ Public Class GTicket
     End Function
 
     ''' <summary>
-    ''' Always calculates in the reserved price group, using the ticket's MinUnit property as the
+    ''' Always calculates in the reserved price group, using the TicketUsage argument as the
     ''' usage.
     ''' </summary>
     Public Function CalculateStopValidityDate(ByRef StartValidityDate As GBasic.GBDate, ByRef TicketUsage As Short, ByRef StopValidityDate As GBasic.GBDate) As Boolean
         CalculateStopValidityDate = GGlobal.MTicket.CalculateStopValidityDate(mvarCompanyCode, _
                                           GGlobal.GDI.ReservedPriceGroup, _
-                                          Me, StartValidityDate, MinUnit, StopValidityDate)
+                                          Me, StartValidityDate, TicketUsage, StopValidityDate)
     End Function
 
     ''' <summary>
