@@ -294,6 +294,7 @@ Module MLocalizedLabel
             ' Each record is updated by its own call, so a failure stops the loop after earlier
             ' records have already been changed.
             If Not Company.Update(True) Then
+              RS.Close()
               Return False
             End If
           End If
@@ -304,6 +305,7 @@ Module MLocalizedLabel
           If GGlobal.GDI.FindCustomerType(CompanyCode, Code, CustomerType) Then
             CustomerType.Label.Value = Label
             If Not CustomerType.Update(True) Then
+              RS.Close()
               Return False
             End If
           End If
@@ -319,6 +321,7 @@ Module MLocalizedLabel
           If GGlobal.GDI.FindInfoListItem(CompanyCode, Owner, ItemCode, InfoListItem) Then
             InfoListItem.Label.Value = Label
             If Not InfoListItem.Update(True) Then
+              RS.Close()
               Return False
             End If
           End If
@@ -329,6 +332,7 @@ Module MLocalizedLabel
           If GGlobal.GDI.FindMoreInfo(CompanyCode, Code, MoreInfo) Then
             MoreInfo.Label.Value = Label
             If Not MoreInfo.Update(True) Then
+              RS.Close()
               Return False
             End If
           End If
@@ -339,6 +343,7 @@ Module MLocalizedLabel
           If GGlobal.GDI.FindPriceGroup(CompanyCode, Code, PriceGroup) Then
             PriceGroup.Label.Value = Label
             If Not PriceGroup.Update(True) Then
+              RS.Close()
               Return False
             End If
           End If
@@ -349,6 +354,7 @@ Module MLocalizedLabel
           If GGlobal.GDI.FindProductType(CompanyCode, Code, ProductType) Then
             ProductType.Label.Value = Label
             If Not ProductType.Update(True) Then
+              RS.Close()
               Return False
             End If
           End If
@@ -360,6 +366,7 @@ Module MLocalizedLabel
           If GGlobal.GDI.FindTicket(CompanyCode, Code, Unit, Ticket) Then
             Ticket.Label.Value = Label
             If Not Ticket.Update(True) Then
+              RS.Close()
               Return False
             End If
           End If
@@ -370,6 +377,7 @@ Module MLocalizedLabel
           If GGlobal.GDI.FindUnit(CompanyCode, Code, U) Then
             U.Label.Value = Label
             If Not U.Update(True) Then
+              RS.Close()
               Return False
             End If
           End If
@@ -380,6 +388,7 @@ Module MLocalizedLabel
           If GGlobal.GDI.FindValidity(CompanyCode, Code, Unit, Validity) Then
             Validity.Label.Value = Label
             If Not Validity.Update(True) Then
+              RS.Close()
               Return False
             End If
           End If
@@ -417,6 +426,8 @@ Module MLocalizedLabel
       RS.MoveNext()
 
     End While
+
+    RS.Close()
 
     Return LanguageList.ToArray
 
