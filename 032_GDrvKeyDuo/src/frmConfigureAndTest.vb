@@ -46,6 +46,7 @@ Friend Class frmConfigureAndTest
             objKDLib.Connect()
         Catch ex As Exception
             MsgBox("Error OpenPort KeyDetector  COM" & GGlobal.NumPortKD & vbCrLf & ex.Message)
+            objKDLib.Dispose()
             ' On a failed connect this returns Nothing after the message box, so every caller must
             ' check for Nothing before use.
             Return Nothing
