@@ -305,7 +305,7 @@ Partial Public Class GImporter
                                 Dim cons As InventoryService.Category
                                 cons = GetConsumer(Cat, GBasic.GGBasic.GetCodeFromId(GCC.ExternalRef.Value).Value)
                                 If cons Is Nothing Then
-                                    Dim locText(1) As InventoryService.LocalizedText
+                                    Dim locText(0) As InventoryService.LocalizedText
                                     locText(0) = New InventoryService.LocalizedText
                                     locText(0).LanguageCode = GGlobal.ContractorLanguage
                                     GCC.Find(DTick.CustomerType_CompanyCode, DTick.CustomerType_Code)
@@ -460,6 +460,7 @@ Partial Public Class GImporter
         ' The package ticket is fetched before strCA is reused for items, so the order of these
         ' steps matters.
         GTicket = GetProduct(ContCat, Package, strCA)
+        If GTicket Is Nothing Then Return True
         ' Only merchandise items are linked. Other product types are ignored.
         For Each elem As InventoryService.PackageItem In Package.PackageItems
             Dim Prod As InventoryService.Product = GetProduct(Cat, elem.ProductId)
