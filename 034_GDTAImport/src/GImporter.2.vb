@@ -145,6 +145,7 @@ Partial Public Class GImporter
                 pos = GGlobal.ConfigServ.GetPointOfSales(criterea)
             Catch ex As Exception
                 ' A service error returns False without raising ErrorEvent.
+                GGlobal.Trace.Print(TraceLevel.Error, ex.Message)
                 Return False
             End Try
             ' The description is used only when exactly one point of sale matches. The key is
@@ -175,6 +176,7 @@ Partial Public Class GImporter
         Try
             sc = GGlobal.ConfigServ.GetSalesChannels(criterea)
         Catch ex As Exception
+            GGlobal.Trace.Print(TraceLevel.Error, ex.Message)
             Return Nothing
         End Try
         ' Zero or several matches are both treated as not found.
@@ -396,6 +398,12 @@ Partial Public Class GImporter
                 pt.CompanyCode.Value = gcal.CompanyCode.Value
                 pt.ExternalRef.Value = gcal.ExternalRef.Value
                 pt.Label.Value = "IXNOREL"
+                ret = pt.AddNew(True)
+                If Not ret Then
+                    GGlobal.Trace.Print(TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
+                    RaiseEvent [ErrorEvent](GGlobal.GDTAI.Error)
+                    Return False
+                End If
 
                 For Each period As GPeriod In periods
                     period.Calendar_Code.Value = gcal.Code.Value
