@@ -397,9 +397,18 @@ Partial Public Class GImporter
             ExtRef = New GBasic.GBString(GBasic.GGBasic.FormatId(New GBasic.GBString(ContCat.CatalogId), New GBasic.GBString(CONSCAT)))
             ProtoC = GData.GCustomerType.FindByExternalRef(ExtRef)
 
+            If ProtoC Is Nothing Then
+                GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
+                RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
+                Return False
+            End If
+
             If ProtoC.Count = 0 Then
                 ' La catégorie n'existe pas. Création
                 mRet = CreateCustomerType(ContCat)
+                If Not mRet Then
+                    Return False
+                End If
             End If
         End If
 
@@ -489,6 +498,7 @@ Partial Public Class GImporter
 
                 If ProtoC.Count = 0 Then
                     ' La catégorie n'existe pas. Création
+                    Proto = New GData.GUnit
                     If Not GData.GCodeGenerator.GetNextUnitCode(GGlobal.GDTAI.Company, Proto.Code.Value) Then
                         GGlobal.Trace.Print(SelraLia.TraceLevel.Error, GGlobal.GDTAI.Error.message.Message)
                         RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
