@@ -260,6 +260,7 @@ Partial Public Class GImporter
 
     Private Function ImportTicketMedias(ByVal ContCat As ContractorCatalogue, ByVal Cat As Catalog) As Boolean
         Dim sup As New GSupport
+        Dim BlankSup As GSupport = sup
         Dim ris As Boolean, ExtRef As New GBasic.GBString
         Dim MedKcol As GBasic.GGenericCollection(Of GSupport)
 
@@ -328,7 +329,7 @@ Partial Public Class GImporter
                     MakeMediaList(sup, TMed)
                 End If
             Next
-            If DefaultSupport Is Nothing Then
+            If DefaultSupport Is Nothing AndAlso sup IsNot BlankSup Then
                 ' With no erasable medium, the default is whatever sup holds last.
                 DefaultSupport = sup
             End If
