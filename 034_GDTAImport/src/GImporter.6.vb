@@ -359,6 +359,8 @@ Partial Public Class GImporter
                     ' Consumer and price categories match as suffixes of the external refs, so
                     ' "C1" also matches a ref ending in "C1" that belongs to another category.
                     isOk = True And isOK
+                Else
+                    isOk = False
                 End If
                 If isOK AndAlso att.Value.Attribute.Key = "ContactRequired" Then
                     ' The attribute value must be a BooleanAttributeValue, otherwise the cast
@@ -397,6 +399,8 @@ Partial Public Class GImporter
                     ' Consumer and price categories match as suffixes of the external refs here as
                     ' well.
                     isOk = True And isOK
+                Else
+                    isOk = False
                 End If
                 If isOK AndAlso att.Value.Attribute.Key = "PhotoRequired" Then
                     ' The attribute value must be a StringAttributeValue, otherwise the cast
