@@ -110,7 +110,9 @@ Partial Public Class GImporter
                     reflist = New GInfoList
                     ' The value list is created or refreshed first, since the field stores the
                     ' list's company and code.
-                    ImportReferenceList(ContCat, attr_enum, reflist)
+                    If ImportReferenceList(ContCat, attr_enum, reflist) = False Then
+                        Return False
+                    End If
 
                     MoreInfo.InfoList_CompanyCode.Value = reflist.CompanyCode.Value
                     MoreInfo.InfoListCode.Value = reflist.Code.Value
@@ -177,13 +179,13 @@ Partial Public Class GImporter
             End If
             ' Without an attribute name the type's name becomes the label, with the same
             ' contractor suffix.
-            If Attr.Name Is Nothing Then
+            If Attr.Name Is Nothing AndAlso Attrtype IsNot Nothing Then
                 MoreInfo.Label.Value = GetLocText(Attrtype.Name)
                 If NumberOfContractors > 1 Then MoreInfo.Label.Value = MoreInfo.Label.Value & GetBracedText(ContCat.Name)
             End If
 
-            ' Only a failed lookup, code allocation or an unknown type returns False; the outcome
-            ' of AddNew goes to the trace only.
+            ' Only a failed lookup, code allocation, value-list import or an unknown type returns
+            ' False; the outcome of AddNew goes to the trace only.
             result = MoreInfo.AddNew(True)
 
             Trace.Print(TraceLevel.Verbose, MMessage.FindMessage(4, 28) & " " & MoreInfo.Label.Value & " [" & Attr.AttributeTypeId & "] ==> " & result.ToString)
