@@ -118,6 +118,7 @@ Partial Public Class GImporter
                 Dim txtmaskitm As GWSDTACommon.TextPrintMaskItem = CType(pit, GWSDTACommon.TextPrintMaskItem)
                 If (Not txtmaskitm.TextPrintItems Is Nothing) AndAlso (txtmaskitm.TextPrintItems.Length > 0) Then
                     For i As Integer = 0 To txtmaskitm.TextPrintItems.Length - 1
+                        MustBeInTheFirstZone = False
 
                         If TypeOf txtmaskitm.TextPrintItems(i) Is GWSDTACommon.TextPrintItemPlaceHolder Then
                             Dim tph As GWSDTACommon.TextPrintItemPlaceHolder = DirectCast(txtmaskitm.TextPrintItems(i), GWSDTACommon.TextPrintItemPlaceHolder)
@@ -692,8 +693,8 @@ Partial Public Class GImporter
 
         End If
 
-        GetFieldProperties.Font.Value = pit.Font.Name
         If Not pit.Font Is Nothing Then
+            GetFieldProperties.Font.Value = pit.Font.Name
 
 
             If Not pit.Font.Style Is Nothing Then
@@ -724,8 +725,10 @@ Partial Public Class GImporter
 
         GetFieldProperties.ULCase = GData.GDeclaration.EFieldULCase.EFULCNone
 
-        GetFieldProperties.FrameWidth = Convert.ToDouble(Math.Round(pit.Size.X, 1)) 'To be compatible with Prism Import
-        GetFieldProperties.FrameHeight = Convert.ToDouble(Math.Round(pit.Size.Y, 1)) 'To be compatible with Prism Import
+        If Not pit.Size Is Nothing Then
+            GetFieldProperties.FrameWidth = Convert.ToDouble(Math.Round(pit.Size.X, 1)) 'To be compatible with Prism Import
+            GetFieldProperties.FrameHeight = Convert.ToDouble(Math.Round(pit.Size.Y, 1)) 'To be compatible with Prism Import
+        End If
         GetFieldProperties.Alignment = TransformAlignment(pit.Alignment)
         GetFieldProperties.LineAlignment = TransformAlignment(pit.LineAlignment)
         Dim taken As Double
@@ -741,7 +744,7 @@ Partial Public Class GImporter
             GetFieldProperties.FirstChar = 1
             ' if the space taken by the number field is more than one line then it is not a multifield
             ' 2 field in line then .
-            If taken > pit.Size.X Then
+            If Not pit.Size Is Nothing AndAlso taken > pit.Size.X Then
                 GetFieldProperties.NumberOfChar = 1
             Else
                 GetFieldProperties.NumberOfChar = 0
