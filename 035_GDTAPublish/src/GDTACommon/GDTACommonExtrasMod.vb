@@ -151,12 +151,12 @@ Namespace GWSDTACommon
             Set(ByVal value As DateTime)
                 ' DateTime.Compare looks at ticks only, not Kind. Setting the value already
                 ' stored, including the default on a new instance, leaves the Specified flag False
-                ' and the element unwritten. A differing value always sets the flag, and nothing
-                ' here clears it. Reading a local value and writing it back stores the converted
+                ' and the element unwritten. A differing value sets the flag, except Nothing,
+                ' which clears it. Reading a local value and writing it back stores the converted
                 ' UTC ticks when the local offset is non-zero.
                 If (DateTime.Compare(Me.validFromField, value) <> 0) Then
                     validFromField = value
-                    Me.validFromFieldSpecified = true
+                    Me.validFromFieldSpecified = (value <> Nothing)
                 End If
             End Set
         End Property
@@ -169,7 +169,7 @@ Namespace GWSDTACommon
             Set(ByVal value As DateTime)
                 If (DateTime.Compare(Me.validToField, value) <> 0) Then
                     validToField = value
-                    Me.validToFieldSpecified = true
+                    Me.validToFieldSpecified = (value <> Nothing)
                 End If
             End Set
         End Property
