@@ -113,11 +113,13 @@ Public Class TicketProduct
     End Property
 
     ''' <summary>
-    ''' This constructor leaves Coding and Printing False, so both are written as false.
+    ''' This constructor sets Coding and Printing True, matching their DefaultValue attributes.
     ''' PhotoRequired stays at the enum's zero value.
     ''' </summary>
     Public Sub New(ByVal Id As String)
         MyBase.New(Id)
+        Me.codingField = True
+        Me.printingField = True
     End Sub
 
     ''' <summary>
