@@ -212,6 +212,7 @@ Public Class GGDTAPublish
             'LARGET-1050
             Dim oPriceCategory As Category
             For Each entry As KeyValuePair(Of String, String) In oSortedPriceGroups
+                sString = vbTab & vbTab & "Price category not found (" & entry.Value & ")"
                 If oPriceCategories.Contains(entry.Value) Then
                     oPriceCategory = oPriceCategories(entry.Value)
                     sString = vbTab & vbTab & getLocalizedItemBylanguage(oPriceCategory.Name, (GGlobal.GetDTALanguageCode(GDataGDGlobal_definst.GD.GetLanguageFromString(GBasicGBGlobal_definst.GB.Language))))
