@@ -56,13 +56,18 @@ Public Class GPublisher
             GGDta.BeginTransaction()
         End If
 
-        'Prepare tmp catalog
-        If bOK Then bOK = PrepareCatalogTMP(catalogTMP)
+        Try
+            'Prepare tmp catalog
+            If bOK Then bOK = PrepareCatalogTMP(catalogTMP)
 
-        'Publish
-        If bOK Then bOK = PublishContractor(catalogTMP, cd, cat)
-        If bOK Then bOK = StoreContractor(cd)
-        If bOK Then bOK = StoreCatalogue(cat)
+            'Publish
+            If bOK Then bOK = PublishContractor(catalogTMP, cd, cat)
+            If bOK Then bOK = StoreContractor(cd)
+            If bOK Then bOK = StoreCatalogue(cat)
+        Catch ex As Exception
+            bOK = False
+            InitError(ex.Message, "", System.Reflection.MethodBase.GetCurrentMethod.Name)
+        End Try
 
         If GGDta.BaseType = GBasic.GDeclaration.EDBDriverType.GDBOSQLServer Then
             GGDta.EndTransaction(bOK)
@@ -672,7 +677,7 @@ Public Class GPublisher
 
             'Compute SortOrder
             vc.SortOrder = 0
-            __proxy.GetValidity(tvc, validity)
+            If __proxy.GetValidity(tvc, validity) Then vc.SortOrder = validity.SortOrder
             vc.SortOrderSpecified = vc.SortOrder > 0
 
             ' DurationType 50 and 54 publish the duration in days, 52 publishes it in points, and
@@ -912,7 +917,7 @@ Public Class GPublisher
                     With CType(attrType, GDTACommon.LongAttributeType)
 
                         .MaxIncludedSpecified = GMoreInfo.GetValue(mi.MaxValue.Value, .MaxIncluded)
-                        .MinIncludedSpecified = GMoreInfo.GetValue(mi.MaxValue.Value, .MinIncluded)
+                        .MinIncludedSpecified = GMoreInfo.GetValue(mi.MinValue.Value, .MinIncluded)
 
                     End With
 
@@ -921,14 +926,14 @@ Public Class GPublisher
 
                     With CType(attrType, GDTACommon.UnsignedLongAttributeType)
                         .MaxIncludedSpecified = GMoreInfo.GetValue(mi.MaxValue.Value, .MaxIncluded)
-                        .MinIncludedSpecified = GMoreInfo.GetValue(mi.MaxValue.Value, .MinIncluded)
+                        .MinIncludedSpecified = GMoreInfo.GetValue(mi.MinValue.Value, .MinIncluded)
                     End With
 
                 Case GData.GDeclaration.EMoreInfoType.EMITInteger
                     attrType = New GDTACommon.IntAttributeType
                     With CType(attrType, GDTACommon.IntAttributeType)
                         .MaxIncludedSpecified = GMoreInfo.GetValue(mi.MaxValue.Value, .MaxIncluded)
-                        .MinIncludedSpecified = GMoreInfo.GetValue(mi.MaxValue.Value, .MinIncluded)
+                        .MinIncludedSpecified = GMoreInfo.GetValue(mi.MinValue.Value, .MinIncluded)
                     End With
 
                 Case Else
@@ -1965,6 +1970,8 @@ Public Class GPublisher
                     rs.MoveNext()
                 Loop
                 rs.Close()
+            Else
+                Return False
             End If
 
         Next _pgc
@@ -2055,7 +2062,7 @@ Public Class GPublisher
                                 System.Reflection.MethodBase.GetCurrentMethod.Name)
                     End If
 
-                    If moreInfo.Value = False Then
+                    If moreInfo.Value = True Then
                         InitWarning(EPublishMessages.EOptionalLinkedTicketMoreInfoNotManaged, _
                                 _currentTicket.GetKey() & "." & linkedTicket.GetKey(), _
                                 System.Reflection.MethodBase.GetCurrentMethod.Name)
@@ -2663,13 +2670,13 @@ Public Class GPublisher
         Dim weekD As New List(Of GDTACommon.DayOfWeekEnum)
         ' Only the weekdays marked as used go into the series. The clock times and the validity
         ' bounds come from the first and last periods, just as in the daily series.
-        If exist.Item(DayOfWeek.Sunday.ToString).Value Then weekD.Add(GDTACommon.DayOfWeekEnum.Sunday)
-        If exist.Item(DayOfWeek.Monday.ToString).Value Then weekD.Add(GDTACommon.DayOfWeekEnum.Monday)
-        If exist.Item(DayOfWeek.Tuesday.ToString).Value Then weekD.Add(GDTACommon.DayOfWeekEnum.Tuesday)
-        If exist.Item(DayOfWeek.Wednesday.ToString).Value Then weekD.Add(GDTACommon.DayOfWeekEnum.Wednesday)
-        If exist.Item(DayOfWeek.Thursday.ToString).Value Then weekD.Add(GDTACommon.DayOfWeekEnum.Thursday)
-        If exist.Item(DayOfWeek.Friday.ToString).Value Then weekD.Add(GDTACommon.DayOfWeekEnum.Friday)
-        If exist.Item(DayOfWeek.Saturday.ToString).Value Then weekD.Add(GDTACommon.DayOfWeekEnum.Saturday)
+        If exist.ExistItem(DayOfWeek.Sunday.ToString) AndAlso exist.Item(DayOfWeek.Sunday.ToString).Value Then weekD.Add(GDTACommon.DayOfWeekEnum.Sunday)
+        If exist.ExistItem(DayOfWeek.Monday.ToString) AndAlso exist.Item(DayOfWeek.Monday.ToString).Value Then weekD.Add(GDTACommon.DayOfWeekEnum.Monday)
+        If exist.ExistItem(DayOfWeek.Tuesday.ToString) AndAlso exist.Item(DayOfWeek.Tuesday.ToString).Value Then weekD.Add(GDTACommon.DayOfWeekEnum.Tuesday)
+        If exist.ExistItem(DayOfWeek.Wednesday.ToString) AndAlso exist.Item(DayOfWeek.Wednesday.ToString).Value Then weekD.Add(GDTACommon.DayOfWeekEnum.Wednesday)
+        If exist.ExistItem(DayOfWeek.Thursday.ToString) AndAlso exist.Item(DayOfWeek.Thursday.ToString).Value Then weekD.Add(GDTACommon.DayOfWeekEnum.Thursday)
+        If exist.ExistItem(DayOfWeek.Friday.ToString) AndAlso exist.Item(DayOfWeek.Friday.ToString).Value Then weekD.Add(GDTACommon.DayOfWeekEnum.Friday)
+        If exist.ExistItem(DayOfWeek.Saturday.ToString) AndAlso exist.Item(DayOfWeek.Saturday.ToString).Value Then weekD.Add(GDTACommon.DayOfWeekEnum.Saturday)
         dp.Weekdays = weekD.ToArray
         tperiod = dp
         Return True
