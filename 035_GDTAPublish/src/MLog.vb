@@ -71,8 +71,8 @@ Friend Module MLog
             If list.Count = 0 Then Return
             For Each itm As KeyValuePair(Of DateTime, MPricing.GPricePeriod) In list
                 Dim txt As New Text.StringBuilder
-                txt.Append("      " & itm.Value.StartDate.Value.ToString("dd/MM/yy hh:mm:ss") + "   ")
-                txt.Append(itm.Value.EndDate.Value.ToString("dd/MM/yy hh:mm:ss") + "   ")
+                txt.Append("      " & itm.Value.StartDate.Value.ToString("dd/MM/yy HH:mm:ss") + "   ")
+                txt.Append(itm.Value.EndDate.Value.ToString("dd/MM/yy HH:mm:ss") + "   ")
                 ' Price_Price lists hold amounts and are formatted in the main currency. Every
                 ' other type holds percentages.
                 If list.Type = GData.GDeclaration.EPriceGroupType.EPGDescribed Then
