@@ -417,7 +417,10 @@ Friend Module MPricing
         Dim I As Integer
 
         If list.Count = 0 Then Return listBase
-        If listBase.Count = 0 Then Return list
+        If listBase.Count = 0 Then
+            If list.Type = GData.GDeclaration.EPriceGroupType.EPGDiscount Then Return New GPricePeriodList
+            Return list
+        End If
 
         'Vérifier si la période sont équivalente
         If list.Count = listBase.Count Then
@@ -442,12 +445,12 @@ Friend Module MPricing
             'Construire une list de PricePeriod
             ResultList = New GPricePeriodList
             For Each key In list.Keys
-                ' A null discount or price is first taken from the base before CalculatePrice
-                ' combines the two.
-                If list(key).MoreUnitPrice.DoubleIsNull Then
+                ' For a sale list, a null price is first taken from the base before CalculatePrice
+                ' combines the two. A null discount stays null.
+                If list(key).MoreUnitPrice.DoubleIsNull AndAlso list.Type <> GData.GDeclaration.EPriceGroupType.EPGDiscount Then
                     list(key).MoreUnitPrice.Value = listBase(key).MoreUnitPrice.Value
                 End If
-                If list(key).Price.DoubleIsNull Then
+                If list(key).Price.DoubleIsNull AndAlso list.Type <> GData.GDeclaration.EPriceGroupType.EPGDiscount Then
                     list(key).Price.Value = listBase(key).Price.Value
                 End If
                 ' For REMISE the result is base * (100 - discount) / 100, so a base of 40 with a
@@ -643,8 +646,8 @@ Friend Module MPricing
             Next
 
             ' Fallback for a list2 period with no piece starting at its start. Sale prices are
-            ' copied as they are. A discount is applied only if reducedPrice was set, and
-            ' otherwise both prices stay null.
+            ' copied as they are, unless a list1 period starting earlier covers that start. A
+            ' discount is applied only if reducedPrice was set, and otherwise both prices stay null.
             If Not ResultList.ContainsKey(kvp2.Value.StartDate.Value) Then
                 Period = New GPricePeriod
                 Period.StartDate.Value = kvp2.Value.StartDate.Value
@@ -654,6 +657,17 @@ Friend Module MPricing
                 If Not discount Then
                     Period.Price.Value = kvp2.Value.Price.Value
                     Period.MoreUnitPrice.Value = kvp2.Value.MoreUnitPrice.Value
+                    If Not BaseOn1 Then
+                        For Each key In list1.Keys
+                            If key < kvp2.Value.StartDate.Value AndAlso list1(key).EndDate.Value >= kvp2.Value.StartDate.Value Then
+                                If list1(key).EndDate.Value < kvp2.Value.EndDate.Value Then
+                                    Period.EndDate.Value = list1(key).EndDate.Value
+                                End If
+                                Period.Price.Value = CalculatePrice(list1(key).Price.Value, kvp2.Value.Price.Value, BaseOn1, discount)
+                                Period.MoreUnitPrice.Value = CalculatePrice(list1(key).MoreUnitPrice.Value, kvp2.Value.MoreUnitPrice.Value, BaseOn1, discount)
+                            End If
+                        Next
+                    End If
                 Else
                     If Not reducedPrice.DoubleIsNull Then
                         Period.Price.Value = CalculatePrice(kvp2.Value.Price.Value, reducedPrice.Value, True, True)
@@ -661,6 +675,15 @@ Friend Module MPricing
                     End If
                 End If
                 ResultList.Add(Period.StartDate.Value, Period)
+                If Period.EndDate.Value < kvp2.Value.EndDate.Value Then
+                    Dim tail As New GPricePeriod
+                    tail.StartDate.Value = Period.EndDate.Value.AddSeconds(1)
+                    tail.EndDate.Value = kvp2.Value.EndDate.Value
+                    tail.Price.Value = kvp2.Value.Price.Value
+                    tail.MoreUnitPrice.Value = kvp2.Value.MoreUnitPrice.Value
+                    ResultList.Add(tail.StartDate.Value, tail)
+                    Period = tail
+                End If
                 DateCourante = CType(Period.EndDate.Value.ToShortDateString, Date)
                 DateCourante = DateCourante.AddDays(1)
             End If
