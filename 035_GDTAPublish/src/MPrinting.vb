@@ -754,6 +754,10 @@ Module MPrinting
             BeginIndice -= 1
         End If
 
+        If BeginIndice > StValue.Length Then
+            BeginIndice = StValue.Length
+        End If
+
         If (Length > StValue.Length - BeginIndice) Then
             Length = 0
         End If
@@ -1393,6 +1397,7 @@ Module MPrinting
         If TF.InfoCode <> GD.GDeclaration.EInfoCode.EICNone Then
             'Cas Infocode
             publishTextField = TranslateTextFieldEnum(catalogTMP, textPMI, TF, PrintAttributes, tpg.PrintAttributes)
+            TextPrintItems.AddRange(textPMI.TextPrintItems)
         ElseIf TF.MoreInfo_Code.Value <> "" Then
             'Cas Infoinput
             If TF.MoreInfo_Code.Value = "CTNUM" AndAlso TF.TicketInfoType <> GD.GDeclaration.ETicketInfoType.ETITNone Then
@@ -1461,6 +1466,7 @@ Module MPrinting
         If TF.InfoCode <> GD.GDeclaration.EInfoCode.EICNone Then
             'Cas Infocode
             publishTextField = TranslateTextFieldEnum(catalogTMP, textPMI, TF, PrintAttributes, lt.LPrintAttributes)
+            TextPrintItems.AddRange(textPMI.TextPrintItems)
         ElseIf TF.MoreInfo_Code.Value <> "" Then
             'Cas Infoinput
             pmif = New TextPrintItemAttributeName
