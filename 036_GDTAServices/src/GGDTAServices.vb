@@ -30,19 +30,18 @@ Public Class GGDTAServices
 
         ' After one successful run, later calls skip every Init and return True.
         If Not _isInitOK Then
-            ' Each assignment overwrites the last one, so the returned value reflects only
-            ' MyGSDControl.Init.
+            ' Every Init runs; the returned value is False if any of them fails.
             myResult = GGlobal.MyGSale.Init()
-            myResult = GGlobal.MyGData.Init()
-            myResult = GGlobal.MyGClient.Init(False, "GDTAServices")
-            myResult = GGlobal.MyGSDControl.Init()
+            myResult = GGlobal.MyGData.Init() And myResult
+            myResult = GGlobal.MyGClient.Init(False, "GDTAServices") And myResult
+            myResult = GGlobal.MyGSDControl.Init() And myResult
 
             ' Returning here leaves _isInitOK False, so the next call repeats all Inits.
             If GGlobal.MyGMessage.Init(_cMessagePath) = False Then
                 Return False
             End If
             'Flag setzen, daß die statischen Initialisierungen erfolgreich waren
-            _isInitOK = True
+            _isInitOK = myResult
         End If
         Return myResult
     End Function
