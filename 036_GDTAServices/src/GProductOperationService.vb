@@ -88,7 +88,12 @@ Public Class GProductOperationService
                 logFile.LogSection("SetProductUnitPrice: End")
                 Return New ValidationView(False)
             End If
+            logFile.LogChapter("SetProductUnitPrice: Error")
+            logFile.Log(SelraLia.TraceLevel.Error, ex.ToString)
             productOperation.UnitPrice = 0
+            productOperation.NoUnitPrice = True
+            logFile.LogSection("SetProductUnitPrice: End")
+            Return New ValidationView(False)
         End Try
         logFile.LogSection("SetProductUnitPrice: End")
         Return New ValidationView(True)
