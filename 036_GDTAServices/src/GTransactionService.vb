@@ -960,9 +960,11 @@ Public Class GTransactionService
                     ' sub-items, and the sum is written back into the item, so the request also
                     ' carries it. Example: sub-items 30 x 2 and 20 x 1 give a package unit price
                     ' of 80.
-                    For Each oi As OrderItem In pack.PackageOrderSubItems
-                        tmpMountPackage += (oi.UnitPrice.Amount * oi.Quantity)
-                    Next
+                    If Not pack.PackageOrderSubItems Is Nothing Then
+                        For Each oi As OrderItem In pack.PackageOrderSubItems
+                            tmpMountPackage += (oi.UnitPrice.Amount * oi.Quantity)
+                        Next
+                    End If
                     pack.UnitPrice.Amount = tmpMountPackage
                 End If
             End If
