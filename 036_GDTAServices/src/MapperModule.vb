@@ -435,7 +435,7 @@ Module MapperModule
   End Function
 
   Private Function GetPriceGroup(ByVal saleOperation As GSale.GSOperation) As GData.GPriceGroup
-    Dim PriceGroupId As String = GBasic.GGBasic.FormatId(saleOperation.TicketCompanyCode, saleOperation.PriceGroupCode)
+    Dim PriceGroupId As String = GBasic.GGBasic.FormatId(saleOperation.CompanyCode, saleOperation.PriceGroupCode)
     Dim pricegroup As GData.GPriceGroup = GetPriceGroup(PriceGroupId)
     ' Refund operations take the price group as is. Every other operation needs the group linked
     ' to this ticket code and min unit, otherwise Nothing is returned.
@@ -489,6 +489,8 @@ Module MapperModule
     If img.Data Is Nothing Or img.Length = 0 Then
       Return Nothing
     Else
+      returnVal = New GWSDTACommon.ImageAttributeValue
+      returnVal.Value = img
       Return returnVal
     End If
   End Function
@@ -504,12 +506,12 @@ Module MapperModule
       ' Read left the position at the end. The stream must be rewound so Image.FromStream can
       ' decode the same bytes.
       f.Position = 0
-      Dim MyImage As System.Drawing.Image
-      MyImage = System.Drawing.Image.FromStream(f)
-      Length = CType(f.Length, ULong)
-      Data = buf
-      Width = CType(MyImage.Width, ULong)
-      Height = CType(MyImage.Height, ULong)
+      Using MyImage As System.Drawing.Image = System.Drawing.Image.FromStream(f)
+        Length = CType(f.Length, ULong)
+        Data = buf
+        Width = CType(MyImage.Width, ULong)
+        Height = CType(MyImage.Height, ULong)
+      End Using
     Catch ex As Exception
       Data = Nothing
       Length = 0
