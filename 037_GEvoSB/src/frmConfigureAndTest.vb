@@ -327,6 +327,12 @@ Friend Class frmConfigureAndTest
 
 		Dim ErrNumber As QualaRix.ErrorEvolis = QualaRix.sbEvGetCardState(StackEmpty, StackAlert, StackFull)
 
+		If ErrNumber <> QualaRix.ErrorEvolis.EEvoOK Then
+			Display(RemoveAmp(cmdTestStacker.Text) & " : " & GGlobal.GetErrorTextEvolis(ErrNumber) & " (" & CStr(ErrNumber) & ")")
+			Me.Cursor = System.Windows.Forms.Cursors.Default
+			Exit Sub
+		End If
+
         ' Bit 1 of each mask is stack 1 and bit 2 is stack 2, and Empty wins over Alert. With
         ' StackEmpty = 2 and StackAlert = 1, stack 1 shows Alert and stack 2 shows Empty.
         Display("Stack 1 : " & IIf((StackEmpty And 1) <> 0, "Empty", IIf((StackAlert And 1) <> 0, "Alert", "OK")))
