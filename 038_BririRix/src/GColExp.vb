@@ -381,6 +381,7 @@ Friend Class GColExp
         f.TypeExp = TypeExp
         f.ColExp = Me
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
     Public Sub SetNoDBVal()
