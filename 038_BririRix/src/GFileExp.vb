@@ -45,10 +45,11 @@ Public Class GFileExp
         Try
             ' The file is opened in append mode and closed again for each line. Every written line
             ' is therefore on disk even if the run stops later, at the cost of one open per line.
-            Dim sw As New StreamWriter(mvarPath, True, GetEncoding)
-            sw.WriteLine(s)
-            sw.Flush()
-            sw.Close()
+            Using sw As New StreamWriter(mvarPath, True, GetEncoding)
+                sw.WriteLine(s)
+                sw.Flush()
+                sw.Close()
+            End Using
             WriteLine_Renamed = True
         Catch ex As Exception
             ' A failure is recorded as fatal on the shared error object and reported by returning
