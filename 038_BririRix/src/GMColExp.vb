@@ -307,6 +307,7 @@ Friend Class GMColExp
                 Call Result.MoveNext()
 
             Loop
+            Call Result.Close()
         End If
 
         GetAllColExpFromLine = bOK
@@ -797,6 +798,7 @@ ErrorHandler:
                 GGlobal.RefUnitList.Add(dRefUnit, Trim$(Result.rdoColumns("Code").Value))
                 Call Result.MoveNext()
             Loop
+            Call Result.Close()
         End If
 
         MakeRefUnitList = bOK
@@ -1143,6 +1145,7 @@ ErrorHandler:
         bOK = GGlobal.MDB.ExecuteQueryWithResultNoNbr(SQLQuery, Result)
         If bOK Then
             nbr = Result.rdoColumns("nbr").Value
+            Call Result.Close()
         End If
 
         CountBalancingColExpFromLine = bOK
