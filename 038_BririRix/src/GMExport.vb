@@ -219,6 +219,7 @@ Friend Class GMExport
 			GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, 13, 0, GBasic.GDeclaration.EErrorLevel.EInfo, "GMExport", "Find", Code.Value)
 		End If
 		
+		If Not Result Is Nothing Then Result.Close()
 		Find = Valid
 	End Function
 	Public Function FindFirstExportUsingTableExp(ByVal TableExp As GTableExp, ByRef Export As GExport) As Boolean
@@ -467,6 +468,10 @@ Friend Class GMExport
                             Next
                             SQLstring = SQLstring & " GROUP BY " & ColSignedList
 
+                            If Not Err_ Is Nothing Then
+                                Err_.Close()
+                                Err_ = Nothing
+                            End If
                             BoolOK = GGlobal.WMDB.ExecuteQueryWithResultNoNbr(SQLstring, Err_)
                             If BoolOK Then
                                 SubSumParam.SQLToVB(Err_.rdoColumns("Diff"))
@@ -506,8 +511,8 @@ Friend Class GMExport
                 Loop
             End If
         End If
-        ' Only the last sub-sum result is still open at this point, because Err_ is reassigned on
-        ' every pass.
+        ' Only the last sub-sum result is still open at this point, because each earlier one is
+        ' closed before Err_ is reassigned.
         If Not Err_ Is Nothing Then Err_.Close()
         If Not CurrentSort Is Nothing Then CurrentSort.Close()
 
