@@ -96,7 +96,7 @@ Friend Class GMLimitCriteria
         LimitCriteria.Limit_Code.SQLToVB(result.rdoColumns("Limit_Code").Value)
         LimitCriteria.Criteria = result.rdoColumns("Criteria").Value
         LimitCriteria.Comparison = result.rdoColumns("Comparison").Value
-        LimitCriteria.Val.SQLToVB(result.rdoColumns("Val"))
+        LimitCriteria.Val.SQLToVB(result.rdoColumns("Val").Value)
 	End Sub
 	
 	Public Sub Describe(ByRef LimitCriteria As GLimitCriteria)
