@@ -172,6 +172,9 @@ Friend Class GMLine
         Else
             GGlobal.GGEXPI.Error.Init(MMessage, 1, EGMLine.ELineNotFound, 0, "GMLine", "Find", Code.Value, "", 0, "")
         End If
+        If Result IsNot Nothing Then
+            Result.Close()
+        End If
 
         Find = Success
 
@@ -680,6 +683,7 @@ NextRecord:
                     GGlobal.GGEXPI.Error.Init(MMessage, 1, EGMLine.EFieldNotValid, 0, "GMLine", "RunToFilePath", MMessage.FindMessage(GDeclaration.EGGEXPDomain.EGGEXPDRefInfo, Line.ColExpList(I).RefInfo_Code), "", 0, "")
                     Line.Trace(GGlobal.ErrMessage())
                     ReportLine = ""
+                    CR = False
                     Exit For
             End Select
             CR = Line.ColExpList(I).Translate()
