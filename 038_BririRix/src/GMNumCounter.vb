@@ -115,7 +115,7 @@ Friend Class GMNumCounter
         NumCounter.CurrentValue.Value = result.rdoColumns("CurrentValue").Value
         NumCounter.EndValue.Value = result.rdoColumns("EndValue").Value
         NumCounter.StepValue.Value = result.rdoColumns("StepValue").Value
-        NumCounter.Comment.SQLToVB(result.rdoColumns("Comment"))
+        NumCounter.Comment.SQLToVB(result.rdoColumns("Comment").Value)
     End Sub
 
     ''' <summary>
