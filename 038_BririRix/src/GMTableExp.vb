@@ -161,6 +161,10 @@ Friend Class GMTableExp
 			
 		End If
 		
+		If Not ResultQueryTableExp Is Nothing Then
+			ResultQueryTableExp.Close()
+		End If
+		
 		Find = ok
 		
 	End Function
