@@ -114,9 +114,12 @@ Friend Class GMTranslation
 		SQLQuery = SQLQuery & " FROM Translation WHERE Code" & Code.VBtoSQLEgal
 		SQLQuery = SQLQuery & " AND CompanyCode" & CompanyCode.VBtoSQLEgal
 		Find = MDB.ExecuteQueryWithResult(SQLQuery, Result, NumRows)
-		Find = Find And (NumRows = 1)
 		If Find Then
-			InitWithResult(Result, Translation)
+			Find = (NumRows = 1)
+			If Find Then
+				InitWithResult(Result, Translation)
+			End If
+			Result.Close()
 		End If
 		
 	End Function
