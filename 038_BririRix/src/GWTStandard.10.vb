@@ -230,6 +230,9 @@ Partial Class GWTStandard
         req = req & " as Col" & i
       End If
     Next i
+    If Limit.UseCriteria(ERefCriteria.ERCPaymentType) Then
+      SalePayDetail = True
+    End If
 
     ' Tables are joined with commas, and the join conditions are in WHERE. Detail and payment
     ' lines each join only to the invoice, so with both tables an invoice gives one row per detail
@@ -273,8 +276,8 @@ Partial Class GWTStandard
     req = req & Limit.MakeQueryLimit(ERefCriteria.ERCContractCustomerCode, "I.ContractCustomer_Code")
     req = req & Limit.MakeQueryLimitWithNull(ERefCriteria.ERCInvoicingGroup, "I.Group_Code")
     req = req & Limit.MakeQueryLimit(ERefCriteria.ERCILettering, "Left(I.Code,2)")
-    ' The payment type limit needs the SPD alias. If no payment column was chosen, this criterion
-    ' is not applied.
+    ' The payment type limit needs the SPD alias. When this criterion is used it forces the
+    ' payment join, even if no payment column was chosen.
     If SalePayDetail Then
       req = req & Limit.MakeQueryLimit(ERefCriteria.ERCPaymentType, "SPD.PaymentTypeCode")
     End If
