@@ -277,6 +277,8 @@ Partial Friend Class GWTStandard
                 req = req & " AND SO.StartValidityDate>=" & StartDate.DateTimeVBtoSQL(GAccountGAGlobal_definst.GA.BaseType)
                 req = req & " AND SO.StartValidityDate<=" & EndDate.DateTimeVBtoSQL(GAccountGAGlobal_definst.GA.BaseType)
             Case EWorkingDate.EWDEndValidityDate
+                req = req & " AND SO.EndValidityDate>=" & StartDate.DateTimeVBtoSQL(GAccountGAGlobal_definst.GA.BaseType)
+                req = req & " AND SO.EndValidityDate<=" & EndDate.DateTimeVBtoSQL(GAccountGAGlobal_definst.GA.BaseType)
         End Select
         ' Validity dates and ticket price are filtered as numeric ranges against the line's
         ' limits.
