@@ -96,6 +96,7 @@ Partial Friend Class GWTStandard
 					Ts.Add(LabelItem, Trim(RS.rdoColumns("CompanyCode").Value) & Trim(RS.rdoColumns("Code").Value) & Trim(RS.rdoColumns("MinUnit").Value))
 					RS.MoveNext()
 				Loop 
+				RS.Close()
 			End If '-- End of the state "The query is a success"
 		End If '-- End of the state "Something is usefull"
 		
@@ -141,6 +142,7 @@ Partial Friend Class GWTStandard
 					CCs.Add(Code, Trim(RS.rdoColumns("Code").Value))
 					RS.MoveNext()
 				Loop 
+				RS.Close()
 			End If '-- End of the state "The query is a success"
 		End If '-- End of the state "Something is usefull"
 		
