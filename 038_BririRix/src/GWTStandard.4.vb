@@ -295,6 +295,8 @@ Partial Friend Class GWTStandard
         ' Client Limit
         req = req & Limit.MakeQueryLimitWithNull(ERefCriteria.ERCClientType, "C.ClientType")    'ERCClientType
         req = req & Limit.MakeQueryLimitWithNull(ERefCriteria.ERCClientExternalRef, "C.CExternalRef")    'ERCClientExternalRef
+        req = req & Limit.MakeQueryLimit(ERefCriteria.ERCClientCardType, "BH.CardType")    'ERCClientCardType
+        req = req & Limit.MakeQueryLimit(ERefCriteria.ERCLoyaltyContract, "BH.ContractCode")    'ERCLoyaltyContract
 
         'Family Limit (change CClient_FamilyCode for Family_Code))
         req = req & Limit.MakeQueryLimit(ERefCriteria.ERCFamilyCode, "M.Family_Code")    'ERCFamilyCode
