@@ -66,7 +66,7 @@ Partial Friend Class GWTStandard
 				Case GDeclaration.ERefInfoCode.ERI_CC_Mail
 					req = req & ", Mail"
 				Case GDeclaration.ERefInfoCode.ERI_CC_FaxNumber
-					req = req & ", TelephonNumber"
+					req = req & ", FaxNumber"
 				Case GDeclaration.ERefInfoCode.ERI_CC_TelephonNumber
 					req = req & ", TelephonNumber"
 				Case GDeclaration.ERefInfoCode.ERI_CC_Country
