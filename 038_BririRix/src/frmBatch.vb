@@ -700,8 +700,9 @@ RowError:
                     Directories.Add(di.Name.Substring(Batch.Code.Value.Length + 1))
                 End If
             Next
-            ' The names are fixed-width digits, so text order matches numeric order. Reversing
-            ' puts the last enumerated folder at the top of the list.
+            ' The names are fixed-width digits, so text order matches numeric order. Sorting then
+            ' reversing puts the newest run at the top of the list.
+            Directories.Sort(StringComparer.Ordinal)
             Directories.Reverse()
             For Each d As String In Directories
                 ' The list shows converted text. LoadHistoryFiles and cmdView turn that text back
@@ -751,7 +752,7 @@ RowError:
         ' This overrides the states set by UpdateContext, depending on whether the selected run
         ' has any files, until UpdateContext runs again.
         cmdView.Enabled = lstFiles.Items.Count > 0
-        cmdClear.Enabled = lstFiles.Items.Count > 0
+        cmdClear.Enabled = lstFiles.Items.Count > 0 And AllowUpd
 
     End Sub
 
