@@ -224,6 +224,7 @@ Friend Class frmColExp
       loadGSelTranslation()
     Else
       GSelTranslation.Code = ""
+      loadGSelTranslation()
     End If
 
     UpdateContext()
