@@ -77,6 +77,11 @@ Friend Class frmFileExp
         Shell("Write.exe """ & FilePath & """", AppWinStyle.MaximizedFocus)
       End If
     Catch ex As Exception
+      If txtFileExp.Text = "" Then
+        cmdSaveAs.Enabled = False
+        cmdPrint.Enabled = False
+        MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+      End If
     End Try
   End Sub
 End Class
