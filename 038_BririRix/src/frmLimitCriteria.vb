@@ -66,6 +66,7 @@ Friend Class frmLimitCriteria
         LimitCriteria.RefCriteria.Find(VB6.GetItemData(cmbCriteria, cmbCriteria.SelectedIndex))
         loadGEComparison()
         GEComparison.BoundText = CStr(2)
+        BoundVal = ""
         UpdateContext()
         ' Clearing the text raises TextChanged, which refreshes OK again.
         txtVal.Text = ""
