@@ -153,9 +153,9 @@ Friend Class frmNumCounter
     ''' </summary>
     Private Sub updCurrentValue_Scroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles updCurrentValue.Scroll
         If e.NewValue < updCurrentValue.Value Then
-            GNumCurrentValue.Text = CDbl(GNumCurrentValue.Text) + 1.0#
+            If GNumCurrentValue.Text <> "" Then GNumCurrentValue.Text = CDbl(GNumCurrentValue.Text) + 1.0#
         ElseIf e.NewValue > updCurrentValue.Value Then
-            GNumCurrentValue.Text = CDbl(GNumCurrentValue.Text) - 1.0#
+            If GNumCurrentValue.Text <> "" Then GNumCurrentValue.Text = CDbl(GNumCurrentValue.Text) - 1.0#
         End If
     End Sub
     Private Sub updEndValue_Scroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles updEndValue.Scroll
@@ -183,7 +183,7 @@ Friend Class frmNumCounter
         Valid = Valid And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(Not (GCreate And mskCode.Text = ""), lblCode)
         Valid = Valid And UpgradeSupport.GUIGUIGlobal_definst.GU.IsFieldValid(Not (txtLabel.Text = ""), lblLabel)
         ' An empty end value is accepted even though AllValidValues is then False.
-        cmdOK.Enabled = Valid And AllowUpd And (AllValidValues() Or GNumEndValue.Text = "")
+        cmdOK.Enabled = Valid And AllowUpd And (AllValidValues() Or (GNumEndValue.Text = "" And IsNumeric(GNumCurrentValue.Text) And IsNumeric(GNumStepValue.Text)))
         ' Any edit hides the exceeded warning. OK shows it again and stays disabled until the next
         ' edit.
         lblExceeding.Visible = False
