@@ -279,7 +279,7 @@ Friend Class frmRefInfoList
 			Case TABALPHA
 				ItemCount = lstAlpha.Items.Count
 			Case TABDOMAINS
-				ItemCount = lstDomains.Items.Count
+				ItemCount = lstRefInfoDomains.Items.Count
 		End Select
 		' OK and Search are enabled only when the list for the current tab has items.
 		cmdOK.Enabled = ItemCount > 0
