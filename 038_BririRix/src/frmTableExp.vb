@@ -342,10 +342,9 @@ Friend Class frmTableExp
 			cmdOK.Enabled = State And AllowUpd
 
             ' And and AndAlso share one precedence level and group left to right, so
-            ' IsLimitAllowed runs only when the update right, a non-empty type and a worker are
-            ' all present; the CType of an empty type is never reached.
-            State = AllowUpd _
-                    And GcmbTypeExp.BoundText <> "" _
+            ' IsLimitAllowed runs only when a non-empty type and a worker are both present; the
+            ' CType of an empty type is never reached.
+            State = GcmbTypeExp.BoundText <> "" _
                     And Not worker Is Nothing _
                     AndAlso worker.IsLimitAllowed(CType(GcmbTypeExp.BoundText, GDeclaration.EExportType))
             ' When limits are not allowed for the type, any limit already chosen is cleared so it
@@ -353,9 +352,9 @@ Friend Class frmTableExp
             If Not State Then
                 GSelLimit.Code = ""
             End If
-            GSelLimit.Enabled = State
+            GSelLimit.Enabled = State And AllowUpd
             GSelLine.Enabled = AllowUpd And GcmbTypeExp.BoundText <> ""
-			If GcmbWorkingDate.Items.Count > 0 Then
+			If GcmbWorkingDate.SelectedIndex <> -1 Then
 				updOffset.Enabled = VB6.GetItemData(GcmbWorkingDate, GcmbWorkingDate.SelectedIndex) <> 0
 				GNumOffset.GEnabled = VB6.GetItemData(GcmbWorkingDate, GcmbWorkingDate.SelectedIndex) <> 0
                 GNumOffset.BackColor = System.Drawing.ColorTranslator.FromOle(IIf(GNumOffset.GEnabled, System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Window), System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Control)))
