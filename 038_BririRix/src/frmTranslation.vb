@@ -88,6 +88,7 @@ Friend Class frmTranslation
         AlphaDialog.AlphaRefInfos = AlphaRefInfos
         AlphaDialog.RefInfo = RefInfo
         AlphaDialog.ShowDialog()
+        AlphaDialog.Dispose()
 
         ' RefInfo is handed to the dialog and its label is read back afterwards. Assigning the
         ' text reloads the grid through txtRefInfo_TextChanged when the label differs.
