@@ -122,9 +122,8 @@ Friend Class frmWorking
         If Not GGlobal.Automatic Then
             txtFileExp.Text = txtFileExp.Text & s
             txtFileExp.Text = txtFileExp.Text & vbCrLf
-            ' A position past the end puts the caret at the end. This scrolls to the newest line
-            ' while the text is under 50000 characters.
-            txtFileExp.SelectionStart = 50000
+            ' Putting the caret at the end of the text scrolls to the newest line.
+            txtFileExp.SelectionStart = txtFileExp.TextLength
             System.Windows.Forms.Application.DoEvents()
             Me.Refresh()
         End If
