@@ -173,7 +173,7 @@ Inherits GInvoicing.GAbstractContractFollowup
         Dim XIFollowup As New GInvoicing.GCCFollowUp
 
         Dim VNewInvoice As Boolean
-        Dim VCalculateInvoice As Boolean
+        Dim VCalculateInvoice As Boolean = True
 
         Dim VDate As Date
 
@@ -183,7 +183,7 @@ Inherits GInvoicing.GAbstractContractFollowup
         VReturn = True
 
         ' The count is raised before the attempt. It is lowered at the end only when
-        ' VCalculateInvoice ends True: failed calculation, no details, or a null invoice.
+        ' VCalculateInvoice ends True: skipped, failed calculation, no details, or a null invoice.
         NbInvoice = NbInvoice + 1
 
         'New invoice = no
@@ -260,7 +260,7 @@ Inherits GInvoicing.GAbstractContractFollowup
 
             'Control Start date >= End date
             If Invoice.StartDate.Value >= Invoice.EndDate.Value Then
-                ' An empty or reversed period creates nothing and leaves NbInvoice raised.
+                ' An empty or reversed period creates nothing, and NbInvoice is lowered at the end.
                 VNewInvoice = True
             Else
                 Invoice.Status = GInvoicing.GDeclaration.EInvoiceStatus.EISControl
@@ -450,6 +450,7 @@ Inherits GInvoicing.GAbstractContractFollowup
         ' Label texts are fetched from the message table on every calculation.
         SSLabel1 = GGlobal.MMessage.FindMessage(GInvoicing.GDeclaration.EMessageType.EMessError, ELabel.ESlabel1)
         SSLabel2 = GGlobal.MMessage.FindMessage(GInvoicing.GDeclaration.EMessageType.EMessError, ELabel.ESlabel2)
+        SSLabel3 = GGlobal.MMessage.FindMessage(GInvoicing.GDeclaration.EMessageType.EMessError, ELabel.ESlabel3)
         VCol = 0
 
         VRes = GDataGDGlobal_definst.GD.FindCompany(ContractCustomer.CompanyCode, VCompany)
@@ -592,7 +593,7 @@ Inherits GInvoicing.GAbstractContractFollowup
                                 ' Counts one day down and moves to the next calendar day.
                                 VTicketSum.Value = VTicketSum.Value - 1
                                 VOpDate.Value = DateAdd(Microsoft.VisualBasic.DateInterval.Day, 1, VOpDate.Value)
-                            Loop Until VTicketSum.Value = 0 Or (VOpDate.IsSupTo(Invoice.EndDate))
+                            Loop Until VTicketSum.Value <= 0 Or (VOpDate.IsSupTo(Invoice.EndDate))
                         End If
                     End If
                 End If
@@ -992,6 +993,9 @@ Inherits GInvoicing.GAbstractContractFollowup
         Dim VSQLRS As GBasic.GMDBResultSet = Nothing
         Dim VRes As Boolean
         Dim VDetail As GInvoicing.GInvoiceDetail
+        Dim VExisting As GInvoicing.GInvoiceDetail
+        Dim VKey As String
+        Dim VAmount As Double
         Dim VQuery As String
 
         'set value default
@@ -1044,9 +1048,18 @@ Inherits GInvoicing.GAbstractContractFollowup
             If ContractCustomer.InvoicingWithGroup.Value Then
                 ' The group key must match the lookups in CalculateInvoiceDetail and
                 ' GenerateDTurnOver.
-                Tmps.Add(VDetail, VDetail.OperationDate.DateFormatString & Trim(CStr(VSQLRS.rdoColumns("Group_Code").Value)))
+                VKey = VDetail.OperationDate.DateFormatString & Trim(CStr(VSQLRS.rdoColumns("Group_Code").Value))
             Else
-                Tmps.Add(VDetail, VDetail.OperationDate.DateFormatString)
+                VKey = VDetail.OperationDate.DateFormatString
+            End If
+            ' Rows of the same day with another price or accounting date are merged into one detail.
+            VExisting = Tmps.FindItem(VKey)
+            If VExisting Is Nothing Then
+                Tmps.Add(VDetail, VKey)
+            Else
+                VAmount = VExisting.Quantity.Value * VExisting.UnitPrice.Value + VDetail.Quantity.Value * VDetail.UnitPrice.Value
+                VExisting.Quantity.Value = VExisting.Quantity.Value + VDetail.Quantity.Value
+                If VExisting.Quantity.Value <> 0 Then VExisting.UnitPrice.Value = VAmount / VExisting.Quantity.Value
             End If
             VSQLRS.MoveNext()
         End While
