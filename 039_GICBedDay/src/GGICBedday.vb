@@ -16,8 +16,8 @@ Public Class GGICBedDay
 
         Ok = True
 
-        ' InitOK is module-wide, so only the first call runs this setup; later calls return True
-        ' at once.
+        ' InitOK is module-wide, so this setup runs until it succeeds once; later calls only look
+        ' up the company.
         If Not InitOK Then
             Ok = GBasicGBGlobal_definst.GB.Init(True, "", "")
             Error_Renamed = GBasicGBGlobal_definst.GB.Error
@@ -63,7 +63,9 @@ Public Class GGICBedDay
                     GBasicGBGlobal_definst.GB.ErrorInitMessage(GBasic.GGBasic.MessageForInit(GBasic.GGBasic.EInitMessages.EIMMessageError) & " GICBedDay", Me.GetType.Name, System.Reflection.MethodInfo.GetCurrentMethod.Name, "")
                 End If
             End If
-            InitOK = True
+            InitOK = Ok
+        Else
+            Ok = GDataGDGlobal_definst.GD.FindCompany(CompanyCode, Company)
         End If
 
         Init = Ok
@@ -93,12 +95,14 @@ Public Class GGICBedDay
     End Function
 
     ''' <summary>
-    ''' Config and MMessage are module-wide, so each new instance replaces them for all; GICBDI
-    ''' refers to the latest instance.
+    ''' Config and MMessage are module-wide, so a new instance replaces them only while setup has
+    ''' not succeeded; GICBDI refers to the latest instance.
     ''' </summary>
     Private Sub Class_Initialize_Renamed()
-        Config = New GBasic.GConfig
-        MMessage = New GBasic.GMMessage
+        If Not InitOK Then
+            Config = New GBasic.GConfig
+            MMessage = New GBasic.GMMessage
+        End If
 
         Company = New GData.GCompany
 

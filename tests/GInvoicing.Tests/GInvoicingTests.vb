@@ -12,7 +12,7 @@ Public Class GInvoicingTests
     Private Shared ReadOnly Company01 As New GBString("1")
     Private Shared ReadOnly SeasonStart As New Date(2024, 1, 1)
     Private Shared Season As Date()
-    ' One plug-in object, as its host holds: a second one starts with an empty company.
+    ' One plug-in object, as its host holds.
     Private Shared ReadOnly Plugin As New GICBedDay.GGICBedDay
     Private Shared ReadOnly ReservationPlugin As New GICReservation.GGICReservation
     Private Shared ReadOnly RidePlugin As New GICRide.GGICRide
