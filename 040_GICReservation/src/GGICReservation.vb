@@ -66,7 +66,7 @@ Public Class GGICReservation
         PriceGroup.Value = True
       End If
     End If
-    InitOK = True ' OK!!!!
+    InitOK = Init ' OK!!!!
   End Function
 
   Public Function FindContractFollowup(ByRef companyCode As GBasic.GBString, ByRef ContractCustomerCode As GBasic.GBString, ByRef ContractFollowUp As GContractFollowup) As Boolean
@@ -120,7 +120,7 @@ Public Class GGICReservation
     Config = Nothing
     MMessage = Nothing
     Company = Nothing
-    GICRI = Nothing
+    If GICRI Is Me Then GICRI = Nothing
     PriceGroup = Nothing
 
   End Sub
