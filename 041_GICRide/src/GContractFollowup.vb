@@ -537,8 +537,12 @@ Public Class GContractFollowup
 
         ' SUM returns NULL when no validated sale invoice exists, and RTurnOverInvoice then stays
         ' 0.
-        If OK = True And Not IsDBNull(rs.rdoColumns("Amount").Value) Then
+        If OK = True AndAlso Not rs Is Nothing AndAlso Not IsDBNull(rs.rdoColumns("Amount").Value) Then
             RTurnOverInvoice.Value = rs.rdoColumns("Amount").Value
+        End If
+
+        If Not rs Is Nothing Then
+            rs.Close()
         End If
 
         GenerateRTurnOverInvoice = OK
@@ -661,6 +665,11 @@ Public Class GContractFollowup
         StreetCode = GGlobal.MMessage.FindMessage(0, EGContractFollowUp.ElblRide)
 
         RideFilters = InitializeFilters(ContractCustomer.CompanyCode, ContractCustomer.Code)
+
+        If RideFilters Is Nothing Then
+            GetRides = False
+            Exit Function
+        End If
 
         GICRI.Log.Print(SelraLia.TraceLevel.Verbose, "GetRides _ RideFilters : " & RideFilters.Count)
 
