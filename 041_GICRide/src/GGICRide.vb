@@ -63,8 +63,8 @@ Public Class GGICRide
         End If
       End If
 
-      ' Set whatever Init returned, so later calls skip the block above and return True.
-      GGlobal.InitOK = True
+      ' Set whatever Init returned, so once it has succeeded later calls skip the block above and return True.
+      GGlobal.InitOK = Init
     End If
   End Function
 
