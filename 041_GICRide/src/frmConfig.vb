@@ -45,6 +45,7 @@ Friend Class frmConfig
 		chkPriceGroup.checkState = IIf(GGlobal.GICRI.PriceGroup.Value, System.Windows.Forms.CheckState.Checked, System.Windows.Forms.CheckState.Unchecked)
 
 		Modify = False
+		UpdateContexte()
         Me.ShowDialog()
 	End Sub
 
@@ -72,11 +73,10 @@ Friend Class frmConfig
         Dim SQLstring As New GBasic.GBString
         Dim Ok As Boolean
 
-        GGlobal.GICRI.PriceGroup.Value = Me.chkPriceGroup.checkState = System.Windows.Forms.CheckState.Checked
-
         ' The check state is stored as a number: Unchecked is 0, Checked is 1.
         Ok = GGlobal.Config.WriteInteger("InvoiceConfig", "PriceGroup", CShort(chkPriceGroup.checkState))
         If Ok Then
+            GGlobal.GICRI.PriceGroup.Value = Me.chkPriceGroup.checkState = System.Windows.Forms.CheckState.Checked
             ' Cleared before Close so the Closing handler does not ask for confirmation after a
             ' successful save.
             Modify = False
