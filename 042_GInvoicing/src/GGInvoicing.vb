@@ -386,7 +386,7 @@ Public Class GGInvoicing
             End If
 
 
-            InitOK = True
+            InitOK = Init
         End If
 
     End Function
@@ -564,7 +564,7 @@ Public Class GGInvoicing
 
 
         If Not GDataGDGlobal_definst.GD.SecondCurrency Is Nothing Then
-            Success = GDataGDGlobal_definst.GD.MainCurrency.Convert(CF.InvoiceRest.Value, GDataGDGlobal_definst.GD.SecondCurrency, tmp)
+            Success = Success And GDataGDGlobal_definst.GD.MainCurrency.Convert(CF.InvoiceRest.Value, GDataGDGlobal_definst.GD.SecondCurrency, tmp)
             CF.InvoiceRestEUR.Value = tmp
         End If
 
@@ -1392,6 +1392,7 @@ Public Class GGInvoicing
                 _GCollectionGBString.Add(_GBString2, Trim(_Code.Value) + Trim(_Result.rdoColumns("Ticket_MinUnit").Value))
                 _Result.MoveNext()
             End While
+            _Result.Close()
 
         End If
 
@@ -1407,6 +1408,7 @@ Public Class GGInvoicing
             _GCollectionGBString2.Add(_GBString2, Trim(_Code.Value) + Trim(_Result2.rdoColumns("MinUnit").Value))
             _Result2.MoveNext()
         End While
+        _Result2.Close()
 
         If CF.ContractCustomer.OrderEntry.Value Then
 
@@ -1825,6 +1827,7 @@ Public Class GGInvoicing
                     Query = MMessage.FindMessage(ErrorLablel.ETicketNotFound, EMessageType.EMessError)
                     tmpStr1 = InvoiceDetail.Reference.Value + " " + InvoiceDetail.AccountingDate.DateFormatString()
                     GGlobal.GII.Error_Renamed.InitWithString(Query, GBasic.GDeclaration.EErrorLevel.ELError, "GGinvoicing", "CalculateInvoiceDetail", tmpStr1)
+                    _Result3.Close()
                     Return False
                 Else
                     InvoiceDetail.Label.Value = _GBString.Value
@@ -1887,6 +1890,7 @@ Public Class GGInvoicing
             End If
             _Result3.MoveNext()
         End While
+        _Result3.Close()
 
         ' Rounding is applied once to each rate's total, not to each line. Three lines of
         ' 0.333 tax at one rate give round(0.999) = 1.00 rather than 3 x 0.33 = 0.99.
@@ -2687,6 +2691,7 @@ Public Class GGInvoicing
         End If
 
         ' The temporary DSN is removed whether or not the copy succeeded.
+        MDB2.Dispose()
         _DSN.Delete()
 
         If dt IsNot Nothing Then
