@@ -1458,6 +1458,9 @@ Public Class GInvoice
         Dim OK As Boolean
         OK = True
         OK = Me.ValidateDelete()
+        If Not OK Then
+            Return OK
+        End If
         If GCommit Then
             OK = GGlobal.GII.BeginTransaction()
         End If
