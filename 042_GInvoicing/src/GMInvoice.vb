@@ -69,7 +69,7 @@ Public Class GMInvoice
             ' Passing False keeps AddNewInvoice inside this transaction. AddNewInvoice also
             ' resets the next number from NewCode; for example, NewCode "FA120" makes the
             ' counter "FA121".
-            ResultOK = AddNewInvoice(Invoice, group, False)
+            If ResultOK Then ResultOK = AddNewInvoice(Invoice, group, False)
         End If
 
         If ResultOK Then
@@ -210,8 +210,11 @@ Public Class GMInvoice
             ' one. "FA0099" gives "FA100" and "FA0041" gives "FA42", so leading zeros in the
             ' numeric part are dropped. The counter is set from this invoice's own code, not
             ' from the counter's current value, so adding an invoice with a lower code moves
-            ' the counter down. A non-numeric tail makes CDbl throw InvalidCastException, and
-            ' by then the insert has already run.
+            ' the counter down. A non-numeric tail makes the method return False, and by then
+            ' the insert has already run.
+            ResultOK = IsNumeric(Mid(Invoice.Code.Value, 3))
+        End If
+        If ResultOK = True Then
             NewValue.Value = Left(Invoice.Code.Value, 2) & CStr(CDbl(Mid(Invoice.Code.Value, 3)) + 1)
             If group Is Nothing Then
                 GII.IConfig.IInvoiceCode.Value = NewValue.Value
@@ -862,6 +865,8 @@ Public Class GMInvoice
         SqlCommand = SqlCommand + ", TaxCode=" + AdjAccount.TaxCode.VBtoSQL
         SqlCommand = SqlCommand + ", TicketCode=" + AdjAccount.TicketCode.VBtoSQL
         SqlCommand = SqlCommand + " WHERE CompanyCode " & AdjAccount.CompanyCode.VBtoSQLEgal
+        SqlCommand = SqlCommand + " AND CType=" + CStr(AdjAccount.CType_Renamed)
+        SqlCommand = SqlCommand + " AND TaxCode " + AdjAccount.TaxCode.VBtoSQLEgal
 
         If GCommit Then
             ResultOK = GGlobal.MDB.BeginTransaction()
@@ -1020,7 +1025,7 @@ Public Class GMInvoice
         SqlCommand += " AND (Status<>" & EInvoiceStatus.EISCancel & ")"
         SqlCommand += ")"
 
-        SqlCommand += " UNION "
+        SqlCommand += " UNION ALL "
 
         ' The second half reads payments (MType 2), dated by PaymentDate. Only cash and cheque
         ' payments count toward the balance.
@@ -1715,7 +1720,7 @@ Public Class GMInvoice
         ResultOK = GGlobal.MDB.ExecuteQueryWithResult(SqlCommand, MyResult, NbR)
 
         If GCommit Then
-            ResultOK = GGlobal.MDB.BeginTransaction()
+            ResultOK = GGlobal.MDB.BeginTransaction() And ResultOK
         End If
         ' Each operation is updated by its own key, one statement per row. Once a statement
         ' fails, the remaining statements are skipped, but the loop still walks the result
@@ -1732,6 +1737,7 @@ Public Class GMInvoice
             End If
             MyResult.MoveNext()
         Next i
+        If MyResult IsNot Nothing Then MyResult.Close()
 
         If GCommit Then
             GGlobal.MDB.EndTransaction(ResultOK)
@@ -1816,6 +1822,7 @@ Public Class GMInvoice
         End If
         SqlCommand += "))"
         ResultOK = GGlobal.MDB.ExecuteQueryWithResult(SqlCommand, MyResult, NbR)
+        ResultOK = ResultOK And NbR > 0
         If ResultOK Then
             Code.SQLToVB(MyResult.rdoColumns("Code").Value)
             LDate.Value = MyResult.rdoColumns("StartDate").Value
@@ -1912,7 +1919,7 @@ Public Class GMInvoice
         SqlCmd = SqlCmd + "ID.Voucher,ID.Adjustment,I.ContractCustomer_Code"
         SqlCmd = SqlCmd + " FROM InformationDetail AS ID,Invoice AS I"
         SqlCmd = SqlCmd + " WHERE ID.CompanyCode " + CompanyCode.VBtoSQLEgal
-        SqlCmd = SqlCmd + " AND ID.Invoice_Code = I.Code"
+        SqlCmd = SqlCmd + " AND ID.Invoice_Code = I.Code AND ID.CompanyCode = I.CompanyCode"
         SqlCmd = SqlCmd + " AND ID.Adjustment = " + AfterOne.VBtoSQL(GGlobal.MDB.BaseType)
         SqlCmd = SqlCmd + " ORDER BY I.ContractCustomer_Code,ID.TaxRate"
 
@@ -2012,7 +2019,7 @@ Public Class GMInvoice
         SqlCmd += "ID.Voucher,I.Adjustment,ID.PriceGroup_Code,ID.PriceGroup_CompanyCode,I.ContractCustomer_Code"
         SqlCmd += " FROM InvoiceDetail AS ID,Invoice AS I"
         SqlCmd += " WHERE ID.CompanyCode " + CompanyCode.VBtoSQLEgal
-        SqlCmd += " AND ID.Invoice_Code = I.Code"
+        SqlCmd += " AND ID.Invoice_Code = I.Code AND ID.CompanyCode = I.CompanyCode"
         SqlCmd += " AND I.Adjustment = " + New GBBoolean(False).VBtoSQL(GGlobal.MDB.BaseType)
         If Validated Then SqlCmd += " AND Status=" + CStr(GDeclaration.EInvoiceStatus.EISValid)
         ' Rows are ordered by customer code and then tax rate, so a caller can total per
@@ -2295,6 +2302,7 @@ Public Class GMInvoice
             If MyResult Is Nothing Then
                 ResultOK = False
             Else
+                MyResult.Close()
                 ResultOK = True
             End If
         End If
@@ -2456,6 +2464,7 @@ Public Class GMInvoice
                 Invoice.InvoiceVouchers.Add(Voucher, CStr(Trim(MyResult.rdoColumns("Voucher").Value)))
                 MyResult.MoveNext()
             Loop
+            MyResult.Close()
         End If
     End Sub
 
@@ -2542,6 +2551,7 @@ Public Class GMInvoice
                 End If
             End With
         End If
+        If MyResult IsNot Nothing Then MyResult.Close()
         Return ResultOK
     End Function
 
@@ -2586,6 +2596,7 @@ Public Class GMInvoice
                 InvoiceRideSet.Add(InvoiceRide, Key)
                 MyResult.MoveNext()
             Loop
+            MyResult.Close()
         End If
         Return InvoiceRideSet
     End Function
