@@ -53,6 +53,7 @@ Partial Friend Class mdiCompany
             End If
             MoService.MoveNext()
         Next
+        If Not IsNothing(MoService) Then MoService.Close()
     End Sub
 	Private Function FindService(ByRef k As String) As MSComctlLib.Node
 		' Nodes.Item raises on an unknown key. The handler turns that into Nothing, so callers
@@ -99,6 +100,7 @@ searchError:
             CServices.Add(BService, BService.Code.Value)
             MoService.MoveNext()
         Next
+        If Not IsNothing(MoService) Then MoService.Close()
         ' Three passes make sure every parent node exists before its children are added:
         ' categories in pass 0, subcategories in pass 1, services in pass 2. Within a level, nodes
         ' follow the Label order of the query.
@@ -412,6 +414,7 @@ searchError:
             j = j + 1
             Mo.MoveNext()
         End While
+        If Not IsNothing(Mo) Then Mo.Close()
         X.BindToGrid(TDBGridIBAN)
         TDBGridIBAN.Refresh()
         TDBGridIBAN.MoveFirst()
@@ -433,6 +436,7 @@ searchError:
             ListFrom.Items.Add(label)
             Mo.MoveNext()
         End While
+        If Not IsNothing(Mo) Then Mo.Close()
 
     End Sub
 	
