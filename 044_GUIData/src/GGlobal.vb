@@ -74,8 +74,10 @@ Friend Module GGlobal
                 GUIData.GGlobal.ShowAction = GUIData.GGlobal.EShowAction.ECloseList
                 ' Each list pass creates a fresh instance, so no state carries over from the
                 ' previous list dialog.
-                FormToShow = Activator.CreateInstance(FormListType)
-                FormToShow.ShowDialog()
+                Dim listForm As System.Windows.Forms.Form = Activator.CreateInstance(FormListType)
+                FormToShow = listForm
+                listForm.ShowDialog()
+                listForm.Dispose()
             ElseIf GUIData.GGlobal.ShowAction = GUIData.GGlobal.EShowAction.EShowNew Then
                 ' Start New Form
                 GUIData.GGlobal.ShowAction = GUIData.GGlobal.EShowAction.ECloseList
