@@ -358,13 +358,14 @@ L0:
             ' Only the first company's box is read. Unchecked: the contract customer lists are
             ' loaded if empty. Checked: both lists are emptied, so cmdOk_Click links none.
             If lstInExpCC.GetItemCheckState(0) = CheckState.Unchecked Then
-                If LstOutCC.Items.Count = 0 Then
+                If LstOutCC.Items.Count = 0 And lstInCC.Items.Count = 0 Then
                     LoadListCC()
                 End If
             Else
                 LstOutCC.Items.Clear()
                 lstInCC.Items.Clear()
             End If
+            UpdateContextLockContractCustomer()
             Modify = True
         End If
     End Sub
@@ -1342,6 +1343,7 @@ L0:
         ' Same pairing as in cmdOk_Click: box k belongs to the k-th configured company.
         For Each cdd As GBasic.GBString In UI.Company.ConfigCompanys
             If lstInExpCC.GetItemChecked(k) Then
+                If CompanySelected Then SQLSplit = SQLSplit & ","
                 CompanySelected = True
                 SQLSplit = SQLSplit & cdd.VBtoSQL()
             End If
