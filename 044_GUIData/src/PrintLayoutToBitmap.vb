@@ -106,8 +106,10 @@ Public Class PrintLayoutToBitmap
 		g2.DrawImage(bmp, 0, 0, bmp2.Width, bmp2.Height)
 		g2.Dispose()
 
+		Dim oldBmp As Image = _pic.Image
 		_pic.Image = bmp2
 		_pic.Refresh()
+		If oldBmp IsNot Nothing Then oldBmp.Dispose()
 
 	End Sub
 
