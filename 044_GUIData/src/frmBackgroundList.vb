@@ -373,8 +373,10 @@ LocalError:
 				Sortfield = "{Background.Code}"
 			Case CLABEL
 				Sortfield = "{Background.Label}"
-			Case Else
+			Case CCOMPANY
 				Sortfield = "{Background.CompanyCode}"
+			Case Else
+				Sortfield = "{PrinterType.Label}"
 		End Select
 		' "+" sorts ascending and "-" descending. Example: colOrder 3 and descOrder True give
 		' "{Background.Label}-" followed by "{Background.Code}+".
