@@ -143,6 +143,8 @@ Friend Class frmCalendarDayCodes
             mskCode.Text = d.DayCode.Value
         End If
 
+        UpdateContext()
+
         ' The form can grow from its loaded size but never shrink below it.
         Me.MinimumSize = Me.Size
 
