@@ -108,10 +108,10 @@ Friend Class frmCalendarDays
         'Search for non matching variables
         If t = GBasic.GReturnAction.VBYes Then
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-            ' When no slot is free, scan up to TBMax. Otherwise scan only up to the slot before
+            ' When no slot is free, scan every slot below TBMax. Otherwise scan only up to the slot before
             ' the first free one.
             If Cal.TBNextEmpty = -1 Then
-                ii = Cal.TBMax
+                ii = Cal.TBMax - 1
             Else
                 ii = Cal.TBNextEmpty - 1
             End If
@@ -142,9 +142,10 @@ Friend Class frmCalendarDays
                                 '                   !--slot A-}
                                 '-------=================-----------------==========
                                 Cal.TBDelete(j) = 1
-                                ' Removing a slot changes the table, so the slot count is lowered
-                                ' to match.
+                                ' Removing a slot changes the table, so the slot count and the
+                                ' last slot scanned are lowered to match.
                                 Cal.TBMax = (Cal.TBMax - 1)
+                                ii = ii - 1
                                 ' Next raises j back to 0, so the scan restarts from the first
                                 ' slot after every removal.
                                 j = -1
