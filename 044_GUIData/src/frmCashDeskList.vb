@@ -421,16 +421,28 @@ bad_bookmark:
 	End Function
 
     ''' <summary>
-    ''' Counts the company's rows in CashDesk alone, with no code or type filter and no join to
-    ''' CashDeskType. Returns 0 when the query fails.
+    ''' Counts the company's rows with the same join and code or type filter as MakeReq.
+    ''' Returns 0 when the query fails.
     ''' </summary>
     Private Function CountReq() As Integer
         Dim Req As String
         Dim MyRS As GBasic.GMDBResultSet = Nothing
+        Dim filter As New GBasic.GBString
 
         Req = "SELECT count(*) as Nbr"
-        Req = Req & " FROM CashDesk"
-        Req = Req & " WHERE CompanyCode" & ui.Company.Code.VBtoSQLEgal
+        Req = Req & " FROM CashDesk, CashDeskType"
+        Req = Req & " WHERE CompanyCode " & ui.Company.Code.VBtoSQLEgal
+        Req = Req & " AND CashDesk.CashDeskType_Code = CashDeskType.Code"
+
+        If (Trim(gcmbCode.Text) <> "") Then
+            filter.Value = gcmbCode.Text
+            Req = Req & " AND " & GBasicGBGlobal_definst.GB.CreateSQLLimitation(True, "CashDesk.Code", filter.TranslateLikeCriteria(True))
+        End If
+
+        If (Trim(gcmbType.Text) <> "") Then
+            filter.Value = gcmbType.Text
+            Req = Req & " AND " & GBasicGBGlobal_definst.GB.CreateSQLLimitation(True, "CashDesk.CashDeskType_Code", filter.TranslateLikeCriteria(True), False)
+        End If
 
         If GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(Req, MyRS) Then
             CountReq = CInt(MyRS.rdoColumns("Nbr").Value)
