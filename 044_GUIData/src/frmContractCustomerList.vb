@@ -397,11 +397,11 @@ Friend Class frmContractCustomerList
             Case 1
                 Dim ContractCode As String
                 If GGlobal.UI.Company.IsOtherConfigSuppliers Then
-                    ' The title comes from the current row. With other-config suppliers it also
+                    ' The title comes from the row passed in itm. With other-config suppliers it also
                     ' shows the company code, for example "C01 - 002  Label".
-                    ContractCode = Trim(CType(TL.Columns(CCODE).Value, String)) & " - " & Trim(CType(TL.Columns(CCOMPANY).Value, String)) & "  " & Trim(CType(TL.Columns(CLABEL).Value, String))
+                    ContractCode = Trim(TL.Columns(CCODE).CellText(itm)) & " - " & Trim(TL.Columns(CCOMPANY).CellText(itm)) & "  " & Trim(TL.Columns(CLABEL).CellText(itm))
                 Else
-                    ContractCode = Trim(CType(TL.Columns(CCODE).Value, String)) & "  " & Trim(CType(TL.Columns(CLABEL).Value, String))
+                    ContractCode = Trim(TL.Columns(CCODE).CellText(itm)) & "  " & Trim(TL.Columns(CLABEL).CellText(itm))
 
                 End If
                 CR1.WindowTitle = GGlobal.MMessage.FindMessage(143, EContractCustomer.ERTitle) & "  " & ContractCode
