@@ -464,6 +464,12 @@ ErrorNoCurRows:
         Req = Req & " FROM Contract "
         Req = Req + " WHERE CompanyCode " + GGlobal.UI.Company.ConfigCodeToSQLEgal(True)
 
+        If Trim(GCmbContract.Text) <> vbNullString Then
+            Dim CritRec As New GBasic.GBString
+            CritRec.Value = Trim(GCmbContract.Text)
+            Req = Req + " AND" + GBasicGBGlobal_definst.GB.CreateSQLLimitation(True, "Code", CritRec.TranslateLikeCriteria(True), False)
+        End If
+
 		If Component.ExecuteQueryWithResultNoNbr(Req, Status) Then
             ' CountReq returns 0 when the query fails.
             CountReq = Status.rdoColumns("Nbr").Value
