@@ -36,6 +36,7 @@ Friend Class frmNamesManager
 		Else
 			Display = False
 		End If
+		f.Dispose()
 	End Function
 	
 	''' <summary>
@@ -91,7 +92,7 @@ Friend Class frmNamesManager
 	End Sub
 	
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
-		TDBGrid1.Update()
+		TDBGrid1.UpdateData()
 		' OK has no DialogResult of its own, so it must be set here for ShowDialog to return OK.
 		Me.DialogResult = Windows.forms.DialogResult.OK
 		
@@ -183,7 +184,7 @@ Friend Class frmNamesManager
 		
 		' Enter on the last row does nothing here. On any other row it commits the edit, then
 		' moves down one row.
-		If e.KeyCode = System.Windows.Forms.Keys.Enter And TDBGrid1.Bookmark < TDBGrid1.VisibleRows - 1 Then
+		If e.KeyCode = System.Windows.Forms.Keys.Enter And TDBGrid1.Bookmark < X.NumberOfRows - 1 Then
 			TDBGrid1.UpdateData()
 			TDBGrid1.EditActive = False
 			TDBGrid1.Bookmark += 1
