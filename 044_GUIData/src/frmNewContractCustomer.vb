@@ -44,6 +44,8 @@ Friend Class frmNewContractCustomer
 		
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 		
+		If (Copy) Then ContractCustomer = CopyContractCustomer
+		
 		' The company code is taken from the current UI company, not from
 		' ContractCustomerCompanyCode.
 		ContractCustomer.CompanyCode.Value = UI.Company.Code.Value
