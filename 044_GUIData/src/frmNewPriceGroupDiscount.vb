@@ -83,7 +83,7 @@ Friend Class frmNewPriceGroupDiscount
                 PriceGroup.Sale.Value = CopyPriceGroup.Sale.Value
                 PriceGroup.Loyalty.Value = CopyPriceGroup.Loyalty.Value
                 Ret = PriceGroup.AddNew(False)
-                If CopyPriceGroup.BPriceGroup_Code.Value <> PriceGroup.BPriceGroup_Code.Value And CopyPriceGroup.BPriceGroup_CompanyCode.Value <> PriceGroup.BPriceGroup_CompanyCode.Value Then
+                If Ret And (CopyPriceGroup.BPriceGroup_Code.Value <> PriceGroup.BPriceGroup_Code.Value Or CopyPriceGroup.BPriceGroup_CompanyCode.Value <> PriceGroup.BPriceGroup_CompanyCode.Value) Then
                     Ret = UpgradeSupport.GDataGDGlobal_definst.GD.FindPriceGroup(CopyPriceGroup.BPriceGroup_CompanyCode, CopyPriceGroup.BPriceGroup_Code, priceGroup1)
                     If Ret Then
                         Ret = UpgradeSupport.GDataGDGlobal_definst.GD.FindPriceGroup(PriceGroup.BPriceGroup_CompanyCode, PriceGroup.BPriceGroup_Code, priceGroup2)
