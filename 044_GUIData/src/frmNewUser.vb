@@ -57,10 +57,10 @@ Friend Class frmNewUser
 			Cashier.Mail = CopyCashier.Mail
 			Cashier.Password = CopyCashier.Password
 			Cashier.PortableNumber = CopyCashier.PortableNumber
-			' In copy mode the saved profile is the source cashier's, replacing the one taken from
-			' the combo above.
-			Cashier.Profile_Code.Value = CopyCashier.Profile_Code.Value
-			Cashier.Profile_CompanyCode.Value = CopyCashier.Profile_CompanyCode.Value
+			' In copy mode the saved profile is the one chosen in the combo, which is preselected
+			' with the source cashier's profile.
+			Cashier.Profile_Code.Value = gComboProfile.BoundText
+			Cashier.Profile_CompanyCode.Value = UI.Company.Code.Value
 			Cashier.StartCash.Value = CopyCashier.StartCash.Value
 			Cashier.StartDate.Value = CopyCashier.StartDate.Value
 			Cashier.Surname = CopyCashier.Surname
