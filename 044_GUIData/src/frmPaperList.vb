@@ -238,18 +238,21 @@ Friend Class frmPaperList
 
         If mFirstTime Then
             mFirstTime = False
-            ' From here on, an error in any step is passed over and the next statement runs.
-            On Error Resume Next
+            ' An error while filling the list is shown to the user; the buttons are still set.
+            Try
+                Cursor = System.Windows.Forms.Cursors.WaitCursor
 
-            Cursor = System.Windows.Forms.Cursors.WaitCursor
+                RefreshList()
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical)
+            Finally
+                UpdateContext()
 
-            RefreshList()
-            UpdateContext()
+                'Passage du focus au bouton de validation.
+                cmdOpen.Focus()
 
-            'Passage du focus au bouton de validation.
-            cmdOpen.Focus()
-
-            Cursor = System.Windows.Forms.Cursors.Default
+                Cursor = System.Windows.Forms.Cursors.Default
+            End Try
         End If
     End Sub
 
