@@ -332,7 +332,10 @@ Friend Class frmParamTicketList
         PrintList = EPrintReport.EPRParamTicketList
 
 		PFV.ShowDialog()
-		If PFV.Text_Renamed = "" Then Exit Sub
+		If PFV.Text_Renamed = "" Then
+			PFV.Dispose()
+			Exit Sub
+		End If
 		
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
@@ -442,6 +445,7 @@ Friend Class frmParamTicketList
         GReport.GReportTicketDetailList.Make(UI.Company, ReportQuery)
         GReport.GReportTicketDetailList.Edit(UI.Company, 0, TitleString, PrintFileName, ReportFormula)
 		Me.Cursor = System.Windows.Forms.Cursors.Default
+		PFV.Dispose()
 		
 		Exit Sub
 	End If
@@ -508,6 +512,7 @@ Friend Class frmParamTicketList
 		TIK.Destination = PFV.destination
         TIK.Connect = "DSN=" & GDataGDGlobal_definst.GD.DSN & ";UID=" & GBasicGBGlobal_definst.GB.UserName & ";PWD=" & GBasicGBGlobal_definst.GB.Password & ";"
 		TIK.Action = 1
+		PFV.Dispose()
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 	End Sub
 	
@@ -780,7 +785,7 @@ Err_MoveLast:
         RQ &= " FROM ParamTicket, Ticket"
         RQ &= " WHERE ParamTicket.CompanyCode " & UI.Company.ConfigCodeToSQLEgal(True)
         RQ &= " AND PriceGroup_Code " & GDataGDGlobal_definst.GD.ReservedPriceGroup.VBtoSQLDiff
-        RQ &= " AND Ticket.CompanyCode=ParamTicket.CompanyCode "
+        RQ &= " AND Ticket.CompanyCode=ParamTicket.Ticket_CompanyCode "
         RQ &= " AND Ticket.Code=ParamTicket.Ticket_Code "
         RQ &= " AND Ticket.MinUnit=ParamTicket.Ticket_MinUnit"
 
