@@ -71,10 +71,10 @@ Friend Class frmRate
                             CurrencyCode1.Value = X.Value(I, CDEV1Code)
                             CurrencyCompanyCode.Value = X.Value(I, CDEV1COMPANY)
                             Ok = GDataGDGlobal_definst.GD.FindCurrency(CurrencyCompanyCode, CurrencyCode1, Currency1)
-                            ' The second currency is looked up again only when its code differs
-                            ' from the previous row's, so runs of rows with the same target reuse
-                            ' Currency2.
-                            If Ok AndAlso CurrencyCode2.Value <> X.Value(I, CDEV2Code) Then
+                            ' The second currency is looked up again only when its code or company
+                            ' differs from the previous row's, so runs of rows with the same target
+                            ' reuse Currency2.
+                            If Ok AndAlso (CurrencyCode2.Value <> X.Value(I, CDEV2Code) OrElse Trim(Currency2.CompanyCode.Value) <> Trim(X.Value(I, CDEV2COMPANY))) Then
                                 CurrencyCode2.Value = X.Value(I, CDEV2Code)
                                 CurrencyCompanyCode.Value = X.Value(I, CDEV2COMPANY)
                                 Ok = GDataGDGlobal_definst.GD.FindCurrency(CurrencyCompanyCode, CurrencyCode2, Currency2)
@@ -243,7 +243,7 @@ Friend Class frmRate
             X.Value(0, CDEV2Code) = GDataGDGlobal_definst.GD.MainCurrency.Code.Value
             X.Value(0, CDEV2COMPANY) = GDataGDGlobal_definst.GD.MainCurrency.CompanyCode.Value
             X.Value(0, CDEV2) = GDataGDGlobal_definst.GD.MainCurrency.Label.Value
-            RateKey = Trim(GDataGDGlobal_definst.GD.EuroCurrency.Code.Value) & Trim(GDataGDGlobal_definst.GD.MainCurrency.Code.Value)
+            RateKey = Trim(GDataGDGlobal_definst.GD.EuroCurrency.CompanyCode.Value) & Trim(GDataGDGlobal_definst.GD.EuroCurrency.Code.Value) & Trim(GDataGDGlobal_definst.GD.MainCurrency.CompanyCode.Value) & Trim(GDataGDGlobal_definst.GD.MainCurrency.Code.Value)
             Rat = FindRate(RateKey)
             If Rat Is Nothing Then
                 X.Value(0, CRATE) = ""
