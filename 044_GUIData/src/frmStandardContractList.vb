@@ -80,6 +80,7 @@ Private Function OwnStandardContract() As Boolean
 
             ' Lit l'objet CONTRACT
             Okandall = GDataGDGlobal_definst.GD.FindContract(CustomerCode, Code, ContractObject)
+            If Not Okandall Then Exit For
 
             ' Securité pour être sure que tous les contracts sont de cette compagnie
             If Okandall And UI.Company.Code.Value <> ContractObject.CompanyCode.Value Then
