@@ -191,7 +191,7 @@ Partial Friend Class frmSupportList
 		CReportDoc.Formulas(6) = "Yes='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(116, ESupport.EPGRYes)) & "'"
 		CReportDoc.Formulas(7) = "No='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(116, ESupport.EPGRNo)) & "'"
         CReportDoc.Formulas(8) = "FHRCompany='" & GGlobal.UI.Company.Name.VBtoCR & " (" & GGlobal.UI.Company.Code.VBtoCR & ")'"
-        CReportDoc.Formulas(8) = "FRHSupportType='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(116, ESupport.SupportType)) & "'"
+        CReportDoc.Formulas(9) = "FRHSupportType='" & UpgradeSupport.GBasicGBGlobal_definst.GB.VBtoCR(GGlobal.MMessage.FindMessage(116, ESupport.SupportType)) & "'"
         CReportDoc.ParameterFields(0) = "PIsOtherConfigSuppliers;" & GGlobal.UI.Company.IsOtherConfigSuppliers().ToString() & ";TRUE"
 
 		' This selection must keep the same company and code filter as MakeReq and CountReq, so
