@@ -97,6 +97,7 @@ Public Class frmSupportTypeList
 					' The loop stops at the first failed delete and shows the error. The list is
 					' not reloaded in that case.
 					If Not SupportType.Delete(True) Then
+						Cursor = System.Windows.Forms.Cursors.Default
 						GUI.GErrorMessage.Display(UpgradeSupport.GDataGDGlobal_definst.GD.Error, True, "", "", Nothing)
 						Exit Sub
 					End If
