@@ -79,6 +79,7 @@ Friend Class frmUserList
     Private Sub cmdClear_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClear.Click
         ' Clears the filter and lists everything again.
         GCombo.BoundText = ""
+        vCode = ""
         CommandList.PerformClick()
     End Sub
 
@@ -473,12 +474,17 @@ PreviousRecord:
         Dim Req As String
         Dim MyRS As GBasic.GMDBResultSet = Nothing
         Dim NoError As Boolean
+        Dim Pcomment As New GBasic.GBString
 
-        ' Counts every cashier of the company; the code filter from MakeReq is not applied. It is
+        ' Counts the cashiers of the company that match the code filter from MakeReq. It is
         ' used only when the grid reports -1 rows.
         Req = "SELECT count(*) as Nbr"
         Req &= " FROM Cashier"
         Req &= " WHERE CompanyCode " & GGlobal.UI.Company.Code.VBtoSQLEgal
+        If Trim(GCombo.BoundText) <> "" Then
+            Pcomment.Value = GCombo.Text
+            Req &= " AND " & GBasicGBGlobal_definst.GB.CreateSQLLimitation(True, "Code", Pcomment.TranslateLikeCriteria(True), False)
+        End If
         NoError = GDataGDGlobal_definst.GD.ExecuteQueryWithResult(Req, MyRS, 0) 'Return the recordset
 
         If NoError = True Then
