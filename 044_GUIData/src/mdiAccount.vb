@@ -110,6 +110,7 @@ Friend Class mdiAccount
 					titre = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 21)
 					msg = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 22)
 					GMessageBox.Exclamation(titre, msg)
+					Exit Sub
 				Else
 					CurrentIban.Num.Value = GetIBAN(Length)
 					' An IBAN that fails the check or is not unique can still be saved if the user
@@ -135,6 +136,8 @@ Friend Class mdiAccount
 					msg = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDAccount, 17)
 					If GMessageBox.Question(titre, msg, MsgBoxStyle.Question) = MsgBoxResult.Yes Then
 						Findok = CurrentIban.Update(True)
+					Else
+						Exit Sub
 					End If
 				End If
 			End If
