@@ -221,8 +221,8 @@ Friend Class mdiCalendar
         End If
     End Sub
     ''' <summary>
-    ''' Returns True when no two blocks of the timeline share a moment. Touching blocks are adjusted
-    ''' in place rather than reported, so calling this changes the timeline. On failure it shows the
+    ''' Returns True when no two blocks of the timeline share a moment. Touching blocks are accepted
+    ''' rather than reported; Ajustement may still change the timeline. On failure it shows the
     ''' clashing pair itself and returns False.
     ''' </summary>
     Private Function Overlap() As Boolean
@@ -230,7 +230,6 @@ Friend Class mdiCalendar
         Dim i As Integer
         Dim j As Short
         Dim OverlapFound As Boolean
-        Dim DtFN As Date
         OverlapFound = True
         ' Runs first so that empty, blank or zero-length blocks are gone; CDate on a blank TBBeg
         ' or TBEnd below would throw.
@@ -254,18 +253,12 @@ Friend Class mdiCalendar
                             DateDiff(Microsoft.VisualBasic.DateInterval.Second, CDate(schCalendar.TBEnd(i)), CDate(schCalendar.TBBeg(j))) <= 0 And
                             DateDiff(Microsoft.VisualBasic.DateInterval.Second, CDate(schCalendar.TBEnd(i)), CDate(schCalendar.TBEnd(j))) >= 0 Then
                                 ' Blocks that only touch, with i ending exactly where a later j
-                                ' begins, are not an overlap: i's end is pulled back one second,
-                                ' e.g. 12:00:00 becomes 11:59:59, and the pair no longer meets.
+                                ' begins, are not an overlap and are left as they are; the save
+                                ' already stores each end one second earlier.
                                 If DateDiff(Microsoft.VisualBasic.DateInterval.Second, CDate(schCalendar.TBEnd(i)), CDate(schCalendar.TBBeg(j))) = 0 And
                                     DateDiff(Microsoft.VisualBasic.DateInterval.Second, CDate(schCalendar.TBBeg(i)), CDate(schCalendar.TBBeg(j))) > 0 Then
-                                    DtFN = CDate(schCalendar.TBEnd(i))
-                                    DtFN = DateAdd(Microsoft.VisualBasic.DateInterval.Second, -1, DtFN)
-                                    schCalendar.TBEnd(i) = CStr(DtFN)
                                 ElseIf DateDiff(Microsoft.VisualBasic.DateInterval.Second, CDate(schCalendar.TBEnd(j)), CDate(schCalendar.TBBeg(i)), FirstDayOfWeek.Sunday) = 0 And
                                 DateDiff(Microsoft.VisualBasic.DateInterval.Second, CDate(schCalendar.TBBeg(j)), CDate(schCalendar.TBBeg(i)), FirstDayOfWeek.Sunday) > 0 Then
-                                    DtFN = CDate(schCalendar.TBEnd(j))
-                                    DtFN = DateAdd(Microsoft.VisualBasic.DateInterval.Second, -1, DtFN)
-                                    schCalendar.TBEnd(j) = CStr(DtFN)
                                 Else
                                     ' Any other meeting is a real overlap: both blocks are shown
                                     ' and the whole check fails at the first one found.
@@ -401,10 +394,13 @@ Friend Class mdiCalendar
         For csTB = 1 To ColTB.Count
             ' The other block covers this block's start: it begins at or before it and ends at or
             ' after it. This block takes over the other's start and the other is deleted; this
-            ' block's end is kept as it is.
+            ' block's end is extended to the other's end when that is later.
             If DateDiff(Microsoft.VisualBasic.DateInterval.Second, CDate(schCalendar.TBBeg(pi_TBNumber)), CDate(schCalendar.TBEnd(ColTB(csTB))), FirstDayOfWeek.Sunday) >= 0 And
                 DateDiff(Microsoft.VisualBasic.DateInterval.Second, CDate(schCalendar.TBBeg(pi_TBNumber)), CDate(schCalendar.TBBeg(ColTB(csTB))), FirstDayOfWeek.Sunday) <= 0 Then
                 schCalendar.TBBeg(pi_TBNumber) = schCalendar.TBBeg(ColTB(csTB))
+                If DateDiff(Microsoft.VisualBasic.DateInterval.Second, CDate(schCalendar.TBEnd(pi_TBNumber)), CDate(schCalendar.TBEnd(ColTB(csTB))), FirstDayOfWeek.Sunday) > 0 Then
+                    schCalendar.TBEnd(pi_TBNumber) = schCalendar.TBEnd(ColTB(csTB))
+                End If
                 schCalendar.TBDelete(ColTB(csTB)) = 1
                 schCalendar.TBMax = schCalendar.TBMax - 1
                 ControlTB = False
@@ -439,7 +435,7 @@ Friend Class mdiCalendar
         ControlTB = True
     End Function
     ''' <summary>
-    ''' Overlap may move touching block ends by one second, so this check can change the timeline.
+    ''' Overlap runs Ajustement first, so this check can change the timeline.
     ''' </summary>
     Private Sub cmdOverlap_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOverlap.Click
         GGlobal.mdiMainForm.Cursor = Windows.Forms.Cursors.WaitCursor
@@ -558,8 +554,15 @@ Friend Class mdiCalendar
         mskType.GEnabled = False
         Found = UpgradeSupport.GDataGDGlobal_definst.GD.FindCalendar(CalendarCompanyCode, CalendarCode, CalendarType, Calendar)
         ' Only a calendar with no ExternalRef can be edited by a non-admin; see the IsOwner rule
-        ' further down.
+        ' just below.
         IsOwner = String.IsNullOrEmpty(Calendar.ExternalRef.Value)
+        ' Admins may edit any calendar; other users only one with no ExternalRef that belongs to
+        ' their own company.
+        If GGlobal.UI.Cashier.IsAdmin Then
+            IsOwner = True
+        Else
+            IsOwner = IsOwner And (GGlobal.UI.Company.Code.Value = Calendar.CompanyCode.Value)
+        End If
         If Found Then
             lblCodeValue.Text = Calendar.Code.Value
             mskLabel.Text = Calendar.Label.Value
@@ -631,13 +634,6 @@ Friend Class mdiCalendar
             cmdOverlap.Visible = True
             ms_helpFileTile = "GUIData_PriceCalendar.htm"
             cmdHelp.Enabled = True
-        End If
-        ' Admins may edit any calendar; other users only one with no ExternalRef that belongs to
-        ' their own company.
-        If GGlobal.UI.Cashier.IsAdmin Then
-            IsOwner = True
-        Else
-            IsOwner = IsOwner And (GGlobal.UI.Company.Code.Value = Calendar.CompanyCode.Value)
         End If
         If Not IsOwner Then
             mskLabel.GEnabled = False
