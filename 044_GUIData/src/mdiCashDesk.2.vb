@@ -104,11 +104,17 @@ Partial Friend Class mdiCashDesk
             If bIsAutomat Then
                 ' CDate raises on text it cannot read as a time. Each mask must hold a time such
                 ' as "07:05", the form written at load with "hh:nn".
-                CashDesk.AutomatChangeValidityHour.Value = CDate(mskChangeValidity.Text)
-                CashDesk.AutomatStopCashDeskHour.Value = CDate(mskStopCashDesk.Text)
-                CashDesk.AutomatSendTransactionsHour.Value = CDate(mskSendTransactions.Text)
-                CashDesk.AutomatRestartHour.Value = CDate(mskRestartHour.Text)
-                CashDesk.AutomatStartHour.Value = CDate(mskStartHour.Text)
+                Try
+                    CashDesk.AutomatChangeValidityHour.Value = CDate(mskChangeValidity.Text)
+                    CashDesk.AutomatStopCashDeskHour.Value = CDate(mskStopCashDesk.Text)
+                    CashDesk.AutomatSendTransactionsHour.Value = CDate(mskSendTransactions.Text)
+                    CashDesk.AutomatRestartHour.Value = CDate(mskRestartHour.Text)
+                    CashDesk.AutomatStartHour.Value = CDate(mskStartHour.Text)
+                Catch ex As InvalidCastException
+                    GMessageBox.Exclamation(Me.Text, ex.Message)
+                    GGlobal.mdiMainForm.Cursor = System.Windows.Forms.Cursors.Default
+                    Return
+                End Try
                 CashDesk.AutomatType.Value = GTemplate.GDeclaration.ECashDeskType.DistributeurEnLigneAllemand
                 CashDesk.AutomatForceDeposit.Value = (chkForceDeposit.CheckState = System.Windows.Forms.CheckState.Checked)
 
@@ -230,7 +236,7 @@ Partial Friend Class mdiCashDesk
             ' Unlink the old list
             If result = True Then
                 result = CashDesk.UnlinkSaleProfiles(False)
-                If LstSaleProfDst.Items.Count > 0 Then
+                If result = True AndAlso LstSaleProfDst.Items.Count > 0 Then
                     CashDeskTab = New Generic.List(Of GBasic.GCodeAndCompany)
                     For Each sale_prof As GBasic.GItem In Me.CashDeskModelsIN
                         Dim newSaleProf As New GBasic.GCodeAndCompany(sale_prof.Code, sale_prof.Suffix)
