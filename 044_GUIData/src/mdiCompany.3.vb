@@ -186,6 +186,7 @@ Partial Friend Class mdiCompany
         GComboAct.GConnectClose()
         GComboWea.GConnectClose()
         GComboDay.GConnectClose()
+        GComboEndValidityList.GConnectClose()
 
 		On Error GoTo 0
 
