@@ -177,8 +177,8 @@ Partial Friend Class mdiCompany
 		ConfigFileEMail.WriteDouble("Invoice", "FooterFontSize", FooterFont.Size)
 		ConfigFileEMail.WriteBoolean("Invoice", "MultiLang", chkMultilingual.Checked)
 		If chkMultilingual.Checked Then
-			' This needs a selected item. Checking chkMultilingual selects the first entry when
-			' nothing is selected.
+			' This needs a selected item. Checking chkMultilingual selects the first entry, if any,
+			' when nothing is selected.
 			Dim SecondLanguage As GMessage = cmbLanguages.SelectedItem
 			ConfigFileEMail.WriteString("Invoice", "SecondLang", SecondLanguage.Code)
 			
@@ -220,7 +220,7 @@ Partial Friend Class mdiCompany
 		cmbLanguages.Visible = chkMultilingual.Checked
 		lblReceiptSecondLanguage.Visible = chkMultilingual.Checked
 		' This selects the first entry so that saving finds a second language.
-		If cmbLanguages.SelectedIndex < 0 AndAlso chkMultilingual.Checked Then
+		If cmbLanguages.SelectedIndex < 0 AndAlso chkMultilingual.Checked AndAlso cmbLanguages.Items.Count > 0 Then
 			cmbLanguages.SelectedIndex = 0
 		End If
 		
