@@ -83,6 +83,7 @@ Partial Friend Class mdiCompany
 		Dim GCashDeskModel As GData.GCashDeskModel
 		Dim GCompany As GData.GCompany
 		Dim ProfileFound As Boolean
+		Dim CashDeskUpdated As Boolean
 		Dim Error_Renamed As Boolean
 		Dim CompanyLinkCollection As Microsoft.VisualBasic.Collection
 		Dim ServerCode As String = Nothing
@@ -295,7 +296,7 @@ Partial Friend Class mdiCompany
 					' then every tree node marked "ON" is linked again, with the node Key used as
 					' the service code. Nodes are 1-based, and the loop stops at the first
 					' failure.
-					If Auto_Renamed Then
+					If ValidationError AndAlso Auto_Renamed Then
 						'autoriser les services pour le compte SUPER
 						GSafeGSGlobal_definst.GSA.BeginTransaction()
 						ValidationError = Company.DeleteAllAutorisations(False)
@@ -320,16 +321,18 @@ Partial Friend Class mdiCompany
 							
 							If ValidationError Then
 								ValidationError = GDataGDGlobal_definst.GD.FindFirstCashDesk(Company.Code, CashDesk)
+								CashDeskUpdated = True
 								Do While ValidationError
 									If CashDesk.Order.Value Then
 										CashDesk.Order.Value = False
-										ValidationError = CashDesk.Update(False)
+										CashDeskUpdated = CashDesk.Update(False)
+										If Not CashDeskUpdated Then Exit Do
 									End If
 									ValidationError = GDataGDGlobal_definst.GD.FindNextCashDesk(CashDesk)
 								Loop
-								' The loop ends on False, so the result is reset once all cash
-								' desks have been walked.
-								ValidationError = True
+								' The loop ends on False, so the result is taken from the cash
+								' desk updates once the loop is over.
+								ValidationError = CashDeskUpdated
 							End If
 						End If
 						
@@ -351,7 +354,7 @@ Partial Friend Class mdiCompany
 						GSafeGSGlobal_definst.GSA.EndTransaction(ValidationError)
 					End If
 					
-					If CompLink Then
+					If ValidationError AndAlso CompLink Then
 						' Modification of the different companies
 						ValidationError = Company.DeleteAllCompanySupplier(False)
 						
@@ -390,6 +393,7 @@ Partial Friend Class mdiCompany
 							
 							For Each ServerCompanyLink In CompanyLinkCollection
 								ValidationError = ServerCompanyLink.AddNew(False)
+								If Not ValidationError Then Exit For
 							Next
 						End If
 					End If
