@@ -41,8 +41,8 @@ Partial Friend Class mdiContractCustomer
 
     Private Sub chkInvoicingWithGroup_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkInvoicingWithGroup.CheckStateChanged
 
-        Modify = True
         If formLoaded Then
+            Modify = True
             UpdateContextInvoicingWithGroup()
         End If
 
