@@ -32,6 +32,7 @@ Partial Friend Class mdiContractCustomer
         Dim DefaultAccount As New GData.GAccount
         Dim StrMessage As String
         Dim StrText As GBasic.GBString
+        Dim BatchOk As Boolean = True
 
         ' Bok stays True when Modify is False, so the form then closes without saving.
         Bok = True
@@ -67,6 +68,7 @@ Partial Friend Class mdiContractCustomer
                     End If
 
                     GDataGDGlobal_definst.GD.BeginTransaction()
+                    Bok = True
 
 
                     ' From here on, each field is copied only when its own tick box is checked. An
@@ -243,7 +245,7 @@ Partial Friend Class mdiContractCustomer
 
                     ' When invoicing with group is off, nothing is added back, so the delete above
                     ' leaves the contract with no links.
-                    If mCustomer.InvoicingWithGroup.Value = True Then
+                    If Bok AndAlso mCustomer.InvoicingWithGroup.Value = True Then
                         Dim mGroup As GBasic.GItem
                         mGroup = New GBasic.GItem
                         ' Each list item is late-bound to GItem under Option Strict Off, so every
@@ -262,9 +264,12 @@ Partial Friend Class mdiContractCustomer
                         Next i
                     End If
 
-                    ' Bok decides how this contract's transaction ends.
+                    ' Bok decides how this contract's transaction ends; a failed one is still
+                    ' reported once all contracts have been tried.
                     GDataGDGlobal_definst.GD.EndTransaction(Bok)
+                    BatchOk = BatchOk And Bok
                 Next mCustomer
+                Bok = BatchOk
             Else
                 ' Stop the modification if critical. 
                 If _criticalModif AndAlso GInvoicingGIGlobal_definst.GI.ExistInvoicesForInventory(Contracts(1)) Then
@@ -417,7 +422,7 @@ Partial Friend Class mdiContractCustomer
                 If Bok Then
                     Bok = mCustomer.DeleteAllInvoiceGroups(False)
                 End If
-                If mCustomer.InvoicingWithGroup.Value = True Then
+                If Bok AndAlso mCustomer.InvoicingWithGroup.Value = True Then
                     Dim mGroup As GBasic.GItem
                     For i = 0 To lstInG.Items.Count - 1
                         mGroup = lstInG.Items.Item(i)
