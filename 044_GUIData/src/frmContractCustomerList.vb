@@ -274,7 +274,7 @@ Friend Class frmContractCustomerList
             If MyList.SelBookmarks.Count > 0 Then
                 Dim newf As New mdiContractCustomer
                 ' All selected rows go into one window. Rows whose customer cannot be found are
-                ' skipped silently, and newf is shown even when none was found.
+                ' skipped silently, and newf is shown only when one was found.
                 For Each itm In MyList.SelBookmarks
                     Dim contract As New GData.GContractCustomer
                     name.Value = TL.Columns(CCODE).CellText(itm)
@@ -283,8 +283,10 @@ Friend Class frmContractCustomerList
                         newf.Contracts.Add(contract, name.Value)
                     End If
                 Next
-                newf.Show()
-                Me.Close()
+                If newf.Contracts.Count > 0 Then
+                    newf.Show()
+                    Me.Close()
+                End If
             End If
         End If
         Me.Cursor = Cursors.Default

@@ -454,7 +454,7 @@ Partial Friend Class mdiContractCustomer
     Private Sub LoadMessage()
 
         ' The multi view shows "..." instead of a code in the title.
-        Text = GGlobal.MMessage.FindMessage(69, 0) & " " & IIf(Simple, Contracts.Item(1).Code.Value, "...")
+        Text = GGlobal.MMessage.FindMessage(69, 0) & " " & If(Simple, Contracts.Item(1).Code.Value, "...")
 
         ' The extra title text is added when the cashier is not the owner or lacks update rights.
         If Not IsOwner Or Not AllowUpd Then
