@@ -78,8 +78,9 @@ Friend Class mdiCurrency
                 Exit Sub
             End If
 
-            ' The record is always saved under the company of the current session.
-            TCurrency.CompanyCode.Value = GGlobal.UI.Company.Code.Value
+            ' A new record is saved under the company of the current session. An existing one keeps
+            ' the company it was loaded with.
+            If Create Then TCurrency.CompanyCode.Value = GGlobal.UI.Company.Code.Value
             TCurrency.Code.Value = mskCode.Text
             TCurrency.Label.Value = mskLabel.Text
             TCurrency.BusinessRound.Value = CDbl(Trim(ComboRound.Text))
