@@ -180,7 +180,7 @@ Friend Class mdiGroup
 			txtFilterIN.Text = ""
 		End If
 		
-		cmdAdd.Enabled = False
+		cmdDelete.Enabled = False
 		lstIn.Items.Clear()
 		
 		For	Each li In TicketsIN
