@@ -227,8 +227,10 @@ L0:
         cmdNew.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(CMNew_USRI)
         cmdOpen.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(CMOpen_USRI)
         cmdDelete.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(CMDelete_USRI)
-        TL.Columns(CCODE).Caption = MMessage.FindMessage(104, ELabel.EColCode)
-        TL.Columns(CLABEL).Caption = MMessage.FindMessage(104, ELabel.EColLabel)
+        If TL IsNot Nothing Then
+            TL.Columns(CCODE).Caption = MMessage.FindMessage(104, ELabel.EColCode)
+            TL.Columns(CLABEL).Caption = MMessage.FindMessage(104, ELabel.EColLabel)
+        End If
 	End Sub
 	Private Sub UpdateContext()
 		Dim EnableButton As Boolean
@@ -300,11 +302,11 @@ L0:
         UpdateContextPT()
     End Sub
     Private Sub UpdateContextPT()
-        ' Open needs a single selected row at most. Delete and New depend on the list's company
-        ' matching the current one, not on ownership.
+        ' Open needs a single selected row at most. Delete and New depend on ownership and on the
+        ' list's company matching the current one.
         cmdOpen.Enabled = AllowUpd And TL.VisibleRows > 0 And MyList.SelBookmarks.Count < 2
-        cmdDelete.Enabled = AllowUpd And TL.VisibleRows > 0 And UI.Company.Code.Value = InfoList.CompanyCode.Value
-        cmdNew.Enabled = AllowUpd And UI.Company.Code.Value = InfoList.CompanyCode.Value
+        cmdDelete.Enabled = AllowUpd And IsOwner And TL.VisibleRows > 0 And UI.Company.Code.Value = InfoList.CompanyCode.Value
+        cmdNew.Enabled = AllowUpd And IsOwner And UI.Company.Code.Value = InfoList.CompanyCode.Value
     End Sub
     Private Sub cmdOpen_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOpen.Click
         Dim Pile_form As New frmInfoListItem
