@@ -112,6 +112,10 @@ Friend Class mdiPaper
             Next
         End With
 
+        If CS IsNot Nothing Then
+            CS.Close()
+        End If
+
         Y.BindToGrid(TDBStock)
 
         TDBStock.Refresh()
@@ -147,11 +151,11 @@ Friend Class mdiPaper
         If GD.ExecuteQueryWithResult(Sql, RS, RecAff) Then
             If Not IsDBNull(RS.rdoColumns("Qty").Value) Then
                 If MsgBox(e4, MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical) = MsgBoxResult.No Then
-                    Return
+                    GoTo L2
                 End If
             Else
                 If GUI.GMessageBox.Display(Nothing) = MsgBoxResult.No Then
-                    Return
+                    GoTo L2
                 End If
             End If
 
@@ -181,9 +185,13 @@ Friend Class mdiPaper
                 cmdDelStk.Enabled = False
             End If
             RS.Close()
+            RS = Nothing
         End If
 
 L2:
+        If RS IsNot Nothing Then
+            RS.Close()
+        End If
     End Sub
 
     Private Sub cmdHelp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdHelp.Click
@@ -277,7 +285,7 @@ L2:
             End If
 
             ' The grid rows below are linked again one by one with LinkStock after this call.
-            Success = Paper.DeleteLinkStock(False)
+            Success = Success AndAlso Paper.DeleteLinkStock(False)
 
             If Success Then
 
@@ -378,7 +386,7 @@ L2:
                                 End If
                             End If
                         End If
-                        If Not Success Then
+                        If Not (Success And Valid) Then
                             Exit For
                         End If
 
