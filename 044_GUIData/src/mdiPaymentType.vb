@@ -216,6 +216,7 @@ Friend Class mdiPaymentType
                         If allOK Then
                             allOK = PaymentType.LinkMoreInfo(aMoreInfo, MIOblig, MIOrder, False)
                         End If
+                        If Not allOK Then Exit For
                     Next
                 End If
             End If
