@@ -329,6 +329,7 @@ err_cmdDeleteText_Click:
         Pic.Value(posr, 8) = 0
         Pic.Value(posr, 9) = 0
         UpdateContext()
+        lstPicture.Refresh()
 
     End Sub
 
@@ -654,6 +655,8 @@ err_cmdDeleteText_Click:
 
             UpdateContext()
 
+        Else
+            GUI.GErrorMessage.Display(GDataGDGlobal_definst.GD.Error, True, "", "", Nothing)
         End If
 
     End Sub
