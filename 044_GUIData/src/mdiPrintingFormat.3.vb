@@ -692,6 +692,7 @@ NewError:
 		End If
 
 		lstPicture.Refresh()
+		Form.Dispose()
 
 	End Sub
 	
