@@ -379,7 +379,7 @@ Friend Class mdiProductType
 					OK = ProductType.AddNewLocalizedLabel(LanguageLabel, False)
 					If Not OK Then
 						UpdateLanguageLabels = False
-						Exit Function
+						Exit For
 					End If
 				End If
 			Next LanguageLabel
