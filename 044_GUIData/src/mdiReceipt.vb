@@ -853,7 +853,7 @@ L0:
 		DeletePrint(TDBGridRPrint, lstRPrint, XR, cmdRDelete, nbrR)
 	End Sub
 	
-	Private Sub lstRPrint_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub lstRPrint_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstRPrint.DoubleClick
 		If cmdRAdd.Enabled Then cmdRAdd.PerformClick()
 	End Sub
 	
