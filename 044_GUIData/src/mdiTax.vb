@@ -150,12 +150,12 @@ LError:
 		
 		If Modify Then
 			
-			' Fields are copied into Tax before the transaction. The company code saved is always
-			' the current user's company, not the one the tax was loaded with.
+			' Fields are copied into Tax before the transaction. A new tax gets the current user's
+			' company code; an existing tax keeps the one it was loaded with.
 			GGlobal.mdiMainForm.Cursor = Cursors.WaitCursor
 			
 			'UPGRADE_WARNING: Couldn't resolve default property of object Tax.CompanyCode. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			Tax.CompanyCode.Value = GGlobal.UI.Company.Code.Value
+			If Create Then Tax.CompanyCode.Value = GGlobal.UI.Company.Code.Value
 			'UPGRADE_WARNING: Couldn't resolve default property of object Tax.Code. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 			Tax.Code.Value = mskCode.Text
 			'UPGRADE_WARNING: Couldn't resolve default property of object Tax.Label. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -536,8 +536,8 @@ LError:
 				Y.Value(LastBookmark, e.ColIndex) = CDate(e.OldValue)
 			Case CRATE
 				'UPGRADE_WARNING: Couldn't resolve default property of object List.Columns.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                List.Columns.Item(e.ColIndex).Value = CDbl(Strings.Left(CStr(e.OldValue), Len(e.OldValue) - 1))
-                Y.Value(LastBookmark, e.ColIndex) = CDbl(Strings.Left(CStr(e.OldValue), Len(e.OldValue) - 1))
+                List.Columns.Item(e.ColIndex).Value = CDbl(Strings.Replace(CStr(e.OldValue), "%", ""))
+                Y.Value(LastBookmark, e.ColIndex) = CDbl(Strings.Replace(CStr(e.OldValue), "%", ""))
 		End Select
 	End Sub
 	
