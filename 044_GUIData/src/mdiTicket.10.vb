@@ -240,7 +240,7 @@ Partial Friend Class mdiTicket
                     sSQL = sSQL & " AND TS.Ticket_MinUnit=" & CStr(ParamTicket.Ticket_MinUnit)
 
                     sSQL = sSQL & " AND TS.TicketSupportType=" & IIf(bSale, EticketSupportType.ETSTSale, EticketSupportType.ETSTCancel)
-                    sSQL = sSQL & " AND S.CompanyCode=TS.CompanyCode AND S.Code = TS.Support_Code"
+                    sSQL = sSQL & " AND S.CompanyCode=TS.Support_CompanyCode AND S.Code = TS.Support_Code"
                     sSQL = sSQL & " ORDER BY S.Code, S.CompanyCode"
 
                 End If
@@ -409,7 +409,7 @@ Partial Friend Class mdiTicket
         Supp = CType(ichklbxIn.SelectedItem, GBasic.GItem)
 
         If Not (Supp Is Nothing) Then
-            blbxIn = ichklbxIn.GetSelected(iSupp)
+            blbxIn = ichklbxIn.GetItemChecked(iSupp)
             ichklbxIn.Items.RemoveAt(iSupp)
 
             ilbxAll.Items.Add(Supp)
