@@ -216,6 +216,7 @@ ErrHandler:
             ' Every write below passes GCommit False. The batch is settled only by
             ' EndTransaction further down.
             UpgradeSupport.GDataGDGlobal_definst.GD.BeginTransaction()
+            Try
             Dim t As GData.GTicket
             For Each t In Tickets
                 ' Label, maximum units and stock use are per-ticket values and are written
@@ -497,6 +498,11 @@ ErrHandler:
             If Simple And NoError = True And bUpdateLanguageLabels Then
                 NoError = UpdateLanguageLabels()
             End If
+            Catch ex As Exception
+                NoError = False
+                ErrorDetected = True
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            End Try
             ' The overall result decides how the transaction ends for all tickets together.
             UpgradeSupport.GDataGDGlobal_definst.GD.EndTransaction(NoError)
             mdiMainForm.Cursor = Cursors.Default
