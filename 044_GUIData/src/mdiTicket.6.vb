@@ -55,6 +55,7 @@ Partial Friend Class mdiTicket
         GD.BeginTransaction()
 
         Dim o As GParamTicket
+        Try
         For Each o In ParamTickets
             'If the new value (or the old value if the check box isn't checked any more use) exists in the parameter
 
@@ -185,7 +186,7 @@ Partial Friend Class mdiTicket
             ' Without the DTA permission the flag is forced to False on every item, even in
             ' multi-edit.
             If bEnablePermissionTypeDTA Then
-                o.LinkedCancelable.Value = chkLinkedCancelable.Checked
+                If Simple Then o.LinkedCancelable.Value = chkLinkedCancelable.Checked
             Else
                 o.LinkedCancelable.Value = False
             End If
@@ -327,6 +328,11 @@ Partial Friend Class mdiTicket
 
             If Not NoError Then Exit For
         Next o
+        Catch ex As Exception
+            NoError = False
+            RetryFlag = True
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+        End Try
 
         ' NoError decides how the single transaction ends for every item in the batch; after the
         ' first failure no further item is stored or updated.
@@ -435,9 +441,10 @@ Partial Friend Class mdiTicket
                 ' that FindTicket did not find.
                 IsOwner = IsOwner And (d.CompanyCode.Value = UI.Company.Code.Value) And (d.ExternalRef.Value = "")
                 If Found Then
-                    ' The key is code followed by MinUnit. For example, "A1" with MinUnit 3 gives
-                    ' "A13". Collection.Add raises an error on a duplicate key.
-                    Tickets.Add(d, d.Code.Value & Trim(Str(d.MinUnit)))
+                    ' The key is company, code and MinUnit with separators. For example, "A1" with
+                    ' MinUnit 3 of company 1 gives "1|A1|3". Collection.Add raises an error on a
+                    ' duplicate key.
+                    Tickets.Add(d, d.CompanyCode.Value & "|" & d.Code.Value & "|" & Trim(Str(d.MinUnit)))
                 End If
             Next d
 
