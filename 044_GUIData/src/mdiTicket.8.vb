@@ -400,7 +400,7 @@ Partial Friend Class mdiTicket
                 SQLQuery = SQLQuery & " AND MTicket_MinUnit=" & aParamTicket.Ticket_MinUnit
                 SQLQuery = SQLQuery & " AND LTicket_Code=Code"
                 SQLQuery = SQLQuery & " AND LTicket_MinUnit=MinUnit"
-                SQLQuery = SQLQuery & " AND LT.CompanyCode=T.CompanyCode"
+                SQLQuery = SQLQuery & " AND LTicket_CompanyCode=T.CompanyCode"
             End If
 
             ' NbrLinkTicket receives the row count used to size the array below.
