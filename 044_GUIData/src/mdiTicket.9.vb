@@ -229,11 +229,12 @@ Partial Friend Class mdiTicket
 						End If
 					Else 
 						' When a non-date is typed into the end date over an old value that is
-						' also not a date, the old value becomes DBNull and nothing is written
-						' back.
+						' also not a date, the old value becomes DBNull and is written back,
+						' which clears the cell.
 						If e.ColIndex <> 7 Then 
 							If Not IsDate(e.OldValue) Then 
 								e.OldValue = System.DBNull.Value
+								gr.Columns(e.ColIndex).Value = e.OldValue
 								Exit Sub
 							End If
 						End If
