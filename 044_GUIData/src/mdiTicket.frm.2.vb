@@ -99,7 +99,7 @@ Partial Friend Class mdiTicket
 					ArrayCPrint.Value(i, 2) = Trim(CStr(Value))
 					
 					'UPGRADE_WARNING: Couldn't resolve default property of object Rs.rdoColumns(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-					If IsDBNull(.rdoColumns("SCode").Value) Or (.rdoColumns("SCode").Value = UpgradeSupport.GDataGDGlobal_definst.GD.UndefinedSupport.Value) Then
+					If IsDBNull(.rdoColumns("SCode").Value) OrElse (.rdoColumns("SCode").Value = UpgradeSupport.GDataGDGlobal_definst.GD.UndefinedSupport.Value) Then
 						' A null support and the undefined support both display as MSupportLabel.
 						Value = MSupportLabel
 					Else
