@@ -20,7 +20,7 @@ Class GGUIDevice
 
 
     ''' <summary>
-    ''' Each step runs only if the previous ones succeeded, so the first failure decides the result.
+    ''' The GUI is always initialised for the splash; every other step runs only if the previous ones succeeded, so the first failure decides the result.
     ''' </summary>
     Public Function Init() As Boolean
         Dim EventName As String
@@ -30,7 +30,7 @@ Class GGUIDevice
         Init = GGPLApplication_definst.Init
 
         'INIT GUI
-        Init = GUIGUIGlobal_definst.GU.Init
+        Init = GUIGUIGlobal_definst.GU.Init And Init
         GUIGUIGlobal_definst.GU.ShowSplash(ApplicationEnum.BOAdmin)
 
         If Init Then
