@@ -16,15 +16,20 @@ Friend Class PaymentTerminalTest
     ''' </summary>
     Sub New(ByVal ptconf As GDevice.GPT)
         Me._paymentTerminalDriver = ptconf.PaymentTerminal.Terminal
-        AddHandler Me._paymentTerminalDriver.Trace, AddressOf Me.DoTrace
+        Try
+            AddHandler Me._paymentTerminalDriver.Trace, AddressOf Me.DoTrace
 
-        Dim trc As New TerminalConfiguration
-        trc.CommunicationChannel = ptconf.Param
-        trc.DeviceId = "00"
-        ' A False from BeginInstall aborts construction with an exception, so EndInstall runs
-        ' only after a successful begin.
-        If Not Me._paymentTerminalDriver.BeginInstall(trc) Then Throw New Exception("Error PaymentTerminal.BeginInstall")
-        Me._paymentTerminalDriver.EndInstall()
+            Dim trc As New TerminalConfiguration
+            trc.CommunicationChannel = ptconf.Param
+            trc.DeviceId = "00"
+            ' A False from BeginInstall aborts construction with an exception, so EndInstall runs
+            ' only after a successful begin.
+            If Not Me._paymentTerminalDriver.BeginInstall(trc) Then Throw New Exception("Error PaymentTerminal.BeginInstall")
+            Me._paymentTerminalDriver.EndInstall()
+        Catch
+            Me.Dispose()
+            Throw
+        End Try
     End Sub
 
     Private Sub DoTrace(ByVal sender As Object, ByVal e As TraceEventArgs)
