@@ -96,6 +96,7 @@ Friend Class frmConfig
 				
 				GGlobal.UI.PictureName = Trim(Me.mskLogo.Text)
 				If Not GGlobal.UI.Cashier.IsAdmin Then
+					Dim prevImage As System.Drawing.Image = GGlobal.MDIMainWindow.BackgroundImage
 					If GGlobal.UI.PictureName <> "" Then
 						Try
 							' A file that cannot be loaded as an image clears the background
@@ -107,6 +108,7 @@ Friend Class frmConfig
 					Else
 						GGlobal.MDIMainWindow.BackgroundImage = Nothing
 					End If
+					If Not prevImage Is Nothing Then prevImage.Dispose()
 				End If
 			End If
 		End If
