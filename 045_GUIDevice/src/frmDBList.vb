@@ -35,9 +35,13 @@ Public Class frmDBList
             .ClientSize = New Size(GetCurrentColumnWidth(dbgrid), .lstItems.PreferredHeight)
         End With
 
-        If frmObject.ShowDialog <> Windows.Forms.DialogResult.OK Then Return Nothing
+        Try
+            If frmObject.ShowDialog <> Windows.Forms.DialogResult.OK Then Return Nothing
 
-        Return frmObject.lstItems.SelectedItem
+            Return frmObject.lstItems.SelectedItem
+        Finally
+            frmObject.Dispose()
+        End Try
     End Function
 
     ''' <summary>
