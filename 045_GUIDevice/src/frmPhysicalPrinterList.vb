@@ -73,10 +73,11 @@ Friend Class frmPhysicalPrinterList
     End Sub
 
     ''' <summary>
-    ''' Read-only users leave immediately, so the buttons keep the state set in Load.
+    ''' Read-only users only get the Open button refreshed, so Delete and New keep the state set in Load.
     ''' </summary>
     Private Sub UpdateContext()
         If GGlobal.ReadOnlyUser Then
+            cmdOpen.Enabled = (TDBGridPrinter.VisibleRows > 0)
             Exit Sub
         End If
 
@@ -117,16 +118,14 @@ Friend Class frmPhysicalPrinterList
             Suppr = False
             If GMyPrinter.PrinterTypeCode = GDevice.GDeclaration.EPrinterType.EPTPapterminal Then
                 PrintDriver = GGPrinterFactory.CreatePrinterDriver(GMyPrinter)
-                If PrintDriver Is Nothing Then
-                    ' Leaving here also skips the Save and UpdateContext calls below.
-                    Exit Sub
+                If PrintDriver IsNot Nothing Then
+                    ErrorMessage = ""
+                    ' DeleteConfig runs only when Init succeeds. Dispose is reached either way.
+                    If PrintDriver.Init(False, ErrorMessage) Then
+                        PrintDriver.DeleteConfig()
+                    End If
+                    PrintDriver.Dispose()
                 End If
-                ErrorMessage = ""
-                ' DeleteConfig runs only when Init succeeds. Dispose is reached either way.
-                If PrintDriver.Init(False, ErrorMessage) Then
-                    PrintDriver.DeleteConfig()
-                End If
-                PrintDriver.Dispose()
             End If
 
             ' Save runs only after the user has confirmed the deletion.
