@@ -211,8 +211,9 @@ Friend Class mdiReader
         If (Modify Or Create) Then
             ' Initialisation des donnees
             GetData(TmpReader)
-            If Create Then
+            If Create AndAlso _reader Is Nothing Then
                 TmpReader.AddNew()
+                _reader = TmpReader
             Else
                 _reader.Update(TmpReader)
             End If
@@ -239,7 +240,7 @@ Friend Class mdiReader
         End Select
 
         ' UpdateContext keeps OK disabled while the wait time is empty.
-        TmpReader.TimeOut = CShort(GNumTimeOut.Text)
+        If GNumTimeOut.Text <> "" Then TmpReader.TimeOut = CShort(GNumTimeOut.Text)
         ' Unchecked converts to False; Checked and Indeterminate both give True.
         TmpReader.Swalling = CBool(chkSwalling.CheckState)
     End Sub
@@ -594,6 +595,11 @@ Friend Class mdiReader
             ' closes without saving.
             If ReturnStatus Then
                 ReturnStatus = GDeviceGDevGlobal_definst.GDev.Save
+                If Not ReturnStatus Then
+                    GUI.GErrorMessage.Display(GDeviceGDevGlobal_definst.GDev.Error, True, "")
+                    UserChooseCancel = True
+                    e.Cancel = True
+                End If
             End If
         End If
     End Sub
