@@ -562,10 +562,11 @@ Friend Partial Class frmInfo
 				
 				Try
                     ' The file opens in append mode as UTF-16 (Encoding.Unicode), so an existing
-                    ' file gets the new rows after its old ones. An error while opening ends the
-                    ' export without a message.
+                    ' file gets the new rows after its old ones. An error while opening is shown
+                    ' and ends the export.
                     theStreamWriter = New IO.StreamWriter(theCompleteFileName, True, System.Text.Encoding.Unicode)
 				Catch ex As Exception
+					MessageBox.Show(ex.Message)
 					Exit Sub
 				End Try
 				
@@ -593,7 +594,7 @@ Friend Partial Class frmInfo
 						' click handler reloads LVFiles before their rows are written.
 						If chkAll.CheckState = System.Windows.Forms.CheckState.Checked Then
 							Counter = Counter + 1
-							If Counter > Me.TVFiles.Nodes.Count - 1 Then
+							If Counter > Me.TVFiles.Nodes.Count Then
 								Exit Do
 							End If
 							TVFiles.Nodes.Item(Counter).Selected = True
@@ -612,9 +613,9 @@ Friend Partial Class frmInfo
 										SubItem = Listitem.SubItems(CPCounter)
 									Catch ex As Exception
 									End Try
-									' A row ends at its first empty subitem. Reading past the last
-									' column throws, and the Try turns that into "".
-									If SubItem = "" Then
+									' A row ends after the last column; an empty subitem is written
+									' as an empty field. A read that throws gives "".
+									If CPCounter >= LVFiles.ColumnHeaders.Count Then
 										Exit Do
 									Else
 										theLine.Value = theLine.Value & ";" & SubItem
@@ -1180,7 +1181,9 @@ Friend Partial Class frmInfo
             ' The update counts as on whenever a value named FlexibleUpdate exists under the
             ' machine Run key; its content is not checked. The checkbox sits on the Language tab,
             ' which is removed for non-administrators.
-            Return GetWindowsRunKey(False).GetValue(RegValueFlexibleUpdate) IsNot Nothing
+            Using runKey As Microsoft.Win32.RegistryKey = GetWindowsRunKey(False)
+                Return runKey.GetValue(RegValueFlexibleUpdate) IsNot Nothing
+            End Using
         End Get
         Set(ByVal value As Boolean)
             If value Then
