@@ -433,8 +433,8 @@ Private Function ShowCursor(ByVal bShow As Integer) As Integer
 
             Config.ReadBoolean("Param", "FullScreen", True, _FullScreen)
             Config.ReadString("Param", "PicturePath", "", _PicturePath)
-            ' Surrounding spaces and backslashes are removed, so "C:\Pics\" becomes "C:\Pics".
-            _PicturePath = _PicturePath.Trim().Trim("\"c)
+            ' Surrounding spaces and trailing backslashes are removed, so "C:\Pics\" becomes "C:\Pics".
+            _PicturePath = _PicturePath.Trim().TrimEnd("\"c)
             Config.ReadInteger("Param", "PictureTime", 5, _PictureTime)
             Config.ReadInteger("Param", "PermissionDelay", 5, _PermissionDelay)
             ' Zero or negative delays fall back to 5.
