@@ -50,8 +50,8 @@ Public Class Trans
     ''' </summary>
     Public Shared Function IsDataToReceiveRemovable() As Boolean
         Try
-            ' File.Copy without overwrite throws if this work-folder file already exists. The
-            ' Catch then returns False.
+            ' File.Copy overwrites any work-folder file left by an earlier receive. Other
+            ' exceptions go to the Catch, which returns False.
             Dim filepath As String = Path.Combine(GB.GPath, "WorkTrans\#GD.g7data")
             Dim drives As System.IO.DriveInfo() = System.IO.DriveInfo.GetDrives()
             ' look for removable drive containing data to receive
@@ -64,7 +64,7 @@ Public Class Trans
                         If System.IO.File.Exists(filepathMedia) Then
                             Dim file As New IO.FileInfo(filepathMedia)
                             If file.Length > 0 Then
-                                System.IO.File.Copy(filepathMedia, filepath)
+                                System.IO.File.Copy(filepathMedia, filepath, True)
                                 ' The first matching drive wins. Its root is remembered so
                                 ' WaitDriveIsRemoved can poll for that drive.
                                 _lastDrive = drive.RootDirectory.FullName
@@ -127,15 +127,18 @@ Public Class Trans
         DisconnectDatabases()
         WriteTrace(SelraLia.TraceLevel.Info, "ReceiveData: Start")
         Try
-            Dim processTrans As Process = System.Diagnostics.Process.Start(IO.Path.Combine(GBasic.GGBasic.GetExePath(), "GuiTransmission.exe"), "Auto:#GD,Recv,Local")
-            ' Waits at most 30 s, so the tool may still be running when the databases reconnect.
-            processTrans.WaitForExit(30000)
+            Using processTrans As Process = System.Diagnostics.Process.Start(IO.Path.Combine(GBasic.GGBasic.GetExePath(), "GuiTransmission.exe"), "Auto:#GD,Recv,Local")
+                ' Waits at most 30 s, so the tool may still be running when the databases reconnect.
+                processTrans.WaitForExit(30000)
+            End Using
             WriteTrace(SelraLia.TraceLevel.Info, "ReceiveData: Done")
         Catch ex As Exception
             WriteTrace(SelraLia.TraceLevel.Error, "Error ReceiveData: " & ex.ToString())
         End Try
         ' This is outside the Try, so it runs even when the launch fails.
-        ReconnectDatabases()
+        If Not ReconnectDatabases() Then
+            WriteTrace(SelraLia.TraceLevel.Error, "ReceiveData: Reconnect databases failed")
+        End If
     End Sub
 
     Private Shared Sub DisconnectDatabases()
