@@ -58,7 +58,9 @@ Public Class frmShow
             Dim sPicture As String = _WelcomePictures.Item(_indexBackground)
 
             Try
+                Dim oldImage As Image = Me.BackgroundImage
                 Me.BackgroundImage = CType(SelraLia.Tool.BitmapFromFile(sPicture), Image)
+                If (oldImage IsNot Nothing) AndAlso (oldImage IsNot _BackgroundPicture) Then oldImage.Dispose()
             Catch ex As Exception
                 WriteTrace(SelraLia.TraceLevel.Error, "Error Setting BackgroundImage <{0}> : {1}", sPicture, ex)
             End Try
@@ -332,9 +334,10 @@ Public Class frmShow
 
     Private Sub DrawString(ByVal gr As Graphics, ByVal s As String, ByVal ft As Font, ByVal brush As Brush, ByVal rc As RectangleF, ByVal alignment As StringAlignment, ByVal lineAlignment As StringAlignment)
         If String.IsNullOrEmpty(s) Then Return
-        Dim strFormat As StringFormat = Me.MkStringFormat(alignment, lineAlignment)
+        Using strFormat As StringFormat = Me.MkStringFormat(alignment, lineAlignment)
 
-        gr.DrawString(s, ft, brush, rc, strFormat)
+            gr.DrawString(s, ft, brush, rc, strFormat)
+        End Using
     End Sub
 
     Private Sub DrawStringWithBackground(ByVal gr As Graphics, ByVal s As String, ByVal foreBrush As Brush, ByVal backColor As Color, ByVal rc As RectangleF, ByVal alignment As StringAlignment, ByVal lineAlignment As StringAlignment)
@@ -348,9 +351,10 @@ Public Class frmShow
             End Using
         End If
 
-        Dim strFormat As StringFormat = Me.MkStringFormat(alignment, lineAlignment)
+        Using strFormat As StringFormat = Me.MkStringFormat(alignment, lineAlignment)
 
-        gr.DrawString(s, ft, foreBrush, rc, strFormat)
+            gr.DrawString(s, ft, foreBrush, rc, strFormat)
+        End Using
     End Sub
 
     Private Function CenterRectangleF(ByVal rc As RectangleF, ByVal siz As SizeF) As RectangleF
@@ -369,7 +373,7 @@ Public Class frmShow
         ' If the lines do not fit at that font height, later texts are dropped. For a height of
         ' 100, a font height of 30 and 5 lines: 150 > 100, so CInt(3.33) gives 3 lines.
         If highestFont.Height * nbLines > rc.Height Then
-            nbLines = CInt(rc.Height / highestFont.Height)
+            nbLines = CInt(Math.Floor(rc.Height / highestFont.Height))
             If nbLines = 0 Then nbLines = 1
         End If
         Dim siz As SizeF = New SizeF(rc.Width, highestFont.Height * nbLines)
