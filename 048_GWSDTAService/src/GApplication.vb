@@ -41,6 +41,7 @@ Public Class GApplication
 
         If success Then
             Dim mdb As GMDB = New GMDB()
+            Try
 
             success = GGDta.ConnectDB(mdb)
 
@@ -52,7 +53,9 @@ Public Class GApplication
             End If
 
             ' Check Config
-            GDataProxy.Init(mdb)
+            If Not GDataProxy.GetConfigs().Any() Then
+                GDataProxy.Init(mdb)
+            End If
 
             For Each config As Config In GDataProxy.GetConfigs()
                 For Each partner As GPartner In GGDta.GetPartners(New GBString(config.CompanyCode), mdb)
@@ -82,9 +85,10 @@ Public Class GApplication
                 LogMaker.AddNewSystemAuditLog(LogLevel.Info, "Application_Start: " & GLogMaker.GetStateWithCount("Clean flow directories", archivedDirectoryCount), mdb)
             End If
 
-            mdb.Dispose()
-
             _isInitialized = True
+            Finally
+                mdb.Dispose()
+            End Try
         End If
     End Sub
 
