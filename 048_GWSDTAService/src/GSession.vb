@@ -97,7 +97,7 @@ Public Class GSession
 
         Dim sessionDuration As TimeSpan = (DateTime.Now - _openDate)
 
-        GGlobal.LogMaker.Trace(LogLevel.Verbose, pc, Id, GetServiceName() & String.Format(": Session closed (duration={0:ss\.ff}s)", sessionDuration))
+        GGlobal.LogMaker.Trace(LogLevel.Verbose, pc, Id, GetServiceName() & String.Format(System.Globalization.CultureInfo.InvariantCulture, ": Session closed (duration={0:0.00}s)", sessionDuration.TotalSeconds))
     End Sub
 
     Public ReadOnly Property ControlType As EControlType Implements ISession.ControlType
