@@ -27,7 +27,7 @@ Public Class GLogMaker
     Private __lockObj As New GBasic.GBString("")
 
     Private Sub New(settings As GSettings)
-        Me.__MinLevel = Math.Min(1, CInt(settings.logLevel))
+        Me.__MinLevel = CInt(settings.logLevel)
         Me.__path = settings.logPath
 
         If String.IsNullOrEmpty(Me.__path) Then
