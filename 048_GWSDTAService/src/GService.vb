@@ -419,9 +419,9 @@ Partial Public MustInherit Class GService
                     refusedItems.Add(subOrderItem)
                 End If
             ElseIf TypeOf subItem Is GDta.GDTAPersist.TicketOrderItem Then
-                ' The clone's ticket list is replaced below with only the tickets chosen for
-                ' cancellation.
-                Dim subTicketOrderItem As GDta.GDTAPersist.TicketOrderItem = CType(subItem.Clone(), GDta.GDTAPersist.TicketOrderItem)
+                ' The sub item's own ticket list is replaced below with only the tickets chosen for
+                ' cancellation, so only they are stored as canceled.
+                Dim subTicketOrderItem As GDta.GDTAPersist.TicketOrderItem = CType(subItem, GDta.GDTAPersist.TicketOrderItem)
                 Dim cancelableTickets As New List(Of GDta.GDTAPersist.TicketItem)
 
                 'Get cancelable ticket items
@@ -444,8 +444,10 @@ Partial Public MustInherit Class GService
                     Me.session.AddNewAuditLog(LogLevel.Warning, GLogMaker.GetStateWithExpected("Not enough cancelable additionnal ticket items can be found", cancelableTickets.Count.ToString(), subCanceledQuantity.ToString()))
                 End If
 
-                'Cancel ticket order item and all sub items
-                cancelationErrors.AddRange(Me.CancelTicketOrderItem(subTicketOrderItem))
+                'Cancel ticket order item and all sub items, refused tickets are not stored as canceled
+                Dim subErrors() As GWSDTACommon.CancelationError = Me.CancelTicketOrderItem(subTicketOrderItem)
+                cancelationErrors.AddRange(subErrors)
+                subTicketOrderItem.TicketItems.RemoveAll(Function(ti As GDta.GDTAPersist.TicketItem) subErrors.Any(Function(e As GWSDTACommon.CancelationError) e.ItemId = ti.Id))
             End If
         Next
 
