@@ -263,11 +263,11 @@ Partial Public MustInherit Class GService
         'Loop to cancel each item (permission by permission)
         cancelationErrors.AddRange(Me.CancelTicketOrderItem(originalTicketOrderItem))
 
-        'Cancel sub items
-        Me.CancelSubItems(originalTicketOrderItem, ticketItemIdentifier.TicketItems.Length)
-
         'Store only canceled ticket items
         If cancelationErrors.Count < originalTicketOrderItem.TicketItems.Count Then
+            'Cancel sub items (only when a main ticket was canceled, as only then is anything stored)
+            Me.CancelSubItems(originalTicketOrderItem, ticketItemIdentifier.TicketItems.Length)
+
             'Create dictionnary of error
             Dim ticketItemsErrors As New Dictionary(Of String, GWSDTACommon.CancelationError)
             For Each cancelationError As GWSDTACommon.CancelationError In cancelationErrors
