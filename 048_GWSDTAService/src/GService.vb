@@ -511,7 +511,7 @@ Partial Public MustInherit Class GService
         If Not success Then Throw New PersistenceException(GGlobal.GB.Error)
 
         'Create new AuditLog
-        Me.session.Trace(LogLevel.Verbose, String.Format("Data stored (duration={0:ss\.ff}s)", sw.Elapsed))
+        Me.session.Trace(LogLevel.Verbose, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Data stored (duration={0:0.00}s)", sw.Elapsed.TotalSeconds))
 
     End Sub
 
@@ -933,7 +933,7 @@ Partial Public MustInherit Class GService
         If Not success Then Throw New PersistenceException(GGlobal.GB.Error)
 
         'Create new AuditLog
-        Me.session.Trace(LogLevel.Verbose, String.Format("Data stored (duration={0:ss\.ff}s)", sw.Elapsed))
+        Me.session.Trace(LogLevel.Verbose, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Data stored (duration={0:0.00}s)", sw.Elapsed.TotalSeconds))
 
     End Sub
 
