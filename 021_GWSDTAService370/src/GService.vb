@@ -44,7 +44,7 @@ Public Class GService
         Dim errors() As PermissionError = cdkService.UnblockPermissions(tac370PermSerialNos.ToArray())
 
         ' log the time until we received seats informations
-        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from 370 server (duration={0:0.00}s)", watch.Elapsed.TotalSeconds))
 
         session.TraceFromBookerFlow(requestId, errors)
 
@@ -73,7 +73,7 @@ Public Class GService
         Dim errors() As IdentificationError = cdkService.BlockIdentifications(BlockIdentificationCallItems)
 
         ' log the time until we received seats informations
-        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from 370 server (duration={0:0.00}s)", watch.Elapsed.TotalSeconds))
 
         session.TraceFromBookerFlow(requestId, errors)
 
@@ -108,7 +108,7 @@ Public Class GService
         Dim errors() As GWSDTACommon.PermissionError = cdkService.BlockPermissions(BlockPermissionCallItems)
 
         ' log the time until we received seats informations
-        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from 370 server (duration={0:0.00}s)", watch.Elapsed.TotalSeconds))
 
         ' output xml to log
         session.TraceFromBookerFlow(requestId, errors)
@@ -329,7 +329,7 @@ Public Class GService
             orderConfirmations = cdkService.BookOrders(orderInfos)
 
             ' log the time until we received seats informations
-            session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+            session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from 370 server (duration={0:0.00}s)", watch.Elapsed.TotalSeconds))
 
             session.TraceFromBookerFlow(requestId, domain.ToString, orderConfirmations)
         Catch ex As Exception
@@ -602,7 +602,7 @@ Public Class GService
         Dim errors() As GWSDTACommon.CancelationError = cdkService.CancelTicketItems(New GWSDTACommon.TicketItemIdentifier() {ticketItemIdentifier})
 
         ' log the time until we received seats informations
-        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from 370 server (duration={0:0.00}s)", watch.Elapsed.TotalSeconds))
 
         session.TraceFromBookerFlow(requestId, errors)
 
@@ -630,7 +630,7 @@ Public Class GService
         Dim errors() As AccessLocationItem = cdkService.CheckOnlineStatus()
 
         ' log the time until we received seats informations
-        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from 370 server (duration={0:0.00}s)", watch.Elapsed.TotalSeconds))
 
         session.TraceFromBookerFlow(requestId, errors)
 
@@ -656,7 +656,7 @@ Public Class GService
         Dim errors() As GWSDTACommon.ConsumptionItem = cdkService.CheckOrderConsumptionStatus(wsIdentifiers.ToArray())
 
         ' log the time until we received seats informations
-        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from 370 server (duration={0:0.00}s)", watch.Elapsed.TotalSeconds))
 
         session.TraceFromBookerFlow(requestId, errors)
 
@@ -681,7 +681,7 @@ Public Class GService
         Dim per As GWSDTACommon.Permission = cdkService.GetPermission(tacPermSerialNo)
 
         ' log the time until we received seats Informations
-        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from 370 server (duration={0:0.00}s)", watch.Elapsed.TotalSeconds))
 
         session.TraceFromBookerFlow(requestId, per)
 
@@ -725,7 +725,7 @@ Public Class GService
         Dim permissions() As GWSDTACommon.Permission = cdkService.GetPermissions(Identification, StartDate, StartDateSpecified, EndDate, EndDateSpecified, OnlyValidOnes)
 
         ' log the time until we received seats Informations
-        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from 370 server (duration={0:0.00}s)", watch.Elapsed.TotalSeconds))
 
         session.TraceFromBookerFlow(requestId, permissions)
 
@@ -756,7 +756,7 @@ Public Class GService
         Dim IdenErrors() As GWSDTACommon.IdentificationError = cdkService.UnblockIdentifications(Identifications)
 
         ' log the time until we received seats information
-        session.Trace(LogLevel.Info, String.Format("Got answer from 370 server (duration={0:ss\.ff}s)", watch.Elapsed))
+        session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from 370 server (duration={0:0.00}s)", watch.Elapsed.TotalSeconds))
 
         ' output xml to log
         session.TraceFromBookerFlow(requestId, IdenErrors)
