@@ -34,9 +34,7 @@ Public Class GService
       End If
       Dim sw As Stopwatch = Stopwatch.StartNew
       Dim validation As GDTASaleAPI.ValidationView = manager.UnblockPermission(comView, dataCarrier, permissionSerialNumber)
-      ' The custom TimeSpan format shows only the seconds part. A call of 1 min 5.3 s is logged as
-      ' "05.30".
-      session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+      session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from Handshake server (duration={0:0.00}s)", sw.Elapsed.TotalSeconds))
       TraceToBookerFlow(requestId, permissionSerialNumber, validation)
       TraceFromBookerFlow(requestId, permissionSerialNumber, validation)
       ' Only failures are collected, so an empty array means every permission was unblocked.
@@ -60,7 +58,7 @@ Public Class GService
       ' Keycard blocks always run from now for one year. Unlike permission blocks, they take no
       ' requested start or end.
       Dim validation As GDTASaleAPI.ValidationView = manager.BlockDataCarrier(comView, identification, Now, Now.AddYears(1), GetBlockingMessage(bif))
-      session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+      session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from Handshake server (duration={0:0.00}s)", sw.Elapsed.TotalSeconds))
       TraceToBookerFlow(requestId, identification.ToString, validation)
       TraceFromBookerFlow(requestId, identification.ToString, validation)
       If Not validation.Value Then
@@ -97,7 +95,7 @@ Public Class GService
       Dim blockEndDate As Date = GetBlockingEndDate(bpci)
       Dim sw As Stopwatch = Stopwatch.StartNew
       Dim validation As GDTASaleAPI.ValidationView = manager.BlockPermission(comView, dataCarrier, bpci.PermissionSerialNumber, blockStartDate, blockEndDate, GetBlockingMessage(bpci))
-      session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+      session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from Handshake server (duration={0:0.00}s)", sw.Elapsed.TotalSeconds))
       TraceToBookerFlow(requestId, bpci.PermissionSerialNumber, validation)
       TraceFromBookerFlow(requestId, bpci.PermissionSerialNumber, validation)
       If Not validation.Value Then
@@ -287,7 +285,7 @@ Public Class GService
     Dim sw As Stopwatch = Stopwatch.StartNew
     'validation 
     Dim resultView As GDTASaleAPI.ValidationView = manager.BookOrderItem(comView, oiv)
-    session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+    session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from Handshake server (duration={0:0.00}s)", sw.Elapsed.TotalSeconds))
     Return resultView
 
   End Function
@@ -406,7 +404,7 @@ Public Class GService
         End With
         Dim sw As Stopwatch = Stopwatch.StartNew
         validation = manager.CancelOrderItem(comView, oiv)
-        session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+        session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from Handshake server (duration={0:0.00}s)", sw.Elapsed.TotalSeconds))
         TraceToBookerFlow(requestId, tif.Id, validation)
         TraceFromBookerFlow(requestId, tif.Id, validation)
         If Not validation.Value Then
@@ -437,7 +435,7 @@ Public Class GService
     Dim AccessLocationItemList As New List(Of GWSDTACommon.AccessLocationItem)
     Dim sw As Stopwatch = Stopwatch.StartNew
     Dim locList As List(Of GDTASaleAPI.LocationStatusView) = manager.CheckOnlineDTALocations(GDataProxy.GetComView(session.partner.CompanyCode.Value))
-    session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+    session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from Handshake server (duration={0:0.00}s)", sw.Elapsed.TotalSeconds))
     session.TraceFromBookerFlow(requestId, locList)
     ' Only the first location status is reported, under the partner's company code. A null or
     ' empty list gives an empty array.
@@ -490,7 +488,7 @@ Public Class GService
       End With
       Dim sw As Stopwatch = Stopwatch.StartNew
       validation = manager.ValidateCancelOrderItem(comView, oiv)
-      session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+      session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from Handshake server (duration={0:0.00}s)", sw.Elapsed.TotalSeconds))
       TraceToBookerFlow(requestId, ci.TicketItemId, validation)
       TraceFromBookerFlow(requestId, ci.TicketItemId, validation)
       ' Any failed validation is reported as Consumed, whatever the error code, including
@@ -545,7 +543,7 @@ Public Class GService
 
     Dim sw As Stopwatch = Stopwatch.StartNew
     validationView = manager.GetPermission(comView, dataCarrier, permissionSerialNumber, hshPermission)
-    session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+    session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from Handshake server (duration={0:0.00}s)", sw.Elapsed.TotalSeconds))
     TraceToBookerFlow(requestId, validationView)
     TraceFromBookerFlow(requestId, validationView)
 
@@ -676,7 +674,7 @@ Public Class GService
 
     Dim sw As Stopwatch = Stopwatch.StartNew
     validationView = manager.GetPermissions(comView, dataCarrier, sDate, eDate, onlyValidOnes, hshPermissions)
-    session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+    session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from Handshake server (duration={0:0.00}s)", sw.Elapsed.TotalSeconds))
     TraceToBookerFlow(requestId, validationView)
     TraceFromBookerFlow(requestId, validationView)
 
@@ -699,7 +697,7 @@ Public Class GService
       identification = Me.GetDatacarrierIdView(GetPersistIdentification(i))
       Dim sw As Stopwatch = Stopwatch.StartNew
       Dim validation As GDTASaleAPI.ValidationView = manager.UnblockDataCarrier(comView, identification)
-      session.Trace(LogLevel.Info, String.Format("Got answer from Handshake server (duration={0:ss\.ff}s)", sw.Elapsed))
+      session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from Handshake server (duration={0:0.00}s)", sw.Elapsed.TotalSeconds))
       TraceToBookerFlow(requestId, identification.ToString, validation)
       TraceFromBookerFlow(requestId, identification.ToString, validation)
       If Not validation.Value Then
