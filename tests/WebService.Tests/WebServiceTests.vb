@@ -114,6 +114,40 @@ Public Class WebServiceTests
         Assert.Equal(4, CInt(Scalar("SELECT CanceledQuantity FROM OrderItem WHERE Order_Id=? AND Id=?", id, id & "-S")))
     End Sub
 
+    ''' <summary>
+    ''' Sub tickets are canceled with their main item and only as far as it is: 2 products with a
+    ''' sub ticket each (2 tickets on 2 cards), 1 canceled takes the first ticket and leaves the
+    ''' other booked; a main ticket whose card the access control no longer knows is refused, and
+    ''' its sub ticket stays booked at the access control as in GDta.
+    ''' </summary>
+    <Fact>
+    Public Sub SubTicketsAreCanceledOnlyAsFarAsTheirMain()
+        Dim id As String = "R" & Now.Ticks
+        Dim serial As String = id.Substring(id.Length - 6)
+        Dim subTicket = Function(Suffix As String, Cards As String()) New TicketOrderItem With {.Id = id & Suffix, .ProductId = "PR1",
+            .ConsumerCategoryId = "AD", .PriceCategoryId = "STD", .Quantity = 1, .OrderType = OrderTypeCode.TICKET_PRODUCTION, .UnitPrice = New Money(40D, CurrencyCodeEnum.EUR),
+            .TicketItems = Cards.Select(Function(c, i) New TicketItem With {.Id = id & Suffix & (i + 1), .PermissionSerialNumber = id & Suffix & "S" & (i + 1),
+                .Identifications = {New DataCarrierDescriptor("1", c & serial, 3)}}).ToArray()}
+        Dim order As OrderInformation = NewOrder(id, "906" & serial)
+        order.Order.OrderItems(0).OrderItems = {subTicket("-U", {"907"})}
+        order.Order.OrderItems(1).OrderItems = {subTicket("-V", {"908", "909"})}
+        Dim confirmation As OrderConfirmation = Assert.Single(Service("pw1").BookOrders({order}))
+        Dim product = confirmation.OrderItemConfirmations.OfType(Of OrderItemConfirmation)().Single()
+
+        Assert.Empty(Service("pw1").CancelItems({New ItemIdentifier With {.OrderItemID = id & "-P", .ReservationNumber = product.ReservationNumber, .Quantity = 1}}))
+        Assert.True(CBool(Scalar("SELECT IsCanceled FROM TicketItem WHERE Order_Id=? AND Id=?", id, id & "-V1")))
+        Assert.False(CBool(Scalar("SELECT IsCanceled FROM TicketItem WHERE Order_Id=? AND Id=?", id, id & "-V2")))
+
+        Dim answer As String = Nothing
+        Assert.True(New GSocket().SendAndReceive("127.0.0.1", Hs2.Port, "<StartSession><UserData IssuerID=""1""/><Recycle Coding=""2"" UTID=""1-906" & serial & """/></StartSession>", answer, New GError, 5000))
+        Dim ticket = confirmation.OrderItemConfirmations.OfType(Of TicketOrderItemConfirmation)().Single(Function(c) c.TicketOrderItemID = id & "-T")
+        Assert.Single(Service("pw1").CancelTicketItems({New TicketItemIdentifier With {.TicketOrderItemID = id & "-T",
+            .TicketItems = {New TicketIdentifier(id & "-T1", ticket.TicketItemConfirmations(0).ReservationNumber)}}}))
+        Assert.True(New GSocket().SendAndReceive("127.0.0.1", Hs2.Port, "<StartSession><UserData IssuerID=""1""/><Inquiry Type=""eInquiryPermission"" Coding=""2"" UTID=""1-907" & serial & """ PermissionStatus=""eCancelled""/></StartSession>", answer, New GError, 5000))
+        Assert.DoesNotContain("<Permission", answer)
+        Assert.False(CBool(Scalar("SELECT IsCanceled FROM TicketItem WHERE Order_Id=? AND Id=?", id, id & "-U1")))
+    End Sub
+
     <Fact>
     Public Sub BlockPermissionsReportsOnlyThePermissionsItCouldNotBlock()
         Dim id As String = "B" & Now.Ticks
