@@ -19,6 +19,7 @@ Partial Friend Class GWTStandard
         ' accounting-date range filter and the user, cash desk model and cash desk limits. Without
         ' the join those filters would name an alias that is missing from the FROM list.
         NeedExpandCashState = (WorkingDate = EWorkingDate.EWDAccountingDate) Or Limit.UseCriteria(ERefCriteria.ERCUser) Or Limit.UseCriteria(ERefCriteria.ERCCashDeskModel) Or Limit.UseCriteria(ERefCriteria.ERCCashDesk)
+        NeedExpandMoreInfo = Limit.UseCriteria(ERefCriteria.ERCMoreInfoCode) Or Limit.UseCriteria(ERefCriteria.ERCMoreInfoValue)
         ' These four columns always come first, ahead of the numbered ColN columns.
         req = "SELECT SO.TicketCompanyCode, SO.TicketCode, SO.TicketMinUnit, SO.ContractCustomerCode as CCCode"
         For I = 1 To Line.ColExpList.Count
