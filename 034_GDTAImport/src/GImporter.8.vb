@@ -445,9 +445,11 @@ Partial Public Class GImporter
         ' the mask height and the label Y comes from the mask X. For angle 0, with pm.Height 100,
         ' Location.Y 20 and Font.Size 10, OrX is 70. Convert.ToInt32 rounds halves to the nearest
         ' even number, so 62.5 becomes 62.
+        Dim FontSize As Decimal = 0
+        If Not pit.Font Is Nothing Then FontSize = pit.Font.Size
         Select Case pit.Angle
             Case 0
-                OrX = Convert.ToInt32(pm.Height - pit.Location.Y - pit.Font.Size)
+                OrX = Convert.ToInt32(pm.Height - pit.Location.Y - FontSize)
                 If Not pit.Size Is Nothing Then
                     ' With a frame, Far alignment anchors the text at the frame bottom and Center
                     ' places it halfway. With Height 100, Location.Y 20, Size.Y 30 and Font.Size
@@ -456,7 +458,7 @@ Partial Public Class GImporter
                     If pit.LineAlignment = InventoryService.StringAlignmentEnum.Far Then
                         OrX = Convert.ToInt32(pm.Height - pit.Location.Y - pit.Size.Y)
                     ElseIf pit.LineAlignment = InventoryService.StringAlignmentEnum.Center Then
-                        OrX = Convert.ToInt32(pm.Height - pit.Location.Y - (pit.Size.Y + pit.Font.Size) / 2)
+                        OrX = Convert.ToInt32(pm.Height - pit.Location.Y - (pit.Size.Y + FontSize) / 2)
                     End If
                 End If
 
@@ -479,12 +481,12 @@ Partial Public Class GImporter
                 OrY = Convert.ToInt32(pit.Location.X + (pit.Size.X / 2))
             ' Any other angle is handled like 0.
             Case Else
-                OrX = Convert.ToInt32(pm.Height - pit.Location.Y - pit.Font.Size)
+                OrX = Convert.ToInt32(pm.Height - pit.Location.Y - FontSize)
                 If Not pit.Size Is Nothing Then
                     If pit.LineAlignment = InventoryService.StringAlignmentEnum.Far Then
                         OrX = Convert.ToInt32(pm.Height - pit.Location.Y - pit.Size.Y)
                     ElseIf pit.LineAlignment = InventoryService.StringAlignmentEnum.Center Then
-                        OrX = Convert.ToInt32(pm.Height - pit.Location.Y - (pit.Size.Y + pit.Font.Size) / 2)
+                        OrX = Convert.ToInt32(pm.Height - pit.Location.Y - (pit.Size.Y + FontSize) / 2)
                     End If
                 End If
 
