@@ -88,10 +88,11 @@ Public Class GACDTATests
                                    ({"LocalizedLabel WHERE Type=3 AND CompanyCode=? AND Code", "Code FROM CustomerType"}), ({"LocalizedLabel WHERE Type=5 AND CompanyCode=? AND Code", "Code FROM PriceGroup"}),
                                    ({"LocalizedLabel WHERE Type=6 AND CompanyCode=? AND Code", "Code FROM ProductType"}), ({"TaxPeriod WHERE CompanyCode=? AND Tax_Code", "Code FROM Tax"}),
                                    ({"TextField WHERE CompanyCode=? AND PrintingFormat_Code", "Code FROM PrintingFormat"}), ({"CashDeskModelCompany WHERE CashDeskModel_CompanyCode=? AND CashDeskModel_Code", "Code FROM CashDeskModel"}),
-                                   ({"CashDeskModelPriceGroup WHERE CashDeskModel_CompanyCode=? AND CashDeskModel_Code", "Code FROM CashDeskModel"}), ({"CashDeskModelPriceGroup WHERE PriceGroup_CompanyCode=? AND PriceGroup_Code", "Code FROM PriceGroup"})}
+                                   ({"CashDeskModelPriceGroup WHERE CashDeskModel_CompanyCode=? AND CashDeskModel_Code", "Code FROM CashDeskModel"}), ({"CashDeskModelPriceGroup WHERE PriceGroup_CompanyCode=? AND PriceGroup_Code", "Code FROM PriceGroup"}),
+                                   ({"Period WHERE CompanyCode=? AND Calendar_Code", "Code FROM Calendar"}), ({"PeriodType WHERE CompanyCode=? AND Calendar_Code", "Code FROM Calendar"})}
             Exec("DELETE FROM " & t(0) & " IN (SELECT " & t(1) & Made & ")", Company, Company, Imported)
         Next
-        For Each t As String In {"ParamTicket", "Validity", "CustomerType", "ProductType", "Unit", "Tax", "TGroup", "PriceGroup", "PrintingFormat", "CashDeskModel", "Support"}
+        For Each t As String In {"ParamTicket", "Validity", "CustomerType", "ProductType", "Unit", "Tax", "TGroup", "PriceGroup", "PrintingFormat", "CashDeskModel", "Support", "Calendar"}
             Exec("DELETE FROM " & t & Made, Company, Imported)
         Next
         For Each t As String() In {({"Ticket WHERE CompanyCode=? AND Code=?", "PLN"}), ({"ParamTicket WHERE CompanyCode=? AND Ticket_Code=?", "PLN"}), ({"Price WHERE CompanyCode=? AND Ticket_Code=?", "PLN"}),
