@@ -31,7 +31,7 @@ Public Class PublishTests
     End Sub
 
     ''' <summary>A day pass at 30 in the (exclusive) price group that the web sale profile may sell.</summary>
-    Private Sub AddDayPassOnSaleProfile()
+    Private Function AddDayPassOnSaleProfile() As GData.GTicket
         ' The main currency is the shipped euro (978); the season is the one the catalogue covers.
         GD.GDConfig.StartDate.Value = New Date(2030, 12, 1)
         GD.GDConfig.EndDate.Value = New Date(2031, 4, 30, 23, 59, 59)
@@ -136,7 +136,8 @@ Public Class PublishTests
         Assert.True(GD.FindCompany(New GBString("1"), Company))
         Assert.True(SaleProfile.LinkCompany(Company, New GBBoolean, False), GD.Error.ToString())
         Assert.True(SaleProfile.LinkPriceGroup(PriceGroup, False), GD.Error.ToString())
-    End Sub
+        Return Ticket
+    End Function
 
     <Fact>
     Public Sub PublishedCatalogueAndTicketsAreWhatTheWebServiceReads()
@@ -161,6 +162,34 @@ Public Class PublishTests
         Dim Stored As New GPartnerContract
         Assert.True(Stored.Find(pc.Partner_CompanyCode, pc.Partner_Code, pc.Contract_CompanyCode, pc.Contract_Code))
         Assert.Equal(GDeclaration.ELastPublishState.ESuccess, Stored.LastPublishState)
+    End Sub
+
+    ''' <summary>
+    ''' The day pass asks for a number of persons from 1 to 9 (an integer more info, as GuiData's
+    ''' more info editor makes it, linked to the ticket): the published attribute type has both bounds.
+    ''' </summary>
+    <Fact>
+    Public Sub PublishesBothBoundsOfANumericMoreInfo()
+        Dim Ticket As GData.GTicket = AddDayPassOnSaleProfile()
+        Dim Persons As New GData.GMoreInfo
+        Persons.CompanyCode.Value = "1"
+        Persons.Code.Value = "PERS"
+        Persons.Label.Value = "Persons"
+        Persons.MIType = GData.GDeclaration.EMoreInfoType.EMITInteger
+        Persons.MinValue.Value = "1"
+        Persons.MaxValue.Value = "9"
+        Assert.True(Persons.AddNew(False), GD.Error.ToString())
+        Assert.True(Ticket.LinkMoreInfo(New GCodeAndCompany("PERS", "1"), New GBBoolean(True), New GBBoolean(False), New GBDate(New Date(2000, 1, 1)), New GBDate(New Date(2099, 12, 31)), 1, 1, New GBBoolean(True), False), GD.Error.ToString())
+        Dim pc As New GPartnerContract
+        Assert.True(pc.Find(New GBString("cl"), New GBString("us"), New GBString("pw"), mdb))
+        Dim Publisher As New GDTAPublish.GPublisher
+        Assert.True(GGDta.GetConfig(pc.Contract_CompanyCode, Publisher.Config))
+        Assert.True(Publisher.Publish("1", pc), GD.Error.ToString())
+
+        Dim Catalogue As New GTicketCatalogue
+        Assert.True(pc.GetTicketCatalogue(mdb, Catalogue))
+        Assert.Equal("1", Text.RegularExpressions.Regex.Match(Catalogue.Catalogue.Value, "MinIncluded[^>]*>([^<]*)<").Groups(1).Value)
+        Assert.Equal("9", Text.RegularExpressions.Regex.Match(Catalogue.Catalogue.Value, "MaxIncluded[^>]*>([^<]*)<").Groups(1).Value)
     End Sub
 
 End Class
