@@ -125,7 +125,7 @@ LError:
 		If Modify Then
 			GGlobal.mdiMainForm.Cursor = Cursors.WaitCursor
 			
-			Advert.CompanyCode.Value = GGlobal.UI.Company.Code.Value
+			If Create Then Advert.CompanyCode.Value = GGlobal.UI.Company.Code.Value
 			Advert.Code.Value = mskCode.Text
 			Advert.Label.Value = mskLabel.Text
 			

@@ -24,7 +24,7 @@ Partial Friend Class mdiMoreInfo
             mdiMainForm.Cursor = Cursors.WaitCursor
 
             MoreInfo.MIType = CShort(GEComboType.BoundText)
-            MoreInfo.CompanyCode.Value = UI.Company.Code.Value
+            If Create Then MoreInfo.CompanyCode.Value = UI.Company.Code.Value
 
             MoreInfo.Code.Value = mskCode.Text
             MoreInfo.Label.Value = mskLabel.Text

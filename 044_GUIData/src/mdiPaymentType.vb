@@ -151,7 +151,7 @@ Friend Class mdiPaymentType
 
             '-> Mise à jour des informations.
             PaymentType.Code.Value = mskCode.Text
-            PaymentType.CompanyCode.Value = GGlobal.UI.Company.Code.Value
+            If Create Then PaymentType.CompanyCode.Value = GGlobal.UI.Company.Code.Value
             PaymentType.Label.Value = mskLabel.Text
             PaymentType.Cash.Value = chkCash.Checked
             PaymentType.Sale.Value = chkSale.Checked

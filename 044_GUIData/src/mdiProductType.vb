@@ -80,7 +80,7 @@ Friend Class mdiProductType
 		If Modify Then
 			
 			GGlobal.mdiMainForm.Cursor = System.Windows.Forms.Cursors.WaitCursor
-			ProductType.CompanyCode.Value = GGlobal.UI.Company.Code.Value
+			If Create Then ProductType.CompanyCode.Value = GGlobal.UI.Company.Code.Value
 			ProductType.Code.Value = mskCode.Text
 			
 			If Not Create And ProductType.Label.Value <> Trim(mskLabel.Text) Then
