@@ -339,6 +339,7 @@ HError:
                 styleForm.col = 13
                 styleForm.FieldType = GDevice.GDeclaration.EFieldType.lblEtiquette
                 styleForm.ShowDialog()
+                styleForm.Dispose()
 
 
             Case TCol.BACKCOLOR 'Background Color
