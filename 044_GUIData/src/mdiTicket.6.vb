@@ -480,10 +480,10 @@ Partial Friend Class mdiTicket
                 'Check if the user can modify this paramTicket
                 IsOwner = IsOwner And (o.CompanyCode.Value = UI.Company.Code.Value) And (o.ExternalRef.Value = "")
                 If Found Then
-                    ' The key joins price group, ticket company, code and MinUnit, so the same
-                    ' ticket can appear once per price group.
-                    ParamTickets.Add(o, o.PriceGroup_CompanyCode.Value & o.PriceGroup_Code.Value &
-                        o.Ticket_CompanyCode.Value & o.Ticket_Code.Value & Trim(Str(o.Ticket_MinUnit)))
+                    ' The key joins price group, ticket company, code and MinUnit with separators,
+                    ' so the same ticket can appear once per price group.
+                    ParamTickets.Add(o, o.PriceGroup_CompanyCode.Value & "|" & o.PriceGroup_Code.Value & "|" &
+                        o.Ticket_CompanyCode.Value & "|" & o.Ticket_Code.Value & "|" & Trim(Str(o.Ticket_MinUnit)))
                 End If
             Next o
 
