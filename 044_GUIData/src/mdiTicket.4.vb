@@ -346,10 +346,10 @@ ErrHandler:
                     t.B2CRequired.Value = chkB2CRequired.Checked
                 End If
 
-                ' Written for every ticket whatever the Mult boxes say. It is forced to False
-                ' when DTA permissions are disabled.
+                ' Written only for a single ticket, whose box alone is enabled. It is forced to
+                ' False on every ticket when DTA permissions are disabled.
                 If bEnablePermissionTypeDTA Then
-                    t.LinkedCancelable.Value = chkLinkedCancelable.Checked
+                    If Simple Then t.LinkedCancelable.Value = chkLinkedCancelable.Checked
                 Else
                     t.LinkedCancelable.Value = False
                 End If
