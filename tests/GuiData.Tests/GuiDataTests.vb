@@ -593,6 +593,38 @@ Public Class GuiDataTests
     End Sub
 
     ''' <summary>
+    ''' A calendar whose high season ends the second before its low season starts is saved again by
+    ''' its editor: the two periods stay contiguous.
+    ''' </summary>
+    <Fact>
+    Public Sub ACalendarSavedAgainKeepsItsContiguousPeriods()
+        StartMainWindow()
+        Dim Activity As Integer = GData.GDeclaration.ECalendarType.ECATActivity
+        Assert.True(Exec("INSERT INTO Calendar (CompanyCode, Code, Label, Type) VALUES ('1', 'TCS', 'Seasons', ?)", Activity))
+        Assert.True(Exec("INSERT INTO PeriodType (CompanyCode, Calendar_Code, Calendar_Type, Code, Label) VALUES ('1', 'TCS', ?, 'HS', 'High'), ('1', 'TCS', ?, 'LS', 'Low')", Activity, Activity))
+        Assert.True(Exec("INSERT INTO Period (CompanyCode, Calendar_Code, Calendar_Type, PeriodType_Code, StartDate, EndDate) VALUES ('1', 'TCS', ?, 'HS', '2027-01-01 00:00:00', '2027-01-31 23:59:59'), ('1', 'TCS', ?, 'LS', '2027-02-01 00:00:00', '2027-02-28 23:59:59')", Activity, Activity))
+        Try
+            Dim Editor As New mdiCalendarAuto
+            Editor.CalendarCode.Value = "TCS"
+            Editor.CalendarCompanyCode.Value = "1"
+            Editor.CalendarType = Activity
+            Editor.Show()
+            Application.DoEvents()
+            Editor.mskLabel.Text = "Seasons 2"
+            Editor.cmdOk.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.Equal({"HS 2027-01-01 00:00:00 2027-01-31 23:59:59", "LS 2027-02-01 00:00:00 2027-02-28 23:59:59"},
+                         ReadRows("SELECT PeriodType_Code, StartDate, EndDate FROM Period WHERE CompanyCode='1' AND Calendar_Code='TCS' ORDER BY StartDate",
+                                  Function(RS) Trim(RS.rdoColumns("PeriodType_Code").Value) & " " & CDate(RS.rdoColumns("StartDate").Value).ToString("yyyy-MM-dd HH:mm:ss") & " " & CDate(RS.rdoColumns("EndDate").Value).ToString("yyyy-MM-dd HH:mm:ss")))
+        Finally
+            Exec("DELETE FROM Period WHERE CompanyCode='1' AND Calendar_Code='TCS'")
+            Exec("DELETE FROM PeriodType WHERE CompanyCode='1' AND Calendar_Code='TCS'")
+            Exec("DELETE FROM Calendar WHERE CompanyCode='1' AND Code='TCS'")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Makes in the new-ticket dialog the ticket of company 1's product type, customer type and
     ''' unit from MinUnit usages, which the dialog opens in the ticket editor.
     ''' </summary>
