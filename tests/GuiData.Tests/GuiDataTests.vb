@@ -986,6 +986,30 @@ Public Class GuiDataTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The administrator, who may edit every company's currencies, saves a currency of company 2:
+    ''' the change lands on that company's row.
+    ''' </summary>
+    <Fact>
+    Public Sub AnAdministratorSavesACurrencyOfAnotherCompanyOnItsRow()
+        StartMainWindow()
+        Assert.True(Exec("INSERT INTO TCurrency (CompanyCode, Code, Label, CodeAlpha, Format, CurrencyPrecision, CashPrecision, BusinessRound) VALUES ('2', '99902', 'Other currency', 'TQY', '#,##0.00', 0.01, 0.05, 0.01)"))
+        Try
+            Dim Editor As New mdiCurrency
+            Editor.CurrencyCodes.Code = "99902"
+            Editor.CurrencyCodes.CompanyCode = "2"
+            Editor.Show()
+            Application.DoEvents()
+            Editor.mskLabel.Text = "Other currency 2"
+            Assert.True(Editor.cmdOK.Enabled)
+            Editor.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.Equal({"2 Other currency 2"}, ReadRows("SELECT CompanyCode, Label FROM TCurrency WHERE Code='99902'", Function(RS) Trim(RS.rdoColumns("CompanyCode").Value) & " " & RS.rdoColumns("Label").Value))
+        Finally
+            Exec("DELETE FROM TCurrency WHERE Code='99902'")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub AContractCustomerIsCreatedEditedAndDeletedThroughItsForms()
         StartMainWindow()
