@@ -60,6 +60,7 @@ Friend Class frmConfig
 
             ' The background picture is applied only for non-admin cashiers with a picture name
             ' set. Admins and an empty name get no background.
+            Dim prevImage As System.Drawing.Image = GGlobal.MdiMainForm.BackgroundImage
             If Not GGlobal.UI.Cashier.IsAdmin() And GGlobal.UI.PictureName <> "" Then
                 Try
                     GGlobal.MdiMainForm.BackgroundImage = System.Drawing.Image.FromFile(GGlobal.UI.PictureName)
@@ -71,6 +72,7 @@ Friend Class frmConfig
             Else
                 GGlobal.MdiMainForm.BackgroundImage = Nothing
             End If
+            If Not prevImage Is Nothing Then prevImage.Dispose()
 
             With UpgradeSupport.GDataGDGlobal_definst.GD.GDConfig
                 ' The combo is keyed by the currency's alpha code (see the load), while the config
