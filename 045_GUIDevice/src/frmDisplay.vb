@@ -169,6 +169,11 @@ Friend Class frmDisplay
             End If
             If bAskSave = True Then
                 bAskSave = GDeviceGDevGlobal_definst.GDev.Save()
+                If Not bAskSave Then
+                    GUI.GErrorMessage.Display(GDeviceGDevGlobal_definst.GDev.Error, True, "")
+                    UserChooseCancel = True
+                    e.Cancel = True
+                End If
             End If
         End If
     End Sub
