@@ -270,6 +270,11 @@ Partial Friend Class mdiPrinterDist
             If DoClose Then
                 ' save the new device
                 DoClose = GDeviceGDevGlobal_definst.GDev.Save
+                If Not DoClose Then
+                    GUI.GErrorMessage.Display(GDeviceGDevGlobal_definst.GDev.Error, True, "")
+                    UserChooseCancel = True
+                    e.Cancel = True
+                End If
             End If
         End If
     End Sub
