@@ -546,10 +546,11 @@ Friend Class mdiPrinter
 
 		If Me.Modify Or Me.Create Then
 			TmpPrinter = GetData()
-			If Me.Create Then
+			If Me.Create AndAlso Me.Printer Is Nothing Then
 				' New printers are added as built. Existing ones are updated from the new copy
 				' rather than edited in place.
 				TmpPrinter.AddNew()
+				Me.Printer = TmpPrinter
 			Else
 				Me.Printer.Update(TmpPrinter)
 			End If
@@ -843,7 +844,14 @@ Friend Class mdiPrinter
                 End If
 			End If
 			' Reached only after OK. It persists what cmdOK_Click added or updated.
-			If bOk Then bOk = GDeviceGDevGlobal_definst.GDev.Save()
+			If bOk Then
+				bOk = GDeviceGDevGlobal_definst.GDev.Save()
+				If Not bOk Then
+					GUI.GErrorMessage.Display(GDeviceGDevGlobal_definst.GDev.Error, True, "")
+					UserChooseCancel = True
+					e.Cancel = True
+				End If
+			End If
 		End If
 
 	End Sub
