@@ -503,6 +503,7 @@ MoveFirst:
 
                 'find the Account
                 Ok = GData.GDGlobal.GD.FindAccount(sCompanyCode, sCode, Account)
+                If Not Ok Then Exit For
                 If Ok = True And GGlobal.UI.Company.Code.Value <> Account.CompanyCode.Value Then
                     Ok = False
                     Exit For
