@@ -451,6 +451,7 @@ LocalError:
 			bte = CByte(TL.Columns(CPRINTERCODE).CellText(CInt(bmk)))
 			
 			Result = GDataGDGlobal_definst.GD.FindBackground(SCompanyCode, bte, Scode, MyBackground)
+			If Not Result Then Exit For
 			' A non-admin can see rows from other configured companies but cannot delete them.
 			If Result And GGlobal.UI.Company.Code.Value <> MyBackground.CompanyCode.Value Then
 				Result = False
