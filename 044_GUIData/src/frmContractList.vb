@@ -76,7 +76,7 @@ Friend Class frmContractList
 	End Sub
 	
 	''' <summary>
-	''' True when every selected contract that is found has the current company. The first mismatch
+	''' True when every selected contract is found and has the current company. The first failure
 	''' stops the loop. With no selected rows it returns True.
 	''' </summary>
 	Private Function OwnContract() As Boolean
@@ -97,6 +97,7 @@ Friend Class frmContractList
             tmpContract.Value = TL.Columns(1).CellText(i)
             
             success = Component.FindContract(tmpContract, tmpCompany, cnt)
+            If Not success Then Exit For
             If success Then
                 
                 If GGlobal.UI.Company.Code.Value <> cnt.CompanyCode.Value Then
