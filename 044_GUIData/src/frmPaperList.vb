@@ -73,8 +73,8 @@ Friend Class frmPaperList
     End Sub
 
     ''' <summary>
-    ''' Returns True when nothing is selected. Only a paper found under a different company stops
-    ''' the loop. A failed lookup sets False for that row, but later rows can overwrite it.
+    ''' Returns True when nothing is selected. A paper that is not found, or is found under a
+    ''' different company, stops the loop with False.
     ''' </summary>
     Private Function OwnPaper() As Boolean
         Dim A As Boolean = True
@@ -86,6 +86,7 @@ Friend Class frmPaperList
             Paper.Value = TL.Columns.Item(CCODE).CellText(row)
             CompanyCode.Value = TL.Columns.Item(CCOMPANY).CellText(row)
             A = GDataGDGlobal_definst.GD.FindPaper(CompanyCode, Paper, PaperRecord)
+            If Not A Then Exit For
             If A And UI.Company.Code.Value <> PaperRecord.CompanyCode.Value Then
                 A = False
                 Exit For
