@@ -68,8 +68,8 @@ Friend Class frmPaylaterNoLinearContractList
 
     ''' <summary>
     ''' Admins always pass. Otherwise each selected row is looked up, and the function returns False
-    ''' as soon as a found contract has another company code. With nothing selected the result stays
-    ''' True.
+    ''' as soon as a row is not found or a found contract has another company code. With nothing
+    ''' selected the result stays True.
     ''' </summary>
     Private Function OwnPaylaterNoLinearContract() As Boolean
         If GGlobal.UI.Cashier.IsAdmin Then
@@ -83,12 +83,12 @@ Friend Class frmPaylaterNoLinearContractList
             For Each i As Object In MyList.SelBookmarks
                 CountAux.Value = TL.Columns(CCODE).CellText(i)
                 CompanyCodeAux.Value = TL.Columns(CCOMPANY).CellText(i)
-                ' A failed lookup sets the result to False, but the next selected row's lookup
-                ' overwrites it.
+                ' A failed lookup returns False at once.
                 OwnPaylaterNoLinearContract = _
                     (UpgradeSupport.GDataGDGlobal_definst.GD.FindPaylaterContract(GData.GDeclaration.ETicketPaylaterContractType.ETPCTNoLinear, _
                                                           CompanyCodeAux, CountAux,
                                                           ABPaylaterNoLinearContract))
+                If Not OwnPaylaterNoLinearContract Then Exit Function
                 If OwnPaylaterNoLinearContract And _
                     GGlobal.UI.Company.Code.Value <> ABPaylaterNoLinearContract.CompanyCode.Value Then
                     OwnPaylaterNoLinearContract = False
