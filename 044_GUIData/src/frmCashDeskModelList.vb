@@ -258,6 +258,7 @@ Friend Class frmCashDeskModelList
 
             PrintList = EPrintReport.EPRCashDeskModelList
             frm.ShowDialog()
+            frm.Dispose()
 
             ' An empty or non-numeric choice from the dialog ends here, before the cursor changes
             ' or any report is set up.
