@@ -302,6 +302,7 @@ Friend Class frmContractCustomerList
 
         GDeclaration.PrintList = GDeclaration.EPrintReport.EPRContractCustomerList
         myForm2.ShowDialog()
+        myForm2.Dispose()
         ' Text_Renamed picks the report: 0 for the list, 1 for the customer detail sheet, 2 for
         ' the price-group ticket. Any other value leaves found False and nothing prints.
         Select Case myForm2.Text_Renamed
