@@ -24,7 +24,9 @@ Public Class frmCoderHeating
         visu._bCreate = bCreate
         visu._allowUpdate = allowUpdate
 
-        If (visu.ShowDialog() <> System.Windows.Forms.DialogResult.OK) Then
+        Dim Result As System.Windows.Forms.DialogResult = visu.ShowDialog()
+        visu.Dispose()
+        If (Result <> System.Windows.Forms.DialogResult.OK) Then
             Return False
         Else
             Return True
