@@ -133,6 +133,7 @@ Friend Class frmData
         Dim MyDialog As New frmConfig()
 
         MyDialog.ShowDialog()
+        MyDialog.Dispose()
     End Sub
 
     Private Sub mnuCompanyList_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuCompanyList.Click
@@ -195,6 +196,7 @@ Friend Class frmData
         Dim MyDialog As New frmRate()
 
         MyDialog.ShowDialog()
+        MyDialog.Dispose()
     End Sub
 
     Private Sub mnuPaymentTypeList_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPaymentTypeList.Click
