@@ -583,4 +583,56 @@ Partial Public Class GuiDataTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A copy made in the new-entry windows as the lists' Copy opens them: a contract customer
+    ''' keeps the source's data under its new code and name, and a user gets the profile chosen in
+    ''' the window, not the source's.
+    ''' </summary>
+    <Fact>
+    Public Sub ACopiedContractCustomerKeepsItsDataAndACopiedUserTakesTheChosenProfile()
+        Dim GD As GData.GGData = UpgradeSupport.GDataGDGlobal_definst.GD
+        Dim Company As New GBasic.GBString("1")
+        Assert.True(Exec("INSERT INTO ContractCustomer (CompanyCode, Code, Name, PostCode, Town, Valid) VALUES ('1', 'TCS', 'Source customer', '74400', 'Chamonix', 1)"))
+        Assert.True(Exec("INSERT INTO Profile (CompanyCode, Code, Label) VALUES ('1', 'TPC', 'Copy profile')"))
+        Assert.True(Exec("INSERT INTO Cashier (CompanyCode, Code, Name, Password, Profile_CompanyCode, Profile_Code, Valid) VALUES ('1', 'TU5', 'Source user', 'pw5', '1', 'AA', 1)"))
+        Try
+            StartMainWindow()
+            Dim NewCustomer As New frmNewContractCustomer
+            NewCustomer.Copy = True
+            NewCustomer.ContractCustomerCode.Value = "TCS"
+            NewCustomer.ContractCustomerCompanyCode.Value = "1"
+            NewCustomer.Show()
+            Application.DoEvents()
+            NewCustomer.mskCode.Text = "TCC"
+            NewCustomer.mskLabel.Text = "Copied customer"
+            NewCustomer.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim Customer As New GData.GContractCustomer
+            Assert.True(GD.FindContractCustomer(Company, New GBasic.GBString("TCC"), Customer))
+            Assert.Equal("Copied customer", Trim(Customer.Name.Value))
+            Assert.Equal("Chamonix", Trim(Customer.Town.Value))
+
+            Dim NewUser As New frmNewUser
+            NewUser.Copy = True
+            NewUser.UserCode.Value = "TU5"
+            NewUser.Show()
+            Application.DoEvents()
+            NewUser.mskCode.Text = "TU6"
+            NewUser.mskLabel.Text = "Copied user"
+            NewUser.gComboProfile.BoundText = "TPC"
+            NewUser.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Dim Cashier As New GData.GCashier
+            Assert.True(GD.FindCashier(Company, New GBasic.GBString("TU6"), Cashier))
+            Assert.Equal("TPC", Trim(Cashier.Profile_Code.Value))
+            Assert.Equal("pw5", Trim(Cashier.Password.Value))
+        Finally
+            Exec("DELETE FROM ContractCustomer WHERE CompanyCode='1' AND Code IN ('TCS', 'TCC')")
+            Exec("DELETE FROM Cashier WHERE CompanyCode='1' AND Code IN ('TU5', 'TU6')")
+            Exec("DELETE FROM Profile WHERE CompanyCode='1' AND Code='TPC'")
+        End Try
+    End Sub
+
 End Class
