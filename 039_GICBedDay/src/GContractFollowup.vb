@@ -154,10 +154,10 @@ Inherits GInvoicing.GAbstractContractFollowup
         ' Example: prior rest 50, DTurnOver 400 and DTurnOverInvoice 250 give a rest of 200.
         InvoiceRest.Value = DTurnOver.Value - DTurnOverInvoice.Value + XRestNow
 
-        ' When a second currency exists, the returned value is the conversion's result and
-        ' replaces the outcome of the earlier steps.
+        ' When a second currency exists, the returned value also needs the conversion to
+        ' succeed.
         If GDataGDGlobal_definst.GD.SecondCurrency IsNot Nothing Then
-            VGenerate = GDataGDGlobal_definst.GD.MainCurrency.Convert(InvoiceRest.Value, GDataGDGlobal_definst.GD.SecondCurrency, XRestEUR)
+            VGenerate = VGenerate And GDataGDGlobal_definst.GD.MainCurrency.Convert(InvoiceRest.Value, GDataGDGlobal_definst.GD.SecondCurrency, XRestEUR)
             InvoiceRestEUR.Value = XRestEUR
         End If
         Generate = VGenerate
