@@ -18,9 +18,10 @@ Public Class GGICReservation
   Public Function Init(ByRef companyCode As GBasic.GBString) As Boolean
     Init = True
 
-    ' InitOK is module-wide, so after any instance sets it, later calls return True at once,
-    ' even for another company code.
+    ' InitOK is module-wide, so after any instance sets it, later calls only look up the
+    ' company.
     If InitOK Then
+      Init = GDataGDGlobal_definst.GD.FindCompany(companyCode, Company)
       Exit Function
     End If
 
@@ -89,7 +90,8 @@ Public Class GGICReservation
   '
   Private Sub Class_Initialize_Renamed()
     Config = New GBasic.GConfig
-    MMessage = New GBasic.GMMessage
+    ' MMessage is module-wide and is replaced only while setup has not succeeded.
+    If Not InitOK Then MMessage = New GBasic.GMMessage
     Company = New GData.GCompany
     ' The shared GICRI always points at the most recently constructed instance.
     GICRI = Me
@@ -118,7 +120,6 @@ Public Class GGICReservation
   Private Sub Class_Terminate_Renamed()
 
     Config = Nothing
-    MMessage = Nothing
     Company = Nothing
     If GICRI Is Me Then GICRI = Nothing
     PriceGroup = Nothing
