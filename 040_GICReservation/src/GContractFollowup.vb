@@ -116,9 +116,9 @@ Public Class GContractFollowup
 
         InvoiceRest.Value = DTurnOver.Value - DTurnOverInvoice.Value + RestTmp
         ' The second-currency remainder is only filled when a second currency is configured. Ret
-        ' then takes the result of the conversion.
+        ' then also needs the conversion to succeed.
         If Not GDataGDGlobal_definst.GD.SecondCurrency Is Nothing Then
-            Ret = GDataGDGlobal_definst.GD.MainCurrency.Convert(InvoiceRest.Value, GDataGDGlobal_definst.GD.SecondCurrency, RetEuro)
+            Ret = Ret And GDataGDGlobal_definst.GD.MainCurrency.Convert(InvoiceRest.Value, GDataGDGlobal_definst.GD.SecondCurrency, RetEuro)
             InvoiceRestEUR.Value = RetEuro
         End If
 
