@@ -63,8 +63,12 @@ Public Class GGICRide
         End If
       End If
 
-      ' Set whatever Init returned, so once it has succeeded later calls skip the block above and return True.
+      ' Set whatever Init returned, so once it has succeeded later calls skip the block above.
       GGlobal.InitOK = Init
+    Else
+      ' Setup already succeeded: this instance only looks up its company and reads its setting.
+      Init = GDataGDGlobal_definst.GD.FindCompany(CompanyCode, Company)
+      Call LoadConfig()
     End If
   End Function
 
@@ -82,11 +86,13 @@ Public Class GGICRide
   End Function
 
   Private Sub Class_Initialize_Renamed()
-    GGlobal.Config = New GBasic.GConfig
-    GGlobal.MMessage = New GBasic.GMMessage
+    If Not GGlobal.InitOK Then
+      GGlobal.Config = New GBasic.GConfig
+      GGlobal.MMessage = New GBasic.GMMessage
+    End If
     Company = New GData.GCompany
-    ' The most recently constructed instance becomes the shared one, and Config and MMessage are
-    ' replaced each time.
+    ' The most recently constructed instance becomes the shared one; Config and MMessage are
+    ' replaced only while setup has not succeeded.
     GGlobal.GICRI = Me
   End Sub
 
