@@ -126,7 +126,7 @@ Public Class GContractFollowup
         InvoiceRest.Value = InvoiceRest.Value + (RTurnOver.Value - RTurnOverInvoice.Value)
 
         If Not GData.GDGlobal.GD.SecondCurrency Is Nothing Then
-            OK = GData.GDGlobal.GD.MainCurrency.Convert(InvoiceRest.Value, GData.GDGlobal.GD.SecondCurrency, TmpAmount)
+            OK = OK And GData.GDGlobal.GD.MainCurrency.Convert(InvoiceRest.Value, GData.GDGlobal.GD.SecondCurrency, TmpAmount)
             InvoiceRestEUR.Value = TmpAmount
         End If
 
