@@ -111,7 +111,7 @@ Friend Class GMLetter
         Requete = Requete & ",LetterLevel=" & Letter.LetterLevel.ToString
         Requete = Requete & ",InsertDate=" & Letter.InsertDate.DateTimeVBtoSQL(MDB.BaseType)
         Requete = Requete & ",LetterPrinted=" & Letter.LetterPrinted.VBtoSQL(MDB.BaseType)
-        Requete = Requete & ",LetterDate=" & Letter.LetterDate.DateTimeVBtoSQL(MDB.BaseType)
+        Requete = Requete & ",LetterDate=" & Letter.LetterDate.DateVBtoSQL(MDB.BaseType)
         ' InternalRef is the row key and is not in the SET list, so an update can never change a
         ' letter's reference.
         Requete = Requete & " WHERE InternalRef=" & Letter.InternalRef.VBtoSQL
@@ -150,6 +150,7 @@ Friend Class GMLetter
             Return True
         Else
             GII.Error_Renamed.Class = "GMLetter"
+            If Result Then Rs.Close()
             GII.Error_Renamed.Method = "FindLetter"
             GII.Error_Renamed.Info = InternalRef.Value.ToString
             Return (False)
@@ -379,6 +380,7 @@ Friend Class GMLetter
             Return True
         Else
             GII.Error_Renamed.Class = "GMLetter"
+            If Result Then Rs.Close()
             GII.Error_Renamed.Method = "FindLetterDetail"
             GII.Error_Renamed.Info = LetterInternalRef.Value.ToString & " " & ItemCode.Value
             Return (False)
@@ -583,6 +585,7 @@ Friend Class GMLetter
             Return True
         Else
             GII.Error_Renamed.Class = "GMLetter"
+            If Result Then Rs.Close()
             GII.Error_Renamed.Method = "FindLetterConfig"
             GII.Error_Renamed.Info = Level.ToString & " " & Nationality.Value
             Return (False)
@@ -706,6 +709,7 @@ Friend Class GMLetter
             Return True
         Else
             GII.Error_Renamed.Class = "GMLetter"
+            If Result Then Rs.Close()
             GII.Error_Renamed.Method = "FindLanguage"
             GII.Error_Renamed.Info = item.CompanyCode.Value & " " & item.InfoList_Code.Value & " " & item.Code.Value
             Return (False)
@@ -733,10 +737,11 @@ Friend Class GMLetter
             While Not Rs.EOF
                 Dim Lang As New GLanguage
                 Call InitLanguage(Rs, Lang)
-                ' Keyed by item code alone, across all lists of the company. A second row with the
-                ' same code, for example in another list, makes Dictionary.Add throw
-                ' ArgumentException.
-                GetAllLanguage.Add(Lang.InfoListItem_Code.Value, Lang)
+                ' Keyed by item code alone, across all lists of the company. When a second row has
+                ' the same code, for example in another list, only the first row read is kept.
+                If Not GetAllLanguage.ContainsKey(Lang.InfoListItem_Code.Value) Then
+                    GetAllLanguage.Add(Lang.InfoListItem_Code.Value, Lang)
+                End If
                 Rs.MoveNext()
             End While
             Rs.Close()
