@@ -344,4 +344,72 @@ Public Class GInvoicingTests
         Assert.True(GInvoicing.GIGlobal.GI.FindAdjustmentOperation(Company01, 990005, Adjustment), GBGlobal.GB.Error.ToString())
         Assert.Equal(Invoice.Code.Value, Adjustment.Invoice_Code.Value)
     End Sub
+
+    ''' <summary>
+    ''' A bed-day customer's invoicing day before the season's start makes no invoice and counts
+    ''' none. Two adjustments of 1 July 2024 (24 and 12) make a standard invoice of two lines of the
+    ''' same day at two prices: once validated, the invoice keeps its lines, and the next
+    ''' follow-up takes both lines as invoiced.
+    ''' </summary>
+    <Fact>
+    Public Sub ValidatedBedDayInvoiceKeepsItsLinesAndIsFollowedUp()
+        Assert.True(Plugin.Init(Company01), GBGlobal.GB.Error.ToString())
+        AddPricedTicket()
+        Insert("GData", "Contract", "Code,CompanyCode,Label,Ticket_Code,Ticket_MinUnit,SixDays,NumberOfDay", "TGIBD", "1", "Bed-days", "TGIT", 1, 0, 2)
+        Insert("GData", "ContractCustomer", "Code,CompanyCode,Name,Contract_CompanyCode,Contract_Code,InvoicingWithGroup", "TGIC7", "1", "Inn", "1", "TGIBD", 0)
+        Insert("GInvoicing1", "AdjustmentOperation", "InternalRef,CompanyCode,ContractCustomerCode,AccountingDate,Reference,Label,TaxRate,Amount", 990007, "1", "TGIC7", New Date(2024, 7, 1), "ADJ", "Late check-out", 20.0, 24.0)
+        Insert("GInvoicing1", "AdjustmentOperation", "InternalRef,CompanyCode,ContractCustomerCode,AccountingDate,Reference,Label,TaxRate,Amount", 990008, "1", "TGIC7", New Date(2024, 7, 1), "ADJ", "Minibar", 20.0, 12.0)
+
+        Dim CF As New GICBedDay.GContractFollowup
+        Assert.True(Plugin.FindContractFollowup(Company01, New GBString("TGIC7"), CF), GBGlobal.GB.Error.ToString())
+        Assert.True(CF.Generate(), GBGlobal.GB.Error.ToString())
+        Dim NbInvoice As Short = 0
+        Dim NoStart As New GBDate
+        NoStart.SetDateNull()
+        Dim Before As New GBDate(New Date(2023, 12, 31))
+        Assert.True(CF.AddNewInvoice(NoStart, Before, Before, Nothing, New GCollectionGBString, GInvoicing.GDeclaration.EIDateMode.EIDMFixedDate, NbInvoice), GBGlobal.GB.Error.ToString())
+        Assert.Equal(0, NbInvoice)
+        Dim Day As New GBDate(New Date(2024, 7, 1))
+        Assert.True(CF.AddNewInvoice(NoStart, Day, Day, Nothing, New GCollectionGBString, GInvoicing.GDeclaration.EIDateMode.EIDMFixedDate, NbInvoice), GBGlobal.GB.Error.ToString())
+        Assert.Equal(1, NbInvoice)
+        Dim Invoice As New GInvoicing.GInvoice
+        Assert.True(GInvoicing.GIGlobal.GI.FindInvoiceWithContractCustomer(Company01, New GBString("TGIC7"), Nothing, GInvoicing.GDeclaration.EInvoiceType.EITStandard, Invoice))
+        Assert.True(CF.ValidateInvoice(Invoice, True), GBGlobal.GB.Error.ToString())
+
+        Assert.False(Invoice.DeleteAllDetail(True))
+        Using cn As New OdbcConnection("DSN=GInvoicing1"), cmd As New OdbcCommand("SELECT COUNT(*) FROM InvoiceDetail WHERE Invoice_Code=?", cn)
+            cmd.Parameters.AddWithValue("", Invoice.Code.Value)
+            cn.Open()
+            Assert.Equal(2, CInt(cmd.ExecuteScalar()))
+        End Using
+        Dim Followup As New GICBedDay.GContractFollowup
+        Assert.True(Plugin.FindContractFollowup(Company01, New GBString("TGIC7"), Followup), GBGlobal.GB.Error.ToString())
+        Assert.True(Followup.Generate(), GBGlobal.GB.Error.ToString())
+    End Sub
+
+    ''' <summary>
+    ''' A company's adjustment accounts, one per tax code: updating the ticket of one leaves the
+    ''' other as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub UpdatingAnAdjustmentAccountLeavesTheOtherAccounts()
+        Assert.True(Plugin.Init(Company01), GBGlobal.GB.Error.ToString())
+        Insert("GInvoicing1", "AdjAccount", "CompanyCode,CType,TaxCode,TicketCode,TicketMinUnit", "TGIA", CInt(GInvoicing.GDeclaration.ECommissionType.ECTComm), "TGITX1", "TGIT1", 1)
+        Insert("GInvoicing1", "AdjAccount", "CompanyCode,CType,TaxCode,TicketCode,TicketMinUnit", "TGIA", CInt(GInvoicing.GDeclaration.ECommissionType.ECTComm), "TGITX2", "TGIT2", 1)
+        Dim Account As New GInvoicing.GAdjAccount
+        Account.CompanyCode.Value = "TGIA"
+        Account.CType_Renamed = GInvoicing.GDeclaration.ECommissionType.ECTComm
+        Account.TaxCode.Value = "TGITX1"
+        Account.TicketCode.Value = "TGIT9"
+        Assert.True(GInvoicing.GIGlobal.GI.IConfig.UpdateAdjAccount(Account, True), GBGlobal.GB.Error.ToString())
+        Using cn As New OdbcConnection("DSN=GInvoicing1"), cmd As New OdbcCommand("SELECT TaxCode, TicketCode FROM AdjAccount WHERE CompanyCode='TGIA' ORDER BY TaxCode", cn)
+            cn.Open()
+            Using r As OdbcDataReader = cmd.ExecuteReader()
+                Assert.True(r.Read())
+                Assert.Equal({"TGITX1", "TGIT9"}, {r.GetString(0), r.GetString(1)})
+                Assert.True(r.Read())
+                Assert.Equal({"TGITX2", "TGIT2"}, {r.GetString(0), r.GetString(1)})
+            End Using
+        End Using
+    End Sub
 End Class
