@@ -299,7 +299,7 @@ Friend Class GMPayment
         ' Deleting the currency held in GDI.SecondCurrency also clears that global and unlinks
         ' every company from the currency. The unlink runs inside this method's transaction, which
         ' is why it is passed False.
-        If Not GDI.SecondCurrency Is Nothing Then
+        If Result AndAlso Not GDI.SecondCurrency Is Nothing Then
             If GDI.SecondCurrency.Code.Value = TCurrency.Code.Value And GDI.SecondCurrency.CompanyCode.Value = TCurrency.CompanyCode.Value Then
                 GDI.SecondCurrency = Nothing
                 Result = GData.MCompany.UnlinkAllFromCurrency(TCurrency, False)
@@ -368,7 +368,7 @@ Friend Class GMPayment
         Dim MyResult As GMDBResultSet = Nothing
 
         SqlString = " SELECT Rate1In2 FROM ExchangeRate WHERE TCurrency_Code1" & BaseCurrency.Code.VBtoSQLEgal
-        SqlString = SqlString & " AND TCurrency_CompanyCode1" & TCurrency.CompanyCode.VBtoSQLEgal
+        SqlString = SqlString & " AND TCurrency_CompanyCode1" & BaseCurrency.CompanyCode.VBtoSQLEgal
         SqlString = SqlString & " AND TCurrency_CompanyCode2" & TCurrency.CompanyCode.VBtoSQLEgal
         SqlString = SqlString & " AND TCurrency_Code2" & TCurrency.Code.VBtoSQLEgal
 
@@ -837,7 +837,7 @@ Friend Class GMPayment
     ''' </summary>
     Public Function UpdatePaymentTypeSortOrder(ByVal PaymentTypes As List(Of GData.GPaymentType), ByVal GCommit As Boolean) As Boolean
 
-        Dim Result As Boolean = False
+        Dim Result As Boolean = True
         Dim SqlString As String
         Dim Index As Long = 1
         Dim CompanyCode As New GBasic.GBString
@@ -942,7 +942,7 @@ Friend Class GMPayment
     End Function
 
     Public Function ResetPaymentTypeSortOrder(ByVal GCommit As Boolean) As Boolean
-        Dim Result As Boolean = False
+        Dim Result As Boolean = True
 
         Dim SqlString As String = "UPDATE PaymentType SET"
         SqlString = SqlString & " SortOrder=0"
@@ -980,6 +980,8 @@ Friend Class GMPayment
                 myResult.MoveNext()
             End While
         End If
+
+        If Not myResult Is Nothing Then myResult.Close()
 
         Return result
 
@@ -1258,7 +1260,7 @@ Friend Class GMPayment
         Dim MyRowCount As Integer
         Dim Result As Boolean = MDB.ExecuteQueryWithResult(SqlString, MyResult, MyRowCount)
         If Result Then
-            If MyRowCount = 1 Then
+            If MyRowCount = 1 AndAlso Not IsDBNull(MyResult.rdoColumns("M").Value) Then
                 Dernum = MyResult.rdoColumns("M").Value
             Else
                 Dernum = 0
@@ -1344,7 +1346,7 @@ Friend Class GMPayment
                 GDI.Error.Init(MMessage, 12, Error_Renamed.EFindTaxCode, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindTaxCode", CStr(RateTax))
                 Result = False
             Else
-                TaxCode.SQLToVB(MyResult.rdoColumns("Code"))
+                TaxCode.SQLToVB(MyResult.rdoColumns("Code").Value)
 
             End If
         End If
@@ -1364,6 +1366,7 @@ Friend Class GMPayment
         Dim SqlString As String
         Dim MyRowCount As Integer
 
+        If Not TaxPeriodResult Is Nothing Then TaxPeriodResult.Close()
         SqlString = "SELECT StartDate,Rate"
         SqlString = SqlString & " FROM TaxPeriod"
         SqlString = SqlString & " WHERE CompanyCode" & TaxCompanyCode.VBtoSQLEgal
@@ -1436,10 +1439,11 @@ Friend Class GMPayment
         SqlString = SqlString & " WHERE PaymentType_Code" & PaymentType.Code.VBtoSQLEgal
         SqlString = SqlString & " AND PaymentType_CompanyCode" & PaymentType.CompanyCode.VBtoSQLEgal
 
-        Result = MDB.ExecuteQuery(SqlString)
+        Result = True
         If GCommit Then
             Result = MDB.BeginTransaction
         End If
+        If Result Then Result = MDB.ExecuteQuery(SqlString)
         DeleteAllLinkMoreInfo = Result
         If GCommit Then
             MDB.EndTransaction(Result)
