@@ -850,10 +850,11 @@ Friend Class GMCashDesk
         Dim newSortValue As Long = 1
         Dim tmpCompanyCode As GBasic.GBString = New GBasic.GBString
 
-        ' The reset clears SortOrder for every model of every company. With GCommit it commits in
-        ' its own transaction before the one below opens, so a later failure leaves those zeros in
-        ' place.
-        If ResetCashDeskModelSortOrder(GCommit) Then
+        ' The reset clears SortOrder for every model of the last listed model's company. With
+        ' GCommit it commits in its own transaction before the one below opens, so a later failure
+        ' leaves those zeros in place.
+        If CashDeskModels.Count > 0 Then tmpCompanyCode.Value = CashDeskModels(CashDeskModels.Count - 1).CompanyCode.Value
+        If ResetCashDeskModelSortOrder(GCommit, tmpCompanyCode) Then
             bOk = True
             If GCommit Then
                 bOk = MDB.BeginTransaction()
@@ -886,8 +887,7 @@ Friend Class GMCashDesk
                 'Then set all rows without sort order
                 st = "UPDATE CashDeskModel SET"
                 st = st & " SortOrder=" & newSortValue
-                ' Only the last listed model's company is used here. Unlisted models of other
-                ' companies keep SortOrder 0.
+                ' Only the last listed model's company is used here, the one the reset cleared.
                 st = st & " WHERE CompanyCode" & tmpCompanyCode.VBtoSQLEgal
                 ' All unlisted models of that company get the same value.
                 st = st & " AND SortOrder=0"
@@ -999,14 +999,16 @@ Friend Class GMCashDesk
     End Function
 
     ''' <summary>
-    ''' There is no WHERE clause, so every CashDeskModel row in the table gets SortOrder 0.
+    ''' Without CompanyCode there is no WHERE clause, so every CashDeskModel row in the table gets
+    ''' SortOrder 0.
     ''' </summary>
-    Public Function ResetCashDeskModelSortOrder(ByVal GCommit As Boolean) As Boolean
+    Public Function ResetCashDeskModelSortOrder(ByVal GCommit As Boolean, Optional ByVal CompanyCode As GBasic.GBString = Nothing) As Boolean
         Dim bOk As Boolean = True
         Dim st As String
 
         st = "UPDATE CashDeskModel SET"
         st = st & " SortOrder=0"
+        If CompanyCode IsNot Nothing Then st = st & " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
 
         If GCommit Then
             bOk = MDB.BeginTransaction()

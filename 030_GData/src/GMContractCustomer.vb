@@ -727,15 +727,16 @@ Friend Class GMContractCustomer
         ' Initialize return value
         MyOk = False
 
-        ' Reset
-        MyOk = ResetContractCustomerSortOrder(GCommit)
+        ' Reset the last listed customer's company
+        If ContractCustomers.Count > 0 Then companyCode.Value = ContractCustomers(ContractCustomers.Count - 1).CompanyCode.Value
+        MyOk = ResetContractCustomerSortOrder(GCommit, companyCode)
         If MyOk Then
 
             ' Begin Transaction
             If GCommit Then
-                ' The reset clears SortOrder for every row of every company and ends its own
-                ' transaction before this one begins. A failure below therefore leaves all rows at
-                ' 0.
+                ' The reset clears SortOrder for every row of that company and ends its own
+                ' transaction before this one begins. A failure below therefore leaves those rows
+                ' at 0.
                 MyOk = GGlobal.MDB.BeginTransaction
             End If
 
@@ -866,7 +867,7 @@ Friend Class GMContractCustomer
     ''' <param name="GCommit">Commit in database.</param>
     ''' <returns>Returns true if OK; if an error occurs, returns false</returns>
     ''' <remarks>CompanyCode and Code cannot be modified.</remarks>
-    Public Function ResetContractCustomerSortOrder(ByVal GCommit As Boolean) As Boolean
+    Public Function ResetContractCustomerSortOrder(ByVal GCommit As Boolean, Optional ByVal companyCode As GBasic.GBString = Nothing) As Boolean
 
         Dim myUpdate As String
         Dim MyOk As Boolean
@@ -876,8 +877,9 @@ Friend Class GMContractCustomer
 
         ' Construct SQL update
         myUpdate = "UPDATE ContractCustomer SET"
-        ' There is no WHERE clause: every contract customer of every company is reset.
+        ' Without companyCode there is no WHERE clause: every contract customer of every company is reset.
         myUpdate = myUpdate & " SortOrder=0"
+        If companyCode IsNot Nothing Then myUpdate = myUpdate & " WHERE CompanyCode" & companyCode.VBtoSQLEgal
 
         ' Begin Transaction
         If GCommit Then

@@ -841,9 +841,10 @@ Friend Class GMPayment
         Dim SqlString As String
         Dim Index As Long = 1
         Dim CompanyCode As New GBasic.GBString
-        ' The reset clears SortOrder on every PaymentType row of every company. It runs in its own
-        ' transaction, which is finished before the one below is opened.
-        If ResetPaymentTypeSortOrder(GCommit) Then
+        ' The reset clears SortOrder on every PaymentType row of the last listed item's company. It
+        ' runs in its own transaction, which is finished before the one below is opened.
+        If PaymentTypes.Count > 0 Then CompanyCode.Value = PaymentTypes(PaymentTypes.Count - 1).CompanyCode.Value
+        If ResetPaymentTypeSortOrder(GCommit, CompanyCode) Then
             If GCommit Then Result = MDB.BeginTransaction
             For Each PaymentType As GData.GPaymentType In PaymentTypes
                 SqlString = "UPDATE PaymentType SET"
@@ -941,11 +942,12 @@ Friend Class GMPayment
         DeletePaymentType = Result
     End Function
 
-    Public Function ResetPaymentTypeSortOrder(ByVal GCommit As Boolean) As Boolean
+    Public Function ResetPaymentTypeSortOrder(ByVal GCommit As Boolean, Optional ByVal CompanyCode As GBasic.GBString = Nothing) As Boolean
         Dim Result As Boolean = True
 
         Dim SqlString As String = "UPDATE PaymentType SET"
         SqlString = SqlString & " SortOrder=0"
+        If CompanyCode IsNot Nothing Then SqlString = SqlString & " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
         If GCommit Then Result = MDB.BeginTransaction
         If Result Then Result = MDB.ExecuteQuery(SqlString)
         If GCommit Then MDB.EndTransaction(Result)

@@ -126,7 +126,8 @@ Partial Friend Class GMTicket
 
         ' The reset runs before this method's own transaction is begun. With GCommit it is
         ' committed on its own, so a failure further down leaves the reset rows at 0.
-        If ResetTicketSortOrder(GCommit) Then
+        If Tickets.Count > 0 Then GCompanyCode.Value = Tickets(Tickets.Count - 1).CompanyCode.Value
+        If ResetTicketSortOrder(GCommit, GCompanyCode) Then
             GExecute = True
             If GCommit Then
                 GExecute = GGlobal.MDB.BeginTransaction
@@ -149,8 +150,8 @@ Partial Friend Class GMTicket
                 ' one.
                 GCount += 1
 
-                ' Keeps the company of the last ticket processed. The final update uses it, so
-                ' unlisted tickets of other companies stay at 0.
+                ' Keeps the company of the last ticket processed, the one the reset cleared. The
+                ' final update uses it.
                 GCompanyCode.Value = GTicket.CompanyCode.Value
 
                 If Not GExecute Then
@@ -404,16 +405,17 @@ Partial Friend Class GMTicket
     End Function
 
     ''' <summary>
-    ''' Sets SortOrder to 0 on every Ticket row, with no filter on company. UpdateTicketSortOrder
-    ''' relies on 0 marking tickets not yet renumbered.
+    ''' Sets SortOrder to 0 on every Ticket row, or on those of CompanyCode when given.
+    ''' UpdateTicketSortOrder relies on 0 marking tickets not yet renumbered.
     ''' </summary>
-    Public Function ResetTicketSortOrder(ByVal GCommit As Boolean) As Boolean
+    Public Function ResetTicketSortOrder(ByVal GCommit As Boolean, Optional ByVal CompanyCode As GBasic.GBString = Nothing) As Boolean
         Dim GSQL As String
         Dim GExecute As Boolean = True
 
         '-- RESET
         GSQL = "UPDATE Ticket SET"
         GSQL += " SortOrder=0"
+        If CompanyCode IsNot Nothing Then GSQL += " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
         '-- RESET
 
 
