@@ -315,7 +315,7 @@ Partial Friend Class GMTicket
                     GSQL = " UPDATE Support SET Ticket_CompanyCode=NULL"
                     GSQL += ",Ticket_Code=NULL"
                     GSQL += ",Ticket_MinUnit=NULL"
-                    GSQL += " WHERE CompanyCode" & Ticket.CompanyCode.VBtoSQLEgal
+                    GSQL += " WHERE Ticket_CompanyCode" & Ticket.CompanyCode.VBtoSQLEgal
                     GSQL += " AND Ticket_Code" & Ticket.Code.VBtoSQLEgal
                     GSQL += " AND Ticket_MinUnit=" & Ticket.MinUnit
                     GExecute = GGlobal.MDB.ExecuteQuery(GSQL)
