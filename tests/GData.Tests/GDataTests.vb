@@ -168,6 +168,40 @@ Public Class GDataTests
         Assert.False(Excl.FindPriceWithDate(Ticket, 1, GD.MainCurrency.Code, Day, Price, False))
     End Sub
 
+    ''' <summary>
+    ''' Reordering a company's price groups or product types (the configurator's custom order)
+    ''' keeps the order of another company's rows.
+    ''' </summary>
+    <Fact>
+    Public Sub ReorderingACompanysListKeepsTheOrderOfTheOtherCompanies()
+        AddCalendar()
+        AddCalendar("8")
+        Dim PriceGroups As New List(Of GPriceGroup)
+        Dim ProductTypes As New List(Of GProductType)
+        For Each CompanyCode As String In {"8", "1"}
+            Dim PriceGroup As GPriceGroup = NewPriceGroup("PG" & CompanyCode, False, CompanyCode)
+            PriceGroup.SortOrder = 5
+            Assert.True(PriceGroup.AddNew(False), GD.Error.ToString())
+            Dim ProductType As New GProductType
+            ProductType.CompanyCode.Value = CompanyCode
+            ProductType.Code.Value = "PT" & CompanyCode
+            ProductType.Label.Value = "Skiing"
+            ProductType.SortOrder = 5
+            Assert.True(ProductType.AddNew(False), GD.Error.ToString())
+            PriceGroups = New List(Of GPriceGroup) From {PriceGroup}
+            ProductTypes = New List(Of GProductType) From {ProductType}
+        Next
+        ' Company 1's lists, as the configurator saves them.
+        Assert.True(GD.UpdatePriceGroupSortOrder(PriceGroups, True), GD.Error.ToString())
+        Assert.True(GD.UpdateProductTypeSortOrder(ProductTypes, True), GD.Error.ToString())
+        Dim Rows As GMDBResultSet = Nothing
+        Dim Nbr As Integer
+        For Each Table As String In {"PriceGroup", "ProductType"}
+            Assert.True(GD.ExecuteQueryWithResult("SELECT SortOrder FROM " & Table & " WHERE CompanyCode='8'", Rows, Nbr))
+            Assert.Equal(5, CInt(Rows.rdoColumns("SortOrder").Value))
+        Next
+    End Sub
+
     <Fact>
     Public Sub CashDeskRoundTrip()
         Dim CashDesk As New GCashDesk
