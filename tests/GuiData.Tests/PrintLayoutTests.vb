@@ -451,4 +451,18 @@ Partial Public Class GuiDataTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A layout's text that ends with a macro, "Company ^{1}", prints the macro's value, the code
+    ''' of the company printed for.
+    ''' </summary>
+    <Fact>
+    Public Sub ATextEndingWithAMacroPrintsItsValue()
+        Dim Field As New GData.GTextField
+        Field.Info.Value = "Company ^{1}"
+        UpgradeSupport.GDataGDGlobal_definst.GD.CompanyToEdit.Value = "1"
+        Dim Request As New GDevice.GRequest
+        Field.PrepareToEdit(Request, False, True)
+        Assert.Equal("Company 1", Request.RFields(1).Info)
+    End Sub
+
 End Class
