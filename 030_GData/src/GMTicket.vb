@@ -97,7 +97,7 @@ Partial Class GMTicket
         ' the old orders. RUpdate starts False, so a failed reset returns False and skips all
         ' renumbering.
         If ProductTypes.Count > 0 Then CompanyCode.Value = ProductTypes(ProductTypes.Count - 1).CompanyCode.Value
-        If ResetProductTypeSortOrder(CompanyCode, GCommit) Then
+        If ResetProductTypeSortOrder(GCommit, CompanyCode) Then
             RUpdate = True
             If GCommit Then RUpdate = MDB.BeginTransaction()
 
@@ -177,30 +177,16 @@ Partial Class GMTicket
         Return RDelete
     End Function
 
-    'Remet à 0 les poids d'une société
-    Private Function ResetProductTypeSortOrder(CompanyCode As GBasic.GBString, GCommit As Boolean) As Boolean
-        Dim RUpdate As Boolean = True
-        Dim ReqUpdate As String = "UPDATE ProductType SET SortOrder=0 WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
-        If GCommit Then RUpdate = MDB.BeginTransaction()
-        If RUpdate Then RUpdate = MDB.ExecuteQuery(ReqUpdate)
-        If GCommit Then MDB.EndTransaction(RUpdate)
-        If Not RUpdate Then
-            GDI.Error.Class = "GMTicket"
-            GDI.Error.Method = "ResetProductTypeSortOrder"
-            GDI.Error.Info = CompanyCode.Value
-        End If
-        Return RUpdate
-    End Function
-
     'Remet à 0 les poids
-    Public Function ResetProductTypeSortOrder(GCommit As Boolean) As Boolean
+    Public Function ResetProductTypeSortOrder(GCommit As Boolean, Optional CompanyCode As GBasic.GBString = Nothing) As Boolean
         Dim RUpdate As Boolean = True
         Dim ReqUpdate As String
 
-        ' The UPDATE has no WHERE clause, so every row in ProductType is set to 0, whatever its
-        ' company. UpdateProductTypeSortOrder resets only one company through a company overload.
+        ' Without CompanyCode the UPDATE has no WHERE clause, so every row in ProductType is set
+        ' to 0, whatever its company. UpdateProductTypeSortOrder resets only its list's company.
         ReqUpdate = "UPDATE ProductType SET"
         ReqUpdate += " SortOrder=0"
+        If CompanyCode IsNot Nothing Then ReqUpdate += " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
         If GCommit Then RUpdate = MDB.BeginTransaction()
         If RUpdate Then RUpdate = MDB.ExecuteQuery(ReqUpdate)
         If GCommit Then MDB.EndTransaction(RUpdate)
@@ -584,7 +570,7 @@ Partial Class GMTicket
         Dim CompanyCode As New GBasic.GBString()
 
         If CustomerTypes.Count > 0 Then CompanyCode.Value = CustomerTypes(CustomerTypes.Count - 1).CompanyCode.Value
-        If ResetCustomerTypeSortOrder(CompanyCode, GCommit) Then
+        If ResetCustomerTypeSortOrder(GCommit, CompanyCode) Then
 
             RUpdate = True
             If GCommit Then RUpdate = MDB.BeginTransaction()
@@ -656,27 +642,15 @@ Partial Class GMTicket
 
     End Function
 
-    Private Function ResetCustomerTypeSortOrder(CompanyCode As GBasic.GBString, GCommit As Boolean) As Boolean
-        Dim RReset As Boolean = True
-        Dim ReqUpdate As String = "UPDATE CustomerType SET SortOrder=0 WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
-        If GCommit Then RReset = MDB.BeginTransaction()
-        If RReset Then RReset = MDB.ExecuteQuery(ReqUpdate)
-        If GCommit Then MDB.EndTransaction(RReset)
-        If Not RReset Then
-            GDI.Error.Class = "GMTicket"
-            GDI.Error.Method = "ResetCustomerTypeSortOrder"
-            GDI.Error.Info = CompanyCode.Value
-        End If
-        Return RReset
-    End Function
-
-    Public Function ResetCustomerTypeSortOrder(GCommit As Boolean) As Boolean
+    Public Function ResetCustomerTypeSortOrder(GCommit As Boolean, Optional CompanyCode As GBasic.GBString = Nothing) As Boolean
         Dim RReset As Boolean = True
         Dim ReqUpdate As String
 
-        ' There is no WHERE clause, so every CustomerType row is set to 0 regardless of company.
+        ' Without CompanyCode there is no WHERE clause, so every CustomerType row is set to 0
+        ' regardless of company.
         ReqUpdate = "UPDATE CustomerType SET"
         ReqUpdate += " SortOrder=0"
+        If CompanyCode IsNot Nothing Then ReqUpdate += " WHERE CompanyCode" & CompanyCode.VBtoSQLEgal
         If GCommit Then RReset = MDB.BeginTransaction()
         If RReset Then RReset = MDB.ExecuteQuery(ReqUpdate)
         If GCommit Then MDB.EndTransaction(RReset)
