@@ -1,4 +1,4 @@
--- BririRix: the export definitions of 038_BririRix (once GExport.mdb, [Database] BririRix of
+-- BririRix: the export definitions of src/BririRix (once GExport.mdb, [Database] BririRix of
 -- g7/Ini/BririRix.ini) and its work tables ([WorkDatabase] GReportExport: ReportLine here, Tmp and
 -- Sort are dropped and created by each run), with the tables and columns that its SQL reads and
 -- writes. Booleans are smallint (GBasic writes them as 1/0); dates are timestamp; enum values are
