@@ -28,8 +28,8 @@ namespace TorvoZo.Devices
         /// </summary>
         public event EventHandler<TicketRemovedEventArgs> TicketRemoved
         {
-            add { bx += value; }
-            remove { bx -= value; }
+            add { _ticketRemoved += value; }
+            remove { _ticketRemoved -= value; }
         }
 
         /// <summary>
@@ -39,7 +39,7 @@ namespace TorvoZo.Devices
         /// <param name="args">Arguments of the Removed event</param>
         protected virtual void OnTicketRemoved(TicketRemovedEventArgs args)
         {
-            EventsHelper.FireAsync<TicketRemovedEventArgs>(bx, this, args);
+            EventsHelper.FireAsync<TicketRemovedEventArgs>(_ticketRemoved, this, args);
         }
 
         /// <summary>
@@ -47,8 +47,8 @@ namespace TorvoZo.Devices
         /// </summary>
         public event EventHandler<TicketInsertedEventArgs> TicketInserted
         {
-            add { bz += value; }
-            remove { bz -= value; }
+            add { _ticketInserted += value; }
+            remove { _ticketInserted -= value; }
         }
 
         /// <summary>
@@ -58,7 +58,7 @@ namespace TorvoZo.Devices
         /// <param name="args">Arguments of the Inserted event</param>
         protected virtual void OnTicketInserted(TicketInsertedEventArgs args)
         {
-            EventsHelper.FireAsync<TicketInsertedEventArgs>(bz, this, args);
+            EventsHelper.FireAsync<TicketInsertedEventArgs>(_ticketInserted, this, args);
         }
 
         #endregion

@@ -273,27 +273,27 @@ namespace TorvoZo.Devices {
 		/// </summary>
 		public event EventHandler<DataCarrierReadEventArgs> DataCarrierRead {
 			// Lock-free subscribe: read the current delegate, build the combined one, and publish
-			// it only if ca still holds what was read. If another thread changed ca in between,
+			// it only if _dataCarrierRead still holds what was read. If another thread changed _dataCarrierRead in between,
 			// CompareExchange returns that newer value and the loop retries on it, so no
 			// concurrent subscription is lost.
 			add {
-				EventHandler<DataCarrierReadEventArgs> current = ca;
+				EventHandler<DataCarrierReadEventArgs> current = _dataCarrierRead;
 				EventHandler<DataCarrierReadEventArgs> previous;
 				do {
 					previous = current;
 					EventHandler<DataCarrierReadEventArgs> combined = (EventHandler<DataCarrierReadEventArgs>)Delegate.Combine(previous, value);
-					current = Interlocked.CompareExchange(ref ca, combined, previous);
+					current = Interlocked.CompareExchange(ref _dataCarrierRead, combined, previous);
 				} while (current != previous);
 			}
 			// Same compare-and-swap retry as add, using Delegate.Remove; removing a handler that
 			// is not subscribed leaves the list unchanged.
 			remove {
-				EventHandler<DataCarrierReadEventArgs> current = ca;
+				EventHandler<DataCarrierReadEventArgs> current = _dataCarrierRead;
 				EventHandler<DataCarrierReadEventArgs> previous;
 				do {
 					previous = current;
 					EventHandler<DataCarrierReadEventArgs> reduced = (EventHandler<DataCarrierReadEventArgs>)Delegate.Remove(previous, value);
-					current = Interlocked.CompareExchange(ref ca, reduced, previous);
+					current = Interlocked.CompareExchange(ref _dataCarrierRead, reduced, previous);
 				} while (current != previous);
 			}
 		}
@@ -309,9 +309,9 @@ namespace TorvoZo.Devices {
 				Trace.Write("Co460DeviceSO.OnDataCarrierRead: " + args.DataCarrier.Xml, TraceLevel.Detailed, "Co460", "CDL");
 			}
 
-			// Hands over the value of ca at this moment, so handlers added or removed after this
+			// Hands over the value of _dataCarrierRead at this moment, so handlers added or removed after this
 			// call do not affect this read.
-			EventsHelper.FireAsync(ca, this, args);
+			EventsHelper.FireAsync(_dataCarrierRead, this, args);
 		}
 
 		/// <summary>

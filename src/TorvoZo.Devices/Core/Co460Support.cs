@@ -109,8 +109,8 @@ namespace TorvoZo.Devices
     public partial class Co460DeviceSO
     {
         // backing fields of the TicketRemoved, TicketInserted and DataCarrierRead events
-        private EventHandler<TicketRemovedEventArgs> bx;
-        private EventHandler<TicketInsertedEventArgs> bz;
-        private EventHandler<DataCarrierReadEventArgs> ca;
+        private EventHandler<TicketRemovedEventArgs> _ticketRemoved;
+        private EventHandler<TicketInsertedEventArgs> _ticketInserted;
+        private EventHandler<DataCarrierReadEventArgs> _dataCarrierRead;
     }
 }
