@@ -169,7 +169,7 @@ namespace TorvoZo.Devices {
             // need only CheckInitialized, while printing, feeding, carrier reads and writes and
             // table changes need CheckClaimed. Put a new member in the matching group.
             CheckInitialized();
-            return ((OposDeviceSO)SO).DetermineSingleReadPosition(ticketMediaType);
+            return SO.DetermineSingleReadPosition(ticketMediaType);
         }
 
         /// <summary>
@@ -183,7 +183,7 @@ namespace TorvoZo.Devices {
                 // Still needs only initialization; callers get a compiler warning because the
                 // property is marked Obsolete.
                 CheckInitialized();
-                return ((OposDeviceSO)SO).EnabledChipIds;
+                return SO.EnabledChipIds;
             }
         }
 
@@ -192,7 +192,7 @@ namespace TorvoZo.Devices {
         /// </summary>
         public DataCarrierReadResult ReadDataCarrier(TicketFeedParams feedParams, DataCarrierReadParams readParams, int timeout) {
             CheckClaimed();
-            return ((OposDeviceSO)SO).ReadDataCarrier(feedParams, readParams, timeout);
+            return SO.ReadDataCarrier(feedParams, readParams, timeout);
         }
 
         /// <summary>
@@ -200,7 +200,7 @@ namespace TorvoZo.Devices {
         /// </summary>
         public DataCarrierReadResult ReadDataCarrier(DataCarrierReadParams readParams, int timeout) {
             CheckClaimed();
-            return ((OposDeviceSO)SO).ReadDataCarrier(readParams, timeout);
+            return SO.ReadDataCarrier(readParams, timeout);
         }
 
         /// <summary>
@@ -210,7 +210,7 @@ namespace TorvoZo.Devices {
 		public bool IsDataCarrierPresent(DataCarrierReadWritePosition antenna) {
 	        // Even a presence check needs a claim, like the reads themselves.
 	        CheckClaimed();  
-            return ((OposDeviceSO)SO).IsDataCarrierPresent(antenna);
+            return SO.IsDataCarrierPresent(antenna);
 		}
 
         /// <summary>
@@ -271,7 +271,7 @@ namespace TorvoZo.Devices {
             // Both WriteDataCarrier overloads need a claim. The one without writeParams leaves the
             // choice of write parameters to the service object.
             CheckClaimed();  
-            ((OposDeviceSO)SO).WriteDataCarrier(dataCarrier);         
+            SO.WriteDataCarrier(dataCarrier);         
         }
 
         /// <summary>
@@ -279,7 +279,7 @@ namespace TorvoZo.Devices {
         /// </summary>
         public void WriteDataCarrier(DataCarrier dataCarrier, DataCarrierWriteParams writeParams) {
 	        CheckClaimed();  
-            ((OposDeviceSO)SO).WriteDataCarrier(dataCarrier, writeParams);         
+            SO.WriteDataCarrier(dataCarrier, writeParams);         
 	    }
 
         /// <summary>
@@ -343,7 +343,7 @@ namespace TorvoZo.Devices {
         /// </remarks>
         public void PrintTicket(Bitmap imprint, TicketPrintParams printParams) {
             CheckClaimed();
-            ((OposDeviceSO)SO).PrintTicket(imprint, printParams);
+            SO.PrintTicket(imprint, printParams);
 		}
 
         /// <summary>
@@ -354,7 +354,7 @@ namespace TorvoZo.Devices {
         /// <exception cref="ArgumentException">No resolution supplied.</exception>
         public void PrintTestCard(TicketTestCardParams printParams) {
             CheckClaimed();
-            ((OposDeviceSO)SO).PrintTestCard(printParams);
+            SO.PrintTestCard(printParams);
         }
 
         /// <summary>
@@ -364,7 +364,7 @@ namespace TorvoZo.Devices {
         {
             // Clearing the print buffer needs a claim, just like printing.
             CheckClaimed();
-            ((OposDeviceSO)SO).ClearPrintBuffer();
+            SO.ClearPrintBuffer();
         }
 
         /// <summary>
@@ -375,7 +375,7 @@ namespace TorvoZo.Devices {
         {
             // Updating the print buffer also needs a claim.
             CheckClaimed();
-            ((OposDeviceSO)SO).UpdatePrintBuffer(imprint);
+            SO.UpdatePrintBuffer(imprint);
         }
         #endregion
 
@@ -390,7 +390,7 @@ namespace TorvoZo.Devices {
             CheckClaimed();
             // This overload returns a TicketPrintResult, while the Bitmap overload returns
             // nothing. Both need a claim.
-            return ((OposDeviceSO)SO).PrintTicket(printParams);
+            return SO.PrintTicket(printParams);
 		}
 
         /// <summary>
@@ -402,7 +402,7 @@ namespace TorvoZo.Devices {
                 // Capabilities can be read right after initialization, without claiming the
                 // device.
                 CheckInitialized();  
-                return ((OposDeviceSO)SO).TicketPrinterCapabilities;
+                return SO.TicketPrinterCapabilities;
             }
         }
         #endregion
@@ -416,7 +416,7 @@ namespace TorvoZo.Devices {
         public TicketEraseResult EraseTicket(TicketEraseParams eraseParams) {
             CheckClaimed();
 			// Erasing needs a claim, like printing.
-			return ((OposDeviceSO)SO).EraseTicket(eraseParams);
+			return SO.EraseTicket(eraseParams);
 		}
         #endregion
 
@@ -429,7 +429,7 @@ namespace TorvoZo.Devices {
 	        get {
 		        // Positions can be queried after initialization without a claim.
 		        CheckInitialized();  
-                return ((OposDeviceSO)SO).AvailablePositions;
+                return SO.AvailablePositions;
 	        }
         }
 
@@ -443,7 +443,7 @@ namespace TorvoZo.Devices {
 		public TicketPosition DefaultEjectPosition {
 			get { 
                 CheckInitialized();  
-                return ((OposDeviceSO)SO).DefaultEjectPosition;
+                return SO.DefaultEjectPosition;
 			}
 		}
 		
@@ -456,7 +456,7 @@ namespace TorvoZo.Devices {
         public void Feed(TicketPosition source) {
             // All Feed and Eject overloads need a claim because they act on the ticket.
             CheckClaimed();
-            ((OposDeviceSO)SO).Feed(source);
+            SO.Feed(source);
         }
 
         /// <summary>
@@ -466,7 +466,7 @@ namespace TorvoZo.Devices {
         /// <param name="timeout">A suitable timeout to wait for ticket leave position</param>
         public void Feed(TicketPosition source, int timeout) {
             CheckClaimed();
-            ((OposDeviceSO)SO).Feed(source, timeout);
+            SO.Feed(source, timeout);
         }
 
         /// <summary>
@@ -475,7 +475,7 @@ namespace TorvoZo.Devices {
         /// <param name="feedParams">TicketFeedParams object</param>
         public void Feed(TicketFeedParams feedParams) {
             CheckClaimed();
-            ((OposDeviceSO)SO).Feed(feedParams);
+            SO.Feed(feedParams);
         }  
 
 		
@@ -485,7 +485,7 @@ namespace TorvoZo.Devices {
 		public void Eject() 
 		{
 			CheckClaimed();  
-			((OposDeviceSO)SO).Eject();
+			SO.Eject();
 		}
 
 		/// <summary>
@@ -495,7 +495,7 @@ namespace TorvoZo.Devices {
 		public void Eject(TicketPosition destination) 
 		{
 			CheckClaimed();  
-			((OposDeviceSO)SO).Eject(destination);
+			SO.Eject(destination);
 		}
 
 		/// <summary>
@@ -505,7 +505,7 @@ namespace TorvoZo.Devices {
 		public void Eject(TicketEjectParams ejectParams) 
 		{
 			CheckClaimed();
-			((OposDeviceSO)SO).Eject(ejectParams);
+			SO.Eject(ejectParams);
 		}
 
 		/// <summary>	
@@ -520,7 +520,7 @@ namespace TorvoZo.Devices {
 			CheckClaimed();  
 			// The single-argument overload uses plain CheckClaimed and always lets DeviceException
 			// through.
-			return ((OposDeviceSO)SO).IsTicketInPosition(position);
+			return SO.IsTicketInPosition(position);
 		}
 
         /// <summary>	
@@ -541,7 +541,7 @@ namespace TorvoZo.Devices {
                 // Exceptions of other types always propagate. With suppressException false, the
                 // caught exception is rethrown with its stack intact.
                 CheckInitializedAndReadyAndClaimed();
-                found = ((OposDeviceSO)SO).IsTicketInPosition(position, suppressException);
+                found = SO.IsTicketInPosition(position, suppressException);
             }
             catch(DeviceException)
             {
@@ -568,7 +568,7 @@ namespace TorvoZo.Devices {
                 // The list version is handled the same way. Any DeviceException makes the whole
                 // result false when suppressed.
                 CheckInitializedAndReadyAndClaimed();
-                found = ((OposDeviceSO)SO).IsTicketInPosition(positionList, suppressException);
+                found = SO.IsTicketInPosition(positionList, suppressException);
             }
             catch (DeviceException)
             {
@@ -587,7 +587,7 @@ namespace TorvoZo.Devices {
             get {
                 CheckInitialized();
                 // This may hold more positions than AvailablePositions.
-                return ((OposDeviceSO)SO).SupportedTicketPositions;                
+                return SO.SupportedTicketPositions;                
             }
         }
 
@@ -600,7 +600,7 @@ namespace TorvoZo.Devices {
         /// <returns>Return <c>true</c> if the device is wireless, <c>false</c> otherwise</returns>
         public bool IsWirelessConnection() {
             CheckInitialized();
-            return ((OposDeviceSO)SO).IsWirelessConnection();
+            return SO.IsWirelessConnection();
         }
         #endregion
 
@@ -615,7 +615,7 @@ namespace TorvoZo.Devices {
                 CheckInitialized();
                 // The identity values come from the hardware through the service object, so they
                 // need initialization but no claim.
-                return ((OposDeviceSO)SO).DeviceSerialNumber;
+                return SO.DeviceSerialNumber;
             }
         }
 
@@ -625,7 +625,7 @@ namespace TorvoZo.Devices {
         public string DeviceId {
             get {
                 CheckInitialized();
-                return ((OposDeviceSO)SO).DeviceId;
+                return SO.DeviceId;
             }
         }
 
@@ -635,7 +635,7 @@ namespace TorvoZo.Devices {
         public string CompleteDeviceSerialNumber {
             get {
                 CheckInitialized();
-                return ((OposDeviceSO)SO).CompleteDeviceSerialNumber;
+                return SO.CompleteDeviceSerialNumber;
             }
         }
         #endregion
@@ -647,7 +647,7 @@ namespace TorvoZo.Devices {
             CheckInitialized();
             // Firmware file checks need initialization only. Scanning also needs the device
             // online, and the update itself needs a claim.
-            return ((OposDeviceSO)SO).CreateFirmwareFileNameFilter();
+            return SO.CreateFirmwareFileNameFilter();
         }
 
         /// <summary>
@@ -661,7 +661,7 @@ namespace TorvoZo.Devices {
         /// <exception cref="FirmwareUpdateException">File cannot be executed on this hardware.</exception>
         public bool IsFirmwareFileNameCorrect(string fileName) {
             CheckInitialized();
-            return ((OposDeviceSO)SO).IsFirmwareFileNameCorrect(fileName);
+            return SO.IsFirmwareFileNameCorrect(fileName);
         }
 
         /// <summary>
@@ -671,7 +671,7 @@ namespace TorvoZo.Devices {
         /// <returns>Returns <c>true</c> if the file can be processed, <c>false</c> otherwise</returns>
         public bool CanHandleFirmwareFile(string fileName) {
             CheckInitialized();
-            return ((OposDeviceSO)SO).CanHandleFirmwareFile(fileName);
+            return SO.CanHandleFirmwareFile(fileName);
         }
 
         /// <summary>
@@ -686,7 +686,7 @@ namespace TorvoZo.Devices {
             // CheckInitialized runs first, so a device that is not initialized is reported as such
             // even when it is also offline.
             CheckOnline();
-            return ((OposDeviceSO)SO).CollectFirmwareUpdate(directoryName, searchOption);
+            return SO.CollectFirmwareUpdate(directoryName, searchOption);
         }
 
         /// <summary>
@@ -700,7 +700,7 @@ namespace TorvoZo.Devices {
         public Collection<FirmwareUpdate> CheckFirmwareUpdate(string directory) {
             CheckInitialized();
             CheckOnline();
-            return ((OposDeviceSO)SO).CheckFirmwareUpdate(directory);
+            return SO.CheckFirmwareUpdate(directory);
         }
 
         /// <summary>
@@ -750,7 +750,7 @@ namespace TorvoZo.Devices {
             // Unlike the scans, an update needs a claim. Per the summary, the device stays
             // Unavailable if the update does not finish.
             CheckClaimed();  
-            ((OposDeviceSO)SO).UpdateFirmware(firmwareUpdate);
+            SO.UpdateFirmware(firmwareUpdate);
         }
 
         /// <summary>
@@ -766,7 +766,7 @@ namespace TorvoZo.Devices {
         /// <exception cref="OposException"></exception>
         public void UpdateFirmware(string fileName) {
             CheckClaimed();  
-            ((OposDeviceSO)SO).UpdateFirmware(fileName);
+            SO.UpdateFirmware(fileName);
         }
 
         /// <summary>
@@ -784,7 +784,7 @@ namespace TorvoZo.Devices {
         /// <exception cref="OposException"></exception>
         public void UpdateFirmware(string fileName, int subDeviceId) {
             CheckClaimed();  
-            ((OposDeviceSO)SO).UpdateFirmware(fileName, subDeviceId);
+            SO.UpdateFirmware(fileName, subDeviceId);
         }
 
         /// <summary>
@@ -853,7 +853,7 @@ namespace TorvoZo.Devices {
 	        get {
                 CheckInitialized();
                 // The warm-up state needs only initialization.
-                return ((OposDeviceSO)SO).WarmUpState;
+                return SO.WarmUpState;
 			}
 		}	
 
@@ -862,7 +862,7 @@ namespace TorvoZo.Devices {
 		/// </summary>
 		public bool IsWarmUpEnabled() {
 			CheckInitialized();
-            return ((OposDeviceSO)SO).IsWarmUpEnabled();
+            return SO.IsWarmUpEnabled();
 		}
 
 		/// <summary>
@@ -873,7 +873,7 @@ namespace TorvoZo.Devices {
 			// This setter is guarded by CheckInitialized, not CheckClaimed, so enabling or
 			// disabling warm-up does not require a claim.
 			CheckInitialized();
-			((OposDeviceSO)SO).SetWarmUpEnabled(enable);
+			SO.SetWarmUpEnabled(enable);
 		}
 	    #endregion
 
@@ -1023,7 +1023,7 @@ namespace TorvoZo.Devices {
             CheckInitialized();
             // Reading the internal ID needs initialization only. The other RFID calls all need a
             // claim.
-            return ((OposDeviceSO)SO).GetId();
+            return SO.GetId();
         }
         #endregion
 
@@ -1040,7 +1040,7 @@ namespace TorvoZo.Devices {
             CheckClaimed();
             // The command bytes go to the service object unchanged, and its reply is returned as
             // it is. No length or content check is made at this level.
-            return ((OposDeviceSO)SO).SendIsoCommand(isoCommand);
+            return SO.SendIsoCommand(isoCommand);
         }
 
         /// <summary>
@@ -1053,7 +1053,7 @@ namespace TorvoZo.Devices {
         /// <exception cref="TorvoZo.Diagnostics.DataCarrierException">Error creating the read params for the data carrier, underlying hardware specific exception.</exception>
         public Bll4.TransactionCounter ReadTransactionCounter(Bll4.ReadUnit antenna) {
             CheckClaimed();
-            return ((OposDeviceSO)SO).ReadTransactionCounter(antenna);
+            return SO.ReadTransactionCounter(antenna);
         }
 
         /// <summary>
@@ -1063,7 +1063,7 @@ namespace TorvoZo.Devices {
         /// <returns>Object of <see cref="Bll4.OnlineId"/> obtained from cipher.</returns>
         public Bll4.OnlineId ReadOnlineId(Bll4.ReadUnit antenna, Bll4.OnlineIdReadFlags options) {
             CheckClaimed();
-            return ((OposDeviceSO)SO).ReadOnlineId(antenna, options);
+            return SO.ReadOnlineId(antenna, options);
         }
 
         /// <summary>
@@ -1074,7 +1074,7 @@ namespace TorvoZo.Devices {
         /// <returns>A list of <see cref="Bll4.PhysicalCardData"/> objects. Verify whether all expected entiries are present.</returns>
         public PhysicalCardDataCollection ReadCardData(Bll4.ReadUnit antenna, Bll4.ReadFlags options) {
             CheckClaimed();
-            return ((OposDeviceSO)SO).ReadCardData(antenna, options);
+            return SO.ReadCardData(antenna, options);
         }
 
         /// <summary>
@@ -1084,7 +1084,7 @@ namespace TorvoZo.Devices {
         /// <returns>A list of <see cref="Bll4.PhysicalCardData"/> objects containing data read from cipher.</returns>
         public PhysicalCardDataCollection ReadCardData(PhysicalCardDataCollection cardDatas) {
             CheckClaimed();
-            return ((OposDeviceSO)SO).ReadCardData(cardDatas);
+            return SO.ReadCardData(cardDatas);
         }
 
         /// <summary>
@@ -1098,7 +1098,7 @@ namespace TorvoZo.Devices {
         /// <exception cref="TorvoZo.Diagnostics.NotSupportedException">Required layout not supported.</exception>
         public Bll4.FreeSpaceDirectory ReadFreeSpaceDirectory(uint chipId, ulong serialNumber, Bll4.ReadUnit readUnit) {
             CheckClaimed();
-            return ((OposDeviceSO)SO).ReadFreeSpaceDirectory(chipId, serialNumber, readUnit);
+            return SO.ReadFreeSpaceDirectory(chipId, serialNumber, readUnit);
         }
 
         /// <summary>
@@ -1111,7 +1111,7 @@ namespace TorvoZo.Devices {
         /// <exception cref="TorvoZo.Diagnostics.NotSupportedException">Required layout not supported.</exception>
         public Bll4.FreeSpaceLayer ReadFreeSpaceLayer(Bll4.FreeSpaceDirectory directory, Bll4.FreeSpaceDirectoryEntry directoryEntry) {
             CheckClaimed();
-            return ((OposDeviceSO)SO).ReadFreeSpaceLayer(directory, directoryEntry);
+            return SO.ReadFreeSpaceLayer(directory, directoryEntry);
         }
 
         /// <summary>
@@ -1146,7 +1146,7 @@ namespace TorvoZo.Devices {
         [SuppressMessage("Microsoft.Naming", "CA1726:UsePreferredTerms", MessageId = "Flags")]
         public int CreateLayer(Bll4.FreeSpaceDirectory directory, byte directoryFlags, DateTime? expirationDate, byte[] layerData) {
             CheckClaimed();
-            return ((OposDeviceSO)SO).CreateLayer(directory, directoryFlags, expirationDate, layerData);
+            return SO.CreateLayer(directory, directoryFlags, expirationDate, layerData);
         }
 
         /// <summary>
@@ -1169,7 +1169,7 @@ namespace TorvoZo.Devices {
         /// <returns>The buffer contains the read layer data</returns>
         public Bll4.Directory ReadDirectory(Bll4.ReadUnit antenna) {
             this.CheckClaimed();
-            return ((OposDeviceSO)SO).ReadDirectory(antenna);
+            return SO.ReadDirectory(antenna);
         }
 
         /// <summary>
@@ -1180,7 +1180,7 @@ namespace TorvoZo.Devices {
         /// <returns>An object <see cref="Bll4.Layer"/> containing data read from cipher.</returns>
         public Bll4.Layer ReadLayer(Bll4.Directory directory, int layerNumber) {
             CheckClaimed();
-            return ((OposDeviceSO)SO).ReadLayer(directory, layerNumber);
+            return SO.ReadLayer(directory, layerNumber);
         }
 
         /// <summary>
@@ -1219,7 +1219,7 @@ namespace TorvoZo.Devices {
           Bll4.LayerData layerData,
           Bll4.WriteFlags writeFlags) {
             CheckClaimed();
-            return ((OposDeviceSO)SO).CreateLayer(directory, applicationNumber, companyNumber, layerData, writeFlags);
+            return SO.CreateLayer(directory, applicationNumber, companyNumber, layerData, writeFlags);
         }
 
         /// <summary>
