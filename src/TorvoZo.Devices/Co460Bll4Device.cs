@@ -151,9 +151,9 @@ namespace TorvoZo.Devices
 
             // Fixed two-digit fields: Release is at characters 1–2, Update at 4–5, Revision at
             // 7–8. For example, "03" parses to 3. A non-digit field throws FormatException.
-            extVersionInfoBll.Release = (byte)byte.Parse(bll4VersionString.Substring(1, 2), CultureInfo.InvariantCulture);
-            extVersionInfoBll.Update = (byte)byte.Parse(bll4VersionString.Substring(4, 2), CultureInfo.InvariantCulture);
-            extVersionInfoBll.Revision = (byte)byte.Parse(bll4VersionString.Substring(7, 2), CultureInfo.InvariantCulture);
+            extVersionInfoBll.Release = byte.Parse(bll4VersionString.Substring(1, 2), CultureInfo.InvariantCulture);
+            extVersionInfoBll.Update = byte.Parse(bll4VersionString.Substring(4, 2), CultureInfo.InvariantCulture);
+            extVersionInfoBll.Revision = byte.Parse(bll4VersionString.Substring(7, 2), CultureInfo.InvariantCulture);
             // The hardware version is not read separately; it mirrors Release.
             extVersionInfoBll.HwVersion = extVersionInfoBll.Release;
 

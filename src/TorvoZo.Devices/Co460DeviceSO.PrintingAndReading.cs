@@ -42,9 +42,9 @@ namespace TorvoZo.Devices
 
 			// Neither result is assigned, so dithering and rotation act on imprint itself. Both
 			// run before GetLayoutBits, so the bits sent reflect them.
-			DeviceHelper.DitherBitmap((Bitmap)imprint);
+			DeviceHelper.DitherBitmap(imprint);
 
-			DeviceHelper.RotateImage((Bitmap)imprint);
+			DeviceHelper.RotateImage(imprint);
 
 			int bytesPerLine;
 			int line = 0;
@@ -251,11 +251,11 @@ namespace TorvoZo.Devices
 			// are replaced only when new ones are given.
 			if (this._productionContext != null)
 			{
-				myContext = (Co460ProductionContext)_productionContext;
+				myContext = _productionContext;
 
 				if (printParams != null)
 				{
-					myContext.PrintParams = (TicketPrintParams)printParams;
+					myContext.PrintParams = printParams;
 				}
 			}
 			else
@@ -270,7 +270,7 @@ namespace TorvoZo.Devices
 
 				if (printParams != null)
 				{
-					ticketPrintParams = (TicketPrintParams)printParams;
+					ticketPrintParams = printParams;
 				}
 				else
 				{
