@@ -77,8 +77,7 @@ namespace TorvoZo.DataCarriers
       int year = 1996 + (value2 / 12);
       int month = 1 + (value2 % 12);
 
-      DateTime result = new DateTime(year, month, day);
-      return result;
+      return new DateTime(year, month, day);
     }
 
     /// <summary>
@@ -435,8 +434,7 @@ namespace TorvoZo.DataCarriers
 
       // A day larger than the month allows (e.g. 31 in April) makes the DateTime constructor throw
       // ArgumentOutOfRangeException. CheckDataForValidExpirationDate depends on that throw.
-      DateTime result = new DateTime(calcYear, calcMonth, day);
-      return result;
+      return new DateTime(calcYear, calcMonth, day);
     }
 
     /// <summary>
