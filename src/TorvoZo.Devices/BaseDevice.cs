@@ -801,8 +801,7 @@ namespace TorvoZo.Devices
 		{
 			// The caller must branch on Abort, Retry or Ignore itself. Raising the event performs
 			// no action.
-			DialogResult result = OnErrorDetected( new ErrorDetectedEventArgs( msg, this, exc, MessageBoxButtons.AbortRetryIgnore));
-			return result;
+			return OnErrorDetected( new ErrorDetectedEventArgs( msg, this, exc, MessageBoxButtons.AbortRetryIgnore));
 		}
 
 		/// <summary>
@@ -821,8 +820,7 @@ namespace TorvoZo.Devices
 		/// <seealso cref="TorvoZo.Devices.ErrorDetectedEventArgs.DialogResult"/>
 		protected DialogResult RetryOnError( Exception exc, string msg)
 		{
-			DialogResult result = OnErrorDetected( new ErrorDetectedEventArgs( msg, this, exc, MessageBoxButtons.RetryCancel));
-			return result;
+			return OnErrorDetected( new ErrorDetectedEventArgs( msg, this, exc, MessageBoxButtons.RetryCancel));
 		}
 
 		/// <summary>

@@ -1225,8 +1225,7 @@ namespace TorvoZo.Devices
 
 		private static Bll4.Technology GetBll4Technology(DataCarrierTechnology technology)
 		{
-			Bll4.Technology result = Bll4DataCarrierAccess.CreateBll4TechnologyFlags(technology);
-			return result;
+			return Bll4DataCarrierAccess.CreateBll4TechnologyFlags(technology);
 		} // GetBll4Technology
 
 		#endregion

@@ -1117,8 +1117,7 @@ namespace TorvoZo.Devices {
         /// 	<c>true</c> if the device accepts version in given file. <c>false</c> otherwise.
         /// </returns>
         bool CanHandleFirmwareFileMain(string fileName) {
-            bool result = true;
-            return result;
+            return true;
         }
 
         /// <summary>

@@ -87,8 +87,7 @@ namespace TorvoZo.Devices {
 			// The code is printed as two hex digits of its byte value plus its enum name. For
 			// example, a code with numeric value 10 gives "Co460TransportErrorCode 0x0A -
 			// '<name>'". An undefined value prints its number as the name.
-			string retVal = string.Format(CultureInfo.InvariantCulture, "Co460TransportErrorCode 0x{0:X2} - '{1}'", (Byte)error, error.ToString());
-			return retVal;
+			return string.Format(CultureInfo.InvariantCulture, "Co460TransportErrorCode 0x{0:X2} - '{1}'", (Byte)error, error.ToString());
 		}
 
 

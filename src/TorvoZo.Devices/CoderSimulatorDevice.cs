@@ -134,8 +134,7 @@ namespace TorvoZo.Devices {
         } // CreateDefaultConfig()
 
         public override DeviceSO CreateServiceObject(Communication primaryComm, Communication secondaryComm) {
-            DeviceSO so = new CoderSimulatorDeviceSO(primaryComm);
-            return so;
+            return new CoderSimulatorDeviceSO(primaryComm);
         }
 
         #region Initialize - Shutdown

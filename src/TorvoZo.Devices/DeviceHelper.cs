@@ -1524,14 +1524,12 @@ namespace TorvoZo.Devices
 
             public static bool operator ==(PixelData a, PixelData b)
             {
-                bool result = ((a._blue == b._blue) && (a._green == b._green) && (a._red == b._red));
-                return result;
+                return ((a._blue == b._blue) && (a._green == b._green) && (a._red == b._red));
             }
 
             public static bool operator !=(PixelData a, PixelData b)
             {
-                bool result = !(a == b);
-                return result;
+                return !(a == b);
             }
 
             public override bool Equals(object obj)

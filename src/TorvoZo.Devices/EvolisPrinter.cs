@@ -659,8 +659,7 @@ namespace TorvoZo.Devices
             string response = Command(text);
             CheckPrinterError(response);
             // A reply that is not a plain integer makes int.Parse throw FormatException.
-            int value = int.Parse(response);
-            return value;
+            return int.Parse(response);
         }
 
         public void ResetPrintContrast(PrintColor color)
@@ -690,8 +689,7 @@ namespace TorvoZo.Devices
             string text = string.Format("Rl;{0}", CommandTextAttribute.GetText(color));
             string response = Command(text);
             CheckPrinterError(response);
-            int value = int.Parse(response);
-            return value;
+            return int.Parse(response);
         }
 
         public void ResetPrintLuminosity(PrintColor color)

@@ -1141,8 +1141,7 @@ namespace TorvoZo.Devices {
         /// 15, and 99 gives 9, not 10.
         /// </summary>
         internal static int GetEvolisPrintContrast(float printIntensityPercent) {
-            int result = (int)(10f * (printIntensityPercent / 100f));
-            return result;
+            return (int)(10f * (printIntensityPercent / 100f));
         }
 
         /// <summary>

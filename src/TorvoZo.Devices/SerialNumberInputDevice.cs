@@ -71,8 +71,7 @@ namespace TorvoZo.Devices {
         {
             // Only the primary communication is passed on. secondaryComm is ignored, and the coder
             // simulator service object serves this device unchanged.
-            var cds = new CoderSimulatorDeviceSO(primaryComm);
-            return cds;
+            return new CoderSimulatorDeviceSO(primaryComm);
         }
 
         /// <summary>

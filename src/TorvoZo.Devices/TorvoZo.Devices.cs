@@ -17,8 +17,7 @@ namespace TorvoZo.Devices
 			{
 			// The byte cast keeps only the low eight bits and X2 pads to two hex digits, so a code
 			// with value 5 reads "Bll4ErrorCode 0x05 - '<enum name>'".
-			string errorString = String.Format(CultureInfo.InvariantCulture, "Bll4ErrorCode 0x{0:X2} - '{1}'", (byte) error, error.ToString());
-			return errorString;
+			return String.Format(CultureInfo.InvariantCulture, "Bll4ErrorCode 0x{0:X2} - '{1}'", (byte) error, error.ToString());
 			}
 
 		/// <summary>Construction zero.</summary>

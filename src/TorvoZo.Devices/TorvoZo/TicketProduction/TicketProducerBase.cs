@@ -232,8 +232,7 @@ namespace TorvoZo.TicketProduction
                 throw new InvalidOperationException("device must be defined!");
             }
             // options is ignored; only timeout is passed on.
-            bool bReturnValue = _device.Claim (timeout);
-            return bReturnValue;
+            return _device.Claim (timeout);
         }
 
 
@@ -247,8 +246,7 @@ namespace TorvoZo.TicketProduction
 			{
                 throw new InvalidOperationException ("device must be defined!");
             }
-            bool bReturnValue = _device.IsClaimed ();
-            return bReturnValue;
+            return _device.IsClaimed ();
         }
 
 
