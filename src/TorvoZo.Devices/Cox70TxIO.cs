@@ -338,7 +338,7 @@ namespace TorvoZo.Devices
 			try 
 			{
 				_comm.Write(mess, mess.Length, out bytesWritten, timeout);
-				// due bug 1821 added a timeout 
+				// a pause of 1 ms after each write
 				System.Threading.Thread.Sleep(1);
 				
 				// A short write is a failure. Only CommunicationException is wrapped, so this

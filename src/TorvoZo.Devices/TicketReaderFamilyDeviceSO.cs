@@ -1500,7 +1500,7 @@ namespace TorvoZo.Devices
 
                         ReconnectForDownload();
 
-                        // [BUG 19265] errors can still happen, esp. on MoboKey device, during flashing of SDC2 ASICs of the device...
+                        // errors can still happen, esp. on MoboKey device, during flashing of SDC2 ASICs of the device...
                         Thread.Sleep(2000);
                     }
                     catch (Exception ex)
