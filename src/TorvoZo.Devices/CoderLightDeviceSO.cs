@@ -175,10 +175,10 @@ namespace TorvoZo.Devices {
 
 		protected override Bll4.ReadUnit AutoScan3(
 			Bll4.ReadUnit readUnit, int scanTimeout) {
-			// ru2 collects the antennas with a carrier present, and ru1 is the single antenna
+			// presentUnits collects the antennas with a carrier present, and activeUnit is the single antenna
 			// reported to the caller.
-			Bll4.ReadUnit ru1 = Bll4.ReadUnit.None;
-			Bll4.ReadUnit ru2 = Bll4.ReadUnit.None;
+			Bll4.ReadUnit activeUnit = Bll4.ReadUnit.None;
+			Bll4.ReadUnit presentUnits = Bll4.ReadUnit.None;
 
 			// check for data carrier presence.
 			// Normally, it is not allowed that carriers are presented to two antennas
@@ -191,13 +191,13 @@ namespace TorvoZo.Devices {
 			DateTime dtScanStarted = DateTime.Now;
 			// This polls every 33 ms until an enabled antenna sees a carrier or scanTimeout
 			// expires. As a do-while it runs at least once, even for a zero timeout. If no carrier
-			// is found, ru1 stays None.
+			// is found, activeUnit stays None.
 			do {
 				if(((readUnit & Bll4.ReadUnit.ExternalAntenna) ==
 					Bll4.ReadUnit.ExternalAntenna)) {
 					if(_bll4DataCarrierAccess.
 						IsDataCarrierPresent(Bll4.ReadUnit.ExternalAntenna)) {
-						ru2 |= Bll4.ReadUnit.ExternalAntenna;
+						presentUnits |= Bll4.ReadUnit.ExternalAntenna;
 					}//if
 				}//if
 
@@ -205,10 +205,10 @@ namespace TorvoZo.Devices {
 					Bll4.ReadUnit.InternalAntenna)) {
 					if(_bll4DataCarrierAccess.
 						IsDataCarrierPresent(Bll4.ReadUnit.InternalAntenna)) {
-						ru2 |= Bll4.ReadUnit.InternalAntenna;
+						presentUnits |= Bll4.ReadUnit.InternalAntenna;
 					}//if
 				}//if
-				if(ru2 != Bll4.ReadUnit.None) {
+				if(presentUnits != Bll4.ReadUnit.None) {
 					break;
 				}//if
 				else {
@@ -217,21 +217,21 @@ namespace TorvoZo.Devices {
 			} while(TimeHelper.IsTimeExpired(dtScanStarted, scanTimeout) == false);
 
 			// check for ticket presence
-			if(ru2 != Bll4.ReadUnit.None) {
-				// Since ru2 only holds bits of enabled antennas, this branch means only the
+			if(presentUnits != Bll4.ReadUnit.None) {
+				// Since presentUnits only holds bits of enabled antennas, this branch means only the
 				// external antenna is enabled. The next branch means only the internal one is
 				// enabled, and the else branch means both are.
 				if((((readUnit & Bll4.ReadUnit.InternalAntenna) == 0) &&
-					((ru2 & Bll4.ReadUnit.InternalAntenna) == 0)) &&
+					((presentUnits & Bll4.ReadUnit.InternalAntenna) == 0)) &&
 					(((readUnit & Bll4.ReadUnit.ExternalAntenna) != 0) &&
-					((ru2 & Bll4.ReadUnit.ExternalAntenna) != 0))) {
+					((presentUnits & Bll4.ReadUnit.ExternalAntenna) != 0))) {
 					// ext antenna enabled only; carrier detected externally only
-					ru1 = Bll4.ReadUnit.ExternalAntenna;
+					activeUnit = Bll4.ReadUnit.ExternalAntenna;
 				}//if
 				else if((((readUnit & Bll4.ReadUnit.InternalAntenna) != 0) &&
-					((ru2 & Bll4.ReadUnit.InternalAntenna) != 0)) &&
+					((presentUnits & Bll4.ReadUnit.InternalAntenna) != 0)) &&
 					(((readUnit & Bll4.ReadUnit.ExternalAntenna) == 0) &&
-					((ru2 & Bll4.ReadUnit.ExternalAntenna) == 0))) {
+					((presentUnits & Bll4.ReadUnit.ExternalAntenna) == 0))) {
 					// int antenna enabled only; carrier detected internally only
 					bool tktDetected = false;
 					// A carrier on the internal antenna alone is not enough. A ticket must be
@@ -247,7 +247,7 @@ namespace TorvoZo.Devices {
 						}//else
 					} while(TimeHelper.IsTimeExpired(dt, 1500) == false);
 
-					ru1 = (tktDetected ?
+					activeUnit = (tktDetected ?
 						Bll4.ReadUnit.InternalAntenna :
 						Bll4.ReadUnit.None);
 				}//if
@@ -267,13 +267,13 @@ namespace TorvoZo.Devices {
 					// externally still yields InternalAntenna if a ticket is inserted within 1.5
 					// s. Otherwise ExternalAntenna is returned, even if the carrier was seen
 					// internally.
-					ru1 = (tktDetected ?
+					activeUnit = (tktDetected ?
 						Bll4.ReadUnit.InternalAntenna :
 						Bll4.ReadUnit.ExternalAntenna);
 				}//else
 			}//if
 
-			return ru1;
+			return activeUnit;
 		}//AutoScan3
 
 		public override List<Bll4ConfigRecord> GetConfigRecords() {
