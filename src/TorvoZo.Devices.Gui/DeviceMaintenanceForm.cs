@@ -926,8 +926,7 @@ namespace TorvoZo.Devices.Gui
 		 sb.Append("Firmware");
 		 sb.Append("\\");
 
-		 object obj = this._device;
-		 Type t = obj.GetType();
+		 Type t = this._device.GetType();
 		 if (t == typeof(Cox70TxDevice))
 		 {
 			sb.Append("COx70");
