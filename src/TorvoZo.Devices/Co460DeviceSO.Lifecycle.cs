@@ -97,12 +97,12 @@ namespace TorvoZo.Devices
 		/// <returns>true if TicketDetected events are actually fired, otherwise false</returns>
 		public bool IsActivated()
 		{
-            bool flag = false;
+            bool isActivated = false;
             using( _ticketDetectionActiveSynchronizer.Access )
             {
-                flag = _ticketDetectionActive;
+                isActivated = _ticketDetectionActive;
             }
-			return flag;
+			return isActivated;
 		}
 		#endregion ITicketDetector members
 
