@@ -673,7 +673,6 @@ Imports GGCardSystem
         Dim Client As New GClient
         Dim CompanyCode As New GBasic.GBString
         Dim codeClientMember As New GBasic.GBString
-        Dim truc As String
         Dim libelle As String
 
         MyResult = True
@@ -692,8 +691,7 @@ Imports GGCardSystem
             CompanyCode.SQLToVB(MyResult2.rdoColumns("CompanyCode").Value)
             codeClientMember.SQLToVB(MyResult2.rdoColumns("Client_Code").Value)
             MyResult = GGCI.FindClient(CompanyCode, codeClientMember, Client)
-            truc = libelle & " " & Client.Name.Value & " " & Client.SurName.Value & "(" & Client.Code.Value & ")"
-            Codes.Add(truc)
+            Codes.Add(libelle & " " & Client.Name.Value & " " & Client.SurName.Value & "(" & Client.Code.Value & ")")
             MyResult2.MoveNext()
         Next i
 
