@@ -106,7 +106,7 @@ Public Class GMLimit
 		If bFind Then
 			Call InitWithResult(result, Limit)
 		Else
-			GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMLimit, 0, CType(0, GBasic.GDeclaration.EErrorLevel), "GMLimit", "Find", Code.Value, "", 0, "")
+			GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMLimit, 0, GBasic.GDeclaration.EErrorLevel.ENone, "GMLimit", "Find", Code.Value, "", 0, "")
 		End If
 		If Not result Is Nothing Then
 			result.Close()
