@@ -732,21 +732,21 @@ Public Class GParamTicket
         ' The ticket key here is built from Ticket_CompanyCode, as in LinkTicket's existence
         ' check. GTicketCodeUsage takes company, code and minimum unit, in that
         ' order.
-        Dim tickeyCodeUsage As New GBasic.GTicketCodeUsage(Me.Ticket_CompanyCode.Value, Me.Ticket_Code.Value, Me.Ticket_MinUnit)
+        Dim ticketCodeUsage As New GBasic.GTicketCodeUsage(Me.Ticket_CompanyCode.Value, Me.Ticket_Code.Value, Me.Ticket_MinUnit)
         ' GCodeAndCompany takes the code first and the company second. For example,
         ' PriceGroup_Code "PG1" and PriceGroup_CompanyCode "C1" give ("PG1", "C1"). Swapping the
         ' two arguments would search under a different key.
         Dim codeandcompany As New GBasic.GCodeAndCompany(Me.PriceGroup_Code.Value, Me.PriceGroup_CompanyCode.Value)
-        Return MMoreInfo.FindTicketLinkMoreInfo(codeandcompany, tickeyCodeUsage, MoreInfoKey, MoreInfo, Store, Obligatory, StartDate, EndDate, Use, Order, ApplyForAll)
+        Return MMoreInfo.FindTicketLinkMoreInfo(codeandcompany, ticketCodeUsage, MoreInfoKey, MoreInfo, Store, Obligatory, StartDate, EndDate, Use, Order, ApplyForAll)
     End Function
 
     Public Function FindLinkTicket(ByVal LinkKey As GBasic.GTicketCodeUsage, ByRef LinkTicketType As ELinkTicketType, ByRef OnePrinting As GBasic.GBBoolean, ByRef FreeLink As GBasic.GBBoolean, ByRef QuantityDeducted As GBasic.GBBoolean, ByRef Quantity As Short, ByRef MoreInfoLink As GBasic.GBBoolean, ByRef SupportUsed As GBasic.GBBoolean) As Boolean
         ' The same keys as FindLinkMoreInfo are used, but this lookup goes through MTicket, not
         ' MMoreInfo. All found values come back through the ByRef parameters, and the return value
         ' only reports whether a link was found.
-        Dim tickeyCodeUsage As New GBasic.GTicketCodeUsage(Me.Ticket_CompanyCode.Value, Me.Ticket_Code.Value, Me.Ticket_MinUnit)
+        Dim ticketCodeUsage As New GBasic.GTicketCodeUsage(Me.Ticket_CompanyCode.Value, Me.Ticket_Code.Value, Me.Ticket_MinUnit)
         Dim codeandcompany As New GBasic.GCodeAndCompany(Me.PriceGroup_Code.Value, Me.PriceGroup_CompanyCode.Value)
-        Return MTicket.FindLinkTicket(codeandcompany, tickeyCodeUsage, LinkKey, LinkTicketType, OnePrinting, FreeLink, QuantityDeducted, Quantity, MoreInfoLink, SupportUsed)
+        Return MTicket.FindLinkTicket(codeandcompany, ticketCodeUsage, LinkKey, LinkTicketType, OnePrinting, FreeLink, QuantityDeducted, Quantity, MoreInfoLink, SupportUsed)
     End Function
 
 
