@@ -814,7 +814,7 @@ Imports GGCardSystem
 
         Dim ClsSelect As New Text.StringBuilder
         Dim ClsOrderBy As New Text.StringBuilder
-        Dim ClsReverseOderBy As New Text.StringBuilder
+        Dim ClsReverseOrderBy As New Text.StringBuilder
         Dim ClsWhere As New Text.StringBuilder
         Dim ClsResult As Boolean
         Dim ClsQuery As New Text.StringBuilder
@@ -829,7 +829,7 @@ Imports GGCardSystem
             sortDirections, _
             ClsSelect, _
             ClsOrderBy, _
-            ClsReverseOderBy, _
+            ClsReverseOrderBy, _
             ClsWhere)
         ClsTableName = GetFamiliesViewTableName(companyCode)
         ClsFilteredResult = ExistAtLeastOneFilter(filtersFromString, filtersFromInfoList)
@@ -894,7 +894,7 @@ Imports GGCardSystem
                     ClsWhereBuilder.Replace(ClsTableName & ".", "f.")
                     ClsPageQuery.Append(ClsWhereBuilder.ToString)
                 End If
-                Dim ClsStringBuilder As New Text.StringBuilder(ClsReverseOderBy.ToString)
+                Dim ClsStringBuilder As New Text.StringBuilder(ClsReverseOrderBy.ToString)
                 ClsStringBuilder.Replace(ClsTableName & ".", "f.")
                 ClsPageQuery.Append(ClsStringBuilder.ToString & ") AS " & ClsTableName)
             ElseIf currentPageNumber > pagesNumber / 2 Then
@@ -908,7 +908,7 @@ Imports GGCardSystem
                     ClsInnerWhereBuilder.Replace(ClsTableName & ".", "f2.")
                     ClsPageQuery.Append(ClsInnerWhereBuilder.ToString)
                 End If
-                Dim ClsInnerOrderBuilder As New Text.StringBuilder(ClsReverseOderBy.ToString)
+                Dim ClsInnerOrderBuilder As New Text.StringBuilder(ClsReverseOrderBy.ToString)
                 ClsInnerOrderBuilder.Replace(ClsTableName & ".", "f2.")
                 ClsPageQuery.Append(ClsInnerOrderBuilder.ToString & ") AS f1 ")
                 If ClsWhere.Length > 0 Then
@@ -942,7 +942,7 @@ Imports GGCardSystem
                     ClsOuterWhereBuilder.Replace(ClsTableName & ".", "f1.")
                     ClsPageQuery.Append(ClsOuterWhereBuilder.ToString)
                 End If
-                Dim ClsOuterOrderBuilder As New Text.StringBuilder(ClsReverseOderBy.ToString)
+                Dim ClsOuterOrderBuilder As New Text.StringBuilder(ClsReverseOrderBy.ToString)
                 ClsOuterOrderBuilder.Replace(ClsTableName & ".", "f1.")
                 ClsPageQuery.Append(ClsOuterOrderBuilder.ToString & ") AS " & ClsTableName)
             End If
@@ -1015,7 +1015,7 @@ Imports GGCardSystem
         Dim ClsSelect As New Text.StringBuilder
         Dim ClsFrom As New Text.StringBuilder
         Dim ClsOrderBy As New Text.StringBuilder
-        Dim ClsReverseOderBy As New Text.StringBuilder
+        Dim ClsReverseOrderBy As New Text.StringBuilder
         Dim ClsWhere As New Text.StringBuilder
         Dim ClsResult As Integer
         Dim ClsResult2 As Boolean
@@ -1048,7 +1048,7 @@ Imports GGCardSystem
                     sortDirections, _
                     ClsSelect, _
                     ClsOrderBy, _
-                    ClsReverseOderBy, _
+                    ClsReverseOrderBy, _
                     ClsWhere)
 
         ClsTableName = GetFamiliesViewTableName(companyCode)
