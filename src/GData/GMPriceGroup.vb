@@ -1527,13 +1527,13 @@ Friend Class GMPriceGroup
         Dim VBTCode, VBTTCCode As New GBasic.GBString
         Dim VBTMinUnit As Short
         Dim ExistLinkTicket As Boolean
-        Dim I_500_OwnerCompanyCode As New GBasic.GBString
+        Dim PriceCompanyCode As New GBasic.GBString
 
         'Business Init
         If OwnerCompanyCode = "" Then
-            I_500_OwnerCompanyCode.Value = PriceGroup.CompanyCode.Value
+            PriceCompanyCode.Value = PriceGroup.CompanyCode.Value
         Else
-            I_500_OwnerCompanyCode.Value = OwnerCompanyCode
+            PriceCompanyCode.Value = OwnerCompanyCode
         End If
         Now.Value = DateAndTime.Now
         NowInsert.Value = DateAndTime.Now
@@ -1590,7 +1590,7 @@ Friend Class GMPriceGroup
                     MySQL1 = " INSERT INTO Price (CompanyCode,PriceGroup_CompanyCode,PriceGroup_Code,Ticket_CompanyCode,Ticket_Code,Ticket_MinUnit,"
                     MySQL1 &= "PeriodType_CompanyCode,PeriodType_Cal,PeriodType_CalType,PeriodType_Code,TCurrency_CompanyCode,"
                     MySQL1 &= "TCurrency_Code,Price,MoreUnitPrice,DiscountPrice,DiscountMoreUnitPrice,InsertDate,UpdateDate)"
-                    MySQL1 = MySQL1 & " values (" & I_500_OwnerCompanyCode.VBtoSQL
+                    MySQL1 = MySQL1 & " values (" & PriceCompanyCode.VBtoSQL
                     MySQL1 = MySQL1 & "," & PriceGroup.CompanyCode.VBtoSQL
                     MySQL1 = MySQL1 & "," & PriceGroup.Code.VBtoSQL
                     MySQL1 = MySQL1 & "," & QuoteSQLText(Trim(RecordSet.rdoColumns("Ticket_CompanyCode").Value))
