@@ -780,8 +780,6 @@ Friend Class GMPlanning
         hSQL &= " AND P.StartDate<=" & endDate.DateTimeVBtoSQL(UpgradeSupport.GDGlobal_definst.GD.BaseType)
         hSQL &= " ORDER BY PT.Code"
 
-        Dim result As Boolean
-
         ' The query outcome is returned, so finding no matching period still gives True with an
         ' empty list. The join yields one row per matching period, so a period type with several
         ' periods starting in range appears that many times, ordered by code. The result set
@@ -802,8 +800,7 @@ Friend Class GMPlanning
                 MyPeriodTypeResult.MoveNext()
             End While
         End If
-        result = Founded
-        Return result
+        Return Founded
     End Function
 
     ''' <summary>
@@ -829,8 +826,6 @@ Friend Class GMPlanning
         hSQL &= " AND P.StartDate>=" & startDate.DateTimeVBtoSQL(UpgradeSupport.GDGlobal_definst.GD.BaseType)
         hSQL &= " AND P.StartDate<=" & endDate.DateTimeVBtoSQL(UpgradeSupport.GDGlobal_definst.GD.BaseType)
         hSQL &= " ORDER BY P.StartDate"
-
-        Dim result As Boolean
 
         If MyPeriodTypeResult IsNot Nothing Then MyPeriodTypeResult.Close()
         Founded = MDB.ExecuteQueryWithResult(hSQL, MyPeriodTypeResult, MyCount)
@@ -872,8 +867,7 @@ Friend Class GMPlanning
                 End If
             End If
         End If
-        result = Founded
-        Return result
+        Return Founded
     End Function
 
     Private Sub InitPeriodType(ByVal MyResult As GMDBResultSet, ByRef PeriodType As GPeriodType)
