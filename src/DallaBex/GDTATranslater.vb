@@ -62,22 +62,16 @@ Public Class GDTATranslater
 	''' the caller's flag.
 	''' </summary>
 	Public Function AddNew(ByVal GCommit As Boolean) As Boolean
-		Dim A_GDTATranslater As GDTATranslater
-		A_GDTATranslater = Me
-        AddNew = GGlobal.MSaleClient.AddNewFlex2DTATranslation(A_GDTATranslater, GCommit)
+        AddNew = GGlobal.MSaleClient.AddNewFlex2DTATranslation(Me, GCommit)
     End Function
 	
 	
 	Function Delete(ByVal GCommit As Boolean) As Boolean
-		Dim A_GDTATranslater As GDTATranslater
-		A_GDTATranslater = Me
-        Delete = GGlobal.MSaleClient.DeleteFlex2DTATranslation(A_GDTATranslater, GCommit)
+        Delete = GGlobal.MSaleClient.DeleteFlex2DTATranslation(Me, GCommit)
     End Function
 	
 	Function Update(ByVal GCommit As Boolean) As Boolean
-		Dim A_GDTATranslater As GDTATranslater
-		A_GDTATranslater = Me
-        Update = GGlobal.MSaleClient.UpdateFlex2DTATranslation(A_GDTATranslater, GCommit)
+        Update = GGlobal.MSaleClient.UpdateFlex2DTATranslation(Me, GCommit)
     End Function
 	
 	''' <summary>
@@ -85,9 +79,7 @@ Public Class GDTATranslater
 	''' the target the manager may fill.
 	''' </summary>
 	Function Find(ByVal CompanyCode As GBasic.GBString, ByVal ListCode As GBasic.GBString, ByVal Code As GBasic.GBString) As Boolean
-		Dim A_GDTATranslater As GDTATranslater
-		A_GDTATranslater = Me
-        Find = GGlobal.MSaleClient.FindFlex2DTATranslation(CompanyCode, ListCode, Code, A_GDTATranslater)
+        Find = GGlobal.MSaleClient.FindFlex2DTATranslation(CompanyCode, ListCode, Code, Me)
     End Function
 	
     Public Sub New()
