@@ -59,21 +59,15 @@ Public Class GFlexTranslater
 	End Property
 	
 	Public Function AddNew(ByVal GCommit As Boolean) As Boolean
-		Dim A_GFlexTranslater As GFlexTranslater
-		A_GFlexTranslater = Me
-        AddNew = GGlobal.MSaleClient.AddNewDTA2FlexTranslation(A_GFlexTranslater, GCommit)
+        AddNew = GGlobal.MSaleClient.AddNewDTA2FlexTranslation(Me, GCommit)
     End Function
 	
 	Function Delete(ByVal GCommit As Boolean) As Boolean
-		Dim A_GFlexTranslater As GFlexTranslater
-		A_GFlexTranslater = Me
-        Delete = GGlobal.MSaleClient.DeleteDTA2FlexTranslation(A_GFlexTranslater, GCommit)
+        Delete = GGlobal.MSaleClient.DeleteDTA2FlexTranslation(Me, GCommit)
     End Function
 	
 	Public Function Update(ByVal GCommit As Boolean) As Boolean
-		Dim A_GFlexTranslater As GFlexTranslater
-		A_GFlexTranslater = Me
-        Update = GGlobal.MSaleClient.UpdateDTA2FlexTranslation(A_GFlexTranslater, GCommit)
+        Update = GGlobal.MSaleClient.UpdateDTA2FlexTranslation(Me, GCommit)
     End Function
 	
 	''' <summary>
@@ -81,9 +75,7 @@ Public Class GFlexTranslater
 	''' the target the manager may fill.
 	''' </summary>
 	Function Find(ByVal ListType As GBasic.GBString, ByVal Code As GBasic.GBString) As Boolean
-		Dim A_GFlexTranslater As GFlexTranslater
-		A_GFlexTranslater = Me
-        Find = GGlobal.MSaleClient.FindDTA2FlexTranslation(ListType, Code, A_GFlexTranslater)
+        Find = GGlobal.MSaleClient.FindDTA2FlexTranslation(ListType, Code, Me)
     End Function
 
     Public Sub New()
