@@ -110,19 +110,15 @@ Imports GDeclaration.ECardQuantity
 	End Function
 	
 	Public Function AddNewPicture() As Boolean
-		Dim ok As Boolean
 		AddNewPicture = True
 		
-		ok = MClient.AddNewPicture(Me)
-		AddNewPicture = ok
+		AddNewPicture = MClient.AddNewPicture(Me)
 	End Function
 	
 	Public Function DeletePicture(ByRef GCommit As Boolean) As Boolean
-		Dim ok As Boolean
 		DeletePicture = True
 		
-		ok = MClient.DeletePicture(Me, GCommit)
-		DeletePicture = ok
+		DeletePicture = MClient.DeletePicture(Me, GCommit)
 	End Function
 	
 	Public Function WhatIsFamily(ByRef CompanyCode As GBasic.GBString, ByRef ClientCode As GBasic.GBString) As Object
@@ -134,13 +130,11 @@ Imports GDeclaration.ECardQuantity
 	''' default, False.
 	''' </summary>
 	Public Function IsCardValid() As Boolean
-		Dim ok As Boolean
 		If CurrentBadgeHisto Is Nothing Then
 			Exit Function
 		End If
 
-		ok = MClient.IsValid(CompanyCode, Code, CurrentBadgeHisto.NumBadge)
-		IsCardValid = ok
+		IsCardValid = MClient.IsValid(CompanyCode, Code, CurrentBadgeHisto.NumBadge)
 	End Function
 	
 	''' <summary>
