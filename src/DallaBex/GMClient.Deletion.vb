@@ -8,7 +8,6 @@ Partial Public Class GMClient
     ''' </summary>
     Public Function DeleteClient(ByVal Client As GClient, ByVal GCommit As Boolean) As Boolean
         Dim PhotoFile As New GBasic.GBasicFile
-        Dim Result As Boolean
         Dim GRQuery As New GGQuery.GQuery
         Dim Ok As Boolean
         Dim Query As String
@@ -579,8 +578,7 @@ Partial Public Class GMClient
         End If
 
 
-        Result = Ok
-        DeleteClient = Result
+        DeleteClient = Ok
     End Function
 
 End Class
