@@ -259,7 +259,6 @@ Public Class GCurrency
     ''' read as format symbols. For "EUR" the escaped text is \E\U\R.
     ''' </summary>
     Public Function FormatCurr(ByVal Amount As Double) As String
-        Dim Rc As String
         Dim i As Integer = 1
         Dim Format As String
         Dim Temp As String
@@ -283,8 +282,7 @@ Public Class GCurrency
         End If
         ' With CFormat "#,##0.00", WithBlank set and SymbolFirst not set, the pattern is "#,##0.00
         ' \E\U\R", and 1234.5 prints as "1,234.50 EUR" (separators follow the current culture).
-        Rc = Amount.ToString(Format)
-        FormatCurr = Rc
+        FormatCurr = Amount.ToString(Format)
     End Function
 
     Public Function FormatCurr(ByVal Amount As String) As String
@@ -298,7 +296,6 @@ Public Class GCurrency
     End Function
 
     Public Function FormatCurrWithoutCodeAlpha(ByVal Amount As Double) As String
-        Dim Rc As String
         Dim Format As String
         Format = mvarCFormat.Value
         If mvarWithBlank.Value Then
@@ -306,8 +303,7 @@ Public Class GCurrency
             ' it.
             Format = Format & " "
         End If
-        Rc = Amount.ToString(Format)
-        FormatCurrWithoutCodeAlpha = Rc
+        FormatCurrWithoutCodeAlpha = Amount.ToString(Format)
     End Function
 
     Public Function FormatCurrWithoutCodeAlpha(ByVal Amount As String) As String
