@@ -314,9 +314,7 @@ Imports GBasic.GBasic
     ''' away.
     ''' </summary>
     Public Function DeleteAllInvoiceGroups(ByVal GCommit As Boolean) As Boolean
-        Dim ret As Boolean
-        ret = GGlobal.MContractCustomer.DeleteAllInvoiceGroups(Me, GCommit)
-        DeleteAllInvoiceGroups = ret
+        DeleteAllInvoiceGroups = GGlobal.MContractCustomer.DeleteAllInvoiceGroups(Me, GCommit)
 End Function
 
 ''' <summary>
