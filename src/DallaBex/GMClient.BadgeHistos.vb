@@ -161,7 +161,7 @@ Partial Public Class GMClient
 			' latest CauseDate, both give False with message 3.
 			If Int_Nb_Result <> 1 Then
 				
-				GGlobal.GGCI.Error.Init(GGlobal.MMessage, 0, 3, EErrorLevel.FATAL, "GMClient", "FindLastBadgeHistoBlocked", CompanyCode.Value, "", 0, "")
+				GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindLastBadgeHistoBlocked, EErrorLevel.FATAL, "GMClient", "FindLastBadgeHistoBlocked", CompanyCode.Value, "", 0, "")
 				OK = False
 				
 			Else
@@ -172,7 +172,7 @@ Partial Public Class GMClient
 			
 		Else
 			
-			GGlobal.GGCI.Error.Init(GGlobal.MMessage, 0, 3, EErrorLevel.FATAL, "GMClient", "FindLastBadgeHistoBlocked", CompanyCode.Value, "", 0, "")
+			GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindLastBadgeHistoBlocked, EErrorLevel.FATAL, "GMClient", "FindLastBadgeHistoBlocked", CompanyCode.Value, "", 0, "")
 			
 		End If
 		
@@ -214,7 +214,7 @@ Partial Public Class GMClient
 			' The key must match exactly one row; no match gives False with message 1.
 			If Int_Nb_Result <> 1 Then
 				
-				GGlobal.GGCI.Error.Init(GGlobal.MMessage, 0, 1, EErrorLevel.FATAL, "GMClient", "FindBadgeHisto", CompanyCode.Value & " " & InternalRef.Value, "", 0, "")
+				GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindBadgeHisto, EErrorLevel.FATAL, "GMClient", "FindBadgeHisto", CompanyCode.Value & " " & InternalRef.Value, "", 0, "")
 				OK = False
 				
 			Else
@@ -225,7 +225,7 @@ Partial Public Class GMClient
 			
 		Else
 			
-			GGlobal.GGCI.Error.Init(GGlobal.MMessage, 0, 1, EErrorLevel.FATAL, "GMClient", "FindBadgeHisto", CompanyCode.Value & " " & InternalRef.Value, "", 0, "")
+			GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindBadgeHisto, EErrorLevel.FATAL, "GMClient", "FindBadgeHisto", CompanyCode.Value & " " & InternalRef.Value, "", 0, "")
 			
 		End If
 		
@@ -269,7 +269,7 @@ Partial Public Class GMClient
 				
 				OK = False
 				
-				GGlobal.GGCI.Error.Init(GGlobal.MMessage, 0, 14, EErrorLevel.FATAL, "GMClient", "FindFavouriteBadgeHisto", "", "", 0, "")
+				GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindFavouriteBadgeHisto, EErrorLevel.FATAL, "GMClient", "FindFavouriteBadgeHisto", "", "", 0, "")
 				
 			Else
 				
@@ -279,7 +279,7 @@ Partial Public Class GMClient
 			
 		Else
 			
-			GGlobal.GGCI.Error.Init(GGlobal.MMessage, 0, 14, EErrorLevel.FATAL, "GMClient", "FindFavouriteBadgeHisto", "", "", 0, "")
+			GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindFavouriteBadgeHisto, EErrorLevel.FATAL, "GMClient", "FindFavouriteBadgeHisto", "", "", 0, "")
 			
 		End If
 		
@@ -508,7 +508,7 @@ Partial Public Class GMClient
 		
 		If Not OK Then
 			
-			GGlobal.GGCI.Error.Init(GGlobal.MMessage, 0, 2, EErrorLevel.FATAL, "GMClient", "FindFirstBadgeHisto", "", "", 0, "")
+			GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindFirstBadgeHisto, EErrorLevel.FATAL, "GMClient", "FindFirstBadgeHisto", "", "", 0, "")
 			
 		End If
 		

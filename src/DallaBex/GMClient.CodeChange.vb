@@ -464,7 +464,7 @@ Partial Public Class GMClient
             ' No match is reported as failure, so the return value alone does not tell an empty
             ' result from a query error.
             If RecordQt = 0 Then
-                GGlobal.GGCI.Error.Init(GGlobal.MMessage, 0, 0, EErrorLevel.EInfo, "GMClient", "FindClient", CompanyCode.Value & " " & Name.Value, "", 0, "")
+                GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, EErrorLevel.EInfo, "GMClient", "FindClient", CompanyCode.Value & " " & Name.Value, "", 0, "")
                 Res = False
             Else
                 While Rs.EOF = False
@@ -515,7 +515,7 @@ Partial Public Class GMClient
                 Rs.Close()
             End If
         Else
-            GGlobal.GGCI.Error.Init(GGlobal.MMessage, 0, 0, EErrorLevel.EInfo, "GMClient", "FindClient", CompanyCode.Value & " " & Name.Value, "", 0, "")
+            GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, EErrorLevel.EInfo, "GMClient", "FindClient", CompanyCode.Value & " " & Name.Value, "", 0, "")
         End If
 
         FindClientByNameSurName = Res

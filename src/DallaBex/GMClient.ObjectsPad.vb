@@ -382,25 +382,25 @@ ErrorHandler:
                 Case "Code"
                     ' Captions come from message group 0, entries 4 to 13, one per known column.
                     ' Any other column keeps its name as its caption.
-                    column.Caption = GGlobal.MMessage.FindMessage(0, 4)
+                    column.Caption = GGlobal.MMessage.FindMessage(EGGCDomain.EGGCGMClient, Error_Renamed.EColumnCode)
                 Case "Name"
-                    column.Caption = GGlobal.MMessage.FindMessage(0, 5)
+                    column.Caption = GGlobal.MMessage.FindMessage(EGGCDomain.EGGCGMClient, Error_Renamed.EColumnName)
                 Case "SurName"
-                    column.Caption = GGlobal.MMessage.FindMessage(0, 6)
+                    column.Caption = GGlobal.MMessage.FindMessage(EGGCDomain.EGGCGMClient, Error_Renamed.EColumnFirstname)
                 Case "PostCode"
-                    column.Caption = GGlobal.MMessage.FindMessage(0, 7)
+                    column.Caption = GGlobal.MMessage.FindMessage(EGGCDomain.EGGCGMClient, Error_Renamed.EColumnZipCode)
                 Case "Town"
-                    column.Caption = GGlobal.MMessage.FindMessage(0, 8)
+                    column.Caption = GGlobal.MMessage.FindMessage(EGGCDomain.EGGCGMClient, Error_Renamed.EColumnTown)
                 Case "CountryLabel"
-                    column.Caption = GGlobal.MMessage.FindMessage(0, 9)
+                    column.Caption = GGlobal.MMessage.FindMessage(EGGCDomain.EGGCGMClient, Error_Renamed.EColumnCountry)
                 Case "ClientTypeLabel"
-                    column.Caption = GGlobal.MMessage.FindMessage(0, 10)
+                    column.Caption = GGlobal.MMessage.FindMessage(EGGCDomain.EGGCGMClient, Error_Renamed.EColumnClientType)
                 Case "ContractCustomerLabel"
-                    column.Caption = GGlobal.MMessage.FindMessage(0, 11)
+                    column.Caption = GGlobal.MMessage.FindMessage(EGGCDomain.EGGCGMClient, Error_Renamed.EColumnContractCustomer)
                 Case "CExternalRef"
-                    column.Caption = GGlobal.MMessage.FindMessage(0, 12)
+                    column.Caption = GGlobal.MMessage.FindMessage(EGGCDomain.EGGCGMClient, Error_Renamed.EColumnExternalReference)
                 Case "BirthDate"
-                    column.Caption = GGlobal.MMessage.FindMessage(0, 13)
+                    column.Caption = GGlobal.MMessage.FindMessage(EGGCDomain.EGGCGMClient, Error_Renamed.EColumnBirthDate)
             End Select
         Next
 

@@ -125,11 +125,11 @@ Partial Public Class GMClient
             If NbrRecs = 1 Then
                 InitWithResult(FindClientResult, Client)
             Else
-                GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.EInfo, "GMClient", "FindClientFromRef", CompanyCode.Value & " " & Ref.Value, "", 0, "")
+                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, GBasic.GDeclaration.EErrorLevel.EInfo, "GMClient", "FindClientFromRef", CompanyCode.Value & " " & Ref.Value, "", 0, "")
                 Found = False
             End If
         Else
-            GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.EInfo, "GMClient", "FindClientFromRef", CompanyCode.Value & " " & Ref.Value, "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, GBasic.GDeclaration.EErrorLevel.EInfo, "GMClient", "FindClientFromRef", CompanyCode.Value & " " & Ref.Value, "", 0, "")
         End If
         If Not FindClientResult Is Nothing Then FindClientResult.Close()
         FindClientFromRef = Found
@@ -163,11 +163,11 @@ Partial Public Class GMClient
             If NbrRecs = 1 Then
                 InitWithResult(FindClientResult, Client)
             Else
-                GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.EInfo, "GMClient", "FindClient", CompanyCode.Value & " " & Code.Value, "", 0, "")
+                GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, GBasic.GDeclaration.EErrorLevel.EInfo, "GMClient", "FindClient", CompanyCode.Value & " " & Code.Value, "", 0, "")
                 Found = False
             End If
         Else
-            GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.EInfo, "GMClient", "FindClient", CompanyCode.Value & " " & Code.Value, "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, GBasic.GDeclaration.EErrorLevel.EInfo, "GMClient", "FindClient", CompanyCode.Value & " " & Code.Value, "", 0, "")
         End If
         If Not FindClientResult Is Nothing Then FindClientResult.Close()
         FindClient = Found
@@ -227,7 +227,7 @@ Partial Public Class GMClient
             InitWithResult(ClientResult, Client)
         End If
         If Not Found Then
-            GGCI.Error.Init(MMessage, 0, 0, GBasic.GDeclaration.EErrorLevel.EInfo, "GMClient", "FindFirstClient", "", "", 0, "")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMClient, Error_Renamed.EFindCLient, GBasic.GDeclaration.EErrorLevel.EInfo, "GMClient", "FindFirstClient", "", "", 0, "")
         End If
         FindFirstClient = Found
     End Function
