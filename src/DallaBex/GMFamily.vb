@@ -192,13 +192,13 @@ Imports GGCardSystem
             ' The external reference must match exactly one family of the company. Zero or
             ' duplicate matches fail.
             If RowNumber <> 1 Then
-                Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamily, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value)
+                Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFamily, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value)
                 MyResult = False
             Else
                 Call InitFamilyWithResult(MyResult2, Family)
             End If
         Else
-            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamily, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value)
+            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFamily, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromRef", CompanyCode.Value & " " & Ref.Value)
         End If
 
         If MyResult2 IsNot Nothing Then MyResult2.Close()
@@ -267,7 +267,7 @@ Imports GGCardSystem
             ' Exactly one row is required. On success the member and client collections are loaded
             ' as well, and their outcome becomes the result.
             If RowNumber <> 1 Then
-                Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamily, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value)
+                Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFamily, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value)
                 MyResult = False
             Else
                 Call InitFamilyWithResult(MyResult2, Family)
@@ -275,7 +275,7 @@ Imports GGCardSystem
                 MyResult = initMemberAndClientCollection(Family)
             End If
         Else
-            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamily, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value)
+            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFamily, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamily", CompanyCode.Value & " " & Code.Value)
         End If
 
         If MyResult2 IsNot Nothing Then MyResult2.Close()
@@ -558,7 +558,7 @@ Imports GGCardSystem
         MyResult = GGCI.ExecuteQueryWithResult(Query, MyResult2, RowNumber)
         If MyResult Then
             If RowNumber <> 1 Then
-                Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindMember, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value)
+                Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindMember, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value)
                 MyResult = False
             Else
                 Member.CompanyCode.SQLToVB(MyResult2.rdoColumns("CompanyCode"))
@@ -568,7 +568,7 @@ Imports GGCardSystem
                 Member.FamilyLink_ListCode.SQLToVB(MyResult2.rdoColumns("FamilyLink_ListCode"))
             End If
         Else
-            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindMember, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value)
+            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindMember, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindMember", Family_Code.Value & " " & Client_Code.Value)
         End If
 
         If MyResult2 IsNot Nothing Then MyResult2.Close()
@@ -601,7 +601,7 @@ Imports GGCardSystem
             Call InitMember(MemberResult, Member)
         End If
         If Not MyResult Then
-            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFirstMember, GBasic.GDeclaration.EErrorLevel.ElError, "GMMember", "FindFirstMember")
+            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFirstMember, GBasic.GDeclaration.EErrorLevel.ElError, "GMMember", "FindFirstMember")
         End If
         FindFirstMember = MyResult
     End Function
@@ -657,7 +657,7 @@ Imports GGCardSystem
         End If
 
         If Not trouve Then
-            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindOneFamilyChef, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindOneFamilyChef", Family_Code.Value)
+            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindOneFamilyChef, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindOneFamilyChef", Family_Code.Value)
         End If
 
         FindOneFamilyChef = trouve
@@ -677,7 +677,7 @@ Imports GGCardSystem
 
         MyResult = True
 
-        libelle = MMessage.FindMessage(23, Error_Renamed.ElblMember)
+        libelle = MMessage.FindMessage(EGGCDomain.EGGCGMFamily, Error_Renamed.ElblMember)
 
         Query = " SELECT CompanyCode,Client_Code"
         Query = Query & " FROM Member "
@@ -727,7 +727,7 @@ Imports GGCardSystem
         ' Exactly one head member is required. Having none or more than one is reported as an
         ' error.
         If (Not MyResult) Or (Not RowNumber = 1) Then
-            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamilyChef, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyChef", FamilyCode.Value)
+            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFamilyChef, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyChef", FamilyCode.Value)
             MyResult = False
         Else
             Call InitMember(MyResult2, Member)
@@ -784,14 +784,14 @@ Imports GGCardSystem
             ' The client must belong to exactly one family. The family is then loaded in full,
             ' members and clients included.
             If RowNumber <> 1 Then
-                Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamilyFromClient, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value)
+                Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFamilyFromClient, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value)
                 MyResult = False
             Else
                 Client_Code.SQLToVB(MyResult2.rdoColumns("Family_Code").Value)
                 MyResult = FindFamily(CompanyCode, Client_Code, Family)
             End If
         Else
-            Call GGCI.Error.Init(MMessage, 23, Error_Renamed.EFindFamilyFromClient, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value)
+            Call GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMFamily, Error_Renamed.EFindFamilyFromClient, GBasic.GDeclaration.EErrorLevel.ElError, "GMFamily", "FindFamilyFromClient", CompanyCode.Value & " " & ClientCode.Value)
         End If
 
         If MyResult2 IsNot Nothing Then MyResult2.Close()
@@ -964,17 +964,17 @@ Imports GGCardSystem
         For Each ClsColumn In table.Columns
             Select Case ClsColumn.ColumnName
                 Case "Code"
-                    ClsColumn.Caption = MMessage.FindMessage(23, 7)
+                    ClsColumn.Caption = MMessage.FindMessage(EGGCDomain.EGGCGMFamily, Error_Renamed.EColumnCode)
                 Case "Name"
-                    ClsColumn.Caption = MMessage.FindMessage(23, 8)
+                    ClsColumn.Caption = MMessage.FindMessage(EGGCDomain.EGGCGMFamily, Error_Renamed.EColumnName)
                 Case "FamilyTypeLabel"
-                    ClsColumn.Caption = MMessage.FindMessage(23, 9)
+                    ClsColumn.Caption = MMessage.FindMessage(EGGCDomain.EGGCGMFamily, Error_Renamed.EColumnFamilyType)
                 Case "ExternalRef"
-                    ClsColumn.Caption = MMessage.FindMessage(23, 10)
+                    ClsColumn.Caption = MMessage.FindMessage(EGGCDomain.EGGCGMFamily, Error_Renamed.EColumnExternalReference)
                 Case "FamilyHeadName"
-                    ClsColumn.Caption = MMessage.FindMessage(23, 11)
+                    ClsColumn.Caption = MMessage.FindMessage(EGGCDomain.EGGCGMFamily, Error_Renamed.EColumnClientName)
                 Case "FamilyHeadCode"
-                    ClsColumn.Caption = MMessage.FindMessage(23, 12)
+                    ClsColumn.Caption = MMessage.FindMessage(EGGCDomain.EGGCGMFamily, Error_Renamed.EColumnClientCode)
             End Select
         Next
 
