@@ -346,7 +346,7 @@ Imports System.Runtime.InteropServices
     End If
 
     ' The error is recorded on GGCI.Error so the caller can report why Delete returned False.
-    If Not Ok Then GGlobal.GGCI.Error.Init(GGlobal.MMessage, 34, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GBadgeHisto", "ValidateDelete", "", "", 0, "")
+    If Not Ok Then GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGBadgeHisto, Error_Renamed.EMilesOwnerCardUsedCannotBeDeleted, GBasic.GDeclaration.EErrorLevel.ELError, "GBadgeHisto", "ValidateDelete", "", "", 0, "")
 
     ValidateDelete = Ok
 

@@ -107,7 +107,7 @@ Public Class GCConfig
             ' An empty Config table is reported as a string-level error. This keeps it apart from
             ' a failed query, which is reported as an SQL-level error below.
             If liNbRows <> 1 Then
-                GGlobal.GGCI.Error.Init(GGlobal.MMessage, 16, 2, GBasic.GDeclaration.EErrorLevel.ELError, "GCConfig", "FindConfig", "", "", 0, "")
+                GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFindConfig, GBasic.GDeclaration.EErrorLevel.ELError, "GCConfig", "FindConfig", "", "", 0, "")
                 lbValidate = False
             Else
                 mvarInfoListCountry.SQLToVB(lrc.rdoColumns("infolistcountry"))
@@ -161,7 +161,7 @@ Public Class GCConfig
         Else
             ' The query itself failed. It is reported as an SQL-level error under the same module
             ' and message number as the empty-table case.
-            GGlobal.GGCI.Error.Init(GGlobal.MMessage, 16, 2, GBasic.GDeclaration.EErrorLevel.ELError, "GCConfig", "FindConfig", "", "", 0, "")
+            GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFindConfig, GBasic.GDeclaration.EErrorLevel.ELError, "GCConfig", "FindConfig", "", "", 0, "")
         End If
         ' The result set may be Nothing when the query failed, hence the check before closing. It
         ' is closed on every path, including error paths.
@@ -219,7 +219,7 @@ Public Class GCConfig
                     ' Whether or not the insert succeeded, the error object is initialised with
                     ' module 16, message 2. The value returned is the INSERT result, not the
                     ' SELECT result.
-                    GGlobal.GGCI.Error.Init(GGlobal.MMessage, 16, 2, GBasic.GDeclaration.EErrorLevel.ELError, "GCConfig", "FindConfig", "", "", 0, "")
+                    GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFindConfig, GBasic.GDeclaration.EErrorLevel.ELError, "GCConfig", "FindConfig", "", "", 0, "")
                 End If
                 ' Resets every field to its default rather than reading back the row just
                 ' inserted. Without this, an object reused for another company would keep the
@@ -273,10 +273,10 @@ Public Class GCConfig
             Else
                 ' Several rows for one company code are reported as an SQL-level error, and no
                 ' field is read.
-                GGlobal.GGCI.Error.Init(GGlobal.MMessage, 16, 2, GBasic.GDeclaration.EErrorLevel.ELError, "GCConfig", "FindConfig", "", "", 0, "")
+                GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFindConfig, GBasic.GDeclaration.EErrorLevel.ELError, "GCConfig", "FindConfig", "", "", 0, "")
             End If
         Else
-            GGlobal.GGCI.Error.Init(GGlobal.MMessage, 16, 2, GBasic.GDeclaration.EErrorLevel.ELError, "GCConfig", "FindConfig", "", "", 0, "")
+            GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFindConfig, GBasic.GDeclaration.EErrorLevel.ELError, "GCConfig", "FindConfig", "", "", 0, "")
         End If
 
         ' Closed on every branch, including the insert and error branches. It is Nothing if
@@ -769,7 +769,7 @@ Public Class GCConfig
         lbValidate = True
         If FieldValue.Value = "" Then
             ' This uses error level 0, where the load errors use 2.
-            GGlobal.GGCI.Error.Init(GGlobal.MMessage, 16, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GCConfig", "ValidateNotEmpty", GGlobal.MMessage.FindMessage(16, CShort(FieldNameCode)), "", 0, "")
+            GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCValidateGCConfig, EValidateGCConfig.EFieldEmpty, GBasic.GDeclaration.EErrorLevel.ELError, "GCConfig", "ValidateNotEmpty", GGlobal.MMessage.FindMessage(EGGCDomain.EGGCValidateGCConfig, CShort(FieldNameCode)), "", 0, "")
             lbValidate = False
         End If
         ValidateNotEmpty = lbValidate

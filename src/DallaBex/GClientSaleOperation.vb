@@ -488,16 +488,16 @@ Imports System.Runtime.InteropServices
         ' This is a plain comparison with "", so a Value of Nothing counts as empty and a string
         ' of spaces counts as filled.
         If mvarCompanyCode.Value = "" Then
-            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, 14, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GSaleOperation", "Mandatory")
+            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCClientSaleOperation, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GSaleOperation", "Mandatory")
             Result = False
         End If
         If Result = True And mvarCashState_InternalRef.Value = "" Then
-            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, 14, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GSaleOperation", "Mandatory")
+            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCClientSaleOperation, Error_Renamed.EMandatoryCashStateInternalRef, GBasic.GDeclaration.EErrorLevel.ELError, "GSaleOperation", "Mandatory")
             Result = False
         End If
         ' The date is tested with DateTimeIsNull, the state Class_Initialize_Renamed leaves it in.
         If Result = True And mvarOperationDate.DateTimeIsNull Then
-            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, 14, 2, GBasic.GDeclaration.EErrorLevel.ELError, "GSaleOperation", "Mandatory")
+            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCClientSaleOperation, Error_Renamed.EMandatoryOperationDate, GBasic.GDeclaration.EErrorLevel.ELError, "GSaleOperation", "Mandatory")
             Result = False
         End If
         Mandatory = Result

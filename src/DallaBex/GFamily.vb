@@ -106,11 +106,11 @@ Imports System.Runtime.InteropServices
 	Private Function Mandatory() As Boolean
         Dim Result As Boolean = True
         If Result = True And mvarCompanyCode.Value = "" Then
-            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, 22, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GFamily", "Mandatory")
+            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGFamily, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GFamily", "Mandatory")
             Result = False
         End If
         If Result = True And mvarCode.Value = "" Then
-            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, 22, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GFamily", "Mandatory")
+            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGFamily, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GFamily", "Mandatory")
             Result = False
         End If
         Mandatory = Result

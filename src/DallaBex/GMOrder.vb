@@ -38,7 +38,7 @@ Public Class GMOrder
 	''' message table.
 	''' </summary>
 	Private Shared Function FindMessage(ByVal localizationNumber As LocalizationEnum) As String
-		FindMessage = GGlobal.MMessage.FindMessage(19, localizationNumber)
+		FindMessage = GGlobal.MMessage.FindMessage(EGGCDomain.EGGCGMOrder, localizationNumber)
 	End Function
 
     'Classes pour afficher les commandes dans une liste

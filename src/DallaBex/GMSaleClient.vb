@@ -1022,7 +1022,7 @@ Public Class GMSaleClient
         ' a query error by the return value alone.
         If RetourOK = False Or NbRows = 0 Then
             RetourOK = False
-            GGCI.Error.Init(MMessage, 21, ELabel.EFindAllMorenfoNumBadge, GBasic.GDeclaration.EErrorLevel.ELError, "GMSaleClient", "FindAllMorenfoNumBadge")
+            GGCI.Error.Init(MMessage, EGGCDomain.EGGCGMSaleClient, ELabel.EFindAllMorenfoNumBadge, GBasic.GDeclaration.EErrorLevel.ELError, "GMSaleClient", "FindAllMorenfoNumBadge")
         End If
 
         If Not Result Is Nothing Then

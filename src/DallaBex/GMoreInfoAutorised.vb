@@ -63,19 +63,19 @@ Imports System.Runtime.InteropServices
         GResult = True
         'Champs obligatoires
         If GResult And Me.mvarCompanyCode.Value = "" Then
-            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, 20, ELabel.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
+            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMoreInfoAutorised, ELabel.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
             GResult = False
         End If
         If GResult And Me.mvarCode.Value = "" Then
-            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, 20, ELabel.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
+            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMoreInfoAutorised, ELabel.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
             GResult = False
         End If
         If GResult And Me.mvarLabel.Value = "" Then
-            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, 20, ELabel.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
+            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMoreInfoAutorised, ELabel.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
             GResult = False
         End If
         If GResult And Me.mvarInfoClient = GDeclaration.EInfoClient.EICNone Then
-            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, 20, ELabel.EMandatoryInfoClient, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
+            Call GGlobal.GGCI.Error.Init(GGlobal.MMessage, EGGCDomain.EGGCGMoreInfoAutorised, ELabel.EMandatoryInfoClient, GBasic.GDeclaration.EErrorLevel.ELError, "GMoreInfoAutorised", "Mandatory", "", "", 0, "")
             GResult = False
         End If
         Mandatory = GResult
