@@ -37,17 +37,17 @@ Public Class GBarCodeField
         LCancel = True
 
         If CompanyCode.Value = "" Then
-            GDI.Error.Init(MMessage, 24, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GBarCodeField", "Mandatory")
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGBarCodeField, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GBarCodeField", "Mandatory")
             LCancel = False
         End If
 
         If LCancel And Label.Value = "" Then
-            GDI.Error.Init(MMessage, 24, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GBarCodeField", "Mandatory")
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGBarCodeField, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GBarCodeField", "Mandatory")
             LCancel = False
         End If
 
         If LCancel And PrintingFormat_Code.Value = "" Then
-            GDI.Error.Init(MMessage, 24, Error_Renamed.EMandatoryPrintingFormat_Code, GBasic.GDeclaration.EErrorLevel.ELError, "GBarCodeField", "Mandatory")
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGBarCodeField, Error_Renamed.EMandatoryPrintingFormat_Code, GBasic.GDeclaration.EErrorLevel.ELError, "GBarCodeField", "Mandatory")
             LCancel = False
         End If
 

@@ -231,20 +231,20 @@ Public Class GCalendar
         LCancel = True
 
         If mvarCompanyCode.Value = "" Then
-            GDI.Error.Init(MMessage, 31, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCalendar", "Mandatory")
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCalendar, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCalendar", "Mandatory")
             LCancel = False
         End If
         If LCancel And mvarCode.Value = "" Then
-            GDI.Error.Init(MMessage, 31, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCalendar", "Mandatory")
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCalendar, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCalendar", "Mandatory")
             LCancel = False
         End If
         If LCancel And mvarLabel.Value = "" Then
-            GDI.Error.Init(MMessage, 31, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GCalendar", "Mandatory")
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCalendar, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GCalendar", "Mandatory")
             LCancel = False
         End If
 
         If LCancel And mvarCType = GDeclaration.ECalendarType.ECATNone Then
-            GDI.Error.Init(MMessage, 31, Error_Renamed.EMandatoryType, GBasic.GDeclaration.EErrorLevel.ELError, "GCalendar", "Mandatory")
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCalendar, Error_Renamed.EMandatoryType, GBasic.GDeclaration.EErrorLevel.ELError, "GCalendar", "Mandatory")
             LCancel = False
         End If
 

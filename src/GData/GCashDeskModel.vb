@@ -99,13 +99,13 @@ Public Class GCashDeskModel
         Else
             '//CASHDESK_PASSWORD_INVALID
             bvalid_local = False
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 30, Error_Renamed.EValidatePassword, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "Validate", , , , "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGCashDeskModel, Error_Renamed.EValidatePassword, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "Validate", , , , "")
         End If
 
         ' Checked even when the password already failed, so both errors can be logged by one call.
         If Not mvarValid.Value Then
             bvalid_local = False
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 30, Error_Renamed.EValidateFlag, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "Validate", , , , "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGCashDeskModel, Error_Renamed.EValidateFlag, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "Validate", , , , "")
         End If
 
         ' Calendar check runs only when password and Valid flag both passed and a calendar is set;
@@ -115,7 +115,7 @@ Public Class GCashDeskModel
             ' found is not used further, only whether one exists.
             bvalid_local = GGlobal.MCashDesk.FindPeriodType(Me, activity, periodType)
             If Not bvalid_local Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 30, Error_Renamed.EValidateActivity, GBasic.GDeclaration.EErrorLevel.ELError, "GCashDEskModel", "Validate", , , , "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGCashDeskModel, Error_Renamed.EValidateActivity, GBasic.GDeclaration.EErrorLevel.ELError, "GCashDEskModel", "Validate", , , , "")
             End If
         End If
 
@@ -403,15 +403,15 @@ Public Class GCashDeskModel
         Dim res As Boolean
         res = True
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 30, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "Mandatory", , , , "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGCashDeskModel, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "Mandatory", , , , "")
             res = False
         End If
         If (res = True) And (mvarCode.Value = "") Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 30, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "Mandatory", , , , "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGCashDeskModel, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "Mandatory", , , , "")
             res = False
         End If
         If (res = True) And (mvarLabel.Value = "") Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 30, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "Mandatory", , , , "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGCashDeskModel, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "Mandatory", , , , "")
             res = False
         End If
         Mandatory = res
@@ -426,7 +426,7 @@ Public Class GCashDeskModel
         res = True
         If mvarCalendar_CompanyCode.Value <> "" Then
             If (mvarCompanyCode.Value <> mvarCalendar_CompanyCode.Value) Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 30, Error_Renamed.EValidateCalendar, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "Mandatory", , , , "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGCashDeskModel, Error_Renamed.EValidateCalendar, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "Mandatory", , , , "")
                 res = False
             End If
         End If
@@ -442,7 +442,7 @@ Public Class GCashDeskModel
         res = True
         If mvarAccount_CompanyCode.Value <> "" Then
             If (mvarCompanyCode.Value <> mvarAccount_CompanyCode.Value) Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 30, Error_Renamed.EValidateAccount, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "ValidateAccount", , , , "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGCashDeskModel, Error_Renamed.EValidateAccount, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "ValidateAccount", , , , "")
                 res = False
             End If
         End If
@@ -465,7 +465,7 @@ Public Class GCashDeskModel
         ' The refusal error is logged only when the check itself returned True and reported that
         ' linking is not allowed; a failed check returns False without this error.
         If btmp And (Not output) Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 30, Error_Renamed.EIsLinkPriceGroupAutorisation, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "ValidateLinkPriceGroup", , , , "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGCashDeskModel, Error_Renamed.EIsLinkPriceGroupAutorisation, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "ValidateLinkPriceGroup", , , , "")
             btmp = False
         End If
         ValidateLinkPriceGroup = btmp
@@ -480,7 +480,7 @@ Public Class GCashDeskModel
         output = True
         btmp = GGlobal.MCashDesk.IsLinkCompany(Me, ContractCustomer.CompanyCode, output)
         If btmp And (Not output) Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 30, Error_Renamed.EIsLinkContractCustomerAutorisation, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "ValidateLinkContractCustomer", , , , "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGCashDeskModel, Error_Renamed.EIsLinkContractCustomerAutorisation, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "ValidateLinkContractCustomer", , , , "")
             btmp = False
         End If
         ValidateLinkContractCustomer = btmp
@@ -495,7 +495,7 @@ Public Class GCashDeskModel
         output = True
         btmp = GGlobal.MCashDesk.IsLinkCompany(Me, Group.CompanyCode, output)
         If btmp And (Not output) Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 30, Error_Renamed.EIsLinkGroupAutorisation, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "ValidateLinkPriceGroup", , , , "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, EGDDomain.EGDDGCashDeskModel, Error_Renamed.EIsLinkGroupAutorisation, GBasic.GDeclaration.EErrorLevel.ELError, MyClassName, "ValidateLinkPriceGroup", , , , "")
             btmp = False
         End If
         ValidateLinkGroup = btmp

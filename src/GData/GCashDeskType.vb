@@ -101,12 +101,12 @@ Imports SelraLia
         res = True
 
         If mvarCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 62, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCashDeskType", MyMethod, , , , "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCashDeskType", MyMethod, , , , "")
             res = False
         End If
 
         If (res = True) And (mvarLabel.Value = "") Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 62, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GCashDeskType", MyMethod, , , , "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GCashDeskType", MyMethod, , , , "")
             res = False
         End If
         Mandatory = res
@@ -119,7 +119,7 @@ Imports SelraLia
 
         ' System desk types are built in and cannot be deleted; any other type may be deleted.
         If IsSystem.Value Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 62, Error_Renamed.ESystemType, GBasic.GDeclaration.EErrorLevel.ELError, "GCashDeskType", MyMethod, , , , "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.ESystemType, GBasic.GDeclaration.EErrorLevel.ELError, "GCashDeskType", MyMethod, , , , "")
             res = False
         End If
 

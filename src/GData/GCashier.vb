@@ -464,7 +464,7 @@ Public Class GCashier
       Dim la_Calendar As GPeriodType = New GPeriodType()
       ValidateActivity = MCashier.FindPeriodType(Me, ld_RefDate, la_Calendar)
       If Not ValidateActivity Then
-        GDI.Error.Init(MMessage, 28, GCashier.Error_Renamed.EValidateActivity, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "ValidateActivity", "", "", 0, "")
+        GDI.Error.Init(MMessage, EGDDomain.EGDDGCashier, GCashier.Error_Renamed.EValidateActivity, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "ValidateActivity", "", "", 0, "")
       End If
     End If
 
@@ -489,7 +489,7 @@ Public Class GCashier
 
     If IsAdmin Then
       If mvarName.Value = "" Then
-        mvarName.Value = MMessage.FindMessage(28, GCashier.Error_Renamed.EAdminName)
+        mvarName.Value = MMessage.FindMessage(EGDDomain.EGDDGCashier, GCashier.Error_Renamed.EAdminName)
       End If
     End If
   End Function
@@ -517,7 +517,7 @@ Public Class GCashier
       ValidatePassword = True
     Else
       ValidatePassword = False
-      GDI.Error.Init(MMessage, 28, GCashier.Error_Renamed.EValidatePassword, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "ValidatePassword", "", "", 0, "")
+      GDI.Error.Init(MMessage, EGDDomain.EGDDGCashier, GCashier.Error_Renamed.EValidatePassword, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "ValidatePassword", "", "", 0, "")
     End If
   End Function
 
@@ -526,7 +526,7 @@ Public Class GCashier
   Public Function ValidateDate() As Boolean
 
     If Not mvarValid.Value Then
-      GDI.Error.Init(MMessage, 28, GCashier.Error_Renamed.EValidateFlag, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "ValidateDate", "", "", 0, "")
+      GDI.Error.Init(MMessage, EGDDomain.EGDDGCashier, GCashier.Error_Renamed.EValidateFlag, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "ValidateDate", "", "", 0, "")
       ValidateDate = False
     Else
       ValidateDate = True
@@ -582,14 +582,14 @@ Public Class GCashier
     lb_Mandatory = True
     If mvarCode.Value = "" Then
       ' Le code est obligatoire
-      GDI.Error.Init(MMessage, 28, GCashier.Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "Mandatory", "", "", 0, "")
+      GDI.Error.Init(MMessage, EGDDomain.EGDDGCashier, GCashier.Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "Mandatory", "", "", 0, "")
       lb_Mandatory = False
     End If
 
     If lb_Mandatory Then
       If mvarCompanyCode.Value = "" Then
         ' Le code CompanyCode est obligatoire
-        GDI.Error.Init(MMessage, 28, GCashier.Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "Mandatory", "", "", 0, "")
+        GDI.Error.Init(MMessage, EGDDomain.EGDDGCashier, GCashier.Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "Mandatory", "", "", 0, "")
         lb_Mandatory = False
       End If
     End If
@@ -597,7 +597,7 @@ Public Class GCashier
     If lb_Mandatory Then
       If mvarProfile_Code.Value = "" Or mvarProfile_CompanyCode.Value = "" Then
         ' Le profile est obligatoire
-        GDI.Error.Init(MMessage, 28, GCashier.Error_Renamed.EMandatoryProfile, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "Mandatory", "", "", 0, "")
+        GDI.Error.Init(MMessage, EGDDomain.EGDDGCashier, GCashier.Error_Renamed.EMandatoryProfile, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "Mandatory", "", "", 0, "")
         lb_Mandatory = False
       End If
     End If
@@ -605,7 +605,7 @@ Public Class GCashier
     If lb_Mandatory Then
       If mvarName.Value = "" Then
         ' Le nom est obligatoire
-        GDI.Error.Init(MMessage, 28, GCashier.Error_Renamed.EMandatoryName, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "Mandatory", "", "", 0, "")
+        GDI.Error.Init(MMessage, EGDDomain.EGDDGCashier, GCashier.Error_Renamed.EMandatoryName, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "Mandatory", "", "", 0, "")
         lb_Mandatory = False
       End If
     End If
@@ -620,7 +620,7 @@ Public Class GCashier
     If mvarCalendar_CompanyCode.Value <> "" Then
       If mvarCompanyCode.Value <> mvarCalendar_CompanyCode.Value Then
         ' Erreur : le calendrier doit être directement défini 
-        GDI.Error.Init(MMessage, 28, GCashier.Error_Renamed.EValidateCalendar, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "ValidateCalendar", "", "", 0, "")
+        GDI.Error.Init(MMessage, EGDDomain.EGDDGCashier, GCashier.Error_Renamed.EValidateCalendar, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "ValidateCalendar", "", "", 0, "")
         ValidateCalendar = False
       End If
     End If
@@ -636,7 +636,7 @@ Public Class GCashier
     If mvarProfile_CompanyCode.Value <> "" Then
       If mvarCompanyCode.Value <> mvarProfile_CompanyCode.Value Then
         ' Erreur : le profil doit être directement défini 
-        GDI.Error.Init(MMessage, 28, GCashier.Error_Renamed.EValidateProfile, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "ValidateProfile", "", "", 0, "")
+        GDI.Error.Init(MMessage, EGDDomain.EGDDGCashier, GCashier.Error_Renamed.EValidateProfile, GBasic.GDeclaration.EErrorLevel.ELError, "GCashier", "ValidateProfile", "", "", 0, "")
         ValidateProfile = False
       End If
     End If

@@ -72,7 +72,7 @@ Public Class GCodeGenerator
         If GetNextCodeFiveDigits(Company, htCashDeskModel, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.ECashDeskModel, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.ECashDeskModel, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
                 System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -95,7 +95,7 @@ Public Class GCodeGenerator
         If GetNextCodeFiveDigits(Company, CType(htGroup(GroupType), Hashtable), code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.EGroup, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.EGroup, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -114,7 +114,7 @@ Public Class GCodeGenerator
         If GetNextCodeFiveDigits(Company, htCurrency, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.ECurrency, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.ECurrency, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -133,7 +133,7 @@ Public Class GCodeGenerator
         If GetNextCodeFiveDigits(Company, htMoreInfo, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.EMoreInfo, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.EMoreInfo, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -151,7 +151,7 @@ Public Class GCodeGenerator
         If GetNextCodeFiveDigits(Company, htCalendar, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.ECalendar, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.ECalendar, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -169,7 +169,7 @@ Public Class GCodeGenerator
         If GetNextCodeFiveDigits(Company, htTax, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.ETax, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.ETax, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -188,7 +188,7 @@ Public Class GCodeGenerator
         If GetNextCodeFiveDigits(Company, htPriceGroup, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.EPriceGroup, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.EPriceGroup, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -207,7 +207,7 @@ Public Class GCodeGenerator
         If GetNextCodeFiveDigits(Company, htInfoList, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.EInfoList, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.EInfoList, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -232,7 +232,7 @@ Public Class GCodeGenerator
         If GetNextCodeFiveDigits(Company, htInfoListItem, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.EInfoListItem, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.EInfoListItem, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -261,7 +261,7 @@ Public Class GCodeGenerator
         If GetNextCodeFiveDigits(Company, htPeriodType, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.EPeriodType, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.EPeriodType, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -279,7 +279,7 @@ Public Class GCodeGenerator
         If GetNextCodeFiveDigits(Company, htPrintingFormat, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.EPrintingFormat, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.EPrintingFormat, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -297,7 +297,7 @@ Public Class GCodeGenerator
         If GetNextCodeFiveDigits(Company, htSupport, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.ESupport, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.ESupport, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -315,7 +315,7 @@ Public Class GCodeGenerator
         If GetNextCodeFiveDigits(Company, htSupportType, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.ESupportType, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.ESupportType, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -335,7 +335,7 @@ Public Class GCodeGenerator
         If GetNextAlphaCode5(Company, htCustomerType, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.ECustomerType, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.ECustomerType, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -353,7 +353,7 @@ Public Class GCodeGenerator
         If GetNextAlphaCode5(Company, htProductType, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.EProductType, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.EProductType, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -371,7 +371,7 @@ Public Class GCodeGenerator
         If GetNextAlphaCode5(Company, htUnit, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.EUnit, _
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.EUnit, _
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator", _
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False
@@ -504,7 +504,7 @@ Public Class GCodeGenerator
         If GetNextAlphaCode5(Company, htTickets, code) Then
             Return True
         Else
-            GDI.Error.Init(MMessage, 70, EError_Code.ETicket,
+            GDI.Error.Init(MMessage, EGDDomain.EGDDGCodeGenerator, EError_Code.ETicket,
              GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GCodeGenerator",
         System.Reflection.MethodInfo.GetCurrentMethod.Name)
             Return False

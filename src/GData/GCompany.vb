@@ -1860,41 +1860,41 @@ Partial Public Class GCompany
         ' message.
         For Each value As CountryCodeEnum In [Enum].GetValues(GetType(CountryCodeEnum))
             key = [Enum].GetName(GetType(CountryCodeEnum), value)
-            AddNewInfoListItem("COUNT", key, MMessage.FindMessage(79, value))
+            AddNewInfoListItem("COUNT", key, MMessage.FindMessage(EGDDomain.EGDDCountries, value))
         Next
 
         ' MoreInfo: Standard file
 
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 0), "GRAT", mvarCode.Value, MMessage.FindMessage(52, 1), 0, 128, "", EMoreInfoType.EMITList, False, False, False, False, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 0), "GRAT", mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 1), 0, 128, "", EMoreInfoType.EMITList, False, False, False, False, Now, Now)
 
         ' Message domain 52 holds code and label pairs, with an even index for the code and the
         ' next odd index for the label. Index 0 above is a list field tied to this company's GRAT
         ' list; the rest are free text up to 128 characters.
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 2), "", "", MMessage.FindMessage(52, 3), 0, 128, "", EMoreInfoType.EMITText, False, False, False, False, Now, Now)
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 4), "", "", MMessage.FindMessage(52, 5), 0, 128, "", EMoreInfoType.EMITText, False, False, False, False, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 2), "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 3), 0, 128, "", EMoreInfoType.EMITText, False, False, False, False, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 4), "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 5), 0, 128, "", EMoreInfoType.EMITText, False, False, False, False, Now, Now)
 
         ' Indexes 0, 2 and 4 have InfoSys False, and from index 6 on it is True. Indexes 0, 2, 4
         ' and 6 are the fields referenced by the FreeBook and TermBook properties below.
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 6), "", "", MMessage.FindMessage(52, 7), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 8), "", "", MMessage.FindMessage(52, 9), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 10), "", "", MMessage.FindMessage(52, 11), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 16), "", "", MMessage.FindMessage(52, 17), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 30), "", "", MMessage.FindMessage(52, 31), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 32), "", "", MMessage.FindMessage(52, 33), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 12), "", "", MMessage.FindMessage(52, 13), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 18), "", "", MMessage.FindMessage(52, 19), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 20), "", "", MMessage.FindMessage(52, 21), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 22), "", "", MMessage.FindMessage(52, 23), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 24), "", "", MMessage.FindMessage(52, 25), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 26), "", "", MMessage.FindMessage(52, 27), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
-        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(52, 28), "", "", MMessage.FindMessage(52, 29), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 6), "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 7), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 8), "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 9), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 10), "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 11), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 16), "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 17), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 30), "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 31), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 32), "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 33), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 12), "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 13), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 18), "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 19), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 20), "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 21), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 22), "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 23), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 24), "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 25), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 26), "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 27), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
+        AddNewMoreInfo(mvarCode.Value, MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 28), "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 29), 0, 128, "", EMoreInfoType.EMITText, False, False, False, True, Now, Now)
 
 
         ' Five multi-line text fields. i is appended to the trimmed code and to the untrimmed
         ' label, giving five distinct codes.
         For i As Integer = 1 To 5
 
-            AddNewMoreInfo(mvarCode.Value, Trim$(MMessage.FindMessage(52, 14)) & i, "", "", MMessage.FindMessage(52, 15) & i, 0, 128, "", EMoreInfoType.EMITText, False, True, False, True, Now, Now)
+            AddNewMoreInfo(mvarCode.Value, Trim$(MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 14)) & i, "", "", MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 15) & i, 0, 128, "", EMoreInfoType.EMITText, False, True, False, True, Now, Now)
 
         Next
 
@@ -1902,16 +1902,16 @@ Partial Public Class GCompany
         ' Set in memory only; the Update in Init saves them, so these assignments must stay before
         ' that call.
         FreeBookSaleDiscount_CompanyCode.Value = Code.Value
-        FreeBookSaleDiscount_Code.Value = MMessage.FindMessage(52, 0)
+        FreeBookSaleDiscount_Code.Value = MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 0)
 
         FreeBookInfo1_CompanyCode.Value = Code.Value
-        FreeBookInfo1_Code.Value = MMessage.FindMessage(52, 2)
+        FreeBookInfo1_Code.Value = MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 2)
 
         FreeBookInfo2_CompanyCode.Value = Code.Value
-        FreeBookInfo2_Code.Value = MMessage.FindMessage(52, 4)
+        FreeBookInfo2_Code.Value = MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 4)
 
         TermBookInfo_CompanyCode.Value = Code.Value
-        TermBookInfo_Code.Value = MMessage.FindMessage(52, 6)
+        TermBookInfo_Code.Value = MMessage.FindMessage(EGDDomain.ECNDMoreInfo, 6)
 
         ' Must follow the payment types, because the EDTPayment entry reads _paymentTypesOrder.
         AddNewDataPresentation(Code, EDataType.EDTProductCategory)
@@ -2030,7 +2030,7 @@ Partial Public Class GCompany
         MyInfoList.CompanyCode.Value = mvarCode.Value
         MyInfoList.Code.Value = Code
         ' The list label is message domain 49 at the list type's numeric value.
-        MyInfoList.Label.Value = MMessage.FindMessage(49, Type)
+        MyInfoList.Label.Value = MMessage.FindMessage(EGDDomain.ECNDInfoList, Type)
         MyInfoList.Type = Type
 
         Call MyInfoList.AddNew(False)

@@ -134,17 +134,17 @@ Public Class GContract
 
         ' Only the empty string fails. A value of spaces passes.
         If mvarCompanyCode.Value = "" Then
-            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, 43, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GContract", "Mandatory")
+            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GContract", "Mandatory")
             Mandatory = False
         End If
 
         If mvarCode.Value = "" Then
-            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, 43, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GContract", "Mandatory")
+            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GContract", "Mandatory")
             Mandatory = False
         End If
 
         If mvarLabel.Value = "" Then
-            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, 43, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GContract", "Mandatory")
+            Call GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.EHSmallWarning, "GContract", "Mandatory")
             Mandatory = False
         End If
 

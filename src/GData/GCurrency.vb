@@ -374,27 +374,27 @@ Public Class GCurrency
         Dim TCurrency As GCurrency = New GCurrency()
         WOk = True
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, MessageEnum.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory", "", "", 0, "")
             WOk = False
         End If
         If WOk And mvarCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, MessageEnum.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory", "", "", 0, "")
             WOk = False
         End If
         If WOk And mvarCodeAlpha.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryCodeAlpha, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, MessageEnum.EMandatoryCodeAlpha, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory", "", "", 0, "")
             WOk = False
         End If
         If WOk And mvarLabel.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, MessageEnum.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory", "", "", 0, "")
             WOk = False
         End If
         If WOk And mvarCFormat.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryFormat, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, MessageEnum.EMandatoryFormat, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory", "", "", 0, "")
             WOk = False
         End If
         If WOk And mvarCurrencyType = GDeclaration.ECurrencyType.ECTNone Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryCurrencyType, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, MessageEnum.EMandatoryCurrencyType, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "Mandatory", "", "", 0, "")
             WOk = False
         End If
         If (WOk) Then
@@ -403,7 +403,7 @@ Public Class GCurrency
             If (mvarCodeIso.Value <> "") Then
                 If (GGlobal.MPayment.FindCurrencyByCodeIso(mvarCodeIso, TCurrency)) Then
                     If (TCurrency.Code.Value <> mvarCode.Value) Then
-                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EMandatoryCodeIso, GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod().Name, "", "", 0, "")
+                        GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, MessageEnum.EMandatoryCodeIso, GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType().Name, System.Reflection.MethodBase.GetCurrentMethod().Name, "", "", 0, "")
                         WOk = False
                     End If
                 End If
@@ -428,11 +428,11 @@ Public Class GCurrency
         ' The main currency and the euro currency can never be deleted. Both checks run, so each
         ' match sets the error.
         If GGlobal.GDI.MainCurrency.Code.Value = mvarCode.Value And GGlobal.GDI.MainCurrency.CompanyCode.Value = mvarCompanyCode.Value Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EValidateDelete, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "ValidateDelete", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, MessageEnum.EValidateDelete, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "ValidateDelete", "", "", 0, "")
             Ok = False
         End If
         If GGlobal.GDI.EuroCurrency.Code.Value = mvarCode.Value And GGlobal.GDI.EuroCurrency.CompanyCode.Value = mvarCompanyCode.Value Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EValidateDelete, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "ValidateDelete", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, MessageEnum.EValidateDelete, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "ValidateDelete", "", "", 0, "")
             Ok = False
         End If
         ValidateDelete = Ok
@@ -453,7 +453,7 @@ Public Class GCurrency
         Ok = True
         ' CurrencyPrecision must not exceed BusinessRound; the defaults 0.01 and 1 pass.
         If CurrencyPrecision.Value > BusinessRound.Value Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 15, MessageEnum.EValidateBusinessRound, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "ValidateBusinessRound", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, MessageEnum.EValidateBusinessRound, GBasic.GDeclaration.EErrorLevel.ELError, "GCurrency", "ValidateBusinessRound", "", "", 0, "")
             Ok = False
         End If
         ValidateBusinessRound = Ok

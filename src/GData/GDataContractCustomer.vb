@@ -1016,14 +1016,14 @@ Private Function Mandatory() As Boolean
     Dim Ret As Boolean = True
     If mvarCompanyCode.Value = "" Then
         GGlobal.GDI.Error.Init(GGlobal.MMessage, _
-                                42, _
+                                MyDomain, _
                                 Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.FATAL, _
                                 "GContractCustomer", "Mandatory")
         Ret = False
     End If
     If mvarCode.Value = "" Then
         GGlobal.GDI.Error.Init(GGlobal.MMessage, _
-                                42, _
+                                MyDomain, _
                                 Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.FATAL, _
                                 "GContractCustomer", "Mandatory")
         Ret = False
@@ -1031,7 +1031,7 @@ Private Function Mandatory() As Boolean
     ' Because of Ret, a missing name is not reported while either key is missing.
     If Ret And (mvarName.Value = "") Then
         GGlobal.GDI.Error.Init(GGlobal.MMessage, _
-                                42, _
+                                MyDomain, _
                                 Error_Renamed.EMandatoryName, GBasic.GDeclaration.EErrorLevel.FATAL, _
                                 "GContractCustomer", "Mandatory")
         Ret = False
@@ -1106,7 +1106,7 @@ Public Function ValidateContractCustomerSale() As Boolean
             ' caller cannot tell them apart.
             If Not Ret Then
                 GGlobal.GDI.Error.Init(GGlobal.MMessage, _
-                                       42, _
+                                       MyDomain, _
                                        Error_Renamed.EValidateSale, GBasic.GDeclaration.EErrorLevel.FATAL, _
                                        "GContractCustomer", "ValidateSale")
             End If

@@ -106,7 +106,7 @@ Public NotInheritable Class GDataProxy
         End If
 
         If GDataProxy._tickets(key) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.ProductNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetTicket", GBasic.GGBasic.GetCodeFromId(priceCategoryId).Value & " " & GBasic.GGBasic.GetCodeFromId(productId).Value & GBasic.GGBasic.GetValidityUnitFromId(productId).ToString, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.ProductNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetTicket", GBasic.GGBasic.GetCodeFromId(priceCategoryId).Value & " " & GBasic.GGBasic.GetCodeFromId(productId).Value & GBasic.GGBasic.GetValidityUnitFromId(productId).ToString, "", 0, "")
         End If
 
         Return GDataProxy._tickets(key)
@@ -145,7 +145,7 @@ Public NotInheritable Class GDataProxy
             If Not newTicket Is Nothing Then GDataProxy._tickets(GetTicketKeyA(priceCategoryId, newTicket, usage)) = newTicket
         End If
         If GDataProxy._tickets(key) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.ProductNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetTicket", GBasic.GGBasic.GetCodeFromId(priceCategoryId).Value & GBasic.GGBasic.GetCodeFromId(productCategoryId).Value & GBasic.GGBasic.GetCodeFromId(consumerCategoryId).Value & GBasic.GGBasic.GetCodeFromId(validityCategoryId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.ProductNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetTicket", GBasic.GGBasic.GetCodeFromId(priceCategoryId).Value & GBasic.GGBasic.GetCodeFromId(productCategoryId).Value & GBasic.GGBasic.GetCodeFromId(consumerCategoryId).Value & GBasic.GGBasic.GetCodeFromId(validityCategoryId).Value, "", 0, "")
         End If
 
         Return GDataProxy._tickets(key)
@@ -190,7 +190,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._paymentTypes(paymentTypeId) = newPaymentType
         End If
         If GDataProxy._paymentTypes(paymentTypeId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.PaymentTypeNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetPaymentType", GBasic.GGBasic.GetCodeFromId(paymentTypeId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.PaymentTypeNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetPaymentType", GBasic.GGBasic.GetCodeFromId(paymentTypeId).Value, "", 0, "")
         End If
         Return GDataProxy._paymentTypes(paymentTypeId)
     End Function
@@ -216,7 +216,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._currencies(currencyId) = newCurrency
         End If
         If GDataProxy._currencies(currencyId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.CurrencyNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetCurrency", GBasic.GGBasic.GetCodeFromId(currencyId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.CurrencyNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetCurrency", GBasic.GGBasic.GetCodeFromId(currencyId).Value, "", 0, "")
         End If
         Return GDataProxy._currencies(currencyId)
     End Function
@@ -237,7 +237,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._contractCustomers(b2bCustomerId) = newContractCustomer
         End If
         If GDataProxy._contractCustomers(b2bCustomerId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.ContractCustomerNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetContractCustomer", GBasic.GGBasic.GetCodeFromId(b2bCustomerId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.ContractCustomerNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetContractCustomer", GBasic.GGBasic.GetCodeFromId(b2bCustomerId).Value, "", 0, "")
         End If
         Return GDataProxy._contractCustomers(b2bCustomerId)
     End Function
@@ -258,7 +258,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._priceGroups(priceCategoryId) = newPriceGroup
         End If
         If GDataProxy._priceGroups(priceCategoryId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.PriceGroupNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetPriceGroup", GBasic.GGBasic.GetCodeFromId(priceCategoryId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.PriceGroupNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetPriceGroup", GBasic.GGBasic.GetCodeFromId(priceCategoryId).Value, "", 0, "")
         End If
         Return GDataProxy._priceGroups(priceCategoryId)
     End Function
@@ -281,7 +281,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._companies(companyId) = newCompany
         End If
         If GDataProxy._companies(companyId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.CompanyNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetCompany", GBasic.GGBasic.GetCodeFromId(companyId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.CompanyNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetCompany", GBasic.GGBasic.GetCodeFromId(companyId).Value, "", 0, "")
         End If
         Return GDataProxy._companies(companyId)
     End Function
@@ -299,7 +299,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._productTypes(productCategoryId) = newProductType
         End If
         If GDataProxy._productTypes(productCategoryId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.ProductTypeNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetProductType", GBasic.GGBasic.GetCodeFromId(productCategoryId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.ProductTypeNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetProductType", GBasic.GGBasic.GetCodeFromId(productCategoryId).Value, "", 0, "")
         End If
         Return GDataProxy._productTypes(productCategoryId)
     End Function
@@ -320,7 +320,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._customerTypes(consumerCategoryId) = newCustomerType
         End If
         If GDataProxy._customerTypes(consumerCategoryId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.CustomerTypeNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetCustomerType", GBasic.GGBasic.GetCodeFromId(consumerCategoryId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.CustomerTypeNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetCustomerType", GBasic.GGBasic.GetCodeFromId(consumerCategoryId).Value, "", 0, "")
         End If
         Return GDataProxy._customerTypes(consumerCategoryId)
     End Function
@@ -341,7 +341,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._units(validityCategoryId) = newUnit
         End If
         If GDataProxy._units(validityCategoryId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.UnitNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetUnit", GBasic.GGBasic.GetCodeFromId(validityCategoryId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.UnitNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetUnit", GBasic.GGBasic.GetCodeFromId(validityCategoryId).Value, "", 0, "")
         End If
         Return GDataProxy._units(validityCategoryId)
     End Function
@@ -362,7 +362,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._cashiers(userId) = newCashier
         End If
         If GDataProxy._cashiers(userId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.CashierNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetCashier", GBasic.GGBasic.GetCodeFromId(userId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.CashierNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetCashier", GBasic.GGBasic.GetCodeFromId(userId).Value, "", 0, "")
         End If
         Return GDataProxy._cashiers(userId)
     End Function
@@ -383,7 +383,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._moreInfos(attributeId) = newMoreInfo
         End If
         If GDataProxy._moreInfos(attributeId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.MoreInfoNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetMoreInfo", GBasic.GGBasic.GetCodeFromId(attributeId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.MoreInfoNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetMoreInfo", GBasic.GGBasic.GetCodeFromId(attributeId).Value, "", 0, "")
         End If
         Return GDataProxy._moreInfos(attributeId)
     End Function
@@ -404,7 +404,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._supports(mediumId) = newSupport
         End If
         If GDataProxy._supports(mediumId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.SupportNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetSupport", GBasic.GGBasic.GetCodeFromId(mediumId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.SupportNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetSupport", GBasic.GGBasic.GetCodeFromId(mediumId).Value, "", 0, "")
         End If
         Return GDataProxy._supports(mediumId)
     End Function
@@ -425,7 +425,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._cashDeskModels(saleProfileId) = newCashDeskModel
         End If
         If GDataProxy._cashDeskModels(saleProfileId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.CashDeskModelNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetCashDeskModel", GBasic.GGBasic.GetCodeFromId(saleProfileId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.CashDeskModelNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetCashDeskModel", GBasic.GGBasic.GetCodeFromId(saleProfileId).Value, "", 0, "")
         End If
         Return GDataProxy._cashDeskModels(saleProfileId)
     End Function
@@ -446,7 +446,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._cashDesks(cashDeskId) = newCashDesk
         End If
         If GDataProxy._cashDesks(cashDeskId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.CashDeskNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetCashDesk", GBasic.GGBasic.GetCodeFromId(cashDeskId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.CashDeskNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetCashDesk", GBasic.GGBasic.GetCodeFromId(cashDeskId).Value, "", 0, "")
         End If
         Return GDataProxy._cashDesks(cashDeskId)
     End Function
@@ -523,7 +523,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._calendars(key) = newCalendar
         End If
         If GDataProxy._calendars(key) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.CalendarNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetCalendar", Code.Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.CalendarNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetCalendar", Code.Value, "", 0, "")
         End If
         Return GDataProxy._calendars(key)
     End Function
@@ -537,7 +537,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._printingFormats(key) = newPrintingformat
         End If
         If GDataProxy._printingFormats(key) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.PrintingFormatNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetPrintingFormat", Code.Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.PrintingFormatNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetPrintingFormat", Code.Value, "", 0, "")
         End If
         Return GDataProxy._printingFormats(key)
     End Function
@@ -556,7 +556,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._validities(key) = newValidity
         End If
         If GDataProxy._validities(key) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.ValidityNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetValidity", Code.Value & Usage.ToString, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.ValidityNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetValidity", Code.Value & Usage.ToString, "", 0, "")
         End If
         Return GDataProxy._validities(key)
     End Function
@@ -602,7 +602,7 @@ Public NotInheritable Class GDataProxy
             End If
         End If
         If GDataProxy._groups(groupId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.GroupNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetGroup", GBasic.GGBasic.GetCodeFromId(groupId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.GroupNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetGroup", GBasic.GGBasic.GetCodeFromId(groupId).Value, "", 0, "")
         End If
         Return GDataProxy._groups(groupId)
     End Function
@@ -622,7 +622,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._infoLists(infoListId) = newInfoList
         End If
         If GDataProxy._infoLists(infoListId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.InfoListNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetInfoList", GBasic.GGBasic.GetCodeFromId(infoListId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.InfoListNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetInfoList", GBasic.GGBasic.GetCodeFromId(infoListId).Value, "", 0, "")
         End If
         Return GDataProxy._infoLists(infoListId)
     End Function
@@ -639,7 +639,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._infoListItems(infoListId) = newList
         End If
         If GDataProxy._infoListItems(infoListId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.InfoListItemsNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetInfoListItems", GBasic.GGBasic.GetCodeFromId(infoListId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.InfoListItemsNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetInfoListItems", GBasic.GGBasic.GetCodeFromId(infoListId).Value, "", 0, "")
         End If
         ' The cached List itself is returned, not a copy. Changing it changes what every later
         ' caller receives until Reset.
@@ -665,7 +665,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._infoItems(infoListItemId) = newInfoListItem
         End If
         If GDataProxy._infoItems(infoListItemId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.InfoListItemNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetInfoListItem", GBasic.GGBasic.GetChildCodeFromId(infoListItemId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.InfoListItemNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetInfoListItem", GBasic.GGBasic.GetChildCodeFromId(infoListItemId).Value, "", 0, "")
         End If
         Return GDataProxy._infoItems(infoListItemId)
     End Function
@@ -684,7 +684,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._actionPads(actionPadId) = newActionPad
         End If
         If GDataProxy._actionPads(actionPadId) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.ActionPadNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetActionPad", GBasic.GGBasic.GetCodeFromId(actionPadId).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.ActionPadNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetActionPad", GBasic.GGBasic.GetCodeFromId(actionPadId).Value, "", 0, "")
         End If
         Return GDataProxy._actionPads(actionPadId)
     End Function
@@ -710,7 +710,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._dataPresentation(key) = newDataPresentation
         End If
         If GDataProxy._dataPresentation(key) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.DataPresentationNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetDataPresentation", dataType.ToString, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.DataPresentationNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetDataPresentation", dataType.ToString, "", 0, "")
         End If
         Return GDataProxy._dataPresentation(key)
     End Function
@@ -731,7 +731,7 @@ Public NotInheritable Class GDataProxy
             GDataProxy._taxes(id) = newCurrency
         End If
         If GDataProxy._taxes(id) Is Nothing Then
-            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(81, CInt(Error_Renamed.TaxNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetTax", GBasic.GGBasic.GetCodeFromId(id).Value, "", 0, "")
+            UpgradeSupport.GBasicGBGlobal_definst.gB.Error.InitWithString(GGlobal.MMessage.FindMessage(EGDDomain.EGDDGDataProxy, CInt(Error_Renamed.TaxNotFound)), GBasic.GDeclaration.EErrorLevel.ELError, "GDataProxy", "GetTax", GBasic.GGBasic.GetCodeFromId(id).Value, "", 0, "")
         End If
         Return GDataProxy._taxes(id)
     End Function

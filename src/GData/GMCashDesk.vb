@@ -317,7 +317,7 @@ Friend Class GMCashDesk
 
         If bOk Then
             If nbrRows <> 1 Then
-                GDI.Error.Init(MMessage, 11, Error_Renamed.EFindMaster, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindMaster", CashDesk.CompanyCode.Value & " " & CashDesk.Code.Value & " " & TFunction, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindMaster, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindMaster", CashDesk.CompanyCode.Value & " " & CashDesk.Code.Value & " " & TFunction, "", 0, "")
 
                 bOk = False
             Else
@@ -472,7 +472,7 @@ Friend Class GMCashDesk
 
         If m_bOk Then
             If m_nbrRows <> 1 Then
-                GDI.Error.Init(MMessage, 11, Error_Renamed.EFindCentral, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCentral", CStr(p_companyCode.Value) & " " & CStr(m_type.Value), "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCentral, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCentral", CStr(p_companyCode.Value) & " " & CStr(m_type.Value), "", 0, "")
                 m_bOk = False
             Else
                 Call InitCashDesk(m_rs, p_cashDesk)
@@ -508,14 +508,14 @@ Friend Class GMCashDesk
         If bOk Then
             Select Case nbrRows
                 Case 0
-                    GDI.Error.Init(MMessage, 11, Error_Renamed.EFindCashDesk, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", CStr(CompanyCode.Value) & " " & CStr(Code.Value), "", 0, "")
+                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDesk, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", CStr(CompanyCode.Value) & " " & CStr(Code.Value), "", 0, "")
 
                     bOk = False
                 Case 1
                     InitCashDesk(MyResult, CashDesk)
                 Case Else
 
-                    GDI.Error.Init(MMessage, 11, Error_Renamed.EFindCashDesk, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", CStr(CompanyCode.Value) & " " & CStr(Code.Value), "", 0, "")
+                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDesk, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", CStr(CompanyCode.Value) & " " & CStr(Code.Value), "", 0, "")
 
                     bOk = False
             End Select
@@ -557,7 +557,7 @@ Friend Class GMCashDesk
             Call InitCashDesk(MyCashDesks, CashDesk)
         Else
             'error, no row created
-            GDI.Error.Init(MMessage, 11, Error_Renamed.EFindFirstCashDesk, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindFirstCashDesk", CompanyCode.Value, "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindFirstCashDesk, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindFirstCashDesk", CompanyCode.Value, "", 0, "")
             If Not MyCashDesks Is Nothing Then
                 MyCashDesks.Close()
             End If
@@ -1054,7 +1054,7 @@ Friend Class GMCashDesk
             Call InitCashDeskModel(MyCashDeskModels, CashDeskModel)
         Else
             'error, no row created
-            GDI.Error.Init(MMessage, 11, Error_Renamed.EFindFirstCashDeskModel, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindFirstCashDeskModel", CompanyCode.Value, "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindFirstCashDeskModel, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindFirstCashDeskModel", CompanyCode.Value, "", 0, "")
             MyCashDeskModels = Nothing
             bOk = False
         End If
@@ -1148,13 +1148,13 @@ Friend Class GMCashDesk
         If bOk Then
             Select Case nbrRows
                 Case 0
-                    GDI.Error.Init(MMessage, 11, Error_Renamed.EFindCashDeskModel, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDeskModel", "FindCashDeskModel", CStr(CompanyCode.Value) & " " & CStr(Code.Value), "", 0, "")
+                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDeskModel, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDeskModel", "FindCashDeskModel", CStr(CompanyCode.Value) & " " & CStr(Code.Value), "", 0, "")
 
                     bOk = False
                 Case 1
                     InitCashDeskModel(MyResult, CashDeskModel)
                 Case Else
-                    GDI.Error.Init(MMessage, 11, Error_Renamed.EFindCashDeskModel, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDeskModel", "FindCashDeskModel", CStr(CompanyCode.Value) & " " & CStr(Code.Value), "", 0, "")
+                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDeskModel, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDeskModel", "FindCashDeskModel", CStr(CompanyCode.Value) & " " & CStr(Code.Value), "", 0, "")
 
                     bOk = False
             End Select
@@ -1533,7 +1533,7 @@ Friend Class GMCashDesk
             Select Case nbr
                 Case 1
                 Case Else
-                    GDI.Error.Init(MMessage, 11, Error_Renamed.EFindLinkCompany, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindLinkCompany", CashDeskModel.CompanyCode.Value & " " & CashDeskModel.Code.Value & " " & Company.Code.Value, "", 0, "")
+                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindLinkCompany, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindLinkCompany", CashDeskModel.CompanyCode.Value & " " & CashDeskModel.Code.Value & " " & Company.Code.Value, "", 0, "")
                     bOk = False
             End Select
         End If
@@ -3702,13 +3702,13 @@ Friend Class GMCashDesk
         If bOk Then
             Select Case nbrRows
                 Case 0
-                    GDI.Error.Init(MMessage, 11, Error_Renamed.EFindCashDeskType, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", CStr(Code.Value), "", 0, "")
+                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDeskType, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", CStr(Code.Value), "", 0, "")
 
                     bOk = False
                 Case 1
                     InitCashDeskType(rs, CashDeskType)
                 Case Else
-                    GDI.Error.Init(MMessage, 11, Error_Renamed.EFindCashDeskType, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", CStr(Code.Value), "", 0, "")
+                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDeskType, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", CStr(Code.Value), "", 0, "")
 
                     bOk = False
             End Select

@@ -160,7 +160,7 @@ Friend Class GMCashier
         If MyResult = True Then
             If MyNbrResult <> 1 Then
                 'Error Not Found
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 4, CInt(Error_Renamed.EFindCashier), GBasic.GDeclaration.EErrorLevel.Fatal, "GMCashier", "FindCashier", CompanyCode.Value, "", 0, "")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, CInt(Error_Renamed.EFindCashier), GBasic.GDeclaration.EErrorLevel.Fatal, "GMCashier", "FindCashier", CompanyCode.Value, "", 0, "")
                 MyResult = False
             Else
                 Call InitCashier(MyRs, Cashier)
@@ -489,7 +489,7 @@ Friend Class GMCashier
         MyResult = GGlobal.MDB.ExecuteQueryWithResult(MyCommand, MyRs, MyNbrResult)
 
         If MyResult AndAlso MyNbrResult = 1 AndAlso CInt(MyRs.rdoColumns("Nbr").Value) <> 0 Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 4, CInt(Error_Renamed.EError_DeleteUsedProfile), GBasic.GDeclaration.EErrorLevel.Fatal, "GMCashier", "ValidateDeleteProfile", profile_CompanyCode.Value & " " & profile_Code.Value, "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, CInt(Error_Renamed.EError_DeleteUsedProfile), GBasic.GDeclaration.EErrorLevel.Fatal, "GMCashier", "ValidateDeleteProfile", profile_CompanyCode.Value & " " & profile_Code.Value, "", 0, "")
             MyResult = False
         End If
 

@@ -859,7 +859,7 @@ Class GMCompany
         If bOK Then
             ' nbr <> 1 covers both a missing code and a code stored more than once.
             If nbr <> 1 Then
-                GDI.Error.Init(MMessage, 1, 0, EErrorLevel.ELError, "GMCompany", "FindCompany", CompanyCode.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 0, EErrorLevel.ELError, "GMCompany", "FindCompany", CompanyCode.Value, "", 0, "")
                 bOK = False
             Else
                 InitFromResultSet(MyResult, Company)
@@ -946,7 +946,7 @@ Class GMCompany
         bOK = bOK And nbr > 0
 
         If Not bOK Then
-            GDI.Error.Init(MMessage, 1, 0, EErrorLevel.ELError, "GMCompany", "FindFirstCompany", Company.Code.Value, "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, 0, EErrorLevel.ELError, "GMCompany", "FindFirstCompany", Company.Code.Value, "", 0, "")
             bOK = False
         Else
             ' The cursor is set on the first row before it is read, so FindNext can then step from
@@ -1389,7 +1389,7 @@ Class GMCompany
         bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
         CloseResult(MyResult)
         If bOK And nbr > 0 Then
-            GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+            GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
             bOK = False
         End If
 
@@ -1400,7 +1400,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1412,7 +1412,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1424,7 +1424,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1436,7 +1436,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1448,7 +1448,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1460,7 +1460,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1472,7 +1472,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1484,7 +1484,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1496,7 +1496,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1510,7 +1510,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1522,7 +1522,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1534,7 +1534,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1546,7 +1546,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1562,7 +1562,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1574,7 +1574,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If
@@ -1586,7 +1586,7 @@ Class GMCompany
             bOK = MDB.ExecuteQueryWithResult(MySQL, MyResult, nbr)
             CloseResult(MyResult)
             If bOK And nbr > 0 Then
-                GDI.Error.Init(MMessage, 1, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 4, EErrorLevel.ELError, "GMCompany", "FindSaleAutorisation", Company.Code.Value, "", 0, "")
                 bOK = False
             End If
         End If

@@ -131,7 +131,7 @@ Friend Class GMContractCustomer
             ' is logged with the key.
             If MyCount <> 1 Then
                 ' Error : Not one and only one result
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 2, Error_renamed.EFindContractCustomer, EErrorLevel.ELError, "GMContractCustomer", "FindContractCustomer", CompanyCode.Value & " " & Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_renamed.EFindContractCustomer, EErrorLevel.ELError, "GMContractCustomer", "FindContractCustomer", CompanyCode.Value & " " & Code.Value)
                 '************
                 MyOk = False
             Else
@@ -1119,7 +1119,7 @@ Friend Class GMContractCustomer
         If MyOk Then
             If MyCount <> 1 Then
                 ' Error : Not one and only one result
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 2, Error_renamed.EFindContract, EErrorLevel.ELError, "GMContractCustomer", "FindContract", CompanyCode.Value & " " & Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_renamed.EFindContract, EErrorLevel.ELError, "GMContractCustomer", "FindContract", CompanyCode.Value & " " & Code.Value)
                 '************
                 MyOk = False
             Else
@@ -1183,7 +1183,7 @@ Friend Class GMContractCustomer
         If MyOk Then
             If MyCount <> 1 Then
                 ' Error : Not one and only one result
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 2, Error_renamed.EFindContractCustomer, EErrorLevel.ELError, "GMContractCustomer", "FindContract", CompanyCode.Value & " " & CustomerCode.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_renamed.EFindContractCustomer, EErrorLevel.ELError, "GMContractCustomer", "FindContract", CompanyCode.Value & " " & CustomerCode.Value)
                 '************
                 MyOk = False
             Else
@@ -1740,21 +1740,21 @@ Friend Class GMContractCustomer
             ' in the Select of GetObjectsPadPage.
             Select Case column.ColumnName
                 Case "MyCode"
-                    column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnCode)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnCode)
                 Case "MyCompanyCode"
-                    column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnCompanyCode)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnCompanyCode)
                 Case "Name"
-                    column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnName)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnName)
                 Case "PostCode"
-                    column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnZipCode)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnZipCode)
                 Case "Town"
-                    column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnTown)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnTown)
                 Case "Country"
-                    column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnCountry)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnCountry)
                 Case "ContractCustomerTypeLabel"
-                    column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnClientType)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnClientType)
                 Case "ExternalRef"
-                    column.Caption = GGlobal.MMessage.FindMessage(2, Error_renamed.EColumnExternalReference)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_renamed.EColumnExternalReference)
             End Select
         Next
 

@@ -56,7 +56,7 @@ Friend Class GMMoreInfo
         Dim rdoResult As GMDBResultSet = Nothing
 
         List = New GCollectionString
-        Dim strMess As String = GGlobal.MMessage.FindMessage(7, 4)
+        Dim strMess As String = GGlobal.MMessage.FindMessage(MyDomain, 4)
         SQLQuery = "SELECT CompanyCode,Code"
         SQLQuery = SQLQuery & " FROM MoreInfo"
         SQLQuery = SQLQuery & " WHERE InfoListCode" & InfoList.Code.VBtoSQLEgal()

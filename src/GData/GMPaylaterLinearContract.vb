@@ -173,7 +173,7 @@ Friend Class GMPaylaterLinearContract
         End If
 
         If Not OK Then
-            Call GDI.Error.Init(MMessage, 73, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GMPaylaterNoLinearContract", "FindContract", CompanyCode.Value & " " & Code.Value, "", 0, "")
+            Call GDI.Error.Init(MMessage, MyDomain, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GMPaylaterNoLinearContract", "FindContract", CompanyCode.Value & " " & Code.Value, "", 0, "")
         End If
 
         ' The result set is closed whether or not the lookup succeeded.

@@ -162,7 +162,7 @@ Friend Class GMPaylaterNoLinearContract
                 InitWithResult(myResult, Contract)
             End If
         Else
-            Call GDI.Error.Init(MMessage, 75, Error_Renamed.EFindContract, , "GMPaylaterNoLinearContract", "FindContract", CompanyCode.Value & " " & Code.Value)
+            Call GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindContract, , "GMPaylaterNoLinearContract", "FindContract", CompanyCode.Value & " " & Code.Value)
         End If
 
         If Not myResult Is Nothing Then myResult.Close()

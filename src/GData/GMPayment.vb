@@ -112,7 +112,7 @@ Friend Class GMPayment
         Result = MDB.ExecuteQueryWithResult(SqlString, MyResult, MyRowCount)
         If Result Then
             If MyRowCount <> 1 Then
-                GDI.Error.Init(MMessage, 12, Error_Renamed.EFindAccount, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindAccount", CompanyCode.Value + Code.Value)
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindAccount, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindAccount", CompanyCode.Value + Code.Value)
                 Result = False
             Else
                 initAccount(MyResult, Account)
@@ -377,7 +377,7 @@ Friend Class GMPayment
         Result = MDB.ExecuteQueryWithResult(SqlString, MyResult, MyRowCount)
         If Result Then
             If MyRowCount <> 1 Then
-                GDI.Error.Init(MMessage, 12, Error_Renamed.EFindCurrency, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindExchangeRateIn", BaseCurrency.Code.Value & " " & TCurrency.Code.Value)
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCurrency, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindExchangeRateIn", BaseCurrency.Code.Value & " " & TCurrency.Code.Value)
                 Result = False
             Else
                 Rate_Renamed.SQLToVB(MyResult.rdoColumns("Rate1In2").Value)
@@ -409,7 +409,7 @@ Friend Class GMPayment
 
         Result = MDB.ExecuteQueryWithResult(SqlString, CurrencyResult, MyRowCount)
         If MyRowCount = 0 Then
-            GDI.Error.Init(MMessage, 12, Error_Renamed.EFindCurrency, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindFirsCurrency")
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCurrency, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindFirsCurrency")
             If Not CurrencyResult Is Nothing Then
                 CurrencyResult.Close()
                 CurrencyResult = Nothing
@@ -496,7 +496,7 @@ Friend Class GMPayment
         Result = MDB.ExecuteQueryWithResult(SqlString, MyResult, MyRowCount)
         If Result Then
             If MyRowCount <> 1 Then
-                GDI.Error.Init(MMessage, 12, Error_Renamed.EFindCurrency, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindCurrency", Code.Value)
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCurrency, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindCurrency", Code.Value)
                 Result = False
             Else
                 InitCurrency(MyResult, TCurrency)
@@ -544,7 +544,7 @@ Friend Class GMPayment
         Result = MDB.ExecuteQueryWithResult(SqlString, MyResult, MyRowCount)
         If Result Then
             If MyRowCount <> 1 Then
-                GDI.Error.Init(MMessage, 12, Error_Renamed.EFindCurrency, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindCurrency", CodeAlpha.Value)
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCurrency, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindCurrency", CodeAlpha.Value)
                 Result = False
             Else
                 InitCurrency(MyResult, TCurrency)
@@ -570,7 +570,7 @@ Friend Class GMPayment
         Result = MDB.ExecuteQueryWithResult(SqlString, MyResult, MyRowCount)
         If Result Then
             If MyRowCount <> 1 Then
-                GDI.Error.Init(MMessage, 12, Error_Renamed.EFindCurrency, GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, CodeIso.Value)
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCurrency, GBasic.GDeclaration.EErrorLevel.ELError, Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, CodeIso.Value)
                 Result = False
             Else
                 InitCurrency(MyResult, TCurrency)
@@ -728,7 +728,7 @@ Friend Class GMPayment
         Result = MDB.ExecuteQueryWithResult(SqlString, MyResult, MyRowCount)
         If Result Then
             If MyRowCount <> 1 Then
-                GDI.Error.Init(MMessage, 12, Error_Renamed.EFindTax, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindTax", CompanyCode.Value + Code.Value)
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindTax, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindTax", CompanyCode.Value + Code.Value)
                 Result = False
             Else
                 InitTax(MyResult, Tax)
@@ -1037,7 +1037,7 @@ Friend Class GMPayment
         Result = MDB.ExecuteQueryWithResult(SqlString, MyResult, MyRowCount)
         If Result Then
             If MyRowCount <> 1 Then
-                GDI.Error.Init(MMessage, 12, Error_Renamed.EFindPaymentType, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindPaymentType", Code.Value)
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindPaymentType, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindPaymentType", Code.Value)
                 Result = False
             Else
                 InitPaymentType(MyResult, PaymentType)
@@ -1092,7 +1092,7 @@ Friend Class GMPayment
 
         Result = MDB.ExecuteQueryWithResult(SqlString, PaymentTypeResult, MyRowCount)
         If MyRowCount = 0 Then
-            GDI.Error.Init(MMessage, 12, Error_Renamed.EFindPaymentType, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindFirstPaymentType")
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindPaymentType, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindFirstPaymentType")
             If Not PaymentTypeResult Is Nothing Then
                 PaymentTypeResult.Close()
                 PaymentTypeResult = Nothing
@@ -1184,7 +1184,7 @@ Friend Class GMPayment
 
         Result = MDB.ExecuteQueryWithResult(SqlString, PaymentTypeToSaleResult, MyRowCount)
         If MyRowCount = 0 Then
-            GDI.Error.Init(MMessage, 12, Error_Renamed.EFindPaymentToSale, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindFirstPaymentTypeToSale")
+            GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindPaymentToSale, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindFirstPaymentTypeToSale")
             If Not PaymentTypeToSaleResult Is Nothing Then
                 PaymentTypeToSaleResult.Close()
                 PaymentTypeToSaleResult = Nothing
@@ -1305,7 +1305,7 @@ Friend Class GMPayment
             ' No period starting on or before TDate gives zero rows. In that case, as with
             ' duplicate start dates, TaxRate is set to 0 and False is returned.
             If MyRowCount <> 1 Then
-                GDI.Error.Init(MMessage, 12, Error_Renamed.EFindTaxRate, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindTaxRate", Code.Value)
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindTaxRate, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindTaxRate", Code.Value)
                 TaxRate.Value = 0
                 Result = False
             Else
@@ -1345,7 +1345,7 @@ Friend Class GMPayment
         Result = MDB.ExecuteQueryWithResult(SqlString, MyResult, MyRowCount)
         If Result Then
             If MyRowCount = 0 Then
-                GDI.Error.Init(MMessage, 12, Error_Renamed.EFindTaxCode, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindTaxCode", CStr(RateTax))
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindTaxCode, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "FindTaxCode", CStr(RateTax))
                 Result = False
             Else
                 TaxCode.SQLToVB(MyResult.rdoColumns("Code").Value)

@@ -643,7 +643,7 @@ Friend Class GMPriceGroup
                 RecordSetNumber = GGlobal.GDI.GDCB.ExecuteQueryWithResult(MySQL, RecordSet, NbrResult)
                 If RecordSetNumber Then
                     If NbrResult > 0 Then
-                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 8, Error_Renamed.EValidateLinkBlock, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "DeletePriceGroup")
+                        GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EValidateLinkBlock, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "DeletePriceGroup")
                         RecordSetNumber = False
                     End If
                 End If
@@ -661,7 +661,7 @@ Friend Class GMPriceGroup
                 RecordSetNumber = GGlobal.GDI.GDCBedDay.ExecuteQueryWithResult(MySQL, RecordSet, NbrResult)
                 If RecordSetNumber Then
                     If NbrResult > 0 Then
-                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 8, Error_Renamed.EValidateLinkBed, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "DeletePriceGroup")
+                        GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EValidateLinkBed, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "DeletePriceGroup")
                         RecordSetNumber = False
                     End If
                 End If
@@ -679,7 +679,7 @@ Friend Class GMPriceGroup
                 RecordSetNumber = GGlobal.GDI.GDCReservation.ExecuteQueryWithResult(MySQL, RecordSet, NbrResult)
                 If RecordSetNumber Then
                     If NbrResult > 0 Then
-                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 8, Error_Renamed.EValidateLinkReservation, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "DeletePriceGroup")
+                        GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EValidateLinkReservation, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "DeletePriceGroup")
                         RecordSetNumber = False
                     End If
                 End If
@@ -696,7 +696,7 @@ Friend Class GMPriceGroup
                 RecordSetNumber = GGlobal.GDI.GDCComm.ExecuteQueryWithResult(MySQL, RecordSet, NbrResult)
                 If RecordSetNumber Then
                     If NbrResult > 0 Then
-                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 8, Error_Renamed.EValidateLinkComm, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "DeletePriceGroup")
+                        GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EValidateLinkComm, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "DeletePriceGroup")
                         RecordSetNumber = False
                     End If
                 End If
@@ -728,7 +728,7 @@ Friend Class GMPriceGroup
                     End If
                 End If
                 If (RecordSetNumber And (NbrResult > 0)) Then
-                    GGlobal.GDI.Error.Init(GGlobal.MMessage, 8, Error_Renamed.EValidateLinkRide, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "DeletePriceGroup")
+                    GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EValidateLinkRide, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "DeletePriceGroup")
                     RecordSetNumber = False
                 End If
             End If
@@ -967,14 +967,14 @@ Friend Class GMPriceGroup
         WithPriceGroup = False
 
         'Text of links
-        Dim ContractCustomerLink As String = GGlobal.MMessage.FindMessage(8, Error_Renamed.ELblContractCustomer)
-        Dim BlockContractLink As String = GGlobal.MMessage.FindMessage(8, Error_Renamed.ELblBlockContract)
-        GGlobal.MMessage.FindMessage(8, Error_Renamed.ELblBedContract)
-        Dim BedDayContractLink As String = GGlobal.MMessage.FindMessage(8, Error_Renamed.ElblBedDayContract)
-        Dim ReservationContractLink As String = GGlobal.MMessage.FindMessage(8, Error_Renamed.ElblReservationContract)
-        Dim CashDeskModelLink As String = GGlobal.MMessage.FindMessage(8, Error_Renamed.ELblCashDeskModel)
-        Dim PriceGroupLink As String = GGlobal.MMessage.FindMessage(8, Error_Renamed.ELblPriceGroup)
-        Dim RideContractLink As String = GGlobal.MMessage.FindMessage(8, Error_Renamed.ElblRideContract)
+        Dim ContractCustomerLink As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblContractCustomer)
+        Dim BlockContractLink As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblBlockContract)
+        GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblBedContract)
+        Dim BedDayContractLink As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ElblBedDayContract)
+        Dim ReservationContractLink As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ElblReservationContract)
+        Dim CashDeskModelLink As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblCashDeskModel)
+        Dim PriceGroupLink As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ELblPriceGroup)
+        Dim RideContractLink As String = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.ElblRideContract)
 
         'Check Customer Contracts 
         MySQL = " SELECT CompanyCode,Contract_Code FROM ContractPriceGroup "
@@ -1205,7 +1205,7 @@ Friend Class GMPriceGroup
         End If
         If RecordSetNbr = True Then
             If Nbr <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 8, Error_Renamed.EFindPriceGroup, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "FindPriceGroup", CompanyCode.Value & " " & Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EFindPriceGroup, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "FindPriceGroup", CompanyCode.Value & " " & Code.Value)
                 RecordSetNbr = False
             Else
                 InitPriceGroup(RecordSet, PriceGroup)
@@ -1446,7 +1446,7 @@ Friend Class GMPriceGroup
         End If
         If Found = True Then
             If Nbr <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 8, Error_Renamed.EFindPrice, GBasic.GDeclaration.EErrorLevel.ELError, "GMPrice", "FindPrice", PriceGroup_CompanyCode.Value & " " & PriceGroup_Code.Value & " " & Ticket_Code.Value & " " & Ticket_MinUnit & " " & PeriodType_cal.Value & " " & PeriodType_Code.Value & " " & TCurrency_Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EFindPrice, GBasic.GDeclaration.EErrorLevel.ELError, "GMPrice", "FindPrice", PriceGroup_CompanyCode.Value & " " & PriceGroup_Code.Value & " " & Ticket_Code.Value & " " & Ticket_MinUnit & " " & PeriodType_cal.Value & " " & PeriodType_Code.Value & " " & TCurrency_Code.Value)
                 Found = False
             Else
                 InitPrice(RecordSet, Price)
@@ -1670,7 +1670,7 @@ Friend Class GMPriceGroup
         End If
         If ExistDefaultPriceGroup Then
             If Nbr <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 8, Error_Renamed.EFindDefaultPriceGroup, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "FindDefaultPriceGroup", CompanyCode.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EFindDefaultPriceGroup, GBasic.GDeclaration.EErrorLevel.ELError, "GMPriceGroup", "FindDefaultPriceGroup", CompanyCode.Value)
                 ExistDefaultPriceGroup = False
             Else
                 PriceGroup.CompanyCode.SQLToVB(RecordSet.rdoColumns("CompanyCode").Value)
@@ -1941,7 +1941,7 @@ Friend Class GMPriceGroup
         End If
 
         If Not Executed Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 8, Error_Renamed.EFindPriceWithDate, GBasic.GDeclaration.EErrorLevel.ELError, "GMPrice", "FindPriceWithDate", PriceGroup.CompanyCode.Value & " " & PriceGroup.Code.Value & " " & Ticket.Code.Value & " " & Ticket.MinUnit, " ")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EFindPriceWithDate, GBasic.GDeclaration.EErrorLevel.ELError, "GMPrice", "FindPriceWithDate", PriceGroup.CompanyCode.Value & " " & PriceGroup.Code.Value & " " & Ticket.Code.Value & " " & Ticket.MinUnit, " ")
         End If
 
         'Business End
@@ -2212,11 +2212,11 @@ Friend Class GMPriceGroup
         For Each column As DataColumn In table.Columns
             Select Case column.ColumnName
                 Case "MyCompanyCode"
-                    column.Caption = GGlobal.MMessage.FindMessage(8, Error_Renamed.EColumnCompanyCode)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.EColumnCompanyCode)
                 Case "MyCode"
-                    column.Caption = GGlobal.MMessage.FindMessage(8, Error_Renamed.EColumnCode)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.EColumnCode)
                 Case "Label"
-                    column.Caption = GGlobal.MMessage.FindMessage(8, Error_Renamed.EColumnName)
+                    column.Caption = GGlobal.MMessage.FindMessage(MyDomain, Error_Renamed.EColumnName)
             End Select
         Next
 

@@ -69,7 +69,7 @@ Friend Class GMPrinting
             ' carrying the key is recorded, and Background is left unchanged.
             If NbrEnr <> 1 Then
                 GGlobal.GDI.Error.Init( _
-                        GGlobal.MMessage, 10, Error_Renamed.EFindBackground, GBasic.GDeclaration.EErrorLevel.EInfo, _
+                        GGlobal.MMessage, MyDomain, Error_Renamed.EFindBackground, GBasic.GDeclaration.EErrorLevel.EInfo, _
                         "GMPrinting", "FindBackground", CompanyCode.Value & " " & PrinterType_Code & " " & Code.Value, "", 0, "")
                 Ok = False
             Else
@@ -109,7 +109,7 @@ Friend Class GMPrinting
             ' unchanged.
             If NbrEnr <> 1 Then
                 GGlobal.GDI.Error.Init(
-                     GGlobal.MMessage, 10, Error_Renamed.EFindPictureLoaded, GBasic.GDeclaration.EErrorLevel.EInfo,
+                     GGlobal.MMessage, MyDomain, Error_Renamed.EFindPictureLoaded, GBasic.GDeclaration.EErrorLevel.EInfo,
                      "GMPrinting", "FindPictureLoaded", CompanyCode.Value & " " & PrinterType_Code & " " & Code.Value, "", 0, "")
                 Ok = False
             Else
@@ -144,7 +144,7 @@ Friend Class GMPrinting
             ' Any count other than exactly one row is not found, and PrinterType is left
             ' unchanged.
             If NbrEnr <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 10, Error_Renamed.EFindPrinterType,
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EFindPrinterType,
                 GBasic.GDeclaration.EErrorLevel.EInfo, "GMPrinting", "FindPrinterType", Code, "",
             0, "")
                 FindPrinterType = False
@@ -182,7 +182,7 @@ Friend Class GMPrinting
             ' Any count other than exactly one row is not found, and PrintingFormat is left
             ' unchanged.
             If NbrEnr <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 10, Error_Renamed.EFindPrintingFormat,
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EFindPrintingFormat,
                 GBasic.GDeclaration.EErrorLevel.EInfo, "GMPrinting", "FindPrintingFormat", CompanyCode.Value & " " & Code.Value, "",
             0, "")
                 FindPrintingFormat = False
@@ -340,7 +340,7 @@ Friend Class GMPrinting
                 AnSQLResult.MoveNext()
             End While
         Else
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 10, Error_Renamed.EFindPrintingFormat,
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EFindPrintingFormat,
                 GBasic.GDeclaration.EErrorLevel.EInfo, "GMprinting", "FindPrintingFormatForOPOS", Ticket.CompanyCode.Value & " " & Ticket.Code.Value, "",
                0, "")
         End If
@@ -372,7 +372,7 @@ Friend Class GMPrinting
             ' Any count other than exactly one row is not found, and Support is left unchanged.
             If NbrEnr <> 1 Then
                 GGlobal.GDI.Error.Init(
-                        GGlobal.MMessage, 10, Error_Renamed.EFindSupport, GBasic.GDeclaration.EErrorLevel.EInfo,
+                        GGlobal.MMessage, MyDomain, Error_Renamed.EFindSupport, GBasic.GDeclaration.EErrorLevel.EInfo,
                         "GMPrinting", "FindSupport", CompanyCode.Value & " " & Code.Value, "", 0, "")
                 Ok = False
             Else
@@ -2470,7 +2470,7 @@ Friend Class GMPrinting
             ' chosen StartDate. Both cases are reported as not found, and Message is left
             ' unchanged.
             If NbrEnr <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 10, Error_Renamed.EfindAdvertMessage,
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EfindAdvertMessage,
                             GBasic.GDeclaration.EErrorLevel.EInfo, "GMTicket", "FindAdvertMessage", CompanyCode.Value & Code.Value, "",
                        0, "")
                 FindAdvertMessage = False
@@ -2689,7 +2689,7 @@ Friend Class GMPrinting
         If FindPaper Then
             ' Any count other than exactly one row is not found, and Paper is left unchanged.
             If NbrEnr <> 1 Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 10, Error_Renamed.EFindPaper,
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EFindPaper,
                               GBasic.GDeclaration.EErrorLevel.EInfo, "GMPrinting", "FindPaper", CompanyCode.Value & Code.Value, "",
                          0, "")
                 FindPaper = False
@@ -2731,7 +2731,7 @@ Friend Class GMPrinting
         ' Zero rows records an info-level error and clears the cursor, so a following
         ' FindNextPaper returns False.
         If NbrEnr = 0 Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 10, Error_Renamed.EFindFirstPaper,
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, Error_Renamed.EFindFirstPaper,
                               GBasic.GDeclaration.EErrorLevel.EInfo, "GMPrinting", "FindFirstPaper", Company.Code.Value, "",
                          0, "")
             If Not Paper_Result Is Nothing Then

@@ -125,7 +125,7 @@ Partial Friend Class GMTicket
                     StopValidityDate.Value = refValidity
                 Else
                     bRes = False
-                    GDI.Error.Init(MMessage, 5, 28, EErrorLevel.ELError, "GMTicket", "CalculateStopValidityDate", Ticket.CompanyCode.Value & " " & Ticket.Code.Value & " " & Str(Ticket.MinUnit))
+                    GDI.Error.Init(MMessage, MyDomain, 28, EErrorLevel.ELError, "GMTicket", "CalculateStopValidityDate", Ticket.CompanyCode.Value & " " & Ticket.Code.Value & " " & Str(Ticket.MinUnit))
                 End If
             End If
         ElseIf GGBasic.IsNewCashDesk Then
@@ -134,7 +134,7 @@ Partial Friend Class GMTicket
             StopValidityDate.Value = StartValidityDate.Value
         Else
             bRes = False
-            GDI.Error.Init(MMessage, 5, 12, EErrorLevel.ELError, "GMTicket", "CalculateStopValidityDate", Ticket.CompanyCode.Value & " " & Ticket.Code.Value & " " & Str(Ticket.MinUnit))
+            GDI.Error.Init(MMessage, MyDomain, 12, EErrorLevel.ELError, "GMTicket", "CalculateStopValidityDate", Ticket.CompanyCode.Value & " " & Ticket.Code.Value & " " & Str(Ticket.MinUnit))
         End If
 
         Return bRes
@@ -346,7 +346,7 @@ Partial Friend Class GMTicket
         If GResult = True Then
             If Count <> 0 Then
                 If ResultSet.rdoColumns("Res").Value <> 100 Then
-                    GDI.Error.Init(MMessage, 5, 8, EErrorLevel.ELError, "GMTicket", "EValidLinkPackage")
+                    GDI.Error.Init(MMessage, MyDomain, 8, EErrorLevel.ELError, "GMTicket", "EValidLinkPackage")
                     GResult = False
                 End If
             End If

@@ -227,19 +227,19 @@ Partial Friend Class GMTicket
             For Each Column As DataColumn In table.Columns
                 Select Case Column.ColumnName
                     Case "Name"
-                        Column.Caption = MMessage.FindMessage(5, 21)
+                        Column.Caption = MMessage.FindMessage(MyDomain, 21)
                     Case "MyCode"
-                        Column.Caption = MMessage.FindMessage(5, 22)
+                        Column.Caption = MMessage.FindMessage(MyDomain, 22)
                     Case "MyCompanyCode"
-                        Column.Caption = MMessage.FindMessage(5, 27)
+                        Column.Caption = MMessage.FindMessage(MyDomain, 27)
                     Case "Ticket_Usage"
-                        Column.Caption = MMessage.FindMessage(5, 23)
+                        Column.Caption = MMessage.FindMessage(MyDomain, 23)
                     Case "ProductCategoryLabel"
-                        Column.Caption = MMessage.FindMessage(5, 24)
+                        Column.Caption = MMessage.FindMessage(MyDomain, 24)
                     Case "CustomerCategoryLabel"
-                        Column.Caption = MMessage.FindMessage(5, 25)
+                        Column.Caption = MMessage.FindMessage(MyDomain, 25)
                     Case "ValidityCategoryLabel"
-                        Column.Caption = MMessage.FindMessage(5, 26)
+                        Column.Caption = MMessage.FindMessage(MyDomain, 26)
                 End Select
             Next
         End If

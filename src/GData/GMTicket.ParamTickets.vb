@@ -178,7 +178,7 @@ Partial Friend Class GMTicket
             ' Zero rows and several rows both fail with a user-level error, and ParamTicket is
             ' then left untouched.
             If NumberOfRecords <> GBasic.GDeclaration.EQueryNumberOfRecords.One Then
-                GDI.Error.Init(MMessage, 5, 7, EErrorLevel.ELError, "GMParamTicket", "FindParamTicket", PGCompanyCode.Value & PriceGroupCode.Value & TicketCode.Value & Str(MinUnit), "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 7, EErrorLevel.ELError, "GMParamTicket", "FindParamTicket", PGCompanyCode.Value & PriceGroupCode.Value & TicketCode.Value & Str(MinUnit), "", 0, "")
                 bTrans = False
             Else
                 InitParamTicket(MyResult, ParamTicket)

@@ -440,7 +440,7 @@ Partial Class GMTicket
         If success Then
             GMPrinting.InitPrintingFormat(RDOQuery, PrintingFormat)
         Else
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, 5, GBasic.GDeclaration.EErrorLevel.ELError,
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 5, GBasic.GDeclaration.EErrorLevel.ELError,
             "GMTicket", "FindPrintingFormat", Ticket.CompanyCode.Value & " " & Ticket.Code.Value & " " & CStr(PrinterTypeCode), "", 0, "")
         End If
 

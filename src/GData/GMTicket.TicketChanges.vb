@@ -215,7 +215,7 @@ Partial Friend Class GMTicket
                     ' is deleted because every step below requires GExecute.
                     If GNb > 0 Then
                         'Impossible de supprimer un service utilisé dans un contrat.
-                        GGlobal.GDI.Error.Init(GGlobal.MMessage, 5, 16, _
+                        GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 16, _
                                                GBasic.GDeclaration.EErrorLevel.ELError, _
                                                "GMTicket", "DeleteTicket", "", "", 0, "")
                         GExecute = False
@@ -466,12 +466,12 @@ Partial Friend Class GMTicket
         Dim GContractMessage As String
         Dim GIndex As Short
 
-        GMTicketMessage = GGlobal.MMessage.FindMessage(5, 9)
-        GGroupTicketMessage = GGlobal.MMessage.FindMessage(5, 10)
-        GPackageMessage = GGlobal.MMessage.FindMessage(5, 11)
-        GPrintingFormatMessage = GGlobal.MMessage.FindMessage(5, 13)
-        GSupportMessage = GGlobal.MMessage.FindMessage(5, 14)
-        GContractMessage = GGlobal.MMessage.FindMessage(5, 15)
+        GMTicketMessage = GGlobal.MMessage.FindMessage(MyDomain, 9)
+        GGroupTicketMessage = GGlobal.MMessage.FindMessage(MyDomain, 10)
+        GPackageMessage = GGlobal.MMessage.FindMessage(MyDomain, 11)
+        GPrintingFormatMessage = GGlobal.MMessage.FindMessage(MyDomain, 13)
+        GSupportMessage = GGlobal.MMessage.FindMessage(MyDomain, 14)
+        GContractMessage = GGlobal.MMessage.FindMessage(MyDomain, 15)
 
 
         ' These references are checked only for simple tickets. Group membership below is checked

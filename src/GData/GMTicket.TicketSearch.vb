@@ -50,7 +50,7 @@ Partial Class GMTicket
             If NbrTickets <> 1 Then
                 ' The info text joins company, code and Str(MinUnit). Str adds a leading space to
                 ' non-negative numbers, so company "C1", code "T1" and MinUnit 3 give "C1T1 3".
-                GDI.Error.Init(MMessage, 5, 3, GBasic.GDeclaration.EErrorLevel.Fatal, "GMTicket", "FindTicket", (CompanyCode.Value & Code.Value & Str(MinUnit)), "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 3, GBasic.GDeclaration.EErrorLevel.Fatal, "GMTicket", "FindTicket", (CompanyCode.Value & Code.Value & Str(MinUnit)), "", 0, "")
                 OK = False
             Else
                 Call InitAllPropertiesTicket(TicketResultSet, Ticket, PGCode.Value)
@@ -148,7 +148,7 @@ Partial Class GMTicket
 
         If OK Then
             If NbrTickets <> 1 Then
-                GDI.Error.Init(MMessage, 5, 3, GBasic.GDeclaration.EErrorLevel.Fatal, "GMTicket", "FindTicketWithOutKey", (CompanyCode.Value & Code.Value & Str(Usage)), "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 3, GBasic.GDeclaration.EErrorLevel.Fatal, "GMTicket", "FindTicketWithOutKey", (CompanyCode.Value & Code.Value & Str(Usage)), "", 0, "")
                 OK = False
             Else
                 Call InitAllPropertiesTicket(TicketResultSet, Ticket, PGCode.Value)
@@ -212,7 +212,7 @@ Partial Class GMTicket
             If NbrTickets <> 1 Then
                 ' The info text looks like "P1-C2-U3-05". ToString("00") pads Usage to two digits,
                 ' so 5 gives "05" while 123 stays "123".
-                GDI.Error.Init(MMessage, 5, 3, GBasic.GDeclaration.EErrorLevel.Fatal, "GMTicket", "FindTicketWithOutKey", String.Format("{0}-{1}-{2}-{3}", ProductTypeKey.Code, ConsumerTypeKey.Code, UnitKey.Code, Usage.ToString("00")), "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, 3, GBasic.GDeclaration.EErrorLevel.Fatal, "GMTicket", "FindTicketWithOutKey", String.Format("{0}-{1}-{2}-{3}", ProductTypeKey.Code, ConsumerTypeKey.Code, UnitKey.Code, Usage.ToString("00")), "", 0, "")
                 OK = False
             Else
                 Call InitAllPropertiesTicket(TicketResultSet, Ticket, PriceGroupKey.Code)

@@ -184,7 +184,7 @@ Partial Friend Class GMTicket
             If Count = 1 Then
                 InitUnitFromResultSet(UnitResult, Unit)
             Else
-                GDI.Error.Init(MMessage, 5, 2, EErrorLevel.EHSmallWarning, _
+                GDI.Error.Init(MMessage, MyDomain, 2, EErrorLevel.EHSmallWarning, _
                 "GMTicket", "FindUnit", CompanyCode.Value + Code.Value, "", 0, "")
                 Found = False
             End If

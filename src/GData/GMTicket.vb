@@ -220,7 +220,7 @@ Partial Class GMTicket
 
         If RFind Then
             If NbrOfRecords <> 1 Then
-                GDI.Error.Init(MMessage, 5, 0, GBasic.GDeclaration.EErrorLevel.EHSmallWarning, _
+                GDI.Error.Init(MMessage, MyDomain, 0, GBasic.GDeclaration.EErrorLevel.EHSmallWarning, _
                                 "GMTicket", "FindProductType", CompanyCode.Value & " " & Code.Value, "", 0, "")
                 RFind = False
             Else
@@ -682,7 +682,7 @@ Partial Class GMTicket
             ' Zero or several matches raise warning 5/1. The info text joins the company and code
             ' without a separator.
             If NbrOfRecords <> 1 Then
-                GDI.Error.Init(MMessage, 5, 1, GBasic.GDeclaration.EErrorLevel.EHSmallWarning, _
+                GDI.Error.Init(MMessage, MyDomain, 1, GBasic.GDeclaration.EErrorLevel.EHSmallWarning, _
                                "GMTicket", "FindCustomerType", CompanyCode.Value & Code.Value, "", 0, "")
                 RFind = False
             Else

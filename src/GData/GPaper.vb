@@ -182,17 +182,17 @@ Public Class GPaper
         Ok = True
 
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 45, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GPaper", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GPaper", "Mandatory", "", "", 0, "")
             Ok = False
         End If
 
         If Ok And mvarCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 45, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GPaper", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GPaper", "Mandatory", "", "", 0, "")
             Ok = False
         End If
 
         If Ok And mvarLabel.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 45, 2, GBasic.GDeclaration.EErrorLevel.ELError, "GPaper", "Mandatory", "", "", 0, "")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 2, GBasic.GDeclaration.EErrorLevel.ELError, "GPaper", "Mandatory", "", "", 0, "")
             Ok = False
         End If
 

@@ -358,20 +358,20 @@ Imports GBasic
     Private Function Mandatory() As Boolean
         Mandatory = True
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 0, , "GPriceGroup", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 0, , "GPriceGroup", "Mandatory")
             Mandatory = False
         End If
         If Mandatory And mvarCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 1, , "GPriceGroup", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 1, , "GPriceGroup", "Mandatory")
             Mandatory = False
         End If
         If Mandatory And mvarLabel.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 2, , "GPriceGroup", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 2, , "GPriceGroup", "Mandatory")
             Mandatory = False
         End If
         ' The reserved price group may keep type EPGTNone; every other group needs a type.
         If Mandatory And (mvarCode.Value <> GGlobal.GDI.ReservedPriceGroup.Value And (mvarPGType = EPriceGroupType.EPGTNone)) Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 3, , "GPriceGroup", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 3, , "GPriceGroup", "Mandatory")
             Mandatory = False
         End If
 
@@ -380,14 +380,14 @@ Imports GBasic
 
             ' A calendar reference needs both its company code and its code.
             If Mandatory And mvarCode.Value <> GGlobal.GDI.ReservedPriceGroup.Value And (mvarCalendar_CompanyCode.Value = "" Or mvarCalendar_Code.Value = "") Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 4, , "GPriceGroup", "Mandatory")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 4, , "GPriceGroup", "Mandatory")
                 Mandatory = False
             End If
 
             ' Only discount groups need a base price group, and both parts of its key must be
             ' filled.
             If Mandatory And mvarCode.Value <> GGlobal.GDI.ReservedPriceGroup.Value And (mvarPGType = EPriceGroupType.EPGDiscount And (mvarBPriceGroup_CompanyCode.Value = "" Or mvarBPriceGroup_Code.Value = "")) Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 5, , "GPriceGroup", "Mandatory")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 5, , "GPriceGroup", "Mandatory")
                 Mandatory = False
             End If
 
@@ -403,7 +403,7 @@ Imports GBasic
         ' The company's own price group (Company.PriceGroup_Code) cannot be deleted, because the
         ' company still refers to it.
         If b And Company.PriceGroup_Code.Value = mvarCode.Value Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 6, , "GPriceGroup", "ValidateDelete")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 6, , "GPriceGroup", "ValidateDelete")
             b = False
         End If
         ValidateDelete = b
@@ -416,16 +416,16 @@ Imports GBasic
         Dim DBPriceGroup As New GPriceGroup
         ValidateLinkPeriodType = True
         If mvarPGType <> EPriceGroupType.EPGDiscount Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 14, , "GPriceGroup", "ValidateLinkPeriodType")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 14, , "GPriceGroup", "ValidateLinkPeriodType")
             ValidateLinkPeriodType = False
         ElseIf mvarCompanyCode.Value <> PeriodType.CompanyCode.Value Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 15, , "GPriceGroup", "ValidateLinkPeriodType")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 15, , "GPriceGroup", "ValidateLinkPeriodType")
             ValidateLinkPeriodType = False
         Else
             ' If the base group is not found, the result is False and this method sets no message.
             ValidateLinkPeriodType = GGlobal.GDI.FindPriceGroup(mvarCompanyCode, mvarBPriceGroup_Code, DBPriceGroup)
             If ValidateLinkPeriodType AndAlso DBPriceGroup.Calendar_Code.Value <> PeriodType.Calendar_Code.Value Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 16, , "GPriceGroup", "ValidateLinkPeriodType")
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 16, , "GPriceGroup", "ValidateLinkPeriodType")
                 ValidateLinkPeriodType = False
             End If
         End If
@@ -504,11 +504,11 @@ Imports GBasic
         ValidateCopyPrices = True
         If ValidateCopyPrices Then
             If mvarCalendar_Code.Value <> CopyPriceGroup.Calendar_Code.Value Then
-                GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 12, , "GPriceGroup", "ValidateCopyPrices", mvarCalendar_Code.Value)
+                GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 12, , "GPriceGroup", "ValidateCopyPrices", mvarCalendar_Code.Value)
                 ValidateCopyPrices = False
             End If
         Else
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 34, 17, , "GPriceGroup", "ValidateCopyPrices", mvarCode.Value)
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, 17, , "GPriceGroup", "ValidateCopyPrices", mvarCode.Value)
             ValidateCopyPrices = False
         End If
     End Function

@@ -65,7 +65,7 @@ Friend Class GServiceDef
             .Flag.Value = Flag
             ' The label text is message number CInt(NumLabel) in group 59. The numeric value of
             ' the EServiceLabel member, not its name, decides which text is stored.
-            .Label.Value = GGlobal.MMessage.FindMessage(59, CInt(NumLabel))
+            .Label.Value = GGlobal.MMessage.FindMessage(EGDDomain.ECNCServiceLabel, CInt(NumLabel))
             '18/11/2013 gérer le cas where update existing data
             If mode = CreateServiceModeEnum.UpdateLabelOnly Then
                 ' The Return inside the With block leaves the function here. In this mode no

@@ -108,18 +108,18 @@ Public Class GSupport
         MyMandatory = True
 
         If CompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 26, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GSupport", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GSupport", "Mandatory")
             MyMandatory = False
         End If
 
         If MyMandatory And Code.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 26, EError.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GSupport", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GSupport", "Mandatory")
             MyMandatory = False
         End If
 
         If MyMandatory And Label.Value = "" Then
 
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 26, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GSupport", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GSupport", "Mandatory")
             MyMandatory = False
 
         End If

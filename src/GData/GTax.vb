@@ -167,17 +167,17 @@ Imports GDevice
         MyMandatory = True
 
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 16, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GTax", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GTax", "Mandatory")
             MyMandatory = False
         End If
 
         If MyMandatory And mvarCode.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 16, EError.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GTax", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GTax", "Mandatory")
             MyMandatory = False
         End If
 
         If MyMandatory And mvarLabel.Value = "" Then
-            GGlobal.GDI.Error.Init(GGlobal.MMessage, 16, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GTax", "Mandatory")
+            GGlobal.GDI.Error.Init(GGlobal.MMessage, MyDomain, EError.EMandatoryLabel, GBasic.GDeclaration.EErrorLevel.ELError, "GTax", "Mandatory")
             MyMandatory = False
         End If
 
