@@ -472,7 +472,7 @@ Friend Class GMCashDesk
 
         If m_bOk Then
             If m_nbrRows <> 1 Then
-                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCentral, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCentral", CStr(p_companyCode.Value) & " " & CStr(m_type.Value), "", 0, "")
+                GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCentral, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCentral", p_companyCode.Value & " " & m_type.Value, "", 0, "")
                 m_bOk = False
             Else
                 Call InitCashDesk(m_rs, p_cashDesk)
@@ -508,14 +508,14 @@ Friend Class GMCashDesk
         If bOk Then
             Select Case nbrRows
                 Case 0
-                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDesk, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", CStr(CompanyCode.Value) & " " & CStr(Code.Value), "", 0, "")
+                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDesk, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", CompanyCode.Value & " " & Code.Value, "", 0, "")
 
                     bOk = False
                 Case 1
                     InitCashDesk(MyResult, CashDesk)
                 Case Else
 
-                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDesk, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", CStr(CompanyCode.Value) & " " & CStr(Code.Value), "", 0, "")
+                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDesk, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", CompanyCode.Value & " " & Code.Value, "", 0, "")
 
                     bOk = False
             End Select
@@ -1148,13 +1148,13 @@ Friend Class GMCashDesk
         If bOk Then
             Select Case nbrRows
                 Case 0
-                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDeskModel, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDeskModel", "FindCashDeskModel", CStr(CompanyCode.Value) & " " & CStr(Code.Value), "", 0, "")
+                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDeskModel, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDeskModel", "FindCashDeskModel", CompanyCode.Value & " " & Code.Value, "", 0, "")
 
                     bOk = False
                 Case 1
                     InitCashDeskModel(MyResult, CashDeskModel)
                 Case Else
-                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDeskModel, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDeskModel", "FindCashDeskModel", CStr(CompanyCode.Value) & " " & CStr(Code.Value), "", 0, "")
+                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDeskModel, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDeskModel", "FindCashDeskModel", CompanyCode.Value & " " & Code.Value, "", 0, "")
 
                     bOk = False
             End Select
@@ -3702,13 +3702,13 @@ Friend Class GMCashDesk
         If bOk Then
             Select Case nbrRows
                 Case 0
-                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDeskType, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", CStr(Code.Value), "", 0, "")
+                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDeskType, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", Code.Value, "", 0, "")
 
                     bOk = False
                 Case 1
                     InitCashDeskType(rs, CashDeskType)
                 Case Else
-                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDeskType, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", CStr(Code.Value), "", 0, "")
+                    GDI.Error.Init(MMessage, MyDomain, Error_Renamed.EFindCashDeskType, GBasic.GDeclaration.EErrorLevel.ELError, "GMCashDesk", "FindCashDesk", Code.Value, "", 0, "")
 
                     bOk = False
             End Select
