@@ -131,7 +131,7 @@ namespace Torvozo.CashDeskApplication
                     OneToOneRelationStruct selectedDisplayType = AvailableDisplayTypes[0];
                     foreach (OneToOneRelationStruct availableDisplayType in AvailableDisplayTypes)
                     {
-                        if ((CustomerDisplayTypeEnum)(object)availableDisplayType.RelatedObject == _customerDisplayConfiguration.DisplayType)
+                        if ((CustomerDisplayTypeEnum)availableDisplayType.RelatedObject == _customerDisplayConfiguration.DisplayType)
                         {
                             selectedDisplayType = availableDisplayType;
                             break;
@@ -143,7 +143,7 @@ namespace Torvozo.CashDeskApplication
                 {
                     // When no port matches the stored channel, CommunicationChannel keeps its
                     // previous value.
-                    if ((string)(object)communicationChannel.RelatedObject == _customerDisplayConfiguration.CommunicationChannel)
+                    if ((string)communicationChannel.RelatedObject == _customerDisplayConfiguration.CommunicationChannel)
                     {
                         CommunicationChannel = communicationChannel;
                         break;
@@ -209,8 +209,8 @@ namespace Torvozo.CashDeskApplication
             }
 
             _customerDisplayConfiguration.CustomerDisplayEnabled = CustomerDisplayEnabled;
-            _customerDisplayConfiguration.CommunicationChannel = (string)(object)CommunicationChannel.RelatedObject;
-            _customerDisplayConfiguration.DisplayType = (CustomerDisplayTypeEnum)(object)DisplayType.RelatedObject;
+            _customerDisplayConfiguration.CommunicationChannel = (string)CommunicationChannel.RelatedObject;
+            _customerDisplayConfiguration.DisplayType = (CustomerDisplayTypeEnum)DisplayType.RelatedObject;
             _customerDisplayConfiguration.EndTransactionMessageLine1 = EndTransactionMessageLine1;
             _customerDisplayConfiguration.EndTransactionMessageLine2 = EndTransactionMessageLine2;
             _customerDisplayConfiguration.DisplayTimeEndTransactionMessage = DisplayTimeEndTransactionMessage;
