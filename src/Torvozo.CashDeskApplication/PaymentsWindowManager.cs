@@ -626,7 +626,7 @@ namespace Torvozo.CashDeskApplication
                 _remainingAmountInMainCurrency = _initialAmountInMainCurrency;
                 _payments.Clear();
 
-                CurrencyView _mainCurrency = CurrencyServiceManager.MyInstance.GetMainCurrency(_currentContext.Login);
+                CurrencyView mainCurrency = CurrencyServiceManager.MyInstance.GetMainCurrency(_currentContext.Login);
                 decimal lastNegativeAmount = decimal.Zero;
 
                 PaymentOperationView[] paymentOperations = CashDeskServices.TransactionServiceManager.MyInstance.GetPaymentOperations(_currentContext.Login, _currentContext.Shift, _currentContext.Transaction);
@@ -659,7 +659,7 @@ namespace Torvozo.CashDeskApplication
                 this.OnPropertyChanged(new PropertyChangedEventArgs("Payments"));
 
                 //Update RemainingAmountValue
-                string remainingAmountValueToSet = CurrencyServiceManager.MyInstance.Format(_remainingAmountInMainCurrency, _mainCurrency);
+                string remainingAmountValueToSet = CurrencyServiceManager.MyInstance.Format(_remainingAmountInMainCurrency, mainCurrency);
                 this.RemainingAmountValue.Text = (!string.IsNullOrEmpty(remainingAmountValueToSet)) ? remainingAmountValueToSet : string.Empty;
                 this.OnPropertyChanged(new PropertyChangedEventArgs("RemainingAmountValue"));
 
@@ -669,7 +669,7 @@ namespace Torvozo.CashDeskApplication
                 // mode. Otherwise the text is cleared.
                 if (!_isPaymentBalance && _remainingAmountInMainCurrency == decimal.Zero)
                 {
-                    moneyBackAmountToSet = CurrencyServiceManager.MyInstance.Format(Math.Abs(lastNegativeAmount), _mainCurrency);
+                    moneyBackAmountToSet = CurrencyServiceManager.MyInstance.Format(Math.Abs(lastNegativeAmount), mainCurrency);
                 }
                 if (moneyBackAmountToSet != this.MoneyBackAmount.Text)
                 {
@@ -680,11 +680,11 @@ namespace Torvozo.CashDeskApplication
                 _withPriceConcat = false;
 
                 //Set current amount
-                CurrencyView _currentCurrency = _currentPaymentTypeView != null ? CurrencyServiceManager.MyInstance.GetCurrency(_currentContext.Login, _currentPaymentTypeView.CurrencyId) : null;
+                CurrencyView currentCurrency = _currentPaymentTypeView != null ? CurrencyServiceManager.MyInstance.GetCurrency(_currentContext.Login, _currentPaymentTypeView.CurrencyId) : null;
                 // The remaining amount, converted into the current type's currency, is proposed as
                 // the amount of the next payment. This replaces any amount that was being typed.
-                decimal _currentAmount = CurrencyServiceManager.MyInstance.Convert(_remainingAmountInMainCurrency, _mainCurrency, _currentCurrency);
-                SetCurrentAmount(_currentAmount);
+                decimal currentAmount = CurrencyServiceManager.MyInstance.Convert(_remainingAmountInMainCurrency, mainCurrency, currentCurrency);
+                SetCurrentAmount(currentAmount);
 
                 HelperClass.UpdateActionPadButtonsGeneric(_currentContext.Login, this, PaymentsPad);
             }
@@ -856,9 +856,9 @@ namespace Torvozo.CashDeskApplication
             }
             UpdateCapturedValue();
 
-            CurrencyView _currentCurrency = _currentPaymentTypeView != null ? CurrencyServiceManager.MyInstance.GetCurrency(_currentContext.Login, _currentPaymentTypeView.CurrencyId) : null;
+            CurrencyView currentCurrency = _currentPaymentTypeView != null ? CurrencyServiceManager.MyInstance.GetCurrency(_currentContext.Login, _currentPaymentTypeView.CurrencyId) : null;
             // The amount is formatted in the current type's currency, not the main currency.
-            string amountString = CurrencyServiceManager.MyInstance.Format(_currentPaymentOperation.Amount, _currentCurrency);
+            string amountString = CurrencyServiceManager.MyInstance.Format(_currentPaymentOperation.Amount, currentCurrency);
             this.CurrentPaymentValue.Text = amountString != null ? amountString : string.Empty;
             this.OnPropertyChanged(new PropertyChangedEventArgs("CurrentPaymentValue"));
             UpdateEnabledActions();
