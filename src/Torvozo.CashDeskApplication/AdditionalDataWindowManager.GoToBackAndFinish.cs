@@ -267,8 +267,7 @@ namespace Torvozo.CashDeskApplication
 				// so the method returns false without closing.
 				if (_productOperation != null && _currentControlContext == CurrentControlContext.SaleAttributes)
 				{
-					Guid myGuid = Guid.NewGuid();
-					var attribute = new AttributeView(myGuid.ToString(), _currentAttribute.AttributeTypeView.StringRepresentation, _currentAttribute.AttributeTypeView.Id, _currentAttribute.Value, 0);
+					var attribute = new AttributeView(Guid.NewGuid().ToString(), _currentAttribute.AttributeTypeView.StringRepresentation, _currentAttribute.AttributeTypeView.Id, _currentAttribute.Value, 0);
 					// A skipped value is saved with a null value rather than as whatever the field
 					// held.
 					if (_currentAttribute.ValueSkipped)
@@ -322,8 +321,7 @@ namespace Torvozo.CashDeskApplication
 								var transactionAttribute = _transactionArray[i];
 								if (transactionAttribute.AttributeTypeView != null)
 								{
-									Guid myGuid = Guid.NewGuid();
-									var attribute = new AttributeView(myGuid.ToString(), transactionAttribute.AttributeTypeView.StringRepresentation, transactionAttribute.AttributeTypeView.Id, transactionAttribute.Value, 0);
+									var attribute = new AttributeView(Guid.NewGuid().ToString(), transactionAttribute.AttributeTypeView.StringRepresentation, transactionAttribute.AttributeTypeView.Id, transactionAttribute.Value, 0);
 									if (transactionAttribute.ValueSkipped)
 									{
 										attribute.Value = null;
@@ -352,8 +350,7 @@ namespace Torvozo.CashDeskApplication
 							return EndFinishProcessError(validationView);
 						}
 
-						Guid myGuid = Guid.NewGuid();
-						var attribute = new AttributeView(myGuid.ToString(), _currentAttribute.AttributeTypeView.StringRepresentation, _currentAttribute.AttributeTypeView.Id, _currentAttribute.Value, 0);
+						var attribute = new AttributeView(Guid.NewGuid().ToString(), _currentAttribute.AttributeTypeView.StringRepresentation, _currentAttribute.AttributeTypeView.Id, _currentAttribute.Value, 0);
 						if (_currentAttribute.ValueSkipped)
 						{
 							attribute.Value = null;
@@ -397,8 +394,7 @@ namespace Torvozo.CashDeskApplication
 								var manualCancellationAttribute = _mainManualCancellationArray[i];
 								if (manualCancellationAttribute.AttributeTypeView != null)
 								{
-									Guid myGuid = Guid.NewGuid();
-									var attribute = new AttributeView(myGuid.ToString(), manualCancellationAttribute.AttributeTypeView.StringRepresentation, manualCancellationAttribute.AttributeTypeView.Id, manualCancellationAttribute.Value, 0);
+									var attribute = new AttributeView(Guid.NewGuid().ToString(), manualCancellationAttribute.AttributeTypeView.StringRepresentation, manualCancellationAttribute.AttributeTypeView.Id, manualCancellationAttribute.Value, 0);
 									if (manualCancellationAttribute.ValueSkipped)
 									{
 										attribute.Value = null;
@@ -417,8 +413,7 @@ namespace Torvozo.CashDeskApplication
 
 					if (_mainMedium != null && _mainMedium.AttributeTypeView != null)
 					{
-						Guid myGuid = Guid.NewGuid();
-						var attribute = new AttributeView(myGuid.ToString(), _mainMedium.AttributeTypeView.StringRepresentation, _mainMedium.AttributeTypeView.Id, _mainMedium.Value, 0);
+						var attribute = new AttributeView(Guid.NewGuid().ToString(), _mainMedium.AttributeTypeView.StringRepresentation, _mainMedium.AttributeTypeView.Id, _mainMedium.Value, 0);
 						if (_mainMedium.ValueSkipped)
 						{
 							attribute.Value = null;
@@ -605,8 +600,7 @@ namespace Torvozo.CashDeskApplication
 								var manualCancellationAttribute = _additionalManualCancellationArray[i];
 								if (manualCancellationAttribute.AttributeTypeView != null)
 								{
-									Guid myGuid = Guid.NewGuid();
-									var attribute = new AttributeView(myGuid.ToString(), manualCancellationAttribute.AttributeTypeView.StringRepresentation, manualCancellationAttribute.AttributeTypeView.Id, manualCancellationAttribute.Value, 0);
+									var attribute = new AttributeView(Guid.NewGuid().ToString(), manualCancellationAttribute.AttributeTypeView.StringRepresentation, manualCancellationAttribute.AttributeTypeView.Id, manualCancellationAttribute.Value, 0);
 									if (manualCancellationAttribute.ValueSkipped)
 									{
 										attribute.Value = null;
@@ -642,8 +636,7 @@ namespace Torvozo.CashDeskApplication
 							return EndFinishProcessError(validationView);
 						}
 
-						Guid myGuid = Guid.NewGuid();
-						var attribute = new AttributeView(myGuid.ToString(), _currentAttribute.AttributeTypeView.StringRepresentation, _currentAttribute.AttributeTypeView.Id, _currentAttribute.Value, 0);
+						var attribute = new AttributeView(Guid.NewGuid().ToString(), _currentAttribute.AttributeTypeView.StringRepresentation, _currentAttribute.AttributeTypeView.Id, _currentAttribute.Value, 0);
 						if (_currentAttribute.ValueSkipped)
 						{
 							attribute.Value = null;
@@ -703,8 +696,7 @@ namespace Torvozo.CashDeskApplication
 								int index = Math.Abs(attributeAux.AdditionalProductQuantity) * attributeAux.IndexQuantity + attributeAux.IndexAdditionalProductQuantity + 1;
 								if (attributeAux.AttributeTypeView != null)
 								{
-									Guid myGuid = Guid.NewGuid();
-									var attribute = new AttributeView(myGuid.ToString(), attributeAux.AttributeTypeView.StringRepresentation, attributeAux.AttributeTypeView.Id, attributeAux.Value, index);
+									var attribute = new AttributeView(Guid.NewGuid().ToString(), attributeAux.AttributeTypeView.StringRepresentation, attributeAux.AttributeTypeView.Id, attributeAux.Value, index);
 									if (attributeAux.ValueSkipped)
 									{
 										attribute.Value = null;

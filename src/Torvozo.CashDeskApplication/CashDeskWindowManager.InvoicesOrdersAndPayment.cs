@@ -192,8 +192,7 @@ namespace Torvozo.CashDeskApplication
                             }
                             else // Printing in the case of a sale => transaction.OrderId= null => Generating a Guid (to avoid conflicts where multiple printing are launched in same time)
                             {
-                                Guid randomGuid = Guid.NewGuid();
-                                fileName = randomGuid.ToString();
+                                fileName = Guid.NewGuid().ToString();
                             }
 
                             fileName += ".pdf";

@@ -736,8 +736,7 @@ namespace Torvozo.CashDeskApplication
                 ListItemView listPrint = new ListItemView("PrintOnly", FindMessage(LocalizationEnum.PrintOnly));
                 ListItemView[] listItemViews = { listMail, listPrint };
                 // A new Guid gives the list attribute a unique name each time.
-                Guid myGuid = Guid.NewGuid();
-                using (IListDataControlManager listManager = HelperClass.GetListAttributeTypeViewControlManager(new ListAttributeTypeView(myGuid.ToString(), null, listPrint, AttributeValueRestrictionsEnum.Mandatory, listItemViews, false, false, null)))
+                using (IListDataControlManager listManager = HelperClass.GetListAttributeTypeViewControlManager(new ListAttributeTypeView(Guid.NewGuid().ToString(), null, listPrint, AttributeValueRestrictionsEnum.Mandatory, listItemViews, false, false, null)))
                 {
                     using (ControlListData controlList = new ControlListData(listManager))
                     {
