@@ -343,8 +343,7 @@ namespace Torvozo.CashDeskApplication
             Controls4LoginWindowEnum hiddenControls = Controls4LoginWindowEnum.SaleProfileCombo | Controls4LoginWindowEnum.SaleProfilePassword | Controls4LoginWindowEnum.UserTextBox | Controls4LoginWindowEnum.UserPassword;
             foreach (AttributeTypeView attributeType in attributeTypes)
             {
-                string id = attributeType.Id;
-                switch (id)
+                switch (attributeType.Id)
                 {
                     case _cSaleProfileAttributeType:
                         _saleProfileAttributeType = attributeType;
@@ -471,9 +470,7 @@ namespace Torvozo.CashDeskApplication
                         AttributeView attribute = new AttributeView();
                         attribute.AttributeTypeId = _cMessageRequiredAttributeType;
                         attribute.Value = RequiredMessage;
-                        AttributeTypeView[] attributeTypes2 =
-                            LoginServiceManager.MyInstance.SetLoginAttribute(_autoLogon != null ? _autoLogon : _contextLogin, attribute);
-                        UpdateLoginAttributeTypes(attributeTypes2);
+                        UpdateLoginAttributeTypes(LoginServiceManager.MyInstance.SetLoginAttribute(_autoLogon != null ? _autoLogon : _contextLogin, attribute));
                         break;
                 }
             }

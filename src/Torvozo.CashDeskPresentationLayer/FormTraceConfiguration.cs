@@ -41,8 +41,7 @@ namespace Torvozo.CashDeskPresentationLayer
 			// level:" stays.
 			if (!DesignMode)
 			{
-				string colon = LocalizedText.Colon;
-				labelTraceLevel.Text = FindMessage(LocalizationEnum.TraceLevel) + colon;
+				labelTraceLevel.Text = FindMessage(LocalizationEnum.TraceLevel) + LocalizedText.Colon;
 			}
 
 			// Items are the TraceLevel values themselves, so SelectedItem casts straight back to
