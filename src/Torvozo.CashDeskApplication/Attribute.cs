@@ -6,7 +6,7 @@ using Torvozo.Services;
 using System.Windows.Forms;
 using Torvozo.PresentationLayer;
 using Services2 = Torvozo.CashDeskServices;
-using Application1 = Torvozo.Application;
+using TorvozoApplication = Torvozo.Application;
 using PresentationLayer = Torvozo.PresentationLayer;
 using TorvoZo.Windows.Forms;
 using System.IO;
@@ -48,7 +48,7 @@ namespace Torvozo.CashDeskApplication
         /// Shared by all instances and keyed by attribute type id, so attributes of the same pad
         /// type reuse one window manager and one form.
         /// </summary>
-        private static Dictionary<string, Application1.ObjectPadWindowManager> _objectPadWindowManagers;
+        private static Dictionary<string, TorvozoApplication.ObjectPadWindowManager> _objectPadWindowManagers;
         private static Dictionary<string, PresentationLayer.ObjectPadForm> _objectPadForms;
 
         #endregion Members
@@ -241,7 +241,7 @@ namespace Torvozo.CashDeskApplication
                 // With a control manager the value is always read back from the control, so a
                 // value set directly earlier is replaced by what the control holds.
                 if (this.AttributeTypeView != null && this.ControlManager != null)
-                    this._value = Application1.HelperClass.GetAttributeValueFrom(this.AttributeTypeView, this.ControlManager);
+                    this._value = TorvozoApplication.HelperClass.GetAttributeValueFrom(this.AttributeTypeView, this.ControlManager);
 
                 return this._value;
             }
@@ -393,7 +393,7 @@ namespace Torvozo.CashDeskApplication
         {
             if (this.AttributeTypeView != null &&  this.ControlManager != null && this.Control != null)
             {
-                this.ControlManager.Name = Application1.HelperClass.GetAttributeTypeViewLabel(this.AttributeTypeView, this.ValueSkipped);
+                this.ControlManager.Name = TorvozoApplication.HelperClass.GetAttributeTypeViewLabel(this.AttributeTypeView, this.ValueSkipped);
             }
         }
 
@@ -614,8 +614,8 @@ namespace Torvozo.CashDeskApplication
                             // AdditionalProductQuantity 2, IndexQuantity 1 and
                             // IndexAdditionalProductQuantity 0 the number is 2*1+0+1 = 3, giving
                             // "<typeId>_<productOpId>_3.jpg".
-                            int lfd_1 = this.AdditionalProductQuantity * IndexQuantity + IndexAdditionalProductQuantity + 1;
-                            defaultPictureFilename += "_" + this.ProductOperationView.Id + "_" + lfd_1.ToString() + ".jpg";
+                            int pictureNumber = this.AdditionalProductQuantity * IndexQuantity + IndexAdditionalProductQuantity + 1;
+                            defaultPictureFilename += "_" + this.ProductOperationView.Id + "_" + pictureNumber.ToString() + ".jpg";
                         }
                         else if (this.PaymentOperationView != null)
                         {
@@ -644,10 +644,10 @@ namespace Torvozo.CashDeskApplication
                     // Object pad attributes get a pad-aware control; all other types use the
                     // generic factory, which also fills the control manager through the out
                     // parameter.
-                    this._control = Application1.HelperClass.GetObjectPadControlFromAttributeType(this._windowManager, aTV, out this._controlManager);
+                    this._control = TorvozoApplication.HelperClass.GetObjectPadControlFromAttributeType(this._windowManager, aTV, out this._controlManager);
                 }
                 else
-                this._control = Application1.HelperClass.GetControlFromAttributeType(this._windowManager, this.AttributeTypeView, out this._controlManager);
+                this._control = TorvozoApplication.HelperClass.GetControlFromAttributeType(this._windowManager, this.AttributeTypeView, out this._controlManager);
 
                 this.UpdateControlLabel();
 
@@ -799,7 +799,7 @@ namespace Torvozo.CashDeskApplication
                 {
                     // Every shared pad manager is finished, not only the one for this attribute's
                     // type.
-                    foreach (Application1.ObjectPadWindowManager objectPadWindowManager in _objectPadWindowManagers.Values)
+                    foreach (TorvozoApplication.ObjectPadWindowManager objectPadWindowManager in _objectPadWindowManagers.Values)
                     {
                         // The flag is set inside the loop, so it stays false when no pad managers
                         // exist and a later call can still run the finish step.
@@ -817,13 +817,13 @@ namespace Torvozo.CashDeskApplication
                 Services.ObjectPadAttributeTypeView aTV = (Services.ObjectPadAttributeTypeView)this.AttributeTypeView;
 
                 if (_objectPadWindowManagers == null)
-                    _objectPadWindowManagers = new Dictionary<string, Application1.ObjectPadWindowManager>();
+                    _objectPadWindowManagers = new Dictionary<string, TorvozoApplication.ObjectPadWindowManager>();
 
                 // A manager is created once per type id; if creation returns null nothing is
                 // stored and the form step below is skipped for that id.
                 if (!_objectPadWindowManagers.ContainsKey(aTV.Id))
                 {
-                    Application1.ObjectPadWindowManager objectPadWindowManager = HelperClass.CreateObjectPadWindowManagerFromAttribute(this._context.Login.GetServicesLogin(), aTV);
+                    TorvozoApplication.ObjectPadWindowManager objectPadWindowManager = HelperClass.CreateObjectPadWindowManagerFromAttribute(this._context.Login.GetServicesLogin(), aTV);
                     if(objectPadWindowManager != null)
                     _objectPadWindowManagers[aTV.Id] = objectPadWindowManager;
                 }
@@ -893,11 +893,11 @@ namespace Torvozo.CashDeskApplication
                     if (this._control != null)
                     {
                         IObjectPadStringDataControlManager mgr = (IObjectPadStringDataControlManager)this._controlManager;
-                        if (mgr != null && mgr.ObjectPadControl != null && mgr.ObjectPadControl.ObjectPadManager != null && mgr.ObjectPadControl.ObjectPadManager is Application1.ObjectPadWindowManager)
+                        if (mgr != null && mgr.ObjectPadControl != null && mgr.ObjectPadControl.ObjectPadManager != null && mgr.ObjectPadControl.ObjectPadManager is TorvozoApplication.ObjectPadWindowManager)
                             // wenn aktueller Dialog noch da ist (ziel verschwindet, wenn eine neue Nachbearbeitung startet (Ident))
                             if (this._control.FindForm() != null)
                             {
-                                Services.ShortView shortView = ((Application1.ObjectPadWindowManager)mgr.ObjectPadControl.ObjectPadManager).FirstSelectedObjectShortView;
+                                Services.ShortView shortView = ((TorvozoApplication.ObjectPadWindowManager)mgr.ObjectPadControl.ObjectPadManager).FirstSelectedObjectShortView;
                                 if (shortView == null)
                                     this._controlManager.Value = null;
                                 else
@@ -978,7 +978,7 @@ namespace Torvozo.CashDeskApplication
 
                 if (_objectPadWindowManagers != null && _objectPadWindowManagers.Count > 0)
                 {
-                        foreach (Application1.ObjectPadWindowManager objectPadWindowManager in _objectPadWindowManagers.Values)
+                        foreach (TorvozoApplication.ObjectPadWindowManager objectPadWindowManager in _objectPadWindowManagers.Values)
                         {
                                 // The handler is removed before disposing, since each instance
                                 // subscribes its own handler to the shared manager.
