@@ -48,9 +48,9 @@ namespace Torvozo.CashDeskApplication
 				b2CCustomerId = CRMApplicationHelper.GetB2CCustomerIdFromCardId(serviceLoginView, dataCarrier.Id);
 				if (!string.IsNullOrEmpty(b2CCustomerId))
 				{
-					OrderObjectPadWindowManager result2 = new OrderObjectPadWindowManager(serviceLoginView, b2CCustomerId, false);
+					OrderObjectPadWindowManager cardOwnerOrderPad = new OrderObjectPadWindowManager(serviceLoginView, b2CCustomerId, false);
 					this.Cursor = cursor;
-					return result2;
+					return cardOwnerOrderPad;
 				}
 			}
 			// The no-customer warning is shown only when the login's settings ask for it.
