@@ -426,7 +426,7 @@ namespace Torvozo.CashDeskApplication
                     // alone would leave it iconic.
                     if (IsIconic(intPtrMainWindow))
                     {
-                        ShowWindowAsync(intPtrMainWindow, 9);
+                        ShowWindowAsync(intPtrMainWindow, SW_RESTORE);
                     }
                     SetForegroundWindow(intPtrMainWindow);
                 }
