@@ -69,7 +69,7 @@ namespace Torvozo.CashDeskApplication
             OneToOneRelationStruct messageBoxResult = exitButton;
             if (!ApplicationMustRestart)
             {
-                List<OneToOneRelationStruct> ouiList = new List<OneToOneRelationStruct>();
+                List<OneToOneRelationStruct> exitButtons = new List<OneToOneRelationStruct>();
 
 
                 // The lock and save-and-exit buttons appear only when the service grants them.
@@ -78,7 +78,7 @@ namespace Torvozo.CashDeskApplication
                 if (validationView != null
                     && validationView.Value)
                 {
-                    ouiList.Add(lockApplicationButton);
+                    exitButtons.Add(lockApplicationButton);
                 }
 
 
@@ -86,14 +86,14 @@ namespace Torvozo.CashDeskApplication
                 if (validationView != null
                     && validationView.Value)
                 {
-                    ouiList.Add(saveExitButton);
+                    exitButtons.Add(saveExitButton);
                 }
 
-                ouiList.Add(exitButton);
-                ouiList.Add(cancelButton);
+                exitButtons.Add(exitButton);
+                exitButtons.Add(cancelButton);
                 messageBoxResult = HelperClass.ShowQuestionMessageBox(this, FindMessage(LocalizationEnum.ShiftExitMessageQuestion)
                     , string.Empty
-                    , ouiList
+                    , exitButtons
                     , cancelButton);
             }
 
@@ -121,11 +121,11 @@ namespace Torvozo.CashDeskApplication
                 }
 
 
-                OneToOneRelationStruct ouiButton = new OneToOneRelationStruct("cmdCloseShiftYes", FindMessage(LocalizationEnum.ShiftClosingButtonYes));
-                OneToOneRelationStruct nonButton = new OneToOneRelationStruct("cmdCloseShiftNo", FindMessage(LocalizationEnum.ShiftClosingButtonNo));
-                List<OneToOneRelationStruct> ouiNonList = new List<OneToOneRelationStruct>();
-                ouiNonList.Add(ouiButton);
-                ouiNonList.Add(nonButton);
+                OneToOneRelationStruct yesButton = new OneToOneRelationStruct("cmdCloseShiftYes", FindMessage(LocalizationEnum.ShiftClosingButtonYes));
+                OneToOneRelationStruct noButton = new OneToOneRelationStruct("cmdCloseShiftNo", FindMessage(LocalizationEnum.ShiftClosingButtonNo));
+                List<OneToOneRelationStruct> yesNoButtons = new List<OneToOneRelationStruct>();
+                yesNoButtons.Add(yesButton);
+                yesNoButtons.Add(noButton);
 
                 string title = string.Empty;
 
@@ -145,10 +145,10 @@ namespace Torvozo.CashDeskApplication
                     title += FindMessage(LocalizationEnum.ShiftClosingHeaderAccountingDate) + LocalizedText.Colon + " " + accountingDateSelected.ToShortDateString();
                 }
 
-                OneToOneRelationStruct ouiNonResult = HelperClass.ShowQuestionMessageBox(this, FindMessage(LocalizationEnum.ShiftClosingMessageQuestion), title, ouiNonList, nonButton);
+                OneToOneRelationStruct yesNoResult = HelperClass.ShowQuestionMessageBox(this, FindMessage(LocalizationEnum.ShiftClosingMessageQuestion), title, yesNoButtons, noButton);
 
                 // The default answer is No, so dismissing the dialog keeps the shift open.
-                if (ouiNonResult.RelatedObject == nonButton.RelatedObject)
+                if (yesNoResult.RelatedObject == noButton.RelatedObject)
                 {
                     return false;
                 }
