@@ -1327,11 +1327,11 @@ namespace Torvozo.CashDeskApplication
                 string ticketId = (string)gridView.GetRowCellValue(e.RowHandle, _cTicketIdentifierColumn);
                 // The list label has the form "<carrier> / <permission>". For example, carrier
                 // "12-345" with permission "P7" gives "12-345 / P7".
-                string dcMk = (string)gridView.GetRowCellValue(e.RowHandle, _cDataCarrierNumberColumn) + " / " + (string)gridView.GetRowCellValue(e.RowHandle, _cPermissionNumberColumn);
+                string ticketLabel = (string)gridView.GetRowCellValue(e.RowHandle, _cDataCarrierNumberColumn) + " / " + (string)gridView.GetRowCellValue(e.RowHandle, _cPermissionNumberColumn);
                 bool isCancelable = (bool)gridView.GetRowCellValue(e.RowHandle, _cIsCancelableColumn);
                 ListItemView ticket = null;
                 if (!String.IsNullOrEmpty(ticketId))
-                    ticket = new ListItemView(ticketId, dcMk);
+                    ticket = new ListItemView(ticketId, ticketLabel);
                 // _ticketIds removes duplicates, because cells are redrawn many times and each
                 // redraw would otherwise add the same ticket again. Rows with an empty ticket id,
                 // or that are not cancelable, are never added.
