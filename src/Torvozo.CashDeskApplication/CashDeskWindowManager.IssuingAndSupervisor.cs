@@ -58,8 +58,8 @@ namespace Torvozo.CashDeskApplication
 					// reads _currentContext.Transaction never gets null.
 					_currentContext.Transaction = new TransactionView();
 				}
-				Boolean recherche;
-				CancelTransactionView(oldTransaction, false, out recherche);
+				Boolean cancellationWasCancelled;
+				CancelTransactionView(oldTransaction, false, out cancellationWasCancelled);
 
                 // A cancelled sale must leave the batch, or its invoice would still be printed
                 // when the batch is finished.
