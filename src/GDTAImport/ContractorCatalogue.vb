@@ -15,7 +15,7 @@ Public Enum MsgNumber
     ImportMsg = 4
 End Enum
 
-''' <summary>The catalogue domain (4) under the names GImporter.3 and GImporter.5 use.</summary>
+''' <summary>The catalogue domain (4) under the names GImporter.PeriodsAndPriceCategories and GImporter.ValiditiesTaxesAndMedia use.</summary>
 Public Enum MSG_USAGE
     PRODUCT_MANAGEMENT = 4
 End Enum
