@@ -57,7 +57,6 @@ Partial Friend Class GWTStandard
                 ' NeedExpandPaymentType is set.
                 Case ERefInfoCode.ERI_PaymentType_Code, ERefInfoCode.ERI_PaymentType_Label
                     req = req & ", PO.PaymentTypeCode"
-                    '** TR2 30744 22/02/2006 Mise à Oui de NeedExpandPaymentType
                     ColExp.NeedExpandPaymentType = (ColExp.RefInfo_Code <> ERefInfoCode.ERI_PaymentType_Code)
                 Case ERefInfoCode.ERI_OperationType
                     req = req & ", PO.OperationType"
@@ -67,7 +66,6 @@ Partial Friend Class GWTStandard
                 ' when NeedExpandCurrency is set.
                 Case ERefInfoCode.ERI_Currency_Code, ERefInfoCode.ERI_Currency_CodeAlpha, ERefInfoCode.ERI_Currency_Label
                     req = req & ", PO.CurrencyCode"
-                    '** TR2 30744 22/02/2006 mise à Oui de NeedExpandCurrency
                     ColExp.NeedExpandCurrency = (ColExp.RefInfo_Code <> ERefInfoCode.ERI_Currency_Code)
                 ' Selecting a PMI column adds an inner join on PaymentMoreInfo. A payment with
                 ' several more-info rows then appears once per row, and a payment with none is
