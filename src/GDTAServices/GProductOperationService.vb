@@ -128,8 +128,7 @@ Public Class GProductOperationService
             Next
         End If
         lastPriceRule = response.CalculatedPrice.BestPriceRule
-        Dim nResult As Decimal = response.CalculatedPrice.BestPrice.Amount
-        Return nResult
+        Return response.CalculatedPrice.BestPrice.Amount
     End Function
 
     Private Function GetInventoryUnitPrice(ByVal productOperation As ProductOperationView) As Decimal
