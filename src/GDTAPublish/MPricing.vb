@@ -984,7 +984,7 @@ Friend Module MPricing
     End Sub
 
     Private Sub InitError(ByVal errNum As GGlobal.EPublishMessages, ByVal Info As String, ByVal methodName As String)
-        GGlobal.InitError(errNum, Info, CStr("MPricing"), methodName)
+        GGlobal.InitError(errNum, Info, "MPricing", methodName)
     End Sub
 #End Region
 
