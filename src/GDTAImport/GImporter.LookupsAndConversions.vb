@@ -96,75 +96,76 @@ Partial Public Class GImporter
 
     ''' <summary>
     ''' Only these two printer codes have a local printer type. Any other string, including Nothing
-    ''' or an empty string, maps to 0.
+    ''' or an empty string, maps to EPTNone.
     ''' </summary>
     Private Function GetPrinterType(ByVal DTAPrinterType As String) As GDevice.GDeclaration.EPrinterType
         If DTAPrinterType = "COX70" Then
-            Return CType(10, GDevice.GDeclaration.EPrinterType)
+            Return GDevice.GDeclaration.EPrinterType.coX70
         End If
         If DTAPrinterType = "CO460" Then
-            Return CType(22, GDevice.GDeclaration.EPrinterType)
+            Return GDevice.GDeclaration.EPrinterType.co460
         End If
-        Return CType(0, GDevice.GDeclaration.EPrinterType)
+        Return GDevice.GDeclaration.EPrinterType.EPTNone
     End Function
 
     ''' <summary>
     ''' Maps an external date/time format string to a local display format. Exact matches are tried
-    ''' first, so "dd MMM yy" gives 17 and "yyyy-MM-dd" gives 18 rather than the generic 7 below.
-    ''' Separator and 12/24-hour style are not kept: "dd.MM.yyyy" and "dd/MM/yyyy" both give 7, and
-    ''' "HH:mm:ss" and "hh:mm:ss" both give 8.
+    ''' first, so "dd MMM yy" gives EFDFTextDate and "yyyy-MM-dd" gives EFDFISO8601Date rather than
+    ''' the generic EFDFDateStd below.
+    ''' Separator and 12/24-hour style are not kept: "dd.MM.yyyy" and "dd/MM/yyyy" both give
+    ''' EFDFDateStd, and "HH:mm:ss" and "hh:mm:ss" both give EFDFHourStd.
     ''' </summary>
     Private Function GetDateFormat(ByVal DTAFormat As String) As GData.GDeclaration.EFieldDisplayFormat
         Select Case DTAFormat
             Case "ddd"
-                Return CType(1, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFDay
             Case "dd MMM"
-                Return CType(2, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFDayMonth
             Case "MMM"
-                Return CType(3, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFMonth
             Case "MMM yyyy"
-                Return CType(4, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFMonthYear
             Case "ddd d MMM yyyy"
-                Return CType(5, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFDayMonthYear
             Case "yyyy"
-                Return CType(6, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFYear
             Case "dd.MM.yyyy", "dd/MM/yyyy"
-                Return CType(7, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFDateStd
             Case "HH:mm:ss", "hh:mm:ss"
-                Return CType(8, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFHourStd
             Case "dd.MM.%Y", "dd/MM/%Y", "dd/MM/yy", "dd.MM.yy"
-                Return CType(9, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFDate
             Case "hh:mm:ss AMPM"
-                Return CType(10, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFHour
             Case "HH:mm", "hh:mm"
-                Return CType(11, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFHourMinutes
             Case "MMM yy"
-                Return CType(12, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFMonthShortYear
             Case "yy"
-                Return CType(13, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFShortYear
             Case "dddd d MMM yyyy"
-                Return CType(14, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFFullDate
             Case "dddd"
-                Return CType(15, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFFullDay
             Case "MMMM"
-                Return CType(16, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFFullMonth
             Case "dd MMM yy", "dd.MMM.yy", "dd.MMM.20yy"
-                Return CType(17, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFTextDate
             Case "yyyy-MM-dd"
-                Return CType(18, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFISO8601Date
             ' VB strings have no escape characters, so the backslashes are literal. Only a source
             ' string that contains them matches this case.
             Case "yyyy-MM-ddTHH\:mm\:ss"
-                Return CType(19, GData.GDeclaration.EFieldDisplayFormat)
+                Return GData.GDeclaration.EFieldDisplayFormat.EFDFISO8601DateTime
         End Select
         ' Fallback for unlisted formats that contain day, month and year letters, with a
-        ' case-sensitive Contains. "d-M-yyyy" gives 7. "MM/yyyy" has no "d" and gives 0, and
-        ' "DD/MM/YYYY" also gives 0. DTAFormat must not be Nothing: Select Case tolerates it, but
+        ' case-sensitive Contains. "d-M-yyyy" gives EFDFDateStd. "MM/yyyy" has no "d" and gives
+        ' EFDFNone, and "DD/MM/YYYY" also gives EFDFNone. DTAFormat must not be Nothing: Select Case tolerates it, but
         ' Contains here would throw.
         If DTAFormat.Contains("d") And DTAFormat.Contains("M") And DTAFormat.Contains("y") Then
-            Return CType(7, GData.GDeclaration.EFieldDisplayFormat)
+            Return GData.GDeclaration.EFieldDisplayFormat.EFDFDateStd
         End If
-        Return CType(0, GData.GDeclaration.EFieldDisplayFormat)
+        Return GData.GDeclaration.EFieldDisplayFormat.EFDFNone
     End Function
 
     ''' <summary>
@@ -173,9 +174,9 @@ Partial Public Class GImporter
     ''' </summary>
     Private Function GetPlaceHolderValue(ByVal DtaPlaceHolder As GWSDTACommon.TextPrintItemPlaceHolder) As String
         Select Case DtaPlaceHolder.PlaceHolder
-            Case CType(14, GWSDTACommon.TextPlaceHolderEnum)
+            Case GWSDTACommon.TextPlaceHolderEnum.CurrencyCode
                 Return GGlobal.MyGdata.GD.MainCurrency.CodeIso.Value
-            Case CType(15, GWSDTACommon.TextPlaceHolderEnum)
+            Case GWSDTACommon.TextPlaceHolderEnum.CurrencySymbol
                 Return GGlobal.MyGdata.GD.MainCurrency.CodeAlpha.Value
             Case Else
                 Return ""
@@ -183,146 +184,150 @@ Partial Public Class GImporter
     End Function
 
     ''' <summary>
-    ''' Maps an external print placeholder to a local info code. A result of 0 means the placeholder
+    ''' Maps an external print placeholder to a local info code. A result of EICNone means the placeholder
     ''' gets no field, and callers cannot tell a traced unsupported value from an unknown one.
-    ''' Isdate is True only for 7, 45, 57, 58, 59 and 60.
+    ''' Isdate is True only for OrderDate, B2CBirthDate, PermissionValidFrom, PermissionValidTo,
+    ''' PermissionExpiryDate and PermissionIssueTime.
     ''' </summary>
     Private Function GetPlaceHolder(ByVal DtaPlaceHolder As GWSDTACommon.TextPlaceHolderEnum, ByRef Isdate As Boolean) As GData.GDeclaration.EInfoCode
         ' Reset first so that every path, including Case Else, leaves a defined value in the
         ' caller's variable.
         Isdate = False
         Select Case DtaPlaceHolder
-            Case CType(65, GWSDTACommon.TextPlaceHolderEnum), CType(66, GWSDTACommon.TextPlaceHolderEnum)
-                ' Known but unsupported placeholders are written to the trace at level 2 and
-                ' produce 0. Values that reach Case Else produce 0 without any trace.
-                GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
-                Return CType(0, GData.GDeclaration.EInfoCode)
-            Case CType(55, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(99, GData.GDeclaration.EInfoCode)
-            ' Several external values share one local code: 21, 25 and 34 give 34; 23 and 24 give
-            ' 37; 35 and 43 give 62; 5 and 12 give 104. The reverse mapping is therefore not
-            ' unique.
-            Case CType(25, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(34, GData.GDeclaration.EInfoCode)
-            Case CType(24, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(37, GData.GDeclaration.EInfoCode)
-            Case CType(21, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(34, GData.GDeclaration.EInfoCode)
-            Case CType(23, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(37, GData.GDeclaration.EInfoCode)
-            Case CType(34, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(34, GData.GDeclaration.EInfoCode)
-            Case CType(26, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(83, GData.GDeclaration.EInfoCode)
-            Case CType(27, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(84, GData.GDeclaration.EInfoCode)
-            Case CType(28, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(85, GData.GDeclaration.EInfoCode)
-            Case CType(30, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(86, GData.GDeclaration.EInfoCode)
-            Case CType(31, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(87, GData.GDeclaration.EInfoCode)
-            Case CType(32, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(88, GData.GDeclaration.EInfoCode)
-            Case CType(43, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(62, GData.GDeclaration.EInfoCode)
-            Case CType(38, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(64, GData.GDeclaration.EInfoCode)
-            Case CType(35, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(62, GData.GDeclaration.EInfoCode)
-            Case CType(40, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(63, GData.GDeclaration.EInfoCode)
-            Case CType(19, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(6, GData.GDeclaration.EInfoCode)
-            Case CType(18, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(5, GData.GDeclaration.EInfoCode)
-            Case CType(17, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(4, GData.GDeclaration.EInfoCode)
-            Case CType(16, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(3, GData.GDeclaration.EInfoCode)
-            Case CType(9, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(12, GData.GDeclaration.EInfoCode)
-            ' 7 and 60 both give 25, and 58 and 59 both give 23, always with Isdate set.
-            Case CType(7, GWSDTACommon.TextPlaceHolderEnum)
+            Case GWSDTACommon.TextPlaceHolderEnum.UserDefinedText, GWSDTACommon.TextPlaceHolderEnum.Barcode
+                ' Known but unsupported placeholders are written to the trace at level Warning and
+                ' produce EICNone. Values that reach Case Else produce EICNone without any trace.
+                GGlobal.Trace.Print(SelraLia.TraceLevel.Warning, "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
+                Return GData.GDeclaration.EInfoCode.EICNone
+            Case GWSDTACommon.TextPlaceHolderEnum.PermissionSerialNumber
+                Return GData.GDeclaration.EInfoCode.EICUpid
+            ' Several external values share one local code: B2BIdentifier, B2BAbbreviation and B2BUID
+            ' give EICContractCusTomerCode; B2BName and B2BAdditionalName give
+            ' EICContractCustomerName; B2CIdentifier and B2CAbbreviation give EICClientCode;
+            ' OrderItemPrice and OrderTotalPrice give EICAmountWithoutSymbol. The reverse mapping is
+            ' therefore not unique.
+            Case GWSDTACommon.TextPlaceHolderEnum.B2BAbbreviation
+                Return GData.GDeclaration.EInfoCode.EICContractCusTomerCode
+            Case GWSDTACommon.TextPlaceHolderEnum.B2BAdditionalName
+                Return GData.GDeclaration.EInfoCode.EICContractCustomerName
+            Case GWSDTACommon.TextPlaceHolderEnum.B2BIdentifier
+                Return GData.GDeclaration.EInfoCode.EICContractCusTomerCode
+            Case GWSDTACommon.TextPlaceHolderEnum.B2BName
+                Return GData.GDeclaration.EInfoCode.EICContractCustomerName
+            Case GWSDTACommon.TextPlaceHolderEnum.B2BUID
+                Return GData.GDeclaration.EInfoCode.EICContractCusTomerCode
+            Case GWSDTACommon.TextPlaceHolderEnum.B2BAddress1stLine
+                Return GData.GDeclaration.EInfoCode.EICB2BAddress1
+            Case GWSDTACommon.TextPlaceHolderEnum.B2BAddress2ndLine
+                Return GData.GDeclaration.EInfoCode.EICB2BAddress2
+            Case GWSDTACommon.TextPlaceHolderEnum.B2BAddress3rdLine
+                Return GData.GDeclaration.EInfoCode.EICB2BAddress3
+            Case GWSDTACommon.TextPlaceHolderEnum.B2BCity
+                Return GData.GDeclaration.EInfoCode.EICB2BCity
+            Case GWSDTACommon.TextPlaceHolderEnum.B2BZipCode
+                Return GData.GDeclaration.EInfoCode.EICB2BZipCode
+            Case GWSDTACommon.TextPlaceHolderEnum.B2BCountryCode
+                Return GData.GDeclaration.EInfoCode.EICB2BCountry
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CAbbreviation
+                Return GData.GDeclaration.EInfoCode.EICClientCode
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CFirstName
+                Return GData.GDeclaration.EInfoCode.EICClientSurname
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CIdentifier
+                Return GData.GDeclaration.EInfoCode.EICClientCode
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CLastName
+                Return GData.GDeclaration.EInfoCode.EICClientName
+            Case GWSDTACommon.TextPlaceHolderEnum.CashDeskName
+                Return GData.GDeclaration.EInfoCode.EICCashDeskLabel
+            Case GWSDTACommon.TextPlaceHolderEnum.CashDeskNumber
+                Return GData.GDeclaration.EInfoCode.EICCashDeskCode
+            Case GWSDTACommon.TextPlaceHolderEnum.CashierName
+                Return GData.GDeclaration.EInfoCode.EICUserName
+            Case GWSDTACommon.TextPlaceHolderEnum.CashierNumber
+                Return GData.GDeclaration.EInfoCode.EICUserCode
+            Case GWSDTACommon.TextPlaceHolderEnum.OrderConsumerCategory
+                Return GData.GDeclaration.EInfoCode.EICCustomerTypeLabel
+            ' OrderDate and PermissionIssueTime both give EICCurrentDate, and PermissionValidTo and
+            ' PermissionExpiryDate both give EICStopValidityDate, always with Isdate set.
+            Case GWSDTACommon.TextPlaceHolderEnum.OrderDate
                 Isdate = True
-                Return CType(25, GData.GDeclaration.EInfoCode)
-            Case CType(6, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(105, GData.GDeclaration.EInfoCode)
-            Case CType(5, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(104, GData.GDeclaration.EInfoCode)
-            Case CType(12, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(104, GData.GDeclaration.EInfoCode)
-            Case CType(10, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(43, GData.GDeclaration.EInfoCode)
-            Case CType(11, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(44, GData.GDeclaration.EInfoCode)
-            Case CType(59, GWSDTACommon.TextPlaceHolderEnum)
+                Return GData.GDeclaration.EInfoCode.EICCurrentDate
+            Case GWSDTACommon.TextPlaceHolderEnum.OrderItemUnitPrice
+                Return GData.GDeclaration.EInfoCode.EICProductUnitPriceWithoutSymbol
+            Case GWSDTACommon.TextPlaceHolderEnum.OrderItemPrice
+                Return GData.GDeclaration.EInfoCode.EICAmountWithoutSymbol
+            Case GWSDTACommon.TextPlaceHolderEnum.OrderTotalPrice
+                Return GData.GDeclaration.EInfoCode.EICAmountWithoutSymbol
+            Case GWSDTACommon.TextPlaceHolderEnum.OrderPriceCategory
+                Return GData.GDeclaration.EInfoCode.EICPriceGroupLabel
+            Case GWSDTACommon.TextPlaceHolderEnum.OrderTransactionNumber
+                Return GData.GDeclaration.EInfoCode.EICNumControlTicket
+            Case GWSDTACommon.TextPlaceHolderEnum.PermissionExpiryDate
                 Isdate = True
-                Return CType(23, GData.GDeclaration.EInfoCode)
-            Case CType(60, GWSDTACommon.TextPlaceHolderEnum)
+                Return GData.GDeclaration.EInfoCode.EICStopValidityDate
+            Case GWSDTACommon.TextPlaceHolderEnum.PermissionIssueTime
                 Isdate = True
-                Return CType(25, GData.GDeclaration.EInfoCode)
-            Case CType(57, GWSDTACommon.TextPlaceHolderEnum)
+                Return GData.GDeclaration.EInfoCode.EICCurrentDate
+            Case GWSDTACommon.TextPlaceHolderEnum.PermissionValidFrom
                 Isdate = True
-                Return CType(22, GData.GDeclaration.EInfoCode)
-            Case CType(58, GWSDTACommon.TextPlaceHolderEnum)
+                Return GData.GDeclaration.EInfoCode.EICStartValidityDate
+            Case GWSDTACommon.TextPlaceHolderEnum.PermissionValidTo
                 Isdate = True
-                Return CType(23, GData.GDeclaration.EInfoCode)
-            Case CType(3, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(39, GData.GDeclaration.EInfoCode)
-            Case CType(0, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(10, GData.GDeclaration.EInfoCode)
-            Case CType(2, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(77, GData.GDeclaration.EInfoCode)
-            Case CType(4, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(82, GData.GDeclaration.EInfoCode)
-            Case CType(20, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(8, GData.GDeclaration.EInfoCode)
-            Case CType(47, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(89, GData.GDeclaration.EInfoCode)
-            Case CType(48, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(90, GData.GDeclaration.EInfoCode)
-            Case CType(49, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(91, GData.GDeclaration.EInfoCode)
-            Case CType(50, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(92, GData.GDeclaration.EInfoCode)
-            Case CType(45, GWSDTACommon.TextPlaceHolderEnum)
+                Return GData.GDeclaration.EInfoCode.EICStopValidityDate
+            Case GWSDTACommon.TextPlaceHolderEnum.ProductCategory
+                Return GData.GDeclaration.EInfoCode.EICProductTypeLabel
+            Case GWSDTACommon.TextPlaceHolderEnum.ProductName
+                Return GData.GDeclaration.EInfoCode.EICTicketLabel
+            Case GWSDTACommon.TextPlaceHolderEnum.ProductTaxRate
+                Return GData.GDeclaration.EInfoCode.EICTicketTaxRate
+            Case GWSDTACommon.TextPlaceHolderEnum.ValidityCategory
+                Return GData.GDeclaration.EInfoCode.EICValidityLabel
+            Case GWSDTACommon.TextPlaceHolderEnum.TicketSellerName
+                Return GData.GDeclaration.EInfoCode.EICCashDeskModelLabel
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CAddress1stLine
+                Return GData.GDeclaration.EInfoCode.EICB2CAddress1
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CAddress2ndLine
+                Return GData.GDeclaration.EInfoCode.EICB2CAddress2
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CAddress3rdLine
+                Return GData.GDeclaration.EInfoCode.EICB2CAddress3
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CAddress4thLine
+                Return GData.GDeclaration.EInfoCode.EICB2CAddress4
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CBirthDate
                 Isdate = True
-                Return CType(93, GData.GDeclaration.EInfoCode)
-            Case CType(51, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(94, GData.GDeclaration.EInfoCode)
-            Case CType(52, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(95, GData.GDeclaration.EInfoCode)
-            Case CType(37, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(96, GData.GDeclaration.EInfoCode)
-            Case CType(46, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(97, GData.GDeclaration.EInfoCode)
-            Case CType(53, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(98, GData.GDeclaration.EInfoCode)
-            Case CType(13, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(29, GData.GDeclaration.EInfoCode)
-            Case CType(70, GWSDTACommon.TextPlaceHolderEnum)
-                Return CType(79, GData.GDeclaration.EInfoCode)
-            Case CType(39, GWSDTACommon.TextPlaceHolderEnum), CType(41, GWSDTACommon.TextPlaceHolderEnum), CType(44, GWSDTACommon.TextPlaceHolderEnum)
-                GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
-                Return CType(0, GData.GDeclaration.EInfoCode)
-            Case CType(36, GWSDTACommon.TextPlaceHolderEnum), CType(42, GWSDTACommon.TextPlaceHolderEnum), CType(54, GWSDTACommon.TextPlaceHolderEnum)
-                GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
-                Return CType(0, GData.GDeclaration.EInfoCode)
-            Case CType(22, GWSDTACommon.TextPlaceHolderEnum), CType(33, GWSDTACommon.TextPlaceHolderEnum), CType(56, GWSDTACommon.TextPlaceHolderEnum)
-                GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
-                Return CType(0, GData.GDeclaration.EInfoCode)
-            Case CType(8, GWSDTACommon.TextPlaceHolderEnum), CType(29, GWSDTACommon.TextPlaceHolderEnum), CType(71, GWSDTACommon.TextPlaceHolderEnum)
-                GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
-                Return CType(0, GData.GDeclaration.EInfoCode)
-            Case CType(67, GWSDTACommon.TextPlaceHolderEnum), CType(68, GWSDTACommon.TextPlaceHolderEnum), CType(69, GWSDTACommon.TextPlaceHolderEnum)
-                GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
-                Return CType(0, GData.GDeclaration.EInfoCode)
-            Case CType(73, GWSDTACommon.TextPlaceHolderEnum)
-                GGlobal.Trace.Print(CType(2, SelraLia.TraceLevel), "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
-                Return CType(0, GData.GDeclaration.EInfoCode)
+                Return GData.GDeclaration.EInfoCode.EICB2CBirthDate
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CCity
+                Return GData.GDeclaration.EInfoCode.EICB2CCity
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CZipCode
+                Return GData.GDeclaration.EInfoCode.EICB2CZipCode
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CTitle
+                Return GData.GDeclaration.EInfoCode.EICB2CTitle
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CNationality
+                Return GData.GDeclaration.EInfoCode.EICB2CNationality
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CCountryCode
+                Return GData.GDeclaration.EInfoCode.EICB2CCountry
+            Case GWSDTACommon.TextPlaceHolderEnum.PaymentType
+                Return GData.GDeclaration.EInfoCode.EICPaymentType
+            Case GWSDTACommon.TextPlaceHolderEnum.UnitPriceTaxAmount
+                Return GData.GDeclaration.EInfoCode.EICProductUnitPriceTaxAmount
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CAdditionalFirstName, GWSDTACommon.TextPlaceHolderEnum.B2CAdditionalLastName, GWSDTACommon.TextPlaceHolderEnum.B2CGender
+                GGlobal.Trace.Print(SelraLia.TraceLevel.Warning, "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
+                Return GData.GDeclaration.EInfoCode.EICNone
+            Case GWSDTACommon.TextPlaceHolderEnum.B2CSalutation, GWSDTACommon.TextPlaceHolderEnum.B2CMiddleName, GWSDTACommon.TextPlaceHolderEnum.B2CRegionName
+                GGlobal.Trace.Print(SelraLia.TraceLevel.Warning, "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
+                Return GData.GDeclaration.EInfoCode.EICNone
+            Case GWSDTACommon.TextPlaceHolderEnum.B2BSalutation, GWSDTACommon.TextPlaceHolderEnum.B2BRegionName, GWSDTACommon.TextPlaceHolderEnum.PermissionLocation
+                GGlobal.Trace.Print(SelraLia.TraceLevel.Warning, "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
+                Return GData.GDeclaration.EInfoCode.EICNone
+            Case GWSDTACommon.TextPlaceHolderEnum.OrderLineDiscount, GWSDTACommon.TextPlaceHolderEnum.B2BAddress4thLine, GWSDTACommon.TextPlaceHolderEnum.CashDeskCardText
+                GGlobal.Trace.Print(SelraLia.TraceLevel.Warning, "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
+                Return GData.GDeclaration.EInfoCode.EICNone
+            Case GWSDTACommon.TextPlaceHolderEnum.ForeignCurrency1, GWSDTACommon.TextPlaceHolderEnum.ForeignCurrency2, GWSDTACommon.TextPlaceHolderEnum.ExpiryYearMinus1
+                GGlobal.Trace.Print(SelraLia.TraceLevel.Warning, "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
+                Return GData.GDeclaration.EInfoCode.EICNone
+            Case GWSDTACommon.TextPlaceHolderEnum.TicketProductionSerialNumber
+                GGlobal.Trace.Print(SelraLia.TraceLevel.Warning, "PlaceHolder: " & DtaPlaceHolder.ToString() & " not inserted in printing layout")
+                Return GData.GDeclaration.EInfoCode.EICNone
             Case Else
-                Return CType(0, GData.GDeclaration.EInfoCode)
+                Return GData.GDeclaration.EInfoCode.EICNone
         End Select
     End Function
 
