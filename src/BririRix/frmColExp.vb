@@ -122,7 +122,7 @@ Friend Class frmColExp
     Dim frmRefInfoList As frmRefInfoList = New frmRefInfoList
 
 
-    Me.Cursor = CType(System.Windows.Forms.Cursors.WaitCursor, System.Windows.Forms.Cursor)
+    Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
     GGlobal.MRefInfo.GetListFromTypeExp(TypeExp, RefInfoList)
     ' The list dialog gets this form's own RefInfo object, and its fields are read back after it
     ' returns.
@@ -141,7 +141,7 @@ Friend Class frmColExp
     End If
 
     UpdateContext()
-    Me.Cursor = CType(System.Windows.Forms.Cursors.Default, System.Windows.Forms.Cursor)
+    Me.Cursor = System.Windows.Forms.Cursors.Default
   End Sub
 
 
@@ -237,7 +237,7 @@ Friend Class frmColExp
 
     Dim frmNumCounterList As frmNumCounterList = New frmNumCounterList
 
-    Me.Cursor = CType(System.Windows.Forms.Cursors.WaitCursor, System.Windows.Forms.Cursor)
+    Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
     frmNumCounterList.CodeSelected = Code
     frmNumCounterList.GSelect = True
     frmNumCounterList.ShowDialog()
@@ -245,7 +245,7 @@ Friend Class frmColExp
     loadGSelNumCounter()
     ' An empty code means the list was closed without a choice, and the current counter stays.
     If Code.Value <> "" Then GSelNumCounter.Code = Trim(Code.Value)
-    Me.Cursor = CType(System.Windows.Forms.Cursors.Default, System.Windows.Forms.Cursor)
+    Me.Cursor = System.Windows.Forms.Cursors.Default
   End Sub
 
 
@@ -260,7 +260,7 @@ Friend Class frmColExp
 
     Dim frmTranslationList As frmTranslationList = New frmTranslationList
 
-    Me.Cursor = CType(System.Windows.Forms.Cursors.WaitCursor, System.Windows.Forms.Cursor)
+    Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
     frmTranslationList.CodeSelected = Code
     ' With the sign late function, tables are listed for the sign info code instead of the
     ' selected field. loadGSelTranslation uses the same rule.
@@ -271,7 +271,7 @@ Friend Class frmColExp
     loadGSelTranslation()
     ' An empty code means nothing was chosen, and the current translation stays.
     If Code.Value <> "" Then GSelTranslation.Code = Trim(Code.Value)
-    Me.Cursor = CType(System.Windows.Forms.Cursors.Default, System.Windows.Forms.Cursor)
+    Me.Cursor = System.Windows.Forms.Cursors.Default
   End Sub
 
 
@@ -288,13 +288,13 @@ Friend Class frmColExp
     ' With no code set, a double-click does nothing. If the lookup fails, the error is shown after
     ' the cursor is restored.
     If GSelTranslation.Code <> "" Then
-      Me.Cursor = CType(System.Windows.Forms.Cursors.WaitCursor, System.Windows.Forms.Cursor)
+      Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
       Code.Value = GSelTranslation.Code
       Found = translation.Find(GGlobal.GGEXPI.Company.Code, Code)
       If Found Then
         translation.Show()
       End If
-      Me.Cursor = CType(System.Windows.Forms.Cursors.Default, System.Windows.Forms.Cursor)
+      Me.Cursor = System.Windows.Forms.Cursors.Default
       If Not Found Then GUI.GErrorMessage.Display(GGlobal.GGEXPI.Error, True, "")
     End If
   End Sub
@@ -306,7 +306,7 @@ Friend Class frmColExp
     Dim Found As Boolean
 
     If GSelNumCounter.Code <> "" Then
-      Me.Cursor = CType(System.Windows.Forms.Cursors.WaitCursor, System.Windows.Forms.Cursor)
+      Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
       Code.Value = GSelNumCounter.Code
 
       Found = numCounter.Find(GGlobal.GGEXPI.Company.Code, Code)
@@ -314,7 +314,7 @@ Friend Class frmColExp
         numCounter.Show(False)
       End If
 
-      Me.Cursor = CType(System.Windows.Forms.Cursors.Default, System.Windows.Forms.Cursor)
+      Me.Cursor = System.Windows.Forms.Cursors.Default
       If Not Found Then GUI.GErrorMessage.Display(GGlobal.GGEXPI.Error, True, "")
     End If
   End Sub
