@@ -471,7 +471,7 @@ L0:
             .PermissionServiceURL = scConfig.PermissionServiceURL
             .SalesServiceURL = scConfig.SalesServiceURL
             .ContactServiceURL = scConfig.ContactServiceURL
-            .EncodingMode = CType(1, GAccessControl.EncodingModeEnum)
+            .EncodingMode = GAccessControl.EncodingModeEnum.AutomaticLoading
             .EncodingMode = scConfig.EncodingMode
             .PointOfSaleName = scConfig.PointOfSaleName
             .WorkingClient = scConfig.WorkingClient
