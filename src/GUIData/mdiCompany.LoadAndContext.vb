@@ -210,8 +210,8 @@ Partial Friend Class mdiCompany
 #End Region
 
 	''' <summary>
-	''' Captions are message numbers in MyDomain. dt, q1 and q1t keep messages as text for later use
-	''' rather than as captions.
+	''' Captions are message numbers in MyDomain. LogoDialogTitle, UseTaxQuestion and
+	''' UseTaxQuestionTitle keep messages as text for later use rather than as captions.
 	''' </summary>
 	Private Sub LoadMessage()
 
@@ -278,7 +278,7 @@ Partial Friend Class mdiCompany
 		Me.lblLogo.Text = MMessage.FindMessage(MyDomain, 42)
 
 		Me.CmdPrint.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUPrint)
-		dt = MMessage.FindMessage(MyDomain, 44)
+		LogoDialogTitle = MMessage.FindMessage(MyDomain, 44)
 
 		Me.TDBGridIBAN.Columns(0).Caption = MMessage.FindMessage(MyDomain, 105)
 		Me.TDBGridIBAN.Columns(1).Caption = MMessage.FindMessage(MyDomain, 106)
@@ -290,8 +290,8 @@ Partial Friend Class mdiCompany
 
 		Me.chkUseTax.Text = MMessage.FindMessage(MyDomain, 115)
 
-		q1 = MMessage.FindMessage(MyDomain, 116)
-		q1t = MMessage.FindMessage(MyDomain, 117)
+		UseTaxQuestion = MMessage.FindMessage(MyDomain, 116)
+		UseTaxQuestionTitle = MMessage.FindMessage(MyDomain, 117)
 
 		Me.lblExplOut.Text = MMessage.FindMessage(MyDomain, 121)
 		Me.LblExplIn.Text = MMessage.FindMessage(MyDomain, 120)

@@ -175,7 +175,7 @@ Partial Friend Class mdiCompany
 				' Turning tax off for a company that used it resets the company's tax data only on
 				' a Yes answer. Otherwise the box is re-checked, so UseTax stays on.
 				If Not chkUseTax.Checked And Company.UseTax.Value Then
-					If GUI.GMessageBox.Question(q1, q1t, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
+					If GUI.GMessageBox.Question(UseTaxQuestion, UseTaxQuestionTitle, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
 						'RAZ Tax
 						GDataGDGlobal_definst.GD.RAZTax(CompanyCode)
 					Else
@@ -559,7 +559,7 @@ Partial Friend Class mdiCompany
 		
 		Dim openFileDialog1 As OpenFileDialog = New OpenFileDialog
 		
-		openFileDialog1.Title = dt
+		openFileDialog1.Title = LogoDialogTitle
 		openFileDialog1.Filter = "Images (*.bmp)|*.bmp"
 		openFileDialog1.FilterIndex = 1
 		openFileDialog1.ShowReadOnly = False

@@ -32,12 +32,12 @@ Partial Friend Class mdiCompany
     Private Const CLABEL As Short = 2 'Company.Complement.Label
     Private Const CNUM As Short = 1 '.Complement.Num
 
-    Dim dt As String
+    Dim LogoDialogTitle As String
 
     'SECURITY 29102010 begin
     'array utilisé pour la colonne formatée ID avec liste déroulante
-    Dim q1 As String 'l'obet en cours avc son ID
-    Dim q1t As String 'l'objet en cours avc son ID
+    Dim UseTaxQuestion As String 'l'obet en cours avc son ID
+    Dim UseTaxQuestionTitle As String 'l'objet en cours avc son ID
     'SECURITY 29102010 END
 
 #End Region
