@@ -284,7 +284,7 @@ SetFirst:
 	
 	Private Sub frmSupportList_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         MyForm.Frm = Me
-        CType(Me, System.Windows.Forms.Form).Cursor = System.Windows.Forms.Cursors.WaitCursor
+        Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         ' This permission controls both New and Delete.
         AllowUpd = GGlobal.UI.Cashier.Allow("SGDSupportUpd")
 
@@ -317,7 +317,7 @@ SetFirst:
 		formLoaded = True
 		
 		UpdateContext()
-		CType(Me, System.Windows.Forms.Form).Cursor = System.Windows.Forms.Cursors.Default
+		Me.Cursor = System.Windows.Forms.Cursors.Default
 	End Sub
 	
 	Private Sub LoadIcon()
