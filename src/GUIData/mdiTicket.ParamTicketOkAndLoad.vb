@@ -75,7 +75,7 @@ Partial Friend Class mdiTicket
                 ' An empty calendar code resets the validity rule, calendar company and type to 0,
                 ' "" and 0. A selected calendar always gets type 4.
                 If o.Calendar_Code.Value <> "" Then
-                    o.SaleValidityRule = (CShort(CType(GEcmbSaleValidityRule.BoundText, Short)))
+                    o.SaleValidityRule = CShort(GEcmbSaleValidityRule.BoundText)
                     o.Calendar_CompanyCode.Value = GComboCalendar.GetSelectedSuffix()
                     o.Calendar_Type.Value = 4
                 Else
