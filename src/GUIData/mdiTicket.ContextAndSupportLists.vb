@@ -432,33 +432,33 @@ L0:
 		' Focuses the first control of the selected page. Simple mode has a fifth page that
 		' multi-edit lacks.
 		If Simple Then
-			If SSTab1.SelectedIndex = 0 Then
+			If SSTab1.SelectedIndex = TABGLOBAL Then
 				mskLabel.Focus()
 			End If
-			If SSTab1.SelectedIndex = 1 Then
+			If SSTab1.SelectedIndex = TABPRINT Then
 				chkPrintable.Focus()
 			End If
-			If SSTab1.SelectedIndex = 2 Then
+			If SSTab1.SelectedIndex = TABCANCEL Then
 				chkRetraining.Focus()
 			End If
-			If SSTab1.SelectedIndex = 3 Then
+			If SSTab1.SelectedIndex = TABLINKTICKET Then
 				lstTicket.Focus()
 			End If
-			If SSTab1.SelectedIndex = 4 Then
+			If SSTab1.SelectedIndex = TABMOREINFO Then
 				lstMoreInfo.Focus()
 			End If
 		Else
 			
-			If SSTab1.SelectedIndex = 0 Then
+			If SSTab1.SelectedIndex = TABGLOBAL Then
 				chkMultDefaultPrice.Focus()
 			End If
-			If SSTab1.SelectedIndex = 1 Then
+			If SSTab1.SelectedIndex = TABPRINT Then
 				chkMultPrintable.Focus()
 			End If
-			If SSTab1.SelectedIndex = 2 Then
+			If SSTab1.SelectedIndex = TABCANCEL Then
 				chkMultRetraining.Focus()
 			End If
-			If SSTab1.SelectedIndex = 3 Then
+			If SSTab1.SelectedIndex = TABLINKTICKET Then
 				chkMultLinkTicket.Focus()
 			End If
 			
