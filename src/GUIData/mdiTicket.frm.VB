@@ -458,31 +458,31 @@ Partial Friend Class mdiTicket
         End If
 	End Sub
 	Private Sub UpdateContextPaylaterContractOver()
-		Dim l_b As Boolean
-		Dim l_b2 As Boolean
-		l_b = bEnablePermissionTypeHS2 AndAlso gcmbPermissionType.Enabled AndAlso (gcmbPermissionType.SelectedIndex > 0) AndAlso (gcmbPermissionType.SelectedIndex = 4)
-		l_b2 = Not Simple AndAlso (chkPaylaterContractOver.CheckState = System.Windows.Forms.CheckState.Checked)
+		Dim HourPermission As Boolean
+		Dim MultiEditChecked As Boolean
+		HourPermission = bEnablePermissionTypeHS2 AndAlso gcmbPermissionType.Enabled AndAlso (gcmbPermissionType.SelectedIndex > 0) AndAlso (gcmbPermissionType.SelectedIndex = 4)
+		MultiEditChecked = Not Simple AndAlso (chkPaylaterContractOver.CheckState = System.Windows.Forms.CheckState.Checked)
 		
 		If GEcmbPaylaterContractOverType.BoundText = "" Then GEcmbPaylaterContractOverType.BoundText = 0
 		
-		GEcmbPaylaterContractOverType.GEnabled = (IsOwner AndAlso l_b OrElse l_b2)
-		gcmbPaylaterContractOver.GEnabled = (IsOwner AndAlso l_b OrElse l_b2) AndAlso (GEcmbPaylaterContractOverType.BoundText <> CStr(0))
+		GEcmbPaylaterContractOverType.GEnabled = (IsOwner AndAlso HourPermission OrElse MultiEditChecked)
+		gcmbPaylaterContractOver.GEnabled = (IsOwner AndAlso HourPermission OrElse MultiEditChecked) AndAlso (GEcmbPaylaterContractOverType.BoundText <> CStr(0))
 		
-		lblPaylaterContractOver.Enabled = IsOwner AndAlso l_b OrElse Not Simple
+		lblPaylaterContractOver.Enabled = IsOwner AndAlso HourPermission OrElse Not Simple
 		
 	End Sub
 	Private Sub UpdateContextPaylaterContractRefund()
-		Dim l_b As Boolean
-		Dim l_b2 As Boolean
-		l_b = bEnablePermissionTypeHS2 AndAlso gcmbPermissionType.Enabled AndAlso (gcmbPermissionType.SelectedIndex > 0) AndAlso (gcmbPermissionType.SelectedIndex = 4)
-		l_b2 = Not Simple AndAlso (chkPaylaterContractRefund.CheckState = System.Windows.Forms.CheckState.Checked)
+		Dim HourPermission As Boolean
+		Dim MultiEditChecked As Boolean
+		HourPermission = bEnablePermissionTypeHS2 AndAlso gcmbPermissionType.Enabled AndAlso (gcmbPermissionType.SelectedIndex > 0) AndAlso (gcmbPermissionType.SelectedIndex = 4)
+		MultiEditChecked = Not Simple AndAlso (chkPaylaterContractRefund.CheckState = System.Windows.Forms.CheckState.Checked)
 		
 		If GEcmbPaylaterContractRefundType.BoundText = "" Then GEcmbPaylaterContractRefundType.BoundText = 0
 		
-		GEcmbPaylaterContractRefundType.GEnabled = (IsOwner AndAlso l_b OrElse l_b2)
-		gcmbPaylaterContractRefund.GEnabled = (IsOwner AndAlso l_b OrElse l_b2) AndAlso (GEcmbPaylaterContractRefundType.BoundText <> CStr(0))
+		GEcmbPaylaterContractRefundType.GEnabled = (IsOwner AndAlso HourPermission OrElse MultiEditChecked)
+		gcmbPaylaterContractRefund.GEnabled = (IsOwner AndAlso HourPermission OrElse MultiEditChecked) AndAlso (GEcmbPaylaterContractRefundType.BoundText <> CStr(0))
 		
-		lblPaylaterContractRefund.Enabled = IsOwner AndAlso l_b OrElse Not Simple
+		lblPaylaterContractRefund.Enabled = IsOwner AndAlso HourPermission OrElse Not Simple
 		
 	End Sub
 	
