@@ -460,7 +460,7 @@ Partial Friend Class mdiTicket
 	Private Sub UpdateContextPaylaterContractOver()
 		Dim HourPermission As Boolean
 		Dim MultiEditChecked As Boolean
-		HourPermission = bEnablePermissionTypeHS2 AndAlso gcmbPermissionType.Enabled AndAlso (gcmbPermissionType.SelectedIndex > 0) AndAlso (gcmbPermissionType.SelectedIndex = 4)
+		HourPermission = bEnablePermissionTypeHS2 AndAlso gcmbPermissionType.Enabled AndAlso (gcmbPermissionType.SelectedIndex > 0) AndAlso (gcmbPermissionType.SelectedIndex = GData.GDeclaration.ETicketPermissionType.ETPTHour)
 		MultiEditChecked = Not Simple AndAlso (chkPaylaterContractOver.CheckState = System.Windows.Forms.CheckState.Checked)
 		
 		If GEcmbPaylaterContractOverType.BoundText = "" Then GEcmbPaylaterContractOverType.BoundText = 0
@@ -474,7 +474,7 @@ Partial Friend Class mdiTicket
 	Private Sub UpdateContextPaylaterContractRefund()
 		Dim HourPermission As Boolean
 		Dim MultiEditChecked As Boolean
-		HourPermission = bEnablePermissionTypeHS2 AndAlso gcmbPermissionType.Enabled AndAlso (gcmbPermissionType.SelectedIndex > 0) AndAlso (gcmbPermissionType.SelectedIndex = 4)
+		HourPermission = bEnablePermissionTypeHS2 AndAlso gcmbPermissionType.Enabled AndAlso (gcmbPermissionType.SelectedIndex > 0) AndAlso (gcmbPermissionType.SelectedIndex = GData.GDeclaration.ETicketPermissionType.ETPTHour)
 		MultiEditChecked = Not Simple AndAlso (chkPaylaterContractRefund.CheckState = System.Windows.Forms.CheckState.Checked)
 		
 		If GEcmbPaylaterContractRefundType.BoundText = "" Then GEcmbPaylaterContractRefundType.BoundText = 0
