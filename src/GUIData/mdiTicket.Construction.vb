@@ -107,8 +107,8 @@ Partial Friend Class mdiTicket
     Public Tickets As New Collection
     Public ParamTickets As New Collection
 	
-    Public X As New GUI.GXArray
-    Public Y As New GUI.GXArray
+    Public ArrayLinkTicket As New GUI.GXArray
+    Public ArrayMoreInfo As New GUI.GXArray
 
     Public ArrayPrint As New GUI.GXArray
     Public ArrayCPrint As New GUI.GXArray

@@ -402,44 +402,44 @@ ListMoreInfo_BeforeColUpdate_err:
 			' Column layout: 0 code, 1 company code, 2 Use, 3 ApplyForAll, 4 Store, 5 Obligatory,
 			' 6 order, 7 start, 8 end, 9 label. ListMoreInfo_BeforeColUpdate depends on these
 			' indices. With 0 rows, the upper bound is -1 and the loop does not run.
-			Y.Redim(0, NbrMoreInfo - 1, 0, 9)
-			For	i = Y.LowerBound(1) To Y.UpperBound(1)
+			ArrayMoreInfo.Redim(0, NbrMoreInfo - 1, 0, 9)
+			For	i = ArrayMoreInfo.LowerBound(1) To ArrayMoreInfo.UpperBound(1)
 				S = RS.rdoColumns("MoreInfo_Code").Value
-				Y.Value(i, 0) = Trim(S)
+				ArrayMoreInfo.Value(i, 0) = Trim(S)
 				S = RS.rdoColumns("MoreInfo_CompanyCode").Value
-				Y.Value(i, 1) = Trim(S)
+				ArrayMoreInfo.Value(i, 1) = Trim(S)
 				I16 = RS.rdoColumns("Use").Value
-				Y.Value(i, 2) = I16
+				ArrayMoreInfo.Value(i, 2) = I16
 				B = RS.rdoColumns("Store").Value
-				Y.Value(i, 4) = B
+				ArrayMoreInfo.Value(i, 4) = B
 				B = RS.rdoColumns("Obligatory").Value
-				Y.Value(i, 5) = B
+				ArrayMoreInfo.Value(i, 5) = B
 				B = RS.rdoColumns("ApplyForAll").Value
-				Y.Value(i, 3) = B
+				ArrayMoreInfo.Value(i, 3) = B
 				I16 = RS.rdoColumns("MIOrder").Value
-				Y.Value(i, 6) = I16
+				ArrayMoreInfo.Value(i, 6) = I16
 				D.Value = RS.rdoColumns("StartDate").Value
-				Y.Value(i, 7) = D.Value
+				ArrayMoreInfo.Value(i, 7) = D.Value
 				D.SQLToVB(RS.rdoColumns("EndDate").Value)
 				' A missing end date is stored as DBNull. The IsDBNull test in BeforeColUpdate
 				' relies on that to skip the range check.
 				If Not D.DateIsNull Then
-					Y.Value(i, 8) = D.Value
+					ArrayMoreInfo.Value(i, 8) = D.Value
 				Else 
-					Y.Value(i, 8) = System.DBNull.Value
+					ArrayMoreInfo.Value(i, 8) = System.DBNull.Value
 				End If
 				S = RS.rdoColumns("Label").Value
-				Y.Value(i, 9) = S
+				ArrayMoreInfo.Value(i, 9) = S
 				RS.MoveNext()
 			Next 
 			RS.Close()
 			
 		Else 
 			NbrMoreInfo = 0
-			Y.Redim(0, NbrMoreInfo - 1, 0, 9)
+			ArrayMoreInfo.Redim(0, NbrMoreInfo - 1, 0, 9)
 		End If
 		
-		Y.BindToGrid(ListMoreInfo)
+		ArrayMoreInfo.BindToGrid(ListMoreInfo)
 		
 		' The delete button is only disabled here. Enabling happens on a grid click.
 		If NbrMoreInfo = 0 Then

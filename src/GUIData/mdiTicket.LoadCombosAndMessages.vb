@@ -408,12 +408,12 @@ Partial Friend Class mdiTicket
             ' Sizes the backing array to NbrLinkTicket rows by 11 columns (0 to 10). Each row must
             ' follow the grid's column order, so a new grid column needs a wider bound here and a
             ' matching index in the loop below. With 3 links the rows run 0 to 2.
-            X.Redim(0, NbrLinkTicket - 1, 0, 10)
+            ArrayLinkTicket.Redim(0, NbrLinkTicket - 1, 0, 10)
             ' The loop reads exactly NbrLinkTicket rows and advances the result set once per row,
             ' so that count and the rows in r must agree.
-            For i = X.LowerBound(1) To X.UpperBound(1)
+            For i = ArrayLinkTicket.LowerBound(1) To ArrayLinkTicket.UpperBound(1)
                 VBstring.SQLToVB(r.rdoColumns("CompanyCode").Value)
-                X(i, 3) = VBstring.Value
+                ArrayLinkTicket(i, 3) = VBstring.Value
                 ' This code is joined with MinUnit into column 1 further down. Code "ABC" with
                 ' MinUnit 2 gives "ABC2": Str returns " 2" with a leading sign space, which Trim
                 ' removes.
@@ -421,30 +421,30 @@ Partial Friend Class mdiTicket
                 ' Option Strict is off, so the column value is converted implicitly to Short. A
                 ' value outside -32768..32767 throws OverflowException instead of being cut down.
                 iTicketMinUnit = r.rdoColumns("MinUnit").Value
-                X(i, 9) = iTicketMinUnit
+                ArrayLinkTicket(i, 9) = iTicketMinUnit
                 iTicketMaxUnit = r.rdoColumns("MaxUnit").Value
-                X(i, 10) = iTicketMaxUnit
+                ArrayLinkTicket(i, 10) = iTicketMaxUnit
                 ' La création de lien sur une catégorie de personne crée 2 lignes identiques
-                X(i, 1) = VBstring.Value & Trim(Str(iTicketMinUnit))
+                ArrayLinkTicket(i, 1) = VBstring.Value & Trim(Str(iTicketMinUnit))
 
-                X(i, 5) = r.rdoColumns("LinkTicketType").Value
+                ArrayLinkTicket(i, 5) = r.rdoColumns("LinkTicketType").Value
                 bOnePrint = r.rdoColumns("OnePrint").Value
                 ' The query returns OnePrinting, while grid column 6 carries the "no print"
                 ' caption, so the flag is stored inverted. OnePrinting True shows an unchecked
                 ' box.
-                X(i, 6) = Not bOnePrint
+                ArrayLinkTicket(i, 6) = Not bOnePrint
                 bFree = r.rdoColumns("FreeLink").Value
-                X(i, 7) = bFree
+                ArrayLinkTicket(i, 7) = bFree
                 bDeduct = r.rdoColumns("QuantityDeducted").Value
-                X(i, 4) = bDeduct
+                ArrayLinkTicket(i, 4) = bDeduct
                 iQty = r.rdoColumns("Quantity").Value
-                X(i, 0) = iQty
+                ArrayLinkTicket(i, 0) = iQty
                 VBstring.SQLToVB(r.rdoColumns("Label").Value)
-                X(i, 2) = VBstring.Value
+                ArrayLinkTicket(i, 2) = VBstring.Value
                 ' bFree is reused here to carry MoreInfoLink into column 8; after this line it no
                 ' longer holds FreeLink.
                 bFree = r.rdoColumns("MoreInfoLink").Value
-                X(i, 8) = bFree
+                ArrayLinkTicket(i, 8) = bFree
                 r.MoveNext()
             Next i
             If Not r Is Nothing Then
@@ -454,9 +454,9 @@ Partial Friend Class mdiTicket
             NbrLinkTicket = 0
             ' With no links the upper row bound is -1, which leaves the array empty. The grid
             ' still binds and keeps its columns but shows no rows.
-            X.Redim(0, NbrLinkTicket - 1, 0, 10)
+            ArrayLinkTicket.Redim(0, NbrLinkTicket - 1, 0, 10)
         End If
-        X.BindToGrid(TDBGridLinkTicket)
+        ArrayLinkTicket.BindToGrid(TDBGridLinkTicket)
 
         ' With no linked tickets there is nothing to delete, and the linked-cancelable option is
         ' locked. When bEnablePermissionTypeDTA is set, it is forced on before being locked.

@@ -76,7 +76,7 @@ ErrHandler:
             If NbrLinkTicket <> 0 Then
                 TDBGridLinkTicket.UpdateData()
             End If
-            X.Delete(1, ss)
+            ArrayLinkTicket.Delete(1, ss)
 
             If NbrLinkTicket > 0 Then
                 If ss > 0 Then
@@ -122,7 +122,7 @@ ErrHandler:
             If NbrMoreInfo <> 0 Then
                 ListMoreInfo.UpdateData()
             End If
-            Y.Delete(1, pp)
+            ArrayMoreInfo.Delete(1, pp)
             If NbrMoreInfo > 0 Then
                 If pp > 0 Then
                     ListMoreInfo.Bookmark = pp - 1
@@ -140,7 +140,7 @@ ErrHandler:
         ' 3, 4 become 1, 2, 3. StoreMoreInfoLinks saves this cell as the display order.
         If NbrMoreInfo > 0 Then
             For index As Integer = 0 To NbrMoreInfo - 1
-                Y.Value(index, 6) = index + 1
+                ArrayMoreInfo.Value(index, 6) = index + 1
             Next
             ListMoreInfo.UpdateData()
             ListMoreInfo.Refresh()
@@ -552,7 +552,7 @@ ErrHandler:
 
         For _short = 0 To NbrMoreInfo - 1
             ' Cells 0 and 1 give the code and the company code that key the link.
-            CodeAndCompany = New GBasic.GCodeAndCompany(CStr(Y.Value(_short, 0)), CStr(Y.Value(_short, 1)))
+            CodeAndCompany = New GBasic.GCodeAndCompany(CStr(ArrayMoreInfo.Value(_short, 0)), CStr(ArrayMoreInfo.Value(_short, 1)))
             Select Case MoreInfoLinkEditionMode
                 Case GUI.GDeclaration.ELinkEditionMode.ClearOldAndAddNew
                     'No Need to Read
@@ -570,19 +570,19 @@ ErrHandler:
             End Select
 
             If ApplyToAllColumns Then
-                MIStore.Value = Y.Value(_short, 4)
-                MIObligatory.Value = Y.Value(_short, 5)
-                MIUse = Y.Value(_short, 2)
-                MIOrder = Y.Value(_short, 6)
-                ApplyAllToAllColumns.Value = Y.Value(_short, 3)
+                MIStore.Value = ArrayMoreInfo.Value(_short, 4)
+                MIObligatory.Value = ArrayMoreInfo.Value(_short, 5)
+                MIUse = ArrayMoreInfo.Value(_short, 2)
+                MIOrder = ArrayMoreInfo.Value(_short, 6)
+                ApplyAllToAllColumns.Value = ArrayMoreInfo.Value(_short, 3)
                 ' A cell that is not a valid date stores a null start or end date.
-                If IsDate(Y.Value(_short, 7)) Then
-                    MIStart.Value = CDate(Y.Value(_short, 7))
+                If IsDate(ArrayMoreInfo.Value(_short, 7)) Then
+                    MIStart.Value = CDate(ArrayMoreInfo.Value(_short, 7))
                 Else
                     MIStart.SetDateNull()
                 End If
-                If IsDate(Y.Value(_short, 8)) Then
-                    MIEnd.Value = CDate(Y.Value(_short, 8))
+                If IsDate(ArrayMoreInfo.Value(_short, 8)) Then
+                    MIEnd.Value = CDate(ArrayMoreInfo.Value(_short, 8))
                 Else
                     MIEnd.SetDateNull()
                 End If
@@ -690,7 +690,7 @@ ErrHandler:
         For iCount = 0 To NbrLinkTicket - 1
             ' Cell 3 is the company code and cell 1 is the ticket code, in the same order as
             ' the refund key.
-            Dim linkTicketKey As New GBasic.GTicketCodeUsage(CStr(X.Value(iCount, 3)), CStr(X.Value(iCount, 1)))
+            Dim linkTicketKey As New GBasic.GTicketCodeUsage(CStr(ArrayLinkTicket.Value(iCount, 3)), CStr(ArrayLinkTicket.Value(iCount, 1)))
             Select Case LinkTicketLinkEditionMode
                 Case GUI.GDeclaration.ELinkEditionMode.ClearOldAndAddNew
                     linkTicketModify = True
@@ -706,13 +706,13 @@ ErrHandler:
                     linkTicketModify = Not IsExistLinkTicket(t, linkTicketKey)
             End Select
             If linkTicketModify Then
-                linkType = X.Value(iCount, 5)
+                linkType = ArrayLinkTicket.Value(iCount, 5)
                 ' Cell 6 holds the opposite sense, so auto-add is stored as its negation.
-                linkAutoAdd.Value = Not CType(X.Value(iCount, 6), Boolean)
-                linkAutoSelect.Value = X.Value(iCount, 7)
-                linkIsPrimary.Value = X.Value(iCount, 4)
-                linkMinUnit = X.Value(iCount, 0)
-                linkLimitMax.Value = X.Value(iCount, 8)
+                linkAutoAdd.Value = Not CType(ArrayLinkTicket.Value(iCount, 6), Boolean)
+                linkAutoSelect.Value = ArrayLinkTicket.Value(iCount, 7)
+                linkIsPrimary.Value = ArrayLinkTicket.Value(iCount, 4)
+                linkMinUnit = ArrayLinkTicket.Value(iCount, 0)
+                linkLimitMax.Value = ArrayLinkTicket.Value(iCount, 8)
                 linkTicketEnable = AddNewLinkTicket(t, linkTicketKey, linkType, linkAutoAdd, linkAutoSelect, linkIsPrimary, linkMinUnit, linkLimitMax, linkUsePermissionTypeCancel, False)
             End If
             If Not linkTicketEnable Then

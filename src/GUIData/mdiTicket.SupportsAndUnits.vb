@@ -699,7 +699,7 @@ Partial Friend Class mdiTicket
 
         ' Only a code that converts to a Short of at least 1 is accepted. Zero, negative values
         ' and text that fails to convert (including overflow) jump to the label, which puts the
-        ' old value back both in the grid and in X at the current row.
+        ' old value back both in the grid and in ArrayLinkTicket at the current row.
         If e.ColIndex = ELabel.EColCode Then
             On Error GoTo Error_Renamed
             If CShort(TDBGridLinkTicket.Columns.Item(e.ColIndex).Value) >= 1 Then Exit Sub
@@ -709,7 +709,7 @@ Error_Renamed:
             iRow = TDBGridLinkTicket.Bookmark
 
             TDBGridLinkTicket.Columns.Item(e.ColIndex).Value = e.OldValue
-            X.Value(iRow, e.ColIndex) = e.OldValue
+            ArrayLinkTicket.Value(iRow, e.ColIndex) = e.OldValue
         End If
 
 
@@ -722,10 +722,10 @@ Error_Renamed:
 
         lRow = TDBGridLinkTicket.Bookmark
 
-        ' Only these six columns are copied into X at the current row. Edits in other columns mark
-        ' the ticket as modified but are not copied here.
+        ' Only these six columns are copied into ArrayLinkTicket at the current row. Edits in other
+        ' columns mark the ticket as modified but are not copied here.
         If e.ColIndex = ELabel.EColQteDeducted Or e.ColIndex = ELabel.EColCode Or e.ColIndex = ELabel.EColMinUnit Or e.ColIndex = ELabel.EColOnePrint Or e.ColIndex = ELabel.EColFreeLink Or e.ColIndex = ELabel.EColLinkTicketType Then
-            X.Value(lRow, e.ColIndex) = TDBGridLinkTicket.Columns.Item(e.ColIndex).Value
+            ArrayLinkTicket.Value(lRow, e.ColIndex) = TDBGridLinkTicket.Columns.Item(e.ColIndex).Value
         End If
 
         Modify = True

@@ -560,23 +560,23 @@ Partial Friend Class mdiTicket
 			NbrLinkTicket = NbrLinkTicket + 1
 			If NbrLinkTicket <> 1 Then
 				TDBGridLinkTicket.UpdateData()
-				X.Insert(1, NbrLinkTicket - 1)
+				ArrayLinkTicket.Insert(1, NbrLinkTicket - 1)
 			Else
-				X.Redim(0, NbrLinkTicket - 1, 0, 10)
+				ArrayLinkTicket.Redim(0, NbrLinkTicket - 1, 0, 10)
 				chkLinkedCancelable.Checked = False
 			End If
 			
-			X.Value(NbrLinkTicket - 1, 1) = oItem.Code
-			X.Value(NbrLinkTicket - 1, 3) = oItem.Suffix
-			X.Value(NbrLinkTicket - 1, 9) = l_min
-			X.Value(NbrLinkTicket - 1, 10) = l_max
-			X.Value(NbrLinkTicket - 1, 5) = 1
-			X.Value(NbrLinkTicket - 1, 7) = False
-			X.Value(NbrLinkTicket - 1, 6) = False
-			X.Value(NbrLinkTicket - 1, 4) = 0
-			X.Value(NbrLinkTicket - 1, 0) = 1
-			X.Value(NbrLinkTicket - 1, 8) = False
-			X.Value(NbrLinkTicket - 1, 2) = l_LinkType
+			ArrayLinkTicket.Value(NbrLinkTicket - 1, 1) = oItem.Code
+			ArrayLinkTicket.Value(NbrLinkTicket - 1, 3) = oItem.Suffix
+			ArrayLinkTicket.Value(NbrLinkTicket - 1, 9) = l_min
+			ArrayLinkTicket.Value(NbrLinkTicket - 1, 10) = l_max
+			ArrayLinkTicket.Value(NbrLinkTicket - 1, 5) = 1
+			ArrayLinkTicket.Value(NbrLinkTicket - 1, 7) = False
+			ArrayLinkTicket.Value(NbrLinkTicket - 1, 6) = False
+			ArrayLinkTicket.Value(NbrLinkTicket - 1, 4) = 0
+			ArrayLinkTicket.Value(NbrLinkTicket - 1, 0) = 1
+			ArrayLinkTicket.Value(NbrLinkTicket - 1, 8) = False
+			ArrayLinkTicket.Value(NbrLinkTicket - 1, 2) = l_LinkType
 			
 			TDBGridLinkTicket.Bookmark = NbrLinkTicket - 1
 			lstTicket.Items.RemoveAt(lstTicket.SelectedIndex)
@@ -591,7 +591,7 @@ Partial Friend Class mdiTicket
 		Dim I As Short
 		
 		For I = 0 To NbrLinkTicket - 1
-			If X.Value(I, 1) = it.Code AndAlso X.Value(I, 3) = it.Suffix Then
+			If ArrayLinkTicket.Value(I, 1) = it.Code AndAlso ArrayLinkTicket.Value(I, 3) = it.Suffix Then
 				FindLinkTicketInGrid = True
 				Exit Function
 			End If
@@ -630,28 +630,28 @@ Partial Friend Class mdiTicket
 		NbrMoreInfo = NbrMoreInfo + 1
 		If NbrMoreInfo <> 1 Then
 			ListMoreInfo.UpdateData()
-			Y.Insert(1, NbrMoreInfo - 1)
+			ArrayMoreInfo.Insert(1, NbrMoreInfo - 1)
 		Else
-			Y.Redim(0, NbrMoreInfo - 1, 0, 9)
+			ArrayMoreInfo.Redim(0, NbrMoreInfo - 1, 0, 9)
 		End If
 		
-		Y.Value(NbrMoreInfo - 1, 0) = oItem.Code
-		Y.Value(NbrMoreInfo - 1, 4) = -1
-		Y.Value(NbrMoreInfo - 1, 5) = 0
-		Y.Value(NbrMoreInfo - 1, 3) = 0
-		Y.Value(NbrMoreInfo - 1, 6) = NbrMoreInfo
-		Y.Value(NbrMoreInfo - 1, 7) = Now
-		Y.Value(NbrMoreInfo - 1, 8) = DBNull.Value
-		Y.Value(NbrMoreInfo - 1, 9) = oItem.Label
-		Y.Value(NbrMoreInfo - 1, 1) = oItem.Suffix
+		ArrayMoreInfo.Value(NbrMoreInfo - 1, 0) = oItem.Code
+		ArrayMoreInfo.Value(NbrMoreInfo - 1, 4) = -1
+		ArrayMoreInfo.Value(NbrMoreInfo - 1, 5) = 0
+		ArrayMoreInfo.Value(NbrMoreInfo - 1, 3) = 0
+		ArrayMoreInfo.Value(NbrMoreInfo - 1, 6) = NbrMoreInfo
+		ArrayMoreInfo.Value(NbrMoreInfo - 1, 7) = Now
+		ArrayMoreInfo.Value(NbrMoreInfo - 1, 8) = DBNull.Value
+		ArrayMoreInfo.Value(NbrMoreInfo - 1, 9) = oItem.Label
+		ArrayMoreInfo.Value(NbrMoreInfo - 1, 1) = oItem.Suffix
 		If Tickets.Count = 1 Then
 			If TicketOrParamTicket Then
-				Y.Value(NbrMoreInfo - 1, 2) = lTicket.MinUnit
+				ArrayMoreInfo.Value(NbrMoreInfo - 1, 2) = lTicket.MinUnit
 			Else
-				Y.Value(NbrMoreInfo - 1, 2) = lParamTicket.Ticket_MinUnit
+				ArrayMoreInfo.Value(NbrMoreInfo - 1, 2) = lParamTicket.Ticket_MinUnit
 			End If
 		Else
-			Y.Value(NbrMoreInfo - 1, 2) = 1
+			ArrayMoreInfo.Value(NbrMoreInfo - 1, 2) = 1
 		End If
 		
 		ListMoreInfo.Bookmark = NbrMoreInfo - 1
