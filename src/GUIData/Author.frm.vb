@@ -400,7 +400,7 @@ searchError:
 
         GDataGDGlobal_definst.GD.ExecuteQueryWithResult((StrQuery), Mo, NbIban)
         ' Four columns are sized, but only columns 0 to 2 are filled; column 3 stays empty.
-        X.Redim(0, (NbIban - 1), 0, 3)
+        ArrayIban.Redim(0, (NbIban - 1), 0, 3)
 
         Dim j As Short
         Dim label As String
@@ -408,14 +408,14 @@ searchError:
         j = 0
         ' Rows are read until EOF, not counted against NbIban.
         While Not Mo.EOF
-            X.Value(j, 0) = Trim(Mo.rdoColumns("Code").Value)
-            X.Value(j, 1) = Trim(Mo.rdoColumns("Label").Value)
-            X.Value(j, 2) = Trim(Mo.rdoColumns("Num").Value)
+            ArrayIban.Value(j, 0) = Trim(Mo.rdoColumns("Code").Value)
+            ArrayIban.Value(j, 1) = Trim(Mo.rdoColumns("Label").Value)
+            ArrayIban.Value(j, 2) = Trim(Mo.rdoColumns("Num").Value)
             j = j + 1
             Mo.MoveNext()
         End While
         If Not IsNothing(Mo) Then Mo.Close()
-        X.BindToGrid(TDBGridIBAN)
+        ArrayIban.BindToGrid(TDBGridIBAN)
         TDBGridIBAN.Refresh()
         TDBGridIBAN.MoveFirst()
 

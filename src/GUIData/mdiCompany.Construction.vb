@@ -32,7 +32,7 @@ Partial Friend Class mdiCompany
     Dim Company As New GData.GCompany
     Dim CServices As New Collection
     Dim MyListIban As New GUI.GTDBGrid
-    Dim X As New GUI.GXArray
+    Dim ArrayIban As New GUI.GXArray
 
     'Required by the Windows Form Designer
 

@@ -29,18 +29,18 @@ Partial Friend Class mdiCompany
 				GDataGDGlobal_definst.GD.ExecuteQueryWithResultNoNbr(SQL, rs)
 				
 				NbIban = NbIban + 1
-				' The first row sizes X to one row of four columns, and later rows are inserted at
+				' The first row sizes ArrayIban to one row of four columns, and later rows are inserted at
 				' the end.
 				If NbIban <> 1 Then
-					' Pending grid edits are pushed before X changes shape.
+					' Pending grid edits are pushed before ArrayIban changes shape.
 					TDBGridIBAN.Update()
-					X.Insert(1, NbIban - 1)
+					ArrayIban.Insert(1, NbIban - 1)
 				Else
-					X.Redim(0, NbIban - 1, 0, 3)
+					ArrayIban.Redim(0, NbIban - 1, 0, 3)
 				End If
-				X.Value(NbIban - 1, 0) = WhereCode.Value
-				X.Value(NbIban - 1, 1) = Trim(CStr(rs.rdoColumns("Label").Value))
-				X.Value(NbIban - 1, 2) = Trim(CStr(rs.rdoColumns("Num").Value))
+				ArrayIban.Value(NbIban - 1, 0) = WhereCode.Value
+				ArrayIban.Value(NbIban - 1, 1) = Trim(CStr(rs.rdoColumns("Label").Value))
+				ArrayIban.Value(NbIban - 1, 2) = Trim(CStr(rs.rdoColumns("Num").Value))
 				
 				TDBGridIBAN.Bookmark = NbIban - 1
 				TDBGridIBAN.Refresh()
@@ -410,7 +410,7 @@ Partial Friend Class mdiCompany
 		If ValidationError AndAlso IbanOK Then
 			ValidationError = Company.DeleteAllIbanLink()
 			For i = 0 To CShort(NbIban - 1)
-				IbanLabel.Value = Trim(CStr(X.Value(i, 0)))
+				IbanLabel.Value = Trim(CStr(ArrayIban.Value(i, 0)))
 				Call Company.AddAnIban(IbanLabel)
 			Next 
 			
@@ -526,7 +526,7 @@ Partial Friend Class mdiCompany
 				
 				' The row is deleted before NbIban is lowered, and the bookmark then moves to the
 				' row above.
-				X.Delete(1, CInt(TextValue))
+				ArrayIban.Delete(1, CInt(TextValue))
 				If NbIban <> 0 Then
 					TDBGridIBAN.Update()
 				End If
@@ -545,7 +545,7 @@ Partial Friend Class mdiCompany
 				ListFrom.Focus()
 				
 				NbIban = NbIban - 1
-				X.Redim(0, NbIban - 1, 0, 3)
+				ArrayIban.Redim(0, NbIban - 1, 0, 3)
 				
 				If NbIban = 0 Then
 					CmdRemove.Enabled = False
