@@ -141,25 +141,25 @@ Partial Friend Class mdiContractCustomer
         ' evaluates And before Or, so this reads: text present Or (Not Simple And box unchecked).
         cOk = cOk And GUIGUIGlobal_definst.GU.IsFieldValid(Trim(mskLabel.Text) <> "" Or Not Simple And chkMultiLabel.CheckState = CheckState.Unchecked, lblLabel)
 
-        Dim rOk As Boolean = True
+        Dim ContractOk As Boolean = True
         ' A contract code is required whenever a non-zero contract type applies. That is always
         ' the case in single edit, and in multi edit only when chkMultiDiscountType is checked. An
         ' empty BoundText skips the check.
         If Simple Or chkMultiDiscountType.Checked Then
             If GEComboDiscountType.BoundText <> "" Then
                 If CInt(GEComboDiscountType.BoundText) <> 0 Then
-                    rOk = Trim(GComboContract.GetSelectedCode) <> ""
+                    ContractOk = Trim(GComboContract.GetSelectedCode) <> ""
                 End If
             End If
         End If
         ' A GroupInvoice contract type cannot be combined with chkInvoicingWithGroup; with both
         ' set, OK stays disabled.
-        If rOk And GEComboDiscountType.BoundText <> "" Then
+        If ContractOk And GEComboDiscountType.BoundText <> "" Then
             If CInt(GEComboDiscountType.BoundText) = EContractCUType.GroupInvoice Then
-                rOk = Not chkInvoicingWithGroup.Checked
+                ContractOk = Not chkInvoicingWithGroup.Checked
             End If
         End If
-        cOk = cOk And GUIGUIGlobal_definst.GU.IsFieldValid(rOk, lblContract)
+        cOk = cOk And GUIGUIGlobal_definst.GU.IsFieldValid(ContractOk, lblContract)
 
         ' In single edit, a contract whose company differs from the current one can never be saved
         ' from here, whatever the fields hold.
