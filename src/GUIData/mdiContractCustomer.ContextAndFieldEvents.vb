@@ -147,7 +147,7 @@ Partial Friend Class mdiContractCustomer
         ' empty BoundText skips the check.
         If Simple Or chkMultiDiscountType.Checked Then
             If GEComboDiscountType.BoundText <> "" Then
-                If CInt(GEComboDiscountType.BoundText) <> 0 Then
+                If CInt(GEComboDiscountType.BoundText) <> EContractCUType.ECCUTNone Then
                     ContractOk = Trim(GComboContract.GetSelectedCode) <> ""
                 End If
             End If
