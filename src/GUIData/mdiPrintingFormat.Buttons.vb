@@ -561,7 +561,7 @@ err_cmdDeleteText_Click:
         supports = list.ToArray()
         If supports.Length = 0 Then
             mdiMainForm.Cursor = System.Windows.Forms.Cursors.Default
-            GUI.GMessageBox.Exclamation(GGlobal.MMessage.FindMessage(23, 140), GGlobal.MMessage.FindMessage(23, 133))
+            GUI.GMessageBox.Exclamation(GGlobal.MMessage.FindMessage(MyDomain, 140), GGlobal.MMessage.FindMessage(MyDomain, 133))
             Exit Sub
         End If
 
@@ -572,7 +572,7 @@ err_cmdDeleteText_Click:
         mdiMainForm.Cursor = System.Windows.Forms.Cursors.Default
         If bSTart = False Then
             'The Tsk printing facility failed to start
-            MsgBox(GGlobal.MMessage.FindMessage(23, 5), , GGlobal.MMessage.FindMessage(23, 133))
+            MsgBox(GGlobal.MMessage.FindMessage(MyDomain, 5), , GGlobal.MMessage.FindMessage(MyDomain, 133))
             Exit Sub
         End If
 
@@ -596,7 +596,7 @@ err_cmdDeleteText_Click:
                     ' The method return no items if the user chose no item or if the list is empty (whatever SelectFirstItem to false or true)
                     .DefaultSelectedItems = New GData.GPrintSupport() {lastUsedSupport}
                 End If
-                .FormTitle = GGlobal.MMessage.FindMessage(23, 141) 'Select a support to test the printing format
+                .FormTitle = GGlobal.MMessage.FindMessage(MyDomain, 141) 'Select a support to test the printing format
                 .SelectionMode = SelectionMode.One
                 .SortList = True
                 .Icon = Me.Icon

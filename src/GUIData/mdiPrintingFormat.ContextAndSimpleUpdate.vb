@@ -20,8 +20,8 @@ Partial Friend Class mdiPrintingFormat
 				Options = CShort(e.Value)
 				e.Value = ""
 				
-				If (Options And 1) = 1 Then e.Value = e.Value & "+" & GGlobal.MMessage.FindMessage(23, 48)
-				If (Options And 2) = 2 Then e.Value = e.Value & "+" & GGlobal.MMessage.FindMessage(23, 128)
+				If (Options And 1) = 1 Then e.Value = e.Value & "+" & GGlobal.MMessage.FindMessage(MyDomain, 48)
+				If (Options And 2) = 2 Then e.Value = e.Value & "+" & GGlobal.MMessage.FindMessage(MyDomain, 128)
 				If e.Value <> "" Then
 					TextMsg = e.Value
 					TextMsg = Mid(TextMsg, 2)

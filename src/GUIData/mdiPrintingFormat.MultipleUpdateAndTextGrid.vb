@@ -413,23 +413,23 @@ HError:
                 ' width. Each set bit appends "+" and its label, so a value of 3 builds
                 ' "+underline+bold" and the leading "+" is cut below. A value of 0 shows as empty.
                 If (value And 2) = 2 Then 'underline
-                    e.Value = CStr(e.Value) & "+" & GGlobal.MMessage.FindMessage(23, 45)
+                    e.Value = CStr(e.Value) & "+" & GGlobal.MMessage.FindMessage(MyDomain, 45)
                 End If
 
                 If (value And 1) = 1 Then 'bold
-                    e.Value = CStr(e.Value) & "+" & GGlobal.MMessage.FindMessage(23, 48)
+                    e.Value = CStr(e.Value) & "+" & GGlobal.MMessage.FindMessage(MyDomain, 48)
                 End If
 
                 If (value And 4) = 4 Then 'italic
-                    e.Value = CStr(e.Value) & "+" & GGlobal.MMessage.FindMessage(23, 46)
+                    e.Value = CStr(e.Value) & "+" & GGlobal.MMessage.FindMessage(MyDomain, 46)
                 End If
 
                 If (value And 8) = 8 Then 'double height
-                    e.Value = CStr(e.Value) & "+" & GGlobal.MMessage.FindMessage(23, 47)
+                    e.Value = CStr(e.Value) & "+" & GGlobal.MMessage.FindMessage(MyDomain, 47)
                 End If
 
                 If (value And 16) = 16 Then 'double width
-                    e.Value = CStr(e.Value) & "+" & GGlobal.MMessage.FindMessage(23, 49)
+                    e.Value = CStr(e.Value) & "+" & GGlobal.MMessage.FindMessage(MyDomain, 49)
                 End If
 
                 If CType(e.Value, String) <> "" Then
