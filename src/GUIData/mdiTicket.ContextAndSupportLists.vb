@@ -527,7 +527,7 @@ L0:
 		Modify = True
 		' If the user cancels, unchecking raises this event again. That nested call runs
 		' EnableSupport(False), so the Exit Sub skips nothing.
-		If Me.chkMultSupport.Checked AndAlso Ask3LinkEditionMode(GGlobal.MMessage.FindMessage(5, 18), Me.SupportEditionMode) = System.Windows.Forms.DialogResult.Cancel Then
+		If Me.chkMultSupport.Checked AndAlso Ask3LinkEditionMode(GGlobal.MMessage.FindMessage(EGFormName._Ticket, 18), Me.SupportEditionMode) = System.Windows.Forms.DialogResult.Cancel Then
 			Me.chkMultSupport.Checked = False
 			Exit Sub
 		End If
@@ -587,7 +587,7 @@ L0:
 
 	Private Sub chkMultCSupport_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkMultCSupport.CheckStateChanged
 		Modify = True
-		If Me.chkMultCSupport.Checked AndAlso Ask3LinkEditionMode(GGlobal.MMessage.FindMessage(5, 71), CSupportEditionMode) = System.Windows.Forms.DialogResult.Cancel Then
+		If Me.chkMultCSupport.Checked AndAlso Ask3LinkEditionMode(GGlobal.MMessage.FindMessage(EGFormName._Ticket, 71), CSupportEditionMode) = System.Windows.Forms.DialogResult.Cancel Then
 			Me.chkMultCSupport.Checked = False
 			Exit Sub
 		End If

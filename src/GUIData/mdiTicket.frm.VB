@@ -194,7 +194,7 @@ Partial Friend Class mdiTicket
 	Private Sub chkMultCPrint_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkMultCPrint.CheckStateChanged
 		Modify = True
 		If chkMultCPrint.Checked Then
-			If Ask2LinkEditionMode(MMessage.FindMessage(5, 71), CFormatEditionMode) = System.Windows.Forms.DialogResult.Cancel Then
+			If Ask2LinkEditionMode(MMessage.FindMessage(EGFormName._Ticket, 71), CFormatEditionMode) = System.Windows.Forms.DialogResult.Cancel Then
 				chkMultCPrint.Checked = False
 				Exit Sub
 			End If
@@ -230,7 +230,7 @@ Partial Friend Class mdiTicket
 	Private Sub chkMultLinkTicket_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkMultLinkTicket.CheckStateChanged
 		Modify = True
 		If chkMultLinkTicket.Checked Then
-			If Ask3LinkEditionMode(MMessage.FindMessage(5, 19), LinkTicketLinkEditionMode) = System.Windows.Forms.DialogResult.Cancel Then
+			If Ask3LinkEditionMode(MMessage.FindMessage(EGFormName._Ticket, 19), LinkTicketLinkEditionMode) = System.Windows.Forms.DialogResult.Cancel Then
 				chkMultLinkTicket.Checked = False
 				Exit Sub
 			End If
@@ -267,7 +267,7 @@ Partial Friend Class mdiTicket
 		
 		Modify = True
 		If chkMultMI.Checked Then
-			If Ask3LinkEditionMode(MMessage.FindMessage(5, 20), MoreInfoLinkEditionMode) = System.Windows.Forms.DialogResult.Cancel Then
+			If Ask3LinkEditionMode(MMessage.FindMessage(EGFormName._Ticket, 20), MoreInfoLinkEditionMode) = System.Windows.Forms.DialogResult.Cancel Then
 				chkMultMI.Checked = False
 				Exit Sub
 			End If
@@ -283,7 +283,7 @@ Partial Friend Class mdiTicket
 	Private Sub chkMultPrint_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkMultPrint.CheckStateChanged
 		Modify = True
 		If chkMultPrint.Checked Then
-			If Ask2LinkEditionMode(MMessage.FindMessage(5, 18), FormatEditionMode) = System.Windows.Forms.DialogResult.Cancel Then
+			If Ask2LinkEditionMode(MMessage.FindMessage(EGFormName._Ticket, 18), FormatEditionMode) = System.Windows.Forms.DialogResult.Cancel Then
 				chkMultPrint.Checked = False
 				Exit Sub
 			End If
