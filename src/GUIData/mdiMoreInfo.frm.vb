@@ -171,14 +171,14 @@ Partial Friend Class mdiMoreInfo
                     End If
 
                 Case GMoreInfo.EMIValidationStatus.MultiLine
-                    Dim tm_Title As String = MMessage.FindMessage(28, 23)
-                    Dim tm_Msg As String = MMessage.FindMessage(28, 24)
-                    MsgBox(tm_Title, MsgBoxStyle.Exclamation, tm_Msg)
+                    Dim tm_Msg As String = MMessage.FindMessage(28, 23)
+                    Dim tm_Title As String = MMessage.FindMessage(28, 24)
+                    MsgBox(tm_Msg, MsgBoxStyle.Exclamation, tm_Title)
 
                 Case Else
-                    Dim tm_Title As String = MMessage.FindMessage(28, 26)
-                    Dim tm_Msg As String = MMessage.FindMessage(28, 24)
-                    MsgBox(tm_Title, MsgBoxStyle.Exclamation, tm_Msg)
+                    Dim tm_Msg As String = MMessage.FindMessage(28, 26)
+                    Dim tm_Title As String = MMessage.FindMessage(28, 24)
+                    MsgBox(tm_Msg, MsgBoxStyle.Exclamation, tm_Title)
 
             End Select
 
