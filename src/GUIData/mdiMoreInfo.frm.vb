@@ -171,13 +171,13 @@ Partial Friend Class mdiMoreInfo
                     End If
 
                 Case GMoreInfo.EMIValidationStatus.MultiLine
-                    Dim tm_Msg As String = MMessage.FindMessage(28, 23)
-                    Dim tm_Title As String = MMessage.FindMessage(28, 24)
+                    Dim tm_Msg As String = MMessage.FindMessage(EMessage.EMoreInfo, 23)
+                    Dim tm_Title As String = MMessage.FindMessage(EMessage.EMoreInfo, ELabel.EErrorDefaultTitle)
                     MsgBox(tm_Msg, MsgBoxStyle.Exclamation, tm_Title)
 
                 Case Else
-                    Dim tm_Msg As String = MMessage.FindMessage(28, 26)
-                    Dim tm_Title As String = MMessage.FindMessage(28, 24)
+                    Dim tm_Msg As String = MMessage.FindMessage(EMessage.EMoreInfo, ELabel.EErrorDefaultWithConstraints)
+                    Dim tm_Title As String = MMessage.FindMessage(EMessage.EMoreInfo, ELabel.EErrorDefaultTitle)
                     MsgBox(tm_Msg, MsgBoxStyle.Exclamation, tm_Title)
 
             End Select
