@@ -57,7 +57,7 @@ Partial Friend Class mdiContractCustomer
                     If _criticalModif AndAlso GInvoicingGIGlobal_definst.GI.ExistInvoicesForInventory(mCustomer) Then
                         ' Warns that this contract cannot take a critical change. Continue For
                         ' then skips it before any transaction is opened for it.
-                        Dim warningBased = GGlobal.MMessage.FindMessage(69, 90)
+                        Dim warningBased = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDContractCustomer, 90)
                         StrText = mCustomer.Name
                         Dim str_Renamed = StrText.Value
                         GMessageBox.Exclamation(warningBased, str_Renamed)
@@ -273,7 +273,7 @@ Partial Friend Class mdiContractCustomer
             Else
                 ' Stop the modification if critical. 
                 If _criticalModif AndAlso GInvoicingGIGlobal_definst.GI.ExistInvoicesForInventory(Contracts(1)) Then
-                    Dim warningBased = GGlobal.MMessage.FindMessage(69, 90)
+                    Dim warningBased = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDContractCustomer, 90)
                     StrText = Contracts(1).Name
                     Dim str_Renamed = StrText.Value
                     GMessageBox.Exclamation(warningBased, str_Renamed)
