@@ -450,18 +450,18 @@ Partial Friend Class mdiCompany
 		
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 		
-		wCrystal.WindowTitle = GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(138, 0))
-		wCrystal.ReportTitle = GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(138, 0))
+		wCrystal.WindowTitle = GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 0))
+		wCrystal.ReportTitle = GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 0))
 		
 		'Prints the Label in the header
-		MsgBuf = MMessage.FindMessage(138, 1)
+		MsgBuf = MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 1)
 		' A single quote in the message would end the report string literal, so the text is split
 		' at the first quote and joined with the {@Quote} formula. "A'B" gives 'A' + {@Quote} + 'B
 		' ... ', because the second part starts with the quote itself. Only the first quote is
 		' handled.
 		MaxLenPrefix = CShort(InStr(1, MsgBuf, "'"))
 		If MaxLenPrefix = 0 Then
-			wCrystal.Formulas(0) = "FRHNow='" & MMessage.FindMessage(138, 1) & " " & Now & " - " & GBasicGBGlobal_definst.GB.VBtoCR(GBasicGBGlobal_definst.GB.ActiveSeasonLabel) & "'"
+			wCrystal.Formulas(0) = "FRHNow='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 1) & " " & Now & " - " & GBasicGBGlobal_definst.GB.VBtoCR(GBasicGBGlobal_definst.GB.ActiveSeasonLabel) & "'"
 		Else
 			wCrystal.Formulas(0) = "FRHNow='" & Mid(MsgBuf, 1, MaxLenPrefix - 1) & "' + {@Quote} + " & Mid(MsgBuf, MaxLenPrefix, Len(MsgBuf)) & " " & Now & " - " & GBasicGBGlobal_definst.GB.VBtoCR(GBasicGBGlobal_definst.GB.ActiveSeasonLabel) & "'"
 		End If
@@ -470,27 +470,27 @@ Partial Friend Class mdiCompany
 		
 		
 		
-		wCrystal.Formulas(2) = "FDAccount='" & MMessage.FindMessage(138, 3) & "'"
-		wCrystal.Formulas(3) = "FDActCalendar='" & MMessage.FindMessage(138, 4) & "'"
-		wCrystal.Formulas(4) = "FDActivity='" & MMessage.FindMessage(138, 5) & "'"
-		wCrystal.Formulas(5) = "FDAdress='" & MMessage.FindMessage(138, 6) & "'"
-		wCrystal.Formulas(6) = "FDCapital='" & MMessage.FindMessage(138, 7) & "'"
-		wCrystal.Formulas(7) = "FDComment='" & MMessage.FindMessage(138, 8) & "'"
-		wCrystal.Formulas(8) = "FDContact='" & MMessage.FindMessage(138, 9) & "'"
-		wCrystal.Formulas(9) = "FDDayCalendar='" & MMessage.FindMessage(138, 10) & "'"
-		wCrystal.Formulas(10) = "FDEMail='" & MMessage.FindMessage(138, 11) & "'"
-		wCrystal.Formulas(11) = "FDFaxNumber='" & MMessage.FindMessage(138, 12) & "'"
-		wCrystal.Formulas(12) = "FDLogo='" & MMessage.FindMessage(138, 13) & "'"
-		wCrystal.Formulas(13) = "FDPhoneNumber='" & MMessage.FindMessage(138, 14) & "'"
-		wCrystal.Formulas(14) = "FDPriceGroup='" & MMessage.FindMessage(138, 15) & "'"
-		wCrystal.Formulas(15) = "FDSiret='" & MMessage.FindMessage(138, 16) & "'"
-		wCrystal.Formulas(16) = "FDStatus='" & MMessage.FindMessage(138, 17) & "'"
-		wCrystal.Formulas(17) = "FDWeaCalendar='" & MMessage.FindMessage(138, 18) & "'"
-		wCrystal.Formulas(18) = "FDTAdress='" & MMessage.FindMessage(138, 19) & "'"
-		wCrystal.Formulas(19) = "FDTStatus='" & MMessage.FindMessage(138, 20) & "'"
-		wCrystal.Formulas(20) = "FDTParam='" & MMessage.FindMessage(138, 21) & "'"
-		wCrystal.Formulas(21) = "FDTAccount='" & MMessage.FindMessage(138, 22) & "'"
-		wCrystal.Formulas(22) = "FDTaxID='" & GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(138, 23)) & "'"
+		wCrystal.Formulas(2) = "FDAccount='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 3) & "'"
+		wCrystal.Formulas(3) = "FDActCalendar='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 4) & "'"
+		wCrystal.Formulas(4) = "FDActivity='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 5) & "'"
+		wCrystal.Formulas(5) = "FDAdress='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 6) & "'"
+		wCrystal.Formulas(6) = "FDCapital='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 7) & "'"
+		wCrystal.Formulas(7) = "FDComment='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 8) & "'"
+		wCrystal.Formulas(8) = "FDContact='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 9) & "'"
+		wCrystal.Formulas(9) = "FDDayCalendar='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 10) & "'"
+		wCrystal.Formulas(10) = "FDEMail='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 11) & "'"
+		wCrystal.Formulas(11) = "FDFaxNumber='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 12) & "'"
+		wCrystal.Formulas(12) = "FDLogo='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 13) & "'"
+		wCrystal.Formulas(13) = "FDPhoneNumber='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 14) & "'"
+		wCrystal.Formulas(14) = "FDPriceGroup='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 15) & "'"
+		wCrystal.Formulas(15) = "FDSiret='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 16) & "'"
+		wCrystal.Formulas(16) = "FDStatus='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 17) & "'"
+		wCrystal.Formulas(17) = "FDWeaCalendar='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 18) & "'"
+		wCrystal.Formulas(18) = "FDTAdress='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 19) & "'"
+		wCrystal.Formulas(19) = "FDTStatus='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 20) & "'"
+		wCrystal.Formulas(20) = "FDTParam='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 21) & "'"
+		wCrystal.Formulas(21) = "FDTAccount='" & MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 22) & "'"
+		wCrystal.Formulas(22) = "FDTaxID='" & GBasicGBGlobal_definst.GB.VBtoCR(MMessage.FindMessage(EUIDataDomain.EUIDDReportCompany, 23)) & "'"
 		
 		' FORMULA SET
 		wCrystal.ParameterFields(0) = "PCompanyCode;" & Company.Code.Value & ";TRUE"
