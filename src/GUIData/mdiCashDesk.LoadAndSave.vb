@@ -14,7 +14,7 @@ Partial Friend Class mdiCashDesk
     ''' Message group 231 is indexed by the display mode value.
     ''' </summary>
     Private Function FindMsgAutomatDisplaymode(ByVal displayMode As GData.GDeclaration.EAutomatDisplayMode) As String
-        Return GGlobal.MMessage.FindMessage(231, displayMode)
+        Return GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDEAutomatDisplayMode, displayMode)
     End Function
 
 	Private Sub chkOrder_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkOrder.CheckStateChanged
@@ -69,8 +69,8 @@ Partial Friend Class mdiCashDesk
                 result = UpgradeSupport.GDataGDGlobal_definst.GD.FindCentral(GGlobal.UI.Company.Code, CashDeskKey)
                 If result = True Then
                     If CashDeskKey.Code.Value <> CashDesk.Code.Value Then
-                        msgTitle = GGlobal.MMessage.FindMessage(79, 35)
-                        msg = GGlobal.MMessage.FindMessage(79, 34)
+                        msgTitle = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashDesk, 35)
+                        msg = GGlobal.MMessage.FindMessage(EUIDataDomain.EUIDDCashDesk, 34)
                         GMessageBox.Exclamation(msgTitle, msg)
                         ' Reset here because this early return skips the cursor reset after the
                         ' transaction.
