@@ -412,7 +412,7 @@ Partial Friend Class mdiTicket
         TabAccessControlLoaded = False
 
         'get default message
-        MSupportLabel = MMessage.FindMessage(CShort(5), CShort(70))
+        MSupportLabel = MMessage.FindMessage(5, 70)
 
         'loading Combo
         GEComboDuration.Language = GB.Language
