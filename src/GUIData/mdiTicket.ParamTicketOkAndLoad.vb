@@ -412,7 +412,7 @@ Partial Friend Class mdiTicket
         TabAccessControlLoaded = False
 
         'get default message
-        MSupportLabel = MMessage.FindMessage(5, 70)
+        MSupportLabel = MMessage.FindMessage(EGFormName._Ticket, 70)
 
         'loading Combo
         GEComboDuration.Language = GB.Language
