@@ -29,7 +29,7 @@ Partial Public Class GSaleGenerator
             Dim LIReglement As New IntegrationPayment
             LIReglement.PaymentTypeCode = LIcodereglement
             LIReglement.Amount = PaymentAmount
-            'DCSC-778 Si le mode d'encaissement a été forcé, alors il faut ajouter le nb de rows dans l'attributs
+            'Si le mode d'encaissement a été forcé, alors il faut ajouter le nb de rows dans l'attributs
             If LIcodereglement = DTAConfig.B2CPaymentTypeCode.Value And String.IsNullOrEmpty(DTAConfig.B2CPaymentMoreInfoCode.Value) = False Then
                 LIReglement.AttributeCode = DTAConfig.B2CPaymentMoreInfoCode.Value
                 LIReglement.AttributeValue = order.PaymentTransactionCode.Value
@@ -138,7 +138,7 @@ Partial Public Class GSaleGenerator
                         ipayment = New IntegrationPayment
                         ipayment.Amount = checkMonant
                         ipayment.PaymentTypeCode = DTAConfig.PITCreditCard.Value
-                        'DCSC-807 Ajouter le rows TljPayOrderHeader.transaction_id où MDR between CB(TER-EPT-CPX) and (CB-Etrangere) dans l'attributs de la table d'intégration InChargeBoxItm
+                        'Ajouter le rows TljPayOrderHeader.transaction_id où MDR between CB(TER-EPT-CPX) and (CB-Etrangere) dans l'attributs de la table d'intégration InChargeBoxItm
                         If Not String.IsNullOrEmpty(DTAConfig.B2CPaymentMoreInfoCode.Value) Then
                             ipayment.AttributeCode = DTAConfig.B2CPaymentMoreInfoCode.Value
                             ipayment.AttributeValue = order.PaymentTransactionCode.Value
