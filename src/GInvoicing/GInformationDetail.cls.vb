@@ -163,14 +163,14 @@ Imports GBasic.GDeclaration
         ' The property setters accept Nothing, but this reads .Value directly, so both wrappers
         ' must be non-Nothing here.
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 10, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.ELError, "GInformationDetail", "Mandatory", "", "", 0, "")
+            GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, GDeclaration.EGIDomain.EGIDGInformationDetail, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.ELError, "GInformationDetail", "Mandatory", "", "", 0, "")
             OK = False
         End If
 
         ' VB "And" does not short-circuit, so the invoice code's Value is read even when the
         ' company code already failed.
         If OK And mvarInvoice_Code.Value = "" Then
-            GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 10, Error_Renamed.EMandatoryInvoiceCode, EErrorLevel.ELError, "GInformationDetail", "Mandatory", "", "", 0, "")
+            GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, GDeclaration.EGIDomain.EGIDGInformationDetail, Error_Renamed.EMandatoryInvoiceCode, EErrorLevel.ELError, "GInformationDetail", "Mandatory", "", "", 0, "")
             OK = False
         End If
 

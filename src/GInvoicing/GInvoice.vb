@@ -1501,7 +1501,7 @@ Public Class GInvoice
 
         OK = True
         If mvarCompanyCode.Value = "" Then
-            GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 4, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GInvoice", "Mandatory", "", "", 0, "")
+            GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, GDeclaration.EGIDomain.EGIDGInvoice, Error_Renamed.EMandatoryCompanyCode, GBasic.GDeclaration.EErrorLevel.ELError, "GInvoice", "Mandatory", "", "", 0, "")
             OK = False
         End If
 
@@ -1509,7 +1509,7 @@ Public Class GInvoice
         ' error.
         If OK And mvarCode.Value = "" Then
 
-            GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 4, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GInvoice", "Mandatory", "", "", 0, "")
+            GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, GDeclaration.EGIDomain.EGIDGInvoice, Error_Renamed.EMandatoryCode, GBasic.GDeclaration.EErrorLevel.ELError, "GInvoice", "Mandatory", "", "", 0, "")
             OK = False
         End If
         Mandatory = OK
@@ -1528,7 +1528,7 @@ Public Class GInvoice
 
         ' Cannot delete an approved invoice
         If mvarStatus = EInvoiceStatus.EISValid Then
-            GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 4, Error_Renamed.EValid, GBasic.GDeclaration.EErrorLevel.ELError, "GInvoice", "ValidateDelete", "", "", 0, "")
+            GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, GDeclaration.EGIDomain.EGIDGInvoice, Error_Renamed.EValid, GBasic.GDeclaration.EErrorLevel.ELError, "GInvoice", "ValidateDelete", "", "", 0, "")
             OK = False
         End If
         ValidateDelete = OK

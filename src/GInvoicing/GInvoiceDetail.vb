@@ -174,14 +174,14 @@ Public Class GInvoiceDetail
 
         Mandatory = True
         If mvarCompanyCode.Value = "" Then
-            GII.Error_Renamed.Init(MMessage, 5, Error_Renamed.EMandatoryCompanyCode, CType(1, EErrorLevel), "GInvoiceDetail", "Mandatory", "", "", 0, "")
+            GII.Error_Renamed.Init(MMessage, GDeclaration.EGIDomain.EGIDGInvoiceDetail, Error_Renamed.EMandatoryCompanyCode, EErrorLevel.EInfo, "GInvoiceDetail", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 
         ' The Mandatory guard skips this check after a CompanyCode failure. That keeps the first
         ' error as the only one raised.
         If Mandatory And mvarInvoice_Code.Value = "" Then
-            GII.Error_Renamed.Init(MMessage, 5, Error_Renamed.EMandatoryInvoiceCode, CType(1, EErrorLevel), "GInvoiceDetail", "Mandatory", "", "", 0, "")
+            GII.Error_Renamed.Init(MMessage, GDeclaration.EGIDomain.EGIDGInvoiceDetail, Error_Renamed.EMandatoryInvoiceCode, EErrorLevel.EInfo, "GInvoiceDetail", "Mandatory", "", "", 0, "")
             Mandatory = False
         End If
 

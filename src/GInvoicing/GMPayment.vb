@@ -259,7 +259,7 @@ Public Class GMPayment
             ' Zero rows means no such payment, and more than one means the key matched several
             ' rows. Both cases fail and leave Payment unchanged.
             If Nbr <> 1 Then
-                GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 2, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicketPayment", "FindPayment", CompanyCode.Value & " " & Code.Value)
+                GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, GDeclaration.EGIDomain.EGIDGMPayment, Error_Renamed.EFindPayment, GBasic.GDeclaration.EErrorLevel.ELError, "GMTicketPayment", "FindPayment", CompanyCode.Value & " " & Code.Value)
                 Valid = False
             Else
                 InitPayment(MValues, Payment)
@@ -385,7 +385,7 @@ Public Class GMPayment
         ' the Nbr column.
         If Nbr <> 0 Then
             If MValues.rdoColumns("Nbr").Value <> 0 Then
-                GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 2, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "UnInvoicingPayment", Invoice.CompanyCode.Value & " " & Invoice.Code.Value)
+                GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, GDeclaration.EGIDomain.EGIDGMPayment, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "UnInvoicingPayment", Invoice.CompanyCode.Value & " " & Invoice.Code.Value)
                 Valid = False
             End If
         End If
@@ -402,7 +402,7 @@ Public Class GMPayment
             If Valid Then Valid = GGlobal.MDB.ExecuteQueryWithResult(Myquery, MValues, Nbr)
             If Nbr <> 0 Then
                 If MValues.rdoColumns("Nbr").Value <> 0 Then
-                    GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 2, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "UnInvoicingPayment", Invoice.CompanyCode.Value & " " & Invoice.Code.Value)
+                    GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, GDeclaration.EGIDomain.EGIDGMPayment, 1, GBasic.GDeclaration.EErrorLevel.ELError, "GMPayment", "UnInvoicingPayment", Invoice.CompanyCode.Value & " " & Invoice.Code.Value)
                     Valid = False
                 End If
             End If

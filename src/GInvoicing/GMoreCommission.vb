@@ -150,7 +150,7 @@ Imports GBasic.GDeclaration
         Dim Valid As Boolean = True
         ' InternalRef is the only mandatory field. Every other property may stay at its default.
         If mvarInternalRef = 0 Then
-            GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 10, 0, EErrorLevel.ELError, "GMoreCommission", "Mandatory")
+            GGlobal.GII.Error_Renamed.Init(GGlobal.MMessage, 10, Error_Renamed.EMandatoryInternalref, EErrorLevel.ELError, "GMoreCommission", "Mandatory")
             Valid = False
         End If
         Mandatory = Valid
