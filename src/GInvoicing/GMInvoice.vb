@@ -407,7 +407,7 @@ Public Class GMInvoice
 
         If ResultOK Then
             If NbR <> 1 Then
-                GII.Error_Renamed.Init(MMessage, GDeclaration.EGIDomain.EGIDGMInvoice, CInt(Error_Renamed.EFindInvoice), EErrorLevel.ELError, "GMInvoice", "FindInvoice", CompanyCode.Value & " " & Code.Value, "", 0, "")
+                GII.Error_Renamed.Init(MMessage, GDeclaration.EGIDomain.EGIDGMInvoice, Error_Renamed.EFindInvoice, EErrorLevel.ELError, "GMInvoice", "FindInvoice", CompanyCode.Value & " " & Code.Value, "", 0, "")
                 ResultOK = False
             Else
                 InitInvoice(MyResult, Invoice)
@@ -549,7 +549,7 @@ Public Class GMInvoice
             If NbR <> 1 Then
                 ' Errors from here are logged under the names GMTicketInvoice and
                 ' FindInvoiceWithContractCustomer.
-                GII.Error_Renamed.Init(MMessage, GDeclaration.EGIDomain.EGIDGMInvoice, CInt(Error_Renamed.EFindControlInvoiceWithContractCustomer), EErrorLevel.ELError, "GMTicketInvoice", "FindInvoiceWithContractCustomer", CCCompanyCode.Value & " " & CCCode.Value, "", 0, "")
+                GII.Error_Renamed.Init(MMessage, GDeclaration.EGIDomain.EGIDGMInvoice, Error_Renamed.EFindControlInvoiceWithContractCustomer, EErrorLevel.ELError, "GMTicketInvoice", "FindInvoiceWithContractCustomer", CCCompanyCode.Value & " " & CCCode.Value, "", 0, "")
                 ResultOK = False
             Else
                 InitInvoice(MyResult, Invoice)
@@ -658,7 +658,7 @@ Public Class GMInvoice
 
         If ResultOK Then
             If NbR <> 1 Then
-                GII.Error_Renamed.Init(MMessage, GDeclaration.EGIDomain.EGIDGMInvoice, CInt(Error_Renamed.EFindConfig), EErrorLevel.ELError, "GMInvoice", "FindConfig", InvoiceConfig.CompanyCode.Value, "", 0, "")
+                GII.Error_Renamed.Init(MMessage, GDeclaration.EGIDomain.EGIDGMInvoice, Error_Renamed.EFindConfig, EErrorLevel.ELError, "GMInvoice", "FindConfig", InvoiceConfig.CompanyCode.Value, "", 0, "")
                 ResultOK = False
             Else
                 InvoiceConfig.CompanyCode.SQLToVB(MyResult.rdoColumns("CompanyCode").Value)
@@ -1439,7 +1439,7 @@ Public Class GMInvoice
 
         If ResultOK Then
             If NbR <> 1 Then
-                GII.Error_Renamed.Init(MMessage, GDeclaration.EGIDomain.EGIDGMInvoice, CInt(Error_Renamed.EFindInvoiceCode), EErrorLevel.ELError, "GMInvoice", "FindInvoiceCode", group.Code.Value, "", 0, "")
+                GII.Error_Renamed.Init(MMessage, GDeclaration.EGIDomain.EGIDGMInvoice, Error_Renamed.EFindInvoiceCode, EErrorLevel.ELError, "GMInvoice", "FindInvoiceCode", group.Code.Value, "", 0, "")
                 ResultOK = False
             Else
                 InvoiceCode.SQLToVB(MyResult.rdoColumns("InvoiceCode").Value)
@@ -1468,7 +1468,7 @@ Public Class GMInvoice
         ResultOK = GGlobal.MDB.ExecuteQueryWithResult(SqlCommand, MyResult, NbR)
         If ResultOK Then
             If NbR <> 1 Then
-                GII.Error_Renamed.Init(MMessage, GDeclaration.EGIDomain.EGIDGMInvoice, CInt(Error_Renamed.EFindAdjAccount), EErrorLevel.ELError, "GMInvoice", "FindAdjAccount", TaxCode.Value, "", 0, "")
+                GII.Error_Renamed.Init(MMessage, GDeclaration.EGIDomain.EGIDGMInvoice, Error_Renamed.EFindAdjAccount, EErrorLevel.ELError, "GMInvoice", "FindAdjAccount", TaxCode.Value, "", 0, "")
                 ResultOK = False
             Else
                 InitAdjAccount(MyResult, AdjAccount)
@@ -1639,7 +1639,7 @@ Public Class GMInvoice
         ResultOK = GGlobal.MDB.ExecuteQueryWithResult(SqlCommand, MyResult, NbR)
         If ResultOK Then
             If NbR <> 1 Then
-                GII.Error_Renamed.Init(MMessage, GDeclaration.EGIDomain.EGIDGMInvoice, CInt(Error_Renamed.EFindAdjustmentOperation), EErrorLevel.ELError, "GMTicketAdjustmentOperation", "FindAdjustmentOperation", CompanyCode.Value & " " & CStr(InternalRef), "", 0, "")
+                GII.Error_Renamed.Init(MMessage, GDeclaration.EGIDomain.EGIDGMInvoice, Error_Renamed.EFindAdjustmentOperation, EErrorLevel.ELError, "GMTicketAdjustmentOperation", "FindAdjustmentOperation", CompanyCode.Value & " " & CStr(InternalRef), "", 0, "")
                 ResultOK = False
             Else
                 InitAdjustmentOperation(MyResult, AdjustmentOperation)
