@@ -100,12 +100,9 @@ Friend Class frmConfig
 
 	' **************************************************************************************************
 	Private Sub UpdateContexte()
-		Dim AllowUpdate As Boolean
-
 		' FOR SOCIETE
 
-		AllowUpdate = AllowUpd
-        Me.cmdOK.Enabled = AllowUpdate
+        Me.cmdOK.Enabled = AllowUpd
 	End Sub
 
 	Private Sub frmConfig_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing

@@ -142,11 +142,9 @@ Friend Class frmTicketList
 
 	' **************************************************************************************************
 	Private Function Formatlst(ByRef Code As String, ByRef Label As String) As String
-		Dim CodeLbl As String
 		' The code is left-aligned and padded with spaces to six characters, at most 11 are kept,
 		' then the label follows; with the Courier New list font the labels line up.
-		CodeLbl = Microsoft.VisualBasic.Left(Microsoft.VisualBasic.Compatibility.VB6.Format(Code, "!" & StrDup(6, "@")), 11) & Label
-		Formatlst = CodeLbl
+		Formatlst = Microsoft.VisualBasic.Left(Microsoft.VisualBasic.Compatibility.VB6.Format(Code, "!" & StrDup(6, "@")), 11) & Label
 	End Function
 
 	Private Sub ListTicket_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ListTicket.SelectedIndexChanged
