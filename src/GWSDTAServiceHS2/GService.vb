@@ -106,9 +106,9 @@ Public Class GService
     Return pErrList.ToArray
   End Function
 
-  Private Function GetBlockingMessage(ByVal bif As GWSDTACommon.BlockPermissionCallItem) As String
-    If bif.BlockingReasonSpecified Then
-      Return bif.BlockingReason.ToString
+  Private Function GetBlockingMessage(ByVal bpci As GWSDTACommon.BlockPermissionCallItem) As String
+    If bpci.BlockingReasonSpecified Then
+      Return bpci.BlockingReason.ToString
     Else
       Return "Perm. blocked"
     End If
@@ -123,12 +123,12 @@ Public Class GService
     Return Now
   End Function
 
-  Private Function GetBlockingEndDate(ByVal blockPerms As GWSDTACommon.BlockPermissionCallItem) As Date
+  Private Function GetBlockingEndDate(ByVal blockPerm As GWSDTACommon.BlockPermissionCallItem) As Date
     ' The block end is capped at one year from now. For example, a requested end two years ahead
     ' is replaced by Now.AddYears(1), while an end six months ahead is kept. An unspecified end
     ' also gives one year.
-    If blockPerms.ValidityEndDateSpecified AndAlso blockPerms.ValidityEndDate < Now.AddYears(1) Then
-      Return blockPerms.ValidityEndDate
+    If blockPerm.ValidityEndDateSpecified AndAlso blockPerm.ValidityEndDate < Now.AddYears(1) Then
+      Return blockPerm.ValidityEndDate
     End If
     Return Now.AddYears(1)
   End Function
