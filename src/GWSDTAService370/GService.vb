@@ -627,14 +627,14 @@ Public Class GService
         Dim watch As Stopwatch = Stopwatch.StartNew()
 
         ' This call has no request payload, so only the response is traced.
-        Dim errors() As AccessLocationItem = cdkService.CheckOnlineStatus()
+        Dim accessLocationItems() As AccessLocationItem = cdkService.CheckOnlineStatus()
 
         ' log the time until we received seats informations
         session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from 370 server (duration={0:0.00}s)", watch.Elapsed.TotalSeconds))
 
-        session.TraceFromBookerFlow(requestId, errors)
+        session.TraceFromBookerFlow(requestId, accessLocationItems)
 
-        Return errors
+        Return accessLocationItems
     End Function
 
     Protected Overrides Function CheckIdentifiersConsumptionStatus_Implementation(ByVal requestId As String, ByVal identifiers As List(Of GDta.GDTAPersist.ConsumptionIdentifier)) As GWSDTACommon.ConsumptionItem()
@@ -653,14 +653,14 @@ Public Class GService
 
         session.TraceToBookerFlow(requestId, wsIdentifiers)
 
-        Dim errors() As GWSDTACommon.ConsumptionItem = cdkService.CheckOrderConsumptionStatus(wsIdentifiers.ToArray())
+        Dim consumptionItems() As GWSDTACommon.ConsumptionItem = cdkService.CheckOrderConsumptionStatus(wsIdentifiers.ToArray())
 
         ' log the time until we received seats informations
         session.Trace(LogLevel.Info, String.Format(System.Globalization.CultureInfo.InvariantCulture, "Got answer from 370 server (duration={0:0.00}s)", watch.Elapsed.TotalSeconds))
 
-        session.TraceFromBookerFlow(requestId, errors)
+        session.TraceFromBookerFlow(requestId, consumptionItems)
 
-        Return errors
+        Return consumptionItems
     End Function
 
     Protected Overrides Function GetPermission_Implementation(ByVal requestId As String, ByVal permissionSerialNumber As String) As GWSDTACommon.Permission
