@@ -325,7 +325,7 @@ Public Class GLogMaker
 
         ' Deletes the oldest entries so that exactly __archives remain. Example: 5 files with
         ' archives = 3 deletes indices 0 and 1.
-        For i As Int32 = 0 To fichs.Length - CInt(Me.__archives) - 1
+        For i As Int32 = 0 To fichs.Length - Me.__archives - 1
             Try
                 File.Delete(fichs(i))
             Catch ex As Exception
