@@ -236,7 +236,7 @@ Public Class GService
         ' Any exception becomes ExternalSystemError on this ticket item only, and the loop goes on
         ' with the next item. This covers an unsupported identification, a missing serial number
         ' counter and a failed server call.
-        SetConfirmation(tif, New GWSDTACommon.ErrorInformation(CInt(ErrorCodeEnum.ExternalSystemError), ex.Message))
+        SetConfirmation(tif, New GWSDTACommon.ErrorInformation(ErrorCodeEnum.ExternalSystemError, ex.Message))
         allFailedWithSocketError = False
       End Try
     Next tif

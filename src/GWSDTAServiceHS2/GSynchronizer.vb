@@ -50,7 +50,7 @@ Friend Class GSynchronizer
 
     Public Shared Function GetSerialNumberCounterKey(partner As GDta.GPartner) As String
         ' Example: cash desk company 12, desk 3 gives "HS2-SerialNumber-12-3".
-        Return "HS2-SerialNumber-" + CStr(partner.CashDeskCompanyCode.Value) + "-" + CStr(partner.CashDeskCode.Value)
+        Return "HS2-SerialNumber-" + partner.CashDeskCompanyCode.Value + "-" + partner.CashDeskCode.Value
     End Function
 
     Private Sub New()
