@@ -217,8 +217,8 @@ Public Class GPersonToClient
         ContactAttribute = New GDta.GContactAttribute
         Rep1 = ContactAttribute.Find(Contact, New GBasic.GBString("G7CLIENTTYPE"))
         If (Rep1) AndAlso (Not String.IsNullOrEmpty(ContactAttribute.StringValue.Value)) Then
-            Dim cfile As New GData.GInfoListItem()
-            Dim find = GGlobal.GD.FindInfoListItem(Cli.CompanyCode, New GBasic.GBString("CTYPE"), ContactAttribute.StringValue, cfile)
+            Dim clientTypeItem As New GData.GInfoListItem()
+            Dim find = GGlobal.GD.FindInfoListItem(Cli.CompanyCode, New GBasic.GBString("CTYPE"), ContactAttribute.StringValue, clientTypeItem)
             ' The client type is set only when the value appears in the company's CTYPE list.
             If (find) Then Cli.ClientType.Value = ContactAttribute.StringValue.Value
         End If
