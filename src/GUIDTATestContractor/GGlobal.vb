@@ -95,13 +95,13 @@ Public Module GGlobal
         End If
 
         ' Validate all certificates
-        Net.ServicePointManager.ServerCertificateValidationCallback = AddressOf getResponse
+        Net.ServicePointManager.ServerCertificateValidationCallback = AddressOf ValidateServerCertificate
 
         LoadDTATestContractor()
 
     End Sub
 
-    Private Function getResponse(ByVal sender As Object, ByVal certificate As System.Security.Cryptography.X509Certificates.X509Certificate, ByVal chain As System.Security.Cryptography.X509Certificates.X509Chain, ByVal sslPolicy As System.Net.Security.SslPolicyErrors) As Boolean
+    Private Function ValidateServerCertificate(ByVal sender As Object, ByVal certificate As System.Security.Cryptography.X509Certificates.X509Certificate, ByVal chain As System.Security.Cryptography.X509Certificates.X509Chain, ByVal sslPolicy As System.Net.Security.SslPolicyErrors) As Boolean
         ' Accepts a server certificate only when there are no SSL policy errors, so any name or
         ' chain error fails the call.
         Return sslPolicy = System.Net.Security.SslPolicyErrors.None
