@@ -377,7 +377,7 @@ Public Class frmMain
             _kd = kd
         Else
             ' This branch is KD Duo: port 0 at 19200.
-            Dim kd = New BLLKDLib(CType(0, KDLibPort), 19200)
+            Dim kd = New BLLKDLib(KDLibPort.COM1, 19200)
             kd.Connect()
             _kd = kd
         End If
