@@ -662,7 +662,7 @@ Public Class GContractFollowup
         RideDetails = New GCollectionGRideDetail
         Key = ""
 
-        StreetCode = GGlobal.MMessage.FindMessage(0, EGContractFollowUp.ElblRide)
+        StreetCode = GGlobal.MMessage.FindMessage(GDeclaration.EGICRDomain.EGICRDContractFollowup, EGContractFollowUp.ElblRide)
 
         RideFilters = InitializeFilters(ContractCustomer.CompanyCode, ContractCustomer.Code)
 

@@ -14,7 +14,7 @@ Friend Class frmConfig
 	' **************************************************************************************************
 	Private Enum EfrmConfig
 		''' <summary>
-		''' Member order sets the numbers passed to FindMessage(1, ...), so inserting or reordering
+		''' Member order sets the numbers passed to FindMessage(EGICRDfrmConfig, ...), so inserting or reordering
 		''' members changes which message each label gets.
 		''' </summary>
 		ETitle
@@ -61,9 +61,9 @@ Friend Class frmConfig
 
 	' **************************************************************************************************
 	Private Sub LoadMessage()
-        Me.Text = GGlobal.MMessage.FindMessage(1, EfrmConfig.ETitle)     'Form title
-        Me.fraContractFollowup.Text = GGlobal.MMessage.FindMessage(1, EfrmConfig.EfraContractFollowup)   ' Label Form fraContractFollowup
-        Me.chkPriceGroup.Text = GGlobal.MMessage.FindMessage(1, EfrmConfig.EchkPriceGroup) ' Label Form chkPriceGroup
+        Me.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGICRDomain.EGICRDfrmConfig, EfrmConfig.ETitle)     'Form title
+        Me.fraContractFollowup.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGICRDomain.EGICRDfrmConfig, EfrmConfig.EfraContractFollowup)   ' Label Form fraContractFollowup
+        Me.chkPriceGroup.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGICRDomain.EGICRDfrmConfig, EfrmConfig.EchkPriceGroup) ' Label Form chkPriceGroup
 		Me.cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUOK)
 		Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
 	End Sub

@@ -14,7 +14,7 @@ Friend Class frmTicketList
 	' **************************************************************************************************
 	Private Enum ELabel
 		''' <summary>
-		''' Numbers follow member order and are passed to FindMessage(2, ...).
+		''' Numbers follow member order and are passed to FindMessage(EGICRDfrmTicketList, ...).
 		''' </summary>
 		ETitle
 		ELcmdOK
@@ -85,7 +85,7 @@ Friend Class frmTicketList
 
 	' **************************************************************************************************
 	Private Sub LoadMessage()
-        Me.Text = GGlobal.MMessage.FindMessage(2, ELabel.ETitle)
+        Me.Text = GGlobal.MMessage.FindMessage(GDeclaration.EGICRDomain.EGICRDfrmTicketList, ELabel.ETitle)
 		Me.cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
 		Me.cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
 	End Sub
