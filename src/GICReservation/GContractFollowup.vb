@@ -551,7 +551,7 @@ Public Class GContractFollowup
                 InvoiceDetail.Quantity.Value = RdoCol.rdoColumns("Qte").Value
                 ' The label is two lines: the group label message with the times, then the
                 ' quantity with the group message.
-                InvoiceDetail.Label.SQLToVB(MMessage.FindMessage(0, ELabel.EGroupLabel) & " " & Trim(RdoCol.rdoColumns("Design").Value) & vbCrLf & InvoiceDetail.Quantity.Value & " " & MMessage.FindMessage(0, ELabel.EGroup))
+                InvoiceDetail.Label.SQLToVB(MMessage.FindMessage(GDeclaration.EGICRDDomain.EGICRContractFollowup, ELabel.EGroupLabel) & " " & Trim(RdoCol.rdoColumns("Design").Value) & vbCrLf & InvoiceDetail.Quantity.Value & " " & MMessage.FindMessage(GDeclaration.EGICRDDomain.EGICRContractFollowup, ELabel.EGroup))
                 ' Every group line is priced at the contract's single price, not from a price
                 ' group.
                 InvoiceDetail.UnitPrice.Value = Contract.Price.Value
