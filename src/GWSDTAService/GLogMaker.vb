@@ -315,19 +315,19 @@ Public Class GLogMaker
 
         ' The pattern matches only archives whose year starts with 2. The live dta.log is never
         ' matched.
-        Dim fichs As String() = Directory.GetFiles(Me.__path, "dta.log.2*", SearchOption.TopDirectoryOnly)
+        Dim archiveFiles As String() = Directory.GetFiles(Me.__path, "dta.log.2*", SearchOption.TopDirectoryOnly)
 
-        If fichs.Length <= Me.__archives Then
+        If archiveFiles.Length <= Me.__archives Then
             Exit Sub
         End If
 
-        Array.Sort(fichs)
+        Array.Sort(archiveFiles)
 
         ' Deletes the oldest entries so that exactly __archives remain. Example: 5 files with
         ' archives = 3 deletes indices 0 and 1.
-        For i As Int32 = 0 To fichs.Length - Me.__archives - 1
+        For i As Int32 = 0 To archiveFiles.Length - Me.__archives - 1
             Try
-                File.Delete(fichs(i))
+                File.Delete(archiveFiles(i))
             Catch ex As Exception
             End Try
         Next

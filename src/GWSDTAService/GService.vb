@@ -1286,10 +1286,10 @@ Partial Public MustInherit Class GService
                 persistAttribute = New GDta.GDTAPersist.BooleanAttribute(.Key, CType(.Value, GWSDTACommon.BooleanAttributeValue).Value)
             ElseIf .Value.GetType() Is GetType(GWSDTACommon.BinaryAttributeValue) Then
                 'Binary
-                Dim aa As GWSDTACommon.BinaryAttributeValue = CType(.Value, GWSDTACommon.BinaryAttributeValue)
+                Dim binaryValue As GWSDTACommon.BinaryAttributeValue = CType(.Value, GWSDTACommon.BinaryAttributeValue)
                 ' Binary values also carry the attribute type id and MIME type, unlike the other
                 ' kinds.
-                persistAttribute = New GDta.GDTAPersist.BinaryAttribute(.Key, aa.Value, .AttributeTypeId, aa.Mimetype)
+                persistAttribute = New GDta.GDTAPersist.BinaryAttribute(.Key, binaryValue.Value, .AttributeTypeId, binaryValue.Mimetype)
             ElseIf .Value.GetType() Is GetType(GWSDTACommon.DecimalAttributeValue) Then
                 'Decimal
                 persistAttribute = New GDta.GDTAPersist.DecimalAttribute(.Key, CType(.Value, GWSDTACommon.DecimalAttributeValue).Value)
