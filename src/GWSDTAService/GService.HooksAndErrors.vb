@@ -77,7 +77,7 @@ Partial Public Class GService
         Select Case errorCode
             Case ErrorCodeEnum.OK
                 ' OK ignores the id and always returns code 0 with "OK".
-                Return New GWSDTACommon.ErrorInformation(0, "OK")
+                Return New GWSDTACommon.ErrorInformation(ErrorCodeEnum.OK, "OK")
 
             Case ErrorCodeEnum.NotSupportedFeature
                 message = "This feature is not supported"
