@@ -71,8 +71,8 @@ Public Class GService
     Protected Overrides Function CheckIdentifiersConsumptionStatus_Implementation(requestId As String, identifiers As List(Of GDTAPersist.ConsumptionIdentifier)) As ConsumptionItem()
         Dim result As New List(Of ConsumptionItem)
         For Each identifierItem In identifiers
-            ' The third argument is always 0, whatever the identifier.
-            result.Add(New ConsumptionItem(identifierItem.TicketItemId, identifierItem.ReservationId, 0))
+            ' The status is always Issued (0), whatever the identifier.
+            result.Add(New ConsumptionItem(identifierItem.TicketItemId, identifierItem.ReservationId, PermissionStatusEnum.Issued))
         Next
         Return result.ToArray
     End Function
