@@ -350,7 +350,7 @@ Partial Public Class GSaleGenerator
         aCreditParameter.SoldProducts = New GCollectionSoldProduct
         aCreditParameter.SoldProducts.Add(aSoldProduct)
 
-        If Not (GGlobal.MyGcard.GC.GetCreditParameterFromTransaction(CType(GGlobal.MyGcard.GC.MLoyaltyCard.ManagementModel, GBCard.GCardManagementModel), CType(GGlobal.MyGcard.GC.MLoyaltyCard.Card, GBCard.GCardCard), aCreditParameter) AndAlso
+        If Not (GGlobal.MyGcard.GC.GetCreditParameterFromTransaction(GGlobal.MyGcard.GC.MLoyaltyCard.ManagementModel, GGlobal.MyGcard.GC.MLoyaltyCard.Card, aCreditParameter) AndAlso
               Not aCreditParameter.SoldProducts Is Nothing AndAlso aCreditParameter.SoldProducts.Count = 1 AndAlso aCreditParameter.SoldProducts(1).Quantity <> 0) Then Return 0
 
         ' Integer division of credit by the absolute quantity: a credit of 10 over quantity -3
