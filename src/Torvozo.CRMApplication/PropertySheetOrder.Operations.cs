@@ -27,57 +27,57 @@ namespace Torvozo.CRMApplication
             {
                 return;
             }
-            Dictionary<string, TreeNode> dictionary = new Dictionary<string, TreeNode>();
+            Dictionary<string, TreeNode> operationNodes = new Dictionary<string, TreeNode>();
             this.Order.Operations = OrderServiceManager.MyInstance.GetOrderOperations(this._login, Torvozo.CRMApplication.Order.OrderToOrderView(this.Order));
-            decimal num = 0.0M;
-            decimal num2 = 0.0M;
+            decimal taxTotal = 0.0M;
+            decimal amountTotal = 0.0M;
             if ((this.Order.Operations != null) && (this.Order.Operations.Length > 0))
             {
                 TreeNode node;
-                TreeNode item = new TreeNode {
+                TreeNode orderNode = new TreeNode {
                     Tag = this.Order
                 };
-                this._flatNodes.Add(item);
-                foreach (OrderOperationView view in this.Order.Operations)
+                this._flatNodes.Add(orderNode);
+                foreach (OrderOperationView operation in this.Order.Operations)
                 {
-                    decimal d = 0.0M;
+                    decimal tax = 0.0M;
                     // A zero amount or zero rate carries no tax, which skips the division
                     // entirely.
-                    if ((view.Amount == decimal.Zero) || (view.TaxRate == decimal.Zero))
+                    if ((operation.Amount == decimal.Zero) || (operation.TaxRate == decimal.Zero))
                     {
-                        d = decimal.Zero;
+                        tax = decimal.Zero;
                     }
-                    else if (view.TaxRate != -100M)
+                    else if (operation.TaxRate != -100M)
                     {
                         // Amount is tax-inclusive, so the tax share is Amount -
                         // Amount*100/(100+rate). Example: Amount 120, rate 20 gives 120 -
                         // 12000/120 = 20 tax. A rate of -100 would divide by zero, so it leaves
                         // the tax at 0.
-                        d = view.Amount - ((view.Amount * 100M) / (100M + view.TaxRate));
+                        tax = operation.Amount - ((operation.Amount * 100M) / (100M + operation.TaxRate));
                     }
-                    // num sums tax and num2 sums tax-inclusive amounts across every operation,
+                    // taxTotal sums tax and amountTotal sums tax-inclusive amounts across every operation,
                     // including sub-operations, before any tree nesting is applied.
-                    num += d;
-                    num2 += view.Amount;
-                    CurrencyView currency = CurrencyServiceManager.MyInstance.GetCurrency(view.CurrencyId);
-                    string str = CurrencyServiceManager.MyInstance.Format(view.UnitPrice, currency) ?? string.Empty;
-                    string str2 = CurrencyServiceManager.MyInstance.Format(view.Amount, currency) ?? string.Empty;
-                    TreeNode node3 = new TreeNode {
-                        Tag = view
+                    taxTotal += tax;
+                    amountTotal += operation.Amount;
+                    CurrencyView currency = CurrencyServiceManager.MyInstance.GetCurrency(operation.CurrencyId);
+                    string str = CurrencyServiceManager.MyInstance.Format(operation.UnitPrice, currency) ?? string.Empty;
+                    string str2 = CurrencyServiceManager.MyInstance.Format(operation.Amount, currency) ?? string.Empty;
+                    TreeNode operationNode = new TreeNode {
+                        Tag = operation
                     };
-                    this._flatNodes.Add(node3);
+                    this._flatNodes.Add(operationNode);
                     // Dictionary.Add throws on a duplicate operation Id, so operation Ids must be
                     // unique within one order.
-                    dictionary.Add(view.Id, node3);
-                    if (view.Items != null)
+                    operationNodes.Add(operation.Id, operationNode);
+                    if (operation.Items != null)
                     {
-                        foreach (OrderOperationItemView view2 in view.Items)
+                        foreach (OrderOperationItemView operationItem in operation.Items)
                         {
                             node = new TreeNode {
-                                Tag = view2
+                                Tag = operationItem
                             };
                             this._flatNodes.Add(node);
-                            node3.Nodes.Add(node);
+                            operationNode.Nodes.Add(node);
                         }
                     }
                 }
@@ -85,42 +85,42 @@ namespace Torvozo.CRMApplication
                 {
                     this.treeViewItems.Select();
                 }
-                this.treeViewItems.Nodes.Add(item);
+                this.treeViewItems.Nodes.Add(orderNode);
                 // Nesting is done in a second pass so that a sub-operation can find its main
                 // operation whatever order the server returns them in. An operation whose
                 // MainOrderOperationId is not among the loaded Ids is never attached, so it stays
                 // out of the tree although its amount is already in the totals.
-                foreach (TreeNode node4 in dictionary.Values)
+                foreach (TreeNode operationNode in operationNodes.Values)
                 {
-                    OrderOperationView tag = (OrderOperationView) node4.Tag;
+                    OrderOperationView tag = (OrderOperationView) operationNode.Tag;
                     if (string.IsNullOrEmpty(tag.MainOrderOperationId))
                     {
-                        item.Nodes.Add(node4);
+                        orderNode.Nodes.Add(operationNode);
                     }
                     else
                     {
                         node = null;
-                        dictionary.TryGetValue(tag.MainOrderOperationId, out node);
+                        operationNodes.TryGetValue(tag.MainOrderOperationId, out node);
                         if (node != null)
                         {
-                            node.Nodes.Add(node4);
+                            node.Nodes.Add(operationNode);
                         }
                     }
                 }
                 // Text, colour and image are filled only after the whole tree is linked, so every
                 // node is in place when it is refreshed.
-                this.RefreshTree(item);
+                this.RefreshTree(orderNode);
             }
             CurrencyView mainCurrency = CurrencyServiceManager.MyInstance.GetMainCurrency();
             // The tax-free total is the inclusive total minus the tax, in the main currency, even
             // though each line is formatted in its own currency.
-            string str3 = CurrencyServiceManager.MyInstance.Format(num2 - num, mainCurrency) ?? string.Empty;
-            string str4 = CurrencyServiceManager.MyInstance.Format(num, mainCurrency) ?? string.Empty;
+            string str3 = CurrencyServiceManager.MyInstance.Format(amountTotal - taxTotal, mainCurrency) ?? string.Empty;
+            string str4 = CurrencyServiceManager.MyInstance.Format(taxTotal, mainCurrency) ?? string.Empty;
             this.labelAmountTaxFreeValue.Text = str3;
             this.labelTaxAmountValue.Text = str4;
             // When the summed operations disagree with the stored total, the order is reloaded and
             // a TotalAmount change is raised so the bound header shows the reloaded value.
-            if (num2 != this.Order.TotalAmount)
+            if (amountTotal != this.Order.TotalAmount)
             {
                 this.Order.Retrieve();
                 this.Order_PropertyChanged(this, new System.ComponentModel.PropertyChangedEventArgs("TotalAmount"));
@@ -145,9 +145,9 @@ namespace Torvozo.CRMApplication
         private void RefreshTree(TreeNode node)
         {
             this.RefreshNode(node);
-            foreach (TreeNode node2 in node.Nodes)
+            foreach (TreeNode childNode in node.Nodes)
             {
-                this.RefreshTree(node2);
+                this.RefreshTree(childNode);
             }
         }
 
@@ -204,10 +204,10 @@ namespace Torvozo.CRMApplication
                 }
                 else if (node.Tag is OrderOperationItemView)
                 {
-                    OrderOperationItemView view2 = (OrderOperationItemView) node.Tag;
-                    OperationImageKeyEnum imageKey = (view2.Status == OrderOperationStatusEnum.FULFILLED) ? OperationImageKeyEnum.TicketProductSolded : OperationImageKeyEnum.TicketProduct;
-                    ShortView view3 = ((ObjectPadServiceManager) B2CCustomerServiceManager.MyInstance).GetShortView(this._login, view2.B2CCustomerId);
-                    this.RefreshNode(view2.ConformityStatus, view2.RejectionReasonId, imageKey, view2.StringRepresentation, view3, view2, node);
+                    OrderOperationItemView operationItem = (OrderOperationItemView) node.Tag;
+                    OperationImageKeyEnum imageKey = (operationItem.Status == OrderOperationStatusEnum.FULFILLED) ? OperationImageKeyEnum.TicketProductSolded : OperationImageKeyEnum.TicketProduct;
+                    ShortView customerView = ((ObjectPadServiceManager) B2CCustomerServiceManager.MyInstance).GetShortView(this._login, operationItem.B2CCustomerId);
+                    this.RefreshNode(operationItem.ConformityStatus, operationItem.RejectionReasonId, imageKey, operationItem.StringRepresentation, customerView, operationItem, node);
                 }
                 else if (node.Tag is Torvozo.CRMApplication.Order)
                 {
@@ -404,31 +404,31 @@ namespace Torvozo.CRMApplication
         {
             OrderOperationItemView tag = (OrderOperationItemView) node.Tag;
             this.Order.UpdateOperationItem(tag, conformityStatus, rejectionReasonId);
-            TreeNode node2 = this.treeViewItems.Nodes[0];
-            Torvozo.CRMApplication.Order order = (Torvozo.CRMApplication.Order) node2.Tag;
+            TreeNode orderNode = this.treeViewItems.Nodes[0];
+            Torvozo.CRMApplication.Order order = (Torvozo.CRMApplication.Order) orderNode.Tag;
             this.RefreshNode(node);
             this.RefreshCheckingReport(node);
-            int ticketConformityStatusCount = this.GetTicketConformityStatusCount(node2, OrderConformityStatusEnum.INVALID);
-            int num2 = this.GetTicketConformityStatusCount(node2, OrderConformityStatusEnum.BLOCKED);
-            int num3 = this.GetTicketConformityStatusCount(node2, OrderConformityStatusEnum.CHECKED);
+            int invalidCount = this.GetTicketConformityStatusCount(orderNode, OrderConformityStatusEnum.INVALID);
+            int blockedCount = this.GetTicketConformityStatusCount(orderNode, OrderConformityStatusEnum.BLOCKED);
+            int checkedCount = this.GetTicketConformityStatusCount(orderNode, OrderConformityStatusEnum.CHECKED);
             // With zero items the counts are both 0, so the order becomes CHECKED.
-            if (num3 == this.GetTicketCount(node2))
+            if (checkedCount == this.GetTicketCount(orderNode))
             {
                 order.ConformityStatus = OrderConformityStatusEnum.CHECKED;
             }
-            else if ((ticketConformityStatusCount == 0) && (num2 == 0))
+            else if ((invalidCount == 0) && (blockedCount == 0))
             {
                 order.ConformityStatus = OrderConformityStatusEnum.UNCHECKED;
             }
-            else if (num2 > 0)
+            else if (blockedCount > 0)
             {
                 order.ConformityStatus = OrderConformityStatusEnum.BLOCKED;
             }
-            else if (ticketConformityStatusCount > 0)
+            else if (invalidCount > 0)
             {
                 order.ConformityStatus = OrderConformityStatusEnum.INVALID;
             }
-            this.RefreshNode(node2);
+            this.RefreshNode(orderNode);
         }
 
         /// <summary>
@@ -437,7 +437,7 @@ namespace Torvozo.CRMApplication
         /// </summary>
         private void SetOrderConformityStatus(TreeNode node, OrderConformityStatusEnum conformityStatus, string rejectionReasonId)
         {
-            TreeNode node2 = this.treeViewItems.Nodes[0];
+            TreeNode orderNode = this.treeViewItems.Nodes[0];
             if (conformityStatus == OrderConformityStatusEnum.INVALID)
             {
                 this.Order.ConformityStatus = conformityStatus;
@@ -446,7 +446,7 @@ namespace Torvozo.CRMApplication
             }
             else
             {
-                this.SetTreeConformityStatus(conformityStatus, string.Empty, node2);
+                this.SetTreeConformityStatus(conformityStatus, string.Empty, orderNode);
             }
             this.RefreshCheckingReport(node);
         }
@@ -470,9 +470,9 @@ namespace Torvozo.CRMApplication
                 tag.RejectionReasonId = rejectionReason;
                 this.RefreshNode(node);
             }
-            foreach (TreeNode node2 in node.Nodes)
+            foreach (TreeNode childNode in node.Nodes)
             {
-                this.SetTreeConformityStatus(status, rejectionReason, node2);
+                this.SetTreeConformityStatus(status, rejectionReason, childNode);
             }
         }
 
@@ -481,40 +481,40 @@ namespace Torvozo.CRMApplication
         /// </summary>
         private int GetTicketConformityStatusCount(TreeNode node, OrderConformityStatusEnum status)
         {
-            int num = 0;
-            foreach (TreeNode node2 in node.Nodes)
+            int count = 0;
+            foreach (TreeNode childNode in node.Nodes)
             {
-                if (node2.Tag is OrderOperationView)
+                if (childNode.Tag is OrderOperationView)
                 {
-                    num += this.GetTicketConformityStatusCount(node2, status);
+                    count += this.GetTicketConformityStatusCount(childNode, status);
                 }
-                else if (node2.Tag is OrderOperationItemView)
+                else if (childNode.Tag is OrderOperationItemView)
                 {
-                    OrderOperationItemView tag = (OrderOperationItemView) node2.Tag;
+                    OrderOperationItemView tag = (OrderOperationItemView) childNode.Tag;
                     if (tag.ConformityStatus == status)
                     {
-                        num++;
+                        count++;
                     }
                 }
             }
-            return num;
+            return count;
         }
 
         private int GetTicketCount(TreeNode node)
         {
-            int num = 0;
-            foreach (TreeNode node2 in node.Nodes)
+            int count = 0;
+            foreach (TreeNode childNode in node.Nodes)
             {
-                if (node2.Tag is OrderOperationView)
+                if (childNode.Tag is OrderOperationView)
                 {
-                    num += this.GetTicketCount(node2);
+                    count += this.GetTicketCount(childNode);
                 }
-                else if (node2.Tag is OrderOperationItemView)
+                else if (childNode.Tag is OrderOperationItemView)
                 {
-                    num++;
+                    count++;
                 }
             }
-            return num;
+            return count;
         }
 
         protected override void OnVisibleChanged(EventArgs e)
@@ -609,11 +609,11 @@ namespace Torvozo.CRMApplication
             this._b2bCustomers.Clear();
             if (listItem != null)
             {
-                foreach (ShortView view in listItem)
+                foreach (ShortView customer in listItem)
                 {
-                    OneToOneRelationStruct struct2 = new OneToOneRelationStruct(view, view.StringRepresentation);
-                    items.Add(struct2);
-                    this._b2bCustomers[view.Id] = struct2;
+                    OneToOneRelationStruct customerRelation = new OneToOneRelationStruct(customer, customer.StringRepresentation);
+                    items.Add(customerRelation);
+                    this._b2bCustomers[customer.Id] = customerRelation;
                 }
             }
             this.oneToOneRelationB2BCustomer.FillValuesList(items.ToArray());
