@@ -114,10 +114,8 @@ namespace Torvozo.CRMApplication
             CurrencyView mainCurrency = CurrencyServiceManager.MyInstance.GetMainCurrency();
             // The tax-free total is the inclusive total minus the tax, in the main currency, even
             // though each line is formatted in its own currency.
-            string str3 = CurrencyServiceManager.MyInstance.Format(amountTotal - taxTotal, mainCurrency) ?? string.Empty;
-            string str4 = CurrencyServiceManager.MyInstance.Format(taxTotal, mainCurrency) ?? string.Empty;
-            this.labelAmountTaxFreeValue.Text = str3;
-            this.labelTaxAmountValue.Text = str4;
+            this.labelAmountTaxFreeValue.Text = CurrencyServiceManager.MyInstance.Format(amountTotal - taxTotal, mainCurrency) ?? string.Empty;
+            this.labelTaxAmountValue.Text = CurrencyServiceManager.MyInstance.Format(taxTotal, mainCurrency) ?? string.Empty;
             // When the summed operations disagree with the stored total, the order is reloaded and
             // a TotalAmount change is raised so the bound header shows the reloaded value.
             if (amountTotal != this.Order.TotalAmount)
