@@ -642,16 +642,16 @@ namespace Torvozo.CRMApplication
         {
             // Delivery fields apply only in DELIVERY mode, and the location field only in COLLECT
             // mode. The delivery contact panel also needs an existing contact.
-            bool flag = (this.Order != null) && (this.Order.DeliveryMode == OrderDeliveryModeEnum.DELIVERY);
-            bool visible = flag && this.oneToOneRelationDeliveryMode.Enabled;
+            bool isDelivery = (this.Order != null) && (this.Order.DeliveryMode == OrderDeliveryModeEnum.DELIVERY);
+            bool visible = isDelivery && this.oneToOneRelationDeliveryMode.Enabled;
             this.SetEnabled(AvailableProperties4OrderWindow.DeliveryContactAndAddress, this.panelDeliveryContact, visible && this._modifyDeliveryContactIsAllowed);
             this.SetEnabled(AvailableProperties4OrderWindow.DeliveryContactAndAddress, this.panelAddress, visible);
             this.SetEnabled(AvailableProperties4OrderWindow.DeliveryContactAndAddress, this.panelTown, visible);
             bool enabled = (this.Order != null) && (this.Order.DeliveryMode == OrderDeliveryModeEnum.COLLECT);
             this.SetEnabled(AvailableProperties4OrderWindow.Location, this.oneToOneRelationLocation, enabled);
-            this.SetVisible(AvailableProperties4OrderWindow.DeliveryContactAndAddress, this.panelDeliveryContact, flag && !string.IsNullOrEmpty(this.Order.DeliveryContactId));
-            this.SetVisible(AvailableProperties4OrderWindow.DeliveryContactAndAddress, this.panelAddress, flag);
-            this.SetVisible(AvailableProperties4OrderWindow.DeliveryContactAndAddress, this.panelTown, flag);
+            this.SetVisible(AvailableProperties4OrderWindow.DeliveryContactAndAddress, this.panelDeliveryContact, isDelivery && !string.IsNullOrEmpty(this.Order.DeliveryContactId));
+            this.SetVisible(AvailableProperties4OrderWindow.DeliveryContactAndAddress, this.panelAddress, isDelivery);
+            this.SetVisible(AvailableProperties4OrderWindow.DeliveryContactAndAddress, this.panelTown, isDelivery);
         }
 
         private void oneToOneRelationDeliveryMode_EnabledChanged(object sender, EventArgs e)
