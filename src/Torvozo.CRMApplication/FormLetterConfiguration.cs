@@ -105,34 +105,34 @@ namespace Torvozo.CRMApplication
             {
                 // The localized colon is appended to field captions, but not to group, tab, check
                 // box or button texts.
-                string str = LocalizedText.Colon;
+                string colon = LocalizedText.Colon;
                 //
                 //This tag "Letters/Labels Templates"
                 //
                 this.tabPageLLTemplates.Text
                     = FormLetterConfiguration.FindMessage(LocalizationEnum.LettersLabelsTemplatesTabPage);
                 this.labelLetterPrinter.Text
-                    = FormLetterConfiguration.FindMessage(LocalizationEnum.Printer) + str;
+                    = FormLetterConfiguration.FindMessage(LocalizationEnum.Printer) + colon;
 
                 this.groupBoxLetterProduction.Text
                     = FormLetterConfiguration.FindMessage(LocalizationEnum.Letters);
                 this.labelLetterPrinter.Text
-                    = FormLetterConfiguration.FindMessage(LocalizationEnum.Printer) + str;
+                    = FormLetterConfiguration.FindMessage(LocalizationEnum.Printer) + colon;
                 this.labelRLetterTemplate.Text
-                    = FormLetterConfiguration.FindMessage(LocalizationEnum.DeliveryLetterTemplate) + str;
+                    = FormLetterConfiguration.FindMessage(LocalizationEnum.DeliveryLetterTemplate) + colon;
                 this.buttonDefaultRLetter.Text
                     = FormLetterConfiguration.FindMessage(LocalizationEnum.TORVOZOTemplate);
                 this.labelNCLetterTemplate.Text
-                    = FormLetterConfiguration.FindMessage(LocalizationEnum.NonconformityLetterTemplate) + str;
+                    = FormLetterConfiguration.FindMessage(LocalizationEnum.NonconformityLetterTemplate) + colon;
                 this.buttonDefaultNCLetter.Text
                     = FormLetterConfiguration.FindMessage(LocalizationEnum.TORVOZOTemplate);
 
                 this.groupBoxLabelProduction.Text
                     = FormLetterConfiguration.FindMessage(LocalizationEnum.Labels);
                 this.labelLabelPrinter.Text
-                    = FormLetterConfiguration.FindMessage(LocalizationEnum.Printer) + str;
+                    = FormLetterConfiguration.FindMessage(LocalizationEnum.Printer) + colon;
                 this.labelLabelTemplate.Text
-                    = FormLetterConfiguration.FindMessage(LocalizationEnum.LabelsTemplate) + str;
+                    = FormLetterConfiguration.FindMessage(LocalizationEnum.LabelsTemplate) + colon;
                 this.buttonDefaultLabel.Text
                     = FormLetterConfiguration.FindMessage(LocalizationEnum.TORVOZOTemplate);
 
@@ -145,15 +145,15 @@ namespace Torvozo.CRMApplication
                 this.groupBoxMail.Text
                     = FormLetterConfiguration.FindMessage(LocalizationEnum.Mail);
                 this.labelRMailTemplate.Text
-                    = FormLetterConfiguration.FindMessage(LocalizationEnum.DeliveryMailTemplate) + str;
+                    = FormLetterConfiguration.FindMessage(LocalizationEnum.DeliveryMailTemplate) + colon;
                 this.labelRMailSubject.Text
-                    = FormLetterConfiguration.FindMessage(LocalizationEnum.DeliveryMailSubject) + str;
+                    = FormLetterConfiguration.FindMessage(LocalizationEnum.DeliveryMailSubject) + colon;
                 this.buttonDefaultRMail.Text
                     = FormLetterConfiguration.FindMessage(LocalizationEnum.TORVOZOTemplate);
                 this.labelNCMailTemplate.Text
-                    = FormLetterConfiguration.FindMessage(LocalizationEnum.NonConformityMailTemplate) + str;
+                    = FormLetterConfiguration.FindMessage(LocalizationEnum.NonConformityMailTemplate) + colon;
                 this.labelNCMailSubject.Text
-                    = FormLetterConfiguration.FindMessage(LocalizationEnum.NonConformityMailSubject) + str;
+                    = FormLetterConfiguration.FindMessage(LocalizationEnum.NonConformityMailSubject) + colon;
                 this.buttonDefaultNCMail.Text
                     = FormLetterConfiguration.FindMessage(LocalizationEnum.TORVOZOTemplate);
 
@@ -203,7 +203,7 @@ namespace Torvozo.CRMApplication
                 this.groupBoxDataExport.Text
                     = FormLetterConfiguration.FindMessage(LocalizationEnum.ExportProductionData);
                 this.labelDataExport.Text
-                    = FormLetterConfiguration.FindMessage(LocalizationEnum.DataExport) + str;
+                    = FormLetterConfiguration.FindMessage(LocalizationEnum.DataExport) + colon;
 
                 this.checkBoxAutoDataExport.Text
                     = FormLetterConfiguration.FindMessage(LocalizationEnum.AutomaticProduction);
@@ -212,13 +212,13 @@ namespace Torvozo.CRMApplication
                 this.radioButtonPerDayBatch.Text
                     = FormLetterConfiguration.FindMessage(LocalizationEnum.OneFilePerDayAndBatch);
                 this.labelFileRepository.Text
-                    = FormLetterConfiguration.FindMessage(LocalizationEnum.ExportFolder) + str;
+                    = FormLetterConfiguration.FindMessage(LocalizationEnum.ExportFolder) + colon;
 
                 //
                 //This tag "Journal"
                 //
                 this.labelProductionJournal.Text
-                    = FormLetterConfiguration.FindMessage(LocalizationEnum.ProductionJournal) + str;
+                    = FormLetterConfiguration.FindMessage(LocalizationEnum.ProductionJournal) + colon;
 
                 this.checkBoxAutoProduction.Text
                     = FormLetterConfiguration.FindMessage(LocalizationEnum.AutomaticPrinting);
