@@ -428,14 +428,14 @@ Public Class GPreferenceService
 
         'Travail direct sur les fichiers Preferences (On-The-Fly)
         'Caisse
-        Dim str As String = String.Empty
+        Dim preferenceId As String = String.Empty
         Dim preferencePath As String = Path.Combine(HelperModule.GetFolderPath(SettingsLevelEnum.CashDesk), "GUISale.ini")
         ' Evaluating CashDesk here is what fills _cashDesk, which the next line reads
         ' directly. The row exists only when GUISale.ini is present and the local cash desk is
         ' found.
         If File.Exists(preferencePath) AndAlso CashDesk IsNot Nothing Then
-            str = GetPreferenceIdFromOwnerAndLevel(True, SettingsLevelEnum.CashDesk, [String].Empty)
-            _dataTable.Rows.Add(str, _cashDesk.StringRepresentation, FindMessage(LocalizationEnum.OwnerTypeCashDesk))
+            preferenceId = GetPreferenceIdFromOwnerAndLevel(True, SettingsLevelEnum.CashDesk, [String].Empty)
+            _dataTable.Rows.Add(preferenceId, _cashDesk.StringRepresentation, FindMessage(LocalizationEnum.OwnerTypeCashDesk))
             _totalObjectsNumber += 1
         End If
 
@@ -448,8 +448,8 @@ Public Class GPreferenceService
                 preferencePath = preferenceFile
                 Dim gCashDeskModel As New GData.GCashDeskModel()
                 If MyGData.FindCashDeskModel(MyGData.CompanyCode, New GBasic.GBString(Path.GetFileNameWithoutExtension(preferencePath)), gCashDeskModel) Then
-                    str = GetPreferenceIdFromOwnerAndLevel(True, SettingsLevelEnum.SaleProfile, gCashDeskModel.Code.Value)
-                    _dataTable.Rows.Add(str, gCashDeskModel.Label.Value, FindMessage(LocalizationEnum.OwnerTypeSaleProfile))
+                    preferenceId = GetPreferenceIdFromOwnerAndLevel(True, SettingsLevelEnum.SaleProfile, gCashDeskModel.Code.Value)
+                    _dataTable.Rows.Add(preferenceId, gCashDeskModel.Label.Value, FindMessage(LocalizationEnum.OwnerTypeSaleProfile))
                     _totalObjectsNumber += 1
                 End If
             Next
@@ -467,8 +467,8 @@ Public Class GPreferenceService
                     Dim label As String = cashier.Name.Value
                     If Not String.IsNullOrEmpty(label) Then label = label + " "
                     label = label + cashier.Surname.Value
-                    str = GetPreferenceIdFromOwnerAndLevel(True, SettingsLevelEnum.User, cashier.Code.Value)
-                    _dataTable.Rows.Add(str, label, FindMessage(LocalizationEnum.OwnerTypeUser))
+                    preferenceId = GetPreferenceIdFromOwnerAndLevel(True, SettingsLevelEnum.User, cashier.Code.Value)
+                    _dataTable.Rows.Add(preferenceId, label, FindMessage(LocalizationEnum.OwnerTypeUser))
                     _totalObjectsNumber += 1
                 End If
             Next
