@@ -284,7 +284,6 @@ namespace Torvozo.CRMApplication
         {
             base.OnShown(e);
 
-            // Gui events... Bug 299035
             if (this.textBoxRLetterTemplate.CanSelect)
             {
                 this.textBoxRLetterTemplate.Select();
@@ -326,7 +325,6 @@ namespace Torvozo.CRMApplication
                         if (!ReferenceEquals(this.tabControl.SelectedTab, this.tabPageLLTemplates))
                         {
                             this.tabControl.SelectedTab = this.tabPageLLTemplates;
-                            // Gui events... Bug 299035
                             if (this.tabPageLLTemplates.CanSelect)
                             {
                                 this.tabPageLLTemplates.Select();
@@ -336,7 +334,6 @@ namespace Torvozo.CRMApplication
                                 this.tabPageLLTemplates.Focus();
                             }
                         }
-                        // Gui events... Bug 299035
                         if (this.comboBoxLetterPrinter.CanSelect)
                         {
                             this.comboBoxLetterPrinter.Select();
@@ -352,7 +349,6 @@ namespace Torvozo.CRMApplication
                         if (!ReferenceEquals(this.tabControl.SelectedTab, this.tabPageLLTemplates))
                         {
                             this.tabControl.SelectedTab = this.tabPageLLTemplates;
-                            // Gui events... Bug 299035
                             if (this.tabPageLLTemplates.CanSelect)
                             {
                                 this.tabPageLLTemplates.Select();
@@ -362,7 +358,6 @@ namespace Torvozo.CRMApplication
                                 this.tabPageLLTemplates.Focus();
                             }
                         }
-                        // Gui events... Bug 299035
                         if (this.textBoxRLetterTemplate.CanSelect)
                         {
                             this.textBoxRLetterTemplate.Select();
@@ -378,7 +373,6 @@ namespace Torvozo.CRMApplication
                         if (!ReferenceEquals(this.tabControl.SelectedTab, this.tabPageLLTemplates))
                         {
                             this.tabControl.SelectedTab = this.tabPageLLTemplates;
-                            // Gui events... Bug 299035
                             if (this.tabPageLLTemplates.CanSelect)
                             {
                                 this.tabPageLLTemplates.Select();
@@ -388,7 +382,6 @@ namespace Torvozo.CRMApplication
                                 this.tabPageLLTemplates.Focus();
                             }
                         }
-                        // Gui events... Bug 299035
                         if (this.textBoxNCLetterTemplate.CanSelect)
                         {
                             this.textBoxNCLetterTemplate.Select();
@@ -404,7 +397,6 @@ namespace Torvozo.CRMApplication
                         if (!ReferenceEquals(this.tabControl.SelectedTab, this.tabPageLLTemplates))
                         {
                             this.tabControl.SelectedTab = this.tabPageLLTemplates;
-                            // Gui events... Bug 299035
                             if (this.tabPageLLTemplates.CanSelect)
                             {
                                 this.tabPageLLTemplates.Select();
@@ -414,7 +406,6 @@ namespace Torvozo.CRMApplication
                                 this.tabPageLLTemplates.Focus();
                             }
                         }
-                        // Gui events... Bug 299035
                         if (this.comboBoxLabelPrinter.CanSelect)
                         {
                             this.comboBoxLabelPrinter.Select();
@@ -430,7 +421,6 @@ namespace Torvozo.CRMApplication
                         if (!ReferenceEquals(this.tabControl.SelectedTab, this.tabPageLLTemplates))
                         {
                             this.tabControl.SelectedTab = this.tabPageLLTemplates;
-                            // Gui events... Bug 299035
                             if (this.tabPageLLTemplates.CanSelect)
                             {
                                 this.tabPageLLTemplates.Select();
@@ -440,7 +430,6 @@ namespace Torvozo.CRMApplication
                                 this.tabPageLLTemplates.Focus();
                             }
                         }
-                        // Gui events... Bug 299035
                         if (this.textBoxLabelTemplate.CanSelect)
                         {
                             this.textBoxLabelTemplate.Select();
@@ -457,7 +446,6 @@ namespace Torvozo.CRMApplication
                         if (!ReferenceEquals(this.tabControl.SelectedTab, this.tabPageMailTemplate))
                         {
                             this.tabControl.SelectedTab = this.tabPageMailTemplate;
-                            // Gui events... Bug 299035
                             if (this.tabPageMailTemplate.CanSelect)
                             {
                                 this.tabPageMailTemplate.Select();
@@ -467,7 +455,6 @@ namespace Torvozo.CRMApplication
                                 this.tabPageMailTemplate.Focus();
                             }
                         }
-                        // Gui events... Bug 299035
                         if (this.textBoxRMailTemplate.CanSelect)
                         {
                             this.textBoxRMailTemplate.Select();
@@ -483,7 +470,6 @@ namespace Torvozo.CRMApplication
                         if (!ReferenceEquals(this.tabControl.SelectedTab, this.tabPageMailTemplate))
                         {
                             this.tabControl.SelectedTab = this.tabPageMailTemplate;
-                            // Gui events... Bug 299035
                             if (this.tabPageMailTemplate.CanSelect)
                             {
                                 this.tabPageMailTemplate.Select();
@@ -493,7 +479,6 @@ namespace Torvozo.CRMApplication
                                 this.tabPageMailTemplate.Focus();
                             }
                         }
-                        // Gui events... Bug 299035
                         if (this.textBoxNCMailTemplate.CanSelect)
                         {
                             this.textBoxNCMailTemplate.Select();
@@ -509,7 +494,6 @@ namespace Torvozo.CRMApplication
                         if (!ReferenceEquals(this.tabControl.SelectedTab, this.tabPageDataExport))
                         {
                             this.tabControl.SelectedTab = this.tabPageDataExport;
-                            // Gui events... Bug 299035
                             if (this.tabPageDataExport.CanSelect)
                             {
                                 this.tabPageDataExport.Select();
@@ -519,7 +503,6 @@ namespace Torvozo.CRMApplication
                                 this.tabPageDataExport.Focus();
                             }
                         }
-                        // Gui events... Bug 299035
                         if (this.textBoxDataExport.CanSelect)
                         {
                             this.textBoxDataExport.Select();
