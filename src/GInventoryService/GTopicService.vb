@@ -62,7 +62,7 @@ Public Class GTopicService
 	Public Overrides Function GetRootTopics(login As LoginView) As TopicView()
 		Return New TopicView() {
 			New TopicView(nTicketing, GGlobal.MyGMessage.FindMessage(_cDomain, _cTicketing), TopicTypeEnum.TaskPad,
-                             CType(TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Objects.Topic", 32, 32), Image))
+                             TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Objects.Topic", 32, 32))
            }
        End Function
 

@@ -40,9 +40,9 @@ Partial Public Class TicketingTaskPad
     ''' <summary>
     ''' These field initializers run before the constructor body. Dispose releases the images.
     ''' </summary>
-    Private _imageDataPresentation As Image = CType(TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance, TorvoZo.Resources.ResourceAccessorNew).GetBitmap("TorvoZo.Resources.CashDeskServices.Objects.DataPresentation", 16, 16)
+    Private _imageDataPresentation As Image = TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Objects.DataPresentation", 16, 16)
     Private _imageActionPad As Image = TorvoZo.Resources.ResourceAccessorNew.MyInstance.GetBitmap("TorvoZo.Resources.Objects.ActionPad", 16, 16)
-    Private _imagePreference As Image = CType(TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance, TorvoZo.Resources.ResourceAccessorNew).GetBitmap("TorvoZo.Resources.CashDeskServices.Actions.CashDeskPreferences", 16, 16)
+    Private _imagePreference As Image = TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Actions.CashDeskPreferences", 16, 16)
 
     Private Sub SetTopicIcons(ByVal cashier As GCashier)
         If cashier IsNot Nothing AndAlso cashier.Allow("SCDIDataPresentation") Then pictureBoxDataPresentation.Image = _imageDataPresentation
