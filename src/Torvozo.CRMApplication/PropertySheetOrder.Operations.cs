@@ -773,11 +773,11 @@ namespace Torvozo.CRMApplication
         {
             if (this._proportionFactor == 0.0)
             {
-                this.splitterGrid.SplitPosition = Convert.ToInt32((double) (((double) this.panelProductList.Width) / 1.5));
+                this.splitterGrid.SplitPosition = Convert.ToInt32(this.panelProductList.Width / 1.5);
             }
             else
             {
-                this.splitterGrid.SplitPosition = Convert.ToInt32((double) (((double) this.panelProductList.Width) / this._proportionFactor));
+                this.splitterGrid.SplitPosition = Convert.ToInt32(this.panelProductList.Width / this._proportionFactor);
             }
         }
 
