@@ -230,7 +230,7 @@ namespace Torvozo.CRMApplication
                                 {
                                     continue;
                                 }
-                                B2CCustomerView b2cCustomerToLink = B2CCustomerServiceManager.MyInstance.GetFastB2CCustomer((LoginView)this._login, (string)selectedId);
+                                B2CCustomerView b2cCustomerToLink = B2CCustomerServiceManager.MyInstance.GetFastB2CCustomer(this._login, (string)selectedId);
                                 if (b2cCustomerToLink != null)
                                 {
                                     // If the customer already has a row, the old displayer is
