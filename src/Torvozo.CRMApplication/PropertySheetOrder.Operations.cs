@@ -195,7 +195,7 @@ namespace Torvozo.CRMApplication
                 {
                     OrderOperationView tag = (OrderOperationView) node.Tag;
                     OperationImageKeyEnum operationImageKey = this.GetOperationImageKey(tag);
-                    ShortView shortView = ((ObjectPadServiceManager) B2CCustomerServiceManager.MyInstance).GetShortView(this._login, tag.B2CCustomerId);
+                    ShortView shortView = B2CCustomerServiceManager.MyInstance.GetShortView(this._login, tag.B2CCustomerId);
                     // An operation itself has no conformity state, so it is always drawn as
                     // unchecked.
                     this.RefreshNode(OrderConformityStatusEnum.UNCHECKED, string.Empty, operationImageKey, tag.StringRepresentation, shortView, tag, node);
@@ -204,7 +204,7 @@ namespace Torvozo.CRMApplication
                 {
                     OrderOperationItemView operationItem = (OrderOperationItemView) node.Tag;
                     OperationImageKeyEnum imageKey = (operationItem.Status == OrderOperationStatusEnum.FULFILLED) ? OperationImageKeyEnum.TicketProductSolded : OperationImageKeyEnum.TicketProduct;
-                    ShortView customerView = ((ObjectPadServiceManager) B2CCustomerServiceManager.MyInstance).GetShortView(this._login, operationItem.B2CCustomerId);
+                    ShortView customerView = B2CCustomerServiceManager.MyInstance.GetShortView(this._login, operationItem.B2CCustomerId);
                     this.RefreshNode(operationItem.ConformityStatus, operationItem.RejectionReasonId, imageKey, operationItem.StringRepresentation, customerView, operationItem, node);
                 }
                 else if (node.Tag is Torvozo.CRMApplication.Order)
