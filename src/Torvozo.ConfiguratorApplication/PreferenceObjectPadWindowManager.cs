@@ -230,7 +230,7 @@ namespace Torvozo.ConfiguratorApplication
             if (objectType == typeof(PreferenceCashDesk))
             {
                 ValidationView CreatePreferenceRight =
-                    ((ObjectPadServiceManager)PreferenceServiceManager.MyInstance).GetObjectPadRight(
+                    PreferenceServiceManager.MyInstance.GetObjectPadRight(
                         _login, ObjectPadFunctionEnum.ManageObjectPadCreate);
                 // Only an explicit false blocks creation. A null right is treated as permission,
                 // as in HandledTypes.
@@ -249,7 +249,7 @@ namespace Torvozo.ConfiguratorApplication
             else if (objectType == typeof(PreferenceSaleProfile))
             {
                 ValidationView CreatePreferenceRight =
-                    ((ObjectPadServiceManager)PreferenceServiceManager.MyInstance).GetObjectPadRight(
+                    PreferenceServiceManager.MyInstance.GetObjectPadRight(
                         _login, ObjectPadFunctionEnum.ManageObjectPadCreate);
                 if (CreatePreferenceRight != null && !CreatePreferenceRight.Value)
                 {
@@ -265,7 +265,7 @@ namespace Torvozo.ConfiguratorApplication
             else if (objectType == typeof(PreferenceUser))
             {
                 ValidationView CreatePreferenceRight =
-                    ((ObjectPadServiceManager)PreferenceServiceManager.MyInstance).GetObjectPadRight(
+                    PreferenceServiceManager.MyInstance.GetObjectPadRight(
                         _login, ObjectPadFunctionEnum.ManageObjectPadCreate);
                 if (CreatePreferenceRight != null && !CreatePreferenceRight.Value)
                 {
