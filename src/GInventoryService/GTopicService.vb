@@ -73,18 +73,18 @@ Public Class GTopicService
 		If topic.Id = nTicketing Then
 			Dim subTopics As New List(Of TopicView)(2)
 			If act IsNot Nothing AndAlso act.Allow("SCDIDataPresentation") Then
-				subTopics.Add(New ObjectPadTopicView(nTicketing & nDataPresentation, GGlobal.MyGMessage.FindMessage(_cDomain, _cDataPresentation), ObjectPadTypeEnum.DataPresentation, CType(TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Objects.DataPresentation", 16, 16), Image)))
+				subTopics.Add(New ObjectPadTopicView(nTicketing & nDataPresentation, GGlobal.MyGMessage.FindMessage(_cDomain, _cDataPresentation), ObjectPadTypeEnum.DataPresentation, TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Objects.DataPresentation", 16, 16)))
 			End If
 			' The CashDesk topic is always shown. Only its children depend on rights.
-			subTopics.Add(New TopicView(nTicketing & nCashDesk, GGlobal.MyGMessage.FindMessage(_cDomain, _cCashDesk), TopicTypeEnum.TaskPad, CType(TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Objects.Topic", 32, 32), Image)))
+			subTopics.Add(New TopicView(nTicketing & nCashDesk, GGlobal.MyGMessage.FindMessage(_cDomain, _cCashDesk), TopicTypeEnum.TaskPad, TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Objects.Topic", 32, 32)))
                Return subTopics.ToArray()
            ElseIf topic.Id = nTicketing & nCashDesk Then
                Dim subTopics As New List(Of TopicView)(2)
                If act IsNot Nothing AndAlso act.Allow("SCDIActionPad") Then
-                   subTopics.Add(New ObjectPadTopicView(nTicketing & nCashDesk & nActionPad, GGlobal.MyGMessage.FindMessage(_cDomain, _cActionPad), ObjectPadTypeEnum.ActionPad, CType(ResourceAccessorNew.MyInstance.GetBitmap("TorvoZo.Resources.Objects.ActionPad", 16, 16), Image)))
+                   subTopics.Add(New ObjectPadTopicView(nTicketing & nCashDesk & nActionPad, GGlobal.MyGMessage.FindMessage(_cDomain, _cActionPad), ObjectPadTypeEnum.ActionPad, ResourceAccessorNew.MyInstance.GetBitmap("TorvoZo.Resources.Objects.ActionPad", 16, 16)))
                End If
                If act IsNot Nothing AndAlso act.Allow("SCDIPreference") Then
-                   subTopics.Add(New ObjectPadTopicView(nTicketing & nCashDesk & nPreference, GGlobal.MyGMessage.FindMessage(_cDomain, _cPreferences), ObjectPadTypeEnum.Preference, CType(TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Actions.CashDeskPreferences", 16, 16), Image)))
+                   subTopics.Add(New ObjectPadTopicView(nTicketing & nCashDesk & nPreference, GGlobal.MyGMessage.FindMessage(_cDomain, _cPreferences), ObjectPadTypeEnum.Preference, TorvoZo.Resources.CashDeskServices.ResourceAccessor.MyInstance.GetBitmap("TorvoZo.Resources.CashDeskServices.Actions.CashDeskPreferences", 16, 16)))
                End If
                Return subTopics.ToArray()
            Else
