@@ -287,7 +287,7 @@ namespace Torvozo.CRMApplication
         /// </summary>
         private void timerCheckingReport_Tick(object sender, EventArgs e)
         {
-            if (((this._selectedNode != null) && (this._checkingNode != this._selectedNode)) && (this.lastNodeSelection.AddMilliseconds(500.0) < DateTime.Now))
+            if (((this._selectedNode != null) && (this._checkingNode != this._selectedNode)) && (this.lastNodeSelection.AddMilliseconds(minNodeSelectionDelay) < DateTime.Now))
             {
                 this.timerCheckingReport.Stop();
                 this._checkingNode = this._selectedNode;
