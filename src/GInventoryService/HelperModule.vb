@@ -243,24 +243,20 @@ Module HelperModule
 
     'Other services
     Friend Function GetB2BCustomerView(login As LoginView, b2bCustomerId As String) As B2BCustomerView
-        Dim value As B2BCustomerView = DirectCast(B2BCustomerServiceManager.MyInstance.GetFullView(login, b2bCustomerId), B2BCustomerView)
-        Return value
+        Return DirectCast(B2BCustomerServiceManager.MyInstance.GetFullView(login, b2bCustomerId), B2BCustomerView)
     End Function
 
     Friend Function GetPriceCategoryView(login As LoginView, priceCategoryId As String) As PriceCategoryView
-        Dim value As PriceCategoryView = DirectCast(PriceCategoryServiceManager.MyInstance.GetFullView(login, priceCategoryId), PriceCategoryView)
-        Return value
+        Return DirectCast(PriceCategoryServiceManager.MyInstance.GetFullView(login, priceCategoryId), PriceCategoryView)
     End Function
 
     Friend Function GetProductView(login As LoginView, productId As String) As ProductView
-        Dim value As ProductView = DirectCast(ProductServiceManager.MyInstance.GetFullView(login, productId), ProductView)
-        Return value
+        Return DirectCast(ProductServiceManager.MyInstance.GetFullView(login, productId), ProductView)
     End Function
 
     'Preferences
     Friend Function GetPreferenceView(login As LoginView, preferenceId As String) As PreferenceView
-        Dim value As PreferenceView = DirectCast(PreferenceServiceManager.MyInstance.GetFullView(login, preferenceId), PreferenceView)
-        Return value
+        Return DirectCast(PreferenceServiceManager.MyInstance.GetFullView(login, preferenceId), PreferenceView)
     End Function
 
 #End Region
