@@ -372,8 +372,7 @@ Public Class GObjectPadActionPad
             .XMLDescription = "Empty" 'Server Panels dosen't run if attribute XmlModelDescription is nothing
             .Label.Value = FindMessage(LocalizationEnum.NewActionPadDescription)
         End With
-        Dim newObject As IStorableObject = New GActionPadHolder(actionPadToAdd, _cashier.IsAdmin() OrElse _cashier.IsSuperAdmin)
-        Return newObject
+        Return New GActionPadHolder(actionPadToAdd, _cashier.IsAdmin() OrElse _cashier.IsSuperAdmin)
     End Function
 
     Public Overrides Sub RefreshData()
