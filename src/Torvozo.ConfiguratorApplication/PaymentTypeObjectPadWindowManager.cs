@@ -114,11 +114,11 @@ namespace Torvozo.ConfiguratorApplication
         public override void Save()
         {
             // Update rights are checked first; a null answer is treated as permission.
-            ValidationView vView1 = PaymentTypeServiceManager.MyInstance.GetObjectRight(_login, PaymentTypeViewToShortView(_paymentType), ObjectFunctionEnum.Update);
-            ValidationView vView2 = null;
-            if (vView1 == null || vView1.Value)
+            ValidationView rightsValidationView = PaymentTypeServiceManager.MyInstance.GetObjectRight(_login, PaymentTypeViewToShortView(_paymentType), ObjectFunctionEnum.Update);
+            ValidationView updateValidationView = null;
+            if (rightsValidationView == null || rightsValidationView.Value)
             {
-                vView2 = PaymentTypeServiceManager.MyInstance.UpdateObject(_login, ((PaymentTypeView)_paymentType));
+                updateValidationView = PaymentTypeServiceManager.MyInstance.UpdateObject(_login, ((PaymentTypeView)_paymentType));
             }
 
             //If some read-only property are changed by the server, these property change event must be catched
@@ -129,13 +129,13 @@ namespace Torvozo.ConfiguratorApplication
                     PropertyChanged(this, new System.ComponentModel.PropertyChangedEventArgs(lPropertyInfo.Name));
                 }
             }
-            // Both results are passed on for display; vView2 stays null when the rights check
+            // Both results are passed on for display; updateValidationView stays null when the rights check
             // refused the update.
-            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, vView1);
-            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, vView2);
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, rightsValidationView);
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, updateValidationView);
             // The id is remembered only when both the rights check and the update succeeded or
             // returned null.
-            if ((vView1 == null || vView1.Value) && (vView2 == null || vView2.Value))
+            if ((rightsValidationView == null || rightsValidationView.Value) && (updateValidationView == null || updateValidationView.Value))
             {
                 LastSavedObjectIdToSelect = this.Id;
             }
@@ -144,17 +144,17 @@ namespace Torvozo.ConfiguratorApplication
         public override void Delete()
         {
             // Unlike Save, the rights message is shown before removal is attempted.
-            ValidationView vView1 = PaymentTypeServiceManager.MyInstance.GetObjectRight(_login, PaymentTypeViewToShortView(_paymentType), ObjectFunctionEnum.Delete);
-            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, vView1);
+            ValidationView rightsValidationView = PaymentTypeServiceManager.MyInstance.GetObjectRight(_login, PaymentTypeViewToShortView(_paymentType), ObjectFunctionEnum.Delete);
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, rightsValidationView);
 
-            ValidationView vView2 = null;
+            ValidationView removeValidationView = null;
             // Removal runs only when rights were granted or not answered.
-            if (vView1 == null || vView1.Value)
+            if (rightsValidationView == null || rightsValidationView.Value)
             {
-                vView2 = PaymentTypeServiceManager.MyInstance.RemoveObject(_login, ((PaymentTypeView)_paymentType));
+                removeValidationView = PaymentTypeServiceManager.MyInstance.RemoveObject(_login, ((PaymentTypeView)_paymentType));
             }
 
-            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, vView2);
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, removeValidationView);
         }
 
         public override void Retrieve()
