@@ -262,14 +262,14 @@ namespace Torvozo.CRMApplication
 		/// </summary>
 		public override void Save()
 		{
-            var validationView1 = Torvozo.CRMServices.OrderServiceManager.MyInstance.GetObjectRight(_login, OrderPaymentViewToShortView(_orderPaymentView), ObjectFunctionEnum.Update);
+            var rightsValidationView = Torvozo.CRMServices.OrderServiceManager.MyInstance.GetObjectRight(_login, OrderPaymentViewToShortView(_orderPaymentView), ObjectFunctionEnum.Update);
 
             // Stays null when the update is skipped. The null is then passed to
             // ShowValidationViewMessage and counts as success in the final test.
-            ValidationView validationView2 = null;
-            if (validationView1 == null || validationView1.Value)
+            ValidationView updateValidationView = null;
+            if (rightsValidationView == null || rightsValidationView.Value)
             {
-                validationView2 = Torvozo.CRMServices.OrderServiceManager.MyInstance.UpdateObject(_login, _orderPaymentView);
+                updateValidationView = Torvozo.CRMServices.OrderServiceManager.MyInstance.UpdateObject(_login, _orderPaymentView);
             }
 
             // These events fire whatever the outcome, so the grid refreshes after a refused save
@@ -280,9 +280,9 @@ namespace Torvozo.CRMApplication
 			}
 			// Both results are shown only after the events. The rights message comes first, then
 			// the update message.
-			Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, validationView1);
-			Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, validationView2);
-			if ((validationView1 == null || validationView1.Value) && (validationView2 == null || validationView2.Value))
+			Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, rightsValidationView);
+			Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, updateValidationView);
+			if ((rightsValidationView == null || rightsValidationView.Value) && (updateValidationView == null || updateValidationView.Value))
 			{
 				LastSavedObjectIdToSelect = Id;
 			}
@@ -295,15 +295,15 @@ namespace Torvozo.CRMApplication
         /// </summary>
         public override void Delete()
         {
-            var validationView1 = Torvozo.CRMServices.OrderServiceManager.MyInstance.GetObjectRight(_login, OrderPaymentViewToShortView(_orderPaymentView), ObjectFunctionEnum.Delete);
+            var rightsValidationView = Torvozo.CRMServices.OrderServiceManager.MyInstance.GetObjectRight(_login, OrderPaymentViewToShortView(_orderPaymentView), ObjectFunctionEnum.Delete);
             
-            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, validationView1);
-            ValidationView validationView2 = null;
-            if (validationView1 == null || validationView1.Value)
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, rightsValidationView);
+            ValidationView removeValidationView = null;
+            if (rightsValidationView == null || rightsValidationView.Value)
             {
-                validationView2 = Torvozo.CRMServices.OrderServiceManager.MyInstance.RemoveObject(_login, _orderPaymentView);
+                removeValidationView = Torvozo.CRMServices.OrderServiceManager.MyInstance.RemoveObject(_login, _orderPaymentView);
             }
-            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, validationView2);
+            Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, removeValidationView);
         }
 
         /// <summary>
