@@ -103,7 +103,7 @@ namespace Torvozo.ConfiguratorApplication
         {
             // The copy is made by the service; if it returns null, the clone wraps an empty view
             // instead.
-            PaymentTypeView ptView = (PaymentTypeView)PaymentTypeServiceManager.MyInstance.DuplicateObject(_login, ((PaymentTypeView)_paymentType));
+            PaymentTypeView ptView = (PaymentTypeView)PaymentTypeServiceManager.MyInstance.DuplicateObject(_login, _paymentType);
             if (ptView == null)
             {
                 ptView = new PaymentTypeView();
@@ -118,7 +118,7 @@ namespace Torvozo.ConfiguratorApplication
             ValidationView updateValidationView = null;
             if (rightsValidationView == null || rightsValidationView.Value)
             {
-                updateValidationView = PaymentTypeServiceManager.MyInstance.UpdateObject(_login, ((PaymentTypeView)_paymentType));
+                updateValidationView = PaymentTypeServiceManager.MyInstance.UpdateObject(_login, _paymentType);
             }
 
             //If some read-only property are changed by the server, these property change event must be catched
@@ -151,7 +151,7 @@ namespace Torvozo.ConfiguratorApplication
             // Removal runs only when rights were granted or not answered.
             if (rightsValidationView == null || rightsValidationView.Value)
             {
-                removeValidationView = PaymentTypeServiceManager.MyInstance.RemoveObject(_login, ((PaymentTypeView)_paymentType));
+                removeValidationView = PaymentTypeServiceManager.MyInstance.RemoveObject(_login, _paymentType);
             }
 
             Torvozo.Application.HelperClass.ShowValidationViewMessage(_windowManagerOwner, removeValidationView);
