@@ -272,7 +272,7 @@ namespace Torvozo.CRMApplication
                 // One quick member is created per click. Any result other than exactly one
                 // customer is ignored, leaving the list unchanged.
                 B2CCustomerView[] newCreatedFastB2CCustomers =
-                B2CCustomerServiceManager.MyInstance.CreateNewFastB2CCustomers((LoginView)this._login, this._ownerGroup, 1);
+                B2CCustomerServiceManager.MyInstance.CreateNewFastB2CCustomers(this._login, this._ownerGroup, 1);
                 if (newCreatedFastB2CCustomers != null && newCreatedFastB2CCustomers.Length == 1)
                 {
                     this._createdB2cCustomers[newCreatedFastB2CCustomers[0].Id] = newCreatedFastB2CCustomers[0];
