@@ -183,27 +183,27 @@ Public Class GPT
         ' Entries Payment1 to PaymentN are read as "type,mode". For example, "CB, 2" under an old
         ' code gives type "CB" and mode "C".
         For i As Integer = 1 To nbopay
-            Dim s1 As String = Nothing
-            GDevI.Config.ReadString("PaymentTerminal", "Payment" & i, "", s1, False)
+            Dim entry As String = Nothing
+            GDevI.Config.ReadString("PaymentTerminal", "Payment" & i, "", entry, False)
             ' Each entry must hold a comma. An entry without one, including a missing entry, is
             ' skipped.
-            Dim virg As Integer = InStr(s1, ",")
-            If virg = 0 Then Continue For
-            Dim s2 As String = Trim(Left(s1, virg - 1))
-            Dim s3 As String = Trim(Mid(s1, virg + 1))
+            Dim comma As Integer = InStr(entry, ",")
+            If comma = 0 Then Continue For
+            Dim paymentType As String = Trim(Left(entry, comma - 1))
+            Dim mode As String = Trim(Mid(entry, comma + 1))
             ' Only old codes are remapped: 0 and 1 are kept, 2 becomes "C", and anything else
             ' becomes "0".
             If Newtype Then
-                If s3 <> "0" And s3 <> "1" Then
-                    If s3 = "2" Then
+                If mode <> "0" And mode <> "1" Then
+                    If mode = "2" Then
                         'changed 2->C for charge
-                        s3 = "C"
+                        mode = "C"
                     Else
-                        s3 = "0"
+                        mode = "0"
                     End If
                 End If
             End If
-            mvarPT.AddPaymentLink(New GPTLink(s2, s3))
+            mvarPT.AddPaymentLink(New GPTLink(paymentType, mode))
         Next
 
     End Sub
