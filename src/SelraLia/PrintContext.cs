@@ -139,7 +139,7 @@ namespace SelraLia
                 lfOutPrecision = OUT_DEFAULT_PRECIS;
                 lfClipPrecision = CLIP_DEFAULT_PRECIS;
                 lfQuality = NONANTIALIASED_QUALITY;
-                lfPitchAndFamily = (byte)DEFAULT_PITCH;
+                lfPitchAndFamily = DEFAULT_PITCH;
             }
         }
 
