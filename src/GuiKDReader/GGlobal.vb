@@ -422,11 +422,11 @@ Private Function ShowCursor(ByVal bShow As Integer) As Integer
             Config.ReadString("Param", "Welcome3", "", welcomeMsg3)
             Config.ReadString("Param", "Welcome4", "", welcomeMsg4)
             Config.ReadString("Param", "Welcome5", "", welcomeMsg5)
-            For Each s3 In New String() {welcomeMsg1, welcomeMsg2, welcomeMsg3, welcomeMsg4, welcomeMsg5}
-                Dim s4 = s3
-                s4 = s4.Trim()
-                If Not String.IsNullOrEmpty(s4) Then
-                    _WelcomeMessages.Add(s4)
+            For Each welcomeMsg In New String() {welcomeMsg1, welcomeMsg2, welcomeMsg3, welcomeMsg4, welcomeMsg5}
+                Dim message = welcomeMsg
+                message = message.Trim()
+                If Not String.IsNullOrEmpty(message) Then
+                    _WelcomeMessages.Add(message)
                 End If
             Next
             Config.ReadInteger("Param", "WelcomeMessageTime", 5, _WelcomeMessageTime)
