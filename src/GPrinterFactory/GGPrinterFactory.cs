@@ -34,8 +34,8 @@ namespace GPrinterFactory
             GPrinterDriver PrinterDriver;
             // The type code is read once here, so every case tests the same value even if the
             // printer's property changes later.
-            GDeclaration.EPrinterType loopVar = Printer.PrinterTypeCode;
-            switch (loopVar)
+            GDeclaration.EPrinterType printerType = Printer.PrinterTypeCode;
+            switch (printerType)
             {
                 case GDeclaration.EPrinterType.EPTWinPrinter:
                     PrinterDriver = new GDrvWinPrinter.GGDrvWinPrinter(Printer);
