@@ -249,21 +249,21 @@ Public Class GGDrvDTA
     ''' and be published for the configured partner contract, otherwise NotSaleableTicket.
     ''' </summary>
     Private Function GetTicket(ByVal pg As GData.GPriceGroup, ByVal cc As GData.GContractCustomer, ByVal dcd As GWSDTACommon.DataCarrierDescriptor, ByVal RTicketCode As GDevice.GRTicketCode) As GTmpTicket
-        Dim binc As Boolean = True
+        Dim found As Boolean = True
         GetTicket = New GTmpTicket
         GetTicket.CompanyCode.Value = DriverParam.Partner_CompanyCode.Value
         With New GBasic.GTicketCodeUsage(DriverParam.Partner_CompanyCode.Value, RTicketCode.TicketCode)
             GetTicket.Code.Value = .Code
             GetTicket.Usage = .Usage
         End With
-        binc = GDataGDGlobal_definst.GD.FindTicketWithoutKeyInPG(pg.CompanyCode, pg.Code, GetTicket.CompanyCode, GetTicket.Code, GetTicket.Usage, GetTicket)
-        If Not binc Then Throw New RequestExeption(GDevice.GDeclaration.ERequestStatus.NotSaleableTicket)
+        found = GDataGDGlobal_definst.GD.FindTicketWithoutKeyInPG(pg.CompanyCode, pg.Code, GetTicket.CompanyCode, GetTicket.Code, GetTicket.Usage, GetTicket)
+        If Not found Then Throw New RequestExeption(GDevice.GDeclaration.ERequestStatus.NotSaleableTicket)
 
         Dim pt As New GDta.GPublishedTicket
         With DriverParam
-            binc = pt.Find(.Partner_CompanyCode, .Partner_CompanyCode, .Partner_Code, .Contract_CompanyCode, .Contract_Code, GetTicket.CompanyCode, GetTicket.Code, GetTicket.Usage, pg.CompanyCode, pg.Code)
+            found = pt.Find(.Partner_CompanyCode, .Partner_CompanyCode, .Partner_Code, .Contract_CompanyCode, .Contract_Code, GetTicket.CompanyCode, GetTicket.Code, GetTicket.Usage, pg.CompanyCode, pg.Code)
         End With
-        If Not binc Then Throw New RequestExeption(GDevice.GDeclaration.ERequestStatus.NotSaleableTicket)
+        If Not found Then Throw New RequestExeption(GDevice.GDeclaration.ERequestStatus.NotSaleableTicket)
 
         ' Depot booking needs a controlled published ticket, active access control, a product that
         ' allows depot, and a contract that allows depot. PartnerContract is only loaded by
