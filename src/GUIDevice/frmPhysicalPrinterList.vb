@@ -141,9 +141,7 @@ Friend Class frmPhysicalPrinterList
     Private Sub CmdNew_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdNew.Click
         ' This form never shows the next form itself. It records the form and the action in
         ' GGlobal and then closes.
-        Dim TempManeger As New frmNewPrinter
-
-        GGlobal.FormToShow = TempManeger
+        GGlobal.FormToShow = New frmNewPrinter
         GGlobal.ShowAction = GGlobal.EShowAction.EShowNew
 
         Me.Close()

@@ -76,10 +76,8 @@ Friend Class frmReaderList
 	End Sub
 	
 	Private Sub CmdNew_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdNew.Click
-		Dim F As New frmNewReader
-
 		' The form to show and the action are passed through GGlobal before this list closes.
-		GGlobal.FormToShow = F
+		GGlobal.FormToShow = New frmNewReader
 		GGlobal.ShowAction = GGlobal.EShowAction.EShowNew
 		Me.Close()
 	End Sub
