@@ -100,7 +100,7 @@ Class PermissionData
         ' And evaluates both sides; in this branch IsValid stays False and no end date is
         ' appended.
         If dc.Descriptor.ChipId = 26 And Not level.IsValid(Now) Then
-            strDayValid = GGlobal.MMessage.FindMessage(0, 19)
+            strDayValid = GGlobal.MMessage.FindMessage(GGlobal.EUIDomain.EDomMain, EMsgMain.EChipEconomyUsed)
         Else
             ' The future-start check must come before IsValid(Now); a not-yet-valid pass still
             ' sets IsValid True, only Expired leaves it False.
@@ -417,7 +417,7 @@ Private Function ShowCursor(ByVal bShow As Integer) As Integer
             Dim welcomeMsg5 As String = Nothing
             ' Welcome1 defaults to a message from the message database, so MMessage.Init must run
             ' before this.
-            Config.ReadString("Param", "Welcome1", MMessage.FindMessage(0, 2), welcomeMsg1)
+            Config.ReadString("Param", "Welcome1", MMessage.FindMessage(EUIDomain.EDomMain, EMsgMain.EShowKC), welcomeMsg1)
             Config.ReadString("Param", "Welcome2", "", welcomeMsg2)
             Config.ReadString("Param", "Welcome3", "", welcomeMsg3)
             Config.ReadString("Param", "Welcome4", "", welcomeMsg4)

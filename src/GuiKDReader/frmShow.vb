@@ -140,11 +140,11 @@ Public Class frmShow
                 ' Clearing the current card makes the next read return OK even if the same card is
                 ' still on the reader, so its permissions are read again from the updated data.
                 Me._currentKC = Nothing
-                Me.DisplayMessage(GGlobal.MMessage.FindMessage(0, 20))
+                Me.DisplayMessage(GGlobal.MMessage.FindMessage(GGlobal.EUIDomain.EDomMain, EMsgMain.msgReceiveData))
                 Me.Refresh()
                 Trans.ReceiveData()
                 If bremovable Then
-                    Me.DisplayMessage(GGlobal.MMessage.FindMessage(0, 21))
+                    Me.DisplayMessage(GGlobal.MMessage.FindMessage(GGlobal.EUIDomain.EDomMain, EMsgMain.msgRemoveUsbKey))
                     Me.Refresh()
                     Trans.WaitDriveIsRemoved(30)
 
@@ -165,7 +165,7 @@ Public Class frmShow
             Me._allPermissionsShown = False
             Me._permissions = Read.ReadPermissions(Me._currentKC)
             If Me._permissions.Count = 0 Then
-                Me.DisplayMessage(GGlobal.MMessage.FindMessage(0, 1))
+                Me.DisplayMessage(GGlobal.MMessage.FindMessage(GGlobal.EUIDomain.EDomMain, EMsgMain.ENoSkiPass))
                 Return
             End If
             Me._selectedPermission = 0
@@ -422,7 +422,7 @@ Public Class frmShow
         ' The position is shown only when the card holds two or more permissions, and it is
         ' 1-based.
         If Me._permissions.Count < 2 Then Return
-        Dim sText As String = GGlobal.MMessage.FindMessage(0, 22) & String.Format(" {0} / {1}", Me._selectedPermission + 1, Me._permissions.Count)
+        Dim sText As String = GGlobal.MMessage.FindMessage(GGlobal.EUIDomain.EDomMain, EMsgMain.msgPermission) & String.Format(" {0} / {1}", Me._selectedPermission + 1, Me._permissions.Count)
         Me.DrawString(gr, sText, _brushPermission, Me.RcAnnounceOther, StringAlignment.Center, StringAlignment.Center)
 
     End Sub
