@@ -16,7 +16,7 @@ Public Shared Sub Show()
 
     ' The running calculator is looked up by this localized title. An empty lookup result falls
     ' back to the French caption.
-    Titre = GGlobal.GlobMMessage.FindMessage(3, 0)
+    Titre = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDCalculate, 0)
       '...de l'incompetence du globmessage Microsoft
     If Titre = "" Then Titre = "Calculatrice"
 
@@ -41,7 +41,7 @@ Public Shared Sub Hide()
     ' Errors are ignored. When no window has the title, nothing is closed.
     On Error Resume Next
 
-    Titre = GGlobal.GlobMMessage.FindMessage(3, 0)
+    Titre = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDCalculate, 0)
       '...de l'incompetence du globmessage Microsoft
     If Titre = "" Then Titre = "Calculatrice"
 

@@ -42,8 +42,8 @@ Public Shared Sub Display(ByVal Error_Renamed As GBasic.GError, Optional ByVal W
   Else
     Dim MessageTitle As String
     Dim MessageInfos As String
-    MessageTitle = GlobMMessage.FindMessage(1, ELabel.ELInfo)
-    MessageInfos = GlobMMessage.FindMessage(1, ELabel.ELTitle)
+    MessageTitle = GlobMMessage.FindMessage(EGUIDomain.EGUIDErrorMessage, ELabel.ELInfo)
+    MessageInfos = GlobMMessage.FindMessage(EGUIDomain.EGUIDErrorMessage, ELabel.ELTitle)
     
     ' Only the gbError level adds the Question style. Both branches are system modal.
     If (Error_Renamed.Level = GBasic.GDeclaration.EErrorLevel.ELError) Then
@@ -75,10 +75,10 @@ Public Shared Function DisplayAdvertWithContinu(ByVal Error_Renamed As GBasic.GE
   Dim Continu As String
   Dim MessageTitle As String
   
-  Titre = GlobMMessage.FindMessage(1, ELabel.ELInfo)
-  Continu = GlobMMessage.FindMessage(1, ELabel.ELContinu)
+  Titre = GlobMMessage.FindMessage(EGUIDomain.EGUIDErrorMessage, ELabel.ELInfo)
+  Continu = GlobMMessage.FindMessage(EGUIDomain.EGUIDErrorMessage, ELabel.ELContinu)
 
-  TitreAdvert = GlobMMessage.FindMessage(1, ELabel.ELTitleAdvert)
+  TitreAdvert = GlobMMessage.FindMessage(EGUIDomain.EGUIDErrorMessage, ELabel.ELTitleAdvert)
 
   If (Error_Renamed.Info <> "") Then
     ' Same layout as Display, with the ELContinu text last.
@@ -96,8 +96,8 @@ Public Shared Sub DisplaySingleMessage(ByVal M As String)
   Dim Titre As String
   Dim MessageInfos As String
   
-  Titre = GlobMMessage.FindMessage(1, ELabel.ELInfo)
-  MessageInfos = GlobMMessage.FindMessage(1, ELabel.ELTitle)
+  Titre = GlobMMessage.FindMessage(EGUIDomain.EGUIDErrorMessage, ELabel.ELInfo)
+  MessageInfos = GlobMMessage.FindMessage(EGUIDomain.EGUIDErrorMessage, ELabel.ELTitle)
 
   ' The ELTitle text is the caption, and this box is not system modal.
   MsgBox(M, MsgBoxStyle.Exclamation, MessageInfos)

@@ -181,7 +181,7 @@ Public Class GGUI
       ' A mode is offered when all of its bits are in possibleModes. A member with value 0 always
       ' passes this test.
       If (possibleModes And mode) = mode Then
-        choices.Add(MMessage.FindMessage(27, CInt(mode)))
+        choices.Add(MMessage.FindMessage(EGUIDomain.EGUIDLinkEditionMode, CInt(mode)))
         ' Maps the list position shown in the dialog back to its mode.
         linkEditionMode.Add(choices.Count - 1, mode)
         ' If defaultMode is not among the offered modes, the first choice stays the default.
@@ -595,8 +595,8 @@ Public Class GGUI
   Public Shared Function PicBrowser(ByRef PicFileName As String) As Boolean
     Dim openFileDialog As OpenFileDialog = New OpenFileDialog
     With openFileDialog
-      .Title = GGlobal.GlobMMessage.FindMessage(14, 50)
-      .Filter = GGlobal.GlobMMessage.FindMessage(14, 51) & " (*.bmp;*.jpg;*.jpeg)|*.bmp;*.jpg;*.jpeg"
+      .Title = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDglobalMessages, 50)
+      .Filter = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDglobalMessages, 51) & " (*.bmp;*.jpg;*.jpeg)|*.bmp;*.jpg;*.jpeg"
       .FilterIndex = 1
       .CheckPathExists = True
       .CheckFileExists = True

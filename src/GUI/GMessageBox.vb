@@ -24,24 +24,24 @@ Public Class GMessageBox
         ' For a type not listed here, no dialog is shown and the result is 0.
         Select Case MType
             Case ETypeMessageBox.ETMBDelete
-                msg = GGlobal.GlobMMessage.FindMessage(0, CInt(ELabel.ELDelete))
-                Title = GGlobal.GlobMMessage.FindMessage(0, CInt(ELabel.ELTitleConfirm))
+                msg = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDMessageBox, CInt(ELabel.ELDelete))
+                Title = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDMessageBox, CInt(ELabel.ELTitleConfirm))
                 ' DefaultButton2 makes No the default button, so pressing Enter does not
                 ' confirm the deletion.
                 Display = MsgBox(msg, MsgBoxStyle.Question Or MsgBoxStyle.YesNo _
                         Or MsgBoxStyle.DefaultButton2, Title)
             Case ETypeMessageBox.ETMBNoImplemented
-                msg = GGlobal.GlobMMessage.FindMessage(0, CInt(ELabel.ELNoImplemented2))
-                Dim MTitle As String = GGlobal.GlobMMessage.FindMessage(0, CInt(ELabel.ELTitle))
+                msg = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDMessageBox, CInt(ELabel.ELNoImplemented2))
+                Dim MTitle As String = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDMessageBox, CInt(ELabel.ELTitle))
                 Display = MsgBox(msg, MsgBoxStyle.Information, MTitle)
             Case ETypeMessageBox.ETMBExit
-                msg = GGlobal.GlobMMessage.FindMessage(0, CInt(ELabel.ELExit))
-                Title = GGlobal.GlobMMessage.FindMessage(0, CInt(ELabel.ELTitleConfirm))
+                msg = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDMessageBox, CInt(ELabel.ELExit))
+                Title = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDMessageBox, CInt(ELabel.ELTitleConfirm))
                 Display = MsgBox(msg, MsgBoxStyle.Question Or MsgBoxStyle.YesNo _
                         Or MsgBoxStyle.DefaultButton2, Title)
             Case ETypeMessageBox.ETMBCancel
-                msg = GGlobal.GlobMMessage.FindMessage(0, CInt(ELabel.ELCancel))
-                Title = GGlobal.GlobMMessage.FindMessage(0, CInt(ELabel.ELTitleConfirm))
+                msg = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDMessageBox, CInt(ELabel.ELCancel))
+                Title = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDMessageBox, CInt(ELabel.ELTitleConfirm))
                 Display = MsgBox(msg, MsgBoxStyle.Question Or MsgBoxStyle.YesNo _
                         Or MsgBoxStyle.DefaultButton2, Title)
         End Select

@@ -21,7 +21,7 @@ Public Class GShortcut
 
         ' The sub folder name comes from message (9, 2), the same lookup CreateShorcuts uses, so
         ' both work on the same folder.
-        subFolder = Path.Combine(mainFolder, GGlobal.GUII.MMessage.FindMessage(9, 2))
+        subFolder = Path.Combine(mainFolder, GGlobal.GUII.MMessage.FindMessage(EGUIDomain.EGUIDSubFolder, 2))
 
         shortcuts = New List(Of Shortcut)
         ' Both lists are taken whole, whatever bCreate says, so every shortcut the suite can make
@@ -108,7 +108,7 @@ Public Class GShortcut
         Dim currentFolder As String
         Dim ex As Exception
 
-        subFolder = Path.Combine(mainFolder, GGlobal.GUII.MMessage.FindMessage(9, 2))
+        subFolder = Path.Combine(mainFolder, GGlobal.GUII.MMessage.FindMessage(EGUIDomain.EGUIDSubFolder, 2))
 
         currentFolder = String.Empty
         ' currentFolder tracks which folder was being created, so the error log names the one that
@@ -338,7 +338,7 @@ Public Class GShortcut
 
             path = folder
             If subFolder <> GDeclaration.EGUISubFolder.None Then
-                path = IO.Path.Combine(path, GGlobal.GUII.MMessage.FindMessage(9, CInt(subFolder)))
+                path = IO.Path.Combine(path, GGlobal.GUII.MMessage.FindMessage(EGUIDomain.EGUIDSubFolder, CInt(subFolder)))
             End If
 
             If Not application = ApplicationEnum.Undefined Then

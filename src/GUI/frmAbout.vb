@@ -72,8 +72,8 @@ Friend Class frmAbout
     End Sub
 
 	Private Sub loadMessage()
-		Me.Text = GGlobal.GlobMMessage.FindMessage(8, 0) & "..."
-		lblVersion.Text = GGlobal.GlobMMessage.FindMessage(8, 1) & " " & SelraLia.GG7.GetAppInstallVersion()
+		Me.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmAbout, 0) & "..."
+		lblVersion.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmAbout, 1) & " " & SelraLia.GG7.GetAppInstallVersion()
 		cmdOK.Text = GGlobal.GUII.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.EGUOK)
 	End Sub
 

@@ -155,8 +155,8 @@ Friend Class frmAmount
 
         Tr = Nothing
 
-        If Me.Text = "" Then Me.Text = GGlobal.GlobMMessage.FindMessage(25, 0)
-        If Me.lblAmount.Text = "" Then Me.lblAmount.Text = GGlobal.GlobMMessage.FindMessage(25, 1)
+        If Me.Text = "" Then Me.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmAmount, 0)
+        If Me.lblAmount.Text = "" Then Me.lblAmount.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmAmount, 1)
     End Sub
 #End Region
 

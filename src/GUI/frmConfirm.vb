@@ -41,11 +41,11 @@ Friend Class frmConfirm
     End Sub
     Private Sub loadMessage()
 
-        Me.Text = GGlobal.GlobMMessage.FindMessage(13, 0)
+        Me.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmConfirm, 0)
         Me.Label.Text = Question
-        Me.cmdOK.Text = GGlobal.GlobMMessage.FindMessage(13, 1)
-        Me.cmdAllOK.Text = GGlobal.GlobMMessage.FindMessage(13, 2)
-        Me.cmdCancel.Text = GGlobal.GlobMMessage.FindMessage(13, 3)
+        Me.cmdOK.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmConfirm, 1)
+        Me.cmdAllOK.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmConfirm, 2)
+        Me.cmdCancel.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmConfirm, 3)
 
     End Sub
 

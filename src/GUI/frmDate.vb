@@ -32,7 +32,7 @@ Friend Class frmDate
 		cmdCancel.Text = GUII.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.EGUCancel)
 		cmdOK.Text = GUII.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.EGUOK)
 		lblDate.Text = IIf(lblDate.Text = "", GUII.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.EGUDate), lblDate.Text)
-		Text = IIf(Text = "", GlobMMessage.FindMessage(22,0), Text)
+		Text = IIf(Text = "", GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmDate, 0), Text)
 	End Sub
 
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click

@@ -118,7 +118,7 @@ Friend Class frmDay
     End Sub
 
     Private Sub LoadMessage()
-        Me.Text = GlobMMessage.FindMessage(21,0)
+        Me.Text = GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmDay, 0)
     End Sub
 
     Private Sub cmdCancel_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click

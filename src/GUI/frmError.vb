@@ -86,16 +86,16 @@ Friend Class frmError
     End Sub
 
     Private Sub loadMessage()
-        Text = GGlobal.GlobMMessage.FindMessage(5, ELabels.ETitle)
-        cmdOK.Text = GGlobal.GlobMMessage.FindMessage(5, ELabels.EcmdOk)
-        showDetails = GGlobal.GlobMMessage.FindMessage(5, ELabels.EShowDetails)
-        hideDetails = GGlobal.GlobMMessage.FindMessage(5, ELabels.EHideDetails)
-        lblClass.Text = GGlobal.GlobMMessage.FindMessage(5, ELabels.ElblClass)
-        lblMethod.Text = GGlobal.GlobMMessage.FindMessage(5, ELabels.ElblMethod)
-        fraDetail.Text = GGlobal.GlobMMessage.FindMessage(5, ELabels.EfraDetail)
-        txtInfo.Text = GGlobal.GlobMMessage.FindMessage(5, ELabels.EtxtInfo)
-        lblErrNumber.Text = GGlobal.GlobMMessage.FindMessage(5, ELabels.ElblErrNumber)
-        cmdViewLog.Text = GGlobal.GlobMMessage.FindMessage(5, ELabels.EcmdViewLog)
+        Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDError, ELabels.ETitle)
+        cmdOK.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDError, ELabels.EcmdOk)
+        showDetails = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDError, ELabels.EShowDetails)
+        hideDetails = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDError, ELabels.EHideDetails)
+        lblClass.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDError, ELabels.ElblClass)
+        lblMethod.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDError, ELabels.ElblMethod)
+        fraDetail.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDError, ELabels.EfraDetail)
+        txtInfo.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDError, ELabels.EtxtInfo)
+        lblErrNumber.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDError, ELabels.ElblErrNumber)
+        cmdViewLog.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDError, ELabels.EcmdViewLog)
     End Sub
 
     Private Sub Updatecontext()

@@ -60,7 +60,7 @@ Friend Class frmPassword
 		If Trim(mskNew1.Text) = Trim(mskNew2.Text) Then
 			Pass.Newpassword = mskNew1.Text
 		Else
-			MsgBox(GGlobal.GlobMMessage.FindMessage(4, ELabel.EmsgInvalidPassword), MsgBoxStyle.Exclamation, GGlobal.GlobMMessage.FindMessage(6, ELabel.EmsgInvalidPasswordTitle))
+			MsgBox(GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDPassword, ELabel.EmsgInvalidPassword), MsgBoxStyle.Exclamation, GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDChangePassword, ELabel.EmsgInvalidPasswordTitle))
 			Exit Sub
 		End If
 		Pass.Login = txtLogin.Text
@@ -91,15 +91,15 @@ Friend Class frmPassword
 	End Sub
 	
 	Private Sub LoadMessage()
-		Text = GGlobal.GlobMMessage.FindMessage(4, ELabel.ETitle)
+		Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDPassword, ELabel.ETitle)
 		If CustomTitle <> "" Then Text = CustomTitle
-		lblPassword.Text = GGlobal.GlobMMessage.FindMessage(4, ELabel.ElblPassword)
-		cmdOK.Text = GGlobal.GlobMMessage.FindMessage(4, ELabel.EcmdOk)
-		cmdCancel.Text = GGlobal.GlobMMessage.FindMessage(4, ELabel.EcmdCancel)
-		cmdChange.Text = GGlobal.GlobMMessage.FindMessage(4, ELabel.EcmdChange)
-		lblNew1.Text = GGlobal.GlobMMessage.FindMessage(4, ELabel.ElblNew1)
-		lblNew2.Text = GGlobal.GlobMMessage.FindMessage(4, ELabel.ElblNew2)
-		lblLogin.Text = GGlobal.GlobMMessage.FindMessage(4, ELabel.ElblLogin)
+		lblPassword.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDPassword, ELabel.ElblPassword)
+		cmdOK.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDPassword, ELabel.EcmdOk)
+		cmdCancel.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDPassword, ELabel.EcmdCancel)
+		cmdChange.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDPassword, ELabel.EcmdChange)
+		lblNew1.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDPassword, ELabel.ElblNew1)
+		lblNew2.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDPassword, ELabel.ElblNew2)
+		lblLogin.Text = GGlobal.GlobMMessage.FindMessage(EGUIDomain.EGUIDPassword, ELabel.ElblLogin)
 	End Sub
 	
 	Private Sub ResizeFrame()

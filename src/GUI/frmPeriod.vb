@@ -46,12 +46,12 @@ Friend Class frmPeriod
 	
 	Private Sub LoadMessage()
 		' A title passed to Init is kept; the stored message is used only when it is empty.
-		Me.Text = VB.IIf(Me.Text = "", GlobMMessage.FindMessage(23, CInt(EfrmPeriod.ETitle)), Me.Text)
+		Me.Text = VB.IIf(Me.Text = "", GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmPeriod, CInt(EfrmPeriod.ETitle)), Me.Text)
 		cmdOK.Text = GUII.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.EGUOK)
 		cmdCancel.Text = GUII.Translator.GetGlobalMessage(GDeclaration.EGGUIDglobalMessages.EGUCancel)
-		lblDate1.Text = GlobMMessage.FindMessage(23, CInt(EfrmPeriod.ElblDate1))
-		lblDate2.Text = GlobMMessage.FindMessage(23, CInt(EfrmPeriod.ElblDate2))
-		lblStatus.Text = GlobMMessage.FindMessage(23, CInt(EfrmPeriod.EPeriodOut))
+		lblDate1.Text = GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmPeriod, CInt(EfrmPeriod.ElblDate1))
+		lblDate2.Text = GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmPeriod, CInt(EfrmPeriod.ElblDate2))
+		lblStatus.Text = GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmPeriod, CInt(EfrmPeriod.EPeriodOut))
 	End Sub
 #End Region
 #End Region 

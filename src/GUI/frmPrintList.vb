@@ -67,13 +67,13 @@ Friend Class frmPrintList
 
     Private Sub LoadMessage()
         If Title = "" Then
-            Me.Text = GlobMMessage.FindMessage(11, CInt(EfrmPrintList.ELTitle))
+            Me.Text = GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmPrintList, CInt(EfrmPrintList.ELTitle))
         Else
             Me.Text = Title
         End If
-        ToolTip1.SetToolTip(Me.cmdShow, GlobMMessage.FindMessage(11, CInt(EfrmPrintList.ELShow)))
-        ToolTip1.SetToolTip(Me.cmdPrint, GlobMMessage.FindMessage(11, CInt(EfrmPrintList.ELPrint)))
-        cmdCancel.Text = GlobMMessage.FindMessage(11, CInt(EfrmPrintList.ELCancel))
+        ToolTip1.SetToolTip(Me.cmdShow, GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmPrintList, CInt(EfrmPrintList.ELShow)))
+        ToolTip1.SetToolTip(Me.cmdPrint, GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmPrintList, CInt(EfrmPrintList.ELPrint)))
+        cmdCancel.Text = GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmPrintList, CInt(EfrmPrintList.ELCancel))
     End Sub
 #End Region 
 

@@ -54,7 +54,7 @@ Friend Class frmSplash
 
 		lblCopyright.Text = GGPLApplication_definst.GetProtectionLaw
 
-		lblVersion.Text = GlobMMessage.FindMessage(7, EfrmSplash.ElblVersion) & VB.Space(1) & SelraLia.GG7.GetAppInstallVersion
+		lblVersion.Text = GlobMMessage.FindMessage(EGUIDomain.EGUIDfrmSplash, EfrmSplash.ElblVersion) & VB.Space(1) & SelraLia.GG7.GetAppInstallVersion
 
         picExe.Image = GGPLApplication_definst.GetApplicationImage(Application)
 
