@@ -21,7 +21,7 @@ Public Class GShortcut
 
         ' The sub folder name comes from message (9, 2), the same lookup CreateShorcuts uses, so
         ' both work on the same folder.
-        subFolder = Path.Combine(mainFolder, GGlobal.GUII.MMessage.FindMessage(EGUIDomain.EGUIDSubFolder, 2))
+        subFolder = Path.Combine(mainFolder, GGlobal.GUII.MMessage.FindMessage(EGUIDomain.EGUIDSubFolder, GDeclaration.EGUISubFolder.Tools))
 
         shortcuts = New List(Of Shortcut)
         ' Both lists are taken whole, whatever bCreate says, so every shortcut the suite can make
@@ -108,7 +108,7 @@ Public Class GShortcut
         Dim currentFolder As String
         Dim ex As Exception
 
-        subFolder = Path.Combine(mainFolder, GGlobal.GUII.MMessage.FindMessage(EGUIDomain.EGUIDSubFolder, 2))
+        subFolder = Path.Combine(mainFolder, GGlobal.GUII.MMessage.FindMessage(EGUIDomain.EGUIDSubFolder, GDeclaration.EGUISubFolder.Tools))
 
         currentFolder = String.Empty
         ' currentFolder tracks which folder was being created, so the error log names the one that
