@@ -117,10 +117,10 @@ Friend Class frmConnect
     Private Sub LoadMessage()
         cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUOK)
         cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUCancel)
-        fraUser.Text = GGlobal.MMessage.FindMessage(2, ELabel.ELfraUser)
+        fraUser.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELfraUser)
         lblUserCode.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(EGGUIDglobalMessages.EGUIdentification)
-        lblPassword.Text = GGlobal.MMessage.FindMessage(2, ELabel.ELlblPassword)
-        lblCompany.Text = GGlobal.MMessage.FindMessage(2, ELabel.ElblCompany)
+        lblPassword.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELlblPassword)
+        lblCompany.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ElblCompany)
     End Sub
 
 End Class

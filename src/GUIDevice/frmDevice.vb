@@ -256,56 +256,56 @@ Friend Class frmDevice
     Private Sub LoadMessages()
 
         '--- MAIN MENU Configuration ---
-        Me.mnuConfiguration.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuConfiguration)
+        Me.mnuConfiguration.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuConfiguration)
         '--- MAIN MENU Option ---
-        Me.mnuOption.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuOption)
+        Me.mnuOption.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuOption)
         '--- MAIN MENU Exit ---
-        Me.mnuDeviceExit.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuDeviceExit)
+        Me.mnuDeviceExit.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuDeviceExit)
         '--- MAIN MENU Printers ---
-        Me.mnuPrinters.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuPrinters)
+        Me.mnuPrinters.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuPrinters)
         '--- MAIN MENU Readers ---
-        Me.mnuReaders.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuReaders)
+        Me.mnuReaders.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuReaders)
         '--- MAIN MENU Supports ---
-        Me.mnuSupports.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuSupports)
+        Me.mnuSupports.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuSupports)
         '--- MAIN MENU Other ---
-        Me.mnuOther.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuOther)
+        Me.mnuOther.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuOther)
         '--- MAIN MENU PhotoDevice ---
-        Me.mnuPhotoDevice.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuPhotoDevice)
+        Me.mnuPhotoDevice.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuPhotoDevice)
         '--- MAIN MENU PTDevice ---
-        Me.mnuPTDevice.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuPTDevice)
+        Me.mnuPTDevice.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuPTDevice)
         '--- MAIN MENU Display ---
-        Me.mnuDisplay.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuDisplay)
+        Me.mnuDisplay.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuDisplay)
         '--- MAIN MENU WinPrinters ---
-        Me.mnuWinPrinters.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuWinPrinters)
+        Me.mnuWinPrinters.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuWinPrinters)
         '--- MAIN MENU TouchScreen ---
-        Me.mnuTouchScreen.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuTouchScreen)
+        Me.mnuTouchScreen.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuTouchScreen)
         '--- MAIN MENU CashDrawer ---
-        Me.mnuCashDrawer.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuCashDrawer)
+        Me.mnuCashDrawer.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuCashDrawer)
         '--- MAIN MENU Window ---
-        Me.mnuWindow.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuWindow)
+        Me.mnuWindow.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuWindow)
         '--- MAIN MENU Window Cascade ---
-        Me.mnuWindowCascade.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuWindowCascade)
+        Me.mnuWindowCascade.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuWindowCascade)
         '--- MAIN MENU Window Close all windows ---
-        Me.mnuWindowCloseAll.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuWindowCloseAll)
+        Me.mnuWindowCloseAll.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuWindowCloseAll)
 
-        Me.mnuHelpSummary.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuHelpSummary)
+        Me.mnuHelpSummary.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuHelpSummary)
 
-        Me.mnuAbout.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuAbout)
+        Me.mnuAbout.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuAbout)
 
         '--- MAIN MENU FiscalDevice ---
-        Me.mnuFiscalDevice.Text = GGlobal.MMessage.FindMessage(1, ELabel.EmnuFiscalDevice)
+        Me.mnuFiscalDevice.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuFiscalDevice)
 
         With GUIGUIGlobal_definst.GU.Translator
             ' Tooltips reuse the same message ids as the matching menu items, so menu and toolbar
             ' texts stay in step. GetCleanMessage is applied only to the tooltips.
-            Me.ToolStripButtonConfig.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(1, ELabel.EmnuOption))
-            Me.ToolStripButtonPrinter.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(1, ELabel.EmnuPrinters))
-            Me.ToolStripButtonReader.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(1, ELabel.EmnuReaders))
-            Me.ToolStripButtonSupport.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(1, ELabel.EmnuSupports))
-            Me.ToolStripButtonPaymentReader.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(1, ELabel.EmnuPTDevice))
-            Me.ToolStripButtonCamera.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(1, ELabel.EmnuPhotoDevice))
-            Me.ToolStripButtonWindowPrinter.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(1, ELabel.EmnuWinPrinters))
-            Me.ToolStripButtonDisplay.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(1, ELabel.EmnuDisplay))
+            Me.ToolStripButtonConfig.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuOption))
+            Me.ToolStripButtonPrinter.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuPrinters))
+            Me.ToolStripButtonReader.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuReaders))
+            Me.ToolStripButtonSupport.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuSupports))
+            Me.ToolStripButtonPaymentReader.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuPTDevice))
+            Me.ToolStripButtonCamera.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuPhotoDevice))
+            Me.ToolStripButtonWindowPrinter.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuWinPrinters))
+            Me.ToolStripButtonDisplay.ToolTipText = .GetCleanMessage(GGlobal.MMessage.FindMessage(MyDomain, ELabel.EmnuDisplay))
         End With
     End Sub
 

@@ -129,9 +129,9 @@ Friend Class mdiPrinter
 			NewPrinter.Param = Mid(CmbPortS.Text, 1, Len(CmbPortS.Text)) & ","
 			NewPrinter.Param = NewPrinter.Param & CmbSpeed.Text & ","
 			Select Case CmbParity.Text
-				Case GGlobal.MMessage.FindMessage(6, 13)
+				Case GGlobal.MMessage.FindMessage(MyDomain, ELabel.ECMBParityN)
 					NewPrinter.Param = NewPrinter.Param & "N" & ","
-				Case GGlobal.MMessage.FindMessage(6, 14)
+				Case GGlobal.MMessage.FindMessage(MyDomain, ELabel.ECMBParityE)
 					NewPrinter.Param = NewPrinter.Param & "E" & ","
 				' Any parity text other than the first two message labels is stored as "O". This
 				' includes an empty text, which only UpdateContext keeps from being saved.
@@ -149,7 +149,7 @@ Friend Class mdiPrinter
 		ElseIf toptConnect(OPT_Disc).Checked Then
 			NewPrinter.Param = "DISC" & "," & txtDiscPath.Text
 		ElseIf toptConnect(OPT_Keyboard).Checked Then
-			NewPrinter.Param = "KB" & "," & GGlobal.MMessage.FindMessage(6, ELabel.EOptKeyboard)
+			NewPrinter.Param = "KB" & "," & GGlobal.MMessage.FindMessage(MyDomain, ELabel.EOptKeyboard)
 			' The message may carry an "&" accelerator marker, which is removed from the stored
 			' text. Only the "KB" prefix is read back.
 			NewPrinter.Param = NewPrinter.Param.Replace("&", "")
@@ -247,9 +247,9 @@ Friend Class mdiPrinter
 
 	Private Sub Load_Combos()
 		'Load parity items
-		CmbParity.Items.Add(GGlobal.MMessage.FindMessage(6, 13))
-		CmbParity.Items.Add(GGlobal.MMessage.FindMessage(6, 14))
-		CmbParity.Items.Add(GGlobal.MMessage.FindMessage(6, 15))
+		CmbParity.Items.Add(GGlobal.MMessage.FindMessage(MyDomain, ELabel.ECMBParityN))
+		CmbParity.Items.Add(GGlobal.MMessage.FindMessage(MyDomain, ELabel.ECMBParityE))
+		CmbParity.Items.Add(GGlobal.MMessage.FindMessage(MyDomain, ELabel.ECMBParityO))
 
 		'Load Speed
 		CmbSpeed.Items.Add("1200")
@@ -314,42 +314,42 @@ Friend Class mdiPrinter
 
 	Private Sub LoadMessage()
 
-		Me.Text = GGlobal.MMessage.FindMessage(6, 0)
+		Me.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ETitle)
 		CmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(5)
 		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(4)
 		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
-		FraId.Text = GGlobal.MMessage.FindMessage(6, 4)
-		lblLocal.Text = GGlobal.MMessage.FindMessage(6, 6)
-		lblType.Text = GGlobal.MMessage.FindMessage(6, 7)
-		SSTab1.TabPages.Item(0).Text = GGlobal.MMessage.FindMessage(6, 8)
-		SSTab1.TabPages.Item(1).Text = GGlobal.MMessage.FindMessage(6, 9)
-		SSTab1.TabPages.Item(2).Text = GGlobal.MMessage.FindMessage(6, 28)
-		fraConnect.Text = GGlobal.MMessage.FindMessage(6, 10)
-		lblSerialPort.Text = GGlobal.MMessage.FindMessage(6, 22)
-		lblSpeed.Text = GGlobal.MMessage.FindMessage(6, 11)
-		lblParity.Text = GGlobal.MMessage.FindMessage(6, 12)
-		lblLongWord.Text = GGlobal.MMessage.FindMessage(6, 2)
-		lblStopBit.Text = GGlobal.MMessage.FindMessage(6, 3)
-		lblParallelPort.Text = GGlobal.MMessage.FindMessage(6, 21)
-		lblDecalX.Text = GGlobal.MMessage.FindMessage(6, 16)
-		lblDecalY.Text = GGlobal.MMessage.FindMessage(6, 17)
-		FrmCut.Text = GGlobal.MMessage.FindMessage(6, 18)
+		FraId.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELFraId)
+		lblLocal.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELlblLocal)
+		lblType.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELlblType)
+		SSTab1.TabPages.Item(0).Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELCommunication)
+		SSTab1.TabPages.Item(1).Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELReglage)
+		SSTab1.TabPages.Item(2).Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELPaper)
+		fraConnect.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EfraConnect)
+		lblSerialPort.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ElblSerialPort)
+		lblSpeed.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELblSpeed)
+		lblParity.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELlblParity)
+		lblLongWord.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELblLongWord)
+		lblStopBit.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELblStopBit)
+		lblParallelPort.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ElblParallelPort)
+		lblDecalX.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELlblDecalX)
+		lblDecalY.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELlblDecalY)
+		FrmCut.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ELlblCut)
 		lblName.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
-		optWithoutCut.Text = GGlobal.MMessage.FindMessage(6, 23)
-		optGroupCut.Text = GGlobal.MMessage.FindMessage(6, 24)
-		optAllCut.Text = GGlobal.MMessage.FindMessage(6, 25)
-		toptConnect(OPT_Serial).Text = GGlobal.MMessage.FindMessage(6, 26)
-		toptConnect(OPT_Parallel).Text = GGlobal.MMessage.FindMessage(6, 27)
-		toptConnect(OPT_USB).Text = GGlobal.MMessage.FindMessage(6, 38)
-		toptConnect(OPT_WinPrinter).Text = GGlobal.MMessage.FindMessage(6, 35)
-		toptConnect(OPT_Disc).Text = GGlobal.MMessage.FindMessage(6, 36)
-		toptConnect(OPT_Keyboard).Text = GGlobal.MMessage.FindMessage(6, 37)
-		toptConnect(OPT_URL).Text = GGlobal.MMessage.FindMessage(6, ELabel.EOptURL)
-		TDBGrid1.Columns(CPAPERSOURCE).Caption = GGlobal.MMessage.FindMessage(6, 29)
-		TDBGrid1.Columns(CPAPER).Caption = GGlobal.MMessage.FindMessage(6, 30)
-		cmdConfigureAndTest.Text = GGlobal.MMessage.FindMessage(6, 1)
-        chkAutoSelectUSBDevice.Text = GGlobal.MMessage.FindMessage(6, ELabel.chkAutoSelectUSBDevice)
-        fraUSBManualSelection.Text = GGlobal.MMessage.FindMessage(6, ELabel.fraUSBManualSelection)
+		optWithoutCut.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EOptWithoutCut)
+		optGroupCut.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EOptGroupCut)
+		optAllCut.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EOptAllCut)
+		toptConnect(OPT_Serial).Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EOptserial)
+		toptConnect(OPT_Parallel).Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EOptParallel)
+		toptConnect(OPT_USB).Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EOptUSB)
+		toptConnect(OPT_WinPrinter).Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EOptWinPrinter)
+		toptConnect(OPT_Disc).Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EOptDisc)
+		toptConnect(OPT_Keyboard).Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EOptKeyboard)
+		toptConnect(OPT_URL).Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EOptURL)
+		TDBGrid1.Columns(CPAPERSOURCE).Caption = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ETDBGPaperSource)
+		TDBGrid1.Columns(CPAPER).Caption = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ETDBGPaper)
+		cmdConfigureAndTest.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.EcmdConfigureAndTest)
+        chkAutoSelectUSBDevice.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.chkAutoSelectUSBDevice)
+        fraUSBManualSelection.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.fraUSBManualSelection)
 		cmdRefreshUSBDeviceList.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGURefresh)
 	End Sub
 
@@ -518,7 +518,7 @@ Friend Class mdiPrinter
 		' The driver is built from the unsaved dialog fields, so a test needs no save first.
 		LPrinterDriver = GPrinterFactory.GGPrinterFactory.CreatePrinterDriver(LPrinter)
 		If LPrinterDriver Is Nothing Then
-			MsgBox(GGlobal.MMessage.FindMessage(6, 34) & LPrinter.PrinterName)
+			MsgBox(GGlobal.MMessage.FindMessage(MyDomain, ELabel.EPrinterTypeUnknown) & LPrinter.PrinterName)
 			Me.Cursor = Cursors.Default
 			Exit Sub
 		Else
@@ -527,7 +527,7 @@ Friend Class mdiPrinter
 				' Configuration writes are allowed only for users who are not read-only.
 				LPrinterDriver.ConfigureAndTest(Not GGlobal.ReadOnlyUser)
 			Else
-                MsgBox(GGlobal.MMessage.FindMessage(6, ELabel.EErrorInitializingPrinter) & sErrorMessage)
+                MsgBox(GGlobal.MMessage.FindMessage(MyDomain, ELabel.EErrorInitializingPrinter) & sErrorMessage)
 			End If
 			' The driver is disposed whether or not Init succeeded.
 			LPrinterDriver.Dispose()
@@ -622,9 +622,9 @@ Friend Class mdiPrinter
 					Start2 = InStr(Start1 + 1, Printer.Param, ",")
 					Value = Mid(Printer.Param, Start1 + 1, Start2 - 1 - Start1)
 					Select Case Value
-						Case "N" : CmbParity.Text = GGlobal.MMessage.FindMessage(6, 13)
-						Case "E" : CmbParity.Text = GGlobal.MMessage.FindMessage(6, 14)
-						Case "O" : CmbParity.Text = GGlobal.MMessage.FindMessage(6, 15)
+						Case "N" : CmbParity.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ECMBParityN)
+						Case "E" : CmbParity.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ECMBParityE)
+						Case "O" : CmbParity.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ECMBParityO)
 						Case Else : CmbParity.Text = ""
 					End Select
 
@@ -717,9 +717,9 @@ Friend Class mdiPrinter
 					toptConnect(OPT_Serial).Checked = True
 					CmbSpeed.Text = CStr(Me.PrinterType.Speed)
 					Select Case Me.PrinterType.Parity
-						Case "N"c : CmbParity.Text = GGlobal.MMessage.FindMessage(6, 13)
-						Case "E"c : CmbParity.Text = GGlobal.MMessage.FindMessage(6, 14)
-						Case "O"c : CmbParity.Text = GGlobal.MMessage.FindMessage(6, 15)
+						Case "N"c : CmbParity.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ECMBParityN)
+						Case "E"c : CmbParity.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ECMBParityE)
+						Case "O"c : CmbParity.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ECMBParityO)
 						Case Else : CmbParity.Text = ""
 					End Select
 					CmbWordLenght.Text = CStr(Me.PrinterType.LongWord)
@@ -904,9 +904,9 @@ Friend Class mdiPrinter
 					End If
 					If CmbParity.Text = "" Then
 						Select Case Me.PrinterType.Parity
-							Case "O"c : CmbParity.Text = GGlobal.MMessage.FindMessage(6, 15)
-							Case "E"c : CmbParity.Text = GGlobal.MMessage.FindMessage(6, 14)
-							Case "N"c : CmbParity.Text = GGlobal.MMessage.FindMessage(6, 13)
+							Case "O"c : CmbParity.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ECMBParityO)
+							Case "E"c : CmbParity.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ECMBParityE)
+							Case "N"c : CmbParity.Text = GGlobal.MMessage.FindMessage(MyDomain, ELabel.ECMBParityN)
 						End Select
 					End If
 					If CmbWordLenght.Text = "" Then

@@ -231,18 +231,18 @@ Partial Friend Class mdiPrinterDist
 	Private Sub LoadMessage()
 		
 		' Message 0 is the title entry, ELabel.ETitle.
-		Text = MMessage.FindMessage(7, 0) & " " & Code
+		Text = MMessage.FindMessage(MyDomain, ELabel.ETitle) & " " & Code
 		CmdOk.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
 		cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
 		cmdHelp.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUHelp)
 		
-		FraId.Text = MMessage.FindMessage(7, ELabel.ELFraId)
-		lblNumero.Text = MMessage.FindMessage(7, ELabel.ELlblNumero)
-		lblLocal.Text = MMessage.FindMessage(7, ELabel.ELlblDistant)
+		FraId.Text = MMessage.FindMessage(MyDomain, ELabel.ELFraId)
+		lblNumero.Text = MMessage.FindMessage(MyDomain, ELabel.ELlblNumero)
+		lblLocal.Text = MMessage.FindMessage(MyDomain, ELabel.ELlblDistant)
 		
 		lblName.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGULabel)
-		LblDrive.Text = MMessage.FindMessage(7, ELabel.ELLblDrive)
-		LblNumDist.Text = MMessage.FindMessage(7, ELabel.ELlblNumDist)
+		LblDrive.Text = MMessage.FindMessage(MyDomain, ELabel.ELLblDrive)
+		LblNumDist.Text = MMessage.FindMessage(MyDomain, ELabel.ELlblNumDist)
 	End Sub
     Private Sub GMaskLib_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles GMaskLib.Change
         Modify = True
@@ -310,7 +310,7 @@ Partial Friend Class mdiPrinterDist
         ' stays empty, so UpdateContext disables OK.
         If strCodeSeason = "" Or strCodeSeason = GBasicGBGlobal_definst.GB.ActiveSeasonCode Then
             ' Messages 7 and 8 are ELNotSeason and ELNotSeasonTitle.
-            MsgBox(MMessage.FindMessage(7, 7), , MMessage.FindMessage(7, 8))
+            MsgBox(MMessage.FindMessage(MyDomain, ELabel.ELNotSeason), , MMessage.FindMessage(MyDomain, ELabel.ELNotSeasonTitle))
             Exit Sub
         End If
 
