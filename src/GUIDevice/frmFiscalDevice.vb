@@ -12,7 +12,7 @@ Partial Public Class frmFiscalDevice
        End Enum
 
 	Private Shared Function FindMsg(ByVal num As ELabel) As String
-		Return GGlobal.MMessage.FindMessage(24, CInt(num))
+		Return GGlobal.MMessage.FindMessage(EUIDeviceDomain.EUIDfrmFiscalDevice, CInt(num))
 	End Function
 
 	Dim Modify As Boolean

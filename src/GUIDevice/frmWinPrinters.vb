@@ -131,11 +131,11 @@ Friend Class frmWinPrinters
     End Sub
 
     Private Sub LoadMessage()
-        Me.Text = MMessage.FindMessage(21, EfrmWinPrinters.ETitle)
+        Me.Text = MMessage.FindMessage(EUIDeviceDomain.EUIDWinPrinters, EfrmWinPrinters.ETitle)
         cmdOK.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUOK)
         cmdCancel.Text = GUIGUIGlobal_definst.GU.Translator.GetGlobalMessage(GUI.GDeclaration.EGGUIDglobalMessages.EGUCancel)
-        Me.lblDefaultPrinter.Text = MMessage.FindMessage(21, EfrmWinPrinters.ElblDefaultPrinter)
-        Me.lblIWinPrinter.Text = MMessage.FindMessage(21, EfrmWinPrinters.ElblIWinPrinter)
+        Me.lblDefaultPrinter.Text = MMessage.FindMessage(EUIDeviceDomain.EUIDWinPrinters, EfrmWinPrinters.ElblDefaultPrinter)
+        Me.lblIWinPrinter.Text = MMessage.FindMessage(EUIDeviceDomain.EUIDWinPrinters, EfrmWinPrinters.ElblIWinPrinter)
     End Sub
 
 End Class
