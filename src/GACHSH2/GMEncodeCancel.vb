@@ -181,7 +181,6 @@ Public Class GMEncodeCancel
             ocw.Action = EACHS2Action.INCREASE_PERMISSION
         End If
 
-        ' ZSDC-421
         ' Determiniamo la data di scadenza più alta tra quelle desiderate dalle varie TIMETICKETPERIOD
         ' perchè se una di queste permission è splittata il valore delle quantità è su più permessi, ma la scadenza no.
         ' Tale data di scadenza minima è portata a +1 anno+1 giorno da oggi, o alla fine della stagione se successiva.
@@ -213,7 +212,6 @@ Public Class GMEncodeCancel
         Next
 
         ocw.Expire.Value = NewExpire
-        ' END ZSDC-421
         Dim Req As New GSDControl.GHS2Request(Request.CompanyCode.Value)
         ocw.SetCodingAndUTID(coding, UTID)
         Req.AddWhitelistRecord(ocw)
@@ -487,7 +485,6 @@ Public Class GMEncodeCancel
             Permission.AddTSProperty(TSP)
         End If
 
-        'ZSDC-34
         'Cambiata implementazione Additional Attribute
         'DIVENTANO una proprietà vera e propria per ogni additional attribute
         'questo nuovo parametro permette a GESTORE DI DEFINIRE QUALI SIANO GLI ADDITIONALT ATTRIBUTE RILEVANTI PER
@@ -507,8 +504,6 @@ Public Class GMEncodeCancel
                 Permission.AddTSProperty(TSP)
             End If
         Next
-
-        'ZSDC-34 end
 
         iNumPermissionForRequest = iNumPermissionForRequest + 1
         ' Example: season 7, company "AB ", cash desk "3", control number 1005, second permission
@@ -571,7 +566,6 @@ Public Class GMEncodeCancel
             TSP.TTo.Value = GGlobal.GD.GDConfig.EndDate.EndOfDay()
         Else
 
-            'ZSDC-367
             'per la scadenza dei biglietti vale lo stesso principio del change dell'inizio giorno
             'quindi la scadenza è quella definita sul biglietto con alle ore il change del giorno.
 
@@ -616,7 +610,6 @@ Public Class GMEncodeCancel
 
                     sPhotoFileName = GGlobal.GB.GLocalPath & "\PRINT\PHOTO\" & sPhotoFileName
 
-                    'ZSDC-369
                     permission.AddTSPropertyPhoto(permission.UPId, sPhotoFileName)
 
                     Exit For
