@@ -105,7 +105,7 @@ Public Class GKDEncode
 
         Dim SDCompId = GetSDCompanyId(Request.CompanyCode.Value)
         If SDCompId > 0 Then
-            Dim sdmlayer = kcDir.FindLayer(27, SDCompId)
+            Dim sdmlayer = kcDir.FindLayer(GKDLibCS.Coding.Loyalty.CodeLoyalty.ApplicationNumber, SDCompId)
             If sdmlayer IsNot Nothing Then
                 ' Loyalty decode errors are swallowed so the permission read still returns True.
                 Try
@@ -189,7 +189,7 @@ Public Class GKDEncode
 
         Rq.MoneticSerialNumber = moneticDir.Descriptor.ToString
 
-        Dim moneticDirEntry = moneticDir.FindEntry(26, CInt(Rq.MoneticCompId))
+        Dim moneticDirEntry = moneticDir.FindEntry(GKDLibCS.Coding.Privilege.CodePrivilege.ApplicationNumber, CInt(Rq.MoneticCompId))
         ' A card without a layer for this company is reported as invalid rather than as a read
         ' error.
         If moneticDirEntry Is Nothing Then
@@ -237,7 +237,7 @@ Public Class GKDEncode
         End If
         Rq.MoneticSerialNumber = newMoneticSerialNumber
 
-        Dim moneticDirEntry = Monetic.FindEntry(26, 1399)
+        Dim moneticDirEntry = Monetic.FindEntry(GKDLibCS.Coding.Privilege.CodePrivilege.ApplicationNumber, GKDLibCS.Coding.Privilege.CodePrivilege.CompanyNumber)
         Dim rfdata = New GKDLibCS.RFDataCarrier(Monetic)
 
         ' An existing layer is updated in place, otherwise a new one is created. Either way,
@@ -307,7 +307,7 @@ Public Class GKDEncode
         Dim SDCompId = GetSDCompanyId(Rq.CompanyCode.Value)
         If SDCompId > 0 Then
             Dim kcDirEntry As GKDLibCS.DirectoryEntry
-            kcDirEntry = kcDir.FindEntry(27, SDCompId)
+            kcDirEntry = kcDir.FindEntry(GKDLibCS.Coding.Loyalty.CodeLoyalty.ApplicationNumber, SDCompId)
             If kcDirEntry IsNot Nothing Then
                 Dim rfDataCarrier = New GKDLibCS.RFDataCarrier(kcDir)
                 Dim kcLayer As GKDLibCS.RFLayer
@@ -372,7 +372,7 @@ Public Class GKDEncode
         ' no existing data has been touched.
         Dim kclayer = GKDLibCS.Coding.Loyalty.CodeLoyalty.MakeNewLayer(datacarrier, sdCompId, False,
                                                                        lyPerso, Rq.PersoClient.EndValidityDate)
-        Dim kcDirEntry = kcdir.FindEntry(27, sdCompId)
+        Dim kcDirEntry = kcdir.FindEntry(GKDLibCS.Coding.Loyalty.CodeLoyalty.ApplicationNumber, sdCompId)
         Try
             If kcDirEntry IsNot Nothing Then
                 ' The existing entry for this company is removed so the new layer replaces it
