@@ -37,7 +37,7 @@ Public Class GMEncodeCancel
         For Each L As RFLayer In dc.Layers
             ' A layer counts as present only when both numbers match. Without a config the company
             ' number is 0.
-            If L.ApplicationNumber = 30 And L.CompanyNumber = CompanyNumber Then
+            If L.ApplicationNumber = CodeHandshake.ApplicationNumber And L.CompanyNumber = CompanyNumber Then
                 bIsHS2Layer = True
                 Exit For
             End If
