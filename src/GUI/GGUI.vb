@@ -44,7 +44,7 @@ Public Class GGUI
         BoolRes = GlobMMessage.Init(Path)
         MMessage = GlobMMessage
         If Not BoolRes Then
-          GB.ErrorInitMessage(MessageForInit(CType(3, EInitMessages)) + " GUI", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, Path)
+          GB.ErrorInitMessage(MessageForInit(EInitMessages.EIMMessageError) + " GUI", Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, Path)
         End If
       End If
       ' Set whether or not the steps above succeeded. A later call skips them and does not retry
