@@ -83,30 +83,30 @@ Public Class GTskPrinting
         Try
             System.IO.File.Delete(statusFilePath)
         Catch ex As Exception
-            GGlobal.GDevI.Error.InitWithString(ex.Message, CType(0, GBasic.GDeclaration.EErrorLevel), "GGDevice", "StartTskPrinting", statusFilePath)
+            GGlobal.GDevI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.ENone, "GGDevice", "StartTskPrinting", statusFilePath)
             Return False
         End Try
         Try
             System.IO.File.Delete(startFilePath)
         Catch ex As Exception
-            GGlobal.GDevI.Error.InitWithString(ex.Message, CType(0, GBasic.GDeclaration.EErrorLevel), "GGDevice", "StartTskPrinting", startFilePath)
+            GGlobal.GDevI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.ENone, "GGDevice", "StartTskPrinting", startFilePath)
             Return False
         End Try
         Dim exeFilePath As String = System.IO.Path.Combine(GBasic.GGBasic.GetExePath(), "GTSKPrinting.exe")
         Try
             ProcessTskPrinting = System.Diagnostics.Process.Start(exeFilePath, arguments)
         Catch ex As Exception
-            GGlobal.GDevI.Error.InitWithString(ex.Message, CType(0, GBasic.GDeclaration.EErrorLevel), "GTskPrinting", "StartTskPrinting", exeFilePath)
+            GGlobal.GDevI.Error.InitWithString(ex.Message, GBasic.GDeclaration.EErrorLevel.ENone, "GTskPrinting", "StartTskPrinting", exeFilePath)
             Return False
         End Try
         If Not WaitStart(30000) Then
             'Erreur: Le service GTskPrinting n'a pas démarré sous 30s
-            GGlobal.GDevI.Error.Init(GGlobal.MMessage, CInt(EMsgCategory.GTSKPRINTING), CInt(ELabel.EStartTskFailed), CType(0, GBasic.GDeclaration.EErrorLevel), "GTskPrinting", "StartTskPrinting", "WaitStart")
+            GGlobal.GDevI.Error.Init(GGlobal.MMessage, CInt(EMsgCategory.GTSKPRINTING), CInt(ELabel.EStartTskFailed), GBasic.GDeclaration.EErrorLevel.ENone, "GTskPrinting", "StartTskPrinting", "WaitStart")
             Return False
         Else
             Dim error1 As String = Nothing
             If Not WaitStatus(error1) Then
-                GGlobal.GDevI.Error.Init(GGlobal.MMessage, CInt(EMsgCategory.GTSKPRINTING), CInt(ELabel.EStartTskFailed), CType(0, GBasic.GDeclaration.EErrorLevel), "GTskPrinting", "StartTskPrinting", error1)
+                GGlobal.GDevI.Error.Init(GGlobal.MMessage, CInt(EMsgCategory.GTSKPRINTING), CInt(ELabel.EStartTskFailed), GBasic.GDeclaration.EErrorLevel.ENone, "GTskPrinting", "StartTskPrinting", error1)
                 Return False
             Else
                 Return True
