@@ -907,8 +907,7 @@ NextField:
     Private Function ComputePointInTenthOfMillimeter(field As GDevice.GRField) As Point
         Dim pf = ComputePointF(field)
         ' Millimetres ×10 give tenths of a millimetre, rounded by CInt; 12.34 mm becomes 123.
-        Dim pr = New Point(CInt(pf.X * 10), CInt(pf.Y * 10))
-        Return pr
+        Return New Point(CInt(pf.X * 10), CInt(pf.Y * 10))
     End Function
 
     Private Sub EditTextFieldNew(Field As GDevice.GRField)
@@ -1055,8 +1054,7 @@ ErrorError:
     Public Function EjectCard(Request As GDevice.GRequest) As Boolean Implements GDevice.IPrinterReadPermission.EjectCard
         Request.NumberOfPrinted = Request.Quantity
         Request.Status = ERequestStatus.ERSSuccess
-        Dim result = Request.UpdateInProcess()
-        Return result
+        Return Request.UpdateInProcess()
     End Function
 
     Public Function TreatMonetic(Request As GDevice.GRequest) As ERequestStatus Implements GDevice.IPrinterMonetic.TreatMonetic
