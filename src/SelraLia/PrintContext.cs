@@ -661,8 +661,7 @@ namespace SelraLia
 
         public static SizeF GetTextExtent(string text, float fontHeight, float fontWidth, string fontName, FontStyle fontStyle)
         {
-            var o = new _printContextTextExtent();
-            return o.GetTextExtent(text, fontHeight, fontWidth, fontName, fontStyle);
+            return new _printContextTextExtent().GetTextExtent(text, fontHeight, fontWidth, fontName, fontStyle);
         }
 
 
