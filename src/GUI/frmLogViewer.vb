@@ -154,8 +154,7 @@ Public Class frmLogViewer
 
         Try
             ' A read failure leaves the previous text box content unchanged.
-            Dim log As String = My.Computer.FileSystem.ReadAllText(currentFile)
-            txtLog.Text = log
+            txtLog.Text = My.Computer.FileSystem.ReadAllText(currentFile)
         Catch ex As Exception
         End Try
     End Sub
