@@ -136,8 +136,7 @@ Public Class GTskPrinting
                 Return True
             End If
             System.Threading.Thread.Sleep(250)
-            Dim stp As DateTime = Now
-            Dim timeElapsed As TimeSpan = stp.Subtract(start)
+            Dim timeElapsed As TimeSpan = Now.Subtract(start)
             If timeElapsed.TotalMilliseconds > timeout Then
                 Return False
             End If
