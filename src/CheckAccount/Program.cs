@@ -33,8 +33,7 @@ namespace CheckAccount
             // same process name is running.
             if (Process.GetProcessesByName(Name).Length > 1)
             {
-                string Msg = "The program <" + Name + "> is already running!";
-                MessageBox.Show(Msg);
+                MessageBox.Show("The program <" + Name + "> is already running!");
                 return;
             }
 
