@@ -807,8 +807,7 @@ namespace GDrvPF4USB
     BWBitmap _bitmap;
 
     public static byte[] Convert(BWBitmap bitmap) {
-      PrbufConverter pc = new PrbufConverter(bitmap);
-      return pc.DoConvert();
+      return new PrbufConverter(bitmap).DoConvert();
     }
     private PrbufConverter(BWBitmap bitmap) {
       _bitmap = bitmap;

@@ -241,8 +241,7 @@ namespace GDrvPF4USB
                 byte[] buf = _printerDriver._comm.ReadData(timeout);
                 if (buf != null && buf.Length > 0)
                 {
-                    String s = Encoding.ASCII.GetString(buf);
-                    resultText += s;
+                    resultText += Encoding.ASCII.GetString(buf);
                     // Normalising the whole accumulated text also joins a CR LF pair split across
                     // two reads.
                     resultText = resultText.Replace("\r\n", "\n");
