@@ -706,8 +706,7 @@ done:
     'Request.Status(type) New ERequestStat
     '=========================================
     Private Sub SelectErrorEvolis(ByRef Request As GDevice.GRequest, cr As ErrorEvolis)
-        Dim result = TranslateErrorEvolis(cr)
-        Request.Status = result
+        Request.Status = TranslateErrorEvolis(cr)
         Request.StatusText = "code : " & GetErrorTextEvolis(cr) & " (" & cr & ")"
         Request.UpdateInProcess()
         Trace(TraceLevel.Error, "SelectErrorEvolis Error Evolis : " & Request.StatusText)
