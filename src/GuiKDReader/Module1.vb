@@ -110,8 +110,7 @@ Public Class Trans
             Catch
                 Exit While
             End Try
-            Dim T1 As DateTime = DateTime.Now
-            Dim DT As TimeSpan = T1.Subtract(T0)
+            Dim DT As TimeSpan = DateTime.Now.Subtract(T0)
             If DT.TotalSeconds >= timeout Then
                 Exit While
             End If
