@@ -189,8 +189,8 @@ namespace TorvoZo.Windows.Forms
       }
       if (defaultFillerSize.IsEmpty)
       {
-        int w = (int)Math.Ceiling((float)48f * UniversalResourceAccessor.ScalingFactor.Width);
-        int h = (int)Math.Ceiling((float)48f * UniversalResourceAccessor.ScalingFactor.Height);
+        int w = (int)Math.Ceiling(48f * UniversalResourceAccessor.ScalingFactor.Width);
+        int h = (int)Math.Ceiling(48f * UniversalResourceAccessor.ScalingFactor.Height);
         defaultFillerSize = new Size(w, h);
       }
 
