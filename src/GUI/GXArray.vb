@@ -8,14 +8,14 @@ Imports System.Data
 Public Class GXArray
 
 
-    Private X As DataTable
+    Private table As DataTable
     Private bDim As Boolean
     Private LoRow As Integer
     Private LoCol As Integer
 
     Public Sub New()
         MyBase.New()
-        X = New DataTable
+        table = New DataTable
     End Sub
 
     ''' <summary>
@@ -26,9 +26,9 @@ Public Class GXArray
         Dim i As Integer
 
         For i = 0 To DbGrid.Columns.Count - 1
-            DbGrid.Columns(i).DataField = X.Columns(i).ColumnName
+            DbGrid.Columns(i).DataField = table.Columns(i).ColumnName
         Next i
-        DbGrid.SetDataBinding(X, "", True)
+        DbGrid.SetDataBinding(table, "", True)
     End Sub
     ''' <summary>
     ''' New columns are appended after any existing ones, yet binding still pairs grid columns with
@@ -54,13 +54,13 @@ Public Class GXArray
         For Each T In Types
             DC = New DataColumn
             DC.DataType = T
-            X.Columns.Add(DC)
+            table.Columns.Add(DC)
         Next
     End Sub
     Public Sub AddColumn(ByVal type As Type)
         Dim DC As New DataColumn
         DC.DataType = type
-        X.Columns.Add(DC)
+        table.Columns.Add(DC)
     End Sub
     Public Sub AddColumn(ByVal type As Type, ByVal number As Integer)
         Dim DC As DataColumn
@@ -68,11 +68,11 @@ Public Class GXArray
         For i = 1 To number
             DC = New DataColumn
             DC.DataType = type
-            X.Columns.Add(DC)
+            table.Columns.Add(DC)
         Next
     End Sub
     Public Sub Clear()
-        X.Clear()
+        table.Clear()
     End Sub
     ''' <summary>
     ''' Growing appends empty rows and shrinking removes rows from the end. A negative value throws
@@ -80,23 +80,23 @@ Public Class GXArray
     ''' </summary>
     Public Property NumberOfRows() As Integer
         Get
-            NumberOfRows = X.Rows.Count
+            NumberOfRows = table.Rows.Count
         End Get
         Set(ByVal Value As Integer)
             Dim CurrentRows As Integer
             Dim i As Integer
-            CurrentRows = X.Rows.Count
+            CurrentRows = table.Rows.Count
             If Value = 0 Then
                 Clear()
             ElseIf Value > CurrentRows Then
                 Dim DR As DataRow
                 For i = 1 To Value - CurrentRows
-                    DR = X.NewRow
-                    X.Rows.Add(DR)
+                    DR = table.NewRow
+                    table.Rows.Add(DR)
                 Next
             ElseIf CurrentRows > Value Then
                 For i = 1 To CurrentRows - Value
-                    X.Rows.RemoveAt(X.Rows.Count - 1)
+                    table.Rows.RemoveAt(table.Rows.Count - 1)
                 Next
             End If
         End Set
@@ -104,13 +104,13 @@ Public Class GXArray
 
     Default Public Property Value(ByVal nRow As Integer, ByVal nColumn As Integer) As Object
         Get
-            Value = X.Rows(nRow - LoRow).Item(nColumn - LoCol)
+            Value = table.Rows(nRow - LoRow).Item(nColumn - LoCol)
         End Get
         Set(ByVal Value As Object)
             ' Nothing is stored as "" rather than DBNull, so IsEmpty returns False afterwards. Use
             ' SetEmpty to store DBNull.
             If Value Is Nothing Then Value = ""
-            X.Rows(nRow - LoRow).Item(nColumn - LoCol) = Value
+            table.Rows(nRow - LoRow).Item(nColumn - LoCol) = Value
         End Set
     End Property
 
@@ -118,18 +118,18 @@ Public Class GXArray
     ''' True only for DBNull, which is what every cell of a newly added row holds.
     ''' </summary>
     Public Function IsEmpty(ByVal nRow As Integer, ByVal nColumn As Integer) As Boolean
-        IsEmpty = IsDBNull(X.Rows(nRow - LoRow).Item(nColumn - LoCol))
+        IsEmpty = IsDBNull(table.Rows(nRow - LoRow).Item(nColumn - LoCol))
     End Function
 
     Public Sub SetEmpty(ByVal nRow As Integer, ByVal nColumn As Integer)
-        X.Rows(nRow - LoRow).Item(nColumn - LoCol) = DBNull.Value
+        table.Rows(nRow - LoRow).Item(nColumn - LoCol) = DBNull.Value
     End Sub
 
     ''' <summary>
     ''' index is a raw table position; LoRow is not applied.
     ''' </summary>
     Public Sub RemoveRowAt(ByVal index As Integer)
-        X.Rows.RemoveAt(index)
+        table.Rows.RemoveAt(index)
     End Sub
     ''' <summary>
     ''' At or past the end, the new row is appended. Otherwise the table is rebuilt with an empty
@@ -137,18 +137,18 @@ Public Class GXArray
     ''' leaves the rows unchanged.
     ''' </summary>
     Public Sub InsertRowAt(ByVal index As Integer)
-        If index >= X.Rows.Count Then
-            X.Rows.Add(X.NewRow)
+        If index >= table.Rows.Count Then
+            table.Rows.Add(table.NewRow)
         Else
             Dim CopyRow As DataTable
-            CopyRow = X.Copy()
-            X.Clear()
+            CopyRow = table.Copy()
+            table.Clear()
             Dim i As Integer
             For i = 0 To CopyRow.Rows.Count - 1
                 If i = index Then
-                    X.Rows.Add(X.NewRow)
+                    table.Rows.Add(table.NewRow)
                 End If
-                X.ImportRow(CopyRow.Rows(i))
+                table.ImportRow(CopyRow.Rows(i))
             Next
         End If
     End Sub
@@ -167,17 +167,17 @@ Public Class GXArray
             For i = LoCol To HiCol
                 Dim col As New DataColumn
                 col.DataType = GetType(Object)
-                X.Columns.Add(col)
+                table.Columns.Add(col)
             Next
             Dim row As DataRow
             For i = LoRow To HiRow
-                row = X.NewRow
-                X.Rows.Add(row)
+                row = table.NewRow
+                table.Rows.Add(row)
             Next
         Else
             If LoCol <> Me.LoCol Then Throw New ArgumentException("Redim Error: LoColumn cannot be changed - old:" & Me.LoCol & " new:" & LoCol)
             ' With LoCol 0 and 3 columns, colAdded is 2, so HiCol must stay 2.
-            colAdded = Me.LoCol + X.Columns.Count - 1
+            colAdded = Me.LoCol + table.Columns.Count - 1
             If HiCol <> colAdded Then
                 Throw New ArgumentException("Redim Error: HiColumn cannot be changed - old:" & colAdded & " new:" & HiCol)
             End If
@@ -200,9 +200,9 @@ Public Class GXArray
         Get
             Select Case nDim
                 Case 1
-                    UpperBound = LoRow + X.Rows.Count - 1
+                    UpperBound = LoRow + table.Rows.Count - 1
                 Case 2
-                    UpperBound = LoCol + X.Columns.Count - 1
+                    UpperBound = LoCol + table.Columns.Count - 1
                 Case Else
                     Throw New ArgumentException("Value not supported : nDim=" & nDim)
             End Select
