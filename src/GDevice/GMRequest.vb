@@ -49,7 +49,6 @@ Friend Class GMRequest
     Public Sub CancelRequest(ByRef Critere As String)
         Dim LPath As String
         Dim OK As Boolean
-        '2.3.4.20
         Dim printerMode As String = ""
         Dim prt As GPrinter
         Dim dicPrt As New Collection
@@ -66,7 +65,6 @@ Friend Class GMRequest
         Dim en As IEnumerator = dicPrt.GetEnumerator()
         Do While en.MoveNext()
             prt = CType(en.Current, GPrinter)
-            ' 2.3.4.20
             OK = StartPausePrint(prt.LocalPrinterCode)
             ' Files are deleted only when the pause flag could be written. Otherwise that
             ' connection's queue is left as it is.
@@ -78,7 +76,6 @@ Friend Class GMRequest
                     Kill(prt.Connection & "\PRINT\WAIT\" & LPath)
                     LPath = Dir()
                 Loop
-                ' 2.3.4.20
                 OK = StopPausePrint(prt.LocalPrinterCode)
             End If
         Loop
@@ -450,7 +447,6 @@ Friend Class GMRequest
                         If Request.Status = GDeclaration.ERequestStatus.ERSWrongKeycard Then
                             Message &= " : " & vbCrLf & Request.SerialNumberToCheck.Value
                         End If
-                        '2.3.4.33
                         ChoiceBox = MsgBox(Message, MsgBoxStyle.OkCancel Or MsgBoxStyle.YesNo Or MsgBoxStyle.SystemModal,
                                           SupportLabel & " (" & SupportPrinterName & " " & Trim(SupportLocalPrinterCode.ToString) & ")")
                         If ChoiceBox = MsgBoxResult.Cancel Then
