@@ -333,15 +333,15 @@ namespace TorvoZo.Windows.Forms
             if (!_formedAddedInTouchScreenFromObjectPad.ContainsKey(objectPadControl) ||
                 _formedAddedInTouchScreenFromObjectPad[objectPadControl] == null ||
                 !_formedAddedInTouchScreenFromObjectPad[objectPadControl].ContainsKey(
-                    (Form) e.MyForm))
+                    e.MyForm))
             {
-                ObjectPadControl_ManageSubForm(false, (Form) e.MyForm, objectPadControl);
+                ObjectPadControl_ManageSubForm(false, e.MyForm, objectPadControl);
             }
         }
 
         private static void ObjectPadControl_FormClosed(object sender, FormCloseEventArgs e)
         {
-            ObjectPadControl_ManageSubForm(true, (Form) e.MyForm, (ObjectPadControl) sender);
+            ObjectPadControl_ManageSubForm(true, e.MyForm, (ObjectPadControl) sender);
         }
 
         private static void NeedTouchScreen(Control controlAssociated, ref List<Control> controlsWhichNeedTouchScreen,
