@@ -562,7 +562,7 @@ namespace GDrvCoUnlimited
 
                 try
                 {
-                    ((TorvoZo.Devices.Bll4)_printerDriver.co460.Bll4Device).ClearPermissionTable();
+                    _printerDriver.co460.Bll4Device.ClearPermissionTable();
                 }
                 catch (Exception ex)
                 {
