@@ -286,7 +286,7 @@ Friend Class mdiReader
 
         If Not Create Then
             GNumTimeOut.Text = CStr(_reader.TimeOut)
-            chkSwalling.Checked = CBool(_reader.Swalling)
+            chkSwalling.Checked = _reader.Swalling
             DisplayCardSupport(_reader.ReaderType.CardSupport)
             ' An existing reader's option comes from its reader type code: TC42 is serial, bar
             ' code is keyboard, printer type is printer.
