@@ -35,11 +35,6 @@ Public Class GCashier
   Private mvarMailAdvertRide As GCashier.EMailAdvertType
   Private mvarMailAdvertInvoice As GCashier.EMailAdvertType
 
-  Private Const CUADMINCODE As String = "ADMIN"
-  Private Const CUADMINPASSWORD As String = "<ADMIN_PASSWORD>"
-  Private Const CUSADMNCODE As String = "SADM"
-  Private Const CUSADMNPASSWORD As String = "<SUPERADMIN_PASSWORD>"
-
   Public Enum EMailAdvertType
     None = 0
     OKOnly = 1
@@ -470,10 +465,20 @@ Public Class GCashier
 
   End Function
 
+  ' True when Value is the setting Key of [Administrator] in Ini\GData.ini under GPath: the
+  ' built-in administrator's and super-administrator's codes and passwords (AdminCode,
+  ' AdminPassword, SAdmCode, SAdmPassword). A missing or empty setting matches nothing.
+  Private Shared Function IsAdminSetting(ByVal Key As String, ByVal Value As String) As Boolean
+    Dim Config As New GBasic.GConfig
+    Dim Setting As String = ""
+    Config.Init(GGlobal.GB.ConcatDirectoryFile(GGlobal.GB.GPath, "Ini\GData.ini"))
+    IsAdminSetting = Config.ReadString("Administrator", Key, "", Setting) AndAlso Setting <> "" AndAlso Value = Setting
+  End Function
+
   ' type:boolean
   '<command>GDI.basics.gbool</command>
   Public Shared Function IsAdminPassword(ByVal password As String) As Boolean
-    IsAdminPassword = password = CUADMINPASSWORD
+    IsAdminPassword = IsAdminSetting("AdminPassword", password)
   End Function
 
   ' type:boolean
@@ -484,7 +489,7 @@ Public Class GCashier
     IsAdmin = IsSuperAdmin()
 
     If Not IsAdmin Then
-      IsAdmin = (mvarCode.Value = CUADMINCODE And mvarPassword.Value = CUADMINPASSWORD)
+      IsAdmin = (IsAdminSetting("AdminCode", mvarCode.Value) And IsAdminSetting("AdminPassword", mvarPassword.Value))
     End If
 
     If IsAdmin Then
@@ -498,7 +503,7 @@ Public Class GCashier
   '<command>GDI.basics.gbool</command>
   Public Function IsSuperAdmin() As Boolean
 
-    IsSuperAdmin = (mvarCode.Value = CUSADMNCODE And mvarPassword.Value = CUSADMNPASSWORD)
+    IsSuperAdmin = (IsAdminSetting("SAdmCode", mvarCode.Value) And IsAdminSetting("SAdmPassword", mvarPassword.Value))
   End Function
 
   ' type:none

@@ -283,4 +283,30 @@ Public Class GDataTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The built-in administrator logs in with the password of the installation's settings.
+    ''' </summary>
+    <Fact>
+    Public Sub AdministratorLogsInWithThePasswordOfTheSettings()
+        Dim G7 As String = Environment.GetEnvironmentVariable("G7PATH")
+        Dim Root As String = IO.Path.Combine(IO.Path.GetTempPath(), "g7admin" & Diagnostics.Process.GetCurrentProcess().Id)
+        IO.Directory.CreateDirectory(IO.Path.Combine(Root, "Ini"))
+        For Each f As String In IO.Directory.GetFiles(IO.Path.Combine(G7, "Ini"))
+            IO.File.Copy(f, IO.Path.Combine(Root, "Ini", IO.Path.GetFileName(f)), True)
+        Next
+        Dim Ini As String = IO.Path.Combine(Root, "Ini", "GData.ini")
+        IO.File.WriteAllText(Ini, IO.File.ReadAllText(Ini).Replace("AdminPassword=<ADMIN_PASSWORD>", "AdminPassword=Site 7"))
+        Environment.SetEnvironmentVariable("G7PATH", Root)
+        Try
+            Assert.True(GBGlobal.GB.Init(False))
+            Dim Cashier As New GCashier
+            Assert.True(GD.ConnectCashier(Company01, New GBString("ADMIN"), New GBString("Site 7"), Cashier))
+            Assert.True(Cashier.IsAdmin())
+            Assert.False(GD.ConnectCashier(Company01, New GBString("ADMIN"), New GBString("<ADMIN_PASSWORD>"), New GCashier))
+        Finally
+            Environment.SetEnvironmentVariable("G7PATH", G7)
+            GBGlobal.GB.Init(False)
+        End Try
+    End Sub
+
 End Class
