@@ -1971,7 +1971,8 @@ Partial Public Class GGData
             Dim rdo As GBasic.GMDBResultSet = Nothing
             OK = MDB.ExecuteQueryWithResult(Query, rdo, Nbr)
             If OK Then
-                While Not rdo.EOF()
+                ' The check stops at the first range that is not covered.
+                While OK1 AndAlso Not rdo.EOF()
                     StartNum = CInt(rdo.rdoColumns("StartNum").Value)
                     EndNum = CInt(rdo.rdoColumns("endnum").Value)
 

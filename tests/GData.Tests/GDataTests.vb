@@ -284,6 +284,30 @@ Public Class GDataTests
     End Sub
 
     ''' <summary>
+    ''' A sequential paper is short of stock when a range of its model is not covered, though a
+    ''' later range is.
+    ''' </summary>
+    <Fact>
+    Public Sub SequentialPaperIsShortWhenAnEarlierRangeIsNotCovered()
+        Dim Paper As New GPaper
+        Paper.CompanyCode.Value = "1"
+        Paper.Code.Value = "PSEQ"
+        Paper.Label.Value = "Numbered tickets"
+        Paper.SequentialPaper.Value = True
+        Assert.True(Paper.AddNew(False), GD.Error.ToString())
+        Dim Day As New GBDate(Now)
+        Assert.True(Paper.LinkStock(Day, 201, 300, 100, False), GD.Error.ToString())
+        Dim Model As New GCashDeskModel
+        Model.CompanyCode.Value = "1"
+        Model.Code.Value = "MSEQ"
+        Model.Label.Value = "Front desk"
+        Assert.True(Model.AddNew(False), GD.Error.ToString())
+        Assert.True(Model.LinkPaper(Day, 1, 100, 100, Paper, False), GD.Error.ToString())
+        Assert.True(Model.LinkPaper(Day, 201, 300, 100, Paper, False), GD.Error.ToString())
+        Assert.False(GD.TestCashDeskModelPaper(Company01, Paper, Model, False))
+    End Sub
+
+    ''' <summary>
     ''' The built-in administrator logs in with the password of the installation's settings.
     ''' </summary>
     <Fact>
