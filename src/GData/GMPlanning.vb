@@ -241,8 +241,8 @@ Friend Class GMPlanning
             While Not MyResult.EOF
                 MyCalendar = New GCalendar
                 InitCalendar(MyResult, MyCalendar)
-                ' Entries are keyed by calendar Code.
-                MyList.Add(MyCalendar, MyCalendar.Code.Value)
+                ' Entries are keyed by company code and calendar Code.
+                MyList.Add(MyCalendar, GBasic.GGBasic.FormatId(MyCalendar.CompanyCode, MyCalendar.Code))
                 MyResult.MoveNext()
             End While
         End If

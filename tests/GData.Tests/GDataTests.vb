@@ -308,6 +308,21 @@ Public Class GDataTests
     End Sub
 
     ''' <summary>
+    ''' Two companies may each have a calendar of one type under the same code: both are listed.
+    ''' </summary>
+    <Fact>
+    Public Sub AllCalendarsOfATypeListTheSameCodeOfTwoCompanies()
+        AddCalendar()
+        AddCalendar("8")
+        Dim Companies As New List(Of String)
+        For Each Calendar As GCalendar In GD.FindAllCalendar(GDeclaration.ECalendarType.ECATPrice)
+            If Calendar.Code.Value.Trim() = "CAL" Then Companies.Add(Calendar.CompanyCode.Value.Trim())
+        Next
+        Assert.Contains("1", Companies)
+        Assert.Contains("8", Companies)
+    End Sub
+
+    ''' <summary>
     ''' The built-in administrator logs in with the password of the installation's settings.
     ''' </summary>
     <Fact>
