@@ -229,7 +229,7 @@ Partial Friend Class mdiCashDesk
                 KeyCode.Value = GComboPartAccInv.BoundText
                 result = UpgradeSupport.GDataGDGlobal_definst.GD.FindCashDesk(GGlobal.UI.Company.Code, KeyCode, CashDeskKey)
                 If result = True Then
-                    result = CashDesk.LinkMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.ETDAccountingData), False)
+                    result = CashDesk.LinkMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.ETDInternalUpload), False)
                 End If
             End If
 
@@ -358,7 +358,7 @@ Partial Friend Class mdiCashDesk
                     GComboACC.BoundText = CashDeskKey.Code.Value
                 End If
 
-                If CashDesk.FindMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.ETDAccountingData)) = True Then
+                If CashDesk.FindMaster(CashDeskKey, (GData.GDeclaration.ETransmissionDirection.ETDInternalUpload)) = True Then
                     Me.GComboPartAccInv.BoundText = CashDeskKey.Code.Value
                 End If
 

@@ -2,7 +2,7 @@
 ''' The back office's lists and editors on good input, each through the window a user opens: a list
 ''' at its first opening, a customer type without ages, a new print layout, an automat cash desk,
 ''' a bank account with its bank details, a pay-later non-linear contract, the site-profile editor,
-''' the support editor's one-line label.
+''' the support editor's one-line label, a desk's partial accounting master.
 ''' </summary>
 Partial Public Class GuiDataTests
 
@@ -243,5 +243,32 @@ Partial Public Class GuiDataTests
                        Assert.True(Editor.IsDisposed)
                        Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ADeskSavedWithAPartialAccountingMasterIsLinkedToItForPartialAccountingOnly()
+        Try
+            StartMainWindow()
+            For Each Code As String In {"95", "96"}
+                Dim Editor As New mdiCashDesk
+                Editor.Create = True
+                Editor.Show()
+                Application.DoEvents()
+                Editor.mskCode.Text = Code
+                Editor.mskLabel.Text = "Test desk " & Code
+                Editor.mskLockKey.Text = "LK" & Code
+                Editor.GComboCDType.BoundText = "1-AUX"
+                ' The second desk sends its partial accounting and invoicing to the first.
+                If Code = "96" Then Editor.GComboPartAccInv.BoundText = "95"
+                Editor.cmdOK.PerformClick()
+                Application.DoEvents()
+            Next
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.Equal(1, CountRows("SELECT Code FROM Transmission WHERE CompanyCode='1' AND Code='96' AND Master_Code='95' AND TFunction=" & CInt(GData.GDeclaration.ETransmissionDirection.ETDInternalUpload)))
+            Assert.Equal(1, CountRows("SELECT Code FROM Transmission WHERE CompanyCode='1' AND Code='96'"))
+        Finally
+            Exec("DELETE FROM Transmission WHERE CompanyCode='1' AND Code IN ('95', '96')")
+            Exec("DELETE FROM CashDesk WHERE CompanyCode='1' AND Code IN ('95', '96')")
+        End Try
     End Sub
 End Class
