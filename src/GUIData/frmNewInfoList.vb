@@ -57,9 +57,18 @@ Friend Class frmNewInfoList
         InfoList.Label.Value = mskLabel.Text
 
         If Copy Then
-            ' In copy mode the add runs inside a transaction whose end receives the AddNew result.
+            ' In copy mode the add and the copy of the source list's items run inside a
+            ' transaction whose end receives their result.
             GDataGDGlobal_definst.GD.BeginTransaction()
             Stop_Renamed = InfoList.AddNew(False)
+            Dim Item As New GData.GInfoListItem
+            If Stop_Renamed AndAlso CopyInfoList.FindFirstInfoListItem(Item) Then
+                Do
+                    Item.CompanyCode.Value = InfoList.CompanyCode.Value
+                    Item.InfoList_Code.Value = InfoList.Code.Value
+                    Stop_Renamed = Item.AddNew(False)
+                Loop While Stop_Renamed AndAlso CopyInfoList.FindNextInfoListItem(Item)
+            End If
             GDataGDGlobal_definst.GD.EndTransaction(Stop_Renamed)
         Else
             Stop_Renamed = InfoList.AddNew(True)

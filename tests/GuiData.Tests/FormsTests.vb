@@ -2,7 +2,8 @@
 ''' The back office's lists and editors on good input, each through the window a user opens: a list
 ''' at its first opening, a customer type without ages, a new print layout, an automat cash desk,
 ''' a bank account with its bank details, a pay-later non-linear contract, the site-profile editor,
-''' the support editor's one-line label, a desk's partial accounting master.
+''' the support editor's one-line label, an info list copied with its items, a desk's partial
+''' accounting master.
 ''' </summary>
 Partial Public Class GuiDataTests
 
@@ -243,6 +244,32 @@ Partial Public Class GuiDataTests
                        Assert.True(Editor.IsDisposed)
                        Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AListCopiedFromTheInfoListListHoldsTheItemsOfItsSource()
+        Assert.True(Exec("INSERT INTO InfoList (CompanyCode, Code, Label) VALUES ('1', 'TCS', 'Colours')"))
+        Assert.True(Exec("INSERT INTO InfoListItem (InfoList_Code, CompanyCode, Code, Label) VALUES ('TCS', '1', 'R', 'Red'), ('TCS', '1', 'B', 'Blue')"))
+        Try
+            StartMainWindow()
+            ' The list's Copy on the row TCS.
+            Dim Dialog As New frmNewInfoList
+            Dialog.Copy = True
+            Dialog.InfoListCode.Value = "TCS"
+            Dialog.InfoListCompanyCode.Value = "1"
+            Dialog.Show()
+            Application.DoEvents()
+            Dialog.mskCode.Text = "TCC"
+            Dialog.mskLabel.Text = "Colours copy"
+            Dialog.cmdOK.PerformClick()
+            Application.DoEvents()
+            Assert.True(boxes.Count = 0, String.Join(" | ", boxes))
+            Assert.Equal(1, CountRows("SELECT Code FROM InfoListItem WHERE CompanyCode='1' AND InfoList_Code='TCC' AND Code='R' AND Label='Red'"))
+            Assert.Equal(2, CountRows("SELECT Code FROM InfoListItem WHERE CompanyCode='1' AND InfoList_Code='TCC'"))
+        Finally
+            Exec("DELETE FROM InfoListItem WHERE CompanyCode='1' AND InfoList_Code IN ('TCS', 'TCC')")
+            Exec("DELETE FROM InfoList WHERE CompanyCode='1' AND Code IN ('TCS', 'TCC')")
+        End Try
     End Sub
 
     <Fact>
