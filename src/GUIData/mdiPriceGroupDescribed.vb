@@ -284,8 +284,8 @@ Friend Class mdiPriceGroupDescribed
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
         If IsOwner Then
-            ' Enter saves only for owners.
-            If KeyAscii = Keys.Return Then
+            ' Enter saves only for owners, and only while OK is enabled.
+            If KeyAscii = Keys.Return And cmdOk.Enabled Then
                 Call cmdOk_Click(cmdOk, New System.EventArgs())
             End If
             If KeyAscii = 0 Then
