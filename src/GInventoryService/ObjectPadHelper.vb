@@ -192,10 +192,7 @@ Friend Class ObjectPadHelper
                     ' MinValue to MaxValue means no restriction, so the entry is removed.
                     If dateRangeFilter.MinValue <> DateTime.MinValue OrElse dateRangeFilter.MaxValue <> DateTime.MaxValue Then
                         _dataTableFilterUpdated = True
-                        ' An entry for this Id must already be in DateColumnFilters, because
-                        ' the stored period is changed in place.
-                        _filtersFromDate(filter.Id).StartDate.Value = dateRangeFilter.MinValue
-                        _filtersFromDate(filter.Id).EndDate.Value = dateRangeFilter.MaxValue
+                        _filtersFromDate(filter.Id) = New GBTimePeriod(New GBDate(dateRangeFilter.MinValue), New GBDate(dateRangeFilter.MaxValue))
                     Else
                         ' The flag is raised even when there was nothing to remove, so an
                         ' unrestricted date or number filter always reports a change.

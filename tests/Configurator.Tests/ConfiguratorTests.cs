@@ -372,5 +372,20 @@ namespace Configurator.Tests
             Assert.Contains("<torvozo:ActionButton def:Name=\"actionButton2\"", saved.XMLDescription);
             Assert.Contains("<torvozo:ActionButton ref:Name=\"actionButton2\" Click=", saved.XMLDescription);
         }
+
+        [Fact]
+        public void ADateFilterIsKeptForAColumnThatHadNoneYet()
+        {
+            LoginView login = Login(Company(), "ADMIN", out _);
+            var filter = new DateRangeFilterView { Id = "CFGDate", MinValue = new DateTime(2024, 1, 1), MaxValue = new DateTime(2024, 12, 31) };
+
+            GPriceCategoryService.MyInstance.SetFilters(login, new FilterView[] { filter });
+
+            object helper = typeof(GPriceCategoryService).GetField("_objectPadHelper", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(GPriceCategoryService.MyInstance);
+            var period = ((System.Collections.Generic.Dictionary<string, GBTimePeriod>)helper.GetType().GetProperty("DateColumnFilters").GetValue(helper))["CFGDate"];
+            GPriceCategoryService.MyInstance.SetFilters(login, null);
+            Assert.Equal(new DateTime(2024, 1, 1), period.StartDate.Value);
+            Assert.Equal(new DateTime(2024, 12, 31), period.EndDate.Value);
+        }
     }
 }
