@@ -101,8 +101,13 @@ Public Class PropertySheetDataPresentation
                 End If
             Next
 
-            'We add a working object if not already exist
-            If (WorkingObject Is Nothing) Or (Not (TypeOf WorkingObject Is GDataPresentationHolder)) Then WorkingObject = boundObjects(0)
+            'We add a working object, a copy of the first object, if not already exist
+            If (WorkingObject Is Nothing) Or (Not (TypeOf WorkingObject Is GDataPresentationHolder)) Then
+                Dim first As GDataPresentationHolder = CType(boundObjects(0), GDataPresentationHolder)
+                Dim copy As New GData.GDataPresentation
+                copy.CompanyCode.Value = first.CompanyCode
+                WorkingObject = New GDataPresentationHolder(copy) With {.DataType = first.DataType, .Representation = first.Representation, .SortOrder = first.SortOrder}
+            End If
 
             'We check all object to update the values
             For index As Int32 = 0 To boundObjects.Count - 1

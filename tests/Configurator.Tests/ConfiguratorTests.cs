@@ -387,5 +387,32 @@ namespace Configurator.Tests
             Assert.Equal(new DateTime(2024, 1, 1), period.StartDate.Value);
             Assert.Equal(new DateTime(2024, 12, 31), period.EndDate.Value);
         }
+
+        [Fact]
+        public void DataPresentationsThatDifferKeepTheirOwnValuesWhenSavedTogether()
+        {
+            var pad = new GObjectPadDataPresentation(Login(Company(), "ADMIN", out _), false);
+            pad.RefreshData();
+            GDataPresentationHolder Holder(int type) => (GDataPresentationHolder)pad.GetObject(pad.ObjectTable.Rows.Cast<DataRow>().Single(r => Convert.ToInt32(r["DataType"]) == type)[pad.ObjectIdProperty]);
+            GDataPresentationHolder saleProfiles = Holder(7);
+            saleProfiles.Representation = DataPresentationRepresentationEnum.CodeName;
+            saleProfiles.SortOrder = DataPresentationSortOrderEnum.Custom;
+            saleProfiles.Save();
+
+            // Sale profiles and validity categories (name, sorted by it) picked together, then OK.
+            using (var sheet = new PropertySheetDataPresentation(false, null))
+            {
+                sheet.BindTo(new IStorableObject[] { Holder(7), Holder(2) });
+                sheet.SaveBoundObjects();
+            }
+
+            var stored = new GData.GDataPresentation();
+            Assert.True(stored.Find("1", (GData.GDeclaration.EDataType)7));
+            saleProfiles.Representation = DataPresentationRepresentationEnum.Name;
+            saleProfiles.SortOrder = DataPresentationSortOrderEnum.Representation;
+            saleProfiles.Save();
+            Assert.Equal(GData.GDeclaration.ERepresentation.ERCodeName, stored.Representation);
+            Assert.Equal(GData.GDeclaration.ESortOrder.ESOCustom, stored.SortOrder);
+        }
     }
 }
