@@ -303,9 +303,6 @@ Imports System.Runtime.InteropServices
 
         Ok = ValidateUpdate()
         If Ok Then
-          ' CreationDate is stamped again on every update, so after an update it holds the time of
-          ' that update.
-          Me.CreationDate.Value = Now
           Ok = GGlobal.MClient.UpdateBadgeHisto(Me, GCommit)
         End If
             

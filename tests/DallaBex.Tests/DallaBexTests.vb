@@ -162,4 +162,28 @@ Public Class DallaBexTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AnEditedCardKeepsTheDateItWasCreated()
+        NewClient("ZZ0000005", "74400")
+        Dim Card As New GBadgeHisto
+        Card.CompanyCode.Value = "1"
+        Card.Client_Code.Value = "ZZ0000005"
+        Card.NumBadge.Value = "ZZB0000005"
+        Card.DeliveryDate.Value = Today
+        Card.Valid.Value = True
+        Assert.True(Card.AddNew(False), GGC.Error.ToString())
+        Dim Created As New GBadgeHisto
+        Assert.True(GGC.FindBadgeHistoFromSerialNumber(Company01, New GBString("ZZB0000005"), True, Created), GGC.Error.ToString())
+
+        ' Edited a while later.
+        Threading.Thread.Sleep(1100)
+        Created.Main_NumBadge.Value = "ZZB0000004"
+        Assert.True(Created.Update(False), GGC.Error.ToString())
+
+        Dim Found As New GBadgeHisto
+        Assert.True(GGC.FindBadgeHistoFromSerialNumber(Company01, New GBString("ZZB0000005"), True, Found), GGC.Error.ToString())
+        Assert.Equal("ZZB0000004", Found.Main_NumBadge.Value.Trim())
+        Assert.Equal(Card.CreationDate.Value.ToString("yyyy-MM-dd HH:mm:ss"), Found.CreationDate.Value.ToString("yyyy-MM-dd HH:mm:ss"))
+    End Sub
+
 End Class
