@@ -217,11 +217,11 @@ Public Class PropertySheetDataPresentation
 #Region "Events Gestion"
 
     Private Sub MassLabel_representation_LinkClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles MassLabel_representation.LinkClicked
-        SetWorkingObjectValue(GetType(GDataPresentationHolder).GetProperty("Representation"), String.Empty)
+        SetWorkingObjectValue(GetType(GDataPresentationHolder).GetProperty("Representation"), DataPresentationRepresentationEnum.Name)
     End Sub
 
     Private Sub MassLabel_sortOrder_LinkClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles MassLabel_sortOrder.LinkClicked
-        SetWorkingObjectValue(GetType(GDataPresentationHolder).GetProperty("SortOrder"), String.Empty)
+        SetWorkingObjectValue(GetType(GDataPresentationHolder).GetProperty("SortOrder"), DataPresentationSortOrderEnum.Representation)
     End Sub
 
     Private Sub oneToOneRepresentation_SelectedObjectChanged(ByVal sender As Object, ByVal e As EventArgs) Handles oneToOneRepresentation.SelectedObjectChanged

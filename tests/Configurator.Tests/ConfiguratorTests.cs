@@ -414,5 +414,31 @@ namespace Configurator.Tests
             Assert.Equal(GData.GDeclaration.ERepresentation.ERCodeName, stored.Representation);
             Assert.Equal(GData.GDeclaration.ESortOrder.ESOCustom, stored.SortOrder);
         }
+
+        [Fact]
+        public void ARepresentationThatDiffersIsMadeEditableForAllByItsLabel()
+        {
+            var pad = new GObjectPadDataPresentation(Login(Company(), "ADMIN", out _), false);
+            pad.RefreshData();
+            GDataPresentationHolder Holder(int type) => (GDataPresentationHolder)pad.GetObject(pad.ObjectTable.Rows.Cast<DataRow>().Single(r => Convert.ToInt32(r["DataType"]) == type)[pad.ObjectIdProperty]);
+            GDataPresentationHolder saleProfiles = Holder(7);
+            saleProfiles.Representation = DataPresentationRepresentationEnum.CodeName;
+            saleProfiles.Save();
+
+            // Two presentations picked, the representation's label clicked, then OK.
+            using (var sheet = new PropertySheetDataPresentation(false, null))
+            {
+                sheet.BindTo(new IStorableObject[] { Holder(7), Holder(2) });
+                var label = (MassEditionLabel)sheet.Controls.Find("MassLabel_representation", true).Single();
+                typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(label, new object[] { EventArgs.Empty });
+                sheet.SaveBoundObjects();
+            }
+
+            var stored = new GData.GDataPresentation();
+            Assert.True(stored.Find("1", (GData.GDeclaration.EDataType)7));
+            saleProfiles.Representation = DataPresentationRepresentationEnum.Name;
+            saleProfiles.Save();
+            Assert.Equal(GData.GDeclaration.ERepresentation.ERName, stored.Representation);
+        }
     }
 }
