@@ -458,9 +458,9 @@ Partial Public Class GSaleGenerator
                         GCSMIOrder.MoreInfoCode.Value = GCIATTMoreInfo.AKey.Value.Substring(GCIATTMoreInfo.AKey.Value.LastIndexOf("-"c) + 1)
                         GCSMIOrder.Info.Value = GCIATTMoreInfo.StringValue.Value
 
-                        ' NumOrder numbers the rows from 1 to Quantity. The loop runs only when
-                        ' Quantity is at least 1.
-                        For i As Int16 = 1 To GCSSaleOrder.Quantity
+                        ' NumOrder numbers the rows from 1 to the order item's Quantity, which is
+                        ' positive for a sale (the line's own Quantity is negated above).
+                        For i As Int16 = 1 To IntegrationTicketOrder.Quantity
                             GCSMIOrder.NumOrder = i
                             GCSMIOrder.Order_Code.Value = OrderCode
                             GCSMIOrder.SOOrder_InternalRef = GCSSaleOrder.InternalRef
@@ -517,7 +517,7 @@ Partial Public Class GSaleGenerator
                             End If
 
                             If addMI Then
-                                For i As Int16 = 1 To GCSSaleOrder.Quantity
+                                For i As Int16 = 1 To IntegrationTicketOrder.Quantity
                                     GCSMIOrder.NumOrder = i
                                     GCSMIOrder.Order_Code.Value = OrderCode
                                     GCSMIOrder.SOOrder_InternalRef = GCSSaleOrder.InternalRef

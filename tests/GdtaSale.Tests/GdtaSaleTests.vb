@@ -55,7 +55,7 @@ Public Class GdtaSaleTests
         For Each t As String In New String() {"SSaleMoreInfo" & WebShifts, "SPaymentMoreInfo" & WebShifts, "SSaleSupport" & WebShifts, "SError" & WebShifts, "SOperation" & WebShifts, "SCashState WHERE CashDeskCode='T9'"}
             Exec(Sale, "DELETE FROM " & t)
         Next
-        For Each t As String In New String() {"PriceGroup WHERE Code='T8'", "Ticket WHERE Code='T8'", "ParamTicket WHERE Ticket_Code='T8'", "TaxPeriod WHERE Tax_Code='T8'"}
+        For Each t As String In New String() {"PriceGroup WHERE Code='T8'", "Ticket WHERE Code='T8'", "ParamTicket WHERE Ticket_Code='T8'", "TaxPeriod WHERE Tax_Code='T8'", "MoreInfo WHERE Code='T8M'", "PriceGroupTicketMoreInfo WHERE MoreInfo_Code='T8M'"}
             Exec(Data, "DELETE FROM " & t)
         Next
         For Each t As String In New String() {"ProductType WHERE Code='T9K'", "CustomerType WHERE Code='T9A'", "Ticket WHERE Code='T9W'", "Calendar WHERE Code='T9C'", "PeriodType WHERE Calendar_Code='T9C'",
@@ -63,6 +63,10 @@ Public Class GdtaSaleTests
                                               "CashDeskModel WHERE Code='T9'", "CashDeskModelCompany WHERE CashDeskModel_Code='T9'", "CashDeskModelPriceGroup WHERE CashDeskModel_Code='T9'",
                                               "CashDeskModelGroup WHERE CashDeskModel_Code='T9'", "GroupTicket WHERE Group_Code='T9G'"}
             Exec(Data, "DELETE FROM " & t)
+        Next
+        ' The CRM order of T8O3.
+        For Each t As String In New String() {"SMICurrentOrder WHERE Order_Code IN (SELECT Code FROM CurrentOrder WHERE ExternalRef='CONFT8O3')", "SOCurrentOrder WHERE ExternalRef='CONFT8O3'", "CurrentOrder WHERE ExternalRef='CONFT8O3'", "CurrentPaymentOrder WHERE ExternalRef='CONFT8O3'"}
+            Exec(Crm, "DELETE FROM " & t)
         Next
         ' The CRM clients of the contacts posted: T8's, and those the web service made for T9 (contacts of its cash desk T9).
         Exec(Crm, "DELETE FROM Client WHERE CExternalRef='T8X1' OR Code LIKE 'T9%'")
@@ -73,7 +77,7 @@ Public Class GdtaSaleTests
                                               "PartnerContract WHERE Partner_Code='T9'", "Contract WHERE Code='T9'", "Partner WHERE Code='T9'"}
             Exec(Dta, "DELETE FROM " & t)
         Next
-        For Each t As String In New String() {"TicketItem WHERE Order_Id LIKE 'T8%'", "OrderItem WHERE Order_Id LIKE 'T8%'", "[Order] WHERE Id LIKE 'T8%'", "PublishedTicket WHERE Partner_Code='T8'", _
+        For Each t As String In New String() {"OrderAttribute WHERE Owner_Id LIKE 'T8%'", "TicketItem WHERE Order_Id LIKE 'T8%'", "OrderItem WHERE Order_Id LIKE 'T8%'", "[Order] WHERE Id LIKE 'T8%'", "PublishedTicket WHERE Partner_Code='T8'", _
                                               "Contact WHERE ContactID LIKE 'T8%'", "PartnerContract WHERE Partner_Code='T8'", "Contract WHERE Code='T8'", "Partner WHERE Code='T8'"}
             Exec(Dta, "DELETE FROM " & t)
         Next
@@ -202,4 +206,28 @@ Public Class GdtaSaleTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A manual order (order type 5) of the day pass booked without a card, whose item carries the
+    ''' partner's answer to a more-info question that the price group asks for the ticket at order
+    ''' level (GuiData's price group, more-info tab, Store), is posted as a CRM order: the answer is
+    ''' kept with its line.
+    ''' </summary>
+    <Fact>
+    Public Sub ACRMOrderKeepsThePartnersMoreInfo()
+        Exec(Data, "INSERT INTO MoreInfo (CompanyCode, Code, Label) VALUES ('1', 'T8M', 'Colour')")
+        Exec(Data, "INSERT INTO PriceGroupTicketMoreInfo (CompanyCode, PriceGroup_CompanyCode, PriceGroup_Code, Ticket_CompanyCode, Ticket_Code, Ticket_MinUnit, MoreInfo_CompanyCode, MoreInfo_Code, Store) " & _
+                   "VALUES ('1', '1', 'T8', '1', 'T8', 1, '1', 'T8M', 1)")
+        Order("T8O3", "EUR")
+        Exec(Dta, "UPDATE OrderItem SET OrderType=5 WHERE Id='T8O3I1'")
+        Exec(Dta, "UPDATE TicketItem SET IdentificationType=3 WHERE Id='T8O3T1'")
+        Exec(Dta, "INSERT INTO OrderAttribute (Owner_Id, AKey, AValue) VALUES ('T8O3I1', '1-T8M', 'Blue')")
+        Assert.True(GGDtaSale.Init(), New GBGlobal().GB.Error.message.Message)
+        Dim pc As New GDta.GPartnerContract
+        Assert.True(pc.Find(New GBString("1"), New GBString("T8"), New GBString("1"), New GBString("T8")))
+
+        Dim generator As New GSaleGenerator(New GBString("1"), True)
+        generator.Generate(New GBDate(Date.Today), pc)
+
+        Assert.Equal("Blue", Value(Crm, "SELECT Info FROM SMICurrentOrder WHERE MoreInfoCode='T8M' AND Order_Code IN (SELECT Code FROM CurrentOrder WHERE ExternalRef='CONFT8O3')"))
+    End Sub
 End Class
