@@ -32,10 +32,11 @@ Public Class GB2BExporter
     End Function
 
     ''' <summary>
-    ''' Transfert creates the address first, so its id can go into the new contact.
+    ''' The address is created first, so its id can go into the new contact.
     ''' </summary>
     Private Function TransfertNew(ByVal B2B As GData.GContractCustomer) As Boolean
         Dim MyB2B As GWSDTACommon.B2BContact = Transfert(B2B)
+        MyB2B.AddressIds = TransfertAddress(B2B)
         Dim Request As New ContactService.CreateContactRequest()
         Request.Contact = MyB2B
         Dim Response As ContactService.CreateContactResponse
@@ -71,8 +72,6 @@ Public Class GB2BExporter
             RaiseEvent ErrorEvent(GGlobal.GDTAI.Error)
             Return False
         End Try
-        ' Transfert calls CreateContactAddress whenever the customer has any address field, so
-        ' this line already makes a remote call before anything is compared.
         Dim MyB2B As GWSDTACommon.B2BContact = Transfert(B2B)
         ' This path returns False without raising ErrorEvent.
         If Not TypeOf ResponseForGet.Contact Is GWSDTACommon.B2BContact Then
@@ -116,6 +115,7 @@ Public Class GB2BExporter
             ' Transfert never sets Id. Without it, the service cannot tell which contact to
             ' update.
             MyB2B.Id = B2B.ExternalRef.Value
+            MyB2B.AddressIds = ContactResponse.AddressIds
             RequestForUpdContact.Contact = MyB2B
             Dim ResponseForUpdContact As ContactService.UpdateContactResponse
             Try
@@ -138,7 +138,6 @@ Public Class GB2BExporter
     Private Function Transfert(ByVal B2B As GData.GContractCustomer) As GWSDTACommon.B2BContact
         Dim MyB2B As New GWSDTACommon.B2BContact
         MyB2B.Abbreviation = B2B.Code.Value
-        MyB2B.AddressIds = TransfertAddress(B2B)
         If Not String.IsNullOrEmpty(B2B.Mail.Value) Then
             MyB2B.Email = B2B.Mail.Value
         End If

@@ -383,4 +383,43 @@ Public Class GACDTATests
         Assert.Equal(GACDTA.GetOrderError.AlreadyProduced, driver.GetReservation(Company, created.ConfirmationNumber, False).ErrorCode)
         Assert.Equal(GACDTA.GetOrderError.NoExist, driver.GetReservation(Company, "999999999", False).ErrorCode)
     End Sub
+
+    ''' <summary>
+    ''' A contract customer with a town (as GuiData's customer window makes one) is sent to the contact
+    ''' service, renamed and sent again: the contact keeps its address, which is updated in place, and
+    ''' no second address is made.
+    ''' </summary>
+    <Fact>
+    Public Sub UpdatingAnExportedCustomerKeepsItsAddress()
+        Exec("INSERT INTO ContractCustomer (CompanyCode, Code, Name, Town, OrderEntry) VALUES (?, 'T9B', 'Alpine Tours', 'Paris', 1)", Company)
+        Dim addressFolder As String = IO.Path.Combine(TorvozoDTAServices.Store.Root, "addresses")
+        Dim before As String() = If(IO.Directory.Exists(addressFolder), IO.Directory.GetFiles(addressFolder), New String() {})
+        Dim contactId As String = Nothing
+        Try
+            Dim imp As GDTAImport.GGDTAImport = New GDTAImport.GDTGlobal().GDTAImp
+            imp.Company.Code.Value = Company
+            Assert.True(imp.Init() AndAlso imp.ConnectContact())
+            Dim customer As New GData.GContractCustomer
+            Assert.True(customer.Find(New GBString(Company), New GBString("T9B")))
+            Assert.True(imp.Exporter.TransfertAndUpdate(customer))
+            contactId = customer.ExternalRef.Value
+            Dim addressId As String = TorvozoDTAServices.Store.Load(Of B2BContact)("contacts", contactId).AddressIds(0)
+            Dim addresses As Integer = TorvozoDTAServices.Store.Count("addresses")
+            customer.Name.Value = "Alpine Tours SA"
+            customer.Town.Value = "Lyon"
+            Assert.True(imp.Exporter.TransfertAndUpdate(customer))
+
+            Dim contact As B2BContact = TorvozoDTAServices.Store.Load(Of B2BContact)("contacts", contactId)
+            Assert.Equal("Alpine Tours SA " & addressId, contact.Name & " " & contact.AddressIds(0))
+            Assert.Equal("Lyon", TorvozoDTAServices.Store.Load(Of Address)("addresses", addressId).City)
+            Assert.Equal(addresses, TorvozoDTAServices.Store.Count("addresses"))
+        Finally
+            Exec("DELETE FROM ContractCustomer WHERE CompanyCode=? AND Code='T9B'", Company)
+            ' The contact and the addresses that the test made.
+            If contactId IsNot Nothing Then IO.File.Delete(IO.Path.Combine(IO.Path.Combine(TorvozoDTAServices.Store.Root, "contacts"), contactId & ".xml"))
+            For Each made As String In IO.Directory.GetFiles(addressFolder).Except(before)
+                IO.File.Delete(made)
+            Next
+        End Try
+    End Sub
 End Class
