@@ -742,8 +742,9 @@ done:
         Dim find = Request.FindFirstField(field)
         While find
 
-            If field.AutoIncr <> 0 And Request.NumberOfPrinted <> 1 Then
-                Dim new_val As Short = Val(field.Info) + field.AutoIncr * (Request.NumberOfPrinted - 1)
+            ' Info keeps the value of the card before, so each card after the first adds one step.
+            If field.AutoIncr <> 0 And Request.NumberOfPrinted <> 0 Then
+                Dim new_val As Short = Val(field.Info) + field.AutoIncr
                 field.Info = Trim(Str(new_val))
             End If
 

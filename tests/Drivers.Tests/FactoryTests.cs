@@ -176,5 +176,33 @@ namespace Drivers.Tests
             Assert.True(drawing.Success, printed);
             Assert.True(int.Parse(drawing.Groups[2].Value) > 2 * int.Parse(drawing.Groups[1].Value), drawing.Value);
         }
+
+        [Fact]
+        public void EvolisNumbersAnAutoIncrementFieldFromItsValueOnTheFirstCard()
+        {
+            File.WriteAllText(Path.Combine(F.Root, "LocalIni", "GEvoSB.ini"), "[Database]\nMessage=Message\\GMGEvoSB.mdb\n");
+            GPrinterDriver driver = Start(GDeclaration.EPrinterType.EPTEvolisSB, "Evolis", "LPT1,");
+            GRequest request = new GRequest();
+            request.CashDeskCode.Value = "C1";
+            request.Code.Value = "E-2";
+            request.LocalPrinterCode = 1;
+            request.Quantity = 3;
+            request.PaperSource = GDeclaration.EPaperSource.EPSPaper;
+            request.RFields.Add(new GRField { Info = "100", AutoIncr = 1 });
+            string page = Path.Combine(F.Root, "PRINT", "sbEvPrinter.txt");
+            long start = File.Exists(page) ? new FileInfo(page).Length : 0;
+            try
+            {
+                string text = "";
+                Assert.Equal(GDeclaration.ERequestStatus.ERSSuccess, driver.Edit(request, ref text));
+            }
+            finally
+            {
+                driver.Dispose();
+            }
+            string printed = File.ReadAllText(page).Substring((int)start);
+            Assert.Equal(new[] { "\"100\"", "\"101\"", "\"102\"" },
+                System.Text.RegularExpressions.Regex.Matches(printed, "\"1\\d\\d\"").Cast<System.Text.RegularExpressions.Match>().Select(m => m.Value));
+        }
     }
 }
