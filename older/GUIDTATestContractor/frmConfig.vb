@@ -47,6 +47,11 @@ Friend Class frmConfig
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
 
+        If Me.CheckBox_proxy.Checked And Me.TextBox_proxyUrl.Text = "" Then
+            MessageBox.Show("Proxy url is required", "Invalid settings", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+            Exit Sub
+        End If
+
         My.Settings.Proxy_url = Me.TextBox_proxyUrl.Text
         My.Settings.Proxy_user = Me.TextBox_proxyUser.Text
         My.Settings.UseProxy = Me.CheckBox_proxy.Checked
@@ -70,13 +75,6 @@ Friend Class frmConfig
         If Not My.Settings.UrlHistory.Contains(Me.ComboBox_wsUrl.Text) Then My.Settings.UrlHistory.Add(Me.ComboBox_wsUrl.Text)
 
         My.Settings.ShowLog = Me.CheckBox_log.Checked
-
-        ' Returning here leaves the values above assigned in My.Settings in memory but unsaved,
-        ' because Save only runs after InitWs succeeds.
-        If Me.CheckBox_proxy.Checked And Me.TextBox_proxyUrl.Text = "" Then
-            MessageBox.Show("Proxy url is required", "Invalid settings", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-            Exit Sub
-        End If
 
         ' Only a UriFormatException is caught, and it keeps the dialog open. Any other exception
         ' from InitWs or Save propagates to the caller.
@@ -106,9 +104,6 @@ Friend Class frmConfig
     End Sub
 
     Private Sub CheckBox_proxy_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox_proxy.CheckedChanged
-        ' This changes the in-memory setting immediately. It is persisted only by Save in
-        ' OK_Button_Click.
-        My.Settings.UseProxy = Me.CheckBox_proxy.Checked
         Me.GroupBox_proxy.Enabled = Me.CheckBox_proxy.Checked
     End Sub
 

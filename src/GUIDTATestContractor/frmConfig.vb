@@ -37,6 +37,11 @@ Friend Class frmConfig
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
 
+        If Me.CheckBox_proxy.Checked And Me.TextBox_proxyUrl.Text = "" Then
+            MessageBox.Show("Proxy url is required", "Invalid settings", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+            Return
+        End If
+
         My.Settings.Proxy_url = Me.TextBox_proxyUrl.Text
         My.Settings.Proxy_user = Me.TextBox_proxyUser.Text
         My.Settings.UseProxy = Me.CheckBox_proxy.Checked
@@ -70,13 +75,6 @@ Friend Class frmConfig
         End If
         My.Settings.ShowLog = Me.CheckBox_log.Checked
 
-        ' Everything assigned above is already applied in memory when this returns. Only Save
-        ' below writes it to disk.
-        If Me.CheckBox_proxy.Checked And Me.TextBox_proxyUrl.Text = "" Then
-            MessageBox.Show("Proxy url is required", "Invalid settings", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-            Return
-        End If
-
         ' A UriFormatException from InitWs keeps the dialog open and skips Save. Any other
         ' exception is not caught here.
         Try
@@ -108,9 +106,6 @@ Friend Class frmConfig
 
     Private Sub CheckBox_proxy_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox_proxy.CheckedChanged
 
-        ' UseProxy changes as soon as the box is ticked, before OK or Cancel. Cancel does not
-        ' restore it.
-        My.Settings.UseProxy = Me.CheckBox_proxy.Checked
         Me.GroupBox_proxy.Enabled = Me.CheckBox_proxy.Checked
 
     End Sub

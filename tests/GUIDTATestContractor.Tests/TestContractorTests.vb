@@ -196,4 +196,27 @@ Public Class TestContractorTests
             dlg.Dispose()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Proxy ticked without its address, OK refused, then Cancel: the settings and the service
+    ''' address and credentials in use stay as they were.
+    ''' </summary>
+    <Fact>
+    Public Sub ConfigCanceledAfterAMissingProxyAddressChangesNothing()
+        Login("pw1")
+        Dim settings = GUIDTATestContractor.My.MySettings.Default
+        Dim useProxy As Boolean = settings.UseProxy, address As String = settings.ws_add
+        Dim dlg As New frmConfig
+        dlg.CheckBox_proxy.Checked = True
+        dlg.TextBox_proxyUrl.Text = ""
+        dlg.ComboBox_wsUrl.Text = "http://127.0.0.1:1/Other.asmx"
+        dlg.TextBox_login.Text = "user2"
+        Press(dlg.OK_Button)
+        Press(dlg.Cancel_Button)
+        Assert.Equal({"Invalid settings: OK"}, boxes)
+        Assert.Equal(useProxy, settings.UseProxy)
+        Assert.Equal(address, settings.ws_add)
+        Assert.Equal(service.Url, GGlobal.WSUrl)
+        Assert.Equal("user1", GGlobal.SelectedCatalogSetting.Login)
+    End Sub
 End Class
