@@ -338,9 +338,8 @@ Public Class GGUI
       ' Nothing as a Boolean is False, so an empty field is invalid.
       Return Nothing
     Else
-      ' Bounds are inclusive, so 1900 and 2030 both pass. Text that CShort cannot convert throws
-      ' instead of returning False.
-      Return CBool(IIf(CShort(Field) >= 1900 And CShort(Field) <= 2030, True, False))
+      ' Bounds are inclusive, so 1900 and 2030 both pass. Text that is no Short is invalid.
+      Return CBool(IIf(IsIntegerFieldValid(Field) AndAlso (CShort(Field) >= 1900 And CShort(Field) <= 2030), True, False))
     End If
   End Function
 
@@ -348,7 +347,7 @@ Public Class GGUI
     If Field = "" Then
       Return Nothing
     Else
-      Return CBool(IIf(CShort(Field) >= 1 And CShort(Field) <= 12, True, False))
+      Return CBool(IIf(IsIntegerFieldValid(Field) AndAlso (CShort(Field) >= 1 And CShort(Field) <= 12), True, False))
     End If
   End Function
 
@@ -356,7 +355,7 @@ Public Class GGUI
     If Field = "" Then
       Return Nothing
     Else
-      Return CBool(IIf(CShort(Field) >= 1 And CShort(Field) <= 31, True, False))
+      Return CBool(IIf(IsIntegerFieldValid(Field) AndAlso (CShort(Field) >= 1 And CShort(Field) <= 31), True, False))
     End If
   End Function
 

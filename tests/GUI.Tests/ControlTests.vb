@@ -85,4 +85,16 @@ Public Class ControlTests
         frm.Dispose()
     End Sub
 
+    ''' <summary>
+    ''' A year, month or day field holding letters or too large a number is invalid.
+    ''' </summary>
+    <Fact>
+    Public Sub DatePartFieldsRefuseTextThatIsNoNumber()
+        Dim gu As GUI.GGUI = New GUI.GUIGlobal().GU
+        Assert.False(gu.IsYearFieldValid("abcd"))
+        Assert.False(gu.IsMonthFieldValid("99999"))
+        Assert.False(gu.IsDayFieldValid("1x"))
+        Assert.True(gu.IsDayFieldValid("31"))
+    End Sub
+
 End Class
