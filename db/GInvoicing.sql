@@ -245,6 +245,13 @@ CREATE TABLE CCFollowUpGroup (
   Group_Code varchar(50),
   LastInvoiceDate timestamp
 );
+CREATE TABLE LetterDetail (
+  LetterInternalRef double precision NOT NULL DEFAULT 0,
+  ItemCode varchar(50),
+  ItemDate timestamp,
+  ItemAmount double precision NOT NULL DEFAULT 0,
+  ItemType smallint NOT NULL DEFAULT 0
+);
 CREATE TABLE Ixnorel (
   VersionNumber varchar(50),
   VersionDate timestamp

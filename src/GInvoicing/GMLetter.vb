@@ -397,10 +397,12 @@ Friend Class GMLetter
 
         Requete = "SELECT " & GetLetterDetailFields() & " FROM LetterDetail " & " WHERE LetterInternalRef=" & LetterInternalRef.VBtoSQL
         Requete &= " AND ItemType=" & CInt(ItemType)
+        ' Items dated up to LetterDate with InfOrEgal, after it otherwise.
+        Requete &= " AND ItemDate" & IIf(InfOrEgal, "<=", ">") & "?"
         ' Sorted by date, with equal dates ordered by item code, so the list order is repeatable
         ' from one call to the next.
         Requete &= " ORDER BY ItemDate, ItemCode"
-        Result = MDB.ExecuteQueryWithResult(Requete, Rs, NbRes)
+        Result = MDB.ExecuteQueryWithResult(Requete, Rs, NbRes, LetterDate.Value)
 
         ' Nothing is returned on a query error and an empty list when the letter has no items of
         ' this type.

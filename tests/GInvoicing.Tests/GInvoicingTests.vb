@@ -88,6 +88,7 @@ Public Class GInvoicingTests
         ' The company's shipped price group back (STAND, db/GData.data).
         Delete("GData", "UPDATE Company SET PriceGroup_CompanyCode='1', PriceGroup_Code='STAND' WHERE PriceGroup_Code=?", "TGIPG")
         Delete("GInvoicing1", "DELETE FROM ContractCustomerFollowUp WHERE ContractCustomer_Code LIKE ?", "TGI%")
+        Delete("GInvoicing1", "DELETE FROM LetterDetail WHERE ItemCode LIKE ?", "TGIL%")
     End Sub
 
     ''' <summary>
@@ -411,5 +412,24 @@ Public Class GInvoicingTests
                 Assert.Equal({"TGITX2", "TGIT2"}, {r.GetString(0), r.GetString(1)})
             End Using
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' A reminder letter's late invoices are its items dated up to the letter, not the later ones.
+    ''' </summary>
+    <Fact>
+    Public Sub LateInvoicesOfALetterAreTheItemsDatedUpToTheLetter()
+        Assert.True(Plugin.Init(Company01), GBGlobal.GB.Error.ToString())
+        Dim Letter As New GInvoicing.GLetter
+        Letter.InternalRef.Value = 990001
+        Letter.InsertDate.Value = New Date(2024, 7, 1, 10, 0, 0)
+        For Each Item As Object() In {New Object() {"TGIL1", New Date(2024, 6, 30)}, New Object() {"TGIL2", New Date(2024, 7, 2)}}
+            Dim Detail As New GInvoicing.GLetterDetail With {.ItemType = GInvoicing.GDeclaration.ELetterDetailType.ELDInvoiceMustBePaid}
+            Detail.LetterInternalRef.Value = 990001
+            Detail.ItemCode.Value = Item(0)
+            Detail.ItemDate.Value = Item(1)
+            Assert.True(Detail.AddNew(True), GBGlobal.GB.Error.ToString())
+        Next
+        Assert.Equal({"TGIL1"}, Letter.GetLateInvoice().Select(Function(d) d.ItemCode.Value))
     End Sub
 End Class
