@@ -345,6 +345,7 @@ Public Class GDataTests
         Finally
             Environment.SetEnvironmentVariable("G7PATH", G7)
             GBGlobal.GB.Init(False)
+            IO.Directory.Delete(Root, True)
         End Try
     End Sub
 
