@@ -662,7 +662,7 @@ namespace TorvoZo.Devices
 
     private void SendBarcodeLayer(DataCarrier dataCarrier, bool dummy)
     {
-      IList<BarcodeLayer> barcodeLayers = dataCarrier.RetrieveLayers<BarcodeLayer>(LayerAction.Delete);
+      IList<BarcodeLayer> barcodeLayers = dataCarrier.RetrieveLayers<BarcodeLayer>(LayerAction.Create);
       foreach (BarcodeLayer barcodeLayer in barcodeLayers)
       {
 	      // Layers with no data are skipped, so no empty barcode block is sent.

@@ -5,7 +5,7 @@
 // configuration, units, ticket positions, transport, bitmap, test patterns, coding) and the messages of its BLL4
 // chip unit, whose chip is the stand-in's Bll4Module: while that chip is present, a ticket lies in
 // the read position. Each coded ticket's imprint is written as a PBM picture to a file (argument 2,
-// default CoderUnlimited.pbm).
+// default CoderUnlimited.pbm); the barcodes sent for it are what its barcode reader then reads.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -58,6 +58,8 @@ namespace CoderUnlimited
             private byte[] _configuration = new byte[6];
             private int _width;
             private readonly SortedDictionary<int, byte[]> _rows = new SortedDictionary<int, byte[]>();
+            private readonly List<byte[]> _barcodes = new List<byte[]>();
+            private List<byte[]> _ticketBarcodes = new List<byte[]>();
 
             public Coder(string output, Bll4Module module)
             {
@@ -105,8 +107,24 @@ namespace CoderUnlimited
                         return Reply(code, new byte[] { 0x00, 0x00, 0xC0, 0x24, 0x00, 200, 0x00, 200 });
                     case 0x0E: // slot, read position, fanfolds, park positions
                         return Reply(code, new byte[] { 0, (byte)(_module.ChipPresent ? 1 : 0), 0, 0, 0, 0 });
-                    case 0x16: // read card data: no barcode, no magnetic track
-                        return Reply(code, new byte[] { 0, 0 });
+                    case 0x16: // read card data: the coded ticket's barcodes, no magnetic track
+                        {
+                            List<byte> data = new List<byte> { (byte)_ticketBarcodes.Count };
+                            foreach (byte[] barcode in _ticketBarcodes)
+                                data.AddRange(barcode);
+                            data.Add(0);
+                            return Reply(code, data.ToArray());
+                        }
+                    case 0x1D: // barcode data: type, direction, x, y, height, thickness, border, length, data
+                        {
+                            // kept as read back: type, side (2, the printed front), x, y, length, data
+                            List<byte> barcode = new List<byte>(Slice(m, 1, 2));
+                            barcode.Add(2);
+                            barcode.AddRange(Slice(m, 4, 4));
+                            barcode.AddRange(Slice(m, 12, m.Length - 12));
+                            _barcodes.Add(barcode.ToArray());
+                            return Reply(code);
+                        }
                     case 0x19: // bitmap data: x, y, width, height, color, attributes, rows
                         {
                             int y = (m[3] << 8) | m[4], width = (m[5] << 8) | m[6], height = (m[7] << 8) | m[8];
@@ -123,7 +141,7 @@ namespace CoderUnlimited
                         WriteTicket();
                         return Reply(code);
                     case 0x03: case 0x04: case 0x05: case 0x08: case 0x09: case 0x0B: case 0x0D: case 0x0F: case 0x10: case 0x11: case 0x12:
-                    case 0x13: case 0x14: case 0x15: case 0x17: case 0x1A: case 0x1B: case 0x1D: case 0x1E:
+                    case 0x13: case 0x14: case 0x15: case 0x17: case 0x1A: case 0x1B: case 0x1E:
                     case 0x20: case 0x21: case 0x25: case 0x26: case 0x27: case 0x28: case 0x29: case 0x2A:
                         return Reply(code);
                 }
@@ -181,6 +199,8 @@ namespace CoderUnlimited
                     }
                 }
                 _rows.Clear();
+                _ticketBarcodes = new List<byte[]>(_barcodes);
+                _barcodes.Clear();
             }
         }
     }

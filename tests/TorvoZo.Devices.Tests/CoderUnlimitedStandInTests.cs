@@ -51,5 +51,33 @@ namespace TorvoZo.Devices.Tests
                 listener.Stop();
             }
         }
+
+        [Fact]
+        public void Co460WritesTheBarcodeLayerMarkedForWriting()
+        {
+            string output = Path.GetTempFileName();
+            TcpListener listener = CoderUnlimited.Program.Listen(0, output, new Bll4Module());
+            CoderUnlimitedConfig config = new CoderUnlimitedConfig();
+            config.DeviceSerialNumber = "127.0.0.1:" + ((IPEndPoint)listener.LocalEndpoint).Port;
+            Co460Device device = (Co460Device)DeviceFactory.CreateDevice(config);
+            device.Initialize(DeviceInitializeOptions.None);
+            try
+            {
+                Assert.True(device.Claim(3000));
+                DataCarrier dc = device.ReadDataCarrier(new DataCarrierReadParams(), 3000).DataCarrier;
+                DataCarrierModifier.CreateBarcodeLayer(dc, "12345678");
+                device.WriteDataCarrier(dc, new DataCarrierWriteParams());
+
+                BarcodeLayer barcode = Assert.Single(device.ReadDataCarrier(new DataCarrierReadParams(), 3000).DataCarrier.RetrieveLayers<BarcodeLayer>());
+                Assert.Equal("12345678", System.Text.Encoding.ASCII.GetString(barcode.GetData()));
+                device.Release();
+            }
+            finally
+            {
+                device.Shutdown();
+                listener.Stop();
+                File.Delete(output);
+            }
+        }
     }
 }
