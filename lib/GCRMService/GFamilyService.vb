@@ -155,6 +155,14 @@ Public Class GFamilyService
     End Function
 
     ''' <summary>
+    ''' The choice list of the family window: the family types, the info list that DallaBex's
+    ''' configuration names.
+    ''' </summary>
+    Public Function GetListItem(ByVal login As LoginView, ByVal family As FamilyView, ByVal dataList As FamilyDataListEnum) As ShortView()
+        Return GGlobal.GetInfoListItems(GGlobal.MyGGC.CConfig.FamilyType_CompanyCode, GGlobal.MyGGC.CConfig.FamilyTypeList)
+    End Function
+
+    ''' <summary>
     ''' The members of a family: names, whether head of the family, and bond.
     ''' </summary>
     Public Function GetFamilyMembersReport(ByVal login As LoginView, ByVal family As ShortView) As CrystalDecisions.CrystalReports.Engine.ReportDocument

@@ -779,6 +779,43 @@ namespace CRM.Tests
             }
         }
 
+        // A family's sheet opened from the family list: its type picker offers the family types
+        // (the info list that DallaBex's configuration names) and shows the family's own.
+        [Fact]
+        public void AFamilysSheetShowsItsType()
+        {
+            int lastFamilyCode = GGC.LastFamilyCode;
+            string typeList = GGC.CConfig.FamilyTypeList.Value, typeCompany = GGC.CConfig.FamilyType_CompanyCode.Value;
+            CRMFixture.Exec("INSERT INTO InfoListItem (InfoList_Code, CompanyCode, Code, Label) VALUES ('ZZT', '1', 'BIG', 'Large family'), ('ZZT', '1', 'ONE', 'Single parent')");
+            try
+            {
+                GGC.CConfig.FamilyTypeList.Value = "ZZT";
+                GGC.CConfig.FamilyType_CompanyCode.Value = "1";
+                FamilyView family = FamilyServiceManager.MyInstance.CreateNewFamily(Clara);
+                family.Name = "Martin";
+                family.FamilyTypeId = "BIG";
+                Assert.True(FamilyServiceManager.MyInstance.UpdateObject(Clara, family).Value);
+
+                using (var pad = new Torvozo.CRMApplication.FamilyObjectPadWindowManager(Clara, null))
+                using (var form = new TorvoZo.Windows.Forms.PropertySheetForm(new[] { pad.GetObject(family.Id) }))
+                {
+                    System.Drawing.Size size;
+                    form.PropertySheetControl = pad.GetPropertySheetControl(family.Id, out size);
+                    var picker = (TorvoZo.Windows.Forms.OneToOneRelation)form.PropertySheetControl.Controls.Find("oneToOneRelationFamilyType", true)[0];
+                    var shown = Assert.IsType<TorvoZo.Windows.Forms.OneToOneRelationStruct>(picker.SelectedObject);
+                    Assert.Equal("Large family", shown.DisplayedName);
+                    Assert.Equal("BIG", ((ShortView)shown.RelatedObject).Id);
+                }
+            }
+            finally
+            {
+                GGC.CConfig.FamilyTypeList.Value = typeList;
+                GGC.CConfig.FamilyType_CompanyCode.Value = typeCompany;
+                CRMFixture.Exec("DELETE FROM InfoListItem WHERE InfoList_Code='ZZT' AND CompanyCode='1'");
+                GGC.LastFamilyCode = lastFamilyCode;
+            }
+        }
+
         // Company 1's mail server for a test: the SmtpServer stand-in (its mails in the folder), as
         // the cash desk reads it when its cashier logs in.
         static void UseMailServer(object port)
