@@ -296,7 +296,7 @@ namespace Torvozo.CRMApplication
     internal void ShowStandardMessageBox(StandardMessageBoxEventArgs e)
     {
       if (e != null)
-        ShowStandardMessageBox(e);
+        OnStandardMessageBoxRequired(e);
     }
 
     private bool SetNewCurrentAttribute(IAdditionalData newCurrentAttribute, CurrentControlContext newContext)
