@@ -144,16 +144,16 @@ Public Class GObjectPadDataPresentation
 		Dim expression As String = String.Empty
 
 		' The messages must be loaded before this point because they are written into the
-		' expression as literals. Values 0 to 6 map to product, consumer, validity and price
-		' categories, products, B2B customers and payment types. Any other value shows as sale
-		' profiles.
-		expression = "IIf(DataType = 0, '" & _productCategoriesPresentation & "',"
-		expression += " IIf(DataType = 1, '" & _consumerCategoriesPresentation & "',"
-		expression += " IIf(DataType = 2, '" & _validityCategoriesPresentation & "',"
-		expression += " IIf(DataType = 3, '" & _priceCategoriesPresentation & "',"
-		expression += " IIf(DataType = 4, '" & _productsPresentation & "',"
-		expression += " IIf(DataType = 5, '" & _b2bCustomersPresentation & "',"
-		expression += " IIf(DataType = 6, '" & _paymentTypesPresentation & "', '" & _saleProfilesPresentation & "')))))))"
+		' expression as literals, each quote doubled. Values 0 to 6 map to product, consumer,
+		' validity and price categories, products, B2B customers and payment types. Any other
+		' value shows as sale profiles.
+		expression = "IIf(DataType = 0, '" & _productCategoriesPresentation.Replace("'", "''") & "',"
+		expression += " IIf(DataType = 1, '" & _consumerCategoriesPresentation.Replace("'", "''") & "',"
+		expression += " IIf(DataType = 2, '" & _validityCategoriesPresentation.Replace("'", "''") & "',"
+		expression += " IIf(DataType = 3, '" & _priceCategoriesPresentation.Replace("'", "''") & "',"
+		expression += " IIf(DataType = 4, '" & _productsPresentation.Replace("'", "''") & "',"
+		expression += " IIf(DataType = 5, '" & _b2bCustomersPresentation.Replace("'", "''") & "',"
+		expression += " IIf(DataType = 6, '" & _paymentTypesPresentation.Replace("'", "''") & "', '" & _saleProfilesPresentation.Replace("'", "''") & "')))))))"
 
 		' The DataTable computes this for every row. The grid shows it and sorts by it by
 		' default.

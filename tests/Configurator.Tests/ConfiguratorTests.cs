@@ -138,6 +138,32 @@ namespace Configurator.Tests
         }
 
         [Fact]
+        public void DataPresentationIsListedWhenItsTypeNameHasAnApostrophe()
+        {
+            LoginView login = Login(Company(), "ADMIN", out _);
+            var messages = new GMDB();
+            Assert.True(messages.Init("GMessage"));
+            Assert.True(messages.ExecuteQuery("DELETE FROM Message WHERE Catalogue = 'GMGInventoryService' AND Domain = 15 AND Code = 1 AND Language = 'French'"));
+            Assert.True(messages.ExecuteQuery("INSERT INTO Message VALUES ('GMGInventoryService', 15, 1, 'French', 'Catégories d''articles')"));
+
+            // The installation's language is French, whose name of product categories has an apostrophe.
+            string language = GBGlobal.GB.Language;
+            GBGlobal.GB.Language = "French";
+            try
+            {
+                var pad = new GObjectPadDataPresentation(login, false);
+                pad.RefreshData();
+                Assert.Equal("Catégories d'articles", pad.ObjectTable.Rows.Cast<DataRow>().Single(r => Convert.ToInt32(r["DataType"]) == 0)["DataTypeName"]);
+            }
+            finally
+            {
+                GBGlobal.GB.Language = language;
+                Assert.True(messages.ExecuteQuery("DELETE FROM Message WHERE Catalogue = 'GMGInventoryService' AND Domain = 15 AND Code = 1 AND Language = 'French'"));
+                messages.Dispose();
+            }
+        }
+
+        [Fact]
         public void ActionPadIsSavedAndListed()
         {
             Exec("DELETE FROM ActionPad WHERE CompanyCode='1' AND Code='PAD'");
