@@ -123,11 +123,12 @@ namespace TorvoZo.Windows.Forms
                     }
                     else if ((propertySheetControl.HelpFilePath == null) || (propertySheetControl.HelpFilePath == String.Empty) || (!System.IO.File.Exists(propertySheetControl.HelpFilePath)))
                     {
-                        // An editable sheet gets OK, Cancel and Apply only when no usable help
-                        // file exists. Otherwise the current ValidationButtons value stays as it
-                        // is.
+                        // An editable sheet gets OK, Cancel and Apply, plus Help when the help
+                        // file exists on disk.
                         this.ValidationButtons = ValidationButtonsEnum.ButtonOKButtonCancelButtonApply;
                     }
+                    else
+                        this.ValidationButtons = ValidationButtonsEnum.ButtonOKButtonCancelButtonApply | ValidationButtonsEnum.Help;
 
                     // Handlers are attached only after binding, so events raised during BindTo do
                     // not reach this form.
