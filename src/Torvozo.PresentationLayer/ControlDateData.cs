@@ -14,6 +14,11 @@ namespace Torvozo.PresentationLayer
     {
         #region fields
 
+        /// <summary>
+        /// True while manager state is pushed into the calendar, so its DateChanged does not
+        /// write back into the manager.
+        /// </summary>
+        bool _managerRefreshing;
         private DateTimePickerPad _padDateTime;
         private IDateTimeDataControlManager _manager;
 
@@ -75,6 +80,7 @@ namespace Torvozo.PresentationLayer
             {
                 return;
             }
+            _managerRefreshing = true;
             if ((e.PropertyName == "MaxDate") || (e.PropertyName == "AllProperties"))
             {
                 DateTime maxDateTime = this.Manager.MaxDateTime;
@@ -158,12 +164,13 @@ namespace Torvozo.PresentationLayer
                     }
                     else
                     {
-                        // SetDate raises DateChanged when the selection moves, so
-                        // monthCalendar_DateChanged writes the date back and sets Modified.
+                        // SetDate raises DateChanged when the selection moves, which
+                        // monthCalendar_DateChanged ignores while the manager is pushed here.
                         this.monthCalendar.SetDate(value);
                     }
                 }
             }
+            _managerRefreshing = false;
         }
 
         #endregion event
@@ -172,7 +179,8 @@ namespace Torvozo.PresentationLayer
 
         private void monthCalendar_DateChanged(object sender, DateRangeEventArgs e)
         {
-            if (this.Manager == null)
+            if ((this.Manager == null) ||
+                (_managerRefreshing))
             {
                 return;
             }
