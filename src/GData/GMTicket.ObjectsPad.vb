@@ -412,6 +412,7 @@ Partial Friend Class GMTicket
         Dim rds1 As GBasic.GMDBResultSet = Nothing
         Dim Nbr As Integer = -1
         If MDB.ExecuteQueryWithResult(resultObjectSql.ToString, rds1, Nbr) Then
+            rds1.Close()
             ' Verify if the row was returned by the engine.
             If Nbr = 0 Then
                 Return 1
