@@ -954,7 +954,7 @@ Friend Class GMPriceGroup
             GGlobal.GDI.Error.Info = String.Empty
         End If
     End Function
-    Public Function ControlLink(ByVal PriceGroup As GPriceGroup, ByVal WithPriceGroup As Boolean, ByRef Codes As GBasic.GCollectionString) As Boolean
+    Public Function ControlLink(ByVal PriceGroup As GPriceGroup, ByRef WithPriceGroup As Boolean, ByRef Codes As GBasic.GCollectionString) As Boolean
         Dim MySQL As String
         Dim RecordSet As GBasic.GMDBResultSet = Nothing
         Dim RecordSetNbr As Boolean

@@ -124,6 +124,26 @@ Public Class GDataTests
     End Sub
 
     ''' <summary>
+    ''' A price group that a discount price group is based on reports that link and its flag.
+    ''' </summary>
+    <Fact>
+    Public Sub ControlLinkFlagsAPriceGroupThatAnotherIsBasedOn()
+        AddCalendar()
+        Dim Base As GPriceGroup = NewPriceGroup("BASE", False)
+        Assert.True(Base.AddNew(False), GD.Error.ToString())
+        Dim Discount As GPriceGroup = NewPriceGroup("DISC", False)
+        Discount.PGType = GDeclaration.EPriceGroupType.EPGDiscount
+        Discount.BPriceGroup_CompanyCode.Value = "1"
+        Discount.BPriceGroup_Code.Value = "BASE"
+        Assert.True(Discount.AddNew(False), GD.Error.ToString())
+        Dim WithPriceGroup As Boolean = False
+        Dim Codes As New GCollectionString
+        Assert.True(Base.ControlLink(WithPriceGroup, Codes), GD.Error.ToString())
+        Assert.Equal(1, Codes.Count)
+        Assert.True(WithPriceGroup)
+    End Sub
+
+    ''' <summary>
     ''' A price group with no price for a ticket sells it at the price of the company's default
     ''' price group, unless it is exclusive.
     ''' </summary>
