@@ -436,8 +436,8 @@ Partial Public Class GImporter
 
     ''' <summary>
     ''' Creates or finds the single default price group of a catalogue, keyed by the catalogue
-    ''' id and DEFPRICAT. Returns False only when no price group code can be generated. With
-    ''' more than one match it does nothing and still returns True.
+    ''' id and DEFPRICAT. Returns False only when the lookup fails or no price group code can be
+    ''' generated. With more than one match it does nothing and still returns True.
     ''' </summary>
     Private Function CreateDummyPriceCategory(ByVal ContCat As ContractorCatalogue, ByVal Cat As GWSDTACommon.Catalog) As Boolean
         Dim Result As Boolean
@@ -447,6 +447,11 @@ Partial Public Class GImporter
         Dim DumId As New GBasic.GBString(GBasic.GGBasic.FormatId(New GBString(ContCat.CatalogId), New GBString(DEFPRICAT)))
         Dim grpMain As New GData.GGroup
         colpg = GPriceGroup.FindByExternalRef(DumId)
+        If colpg Is Nothing Then
+            GGlobal.Trace.Print(TraceLevel.Error, GGlobal.MyGdata.GD.Error.message.Message)
+            RaiseEvent ErrorEvent(GGlobal.MyGdata.GD.Error)
+            Return False
+        End If
         If colpg.Count = 0 Then
             pg = New GPriceGroup
             pg.CompanyCode.Value = GGlobal.GDTAI.Company.Code.Value
