@@ -508,7 +508,7 @@ Partial Public Class GImporter
             ml.CompanyCode = Supp.CompanyCode.Value
             ml.DTA_Id = Supp.Code.Value
             If Not String.IsNullOrEmpty(Supp.SupportType_Code.Value) Then
-                Dim suppType As GSupportType = GSupportType.Find(Supp.SupportType_CompanyCode.Value, Supp.SupportType_CompanyCode.Value)
+                Dim suppType As GSupportType = GSupportType.Find(Supp.SupportType_CompanyCode.Value, Supp.SupportType_Code.Value)
                 If Not suppType Is Nothing Then
                     ml.MediaType = GetMediaKind(suppType.Kind.Value)
                     ml.SupportTypeCode = suppType.Code

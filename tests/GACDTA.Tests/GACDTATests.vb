@@ -168,6 +168,48 @@ Public Class GACDTATests
     End Sub
 
     ''' <summary>
+    ''' The day pass sold on the catalogue's key card and renewed on the company's own key-card support
+    ''' (a support of the key-card support type, made as GuiData's supports window makes it), key card
+    ''' being its default medium type: the own support is the renewal support of the imported ticket
+    ''' in the company's price group.
+    ''' </summary>
+    <Fact>
+    Public Sub RenewsOnTheOwnSupportOfTheDefaultMediumType()
+        Dim stored As TorvozoDTAServices.StoredCatalog = SmallCatalog()
+        Dim cat As Catalog = stored.Catalog
+        cat.TicketMedias = {New TicketMedia With {.Id = "KC", .Name = Text("Key card"), .TicketMediaType = TicketMediaTypeEnum.Keycard, .Erasable = True}}
+        cat.PrintMasks = {New PrintMask With {.Id = "PM1", .Name = Text("Day pass"), .Width = 54, .Height = 86}}
+        Dim p As TicketProduct = cat.Products(0)
+        p.PrintMaskMap = {New PrintMaskMapItem With {.Key = New PrintMaskMapItemKey With {.PrintMaskUsage = PrintMaskUsageEnum.Default}, .Value = New PrintMaskMapItemValue With {.PrintMaskId = "PM1", .TicketMediaId = "KC"}},
+                          New PrintMaskMapItem With {.Key = New PrintMaskMapItemKey With {.PrintMaskUsage = PrintMaskUsageEnum.Renewal}, .Value = New PrintMaskMapItemValue With {.PrintMaskId = "PM1", .TicketMediaId = "ZZKC"}}}
+        p.Attributes = {New AttributeMapItem With {.Key = New AttributeMapItemKey, .Value = New AttributeMapItemValue With {.Attribute = New GWSDTACommon.Attribute With {.Key = "DefaultTicketMediaType", .AttributeTypeId = "AT1", .Value = New StringAttributeValue With {.Value = "keycard"}}}}}
+        TorvozoDTAServices.Store.SaveCatalog(stored)
+        Assert.True(New GData.GDGlobal().GD.Init())
+        Dim keyCard As New GData.GSupportType With {.CompanyCode = Company, .Code = "ZZKT", .Label = "Own key cards", .Kind = New GDevice.MediaKind(GDevice.GDeclaration.MediaKindEnum.Keycard)}
+        Assert.True(keyCard.AddNew(Nothing, True))
+        Dim own As New GData.GSupport
+        own.CompanyCode.Value = Company
+        own.Code.Value = "ZZKC"
+        own.Label.Value = "Own key card"
+        own.SupportType_CompanyCode.Value = Company
+        own.SupportType_Code.Value = "ZZKT"
+        Try
+            Assert.True(own.AddNew(True))
+            ' The importer of a new process: the shared one lists the own supports of its first import.
+            Dim importer As GDTAImport.GGDTAImport = New GDTAImport.GDTGlobal().GDTAImp
+            importer.Importer = New GDTAImport.GImporter
+            Import()
+            Dim rs As GMDBResultSet = Nothing
+            Assert.True(Data.ExecuteQueryWithResult("SELECT CSupport_Code FROM ParamTicket WHERE CompanyCode=? AND ExternalRef=? AND CSupport_Code IS NOT NULL", rs, 0, Company, GGBasic.FormatId(CatalogId, "P1")))
+            Assert.Equal(1, rs.RowCount)
+            Assert.Equal("ZZKC", Trim(rs.rdoColumns("CSupport_Code").Value))
+        Finally
+            Exec("DELETE FROM Support WHERE CompanyCode=? AND Code=?", Company, "ZZKC")
+            Exec("DELETE FROM SupportType WHERE CompanyCode=? AND Code=?", Company, "ZZKT")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The day pass in two price categories, Standard and Reduced, imported, then imported again
     ''' from the catalogue's next version: each time one ticket of its code, one link of each group
     ''' to it, and in each category's price group its one entry and a price (the import's, 20, in the
