@@ -495,6 +495,11 @@ Friend Class GMBatch
         If Not Result_Renamed Then
             GBasicGBGlobal_definst.GB.Error.Level = GBasic.GDeclaration.EErrorLevel.ELError
             Batch.Trace((GGlobal.ErrMessage))
+            StartDate = Nothing
+            EndDate = Nothing
+            StartRunDate = Nothing
+            RunningBatch = Nothing
+            NumCounterList = Nothing
             Run = False
             Exit Function
         End If

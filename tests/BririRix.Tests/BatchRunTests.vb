@@ -333,6 +333,31 @@ Public Class BatchRunTests
     End Sub
 
     ''' <summary>
+    ''' A run with dates chosen (as the dates window leaves them) whose archive folder can't be made
+    ''' fails; the next run, of a batch that needs no dates, then stores no last end date.
+    ''' </summary>
+    <Fact>
+    Public Sub AFailedRunLeavesItsDatesToNoLaterRun()
+        Assert.True(Ready)
+        DefineLine("LSTALE", EExportType.EETContractCustomer, ERefInfoCode.ERI_CC_Code, "", "")
+        Dim Blocked As BririRix.GBatch = DefineBatch("STALEA", EExportType.EETContractCustomer, "LSTALE", "")
+        ' The archive path is a file, so no folder can be made in it.
+        Directory.CreateDirectory(Archive)
+        File.WriteAllText(Path.Combine(Archive, "STALEA.txt"), "")
+        Blocked.ArchivePath = S(Path.Combine(Archive, "STALEA.txt"))
+        Assert.True(Blocked.Update(True))
+        BririRix.GGlobal.MBatch.StartDate = New GBDate
+        BririRix.GGlobal.MBatch.EndDate = New GBDate
+        BririRix.GGlobal.MBatch.StartDate.Value = #3/1/2024#
+        BririRix.GGlobal.MBatch.EndDate.Value = #3/31/2024 11:59:59 PM#
+        Assert.False(Blocked.Run())
+        Dim Dateless As BririRix.GBatch = DefineBatch("STALEB", EExportType.EETContractCustomer, "LSTALE", "")
+        RunBatch(Dateless)
+        Assert.True(Dateless.Find(Logged(), Dateless.Code))
+        Assert.True(Dateless.LastEndDate.DateIsNull, Dateless.LastEndDate.DateFormatString)
+    End Sub
+
+    ''' <summary>
     ''' A counter as frmNumCounter saves it: current value 7, step 1 and no end value.
     ''' </summary>
     Private Shared Function DefineCounter(ByVal Code As String) As BririRix.GNumCounter
