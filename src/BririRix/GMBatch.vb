@@ -628,6 +628,9 @@ Friend Class GMBatch
             'UPGRADE_NOTE: Set property frmWorking.batch. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="DC3C49DF-D3A0-4FD4-96B3-0BFE0EA041F1"'
             frmWorking.DefInstance.Batch = Batch
             frmWorking.DefInstance.ShowDialog()
+        Else
+            GGlobal.MBatch.StartDate = Nothing
+            GGlobal.MBatch.EndDate = Nothing
         End If
         RunNotAutomatic = Not canceled.Value
     End Function

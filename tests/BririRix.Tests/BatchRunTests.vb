@@ -358,6 +358,35 @@ Public Class BatchRunTests
     End Sub
 
     ''' <summary>
+    ''' The dates window of a batch whose table export has a working date, cancelled (the batch
+    ''' list's Run), leaves its dates to no later run: a batch that needs none then stores no last
+    ''' end date.
+    ''' </summary>
+    <Fact>
+    Public Sub CancelledDatesAreLeftToNoLaterRun()
+        Assert.True(Ready)
+        DefineLine("LCANC", EExportType.EETContractCustomer, ERefInfoCode.ERI_CC_Code, "", "")
+        Dim Dated As BririRix.GBatch = DefineBatch("CANCA", EExportType.EETContractCustomer, "LCANC", "")
+        Dim TableExp As New BririRix.GTableExp
+        Assert.True(TableExp.Find(S(Company), S("CANCA")))
+        TableExp.WorkingDate = EWorkingDate.EWDInsertDate
+        Assert.True(TableExp.Update(True))
+        Dim Ticker As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler Ticker.Tick, Sub()
+                                    Dim f As frmDates = Windows.Forms.Application.OpenForms.OfType(Of frmDates)().FirstOrDefault()
+                                    If f Is Nothing Then Return
+                                    Ticker.Stop()
+                                    f.cmdCancel.PerformClick()
+                                End Sub
+        Ticker.Start()
+        Assert.False(BririRix.GGlobal.MBatch.RunNotAutomatic(Dated))
+        Dim Dateless As BririRix.GBatch = DefineBatch("CANCB", EExportType.EETContractCustomer, "LCANC", "")
+        RunBatch(Dateless)
+        Assert.True(Dateless.Find(Logged(), Dateless.Code))
+        Assert.True(Dateless.LastEndDate.DateIsNull, Dateless.LastEndDate.DateFormatString)
+    End Sub
+
+    ''' <summary>
     ''' A counter as frmNumCounter saves it: current value 7, step 1 and no end value.
     ''' </summary>
     Private Shared Function DefineCounter(ByVal Code As String) As BririRix.GNumCounter
