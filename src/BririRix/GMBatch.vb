@@ -210,6 +210,7 @@ Friend Class GMBatch
         Else
             Call GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, 8, 0, GBasic.GDeclaration.EErrorLevel.ELError, "GMBatch", "Find", Code.Value, "", 0, "")
         End If
+        If Not result Is Nothing Then result.Close()
 
         Find = ret
     End Function

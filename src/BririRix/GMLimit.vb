@@ -154,6 +154,7 @@ Friend Class GMLimit
 		Else
 			Call GGlobal.GGEXPI.Error.Init(GGlobal.MMessage, 7, , , "GMLimit", "Find", Code.Value)
 		End If
+		If Not result Is Nothing Then result.Close()
 		
 		Find = ReturnValue
 	End Function

@@ -101,6 +101,7 @@ Friend Class GMNumCounter
         Else
             GGEXPI.Error.Init(MMessage, 44, 0, 0, "GMNumCounter", "Find", Code.Value, "", 0, "")
         End If
+        If Not result Is Nothing Then result.Close()
         Find = NoError
     End Function
 
