@@ -582,7 +582,7 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.Cash
   ('Torvozo.CashDeskApplication.mdb', '63', 4, 'Cancellation of the tickets'),
   ('Torvozo.CashDeskApplication.mdb', '63', 5, 'The tickets could not be cancelled.');
 -- The shift windows (049): the accounting date (AccountingDateSelectionWindowManager, domain 30: its date texts, the
--- one kind it is opened in with texts), the shift selection (SelectShiftWindowManager, domain 42)
+-- one kind it is opened in, for a shift and for the shift closing), the shift selection (SelectShiftWindowManager, domain 42)
 -- and its attribute filter (AttributeFilterWindowManager, domain 23), the shift list (ShiftObjectPadWindowManager, domain 65),
 -- the shift history's messages (ShiftHistoryWindowManager, domain 16) and filters (B2BCustomerFilterWindowManager, 21;
 -- B2CCustomerFilterWindowManager, 24; OrderFilterWindowManager, 20; PermissionFilterWindowManager, 25), the contract customer
@@ -590,7 +590,9 @@ INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.Cash
 -- the reports (ReportsWindowManager, domain 38; ReportFiltersWindowManager, domain 55), named after their enum members.
 INSERT INTO LocalizedText (FileName, Domain, Number, Text) VALUES ('Torvozo.CashDeskApplication.mdb', '30', 1, 'Accounting date'),
   ('Torvozo.CashDeskApplication.mdb', '30', 4, 'Choose the accounting date of the shift.'),
-  ('Torvozo.CashDeskApplication.mdb', '30', 7, 'Date'), ('Torvozo.CashDeskApplication.mdb', '42', 0, 'Shift to adjust'),
+  ('Torvozo.CashDeskApplication.mdb', '30', 7, 'Date'), ('Torvozo.CashDeskApplication.mdb', '30', 10, 'Shift closing date'),
+  ('Torvozo.CashDeskApplication.mdb', '30', 13, 'Choose the accounting date the shift is closed on.'),
+  ('Torvozo.CashDeskApplication.mdb', '30', 16, 'Date'), ('Torvozo.CashDeskApplication.mdb', '42', 0, 'Shift to adjust'),
   ('Torvozo.CashDeskApplication.mdb', '42', 1, 'Shift to consult'),
   ('Torvozo.CashDeskApplication.mdb', '42', 2, 'Choose the shift to adjust or consult.'),
   ('Torvozo.CashDeskApplication.mdb', '42', 3, 'Shift selection'),

@@ -64,7 +64,7 @@ namespace Torvozo.CashDeskApplication
                                                     Boolean usedForShiftClosing)
         {
             // Must be set before DateTimeType, because the DateTimeType setter reads this flag to
-            // decide whether to set the titles and hints.
+            // choose between the accounting and the shift-closing titles and hints.
             this._usedForShiftClosing = usedForShiftClosing;
             this.TitleIcon = this._defaultIcon;
             this.DefinitionImage = this._defaultImage;
@@ -108,38 +108,34 @@ namespace Torvozo.CashDeskApplication
             set
             {
                 base.DateTimeType = value;
-                // In shift-closing mode the texts are not set here, whatever kind is chosen.
-                if (!this._usedForShiftClosing)
+                switch (this.DateTimeType)
                 {
-                    switch (this.DateTimeType)
-                    {
-                        case PresentationLayer.DateTimeTypeEnum.DateTimeWithMinMaxConstraints:
-                            this.TitleText = this._usedForShiftClosing ? FindMessage(LocalizationEnum.ShiftClosingDateTime) : FindMessage(LocalizationEnum.AccountingDateTime);
-                            this.DefinitionText = this._usedForShiftClosing ? FindMessage(LocalizationEnum.ShiftClosingDateTimeDefinitionText) : FindMessage(LocalizationEnum.AccountingDateTimeDefinitionText);
-                            this.GroupBoxHeader = this._usedForShiftClosing ? FindMessage(LocalizationEnum.ShiftClosingDateTimeGroupBoxHeader) : FindMessage(LocalizationEnum.AccountingDateTimeGroupBoxHeader);
-                            break;
-                        case PresentationLayer.DateTimeTypeEnum.OnlyDateWithMinMaxConstraints:
-                        // Both date-only kinds share the same date texts.
-                        case PresentationLayer.DateTimeTypeEnum.OnlyDateWithoutConstraints:
-                            this.TitleText = this._usedForShiftClosing ? FindMessage(LocalizationEnum.ShiftClosingDate) : FindMessage(LocalizationEnum.AccountingDate);
-                            this.DefinitionText = this._usedForShiftClosing ? FindMessage(LocalizationEnum.ShiftClosingDateDefinitionText) : FindMessage(LocalizationEnum.AccountingDateDefinitionText);
-                            this.GroupBoxHeader = this._usedForShiftClosing ? FindMessage(LocalizationEnum.ShiftClosingDateGroupBoxHeader) : FindMessage(LocalizationEnum.AccountingDateGroupBoxHeader);
-                            break;
-                        case PresentationLayer.DateTimeTypeEnum.OnlyTimeWithMinMaxConstraints:
-                            this.TitleText =
-                                this._usedForShiftClosing
-                                    ? FindMessage(LocalizationEnum.ShiftClosingTime)
-                                    : FindMessage(LocalizationEnum.AccountingTime);
-                            this.DefinitionText =
-                                this._usedForShiftClosing
-                                    ? FindMessage(LocalizationEnum.ShiftClosingTimeDefinitionText)
-                                    : FindMessage(LocalizationEnum.AccountingTimeDefinitionText);
-                            this.GroupBoxHeader =
-                                this._usedForShiftClosing
-                                    ? FindMessage(LocalizationEnum.ShiftClosingTimeGroupBoxHeader)
-                                    : FindMessage(LocalizationEnum.AccountingTimeGroupBoxHeader);
-                            break;
-                    }
+                    case PresentationLayer.DateTimeTypeEnum.DateTimeWithMinMaxConstraints:
+                        this.TitleText = this._usedForShiftClosing ? FindMessage(LocalizationEnum.ShiftClosingDateTime) : FindMessage(LocalizationEnum.AccountingDateTime);
+                        this.DefinitionText = this._usedForShiftClosing ? FindMessage(LocalizationEnum.ShiftClosingDateTimeDefinitionText) : FindMessage(LocalizationEnum.AccountingDateTimeDefinitionText);
+                        this.GroupBoxHeader = this._usedForShiftClosing ? FindMessage(LocalizationEnum.ShiftClosingDateTimeGroupBoxHeader) : FindMessage(LocalizationEnum.AccountingDateTimeGroupBoxHeader);
+                        break;
+                    case PresentationLayer.DateTimeTypeEnum.OnlyDateWithMinMaxConstraints:
+                    // Both date-only kinds share the same date texts.
+                    case PresentationLayer.DateTimeTypeEnum.OnlyDateWithoutConstraints:
+                        this.TitleText = this._usedForShiftClosing ? FindMessage(LocalizationEnum.ShiftClosingDate) : FindMessage(LocalizationEnum.AccountingDate);
+                        this.DefinitionText = this._usedForShiftClosing ? FindMessage(LocalizationEnum.ShiftClosingDateDefinitionText) : FindMessage(LocalizationEnum.AccountingDateDefinitionText);
+                        this.GroupBoxHeader = this._usedForShiftClosing ? FindMessage(LocalizationEnum.ShiftClosingDateGroupBoxHeader) : FindMessage(LocalizationEnum.AccountingDateGroupBoxHeader);
+                        break;
+                    case PresentationLayer.DateTimeTypeEnum.OnlyTimeWithMinMaxConstraints:
+                        this.TitleText =
+                            this._usedForShiftClosing
+                                ? FindMessage(LocalizationEnum.ShiftClosingTime)
+                                : FindMessage(LocalizationEnum.AccountingTime);
+                        this.DefinitionText =
+                            this._usedForShiftClosing
+                                ? FindMessage(LocalizationEnum.ShiftClosingTimeDefinitionText)
+                                : FindMessage(LocalizationEnum.AccountingTimeDefinitionText);
+                        this.GroupBoxHeader =
+                            this._usedForShiftClosing
+                                ? FindMessage(LocalizationEnum.ShiftClosingTimeGroupBoxHeader)
+                                : FindMessage(LocalizationEnum.AccountingTimeGroupBoxHeader);
+                        break;
                 }
             }
         }

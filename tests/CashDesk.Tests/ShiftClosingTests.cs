@@ -131,6 +131,43 @@ namespace CashDesk.Tests
             }
         }
 
+        // The close shift button's date window is the shift closing's: its title, hint and header
+        // are the shift closing's texts (domain 30), not the plain date window's.
+        [Fact]
+        public void TheCloseShiftDateWindowShowsTheShiftClosingTexts()
+        {
+            CashDeskFixture.Exec("GData", "INSERT INTO Profile (CompanyCode, Code, Label) VALUES ('1', 'CDCLOSE', 'Close')");
+            CashDeskFixture.Exec("GData", "INSERT INTO ProfileService (Profile_CompanyCode, Profile_Code, Service_Code) VALUES ('1', 'CDCLOSE', 'SSale')");
+            CashDeskFixture.Exec("GData", "INSERT INTO Cashier (CompanyCode, Code, Name, Surname, Valid, Profile_CompanyCode, Profile_Code) VALUES ('1', 'CDCLOSE', 'Cleo', 'Close', 1, '1', 'CDCLOSE')");
+            try
+            {
+                OnPad("CDCLOSE", "closeshift", (login, shift, manager) =>
+                {
+                    string[] texts = null;
+                    manager.SecondaryWindowRequired += (s, e) =>
+                    {
+                        var date = Assert.IsType<Torvozo.CashDeskApplication.AccountingDateSelectionWindowManager>(e.Manager);
+                        texts = new[] { date.TitleText, date.DefinitionText, date.GroupBoxHeader };
+                        date.DialogResult = DialogResult.Cancel;
+                    };
+                    manager.CloseWindowRequired += (s, e) =>
+                    {
+                        using (Answer(Text049(49)))
+                            manager.FinishProcess();
+                    };
+
+                    Click(manager);
+
+                    Assert.Equal(new[] { 10, 13, 16 }.Select(n => Torvozo.Internationalization.LocalizedText.MyInstance.GetLocalizedText("Torvozo.CashDeskApplication.mdb", 30, n)), texts);
+                });
+            }
+            finally
+            {
+                foreach (string t in new[] { "Cashier WHERE Code='CDCLOSE'", "ProfileService WHERE Profile_Code='CDCLOSE'", "Profile WHERE Code='CDCLOSE'" })
+                    CashDeskFixture.Exec("GData", "DELETE FROM " + t);
+            }
+        }
+
         // A cashier whose profile lacks the sale can't close the shift: its button stays disabled.
         [Fact]
         public void TheCloseShiftButtonIsRefusedWithoutTheSaleInTheProfile()
