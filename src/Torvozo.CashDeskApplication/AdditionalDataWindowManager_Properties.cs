@@ -74,9 +74,7 @@ namespace Torvozo.CashDeskApplication
         {
             if (e != null)
             {
-                // The call resolves to this same method with the same argument, so for a non-null
-                // e it recurses without end.
-                ShowStandardMessageBox(e);
+                OnStandardMessageBoxRequired(e);
             }
         }
 

@@ -1407,5 +1407,23 @@ namespace CashDesk.Tests
                 Assert.Equal(ReadCard(null).Descriptor.ToStringWithLuhnNumber(), context.ProductOperation.DataCarrierId);
             }));
         }
+
+        // An additional data window asked to show a message box hands it to whoever listens for
+        // its message boxes, as the sales screen does.
+        [Fact]
+        public void TheAdditionalDataWindowHandsItsMessageBoxToItsListener()
+        {
+            LoginView login;
+            ShiftView shift = NewShift(out login);
+            using (var manager = new Torvozo.CashDeskApplication.AdditionalDataWindowManager(new Torvozo.CashDeskApplication.Context(login, shift, null, null)))
+            {
+                var messages = new System.Collections.Generic.List<string>();
+                manager.StandardMessageBoxRequired += (sender, e) => { messages.Add(e.Parameters.Text); e.Handled = true; };
+
+                manager.ShowStandardMessageBox(new TorvoZo.Windows.Forms.StandardMessageBoxEventArgs("The value is missing.", "Additional data"));
+
+                Assert.Equal(new[] { "The value is missing." }, messages);
+            }
+        }
     }
 }
