@@ -750,9 +750,9 @@ namespace Torvozo.CashDeskApplication
 						}
 						break;
 					case ActionPadActionEnum.SwitchLoginModeSupervisor:
-						// The button toggles supervisor mode: it disconnects from cashier mode and
-						// connects as supervisor otherwise.
-						if (_currentContext.Login.LoginMode == LoginModeEnum.Cashier)
+						// The button toggles supervisor mode: it disconnects the supervisor in
+						// supervisor mode and connects as supervisor otherwise.
+						if (_currentContext.Login.LoginMode == LoginModeEnum.Supervisor)
 						{
 							this.DisconnectSupervisor();
 						}
