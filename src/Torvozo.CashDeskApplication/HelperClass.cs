@@ -165,13 +165,12 @@ namespace Torvozo.CashDeskApplication
         // Convenient method to test OK for numbers or not
         internal static bool IsOKForNumbers(char c)
         {
-            // Only these characters reach the number editor. CharClear is not in this list, so
-            // HandleCharForNumbers returns the value unchanged for it before its clear branch is
-            // reached.
+            // Only these characters reach the number editor.
             return (Char.IsDigit(c)
                     || c == CharDecimal
                     || c == CharDelete
                     || c == CharBackSpace
+                    || c == CharClear
                     || c == '-');
         }
 

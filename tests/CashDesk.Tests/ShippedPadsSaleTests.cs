@@ -149,6 +149,38 @@ namespace CashDesk.Tests
             }
         }
 
+        // The clear key of a numeric keypad (U+239A, the char that an EmulateKeyPress button of that
+        // reference sends to the sales screen) clears the quantity typed for the line: it is back at 1.
+        [Fact]
+        public void TheClearKeyClearsTheTypedQuantity()
+        {
+            // The catalogue lists the day pass with its customer type and validity unit.
+            CashDeskFixture.Exec("GData", "INSERT INTO CustomerType (CompanyCode, Code, Label) VALUES ('1', 'CDQA', 'Adult')");
+            CashDeskFixture.Exec("GData", "INSERT INTO Unit (CompanyCode, Code, Label, RefUnit, NumberOfRefUnit) VALUES ('1', 'CDQU', 'Day', ?, 1)", (int)GData.GDeclaration.ERefUnit.ERUDay);
+            CashDeskFixture.Exec("GData", "UPDATE Ticket SET CustomerType_CompanyCode='1', CustomerType_Code='CDQA', Unit_CompanyCode='1', Unit_Code='CDQU' WHERE Code='CDT'");
+            try
+            {
+                OnShippedPads((shift, manager, pad) =>
+                {
+                    var context = (Torvozo.CashDeskApplication.Context)typeof(Torvozo.CashDeskApplication.CashDeskWindowManager)
+                        .GetField("_currentContext", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(manager);
+                    ChooseProduct(pad, "Day pass");
+                    Click(pad, "2");
+                    Assert.Equal(2, context.ProductOperation.Quantity);
+
+                    manager.ProcessKeyPress(new KeyPressEventArgs(Torvozo.CashDeskApplication.HelperClass.GetCharFromReferenceId("U+239A")));
+
+                    Assert.Equal(1, context.ProductOperation.Quantity);
+                });
+            }
+            finally
+            {
+                CashDeskFixture.Exec("GData", "UPDATE Ticket SET CustomerType_CompanyCode=NULL, CustomerType_Code=NULL, Unit_CompanyCode=NULL, Unit_Code=NULL WHERE Code='CDT'");
+                CashDeskFixture.Exec("GData", "DELETE FROM CustomerType WHERE Code='CDQA'");
+                CashDeskFixture.Exec("GData", "DELETE FROM Unit WHERE Code='CDQU'");
+            }
+        }
+
         // The shipped pad's Cash in/out (ControlCashIn) opens the money window at the machine's cash
         // desk, which a login finds by its lock key (a real login is refused without it): 80.25
         // typed, OK, is put into the shift in cash.
