@@ -342,13 +342,14 @@ namespace Torvozo.CashDeskApplication
         // Convenient method to test OK for strings or not
         internal static bool IsOKForStrings(char c)
         {
-            // Letters, digits, punctuation, white space, symbols and CharDelete are accepted.
-            // CharBackSpace and CharClear pass only if the Char categories accept them.
+            // Letters, digits, punctuation, white space, symbols (CharClear among them),
+            // CharDelete and CharBackSpace are accepted.
             return (Char.IsLetterOrDigit(c)
                     || Char.IsPunctuation(c)
                     || Char.IsWhiteSpace(c)
                     || Char.IsSymbol(c)
-                    || c == CharDelete);
+                    || c == CharDelete
+                    || c == CharBackSpace);
         }
 
         // Convenient method to retrieve now a string from a char and for strings

@@ -25,6 +25,16 @@ namespace CashDesk.Tests
             Assert.Equal(2m, attribute.Value);
         }
 
+        // The keypad's back space key (U+0008, the char that an EmulateKeyPress button of that
+        // reference sends) deletes the last character of a text being typed.
+        [Fact]
+        public void TheBackSpaceKeyDeletesTheLastCharacterOfAText()
+        {
+            char backSpace = Torvozo.CashDeskApplication.HelperClass.GetCharFromReferenceId("U+0008");
+
+            Assert.Equal("Smit", Torvozo.CashDeskApplication.HelperClass.HandleCharForStrings(backSpace, "Smith", true));
+        }
+
         static TorvoZo.Windows.Forms.NumericBox Box(Control control)
         {
             return control as TorvoZo.Windows.Forms.NumericBox ?? control.Controls.Cast<Control>().Select(Box).FirstOrDefault(b => b != null);
