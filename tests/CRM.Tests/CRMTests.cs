@@ -786,6 +786,7 @@ namespace CRM.Tests
         {
             int lastFamilyCode = GGC.LastFamilyCode;
             string typeList = GGC.CConfig.FamilyTypeList.Value, typeCompany = GGC.CConfig.FamilyType_CompanyCode.Value;
+            CRMFixture.Exec("INSERT INTO InfoList (CompanyCode, Code, Label) VALUES ('1', 'ZZT', 'Family types')");
             CRMFixture.Exec("INSERT INTO InfoListItem (InfoList_Code, CompanyCode, Code, Label) VALUES ('ZZT', '1', 'BIG', 'Large family'), ('ZZT', '1', 'ONE', 'Single parent')");
             try
             {
@@ -812,6 +813,7 @@ namespace CRM.Tests
                 GGC.CConfig.FamilyTypeList.Value = typeList;
                 GGC.CConfig.FamilyType_CompanyCode.Value = typeCompany;
                 CRMFixture.Exec("DELETE FROM InfoListItem WHERE InfoList_Code='ZZT' AND CompanyCode='1'");
+                CRMFixture.Exec("DELETE FROM InfoList WHERE Code='ZZT' AND CompanyCode='1'");
                 GGC.LastFamilyCode = lastFamilyCode;
             }
         }

@@ -143,7 +143,6 @@ namespace Configurator.Tests
             LoginView login = Login(Company(), "ADMIN", out _);
             var messages = new GMDB();
             Assert.True(messages.Init("GMessage"));
-            Assert.True(messages.ExecuteQuery("DELETE FROM Message WHERE Catalogue = 'GMGInventoryService' AND Domain = 15 AND Code = 1 AND Language = 'French'"));
             Assert.True(messages.ExecuteQuery("INSERT INTO Message VALUES ('GMGInventoryService', 15, 1, 'French', 'Catégories d''articles')"));
 
             // The installation's language is French, whose name of product categories has an apostrophe.
