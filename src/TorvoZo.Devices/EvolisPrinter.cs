@@ -1059,16 +1059,17 @@ namespace TorvoZo.Devices
         {
             int offset;
 
+            // A 24 bpp pixel lies in memory as blue, green, red.
             switch (color)
             {
                 case KnownColor.Red:
-                    offset = 0;
+                    offset = 2;
                     break;
                 case KnownColor.Green:
                     offset = 1;
                     break;
                 case KnownColor.Blue:
-                    offset = 2;
+                    offset = 0;
                     break;
                 default:
                     throw new ArgumentException("color must be red, green or blue", "color");

@@ -11,6 +11,18 @@ namespace TorvoZo.Devices.Tests
     public class EvolisStandInTests
     {
         [Fact]
+        public void RedLayerOfAColourPictureTakesItsRedDots()
+        {
+            using (System.Drawing.Bitmap picture = new System.Drawing.Bitmap(2, 1))
+            {
+                picture.SetPixel(0, 0, System.Drawing.Color.Red);
+                picture.SetPixel(1, 0, System.Drawing.Color.Blue);
+                // 5 bits per dot: full red is 31, none 0
+                Assert.Equal(new byte[] { 31, 0 }, new EvolisColorDataCompression(picture, System.Drawing.KnownColor.Red, 5).GetData());
+            }
+        }
+
+        [Fact]
         public void CardPrinterInitialisesReadsThroughItsEncoderAndPrintsATestCard()
         {
             string output = Path.GetTempFileName();
