@@ -428,12 +428,12 @@ namespace TorvoZo.Devices
         {
             string text = "Se";
 
-            // Only Retract selects the reject box. Every other position ends with a front eject,
-            // using the default 2500 ms read timeout.
+            // Only Retract selects the reject box. Every other position ends with a front eject.
+            // Either eject may take up to 30 s, as in SequenceEnd and SequenceEndRejectBox.
             if (ejectPosition == TransportPosition.Retract)
                 text = "Seb";
 
-            string response = Command(text);
+            string response = Command(text, 30000);
             CheckPrinterError(response);
         }
 
