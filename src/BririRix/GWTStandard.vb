@@ -86,7 +86,7 @@ Partial Friend Class GWTStandard
 			UseTicketAcc = Limit.UseCriteria(GDeclaration.ERefCriteria.ERCTicketAcc)
 			UseTicketType = Limit.UseCriteria(GDeclaration.ERefCriteria.ERCTicketType)
 			UseCC = Line.UseDBRefInfo()
-			If UseCC Then
+			If [Return] And UseCC Then
 				TableExp.Trace(GGlobal.MMessage.FindMessage(33, 6))
 				frmWorking.DefInstance.DisplayStatus(GGlobal.MMessage.FindMessage(33, 6) & "...")
 				Select Case TableExp.TypeExp

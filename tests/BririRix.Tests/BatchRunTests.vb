@@ -174,6 +174,19 @@ Public Class BatchRunTests
     End Sub
 
     ''' <summary>
+    ''' A table export naming a limit that is not there (a code typed in its limit box): the run
+    ''' fails with the limit's error and exports no row.
+    ''' </summary>
+    <Fact>
+    Public Sub ATableExportWithAMissingLimitFailsAndExportsNothing()
+        Assert.True(Ready)
+        DefineLine("LNOLIM", EExportType.EETContractCustomer, ERefInfoCode.ERI_CC_Code, "", "")
+        Assert.False(DefineBatch("NOLIM", EExportType.EETContractCustomer, "LNOLIM", "NOSUCH").Run())
+        Dim batchFile As String = Path.Combine(Assert.Single(Directory.GetDirectories(Archive, "NOLIM-*")), "Batch.txt")
+        Assert.True(Not File.Exists(batchFile) OrElse File.ReadAllText(batchFile) = "")
+    End Sub
+
+    ''' <summary>
     ''' An export with "Group the table exports" ticked over a contract-customer and a client table
     ''' export, "Balancing group" ticked on the first column of the first line: both's rows go
     ''' through Sort into the one file, sorted on that column.
