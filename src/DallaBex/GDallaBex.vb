@@ -2144,16 +2144,16 @@ GetOut:
         Dim MaxCode As Double
         MaxCode = 0
         'Recherche du max
-        If MaxCode1 > MaxCode2 And MaxCode1 > MaxCode3 And MaxCode1 > MaxCode4 Then
+        If MaxCode1 >= MaxCode2 And MaxCode1 >= MaxCode3 And MaxCode1 >= MaxCode4 Then
             MaxCode = MaxCode1
         End If
-        If MaxCode2 > MaxCode1 And MaxCode2 > MaxCode3 And MaxCode2 > MaxCode4 Then
+        If MaxCode2 >= MaxCode1 And MaxCode2 >= MaxCode3 And MaxCode2 >= MaxCode4 Then
             MaxCode = MaxCode2
         End If
-        If MaxCode3 > MaxCode1 And MaxCode3 > MaxCode2 And MaxCode3 > MaxCode4 Then
+        If MaxCode3 >= MaxCode1 And MaxCode3 >= MaxCode2 And MaxCode3 >= MaxCode4 Then
             MaxCode = MaxCode3
         End If
-        If MaxCode4 > MaxCode1 And MaxCode4 > MaxCode2 And MaxCode4 > MaxCode3 Then
+        If MaxCode4 >= MaxCode1 And MaxCode4 >= MaxCode2 And MaxCode4 >= MaxCode3 Then
             MaxCode = MaxCode4
         End If
         FindMaxCode = MaxCode
