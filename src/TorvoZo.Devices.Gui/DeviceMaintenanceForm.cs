@@ -281,9 +281,9 @@ namespace TorvoZo.Devices.Gui
 		 }
 
 		 this.InitializeComponent();
-		 // Device_ErrorDetected writes to the form without Invoke (the device hands StateChanged
-		 // to the form's thread). This turns off the check that would otherwise throw when it runs
-		 // on a thread other than the UI thread.
+		 // The device's events reach the controls on the form's thread: the device hands StateChanged
+		 // there, and Device_ErrorDetected invokes itself there. This turns off the check that throws
+		 // when a control is used on a thread other than its own.
 		 DeviceMaintenanceForm.CheckForIllegalCrossThreadCalls = false;
 
 		 this.cmbDeviceType.Items.Add(new ListBoxItem((int)DeviceType.Cox70Tx, "Cox70TX"));
@@ -646,6 +646,13 @@ namespace TorvoZo.Devices.Gui
 
 	  private void Device_ErrorDetected(object sender, ErrorDetectedEventArgs args)
 	  {
+		 // The device raises the event on its own threads: the answer is asked on the form's thread.
+		 if (this.InvokeRequired)
+		 {
+			this.Invoke(new EventHandler<ErrorDetectedEventArgs>(this.Device_ErrorDetected), sender, args);
+			return;
+		 }
+
 		 string errorDetails = string.Format(Properties.Resources.ShowDeviceErrorDetails, args.Message, args.Exception.GetType(), args.Exception.Message);
 		 DialogResult dr = MessageBox.Show(this, errorDetails, Properties.Resources.DeviceErrorDlgCaption, MessageBoxButtons.OK, MessageBoxIcon.Hand);
 		 // Hands the user's answer back to the device that raised the event.
