@@ -94,13 +94,19 @@ namespace Torvozo.CRMApplication
 		public void InitializeSpecificContextOfUsing(BasicB2CCustomer b2cCustomer, bool forceReadOnly)
 		{
             // The list is reloaded only when a different customer instance is passed. Passing the
-            // same instance again keeps the current list and selection.
+            // same instance again keeps the current list and selection, and updates the actions
+            // only when the read-only flag changes.
+            bool updateActions = _forceReadOnly != forceReadOnly;
+			_forceReadOnly = forceReadOnly;
             if (!object.ReferenceEquals(_b2cCustomer, b2cCustomer))
             {
                 _b2cCustomer = b2cCustomer;
                 UpdateListViewItems();
             }
-			_forceReadOnly = forceReadOnly;
+            else if (updateActions)
+            {
+                UpdateActions();
+            }
         }
 
 		public void UpdateActions(bool forceDisabledActions)
