@@ -374,6 +374,7 @@ Friend Class GMPriceGroup
     Public Function FindFirstTicket(ByVal PriceGroup As GPriceGroup, ByRef Ticket As GTicket) As Boolean
         Dim MySQL As String
         Dim NbrResult As Integer
+        Dim Values() As Object = Nothing
 
         FindFirstTicket = True
         MySQL = " SELECT Ticket.CompanyCode,Code,MinUnit,MaxUnit,Type,Label,"
@@ -381,6 +382,8 @@ Friend Class GMPriceGroup
         MySQL &= "CustomerType_CompanyCode,CustomerType_Code,Unit_CompanyCode,Unit_Code,SortOrder"
         If PriceGroup.Group_Code.Value = "" Then
             MySQL = MySQL & " FROM Ticket "
+            MySQL = MySQL & " WHERE Ticket.CompanyCode=?"
+            Values = {PriceGroup.CompanyCode.Value}
             MySQL &= GGlobal.GDI.OrderByClause(PriceGroup.CompanyCode, GDeclaration.EDataType.EDTProduct, "Ticket")
         Else
             MySQL = MySQL & " FROM Ticket,GroupTicket "
@@ -392,7 +395,7 @@ Friend Class GMPriceGroup
             MySQL &= " AND GroupTicket.Ticket_CompanyCode=Ticket.CompanyCode"
             MySQL &= GGlobal.GDI.OrderByClause(PriceGroup.CompanyCode, GDeclaration.EDataType.EDTProduct, "Ticket")
         End If
-        FindFirstTicket = GGlobal.MDB.ExecuteQueryWithResult(MySQL, MyResult, NbrResult)
+        FindFirstTicket = GGlobal.MDB.ExecuteQueryWithResult(MySQL, MyResult, NbrResult, Values)
         If (NbrResult = 0) Then
             If Not MyResult Is Nothing Then MyResult.Close()
             FindFirstTicket = False

@@ -278,6 +278,30 @@ Public Class GDataTests
     End Sub
 
     ''' <summary>
+    ''' A price group with no ticket group lists the tickets of its own company only.
+    ''' </summary>
+    <Fact>
+    Public Sub PriceGroupWithoutTicketGroupListsOnlyItsCompanysTickets()
+        Dim Company As New GCompany
+        Company.Code.Value = "8"
+        Company.Name.Value = "Prices"
+        Assert.True(Company.AddNew(False), GD.Error.ToString())
+        AddCalendar("8")
+        Assert.True(NewTicket("TK8", "8").AddNew(False), GD.Error.ToString())
+        Assert.True(NewTicket("TK1").AddNew(False), GD.Error.ToString())
+        Dim PriceGroup As GPriceGroup = NewPriceGroup("PG8", False, "8")
+        Assert.True(PriceGroup.AddNew(False), GD.Error.ToString())
+        Dim Ticket As New GTicket
+        Dim Codes As New List(Of String)
+        Dim Found As Boolean = PriceGroup.FindFirstTicket(Ticket)
+        While Found
+            Codes.Add(Ticket.CompanyCode.Value.Trim() & "/" & Ticket.Code.Value.Trim())
+            Found = PriceGroup.FindNextTicket(Ticket)
+        End While
+        Assert.Equal({"8/TK8"}, Codes)
+    End Sub
+
+    ''' <summary>
     ''' A cashier's profile allows only the services linked to it.
     ''' </summary>
     <Fact>
