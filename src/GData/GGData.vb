@@ -2323,7 +2323,8 @@ Partial Public Class GGData
     ''' <summary>
     ''' Builds and returns, without running it, the SQL that lists the price groups a contract
     ''' customer may use. The SQL depends on the customer's contract type. Query keeps its initial
-    ''' value when the customer is not found exactly once or the contract type has no case here.
+    ''' value when the customer is not found exactly once, the contract type has no case here, or
+    ''' the module of its contract is not installed or has no such contract.
     ''' </summary>
     Public Function MakeReqPriceGroupOfContractCustomer(ByVal CompanyCode As GBasic.GBString, ByVal ContractCustomerCode As GBasic.GBString) As String
 
@@ -2380,8 +2381,9 @@ Partial Public Class GGData
                             GDC = GDI.GDCReservation
                     End Select
                     ' Block, commission, bed-day and reservation contracts are read through their
-                    ' own module, selected just above.
-                    Call GDC.FindContract(CompanyCode, ContractCode, Contract)
+                    ' own module, selected just above; without the module or the contract, Query
+                    ' keeps its initial value.
+                    If GDC Is Nothing OrElse Not GDC.FindContract(CompanyCode, ContractCode, Contract) Then Exit Select
                     If rdo.rdoColumns("contracttype").Value <> GDeclaration.EContractCUType.ECCUTBedDayContract And _
                     rdo.rdoColumns("contracttype").Value <> GDeclaration.EContractCUType.ECCUTReservationContract Then
                         ' For block and commission contracts, the ContractPriceGroup links are

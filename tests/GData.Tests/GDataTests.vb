@@ -302,6 +302,22 @@ Public Class GDataTests
     End Sub
 
     ''' <summary>
+    ''' A customer with a block contract, while the block contract module is not installed, gets
+    ''' no price group query instead of an error.
+    ''' </summary>
+    <Fact>
+    Public Sub PriceGroupQueryOfABlockContractCustomerWithoutItsModuleIsEmpty()
+        Dim Customer As New GContractCustomer
+        Customer.CompanyCode.Value = "1"
+        Customer.Code.Value = "CCB"
+        Customer.Name.Value = "Block"
+        Customer.ContractType = GDeclaration.EContractCUType.ECCUTBlockContract
+        Customer.Contract_Code.Value = "BL1"
+        Assert.True(Customer.AddNew(False), GD.Error.ToString())
+        Assert.Equal("", GD.MakeReqPriceGroupOfContractCustomer(Company01, New GBString("CCB")))
+    End Sub
+
+    ''' <summary>
     ''' A cashier's profile allows only the services linked to it.
     ''' </summary>
     <Fact>
