@@ -48,7 +48,7 @@ Friend Class GMMoreInfo
     ''' <summary>
     ''' Fills List with one line per MoreInfo that uses the InfoList. Each line is the text from
     ''' FindMessage, then " : ", then the MoreInfo code. Any list passed in is replaced, and an
-    ''' empty List means no MoreInfo references the InfoList.
+    ''' empty List means no MoreInfo references the InfoList or the query failed.
     ''' </summary>
     Public Sub ContolLink(ByVal InfoList As GInfoList, ByRef List As GCollectionString)
 
@@ -62,12 +62,15 @@ Friend Class GMMoreInfo
         SQLQuery = SQLQuery & " WHERE InfoListCode" & InfoList.Code.VBtoSQLEgal()
         SQLQuery = SQLQuery & " AND InfoList_CompanyCode" & InfoList.CompanyCode.VBtoSQLEgal()
 
-        Call GGlobal.MDB.ExecuteQueryWithResultNoNbr(SQLQuery, rdoResult)
-
-        While Not rdoResult.EOF
-            List.Add(strMess & " : " & rdoResult.rdoColumns("Code").Value)
-            rdoResult.MoveNext()
-        End While
+        If GGlobal.MDB.ExecuteQueryWithResultNoNbr(SQLQuery, rdoResult) Then
+            While Not rdoResult.EOF
+                List.Add(strMess & " : " & rdoResult.rdoColumns("Code").Value)
+                rdoResult.MoveNext()
+            End While
+        End If
+        If rdoResult IsNot Nothing Then
+            rdoResult.Close()
+        End If
 
     End Sub
 	
