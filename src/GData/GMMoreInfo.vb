@@ -310,6 +310,7 @@ Friend Class GMMoreInfo
                 returnList.Add(moreInfoCodeAndcompany)
                 rdoResult.MoveNext()
             End While
+            rdoResult.Close()
             Return returnList
 
         Else
