@@ -394,8 +394,8 @@ Partial Friend Class GMTicket
         If clauseTwo.Length > 0 Then
             clauseTwo.Append(" OR (" & clauseOne.ToString())
             clauseTwo.Append(" '" & GBasic.GGBasic.FormatId(
-                                       New GBasic.GBString("' & RTRIM(" & tableName & ".CompanyCode) & '"),
-                                       New GBasic.GBString("' & RTRIM(" & tableName & ".Code) & '"),
+                                       New GBasic.GBString("' & RTRIM(" & tableName & ".MyCompanyCode) & '"),
+                                       New GBasic.GBString("' & RTRIM(" & tableName & ".MyCode) & '"),
                                        New GBasic.GBString("' & " & tableName & ".Ticket_Usage")) &
                     " <= " & objectId1.TranslateLikeCriteria(False) & ")")
 
@@ -406,7 +406,7 @@ Partial Friend Class GMTicket
             End If
         End If
 
-        resultObjectSql.Append("SELECT " & tableName & ".Code " & fromClause.ToString & whereClause.ToString & countObjectClause.ToString)
+        resultObjectSql.Append("SELECT " & tableName & ".MyCode " & fromClause.ToString & whereClause.ToString & countObjectClause.ToString)
 
         Dim count1 As Integer = -1
         Dim rds1 As GBasic.GMDBResultSet = Nothing
