@@ -346,7 +346,7 @@ Partial Friend Class GMTicket
                 End If
 
                 Dim field As String = tableName & "." & property1 & ""
-                Dim type As New GBasic.GBString
+                Dim type As GBasic.GBString = Nothing
                 Dim usage As Short
                 Dim value As String
                 Select Case property1
@@ -365,7 +365,7 @@ Partial Friend Class GMTicket
                     Case "ValidityCategoryLabel"
                         type = objectValidityCategoryLabel
                 End Select
-                value = IIf(type IsNot Nothing, type.TranslateLikeCriteria(False), Nothing)
+                value = If(type IsNot Nothing, type.TranslateLikeCriteria(False), Nothing)
                 If value IsNot Nothing AndAlso value.Length = 1 Then
                     value = "'" & value & "'"
                 End If
@@ -374,13 +374,13 @@ Partial Friend Class GMTicket
                 ' using "<" for ascending and ">" for descending. From the second key on, the test
                 ' is wrapped as " OR (prefix AND key<value)", where the prefix holds equality on
                 ' all earlier keys. This gives k1<v1 OR (k1=v1 AND k2<v2) OR ...
-                Dim clauseTmp As String = field + IIf(sortDirections.Item(property1) = GBasic.GDeclaration.ESortDirection.ASC, "<", ">") + IIf(value IsNot Nothing, value, usage)
+                Dim clauseTmp As String = field & IIf(sortDirections.Item(property1) = GBasic.GDeclaration.ESortDirection.ASC, "<", ">") & IIf(value IsNot Nothing, value, usage)
                 If clauseTwo.Length > 0 Then
                     clauseTmp = " OR (" & clauseOne.ToString & clauseTmp & ")"
                 End If
                 clauseTwo.Append(clauseTmp)
 
-                clauseOne.Append(field.ToString() & type.VBtoSQLEgal)
+                clauseOne.Append(field.ToString() & If(type IsNot Nothing, type.VBtoSQLEgal, "=" & usage))
             Next
         End If
 

@@ -318,6 +318,22 @@ Public Class GDataTests
     End Sub
 
     ''' <summary>
+    ''' The ticket pad sorted by usage finds the page of a ticket's usage.
+    ''' </summary>
+    <Fact>
+    Public Sub TicketPadSortedByUsageFindsTheObjectsPage()
+        Dim Ticket As GTicket = NewTicket("TKP")
+        Ticket.MaxUnit = 2
+        Assert.True(Ticket.AddNew(False), GD.Error.ToString())
+        Assert.True(New GProductType With {.CompanyCode = Company01, .Code = New GBString("P"), .Label = New GBString("Ski")}.AddNew(False), GD.Error.ToString())
+        Assert.True(New GCustomerType With {.CompanyCode = Company01, .Code = New GBString("C"), .Label = New GBString("Adult"), .AgeMin = -1, .AgeMax = -1}.AddNew(False), GD.Error.ToString())
+        Assert.True(New GUnit With {.CompanyCode = Company01, .Code = New GBString("U"), .Label = New GBString("Day"), .RefUnit = GDeclaration.ERefUnit.ERUNone}.AddNew(False), GD.Error.ToString())
+        Assert.True(GD.ExtractAllTicket(Company01), GD.Error.ToString())
+        Dim Sort As New Dictionary(Of String, GBasic.GDeclaration.ESortDirection) From {{"Ticket_Usage", GBasic.GDeclaration.ESortDirection.ASC}}
+        Assert.Equal(1, GD.GetTicketsPadPage(Company01, New GBString("CD"), Nothing, Nothing, Nothing, Nothing, Sort, GGBasic.FormatId("1", "TKP", 2), Nothing))
+    End Sub
+
+    ''' <summary>
     ''' A cashier's profile allows only the services linked to it.
     ''' </summary>
     <Fact>
