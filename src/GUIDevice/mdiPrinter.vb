@@ -925,6 +925,7 @@ Friend Class mdiPrinter
 				Case OPT_Disc
 				Case OPT_Keyboard
 				Case OPT_URL
+					If PrinterRef = 0 Then PrinterRef = GBasicGBGlobal_definst.GB.InternalRef()
 			End Select
 			' The sender's index is passed rather than scanning the options.
 			UpdateContext(tmpConnect)

@@ -182,6 +182,35 @@ Public Class GUIDeviceTests
     End Sub
 
     <Fact>
+    Public Sub APrinterSwitchedToURLIsSavedWithAReferenceOfItsOwn()
+        ' A DTA printer that GDevice.ini names by its type and name alone: its window's URL
+        ' option is clicked, a URL typed, OK.
+        Dim ini As String = Path.Combine(F.Root, "LocalIni", "S1", "GDevice.ini")
+        Dim keptIni As Byte() = File.ReadAllBytes(ini)
+        Dim kept As New GDevice.GPrinter
+        kept.Update(GDevice.GPrinter.GetPrinter(1))
+        Dim dta As New GDevice.GPrinter With {.PrinterName = "DTA", .PrinterType = GDevice.GPrinterType.GetKnownPrinterType(GDevice.GDeclaration.EPrinterType.EPTVirtualDTA)}
+        GDevice.GPrinter.GetPrinter(1).Update(dta)
+        Dim box As New mdiPrinter
+        Try
+            box.Printer = GDevice.GPrinter.GetPrinter(1)
+            box.Create = False
+            box.Show()
+            Application.DoEvents()
+            box._optConnect_6.PerformClick()
+            box.txtURL.Text = "http://127.0.0.1:8080/GWSDTA.asmx"
+            box.CmdOk.PerformClick()
+
+            Assert.Contains("Param=URL,", F.Saved())
+            Assert.DoesNotContain("{0}", F.Saved())
+        Finally
+            box.Dispose()
+            GDevice.GPrinter.GetPrinter(1).Update(kept)
+            File.WriteAllBytes(ini, keptIni)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheLoginFindsTheCompanyOfTheCodeItsComboShows()
         ' The only company is chosen (its combo shows "code name"); the administrator's login finds
         ' it and then stops at the lock key, which can't be had here.
