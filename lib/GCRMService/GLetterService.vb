@@ -88,8 +88,8 @@ Public Class GLetterService
     End Function
 
     ''' <summary>
-    ''' Each letter, label or delivery mail to produce needs its template (under the install root or a
-    ''' full path), and the data export its folder; the first one missing is named.
+    ''' Each letter, label, delivery or nonconformity mail to produce needs its template (under the
+    ''' install root or a full path), and the data export its folder; the first one missing is named.
     ''' </summary>
     Public Function ValidateLetterConfiguration(ByVal letterConfiguration As LetterConfigurationView) As LetterConfigurationValidationView Implements ILetterService.ValidateLetterConfiguration
         Dim view As New LetterConfigurationValidationView()
@@ -102,6 +102,8 @@ Public Class GLetterService
             view.Value = LetterConfigurationValidationValueEnum.LabelTemplateIsNotValid
         ElseIf letterConfiguration.ProduceReservationMail AndAlso Not TemplateExists(letterConfiguration.ReservationMailTemplate, path) Then
             view.Value = LetterConfigurationValidationValueEnum.ReservationMailTemplateIsNotValid
+        ElseIf letterConfiguration.ProduceNonConformityMail AndAlso Not TemplateExists(letterConfiguration.NonConformityMailTemplate, path) Then
+            view.Value = LetterConfigurationValidationValueEnum.NonconformityMailTemplateIsNotValid
         ElseIf letterConfiguration.ProduceDataExport AndAlso Not System.IO.Directory.Exists(If(letterConfiguration.FilePathDataExport, "")) Then
             view.Value = LetterConfigurationValidationValueEnum.FilePathDataExportIsNotValid
             view.Message = letterConfiguration.FilePathDataExport

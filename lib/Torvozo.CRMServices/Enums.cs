@@ -296,6 +296,7 @@ namespace Torvozo.CRMServices
         NonconformityLetterTemplateIsNotValid,
         ReservationMailTemplateIsNotValid,
         LabelTemplateIsNotValid,
-        FilePathDataExportIsNotValid
+        FilePathDataExportIsNotValid,
+        NonconformityMailTemplateIsNotValid
     }
 }

@@ -292,6 +292,8 @@ namespace Torvozo.CRMApplication
             return LetterConfigurationValidityEnum.LabelTemplateIsNotValid;
           case LetterConfigurationValidationValueEnum.ReservationMailTemplateIsNotValid:
             return LetterConfigurationValidityEnum.ReservationMailTemplateIsNotValid;
+          case LetterConfigurationValidationValueEnum.NonconformityMailTemplateIsNotValid:
+            return LetterConfigurationValidityEnum.NonconformityMailTemplateIsNotValid;
           case LetterConfigurationValidationValueEnum.FilePathDataExportIsNotValid:
             return LetterConfigurationValidityEnum.FilePathDataExportIsNotValid;
           // Any invalid result without a matching value here is reported as valid to the caller,

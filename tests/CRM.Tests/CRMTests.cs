@@ -475,6 +475,9 @@ namespace CRM.Tests
                 Assert.Contains("NoSuchLabel.rpt", checkedView.Message);
                 configuration.ProduceLabel = false;
                 Assert.Equal(LetterConfigurationValidationValueEnum.Valid, LetterServiceManager.MyInstance.ValidateLetterConfiguration(configuration).Value);
+                configuration.ProduceNonConformityMail = true;
+                configuration.NonConformityMailTemplate = "DesignReport\\NoSuchMail.dot";
+                Assert.Equal(LetterConfigurationValidationValueEnum.NonconformityMailTemplateIsNotValid, LetterServiceManager.MyInstance.ValidateLetterConfiguration(configuration).Value);
             }
             finally
             {
