@@ -181,7 +181,7 @@ Public Class BatchRunTests
     Public Sub ATableExportWithAMissingLimitFailsAndExportsNothing()
         Assert.True(Ready)
         DefineLine("LNOLIM", EExportType.EETContractCustomer, ERefInfoCode.ERI_CC_Code, "", "")
-        Assert.False(DefineBatch("NOLIM", EExportType.EETContractCustomer, "LNOLIM", "NOSUCH").Run())
+        Assert.False(DefineBatch("NOLIM", EExportType.EETContractCustomer, "LNOLIM", "NOSUC").Run())
         Dim batchFile As String = Path.Combine(Assert.Single(Directory.GetDirectories(Archive, "NOLIM-*")), "Batch.txt")
         Assert.True(Not File.Exists(batchFile) OrElse File.ReadAllText(batchFile) = "")
     End Sub

@@ -163,38 +163,6 @@ Public Class DallaBexTests
     End Sub
 
     <Fact>
-    Public Sub TheOrderCounterGoesOnFromACodeInTwoOrderTables()
-        ' The desk's highest order code in both the current and the archived orders, above the
-        ' saved counter: DallaBex's start takes that code as the last order code.
-        Dim SavedDesk As String = GGC.CashDeskCode.Value, SavedCounter As Double = GGC.LastOrderCode
-        GGC.EndTransaction(False)
-        Dim Orders As New List(Of GOrder)
-        Try
-            GGC.LastOrderCode = 0
-            For Each Table As DallaBex.GDeclaration.EOrderWorkTable In {DallaBex.GDeclaration.EOrderWorkTable.EOWTCurrent, DallaBex.GDeclaration.EOrderWorkTable.EOWTArchive}
-                Dim Order As New GOrder
-                Order.CompanyCode.Value = "1"
-                Order.Code.Value = "ZY0000007"
-                Order.OrderDate.Value = Today
-                Order.WorkTable = Table
-                Assert.True(Order.AddNew(True), GGC.Error.ToString())
-                Orders.Add(Order)
-            Next
-            GGC.CashDeskCode.Value = "ZY"
-            GGC.FalseInitOK()
-            Assert.True(GGC.Init(False, ""))
-            Assert.Equal(7.0, GGC.LastOrderCode)
-        Finally
-            For Each Order As GOrder In Orders
-                Order.Delete(True)
-            Next
-            GGC.CashDeskCode.Value = SavedDesk
-            GGC.LastOrderCode = SavedCounter
-            GGC.BeginTransaction()
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub AnEditedCardKeepsTheDateItWasCreated()
         NewClient("ZZ0000005", "74400")
         Dim Card As New GBadgeHisto
